@@ -1,0 +1,92 @@
+Imports System.Drawing.Printing
+Imports System.Xml.Serialization
+Imports Microsoft.Win32
+Imports System.Drawing.Imaging
+Imports Microsoft.Office.Interop
+Imports System.Runtime.InteropServices
+Imports Bpartner.Relax_Support
+Imports System.Math
+Imports Excel = Microsoft.Office.Interop.Excel
+Imports System.Data.SqlClient
+
+Partial Public Class Cls_Print
+
+    ''' <summary>
+    ''' Returns the spare parts of every job card in the group, taking the first row of
+    ''' Dv_Job_Head's JobCard_No as the group number. Dv_Job_Head must hold at least one row.
+    ''' </summary>
+    Private Function Get_JobCard_Spares_Dv() As DataView
+        Sql = "Select Item_Name, Spares_Qty, Spares_Rate, Spares_Amount"
+        Sql += " From Srv_Tran_Job_Card_Spares"
+        Sql += " Inner join Mast_Item on item_code = Spares_item_code"
+        ' Val turns non-numeric text into 0, so the filter then matches group 0.
+        Sql += " Where Spares_JobCard_No  in ( Select JobCard_No From Srv_Tran_Job_Card_Head Where JobCard_Group_No=" & Val(Dv_Job_Head(0).Item("JobCard_No")) & ")"
+
+        Con.Remove_DataTable("JobCard_Sparea_Dv", False)
+        Con.Fill_DataSet(Sql, "JobCard_Sparea_Dv", False)
+
+        ' No filter or sort, so rows keep the order the query returned them.
+        Dim Dv_JobCard_Sparea As New DataView(Con_DataSet.Tables("JobCard_Sparea_Dv"), "", "", DataViewRowState.CurrentRows)
+
+        Return Dv_JobCard_Sparea
+    End Function
+
+    Private Function JobCard_WinPrint_Job_01() As PrintDocument
+        Dim Pdoc As New PrintDocument
+        ' An empty name keeps the system default printer.
+        If JobCard_Print_Ini.Printer_Name <> String.Empty Then
+            Pdoc.PrinterSettings.PrinterName = JobCard_Print_Ini.Printer_Name
+        End If
+
+        ' Read after the printer is chosen, because the printable area depends on that printer.
+        Dim ppaper As RectangleF = Pdoc.DefaultPageSettings.PrintableArea
+        Dim pimage As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(ppaper.Width)), Convert.ToInt32(Math.Floor(ppaper.Height)))
+        Dim pg As Graphics = Graphics.FromImage(pimage)
+
+        Dim printSize As Rectangle = New Rectangle(CInt(ppaper.X), CInt(ppaper.Y), CInt(ppaper.Width), CInt(ppaper.Height))
+        Dim destRect As Rectangle = New Rectangle(CInt(ppaper.X), CInt(ppaper.Y), CInt(ppaper.Width), CInt(ppaper.Height))
+
+        Dim ps As New PageSettings
+
+        ' The bottom margin is not set here and keeps its default.
+        Pdoc.DefaultPageSettings.Margins.Left = JobCard_Print_Ini.Margin_left
+        Pdoc.DefaultPageSettings.Margins.Top = JobCard_Print_Ini.Margin_Top
+        Pdoc.DefaultPageSettings.Margins.Right = JobCard_Print_Ini.Margin_Right
+
+        ' Prints without the progress dialog shown by default.
+        Pdoc.PrintController = New StandardPrintController()
+        ' Coordinates in the PrintPage handler start at the top-left margin, not the paper edge.
+        Pdoc.OriginAtMargins = True
+
+        AddHandler Pdoc.PrintPage, AddressOf Print_PrintPage_JobCard_Winprint_job_01
+        Return Pdoc
+    End Function
+
+
+    Private Function JobCard_AckPrint_Job_01() As PrintDocument
+        Dim Pdoc As New PrintDocument
+        If JobCard_Print_Ini.Printer_Name <> String.Empty Then
+            Pdoc.PrinterSettings.PrinterName = JobCard_Print_Ini.Printer_Name
+        End If
+
+        Dim ppaper As RectangleF = Pdoc.DefaultPageSettings.PrintableArea
+        Dim pimage As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(ppaper.Width)), Convert.ToInt32(Math.Floor(ppaper.Height)))
+        Dim pg As Graphics = Graphics.FromImage(pimage)
+
+        Dim printSize As Rectangle = New Rectangle(CInt(ppaper.X), CInt(ppaper.Y), CInt(ppaper.Width), CInt(ppaper.Height))
+        Dim destRect As Rectangle = New Rectangle(CInt(ppaper.X), CInt(ppaper.Y), CInt(ppaper.Width), CInt(ppaper.Height))
+
+        Dim ps As New PageSettings
+
+        Pdoc.DefaultPageSettings.Margins.Left = JobCard_Print_Ini.Margin_left
+        Pdoc.DefaultPageSettings.Margins.Top = JobCard_Print_Ini.Margin_Top
+        Pdoc.DefaultPageSettings.Margins.Right = JobCard_Print_Ini.Margin_Right
+
+        Pdoc.PrintController = New StandardPrintController()
+        Pdoc.OriginAtMargins = True
+
+        AddHandler Pdoc.PrintPage, AddressOf Print_PrintPage_JobCard_Acknowledgement_Winprint_job_01
+        Return Pdoc
+    End Function
+
+End Class

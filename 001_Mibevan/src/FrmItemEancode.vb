@@ -1,0 +1,331 @@
+Imports Bp_Panel
+Imports ZendeNo
+Imports System.ComponentModel
+Imports Newtonsoft.Json
+
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class FrmItemEancode
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    ''' <summary>
+    ''' WithEvents lets handlers bind through Handles clauses. Assigning a new control to one of
+    ''' these fields moves those handlers to the new instance and detaches them from the old one.
+    ''' Friend makes each field reachable from anywhere in the same assembly.
+    ''' </summary>
+    Friend WithEvents Pan_Bot As Bp_Panel.Bp_Panel
+    Friend WithEvents Dgv_ProdEancode As Bp_Dgv
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Pan_Fill As Bp_Panel.Bp_Panel
+    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents Pan_Lov As System.Windows.Forms.Panel
+    Friend WithEvents Lov_Bp As ZendeNo.Bp_Lov
+    Friend WithEvents Pan_Top As Bp_Panel.Bp_Panel
+    Friend WithEvents TxtItemName As ZendeNo.Bp_TextBox
+    Friend WithEvents TxtItemCode As System.Windows.Forms.TextBox
+    Friend WithEvents LblSearch As System.Windows.Forms.Label
+    Friend WithEvents Lblformhead As CButtonLib.CButton
+    Friend WithEvents DataGridViewTextBoxColumn8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Pan_Eancode As System.Windows.Forms.Panel
+    Friend WithEvents Txt_Eancode As ZendeNo.Bp_TextBox
+    Friend WithEvents LblEancode As System.Windows.Forms.Label
+    Friend WithEvents Pan_Price As System.Windows.Forms.Panel
+    Friend WithEvents Txt_Cost As ZendeNo.Bp_TextBox
+    Friend WithEvents Lbl_Cost As System.Windows.Forms.Label
+    Friend WithEvents Txt_MRP As ZendeNo.Bp_TextBox
+    Friend WithEvents Lbl_Mrp As System.Windows.Forms.Label
+    Friend WithEvents Txt_Selling As ZendeNo.Bp_TextBox
+    Friend WithEvents Lbl_Selling As System.Windows.Forms.Label
+    Friend WithEvents CmdUpdate As System.Windows.Forms.Button
+    Friend WithEvents DataGridViewTextBoxColumn9 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TxtSellingType As System.Windows.Forms.TextBox
+    Friend WithEvents DataGridViewTextBoxColumn10 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CmdDelete As System.Windows.Forms.Button
+    Friend WithEvents DataGridViewTextBoxColumn11 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CmdSelect As System.Windows.Forms.Button
+    Friend WithEvents DataGridViewTextBoxColumn12 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn13 As System.Windows.Forms.DataGridViewTextBoxColumn
+
+    ''' <summary>
+    ''' Until they are assigned, the numeric fields below hold 0, and the String, DataView and
+    ''' object fields hold Nothing. Code that reads them first has to allow for that.
+    ''' </summary>
+    Private Prop_Item_Vs As Item_Vs_SubMast
+    Private Prop_Product_Code As Int64
+    Private Prop_Batch_Code As Int64
+    Private Prop_Selling As Double
+    Private Prop_Net_Price As Double
+    Private Prop_Mrp As Double
+    Private Prop_Shiping_Code As String
+    Private Prop_Varaint_Dv As DataView
+    Private Prop_Dist_code As Int64
+    Private Prop_Audt_NAme As String
+    Private Prop_Audit_Type As String
+    Private Prop_Transaction As ClsTransaction.Transaction
+
+
+    Private Purc_Tran As Cls_Tran_Purchase
+    Private Cfg_WholeSale As Integer
+
+    Private Batch_Tran As Cls_Tran_Batch
+    ''' <summary>
+    ''' Long and Int64 are the same type, so these codes can pass to and from Prop_Product_Code or
+    ''' Prop_Batch_Code without conversion.
+    ''' </summary>
+    Private Batch_Dtl_Code As Long
+    Private BatchSum_Code As Long
+
+    ''' <summary>
+    ''' Dim at class level declares a Private field. Without WithEvents these controls cannot use
+    ''' Handles clauses, so any event on them has to be wired with AddHandler.
+    ''' </summary>
+    Dim Lbl_Varaint As Label
+    Dim Txt_Varaint As Bp_TextBox
+    Dim Lbl_Brand As Label
+
+    Dim Txt_Brand As Bp_TextBox
+
+    Dim Lbl_Style As Label
+    Dim Txt_Style As Bp_TextBox
+
+    Dim Lbl_Colour As Label
+    Dim Txt_Colour As Bp_TextBox
+
+    Dim Lbl_Size As Label
+    Dim Txt_Size As Bp_TextBox
+
+    Dim Lbl_Design As Label
+    Dim Txt_Design As Bp_TextBox
+
+    Dim Lbl_Stock As Label
+    Dim Txt_Stock As Bp_TextBox
+
+    Dim Lbl_ChqDate As Label
+    Dim Dtp_ChqDate As DateTimePicker
+
+    Dim Lbl_ChqAmt_Limit As Label
+    Dim Txt_ChqAmt_Limit As Bp_TextBox
+
+    Dim Lbl_Agent_Name As Label
+    Dim Txt_Agent_Name As Bp_TextBox
+
+    Dim Lbl_Agent_Comm_Perc As Label
+    Dim Txt_Agent_Comm_Perc As Bp_TextBox
+
+    Dim Lbl_Agent_Remarks As Label
+
+    Dim Lbl_Uom As Label
+
+    Dim Cmb_Uom As System.Windows.Forms.ComboBox
+
+    Dim Lbl_Ws1 As Label
+    Dim Lbl_Ws2 As Label
+    Dim Lbl_Ws3 As Label
+
+    Dim Txt_Ws1 As Bp_TextBox
+    Dim Txt_Ws2 As Bp_TextBox
+    Dim Txt_Ws3 As Bp_TextBox
+
+
+    Dim Lbl_Ship_Code As Label
+
+    Dim Lbl_Ship_Name As Label
+    Dim Txt_Ship_Name As Bp_TextBox
+
+    Dim Lbl_Ship_Adr1 As Label
+    Dim Txt_Ship_Adr1 As Bp_TextBox
+
+
+    Dim Lbl_Ship_Adr2 As Label
+    Dim Txt_Ship_Adr2 As Bp_TextBox
+
+    Dim Lbl_Ship_Adr3 As Label
+    Dim Txt_Ship_Adr3 As Bp_TextBox
+
+
+    Dim Lbl_Ship_Place As Label
+    Dim Txt_Ship_Place As Bp_TextBox
+
+    Dim Lbl_Ship_City As Label
+    Dim Txt_Ship_City As Bp_TextBox
+
+    Dim Lbl_Ship_Pin As Label
+    Dim Txt_Ship_Pin As Bp_TextBox
+
+    Dim Lbl_Ship_LandMark As Label
+    Dim Txt_Ship_LandMark As Bp_TextBox
+
+    Dim Lbl_Ship_Mobile As Label
+    Dim Txt_Ship_Mobile As Bp_TextBox
+
+    Dim Lbl_Ship_Status As Label
+    Dim Lbl_Ship_Area As Label
+    Dim Cmb_Ship_Area As System.Windows.Forms.ComboBox
+
+    Dim Lbl_Imei As Label
+    Dim Lbl_Battery As Label
+    Dim Lbl_Charger As Label
+    Dim Lbl_Serial As Label
+    Dim Lbl_Status As Label
+
+    Dim Txt_Imei As Bp_TextBox
+    Dim Txt_Battery As Bp_TextBox
+    Dim Txt_Charger As Bp_TextBox
+    Dim Txt_Serial As Bp_TextBox
+    Dim lbl_Status_Dynamic As Label
+
+    Dim Chk_ChqExc_Month As CheckBox
+    Dim LblChq_month As Label
+
+    Private Dv_SubMast As DataView
+    ''' <summary>
+    ''' This field is declared As Object, so member calls made through it are late-bound and
+    ''' resolved only at run time.
+    ''' </summary>
+    Private Obj_Bfr_Lov As Object
+
+    Private Dgv_Comp As Bp_Dgv
+    Private Dgv_AudDtl As Bp_Dgv
+
+#Region "Flex Structure"
+    ''' <summary>
+    ''' Every field in this region is Private through Dim.
+    ''' </summary>
+    Dim FlexHis_Sno As String
+    Dim FlexHis_Tran_Date As String
+    Dim FlexHis_Tran_RefNo As String
+    Dim FlexHis_Tran_Type As String
+    Dim FlexHis_Qty As String
+    Dim FlexHis_Bal As String
+    Dim FlexHis_MRP As String
+    Dim FlexHis_Selling As String
+    Dim FlexHis_Cost As String
+    Dim FlexHis_Party As String
+    Dim FlexHis_Inv_Dt As String
+    Dim FlexHis_Inv_No As String
+    ''' <summary>
+    ''' FlexHis_Cols and FlexShip_Cols are String, while the later _Cols fields are Integer. Keep
+    ''' this in mind wherever they are compared or used in arithmetic.
+    ''' </summary>
+    Dim FlexHis_Cols As String
+
+    ''' <Shipping>
+    ''' </Shipping>
+    Dim FlexShip_Sno As String
+    Dim FlexShip_Code As String
+    Dim FlexShip_Contact As String
+    Dim FlexShip_Address As String
+    Dim FlexShip_Address_raw As String
+    Dim FlexShip_Mobile As String
+    Dim FlexShip_Status As String
+    Dim FlexShip_Cols As String
+
+    ''' <Item Company>
+    ''' </Item Company>
+    Dim FlexItemComp_Sno As String
+    Dim FlexItemComp_Name As String
+    Dim FlexItemLoca_Name As String
+    Dim FlexItem_Batch_Selling As String
+    Dim FlexItem_Batch_Mrp As String
+    Dim FlexItem_Stock As String
+    Dim FlexItem_cols As Integer
+
+    ''' <Serial>
+    ''' </Serial>
+    Dim FlexSer_Sno As String
+    Dim FlexSer_SerNo As String
+    Dim FlexSer_ItemCode As String
+    Dim FlexSer_IMEI_No As String
+    Dim FlexSer_Batery_No As String
+    Dim FlexSer_Charger_No As String
+    Dim FlexSer_Serial_No As String
+    Dim FlexSer_TranType As String
+    Dim FlexSer_Party As String
+    Dim FlexSer_TranDate As String
+    Dim FlexSer_Age As String
+    Dim FlexSer_NetCost As String
+    Dim FlexSer_Selling As String
+    Dim FlexSer_Mrp As String
+    Dim FlexSer_Cols As Integer
+
+    ''' <Weight>
+    ''' </Weight>
+
+    Dim FlexWg_Sno As String
+    Dim FlexWg_BatchDtl_Code As String
+    Dim FlexWg_Weight As String
+    Dim FlexWg_Cost As String
+    Dim FlexWg_Selling As String
+    Dim FlexWg_Mrp As String
+    Dim FlexWg_Cols As Integer
+
+    Dim FlexDmg_Slno As String
+
+    Dim FlexDmg_No As String
+    Dim FlexDmg_Date As String
+    Dim FlexDmg_ItemId As String
+    Dim FlexDmg_ItemName As String
+    Dim FlexDmg_ItemQty As String
+    Dim FlexDmg_ItemMrp As String
+    Dim FlexDmg_ItemNet As String
+
+    Dim FlexDmg_Cols As Integer
+
+    ''' <Audit detail>
+    ''' </Audit detail>
+
+    Dim FlexAud_Slno As String
+    Dim FlexAud_Aud_No As String
+    Dim FlexAud_Date As String
+    Dim FlexAud_Time As String
+    Dim FlexAud_User As String
+    Dim FlexAud_Counter As String
+    Dim FlexAud_Cols As Integer
+
+    ''' <Audit Control detail>
+    ''' </Audit Control detail>
+    Dim FlexAud_Ctrl_Sno As String
+    Dim FlexAud_Ctrl_Name As String
+    Dim FlexAud_Ctrl_old As String
+    Dim FlexAud_Ctrl_New As String
+    Dim FlexAud_Ctrl_Audno As String
+    Dim FlexAud_ctrl_Cols As Integer
+
+    ''' <Uom detail>
+    ''' </Uom detail>
+
+    Dim FlexUOm_Slno As String
+    Dim FlexUom_UomCode As String
+    Dim FlexUom_UomName As String
+    Dim FlexUom_UomSelling As String
+    Dim FlexUom_UomMrp As String
+    Dim FlexUom_UomWs1 As String
+    Dim FlexUom_UomWs2 As String
+    Dim FlexUom_UomWs3 As String
+    Dim FlexUom_BatchCode As String
+    Dim FlexUom_Cost As String
+    Dim FlexUom_UomCols As Integer
+#End Region
+
+End Class

@@ -1,0 +1,262 @@
+Imports System.Data.SqlClient
+Imports Bp_Panel
+Imports ZendeNo
+
+Partial Public Class FrmRep_Sales
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Pan_Rep As Bp_Panel.Bp_Panel
+    Dim Panel_Filter As Bp_Panel.Bp_Panel
+    Dim TxtMatrixFilter As Label
+    ''' <summary>
+    ''' An empty value means there is no server table to drop when the screen closes.
+    ''' </summary>
+    Private TmpSqlTable As String
+    ''' <summary>
+    ''' This holds the accumulated drill-down filter. Every open report's Tag holds the piece it
+    ''' added, so the filter can be removed again when that report closes.
+    ''' </summary>
+    Private Drill_Down_Report_Query As String
+    Private Drill_Down_Report_NameDiplay As String
+    Dim MyRep As ZendeNo.Bp_Report
+    Dim Prop_Tran_Type As Report_Sales
+
+
+    Private Sub ExitScreen()
+        ' Only the first Bp_Report found in Pan_Rep.Controls is closed, and Exit Sub ends the
+        ' method afterwards, so each Escape closes at most one report. The screen itself closes
+        ' only when no report is left.
+        For Each MyReport As Control In Pan_Rep.Controls
+
+            If TypeOf (MyReport) Is Bp_Report Then
+                If Prop_Tran_Type = Report_Sales.Matrix_Sales Then
+                    ' The Tag holds this report's query fragment and, optionally, its display
+                    ' fragment, joined by rowSplitter. Removing both takes this level's filter out
+                    ' of the text built up for drill-down.
+                    Dim Values() As String = Split(MyReport.Tag, rowSplitter)
+
+                    Drill_Down_Report_Query = Replace(Drill_Down_Report_Query, Values(0), "")
+                    ' Values.Length can be 1 when the Tag has no display part. In that case only
+                    ' the query text changes.
+                    If Values.Length > 1 Then
+                        Drill_Down_Report_NameDiplay = Replace(Drill_Down_Report_NameDiplay, Values(1), "")
+                    End If
+
+                    ' Each filter goes on its own line, with its value indented and quotes
+                    ' removed. For example, Brand='A' and Size='M' becomes "Brand", "    A",
+                    ' "Size", "    M". The label is hidden when no filter is left.
+                    TxtMatrixFilter.Text = Replace(Replace(Replace(Drill_Down_Report_NameDiplay, " and ", vbLf), "=", vbLf & "    "), "'", "")
+                    If TxtMatrixFilter.Text = "" Then
+                        TxtMatrixFilter.Visible = False
+                    Else
+                        TxtMatrixFilter.Visible = True
+                    End If
+                End If
+
+                ' The loop exits right after this disposal, so the Controls collection is not
+                ' enumerated again after it changes. The search below starts a fresh loop over the
+                ' remaining controls.
+                MyReport.Visible = False
+                MyReport.Dispose()
+
+                ' If another report remains, it becomes MyRep and its grid takes focus. The filter
+                ' panel stays hidden while any report is open.
+                For Each MyContrl As Control In Pan_Rep.Controls
+                    If TypeOf (MyContrl) Is Bp_Report Then
+                        MyRep = MyContrl
+                        CType(MyContrl, Bp_Report).Dgv_Body.Focus()
+                        Exit Sub
+                    End If
+                Next
+
+                ' This runs only after the last report is gone. It brings back the filter panel
+                ' but leaves the screen open, so a second Escape is needed to leave.
+                Panel_Filter.Visible = True
+
+                Exit Sub
+            End If
+
+        Next
+
+        ' The existence check lets the drop run even if the table is already gone. An empty name
+        ' means no server table was created.
+        If TmpSqlTable <> String.Empty Then
+            Sql = "if exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo." & TmpSqlTable & "') and [Type] = 'U') Drop table " & TmpSqlTable
+            Con.Execute(Sql)
+        End If
+
+        ' Only the cached tables of the current report type are released. The names must match the
+        ' ones used when those tables were loaded.
+        If Prop_Tran_Type = Report_Sales.Bill_Wise Then
+            Con.Remove_DataTable("Sales_MonSum_Report", False)
+            Con.Remove_DataTable("Sales_DailySum_Report", False)
+            Con.Remove_DataTable("Sales_CtrUserSum_Report", False)
+            Con.Remove_DataTable("Sales_Dtl_Report", False)
+            Con.Remove_DataTable("Sales_ChequeDtl_Report", False)
+            Con.Remove_DataTable("Sales_CreditDtl_Report", False)
+            Con.Remove_DataTable("Sales_CreditCardDtl_Report", False)
+            Con.Remove_DataTable("Sales_CouponDtl_Report", False)
+            Con.Remove_DataTable("Sales_DueDtl_Report", False)
+            Con.Remove_DataTable("Sales_CrditNoteDtl_Report", False)
+            Con.Remove_DataTable("Sales_TimeMonSum_Report", False)
+            Con.Remove_DataTable("Sales_TimeDailySum_Report", False)
+            Con.Remove_DataTable("Sales_Profit_MonSum_Report", False)
+            Con.Remove_DataTable("Sales_Profit_DailySum_Report", False)
+            Con.Remove_DataTable("Sales_Profit_Dtl_Report", False)
+            Con.Remove_DataTable("Sales_SalesManSum_Report", False)
+            Con.Remove_DataTable("Sales_SalesManMonSum_Report", False)
+            Con.Remove_DataTable("Sales_SalesManDailySum_Report", False)
+            Con.Remove_DataTable("Sales_SalesManDtl_Report", False)
+            Con.Remove_DataTable("Sales_CustNew_Report", False)
+            Con.Remove_DataTable("Sales_CustMis_Report", False)
+            Con.Remove_DataTable("Sales_CustSum_Report", False)
+            Con.Remove_DataTable("Sales_CustBillWise_Report", False)
+            Con.Remove_DataTable("Sales_CustLoyRedem_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Item_Wise Then
+
+            Con.Remove_DataTable("Sales_ProdSum_Report", False)
+            Con.Remove_DataTable("Sales_FloorSum_Report", False)
+            Con.Remove_DataTable("Sales_MfrSum_Report", False)
+            Con.Remove_DataTable("Sales_BrandSum_Report", False)
+            Con.Remove_DataTable("Sales_MajorSum_Report", False)
+            Con.Remove_DataTable("Sales_MinorSum_Report", False)
+            Con.Remove_DataTable("Sales_InterSum_Report", False)
+
+            Con.Remove_DataTable("Sales_MfrGrpSum_Report", False)
+            Con.Remove_DataTable("Sales_BrandGrpSum_Report", False)
+            Con.Remove_DataTable("Sales_MajorGrpSum_Report", False)
+            Con.Remove_DataTable("Sales_MinorGrpSum_Report", False)
+            Con.Remove_DataTable("Sales_InterGrpSum_Report", False)
+
+            Con.Remove_DataTable("Sales_SalesManItemMonSum_Report", False)
+            Con.Remove_DataTable("Sales_SalesManItemDailySum_Report", False)
+            Con.Remove_DataTable("Sales_SalesManItemSum_Report", False)
+
+            Con.Remove_DataTable("Sales_DistSum_Report", False)
+            Con.Remove_DataTable("Sales_DistProdSum_Report", False)
+
+
+            Con.Remove_DataTable("Sales_DistInvSum_Report", False)
+            Con.Remove_DataTable("Sales_DistInvProdSum_Report", False)
+
+            Con.Remove_DataTable("Sales_ProdDtl_Report", False)
+            Con.Remove_DataTable("Sales_TaxSum_Report", False)
+            Con.Remove_DataTable("Sales_TaxDtl_Report", False)
+
+            Con.Remove_DataTable("Sales_ProfitProdSum_Report", False)
+            Con.Remove_DataTable("Sales_ProfitProdDtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Matrix_Sales Then
+
+            Con.Remove_DataTable("Sales_Mat_ProdSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_FloorSum_Report", False)
+
+            Con.Remove_DataTable("Sales_Mat_MfrSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_BrandSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_MajorSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_MinorSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_InterSum_Report", False)
+
+            Con.Remove_DataTable("Sales_Mat_VarBrandSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_VarStyleSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_VarSizeSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_VarColourSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_VarGenderSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_VarMaterialSum_Report", False)
+            Con.Remove_DataTable("Sales_Mat_VarDesignSum_Report", False)
+
+            Con.Remove_DataTable("Sales_Mat_SalManSum_Report", False)
+
+            Con.Remove_DataTable("Sales_Mat_DistSum_Report", False)
+
+
+            Con.Remove_DataTable("Sales_Mat_ProdDtl_Report", False)
+        ElseIf Prop_Tran_Type = Report_Sales.SRet_Bill_Wise Then
+            Con.Remove_DataTable("SalesRet_MonSum_Report", False)
+            Con.Remove_DataTable("SalesRet_DailySum_Report", False)
+            Con.Remove_DataTable("SalesRet_Dtl_Report", False)
+            Con.Remove_DataTable("SalesRet_CreditDtl_Report", False)
+            Con.Remove_DataTable("SalesRet_CreditNoteDtl_Report", False)
+            Con.Remove_DataTable("SalesRet_Creditnote_Status", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.SRet_Item_Wise Then
+            Con.Remove_DataTable("SalesRet_ProdSum_Report", False)
+            Con.Remove_DataTable("SalesRet_ProdDtl_Report", False)
+            Con.Remove_DataTable("SalesRet_TaxSum_Report", False)
+            Con.Remove_DataTable("SalesRet_TaxDtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Estimate_BillWise Then
+            Con.Remove_DataTable("SalesEst_MonSum_Report", False)
+            Con.Remove_DataTable("SalesEst_DailySum_Report", False)
+            Con.Remove_DataTable("SalesEst_Dtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Estimate_Itemwise Then
+            Con.Remove_DataTable("SalesEst_ProdSum_Report", False)
+            Con.Remove_DataTable("SalesEst_ProdDtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Dn_BillWise Then
+            Con.Remove_DataTable("SalesDn_MonSum_Report", False)
+            Con.Remove_DataTable("SalesDn_DailySum_Report", False)
+            Con.Remove_DataTable("SalesDn_Dtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Dn_ItemWise Then
+            Con.Remove_DataTable("SalesEst_ProdSum_Report", False)
+            Con.Remove_DataTable("SalesEst_ProdDtl_Report", False)
+        ElseIf Prop_Tran_Type = Report_Sales.Audit Then
+            Con.Remove_DataTable("Aud_Sales_Summary", False)
+            Con.Remove_DataTable("Aud_Sales_Detail", False)
+            Con.Remove_DataTable("Aud_SalRn_Summary", False)
+            Con.Remove_DataTable("Aud_SalRn_Detail", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.SO_Bill_Wise Then
+            Con.Remove_DataTable("SalesSo_MonSum_Report", False)
+            Con.Remove_DataTable("SalesSo_DailySum_Report", False)
+            Con.Remove_DataTable("SalesSo_Dtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.So_Item_Wise Then
+            Con.Remove_DataTable("SalesSo_ProdSum_Report", False)
+            Con.Remove_DataTable("SalesSo_ProdDtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.ScrapRet_Billwise Then
+            Con.Remove_DataTable("ScrapRet_MonSum_Report", False)
+            Con.Remove_DataTable("ScrapRet_DailySum_Report", False)
+            Con.Remove_DataTable("ScrapRet_Dtl_Report", False)
+            Con.Remove_DataTable("ScrapRet_CreditDtl_Report", False)
+            Con.Remove_DataTable("ScrapRet_CreditNoteDtl_Report", False)
+            Con.Remove_DataTable("ScrapRet_CreditNotestatus_Report", False)
+        ElseIf Prop_Tran_Type = Report_Sales.ScrapRet_ItemWise Then
+            Con.Remove_DataTable("ScrapRet_ProdSum_Report", False)
+            Con.Remove_DataTable("SCrapRet_ProdDtl_Report", False)
+            Con.Remove_DataTable("ScrapRet_TaxSum_Report", False)
+            Con.Remove_DataTable("ScrapRet_TaxDtl_Report", False)
+
+        ElseIf Prop_Tran_Type = Report_Sales.Session_Report Then
+            Con.Remove_DataTable("Sess_DailySum_Report", False)
+            Con.Remove_DataTable("Sess_MonSum_Report", False)
+        End If
+        ' This clears the status hint set on load, so it does not outlive the screen.
+        Show_Message_Status("")
+
+        Me.Close()
+        Me.Dispose()
+
+    End Sub
+
+    Private Sub FrmRep_Sales_KeyDown(sender As Object, e As KeyEventArgs)
+        ' Handled and SuppressKeyPress stop Escape from being processed further after this
+        ' handler. Each press goes back one level.
+        If e.KeyCode = Keys.Escape Then e.Handled = True : e.SuppressKeyPress = True : ExitScreen() : Exit Sub
+    End Sub
+
+    Private Sub FrmRep_Sales_Load(sender As Object, e As EventArgs)
+        SetThemes(Me)
+
+        DesignForm()
+        Designform_Filter()
+
+        ' This hint is cleared again in ExitScreen.
+        Show_Message_Status("Press Ctrl to toggle filter in reports")
+    End Sub
+
+End Class

@@ -1,0 +1,3 @@
+Partial Module Mod_SoftRead_PrepColumnStruct
+
+End Module

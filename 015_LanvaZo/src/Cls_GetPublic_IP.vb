@@ -1,0 +1,26 @@
+Imports System.IO
+Imports System.Net
+
+Public Class Cls_GetPublic_IP
+    Private strURL As String = "http://checkip.dyndns.org"
+    ''' <summary>
+    ''' Takes the text after the last ":" and up to the next "&lt;", e.g. "Address:
+    ''' a.b.c.d&lt;/body&gt;" gives "a.b.c.d". Any failure returns an empty string.
+    ''' </summary>
+    Public Function Get_Public_Ip() As String
+        Try
+            Dim wRemote As WebRequest
+            Dim sr As StreamReader
+            Dim sData As String
+            Dim strArr As String()
+            wRemote = WebRequest.Create(strURL)
+            Dim wResp As WebResponse = wRemote.GetResponse()
+            sr = New System.IO.StreamReader(wResp.GetResponseStream())
+            sData = sr.ReadToEnd()
+            strArr = sData.Split(":")
+            Return strArr(strArr.Count - 1).Trim.Split("<")(0).ToString
+        Catch ex As Exception
+            Return String.Empty
+        End Try
+    End Function
+End Class
