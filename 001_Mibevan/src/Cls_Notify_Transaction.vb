@@ -63,7 +63,7 @@ Public Class Cls_Notify_Transaction
     ''' Returns an empty string on success and the exception message on failure, so callers must
     ''' check the result rather than catch an exception.
     ''' </summary>
-    Public Function Insert_Notification(ByVal Con_Tran As ZendeNo.ClsConnection) As String
+    Public Function Insert_Notification(ByVal Con_Tran As Object) As String
 
         Dim Ch_Error As String = String.Empty
         Try

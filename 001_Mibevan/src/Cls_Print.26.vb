@@ -1,4 +1,3 @@
-Imports System.IO.FileAccess
 Imports System.Data.OleDb
 Imports System.Drawing.Printing
 

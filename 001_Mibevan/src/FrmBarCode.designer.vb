@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmBarCode
     Inherits System.Windows.Forms.Form
 
@@ -617,4 +618,56 @@ Partial Class FrmBarCode
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents Pan_Top As Bp_Panel.Bp_Panel
+    Friend WithEvents Cmb_BarDesign As System.Windows.Forms.ComboBox
+    Friend WithEvents Cmb_BarSource As System.Windows.Forms.ComboBox
+    Friend WithEvents Lbl_BarDesign As System.Windows.Forms.Label
+    Friend WithEvents Lbl_BarSource As System.Windows.Forms.Label
+    Friend WithEvents TxtTotQty As System.Windows.Forms.Label
+    Friend WithEvents LblTotQty As System.Windows.Forms.Label
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Lblformhead As CButtonLib.CButton
+    Friend WithEvents Pan_Lov As Bp_Panel.Bp_Panel
+    Friend WithEvents Pan_Fill As Bp_Panel.Bp_Panel
+    Friend WithEvents Cmb_BarDistributor As System.Windows.Forms.ComboBox
+    Friend WithEvents Lbl_BarDistributor As System.Windows.Forms.Label
+    Friend WithEvents Bp_Item As Bp_dataGridView
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn20 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn19 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn18 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn17 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn16 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn15 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn14 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn13 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn12 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn11 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn10 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn9 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn8 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn7 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn6 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Lov_Transaction As ZendeNo.Bp_Lov
+    Friend WithEvents Lov_Batch As ZendeNo.Bp_Lov
+    Friend WithEvents Lov_Item As ZendeNo.Bp_Lov
 End Class

@@ -743,4 +743,45 @@ Partial Public Class FrmBarCode
         Return True
     End Function
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Transaction_Type As ClsTransaction.Transaction
+    Public Property FromMaster As Boolean
+    Public Property Tran_Number As Long
+#End Region
+#Region "Label job"
+    ''' <summary>
+    ''' The label job: stickers per row and lead-zero width from the chosen design, the mapping
+    ''' file, the values of one sticker (BarcdPrint_*) and of each sticker in a row (ArrBarcdPrint_*).
+    ''' </summary>
+    Private BarcodestickernoperRow, BarcodeLeadZeroWidth, GLBLength, BarcodeSingleno As Integer
+    Private BarcodeCfg, StickerFileName As String
+    Private BarcodeSinglePrint, ifNonBarcodePrinter, LeaveBlankcolumns, DontPrintBlankLabel As Boolean
+    Private Cfg_Ten_Digit_Word As String = ""
+    Private Cfg_Remove_Decimal_in_Selling, Cfg_Print_Date_in_Alpha As Integer
+    Private BarcdPrint_Alias, BarcdPrint_Barcode, BarcdPrint_BatchNo, BarcdPrint_BoxNo, BarcdPrint_Brand, BarcdPrint_ComName As String
+    Private BarcdPrint_CustOffer, BarcdPrint_DistCode, BarcdPrint_DivName, BarcdPrint_Eancode, BarcdPrint_ExpDate, BarcdPrint_HumanReadable As String
+    Private BarcdPrint_Inter, BarcdPrint_InvNo, BarcdPrint_ItemCode, BarcdPrint_ItemWeight, BarcdPrint_LngProdName, BarcdPrint_LocName As String
+    Private BarcdPrint_Location, BarcdPrint_Major, BarcdPrint_Mfr, BarcdPrint_Minor, BarcdPrint_Mrp, BarcdPrint_NetCost As String
+    Private BarcdPrint_Packed, BarcdPrint_PackedMMYY, BarcdPrint_PerGram, BarcdPrint_Print_Date, BarcdPrint_ProdName, BarcdPrint_Qty As String
+    Private BarcdPrint_RackNo, BarcdPrint_RefSno, BarcdPrint_SalDiscPerc, BarcdPrint_Saved, BarcdPrint_SellingPrice, BarcdPrint_SellingPrice_Tag As String
+    Private BarcdPrint_ShelfNo, BarcdPrint_SuppShortName, BarcdPrint_UnitAmount, BarcdPrint_Var_Brand, BarcdPrint_Var_Colour, BarcdPrint_Var_Design As String
+    Private BarcdPrint_Var_Gender, BarcdPrint_Var_Material, BarcdPrint_Var_Size, BarcdPrint_Var_Style, BarcdPrint_Weight, BarcdPrint_WholeSale1 As String
+    Private BarcdPrint_WholeSale2, BarcdPrint_WholeSale3 As String
+    Private ArrBarcdPrint_Alias, ArrBarcdPrint_Barcode, ArrBarcdPrint_BatchNo, ArrBarcdPrint_BoxNo, ArrBarcdPrint_Brand As String()
+    Private ArrBarcdPrint_ComName, ArrBarcdPrint_CustOffer, ArrBarcdPrint_DistCode, ArrBarcdPrint_DivName, ArrBarcdPrint_Eancode As String()
+    Private ArrBarcdPrint_ExpDate, ArrBarcdPrint_HumanReadable, ArrBarcdPrint_Inter, ArrBarcdPrint_InvNo, ArrBarcdPrint_ItemCode As String()
+    Private ArrBarcdPrint_ItemWeight, ArrBarcdPrint_LngProdName, ArrBarcdPrint_LocName, ArrBarcdPrint_Location, ArrBarcdPrint_Major As String()
+    Private ArrBarcdPrint_Mfr, ArrBarcdPrint_Minor, ArrBarcdPrint_Mrp, ArrBarcdPrint_NetCost, ArrBarcdPrint_Packed As String()
+    Private ArrBarcdPrint_PackedMMYY, ArrBarcdPrint_PerGram, ArrBarcdPrint_Print_Date, ArrBarcdPrint_ProdName, ArrBarcdPrint_RackNo As String()
+    Private ArrBarcdPrint_RefSno, ArrBarcdPrint_SalDiscPerc, ArrBarcdPrint_Saved, ArrBarcdPrint_SellingPrice, ArrBarcdPrint_SellingPrice_Tag As String()
+    Private ArrBarcdPrint_ShelfNo, ArrBarcdPrint_ShortName, ArrBarcdPrint_SuppShortName, ArrBarcdPrint_UnitAmount, ArrBarcdPrint_Var_Brand As String()
+    Private ArrBarcdPrint_Var_Colour, ArrBarcdPrint_Var_Design, ArrBarcdPrint_Var_Gender, ArrBarcdPrint_Var_Material, ArrBarcdPrint_Var_Size As String()
+    Private ArrBarcdPrint_Var_Style, ArrBarcdPrint_Weight, ArrBarcdPrint_WholeSale1, ArrBarcdPrint_WholeSale2, ArrBarcdPrint_WholeSale3 As String()
+    Private BarCode_PrintCls As New Cls_Print
+    Private pd As New System.Drawing.Printing.PrintDocument
+    Private MyRawPrint As New RawPrint.RawPrinterHelper
+#End Region
 End Class

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmCustomer
     Inherits System.Windows.Forms.Form
 
@@ -1619,4 +1620,64 @@ Partial Class FrmCustomer
         Me.ResumeLayout(False)
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents Ts_Tab_General As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LblTitle_General As CButtonLib.CButton
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents MastToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents LblTitle_Address As CButtonLib.CButton
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents LblTitle_Personal As CButtonLib.CButton
+    Friend WithEvents Ts_Tab_Search As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LblTitle_Setting As CButtonLib.CButton
+    Friend WithEvents Lblformhead As CButtonLib.CButton
+    Friend WithEvents Panel_General As System.Windows.Forms.Panel
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Panel_Tab_Lov As System.Windows.Forms.Panel
+    Friend WithEvents Cust_Lov As ZendeNo.Bp_Lov
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents Panel_Tab_General As System.Windows.Forms.Panel
+    Friend WithEvents Panel_Setting As System.Windows.Forms.Panel
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Panel_Personal As System.Windows.Forms.Panel
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Panel_Address As System.Windows.Forms.Panel
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents LblDiscount As System.Windows.Forms.Label
 End Class

@@ -108,4 +108,10 @@ Partial Public Class FrmCustomer
         End Try
     End Sub
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property FromMaster As Boolean
+#End Region
 End Class

@@ -10,8 +10,6 @@ Partial Public Class FrmDistItem
 #Region "Sto Veichle Register FlexiGrid Declaration"
 #End Region
 
-    Public Property Item_code() As Integer
-    Public Property Item_Name() As String
     'Dist Offer Items Start
     Private Sub Fill_Dist_Item_Offer_Details()
         Dim Dist_Item_Offer_View As New DataView

@@ -266,7 +266,7 @@ Partial Public Class FrmDistItem
         End Set
     End Property
 
-    Private Sub FrmDistItem_Load(sender As Object, e As EventArgs)
+    Private Sub FrmDistItem_Load(sender As Object, e As EventArgs) Handles Me.Load
         Call Designform()
         Call SetThemes(Me, True, False)
         Call Design_Function_Key(Me, GrpFuncKey, ScreenCode, False)
@@ -274,7 +274,7 @@ Partial Public Class FrmDistItem
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Dist_Acc_Dtl Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Item_Stock_Ledger Then GrpFuncKey.Visible = False
     End Sub
 
-    Private Sub FrmDistItem_Shown(sender As Object, e As EventArgs)
+    Private Sub FrmDistItem_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         ' Every mode except item statistics uses the grid.
         If Prop_Tran_Type <> ClsTransaction.Transaction.Nt_Item_Statistics Then Call Design_Dgv()
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Dist_Item_Offer Then Call Fill_Dist_Item_Offer_Details()
@@ -293,7 +293,7 @@ Partial Public Class FrmDistItem
         End If
     End Sub
 
-    Private Sub FrmDistItem_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub FrmDistItem_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Try
             If e.KeyCode = Keys.Escape Then
                 ' In statistics mode Escape goes straight to the exit prompt without checking any
@@ -404,7 +404,7 @@ Partial Public Class FrmDistItem
         End Try
     End Sub
 
-    Private Sub FrmDistItem_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub FrmDistItem_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         Try
             If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Dist_Acc_Dtl Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Item_Stock_Ledger Then
             Else

@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports Bp_Panel.Bp_Panel
+Imports Bp_Panel
 Imports ZendeNo.Bp_TextBox
 Imports CButtonLib
 Imports Newtonsoft.Json

@@ -28,11 +28,6 @@ Partial Public Class FrmDistItem
 #Region " " 'Declaration for Kitchen Note
 #End Region
 
-#Region " " ' Item code and name properties
-
-    Public Property Item_code() As Integer
-    Public Property Item_Name() As String
-#End Region
 
     ''' <summary>
     ''' Shows one row per schedule record of the item in Txt_ItemCode. Through the left join, an

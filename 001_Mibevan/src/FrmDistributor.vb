@@ -178,4 +178,17 @@ Partial Public Class FrmDistributor
     Private Const FlexDistMst_Value = 2
     Private Const FlexDistMst_Count = 3
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property FromMaster As Boolean
+        Get
+            Return Prop_FromMaster
+        End Get
+        Set(ByVal value As Boolean)
+            Prop_FromMaster = value
+        End Set
+    End Property
+#End Region
 End Class

@@ -48,11 +48,6 @@ Partial Public Class FrmHomeDelivery
     Dim Tmp_Email_Dv As New DataView
     Dim MRP_Apply_by As Integer = 0
     Dim Chq_Tran As New Cls_Out_Distributor
-    ''' <summary>
-    ''' A field with no As clause is typed Object, because field types are never inferred. The 0
-    ''' here is a boxed Integer, and arithmetic on it is late-bound.
-    ''' </summary>
-    Dim Stock_Audit_Count = 0
     Dim Allow_Clear_Unadit_Product As Boolean = False
     Dim ActionType As String = ""
     Dim Chq_Action As Integer = 0

@@ -56,4 +56,17 @@ Partial Public Class FrmHomeDelivery
 
 
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Transaction_Type As ClsTransaction.Transaction
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As ClsTransaction.Transaction)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+#End Region
 End Class

@@ -12,7 +12,6 @@ Imports System.Math
 Partial Public Class FrmItem
     Inherits System.Windows.Forms.Form
 
-    Private Property cmbItemoutlet As System.Windows.Forms.ComboBox
 
 
 #Region "Combo Boxes"

@@ -202,4 +202,25 @@ Partial Public Class FrmItem
     ''' the assembly cannot reach it, and no Handles clause can bind to it.
     ''' </summary>
     Private Lblitemoutlet As Label
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property FromMaster As Boolean
+        Get
+            Return Prop_FromMaster
+        End Get
+        Set(ByVal value As Boolean)
+            Prop_FromMaster = value
+        End Set
+    End Property
+    Public Property Distcode As Integer
+        Get
+            Return Prop_DistCode
+        End Get
+        Set(ByVal value As Integer)
+            Prop_DistCode = value
+        End Set
+    End Property
+#End Region
 End Class

@@ -181,7 +181,7 @@ Partial Public Class FrmItemEancode
         End If
     End Sub
 
-    Private Sub FrmItemCategory_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub FrmItemCategory_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Try
 
             ' Escape closes only the lookup list when it is open. The screen itself closes only
@@ -210,7 +210,7 @@ Partial Public Class FrmItemEancode
         End Try
     End Sub
 
-    Private Sub FrmItemCategory_Load(sender As Object, e As EventArgs)
+    Private Sub FrmItemCategory_Load(sender As Object, e As EventArgs) Handles Me.Load
         Call SetThemes(Me, True, False)
         Call DesignForm()
     End Sub

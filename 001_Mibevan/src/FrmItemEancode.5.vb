@@ -10,7 +10,7 @@ Partial Public Class FrmItemEancode
     Private Sub Show_Agent()
         Dim Tmp_Dv As New DataView
         Dim Tmp_Dv_2 As New DataView
-        Dim Agent_Lov As New Cask_Lov.Cls_Lov
+        Dim Agent_Lov As New Cls_Lov
 
         Dim Search_Col As String = "Agent_Name"
         Dim Agent_Code As Int64 = 0

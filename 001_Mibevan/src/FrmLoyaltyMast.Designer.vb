@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmLoyaltyMast
     Inherits System.Windows.Forms.Form
 
@@ -344,4 +345,18 @@ Partial Class FrmLoyaltyMast
     Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
     Friend WithEvents Pan_Lov As System.Windows.Forms.Panel
     Friend WithEvents Lov_Loyalty As ZendeNo.Bp_Lov
+    Private components As System.ComponentModel.IContainer
+#Region "Controls the screen builds"
+    ''' <summary>
+    ''' Controls that Designform lays out and fills.
+    ''' </summary>
+    Private WithEvents Lbl_Id As New Label
+    Private WithEvents Lbl_Name As New Label
+    Private WithEvents Lbl_Redeem_Eligible As New Label
+    Private WithEvents Lbl_Redeem_MinBal As New Label
+    Private WithEvents Lbl_Redeem_Notify As New Label
+    Private WithEvents Lbl_Status As New Label
+    Private WithEvents Lbl_Type As New Label
+    Private WithEvents Pan_Redeem As New Panel
+#End Region
 End Class

@@ -18,7 +18,7 @@ Partial Public Class FrmLoyaltyMast
     End Sub
 #End Region
 #Region "Key Press"
-    Private Sub FrmLoyaltyMast_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmLoyaltyMast_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             If e.KeyCode = Keys.Escape Then
                 If Lov_Loyalty.Visible = True Then
@@ -87,7 +87,7 @@ Partial Public Class FrmLoyaltyMast
 #End Region
 #Region "Key Release"
 
-    Private Sub FrmItem_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmItem_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Try
             ' Releasing any modifier returns the panel to the unmodified layer.
             If e.KeyCode = Keys.ShiftKey Or e.KeyCode = Keys.ControlKey Or e.KeyCode = Keys.Menu Or e.Alt Or e.Control Or e.Shift Then
@@ -155,7 +155,7 @@ Partial Public Class FrmLoyaltyMast
     End Sub
 #End Region
 
-    Private Sub FrmLoyaltyMast_Load(sender As Object, e As EventArgs)
+    Private Sub FrmLoyaltyMast_Load(sender As Object, e As EventArgs) Handles Me.Load
         SetThemes(Me, True)
         DesignForm()
     End Sub

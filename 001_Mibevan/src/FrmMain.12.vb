@@ -399,8 +399,6 @@ Partial Public Class FrmMain
     End Sub
 
     Private Delegate Sub MyDelegate()
-    Public Delegate Sub DownloadCompleteSafe(ByVal cancelled As Boolean, ByVal FileName As String)
-    Public Delegate Sub ChangeTextsSafe(ByVal length As Long, ByVal position As Integer, ByVal percent As Integer, ByVal speed As Double)
 
     ''' <summary>
     ''' Rebuilds the shared Con connection. Steps run in this order: build the server data source,

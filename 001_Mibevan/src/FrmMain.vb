@@ -158,7 +158,7 @@ Partial Public Class FrmMain
         If PanelDown.Visible = False Then PanelDown.Visible = True
         Mnu_DownPBar.Value = percent
     End Sub
-    Private Sub BackgroundWorker1_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs)
+    Private Sub BackgroundWorker1_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
         Dim filename As String = Mnu_Updates.Tag & ""
         Dim SplitIndex As Integer = filename.Split("/").ToArray().Count - 1
         Dim webClient As System.Net.HttpWebRequest

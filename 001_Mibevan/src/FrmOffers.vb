@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FrmOffers
     Inherits System.Windows.Forms.Form
 
@@ -295,7 +296,7 @@ Partial Public Class FrmOffers
 #End Region
 
 #Region " FORM LOAD "
-    Private Sub FrmOffers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmOffers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Designform()
         ' The transparent backgrounds below come after SetThemes, so they are the last values
         ' applied.
@@ -326,7 +327,7 @@ Partial Public Class FrmOffers
 #End Region
 
 #Region " KEY UP AND DOWN EVENTS "
-    Private Sub FrmArea_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmArea_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             If e.KeyCode = Keys.Escape Then
                 ' Suppressing Escape keeps it from reaching the focused control before the screen
@@ -431,7 +432,7 @@ Partial Public Class FrmOffers
             MsgBox(ex.Message)
         End Try
     End Function
-    Private Sub FrmArea_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmArea_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Try
             ' Keys.Menu is the Alt key. Releasing any modifier returns the bar to the base set
             ' (0), even if other modifiers are still held.
@@ -447,4 +448,59 @@ Partial Public Class FrmOffers
 
 #End Region
 
+#Region "Controls the screen builds"
+    ''' <summary>
+    ''' Controls that Designform lays out and fills.
+    ''' </summary>
+    Private WithEvents Chk_Confirm As New CheckBox
+    Private WithEvents Chk_Happy_Days As New CheckBox
+    Private WithEvents Chk_Multiples As New CheckBox
+    Private WithEvents Chk_Period As New CheckBox
+    Private WithEvents Chk_Status As New CheckBox
+    Private WithEvents Chk_Token As New CheckBox
+    Private WithEvents Chk_is_NewCust As New CheckBox
+    Private WithEvents Clb_Happy_Days As New CheckedListBox
+    Private WithEvents Cmb_Offer_Buy As New ComboBox
+    Private WithEvents Cmb_Offer_Extra As New ComboBox
+    Private WithEvents Cmb_Offer_Get As New ComboBox
+    Private WithEvents Cmb_Offer_On As New ComboBox
+    Private WithEvents Cmb_Offer_Type As New ComboBox
+    Private WithEvents Cmb_Operator As New ComboBox
+    Private WithEvents Dtp_From_Date As New DateTimePicker
+    Private WithEvents Dtp_To_Date As New DateTimePicker
+    Private WithEvents Lbl_Bill As New CButtonLib.CButton
+    Private WithEvents Lbl_Bill_Get_Lbl As New Label
+    Private WithEvents Lbl_Bill_Lbl As New Label
+    Private WithEvents Lbl_Bill_Notify_Lbl As New Label
+    Private WithEvents Lbl_Buy As New CButtonLib.CButton
+    Private WithEvents Lbl_Buy_Lbl As New Label
+    Private WithEvents Lbl_Cust_Type As New Label
+    Private WithEvents Lbl_From_Date As New Label
+    Private WithEvents Lbl_Get As New CButtonLib.CButton
+    Private WithEvents Lbl_Get_Lbl As New Label
+    Private WithEvents Lbl_Happy_Days As New Label
+    Private WithEvents Lbl_Happy_Hours As New Label
+    Private WithEvents Lbl_Is_confirm As New Label
+    Private WithEvents Lbl_List As New CButtonLib.CButton
+    Private WithEvents Lbl_Mutliples As New Label
+    Private WithEvents Lbl_Offer_Name As New Label
+    Private WithEvents Lbl_Period As New Label
+    Private WithEvents Lbl_Status As New Label
+    Private WithEvents Lbl_To_Date As New Label
+    Private WithEvents Lbl_Token As New Label
+    Private WithEvents Lbl_is_NewCust As New Label
+    Private WithEvents Pan_Bot As New Bp_Panel.Bp_Panel
+    Private WithEvents Pan_Fill As New Bp_Panel.Bp_Panel
+    Private WithEvents Pan_Top As New Bp_Panel.Bp_Panel
+    Private WithEvents Txt_Buy_From_Qty As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Buy_Prod_Code As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Buy_Prod_Name As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Buy_To_Qty As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Get_Extra_Qty As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Get_Prod_Code As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Get_Prod_Name As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Get_Qty As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_Offer_Code As New TextBox
+    Private WithEvents Txt_Offer_Name As New ZendeNo.Bp_TextBox
+#End Region
 End Class

@@ -48,7 +48,7 @@ Partial Public Class FrmOpening
         Con.Remove_DataTable("Opening_HoldTran_Lov", False)
     End Sub
 
-    Private Sub FrmOpening_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub FrmOpening_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Dim Functionkey As Integer = 0
 
         Try
@@ -144,7 +144,7 @@ Partial Public Class FrmOpening
         End Try
     End Sub
 
-    Private Sub FrmItem_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub FrmItem_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         Try
             ' Releasing any modifier resets the panel to the plain (0) set. Clearing functkeypost
             ' lets the next modifier press redraw it.
@@ -163,7 +163,7 @@ Partial Public Class FrmOpening
     ''' The grid stays read-only with hidden headers while the lookup and grid are set up. DoEvents
     ''' lets the form paint first.
     ''' </summary>
-    Private Sub FrmOpening_Shown(sender As Object, e As EventArgs)
+    Private Sub FrmOpening_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Bp_Item.ReadOnly = True
         Bp_Item.ColumnHeadersVisible = False
         Application.DoEvents()
@@ -253,7 +253,7 @@ Partial Public Class FrmOpening
         End Try
     End Sub
 
-    Private Sub FrmOpening_Load(sender As Object, e As EventArgs)
+    Private Sub FrmOpening_Load(sender As Object, e As EventArgs) Handles Me.Load
         SetThemes(Me, True)
         ' Recipe item detail has no voucher code lookup.
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Recipe_Item_Dtl Then

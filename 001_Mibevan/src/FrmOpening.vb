@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports Excel = Microsoft.Office.Interop.Excel
 Imports Bpartner.Cls_Movement_Management
-Imports Recipe = Bpartner.Cls_Recipe_Management
+Imports Recipe = Mibevan.Cls_Recipe_Management
 Imports Unit_Conversion_Mang = Bpartner.Cls_Unit_Conversion_Management
 Imports Bpartner.Cls_CustomerType
 
@@ -166,7 +166,7 @@ Partial Public Class FrmOpening
     Dim LblPlanDate As Label
     Dim DtpplanDate As DateTimePicker
     ''' <summary>
-    ''' Recipe is the import alias for Bpartner.Cls_Recipe_Management at the top of this file, so
+    ''' Recipe is the import alias for Mibevan.Cls_Recipe_Management at the top of this file, so
     ''' changing that alias changes the type of this field. It is Nothing until assigned.
     ''' </summary>
     Dim Recipe_Tran As Recipe

@@ -439,4 +439,30 @@ Partial Public Class FrmOutAdjust
 #End Region
 
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Transaction_Type As ClsTransaction.Transaction
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As ClsTransaction.Transaction)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+    Public Property Transaction_Voucher_Tran_No As Long
+    Public Property Transaction_Voucher_Book_Type As Long
+    Public Property Transaction_Voucher_No As Long
+#End Region
+#Region "Declarations"
+    ''' <summary>
+    ''' The screen's book type, date and company / location, as the other transaction screens hold them.
+    ''' </summary>
+    Dim Prop_BookTypeCode As Integer = 1
+    Dim Prop_SystemDate As Date = GetSqlDate()
+    Dim Prop_Multiple_Company_Code As Integer = Multiple_Company_Code
+    Dim Prop_Multiple_Location_Code As Integer = Multiple_Location_Code
+    Dim Prop_FromPOS As Boolean
+#End Region
 End Class

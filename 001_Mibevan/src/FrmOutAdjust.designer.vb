@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmOutAdjust
     Inherits System.Windows.Forms.Form
 
@@ -1061,4 +1062,32 @@ Partial Class FrmOutAdjust
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents DataGridViewTextBoxColumn9 As System.Windows.Forms.DataGridViewTextBoxColumn
+#Region "Controls the screen builds"
+    ''' <summary>
+    ''' Controls that Designform lays out and fills.
+    ''' </summary>
+    Private WithEvents Chk_GstClaim As New CheckBox
+    Private WithEvents Dgv_Bank As New Bp_Dgv
+    Private WithEvents Dtp_Invdate As New DateTimePicker
+    Private WithEvents Lbl_BillStatus_CustName As New Label
+    Private WithEvents Lbl_BillStatus_Details As New Label
+    Private WithEvents Lbl_BillStatus_Status As New Label
+    Private WithEvents Lbl_BillStatus_SubStatus As New Label
+    Private WithEvents Lbl_Cgst As New Label
+    Private WithEvents Lbl_GstPerc As New Label
+    Private WithEvents Lbl_Gstclaim As New Label
+    Private WithEvents Lbl_Gstnum As New Label
+    Private WithEvents Lbl_Igst As New Label
+    Private WithEvents Lbl_Invdate As New Label
+    Private WithEvents Lbl_Invno As New Label
+    Private WithEvents Lbl_sgst As New Label
+    Private WithEvents Txt_GstNum As New TextBox
+    Private WithEvents Txt_GstPerc As New TextBox
+    Private WithEvents Txt_Igst As New TextBox
+    Private WithEvents Txt_Invno As New TextBox
+    Private WithEvents Txt_Sgst As New TextBox
+    Private WithEvents Txt_cgst As New TextBox
+#End Region
 End Class

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmOutPending
     Inherits System.Windows.Forms.Form
 
@@ -371,4 +372,13 @@ Partial Class FrmOutPending
     Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
     Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
     Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Private components As System.ComponentModel.IContainer
+#Region "Controls the screen builds"
+    ''' <summary>
+    ''' Controls that Designform lays out and fills.
+    ''' </summary>
+    Private WithEvents Lbl_DistType As New Label
+    Private WithEvents Lbl_DueType As New Label
+    Private WithEvents Pan_Lov As New Panel
+#End Region
 End Class

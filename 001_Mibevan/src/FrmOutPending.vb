@@ -101,7 +101,7 @@ Partial Public Class FrmOutPending
         Dv_OutDtl.Dispose()
     End Sub
 
-    Private Sub FrmOutAdjust_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmOutAdjust_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Try
 
@@ -196,7 +196,7 @@ Partial Public Class FrmOutPending
         End Try
     End Sub
 
-    Private Sub FrmOutAdjust_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmOutAdjust_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Try
             ' Releasing any modifier returns the bar to the unmodified key set and clears the
             ' indicator.
@@ -215,7 +215,7 @@ Partial Public Class FrmOutPending
 
 #Region "Form Load"
 
-    Private Sub FrmOutAdjust_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmOutAdjust_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         SetThemes(Me, True, False)
         ' Loyalty management needs no voucher code, so the lookup is skipped for it.

@@ -129,4 +129,17 @@ Partial Public Class FrmOutletSync
 #End Region
 
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Outlet_Sync_Action As OutletSync_Action
+        Get
+            Return Prop_OutletSync_Action
+        End Get
+        Set(ByVal value As OutletSync_Action)
+            Prop_OutletSync_Action = value
+        End Set
+    End Property
+#End Region
 End Class

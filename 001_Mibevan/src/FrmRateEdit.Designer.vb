@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmRateEdit
     Inherits System.Windows.Forms.Form
 
@@ -1067,4 +1068,71 @@ Partial Class FrmRateEdit
         Me.PerformLayout()
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents Lblformhead As CButtonLib.CButton
+    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents Panel_General As System.Windows.Forms.Panel
+    Friend WithEvents TxtItemType As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents TxtWsPrice3 As ZendeNo.Bp_TextBox
+    Friend WithEvents LblWsPrice3 As System.Windows.Forms.Label
+    Friend WithEvents TxtWsPrice2 As ZendeNo.Bp_TextBox
+    Friend WithEvents LblWsPrice2 As System.Windows.Forms.Label
+    Friend WithEvents TxtWsPrice1 As ZendeNo.Bp_TextBox
+    Friend WithEvents LblWsPrice1 As System.Windows.Forms.Label
+    Friend WithEvents TxtStock As ZendeNo.Bp_TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents TxtBatchCode As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents TxtNewMrp As ZendeNo.Bp_TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TxtNewSelling As ZendeNo.Bp_TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents TxtMrp As ZendeNo.Bp_TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents TxtSelling As ZendeNo.Bp_TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TxtItemName As ZendeNo.Bp_TextBox
+    Friend WithEvents LblName As System.Windows.Forms.Label
+    Friend WithEvents TxtItemId As ZendeNo.Bp_TextBox
+    Friend WithEvents TxtItemCode As System.Windows.Forms.TextBox
+    Friend WithEvents LblUdId As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents LblTitle_General As CButtonLib.CButton
+    Friend WithEvents Pan_Lov As System.Windows.Forms.Panel
+    Friend WithEvents Lov_Batch As ZendeNo.Bp_Lov
+    Friend WithEvents Lov_Item As ZendeNo.Bp_Lov
+    Friend WithEvents TxtPkdDt As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents TxtExpDt As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents TxtBatchNo As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Cmd_SinglePrice As System.Windows.Forms.Button
+    Friend WithEvents Dgv_Single As Bp_Dgv
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TxtNetCost As ZendeNo.Bp_TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property FromMaster As Boolean
+#End Region
 End Class

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FrmReorder
     Inherits System.Windows.Forms.Form
 
@@ -269,7 +270,7 @@ Partial Public Class FrmReorder
         End Set
     End Property
 
-    Private Sub FrmReorder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmReorder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Check_Temp_Save(Hold_TableName_Head, Hold_TableName_Dtl, Prop_Tran_Type)
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Reorder Then
             Cfg_Show_Floor = Val(Get_Config_Value(51, 6))
@@ -300,11 +301,11 @@ Partial Public Class FrmReorder
         End If
         Design_Function_Key(Me, GrpFuncKey, ScreenCode, False)
     End Sub
-    Private Sub FrmReorder_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmReorder_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Design_Dgv()
     End Sub
 
-    Private Sub FrmReorder_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmReorder_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             ' Escape closes only the first visible list in this order per press; the exit prompt
             ' comes only when no list is open.
@@ -386,7 +387,7 @@ Partial Public Class FrmReorder
             ShowErrorMsg(Me.Name, "FrmReorder_KeyDown", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
-    Private Sub FrmReorder_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmReorder_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Try
 
             ' Releasing any one modifier drops the bar back to the unmodified set, even if another
@@ -417,4 +418,44 @@ Partial Public Class FrmReorder
         Me.Close()
         MyBase.Dispose()
     End Sub
+    Private components As System.ComponentModel.IContainer
+#Region "Declarations"
+    ''' <summary>
+    ''' Set through Is_Outlet (menu 8019, the outlet reorder level).
+    ''' </summary>
+    Dim Prop_Is_Outlet As Boolean
+#End Region
+#Region "Controls the screen builds"
+    ''' <summary>
+    ''' Controls that Designform lays out and fills.
+    ''' </summary>
+    Private WithEvents Btn_Load As New Button
+    Private WithEvents But_apply As New Button
+    Private WithEvents But_cancel As New Button
+    Private WithEvents Chk_RemoveFilter As New CheckBox
+    Private WithEvents Dgv_Branch As New Bp_Dgv
+    Private WithEvents Dgv_Sales As New Bp_Dgv
+    Private WithEvents Lbl_Days As New Label
+    Private WithEvents Lbl_Dept As New Label
+    Private WithEvents Lbl_Dist As New Label
+    Private WithEvents Lbl_Expiry As New Label
+    Private WithEvents Lbl_Grpfilter As New Label
+    Private WithEvents Lbl_Max As New Label
+    Private WithEvents Lbl_Max_Week1 As New Label
+    Private WithEvents Lbl_Max_Week2 As New Label
+    Private WithEvents Lbl_Max_Week3 As New Label
+    Private WithEvents Lbl_Max_Week4 As New Label
+    Private WithEvents Lbl_Min As New Label
+    Private WithEvents Lbl_Min_Week1 As New Label
+    Private WithEvents Lbl_Min_Week2 As New Label
+    Private WithEvents Lbl_Min_Week3 As New Label
+    Private WithEvents Lbl_Min_Week4 As New Label
+    Private WithEvents Lbl_Outlet As New Label
+    Private WithEvents Lbl_Prod_Name As New Label
+    Private WithEvents Lbl_SugQty As New Label
+    Private WithEvents Lbl_search As New Label
+    Private WithEvents Lblfloor As New Label
+    Private WithEvents Pan_Branch As New Bp_Panel.Bp_Panel
+    Private WithEvents Pan_Prod_Staus As New Bp_Panel.Bp_Panel
+#End Region
 End Class

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmRep_Ledger
     Inherits System.Windows.Forms.Form
 
@@ -663,4 +664,50 @@ Partial Class FrmRep_Ledger
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents Lblformhead As CButtonLib.CButton
+    Friend WithEvents TxtLedgerCode As System.Windows.Forms.TextBox
+    Friend WithEvents Pan_Fill As Bp_Panel.Bp_Panel
+    Friend WithEvents Bp_OutSum As Bp_Dgv
+    Friend WithEvents DataGridViewTextBoxColumn5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn4 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Pan_Top As Bp_Panel.Bp_Panel
+    Friend WithEvents BtnRefresh As System.Windows.Forms.Button
+    Friend WithEvents TxtGroupCode As System.Windows.Forms.TextBox
+    Friend WithEvents TxtGroupName As ZendeNo.Bp_TextBox
+    Friend WithEvents LblGroup As System.Windows.Forms.Label
+    Friend WithEvents DtpEndDt As System.Windows.Forms.DateTimePicker
+    Friend WithEvents DtpStartDt As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Lbl_Period As System.Windows.Forms.Label
+    Friend WithEvents TxtLedgerName As ZendeNo.Bp_TextBox
+    Friend WithEvents LblLedger As System.Windows.Forms.Label
+    Friend WithEvents TxtDebitAmt As System.Windows.Forms.Label
+    Friend WithEvents TxtCreditAmt As System.Windows.Forms.Label
+    Friend WithEvents Pan_Bot As Bp_Panel.Bp_Panel
+    Friend WithEvents LblRemarks As System.Windows.Forms.Label
+    Friend WithEvents TxtRemarks As System.Windows.Forms.Label
+    Friend WithEvents LblTotal As System.Windows.Forms.Label
+    Friend WithEvents LblCloseAmt As System.Windows.Forms.Label
+    Friend WithEvents LblOpenAmt As System.Windows.Forms.Label
+    Friend WithEvents TxtCloseAmt As System.Windows.Forms.Label
+    Friend WithEvents TxtOpenAmt As System.Windows.Forms.Label
+    Friend WithEvents Pan_Lov As System.Windows.Forms.Panel
+    Friend WithEvents Lov_Cust As ZendeNo.Bp_Lov
 End Class

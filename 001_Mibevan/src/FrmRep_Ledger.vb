@@ -786,4 +786,39 @@ Skip:
         End Try
     End Sub
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    ''' <summary>
+    ''' The account reports FrmMain opens this form for (Transaction_Type).
+    ''' </summary>
+    Public Enum Bp_Leder_Report
+        LedRep_Ledger
+        LedRep_DayBook
+        LedRep_Group_Summary
+        LedRep_Monthly_Summary
+        LedRep_Daily_Summary
+        LedRep_BRS
+        LedRep_Trial_Balance
+        LedRep_Profit_N_Loss
+        LedRep_Balance_Sheet
+    End Enum
+    Dim Prop_Tran_Type As Bp_Leder_Report
+    Public Property Transaction_Type As Bp_Leder_Report
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As Bp_Leder_Report)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+#End Region
+#Region "Declarations"
+    ''' <summary>
+    ''' The screen's book type, date and company / location, as the other transaction screens hold them.
+    ''' </summary>
+    Dim Prop_BookTypeCode As Integer = 1
+    Dim Prop_Multiple_Company_Code As Integer = Multiple_Company_Code
+#End Region
 End Class

@@ -515,4 +515,18 @@ Partial Public Class FrmRep_Payment
         End Try
     End Sub
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Dim Prop_Tran_Type As Report_Payment
+    Public Property Report_Type As Report_Payment
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As Report_Payment)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+#End Region
 End Class

@@ -230,4 +230,17 @@ Partial Public Class FrmRep_Purchase
     End Sub
 
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Report_Type As Report_Purchase
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As Report_Purchase)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+#End Region
 End Class

@@ -243,13 +243,13 @@ Partial Public Class FrmRep_Sales
 
     End Sub
 
-    Private Sub FrmRep_Sales_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub FrmRep_Sales_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' Handled and SuppressKeyPress stop Escape from being processed further after this
         ' handler. Each press goes back one level.
         If e.KeyCode = Keys.Escape Then e.Handled = True : e.SuppressKeyPress = True : ExitScreen() : Exit Sub
     End Sub
 
-    Private Sub FrmRep_Sales_Load(sender As Object, e As EventArgs)
+    Private Sub FrmRep_Sales_Load(sender As Object, e As EventArgs) Handles Me.Load
         SetThemes(Me)
 
         DesignForm()
@@ -259,4 +259,37 @@ Partial Public Class FrmRep_Sales
         Show_Message_Status("Press Ctrl to toggle filter in reports")
     End Sub
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Report_Type As Report_Sales
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As Report_Sales)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+#End Region
+    ''' <summary>
+    ''' The sales reports FrmMain opens this form for (Report_Type).
+    ''' </summary>
+    Public Enum Report_Sales
+        Item_Wise
+        Bill_Wise
+        SRet_Bill_Wise
+        SRet_Item_Wise
+        Estimate_BillWise
+        Estimate_Itemwise
+        Dn_BillWise
+        Dn_ItemWise
+        SO_Bill_Wise
+        So_Item_Wise
+        Matrix_Sales
+        Audit
+        ScrapRet_Billwise
+        ScrapRet_ItemWise
+        Session_Report
+    End Enum
 End Class

@@ -380,4 +380,43 @@ Partial Public Class FrmRep_Stock
         End Try
     End Sub
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    ''' <summary>
+    ''' The stock reports FrmMain opens this form for (Report_Type).
+    ''' </summary>
+    Public Enum Report_Stock
+        Opening
+        Wastage
+        Stock_Update
+        Split_Stock
+        Location_Transfer
+        Price_Confirm
+        SellingPrice_Update
+    End Enum
+    Dim Prop_Tran_Type As Report_Stock
+    Public Property Report_Type As Report_Stock
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As Report_Stock)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+#End Region
+#Region "Drill down"
+    ''' <summary>
+    ''' A report row's Drill_Down (joined to each Bp_Report built here): the next report runs on the
+    ''' row's query and book type, which then go back to empty and book 1 for the tree's reports.
+    ''' </summary>
+    Private Sub Drill_Down_Report(ByVal Drill_Down_Query As String, ByVal Report_Type As String, ByVal Repor_Book_Type As Integer)
+        Drill_Down_Report_Query = Drill_Down_Query
+        Drill_Down_Report_Book_Type = Repor_Book_Type
+        Show_Report(Report_Type)
+        Drill_Down_Report_Query = String.Empty
+        Drill_Down_Report_Book_Type = 1
+    End Sub
+#End Region
 End Class

@@ -283,7 +283,7 @@ Partial Public Class FrmRoleRights
     End Sub
 #End Region
 
-    Private Sub FrmRoleRights_Shown(sender As Object, e As EventArgs)
+    Private Sub FrmRoleRights_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         If Prop_Security_type = Role_Security_Type.Configuration Then
             Txt_Search.Focus()
         End If

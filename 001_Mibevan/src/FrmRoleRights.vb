@@ -215,4 +215,17 @@ Partial Public Class FrmRoleRights
 #End Region
 
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Security_Type As Role_Security_Type
+        Get
+            Return Prop_Security_type
+        End Get
+        Set(ByVal value As Role_Security_Type)
+            Prop_Security_type = value
+        End Set
+    End Property
+#End Region
 End Class

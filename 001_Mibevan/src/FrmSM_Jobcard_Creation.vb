@@ -74,7 +74,7 @@ Partial Public Class FrmSm_Jobcard_Creation
 #End Region
 #Region "FORMLOAD"
 
-    Private Sub FrmSM_Jobcard_creation_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmSM_Jobcard_creation_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Any failure in this block only shows its message and skips the remaining steps. The form
         ' still opens, and if the voucher lookup fails, Designform and SetThemes never run.
         Try

@@ -10,7 +10,7 @@ Partial Public Class FrmSm_Jobcard_Creation
     Private Cust_Lov As ZendeNo.Bp_Lov
     Private ActionType As String
 
-    Private Sub FrmSm_Jobcard_Creation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmSm_Jobcard_Creation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             '======Start to execute while press Esc Key
             If e.KeyCode = Keys.Escape Then
@@ -98,7 +98,7 @@ Partial Public Class FrmSm_Jobcard_Creation
             ShowErrorMsg(Me.Name, "FrmDistributor_KeyDown", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
-    Private Sub FrmItem_KeyUp(sender As Object, e As KeyEventArgs)
+    Private Sub FrmItem_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
         Try
             ' Releasing Shift, Ctrl or Alt (Menu) returns the panel to the unmodified set, mask 0.
             If e.KeyCode = Keys.ShiftKey Or e.KeyCode = Keys.ControlKey Or e.KeyCode = Keys.Menu Or e.Alt Or e.Control Or e.Shift Then

@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmSm_Jobcard_Creation
     Inherits System.Windows.Forms.Form
 
@@ -931,4 +932,21 @@ Partial Class FrmSm_Jobcard_Creation
 
     End Sub
 
+    Private components As System.ComponentModel.IContainer
+#Region "Controls the screen builds"
+    ''' <summary>
+    ''' Controls that Designform lays out and fills.
+    ''' </summary>
+    Private WithEvents ButQuickAdd As New Button
+    Private WithEvents ButSearch As New Button
+    Private WithEvents LblCardNo As New Label
+    Private WithEvents Lblcomplaint As New Label
+    Private WithEvents Lblcustomer As New Label
+    Private WithEvents Pan_Lov As New Panel
+    Private WithEvents Txt_AdvAmt As New TextBox
+    Private WithEvents dgv_Addeditems As New Bp_Dgv
+    Private WithEvents lbl_qty As New Label
+    Private WithEvents txt_qty As New ZendeNo.Bp_TextBox
+    Private WithEvents txtjobcard_refno As New TextBox
+#End Region
 End Class

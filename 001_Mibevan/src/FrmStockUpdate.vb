@@ -203,4 +203,25 @@ Partial Public Class FrmStockUpdate
     Private MnuHead As ContextMenu
     Private menuitem As ContextMenuStrip
     Private Tmp_Tran_Table_Name As String
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property Transaction_Type As ClsTransaction.Transaction
+        Get
+            Return Prop_Tran_Type
+        End Get
+        Set(ByVal value As ClsTransaction.Transaction)
+            Prop_Tran_Type = value
+        End Set
+    End Property
+    Public Property FromMaster As Boolean
+        Get
+            Return Prop_FromMaster
+        End Get
+        Set(ByVal value As Boolean)
+            Prop_FromMaster = value
+        End Set
+    End Property
+#End Region
 End Class

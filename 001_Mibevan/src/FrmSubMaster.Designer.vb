@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmSubMaster
     Inherits System.Windows.Forms.Form
 
@@ -728,4 +729,29 @@ Partial Class FrmSubMaster
         Me.ResumeLayout(False)
 
     End Sub
+    Private components As System.ComponentModel.IContainer
+    Friend WithEvents LblMajStatus As System.Windows.Forms.Label
+    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
+    Friend WithEvents LblMajName As System.Windows.Forms.Label
+    Friend WithEvents LblMajId As System.Windows.Forms.Label
+    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents TxtMajPrintName As ZendeNo.Bp_TextBox
+    Friend WithEvents LblMajPrintName As System.Windows.Forms.Label
+    Friend WithEvents LblMajPriceLevel As System.Windows.Forms.Label
+    Friend WithEvents LblMajDiscount As System.Windows.Forms.Label
+    Friend WithEvents LblMajMobile As System.Windows.Forms.Label
+    Friend WithEvents LblMajOrder As System.Windows.Forms.Label
+    Friend WithEvents LblMajCode As System.Windows.Forms.Label
+    Friend WithEvents LblTitle_General As CButtonLib.CButton
 End Class

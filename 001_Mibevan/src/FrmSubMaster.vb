@@ -426,4 +426,25 @@ Partial Public Class FrmSubMaster
         Return True
     End Function
 
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
+    ''' </summary>
+    Public Property FromMaster As Boolean
+        Get
+            Return Prop_FromMaster
+        End Get
+        Set(ByVal value As Boolean)
+            Prop_FromMaster = value
+        End Set
+    End Property
+    Public Property Master_Type As Screen_Type
+        Get
+            Return Prop_Master_Type
+        End Get
+        Set(ByVal value As Screen_Type)
+            Prop_Master_Type = value
+        End Set
+    End Property
+#End Region
 End Class

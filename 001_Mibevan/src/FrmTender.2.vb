@@ -54,7 +54,7 @@ Partial Public Class FrmTender
         End Get
     End Property
 
-    Private Sub FrmTender_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmTender_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         Try
             ' The default payment applies to one activation only, so it is cleared each time the
             ' form is activated.
@@ -83,7 +83,7 @@ Partial Public Class FrmTender
         End Try
     End Sub
 
-    Private Sub FrmTender_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmTender_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
 
         Try
@@ -123,7 +123,7 @@ Partial Public Class FrmTender
 
     End Sub
 
-    Private Sub FrmTender_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
+    Private Sub FrmTender_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
         Try
 
             With DgvTender
@@ -154,7 +154,7 @@ Partial Public Class FrmTender
         End Try
     End Sub
 
-    Private Sub FrmTender_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FrmTender_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
 
             Me.Width = 767

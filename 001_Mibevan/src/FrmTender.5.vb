@@ -92,7 +92,7 @@ Partial Public Class FrmTender
             Con.Remove_DataTable("Tender_coupon_Mast", False)
             Con.Fill_DataSet(Sql, "Tender_coupon_Mast", False)
             DV = New DataView(Con_DataSet.Tables("Tender_coupon_Mast"), _
-                              Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                              RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             With TxtCouponAc
                 Dim I As Integer : .Items.Clear()
                 For I = 0 To DV.Count - 1
@@ -127,11 +127,11 @@ Partial Public Class FrmTender
             ' limited the rows to that code.
             If ChkOffline() Then
                 DV = New DataView(Con_DataSet.Tables("Tender_coupon_Mast"), _
-                                   Filter:="Coupon_Code = " & Val(TxtCouponAc.Items(TxtCouponAc.SelectedIndex).itemdata_id), _
+                                   RowFilter:="Coupon_Code = " & Val(TxtCouponAc.Items(TxtCouponAc.SelectedIndex).itemdata_id), _
                                    sort:="", rowState:=DataViewRowState.CurrentRows)
             Else
                 DV = New DataView(Con_DataSet.Tables("Tender_coupon_Mast"), _
-                                   Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                                   RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             End If
             With TxtCouponAc
                 ' This assumes at least one row. If the code is not found, Item(0) throws and the
@@ -172,7 +172,7 @@ Partial Public Class FrmTender
             Con.Remove_DataTable("Tender_CreditCard_Mast", False)
             Con.Fill_DataSet(Sql, "Tender_CreditCard_Mast", False)
             DV = New DataView(Con_DataSet.Tables("Tender_CreditCard_Mast"), _
-                              Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                              RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             With TxtCardAc
                 Dim I As Integer : .Items.Clear()
                 For I = 0 To DV.Count - 1
@@ -204,11 +204,11 @@ Partial Public Class FrmTender
             Con.Fill_DataSet(Sql, "Tender_CreditCard_Mast", False)
             If ChkOffline() Then
                 DV = New DataView(Con_DataSet.Tables("Tender_CreditCard_Mast"), _
-                                    Filter:="Bank_Code = " & Val(TxtCardAc.Items(TxtCardAc.SelectedIndex).itemdata_id), _
+                                    RowFilter:="Bank_Code = " & Val(TxtCardAc.Items(TxtCardAc.SelectedIndex).itemdata_id), _
                                     sort:="", rowState:=DataViewRowState.CurrentRows)
             Else
                 DV = New DataView(Con_DataSet.Tables("Tender_CreditCard_Mast"), _
-                                    Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                                    RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             End If
             With TxtCardAc
                 .Text = DV.Item(0)("Bank_Name")
@@ -243,7 +243,7 @@ Partial Public Class FrmTender
             Con.Remove_DataTable("Tender_Wallet_Mast", False)
             Con.Fill_DataSet(Sql, "Tender_Wallet_Mast", False)
             DV = New DataView(Con_DataSet.Tables("Tender_Wallet_Mast"), _
-                              Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                              RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             With TxtWalletAc
                 Dim I As Integer : .Items.Clear()
                 For I = 0 To DV.Count - 1
@@ -275,11 +275,11 @@ Partial Public Class FrmTender
             Con.Fill_DataSet(Sql, "Tender_Wallet_Mast", False)
             If ChkOffline() Then
                 DV = New DataView(Con_DataSet.Tables("Tender_Wallet_Mast"), _
-                                  Filter:="Wallet_Code = " & Val(TxtWalletAc.Items(TxtWalletAc.SelectedIndex).itemdata_id), _
+                                  RowFilter:="Wallet_Code = " & Val(TxtWalletAc.Items(TxtWalletAc.SelectedIndex).itemdata_id), _
                                   sort:="", rowState:=DataViewRowState.CurrentRows)
             Else
                 DV = New DataView(Con_DataSet.Tables("Tender_Wallet_Mast"), _
-                                    Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                                    RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             End If
             With TxtWalletAc
                 .Text = DV.Item(0)("Wallet_Name")
@@ -312,7 +312,7 @@ Partial Public Class FrmTender
             Con.Remove_DataTable("Tender_Neft_Mast", False)
             Con.Fill_DataSet(Sql, "Tender_Neft_Mast", False)
             DV = New DataView(Con_DataSet.Tables("Tender_Neft_Mast"), _
-                              Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                              RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             With TxtNeftAc
                 Dim I As Integer : .Items.Clear()
                 For I = 0 To DV.Count - 1
@@ -345,11 +345,11 @@ Partial Public Class FrmTender
             Con.Fill_DataSet(Sql, "Tender_Neft_Mast", False)
             If ChkOffline() Then
                 DV = New DataView(Con_DataSet.Tables("Tender_Neft_Mast"), _
-                                  Filter:="Ledger_Code = " & Val(TxtNeftAc.Items(TxtNeftAc.SelectedIndex).itemdata_id), _
+                                  RowFilter:="Ledger_Code = " & Val(TxtNeftAc.Items(TxtNeftAc.SelectedIndex).itemdata_id), _
                                   sort:="", rowState:=DataViewRowState.CurrentRows)
             Else
                 DV = New DataView(Con_DataSet.Tables("Tender_Neft_Mast"), _
-                                    Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                                    RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             End If
             With TxtNeftAc
                 .Text = DV.Item(0)("Ledger_Name")
@@ -382,7 +382,7 @@ Partial Public Class FrmTender
             Con.Remove_DataTable("Tender_Gv_Mast", False)
             Con.Fill_DataSet(Sql, "Tender_Gv_Mast", False)
             DV = New DataView(Con_DataSet.Tables("Tender_Gv_Mast"), _
-                              Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                              RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             With TxtGiftVoucherAc
                 Dim I As Integer : .Items.Clear()
                 For I = 0 To DV.Count - 1
@@ -414,11 +414,11 @@ Partial Public Class FrmTender
             Con.Fill_DataSet(Sql, "Tender_Gv_Mast", False)
             If ChkOffline() Then
                 DV = New DataView(Con_DataSet.Tables("Tender_Gv_Mast"), _
-                                  Filter:="Ledger_Code = " & Val(TxtGiftVoucherAc.Items(TxtGiftVoucherAc.SelectedIndex).itemdata_id), _
+                                  RowFilter:="Ledger_Code = " & Val(TxtGiftVoucherAc.Items(TxtGiftVoucherAc.SelectedIndex).itemdata_id), _
                                   sort:="", rowState:=DataViewRowState.CurrentRows)
             Else
                 DV = New DataView(Con_DataSet.Tables("Tender_Gv_Mast"), _
-                                    Filter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
+                                    RowFilter:="", sort:="", rowState:=DataViewRowState.CurrentRows)
             End If
             With TxtGiftVoucherAc
                 .Text = DV.Item(0)("Ledger_Name")

@@ -2,8 +2,6 @@ Imports Bpartner.ModTender_Variables
 Partial Public Class FrmTender
     Inherits System.Windows.Forms.Form
 
-    Public Property Tender_Bill_Mode As String
-    Public Property Tender_PBill_No As String
 
 #Region "Credit Card / Forex Card / E-Wallet"
 

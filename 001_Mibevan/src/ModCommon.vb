@@ -960,4 +960,24 @@ JmpPoint:
         End Try
     End Sub
 #End Region
+#Region "Folders and monitor log"
+    ''' <summary>
+    ''' Makes the folder (and its parents) when it is not there yet.
+    ''' </summary>
+    Public Sub Create_Dir(ByVal Dir_Path As String)
+        Try
+            If Not System.IO.Directory.Exists(Dir_Path) Then System.IO.Directory.CreateDirectory(Dir_Path)
+        Catch ex As Exception
+            ShowErrorMsg("ModCommon", "Create_Dir", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds one line to the monitor log (Monitor_FileName beside the program); callers check
+    ''' Monitor_Log first.
+    ''' </summary>
+    Public Sub MonitorLog_Write(ByVal data As String)
+        System.IO.File.AppendAllText(MyappPath & "\" & Monitor_FileName, data & vbCrLf)
+    End Sub
+#End Region
 End Module

@@ -9,7 +9,7 @@ Partial Module ModConnect
     ''' exception is reported through ShowErrorMsg and not rethrown. Fields read before the failure
     ''' keep their new values.
     ''' </summary>
-    Public Sub Assign_Print_Config_Unicode(ByVal Print_Cfg As ModPrint.Print_Configuration, ByVal Config_FileName As String)
+    Public Sub Assign_Print_Config_Unicode(ByVal Print_Cfg As ModPrint.Print_Configuration, ByVal Config_FileName As String, Optional ByVal File_Encoding As System.Text.Encoding = Nothing)
         Try
             With Print_Cfg
                 Dim sipdcChar As String
@@ -19,7 +19,7 @@ Partial Module ModConnect
                 ' Encoding.Unicode is UTF-16 little-endian. This constructor still honours a byte
                 ' order mark, so a UTF-8 file that starts with a BOM reads correctly. A UTF-8 file
                 ' without a BOM is misread and matches no keys.
-                Dim ReadFileNew As New System.IO.StreamReader(flsPath, System.Text.Encoding.Unicode)
+                Dim ReadFileNew As New System.IO.StreamReader(flsPath, If(File_Encoding, System.Text.Encoding.Unicode))
 
                 Do Until ReadFileNew.EndOfStream
                     sipdcChar = ReadFileNew.ReadLine

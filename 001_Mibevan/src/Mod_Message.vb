@@ -32,7 +32,7 @@ Module Mod_Message
         End If
     End Sub
 
-    Public Sub ShowMsg(ByVal Form_Name As String, ByVal Sub_Name As String, ByVal Msg As String, Optional ByVal MYButtons As MsgBoxStyle = MsgBoxStyle.Critical)
+    Public Sub ShowMsg(ByVal Form_Name As String, Optional ByVal Sub_Name As String = "", Optional ByVal Msg As String = "", Optional ByVal MYButtons As MsgBoxStyle = MsgBoxStyle.Critical)
 
         Dim Title As String = Form_Name
 

@@ -97,7 +97,7 @@ Module ModConnect
             ' A data source with both a dot and a comma, such as host.name,1433, is replaced by
             ' the address Get_Current_IP returns for the licence customer id.
             If InStr(Server_DataSource, ".") > 0 And InStr(Server_DataSource, ",") > 0 Then
-                Dim get_ip As New Cls_GetPublicIP
+                Dim get_ip As New Cls_API
                 Server_DataSource = get_ip.Get_Current_IP(MyLic.License_Customer_Id)
             End If
             ' Keep this order: data source, connection string, handing Con to the library, then

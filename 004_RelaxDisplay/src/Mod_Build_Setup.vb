@@ -1,5 +1,4 @@
 Imports ZendeNo.Cls_ColorTheme
-Imports ZendeNo.ModConnect
 Imports ZendeNo.ModCommon_Variables
 
 Module Mod_Build_Setup

@@ -737,8 +737,8 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
             If lngLastStartPosition = 0 Then
                 Exit Do
             End If
-            lngLastEndPosition = InStr(lngLastStartPosition, cRTB.Text, "</FONT>")
-            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(lngLastStartPosition + lngStartTagLength, cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
+            lngLastEndPosition = InStr(CInt(lngLastStartPosition), cRTB.Text, "</FONT>")
+            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(CInt(lngLastStartPosition + lngStartTagLength), cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
             lngParamaterLength = Len(strTag & strParameter & ">")
             ' Length of the enclosed text once the open tag is gone. For
             ' "<FONT=Arial>ab</FONT>", start is 1, end is 15 and the tag length is 12, so 15 -
@@ -778,8 +778,8 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
             If lngLastStartPosition = 0 Then
                 Exit Do
             End If
-            lngLastEndPosition = InStr(lngLastStartPosition, cRTB.Text, "</SIZE>")
-            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(lngLastStartPosition + lngStartTagLength, cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
+            lngLastEndPosition = InStr(CInt(lngLastStartPosition), cRTB.Text, "</SIZE>")
+            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(CInt(lngLastStartPosition + lngStartTagLength), cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
             lngParamaterLength = Len(strTag & strParameter & ">")
             lngLength = lngLastEndPosition - lngParamaterLength - lngLastStartPosition
             'remove our close tag
@@ -819,8 +819,8 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
             If lngLastStartPosition = 0 Then
                 Exit Do
             End If
-            lngLastEndPosition = InStr(lngLastStartPosition, cRTB.Text, "</COLOR>")
-            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(lngLastStartPosition + lngStartTagLength, cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
+            lngLastEndPosition = InStr(CInt(lngLastStartPosition), cRTB.Text, "</COLOR>")
+            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(CInt(lngLastStartPosition + lngStartTagLength), cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
             ' An unknown name yields a color with all components zero rather than an error.
             tColor = Color.FromName(strParameter)
             lngParamaterLength = Len(strTag & strParameter & ">")
@@ -860,8 +860,8 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
             If lngLastStartPosition = 0 Then
                 Exit Do
             End If
-            lngLastEndPosition = InStr(lngLastStartPosition, cRTB.Text, "</ALIGN>")
-            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(lngLastStartPosition + lngStartTagLength, cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
+            lngLastEndPosition = InStr(CInt(lngLastStartPosition), cRTB.Text, "</ALIGN>")
+            strParameter = Mid(cRTB.Text, lngLastStartPosition + lngStartTagLength, InStr(CInt(lngLastStartPosition + lngStartTagLength), cRTB.Text, ">") - (lngLastStartPosition + lngStartTagLength))
             lngParamaterLength = Len(strTag & strParameter & ">")
             lngLength = lngLastEndPosition - lngParamaterLength - lngLastStartPosition
             'remove our close tag
@@ -918,7 +918,7 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
                 If lngLastStartPosition = 0 Then
                     Exit Do
                 End If
-                lngLastEndPosition = InStr(lngLastStartPosition, cRTB.Text, strParameter)
+                lngLastEndPosition = InStr(CInt(lngLastStartPosition), cRTB.Text, strParameter)
                 lngParamaterLength = Len(strTag)
                 ' Same arithmetic as above: "<B>hi</B>" gives 6 - 3 - 1 = 2.
                 lngLength = lngLastEndPosition - lngParamaterLength - lngLastStartPosition

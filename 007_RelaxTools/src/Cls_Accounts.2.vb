@@ -130,7 +130,7 @@ Partial Public Class Cls_Accounts
                 If PayRefDate <> "1900-01-01" Then 'Update in Tran_Cheque dtl
                     ' Single quotes are doubled so the values stay inside their SQL string
                     ' literals.
-                    Sql_FullQuery = "Update Tran_ChqBook_Dtl set Chq_Vouch_No = " & Vouch_No & ", Chq_Date = '" & Replace(PayRefDate, "'", "''") & "', Chq_Status = " & VChequeBook_Status.Ch_IsUsed & " where Chq_Ledger = " & Opp_Led & " and Chq_No = '" & Replace(PayRefNo, "'", "''") & "' and Chq_Book_No > 0"
+                    Sql_FullQuery = "Update Tran_ChqBook_Dtl set Chq_Vouch_No = " & Vouch_No & ", Chq_Date = '" & Replace(PayRefDate, "'", "''") & "', Chq_Status = " & Enum_Cheque_Status.Issued & " where Chq_Ledger = " & Opp_Led & " and Chq_No = '" & Replace(PayRefNo, "'", "''") & "' and Chq_Book_No > 0"
                     Con.Execute(Sql_FullQuery)
                 End If
 

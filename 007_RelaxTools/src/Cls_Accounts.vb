@@ -108,8 +108,8 @@ Partial Public Class Cls_Accounts
     End Property
 
 
-    Public Event Status(ByVal Mainstatus As String, ByVal Percent As Double)
-    Public Event Process_Completed(ByVal Main_Status As String, ByVal Status As Boolean)
+    Public Event Status As StatusEventHandler
+    Public Event Process_Completed As Process_CompletedEventHandler
     '==================================== Accounts Posting Tables ==============================================================
     '*****************************************DataPost*****************************************************************
     Public Function Accounts_Execute(ByVal Integrated_Accounts As Boolean, Optional ByVal Start_Date As String = "", Optional ByVal End_Date As String = "") As String

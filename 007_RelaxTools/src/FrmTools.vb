@@ -52,7 +52,7 @@ Public Class FrmTools
     End Sub
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'connect database
-        Prop_My_ServerConnection = "Data Source=.\BPS;Initial Catalog=Bpartner;User ID=sa;Password=<password>"
+        Prop_My_ServerConnection = My.Settings.ServerConnection
         Con.ServerConnection = Prop_My_ServerConnection
         Con.Open()
         Con.Initiate_Dll_Connetion(Con)

@@ -22,7 +22,7 @@ Module ModCommon
     Public Multiple_Company_Code As Integer = 1
     Public Multiple_Location_Code As Integer = 1
 
-    Public Function Check_Runtime_Password(ByVal Title As String, ByVal Message As String, ByVal Default_Value As String) As Boolean
+    Public Function Check_Runtime_Password(ByVal Title As String, ByVal Message As String, Optional ByVal Default_Value As String = "") As Boolean
         Try
             Dim Password As String
             Password = InputBox(Message, Title, Default_Value)

@@ -110,6 +110,7 @@ Public Class Cls_Relax_SMS_Service
             End With
 
             MyLic.License_File_Path = MyAppPath
+            MyLic.License_Connection = Db_Con
             LicCompanyName = MyLic.License_Comp_Name
             LicCompanyId = MyLic.License_Customer_Id
             ' LicShopId is the customer id from its third character on, e.g. AB1234 gives 1234.

@@ -359,6 +359,10 @@ Public Class FrmSmsService
                 Threading.Thread.Sleep(15000)
                 Return True
             End If
+        Catch ex As NotImplementedException
+            ' No service manager on this platform (Mono): the server is not waited for, and the
+            ' connection's own error handling follows.
+            Return True
         Catch ex As Exception
             Return False
         End Try

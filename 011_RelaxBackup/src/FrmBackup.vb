@@ -436,7 +436,7 @@ Public Class FrmBackup
     End Sub
 
     Private Sub Check_RegisterIni()
-        Dim My_Register As New Relax_Backup.Cls_RegisterIni
+        Dim My_Register As New ZendeNo.Cls_RegisterIni
         Dim BackupIni As New Cls_BackupIni
         Dim Database As String = String.Empty
         Dim Password As String = String.Empty

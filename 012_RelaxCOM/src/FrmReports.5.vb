@@ -1,4 +1,3 @@
-Imports ZendeNo.ModConnect
 Imports ZendeNo
 Partial Public Class FrmReports
     Inherits System.Windows.Forms.Form

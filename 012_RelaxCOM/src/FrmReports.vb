@@ -266,10 +266,6 @@ Partial Public Class FrmReports
     Dim Is_Var_Design As Boolean = False
     Dim Is_Var_Colour As Boolean = False
     Dim Is_Var_Size As Boolean = False
-    Enum Reports_Type
-        Bill_Wise
-        Item_Wise
-    End Enum
     Dim Prop_Tran_Type As Reports_Type = Reports_Type.Bill_Wise
     Public Property Report_Type() As Reports_Type
         Get

@@ -465,7 +465,7 @@ Module ModCommon
             ' The button is drawn flat with its face in UserColourCommandBackColor, and any image
             ' is aligned middle left.
             If Apply_Button And TypeOf RepForm Is Button Then
-                DirectCast(RepForm, Button).FlatStyle = FlatStyle.Flat
+                DirectCast(RepForm, Button).FlatStyle = Windows.Forms.FlatStyle.Flat
                 DirectCast(RepForm, Button).ImageAlign = Drawing.ContentAlignment.MiddleLeft
                 RepForm.BackColor = UserColourCommandBackColor
             End If

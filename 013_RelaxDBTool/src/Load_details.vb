@@ -342,7 +342,7 @@ Public Class Load_details
         con.Execute(fill_db_qury)
         con.Remove_DataTable("Fill_db", False)
         con.Fill_DataSet(fill_db_qury, "Fill_db", False)
-        Dim dv_db As New DataView(con.GetDataset.Tables("Fill_db"), "", "", DataViewRowState.CurrentRows)
+        Dim dv_db As New DataView(con.Con_DataSet.Tables("Fill_db"), "", "", DataViewRowState.CurrentRows)
         With Me.dgvdb
             .Rows.Clear()
             .ColumnCount = 3
@@ -381,7 +381,7 @@ Public Class Load_details
     End Sub
     Private Sub connection()
         Try
-            con.Build_Connection_String("Localhost\ELLERA", "master", "<password>", "")
+            con.Build_Connection_String(My.Settings.Server_DataSource, "master", My.Settings.Server_Password, "")
 
             con.Build_Connection_Server_DataSource("master")
             con.Open()
@@ -632,7 +632,7 @@ Public Class Load_details
                     con.Fill_DataSet(mach_name, "Used_Machine", False)
 
                     Dim dv_machine As New DataView
-                    dv_machine = New DataView(con.GetDataset.Tables("Used_Machine"), "", "", DataViewRowState.CurrentRows)
+                    dv_machine = New DataView(con.Con_DataSet.Tables("Used_Machine"), "", "", DataViewRowState.CurrentRows)
                     With Me.dgcon
                         .Rows.Clear()
                         .ColumnCount = 1
@@ -712,7 +712,7 @@ Public Class Load_details
         StopAndStart_SQL()
 
     End Sub
-    Private Sub StopAndStart_SQL()
+    Friend Sub StopAndStart_SQL()
         app_path = Path.GetDirectoryName(Assembly.GetExecutingAssembly.Location)
         Dim pathstring As String = ""
         Dim sf As New ProcessStartInfo
@@ -813,7 +813,7 @@ Public Class Load_details
             con.Remove_DataTable("Table_columns", False)
             con.Fill_DataSet(columns_qry, "Table_columns", False)
             Dim dv_tab_col As New DataView
-            dv_tab_col = New DataView(con.GetDataset.Tables("Table_columns"), "", "", DataViewRowState.CurrentRows)
+            dv_tab_col = New DataView(con.Con_DataSet.Tables("Table_columns"), "", "", DataViewRowState.CurrentRows)
             insert_str = ""
             For index As Integer = 0 To dv_tab_col.Count - 1
                 insert_str = insert_str & "," & SqlName(dv_tab_col.Item(index)(0).ToString())
@@ -849,7 +849,7 @@ Public Class Load_details
             con.Remove_DataTable("Fetch_tables", False)
             con.Fill_DataSet(table_qry, "Fetch_tables", False)
             Dim dv_table As New DataView
-            dv_table = New DataView(con.GetDataset.Tables("Fetch_tables"), "", "", DataViewRowState.CurrentRows)
+            dv_table = New DataView(con.Con_DataSet.Tables("Fetch_tables"), "", "", DataViewRowState.CurrentRows)
             ProgressBar1.Visible = True
             ProgressBar1.Maximum = dv_table.Count
             Dim tablename As String
@@ -885,7 +885,7 @@ Public Class Load_details
             con.Remove_DataTable("Live_tables", False)
             con.Fill_DataSet(table_qry, "Live_tables", False)
             Dim dv_table As New DataView
-            dv_table = New DataView(con.GetDataset.Tables("Live_tables"), "", "", DataViewRowState.CurrentRows)
+            dv_table = New DataView(con.Con_DataSet.Tables("Live_tables"), "", "", DataViewRowState.CurrentRows)
             ProgressBar1.Visible = True
             ProgressBar1.Maximum = dv_table.Count
             For index As Integer = 0 To dv_table.Count - 1

@@ -4,41 +4,6 @@ Imports System.Windows.Forms.DataVisualization.Charting
 Partial Public Class Bp_Report
     Inherits Panel
 
-    Dim Document_Viewer As New C1.Win.C1Preview.C1PreviewPane
-    Dim C1PP_FileStrip As New ToolStrip
-    Dim C1PP_btnFilePrint As New ToolStripButton
-    Dim C1PP_btnFileSave As New ToolStripButton
-    Dim C1PP_navigationStrip As New ToolStrip
-    Dim C1PP_btnGoFirst As New ToolStripButton
-    Dim C1PP_btnGoPrev As New ToolStripButton
-    Dim C1PP_lblPage As New ToolStripLabel
-    Dim C1PP_txtPageNo As New ToolStripTextBox
-    Dim C1PP_lblOfPages As New ToolStripLabel
-    Dim C1PP_btnGoNext As New ToolStripButton
-    Dim C1PP_btnGoLast As New ToolStripButton
-    Dim C1PP_zoomStrip As New ToolStrip
-    Dim C1PP_btnZoomOut As New ToolStripButton
-    Dim C1PP_txtZoomFactor As New ToolStripTextBox
-    Dim C1PP_dropZoomFactor As New ToolStripDropDownButton
-    Dim C1PP_dropZoomFactor_25 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_50 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_75 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_100 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_125 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_150 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_200 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_400 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_800 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_1000 As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_Sep As New ToolStripSeparator
-    Dim C1PP_dropZoomFactor_Actual As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_Page As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_Text As New ToolStripMenuItem
-    Dim C1PP_dropZoomFactor_Whole As New ToolStripMenuItem
-    Dim C1PP_btnZoomIn As New ToolStripButton
-    Dim Chart_Report As New Chart
-    Dim Btn_Report As New Button
-    Dim Btn_Export As New Button
 
     ''' <summary>
     ''' Builds every child control once. The title, status label, chart button, viewer, chart and
@@ -411,6 +376,9 @@ Partial Public Class Bp_Report
             .Parent = Pan_Chart
             .Dock = DockStyle.Fill
             .Visible = True
+            ' A runtime whose chart control adds no areas (Mono's) leaves the report without its
+            ' chart; the grids work as before.
+            Try
             Dim objChartArea As ChartArea = _
               New ChartArea("ChartArea1")
             Chart_Report.ChartAreas.Add(objChartArea)
@@ -429,7 +397,8 @@ Partial Public Class Bp_Report
             ' turn up to 90 degrees to fit.
             Chart_Report.ChartAreas("ChartArea1").AxisX.Interval = 1
             Chart_Report.ChartAreas("ChartArea1").Area3DStyle.Enable3D = True
-
+            Catch ex As Exception
+            End Try
         End With
         With Pan_Head
             .Parent = Me

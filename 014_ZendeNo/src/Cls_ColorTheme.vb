@@ -31,6 +31,12 @@ Public Class Cls_ColorTheme
         Yellow = 2
         Orange = 3
         Red = 5
+
+        ' Names the programs give their default themes.
+        Default_Theme = Normal
+        Premium_Theme = Black_N_White
+        BLACK_BLUE = Indian_Blue
+        Leather = Dove_Grey
     End Enum
 
 

@@ -346,7 +346,7 @@ Public Class FrmRegister
     ''' page, copying them from OrgData if absent. Returns True only if a connection to the database
     ''' itself then opens.
     ''' </summary>
-    Private Function AttachMyDb(ByVal DbName As Object, ByVal DataFileName As Object, ByVal LogfileName As Object) As Boolean
+    Friend Function AttachMyDb(ByVal DbName As Object, ByVal DataFileName As Object, ByVal LogfileName As Object) As Boolean
 
         Dim Cmd As String
         Dim DbPath As String

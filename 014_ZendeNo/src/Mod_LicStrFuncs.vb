@@ -290,7 +290,7 @@ Module Mod_LicStrFuncs
         For x = 1 To Len(StrIn) Step 2
             y = Mid$(StrIn, x, 2)
             z = CLng(Val("&H" + y))
-            ConvStr = Chr$(z)
+            ConvStr = Chr(z)
             OutStr = OutStr + ConvStr
         Next x
 

@@ -2,7 +2,10 @@ Imports System.IO
 Imports System.Net
 
 Public Class Cls_GetPublic_IP
-    Private strURL As String = "http://checkip.dyndns.org"
+    ''' <summary>
+    ''' The public-IP lookup page (e.g. http://checkip.dyndns.org), from the setting Public_IP_URL.
+    ''' </summary>
+    Private strURL As String = System.Configuration.ConfigurationManager.AppSettings("Public_IP_URL") & ""
     ''' <summary>
     ''' Takes the text after the last ":" and up to the next "&lt;", e.g. "Address:
     ''' a.b.c.d&lt;/body&gt;" gives "a.b.c.d". Any failure returns an empty string.

@@ -40,7 +40,8 @@ Public Class FrmOutletManagementService
             Me.NotifyOutletManagementService.Icon = My.Resources.ResourceManager.GetObject("oms_icon")
             Me.NotifyOutletManagementService.Text = Me.Text
             ' Waits here until the database service reports Running. A missing service makes
-            ' reading its status throw, which counts as offline, so the wait never ends.
+            ' reading its status throw, which counts as offline, so the wait never ends. Where
+            ' the platform has no service manager (Mono) the wait ends at once.
             Do
                 If Sql_Service_Online("MSSQL$BPS") = True Then
                     Exit Do
@@ -281,6 +282,10 @@ Public Class FrmOutletManagementService
                 Thread.Sleep(15000)
                 Sql_Service_Online = True
             End If
+        Catch ex As NotImplementedException
+            ' No service manager on this platform (Mono): the server is not waited for, and the
+            ' connection's own error handling follows.
+            Sql_Service_Online = True
         Catch ex As Exception
             Sql_Service_Online = False
         End Try

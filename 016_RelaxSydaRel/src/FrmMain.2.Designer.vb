@@ -1,5 +1,21 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FrmMain
     Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     Friend WithEvents Pic_ItemImg As System.Windows.Forms.PictureBox
     Friend WithEvents Btn_ItemPasteImg As System.Windows.Forms.Button
@@ -66,4 +82,30 @@ Partial Class FrmMain
     Friend WithEvents TxtFilter As System.Windows.Forms.TextBox
     Friend WithEvents CmbCondition As System.Windows.Forms.ComboBox
     Friend WithEvents CmbType As System.Windows.Forms.ComboBox
+    Friend WithEvents BtnOfferUpload As System.Windows.Forms.Button
+    Friend WithEvents BtnSliderUpload As System.Windows.Forms.Button
+    Friend WithEvents Btn_OfferPasteImg As System.Windows.Forms.Button
+    Friend WithEvents Btn_OfferSearch As System.Windows.Forms.Button
+    Friend WithEvents Btn_SliderPasteImg As System.Windows.Forms.Button
+    Friend WithEvents Btn_SliderSearch As System.Windows.Forms.Button
+    Friend WithEvents Chk_SliderStatus As System.Windows.Forms.CheckBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Pic_OfferImg As System.Windows.Forms.PictureBox
+    Friend WithEvents Pic_SliderImg As System.Windows.Forms.PictureBox
+    Friend WithEvents TabOffer As System.Windows.Forms.TabPage
+    Friend WithEvents TabSlider As System.Windows.Forms.TabPage
+    Friend WithEvents Txt_OfferCode As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_SliderCode As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_SliderName As System.Windows.Forms.TextBox
 End Class

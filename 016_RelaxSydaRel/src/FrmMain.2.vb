@@ -417,4 +417,284 @@ Partial Public Class FrmMain
         End With
     End Sub
 
+#Region "Grid, filter and image handlers"
+
+    ''' <summary>
+    ''' Returns the cell of the named column as text, or "" when the grid has no such column.
+    ''' </summary>
+    Private Function Get_Cell(ByVal Row As DataGridViewRow, ByVal Column_Name As String) As String
+        If Not Dgv.Columns.Contains(Column_Name) Then Return ""
+        Return Row.Cells(Column_Name).Value & ""
+    End Function
+
+    ''' <summary>
+    ''' Shows an image of the shop's web folder, e.g. "5.jpg" of shop 12 from
+    ''' baseURL + hostuimages + "/shop_12/5.jpg". An empty name clears the box.
+    ''' </summary>
+    Private Sub Show_Web_Image(ByVal Pic As PictureBox, ByVal File_Name As String)
+        Pic.Image = Nothing
+        Pic.Tag = ""
+        If File_Name = "" Then Exit Sub
+        Try
+            Pic.Load(baseURL & hostuimages & shopFolder & "/" & File_Name)
+        Catch ex As Exception
+            Pic.Image = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Shows the entered row on the edit tab that is open. Offer and slider columns are read by
+    ''' position, in the order aligin_dgv gives them.
+    ''' </summary>
+    Private Sub Obj_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        Try
+            Dim Row As DataGridViewRow = Dgv.Rows(e.RowIndex)
+            Sb_RecordPosition.Text = CStr(e.RowIndex + 1)
+            Select Case Tab.SelectedTab.Name.ToLower
+                Case "tabitem"
+                    Txt_Code.Text = Get_Cell(Row, "item_code")
+                    Txt_Name.Text = Get_Cell(Row, "item_name")
+                    Txt_DisplayName.Text = Get_Cell(Row, "item_display_name")
+                    Txt_Uom.Text = Get_Cell(Row, "item_uom")
+                    Txt_Weight.Text = Get_Cell(Row, "item_weight")
+                    Txt_Eancode.Text = Get_Cell(Row, "item_eancode")
+                    If Cmb_Major.DataSource IsNot Nothing Then Cmb_Major.SelectedValue = Get_Cell(Row, "major_code")
+                    If Cmb_Minor.DataSource IsNot Nothing Then Cmb_Minor.SelectedValue = Get_Cell(Row, "minor_code")
+                    If Cmb_Inter.DataSource IsNot Nothing Then Cmb_Inter.SelectedValue = Get_Cell(Row, "inter_code")
+                    If Cmb_Offer.DataSource IsNot Nothing Then Cmb_Offer.SelectedValue = Get_Cell(Row, "offer_code")
+                    Show_Web_Image(Pic_ItemMajorImg, Get_Cell(Row, "major_image"))
+                    Show_Web_Image(Pic_ItemMinorImg, Get_Cell(Row, "minor_image"))
+                    Show_Web_Image(Pic_ItemImg, Get_Cell(Row, "item_image"))
+                Case "tabmajor"
+                    Txt_MajorCode.Text = Row.Cells(0).Value & ""
+                    Txt_MajorName.Text = Row.Cells(1).Value & ""
+                    Show_Web_Image(Pic_MajorImg, Row.Cells(2).Value & "")
+                Case "tabminor"
+                    Txt_MinorCode.Text = Row.Cells(0).Value & ""
+                    Txt_MinorName.Text = Row.Cells(1).Value & ""
+                    Show_Web_Image(Pic_MinorImg, Row.Cells(2).Value & "")
+                Case "taboffer"
+                    Txt_OfferCode.Text = Row.Cells(0).Value & ""
+                    Txt_OfferName.Text = Row.Cells(1).Value & ""
+                    Show_Web_Image(Pic_OfferImg, Row.Cells(2).Value & "")
+                    Chk_OfferStatus.Checked = (Row.Cells(4).Value & "").ToUpper = "Y"
+                    Txt_OfferDisPerc.Text = Row.Cells(5).Value & ""
+                    Txt_OfferDisPrice.Text = Row.Cells(6).Value & ""
+                Case "tabslider"
+                    Txt_SliderCode.Text = Row.Cells(0).Value & ""
+                    Txt_SliderName.Text = Row.Cells(1).Value & ""
+                    Show_Web_Image(Pic_SliderImg, Row.Cells(2).Value & "")
+                    Chk_SliderStatus.Checked = (Row.Cells(3).Value & "").ToUpper = "Y"
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Obj_RowEnter", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A major, minor or inter choice narrows the other two combos of its row (filter or set) to
+    ''' the codes that the shop's submaster pairs with it; "All" (-1) always stays.
+    ''' </summary>
+    Private Sub Obj_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            If SubMaster_Dt Is Nothing Then Exit Sub
+            Dim Obj As ComboBox = CType(sender, ComboBox)
+            Dim Is_Set As Boolean = Obj.Name.ToLower.EndsWith("set")
+            Dim Filter As String = If(Is_Set, get_FilterSet_Data(Obj.Name, True), get_Filter_Data(Obj.Name, True))
+            Dim Dv_Sub As New DataView(SubMaster_Dt, Filter, "", DataViewRowState.CurrentRows)
+            Dim Group() As ComboBox = If(Is_Set, {Cmb_MajSet, Cmb_MinSet, Cmb_IntSet}, {Cmb_MajFilter, Cmb_MinFilter, Cmb_IntFilter})
+            Dim Fields() As String = {"major_code", "minor_code", "inter_code"}
+            For I As Integer = 0 To Group.Length - 1
+                If Group(I) Is Obj OrElse Group(I).DataSource Is Nothing Then Continue For
+                Dim Codes As String = "-1"
+                For Each Code As DataRow In Dv_Sub.ToTable(True, Fields(I)).Rows
+                    Codes = Codes & "," & Val(Code(0) & "")
+                Next
+                CType(Group(I).DataSource, DataTable).DefaultView.RowFilter = "code in (" & Codes & ")"
+            Next
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Obj_SelectionChangeCommitted", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The grid's filter menu: filters the shown rows on the column of the current cell.
+    ''' </summary>
+    Private Sub obj_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            If Dgv.CurrentCell Is Nothing OrElse Not TypeOf Dgv.DataSource Is DataView Then Exit Sub
+            Dim Dv As DataView = CType(Dgv.DataSource, DataView)
+            Dim Col As String = "Convert([" & Dgv.Columns(Dgv.CurrentCell.ColumnIndex).DataPropertyName & "], 'System.String')"
+            Dim Value As String = ""
+            Select Case CType(sender, ToolStripMenuItem).Name.ToLower
+                Case "selected"
+                    Dv.RowFilter = Col & " = '" & (Dgv.CurrentCell.Value & "").Replace("'", "''") & "'"
+                Case "nonempty"
+                    Dv.RowFilter = "IsNull(" & Col & ", '') <> ''"
+                Case "empty"
+                    Dv.RowFilter = "IsNull(" & Col & ", '') = ''"
+                Case "begin", "end", "contain"
+                    Value = InputBox(CType(sender, ToolStripMenuItem).Text, "Filter").Replace("'", "''")
+                    If Value = "" Then Exit Sub
+                    Select Case CType(sender, ToolStripMenuItem).Name.ToLower
+                        Case "begin" : Dv.RowFilter = Col & " like '" & Value & "*'"
+                        Case "end" : Dv.RowFilter = Col & " like '*" & Value & "'"
+                        Case Else : Dv.RowFilter = Col & " like '*" & Value & "*'"
+                    End Select
+                Case "clear"
+                    Dv.RowFilter = ""
+            End Select
+            Sb_RecordCount.Text = CStr(Dv.Count)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "obj_Click", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The picture box of the tab that holds the button: TabItem gives Pic_ItemImg, TabMajor
+    ''' Pic_MajorImg and so on.
+    ''' </summary>
+    Private Function Get_Tab_Picture(ByVal Obj As Control) As PictureBox
+        Return CType(Obj.Parent.Controls("Pic_" & Mid(Obj.Parent.Name, 4) & "Img"), PictureBox)
+    End Function
+
+    Private Sub Btn_PasteImg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_ItemPasteImg.Click, Btn_MajorPasteImg.Click, Btn_MinorPasteImg.Click, Btn_OfferPasteImg.Click, Btn_SliderPasteImg.Click
+        If Not Clipboard.ContainsImage Then
+            ShowMsg(Me.Name, "Paste Image", "No image in the clipboard")
+            Exit Sub
+        End If
+        With Get_Tab_Picture(sender)
+            .Image = Clipboard.GetImage()
+            .Tag = "New"
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Item, major and minor images are searched in the browser, on the shop's image folder;
+    ''' offer and slider images are picked from a file. A second click closes the browser.
+    ''' </summary>
+    Private Sub Btn_Search_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_ItemSearch.Click, Btn_MajorSearch.Click, Btn_MinorSearch.Click, Btn_OfferSearch.Click, Btn_SliderSearch.Click
+        Try
+            If sender Is Btn_OfferSearch Or sender Is Btn_SliderSearch Then
+                Using Dlg As New OpenFileDialog
+                    Dlg.Filter = "Images|*.jpg;*.jpeg;*.png;*.bmp;*.gif"
+                    If Dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+                    With Get_Tab_Picture(sender)
+                        .Image = Image.FromFile(Dlg.FileName)
+                        .Tag = "New"
+                    End With
+                End Using
+            ElseIf WebBrow_Search.Visible And Obj_Btn_Search Is sender Then
+                WebBrow_Search.Visible = False
+                Dgv.Visible = True
+            Else
+                WebBrow_Search.Visible = False
+                Obj_Btn_Search = sender
+                Dgv.Visible = False
+                WebBrow_Search.BringToFront()
+                WebBrow_Search.Visible = True
+                WebBrow_Search.Navigate(baseURL & hostuimages & shopFolder & "/")
+            End If
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Btn_Search_Click", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Puts a new image of a tab on the FTP host as type_code.jpg in the shop's folder under
+    ''' remoteFolder, and returns that name; "" when the tab has no new image.
+    ''' </summary>
+    Private Function Upload_Image(ByVal Pic As PictureBox, ByVal Type_Name As String, ByVal Code As String) As String
+        If Pic.Image Is Nothing OrElse Pic.Tag & "" <> "New" Then Return ""
+        Dim File_Name As String = Type_Name & "_" & Code & ".jpg"
+        Using Ms As New IO.MemoryStream
+            Pic.Image.Save(Ms, Imaging.ImageFormat.Jpeg)
+            Dim Request As Net.FtpWebRequest = CType(Net.WebRequest.Create("ftp://" & host & remoteFolder & shopFolder & "/" & File_Name), Net.FtpWebRequest)
+            Request.Method = Net.WebRequestMethods.Ftp.UploadFile
+            Request.ContentLength = Ms.Length
+            Using Ftp_Stream As IO.Stream = Request.GetRequestStream()
+                Ms.WriteTo(Ftp_Stream)
+            End Using
+            Request.GetResponse().Close()
+        End Using
+        Pic.Tag = ""
+        Return File_Name
+    End Function
+
+    ''' <summary>
+    ''' "Update Data" of each tab: uploads the tab's new image, then sends the item's categories
+    ''' (as the Set panel's upload does) or the master's fields with the image name.
+    ''' </summary>
+    Private Sub BtnUpload_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnUpload.Click, BtnMajorUpload.Click, BtnMinorUpload.Click, BtnOfferUpload.Click, BtnSliderUpload.Click
+        Dim strJson As String = ""
+        Try
+            If BtnRefresh.Tag & "" <> Shop_id Then
+                If validate_shop() = False Then Return
+                BtnRefresh.Tag = Shop_id
+            End If
+            If sender Is BtnUpload Then
+                Dim Image_Name As String = Upload_Image(Pic_ItemImg, "item", Txt_Code.Text)
+                strJson = "{""shopid"":""" & Shop_id & """,""data"":[{""item_code"":""" & Txt_Code.Text & """"
+                strJson = strJson & ",""major_code"":""" & Val(Cmb_Major.SelectedValue & "") & """,""minor_code"":""" & Val(Cmb_Minor.SelectedValue & "") & """"
+                strJson = strJson & ",""inter_code"":""" & Val(Cmb_Inter.SelectedValue & "") & """,""offer_code"":""" & Val(Cmb_Offer.SelectedValue & "") & """"
+                strJson = strJson & ",""item_image"":""" & Image_Name & """}]}"
+                Send_Data(strJson, baseURL & Apiurl & "/update_category.php")
+                Exit Sub
+            End If
+            Dim Tab_Page As Control = CType(sender, Control).Parent
+            Dim Type_Name As String = Mid(Tab_Page.Name, 4).ToLower
+            Dim Code As String = Tab_Page.Controls("Txt_" & Mid(Tab_Page.Name, 4) & "Code").Text
+            Dim Fields As New Dictionary(Of String, String) From {{"shopid", Shop_id}, {"type", Type_Name}, {"code", Code}, {"image", Upload_Image(Get_Tab_Picture(sender), Type_Name, Code)}}
+            If sender Is BtnOfferUpload Then
+                Fields.Add("name", Txt_OfferName.Text)
+                Fields.Add("status", If(Chk_OfferStatus.Checked, "Y", "N"))
+                Fields.Add("disperc", Val(Txt_OfferDisPerc.Text).ToString)
+                Fields.Add("disprice", Val(Txt_OfferDisPrice.Text).ToString)
+            ElseIf sender Is BtnSliderUpload Then
+                Fields.Add("name", Txt_SliderName.Text)
+                Fields.Add("status", If(Chk_SliderStatus.Checked, "Y", "N"))
+            End If
+            Send_Data(JsonConvert.SerializeObject(Fields), baseURL & Apiurl & "/update_master.php")
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "BtnUpload_Click", ex)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Sync to the web shop"
+
+    ''' <summary>
+    ''' Sends this shop's own data (the local database) to the web shop under the names of
+    ''' Master_Column and Master_Cust_Column: "Sync Item" the items allowed for e-commerce, "Sync
+    ''' Customer" the active customers.
+    ''' </summary>
+    Private Sub Btn_Sync_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_Expo_Webcart.Click, Btn_Expo_Customer.Click
+        Dim Json_Title As String
+        Try
+            If sender Is Btn_Expo_Webcart Then
+                Json_Title = "item"
+                Sql = "Select i.Item_Code as Code, i.Item_Name as Full_Name, isnull(u.Uom_Name, '') as Uom, i.Item_Weight as Weight, isnull(i.Item_Short_Name, '') as General_Name"
+                Sql += ", isnull(b.Brand_Name, '') as Brand, isnull((Select top 1 e.Item_Eancode from Mast_Item_Eancode e where e.Item_Code = i.Item_Code), '') as Eancode"
+                Sql += ", i.Item_Comp as Company_code, isnull(c.Comp_Name, '') as Company, i.Item_Mfr as Mfr_code, isnull(m.Mfr_Name, '') as Mfr"
+                Sql += ", i.Item_Cat_Major as Family_code, isnull(mj.Maj_Name, '') as Family, i.Item_Cat_Minor as Category_code, isnull(mn.Min_Name, '') as Category"
+                Sql += ", i.Item_Cat_Inter as SubCategory_code, isnull(it.Int_Name, '') as SubCategory, i.Item_Selling as selling, i.Item_Mrp as mrp"
+                Sql += ", isnull((Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = i.Item_Code), 0) as stock, i.Item_Status as status"
+                Sql += " from Mast_Item i left outer join Mast_Uom u on u.Uom_Code = i.Item_Uom left outer join Mast_Brand b on b.Brand_Code = i.Item_Brand"
+                Sql += " left outer join Mast_Company c on c.Comp_Code = i.Item_Comp left outer join Mast_Mfr m on m.Mfr_Code = i.Item_Mfr"
+                Sql += " left outer join Mast_Category_Major mj on mj.Maj_Code = i.Item_Cat_Major left outer join Mast_Category_Minor mn on mn.Min_Code = i.Item_Cat_Minor"
+                Sql += " left outer join Mast_Category_Inter it on it.Int_Code = i.Item_Cat_Inter where i.Item_Allow_Ecommerce = 1"
+            Else
+                Json_Title = "customer"
+                Sql = "Select Cust_Code as code, Cust_Id as id, Cust_Name as name, Cust_Mobile as mobile, Cust_Phone_Res as resmobile, Cust_Address_1 as addr1"
+                Sql += ", Cust_Address_2 as addr2, Cust_Address_3 as addr3, Cust_Place as place, Cust_City as city, Cust_PinCode as pincode from Mast_Customer where Cust_Status = 1"
+            End If
+            Send_Data("{""shopid"":""" & Shop_id & """," & Sql_2_Json(Con, Sql, "Sync_" & Json_Title, "data") & "}", baseURL & Apiurl & "/sync_" & Json_Title & ".php")
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Btn_Sync_Click", ex)
+        End Try
+    End Sub
+
+#End Region
+
 End Class

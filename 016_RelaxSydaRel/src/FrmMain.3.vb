@@ -233,7 +233,7 @@ Partial Public Class FrmMain
 
 #End Region
 
-    Private Sub BtnSetValue_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub BtnSetValue_Click(sender As System.Object, e As System.EventArgs) Handles BtnSetValue.Click
         With CType(Dgv, DataGridView)
             For i As Integer = 0 To .RowCount - 1
                 If Val(CType(Cmb_MajSet.SelectedValue, Object)) > 0 Then
@@ -256,7 +256,7 @@ Partial Public Class FrmMain
         End With
     End Sub
 
-    Private Sub BtnSetUpload_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub BtnSetUpload_Click(sender As System.Object, e As System.EventArgs) Handles BtnSetUpload.Click
         Dim strJson As String = ""
         Dim sep As String = ""
         With CType(Dgv, DataGridView)

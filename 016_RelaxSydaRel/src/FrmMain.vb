@@ -4,7 +4,7 @@ Imports ZendeNo
 Partial Public Class FrmMain
     Inherits System.Windows.Forms.Form
 
-    Private MyApi As ZendeNo.Cls_API
+    Private MyApi As New ZendeNo.Cls_API
     Private Shop_id As String
     Private remoteFolder As String      ' ftp Folder
     Private hostuimages As String
@@ -12,14 +12,14 @@ Partial Public Class FrmMain
     Private baseURL As String
     Private host As String
 
-    Private Txt_OfferDisPerc As ZendeNo.Bp_TextBox
-    Private Txt_OfferDisPrice As ZendeNo.Bp_TextBox
-    Private Lbl_Offfilter As Label
-    Private Cmb_OffFilter As ComboBox
-    Private Cmb_OffSet As ComboBox
+    Private Txt_OfferDisPerc As New ZendeNo.Bp_TextBox
+    Private Txt_OfferDisPrice As New ZendeNo.Bp_TextBox
+    Private Lbl_Offfilter As New Label
+    Private Cmb_OffFilter As New ComboBox
+    Private Cmb_OffSet As New ComboBox
 
 #Region "Offer Data Next"
-    Private MnuFilter As ContextMenuStrip
+    Private MnuFilter As New ContextMenuStrip
 
 #End Region
 
@@ -36,6 +36,7 @@ Partial Public Class FrmMain
     Const Field_Item_Mrp As Integer = 18
     Const Field_Item_Stock As Integer = 19
     Const Field_Item_Status As Integer = 20
+    Const Field_Item_Rows As Integer = 21
 
 
     Private Master_Column(,) As String
@@ -93,7 +94,7 @@ Partial Public Class FrmMain
     End Sub
 
 #Region "Control_key_Event"
-    Private Sub FrmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FrmMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' Only plain F2 toggles the edit panel. Ctrl+F2 and Shift+F2 are ignored.
         If Not e.Control And Not e.Shift And e.KeyCode = Keys.F2 Then
             show_PanEdit()
@@ -104,7 +105,7 @@ Partial Public Class FrmMain
 
 #Region "PanEdit"
 
-    Private Sub LblEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LblEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LblEdit.Click
         show_PanEdit()
     End Sub
 
@@ -128,7 +129,7 @@ Partial Public Class FrmMain
 
 #Region "Form Load"
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim opj As Object
         Get_Application_Path()
@@ -454,7 +455,7 @@ Partial Public Class FrmMain
 
 #Region "Refresh Button Clicked "
 
-    Private Sub BtnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnRefresh.Click
         Dim Select_Fields As String
         Dim Filter_Values As String
 

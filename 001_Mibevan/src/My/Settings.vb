@@ -43,6 +43,70 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        ''' <summary>
+        ''' The user settings of the program: the connection string (Get_App_Details), the last login
+        ''' name and date (FrmLogin), the company and location (Cls_MultiCompny).
+        ''' </summary>
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Data Source=;Initial Catalog=Bpartner;User ID=sa;Password=")>  _
+        Public Property ServerConnection() As String
+            Get
+                Return CType(Me("ServerConnection"),String)
+            End Get
+            Set
+                Me("ServerConnection") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("Admin")>  _
+        Public Property Username() As String
+            Get
+                Return CType(Me("Username"),String)
+            End Get
+            Set
+                Me("Username") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property TodayDate() As String
+            Get
+                Return CType(Me("TodayDate"),String)
+            End Get
+            Set
+                Me("TodayDate") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property Comp_Code() As String
+            Get
+                Return CType(Me("Comp_Code"),String)
+            End Get
+            Set
+                Me("Comp_Code") = value
+            End Set
+        End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property Loca_Code() As String
+            Get
+                Return CType(Me("Loca_Code"),String)
+            End Get
+            Set
+                Me("Loca_Code") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -14,4 +14,17 @@ Namespace My
         End Property
     End Class
 
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.Relax_Backup.My.MySettings
+            Get
+                Return Global.Relax_Backup.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+
 End Namespace

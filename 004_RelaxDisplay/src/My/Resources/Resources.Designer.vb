@@ -36,5 +36,14 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' The program's logo: a blank placeholder, as its resource file is not in the repository.
+        ''' </summary>
+        Friend ReadOnly Property Relax() As Global.System.Drawing.Bitmap
+            Get
+                Return New Global.System.Drawing.Bitmap(32, 32)
+            End Get
+        End Property
     End Module
 End Namespace

@@ -52,5 +52,12 @@ Namespace My.Resources
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
+        
+        Friend ReadOnly Property Relax() As System.Drawing.Icon
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Relax", resourceCulture)
+                Return CType(obj,System.Drawing.Icon)
+            End Get
+        End Property
     End Module
 End Namespace

@@ -1,0 +1,85 @@
+Partial Module ModCommon
+
+#Region "Reference numbers"
+    ''' <summary>
+    ''' The next number of a Ref_Number counter (the stored one plus one). Lock_Record first
+    ''' touches the row, so inside a transaction no other till takes the same number before
+    ''' Set_RefNum writes it back.
+    ''' </summary>
+    Public Function Get_RefNum(ByVal TranType As String, Optional ByVal Lock_Record As Boolean = False) As Long
+        If Lock_Record Then Con.Execute_Params("Update Ref_Number set Ref_Number = Ref_Number where Ref_Type = @P0", TranType)
+        Return Val(Con.GetValue_Params("Select isnull(Ref_Number, 0) + 1 from Ref_Number where Ref_Type = @P0", TranType) & "")
+    End Function
+
+    ''' <summary>
+    ''' Stores the number a transaction used in its Ref_Number counter.
+    ''' </summary>
+    Public Sub Set_RefNum(ByVal TranType As String, ByVal Code As Long)
+        Con.Execute_Params("Update Ref_Number set Ref_Number = @P1 where Ref_Type = @P0", TranType, Code)
+    End Sub
+
+    ''' <summary>
+    ''' The next voucher (reference) number of a transaction table for its voucher type, book type
+    ''' and company: one more than the highest Ref_No_Column among its rows. 0 when Tran_Ref_Master
+    ''' holds no row for this voucher and book type, which the callers report as "No Master settings
+    ''' for this Transaction". Empty column names leave that condition out.
+    ''' </summary>
+    Public Function GetSeqNo(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Table_Name As String, Optional ByVal Book_Type_Column As String = "",
+                             Optional ByVal Comp_Column As String = "", Optional ByVal Loca_Column As String = "", Optional ByVal Till_Column As String = "",
+                             Optional ByVal Ref_No_Column As String = "", Optional ByVal Date_Column As String = "", Optional ByVal Voucher_Code As Integer = 0,
+                             Optional ByVal Book_Type As Integer = 0, Optional ByVal Comp_Code As Integer = 0, Optional ByVal Loca_Code As Integer = 0,
+                             Optional ByVal Till As String = "", Optional ByVal Tran_Date As Date = Nothing, Optional ByVal Invoice_Type_Column As String = "",
+                             Optional ByVal Tran_Type_Column As String = "", Optional ByVal Extra_Condition As String = "") As Long
+        If Val(Con_Tran.GetValue_Params("Select count(*) from Tran_Ref_Master where Tran_Ref_Tran_Id = @P0 and Tran_Ref_Book_Type = @P1", Voucher_Code, Book_Type) & "") = 0 Then Return 0
+        Dim Sql_Where As String = " where 1 = 1"
+        If Book_Type_Column <> "" Then Sql_Where &= " and " & Book_Type_Column & " = @P1"
+        If Comp_Column <> "" Then Sql_Where &= " and " & Comp_Column & " = @P2"
+        If Loca_Column <> "" Then Sql_Where &= " and " & Loca_Column & " = @P3"
+        If Till_Column <> "" Then Sql_Where &= " and " & Till_Column & " = @P4"
+        If Tran_Type_Column <> "" Then Sql_Where &= " and " & Tran_Type_Column & " = @P0"
+        Return Val(Con_Tran.GetValue_Params("Select isnull(max(" & Ref_No_Column & "), 0) + 1 from " & Table_Name & Sql_Where,
+                                            Voucher_Code, Book_Type, Comp_Code, Loca_Code, Till) & "")
+    End Function
+
+    ''' <summary>
+    ''' Confirms the number a transaction took from GetSeqNo: the number itself, or 0 when the
+    ''' voucher has no master settings (the number lives in the saved rows).
+    ''' </summary>
+    Public Function SetSeqNo(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Voucher_Code As Integer, ByVal Book_Type As Integer, ByVal Comp_Code As Integer,
+                             ByVal Invoice_Type As Integer, ByVal Seq_No As Long, ByVal Tran_Date As Date, ByVal Till As String, ByVal Extra_Condition As String) As Long
+        If Val(Con_Tran.GetValue_Params("Select count(*) from Tran_Ref_Master where Tran_Ref_Tran_Id = @P0 and Tran_Ref_Book_Type = @P1", Voucher_Code, Book_Type) & "") = 0 Then Return 0
+        Return Seq_No
+    End Function
+#End Region
+
+#Region "Accounts"
+    ''' <summary>
+    ''' The code of the ledger with this name under the account group Parent_Group (e.g. "-30"
+    ''' duties and taxes); 0 when there is none.
+    ''' </summary>
+    Public Function Get_Ledger_Code(ByVal Ledger_Name As String, ByVal Parent_Group As String) As Long
+        Return Val(Con.GetValue_Params("Select max(Ledger_Code) from Mast_Acc_Ledger where Ledger_Name = @P0 and (ledger_parent_code = @P1 or Ledger_Parent like '%.' + @P2 + '.%')",
+                                       Ledger_Name, Val(Parent_Group), Parent_Group) & "")
+    End Function
+
+    ''' <summary>
+    ''' Rounds an amount (text) to the coin Round_Off (in paise, e.g. 100 for a rupee): CoinOption
+    ''' 1 rounds down, 3 up, 2 to the nearer; 0 or a zero coin only formats it to two decimals.
+    ''' </summary>
+    Public Function roundedoff(ByVal roundoff As Double, ByVal txt_Name As String, Optional CoinOption As Integer = 2) As String
+        If roundoff = 0 Or CoinOption = 0 Then Return Format(Val(txt_Name), "#0.00")
+        Dim mints As Double = Val(txt_Name) * 100
+        Dim mrem As Double = mints Mod roundoff
+        Dim Result As Double = Val(txt_Name)
+        If mrem = 0 Then
+            If Int(mints) <> mints Then Result = (mints + roundoff) / 100
+        ElseIf (mrem < (roundoff / 2) And CoinOption = 2) Or CoinOption = 1 Then
+            Result = (mints - mrem) / 100
+        ElseIf CoinOption = 3 Or CoinOption = 2 Then
+            Result = (mints + (roundoff - mrem)) / 100
+        End If
+        Return Format(Result, "#0.00")
+    End Function
+#End Region
+
+End Module

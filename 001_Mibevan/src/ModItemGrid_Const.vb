@@ -1,0 +1,33 @@
+''' <summary>
+''' Helpers on the item grid of the transaction screens (Bp_dataGridView): the quantity of a line
+''' and the end of an edit before a save.
+''' </summary>
+Module ModItemGrid_Const
+
+    ''' <summary>
+    ''' Commits the cell being typed in, so a save reads what the user sees.
+    ''' </summary>
+    Public Sub GridCheckandEndEdit(ByVal Grid As DataGridView)
+        If Grid IsNot Nothing AndAlso Grid.IsCurrentCellInEditMode Then Grid.EndEdit()
+    End Sub
+
+    ''' <summary>
+    ''' A line's quantity with its free quantity (when the grid has a FreeQty column).
+    ''' </summary>
+    Public Function GetQty_wtih_Free(ByVal Grid As DataGridView, ByVal Row As Integer, Optional ByVal Sender As Object = Nothing) As Double
+        Dim Qty As Double = Val(Grid.Item("Qty", Row).Value & "")
+        If Grid.Columns.Contains("FreeQty") Then Qty += Val(Grid.Item("FreeQty", Row).Value & "")
+        Return Qty
+    End Function
+
+    ''' <summary>
+    ''' The metres of a line sold by the metre (Meter_Conf = 1), else 1: the quantity is
+    ''' multiplied by it.
+    ''' </summary>
+    Public Function GetMtrQty(ByVal Grid As DataGridView, ByVal Row As Integer) As Double
+        If Not Grid.Columns.Contains("Meter") OrElse Not Grid.Columns.Contains("Meter_Conf") Then Return 1
+        If Val(Grid.Item("Meter_Conf", Row).Value & "") <> 1 Then Return 1
+        Return Val(Grid.Item("Meter", Row).Value & "")
+    End Function
+
+End Module

@@ -1,0 +1,44 @@
+Imports System.Data.SqlClient
+
+Partial Public Class ClsConnection
+#Region "Commands with parameters"
+    ''' <summary>
+    ''' Runs Sql with its values as parameters @P0, @P1 ... (in the order given), on the open
+    ''' connection and transaction, as Execute does; returns the affected row count as text.
+    ''' </summary>
+    Public Function Execute_Params(ByVal [Sql] As String, ByVal ParamArray Values() As Object) As String
+        Dim Toggle_Open As Boolean
+        If Con_Server Is Nothing OrElse Con_Server.State = ConnectionState.Closed Then Open() : Toggle_Open = True
+        Try
+            Return Param_Command([Sql], Values).ExecuteNonQuery().ToString
+        Finally
+            If Toggle_Open Then Close()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' GetValue with its values as parameters @P0, @P1 ...: the first column of the first row,
+    ''' Nothing when there is no row.
+    ''' </summary>
+    Public Function GetValue_Params(ByVal [Sql] As String, ByVal ParamArray Values() As Object) As Object
+        Dim Toggle_Open As Boolean
+        If Con_Server Is Nothing OrElse Con_Server.State = ConnectionState.Closed Then Open() : Toggle_Open = True
+        Try
+            Return Param_Command([Sql], Values).ExecuteScalar()
+        Finally
+            If Toggle_Open Then Close()
+        End Try
+    End Function
+
+    Private Function Param_Command(ByVal [Sql] As String, ByVal Values() As Object) As SqlCommand
+        Dim Cmd As New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+        Cmd.CommandTimeout = 0
+        For i As Integer = 0 To Values.Length - 1
+            Cmd.Parameters.AddWithValue("@P" & i, If(Values(i), DBNull.Value))
+        Next
+        SW_Write("Execute_Params :")
+        SW_Write([Sql])
+        Return Cmd
+    End Function
+#End Region
+End Class

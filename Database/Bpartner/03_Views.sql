@@ -1,0 +1,145 @@
+-- Bpartner: views over the tables, giving the columns the programs read from them.
+CREATE VIEW [dbo].[View_Acc_Pending_Sales] AS
+SELECT b.*,
+  CAST(NULL AS datetime) AS [Bill_date]
+FROM [dbo].[Tran_Paym_Dtl] b
+GO
+CREATE VIEW [dbo].[View_Agent] AS
+SELECT b.*,
+  CAST(NULL AS varchar(250)) AS [Agent_Group_Name]
+FROM [dbo].[Mast_Agent] b
+GO
+CREATE VIEW [dbo].[View_Agent_Group] AS
+SELECT b.*,
+  CAST(NULL AS varchar(250)) AS [Agent_Group_Name]
+FROM [dbo].[Mast_Agent] b
+GO
+CREATE VIEW [dbo].[View_Bill_Payment] AS
+SELECT b.*,
+  CAST(NULL AS decimal(18,3)) AS [Bill_Void_qty]
+FROM [dbo].[Tran_Paym_Dtl] b
+GO
+CREATE VIEW [dbo].[View_ChitReceipt_Payment] AS
+SELECT b.*
+FROM [dbo].[Tran_Paym_Dtl] b
+GO
+CREATE VIEW [dbo].[View_Customer] AS
+SELECT b.*,
+  CAST(NULL AS bigint) AS [Branch_Code]
+FROM [dbo].[Mast_Customer] b
+GO
+CREATE VIEW [dbo].[View_Damage_Pending] AS
+SELECT b.*,
+  CAST(NULL AS varchar(100)) AS [Item_id],
+  CAST(NULL AS varchar(250)) AS [Item_Name]
+FROM [dbo].[tran_damage_head] b
+GO
+CREATE VIEW [dbo].[View_Distributor] AS
+SELECT b.*
+FROM [dbo].[Mast_Distributor] b
+GO
+CREATE VIEW [dbo].[View_Expense_Voucher] AS
+SELECT b.*,
+  CAST(NULL AS datetime) AS [chqdate],
+  CAST(NULL AS int) AS [Cheque]
+FROM [dbo].[Tran_Voucher] b
+GO
+CREATE VIEW [dbo].[View_Income_Voucher] AS
+SELECT b.*
+FROM [dbo].[Tran_Voucher] b
+GO
+CREATE VIEW [dbo].[View_Item_Category_List] AS
+SELECT b.*
+FROM [dbo].[Mast_Item] b
+GO
+CREATE VIEW [dbo].[View_item_variant_Dtl] AS
+SELECT b.*,
+  j1.[brand_name] AS [Brand_Name],
+  CAST(NULL AS varchar(250)) AS [Style_Name],
+  CAST(NULL AS varchar(250)) AS [Colour_Name],
+  CAST(NULL AS varchar(250)) AS [Size_Name],
+  CAST(NULL AS varchar(250)) AS [Gender_Name],
+  CAST(NULL AS varchar(250)) AS [Material_Name]
+FROM [dbo].[Mast_Item_Variant_Dtl] b
+LEFT JOIN [dbo].[Mast_Brand] j1 ON j1.[brand_code] = b.[Var_Brand_Code]
+GO
+CREATE VIEW [dbo].[View_ItemKitchen] AS
+SELECT b.*
+FROM [dbo].[Mast_Item] b
+GO
+CREATE VIEW [dbo].[View_Offer_Eligible] AS
+SELECT b.*
+FROM [dbo].[Mast_Offer_Head] b
+GO
+CREATE VIEW [dbo].[View_Offer_Issue] AS
+SELECT b.*
+FROM [dbo].[Mast_Offer_Issue] b
+GO
+CREATE VIEW [dbo].[View_Offer_Mast_Item] AS
+SELECT b.*
+FROM [dbo].[Mast_Item] b
+GO
+CREATE VIEW [dbo].[View_Offer_MonthlyRation] AS
+SELECT b.*
+FROM [dbo].[Mast_Offer_Head] b
+GO
+CREATE VIEW [dbo].[View_Offer_Product] AS
+SELECT b.*
+FROM [dbo].[Mast_Offer_Product] b
+GO
+CREATE VIEW [dbo].[View_Offer_Product_Exception] AS
+SELECT b.*
+FROM [dbo].[Mast_Offer_Product] b
+GO
+CREATE VIEW [dbo].[View_Offer_Promotion_Type] AS
+SELECT b.*
+FROM [dbo].[Mast_Offer_Head] b
+GO
+CREATE VIEW [dbo].[View_Payment_Payment] AS
+SELECT b.*,
+  CAST(NULL AS datetime) AS [chqdate],
+  CAST(NULL AS int) AS [Cheque]
+FROM [dbo].[Tran_Paym_Dtl] b
+GO
+CREATE VIEW [dbo].[View_SalRet_Payment] AS
+SELECT b.*
+FROM [dbo].[Tran_Paym_Dtl] b
+GO
+CREATE VIEW [dbo].[View_ScrapRet_Payment] AS
+SELECT b.*
+FROM [dbo].[Tran_Paym_Dtl] b
+GO
+CREATE VIEW [dbo].[view_tax] AS
+SELECT b.*
+FROM [dbo].[Mast_Tax] b
+GO
+CREATE VIEW [dbo].[View_Ticket_Dtl] AS
+SELECT b.[Bill_no] AS [Bill_No],
+  b.[Bill_Qty] AS [Bill_Qty],
+  b.[Bill_Net_Amt] AS [Bill_Net_Amt],
+  CAST(NULL AS decimal(18,3)) AS [pending],
+  b.[Bill_Formula_Id] AS [Bill_Formula_Id],
+  b.[Bill_Vat_Amt] AS [Bill_Vat_Amt],
+  b.[Bill_Selling] AS [Bill_Selling],
+  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
+  b.[Bill_Item_Code] AS [Bill_Item_Code]
+FROM [dbo].[Tran_Ticket_Dtl] b
+GO
+CREATE VIEW [dbo].[View_Ticket_Head] AS
+SELECT b.[Bill_no] AS [Bill_No],
+  b.[Bill_Net_Amt] AS [Bill_Net_Amt],
+  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
+  b.[Bill_Item_Disc_Amt] AS [Bill_Item_Disc_Amt],
+  b.[Bill_Cash_Disc1_Amt] AS [Bill_Cash_Disc1_Amt],
+  b.[Bill_SrvTax_Amt] AS [Bill_SrvTax_Amt],
+  b.[Bill_SrvChrg_Amt] AS [Bill_SrvChrg_Amt],
+  b.[Bill_Round_Off_Amt] AS [Bill_Round_Off_Amt],
+  CAST(NULL AS decimal(18,3)) AS [pending],
+  b.[User_Id] AS [User_Id],
+  b.[Bill_Item_Disc_Perc] AS [Bill_Item_Disc_Perc]
+FROM [dbo].[Tran_Ticket_Head] b
+GO
+CREATE VIEW [dbo].[Vw_Item_Variant_Dist] AS
+SELECT b.*
+FROM [dbo].[Mast_Item_Variant_Dtl] b
+GO

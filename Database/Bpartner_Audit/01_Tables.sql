@@ -1,0 +1,91 @@
+-- Bpartner_Audit: its tables, with the columns the programs read and write.
+CREATE TABLE [dbo].[Aud_Master] (
+  [Aud_No] bigint NULL,
+  [Aud_Date] datetime NULL,
+  [Aud_Ctr_Code] varchar(250) NULL,
+  [Aud_Login] varchar(250) NULL,
+  [Aud_Tran_Name] varchar(250) NULL,
+  [Aud_Tran_No] bigint NULL,
+  [Aud_Tran_Id] varchar(100) NULL,
+  [Aud_Tran_Type] varchar(250) NULL,
+  [Aud_Tran_Action] varchar(250) NULL
+)
+GO
+CREATE TABLE [dbo].[Aud_Tran_Dtl] (
+  [Aud_No] bigint NULL,
+  [Aud_Basic_Amt] decimal(18,3) NULL,
+  [Aud_Item_Disc_Amt] decimal(18,3) NULL,
+  [Aud_Item_Disc2_Perc] decimal(18,3) NULL,
+  [Aud_Item_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Vat_Perc] decimal(18,3) NULL,
+  [Aud_Vat_Amt] decimal(18,3) NULL,
+  [Aud_Cash_Disc1_Amt] decimal(18,3) NULL,
+  [Aud_Freight_Amt] decimal(18,3) NULL,
+  [Aud_Net_Amt] decimal(18,3) NULL,
+  [Aud_Cash_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Exchange_amt] decimal(18,3) NULL,
+  [Aud_Packing_Amt] decimal(18,3) NULL,
+  [Aud_Action] varchar(250) NULL,
+  [Aud_Item_code] bigint NULL,
+  [Aud_Qty] decimal(18,3) NULL,
+  [Aud_Void_Qty] decimal(18,3) NULL,
+  [Aud_Free_Qty] decimal(18,3) NULL,
+  [Aud_Cost] decimal(18,3) NULL,
+  [Aud_Selling] decimal(18,3) NULL,
+  [Aud_Mrp] decimal(18,3) NULL,
+  [Aud_Item_Disc_Perc] decimal(18,3) NULL,
+  [Aud_Old_Qty] decimal(18,3) NULL,
+  [Aud_Old_Void_Qty] decimal(18,3) NULL,
+  [Aud_Old_Free_Qty] decimal(18,3) NULL,
+  [Aud_Old_Cost] decimal(18,3) NULL,
+  [Aud_Old_Selling] decimal(18,3) NULL,
+  [Aud_Old_Mrp] decimal(18,3) NULL,
+  [Aud_Old_Basic_Amt] decimal(18,3) NULL,
+  [Aud_Old_Net_Amt] decimal(18,3) NULL,
+  [Aud_Old_Item_Disc_Perc] decimal(18,3) NULL,
+  [Aud_Old_Item_Disc_Amt] decimal(18,3) NULL,
+  [Aud_Old_Item_Disc2_Perc] decimal(18,3) NULL,
+  [Aud_Old_Item_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Old_Vat_Perc] decimal(18,3) NULL,
+  [Aud_Old_Vat_Amt] decimal(18,3) NULL,
+  [Aud_Old_Cash_Disc1_Amt] decimal(18,3) NULL,
+  [Aud_Old_Cash_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Old_Exchange_Amt] decimal(18,3) NULL,
+  [Aud_Old_Freight_Amt] decimal(18,3) NULL,
+  [Aud_Old_Packing_Amt] decimal(18,3) NULL
+)
+GO
+CREATE TABLE [dbo].[Aud_Tran_Head] (
+  [Aud_No] bigint NULL,
+  [Aud_Net_Amt] decimal(18,3) NULL,
+  [Aud_Basic_Amt] decimal(18,3) NULL,
+  [Aud_Item_Disc_Amt] decimal(18,3) NULL,
+  [Aud_Item_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Vat_Amt] decimal(18,3) NULL,
+  [Aud_Cash_Disc1_Perc] decimal(18,3) NULL,
+  [Aud_Cash_Disc1_Amt] decimal(18,3) NULL,
+  [Aud_Freight_Amt] decimal(18,3) NULL,
+  [Aud_Round_Off_Amt] decimal(18,3) NULL,
+  [Aud_Cash_Disc2_Perc] decimal(18,3) NULL,
+  [Aud_Cash_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Manual_Disc1_Amt] decimal(18,3) NULL,
+  [Aud_Manual_Disc2_Amt] decimal(18,3) NULL,
+  [Aud_Manual_Add1_Amt] decimal(18,3) NULL,
+  [Aud_Manual_Add2_Amt] decimal(18,3) NULL,
+  [Aud_Manual_Add3_Amt] decimal(18,3) NULL,
+  [Aud_Packing_Amt] decimal(18,3) NULL,
+  [Aud_Exchange_amt] decimal(18,3) NULL,
+  [Aud_Party_Name] varchar(250) NULL,
+  [Aud_Manual_Disc3_Amt] decimal(18,3) NULL,
+  [Aud_Redeem_Dis_Amt] decimal(18,3) NULL,
+  [Aud_Total_Qty] decimal(18,3) NULL,
+  [Aud_Paym_Cash_Tender] decimal(18,3) NULL
+)
+GO
+CREATE TABLE [dbo].[Audit_Mast_dtl] (
+  [Aud_No] bigint NULL,
+  [Aud_Name] varchar(250) NULL,
+  [Aud_Old_value] varchar(250) NULL,
+  [Aud_Value] varchar(250) NULL
+)
+GO
