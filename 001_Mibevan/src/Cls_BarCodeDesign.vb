@@ -332,6 +332,17 @@ Public Class Cls_BarCodeDesign
         End Set
     End Property
     ''' <summary>
+    ''' The sticker's own image field as Cls_Print names it (the Image design array).
+    ''' </summary>
+    Public Property BarDesign_Sticker(Index As Integer) As String
+        Get
+            Return Prop_Image(Index)
+        End Get
+        Set(value As String)
+            Prop_Image(Index) = value
+        End Set
+    End Property
+    ''' <summary>
     ''' Values [BarDesign_CompanyName]
     ''' </summary>
     Private Prop_CompanyName(_Var) As String

@@ -781,7 +781,7 @@ Partial Public Class FrmBarCode
     Private ArrBarcdPrint_Var_Colour, ArrBarcdPrint_Var_Design, ArrBarcdPrint_Var_Gender, ArrBarcdPrint_Var_Material, ArrBarcdPrint_Var_Size As String()
     Private ArrBarcdPrint_Var_Style, ArrBarcdPrint_Weight, ArrBarcdPrint_WholeSale1, ArrBarcdPrint_WholeSale2, ArrBarcdPrint_WholeSale3 As String()
     Private BarCode_PrintCls As New Cls_Print
-    Private pd As New System.Drawing.Printing.PrintDocument
+    Private pd As New PrintDialog
     Private MyRawPrint As New RawPrint.RawPrinterHelper
 #End Region
 End Class

@@ -465,4 +465,11 @@ Partial Public Class FrmOutAdjust
     Dim Prop_Multiple_Location_Code As Integer = Multiple_Location_Code
     Dim Prop_FromPOS As Boolean
 #End Region
+#Region "Declarations of the screen"
+    ''' <summary>
+    ''' "" for a new entry, else the edit mode; the screen code of the function keys.
+    ''' </summary>
+    Dim ActionType As String = ""
+    Dim ScreenCode As Integer
+#End Region
 End Class

@@ -343,4 +343,10 @@ Partial Public Class FrmOutPending
         Grid.ClearSelection()
     End Sub
 
+#Region "Declarations of the screen"
+    ''' <summary>
+    ''' The export menu of the lists.
+    ''' </summary>
+    Dim MnuHead As New ContextMenu
+#End Region
 End Class

@@ -458,4 +458,11 @@ Partial Public Class FrmReorder
     Private WithEvents Pan_Branch As New Bp_Panel.Bp_Panel
     Private WithEvents Pan_Prod_Staus As New Bp_Panel.Bp_Panel
 #End Region
+#Region "Declarations of the screen"
+    ''' <summary>
+    ''' The screen code of the function keys, and the export menu of the list.
+    ''' </summary>
+    Dim ScreenCode As Integer
+    Dim MnuHead As New ContextMenu
+#End Region
 End Class

@@ -46,7 +46,8 @@ Partial Module ModCommon
     ''' voucher has no master settings (the number lives in the saved rows).
     ''' </summary>
     Public Function SetSeqNo(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Voucher_Code As Integer, ByVal Book_Type As Integer, ByVal Comp_Code As Integer,
-                             ByVal Invoice_Type As Integer, ByVal Seq_No As Long, ByVal Tran_Date As Date, ByVal Till As String, ByVal Extra_Condition As String) As Long
+                             Optional ByVal Invoice_Type As Integer = 0, Optional ByVal Seq_No As Long = 0, Optional ByVal Tran_Date As Date = Nothing,
+                             Optional ByVal Till As String = "", Optional ByVal Extra_Condition As String = "") As Long
         If Val(Con_Tran.GetValue_Params("Select count(*) from Tran_Ref_Master where Tran_Ref_Tran_Id = @P0 and Tran_Ref_Book_Type = @P1", Voucher_Code, Book_Type) & "") = 0 Then Return 0
         Return Seq_No
     End Function

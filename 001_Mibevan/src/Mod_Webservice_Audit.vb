@@ -195,7 +195,7 @@ Module Mod_Webservice_Audit
 
 
     End Function
-    Private Function Get_TreeNode_Child(ParentNode As TreeNode) As String
+    Public Function Get_TreeNode_Child(ParentNode As TreeNode) As String
 
         Dim NodeStr As String = ""
         For Each node As TreeNode In ParentNode.Nodes

@@ -3,14 +3,8 @@ Imports Microsoft.Win32
 Module Mod_WsConnect
 
 
-    Public MyappPath As String
-    Public Instal_Type As String
-    Public Server_DataSource As String
-    Public Db_Version As String
-    Public Till_Name As String
-
-
-    Public MyLic As New ZendeNo.Cls_License
+    ' MyappPath, Instal_Type, Server_DataSource, Db_Version, Till_Name, MyLic and Config_View are the back
+    ' office's globals (001), which its code called from here reads.
 
     Private MyPartner As New Cls_Channel_Partner
 
@@ -141,7 +135,6 @@ Module Mod_WsConnect
 
     End Function
 
-    Public Config_View As DataView
     Public Sub Get_Config_data()
         Sql = "Select cfg_Screen_code,Cfg_Keyvalue,Cfg_value from Mast_config"
         Con.Remove_DataTable("Mast_Configure", False)

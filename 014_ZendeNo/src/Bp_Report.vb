@@ -171,8 +171,8 @@ Partial Public Class Bp_Report
                     Col.Name = FieldName(i)
                     Col.HeaderText = FieldCaption(i)
                     Col.SortMode = DataGridViewColumnSortMode.NotSortable
-                    Col.Width = Math.Max(CInt(Val(FieldWidth(i) & "")), 2)
-                    If Prop_isAutofit And Val(FieldAutoFitSize(i) & "") > 0 Then Col.Width = Math.Max(CInt(Me.ClientSize.Width * Val(FieldAutoFitSize(i))), 2)
+                    Col.Width = Math.Max(CInt(Val(FieldWidth(i) & "")), Col.MinimumWidth)
+                    If Prop_isAutofit And Val(FieldAutoFitSize(i) & "") > 0 Then Col.Width = Math.Max(CInt(Me.ClientSize.Width * Val(FieldAutoFitSize(i))), Col.MinimumWidth)
                     Col.Visible = Not CBool(FieldHide(i)) And CBool(FieldIsShow(i)) And Val(FieldWidth(i) & "") > 0
                     Col.DefaultCellStyle.Format = FieldDisplayFormat(i) & ""
                     Col.DefaultCellStyle.Alignment = If(FieldAllign(i) = "R", DataGridViewContentAlignment.MiddleRight, If(FieldAllign(i) = "C", DataGridViewContentAlignment.MiddleCenter, DataGridViewContentAlignment.MiddleLeft))

@@ -1,20 +1,44 @@
 Imports Relax_DB_Tool
 Imports Xunit
 
-''' <summary>013: the databases of the server and their check (Load_details).</summary>
+''' <summary>013: the databases of the server, their check and the restore of Mibevan (Load_details).</summary>
 Public Class RelaxDBTool_Tests
+
+    ''' <summary>Shows the tool on the stand-in with the database named Db_Name ticked.</summary>
+    Private Function Show_Tool(ByVal Db_Name As String) As Load_details
+        Relax_DB_Tool.My.MySettings.Default("Server_DataSource") = Data_Source
+        Relax_DB_Tool.My.MySettings.Default("Server_Password") = Sa_Password
+        Dim Frm As New Load_details
+        Frm.Show()
+        Dim Names = Frm.dgvdb.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells(1).Value)).ToList
+        Assert.Contains(Db_Name, Names)
+        Frm.dgvdb.Rows(Names.IndexOf(Db_Name)).Cells(3).Value = True
+        Return Frm
+    End Function
 
     <Fact>
     Public Sub Lists_The_Databases_And_Checks_The_Selected_One()
-        Relax_DB_Tool.My.MySettings.Default("Server_DataSource") = Data_Source
-        Relax_DB_Tool.My.MySettings.Default("Server_Password") = Sa_Password
-        Using Closer As New Modal_Closer, Frm As New Load_details
-            Frm.Show()
-            Dim Names = Frm.dgvdb.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells(1).Value)).ToList
-            Assert.Contains("master", Names)
-            Frm.dgvdb.Rows(Names.IndexOf("master")).Cells(3).Value = True
+        Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("master")
             Frm.butcheckdb.PerformClick()
             Assert.Equal({"Check Database: Check Database Completed"}, Closer.Texts)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Restores_Mibevan_From_A_Full_And_A_Differential_Backup()
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "RelaxDBTool_" & Guid.NewGuid.ToString("N"))).FullName
+        Run_Sql("backup database Bpartner to disk = @p0", Folder & "/Full.bak")
+        Run_Sql("backup database Bpartner to disk = @p0 with differential", Folder & "/Diff.bak")
+        Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("msdb")
+            Frm.butrest.PerformClick()
+            Frm.txtfull.Text = Folder & "/Full.bak"
+            Frm.txtdiff.Text = Folder & "/Diff.bak"
+            Frm.butrestore.PerformClick()
+            Assert.Equal({"Restore: Restore Database Completed"}, Closer.Texts)
+        End Using
+        Assert.Equal("ONLINE", Run_Sql("select state_desc from sys.databases where name = 'Mibevan'"))
+        Assert.NotNull(Run_Sql("select top 1 Outlet_Code from Mibevan..Info_Outlet"))
+        Run_Sql("drop database Mibevan")
+        IO.Directory.Delete(Folder, True)
     End Sub
 End Class
