@@ -213,7 +213,7 @@ Module Mod_SalOrdUpdateData
             ' and id are replaced by an existing customer's values when the mobile number matches.
             If Val(TxtCustCode.Text) = 0 And TxtCustName.Text <> String.Empty Then
                 If Trim(TxtCustId.Text) = String.Empty And Trim(TxtCustName.Text) <> String.Empty Then
-                    TmpStr = Mod_WebService.Get_RefNum("Ledger Master", False)
+                    TmpStr = Get_RefNum("Ledger Master", False)
                     ' Pads the counter to five digits. For example, 42 becomes "0000042", then
                     ' "00042", then "APP00042". Numbers of 100000 and over keep only their last
                     ' five digits, e.g. 123456 gives "APP23456".

@@ -37,7 +37,7 @@ Module Mod_WsConnect
                 Throw New Exception(RunTimeErrorMsg & MyShellMsg)
             End If
 
-            RegKey = "Mibevan"
+            RegKey = "BPartner"
             Instal_Type = MyAssityIni.Get_Installation_Type
             Till_Name = MyAssityIni.Get_Till_Name
             Server_DataSource = MyAssityIni.Get_Server_DataSource

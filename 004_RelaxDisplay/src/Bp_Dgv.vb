@@ -136,6 +136,19 @@ Public Class Bp_Dgv
         End Set
     End Property
     ''' <summary>
+    ''' The grid's own cell indexer, grid(column, row), which the default Maximum_Value hides.
+    ''' </summary>
+    Default Public ReadOnly Property Maximum_Value(ByVal Column_Index As Integer, ByVal Row_Index As Integer) As DataGridViewCell
+        Get
+            Return MyBase.Item(Column_Index, Row_Index)
+        End Get
+    End Property
+    Default Public ReadOnly Property Maximum_Value(ByVal Column_Name As String, ByVal Row_Index As Integer) As DataGridViewCell
+        Get
+            Return MyBase.Item(Column_Name, Row_Index)
+        End Get
+    End Property
+    ''' <summary>
     ''' Returns -1 for a Nothing or unknown name, so callers can test before indexing.
     ''' </summary>
     Public Function Get_Column_Index(ByVal Column_Name As String) As Integer

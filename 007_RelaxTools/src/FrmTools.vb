@@ -1229,6 +1229,8 @@ ExitProc:
                 ' to read.
                 With dgv
                     If Screen_Dv.Count = 0 Then Exit Sub
+                    ' Without the new-row line every row holds an item (Mono keeps no values in it).
+                    .AllowUserToAddRows = False
                     .ColumnCount = dt1.Columns.Count
                     .RowCount = Screen_Dv.Count
                     For k As Integer = 0 To dt1.Columns.Count - 1

@@ -343,8 +343,9 @@ Public Class FrmSmsService
     End Sub
 
     ''' <summary>
-    ''' Returns True only for Running, after a 15-second wait. Stopped waits 1 second. Other states
-    ''' and any exception, such as an unknown service name, return False at once.
+    ''' Returns True for Running, after a 15-second wait, and where the platform has no service
+    ''' manager. Stopped waits 1 second. Other states and any other exception, such as an unknown
+    ''' service name, return False at once.
     ''' </summary>
     Private Function Sql_Service_Online(ByVal myServiceName As String) As Boolean
 

@@ -30,6 +30,19 @@ Partial Public Class ClsConnection
         End Try
     End Function
 
+    ''' <summary>Fill_DataSet with its values as parameters @P0, @P1 ...: the rows go to table DataTableName of Con_DataSet.</summary>
+    Public Sub Fill_DataSet_Params(ByVal Sql_Query As String, ByVal DataTableName As String, ByVal ParamArray Values() As Object)
+        Dim Toggle_Open As Boolean
+        If Con_Server Is Nothing OrElse Con_Server.State = ConnectionState.Closed Then Open() : Toggle_Open = True
+        Try
+            Using Adapter As New SqlDataAdapter(Param_Command(Sql_Query, Values))
+                Adapter.Fill(Con_DataSet, DataTableName)
+            End Using
+        Finally
+            If Toggle_Open Then Close()
+        End Try
+    End Sub
+
     Private Function Param_Command(ByVal [Sql] As String, ByVal Values() As Object) As SqlCommand
         Dim Cmd As New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
         Cmd.CommandTimeout = 0

@@ -725,7 +725,7 @@ Public Class ClsConnection
         SW_Write(Sql_Query)
         SW_Write("======================================================================")
     End Sub
-    Public Sub Fill_DataSet_Sp(ByVal Sql_Query As String, ByVal DataTableName As String, ByVal Sp_Param As String, ByVal Sp_Param_Type As String, ByVal Sp_Param_Value As String, Optional ByVal With_Schema As Boolean = False)
+    Public Sub Fill_DataSet_Sp(ByVal Sql_Query As String, ByVal DataTableName As String, Optional ByVal Sp_Param As String = "", Optional ByVal Sp_Param_Type As String = "", Optional ByVal Sp_Param_Value As String = "", Optional ByVal With_Schema As Boolean = False)
         If Isit_POS And Not Con_Server_Status Then
             Exit Sub
         End If

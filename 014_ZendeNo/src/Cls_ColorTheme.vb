@@ -37,6 +37,19 @@ Public Class Cls_ColorTheme
         Premium_Theme = Black_N_White
         BLACK_BLUE = Indian_Blue
         Leather = Dove_Grey
+        ' The names the back office's theme menu (FrmMain) and Cls_Channel_Partner give them.
+        Blue = Indian_Blue
+        Gray = Dove_Grey
+        Lighter_Gray = Dove_Grey
+        BaggyGreen = Baggy_Green
+        BluishGreen = Blue_Green
+        YellowishGreen = Yellow_Green
+        GreenAndOrange = Green_N_Orange
+        YellowishOrange = Yellow_Orange
+        ReddishOrange = Red_Orange
+        ReddishPurple = Red_Purple
+        BluishPurple = Blue_Purple
+        PurpleAndOrange = Purple_N_Orange
     End Enum
 
 

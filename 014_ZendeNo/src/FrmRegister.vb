@@ -23,7 +23,7 @@ Public Class FrmRegister
     ''' The product name drives the registry key choice, the database and file names, and the
     ''' license product.
     ''' </summary>
-    Private Prop_Database_Name As String = "Mibevan"
+    Private Prop_Database_Name As String = "BPartner"
     Public Property Database_Name() As String
         Get
             Return Prop_Database_Name

@@ -11,7 +11,7 @@ Imports Newtonsoft.Json
 ''' </summary>
 Friend Module ModConnect
     Public InstComp_Name As String = "DEMO"
-    Public MyappPath As String
+    Public MyappPath As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
     ''' <summary>
     ''' The key of the first line of Register.ini and License.ini; every other line is encrypted

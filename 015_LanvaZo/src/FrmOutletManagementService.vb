@@ -269,8 +269,9 @@ Public Class FrmOutletManagementService
     End Sub
 
     ''' <summary>
-    ''' Returns True only after a further 15 second pause once the service is Running. Stopped waits
-    ''' 1 second and returns False. Any other status returns False at once with no wait.
+    ''' Returns True after a further 15 second pause once the service is Running, and at once where
+    ''' the platform has no service manager. Stopped waits 1 second and returns False. Any other
+    ''' status returns False at once with no wait.
     ''' </summary>
     Private Function Sql_Service_Online(ByVal myServiceName As String) As Boolean
         Try

@@ -598,7 +598,9 @@ CREATE TABLE [dbo].[Mast_Func_Prog_Value] (
 GO
 CREATE TABLE [dbo].[Mast_Gift_Voucher] (
   [Gv_Serialno_type] int NULL,
-  [Gv_Code] bigint NULL
+  [Gv_Code] bigint NULL,
+  [Gv_Name] varchar(250) NULL,
+  [Gv_Status] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Gift_Voucher_Head] (
@@ -1367,7 +1369,34 @@ CREATE TABLE [dbo].[Mast_Variant_Type_Dtl] (
   [VarTypeDtl_Code] bigint NULL,
   [VarTypeDtl_Name] varchar(250) NULL,
   [VarTypeDtl_Type_Code] bigint NULL,
-  [VarTypeDtl_Status] int NULL
+  [VarTypeDtl_Status] int NULL,
+  [VarTypeDtl_Order] int NULL
+)
+GO
+CREATE TABLE [dbo].[Mast_Dist_Target] (
+  [Target_Code] bigint NULL,
+  [Target_Dist_Code] bigint NULL,
+  [Target_From_Date] datetime NULL,
+  [Target_To_Date] datetime NULL,
+  [Target_Amount] decimal(18,3) NULL
+)
+GO
+CREATE TABLE [dbo].[Mast_Transport] (
+  [Transport_Code] bigint NULL,
+  [Transport_Id] varchar(50) NULL,
+  [Transport_Name] varchar(250) NULL,
+  [Transport_Mobile] varchar(50) NULL,
+  [Transport_Vehicle_No] varchar(50) NULL,
+  [Transport_Status] int NULL
+)
+GO
+CREATE TABLE [dbo].[Srv_Mast_Engineer] (
+  [Eng_Code] bigint NULL,
+  [Eng_Type] int NULL,
+  [Eng_Id] varchar(50) NULL,
+  [Eng_Name] varchar(250) NULL,
+  [Eng_Mobile] varchar(50) NULL,
+  [Eng_Status] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Wallet] (

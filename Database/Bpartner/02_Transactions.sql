@@ -17,9 +17,9 @@ CREATE TABLE [dbo].[Acc_Voucher] (
   [Vouch_Opp_Ledger_Code] bigint NULL,
   [Vouch_Amt] decimal(18,3) NULL,
   [Vouch_DefaultEntry] int NULL,
-  [Vouch_Remarks] int NULL,
+  [Vouch_Remarks] varchar(max) NULL,
   [Vouch_Chq_Date] datetime NULL,
-  [Vouch_Chq_No] bigint NULL,
+  [Vouch_Chq_No] varchar(250) NULL,
   [Vouch_Comp] varchar(250) NULL,
   [Vouch_Loca] varchar(250) NULL,
   [User_Id] varchar(100) NULL,
@@ -265,6 +265,12 @@ CREATE TABLE [dbo].[Srv_Tran_Job_Card_Spares] (
   [Spares_Rate] decimal(18,3) NULL,
   [Spares_Amount] decimal(18,3) NULL,
   [Spares_JobCard_No] bigint NULL
+)
+GO
+CREATE TABLE [dbo].[Sync_Tran] (
+  [Sync_Type] int NULL,
+  [Sync_Ts] datetime NULL,
+  [Sync_Max_No] bigint NULL
 )
 GO
 CREATE TABLE [dbo].[Tmp_Bill_Payment] (
@@ -1493,7 +1499,9 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Invoice_Type] int NULL,
   [Bill_Offline_Status] int NULL,
   [Bill_Offer_Code] bigint NULL,
-  [Bill_Cust_Name] varchar(250) NULL
+  [Bill_Cust_Name] varchar(250) NULL,
+  [Bill_Comp] int NULL,
+  [Bill_Loca] int NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head_Agent] (

@@ -1,8 +1,9 @@
 -- Bpartner: views over the tables, giving the columns the programs read from them.
 CREATE VIEW [dbo].[View_Acc_Pending_Sales] AS
 SELECT b.*,
-  CAST(NULL AS datetime) AS [Bill_date]
+  h.[Bill_Date] AS [Bill_date]
 FROM [dbo].[Tran_Paym_Dtl] b
+INNER JOIN [dbo].[Tran_Sales_Head] h ON h.[Bill_No] = b.[Bill_Paym_Tran_No] AND b.[Bill_Paym_Tran_Type] = 15
 GO
 CREATE VIEW [dbo].[View_Agent] AS
 SELECT b.*,

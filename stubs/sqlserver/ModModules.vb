@@ -129,7 +129,7 @@ Public Module ModModules
     ''' <summary>The module Name of database Db, or Nothing.</summary>
     Public Function Get_Module(ByVal Exe As ClsExecutor, ByVal Db As String, ByVal Name As String) As ClsModule
         Dim Def As String = Nothing
-        Using Cmd = Exe.Command("SELECT definition FROM " & ClsTsql_Rewriter.Pg_Ident(Db) & ".tsql_modules WHERE name = @n")
+        Using Cmd = Exe.Command("SELECT definition FROM " & ClsTsql_Rewriter.Pg_Ident(Db) & ".tsql_modules WHERE name = @n::citext")
             Cmd.Parameters.AddWithValue("n", Name)
             Dim R = Cmd.ExecuteScalar()
             If R Is Nothing OrElse TypeOf R Is DBNull Then Return Nothing

@@ -1,3 +1,6 @@
+' The programs' forms and dialogs share one screen, so the tests run one at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Closes the modal dialogs (MsgBox, Bp_Message_Box) that a job opens while a test drives it, and
 ''' keeps their caption and text, so a test can run a program's job without hanging on a dialog.

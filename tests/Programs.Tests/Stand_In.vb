@@ -5,7 +5,7 @@ Imports Xunit
 ''' settings and Register.ini point at in the tests.
 ''' </summary>
 Public Module Stand_In
-    Public Const Data_Source As String = "127.0.0.1,14330"
+    Public Const Data_Source As String = "localhost,14330"
     Public Const Sa_Password As String = "StandIn_sa1"
 
     ''' <summary>

@@ -15,22 +15,29 @@ Public Class RelaxEasyReach_Tests
         Dim Connection As String = "Data Source=" & Data_Source & ";Initial Catalog=BPartner;User ID=sa;Password=" & Sa_Password
         Dim Con As New ZendeNo.ClsConnection With {.ServerConnection = Connection}
         Con.Open()
-        Con.Execute("Delete from Sms_Config; Delete from Sms_Tran_Notify; Delete from Sms_Mast_Template where Temp_Code = 2002; Delete from Mast_Customer where Cust_Code = 9001")
+        Con.Execute("Delete from Sms_Config; Delete from Sms_Tran_Notify where Tran_No = 9001; Delete from Sms_Mast_Template where Temp_Code = 2002; Delete from Mast_Customer where Cust_Code = 9001")
         Con.Execute("Insert into Sms_Config (Sms_Status, Sms_Url, Sms_User_Id, Sms_Password, Sms_SP_ID, Sms_Url_Promo, Sms_Promo_User_Id, Sms_Promo_Password, Sms_Url_Balance, Sms_Url_Promo_Balance, Sms_Mobile_CountryCode) " &
                     "values (1, 'http://127.0.0.1:18093/sms?user=<<uid>>&to=<<mobile>>&text=<<msg>>', '" & Encrypt("shop1") & "', '" & Encrypt("pw") & "', '" & Encrypt("RELAX") & "', '', '', '', '', '', '91')")
         Con.Execute("Insert into Sms_Mast_Template (Temp_Code, Temp_Message, Temp_UD_Message) values (2002, 'Welcome <<Cust_Name>>', '')")
         Con.Execute("Insert into Mast_Customer (Cust_Code, Cust_Title, Cust_Name, Cust_Mobile) values (9001, 'Ms', 'Asha', '9876543210')")
         Con.Execute("Insert into Sms_Tran_Notify (Tran_Status, Tran_Temp_Code, Tran_No, Tran_RefNo, TS) values (0, 2002, 9001, 1, getdate())")
-        Dim Sent As String = ""
+        Dim Sent As New Concurrent.ConcurrentBag(Of String)
         Using Gateway As New HttpListener
             Gateway.Prefixes.Add("http://127.0.0.1:18093/")
             Gateway.Start()
-            Dim Reply = Gateway.GetContextAsync().ContinueWith(Sub(T)
-                                                                   Sent = T.Result.Request.Url.Query
-                                                                   Dim Data() As Byte = System.Text.Encoding.UTF8.GetBytes("Message Accepted 42")
-                                                                   T.Result.Response.OutputStream.Write(Data, 0, Data.Length)
-                                                                   T.Result.Response.Close()
-                                                               End Sub)
+            Dim Serve As New Threading.Thread(Sub()
+                                                  Try
+                                                      Do
+                                                          Dim Ctx As HttpListenerContext = Gateway.GetContext()
+                                                          Sent.Add(Ctx.Request.Url.Query)
+                                                          Dim Data() As Byte = System.Text.Encoding.UTF8.GetBytes("Message Accepted 42")
+                                                          Ctx.Response.OutputStream.Write(Data, 0, Data.Length)
+                                                          Ctx.Response.Close()
+                                                      Loop
+                                                  Catch ex As Exception
+                                                  End Try
+                                              End Sub) With {.IsBackground = True}
+            Serve.Start()
             Dim Service As New Cls_Relax_SMS_Service With {.Database_Connection = Connection}
             Using Closer As New Modal_Closer
                 Service.Start()
@@ -41,7 +48,7 @@ Public Class RelaxEasyReach_Tests
                 Next
             End Using
         End Using
-        Assert.Equal("?user=shop1&to=919876543210&text=Welcome+Asha", Sent)
+        Assert.Contains("?user=shop1&to=919876543210&text=Welcome+Asha", Sent)
         Assert.Equal("Message Accepted 42", Con.GetValue("Select Tran_Response from Sms_Tran_Notify where Tran_No = 9001"))
     End Sub
 

@@ -4,7 +4,7 @@ Imports System.Net
 Imports Relax_SydaRel
 Imports Xunit
 
-''' <summary>016: a shop's masters and items from the web API, and the category change sent back.</summary>
+''' <summary>016: a shop's masters and items from the web API; category changes sent back, item images to the FTP host of the settings (127.0.0.1:18092).</summary>
 Public Class RelaxSydaRel_Tests
 
     ''' <summary>
@@ -59,7 +59,7 @@ Public Class RelaxSydaRel_Tests
     End Class
 
     <Fact>
-    Public Sub Loads_The_Shops_Items_And_Uploads_A_New_Major_For_The_Found_Items()
+    Public Sub Loads_The_Shops_Items_And_Uploads_A_New_Major_And_An_Item_Image()
         Write_Register_Ini()
         Using Api As New Shop_Api, Closer As New Modal_Closer, Frm As New FrmMain
             Frm.Show()
@@ -75,6 +75,11 @@ Public Class RelaxSydaRel_Tests
             Frm.BtnSetUpload.PerformClick()
             Assert.Contains("""item_code"":""12"",""major_code"":""2""", Api.Received("update_category.php"))
             Assert.Equal("2", Frm.Sb_UploadStatus.Text)
+            Frm.Dgv.CurrentCell = Frm.Dgv.Rows(0).Cells("item_name")
+            Frm.Pic_ItemImg.Image = New Bitmap(8, 8)
+            Frm.Pic_ItemImg.Tag = "New"
+            Frm.BtnUpload.PerformClick()
+            Assert.Contains("""item_image"":""item_11.jpg""", Api.Received("update_category.php"))
         End Using
     End Sub
 

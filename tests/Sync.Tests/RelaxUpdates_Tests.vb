@@ -44,6 +44,8 @@ Public Class RelaxUpdates_Tests
                 Run(Frm, "Display_Status")
                 Run(Frm, "Check_Version_History_Table")
                 Run(Frm, "Create_Patch_Log_Folder")
+                Assert.True(Run(Frm, "Take_Backup_2_Revert"))
+                Assert.True(File.Exists(Pkg & "/Revert_Patch/BPartner_" & Old_Version & ".bak"))
                 Run(Frm, "Process_Ini", "Update Scripts", 0)
                 Run(Frm, "Version_Update")
                 Run(Frm, "Version_History_Update", "Relax Updates applied")

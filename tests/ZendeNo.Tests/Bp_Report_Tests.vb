@@ -1,6 +1,9 @@
 Imports Xunit
 Imports ZendeNo
 
+' Mono's WinForms is not safe across threads: the test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>A Bp_Report filled from a result the way Execute gets one (Report_View).</summary>
 Public Class Bp_Report_Tests
 

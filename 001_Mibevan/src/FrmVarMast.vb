@@ -1,0 +1,51 @@
+''' <summary>
+''' The six variant masters (brand 1045, style 1046, colour 1047, size 1048, gender 1080, material 1081): rows of Mast_Variant_Type_Dtl, one variant type each (VarTypeDtl_Type_Code 1 to 6).
+''' </summary>
+Public Class FrmVarMast
+
+#Region "Declarations"
+    Private Prop_Transaction_Type As ClsTransaction.Transaction
+
+    ''' <summary>One variant type: its rows carry Type_Code in VarTypeDtl_Type_Code.</summary>
+    Private Sub Set_Variant(ByVal Title As String, ByVal Type_Code As Integer)
+        Set_Master(Title, "Mast_Variant_Type_Dtl", "VarTypeDtl_Code", "Variant Master", "", "", "VarTypeDtl_Name", "VarTypeDtl_Status")
+        Add_Field("VarTypeDtl_Order", "Order", "N")
+        Mast_Filter_Column = "VarTypeDtl_Type_Code"
+        Mast_Filter_Value = Type_Code
+    End Sub
+#End Region
+
+#Region "Properties set by the caller"
+    ''' <summary>
+    ''' Selects the table the screen works on. Set on an open screen (FrmMain reuses the default
+    ''' instance), the screen is built again for the new mode.
+    ''' </summary>
+    Public Property Transaction_Type As ClsTransaction.Transaction
+        Get
+            Return Prop_Transaction_Type
+        End Get
+        Set(ByVal value As ClsTransaction.Transaction)
+            Prop_Transaction_Type = value
+            If Me.Created Then Init_Screen()
+        End Set
+    End Property
+#End Region
+
+    Protected Overrides Sub Set_Mode()
+        Select Case Prop_Transaction_Type
+            Case ClsTransaction.Transaction.Nt_Variant_Style_Master
+                Set_Variant("Variant Style", 2)
+            Case ClsTransaction.Transaction.Nt_Variant_Colour_Master
+                Set_Variant("Variant Colour", 3)
+            Case ClsTransaction.Transaction.Nt_Variant_Size_Master
+                Set_Variant("Variant Size", 4)
+            Case ClsTransaction.Transaction.Nt_Variant_Gender_Master
+                Set_Variant("Variant Gender", 5)
+            Case ClsTransaction.Transaction.Nt_Variant_Material_Master
+                Set_Variant("Variant Material", 6)
+            Case Else
+                Set_Variant("Variant Brand", 1)
+        End Select
+    End Sub
+
+End Class

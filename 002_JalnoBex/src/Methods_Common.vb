@@ -1,0 +1,357 @@
+Imports Newtonsoft.Json
+
+''' <summary>
+''' The common methods the service's jobs call: the configuration it loads at start, the mobile job
+''' ids (one request posted once), the open session, the ticket (KOT) rows, the sales order rows,
+''' the stock job rows, the barcode lookups and the web report login. Each insert returns "" on
+''' success or the error text, as the back office's Cls_Tran_* inserts do; new SQL takes its values
+''' as parameters.
+''' </summary>
+Module Methods_Common
+
+    ''' <summary>The Tmp_Elvilin response that marks a job id as posted.</summary>
+    Private Const Closed_Job_Response As String = "JOB CLOSED"
+
+#Region "Configuration"
+    ''' <summary>
+    ''' The general settings of Mast_config the service's jobs read (round off, loyalty and print
+    ''' options, the weighing-scale barcode layout): the back office's own loaders.
+    ''' </summary>
+    Public Sub Get_General_Cfg_Value()
+        Try
+            Get_Global_config_values()
+            Get_BarCode_WeighingScale_Config_Variable_Details()
+        Catch ex As Exception
+            ShowErrorMsg("Methods_Common", "Get_General_Cfg_Value", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+#End Region
+
+#Region "Mobile job ids"
+    ''' <summary>
+    ''' A device posts each job once: "" when the job id of this device was not posted yet (or is
+    ''' empty), else the message that stops the second post. Tran_Type is the transaction the job
+    ''' posts, named in the message.
+    ''' </summary>
+    Public Function Check_JobId(ByVal Imei As String, ByVal JobId As String, ByVal Tran_Type As ClsTransaction.Transaction) As String
+        Try
+            If Trim(JobId & "") = "" Or Trim(JobId & "") = "0" Then Return ""
+            Sql = "Select count(*) from Tmp_Elvilin with (nolock) where IMEI = @P0 and Job_Id = @P1 and Response = @P2"
+            If Val(Con.GetValue_Params(Sql, Imei & "", JobId & "", Closed_Job_Response) & "") > 0 Then
+                Return "Job " & JobId & " (" & Tran_Type.ToString & ") is already updated"
+            End If
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        Return ""
+    End Function
+
+    ''' <summary>Marks the job id of this device as posted, once its data is committed.</summary>
+    Public Function Close_JobId(ByVal Imei As String, ByVal JobId As String) As String
+        Try
+            If Trim(JobId & "") = "" Or Trim(JobId & "") = "0" Then Return ""
+            Sql = "Insert into Tmp_Elvilin (IMEI, Job_Id, Bill_No, Table_No, Stw_Code, Response, TS) values (@P0, @P1, 0, 0, 0, @P2, getdate())"
+            Con.Execute_Params(Sql, Imei & "", JobId & "", Closed_Job_Response)
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        Return ""
+    End Function
+#End Region
+
+#Region "Session and tickets"
+    ''' <summary>The open sessions (Sess_Status 0), oldest first: no row means no ticket or bill.</summary>
+    Public Function Check_Session_Exist() As DataView
+        Sql = "Select * from Tran_Session_Head with (nolock) where Sess_Status = 0 order by Sess_Date, Sess_Code"
+        Con.Remove_DataTable("Session_Exist", False)
+        Con.Fill_DataSet(Sql, "Session_Exist", False)
+        Return New DataView(Con_DataSet.Tables("Session_Exist"), "", "", DataViewRowState.CurrentRows)
+    End Function
+
+    ''' <summary>
+    ''' The saved lines of ticket Bill_No with their head, their notes and the item's master row
+    ''' (Item_Master of the till), in line order, for reloading the ticket into the grid.
+    ''' </summary>
+    Public Function Fill_Bill_Data_KOT(ByVal Head_Table As String, ByVal Dtl_Table As String, ByVal Head_Note_Table As String, _
+                                       ByVal Dtl_Note_Table As String, ByVal Bill_No As Long) As DataView
+        Sql = "Select d.*, h.Bill_Ref_No, h.Bill_is_Printed, h.Bill_Time, h.Bill_Table_No, h.Bill_Steward_Code, h.Bill_Cust_Code"
+        Sql &= ", isnull(n.Bill_Note, '') as Bill_Note, isnull(hn.Bill_Note, '') as Bill_Head_Note"
+        Sql &= ", i.Item_Code, i.Item_Id, i.Item_Name, i.Item_Selling, i.Item_Mrp, d.Bill_Batch_Code as Batch_Code"
+        Sql &= " from " & Dtl_Table & " d with (nolock)"
+        Sql &= " inner join " & Head_Table & " h with (nolock) on h.Bill_No = d.Bill_No"
+        Sql &= " left outer join " & Dtl_Note_Table & " n with (nolock) on n.Bill_No = d.Bill_No and n.Bill_Ord_No = d.Bill_Ord_No and n.Bill_Sno = d.Bill_Sno"
+        Sql &= " left outer join " & Head_Note_Table & " hn with (nolock) on hn.Bill_No = d.Bill_No"
+        Sql &= " inner join Mast_Item i with (nolock) on i.Item_Code = d.Bill_Item_Code"
+        Sql &= " where d.Bill_No = @P0 order by d.Bill_Sno"
+        Con.Remove_DataTable("Bill_Data_KOT", False)
+        Con.Fill_DataSet_Params(Sql, "Bill_Data_KOT", Bill_No)
+        Return New DataView(Con_DataSet.Tables("Bill_Data_KOT"), "", "", DataViewRowState.CurrentRows)
+    End Function
+
+    ''' <summary>
+    ''' Fills the item's columns of grid row Row from its master row (Item_Dv(0)): code, id, name,
+    ''' tax and the formula (tax inclusive or exclusive); the caller sets quantity and rates.
+    ''' </summary>
+    Public Sub Fill_Item_Grid_Value(ByVal Grid As Bp_DataGridView, ByVal Item_Dv As DataView, ByVal Row As Integer, _
+                                    ByVal Formula_Id_Incl As Integer, ByVal Formula_Id_Excl As Integer)
+        If Item_Dv.Count = 0 Then Throw New Exception("Item not found in item master")
+        Dim Item As DataRowView = Item_Dv(0)
+        Dim Cols As DataColumnCollection = Item_Dv.Table.Columns
+        With Grid
+            .Item("Sno", Row).Value = Row + 1
+            .Item("Code", Row).Value = Item("Item_Code") & ""
+            .Item("UD_Id", Row).Value = Item("Item_Id") & ""
+            .Item("Name", Row).Value = Item("Item_Name") & ""
+            If Cols.Contains("Sal_Tax_Perc") Then .Item("Tax_Perc", Row).Value = Format(Val(Item("Sal_Tax_Perc") & ""), "#0.00")
+            .Item("Formula_Id", Row).Value = If(Cols.Contains("Item_Tax_IE") AndAlso Val(Item("Item_Tax_IE") & "") = 1, Formula_Id_Excl, Formula_Id_Incl)
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Writes the ticket head (Tran_Ticket_Head, and its note) from the totals grid: a KOT has no
+    ''' sales voucher yet, the bill is made from it at settlement.
+    ''' </summary>
+    Public Function Insert_Sales_Head(ByVal Sales_Tran As Cls_Tran_Sales, ByVal InvTotal As Bp_dataGridViewTotal, ByVal Voucher_Code As Long, _
+                                      ByVal Voucher_Book_Code As Long, ByVal Voucher_Ref_Code As Long, ByVal Bill_No As Long, ByVal Bill_Ref_No As Long, _
+                                      ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal Bill_Prefix As Integer, ByVal Book_Type As Integer, _
+                                      ByVal Invoice_Type As Integer, ByVal Purchase_Type As Mod_EnumTypes.Enum_Purchase_Type, ByVal Bill_Date As Date, _
+                                      ByVal Cust_Code As Long, ByVal Bill_Note As String, ByVal Order_Type As Integer, ByVal Table_No As Long, _
+                                      ByVal Steward_Code As Long, ByVal Cash_Disc_Perc As Double, ByVal Printed_Status As String, ByVal Is_Ticket As Boolean, _
+                                      ByVal Order_Type_Code As Integer, ByRef Ref_Order_Status As String) As String
+        Dim T As Func(Of Integer, Double) = Function(R) Val(InvTotal.Item(1, R).Value & "")
+        Dim Head As New Dictionary(Of String, Object) From {
+            {"Bill_No", Bill_No}, {"Bill_Ref_No", Bill_Ref_No}, {"Bill_Prefix", Bill_Prefix}, {"Bill_Date", Bill_Date},
+            {"Bill_Order_Type", Order_Type}, {"Bill_Table_No", Table_No}, {"Bill_Steward_Code", Steward_Code}, {"Bill_Cust_Code", Cust_Code},
+            {"Bill_Net_Amt", T(91)}, {"Bill_Basic_Amt", T(40)}, {"Bill_Item_Disc_Amt", T(41)}, {"Bill_Vat_Amt", T(54)},
+            {"Bill_Cash_Disc1_Perc", Cash_Disc_Perc}, {"Bill_Cash_Disc1_Amt", T(44)}, {"Bill_SrvTax_Perc", T(57)}, {"Bill_SrvTax_Amt", T(58)},
+            {"Bill_SrvChrg_Perc", T(77)}, {"Bill_SrvChrg_Amt", T(78)}, {"Bill_Round_Off_Amt", T(90)}, {"Bill_Total_Qty", T(109)},
+            {"Bill_is_Compliment", 0}, {"Bill_is_Printed", CInt(Val(Printed_Status & ""))}, {"Bill_Time", CDate(InvTotal.Item(1, 112).Value)},
+            {"Bill_Status", 1}, {"Bill_Comp", Comp_Code}, {"Bill_Loca", Loca_Code},
+            {"User_Id", InvTotal.Item(1, 110).Value & ""}, {"Ctr_Code", InvTotal.Item(1, 98).Value & ""}}
+        Dim Msg As String = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head", Head)
+        If Msg = "" And Trim(Bill_Note & "") <> "" Then
+            Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head_Note", New Dictionary(Of String, Object) From {{"Bill_No", Bill_No}, {"Bill_Note", Bill_Note}})
+        End If
+        Return Msg
+    End Function
+
+    ''' <summary>
+    ''' Writes one ticket line (Tran_Ticket_Dtl, and its kitchen note) from grid row Row; Void_No
+    ''' numbers the save, Pkd_Date holds the order time and its tag the void flag.
+    ''' </summary>
+    Public Function Insert_Sales_Dtl(ByVal Sales_Tran As Cls_Tran_Sales, ByVal Row As DataGridViewRow, ByVal Row_Index As Integer, _
+                                     ByVal Voucher_Code As Long, ByVal Voucher_Book_Code As Long, ByVal Bill_No As Long, ByVal Bill_Prefix As Integer, _
+                                     ByVal Book_Type As Integer, ByVal Is_Compliment As Integer, ByVal Void_No As Integer, _
+                                     ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal Is_Ticket As Boolean) As String
+        Dim C As Func(Of String, Double) = Function(Name) Val(Row.Cells(Name).Value & "")
+        Dim Ord_Time As Object = Row.Cells("Pkd_Date").Value
+        Dim Dtl As New Dictionary(Of String, Object) From {
+            {"Bill_Is_Void", If(Val(Row.Cells("Pkd_Date").Tag & "") <> 0, Void_No, 0)}, {"Bill_No", Bill_No},
+            {"Bill_Batch_Code", CLng(C("BatchSumId"))}, {"Bill_Ord_No", CLng(C("RefNo"))}, {"Bill_Sno", CInt(C("Sno"))},
+            {"Bill_Item_Code", CLng(C("Code"))}, {"Bill_Qty", C("Qty")}, {"Bill_Void_Qty", C("Return_Qty")}, {"Bill_Free_Qty", C("FreeQty")},
+            {"Bill_Selling", C("Rate")}, {"Bill_Mast_Selling", C("Selling")}, {"Bill_Mrp", C("Mrp")}, {"Bill_Formula_Id", CLng(C("Formula_Id"))},
+            {"Bill_Basic_Amt", C("Amount")}, {"Bill_Item_Disc_Perc", C("Item_Discount_Perc_1")}, {"Bill_Item_Disc_Amt", C("Item_Discount_Amt_1")},
+            {"Bill_Vat_Perc", C("Tax_Perc")}, {"Bill_Vat_Amt", C("Tax_Amt")}, {"Bill_Cash_Disc1_Amt", C("Cash_Discount_Amt_1")},
+            {"Bill_Net_Amt", C("Net_Amt")}, {"Bill_Item_Name", Row.Cells("Name").Value & ""},
+            {"Bill_Ord_Time", If(IsDate(Ord_Time), CDate(Ord_Time), Now)}, {"Bill_is_Compliment", Is_Compliment},
+            {"Bill_Comp", Comp_Code}, {"Bill_Loca", Loca_Code}}
+        Dim Msg As String = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Dtl", Dtl)
+        Dim Note As String = Row.Cells("Cust_Offer_Name").Tag & ""
+        If Msg = "" And Trim(Note) <> "" Then
+            Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Dtl_Note", New Dictionary(Of String, Object) From {
+                  {"Bill_No", Bill_No}, {"Bill_Ord_No", CLng(C("RefNo"))}, {"Bill_Sno", CInt(C("Sno"))}, {"Bill_Note", Note}})
+        End If
+        Return Msg
+    End Function
+
+    ''' <summary>The bill print of a ticket locks it: Bill_is_Printed 1.</summary>
+    Public Function Update_KotBillPrint(ByVal Bill_No As Long) As String
+        Try
+            If Val(Con.Execute_Params("Update Tran_Ticket_Head set Bill_is_Printed = 1 where Bill_No = @P0", Bill_No) & "") = 0 Then
+                Return "Ticket not found : " & Bill_No
+            End If
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        Return ""
+    End Function
+#End Region
+
+#Region "Sales order"
+    ''' <summary>The order head from the totals grid: 40 basic, 41 discount, 44 cash discount, 54 tax, 90 round off, 91 net, 109 quantity, 98 till, 110 user, 112 time.</summary>
+    Public Function Insert_SalesOrd_Head(ByVal SalesOrd_Tran As Cls_Tran_SalesOrder, ByVal InvTotal As Bp_dataGridViewTotal, ByVal SalOrd_No As Long, _
+                                         ByVal SalOrd_Ref_No As Long, ByVal SalOrd_Date As Date, ByVal Cust_Code As String, ByVal Advance_Amt As Double, _
+                                         ByVal Note As String, ByVal Status As Integer, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
+        With SalesOrd_Tran
+            .SalesOrd_Head_No = SalOrd_No
+            .SalesOrd_Head_RefNo = SalOrd_Ref_No
+            .SalesOrd_Head_Date = SalOrd_Date
+            .SalesOrd_Head_Cust_Code = Val(Cust_Code)
+            .SalesOrd_Head_Advance_Amt = Advance_Amt
+            .SalesOrd_Head_Basic_Amt = Val(InvTotal.Item(1, 40).Value & "")
+            .SalesOrd_Head_Item_Disc_Amt = Val(InvTotal.Item(1, 41).Value & "")
+            .SalesOrd_Head_Cash_Disc1_Amt = Val(InvTotal.Item(1, 44).Value & "")
+            .SalesOrd_Head_Vat_Amt = Val(InvTotal.Item(1, 54).Value & "")
+            .SalesOrd_Head_Round_Off_Amt = Val(InvTotal.Item(1, 90).Value & "")
+            .SalesOrd_Head_Net_Amt = Val(InvTotal.Item(1, 91).Value & "")
+            .SalesOrd_Head_Total_Qty = Val(InvTotal.Item(1, 109).Value & "")
+            .SalesOrd_Head_Paym_Type = If(Advance_Amt <> 0, "Advance", "")
+            .SalesOrd_Head_Time = Format(If(IsDate(InvTotal.Item(1, 112).Value), CDate(InvTotal.Item(1, 112).Value), Now), "yyyy-MM-dd HH:mm:ss")
+            .SalesOrd_Head_Note = Note
+            .SalesOrd_Head_Status = Status
+            .SalesOrd_Head_is_Online = 1
+            .SalesOrd_Head_Comp_Code = Comp_Code
+            .SalesOrd_Head_Loca_Code = Loca_Code
+            .SalesOrd_Head_User_ID = InvTotal.Item(1, 110).Value & ""
+            .SalesOrd_Head_Ctr_Code = InvTotal.Item(1, 98).Value & ""
+            Return .Insert_SalesOrd_Header(Con)
+        End With
+    End Function
+
+    ''' <summary>One order line from grid row Row, under order SalOrd_No.</summary>
+    Public Function Insert_SalesOrd_Dtl(ByVal SalesOrd_Tran As Cls_Tran_SalesOrder, ByVal Row As DataGridViewRow, ByVal Row_Index As Integer, _
+                                        ByVal SalOrd_No As Long, ByVal Status As Integer, ByVal PriceLevel_Code As Integer, _
+                                        ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
+        Dim C As Func(Of String, Double) = Function(Name) Val(Row.Cells(Name).Value & "")
+        With SalesOrd_Tran
+            .SalesOrd_Dtl_Tran_SumId = C("BatchSumId")
+            .SalesOrd_Dtl_No = SalOrd_No
+            .SalesOrd_Dtl_Sno = C("Sno")
+            .SalesOrd_Dtl_Item_Code = C("Code")
+            .SalesOrd_Dtl_Qty = C("Qty")
+            .SalesOrd_Dtl_Selling = C("Rate")
+            .SalesOrd_Dtl_Mast_Selling = C("Selling")
+            .SalesOrd_Dtl_Mrp = C("Mrp")
+            .SalesOrd_Dtl_Cust_Offer = ""
+            .SalesOrd_Dtl_PriceLevel_Code = PriceLevel_Code
+            .SalesOrd_Dtl_Formula_Id = C("Formula_Id")
+            .SalesOrd_Dtl_BasicAmt = C("Amount")
+            .SalesOrd_Dtl_Item_Disc_Perc = C("Item_Discount_Perc_1")
+            .SalesOrd_Dtl_Item_Disc_Amt = C("Item_Discount_Amt_1")
+            .SalesOrd_Dtl_Vat_Perc = C("Tax_Perc")
+            .SalesOrd_Dtl_Vat_Amt = C("Tax_Amt")
+            .SalesOrd_Dtl_Net_Amt = C("Net_Amt")
+            .SalesOrd_Dtl_Comp_Code = Comp_Code
+            .SalesOrd_Dtl_Loca_Code = Loca_Code
+            Return .Insert_SalesOrd_Detail(Con)
+        End With
+    End Function
+#End Region
+
+#Region "Stock job"
+    ''' <summary>One counted line of a stock job (Tran_Stkjob_Dtl) from grid row Row.</summary>
+    Public Function Insert_StockJob_Dtl(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Row As DataGridViewRow, ByVal Job_No As Long, _
+                                        ByVal Device_Code As Integer, ByVal User_Code As Integer) As String
+        Try
+            Sql = "Insert into Tran_Stkjob_Dtl (DorrevikJob_Sno, DorrevikJob_No, DorrevikJob_Batch_Code, DorrevikJob_Item_Code, DorrevikJob_Phy_Stock"
+            Sql &= ", DorrevikJob_Cur_Stock, DorrevikJob_Aud_Stock, DorrevikJob_Device_Code, DorrevikJob_User_Code, DorrevikJob_Aud_Count"
+            Sql &= ", DorrevikJob_UnAud_Count, DorrevikJob_Status, TS) values (@P0, @P1, @P2, @P3, @P4, @P5, 0, @P6, @P7, 0, 0, 0, getdate())"
+            Con.Execute_Params(Sql, Row.Cells("Sno").Value & "", Job_No, Row.Cells("BatchSumId").Value & "", CLng(Val(Row.Cells("Code").Value & "")), _
+                               Val(Row.Cells("Qty").Value & ""), Val(Row.Cells("Stock").Value & ""), Device_Code, User_Code)
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        Return ""
+    End Function
+
+    ''' <summary>The head of a stock job (Tran_Stkjob_Head), for a direct stock taking from the device.</summary>
+    Public Function Insert_Stkjob_Head(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Job_No As Long, ByVal Job_Name As String, _
+                                       ByVal StockUpdt_No As Long, ByVal Job_Date As Date, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
+        Try
+            Sql = "Insert into Tran_Stkjob_Head (DorrevikUpdt_No, DorrevikJob_No, DorrevikJob_Date, DorrevikJob_Name, Stkjob_comp, Stkjob_loca, TS)"
+            Sql &= " values (@P0, @P1, @P2, @P3, @P4, @P5, getdate())"
+            Con.Execute_Params(Sql, StockUpdt_No.ToString, Job_No, Job_Date, Job_Name, Comp_Code, Loca_Code)
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+        Return ""
+    End Function
+
+    ''' <summary>The stock update head (Tran_DorrevikUpdt_Head) that posts a stock job: the back office's insert.</summary>
+    Public Function Insert_StockUpdt_Head(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Updt_Date As Date, ByVal Book_Type As Integer, _
+                                          ByVal Is_Real_Time As Integer, ByVal Job_No As Long, ByVal StockUpdt_No As Long, ByVal Voucher_No As Long, _
+                                          ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
+        With StockUpdt_Tran
+            .DorrevikUpdt_Head_No = StockUpdt_No
+            .DorrevikUpdt_Head_RefNo = Voucher_No
+            .DorrevikUpdt_Head_JobId = Job_No
+            .DorrevikUpdt_Head_BookType = Book_Type
+            .DorrevikUpdt_Head_Date = Updt_Date
+            .DorrevikUpdt_Head_Comp_Code = Comp_Code
+            .DorrevikUpdt_Head_Loca_Code = Loca_Code
+            .DorrevikUpdt_Head_RealTimeUpdate = Is_Real_Time
+            .DorrevikUpdt_Head_User_ID = Login_Id & ""
+            .DorrevikUpdt_Head_Ctr_Code = Till_Name & ""
+            Return .Insert_StockUpdate_Header(Con)
+        End With
+    End Function
+#End Region
+
+#Region "Barcodes"
+    ''' <summary>"ZZ" + number: the item, batch and selling of that value in Mast_iBarCode; the item code, or 0.</summary>
+    Public Function Check_iBarCode(ByVal Cell_Data As String, ByVal Var As Cls_Variable) As Long
+        Sql = "Select ibar_Item_Code, ibar_Batch_Code, ibar_Selling from Mast_iBarCode with (nolock) where ibar_barcode_value = @P0"
+        Con.Remove_DataTable("Scan_iBarCode", False)
+        Con.Fill_DataSet_Params(Sql, "Scan_iBarCode", Val(Mid(Cell_Data, 3)))
+        For Each Row As DataRow In Con_DataSet.Tables("Scan_iBarCode").Rows
+            Var.Var_Scanned_ItemCode = Row("ibar_Item_Code") & ""
+            Var.Var_Scanned_BatchSum = Val(Row("ibar_Batch_Code") & "")
+            Var.Var_Scanned_Weighing_Scale_Rate = Row("ibar_Selling") & ""
+            Return Val(Var.Var_Scanned_ItemCode)
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' An EAN code: a weighing-scale label (the configured prefix and widths give the item code
+    ''' and the weight), else the item (and batch) of Mast_Item_Eancode; the item code, or 0.
+    ''' </summary>
+    Public Function Check_Eancode(ByVal Cell_Data As String, ByVal Var As Cls_Variable, ByVal Batch_Code As String) As Long
+        If Config_Var_Weight_Prefix & "" <> "" AndAlso Cell_Data.Length = Val(Config_Var_Weight_Total_Width) _
+           AndAlso Mid(Cell_Data, Val(Config_Var_Weight_Prefix_Position), Val(Config_Var_Weight_Prefix_Width)) = Config_Var_Weight_Prefix Then
+            Var.Var_Scanned_ItemCode = Val(Mid(Cell_Data, Val(Config_Var_Weight_ItemCode_Position), Val(Config_Var_Weight_ItemCode_Width))).ToString
+            Var.Var_Scanned_Weighing_Scale = (Val(Mid(Cell_Data, Val(Config_Var_Weight_Weight_Position), Val(Config_Var_Weight_Weight_Width))) / 10 ^ Val(Config_Var_Weight_Weight_Precision)).ToString
+            Return Val(Var.Var_Scanned_ItemCode)
+        End If
+        Sql = "Select Item_Code, Item_BatchCode from Mast_Item_Eancode with (nolock) where Item_Eancode = @P0"
+        Con.Remove_DataTable("Scan_Eancode", False)
+        Con.Fill_DataSet_Params(Sql, "Scan_Eancode", Cell_Data)
+        For Each Row As DataRow In Con_DataSet.Tables("Scan_Eancode").Rows
+            Var.Var_Scanned_ItemCode = Row("Item_Code") & ""
+            Var.Var_Scanned_BatchSum = Val(Row("Item_BatchCode") & "")
+            Return Val(Var.Var_Scanned_ItemCode)
+        Next
+        Return 0
+    End Function
+
+    ''' <summary>A tag code: the item whose Item_Id is the scanned text; the item code, or 0.</summary>
+    Public Function Check_TagCode(ByVal Cell_Data As String, ByVal Var As Cls_Variable) As Long
+        Dim Code As Object = Con.GetValue_Params("Select top 1 Item_Code from Mast_Item with (nolock) where Item_Id = @P0", Cell_Data)
+        If Code Is Nothing OrElse IsDBNull(Code) Then Return 0
+        Var.Var_Scanned_ItemCode = Code.ToString
+        Return Val(Code)
+    End Function
+#End Region
+
+#Region "Web report"
+    ''' <summary>The web report's sign-in: the user's row when the id is active and the password (or PIN) fits.</summary>
+    Public Function WebReport_Login(ByVal User_Id As String, ByVal Password As String) As String
+        Try
+            Con.Remove_DataTable("WebReport_Login")
+            Con.Fill_DataSet_Sp("Sp_Eze_GetUser", "WebReport_Login", "@id", "varchar", User_Id)
+            Dim Dv As New DataView(Con.Con_DataSet.Tables("WebReport_Login"), "", "", DataViewRowState.CurrentRows)
+            If Dv.Count = 0 Then Throw New Exception("User Id not found ...")
+            If Val(Dv(0)("user_status") & "") = 0 Then Throw New Exception("In-Active user ...")
+            For Each Row As DataRowView In Dv
+                If Row("User_Password") & "" = Password Or Row("User_Pin") & "" = Password Then
+                    Return JsonConvert.SerializeObject(Dv.ToTable.Select("", "").Where(Function(R) R("User_Password") & "" = Password Or R("User_Pin") & "" = Password).CopyToDataTable)
+                End If
+            Next
+            Throw New Exception("Incorrect password ...")
+        Catch ex As Exception
+            Return RunTimeErrorMsg & ex.Message
+        End Try
+    End Function
+#End Region
+
+End Module

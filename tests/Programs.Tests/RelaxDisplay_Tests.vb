@@ -1,0 +1,39 @@
+Imports Relax_Display
+Imports Xunit
+
+''' <summary>004: the kitchen display's pending orders and the change of a bill's status (FrmDisplay).</summary>
+Public Class RelaxDisplay_Tests
+
+    <Fact>
+    Public Sub Shows_A_Pending_Order_And_Closes_It_From_The_Status_Menu()
+        Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Mast_Kitchen_Tracker (Track_Code, Track_Name, Track_isClosed) values (@p0, 'Test Served', 1)", CInt(Bill Mod 10000) + 900000)
+        Run_Sql("insert into Tran_Ticket_Head (Bill_No, Bill_Ref_No, Bill_Time, Bill_Date, Ctr_Code) values (@p0, 7, @p1, @p2, '1')", Bill, Date.Now, Date.Today)
+        Run_Sql("insert into Tran_Ticket_Dtl (Bill_No, Bill_Sno, Bill_Item_Name, Bill_Qty) values (@p0, 1, 'Test Dosa', 2)", Bill)
+        Try
+            Write_Register_Ini()
+            Using Closer As New Modal_Closer, Frm As New FrmDisplay
+                Frm.Show()
+                Dim Grid As DataGridView = Frm.Controls.Find("MyDgv", True).Single
+                Dim Bill_Row = Function() Grid.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(R) CStr(R.Cells("FlexDisp_ItemName").Value) = "Test Dosa" And Val(R.Cells("FlexDisp_No").Value & "") = Bill)
+                Dim Wait_Until As Date = Date.Now.AddSeconds(20)
+                Do While Bill_Row() Is Nothing And Date.Now < Wait_Until
+                    Application.DoEvents()
+                Loop
+                If Closer.Texts.Count > 0 Then Throw New Exception(String.Join(" || ", Closer.Texts).Replace(vbLf, " "))
+                Assert.Equal("2", Bill_Row().Cells("FlexDisp_Qty").Value)
+                Grid.CurrentCell = Bill_Row().Cells("FlexDisp_Status")
+                Dim Menu As ToolStrip = Grid.Controls("MnuHead")
+                Menu.Items(CStr(CInt(Bill Mod 10000) + 900000)).PerformClick()
+                Assert.Empty(Closer.Texts)
+                Assert.Null(Bill_Row())
+            End Using
+            Assert.Equal(1, CInt(Run_Sql("select Target_Tran_Qty from Tran_Track_Transaction where Source_Type = 'KOT' and Source_Tran_No = @p0", Bill)))
+        Finally
+            Run_Sql("delete from Tran_Track_Transaction where Source_Type = 'KOT' and Source_Tran_No = @p0", Bill)
+            Run_Sql("delete from Tran_Ticket_Dtl where Bill_No = @p0", Bill)
+            Run_Sql("delete from Tran_Ticket_Head where Bill_No = @p0", Bill)
+            Run_Sql("delete from Mast_Kitchen_Tracker where Track_Code = @p0", CInt(Bill Mod 10000) + 900000)
+        End Try
+    End Sub
+End Class
