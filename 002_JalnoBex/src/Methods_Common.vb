@@ -239,32 +239,34 @@ Module Methods_Common
 #End Region
 
 #Region "Stock job"
-    ''' <summary>One counted line of a stock job (Tran_Stkjob_Dtl) from grid row Row.</summary>
+    ''' <summary>One counted line of a stock job (Tran_Stkjob_Dtl) from grid row Row: the back office's insert.</summary>
     Public Function Insert_StockJob_Dtl(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Row As DataGridViewRow, ByVal Job_No As Long, _
                                         ByVal Device_Code As Integer, ByVal User_Code As Integer) As String
-        Try
-            Sql = "Insert into Tran_Stkjob_Dtl (DorrevikJob_Sno, DorrevikJob_No, DorrevikJob_Batch_Code, DorrevikJob_Item_Code, DorrevikJob_Phy_Stock"
-            Sql &= ", DorrevikJob_Cur_Stock, DorrevikJob_Aud_Stock, DorrevikJob_Device_Code, DorrevikJob_User_Code, DorrevikJob_Aud_Count"
-            Sql &= ", DorrevikJob_UnAud_Count, DorrevikJob_Status, TS) values (@P0, @P1, @P2, @P3, @P4, @P5, 0, @P6, @P7, 0, 0, 0, getdate())"
-            Con.Execute_Params(Sql, Row.Cells("Sno").Value & "", Job_No, Row.Cells("BatchSumId").Value & "", CLng(Val(Row.Cells("Code").Value & "")), _
-                               Val(Row.Cells("Qty").Value & ""), Val(Row.Cells("Stock").Value & ""), Device_Code, User_Code)
-        Catch ex As Exception
-            Return ex.Message
-        End Try
-        Return ""
+        With StockUpdt_Tran
+            .DorrevikUpdt_Dtl_No = Job_No
+            .DorrevikUpdt_Dtl_Sno = Val(Row.Cells("Sno").Value & "")
+            .DorrevikUpdt_Dtl_Tran_Sum_Id = Val(Row.Cells("BatchSumId").Value & "")
+            .DorrevikUpdt_Dtl_Item_Code = Val(Row.Cells("Code").Value & "")
+            .DorrevikUpdt_Dtl_Phy_Stock = Val(Row.Cells("Qty").Value & "")
+            .DorrevikUpdt_Dtl_Cur_Stock = Val(Row.Cells("Stock").Value & "")
+            .DorrevikUpdt_Dtl_Adj_Stock = 0
+            .DorrevikUpdt_Head_Ctr_Code = Device_Code.ToString
+            .DorrevikUpdt_Head_User_ID = User_Code.ToString
+            Return .Insert_DorrevikJob_Stkupdt_Insert_Dtl(Con)
+        End With
     End Function
 
-    ''' <summary>The head of a stock job (Tran_Stkjob_Head), for a direct stock taking from the device.</summary>
+    ''' <summary>The head of a stock job (Tran_Stkjob_Head), for a direct stock taking from the device: the back office's insert.</summary>
     Public Function Insert_Stkjob_Head(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Job_No As Long, ByVal Job_Name As String, _
                                        ByVal StockUpdt_No As Long, ByVal Job_Date As Date, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
-        Try
-            Sql = "Insert into Tran_Stkjob_Head (DorrevikUpdt_No, DorrevikJob_No, DorrevikJob_Date, DorrevikJob_Name, Stkjob_comp, Stkjob_loca, TS)"
-            Sql &= " values (@P0, @P1, @P2, @P3, @P4, @P5, getdate())"
-            Con.Execute_Params(Sql, StockUpdt_No.ToString, Job_No, Job_Date, Job_Name, Comp_Code, Loca_Code)
-        Catch ex As Exception
-            Return ex.Message
-        End Try
-        Return ""
+        With StockUpdt_Tran
+            .Mob_Stkupdt_No = Job_No
+            .Mob_Stkupdt_DAte = Job_Date
+            .Mob_Stkupdt_Name = Job_Name
+            .DorrevikUpdt_Head_Comp_Code = Comp_Code
+            .DorrevikUpdt_Head_Loca_Code = Loca_Code
+            Return .Insert_DorrevikJob_Stkupdt_Insert_Head(Con)
+        End With
     End Function
 
     ''' <summary>The stock update head (Tran_DorrevikUpdt_Head) that posts a stock job: the back office's insert.</summary>

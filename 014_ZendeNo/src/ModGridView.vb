@@ -1,6 +1,6 @@
 Option Explicit On
 
-Module ModGridView
+Public Module ModGridView
 
     ''' <summary>
     ''' Binds Mast_Lov to the query result, or to Data_View when given. Field_Caption and
@@ -238,4 +238,82 @@ Module ModGridView
         End Try
     End Sub
 
+#Region "Export"
+    ''' <summary>
+    ''' Writes the grid's shown columns for the rows of Dv to a new Excel sheet named Sheet_Name,
+    ''' under the title lines, and saves it as Export\File_Name.xlsx in the program folder. A
+    ''' Sno_Column is filled with the running row number; Row_Filter, when given, narrows Dv.
+    ''' </summary>
+    Public Sub Export_DataGridView(ByVal Dgv As DataGridView, ByVal Dv As DataView, ByVal Sno_Column As String, ByVal Sheet_Name As String, ByVal File_Name As String, ByVal Title As String, ByVal Title_Header As String, ByVal Title_Bottom As String, ByVal Row_Filter As String)
+        Try
+            If Row_Filter <> "" Then Dv = New DataView(Dv.Table, Row_Filter, Dv.Sort, DataViewRowState.CurrentRows)
+            Dim Excel As New Microsoft.Office.Interop.Excel.Application
+            Dim Row As Integer = Export_Begin(Excel, Dgv, Sheet_Name, Title, Title_Header)
+            Row = Export_Rows(Excel.ActiveSheet, Dgv, Dv.Cast(Of DataRowView).ToList(), Sno_Column, Row)
+            Export_End(Excel, Row, Title_Bottom, File_Name)
+        Catch ex As Exception
+            ShowErrorMsg("ModGridView", "Export_DataGridView", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' As Export_DataGridView for a summary and its details: each row of Dv_Sum is followed by the
+    ''' rows of Dv_Dtl that Dtl_Filter (e.g. "Code = {0}") picks with the row's Key_Column value.
+    ''' </summary>
+    Public Sub Export_DataView(ByVal Dgv_Sum As DataGridView, ByVal Dgv_Dtl As DataGridView, ByVal Dv_Sum As DataView, ByVal Dv_Dtl As DataView, ByVal Dtl_Filter As String, ByVal Key_Column As String, ByVal Sno_Column As String, ByVal Sheet_Name As String, ByVal File_Name As String, ByVal Title As String, ByVal Title_Header As String, ByVal Title_Bottom As String)
+        Try
+            Dim Excel As New Microsoft.Office.Interop.Excel.Application
+            Dim Row As Integer = Export_Begin(Excel, Dgv_Sum, Sheet_Name, Title, Title_Header)
+            For i = 0 To Dv_Sum.Count - 1
+                Row = Export_Rows(Excel.ActiveSheet, Dgv_Sum, {Dv_Sum(i)}.ToList(), Sno_Column, Row)
+                Dim Key As String = Replace(Dv_Sum(i)(Key_Column) & "", "'", "''")
+                Row = Export_Rows(Excel.ActiveSheet, Dgv_Dtl, New DataView(Dv_Dtl.Table, String.Format(Dtl_Filter, Key), Dv_Dtl.Sort, DataViewRowState.CurrentRows).Cast(Of DataRowView).ToList(), Sno_Column, Row)
+            Next
+            Export_End(Excel, Row, Title_Bottom, File_Name)
+        Catch ex As Exception
+            ShowErrorMsg("ModGridView", "Export_DataView", ex)
+        End Try
+    End Sub
+
+    Private Function Export_Begin(ByVal Excel As Microsoft.Office.Interop.Excel.Application, ByVal Dgv As DataGridView, ByVal Sheet_Name As String, ByVal Title As String, ByVal Title_Header As String) As Integer
+        Dim Sheet As Microsoft.Office.Interop.Excel.Worksheet = Excel.Workbooks.Add().ActiveSheet
+        If Sheet_Name <> "" Then Sheet.Name = Sheet_Name
+        Sheet.Range("A1").Value = Title
+        Sheet.Range("A2").Value = Title_Header
+        Dim Col As Integer = 0
+        For Each Dgc As DataGridViewColumn In Dgv.Columns
+            If Dgc.Visible Then
+                Sheet.Range("A4").Offset(0, Col).Value = Dgc.HeaderText
+                Col += 1
+            End If
+        Next
+        Sheet.Range("A1", "A4").Font.Bold = True
+        Return 5
+    End Function
+
+    Private Function Export_Rows(ByVal Sheet As Microsoft.Office.Interop.Excel.Worksheet, ByVal Dgv As DataGridView, ByVal Rows As List(Of DataRowView), ByVal Sno_Column As String, ByVal Row As Integer) As Integer
+        For i = 0 To Rows.Count - 1
+            Dim Col As Integer = 0
+            For Each Dgc As DataGridViewColumn In Dgv.Columns
+                If Dgc.Visible Then
+                    Dim Field As String = If(Dgc.DataPropertyName <> "", Dgc.DataPropertyName, Dgc.Name)
+                    If Sno_Column <> "" AndAlso UCase(Field) = UCase(Sno_Column) Then
+                        Sheet.Range("A" & Row).Offset(0, Col).Value = i + 1
+                    ElseIf Rows(i).DataView.Table.Columns.Contains(Field) Then
+                        Sheet.Range("A" & Row).Offset(0, Col).Value = Rows(i)(Field)
+                    End If
+                    Col += 1
+                End If
+            Next
+            Row += 1
+        Next
+        Return Row
+    End Function
+
+    Private Sub Export_End(ByVal Excel As Microsoft.Office.Interop.Excel.Application, ByVal Row As Integer, ByVal Title_Bottom As String, ByVal File_Name As String)
+        Excel.ActiveSheet.Range("A" & Row + 1).Value = Title_Bottom
+        IO.Directory.CreateDirectory(MyappPath & "\Export")
+        Excel.ActiveWorkbook.SaveAs(MyappPath & "\Export\" & File_Name & ".xlsx")
+    End Sub
+#End Region
 End Module

@@ -2080,7 +2080,7 @@ CREATE TABLE [dbo].[Tran_Stkjob_Head] (
   [DorrevikUpdt_No] varchar(250) NULL,
   [DorrevikJob_No] bigint NULL,
   [DorrevikJob_Date] datetime NULL,
-  [DorrevikJob_Name] int NULL,
+  [DorrevikJob_Name] varchar(250) NULL,
   [Stkjob_comp] int NULL,
   [Stkjob_loca] int NULL,
   [TS] datetime NULL

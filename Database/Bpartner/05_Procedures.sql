@@ -114,14 +114,16 @@ BEGIN
   SELECT h.Purc_No, h.Purc_Date, h.Purc_Ref_No, h.Purc_Dist_Code, h.Purc_Inv_No, h.Purc_Inv_Dt, h.Purc_Type, h.Purc_Book_Type, h.Purc_Comp, h.Purc_Loca
     , h.Purc_Net_Amt, h.Purc_Round_Off_Amt, h.Purc_Freight_Payable, h.Purc_Packing_Payable, h.Purc_Remarks, h.User_Id, h.Ctr_Code
     , h.Purc_Manual_Disc1_Amt, h.Purc_Manual_Disc2_Amt, h.Purc_Manual_Disc3_Amt, h.Purc_Manual_Add1_Amt, h.Purc_Manual_Add2_Amt, h.Purc_Manual_Add3_Amt
-    , isnull(d.Purc_Vat_Perc, 0) AS Purc_Vat_Perc
+    , isnull(d.Purc_Vat_Perc, 0) AS Purc_Vat_Perc, isnull(o.Out_Tran_Type, 16) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
+    , isnull((SELECT sum(case when a.Mad_IsAdd = 1 then a.Mad_Amount else -a.Mad_Amount end) FROM Tran_Purc_Head_Add_Deduction a WHERE a.Mad_Purc_no = h.Purc_No), 0) AS Add_Amount
     , sum(d.Purc_Net_Amt - isnull(d.Purc_Vat_Amt, 0)) AS Purc_Basic_Amt, sum(isnull(d.Purc_Vat_Amt, 0)) AS Purc_Vat_Amt
     , sum(isnull(d.Purc_Sgst_Amt, 0)) AS Purc_SGST_Amt, sum(isnull(d.Purc_cgst_Amt, 0)) AS Purc_CGST_Amt
   FROM Tran_Purc_Head h INNER JOIN Tran_Purc_Dtl d ON d.Purc_No = h.Purc_No
+  LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.Purc_No AND o.Out_Tran_Type = 16
   WHERE h.Purc_No = @Tran_No
   GROUP BY h.Purc_No, h.Purc_Date, h.Purc_Ref_No, h.Purc_Dist_Code, h.Purc_Inv_No, h.Purc_Inv_Dt, h.Purc_Type, h.Purc_Book_Type, h.Purc_Comp, h.Purc_Loca
     , h.Purc_Net_Amt, h.Purc_Round_Off_Amt, h.Purc_Freight_Payable, h.Purc_Packing_Payable, h.Purc_Remarks, h.User_Id, h.Ctr_Code
-    , h.Purc_Manual_Disc1_Amt, h.Purc_Manual_Disc2_Amt, h.Purc_Manual_Disc3_Amt, h.Purc_Manual_Add1_Amt, h.Purc_Manual_Add2_Amt, h.Purc_Manual_Add3_Amt, isnull(d.Purc_Vat_Perc, 0)
+    , h.Purc_Manual_Disc1_Amt, h.Purc_Manual_Disc2_Amt, h.Purc_Manual_Disc3_Amt, h.Purc_Manual_Add1_Amt, h.Purc_Manual_Add2_Amt, h.Purc_Manual_Add3_Amt, isnull(d.Purc_Vat_Perc, 0), o.Out_Tran_Type, o.Out_Paym_Type
 END
 GO
 CREATE PROCEDURE [dbo].[sp_acc_purchaseRet] @Tran_No int
@@ -131,13 +133,15 @@ BEGIN
   SELECT h.PurRet_No, h.PurRet_Date, h.PurRet_Ref_No, h.PurRet_Dist_Code, h.PurRet_Type, h.PurRet_Book_Type, h.PurRet_Comp, h.PurRet_Loca
     , h.PurRet_Net_Amt, h.PurRet_Round_Off_Amt, h.PurRet_Remarks, h.User_Id, h.Ctr_Code
     , h.PurRet_Manual_Disc1_Amt, h.PurRet_Manual_Disc2_Amt, h.PurRet_Manual_Disc3_Amt, isnull(d.PurRet_Vat_Perc, 0) AS PurRet_Vat_Perc
+    , isnull(o.Out_Tran_Type, 28) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
     , sum(d.PurRet_Net_Amt - isnull(d.PurRet_Vat_Amt, 0)) AS PurRet_Basic_Amt, sum(isnull(d.PurRet_Vat_Amt, 0)) AS PurRet_Vat_Amt
     , sum(isnull(d.PurRet_Sgst_Amt, 0)) AS PurRet_SGST_Amt, sum(isnull(d.PurRet_CGST_Amt, 0)) AS PurRet_CGST_Amt
   FROM Tran_PurcRet_Head h INNER JOIN Tran_PurcRet_Dtl d ON d.PurRet_No = h.PurRet_No
+  LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.PurRet_No AND o.Out_Tran_Type = 28
   WHERE h.PurRet_No = @Tran_No
   GROUP BY h.PurRet_No, h.PurRet_Date, h.PurRet_Ref_No, h.PurRet_Dist_Code, h.PurRet_Type, h.PurRet_Book_Type, h.PurRet_Comp, h.PurRet_Loca
     , h.PurRet_Net_Amt, h.PurRet_Round_Off_Amt, h.PurRet_Remarks, h.User_Id, h.Ctr_Code
-    , h.PurRet_Manual_Disc1_Amt, h.PurRet_Manual_Disc2_Amt, h.PurRet_Manual_Disc3_Amt, isnull(d.PurRet_Vat_Perc, 0)
+    , h.PurRet_Manual_Disc1_Amt, h.PurRet_Manual_Disc2_Amt, h.PurRet_Manual_Disc3_Amt, isnull(d.PurRet_Vat_Perc, 0), o.Out_Tran_Type, o.Out_Paym_Type
 END
 GO
 -- Payments and receipts: the outstanding rows of the payment with its tenders.
@@ -442,15 +446,18 @@ BEGIN
   FROM Out_Crate WHERE Out_Cust_Code = @Cust_Code
 END
 GO
--- Restaurant: a table's open tickets (status 1 free, 2 occupied, 3 all printed, pending payment),
--- and the open delivery (order type 2) and take-away (3) tickets by customer.
+-- Restaurant: a table's (0: every table's) open tickets (status 1 free, 2 occupied, 3 all printed,
+-- pending payment), and the open delivery (order type 2) and take-away (3) tickets by customer.
 CREATE PROCEDURE [dbo].[sp_table_status] @Table_No int
 AS
 BEGIN
   SET NOCOUNT ON
-  SELECT @Table_No AS Table_No, count(*) AS Bill_Count, min(Bill_Time) AS Bill_Time
-    , case when count(*) = 0 then 1 when min(isnull(Bill_is_Printed, 0)) = 1 then 3 else 2 end AS Bill_Status
-  FROM Tran_Ticket_Head WHERE Bill_Table_No = @Table_No AND isnull(Bill_Order_Type, 1) = 1
+  SELECT t.Table_No, t.Table_Id, count(h.Bill_No) AS Bill_Count, min(h.Bill_Time) AS Bill_Time
+    , case when count(h.Bill_No) = 0 then 1 when min(isnull(h.Bill_is_Printed, 0)) = 1 then 3 else 2 end AS Bill_Status
+  FROM Mast_Table t LEFT OUTER JOIN Tran_Ticket_Head h ON h.Bill_Table_No = t.Table_No AND isnull(h.Bill_Order_Type, 1) = 1
+  WHERE @Table_No = 0 OR t.Table_No = @Table_No
+  GROUP BY t.Table_No, t.Table_Id
+  ORDER BY t.Table_No
 END
 GO
 CREATE PROCEDURE [dbo].[sp_DeliveryOrder_status] @Cust_Code int, @Cust_Name varchar(250) = ''
