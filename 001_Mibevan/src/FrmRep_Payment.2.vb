@@ -58,4 +58,33 @@ Partial Public Class FrmRep_Payment
     End Function
     
 #End Region
+#Region "Drill down"
+    ''' <summary>
+    ''' Runs the report named by a drill-down type (Report_Drill_Down_Report_Type of the report rows).
+    ''' </summary>
+    Private Sub Show_Report(ByVal Rep_Type As String)
+        Try
+            Select Case Rep_Type.ToUpper
+                Case "IncomeDailySum".ToUpper : Report_IncomeDailySum()
+                Case "IncomeDetail".ToUpper : Report_IncomeDetail()
+                Case "ChitDailySum".ToUpper : Report_ChitDailySum()
+                Case "ChitDetail".ToUpper : Report_ChitDetail()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A report row's Drill_Down: the next report runs on the row's query and book type, which then
+    ''' go back to empty and book 1.
+    ''' </summary>
+    Private Sub Drill_Down_Report(ByVal Drill_Down_Query As String, ByVal Report_Type As String, ByVal Repor_Book_Type As Integer)
+        Drill_Down_Report_Query = Drill_Down_Query
+        Drill_Down_Report_Book_Type = Repor_Book_Type
+        Show_Report(Report_Type)
+        Drill_Down_Report_Query = String.Empty
+        Drill_Down_Report_Book_Type = 1
+    End Sub
+#End Region
 End Class

@@ -50,7 +50,7 @@ Partial Public Class FrmRep_Purchase
         Dim Dv As New DataView, MainRepView As String = "", DefaultFilter As String
         Try
             MainRepView = Get_Default_Filter()
-            SQL = Get_Report_Purc_StatWh_BranchDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, MainRepView, DefaultFilter, , , Is_Var_Brand, Is_Var_Style, _
+            SQL = Get_Report_Purc_StatWh_BranchDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, MainRepView, DefaultFilter, "", "", Is_Var_Brand, Is_Var_Style, _
                                                          Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material, Cfg_Dist_Name_Display_Type)
             ' The old table is dropped first so that rows from the last run under this name are
             ' not kept alongside the new result.
@@ -75,7 +75,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Report_Title = "Statistics Invoice Product Branch Wise Detail"
             ' Pass the same variant flags as the query call, so the columns set up here match the
             ' columns the query returns.
-            Call Set_Report_Purc_StatWh_BranchDtl_Columns(MyRep, , Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
+            Call Set_Report_Purc_StatWh_BranchDtl_Columns(MyRep, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             ' Each run builds a new report instance, so it needs its own handler for drill-down to
@@ -93,7 +93,7 @@ Partial Public Class FrmRep_Purchase
         Dim Dv As New DataView, MainRepView As String = "", DefaultFilter As String
         Try
             MainRepView = Get_Default_Filter()
-            SQL = Get_Report_Purc_StatWh_BranchDtl_Filter_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, MainRepView, DefaultFilter, , , Is_Var_Brand, Is_Var_Style, _
+            SQL = Get_Report_Purc_StatWh_BranchDtl_Filter_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, MainRepView, DefaultFilter, "", "", Is_Var_Brand, Is_Var_Style, _
                                                          Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material, Cfg_Dist_Name_Display_Type)
             Con.Remove_DataTable("PurcWhStat_DistProdDtl_Branch_Report")
             Con.Fill_DataSet(SQL, "PurcWhStat_DistProdDtl_Branch_Report")
@@ -104,7 +104,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Report_Book_Type_Column = "Purc_Book_Type" : MyRep.Report_Book_Type = Drill_Down_Report_Book_Type
             MyRep.Report_View = Dv : MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Statistics Invoice Product Branch Wise Detail"
-            Call Set_Report_Purc_StatWh_BranchDtl_Filter_Columns(MyRep, , Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
+            Call Set_Report_Purc_StatWh_BranchDtl_Filter_Columns(MyRep, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
@@ -116,7 +116,7 @@ Partial Public Class FrmRep_Purchase
         Dim Dv As New DataView, MainRepView As String = "", DefaultFilter As String
         Try
             MainRepView = Get_Default_Filter()
-            SQL = Get_Report_Purc_StatWh_BranchSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, MainRepView, DefaultFilter, , , Is_Var_Brand, Is_Var_Style, _
+            SQL = Get_Report_Purc_StatWh_BranchSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, MainRepView, DefaultFilter, "", "", Is_Var_Brand, Is_Var_Style, _
                                                          Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material, Cfg_Dist_Name_Display_Type)
             Con.Remove_DataTable("PurcWhStat_DistBrsum_Report")
             Con.Fill_DataSet(SQL, "PurcWhStat_DistBrsum_Report")
@@ -134,7 +134,7 @@ Partial Public Class FrmRep_Purchase
             ' A summary row drills into the branch filter detail report, keyed by invoice and
             ' outlet.
             MyRep.Report_Drill_Down_Param = "Purc_No,Outlet_code" : MyRep.Report_Drill_Down_Report_Type = "WhStatDistBranchFilterProdDtl"
-            Call Set_Report_Purc_StatWh_BranchSum_Columns(MyRep, , Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
+            Call Set_Report_Purc_StatWh_BranchSum_Columns(MyRep, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
@@ -161,7 +161,7 @@ Partial Public Class FrmRep_Purchase
             ' report type. Only the key column differs.
             MyRep.Report_Drill_Down_Query = "Brand_code={0}"
             MyRep.Report_Drill_Down_Param = "Brand_code" : MyRep.Report_Drill_Down_Report_Type = "PurcStatDistInvProdDtl"
-            Call Set_Report_Purc_StatWh_BrandSum_Columns(MyRep)
+            Call Set_Report_Purc_StatWh_BrandSum_Columns(MyRep, "")
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
@@ -186,7 +186,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Report_Title = "Statistics Major Category Wise Summary"
             MyRep.Report_Drill_Down_Query = "Maj_code={0}"
             MyRep.Report_Drill_Down_Param = "Maj_code" : MyRep.Report_Drill_Down_Report_Type = "PurcStatDistInvProdDtl"
-            Call Set_Report_Purc_StatWh_MajSum_Columns(MyRep)
+            Call Set_Report_Purc_StatWh_MajSum_Columns(MyRep, "")
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
@@ -211,7 +211,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Report_Title = "Statistics Minor Category Wise Summary"
             MyRep.Report_Drill_Down_Query = "Min_code={0}"
             MyRep.Report_Drill_Down_Param = "Min_code" : MyRep.Report_Drill_Down_Report_Type = "PurcStatDistInvProdDtl"
-            Call Set_Report_Purc_StatWh_MinSum_Columns(MyRep)
+            Call Set_Report_Purc_StatWh_MinSum_Columns(MyRep, "")
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
@@ -236,7 +236,7 @@ Partial Public Class FrmRep_Purchase
             MyRep.Report_Title = "Statistics Inter Category Wise Summary"
             MyRep.Report_Drill_Down_Query = "Int_code={0}"
             MyRep.Report_Drill_Down_Param = "Int_code" : MyRep.Report_Drill_Down_Report_Type = "PurcStatDistInvProdDtl"
-            Call Set_Report_Purc_StatWh_IntSum_Columns(MyRep)
+            Call Set_Report_Purc_StatWh_IntSum_Columns(MyRep, "")
             MyRep.Execute()
             MyRep.BringToFront() : MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
@@ -245,4 +245,44 @@ Partial Public Class FrmRep_Purchase
         End Try
     End Sub
 
+#Region "Filters and drill down"
+    ''' <summary>
+    ''' The report filters of the screen (Cls_Report_Filter controls); the filter text comes from those
+    ''' with a selection.
+    ''' </summary>
+    Dim Panel_Filter As Bp_Panel.Bp_Panel
+
+    Private Function Get_Default_Filter() As String
+        Return Get_Report_Filter(Panel_Filter)
+    End Function
+
+    Private Function Get_Distributor_Filter() As String
+        Return Get_Report_Filter(Panel_Filter, Cls_Report_Filter.Report_Filter_Type.Distributor)
+    End Function
+
+    ''' <summary>
+    ''' Runs the report named by a drill-down type (Report_Drill_Down_Report_Type of the report rows).
+    ''' </summary>
+    Private Sub Show_Report(ByVal Rep_Type As String)
+        Try
+            Select Case Rep_Type.ToUpper
+                Case "WhStatDistBranchFilterProdDtl".ToUpper : Report_PurcWhStatDistBranch_Filter_ProdDtl()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A report row's Drill_Down: the next report runs on the row's query and book type, which then
+    ''' go back to empty and book 1.
+    ''' </summary>
+    Private Sub Drill_Down_Report(ByVal Drill_Down_Query As String, ByVal Report_Type As String, ByVal Repor_Book_Type As Integer)
+        Drill_Down_Report_Query = Drill_Down_Query
+        Drill_Down_Report_Book_Type = Repor_Book_Type
+        Show_Report(Report_Type)
+        Drill_Down_Report_Query = String.Empty
+        Drill_Down_Report_Book_Type = 1
+    End Sub
+#End Region
 End Class

@@ -292,4 +292,74 @@ Partial Public Class FrmRep_Sales
         ScrapRet_ItemWise
         Session_Report
     End Enum
+#Region "Design"
+    ''' <summary>
+    ''' The screen's panels: the dates on top, the product filters on the left, the matrix filter text
+    ''' under them, and Pan_Rep, where each report is docked, filling the rest.
+    ''' </summary>
+    Private Sub DesignForm()
+        Try
+            Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
+            Panel_Filter = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Left, .Width = 240, .AutoScroll = True}
+            TxtMatrixFilter = New Label With {.Dock = DockStyle.Bottom, .Height = 120, .Visible = False}
+            DtpFromDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5}
+            DtpToDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5}
+            Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
+            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt})
+            Panel_Filter.Controls.Add(TxtMatrixFilter)
+            Me.Controls.AddRange(New Control() {Pan_Rep, Panel_Filter, Pan_Date})
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The product filters of the item-wise and matrix reports (Get_Default_Filter reads them).
+    ''' </summary>
+    Private Sub Designform_Filter()
+        Try
+            Add_Report_Filters(Panel_Filter, Cls_Report_Filter.Report_Filter_Type.Product_Type, Cls_Report_Filter.Report_Filter_Type.Mfr,
+                               Cls_Report_Filter.Report_Filter_Type.Brand, Cls_Report_Filter.Report_Filter_Type.Major,
+                               Cls_Report_Filter.Report_Filter_Type.Minor, Cls_Report_Filter.Report_Filter_Type.Inter)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Designform_Filter", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Function Get_Default_Filter() As String
+        Return Get_Report_Filter(Panel_Filter)
+    End Function
+#End Region
+
+#Region "Drill down"
+    ''' <summary>
+    ''' Runs the report named by a drill-down type (Report_Drill_Down_Report_Type of the report rows).
+    ''' </summary>
+    Private Sub Show_Report(ByVal Rep_Type As String)
+        Try
+            Select Case Rep_Type.ToUpper
+                Case "SManItemWiseSum".ToUpper : Report_SalesManItem_ItemSum()
+                Case "TimeDailySum".ToUpper : Report_TimeDailySum()
+                Case "ProfitDailySum".ToUpper : Report_ProfitDailySum()
+                Case "ProfitDetail".ToUpper : Report_ProfitDetail()
+                Case "ProfitProdDetail".ToUpper : Report_ProfitProdDtl()
+                Case "ProdMatSum".ToUpper : Report_ProdMatSum()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A report row's Drill_Down: the next report runs on the row's query and book type, which then
+    ''' go back to empty and book 1.
+    ''' </summary>
+    Private Sub Drill_Down_Report(ByVal Drill_Down_Query As String, ByVal Report_Type As String, ByVal Repor_Book_Type As Integer)
+        Drill_Down_Report_Query = Drill_Down_Query
+        Drill_Down_Report_Book_Type = Repor_Book_Type
+        Show_Report(Report_Type)
+        Drill_Down_Report_Query = String.Empty
+        Drill_Down_Report_Book_Type = 1
+    End Sub
+#End Region
 End Class

@@ -427,4 +427,175 @@ Partial Public Class FrmRep_Stock
 #End Region
 
 
+#Region "Wastage, opening, transfer and level reports"
+    ''' <summary>The company of the location transfer reports (0: all), as on the other report screens.</summary>
+    Dim Prop_Multiple_Company_Code As Integer
+
+    ''' <summary>
+    ''' Shows one stock report in Pan_Rep as the other reports of the screen do: the rows of Sql_Query
+    ''' sorted by Sort_Column, a drill-down on Drill_Column into Drill_Type when one is given.
+    ''' </summary>
+    Private Sub Show_Stock_Report(ByVal Sql_Query As String, ByVal Table_Name As String, ByVal Sort_Column As String, ByVal Title As String,
+                                  ByVal Drill_Column As String, ByVal Drill_Type As String, ByVal Set_Columns As Action(Of Bp_Report))
+        Try
+            SQL = Sql_Query
+            Con.Remove_DataTable(Table_Name, False)
+            Con.Fill_DataSet(SQL, Table_Name, False)
+            If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
+            MyRep = New Bp_Report With {.Parent = Pan_Rep, .Dock = DockStyle.Fill}
+            MyRep.Report_View = New DataView(Con_DataSet.Tables(Table_Name), "", Sort_Column, DataViewRowState.CurrentRows)
+            MyRep.Report_Show_AlternateColor = False
+            MyRep.Report_Title = Title
+            MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
+            If Drill_Column <> "" Then
+                MyRep.Report_Drill_Down_Query = Drill_Column & " = '{0}'"
+                MyRep.Report_Drill_Down_Param = Drill_Column
+                MyRep.Report_Drill_Down_Report_Type = Drill_Type
+            End If
+            Set_Columns(MyRep)
+            MyRep.Execute()
+            MyRep.BringToFront()
+            MyRep.Focus()
+            AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Stock_Report", ex, Title)
+        End Try
+    End Sub
+
+    Private Sub Report_NonMovMinorSum()
+        Show_Stock_Report(Get_Report_Stock_NonMov_Minsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
+                          "NonMovDorrevik_MinorSum_Report", "Min_Name", "Minor Category Non Moving Stock Summary", "Min_Code", "NonMovProdSum", Sub(R) Set_Report_Stock_NonMov_Minsum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_NonMovInterSum()
+        Show_Stock_Report(Get_Report_Stock_NonMov_Intsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
+                          "NonMovDorrevik_InterSum_Report", "Int_Name", "Inter Category Non Moving Stock Summary", "Int_Code", "NonMovProdSum", Sub(R) Set_Report_Stock_NonMov_Intsum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_ExpiredStockProSum()
+        Show_Stock_Report(Get_Report_Stock_Expired_Prodsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, "", Cfg_show_Short_Name),
+                          "Expired_ProdSum_Report", "Item_Name", "Product Expired Stock Summary", "", "", Sub(R) Set_Report_Stock_Expired_ProdSum_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, Cfg_show_Short_Name))
+    End Sub
+
+    Private Sub Report_ExpiryStockProSum()
+        Show_Stock_Report(Get_Report_Stock_Expiry_Prodsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, "", Cfg_show_Short_Name, DtpFromDt.Value, DtpToDt.Value),
+                          "Expiry_ProdSum_Report", "Item_Name", "Product Expiry Stock Summary", "", "", Sub(R) Set_Report_Stock_Expiry_ProdSum_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, Cfg_show_Short_Name))
+    End Sub
+
+    Private Sub Report_DorrevikBlwMin()
+        Show_Stock_Report(Get_Report_Stock_Blw_Min_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
+                          "Stock_BlwMin_Report", "", "Stock Below Minimum Level", "", "", Sub(R) Set_Report_Stock_Blw_Min_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_DorrevikAbwMax()
+        Show_Stock_Report(Get_Report_Stock_Abv_Max_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
+                          "Stock_AbvMax_Report", "", "Stock Above Maximum Level", "", "", Sub(R) Set_Report_Stock_Abv_Max_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_TaxStock()
+        Show_Stock_Report(Get_Report_Stock_Tax_Wise_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
+                          "Stock_TaxWise_Report", "", "Tax Wise Current Stock", "", "", Sub(R) Set_Report_Stock_Tax_wise_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastProdSum()
+        Show_Stock_Report(Get_Report_Stock_Wastage_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Wast_ProdSum_Report", "Item_Name", "Product Wastage Summary", "Item_Code", "WastProdDtl", Sub(R) Set_Report_Stock_Wastage_ProdSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastMfrSum()
+        Show_Stock_Report(Get_Report_Stock_Wastage_MfrSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Wast_MfrSum_Report", "Mfr_Name", "Mfr Wastage Summary", "Mfr_Code", "WastProdSum", Sub(R) Set_Report_Stock_Wastage_MfrSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastBrandSum()
+        Show_Stock_Report(Get_Report_Stock_Wastage_BrandSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Wast_BrandSum_Report", "Brand_Name", "Brand Wastage Summary", "Brand_Code", "WastProdSum", Sub(R) Set_Report_Stock_Wastage_BrandSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastMajorSum()
+        Show_Stock_Report(Get_Report_Stock_Wastage_MajorSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Wast_MajorSum_Report", "Maj_Name", "Major Category Wastage Summary", "Maj_Code", "WastProdSum", Sub(R) Set_Report_Stock_Wastage_MajorSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastMinorSum()
+        Show_Stock_Report(Get_Report_Stock_Wastage_MinorSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Wast_MinorSum_Report", "Min_Name", "Minor Category Wastage Summary", "Min_Code", "WastProdSum", Sub(R) Set_Report_Stock_Wastage_MinorSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastInterSum()
+        Show_Stock_Report(Get_Report_Stock_Wastage_InterSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Wast_InterSum_Report", "Int_Name", "Inter Category Wastage Summary", "Int_Code", "WastProdSum", Sub(R) Set_Report_Stock_Wastage_InterSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_WastProdDtl()
+        Show_Stock_Report(Get_Report_Stock_Wastage_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material),
+                          "Wast_ProdDtl_Report", "Item_Name", "Product Wastage Detail", "", "", Sub(R) Set_Report_Stock_Wastage_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material))
+    End Sub
+
+    Private Sub Report_OpenProdSum()
+        Show_Stock_Report(Get_Report_Stock_Opening_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Open_ProdSum_Report", "Item_Name", "Product Opening Stock Summary", "Item_Code", "OpenProdDtl", Sub(R) Set_Report_Stock_Opening_ProdSum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_OpenMfrSum()
+        Show_Stock_Report(Get_Report_Stock_Opening_Mfr_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Open_MfrSum_Report", "Mfr_Name", "Mfr Opening Stock Summary", "Mfr_Code", "OpenProdSum", Sub(R) Set_Report_Stock_Opening_Mfr_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_OpenBrandSum()
+        Show_Stock_Report(Get_Report_Stock_Opening_Brand_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Open_BrandSum_Report", "Brand_Name", "Brand Opening Stock Summary", "Brand_Code", "OpenProdSum", Sub(R) Set_Report_Stock_Opening_Brand_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_OpenMajorSum()
+        Show_Stock_Report(Get_Report_Stock_Opening_Major_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Open_MajorSum_Report", "Maj_Name", "Major Category Opening Stock Summary", "Maj_Code", "OpenProdSum", Sub(R) Set_Report_Stock_Opening_Major_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_OpenMinorSum()
+        Show_Stock_Report(Get_Report_Stock_Opening_Minor_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Open_MinorSum_Report", "Min_Name", "Minor Category Opening Stock Summary", "Min_Code", "OpenProdSum", Sub(R) Set_Report_Stock_Opening_Minor_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_OpenInterSum()
+        Show_Stock_Report(Get_Report_Stock_Opening_Inter_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "Open_InterSum_Report", "Int_Name", "Inter Category Opening Stock Summary", "Int_Code", "OpenProdSum", Sub(R) Set_Report_Stock_Opening_Inter_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_OpenProdDtl()
+        Show_Stock_Report(Get_Report_Stock_Opening_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material),
+                          "Open_ProdDtl_Report", "Item_Name", "Product Opening Stock Detail", "", "", Sub(R) Set_Report_Stock_Opening_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material))
+    End Sub
+
+    Private Sub Report_DorrevikUpdtProdDtl()
+        Show_Stock_Report(Get_Report_Stock_Update_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material),
+                          "StkUpdt_ProdDtl_Report", "Item_Name", "Stock Update Product Detail", "", "", Sub(R) Set_Report_Stock_Update_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material))
+    End Sub
+
+    Private Sub Report_SPUpdtProdDtl()
+        Show_Stock_Report(Get_Report_Stock_Sp_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, False),
+                          "SPUpdt_ProdDtl_Report", "Item_Name", "Selling Price Update Detail", "", "", Sub(R) Set_Report_Stock_Sp_ProdDtl_Columns(R, "", False))
+    End Sub
+
+    Private Sub Report_PriceConfirmDtl()
+        Show_Stock_Report(Get_Report_Stock_pricecnfm_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "PriceConfirm_ProdDtl_Report", "Item_Name", "Price Confirmation Detail", "", "", Sub(R) Set_Report_Stock_pricecnfm_ProdDtl_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_LocaTransSum()
+        Show_Stock_Report(Get_Report_Stock_LocTrnsfer_Sum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Prop_Multiple_Company_Code),
+                          "LocTrans_Sum_Report", "", "Location Transfer Summary", "", "", Sub(R) Set_Report_Stock_LocTrnsfer_Sum_Columns(R, ""))
+    End Sub
+
+    Private Sub Report_LocaTransDetail()
+        Show_Stock_Report(Get_Report_Stock_LocTransfer_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Prop_Multiple_Company_Code, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material),
+                          "LocTrans_ProdDtl_Report", "Item_Name", "Location Transfer Detail", "", "", Sub(R) Set_Report_Stock_LocTransfer_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material))
+    End Sub
+
+    Private Sub Report_SplitStockDtl()
+        Show_Stock_Report(Get_Report_Stock_SpDorrevik_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "SplitStock_ProdDtl_Report", "Item_Name", "Split Stock Detail", "", "", Sub(R) Set_Report_Stock_SpDorrevik_ProdDtl_Columns(R, ""))
+    End Sub
+
+#End Region
 End Class

@@ -30,4 +30,14 @@ Module ModItemGrid_Const
         Return Val(Grid.Item("Meter", Row).Value & "")
     End Function
 
+    ''' <summary>
+    ''' Screens that find their grid columns by name keep the names in Flex* fields (As Object):
+    ''' each such field of the form gets its own name, the name its column is given and found by.
+    ''' </summary>
+    Public Sub Name_Flex_Columns(ByVal Frm As Form)
+        For Each Fld As Reflection.FieldInfo In Frm.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            If Fld.FieldType Is GetType(Object) AndAlso Fld.Name.StartsWith("Flex") Then Fld.SetValue(Frm, Fld.Name)
+        Next
+    End Sub
+
 End Module

@@ -289,4 +289,25 @@ Partial Module Mod_WebService
         Return Sql
     End Function
 
+    ''' <summary>
+    ''' The columns of Get_Report_Sales_ItemWise_TaxDtl_Query: one row per bill and tax rate.
+    ''' </summary>
+    Public Sub Set_Report_Sales_ItemWise_TaxDtl_Columns(ByRef MyRep As ZendeNo.Bp_Report, ByRef Json As String)
+        With MyRep
+            .Add("Bill_No", "Bill No", 0, True, "", "", "L")
+            .Add("Bill_Date", "Bill Date", 80, , "dd/MM/yyyy", , "L")
+            .Add("Bill_Ref_No", "Bill Ref No", 100, , , , "L")
+            .Add("Cust_Name", "Customer", 180, , , , "L")
+            .Add("Gst_Number", "GST No", 120, , , , "L")
+            .Add("Amount", "Taxable Value", 100, , "#,##,##,###.00", "Sum", "R")
+            .Add("Bill_Vat_Perc", "Tax Rate", 80, , "#0.00", , "R")
+            .Add("GST", "GST Amount", 100, , "#,##,##,###.00", "Sum", "R")
+            .Add("SGST", "SGST Amount", 100, , "#,##,##,###.00", "Sum", "R")
+            .Add("CGST", "CGST Amount", 100, , "#,##,##,###.00", "Sum", "R")
+            .Add("IGST", "IGST Amount", 100, , "#,##,##,###.00", "Sum", "R")
+            .Add("Bill_Cess_Amt", "Cess Amt", 100, , "#,##,##,###.00", "Sum", "R")
+            .Add("Bill_AddlCess_Amt", "AddlCess Amt", 100, , "#,##,##,###.00", "Sum", "R")
+            If Json <> "" Then Json = .Export_Columns_2_Json
+        End With
+    End Sub
 End Module

@@ -355,6 +355,8 @@ Partial Public Class Bp_Report
         AddHandler Doc.PrintPage, AddressOf Document_PrintPage
         Document_Viewer.Document = Doc
         Show_View(Pan_Viewer)
+        C1PP_txtPageNo.Text = Document_Viewer.StartPageIdx + 1
+        C1PP_lblOfPages.Text = "of " & Document_Viewer.Pages.Count
     End Sub
 
     ''' <summary>

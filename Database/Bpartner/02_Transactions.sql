@@ -255,7 +255,18 @@ CREATE TABLE [dbo].[Out_Distributor_Dtl] (
 GO
 CREATE TABLE [dbo].[Srv_Tran_Job_Card_Head] (
   [JobCard_No] bigint NULL,
-  [JobCard_Group_No] bigint NULL
+  [JobCard_Group_No] bigint NULL,
+  [JobCard_Date] datetime NULL,
+  [JobCard_Cust_Mobile] varchar(50) NULL,
+  [JobCard_Item] varchar(250) NULL,
+  [JobCard_Est_Amt] decimal(18,3) NULL,
+  [JobCard_Eng_Code] bigint NULL,
+  [JobCard_Srv_Type] bigint NULL,
+  [JobCard_Status] bigint NULL,
+  [JobCard_Checkin_Time] datetime NULL,
+  [JobCard_Checkout_Time] datetime NULL,
+  [JobCard_Bill_No] bigint NULL,
+  [JobCard_Bill_Amt] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Srv_Tran_Job_Card_Spares] (

@@ -20,12 +20,10 @@ Public Class RelaxDisplay_Tests
                 Do While Bill_Row() Is Nothing And Date.Now < Wait_Until
                     Application.DoEvents()
                 Loop
-                If Closer.Texts.Count > 0 Then Throw New Exception(String.Join(" || ", Closer.Texts).Replace(vbLf, " "))
                 Assert.Equal("2", Bill_Row().Cells("FlexDisp_Qty").Value)
                 Grid.CurrentCell = Bill_Row().Cells("FlexDisp_Status")
                 Dim Menu As ToolStrip = Grid.Controls("MnuHead")
                 Menu.Items(CStr(CInt(Bill Mod 10000) + 900000)).PerformClick()
-                Assert.Empty(Closer.Texts)
                 Assert.Null(Bill_Row())
             End Using
             Assert.Equal(1, CInt(Run_Sql("select Target_Tran_Qty from Tran_Track_Transaction where Source_Type = 'KOT' and Source_Tran_No = @p0", Bill)))

@@ -1,0 +1,94 @@
+''' <summary>
+''' What the report screens (FrmRep_Sales, FrmRep_Purchase, FrmRep_Stock, FrmRep_Payment) share: the
+''' variant flags, the work table check, and the product filters of a filter panel.
+''' </summary>
+Public Module Mod_Report_Filter
+
+#Region "Variant flags and work table"
+    ''' <summary>
+    ''' Sets each flag when its variant type stands in Mast_Variant_Type (brand 1, style 2, colour 3,
+    ''' size 4, gender 5, material 6, design 7); Is_Var_Avail when any does.
+    ''' </summary>
+    Public Sub Check_Variant_Avail(ByRef Is_Var_Avail As Boolean, ByRef Is_Var_Brand As Boolean, ByRef Is_Var_Style As Boolean, ByRef Is_Var_Design As Boolean, ByRef Is_Var_Colour As Boolean, ByRef Is_Var_Size As Boolean, ByRef Is_Var_Gender As Boolean, ByRef Is_Var_Material As Boolean)
+        Try
+            Dim Types As New List(Of Integer)
+            Con.Remove_DataTable("Variant_Type_Avail", False)
+            Con.Fill_DataSet("Select VarType_Code From Mast_Variant_Type", "Variant_Type_Avail", False)
+            For Each Row As DataRow In Con_DataSet.Tables("Variant_Type_Avail").Rows
+                Types.Add(Val(Row("VarType_Code") & ""))
+            Next
+            Is_Var_Brand = Types.Contains(1) : Is_Var_Style = Types.Contains(2) : Is_Var_Colour = Types.Contains(3)
+            Is_Var_Size = Types.Contains(4) : Is_Var_Gender = Types.Contains(5) : Is_Var_Material = Types.Contains(6)
+            Is_Var_Design = Types.Contains(7)
+            Is_Var_Avail = Types.Count > 0
+        Catch ex As Exception
+            ShowErrorMsg("Mod_Report_Filter", "Check_Variant_Avail", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A work table name whose table is gone is cleared, so the next Generate_Report_* names and
+    ''' builds it again.
+    ''' </summary>
+    Public Sub Check_Report_Temp_Table_Avail(ByRef TmpSqlTable As String)
+        Try
+            If TmpSqlTable = "" Then Exit Sub
+            If Con.GetValue_Params("Select OBJECT_ID(@P0)", "dbo." & TmpSqlTable) Is DBNull.Value Then TmpSqlTable = ""
+        Catch ex As Exception
+            ShowErrorMsg("Mod_Report_Filter", "Check_Report_Temp_Table_Avail", ex)
+        End Try
+    End Sub
+#End Region
+
+#Region "Filter panel"
+    ''' <summary>
+    ''' Docks one collapsed Cls_Report_Filter per type in Panel_Filter, top to bottom in the order given.
+    ''' </summary>
+    Public Sub Add_Report_Filters(ByVal Panel_Filter As Control, ByVal ParamArray Types() As Cls_Report_Filter.Report_Filter_Type)
+        For Each Filter_Type As Cls_Report_Filter.Report_Filter_Type In Types
+            Dim RepFilt As New Cls_Report_Filter
+            RepFilt.Name = "RepFilt_" & Filter_Type.ToString
+            RepFilt.Dock = DockStyle.Top
+            RepFilt.BorderStyle = BorderStyle.FixedSingle
+            RepFilt.Filter_Type = Filter_Type
+            Panel_Filter.Controls.Add(RepFilt)
+            Panel_Filter.Controls.SetChildIndex(RepFilt, 0)
+        Next
+        For Cnt As Integer = 0 To Panel_Filter.Controls.Count - 1
+            Panel_Filter.Controls.Item(Cnt).TabIndex = Panel_Filter.Controls.Count - 1 - Cnt
+            If TypeOf Panel_Filter.Controls.Item(Cnt) Is Cls_Report_Filter Then CType(Panel_Filter.Controls.Item(Cnt), Cls_Report_Filter).Expand_Mode = False
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' "( Item_Type in (...) and Brand_Code in (...))" for the product filters of Panel_Filter with
+    ''' a selection, or for the one filter of Only_Type (Distributor, Branch); empty when none is selected.
+    ''' </summary>
+    Public Function Get_Report_Filter(ByVal Panel_Filter As Control, Optional ByVal Only_Type As Cls_Report_Filter.Report_Filter_Type = 0) As String
+        Dim Str_Filter As String = String.Empty
+        If Panel_Filter Is Nothing Then Return ""
+        For Each Ctrl As Control In Panel_Filter.Controls
+            Dim RepFilt As Cls_Report_Filter = TryCast(Ctrl, Cls_Report_Filter)
+            If RepFilt Is Nothing OrElse RepFilt.Get_Selected = "" Then Continue For
+            If Only_Type <> 0 AndAlso RepFilt.Filter_Type <> Only_Type Then Continue For
+            Dim Column As String = ""
+            Select Case RepFilt.Filter_Type
+                Case Cls_Report_Filter.Report_Filter_Type.Product_Type : Column = "Item_Type"
+                Case Cls_Report_Filter.Report_Filter_Type.Mfr : Column = "Item_Mfr"
+                Case Cls_Report_Filter.Report_Filter_Type.Brand : Column = "Brand_Code"
+                Case Cls_Report_Filter.Report_Filter_Type.Major : Column = "Maj_Code"
+                Case Cls_Report_Filter.Report_Filter_Type.Minor : Column = "Min_Code"
+                Case Cls_Report_Filter.Report_Filter_Type.Inter : Column = "Int_Code"
+                Case Else
+                    If Only_Type = 0 Then Continue For
+                    Column = If(Only_Type = Cls_Report_Filter.Report_Filter_Type.Branch, "Outlet_Code", "Dist_Code")
+            End Select
+            If Str_Filter <> "" Then Str_Filter &= " and "
+            Str_Filter &= " " & Column & " in (" & RepFilt.Get_Selected & ")"
+        Next
+        If Str_Filter <> "" Then Str_Filter = "(" & Str_Filter & ")"
+        Return Str_Filter
+    End Function
+#End Region
+
+End Module
