@@ -149,6 +149,8 @@ Public Class ClsTransaction
         Nt_Item_Vs_Variant_Size = 146
         Nt_Item_DisplayOrder = 147
         Nt_Variant_Inward = 148
+        Nt_Excise_Register = 149
+        Inventory = 150
         Nt_Sto_Transport_Entry = 151
         Nt_StockAllocation = 152
     End Enum
@@ -171,5 +173,10 @@ Public Class ClsTransaction
         Nt_FromSales = 7
         Nt_FromSalesOrder = 8
         Nt_FromReturnRequest = 9
+    End Enum
+    ''' <summary>A yes/no setting of Mast_Config as its value (Cfg_Show_Floor ...).</summary>
+    Public Enum CustomFieldBool
+        Fb_No = 0
+        Fb_Yes = 1
     End Enum
 End Class

@@ -12,7 +12,7 @@ Partial Public Class Cls_Print
         Dim Pur_Item_Code As Long
         Dim ItemSNo As Integer
         Dim BillNo As String
-        Dim Qty As Double, Rate As Double, ItemAmount As Double
+        Dim Qty As Double, Rate As Double, ItemAmount As Double, Free_Qty_print As Double
         Dim ItmDisPer As Double, VatPer As Double
         Dim BillAmount As Double
         Dim expdate As String, Batch As String

@@ -6,15 +6,15 @@ Partial Public Class FrmCustomer
 
     Dim ActionType As String
     Dim Cfg_SMS_NewCust, Cfg_WhatsApp_NewCust As Boolean
-    Private TxtCustEmail As ZendeNo.Bp_TextBox
-    Private TxtCustGstNo As ZendeNo.Bp_TextBox
-    Private CmbState As ComboBox
-    Private TxtTcsPerc As ZendeNo.Bp_TextBox
-    Private LblBondno As Label
-    Private TxtBondno As ZendeNo.Bp_TextBox
-    Private LblBondFrom As Label
-    Private DtpBondFrom As DateTimePicker
-    Private DtpBondTo As DateTimePicker
+    Private TxtCustEmail As New ZendeNo.Bp_TextBox
+    Private TxtCustGstNo As New ZendeNo.Bp_TextBox
+    Private CmbState As New ComboBox
+    Private TxtTcsPerc As New ZendeNo.Bp_TextBox
+    Private LblBondno As New Label
+    Private TxtBondno As New ZendeNo.Bp_TextBox
+    Private LblBondFrom As New Label
+    Private DtpBondFrom As New DateTimePicker
+    Private DtpBondTo As New DateTimePicker
 
     Friend WithEvents TxtCustId As ZendeNo.Bp_TextBox
     Friend WithEvents ChkCustStatus As System.Windows.Forms.CheckBox
@@ -46,7 +46,7 @@ Partial Public Class FrmCustomer
     Friend WithEvents DtpMD As System.Windows.Forms.DateTimePicker
     Friend WithEvents TxtCustTin As ZendeNo.Bp_TextBox
     Friend WithEvents CmbCustDiscount As System.Windows.Forms.ComboBox
-    Private WithEvents Cmb_Custsales_Type As ComboBox
+    Private WithEvents Cmb_Custsales_Type As New ComboBox
 
     ''' <summary>
     ''' Insert data into table Mast_Customer with  New customer details

@@ -37,15 +37,15 @@ Partial Public Class FrmDistItem
     ''' A class-level Dim is Private, the same as this line's explicit Private. These fields are
     ''' visible to every part of this partial class but not outside it.
     ''' </summary>
-    Private Pan_Filter As Bp_Panel.Bp_Panel
-    Dim MapFilt_Prod_Type As Cls_Report_Filter
-    Dim MapFilt_MFR As Cls_Report_Filter
-    Dim MapFilt_Brand As Cls_Report_Filter
-    Dim MapFilt_Major As Cls_Report_Filter
-    Dim MapFilt_Minor As Cls_Report_Filter
-    Dim MapFilt_Inter As Cls_Report_Filter
-    Dim MapFilt_Floor As Cls_Report_Filter
-    Dim MapFilt_Dist As Cls_Report_Filter
+    Private Pan_Filter As New Bp_Panel.Bp_Panel
+    Dim MapFilt_Prod_Type As New Cls_Report_Filter
+    Dim MapFilt_MFR As New Cls_Report_Filter
+    Dim MapFilt_Brand As New Cls_Report_Filter
+    Dim MapFilt_Major As New Cls_Report_Filter
+    Dim MapFilt_Minor As New Cls_Report_Filter
+    Dim MapFilt_Inter As New Cls_Report_Filter
+    Dim MapFilt_Floor As New Cls_Report_Filter
+    Dim MapFilt_Dist As New Cls_Report_Filter
     Dim Prop_Tran_Type As ClsTransaction.Transaction
     Dim Prop_Multiple_Company_Code As Integer
     Dim Prop_Multiple_Location_Code As Integer
@@ -69,145 +69,145 @@ Partial Public Class FrmDistItem
 
 #Region "Form Property"
     Dim Cfg_Dist_offer_Day As Integer
-    Dim Pan_Top As Bp_Panel.Bp_Panel
-    Dim Pan_Fill As Bp_Panel.Bp_Panel
-    Dim Pan_Bot As Bp_Panel.Bp_Panel
-    Dim Pan_Lov As System.Windows.Forms.Panel
-    Dim Lbl_Dist As System.Windows.Forms.Label
-    Dim Txt_DistCode As Bp_TextBox
-    Dim Txt_DistName As Bp_TextBox
-    Dim Lbl_Item As System.Windows.Forms.Label
-    Dim Txt_ItemCode As Bp_TextBox
-    Dim Txt_ItemName As Bp_TextBox
-    Dim Lbl_Cash_Dis_Perc As System.Windows.Forms.Label
+    Dim Pan_Top As New Bp_Panel.Bp_Panel
+    Dim Pan_Fill As New Bp_Panel.Bp_Panel
+    Dim Pan_Bot As New Bp_Panel.Bp_Panel
+    Dim Pan_Lov As New System.Windows.Forms.Panel
+    Dim Lbl_Dist As New System.Windows.Forms.Label
+    Dim Txt_DistCode As New Bp_TextBox
+    Dim Txt_DistName As New Bp_TextBox
+    Dim Lbl_Item As New System.Windows.Forms.Label
+    Dim Txt_ItemCode As New Bp_TextBox
+    Dim Txt_ItemName As New Bp_TextBox
+    Dim Lbl_Cash_Dis_Perc As New System.Windows.Forms.Label
     ''' <summary>
     ''' This is a Label despite the Txt prefix, as are Txt_Tot_Perc and Txt_Tot_Percon, so the
     ''' values shown are display-only and the user cannot edit them.
     ''' </summary>
-    Dim Txt_Cash_Dis_Perc As System.Windows.Forms.Label
-    Dim Lbl_Tot_Perc As System.Windows.Forms.Label
-    Dim Txt_Tot_Perc As System.Windows.Forms.Label
-    Dim Txt_Tot_Percon As Label
-    Dim LblComValid As System.Windows.Forms.Label
-    Dim LblComHead As System.Windows.Forms.Label
-    Dim LblFrmDate As System.Windows.Forms.Label
-    Dim LblToDate As System.Windows.Forms.Label
-    Dim LblComType As System.Windows.Forms.Label
-    Dim LblComValues As System.Windows.Forms.Label
-    Dim LblActive As System.Windows.Forms.Label
+    Dim Txt_Cash_Dis_Perc As New System.Windows.Forms.Label
+    Dim Lbl_Tot_Perc As New System.Windows.Forms.Label
+    Dim Txt_Tot_Perc As New System.Windows.Forms.Label
+    Dim Txt_Tot_Percon As New Label
+    Dim LblComValid As New System.Windows.Forms.Label
+    Dim LblComHead As New System.Windows.Forms.Label
+    Dim LblFrmDate As New System.Windows.Forms.Label
+    Dim LblToDate As New System.Windows.Forms.Label
+    Dim LblComType As New System.Windows.Forms.Label
+    Dim LblComValues As New System.Windows.Forms.Label
+    Dim LblActive As New System.Windows.Forms.Label
     ''' <summary>
     ''' Value carries a time of day as well as the date. When these two pickers bound a range, take
     ''' .Date from both so the last day is not cut short.
     ''' </summary>
-    Dim DtpFrmdt As System.Windows.Forms.DateTimePicker
-    Dim DtpTodt As System.Windows.Forms.DateTimePicker
-    Dim CmbComType As System.Windows.Forms.ComboBox
-    Dim TxtCmbValues As Bp_TextBox
-    Dim ChkActive As System.Windows.Forms.CheckBox
-    Dim LblDetail As System.Windows.Forms.Label
-    Dim ChkDetail As System.Windows.Forms.CheckBox
-    Dim CmdFilter As System.Windows.Forms.Button
-    Dim Lbl_Acc As Label
-    Dim Pnl_Acc As Bp_Panel.Bp_Panel
-    Dim Lbl_Bankname As Label
-    Dim Lbl_Account_No As Label
-    Dim Lbl_Ifsc_Code As Label
-    Dim Lbl_Branch As Label
-    Dim Txt_Bank As Bp_TextBox
-    Dim cmb_Bank As ComboBox
-    Dim Txt_AccNo As Bp_TextBox
-    Dim Txt_Ifsc As Bp_TextBox
-    Dim Txt_Branch As Bp_TextBox
-    Dim ButNew As Button
-    Dim ButDone As Button
+    Dim DtpFrmdt As New System.Windows.Forms.DateTimePicker
+    Dim DtpTodt As New System.Windows.Forms.DateTimePicker
+    Dim CmbComType As New System.Windows.Forms.ComboBox
+    Dim TxtCmbValues As New Bp_TextBox
+    Dim ChkActive As New System.Windows.Forms.CheckBox
+    Dim LblDetail As New System.Windows.Forms.Label
+    Dim ChkDetail As New System.Windows.Forms.CheckBox
+    Dim CmdFilter As New System.Windows.Forms.Button
+    Dim Lbl_Acc As New Label
+    Dim Pnl_Acc As New Bp_Panel.Bp_Panel
+    Dim Lbl_Bankname As New Label
+    Dim Lbl_Account_No As New Label
+    Dim Lbl_Ifsc_Code As New Label
+    Dim Lbl_Branch As New Label
+    Dim Txt_Bank As New Bp_TextBox
+    Dim cmb_Bank As New ComboBox
+    Dim Txt_AccNo As New Bp_TextBox
+    Dim Txt_Ifsc As New Bp_TextBox
+    Dim Txt_Branch As New Bp_TextBox
+    Dim ButNew As New Button
+    Dim ButDone As New Button
     ''' <summary>
     ''' This is a DateTimePicker despite the Txt prefix, so read its Value, not Text, to get a date.
     ''' </summary>
-    Dim Txt_PlanDate As DateTimePicker
+    Dim Txt_PlanDate As New DateTimePicker
 
-    Dim Lbl_Plan As Label
-    Dim Lbl_Uom As Label
-    Dim Txt_Uomname As Bp_TextBox
-    Dim Txt_Uomcode As Bp_TextBox
-    Dim Txt_Qty As Bp_TextBox
-    Dim Lbl_Qty As Label
-    Dim Txt_KitchenNote As Bp_TextBox
-    Dim Txt_Kitchenkode As Bp_TextBox
-    Dim Lbl_Selling As Label
-    Dim Lbl_Mrp As Label
+    Dim Lbl_Plan As New Label
+    Dim Lbl_Uom As New Label
+    Dim Txt_Uomname As New Bp_TextBox
+    Dim Txt_Uomcode As New Bp_TextBox
+    Dim Txt_Qty As New Bp_TextBox
+    Dim Lbl_Qty As New Label
+    Dim Txt_KitchenNote As New Bp_TextBox
+    Dim Txt_Kitchenkode As New Bp_TextBox
+    Dim Lbl_Selling As New Label
+    Dim Lbl_Mrp As New Label
 
-    Dim But_Load As Button
-    Dim But_clear As Button
-    Dim Txt_Selling As Bp_TextBox
-    Dim Txt_Mrp As Bp_TextBox
+    Dim But_Load As New Button
+    Dim But_clear As New Button
+    Dim Txt_Selling As New Bp_TextBox
+    Dim Txt_Mrp As New Bp_TextBox
 
-    Dim Dgv_Item As Bp_Dgv
+    Dim Dgv_Item As New Bp_Dgv
     Dim PBar As ProgressBar
 
-    Dim Lov_Dist As Bp_Lov
-    Dim Lov_Item As Bp_Lov
-    Dim Lov_Uom As Bp_Lov
-    Dim Lov_Commission As Bp_Lov
-    Dim Lov_Kitchen As Bp_Lov
-    Dim Lov_Production As Bp_Lov
-    Dim Lov_Edit As Bp_Lov
-    Dim Pnl_Menu As System.Windows.Forms.Panel
-    Dim Pnl_Detail As System.Windows.Forms.Panel
+    Dim Lov_Dist As New Bp_Lov
+    Dim Lov_Item As New Bp_Lov
+    Dim Lov_Uom As New Bp_Lov
+    Dim Lov_Commission As New Bp_Lov
+    Dim Lov_Kitchen As New Bp_Lov
+    Dim Lov_Production As New Bp_Lov
+    Dim Lov_Edit As New Bp_Lov
+    Dim Pnl_Menu As New System.Windows.Forms.Panel
+    Dim Pnl_Detail As New System.Windows.Forms.Panel
 
-    Dim Dgv_Report As System.Windows.Forms.DataGridView
+    Dim Dgv_Report As New System.Windows.Forms.DataGridView
 
-    Dim Lbl_ItmAnlys_Head As Label
+    Dim Lbl_ItmAnlys_Head As New Label
     ''' <summary>
     ''' These are Buttons despite the Lbl prefix, so each one can raise Click.
     ''' </summary>
-    Dim Lbl_ItmAnlys_Sales As Button
-    Dim lbl_ItmAnlys_Purchase As Button
-    Dim Lbl_ItmAnlys_Stocks As Button
-    Dim Lbl_ItmAnlys_Promotion As Button
-    Dim Lbl_ItmAnlys_Ean_barcode As Button
-    Dim Lbl_ItmAnlys_Stock_Ledger As Button
+    Dim Lbl_ItmAnlys_Sales As New Button
+    Dim lbl_ItmAnlys_Purchase As New Button
+    Dim Lbl_ItmAnlys_Stocks As New Button
+    Dim Lbl_ItmAnlys_Promotion As New Button
+    Dim Lbl_ItmAnlys_Ean_barcode As New Button
+    Dim Lbl_ItmAnlys_Stock_Ledger As New Button
 
 
-    Dim Grp_Report_Type As System.Windows.Forms.GroupBox
-    Dim Radio_year As System.Windows.Forms.RadioButton
-    Dim Radio_Monthly As System.Windows.Forms.RadioButton
-    Dim Radio_Weekly As System.Windows.Forms.RadioButton
-    Dim cmb_Month As ComboBox
-    Dim Cmb_Year As ComboBox
-    Dim But_go As Button
-    Dim But_Graph As Button
+    Dim Grp_Report_Type As New System.Windows.Forms.GroupBox
+    Dim Radio_year As New System.Windows.Forms.RadioButton
+    Dim Radio_Monthly As New System.Windows.Forms.RadioButton
+    Dim Radio_Weekly As New System.Windows.Forms.RadioButton
+    Dim cmb_Month As New ComboBox
+    Dim Cmb_Year As New ComboBox
+    Dim But_go As New Button
+    Dim But_Graph As New Button
     Dim Chart_Report As System.Windows.Forms.DataVisualization.Charting.Chart
     Dim Filter_dv As DataView
-    Dim Lbl_tot As Label
-    Dim Lbl_Tot_Value As Label
-    Dim Lbl_Tot_Qty As Label
-    Dim Lbl_Tot_Qty_value As Label
-    Dim Lbl_Tot_Last_30days As Label
-    Dim Lbl_tot_Last_30Days_Value As Label
-    Dim Lbl_Tot_Last_1year As Label
-    Dim Lbl_Tot_Last_1year_Value As Label
-    Dim Lbl_Tot_Profit As Label
-    Dim Lbl_Tot_Profit_value As Label
-    Dim lbl_month As Label
-    Dim Dtp_selection As DateTimePicker
-    Dim Bt_path As Button
-    Dim Txt_Path As Bp_TextBox
-    Dim Bt_Validate As Button
-    Dim Lbl_Type As Label
-    Dim Cmb_Type As ComboBox
+    Dim Lbl_tot As New Label
+    Dim Lbl_Tot_Value As New Label
+    Dim Lbl_Tot_Qty As New Label
+    Dim Lbl_Tot_Qty_value As New Label
+    Dim Lbl_Tot_Last_30days As New Label
+    Dim Lbl_tot_Last_30Days_Value As New Label
+    Dim Lbl_Tot_Last_1year As New Label
+    Dim Lbl_Tot_Last_1year_Value As New Label
+    Dim Lbl_Tot_Profit As New Label
+    Dim Lbl_Tot_Profit_value As New Label
+    Dim lbl_month As New Label
+    Dim Dtp_selection As New DateTimePicker
+    Dim Bt_path As New Button
+    Dim Txt_Path As New Bp_TextBox
+    Dim Bt_Validate As New Button
+    Dim Lbl_Type As New Label
+    Dim Cmb_Type As New ComboBox
     Dim Dt_Gst As DataTable
     Dim Dv_Gst As DataView
-    Dim Chk_Unmatched As CheckBox
-    Dim chk_Mismatched As CheckBox
+    Dim Chk_Unmatched As New CheckBox
+    Dim chk_Mismatched As New CheckBox
 
-    Dim Btn_Matched As Button
-    Dim Btn_Notmatched As Button
-    Dim Btn_Invoicenumber As Button
-    Dim Btn_Gstissue As Button
-    Dim Btn_InvAmt As Button
-    Dim Btn_InvTaxable As Button
-    Dim Btn_Blue As Button
-    Dim Btn_Gstnum As Button
+    Dim Btn_Matched As New Button
+    Dim Btn_Notmatched As New Button
+    Dim Btn_Invoicenumber As New Button
+    Dim Btn_Gstissue As New Button
+    Dim Btn_InvAmt As New Button
+    Dim Btn_InvTaxable As New Button
+    Dim Btn_Blue As New Button
+    Dim Btn_Gstnum As New Button
 
     ''' <summary>
     ''' ContextMenu and ContextMenuStrip are separate menu types. A control's ContextMenu and
@@ -215,11 +215,11 @@ Partial Public Class FrmDistItem
     ''' </summary>
     Dim MnuHead As System.Windows.Forms.ContextMenu
     Dim menuitem As System.Windows.Forms.ContextMenuStrip
-    Dim Lbl_Driver As Label
-    Dim CmbDriver As ComboBox
-    Dim Lbl_Veichle As Label
-    Dim Txt_Veichle As Bp_TextBox
-    Dim ButSto As Button
+    Dim Lbl_Driver As New Label
+    Dim CmbDriver As New ComboBox
+    Dim Lbl_Veichle As New Label
+    Dim Txt_Veichle As New Bp_TextBox
+    Dim ButSto As New Button
 #End Region
 
 #Region "Flex Property"

@@ -156,15 +156,15 @@ Partial Public Class FrmDistributor
     ''' These are Dim (Private) fields without WithEvents, so they stay Nothing until code creates
     ''' them, and their events can only be wired with AddHandler.
     ''' </summary>
-    Dim TxtDistGstno As ZendeNo.Bp_TextBox
-    Dim LblDistPo As Label
+    Dim TxtDistGstno As New ZendeNo.Bp_TextBox
+    Dim LblDistPo As New Label
     ''' <summary>
     ''' Unlike its neighbours this one is WithEvents, so a Handles ChkDistPo clause works once the
     ''' field holds a CheckBox.
     ''' </summary>
-    Dim WithEvents ChkDistPo As CheckBox
-    Dim Lbltcs_perc As Label
-    Dim TxtTcsPerc As ZendeNo.Bp_TextBox
+    Dim WithEvents ChkDistPo As New CheckBox
+    Dim Lbltcs_perc As New Label
+    Dim TxtTcsPerc As New ZendeNo.Bp_TextBox
 
     '** For Prop
     Private Prop_FromMaster As Boolean

@@ -17,20 +17,20 @@ Partial Public Class FrmHomeDelivery
     ''' drops them from the old one.
     ''' </summary>
     Friend WithEvents Lblformhead As CButtonLib.CButton
-    Friend WithEvents FuncKey_Type As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_7 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_8 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_9 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_10 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_11 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_12 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_1 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_2 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_3 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_4 As System.Windows.Forms.Button
-    Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
-    Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
-    Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
+    Friend WithEvents FuncKey_Type As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_7 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_8 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_9 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_10 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_11 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_12 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_1 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_2 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_3 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_4 As New System.Windows.Forms.Button
+    Friend WithEvents GrpFuncKey As New System.Windows.Forms.Panel
+    Friend WithEvents FuncKey_5 As New System.Windows.Forms.Button
+    Friend WithEvents FuncKey_6 As New System.Windows.Forms.Button
 
     ''' <summary>
     ''' None of these Prop_ fields has an initializer. Reference types start as Nothing, Integer,

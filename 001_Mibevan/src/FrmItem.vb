@@ -170,12 +170,12 @@ Partial Public Class FrmItem
     ''' This is declared WithEvents, unlike Dgv_Out next to it. Only the panel can be bound with a
     ''' Handles clause.
     ''' </summary>
-    Friend WithEvents Pnl_Dgv As System.Windows.Forms.Panel
+    Friend WithEvents Pnl_Dgv As New System.Windows.Forms.Panel
     ''' <summary>
     ''' This is not WithEvents, so Dgv_Out's events can only be received through AddHandler. Each
     ''' AddHandler must run once per instance, or handlers fire more than once.
     ''' </summary>
-    Dim Dgv_Out As Bp_Dgv
+    Dim Dgv_Out As New Bp_Dgv
     Dim DgvOut_Sno As String
     Dim DgvOut_Code As String
     Dim DgvOut_id As String
@@ -190,18 +190,18 @@ Partial Public Class FrmItem
     ''' But_ok and But_cancel are not WithEvents. Their Click events need AddHandler, and no Handles
     ''' clause can target them.
     ''' </summary>
-    Dim But_ok As Button
-    Dim But_cancel As Button
+    Dim But_ok As New Button
+    Dim But_cancel As New Button
     ''' <summary>
     ''' This is Friend WithEvents, the same as the other designer controls, even though it is
     ''' declared among the private fields.
     ''' </summary>
-    Friend WithEvents cmbItemoutlet As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbItemoutlet As New System.Windows.Forms.ComboBox
     ''' <summary>
     ''' This is Private and not WithEvents, unlike every other label on the form. Other classes in
     ''' the assembly cannot reach it, and no Handles clause can bind to it.
     ''' </summary>
-    Private Lblitemoutlet As Label
+    Private Lblitemoutlet As New Label
 #Region "Properties set by the caller"
     ''' <summary>
     ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).

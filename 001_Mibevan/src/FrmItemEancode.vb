@@ -100,103 +100,103 @@ Partial Public Class FrmItemEancode
     ''' Dim at class level declares a Private field. Without WithEvents these controls cannot use
     ''' Handles clauses, so any event on them has to be wired with AddHandler.
     ''' </summary>
-    Dim Lbl_Varaint As Label
-    Dim Txt_Varaint As Bp_TextBox
-    Dim Lbl_Brand As Label
+    Dim Lbl_Varaint As New Label
+    Dim Txt_Varaint As New Bp_TextBox
+    Dim Lbl_Brand As New Label
 
-    Dim Txt_Brand As Bp_TextBox
+    Dim Txt_Brand As New Bp_TextBox
 
-    Dim Lbl_Style As Label
-    Dim Txt_Style As Bp_TextBox
+    Dim Lbl_Style As New Label
+    Dim Txt_Style As New Bp_TextBox
 
-    Dim Lbl_Colour As Label
-    Dim Txt_Colour As Bp_TextBox
+    Dim Lbl_Colour As New Label
+    Dim Txt_Colour As New Bp_TextBox
 
-    Dim Lbl_Size As Label
-    Dim Txt_Size As Bp_TextBox
+    Dim Lbl_Size As New Label
+    Dim Txt_Size As New Bp_TextBox
 
-    Dim Lbl_Design As Label
-    Dim Txt_Design As Bp_TextBox
+    Dim Lbl_Design As New Label
+    Dim Txt_Design As New Bp_TextBox
 
-    Dim Lbl_Stock As Label
-    Dim Txt_Stock As Bp_TextBox
+    Dim Lbl_Stock As New Label
+    Dim Txt_Stock As New Bp_TextBox
 
-    Dim Lbl_ChqDate As Label
-    Dim Dtp_ChqDate As DateTimePicker
+    Dim Lbl_ChqDate As New Label
+    Dim Dtp_ChqDate As New DateTimePicker
 
-    Dim Lbl_ChqAmt_Limit As Label
-    Dim Txt_ChqAmt_Limit As Bp_TextBox
+    Dim Lbl_ChqAmt_Limit As New Label
+    Dim Txt_ChqAmt_Limit As New Bp_TextBox
 
-    Dim Lbl_Agent_Name As Label
-    Dim Txt_Agent_Name As Bp_TextBox
+    Dim Lbl_Agent_Name As New Label
+    Dim Txt_Agent_Name As New Bp_TextBox
 
-    Dim Lbl_Agent_Comm_Perc As Label
-    Dim Txt_Agent_Comm_Perc As Bp_TextBox
+    Dim Lbl_Agent_Comm_Perc As New Label
+    Dim Txt_Agent_Comm_Perc As New Bp_TextBox
 
-    Dim Lbl_Agent_Remarks As Label
+    Dim Lbl_Agent_Remarks As New Label
 
-    Dim Lbl_Uom As Label
+    Dim Lbl_Uom As New Label
 
-    Dim Cmb_Uom As System.Windows.Forms.ComboBox
+    Dim Cmb_Uom As New System.Windows.Forms.ComboBox
 
-    Dim Lbl_Ws1 As Label
-    Dim Lbl_Ws2 As Label
-    Dim Lbl_Ws3 As Label
+    Dim Lbl_Ws1 As New Label
+    Dim Lbl_Ws2 As New Label
+    Dim Lbl_Ws3 As New Label
 
-    Dim Txt_Ws1 As Bp_TextBox
-    Dim Txt_Ws2 As Bp_TextBox
-    Dim Txt_Ws3 As Bp_TextBox
-
-
-    Dim Lbl_Ship_Code As Label
-
-    Dim Lbl_Ship_Name As Label
-    Dim Txt_Ship_Name As Bp_TextBox
-
-    Dim Lbl_Ship_Adr1 As Label
-    Dim Txt_Ship_Adr1 As Bp_TextBox
+    Dim Txt_Ws1 As New Bp_TextBox
+    Dim Txt_Ws2 As New Bp_TextBox
+    Dim Txt_Ws3 As New Bp_TextBox
 
 
-    Dim Lbl_Ship_Adr2 As Label
-    Dim Txt_Ship_Adr2 As Bp_TextBox
+    Dim Lbl_Ship_Code As New Label
 
-    Dim Lbl_Ship_Adr3 As Label
-    Dim Txt_Ship_Adr3 As Bp_TextBox
+    Dim Lbl_Ship_Name As New Label
+    Dim Txt_Ship_Name As New Bp_TextBox
+
+    Dim Lbl_Ship_Adr1 As New Label
+    Dim Txt_Ship_Adr1 As New Bp_TextBox
 
 
-    Dim Lbl_Ship_Place As Label
-    Dim Txt_Ship_Place As Bp_TextBox
+    Dim Lbl_Ship_Adr2 As New Label
+    Dim Txt_Ship_Adr2 As New Bp_TextBox
 
-    Dim Lbl_Ship_City As Label
-    Dim Txt_Ship_City As Bp_TextBox
+    Dim Lbl_Ship_Adr3 As New Label
+    Dim Txt_Ship_Adr3 As New Bp_TextBox
 
-    Dim Lbl_Ship_Pin As Label
-    Dim Txt_Ship_Pin As Bp_TextBox
 
-    Dim Lbl_Ship_LandMark As Label
-    Dim Txt_Ship_LandMark As Bp_TextBox
+    Dim Lbl_Ship_Place As New Label
+    Dim Txt_Ship_Place As New Bp_TextBox
 
-    Dim Lbl_Ship_Mobile As Label
-    Dim Txt_Ship_Mobile As Bp_TextBox
+    Dim Lbl_Ship_City As New Label
+    Dim Txt_Ship_City As New Bp_TextBox
 
-    Dim Lbl_Ship_Status As Label
-    Dim Lbl_Ship_Area As Label
-    Dim Cmb_Ship_Area As System.Windows.Forms.ComboBox
+    Dim Lbl_Ship_Pin As New Label
+    Dim Txt_Ship_Pin As New Bp_TextBox
 
-    Dim Lbl_Imei As Label
-    Dim Lbl_Battery As Label
-    Dim Lbl_Charger As Label
-    Dim Lbl_Serial As Label
-    Dim Lbl_Status As Label
+    Dim Lbl_Ship_LandMark As New Label
+    Dim Txt_Ship_LandMark As New Bp_TextBox
 
-    Dim Txt_Imei As Bp_TextBox
-    Dim Txt_Battery As Bp_TextBox
-    Dim Txt_Charger As Bp_TextBox
-    Dim Txt_Serial As Bp_TextBox
-    Dim lbl_Status_Dynamic As Label
+    Dim Lbl_Ship_Mobile As New Label
+    Dim Txt_Ship_Mobile As New Bp_TextBox
 
-    Dim Chk_ChqExc_Month As CheckBox
-    Dim LblChq_month As Label
+    Dim Lbl_Ship_Status As New Label
+    Dim Lbl_Ship_Area As New Label
+    Dim Cmb_Ship_Area As New System.Windows.Forms.ComboBox
+
+    Dim Lbl_Imei As New Label
+    Dim Lbl_Battery As New Label
+    Dim Lbl_Charger As New Label
+    Dim Lbl_Serial As New Label
+    Dim Lbl_Status As New Label
+
+    Dim Txt_Imei As New Bp_TextBox
+    Dim Txt_Battery As New Bp_TextBox
+    Dim Txt_Charger As New Bp_TextBox
+    Dim Txt_Serial As New Bp_TextBox
+    Dim lbl_Status_Dynamic As New Label
+
+    Dim Chk_ChqExc_Month As New CheckBox
+    Dim LblChq_month As New Label
 
     Private Dv_SubMast As DataView
     ''' <summary>
@@ -205,8 +205,8 @@ Partial Public Class FrmItemEancode
     ''' </summary>
     Private Obj_Bfr_Lov As Object
 
-    Private Dgv_Comp As Bp_Dgv
-    Private Dgv_AudDtl As Bp_Dgv
+    Private Dgv_Comp As New Bp_Dgv
+    Private Dgv_AudDtl As New Bp_Dgv
 
 #Region "Flex Structure"
     ''' <summary>

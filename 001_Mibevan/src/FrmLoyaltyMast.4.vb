@@ -10,9 +10,9 @@ Partial Public Class FrmLoyaltyMast
     Dim FlexRedeem_Sno, FlexRedeem_StartPoint, FlexRedeem_EndPoint As Object
     Dim FlexGift_Sno, FlexGift_FromRedeemPoint, FlexGift_ToRedeemPoint As Object
 
-    Dim Dgv_Loyalty As Bp_Dgv
-    Dim Dgv_Redeem As Bp_Dgv
-    Dim Dgv_Gift As Bp_Dgv
+    Dim Dgv_Loyalty As New Bp_Dgv
+    Dim Dgv_Redeem As New Bp_Dgv
+    Dim Dgv_Gift As New Bp_Dgv
 
 #Region "Dgv_CellValidating"
 

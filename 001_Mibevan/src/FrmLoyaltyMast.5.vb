@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Partial Public Class FrmLoyaltyMast
     Inherits System.Windows.Forms.Form
 
-    Private Txt_Id As ZendeNo.Bp_TextBox
+    Private Txt_Id As New ZendeNo.Bp_TextBox
 
     ''' <summary>
     ''' These hold column names and are compared with column Name strings through late binding under

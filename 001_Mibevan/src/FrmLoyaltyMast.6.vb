@@ -9,18 +9,18 @@ Partial Public Class FrmLoyaltyMast
     ''' closes.
     ''' </summary>
     Private Obj_Bfr_Lov As Object
-    Private Pan_General As System.Windows.Forms.Panel
-    Private Pan_Body As System.Windows.Forms.Panel
-    Private Lbl_From_Dt As System.Windows.Forms.Label
-    Private Lbl_Recur_Period As System.Windows.Forms.Label
-    Private Txt_Name As ZendeNo.Bp_TextBox
-    Private Cmb_Type As System.Windows.Forms.ComboBox
-    Private Dtp_From_Dt As System.Windows.Forms.DateTimePicker
-    Private Dtp_To_Dt As System.Windows.Forms.DateTimePicker
-    Private Txt_Recur_Period As ZendeNo.Bp_TextBox
+    Private Pan_General As New System.Windows.Forms.Panel
+    Private Pan_Body As New System.Windows.Forms.Panel
+    Private Lbl_From_Dt As New System.Windows.Forms.Label
+    Private Lbl_Recur_Period As New System.Windows.Forms.Label
+    Private Txt_Name As New ZendeNo.Bp_TextBox
+    Private Cmb_Type As New System.Windows.Forms.ComboBox
+    Private Dtp_From_Dt As New System.Windows.Forms.DateTimePicker
+    Private Dtp_To_Dt As New System.Windows.Forms.DateTimePicker
+    Private Txt_Recur_Period As New ZendeNo.Bp_TextBox
 
     Private Sub ComboBox_SelectionChangeCommitted(sender As Object, e As EventArgs)
-        Dim m_Combo As ComboBox
+        Dim m_Combo As New ComboBox
         m_Combo = sender
         If m_Combo.Name = Cmb_Type.Name Then
             ' Item id 1 is the recurring type. It shows the recurrence period in place of the date

@@ -3,11 +3,11 @@ Imports ZendeNo
 Partial Public Class FrmLoyaltyMast
     Inherits System.Windows.Forms.Form
 
-    Private Txt_Code As Bp_TextBox
-    Private Chk_Status As CheckBox
-    Private Txt_Redeem_MinBal As Bp_TextBox
-    Private Txt_Redeem_Eligible As Bp_TextBox
-    Private Txt_Redeem_Notify As Bp_TextBox
+    Private Txt_Code As New Bp_TextBox
+    Private Chk_Status As New CheckBox
+    Private Txt_Redeem_MinBal As New Bp_TextBox
+    Private Txt_Redeem_Eligible As New Bp_TextBox
+    Private Txt_Redeem_Notify As New Bp_TextBox
     Private FlexLoy_Every As Object
     Private FlexRedeem_Every As Object
 

@@ -110,8 +110,10 @@ Public Class FrmMastBase
                         Fld.Box = New ZendeNo.Bp_TextBox With {.Width = If(Fld.Kind = "N", 90, 220)}
                 End Select
                 Fld.Box.Name = "Txt_" & Fld.Column
-                PanFields.Controls.Add(Lbl)
-                PanFields.Controls.Add(Fld.Box)
+                ' A caption and its box stay on one line when the fields wrap.
+                Dim Pair As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False, .Margin = New Padding(0)}
+                Pair.Controls.AddRange({Lbl, Fld.Box})
+                PanFields.Controls.Add(Pair)
             Next
             ChkStatus = Nothing
             If Mast_Status_Column <> "" Then

@@ -5,18 +5,18 @@ Imports ZendeNo
 Partial Public Class FrmOffers
     Inherits System.Windows.Forms.Form
 
-    Private Pan_Image As System.Windows.Forms.Panel
-    Private Lbl_Flyer As System.Windows.Forms.Label
-    Dim Txt_Bill_From_Value As ZendeNo.Bp_TextBox
-    Dim Txt_Bill_To_Value As ZendeNo.Bp_TextBox
-    Dim Txt_Bill_Notify_Value As ZendeNo.Bp_TextBox
-    Dim Txt_Bill_Value As ZendeNo.Bp_TextBox
-    Dim Chk_Happy_Hours As System.Windows.Forms.CheckBox
-    Dim Chk_Cust_Type As System.Windows.Forms.CheckBox
-    Dim Chk_Flyer As System.Windows.Forms.CheckBox
-    Dim Cmb_Bill_Operator As System.Windows.Forms.ComboBox
-    Dim Cmb_Bill_Offer_Type As System.Windows.Forms.ComboBox
-    Dim Dgv_Happy_Hours As Bp_Dgv
+    Private Pan_Image As New System.Windows.Forms.Panel
+    Private Lbl_Flyer As New System.Windows.Forms.Label
+    Dim Txt_Bill_From_Value As New ZendeNo.Bp_TextBox
+    Dim Txt_Bill_To_Value As New ZendeNo.Bp_TextBox
+    Dim Txt_Bill_Notify_Value As New ZendeNo.Bp_TextBox
+    Dim Txt_Bill_Value As New ZendeNo.Bp_TextBox
+    Dim Chk_Happy_Hours As New System.Windows.Forms.CheckBox
+    Dim Chk_Cust_Type As New System.Windows.Forms.CheckBox
+    Dim Chk_Flyer As New System.Windows.Forms.CheckBox
+    Dim Cmb_Bill_Operator As New System.Windows.Forms.ComboBox
+    Dim Cmb_Bill_Offer_Type As New System.Windows.Forms.ComboBox
+    Dim Dgv_Happy_Hours As New Bp_Dgv
     Dim Clb_Cust_Type As System.Windows.Forms.CheckedListBox 'Cust_type
     ''' <summary>
     ''' The offer type decides which tables are filled. OT_Bill skips every product, sub-product and
@@ -30,11 +30,10 @@ Partial Public Class FrmOffers
         OT_Variant = 5
     End Enum
     ''' <summary>
-    ''' These hold grid column keys used with Dgv.Item; the happy-hour keys are column names and the
-    ''' rest are column indices.
+    ''' The grid column indices used with Dgv.Item (Sub New gives them their values).
     ''' </summary>
-    Dim FlexHH_From_Time As String
-    Dim FlexHH_To_Time As String
+    Dim FlexHH_From_Time As Integer
+    Dim FlexHH_To_Time As Integer
     Dim FlexBuy_Sno As Integer
     Dim FlexBuy_Buy_From_Qty As Integer
     Dim FlexBuy_Buy_To_Qty As Integer

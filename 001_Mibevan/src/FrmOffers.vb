@@ -254,18 +254,18 @@ Partial Public Class FrmOffers
     Private ScreenCode As Integer
     Private User_Input As String
 
-    Private Pan_Bill As Bp_Panel.Bp_Panel
-    Private Pan_Buy As Bp_Panel.Bp_Panel
-    Private Pan_Get As Bp_Panel.Bp_Panel
-    Private Pan_Head As Panel
-    Private Pan_Status As Panel
+    Private Pan_Bill As New Bp_Panel.Bp_Panel
+    Private Pan_Buy As New Bp_Panel.Bp_Panel
+    Private Pan_Get As New Bp_Panel.Bp_Panel
+    Private Pan_Head As New Panel
+    Private Pan_Status As New Panel
 
-    Private Btn_Buy_Next As Button
-    Private Btn_Get_Next As Button
+    Private Btn_Buy_Next As New Button
+    Private Btn_Get_Next As New Button
 
-    Private Dgv_Buy As Bp_Dgv
-    Private Dgv_Get As Bp_Dgv
-    Private Dgv_Variant As Bp_Dgv
+    Private Dgv_Buy As New Bp_Dgv
+    Private Dgv_Get As New Bp_Dgv
+    Private Dgv_Variant As New Bp_Dgv
 
 #End Region
 

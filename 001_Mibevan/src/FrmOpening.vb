@@ -158,13 +158,13 @@ Partial Public Class FrmOpening
     ''' event on them has to be attached with AddHandler, and each stays Nothing until it is created
     ''' in code.
     ''' </summary>
-    Dim Dgv_Issueddtl As DataGridView
-    Dim BtnIssued As Button
+    Dim Dgv_Issueddtl As New DataGridView
+    Dim BtnIssued As New Button
     Dim Bom_Currentrow As Integer
-    Dim LblPlanno As Label
-    Dim Txt_PlanNo As TextBox
-    Dim LblPlanDate As Label
-    Dim DtpplanDate As DateTimePicker
+    Dim LblPlanno As New Label
+    Dim Txt_PlanNo As New TextBox
+    Dim LblPlanDate As New Label
+    Dim DtpplanDate As New DateTimePicker
     ''' <summary>
     ''' Recipe is the import alias for Mibevan.Cls_Recipe_Management at the top of this file, so
     ''' changing that alias changes the type of this field. It is Nothing until assigned.

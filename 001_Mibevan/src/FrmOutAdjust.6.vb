@@ -5,7 +5,6 @@ Imports Bp_Panel
 Imports Microsoft.VisualBasic.ControlChars
 Imports System.Data.SqlClient
 Imports System.Windows.Forms.DataVisualization.Charting
-Imports System.String
 Imports Newtonsoft
 Imports Newtonsoft.Json
 Imports System.Runtime.CompilerServices

@@ -4,7 +4,7 @@ Partial Public Class FrmOutPending
     Inherits System.Windows.Forms.Form
 
     Private Cfg_UD_Date_Filter As Integer
-    Private Lov_Search As ZendeNo.Bp_Lov
+    Private Lov_Search As New ZendeNo.Bp_Lov
     Private DtpDueDate As System.Windows.Forms.DateTimePicker
     Private DtpDueToDate As System.Windows.Forms.DateTimePicker
 

@@ -602,4 +602,57 @@ Partial Public Class FrmOutPending
         End Try
     End Function
 
+#Region "Payment approvals"
+    Dim menuitem As ContextMenuStrip
+
+    ''' <summary>
+    ''' Writes one approved outstanding (Tran_Out_Distributor_Approval) under the approval number
+    ''' Seq (voucher number No); returns an error text, empty when written.
+    ''' </summary>
+    Private Function Insert_Dist_Payment_Approval(ByVal Seq As Long, ByVal No As Long, ByVal Tran_No As Long, ByVal Ref_No As String, ByVal Tran_Type As Integer, ByVal Amount As Double, ByVal Dist_Code As Long, ByVal Ref_Date As String) As String
+        Try
+            Con.Execute_Params("Insert into Tran_Out_Distributor_Approval (Out_App_No, Out_App_Ref_No, Out_App_Date, Out_App_Distcode, Out_app_trantype, Out_App_Tranno, Out_App_Refno, Out_App_RefAmt, Out_App_Refdate)" &
+                               " values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8)", Seq, No, Prop_SystemDate, Dist_Code, Tran_Type, Tran_No, Ref_No, Amount,
+                               If(IsDate(Ref_Date), CDate(Ref_Date), CObj(DBNull.Value)))
+            Return String.Empty
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+    End Function
+
+    ''' <summary>The approvals made (number, date, distributor, amount), to print one again.</summary>
+    Private Sub Show_Approval_Lov()
+        Try
+            With Approval_Lov
+                .Sql_Query = "Select Out_App_No, Out_App_Ref_No, Out_App_Date, Dist_Name, Sum(Out_App_RefAmt) As Amount From Tran_Out_Distributor_Approval with (nolock)" &
+                             " Inner join Mast_Distributor with (nolock) on Dist_Code = Out_App_Distcode Group by Out_App_No, Out_App_Ref_No, Out_App_Date, Dist_Name Order by Out_App_No desc"
+                Pan_Lov.Visible = True
+                .Visible = True
+                .Display()
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Approval_Lov", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The approval chosen is printed again.</summary>
+    Private Sub Lov_Selected(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            With sender
+                If .RowCount = 0 OrElse .CurrentRow Is Nothing Then Exit Sub
+                Dim App_No As Long = Val(.Item("Out_App_No", .CurrentRow.Index).Value & "")
+                App_Lov_Cancelled()
+                PrintPayment_Approval(App_No, True, False, False)
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Lov_Selected", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub App_Lov_Cancelled()
+        Approval_Lov.Visible = False
+        Pan_Lov.Visible = False
+        Bp_OutDtl.Focus()
+    End Sub
+#End Region
 End Class

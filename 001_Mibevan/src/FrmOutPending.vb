@@ -36,7 +36,7 @@ Partial Public Class FrmOutPending
 
 #End Region
 
-    Private Approval_Lov As ZendeNo.Bp_Lov
+    Private Approval_Lov As New ZendeNo.Bp_Lov
     Private WithEvents Lbl_Loyalty As System.Windows.Forms.Label
     Private WithEvents Cmb_Loyalty As System.Windows.Forms.ComboBox
     Private WithEvents Lbl_PaymDays As System.Windows.Forms.Label

@@ -2,7 +2,7 @@ Imports Newtonsoft.Json.Linq
 Partial Public Class FrmOutletSync
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents Dgv_Head As Bp_Dgv
+    Friend WithEvents Dgv_Head As New Bp_Dgv
 
     Private FlexSync_Head_Tran_Type
     Private FlexSync_Head_Tran_Desc

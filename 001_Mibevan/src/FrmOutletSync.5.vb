@@ -6,7 +6,7 @@ Imports ZendeNo
 Partial Public Class FrmOutletSync
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents Hq_Source As Label
+    Friend WithEvents Hq_Source As New Label
 
     Dim Dgv_Satus_RowNo As Integer
 

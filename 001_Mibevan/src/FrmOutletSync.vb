@@ -4,7 +4,7 @@ Imports Newtonsoft.Json
 Partial Public Class FrmOutletSync
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents Dgv_Status As Bp_Dgv
+    Friend WithEvents Dgv_Status As New Bp_Dgv
 
     Dim Con_Hq As ZendeNo.ClsConnection
     Dim FlexSelling_Sno, FlexSelling_ItemCode, FlexSelling_ItemName As Object

@@ -17,7 +17,7 @@ Partial Public Class FrmPurchase
 
     Private Sub Fill_Variant_Inward_Data(ByVal Variant_Data As String)
         Try
-            Dim GridObj As Bp_dataGridView
+            Dim GridObj As New Bp_dataGridView
             Dim ColDt As Array
             Dim RowDt As Array
             Dim SizeDt As Array

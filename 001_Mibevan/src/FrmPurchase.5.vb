@@ -348,7 +348,7 @@ Partial Public Class FrmPurchase
                     Bp_Confirm(Str_Err_Msg, "Qty Mismatch", MessageBoxIcon.Exclamation)
                     ' Sno holds the grid row index, not the Sno cell value, so this selects the
                     ' row of the first returned mismatch.
-                    If Str_Err_Msg <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", Rs_Val.Item(0)("Sno").ToString())
+                    If Str_Err_Msg <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", CInt(Val(Rs_Val.Item(0)("Sno").ToString())))
                     Return False
                 End If
             End If

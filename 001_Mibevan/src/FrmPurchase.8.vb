@@ -55,8 +55,8 @@ Partial Public Class FrmPurchase
                     With Bp_Item
                         For Icnt As Integer = 0 To .RowCount - 1
                             If .Item("Serial_Details", Icnt).Value <> "" Then
-                                Prop_Trantype = Prop_Tran_Type
-                                prop_Tranno = Val(TxtGrnNo.Text)
+                                Mod_Serialized.Prop_Trantype = Prop_Tran_Type
+                                Mod_Serialized.prop_Tranno = Val(TxtGrnNo.Text)
                                 Prop_Serial_Transno = Val(Bp_Item.Item("Sno", Icnt).Value)
 
                                 Saved_Val = Parse_Sting(ActionType, .Item("Serial_Details", Icnt).Value, Serial_Seq_No, _
@@ -370,8 +370,8 @@ Partial Public Class FrmPurchase
                             '******************************************************
 
                             If Bp_Item.Item("Serial_Details", ItemCnt).Value <> "" Then
-                                Prop_Trantype = Prop_Tran_Type
-                                prop_Tranno = Purchase_No
+                                Mod_Serialized.Prop_Trantype = Prop_Tran_Type
+                                Mod_Serialized.prop_Tranno = Purchase_No
                                 Prop_Serial_Transno = Val(Bp_Item.Item("Sno", ItemCnt).Value)
 
                                 Saved_Val = Parse_Sting(ActionType, Bp_Item.Item("Serial_Details", ItemCnt).Value, Serial_Seq_No, _

@@ -18,7 +18,7 @@ Partial Public Class FrmReorder
     Private Clb_Dept As System.Windows.Forms.CheckedListBox
     Private Txt_Search As ZendeNo.Bp_TextBox
     Private Lov_Search As ZendeNo.Bp_Lov
-    Private Dgv_Item As Bp_Dgv
+    Private Dgv_Item As New Bp_Dgv
     Private Lov_Dist As ZendeNo.Bp_Lov
     Private Lov_Reprint As ZendeNo.Bp_Lov
     Private Lov_HoldTran As ZendeNo.Bp_Lov

@@ -254,4 +254,28 @@ Partial Public Class FrmReorder
 
 #End Region
 
+#Region " Columns and settings "
+    ''' <summary>
+    ''' The columns of the schedule grid (Fill_Item_Schedule), named as they are set in Design_Dgv,
+    ''' and the stock/sales column of the reorder grid.
+    ''' </summary>
+    Private Const FlexSch_Columns As Integer = 20
+    Private FlexSch_Sno As String = "FlexSch_Sno", FlexSch_Item_Id As String = "FlexSch_Item_Id", FlexSch_Item_Name As String = "FlexSch_Item_Name"
+    Private FlexSch_Lastupdt_Date As String = "FlexSch_Lastupdt_Date", FlexSch_Sch1_Qty As String = "FlexSch_Sch1_Qty", FlexSch_Sch2_Qty As String = "FlexSch_Sch2_Qty"
+    Private FlexSch_Sch3_Qty As String = "FlexSch_Sch3_Qty", FlexSch_Sch4_Qty As String = "FlexSch_Sch4_Qty", FlexSch_Item_SoldQty As String = "FlexSch_Item_SoldQty"
+    Private FlexSch_Item_Selling As String = "FlexSch_Item_Selling", FlexSch_Item_Mrp As String = "FlexSch_Item_Mrp", FlexSch_Item_Stock As String = "FlexSch_Item_Stock"
+    Private FlexSch_Damage_Stock As String = "FlexSch_Damage_Stock", FlexSch_Item_LastTransQty As String = "FlexSch_Item_LastTransQty"
+    Private Flexsch_Item_LastSug_qty As String = "Flexsch_Item_LastSug_qty", FlexSch_Item_DiffStock As String = "FlexSch_Item_DiffStock"
+    Private FlexSch_Decimal_Format As String = "FlexSch_Decimal_Format", FlexRord_StockSales As String = "FlexRord_StockSales"
+
+    ''' <summary>Reorder settings (Mast_Config 51 and 59), read on load.</summary>
+    Private Cfg_Show_Floor, Cfg_Calculate_Sales_Accumulate, Cfg_Consider_Sto_Qty, Cfg_Reorder_Average_Month_Sales As Integer
+    Private Cfg_Fill_Suggested_Qty, Cfg_Consider_Repack_Stock As Integer
+    Private Cfg_Damage_Caption As String
+
+    ''' <summary>The gap between controls on a row (DesignForm).</summary>
+    Dim Column_Space As Integer = 20
+    Dim PBar As New ProgressBar
+    Dim menuitem As ContextMenuStrip
+#End Region
 End Class

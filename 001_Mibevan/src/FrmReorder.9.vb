@@ -367,4 +367,216 @@ Partial Public Class FrmReorder
             ShowErrorMsg(Me.Name, "MenuItem_Click", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
+#Region " Reorder grid and its data "
+    ''' <summary>
+    ''' The grids of the screen: the schedule grid in schedule upload, else the reorder grid (item,
+    ''' MRP, cost, stock, month sales, suggested and ordered quantity, remarks), the month-wise sales
+    ''' of the current item (Dgv_Sales) and its stock by branch (Dgv_Branch).
+    ''' </summary>
+    Private Sub Design_Dgv()
+        Try
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Item_Schelude_Upload Then
+                Design_Schedule_Dgv()
+                Exit Sub
+            End If
+            FlexRord_Item_Code = "Item_Code" : FlexRord_Item_Name = "Item_Name" : FlexRord_Mrp = "Mrp" : FlexRord_Net_Cost = "Net_Cost"
+            FlexRord_Cur_Stock = "Cur_Stock" : FlexRord_Sug_Qty = "Sug_Qty" : FlexRord_Ord_Qty = "Ord_Qty" : FlexRord_Remarks = "Remarks"
+            Dim Cols As String(,) = {{FlexRord_Item_Code, "Code", "0", "L"}, {FlexRord_Item_Name, "Name", "0.34", "L"}, {FlexRord_Mrp, "MRP", "0.08", "R"},
+                                     {FlexRord_Net_Cost, "Cost", "0.08", "R"}, {FlexRord_Cur_Stock, "Stock", "0.08", "R"}, {FlexRord_StockSales, "Sales", "0.1", "R"},
+                                     {FlexRord_Sug_Qty, "Sug Qty", "0.08", "R"}, {FlexRord_Ord_Qty, "Order Qty", "0.08", "R"}, {FlexRord_Remarks, "Remarks", "0.14", "L"}}
+            With Dgv_Item
+                .RowCount = 0
+                .ColumnCount = Cols.GetLength(0)
+                For C As Integer = 0 To Cols.GetLength(0) - 1
+                    With .Columns(C)
+                        .Name = Cols(C, 0)
+                        .HeaderText = Cols(C, 1)
+                        .Width = Dgv_Item.Width * Val(Cols(C, 2))
+                        .Visible = Val(Cols(C, 2)) > 0
+                        .Tag = If(.Name = FlexRord_Ord_Qty, "", "DISABLED")
+                        .DefaultCellStyle.Alignment = If(Cols(C, 3) = "R", DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.MiddleLeft)
+                        .ReadOnly = .Name <> FlexRord_Ord_Qty
+                    End With
+                Next
+            End With
+            With Dgv_Sales
+                .ColumnCount = 7
+                For C As Integer = 0 To 6
+                    .Columns(C).HeaderText = {"Month", "Week 1", "Week 2", "Week 3", "Week 4", "Week 5", "Total"}(C)
+                    .Columns(C).Width = .Width \ 7
+                Next
+                .RowCount = 6
+            End With
+            Con.Remove_DataTable("Reorder_Branch", False)
+            Con.Fill_DataSet("Select Branch_Code, Branch_Name From Mast_Branch with (nolock) where Branch_Status = 1 order by Branch_Code", "Reorder_Branch", False)
+            With Dgv_Branch
+                .ColumnCount = Math.Max(Con_DataSet.Tables("Reorder_Branch").Rows.Count, 1)
+                For C As Integer = 0 To Con_DataSet.Tables("Reorder_Branch").Rows.Count - 1
+                    .Columns(C).Name = Con_DataSet.Tables("Reorder_Branch").Rows(C)("Branch_Code") & ""
+                    .Columns(C).HeaderText = Con_DataSet.Tables("Reorder_Branch").Rows(C)("Branch_Name") & ""
+                Next
+                .RowCount = 1
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Design_Dgv", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The code of the distributor whose Id is Data in the lookup's rows (loading them first), or -1.
+    ''' </summary>
+    Private Function Lookup_DistCode(ByVal Data As String, ByVal Lov As ZendeNo.Bp_Lov, ByRef Lov_Dv As DataView) As Long
+        If Trim(Data) = "" Then Return -1
+        If Lov.Mast_Lov.RowCount <= 0 Then Lov.Display()
+        Lov_Dv = Lov.Get_DataView
+        If Lov_Dv Is Nothing Then Return -1
+        For Each Drv As DataRowView In Lov_Dv
+            If Trim(Drv("Dist_Id") & "").ToUpper = Trim(Data).ToUpper Then Return Val(Drv("Dist_Code") & "")
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Takes the distributor (Code, or the lookup row Row_Index) and, with Load_Items, lists its items:
+    ''' stock and MRP of their batches, cost, the sales of the last Cfg_Reorder_Average_Month_Sales months
+    ''' (suggested quantity: a month's average sales less the stock, filled in as the order when
+    ''' Cfg_Fill_Suggested_Qty is set), or the quantities and remarks of the order being edited.
+    ''' </summary>
+    Private Sub Fill_Dist_Data(ByVal Row_Index As Integer, ByVal Lov_Dv As DataView, ByVal Load_Items As Boolean, ByVal Code As Long, ByVal Clear_Items As Boolean)
+        Try
+            If Code = 0 AndAlso Lov_Dv IsNot Nothing AndAlso Row_Index < Lov_Dv.Count Then Code = Val(Lov_Dv(Row_Index)("Dist_Code") & "")
+            If Code = 0 Then Exit Sub
+            Txt_DistCode.Text = Code
+            Txt_DistName.Text = Con.GetValue_Params("Select Dist_Name From Mast_Distributor with (nolock) where Dist_Code = @P0", Code) & ""
+            If Not Load_Items Then Exit Sub
+            Dim Months As Integer = Math.Max(Cfg_Reorder_Average_Month_Sales, 1)
+            Con.Remove_DataTable("Reorder_Dist_Items", False)
+            Con.Fill_DataSet_Params("Select D.DistItem_Item_Code As Item_Code, Item_Name, isnull(D.DistItem_Cost, 0) As Net_Cost" &
+                                    ", isnull((Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = D.DistItem_Item_Code), D.DistItem_Mrp) As Mrp" &
+                                    ", isnull((Select sum(Batch_Cur_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = D.DistItem_Item_Code), 0) As Cur_Stock" &
+                                    ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl S where S.Bill_Item_Code = D.DistItem_Item_Code and S.Bill_Date >= @P1), 0) As Sales_Qty" &
+                                    " From Mast_Dist_Item_Dtl D with (nolock) Inner join Mast_Item I with (nolock) on I.Item_Code = D.DistItem_Item_Code and I.Item_Status = 1" &
+                                    " where D.DistItem_Dist_Code = @P0 Order by Item_Name", "Reorder_Dist_Items", Code, Prop_SystemDate.AddMonths(-Months))
+            Dim Items As DataTable = Con_DataSet.Tables("Reorder_Dist_Items")
+            With Dgv_Item
+                If Clear_Items Then .RowCount = 0
+                .RowCount = Items.Rows.Count
+                For R As Integer = 0 To Items.Rows.Count - 1
+                    Dim Row As DataRow = Items.Rows(R)
+                    Dim Sales As Double = Val(Row("Sales_Qty") & ""), Stock As Double = Val(Row("Cur_Stock") & "")
+                    Dim Sug_Qty As Double = Math.Max(Math.Ceiling(Sales / Months - Stock), 0)
+                    .Item(FlexRord_Item_Code, R).Value = Row("Item_Code")
+                    .Item(FlexRord_Item_Name, R).Value = Row("Item_Name") & ""
+                    .Item(FlexRord_Mrp, R).Value = Format(Val(Row("Mrp") & ""), Format_AmtWithPaise)
+                    .Item(FlexRord_Net_Cost, R).Value = Format(Val(Row("Net_Cost") & ""), Format_AmtWithPaise)
+                    .Item(FlexRord_Cur_Stock, R).Value = Stock
+                    .Item(FlexRord_StockSales, R).Value = Sales
+                    .Item(FlexRord_Sug_Qty, R).Value = Sug_Qty
+                    .Item(FlexRord_Ord_Qty, R).Value = If(Cfg_Fill_Suggested_Qty = 1 AndAlso Sug_Qty > 0, CObj(Sug_Qty), "")
+                    .Item(FlexRord_Remarks, R).Value = ""
+                    If Edit_Dw IsNot Nothing AndAlso ActionType = "Edit" Then
+                        For Each Drv As DataRowView In Edit_Dw
+                            If Val(Drv("DistItem_Item_Code") & "") = Val(Row("Item_Code") & "") Then
+                                .Item(FlexRord_Ord_Qty, R).Value = If(Val(Drv("Qty") & "") = 0, "", Drv("Qty") & "")
+                                .Item(FlexRord_Remarks, R).Value = Drv("Remarks") & ""
+                            End If
+                        Next
+                    End If
+                Next
+                If .RowCount > 0 Then .CurrentCell = .Item(FlexRord_Ord_Qty, 0)
+            End With
+            Show_order_values("Order Value : ")
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Fill_Dist_Data", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The stock of the line's item at each branch (its batches by outlet).</summary>
+    Private Sub Fill_Hq_Stock(ByVal Row As Integer)
+        Try
+            If Row < 0 OrElse Dgv_Branch.ColumnCount = 0 Then Exit Sub
+            Con.Remove_DataTable("Reorder_Branch_Stock", False)
+            Con.Fill_DataSet_Params("Select Batch_Outlet_Code, sum(Batch_Cur_Stock) As Stock From Mast_Item_Batch with (nolock) where Batch_Item_Code = @P0 group by Batch_Outlet_Code",
+                                    "Reorder_Branch_Stock", Val(Dgv_Item.Item(FlexRord_Item_Code, Row).Value & ""))
+            Dgv_Branch.RowCount = 0 : Dgv_Branch.RowCount = 1
+            For Each Stock_Row As DataRow In Con_DataSet.Tables("Reorder_Branch_Stock").Rows
+                If Dgv_Branch.Columns.Contains(Stock_Row("Batch_Outlet_Code") & "") Then Dgv_Branch.Item(Stock_Row("Batch_Outlet_Code") & "", 0).Value = Stock_Row("Stock")
+            Next
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Fill_Hq_Stock", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The line's item's sales by month and week (Tmp_Stock_Sales, which Sp_StockSales writes) in
+    ''' Dgv_Sales, and the smallest sales of each week under it.
+    ''' </summary>
+    Private Sub Fill_Stock_Sales(ByVal Row As Integer)
+        Try
+            If Row < 0 Then Exit Sub
+            Lbl_Prod_Name.Text = Dgv_Item.Item(FlexRord_Item_Name, Row).Value & ""
+            Dgv_Sales.RowCount = 0 : Dgv_Sales.RowCount = 6
+            If Con.GetValue("Select OBJECT_ID('dbo.Tmp_Stock_Sales')") Is DBNull.Value Then Exit Sub
+            Con.Remove_DataTable("Reorder_Stock_Sales", False)
+            Con.Fill_DataSet_Params("Select Top 6 Sales_Year, Sales_Month, Week_1, Week_2, Week_3, Week_4, Week_5, Month_Qty From Tmp_Stock_Sales where Item_Code = @P0 order by Sales_Year desc, Sales_Month desc",
+                                    "Reorder_Stock_Sales", Val(Dgv_Item.Item(FlexRord_Item_Code, Row).Value & ""))
+            Dim Sales As DataTable = Con_DataSet.Tables("Reorder_Stock_Sales")
+            Dim Min_Week(3) As Double
+            For R As Integer = 0 To Sales.Rows.Count - 1
+                Dgv_Sales.Item(0, R).Value = MonthName(Val(Sales.Rows(R)("Sales_Month") & ""), True) & " " & Sales.Rows(R)("Sales_Year")
+                For W As Integer = 1 To 5
+                    Dgv_Sales.Item(W, R).Value = Sales.Rows(R)("Week_" & W)
+                    If W <= 4 Then Min_Week(W - 1) = If(R = 0, Val(Sales.Rows(R)("Week_" & W) & ""), Math.Min(Min_Week(W - 1), Val(Sales.Rows(R)("Week_" & W) & "")))
+                Next
+                Dgv_Sales.Item(6, R).Value = Sales.Rows(R)("Month_Qty")
+            Next
+            Lbl_Min_Week1.Text = Min_Week(0) : Lbl_Min_Week2.Text = Min_Week(1) : Lbl_Min_Week3.Text = Min_Week(2) : Lbl_Min_Week4.Text = Min_Week(3)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Fill_Stock_Sales", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The items of a stock schedule (Mast_Schedule_Item_Dtl, any of its four schedules) in the
+    ''' schedule grid, with their stock, prices and last quantities; Show_Empty tells when none.
+    ''' </summary>
+    Private Sub Fill_Item_Schedule(ByVal Sch_Code As Long, ByVal Show_Empty As Boolean)
+        Try
+            Con.Remove_DataTable("Reorder_Schedule_Items", False)
+            Con.Fill_DataSet_Params("Select S.*, Item_Id, Item_Name, (Select sum(Batch_Cur_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Cur_Stock" &
+                                    ", (Select sum(Batch_Damage_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Damage_Stock" &
+                                    ", (Select max(Batch_Selling) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Selling" &
+                                    ", (Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Mrp" &
+                                    " From Mast_Schedule_Item_Dtl S Inner join Mast_Item I on I.Item_Code = S.SchItem_Item_Code" &
+                                    " where @P0 in (S.SchItem_sch1, S.SchItem_sch2, S.SchItem_sch3, S.SchItem_sch4) Order by Item_Name", "Reorder_Schedule_Items", Sch_Code)
+            Dim Items As DataTable = Con_DataSet.Tables("Reorder_Schedule_Items")
+            If Items.Rows.Count = 0 AndAlso Show_Empty Then Bp_Confirm("No items in this schedule", "Schedule", MessageBoxIcon.Information)
+            With Dgv_Item
+                .RowCount = 0
+                .RowCount = Items.Rows.Count
+                For R As Integer = 0 To Items.Rows.Count - 1
+                    Dim Row As DataRow = Items.Rows(R)
+                    .Item(FlexSch_Sno, R).Value = R + 1
+                    .Item(FlexSch_Item_code, R).Value = Row("SchItem_Item_Code")
+                    .Item(FlexSch_Item_Id, R).Value = Row("Item_Id")
+                    .Item(FlexSch_Item_Name, R).Value = Row("Item_Name")
+                    .Item(FlexSch_Lastupdt_Date, R).Value = Row("SchItem_LastUpdt_Time")
+                    .Item(FlexSch_Sch1_Qty, R).Value = Row("SchItem_Sch1_Qty") : .Item(FlexSch_Sch2_Qty, R).Value = Row("SchItem_Sch2_Qty")
+                    .Item(FlexSch_Sch3_Qty, R).Value = Row("SchItem_Sch3_Qty") : .Item(FlexSch_Sch4_Qty, R).Value = Row("SchItem_Sch4_Qty")
+                    .Item(FlexSch_Item_Selling, R).Value = Row("Selling") : .Item(FlexSch_Item_Mrp, R).Value = Row("Mrp")
+                    .Item(FlexSch_Item_Stock, R).Value = Row("Cur_Stock") : .Item(FlexSch_Damage_Stock, R).Value = Row("Damage_Stock")
+                    .Item(FlexSch_Item_LastTransQty, R).Value = Row("SchItem_LastTrans_Qty")
+                    .Item(Flexsch_Item_LastSug_qty, R).Value = Row("SchItem_Last_Suggest_Qty")
+                Next
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Fill_Item_Schedule", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>Whether the order goes to the distributor by mail (Mast_Email_Dtl of this screen), in Email_Status.</summary>
+    Private Sub Check_Email_Settings(ByVal Dist_Code As Long)
+        Email_Status = Val(Con.GetValue_Params("Select Email_Status From Mast_Email_Dtl with (nolock) where Email_Screen_Code = @P0 and Email_Ledger_Code = @P1", ScreenCode, Dist_Code) & "")
+    End Sub
+#End Region
 End Class

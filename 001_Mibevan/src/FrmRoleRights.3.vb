@@ -189,7 +189,7 @@ Partial Public Class FrmRoleRights
 #End Region
 
 #Region "Declare Variable Section"
-    Friend WithEvents Bp_Menu As Bp_Dgv
+    Friend WithEvents Bp_Menu As New Bp_Dgv
     Private FlexMnu_Rights_Menu_ShortCutKeyDisply
     ''' <summary>
     ''' These fields keep the last shortcut being built between key events.

@@ -5,15 +5,15 @@ Imports ZendeNo
 Partial Public Class FrmRoleRights
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents Pan_Bot As Bp_Panel.Bp_Panel
+    Friend WithEvents Pan_Bot As New Bp_Panel.Bp_Panel
     Friend WithEvents Lblformhead As CButtonLib.CButton
-    Friend WithEvents Pan_Fill As Bp_Panel.Bp_Panel
-    Friend WithEvents Pan_Top As Bp_Panel.Bp_Panel
-    Friend WithEvents LblRole As System.Windows.Forms.Label
-    Friend WithEvents CmbRole As System.Windows.Forms.ComboBox
-    Private WithEvents Cmb_Screen As System.Windows.Forms.ComboBox
-    Private WithEvents Cmb_Screen_Group As System.Windows.Forms.ComboBox
-    Private WithEvents Btn_Load As System.Windows.Forms.Button
+    Friend WithEvents Pan_Fill As New Bp_Panel.Bp_Panel
+    Friend WithEvents Pan_Top As New Bp_Panel.Bp_Panel
+    Friend WithEvents LblRole As New System.Windows.Forms.Label
+    Friend WithEvents CmbRole As New System.Windows.Forms.ComboBox
+    Private WithEvents Cmb_Screen As New System.Windows.Forms.ComboBox
+    Private WithEvents Cmb_Screen_Group As New System.Windows.Forms.ComboBox
+    Private WithEvents Btn_Load As New System.Windows.Forms.Button
 
 #Region "Design-Form"
     Dim Prop_Security_type As Role_Security_Type
@@ -210,8 +210,8 @@ Partial Public Class FrmRoleRights
         End Try
     End Sub
 
-    Private Txt_Search As ZendeNo.Bp_TextBox
-    Private lbl_search As System.Windows.Forms.Label
+    Private Txt_Search As New ZendeNo.Bp_TextBox
+    Private lbl_search As New System.Windows.Forms.Label
 #End Region
 
 

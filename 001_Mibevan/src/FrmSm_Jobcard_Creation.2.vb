@@ -7,7 +7,7 @@ Partial Public Class FrmSm_Jobcard_Creation
     Private Prop_Tran_Type As ClsTransaction.Transaction
     Private Prop_Voucher_Code As Integer
     Private Prop_BookTypeCode As Integer
-    Private Cust_Lov As ZendeNo.Bp_Lov
+    Private Cust_Lov As New ZendeNo.Bp_Lov
     Private ActionType As String
 
     Private Sub FrmSm_Jobcard_Creation_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

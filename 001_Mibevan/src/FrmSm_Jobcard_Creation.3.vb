@@ -738,4 +738,107 @@ Partial Class FrmSm_Jobcard_Creation
     End Sub
 
 
+#Region "Grid columns, lookups and handlers"
+    ''' <summary>The columns of the added-items grid (Designform sets them by position).</summary>
+    Private Const JobAdd_columns As Integer = 10
+    Private JobAdd_SerNo As String = "JobAdd_SerNo", JobAdd_No As String = "JobAdd_No", JobAdd_Group_No As String = "JobAdd_Group_No"
+    Private JobAdd_Item_code As String = "JobAdd_Item_code", JobAdd_Item_id As String = "JobAdd_Item_id", JobAdd_Item_Name As String = "JobAdd_Item_Name"
+    Private JobAdd_Qty As String = "JobAdd_Qty", JobAdd_SrvName As String = "JobAdd_SrvName", JobAdd_SrvAmt As String = "JobAdd_SrvAmt"
+    Private JobAdd_Complaint As String = "JobAdd_Complaint"
+
+    ''' <summary>The service types (code, name, amount) behind CmbSrvCardtype and SrvChqlistbox.</summary>
+    Private WithEvents dgv_servicetype As New DataGridView
+
+    ''' <summary>
+    ''' Lists the service types, held in dgv_servicetype, in the card type box and the check list.
+    ''' </summary>
+    Private Sub Set_Service_type()
+        Try
+            CmbSrvCardtype.Items.Clear()
+            SrvChqlistbox.Items.Clear()
+            For Each Row As DataGridViewRow In dgv_servicetype.Rows
+                CmbSrvCardtype.Items.Add(Row.Cells(1).Value & "")
+                SrvChqlistbox.Items.Add(Row.Cells(1).Value & "")
+            Next
+            If CmbSrvCardtype.Items.Count > 0 Then CmbSrvCardtype.SelectedIndex = 0
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Set_Service_type", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>ButSearch opens the customer lookup; ButQuickAdd clears the customer for a new one.</summary>
+    Private Sub Obj_click(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            If sender Is ButSearch AndAlso Cust_Lov IsNot Nothing Then
+                Cust_Lov.Sql_Query = "Select Cust_Code, Cust_Name, Cust_Mobile, Cust_Address_1, Cust_Address_2, Cust_Place From Mast_Customer with (nolock)"
+                Pan_Lov.Visible = True
+                Cust_Lov.Visible = True
+                Cust_Lov.Display()
+            ElseIf sender Is ButQuickAdd Then
+                For Each Txt As Control In New Control() {TxtCustName, TxtMobile, TxtAddress1, TxtAddress2, TxtPlace}
+                    Txt.Text = ""
+                Next
+                TxtCustName.Focus()
+            End If
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Obj_click", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The chosen customer fills the customer boxes.</summary>
+    Private Sub Lov_Selected(ByVal sender As Object, ByVal e As EventArgs)
+        Try
+            With sender
+                If .RowCount = 0 OrElse .CurrentRow Is Nothing Then Exit Sub
+                Dim Row As Integer = .CurrentRow.Index
+                TxtCustName.Text = .Item("Cust_Name", Row).Value & ""
+                TxtMobile.Text = .Item("Cust_Mobile", Row).Value & ""
+                TxtAddress1.Text = .Item("Cust_Address_1", Row).Value & ""
+                TxtAddress2.Text = .Item("Cust_Address_2", Row).Value & ""
+                TxtPlace.Text = .Item("Cust_Place", Row).Value & ""
+            End With
+            Cust_Lov_Cancelled()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Lov_Selected", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub Cust_Lov_Cancelled()
+        Pan_Lov.Visible = False
+        If Cust_Lov IsNot Nothing Then Cust_Lov.Visible = False
+        TxtMobile.Focus()
+    End Sub
+
+    Private Sub Obj_Show_Help_Message(ByVal sender As Object, ByVal Help_Message As String)
+        Show_Message_Status(Help_Message)
+    End Sub
+
+    Private Sub Obj_GotFocus(ByVal sender As Object, ByVal e As EventArgs)
+        sender.BackColor = ModCommon_Variables.UserColourTextBackColor
+    End Sub
+
+    Private Sub Obj_LostFocus(ByVal sender As Object, ByVal e As EventArgs)
+        sender.BackColor = Me.BackColor
+    End Sub
+
+    ''' <summary>A function key with a modifier returns the key bar to its plain set.</summary>
+    Private Sub FunctionKey_Action(ByVal shiftvalue As Object, ByVal keyvalue As Object)
+        Try
+            If shiftvalue <> 0 Then
+                FuncKey_Type.Text = ""
+                Set_Function_Key(GrpFuncKey, SCreencode, 0)
+            End If
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>Closes the screen, asking first unless Force_Exit.</summary>
+    Private Sub Exitscreen(ByVal Force_Exit As Boolean)
+        If Not Force_Exit AndAlso Bp_Confirm("Do you want to exit ?", "Exit", MessageBoxIcon.Question, ModCommon_Variables.Default_Exit_Screen, "Yes", "No") = MsgBoxResult.No Then Exit Sub
+        Show_Message_Status("")
+        Me.Close()
+        Me.Dispose()
+    End Sub
+#End Region
 End Class

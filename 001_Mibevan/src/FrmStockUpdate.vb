@@ -140,10 +140,10 @@ Partial Public Class FrmStockUpdate
     ''' events have to be wired with AddHandler, and other forms in the project cannot reach them as
     ''' they can the Friend fields.
     ''' </summary>
-    Private LblFrmcomp As Label
-    Private LblToComp As Label
-    Private CmbFrmComp As ComboBox
-    Private CmbToComp As ComboBox
+    Private LblFrmcomp As New Label
+    Private LblToComp As New Label
+    Private CmbFrmComp As New ComboBox
+    Private CmbToComp As New ComboBox
 
     ''' <summary>
     ''' Both configuration values read 0 until they are assigned, so a check made before loading
@@ -174,27 +174,27 @@ Partial Public Class FrmStockUpdate
     Private Allow_Edit As Boolean
     Private All_Control_Data_2_Hold As String
     Private Formul_Id As Integer
-    Dim Bp_Parent As Bp_Panel.Bp_Panel
-    Dim Bp_Filter As Bp_Panel.Bp_Panel
+    Dim Bp_Parent As New Bp_Panel.Bp_Panel
+    Dim Bp_Filter As New Bp_Panel.Bp_Panel
 
 
     ''' <summary>
     ''' The report filters are Private, not WithEvents, and start as Nothing. Reading a member of
     ''' any of them before it is created throws a NullReferenceException.
     ''' </summary>
-    Private RepFilt_Prod_Type As Cls_Report_Filter
-    Private RepFilt_Dorrevik_Type As Cls_Report_Filter
-    Private RepFilt_Dist As Cls_Report_Filter
-    Private RepFilt_MFR As Cls_Report_Filter
-    Private RepFilt_Brand As Cls_Report_Filter
-    Private RepFilt_Major As Cls_Report_Filter
-    Private RepFilt_Minor As Cls_Report_Filter
-    Private RepFilt_Inter As Cls_Report_Filter
-    Private LblJobname As Label
-    Private txtJobName As ZendeNo.Bp_TextBox
-    Private Chk_Negative_Stock As CheckBox
-    Private But_Apply As Button
-    Private But_Cancel As Button
+    Private RepFilt_Prod_Type As New Cls_Report_Filter
+    Private RepFilt_Dorrevik_Type As New Cls_Report_Filter
+    Private RepFilt_Dist As New Cls_Report_Filter
+    Private RepFilt_MFR As New Cls_Report_Filter
+    Private RepFilt_Brand As New Cls_Report_Filter
+    Private RepFilt_Major As New Cls_Report_Filter
+    Private RepFilt_Minor As New Cls_Report_Filter
+    Private RepFilt_Inter As New Cls_Report_Filter
+    Private LblJobname As New Label
+    Private txtJobName As New ZendeNo.Bp_TextBox
+    Private Chk_Negative_Stock As New CheckBox
+    Private But_Apply As New Button
+    Private But_Cancel As New Button
     ''' <summary>
     ''' ContextMenu and ContextMenuStrip are separate menu types, and a control takes each through
     ''' its own property. A menu held in one of these fields cannot be assigned where the other type

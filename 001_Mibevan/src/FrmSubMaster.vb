@@ -7,7 +7,7 @@ Partial Public Class FrmSubMaster
     ''' Each validation builds a new view here, so the view holds only the result of the last check.
     ''' </summary>
     Private Temp_DataView As DataView
-    Private Cmbprinter As ComboBox
+    Private Cmbprinter As New ComboBox
     ''' <summary>
     ''' When this is set, a clear closes the screen instead of resetting it.
     ''' </summary>

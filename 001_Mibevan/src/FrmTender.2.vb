@@ -466,7 +466,7 @@ Partial Public Class FrmTender
                     ' A new QR code is made only for a positive amount. A zero or cleared amount
                     ' leaves the last image showing.
                     If Val(TxtWalletAmount.Text) > 0 Then
-                        PicWalletQRCode.Image = MyQrCode.Get_UPI_QR_Code(Cfg_UPI_ID, Val(TxtWalletAmount.Text))
+                        PicWalletQRCode.Image = MyQrCode.Get_UPI_QR_Code(Cfg_UPI_ID, Val(TxtWalletAmount.Text), "")
                     End If
                 End If
 

@@ -666,4 +666,359 @@ Partial Public Class FrmTender
 
 #End Region
 
+#Region "Setting Frame - Voucher, Card, Credit, Due, Wallet, Neft"
+    ''' <summary>
+    ''' Lays a tender frame out as the cash and cheque frames are: over PanCash, each label with its
+    ''' box (and the box beside it) one under the other from PanelTop_Post, the frame's grid or picture
+    ''' under them, and its Yes and No buttons in the bottom right corner.
+    ''' </summary>
+    Private Sub Set_Frame_Rows(ByVal Pan As Panel, ByVal Rows As Control()(), ByVal CmdYes As Button, ByVal CmdNo As Button, Optional ByVal Below As Control = Nothing)
+        With Pan
+            .Left = PanCash.Left : .Top = PanCash.Top : .Width = PanCash.Width : .Height = PanCash.Height
+            .BackColor = UserColourTextBackColor
+            .Visible = False
+        End With
+        Dim LeftMargin As Integer = (Pan.ClientSize.Width - (Rows(0)(0).Width + Rows(0)(1).Width + 3)) / 2
+        Dim Top As Integer = PanelTop_Post, Tab_No As Integer = 0
+        For Each Row As Control() In Rows
+            Row(0).Left = LeftMargin : Row(0).Top = Top
+            Row(1).Left = LeftMargin + Rows(0)(0).Width + 3 : Row(1).Top = Top : Row(1).TabIndex = Tab_No
+            For Col As Integer = 2 To Row.Length - 1
+                Row(Col).Left = Row(Col - 1).Left + Row(Col - 1).Width + 2 : Row(Col).Top = Top : Row(Col).TabIndex = Tab_No + Col - 1
+            Next
+            Tab_No += Row.Length - 1
+            Top += Math.Max(Row(0).Height, Row(1).Height) + 2
+        Next
+        CmdNo.Left = Pan.ClientSize.Width - CmdNo.Width : CmdNo.Top = Pan.ClientSize.Height - CmdNo.Height : CmdNo.TabIndex = Tab_No + 1
+        CmdYes.Top = CmdNo.Top : CmdYes.Left = CmdNo.Left - CmdYes.Width + 1 : CmdYes.TabIndex = Tab_No
+        If Below IsNot Nothing Then
+            Below.Left = -1 : Below.Top = Top + 10
+            Below.Width = Pan.ClientSize.Width + 1 : Below.Height = Math.Max(CmdYes.Top - Below.Top, 0)
+        End If
+    End Sub
+
+    ''' <summary>The details grid of a frame: caption and value columns, no headers of rows.</summary>
+    Private Sub Set_Frame_Grid(ByVal Dgv As DataGridView, ByVal Column_Count As Integer, ByVal ParamArray Captions() As String)
+        With Dgv
+            .AllowUserToAddRows = False : .AllowUserToDeleteRows = False : .AllowUserToResizeRows = False
+            .RowHeadersVisible = False
+            .ColumnCount = Column_Count
+            .Font = New System.Drawing.Font("Verdana", 8, FontStyle.Regular)
+            .BackColor = ModCommon_Variables.UserColourLabelBackColor
+            .ForeColor = ModCommon_Variables.UserColourLabelForeColor
+            .GridColor = ModCommon_Variables.UserColourTextBackColor
+            For I As Integer = 0 To Math.Min(Captions.Length, Column_Count) - 1
+                .Columns(I).HeaderText = Captions(I)
+            Next
+        End With
+    End Sub
+
+    Private Sub set_frame_voucher()
+        Try
+            Set_Frame_Rows(PanGiftVoucher, {New Control() {LblGiftVoucherAc, TxtGiftVoucherAc}, New Control() {LblGiftVoucherAmount, TxtGiftVoucherAmount},
+                           New Control() {LblGiftVoucherSerial, TxtGiftVoucherSerial, TxtGiftVoucherValue}}, CmdYes_07, CmdNo_07, DgvGiftVoucher_Denom)
+            TxtGiftVoucherValue.Visible = False
+            ' Serial, value and the serial's code (Mast_Gift_Voucher_Serial).
+            Set_Frame_Grid(DgvGiftVoucher_Denom, 3, "Serial", "Value")
+            DgvGiftVoucher_Denom.Columns(2).Visible = False
+            DgvGiftVoucher_Denom.RowCount = 1
+            DgvGiftVoucher_Denom.Rows(0).Visible = False
+            Fill_GiftVoucher_Mast()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "set_frame_voucher", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub set_frame_card()
+        Try
+            Set_Frame_Rows(PanCard, {New Control() {LblCardAc, TxtCardAc}, New Control() {LblCardAmount, TxtCardAmount},
+                           New Control() {LblCardSrChrg, TxtCardSrChrgPerc, TxtCardSrChrgAmt}, New Control() {LblCardTotal, TxtCardTotal},
+                           New Control() {lblCrcardInteg, ChkCrCardInteg}}, CmdYes_04, CmdNo_04, DgvCard_Denom)
+            ' The card's details by row, as Get/Set_CardData keep them in the tender grid.
+            Set_Frame_Grid(DgvCard_Denom, 2)
+            DgvCard_Denom.ColumnHeadersVisible = False
+            DgvCard_Denom.RowCount = 6
+            For Row As Integer = 0 To 5
+                DgvCard_Denom.Item(0, Row).Value = {"Card No", "Auth No", "Slip No", "Customer Name", "Expiry Date", "Bank Name"}(Row)
+            Next
+            DgvCard_Denom.Columns(0).ReadOnly = True
+            Fill_CreditCard_Mast()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "set_frame_card", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub set_frame_credit()
+        Try
+            Set_Frame_Rows(PanCredit, {New Control() {LblCreditAmount, TxtCreditAmount}}, CmdYes_03, CmdNo_03, DgvCredit_Detail)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "set_frame_credit", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub set_frame_duebill()
+        Try
+            Set_Frame_Rows(PanDue, {New Control() {LblDueAmount, TxtDueAmount}}, CmdYes_06, CmdNo_06)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "set_frame_duebill", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub set_frame_Wallet()
+        Try
+            Set_Frame_Rows(PanWallet, {New Control() {LblWalletAc, TxtWalletAc}, New Control() {LblWalletAmount, TxtWalletAmount},
+                           New Control() {LblWalletMobileNo, TxtWalletMobileNo}, New Control() {lblUPIInteg, ChkUPIInteg}}, CmdYes_14, CmdNo_14, PicWalletQRCode)
+            PicWalletQRCode.SizeMode = PictureBoxSizeMode.Zoom
+            Fill_Wallet_Mast()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "set_frame_Wallet", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub set_frame_Neft()
+        Try
+            Set_Frame_Rows(PanNeft, {New Control() {LblNeftAc, TxtNeftAc}, New Control() {LblNeftAmount, TxtNeftAmount},
+                           New Control() {LblNeftRefNo, TxtNeftRefNo}}, CmdYes_12, CmdNo_12)
+            Fill_Neft_Mast()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "set_frame_Neft", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+#End Region
+
+#Region "Tender amounts"
+    ''' <summary>The terminals a UPI payment can go through (UPITerminal_Integration_Option).</summary>
+    Private Enum DeviceIntegration
+        Paytm_EDC_Machine_Using_LAN_Mode = 6
+        Paytm_EDC_Machine_USB_Over_RNDIS_Mode = 7
+        ADITYA_Birla_Finance_USB_CDC_Integration = 8
+    End Enum
+
+    ''' <summary>Selects a box's text, so typing replaces it.</summary>
+    Private Sub Set_SelectText(ByVal Txt As Object)
+        Txt.SelectionStart = 0
+        Txt.SelectionLength = Len(Txt.Text & "")
+    End Sub
+
+    ''' <summary>True when no text box has the focus, so a letter key picks a tender.</summary>
+    Private Function MyActiveControl() As Boolean
+        Return Not TypeOf Me.ActiveControl Is TextBoxBase
+    End Function
+
+    ''' <summary>Puts the amount into column Col of the tender chosen (blank for none).</summary>
+    Private Sub Set_Tender_Amount(ByVal Col As Integer, ByVal Amount As Double)
+        With DgvTender
+            If .CurrentRow Is Nothing Then Exit Sub
+            .Item(Col, .CurrentRow.Index).Value = If(Amount = 0, "", Format(Amount, Format_AmtWithPaise))
+        End With
+    End Sub
+
+    ''' <summary>The service charge at the given percentage of the amount, and the amount with it.</summary>
+    Private Sub Get_ServiceCharge(ByVal Txt_Perc As Object, ByVal Txt_Charge As Object, ByVal Txt_Amount As Object, ByVal Txt_Total As Object)
+        Dim Charge As Double = Math.Round(Val(Txt_Amount.Text) * Val(Txt_Perc.Text) / 100, 2)
+        Txt_Charge.Text = If(Charge = 0, "", Format(Charge, Format_AmtWithPaise))
+        Txt_Total.Text = If(Val(Txt_Amount.Text) = 0, "", Format(Val(Txt_Amount.Text) + Charge, Format_AmtWithPaise))
+    End Sub
+
+    ''' <summary>Enter on a card detail moves to the next detail shown, after the last to Yes.</summary>
+    Private Sub ValidateNextRow(ByVal Dgv As DataGridView, ByVal Row_Index As Integer)
+        For Row As Integer = Row_Index + 1 To Dgv.RowCount - 1
+            If Dgv.Rows(Row).Visible Then
+                Dgv.CurrentCell = Dgv.Item(1, Row)
+                Exit Sub
+            End If
+        Next
+        If CmdYes_04.Visible And CmdYes_04.Enabled Then CmdYes_04.Focus()
+    End Sub
+
+    ''' <summary>The rows from 1 on of a details grid, their cells joined by Col_Split and the rows by Row_Split.</summary>
+    Private Function get_Serial_Data(ByVal Dgv As DataGridView, ByVal Row_Split As String, ByVal Col_Split As String) As String
+        Dim Rows As New List(Of String)
+        For Row As Integer = 1 To Dgv.RowCount - 1
+            If Trim(Dgv.Item(1, Row).Value & "") = "" Then Continue For
+            Rows.Add(String.Join(Col_Split, Dgv.Rows(Row).Cells.Cast(Of DataGridViewCell).Select(Function(C) C.Value & "")))
+        Next
+        Return String.Join(Row_Split, Rows)
+    End Function
+
+    ''' <summary>Fills rows from 1 on of a details grid from get_Serial_Data's text.</summary>
+    Private Sub Set_Serial_Data(ByVal Dgv As DataGridView, ByVal Serial_Data As String, ByVal Row_Split As String, ByVal Col_Split As String)
+        Dgv.RowCount = 1
+        If Trim(Serial_Data) = "" Then Exit Sub
+        For Each Row_Data As String In Split(Serial_Data, Row_Split)
+            Dim Row As Integer = Dgv.Rows.Add()
+            Dim Cells As String() = Split(Row_Data, Col_Split)
+            For Col As Integer = 0 To Math.Min(Cells.Length, Dgv.ColumnCount) - 1
+                Dgv.Item(Col, Row).Value = Cells(Col)
+            Next
+        Next
+    End Sub
+#End Region
+
+#Region "Coupon and gift voucher denominations"
+    ''' <summary>
+    ''' The coupon value typed (with its serial when given) picks its row of the denominations, or
+    ''' adds one; the count then typed goes on it. A serial already taken is refused.
+    ''' </summary>
+    Private Function Validate_Coupon_Denom() As Boolean
+        Dim Value As Double = Val(TxtCouponValue.Text), Serial As String = Trim(TxtCouponSerial.Text)
+        If Value <= 0 Then Return False
+        With DgvCoupon_Denom
+            Dim Found As Integer = -1
+            For Row As Integer = 1 To .RowCount - 1
+                If Serial <> "" AndAlso Trim(.Item(3, Row).Value & "") = Serial Then
+                    ShowMsg(Me.Name, , "Coupon serial " & Serial & " is already entered", MsgBoxStyle.Critical)
+                    Return False
+                End If
+                If Found < 0 AndAlso Val(.Item(1, Row).Value) = Value AndAlso Serial = "" AndAlso Trim(.Item(3, Row).Value & "") = "" Then Found = Row
+            Next
+            If Found < 0 Then
+                Found = .Rows.Add()
+                .Item(0, Found).Value = Format(Value, Format_AmtWithPaise)
+                .Item(1, Found).Value = Value
+                .Item(3, Found).Value = Serial
+                If TxtCouponAc.SelectedIndex >= 0 Then .Item(6, Found).Value = Val(TxtCouponAc.Items(TxtCouponAc.SelectedIndex).itemdata_id)
+            End If
+            .CurrentCell = .Item(0, Found)
+            TxtCouponCount.Tag = Val(.Item(2, Found).Value)
+        End With
+        Return True
+    End Function
+
+    ''' <summary>Each denomination's amount (value times count), and their total.</summary>
+    Private Function Calc_Coupon_Denom() As String
+        Dim Total As Double = 0
+        With DgvCoupon_Denom
+            For Row As Integer = 1 To .RowCount - 1
+                Dim Amount As Double = Val(.Item(1, Row).Value) * Val(.Item(2, Row).Value)
+                .Item(4, Row).Value = Format(Amount, Format_AmtWithPaise)
+                Total += Amount
+            Next
+        End With
+        Return If(Total = 0, "", Format(Total, Format_AmtWithPaise))
+    End Function
+
+    ''' <summary>The total of the gift vouchers entered.</summary>
+    Private Function Calc_GifrVoucher_Denom() As String
+        Dim Total As Double = 0
+        For Row As Integer = 1 To DgvGiftVoucher_Denom.RowCount - 1
+            Total += Val(DgvGiftVoucher_Denom.Item(1, Row).Value)
+        Next
+        Return If(Total = 0, "", Format(Total, Format_AmtWithPaise))
+    End Function
+
+    ''' <summary>
+    ''' A gift voucher serial must stand in Mast_Gift_Voucher_Serial with value left, and not be
+    ''' entered twice; it gets a row, and its value left is offered in TxtGiftVoucherValue.
+    ''' </summary>
+    Private Function Validate_GiftVoucher_SerialNo(ByVal Serial As String) As Boolean
+        Try
+            With DgvGiftVoucher_Denom
+                For Row As Integer = 1 To .RowCount - 1
+                    If Trim(.Item(0, Row).Value & "") = Trim(Serial) Then
+                        ShowMsg(Me.Name, , "Gift voucher " & Serial & " is already entered", MsgBoxStyle.Critical)
+                        Return False
+                    End If
+                Next
+                Con.Remove_DataTable("Tender_GiftVoucher_Serial", False)
+                Con.Fill_DataSet_Params("Select Gvs_Code, Gvs_Value - isnull(Gvs_Value_Used, 0) As Gvs_Balance From Mast_Gift_Voucher_Serial with (nolock) where Gvs_Serial_no = @P0", "Tender_GiftVoucher_Serial", Trim(Serial))
+                Dim Dv As New DataView(Con_DataSet.Tables("Tender_GiftVoucher_Serial"))
+                If Dv.Count = 0 OrElse Val(Dv(0)("Gvs_Balance") & "") <= 0 Then
+                    ShowMsg(Me.Name, , "Gift voucher " & Serial & " is not valid", MsgBoxStyle.Critical)
+                    Return False
+                End If
+                Dim New_Row As Integer = .Rows.Add()
+                .Item(0, New_Row).Value = Trim(Serial)
+                .Item(2, New_Row).Value = Dv(0)("Gvs_Code")
+                .CurrentCell = .Item(0, New_Row)
+                TxtGiftVoucherSerial.Width -= TxtGiftVoucherValue.Width
+                TxtGiftVoucherValue.Text = Format(Val(Dv(0)("Gvs_Balance") & ""), "#0")
+                TxtGiftVoucherValue.Visible = True
+            End With
+            Return True
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Validate_GiftVoucher_SerialNo", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
+#End Region
+
+#Region "Neft and gift voucher tenders"
+    Private Sub Get_NeftData()
+        Try
+            With DgvTender
+                TxtNeftAc.Enabled = Val(.Item(21, .CurrentRow.Index).Value) <> 0 And Trim(.Item(31, .CurrentRow.Index).Value & "") = ""
+                TxtNeftAmount.Text = Trim(.Item(17, .CurrentRow.Index).Value & "")
+                TxtNeftAc.Tag = .Item(3, .CurrentRow.Index).Value
+                If Trim(.Item(22, .CurrentRow.Index).Value & "") <> String.Empty Then TxtNeftAc.Text = .Item(22, .CurrentRow.Index).Value
+                If TxtNeftAc.Text = String.Empty AndAlso TxtNeftAc.Items.Count > 0 Then TxtNeftAc.SelectedIndex = 0
+                TxtNeftRefNo.Text = .Item(13, .CurrentRow.Index).Value & ""
+                If TxtNeftAmount.Text <> "" Then Set_SelectText(TxtNeftAmount)
+                If TxtNeftAmount.Visible And TxtNeftAmount.Enabled Then TxtNeftAmount.Focus()
+                If TxtNeftAc.Visible And TxtNeftAc.Enabled Then TxtNeftAc.Focus()
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Get_NeftData", ex, "", vbCritical)
+        End Try
+    End Sub
+
+    Private Function Set_NeftData() As Boolean
+        Try
+            With DgvTender
+                .Item(17, .CurrentRow.Index).Value = ""
+                .Item(1, .CurrentRow.Index).Value = ""
+                If Val(TxtNeftAmount.Text) <> 0 Then
+                    .Item(17, .CurrentRow.Index).Value = Format(Val(TxtNeftAmount.Text), Format_AmtWithPaise)
+                    .Item(1, .CurrentRow.Index).Value = Format(Val(TxtNeftAmount.Text), Format_AmtWithPaise)
+                    .Item(3, .CurrentRow.Index).Value = Val(TxtNeftAc.Tag)
+                    .Item(22, .CurrentRow.Index).Value = TxtNeftAc.Text
+                    .Item(13, .CurrentRow.Index).Value = TxtNeftRefNo.Text
+                End If
+                CalcTotal(0)
+            End With
+            Return True
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Set_NeftData", ex, "", vbCritical)
+            Return False
+        End Try
+    End Function
+
+    Private Sub Get_GiftVoucherData()
+        Try
+            With DgvTender
+                TxtGiftVoucherAmount.Text = Trim(.Item(17, .CurrentRow.Index).Value & "")
+                TxtGiftVoucherAc.Tag = .Item(3, .CurrentRow.Index).Value
+                If Trim(.Item(22, .CurrentRow.Index).Value & "") <> String.Empty Then TxtGiftVoucherAc.Text = .Item(22, .CurrentRow.Index).Value
+                If TxtGiftVoucherAc.Text = String.Empty AndAlso TxtGiftVoucherAc.Items.Count > 0 Then TxtGiftVoucherAc.SelectedIndex = 0
+                Set_Serial_Data(DgvGiftVoucher_Denom, .Item(18, .CurrentRow.Index).Value & "", "zyxwv", "edcba")
+                TxtGiftVoucherSerial.Text = ""
+                If TxtGiftVoucherSerial.Visible And TxtGiftVoucherSerial.Enabled Then TxtGiftVoucherSerial.Focus()
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Get_GiftVoucherData", ex, "", vbCritical)
+        End Try
+    End Sub
+
+    Private Function Set_GiftVoucherData() As Boolean
+        Try
+            With DgvTender
+                .Item(17, .CurrentRow.Index).Value = ""
+                .Item(1, .CurrentRow.Index).Value = ""
+                .Item(18, .CurrentRow.Index).Value = ""
+                If Val(TxtGiftVoucherAmount.Text) <> 0 Then
+                    .Item(17, .CurrentRow.Index).Value = Format(Val(TxtGiftVoucherAmount.Text), Format_AmtWithPaise)
+                    .Item(1, .CurrentRow.Index).Value = Format(Val(TxtGiftVoucherAmount.Text), Format_AmtWithPaise)
+                    .Item(3, .CurrentRow.Index).Value = Val(TxtGiftVoucherAc.Tag)
+                    .Item(22, .CurrentRow.Index).Value = TxtGiftVoucherAc.Text
+                    .Item(18, .CurrentRow.Index).Value = get_Serial_Data(DgvGiftVoucher_Denom, "zyxwv", "edcba")
+                End If
+                CalcTotal(0)
+            End With
+            Return True
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Set_GiftVoucherData", ex, "", vbCritical)
+            Return False
+        End Try
+    End Function
+#End Region
 End Class

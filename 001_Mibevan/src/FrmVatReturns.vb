@@ -62,7 +62,7 @@ Public Class FrmVatReturns
                 MyRep.Add("Sess_Collection_Amount", "Collection", 100, , "0.00", "SUM", "R")
                 MyRep.Add("Sess_Dif_Amount", "Difference", 100, , "0.00", "SUM", "R")
             Case Else
-                Sql = "Select Purc_Vat_Perc Tax_Perc, count(distinct d.Purc_No) Bills, sum(Purc_Taxable_Cost * (Purc_Recd_Qty)) Taxable_Amt"
+                Sql = "Select Purc_Vat_Perc Tax_Perc, count(distinct d.Purc_No) Bills, sum(d.Purc_Net_Amt - d.Purc_Vat_Amt - isnull(d.Purc_Cess_Amt, 0)) Taxable_Amt"
                 Sql &= ", sum(isnull(Purc_Sgst_Amt, 0)) Sgst_Amt, sum(isnull(Purc_cgst_Amt, 0)) Cgst_Amt, sum(d.Purc_Vat_Amt) Tax_Amt, sum(isnull(d.Purc_Cess_Amt, 0)) Cess_Amt, sum(d.Purc_Net_Amt) Net_Amt"
                 Sql &= " from Tran_Purc_Dtl d inner join Tran_Purc_Head h on h.Purc_No = d.Purc_No"
                 Sql &= " where h.Purc_Date >= @P0 and h.Purc_Date < @P1 group by Purc_Vat_Perc order by Purc_Vat_Perc"

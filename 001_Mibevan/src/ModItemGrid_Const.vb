@@ -31,12 +31,22 @@ Module ModItemGrid_Const
     End Function
 
     ''' <summary>
-    ''' Screens that find their grid columns by name keep the names in Flex* fields (As Object):
-    ''' each such field of the form gets its own name, the name its column is given and found by.
+    ''' Screens that find their grid columns by name keep the names in Flex* fields (As Object or
+    ''' String): each such field of the form not yet set gets its own name, the name its column is
+    ''' given and found by.
     ''' </summary>
     Public Sub Name_Flex_Columns(ByVal Frm As Form)
         For Each Fld As Reflection.FieldInfo In Frm.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            If Fld.FieldType Is GetType(Object) AndAlso Fld.Name.StartsWith("Flex") Then Fld.SetValue(Frm, Fld.Name)
+            If (Fld.FieldType Is GetType(Object) Or Fld.FieldType Is GetType(String)) AndAlso Fld.Name.StartsWith("Flex") AndAlso Fld.GetValue(Frm) Is Nothing Then Fld.SetValue(Frm, Fld.Name)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Numbers the grid's Sno_Column from row Start_Row on (1, 2 ...) after a row is removed.
+    ''' </summary>
+    Public Sub Reset_DataGrid_View_Sno(ByVal Grid As DataGridView, ByVal Sno_Column As String, ByVal Start_Row As Integer)
+        For Row As Integer = Start_Row To Grid.RowCount - 1
+            Grid.Item(Sno_Column, Row).Value = Row + 1
         Next
     End Sub
 

@@ -220,8 +220,8 @@ Partial Module ModTransaction
   ''' </summary>
   Public Function Insert_SMS_Notify(ByVal Template_Code As String, _
                                     ByVal Tran_Number As Long, _
-                                    ByVal Tran_Sub_Details As String, _
-                                    ByVal Ctr_Code As String, ByVal User_ID As String, _
+                                    Optional ByVal Tran_Sub_Details As String = "", _
+                                    Optional ByVal Ctr_Code As String = "", Optional ByVal User_ID As String = "", _
                                     Optional ByVal SubQuery As String = "")
 
     Dim Error_Str As String = ""

@@ -103,7 +103,7 @@ Module Mod_Message
         Return Str.User_Input(Caption, Icon, Title, Default_Value, Text_Format)
     End Function
 
-    Public Function Bp_Confirm(ByVal Message As String, ByVal Title As String, ByVal Icon As System.Windows.Forms.MessageBoxIcon) As MsgBoxResult
+    Public Function Bp_Confirm(ByVal Message As String, ByVal Title As String, Optional ByVal Icon As System.Windows.Forms.MessageBoxIcon = MessageBoxIcon.Question) As MsgBoxResult
         Dim Str As New ZendeNo.Bp_Message_Box
         Return Str.Show_Msg(Message, Title, Icon)
     End Function

@@ -673,7 +673,7 @@ Module Mod_Serialized
     ''' against the Ser_No of grid row 0 only. A Ser_No of 0 means not in inventory. Any error
     ''' returns False.
     ''' </summary>
-    Public Function Check_sales_Duplicate_validation(ByVal Dgv_Serial As DataGridView, tmp_dw As DataView, type As String, SerNo As Integer) As Boolean
+    Public Function Check_sales_Duplicate_validation(ByVal Dgv_Serial As DataGridView, tmp_dw As DataView, type As String, Optional SerNo As Integer = 0) As Boolean
         '''To check whether the entered type is Available in Inventory or not
         Try
             If type = "Single" Then

@@ -69,7 +69,7 @@ Partial Module Mod_WebService
                         If HeaderCalculation And Val(Tmprs(i)("Calc_Bill_Wise").ToString) = 1.0# And Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# And (Val(Tmprs(i)("Calc_Total").ToString) = 1.0# Or Val(Tmprs(i)("Calc_Profitperc").ToString) = 1.0#) Then
                             FormatString = FormatString
                         Else
-                            FormatString = "#0." & StrDup(Tmprs(i)("Calc_Cat_precision").ToString, "0")
+                            FormatString = "#0." & StrDup(CInt(Val(Tmprs(i)("Calc_Cat_precision").ToString)), "0")
                         End If
                     End If
 

@@ -123,7 +123,7 @@ Partial Module Mod_WebService
                                         ' from Bp_Total into the row's first column and blanks
                                         ' the amount column.
                                         If Val(Formula_DT(i)("Calc_Bill_Wise").ToString) = 1 And Val(Formula_DT(i)("Calc_Perc").ToString) = 1 Then
-                                            TotalCalc = Val(Bp_Total(1, FormulaContent(Calc_No, 3)).Value)
+                                            TotalCalc = Val(Bp_Total(1, CInt(Val(FormulaContent(Calc_No, 3)))).Value)
 
                                             .Item(FormulaContent(Calc_No, 1), Row).Value = TotalCalc
                                             .Item(FormulaContent(Calc_No, 2), Row).Value = ""

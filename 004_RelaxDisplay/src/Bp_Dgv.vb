@@ -269,6 +269,8 @@ Public Class Bp_Dgv
                 Dim bytCurrentRow As Integer
                 If Allow_RowCol_Change = False Then Exit Sub
                 If Prop_Sno_Name Is Nothing Then Exit Sub
+                ' A cell of a removed row is no position to move from (Mono forgets its column).
+                If PreviousCellPosition IsNot Nothing AndAlso PreviousCellPosition.DataGridView Is Nothing Then PreviousCellPosition = Nothing
 
                 ' A move is only judged when a previous cell was captured. Without one the new
                 ' selection stands.

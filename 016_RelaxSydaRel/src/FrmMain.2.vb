@@ -428,6 +428,15 @@ Partial Public Class FrmMain
     End Function
 
     ''' <summary>
+    ''' Selects in a bound combo the value of the named column, taken as the combo's value type
+    ''' (the web API may send a code as text or as a number).
+    ''' </summary>
+    Private Sub Set_Combo(ByVal Cmb As ComboBox, ByVal Row As DataGridViewRow, ByVal Column_Name As String)
+        If Cmb.DataSource Is Nothing OrElse Not Dgv.Columns.Contains(Column_Name) OrElse IsDBNull(Row.Cells(Column_Name).Value) Then Exit Sub
+        Cmb.SelectedValue = Convert.ChangeType(Row.Cells(Column_Name).Value, CType(Cmb.DataSource, DataTable).Columns(Cmb.ValueMember).DataType)
+    End Sub
+
+    ''' <summary>
     ''' Shows an image of the shop's web folder, e.g. "5.jpg" of shop 12 from
     ''' baseURL + hostuimages + "/shop_12/5.jpg". An empty name clears the box.
     ''' </summary>
@@ -458,10 +467,10 @@ Partial Public Class FrmMain
                     Txt_Uom.Text = Get_Cell(Row, "item_uom")
                     Txt_Weight.Text = Get_Cell(Row, "item_weight")
                     Txt_Eancode.Text = Get_Cell(Row, "item_eancode")
-                    If Cmb_Major.DataSource IsNot Nothing Then Cmb_Major.SelectedValue = Get_Cell(Row, "major_code")
-                    If Cmb_Minor.DataSource IsNot Nothing Then Cmb_Minor.SelectedValue = Get_Cell(Row, "minor_code")
-                    If Cmb_Inter.DataSource IsNot Nothing Then Cmb_Inter.SelectedValue = Get_Cell(Row, "inter_code")
-                    If Cmb_Offer.DataSource IsNot Nothing Then Cmb_Offer.SelectedValue = Get_Cell(Row, "offer_code")
+                    Set_Combo(Cmb_Major, Row, "major_code")
+                    Set_Combo(Cmb_Minor, Row, "minor_code")
+                    Set_Combo(Cmb_Inter, Row, "inter_code")
+                    Set_Combo(Cmb_Offer, Row, "offer_code")
                     Show_Web_Image(Pic_ItemMajorImg, Get_Cell(Row, "major_image"))
                     Show_Web_Image(Pic_ItemMinorImg, Get_Cell(Row, "minor_image"))
                     Show_Web_Image(Pic_ItemImg, Get_Cell(Row, "item_image"))

@@ -1436,7 +1436,7 @@ CREATE TABLE [dbo].[Sms_Tran_Notify] (
   [Tran_No] bigint NULL,
   [Tran_RefNo] bigint NULL,
   [Tran_Sub_Details] varchar(max) NULL,
-  [Tran_Ctr_Code] bigint NULL,
+  [Tran_Ctr_Code] varchar(50) NULL,
   [Tran_User_Id] varchar(100) NULL,
   [TS] datetime NULL
 )

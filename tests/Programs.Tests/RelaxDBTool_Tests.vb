@@ -29,16 +29,40 @@ Public Class RelaxDBTool_Tests
         Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "RelaxDBTool_" & Guid.NewGuid.ToString("N"))).FullName
         Run_Sql("backup database Bpartner to disk = @p0", Folder & "/Full.bak")
         Run_Sql("backup database Bpartner to disk = @p0 with differential", Folder & "/Diff.bak")
-        Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("msdb")
-            Frm.butrest.PerformClick()
-            Frm.txtfull.Text = Folder & "/Full.bak"
-            Frm.txtdiff.Text = Folder & "/Diff.bak"
-            Frm.butrestore.PerformClick()
-            Assert.Equal({"Restore: Restore Database Completed"}, Closer.Texts)
-        End Using
-        Assert.Equal("ONLINE", Run_Sql("select state_desc from sys.databases where name = 'Mibevan'"))
-        Assert.NotNull(Run_Sql("select top 1 Outlet_Code from Mibevan..Info_Outlet"))
-        Run_Sql("drop database Mibevan")
-        IO.Directory.Delete(Folder, True)
+        Try
+            Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("msdb")
+                Frm.butrest.PerformClick()
+                Frm.txtfull.Text = Folder & "/Full.bak"
+                Frm.txtdiff.Text = Folder & "/Diff.bak"
+                Frm.butrestore.PerformClick()
+                Assert.Equal({"Restore: Restore Database Completed"}, Closer.Texts)
+            End Using
+            Assert.Equal("ONLINE", Run_Sql("select state_desc from sys.databases where name = 'Mibevan'"))
+            Assert.NotNull(Run_Sql("select top 1 Outlet_Code from Mibevan..Info_Outlet"))
+        Finally
+            Run_Sql("if db_id('Mibevan') is not null drop database Mibevan")
+            IO.Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Attaches_A_Database_From_Its_Data_File()
+        Dim Db As String = "Attach_" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "RelaxDBTool_" & Db)).FullName
+        ' The stand-in's data file of a database is its backup.
+        Run_Sql("backup database Bpartner to disk = @p0", Folder & "/" & Db & "_Dat.mdf")
+        Try
+            Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("master")
+                Frm.ButAttach.PerformClick()
+                Frm.OpenFileDialog1.FileName = Folder & "/" & Db & "_Dat.mdf"
+                Frm.ButAth.PerformClick()
+                Frm.butrestore.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.EndsWith(": Database Attached Successfully"))
+            End Using
+            Assert.NotNull(Run_Sql("select top 1 Outlet_Code from " & Db & "..Info_Outlet"))
+        Finally
+            Run_Sql("if db_id('" & Db & "') is not null drop database " & Db)
+            IO.Directory.Delete(Folder, True)
+        End Try
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports System.Net
 Imports Relax_SydaRel
 Imports Xunit
 
-''' <summary>016: a shop's masters and items from the web API; category changes sent back, item images to the FTP host of the settings (127.0.0.1:18092).</summary>
+''' <summary>016: a shop's masters and items from the web API; category changes sent back, item images to the FTP host of the settings (the cloud stand-in's).</summary>
 Public Class RelaxSydaRel_Tests
 
     ''' <summary>

@@ -29,7 +29,7 @@ Public Class RelaxUpdates_Tests
     End Function
 
     <Fact>
-    Public Sub Data_Update_Runs_The_Scripts_And_Records_The_Version()
+    Public Sub Data_Update_Backs_Up_Runs_The_Scripts_Records_The_Version_And_Uploads_The_Package()
         Dim Pkg As String = New_Folder()
         Directory.CreateDirectory(Pkg & "/Scripts")
         File.WriteAllText(Pkg & "/Relax_Updates.ini", "[Version]" & vbLf & "Number=9.9.9.9" & vbLf & "Relax_Base_Version=9.0.0.0" & vbLf & "[Update Scripts]" & vbLf & "1=Scripts\01.sql" & vbLf)
@@ -50,6 +50,9 @@ Public Class RelaxUpdates_Tests
                 Run(Frm, "Version_Update")
                 Run(Frm, "Version_History_Update", "Relax Updates applied")
                 Run(Frm, "writeToLogFile")
+                File.WriteAllBytes(Pkg & "/RelaxUpdates.zip", {80, 75, 5, 6})
+                Run(Frm, "Upload_Updates_2_Server")
+                Assert.Equal(4, CInt(Con.GetValue("Select datalength(Updt_ServicePack) from RelaxUpdates..Rlx_Updates")))
                 Assert.Equal("9.9.9.9", Con.GetValue("Select Ver_Cur from Info_Version"))
                 Assert.Equal("Script 01", Con.GetValue("Select Ver_RelNotes_Path from Info_Version"))
                 Assert.Equal(Old_Version & ">9.9.9.9:Relax Updates applied", Con.GetValue("Select top 1 His_Ver_From + '>' + His_Ver_To + ':' + His_Remarks from Info_Version_History order by His_Id desc"))

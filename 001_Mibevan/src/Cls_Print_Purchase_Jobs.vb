@@ -1,0 +1,89 @@
+Imports System.Drawing.Printing
+
+''' <summary>
+''' The entry points of the purchase, purchase order and pick list prints: each loads the views
+''' its layouts read (Dv_Head, Dv_Dtl, the batches, items and distributor) for Print_RefNo, then
+''' prints the layout of Print_Job_Id, or the plain layout for a job without one.
+''' </summary>
+Partial Public Class Cls_Print
+
+#Region "Views"
+    ''' <summary>The rows of Sql (values as @P0, @P1 ...) as a view sorted by Sort.</summary>
+    Private Function Load_Print_Dv(ByVal Sql As String, ByVal Table_Name As String, ByVal Sort As String, ByVal ParamArray Values() As Object) As DataView
+        Con.Remove_DataTable(Table_Name, False)
+        Con.Fill_DataSet_Params(Sql, Table_Name, Values)
+        Return New DataView(Con_DataSet.Tables(Table_Name), "", Sort, DataViewRowState.CurrentRows)
+    End Function
+
+    ''' <summary>Prints Doc, or shows it in a preview.</summary>
+    Private Sub Print_Or_Preview(ByVal Doc As PrintDocument)
+        If Prop_Preview Then
+            Dim Preview As New PrintPreviewDialog With {.Document = Doc, .WindowState = FormWindowState.Maximized}
+            Preview.ShowDialog()
+        Else
+            Doc.Print()
+        End If
+    End Sub
+#End Region
+
+#Region "Entry points"
+    Public Sub Print_Purchase()
+        Try
+            Dv_Head = Load_Print_Dv("Select * From Tran_Purc_Head with (nolock) where Purc_No = @P0", "Purchase_Print_Head", "", Val(Prop_Print_RefNo))
+            Dv_Dtl = Load_Print_Dv("Select * From Tran_Purc_Dtl with (nolock) where Purc_No = @P0 order by Purc_Sno", "Purchase_Print_Dtl", "", Val(Prop_Print_RefNo))
+            Dv_Batch_Dtl = Load_Print_Dv("Select * From Mast_Item_Batch_Dtl with (nolock) where BatchDtl_Code in (Select Purc_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0 union Select Purc_Prev_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0)", "Purchase_Print_BatchDtl", "BatchDtl_Code", Val(Prop_Print_RefNo))
+            Dv_Batch = Load_Print_Dv("Select * From Mast_Item_Batch with (nolock) where Batch_Code in (Select BatchDtl_Batch_Code From Mast_Item_Batch_Dtl where BatchDtl_Code in (Select Purc_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0 union Select Purc_Prev_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0))", "Purchase_Print_Batch", "Batch_Code", Val(Prop_Print_RefNo))
+            Dv_PrvDtl = Load_Print_Dv("Select * From Tran_Purc_Dtl with (nolock) where Purc_BatchDtl_Code in (Select Purc_Prev_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0)", "Purchase_Print_PrvDtl", "Purc_BatchDtl_Code", Val(Prop_Print_RefNo))
+            Dv_Item = Get_Item_Master_Print_Dv()
+            If Dv_Head.Count > 0 Then Dv_Cust = Get_Dist_Master_Print_Dv(Val(Dv_Head(0)("Purc_Dist_Code") & ""))
+            If Prop_DosMode_Print Then
+                Select Case Prop_Print_Job_Id
+                    Case 6 : Purchase_DosPrint_Job_06()
+                    Case Else : Purchase_DosPrint_Job_02()
+                End Select
+            Else
+                Select Case Prop_Print_Job_Id
+                    Case 4 : Print_Or_Preview(Purchase_WinPrint_Job_04())
+                    Case 5 : Print_Or_Preview(Purchase_WinPrint_Job_05())
+                    Case Else : Print_Or_Preview(Plain_WinPrint(Purchase_Print_Ini, "PURCHASE"))
+                End Select
+            End If
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Print_Purchase", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub Print_Purchase_Order()
+        Try
+            Dv_Head = Load_Print_Dv("Select * From Tran_PurcOrd_Head with (nolock) where PurOrd_No = @P0", "PurchaseOrd_Print_Head", "", Val(Prop_Print_RefNo))
+            Dv_Dtl = Load_Print_Dv("Select * From Tran_PurcOrd_Dtl with (nolock) where PurOrd_No = @P0 order by PurOrd_Sno", "PurchaseOrd_Print_Dtl", "", Val(Prop_Print_RefNo))
+            Dv_Batch = Load_Print_Dv("Select Batch_Item_Code, Sum(Batch_Cur_Stock) As Batch_Cur_Stock, Max(Batch_Mrp) As Batch_Mrp, Max(Batch_Selling) As Batch_Selling From Mast_Item_Batch with (nolock) where Batch_Item_Code in (Select PurOrd_Item_Code From Tran_PurcOrd_Dtl where PurOrd_No = @P0) group by Batch_Item_Code", "PurchaseOrd_Print_Batch", "Batch_Item_Code", Val(Prop_Print_RefNo))
+            Dv_Item = Get_Item_Master_Print_Dv()
+            Dv_Outlet = Get_Outlet_Details_Dv()
+            If Dv_Head.Count > 0 Then Dv_Cust = Get_Dist_Master_Print_Dv(Val(Dv_Head(0)("PurOrd_Dist_Code") & ""))
+            Select Case Prop_Print_Job_Id
+                Case 3 : Print_Or_Preview(Purchase_Order_WinPrint_Job_03())
+                Case 4 : Print_Or_Preview(Purchase_Order_WinPrint_Job_04())
+                Case 5 : Print_Or_Preview(Purchase_Order_WinPrint_Job_05())
+                Case Else : Print_Or_Preview(Plain_WinPrint(PurchaseOrd_Print_Ini, "PURCHASE ORDER"))
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Print_Purchase_Order", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>A pick list (Tran_PickList_Head/Dtl) in the plain layout.</summary>
+    Public Sub Print_PickList()
+        Try
+            Dv_Head = Load_Print_Dv("Select * From Tran_PickList_Head with (nolock) where Pl_No = @P0", "PickList_Print_Head", "", Val(Prop_Print_RefNo))
+            Dv_Dtl = Load_Print_Dv("Select * From Tran_PickList_Dtl with (nolock) where Pl_No = @P0 order by PL_Sno", "PickList_Print_Dtl", "", Val(Prop_Print_RefNo))
+            Dv_Item = Get_Item_Master_Print_Dv()
+            If Prop_DosMode_Print Then Plain_DosPrint(PickList_Print_Ini, "PICK LIST", "PickList.txt") Else Print_Or_Preview(Plain_WinPrint(PickList_Print_Ini, "PICK LIST"))
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Print_PickList", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,53 @@
+Partial Public Class FrmCustomer
+
+#Region "Save"
+    ''' <summary>
+    ''' The column list of the new-customer insert, in the order UpdateData gives its values.
+    ''' </summary>
+    Private Function Get_SqlCustomerMast() As String
+        Dim Sql_Insert As String = "Insert into Mast_Customer (Cust_Code, Cust_Title, Cust_Id, Cust_TNGST, Cust_Name, Cust_Groups, Cust_Type, Cust_Area_Code"
+        Sql_Insert += ", Cust_Address_1, Cust_Address_2, Cust_Address_3, Cust_Place, Cust_City, Cust_PinCode, Cust_Mobile, Cust_Phone_Res"
+        Sql_Insert += ", Cust_Credit_Allowed, Cust_Credit_Limit, Cust_Credit_Days, Cust_DOB, Cust_MD"
+        Sql_Insert += ", Cust_HomeDeliv_Allowed, Cust_Loyalty_Allowed, Cust_Offer_Allowed, Cust_Discount_Allowed, Cust_Price_Level"
+        Sql_Insert += ", Cust_Emotion_Remark, Cust_Tin_Number, Cust_Gst_Number, Cust_Email, Cust_Sales_Type, Cust_Dis_Code, Cust_Status"
+        Sql_Insert += ", Cust_State_Code, Cust_Tcs_Perc, Cust_Bond_No, Cust_Bond_From, Cust_Bond_To, Cust_Cr_Date, Ts)"
+        Return Sql_Insert
+    End Function
+
+    ''' <summary>
+    ''' A customer needs a name, a mobile number no other customer has, and a choice in each list
+    ''' the save reads.
+    ''' </summary>
+    Private Function Validateall_DistMast() As Boolean
+        Try
+            If TxtCustName.Text.Trim = String.Empty Then
+                MsgBox("Customer Name cannot be empty", MsgBoxStyle.Critical)
+                If TxtCustName.Enabled And TxtCustName.Visible Then TxtCustName.Focus()
+                Return False
+            End If
+            If TxtCustMobile.Text.Trim = String.Empty Then
+                MsgBox("Customer Mobile cannot be empty", MsgBoxStyle.Critical)
+                If TxtCustMobile.Enabled And TxtCustMobile.Visible Then TxtCustMobile.Focus()
+                Return False
+            End If
+            For Each Cmb As ComboBox In New ComboBox() {CmbCustGroups, CmbCustType, CmbCustAreaCode, CmbCustPriceLevel, Cmb_Custsales_Type, CmbCustDiscount, CmbState}
+                If Cmb.SelectedIndex < 0 Then
+                    MsgBox("Select a value from the list", MsgBoxStyle.Critical)
+                    If Cmb.Enabled And Cmb.Visible Then Cmb.Focus()
+                    Return False
+                End If
+            Next
+            If Val(Con.GetValue_Params("Select count(*) from Mast_Customer where Cust_Mobile = @P0 and Cust_Code <> @P1", TxtCustMobile.Text.Trim, Val(TxtCustCode.Text)) & "") > 0 Then
+                MsgBox("Mobile number [" & TxtCustMobile.Text.Trim & "] already exists", MsgBoxStyle.Critical)
+                If TxtCustMobile.Enabled And TxtCustMobile.Visible Then TxtCustMobile.Focus()
+                Return False
+            End If
+            Return True
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Validateall_DistMast", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
+#End Region
+
+End Class

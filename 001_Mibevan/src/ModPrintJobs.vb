@@ -1,0 +1,70 @@
+''' <summary>
+''' The screens' print calls (PrintPurchase, PrintPurchaseOrder, PrintReceipt, PrintPickList,
+''' PrintPayment_Approval): a Cls_Print with the company's details and the document's print profile,
+''' then the document's entry point. Arguments: the document number, a duplicate (reprint), a
+''' preview, and the DOS (text) mode.
+''' </summary>
+Module ModPrintJobs
+
+    Private Function New_Print(ByVal Tran_No As Long, ByVal Print_Ini As Print_Configuration, ByVal Print_Duplicate As Boolean, ByVal Print_Preview As Boolean, ByVal Dos_Mode As Boolean) As Cls_Print
+        Dim Doc_Print As New Cls_Print
+        With Doc_Print
+            .Print_CompName = InstComp_Name
+            .Print_CompAddr1 = InstComp_Address_Print
+            .Print_CompAddr = InstComp_Address
+            .Print_CompPlace = InstComp_Place
+            .Print_CompCity = InstComp_City
+            .Print_CompPin = InstComp_Pin
+            .Print_CompPhone = InstComp_Phone
+            .Print_CompTin = InstComp_Tin
+            .Print_CompTitle = Print_Ini.CompTitle
+            .Print_Job_Id = Print_Ini.Profile_Id
+            .Print_RefNo = Tran_No
+            .Print_Duplicate = Print_Duplicate
+            .Print_Preview = Print_Preview
+            .DosMode_Print = Dos_Mode
+        End With
+        Return Doc_Print
+    End Function
+
+    Public Sub PrintPurchase(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, Purchase_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintPurchase", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintPurchaseOrder(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, PurchaseOrd_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase_Order()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintPurchaseOrder", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Receipt()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintReceipt", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintPickList(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, PickList_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_PickList()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintPickList", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintPayment_Approval(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, PaymentConfirmation_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Payment_Approval()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintPayment_Approval", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+End Module
