@@ -149,6 +149,7 @@ CREATE TABLE [dbo].[Mast_Bank] (
 GO
 CREATE TABLE [dbo].[Mast_Branch] (
   [Branch_Ip] varchar(250) NULL,
+  [Branch_Type] varchar(10) NULL,
   [Branch_Code] bigint NULL,
   [Notify_Source_Outlet_Code] bigint NULL,
   [Branch_Name] varchar(250) NULL,
@@ -1420,7 +1421,15 @@ GO
 CREATE TABLE [dbo].[Sms_Config] (
   [Sms_Status] int NULL,
   [Sms_Url] varchar(max) NULL,
-  [Sms_Password] varchar(250) NULL
+  [Sms_Password] varchar(250) NULL,
+  [Sms_User_Id] varchar(250) NULL,
+  [Sms_SP_ID] varchar(250) NULL,
+  [Sms_Url_Promo] varchar(max) NULL,
+  [Sms_Promo_User_Id] varchar(250) NULL,
+  [Sms_Promo_Password] varchar(250) NULL,
+  [Sms_Url_Balance] varchar(max) NULL,
+  [Sms_Url_Promo_Balance] varchar(max) NULL,
+  [Sms_Mobile_CountryCode] varchar(10) NULL
 )
 GO
 CREATE TABLE [dbo].[Sms_Mast_Template] (

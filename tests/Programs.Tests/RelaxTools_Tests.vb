@@ -20,6 +20,20 @@ Public Class RelaxTools_Tests
         End Using
     End Function
 
+    ''' <summary>
+    ''' Posts one transaction as FrmTools' Accounts Posting does, in a transaction of the program's
+    ''' connection that a failed posting rolls back; gives the posting's message ("" when posted).
+    ''' </summary>
+    Private Function Post(ByVal Tran_No As Long, ByVal Tran_Type As ClsTransaction.Transaction) As String
+        ModCommon.Con.ServerConnection = "Data Source=" & Data_Source & ";Initial Catalog=Bpartner;User ID=sa;Password=" & Sa_Password
+        ModCommon.Con.Open()
+        ModCommon.Con_DataSet = ModCommon.Con.Con_DataSet
+        ModCommon.Con.BeginTransaction()
+        Dim Message As String = New Cls_Accounts With {.Accounts_Tran_No = Tran_No, .Accounts_Tran_Type = Tran_Type}.Accounts_Execute(True)
+        If Message = "" Then ModCommon.Con.CommitTransaction() Else ModCommon.Con.RollBack()
+        Return Message
+    End Function
+
     <Fact>
     Public Sub Closes_The_Sessions_Of_Earlier_Days()
         Dim Code As Long = 900000000 + Date.Now.Ticks Mod 100000000
@@ -70,13 +84,7 @@ Public Class RelaxTools_Tests
         Run_Sql("insert into Out_Distributor (Out_No, Out_Dist_Code, Out_Date, Out_Ref_No, Out_Ref_Amt, Out_Dis_Amt, Out_Tran_Type, Out_Book_Type, Out_Comp, Out_Loca, Out_AccVouc_No, User_Id, Ctr_Code, Out_Paym_Ref_Name) values (@p0, 501, @p1, 1, 1500, 0, 10, 1, '1', '1', 0, 'admin', '1', 'Test payment')", Out_No, Date.Today)
         Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_Amount, Bill_Paym_Ref_Number, Bill_Paym_Ref_Date) values (@p0, 10, 2001, -1500, '', @p1)", Out_No, Date.Today)
         Try
-            ModCommon.Con.ServerConnection = "Data Source=" & Data_Source & ";Initial Catalog=Bpartner;User ID=sa;Password=" & Sa_Password
-            ModCommon.Con.Open()
-            ModCommon.Con_DataSet = ModCommon.Con.Con_DataSet
-            ModCommon.Con.BeginTransaction()
-            Dim Accounts As New Cls_Accounts With {.Accounts_Tran_No = Out_No, .Accounts_Tran_Type = ClsTransaction.Transaction.Nt_DistributorPayment}
-            Assert.Equal("", Accounts.Accounts_Execute(True))
-            ModCommon.Con.CommitTransaction()
+            Assert.Equal("", Post(Out_No, ClsTransaction.Transaction.Nt_DistributorPayment))
             Dim Voucher As Long = CLng(Run_Sql("select Out_AccVouc_No from Out_Distributor where Out_No = @p0", Out_No))
             Assert.NotEqual(0L, Voucher)
             Assert.Equal(2, CInt(Run_Sql("select count(*) from Acc_Voucher where Vouch_No = @p0 and Vouch_Tran_No = @p1", Voucher, Out_No)))
@@ -169,13 +177,7 @@ Public Class RelaxTools_Tests
         Run_Sql("insert into Tran_Purc_Dtl (Purc_No, Purc_Net_Amt, Purc_Vat_Perc, Purc_Vat_Amt, Purc_Sgst_Amt, Purc_Cgst_Amt) values (@p0, 1180, 18, 180, 90, 90)", Purc)
         Run_Sql("insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Parent_Code, Ledger_Status) values (@p0, 'Purchase - 18%', -14, 1), (@p1, 'SGST - 9%', -30, 1), (@p2, 'CGST - 9%', -30, 1)", Purc, Purc + 1, Purc + 2)
         Try
-            ModCommon.Con.ServerConnection = "Data Source=" & Data_Source & ";Initial Catalog=Bpartner;User ID=sa;Password=" & Sa_Password
-            ModCommon.Con.Open()
-            ModCommon.Con_DataSet = ModCommon.Con.Con_DataSet
-            ModCommon.Con.BeginTransaction()
-            Dim Accounts As New Cls_Accounts With {.Accounts_Tran_No = Purc, .Accounts_Tran_Type = ClsTransaction.Transaction.Nt_Purchase}
-            Assert.Equal("", Accounts.Accounts_Execute(True))
-            ModCommon.Con.CommitTransaction()
+            Assert.Equal("", Post(Purc, ClsTransaction.Transaction.Nt_Purchase))
             Assert.Equal(1000D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = @p1", Purc, Purc)))
             Assert.Equal(-90D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = @p1", Purc, Purc + 1)))
         Finally
