@@ -24,17 +24,33 @@ Partial Public Class Bp_dataGridView
     Public Event Variant_Selected As Variant_SelectedEventHandler
 #End Region
 
+    ''' <summary>
+    ''' Starts as 002's copy of this grid does: no row added by the user and one row, so a layout
+    ''' can number its first row; 30 rows unless the screen sets Define_RowCount.
+    ''' </summary>
+    Public Sub New()
+        MyBase.New()
+        AllowUserToAddRows = False
+        Rows_Count = 30
+        RowCount = 1
+    End Sub
+
 #Region "Properties"
     Private Prop_From_Transaction As ClsTransaction.FromTransaction
     Private Prop_Allow_Delete_Line_Item As Boolean
     Private MovedToNextRow As Boolean
 
+    ''' <summary>
+    ''' Setting it loads the grid's columns from Mast_transaction_layout (Set_Grid_Layout), as
+    ''' the screens' Set_GridStyle expects.
+    ''' </summary>
     Public Property Transaction_type As ClsTransaction.Transaction
         Get
             Return Prop_Transaction
         End Get
         Set(ByVal value As ClsTransaction.Transaction)
             Prop_Transaction = value
+            Set_Grid_Layout()
         End Set
     End Property
     Public Property Transaction_From_type As ClsTransaction.FromTransaction

@@ -78,14 +78,14 @@ Partial Public Class FrmDistItem
         End Try
     End Function
     ''' <summary>
-    ''' Looks up the code through the online IFSC service and fills Txt_Bank and Txt_Branch from the
+    ''' Looks up the code through the IFSC service at the IFSC_URL setting and fills Txt_Bank and Txt_Branch from the
     ''' reply. If the request fails, including an HTTP error status that GetResponse raises as an
     ''' exception, the user is asked to check manually and the check still passes, so an outage does
     ''' not block the caller.
     ''' </summary>
     Public Function Check_IFSC_COde(ByVal IFSC_Code As String) As String
         Dim url As String
-        url = "https://ifsc.razorpay.com/" & IFSC_Code
+        url = System.Configuration.ConfigurationManager.AppSettings("IFSC_URL") & IFSC_Code
         Try
 
             Dim Tmp_Array As Array

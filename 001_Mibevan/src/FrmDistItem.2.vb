@@ -337,6 +337,10 @@ Partial Public Class FrmDistItem
                     e.SuppressKeyPress = True
                     Production_Edit_Lov_cancelled()
                     e.Handled = True
+                ElseIf Lov_Rows.Parent IsNot Nothing AndAlso Lov_Rows.Visible Then
+                    e.SuppressKeyPress = True
+                    Lov_Rows_Selected(Nothing, Lov_Rows.Name, e)
+                    e.Handled = True
                 Else
                     e.SuppressKeyPress = True
                     e.Handled = True

@@ -142,7 +142,7 @@ Partial Public Class FrmDistItem
     Dim Txt_Mrp As New Bp_TextBox
 
     Dim Dgv_Item As New Bp_Dgv
-    Dim PBar As ProgressBar
+    Dim PBar As New ProgressBar
 
     Dim Lov_Dist As New Bp_Lov
     Dim Lov_Item As New Bp_Lov
@@ -176,7 +176,7 @@ Partial Public Class FrmDistItem
     Dim Cmb_Year As New ComboBox
     Dim But_go As New Button
     Dim But_Graph As New Button
-    Dim Chart_Report As System.Windows.Forms.DataVisualization.Charting.Chart
+    Dim Chart_Report As New System.Windows.Forms.DataVisualization.Charting.Chart
     Dim Filter_dv As DataView
     Dim Lbl_tot As New Label
     Dim Lbl_Tot_Value As New Label
@@ -213,7 +213,7 @@ Partial Public Class FrmDistItem
     ''' ContextMenu and ContextMenuStrip are separate menu types. A control's ContextMenu and
     ''' ContextMenuStrip properties are set independently of each other.
     ''' </summary>
-    Dim MnuHead As System.Windows.Forms.ContextMenu
+    Dim MnuHead As New System.Windows.Forms.ContextMenu
     Dim menuitem As System.Windows.Forms.ContextMenuStrip
     Dim Lbl_Driver As New Label
     Dim CmbDriver As New ComboBox

@@ -71,7 +71,7 @@ Partial Public Class FrmItemEancode
     ''' Until they are assigned, the numeric fields below hold 0, and the String, DataView and
     ''' object fields hold Nothing. Code that reads them first has to allow for that.
     ''' </summary>
-    Private Prop_Item_Vs As Item_Vs_SubMast
+    Private Prop_Item_Vs As Item_Vs_SubMast = Item_Vs_SubMast.IvsM_EanCode_Pricing
     Private Prop_Product_Code As Int64
     Private Prop_Batch_Code As Int64
     Private Prop_Selling As Double
@@ -85,10 +85,10 @@ Partial Public Class FrmItemEancode
     Private Prop_Transaction As ClsTransaction.Transaction
 
 
-    Private Purc_Tran As Cls_Tran_Purchase
-    Private Cfg_WholeSale As Integer
+    Private Purc_Tran As New Cls_Tran_Purchase
+    Private Cfg_WholeSale As Integer = 0
 
-    Private Batch_Tran As Cls_Tran_Batch
+    Private Batch_Tran As New Cls_Tran_Batch
     ''' <summary>
     ''' Long and Int64 are the same type, so these codes can pass to and from Prop_Product_Code or
     ''' Prop_Batch_Code without conversion.
@@ -198,7 +198,7 @@ Partial Public Class FrmItemEancode
     Dim Chk_ChqExc_Month As New CheckBox
     Dim LblChq_month As New Label
 
-    Private Dv_SubMast As DataView
+    Private Dv_SubMast As New DataView
     ''' <summary>
     ''' This field is declared As Object, so member calls made through it are late-bound and
     ''' resolved only at run time.
@@ -212,120 +212,120 @@ Partial Public Class FrmItemEancode
     ''' <summary>
     ''' Every field in this region is Private through Dim.
     ''' </summary>
-    Dim FlexHis_Sno As String
-    Dim FlexHis_Tran_Date As String
-    Dim FlexHis_Tran_RefNo As String
-    Dim FlexHis_Tran_Type As String
-    Dim FlexHis_Qty As String
-    Dim FlexHis_Bal As String
-    Dim FlexHis_MRP As String
-    Dim FlexHis_Selling As String
-    Dim FlexHis_Cost As String
-    Dim FlexHis_Party As String
-    Dim FlexHis_Inv_Dt As String
-    Dim FlexHis_Inv_No As String
+    Dim FlexHis_Sno As String = "FlexHis_Sno"
+    Dim FlexHis_Tran_Date As String = "FlexHis_Tran_Date"
+    Dim FlexHis_Tran_RefNo As String = "FlexHis_Tran_RefNo"
+    Dim FlexHis_Tran_Type As String = "FlexHis_Tran_Type"
+    Dim FlexHis_Qty As String = "FlexHis_Qty"
+    Dim FlexHis_Bal As String = "FlexHis_Bal"
+    Dim FlexHis_MRP As String = "FlexHis_MRP"
+    Dim FlexHis_Selling As String = "FlexHis_Selling"
+    Dim FlexHis_Cost As String = "FlexHis_Cost"
+    Dim FlexHis_Party As String = "FlexHis_party"
+    Dim FlexHis_Inv_Dt As String = "FlexHis_Inv_Dt"
+    Dim FlexHis_Inv_No As String = "FlexHis_Inv_No"
     ''' <summary>
     ''' FlexHis_Cols and FlexShip_Cols are String, while the later _Cols fields are Integer. Keep
     ''' this in mind wherever they are compared or used in arithmetic.
     ''' </summary>
-    Dim FlexHis_Cols As String
+    Dim FlexHis_Cols As String = 12
 
     ''' <Shipping>
     ''' </Shipping>
-    Dim FlexShip_Sno As String
-    Dim FlexShip_Code As String
-    Dim FlexShip_Contact As String
-    Dim FlexShip_Address As String
-    Dim FlexShip_Address_raw As String
-    Dim FlexShip_Mobile As String
-    Dim FlexShip_Status As String
-    Dim FlexShip_Cols As String
+    Dim FlexShip_Sno As String = "FlexShip_Sno"
+    Dim FlexShip_Code As String = "FlexShip_Code"
+    Dim FlexShip_Contact As String = "FlexShip_Contact"
+    Dim FlexShip_Address As String = "FlexShip_Address"
+    Dim FlexShip_Address_raw As String = "FlexShip_Address_raw"
+    Dim FlexShip_Mobile As String = "FlexShip_Mobile"
+    Dim FlexShip_Status As String = "FlexShip_Status"
+    Dim FlexShip_Cols As String = 7
 
     ''' <Item Company>
     ''' </Item Company>
-    Dim FlexItemComp_Sno As String
-    Dim FlexItemComp_Name As String
-    Dim FlexItemLoca_Name As String
-    Dim FlexItem_Batch_Selling As String
-    Dim FlexItem_Batch_Mrp As String
-    Dim FlexItem_Stock As String
-    Dim FlexItem_cols As Integer
+    Dim FlexItemComp_Sno As String = "FlexItemComp_Sno"
+    Dim FlexItemComp_Name As String = "FlexItemComp_Name"
+    Dim FlexItemLoca_Name As String = "FlexItemLoca_Name"
+    Dim FlexItem_Batch_Selling As String = "FlexItem_Batch_Selling"
+    Dim FlexItem_Batch_Mrp As String = "FlexItem_Batch_Mrp"
+    Dim FlexItem_Stock As String = "FlexItem_Stock"
+    Dim FlexItem_cols As Integer = 6
 
     ''' <Serial>
     ''' </Serial>
-    Dim FlexSer_Sno As String
-    Dim FlexSer_SerNo As String
-    Dim FlexSer_ItemCode As String
-    Dim FlexSer_IMEI_No As String
-    Dim FlexSer_Batery_No As String
-    Dim FlexSer_Charger_No As String
-    Dim FlexSer_Serial_No As String
-    Dim FlexSer_TranType As String
-    Dim FlexSer_Party As String
-    Dim FlexSer_TranDate As String
-    Dim FlexSer_Age As String
-    Dim FlexSer_NetCost As String
-    Dim FlexSer_Selling As String
-    Dim FlexSer_Mrp As String
-    Dim FlexSer_Cols As Integer
+    Dim FlexSer_Sno As String = "FlexSer_Sno"
+    Dim FlexSer_SerNo As String = "FlexSer_SerNo"
+    Dim FlexSer_ItemCode As String = "FlexSer_ItemCode"
+    Dim FlexSer_IMEI_No As String = "FlexSer_IMEI_No"
+    Dim FlexSer_Batery_No As String = "FlexSer_Batery_No"
+    Dim FlexSer_Charger_No As String = "FlexSer_Charger_No"
+    Dim FlexSer_Serial_No As String = "FlexSer_Serial_No"
+    Dim FlexSer_TranType As String = "FlexSer_TranType"
+    Dim FlexSer_Party As String = "FlexSer_Party"
+    Dim FlexSer_TranDate As String = "FlexSer_TranDate"
+    Dim FlexSer_Age As String = "FlexSer_Age"
+    Dim FlexSer_NetCost As String = "FlexSer_NetCost"
+    Dim FlexSer_Selling As String = "FlexSer_Selling"
+    Dim FlexSer_Mrp As String = "FlexSer_Mrp"
+    Dim FlexSer_Cols As Integer = 10
 
     ''' <Weight>
     ''' </Weight>
 
-    Dim FlexWg_Sno As String
-    Dim FlexWg_BatchDtl_Code As String
-    Dim FlexWg_Weight As String
-    Dim FlexWg_Cost As String
-    Dim FlexWg_Selling As String
-    Dim FlexWg_Mrp As String
-    Dim FlexWg_Cols As Integer
+    Dim FlexWg_Sno As String = "FlexWg_Sno"
+    Dim FlexWg_BatchDtl_Code As String = "FlexWg_BatchDtl_Code"
+    Dim FlexWg_Weight As String = "FlexWg_Weight"
+    Dim FlexWg_Cost As String = "FlexWg_Cost"
+    Dim FlexWg_Selling As String = "FlexWg_Selling"
+    Dim FlexWg_Mrp As String = "FlexWg_Mrp"
+    Dim FlexWg_Cols As Integer = 6
 
-    Dim FlexDmg_Slno As String
+    Dim FlexDmg_Slno As String = "FlexDmg_Slno"
 
-    Dim FlexDmg_No As String
-    Dim FlexDmg_Date As String
-    Dim FlexDmg_ItemId As String
-    Dim FlexDmg_ItemName As String
-    Dim FlexDmg_ItemQty As String
-    Dim FlexDmg_ItemMrp As String
-    Dim FlexDmg_ItemNet As String
+    Dim FlexDmg_No As String = "FlexDmg_No"
+    Dim FlexDmg_Date As String = "FlexDmg_Date"
+    Dim FlexDmg_ItemId As String = "FlexDmg_ItemId"
+    Dim FlexDmg_ItemName As String = "FlexDmg_ItemName"
+    Dim FlexDmg_ItemQty As String = "FlexDmg_ItemQty"
+    Dim FlexDmg_ItemMrp As String = "FlexDmg_ItemMrp"
+    Dim FlexDmg_ItemNet As String = "FlexDmg_ItemNet"
 
-    Dim FlexDmg_Cols As Integer
+    Dim FlexDmg_Cols As Integer = 8
 
     ''' <Audit detail>
     ''' </Audit detail>
 
-    Dim FlexAud_Slno As String
-    Dim FlexAud_Aud_No As String
-    Dim FlexAud_Date As String
-    Dim FlexAud_Time As String
-    Dim FlexAud_User As String
-    Dim FlexAud_Counter As String
-    Dim FlexAud_Cols As Integer
+    Dim FlexAud_Slno As String = "FlexDmg_Slno"
+    Dim FlexAud_Aud_No As String = "FlexAud_Aud_No"
+    Dim FlexAud_Date As String = "FlexAud_Date"
+    Dim FlexAud_Time As String = "FlexAud_Time"
+    Dim FlexAud_User As String = "FlexAud_User"
+    Dim FlexAud_Counter As String = "FlexAud_Counter"
+    Dim FlexAud_Cols As Integer = 6
 
     ''' <Audit Control detail>
     ''' </Audit Control detail>
-    Dim FlexAud_Ctrl_Sno As String
-    Dim FlexAud_Ctrl_Name As String
-    Dim FlexAud_Ctrl_old As String
-    Dim FlexAud_Ctrl_New As String
-    Dim FlexAud_Ctrl_Audno As String
-    Dim FlexAud_ctrl_Cols As Integer
+    Dim FlexAud_Ctrl_Sno As String = "FlexAud_Ctrl_Sno"
+    Dim FlexAud_Ctrl_Name As String = "FlexAud_Ctrl_Name"
+    Dim FlexAud_Ctrl_old As String = "FlexAud_Ctrl_old"
+    Dim FlexAud_Ctrl_New As String = "FlexAud_Ctrl_New"
+    Dim FlexAud_Ctrl_Audno As String = "FlexAud_Ctrl_Audno"
+    Dim FlexAud_ctrl_Cols As Integer = 5
 
     ''' <Uom detail>
     ''' </Uom detail>
 
-    Dim FlexUOm_Slno As String
-    Dim FlexUom_UomCode As String
-    Dim FlexUom_UomName As String
-    Dim FlexUom_UomSelling As String
-    Dim FlexUom_UomMrp As String
-    Dim FlexUom_UomWs1 As String
-    Dim FlexUom_UomWs2 As String
-    Dim FlexUom_UomWs3 As String
-    Dim FlexUom_BatchCode As String
-    Dim FlexUom_Cost As String
-    Dim FlexUom_UomCols As Integer
+    Dim FlexUOm_Slno As String = "FlexUOm_Slno"
+    Dim FlexUom_UomCode As String = "FlexUom_Code"
+    Dim FlexUom_UomName As String = "FlexUom_UomName"
+    Dim FlexUom_UomSelling As String = "FlexUom_UomSelling"
+    Dim FlexUom_UomMrp As String = "FlexUom_UomMrp"
+    Dim FlexUom_UomWs1 As String = "FlexUom_UomWs1"
+    Dim FlexUom_UomWs2 As String = "FlexUom_UomWs2"
+    Dim FlexUom_UomWs3 As String = "FlexUom_UomWs3"
+    Dim FlexUom_BatchCode As String = "FlexUom_BatchCode"
+    Dim FlexUom_Cost As String = "FlexUom_Cost"
+    Dim FlexUom_UomCols As Integer = 10
 #End Region
 
 End Class

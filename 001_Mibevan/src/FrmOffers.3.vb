@@ -17,7 +17,7 @@ Partial Public Class FrmOffers
     Dim Cmb_Bill_Operator As New System.Windows.Forms.ComboBox
     Dim Cmb_Bill_Offer_Type As New System.Windows.Forms.ComboBox
     Dim Dgv_Happy_Hours As New Bp_Dgv
-    Dim Clb_Cust_Type As System.Windows.Forms.CheckedListBox 'Cust_type
+    Dim Clb_Cust_Type As New System.Windows.Forms.CheckedListBox 'Cust_type
     ''' <summary>
     ''' The offer type decides which tables are filled. OT_Bill skips every product, sub-product and
     ''' issue insert.

@@ -75,7 +75,7 @@ Partial Public Class FrmPurchase
 
 #Region "Function key Press"
 
-    Private Sub FuncKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FuncKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
         Try
             If sender.name = "FuncKey_Type" Then
             Else

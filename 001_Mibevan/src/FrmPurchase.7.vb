@@ -7,7 +7,7 @@ Partial Public Class FrmPurchase
     Inherits Form
 
     Dim Prop_Tran_Type As ClsTransaction.Transaction
-    Dim Batch_Tran As Cls_Tran_Batch
+    Dim Batch_Tran As New Cls_Tran_Batch
 
     ''' <summary>
     ''' Returns an empty string on success, otherwise the error message; it never throws.

@@ -2,7 +2,7 @@ Imports Newtonsoft.Json
 
 ''' <summary>
 ''' The common methods the service's jobs call: the configuration it loads at start, the mobile job
-''' ids (one request posted once), the open session, the ticket (KOT) rows, the sales order rows,
+''' ids (one request posted once), the ticket (KOT) rows, the sales order rows,
 ''' the stock job rows, the barcode lookups and the web report login. Each insert returns "" on
 ''' success or the error text, as the back office's Cls_Tran_* inserts do; new SQL takes its values
 ''' as parameters.
@@ -59,15 +59,7 @@ Module Methods_Common
     End Function
 #End Region
 
-#Region "Session and tickets"
-    ''' <summary>The open sessions (Sess_Status 0), oldest first: no row means no ticket or bill.</summary>
-    Public Function Check_Session_Exist() As DataView
-        Sql = "Select * from Tran_Session_Head with (nolock) where Sess_Status = 0 order by Sess_Date, Sess_Code"
-        Con.Remove_DataTable("Session_Exist", False)
-        Con.Fill_DataSet(Sql, "Session_Exist", False)
-        Return New DataView(Con_DataSet.Tables("Session_Exist"), "", "", DataViewRowState.CurrentRows)
-    End Function
-
+#Region "Tickets"
     ''' <summary>
     ''' The saved lines of ticket Bill_No with their head, their notes and the item's master row
     ''' (Item_Master of the till), in line order, for reloading the ticket into the grid.

@@ -47,7 +47,7 @@ Module Mod_SalOrdUpdateData
 
     End Sub
     Private Sub Initiate(ByVal Bill_No As Long)
-        Mod_WebService.Assign_Formula_Content()
+        Assign_Formula_Content()
         Set_Configure_Value()
 
         Prop_Bill_No = Bill_No
@@ -309,7 +309,7 @@ Module Mod_SalOrdUpdateData
             ' TmpSessCode is still 0 here, so a session is created for every order with an
             ' advance.
             If Val(TmpSessCode) = 0 And Val(Bp_InvTotal.Item(1, 93).Value) <> 0 Then
-                Tmp_Str = Mod_WebService.Create_Session(DtpBillDt.Value, CStr(Bp_InvTotal.Item(1, 98).Value), CStr(Bp_InvTotal.Item(1, 110).Value), False, False)
+                Tmp_Str = Create_Session(DtpBillDt.Value, CStr(Bp_InvTotal.Item(1, 98).Value), CStr(Bp_InvTotal.Item(1, 110).Value), False, False)
                 ' The session code is the number after the first "=" in the reply, e.g. "x=17"
                 ' gives 17.
                 TmpSessCode = Val(Tmp_Str.Split("=").GetValue(1))

@@ -417,7 +417,7 @@ Public Class ClsConnection
                     Dim MsSQL_Key As String = "SOFTWARE\Microsoft\Microsoft SQL Server"
                     Using ParentKey As RegistryKey = Registry.LocalMachine.OpenSubKey(MsSQL_Key)
                         Dim Cnta As Integer = 0
-                        For Each eachSubkey As String In ParentKey.GetSubKeyNames()
+                        For Each eachSubkey As String In If(ParentKey?.GetSubKeyNames(), {})
                             ' Only subkeys whose names contain both "mssql" and "bps" are treated
                             ' as the local instance.
                             If InStr(eachSubkey.ToLower, "mssql") > 0 And InStr(eachSubkey.ToLower, "bps") > 0 Then

@@ -1335,11 +1335,11 @@ CREATE TABLE [dbo].[Mast_Transaction_Layout] (
   [Layout_Column_Name] varchar(250) NULL,
   [Layout_Column_Width] decimal(18,3) NULL,
   [Layout_Column_Display] varchar(250) NULL,
-  [Layout_Column_WordWrap] varchar(250) NULL,
-  [Layout_Column_Disabled] varchar(250) NULL,
-  [Layout_Column_TabStop] varchar(250) NULL,
-  [Layout_Column_ReadOnly] varchar(250) NULL,
-  [Layout_Column_Allign] varchar(250) NULL
+  [Layout_Column_WordWrap] int NULL,
+  [Layout_Column_Disabled] int NULL,
+  [Layout_Column_TabStop] int NULL,
+  [Layout_Column_ReadOnly] int NULL,
+  [Layout_Column_Allign] varchar(2) NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Uom] (

@@ -45,14 +45,21 @@ CREATE TABLE [dbo].[chit_Customer] (
   [chit_Ref_No] bigint NULL,
   [chit_Ref_Amt] decimal(18,3) NULL,
   [Chit_Paym_Ref_Dt] datetime NULL,
-  [Chit_Cust_Code] bigint NULL
+  [Chit_Cust_Code] bigint NULL,
+  [Chit_Paym_Ref_No] bigint NULL,
+  [User_Id] varchar(100) NULL,
+  [Ctr_Code] varchar(250) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[chit_Customer_dtl] (
   [Chit_Cust_Code] bigint NULL,
   [chit_ref_type] int NULL,
   [chit_Ref_No] bigint NULL,
-  [chit_Ref_Amt] decimal(18,3) NULL
+  [chit_Ref_Amt] decimal(18,3) NULL,
+  [Chit_Tran_Type] int NULL,
+  [Chit_Tran_No] bigint NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Due_Customer] (
@@ -299,13 +306,10 @@ CREATE TABLE [dbo].[Tmp_Elvilin] (
   [Id] int IDENTITY(1,1) NOT NULL
 )
 GO
-CREATE TABLE [dbo].[Tmp_Hd_15] (
-  [Hold_No] bigint NULL
-)
+-- The hold tables of screen 15 as Check_Temp_Save (001) creates them on the first hold.
+CREATE TABLE [dbo].[Tmp_Hd_15] (Hold_Screen_Code int, Hold_No bigint, Hold_Sno int, Hold_Grid_Data nvarchar(max), Ts datetime)
 GO
-CREATE TABLE [dbo].[Tmp_Hs_15] (
-  [Hold_Dt] datetime NULL
-)
+CREATE TABLE [dbo].[Tmp_Hs_15] (Hold_Screen_Code int, Hold_Ctr varchar(100), Hold_No bigint, Hold_Dt datetime, Hold_Amount decimal(18,3), Hold_Ref_Name varchar(100), Hold_All_Control_Data nvarchar(max), Ts datetime)
 GO
 CREATE TABLE [dbo].[Tmp_Litre_Stock] (
   [Maj_Code] bigint NULL,
@@ -898,7 +902,8 @@ CREATE TABLE [dbo].[Tran_Paym_Dtl] (
   [Bill_Paym_SrvAmt] decimal(18,3) NULL,
   [Bill_Paym_Cash_Tender] decimal(18,3) NULL,
   [Bill_Paym_Cash_Return] decimal(18,3) NULL,
-  [Bill_Paym_Tender] decimal(18,3) NULL
+  [Bill_Paym_Tender] decimal(18,3) NULL,
+  [User_Id] varchar(100) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_PickList_Dtl] (
@@ -1973,7 +1978,7 @@ GO
 CREATE TABLE [dbo].[Tran_Session_Head] (
   [Sess_Status] int NULL,
   [Sess_Date] datetime NULL,
-  [Sess_Ctr_Code] bigint NULL,
+  [Sess_Ctr_Code] varchar(250) NULL,
   [Sess_User_Id] varchar(100) NULL,
   [Sess_Code] bigint NULL,
   [Sess_Handover_Time] datetime NULL,

@@ -1,4 +1,8 @@
 -- Bpartner: views over the tables, giving the columns the programs read from them.
+-- The accounts ledgers by code and name, as the settlement sheet joins the vouchers' ledgers.
+CREATE VIEW [dbo].[Mast_Ledger] AS
+SELECT Ledger_Code, Ledger_Name FROM [dbo].[Mast_Acc_Ledger]
+GO
 CREATE VIEW [dbo].[View_Acc_Pending_Sales] AS
 SELECT b.*,
   h.[Bill_Date] AS [Bill_date]

@@ -684,6 +684,8 @@ INSERT INTO [dbo].[Tran_Ref_Master] (Tran_Ref_Tran_Id, Tran_Ref_Screen_Code, Tra
 GO
 INSERT INTO [dbo].[Mast_Tender] (TID_Pk, Description, Print_Name, TenderType, Tender_Prefix, Hide, Displayorder, Details_Must) VALUES
   (1, 'Cash', 'Cash', 1, 'CS', 0, 1, 0),
+  (2, 'Cheque', 'Cheque', 2, 'CQ', 0, 5, 1),
+  (3, 'Credit Sale', 'Credit Sale', 3, 'CL', 0, 6, 0),
   (4, 'Card', 'Card', 4, 'CD', 0, 2, 0),
   (5, 'Coupon', 'Coupon', 5, 'CP', 0, 3, 0),
   (6, 'Credit', 'Credit', 6, 'CR', 0, 4, 0)

@@ -116,8 +116,13 @@ BEGIN
     , h.Purc_Manual_Disc1_Amt, h.Purc_Manual_Disc2_Amt, h.Purc_Manual_Disc3_Amt, h.Purc_Manual_Add1_Amt, h.Purc_Manual_Add2_Amt, h.Purc_Manual_Add3_Amt
     , isnull(d.Purc_Vat_Perc, 0) AS Purc_Vat_Perc, isnull(o.Out_Tran_Type, 16) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
     , isnull((SELECT sum(case when a.Mad_IsAdd = 1 then a.Mad_Amount else -a.Mad_Amount end) FROM Tran_Purc_Head_Add_Deduction a WHERE a.Mad_Purc_no = h.Purc_No), 0) AS Add_Amount
-    , sum(d.Purc_Net_Amt - isnull(d.Purc_Vat_Amt, 0)) AS Purc_Basic_Amt, sum(isnull(d.Purc_Vat_Amt, 0)) AS Purc_Vat_Amt
+    , sum(d.Purc_Net_Amt - isnull(d.Purc_Vat_Amt, 0) - isnull(d.Purc_Cess_Amt, 0) - isnull(d.Purc_AddlCess_Amt, 0) - isnull(d.Purc_LevyTax_Amt, 0)
+      - isnull(d.Purc_Freight_Amt, 0) - isnull(d.Purc_Packing_Amt, 0) - isnull(d.Purc_ExDuty_Amt, 0) - isnull(d.Purc_Tcs_Amt, 0)
+      + isnull(d.Purc_Cash_Disc1_Amt, 0) + isnull(d.Purc_Cash_Disc2_Amt, 0)) AS Purc_Basic_Amt, sum(isnull(d.Purc_Vat_Amt, 0)) AS Purc_Vat_Amt
     , sum(isnull(d.Purc_Sgst_Amt, 0)) AS Purc_SGST_Amt, sum(isnull(d.Purc_cgst_Amt, 0)) AS Purc_CGST_Amt
+    , sum(isnull(d.Purc_Cess_Amt, 0)) AS Purc_Cess_Amt, sum(isnull(d.Purc_AddlCess_Amt, 0)) AS Purc_AddlCess_Amt, sum(isnull(d.Purc_LevyTax_Amt, 0)) AS Purc_LevyTax_Amt
+    , sum(isnull(d.Purc_Freight_Amt, 0)) AS Purc_Freight_Amt, sum(isnull(d.Purc_Packing_Amt, 0)) AS Purc_Packing_Amt
+    , sum(isnull(d.Purc_Cash_Disc1_Amt, 0) + isnull(d.Purc_Cash_Disc2_Amt, 0)) AS Purc_Disc_Amt, sum(isnull(d.Purc_ExDuty_Amt, 0)) AS Purc_ExDuty_Amt, sum(isnull(d.Purc_Tcs_Amt, 0)) AS Purc_Tcs_Amt
   FROM Tran_Purc_Head h INNER JOIN Tran_Purc_Dtl d ON d.Purc_No = h.Purc_No
   LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.Purc_No AND o.Out_Tran_Type = 16
   WHERE h.Purc_No = @Tran_No

@@ -302,6 +302,12 @@ Public Class ClsExecutor
                     Cursors(S.Name).Rows = Nothing
                 End If
             Case Stmt_Kind.Noop
+                If T(S.A).Up = "DBCC" AndAlso S.A + 1 < S.B AndAlso T(S.A + 1).Up = "CHECKDB" Then
+                    ' DBCC CHECKDB: the database must exist; its tables are PostgreSQL's, so it reports no errors.
+                    Dim Db As String = If(S.A + 3 < S.B AndAlso T(S.A + 2).Is_Op("("), T(S.A + 3).Text, Current_Db)
+                    If Database_Spelling(Db) Is Nothing Then Throw New ClsTsql_Error(2520, 16, "Could not find database '" & Db & "'. The database either does not exist, or was dropped before a statement tried to use it.")
+                    Run_Batch("select 8989 as Error, 10 as Level, 1 as State, 'CHECKDB found 0 allocation errors and 0 consistency errors in database ''" & Database_Spelling(Db).Replace("'", "''") & "''.' as MessageText", Scope)
+                End If
         End Select
         Return Flow.Normal
     End Function

@@ -106,6 +106,8 @@ CREATE OR REPLACE FUNCTION public.tsql_fmt(d timestamp, style int) RETURNS text 
 CREATE OR REPLACE FUNCTION public.tsql_fmt(v numeric, style int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN style = 1 THEN to_char(v, 'FM999,999,999,999,990.00') ELSE v::text END $$;
 CREATE OR REPLACE FUNCTION public.tsql_fmt(v double precision, style int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT v::text $$;
 CREATE OR REPLACE FUNCTION public.tsql_fmt(v text, style int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT v $$;
+-- A datetime less a datetime is, in SQL Server, a datetime that far past 1900-01-01.
+CREATE OR REPLACE FUNCTION public.tsql_fmt(v interval, style int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT public.tsql_fmt(timestamp '1900-01-01' + v, style) $$;
 CREATE OR REPLACE FUNCTION public.tsql_to_datetime(s text, style int) RETURNS timestamp LANGUAGE plpgsql IMMUTABLE AS $$
 DECLARE t text := trim(s);
 BEGIN

@@ -21,6 +21,7 @@ Public Class RelaxDBTool_Tests
         Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("master")
             Frm.butcheckdb.PerformClick()
             Assert.Equal({"Check Database: Check Database Completed"}, Closer.Texts)
+            Assert.Equal("CHECKDB found 0 allocation errors and 0 consistency errors in database 'master'.", Frm.pnldesc.Text)
         End Using
     End Sub
 

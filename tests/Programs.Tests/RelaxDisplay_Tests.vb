@@ -21,7 +21,8 @@ Public Class RelaxDisplay_Tests
                     Application.DoEvents()
                 Loop
                 Assert.Equal("2", Bill_Row().Cells("FlexDisp_Qty").Value)
-                Grid.CurrentCell = Bill_Row().Cells("FlexDisp_Status")
+                ' The bill's status stands on its first row, above its items.
+                Grid.CurrentCell = Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells("FlexDisp_No").Value & "") = Bill).Cells("FlexDisp_Status")
                 Dim Menu As ToolStrip = Grid.Controls("MnuHead")
                 Menu.Items(CStr(CInt(Bill Mod 10000) + 900000)).PerformClick()
                 Assert.Null(Bill_Row())

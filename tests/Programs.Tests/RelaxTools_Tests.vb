@@ -171,14 +171,14 @@ Public Class RelaxTools_Tests
     <Fact>
     Public Sub Posts_A_Purchase_To_Its_Gst_Ledgers()
         ' A purchase of 1000 + 18% GST (SGST 90, CGST 90) from distributor 501; the ledgers are
-        ' found by the names the posting builds.
+        ' found by the names the posting builds; charges post negative, the supplier's net positive.
         Dim Purc As Long = 900000000 + Date.Now.Ticks Mod 100000000
-        Run_Sql("insert into Tran_Purc_Head (Purc_No, Purc_Date, Purc_Ref_No, Purc_Dist_Code, Purc_Type, Purc_Book_Type, Purc_Comp, Purc_Loca, Purc_Net_Amt, Purc_Round_Off_Amt, Purc_AccVouc_No, Purc_Status, User_Id, Ctr_Code) values (@p0, @p1, 1, 501, 1, 1, 1, 1, 1180, 0, 0, 1, 'admin', '1')", Purc, Date.Today)
+        Run_Sql("insert into Tran_Purc_Head (Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_No, Purc_Inv_Dt, Purc_Dist_Code, Purc_Type, Purc_Book_Type, Purc_Comp, Purc_Loca, Purc_Net_Amt, Purc_Round_Off_Amt, Purc_AccVouc_No, Purc_Status, User_Id, Ctr_Code) values (@p0, @p1, 1, 1, @p1, 501, 1, 1, 1, 1, 1180, 0, 0, 1, 'admin', '1')", Purc, Date.Today)
         Run_Sql("insert into Tran_Purc_Dtl (Purc_No, Purc_Net_Amt, Purc_Vat_Perc, Purc_Vat_Amt, Purc_Sgst_Amt, Purc_Cgst_Amt) values (@p0, 1180, 18, 180, 90, 90)", Purc)
         Run_Sql("insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Parent_Code, Ledger_Status) values (@p0, 'Purchase - 18%', -14, 1), (@p1, 'SGST - 9%', -30, 1), (@p2, 'CGST - 9%', -30, 1)", Purc, Purc + 1, Purc + 2)
         Try
             Assert.Equal("", Post(Purc, ClsTransaction.Transaction.Nt_Purchase))
-            Assert.Equal(1000D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = @p1", Purc, Purc)))
+            Assert.Equal(-1000D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = @p1", Purc, Purc)))
             Assert.Equal(-90D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = @p1", Purc, Purc + 1)))
         Finally
             Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0", Purc)

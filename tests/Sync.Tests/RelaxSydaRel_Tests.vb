@@ -1,85 +1,56 @@
-Imports System.Collections.Concurrent
-Imports System.IO
 Imports System.Net
+Imports Newtonsoft.Json
+Imports Newtonsoft.Json.Linq
 Imports Relax_SydaRel
 Imports Xunit
 
-''' <summary>016: a shop's masters and items from the web API; category changes sent back, item images to the FTP host of the settings (the cloud stand-in's).</summary>
+''' <summary>016: a shop's masters and items from the web catalogue (the cloud stand-in, stubs/CloudApi); category changes sent back, item images to its FTP.</summary>
 Public Class RelaxSydaRel_Tests
 
-    ''' <summary>
-    ''' The shop's web API as the tests' settings name it (http://127.0.0.1:18091/sydarel): one shop,
-    ''' two majors, two items; it keeps every request body by page.
-    ''' </summary>
-    Private Class Shop_Api
-        Implements IDisposable
-        Private ReadOnly Listener As New HttpListener
-        Public ReadOnly Received As New ConcurrentDictionary(Of String, String)
+    ''' <summary>Posts Request as JSON to a page of the catalogue the tests' settings name.</summary>
+    Private Shared Function Catalogue(ByVal Page As String, ByVal Request As Object) As JObject
+        Using Web As New WebClient
+            Return JObject.Parse(Web.UploadString("http://127.0.0.1:18080/sydarel/" & Page, JsonConvert.SerializeObject(Request)))
+        End Using
+    End Function
 
-        Public Sub New()
-            Listener.Prefixes.Add("http://127.0.0.1:18091/sydarel/")
-            Listener.Start()
-            Dim Worker As New Threading.Thread(AddressOf Serve) With {.IsBackground = True}
-            Worker.Start()
-        End Sub
-
-        Private Sub Serve()
-            Try
-                Do
-                    Dim Ctx As HttpListenerContext = Listener.GetContext()
-                    Dim Page As String = Path.GetFileName(Ctx.Request.Url.AbsolutePath)
-                    Received(Page) = New StreamReader(Ctx.Request.InputStream).ReadToEnd()
-                    Dim Reply As String = "{}"
-                    Select Case Page
-                        Case "get_sydarel.php"
-                            Reply = "{""version"":"""",""path"":"""",""shop"":[{""code"":""12"",""name"":""Shop 12"",""password"":"""",""expdate"":""2099-12-31""}]}"
-                        Case "get_master.php"
-                            Reply = "{""major"":[{""code"":1,""name"":""Fruits""},{""code"":2,""name"":""Vegetables""}],""minor"":[{""code"":5,""name"":""Fresh""}],""inter"":[{""code"":7,""name"":""Loose""}]," &
-                                    """offer"":[{""offer_code"":0,""offer_name"":""None""}],""item"":[" & Item("11", "Apple") & "," & Item("12", "Apricot") & "]}"
-                        Case "update_category.php"
-                            Reply = "{""status"":1,""records"":2}"
-                    End Select
-                    Dim Data() As Byte = System.Text.Encoding.UTF8.GetBytes(Reply)
-                    Ctx.Response.OutputStream.Write(Data, 0, Data.Length)
-                    Ctx.Response.Close()
-                Loop
-            Catch ex As Exception
-            End Try
-        End Sub
-
-        Private Shared Function Item(ByVal Code As String, ByVal Name As String) As String
-            Return "{""item_code"":""" & Code & """,""item_name"":""" & Name & """,""item_display_name"":""" & Name & """,""item_uom"":""KG"",""item_weight"":""1""," &
-                   """major_code"":""1"",""major_name"":""Fruits"",""major_image"":"""",""minor_code"":""5"",""minor_name"":""Fresh"",""minor_image"":""""," &
-                   """inter_code"":""7"",""inter_name"":""Loose"",""offer_code"":""0"",""offer_name"":""None""}"
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Listener.Close()
-        End Sub
-    End Class
+    Private Shared Function Item(ByVal Code As String, ByVal Name As String, ByVal Family_Code As Integer, ByVal Family As String) As Object
+        Return New With {.Code = Code, .Full_Name = Name, .General_Name = "", .Uom = "KG", .Weight = "1", .selling = "10", .mrp = "10", .stock = "1", .status = "Y",
+                         .Family_code = Family_Code, .Family = Family, .Category_code = 5, .Category = "Fresh", .SubCategory_code = 7, .SubCategory = "Loose"}
+    End Function
 
     <Fact>
     Public Sub Loads_The_Shops_Items_And_Uploads_A_New_Major_And_An_Item_Image()
+        Dim Shop As String = CStr(900000 + Date.Now.Ticks Mod 100000)
+        Catalogue("add_shop.php", New With {.code = Shop, .name = "Shop " & Shop, .password = "", .expdate = "2099-12-31"})
+        Catalogue("sync_item.php", New With {.shopid = Shop, .data = {Item("11", "Apple", 1, "Fruits"), Item("12", "Apricot", 1, "Fruits"), Item("13", "Carrot", 2, "Vegetables")}})
+        ' An empty master list ("[]") in get_master.php's answer locks the edit panel: one slider too.
+        Catalogue("update_master.php", New With {.shopid = Shop, .type = "slider", .code = 1, .name = "Welcome"})
         Write_Register_Ini()
-        Using Api As New Shop_Api, Closer As New Modal_Closer, Frm As New FrmMain
+        Using Closer As New Modal_Closer, Frm As New FrmMain
             Frm.Show()
-            Assert.Equal("Shop 12", Frm.Cmb_Shop.Text)
+            Frm.Cmb_Shop.SelectedValue = Shop
+            Assert.Equal("Shop " & Shop, Frm.Cmb_Shop.Text)
             Frm.CmbType.SelectedIndex = 1
             Frm.TxtFilter.Text = "Ap"
             Frm.BtnRefresh.PerformClick()
-            Assert.Contains("""filter"":""item_name like 'Ap%'""", Api.Received("get_master.php"))
             Assert.Equal(2, Frm.Dgv.RowCount)
+            ' The two items shown are moved to the second major (Vegetables).
             Frm.show_PanEdit()
             Frm.Cmb_MajSet.SelectedIndex = 2
             Frm.BtnSetValue.PerformClick()
             Frm.BtnSetUpload.PerformClick()
-            Assert.Contains("""item_code"":""12"",""major_code"":""2""", Api.Received("update_category.php"))
             Assert.Equal("2", Frm.Sb_UploadStatus.Text)
             Frm.Dgv.CurrentCell = Frm.Dgv.Rows(0).Cells("item_name")
             Frm.Pic_ItemImg.Image = New Bitmap(8, 8)
             Frm.Pic_ItemImg.Tag = "New"
             Frm.BtnUpload.PerformClick()
-            Assert.Contains("""item_image"":""item_11.jpg""", Api.Received("update_category.php"))
+        End Using
+        Dim Items = Catalogue("get_master.php", New With {.shopid = Shop, .filter = ""})("item").ToDictionary(Function(I) CStr(I("item_code")))
+        Assert.Equal({2L, 2L}, {"11", "12"}.Select(Function(Code) CLng(Items(Code)("major_code"))))
+        Assert.Equal("item_11.jpg", CStr(Items("11")("item_image")))
+        Using Web As New WebClient
+            Assert.NotEmpty(Web.DownloadData("http://127.0.0.1:18080/images/shop_" & Shop & "/item_11.jpg"))
         End Using
     End Sub
 

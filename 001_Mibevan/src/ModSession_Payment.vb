@@ -1,0 +1,86 @@
+''' <summary>
+''' The till session (Tran_Session_Head) and the tender lines of a payment (Tran_Paym_Dtl), shared
+''' by the back office (FrmOutAdjust), the touch POS (003) and the mobile service (002).
+''' </summary>
+Module ModSession_Payment
+
+#Region "Session"
+    ''' <summary>
+    ''' The open sessions: status 0 (not handed over or settled) and a closing time still in 1900,
+    ''' oldest first. No row means no ticket or bill can be taken.
+    ''' </summary>
+    Public Function Check_Session_Exist() As DataView
+        Sql = "Select * from Tran_Session_Head with (nolock) where Sess_Status = 0 and year(Sess_Closing_Time) = 1900 order by Sess_Date, Sess_Code"
+        Con.Remove_DataTable("Session_Exist", False)
+        Con.Fill_DataSet(Sql, "Session_Exist", False)
+        Return New DataView(Con_DataSet.Tables("Session_Exist"), "", "", DataViewRowState.CurrentRows)
+    End Function
+
+    ''' <summary>
+    ''' The open session of Sess_Date for the counter and user, started here when there is none.
+    ''' Answers "Session=code", or "Error=message" when Check_Status finds it handed over or settled.
+    ''' From_Offline (bills uploaded later) starts the session at the bill's date, not at the clock.
+    ''' </summary>
+    Public Function Create_Session(ByVal Sess_Date As Date, ByVal Ctr_Code As String, ByVal User_Id As String, _
+                                   Optional ByVal Check_Status As Boolean = False, Optional ByVal From_Offline As Boolean = False) As String
+        Dim Dv As DataView
+        Dim Sess_Code As Long
+        Try
+            Sql = "Select Sess_Code, Sess_Status from Tran_Session_Head where Sess_Date = @P0 and Sess_Ctr_Code = @P1 and Sess_User_Id = @P2"
+            Sql &= " and year(Sess_Closing_Time) = 1900 order by Sess_Code desc"
+            Con.Remove_DataTable("Create_Session", False)
+            Con.Fill_DataSet_Params(Sql, "Create_Session", Sess_Date.Date, Ctr_Code & "", User_Id & "")
+            Dv = New DataView(Con_DataSet.Tables("Create_Session"), "", "", DataViewRowState.CurrentRows)
+            If Dv.Count > 0 Then
+                If Check_Status And Val(Dv(0)("Sess_Status") & "") = 1 Then Return "Error=Billing cannot be possible for the Handovered session, please re-open the session to proceed ..."
+                If Check_Status And Val(Dv(0)("Sess_Status") & "") = 2 Then Return "Error=Session Settlement completed, billing cannot be possible for this session"
+                Return "Session=" & Val(Dv(0)("Sess_Code") & "")
+            End If
+            Sess_Code = Val(Con.GetValue("Select isnull(max(Sess_Code), 0) + 1 from Tran_Session_Head") & "")
+            Sql = "Insert into Tran_Session_Head (Sess_Code, Sess_Date, Sess_Ctr_Code, Sess_User_Id, Sess_Status, Sess_Start_Time"
+            Sql &= ", Sess_Handover_Time, Sess_Closing_Time, Sess_Dif_Amount, Sess_Dif_Tender) values (@P0, @P1, @P2, @P3, 0, @P4, @P5, @P5, 0, 0)"
+            Con.Execute_Params(Sql, Sess_Code, Sess_Date.Date, Ctr_Code & "", User_Id & "", If(From_Offline, Sess_Date, GetSqlDateTime()), New Date(1900, 1, 1))
+            Return "Session=" & Sess_Code
+        Catch ex As Exception
+            Return "Error=" & ex.Message
+        End Try
+    End Function
+#End Region
+
+#Region "Payment"
+    ''' <summary>
+    ''' Writes one Tran_Paym_Dtl row per tender line of Paym_Result (fields as FrmTender joins them:
+    ''' 2 tender type, 3 ledger / bank code, 11 name, 12 date, 13 number, 16 surcharge, 17 amount,
+    ''' 19 Mast_Tender code, 33 change returned) under payment number Rec_Ref_No. With is_Cash_Out the
+    ''' change handed back on cash lines is taken off the amount and kept as tender and return;
+    ''' Cust_Code is the ledger of credit and due lines that name none. Returns "" or the error.
+    ''' </summary>
+    Public Function Insert_Payment(ByVal Rec_Ref_No As Long, ByVal Tran_Type As Integer, ByVal Tran_No As Long, ByVal Sess_Code As Long, _
+                                   ByVal Ctr_Code As String, ByVal User_Id As String, Optional ByVal is_Cash_Out As Boolean = False, _
+                                   Optional ByVal Cust_Code As Long = 0) As String
+        Try
+            If Trim(Paym_Result & "") = "" Then Return String.Empty
+            Sql = "Insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Ctr_Code, Bill_Paym_No, Bill_Paym_Ledger, Bill_Paym_Ref_Name"
+            Sql &= ", Bill_Paym_Ref_Date, Bill_Paym_Ref_Number, Bill_Paym_Sess_Code, Bill_Paym_TenderType, Bill_Paym_Amount, Bill_Paym_TenderCode"
+            Sql &= ", Bill_Paym_SrvChrg_Amt, Bill_Paym_Balance, Bill_Paym_Cash_Tender, Bill_Paym_Cash_Return, Bill_Paym_Tender, User_Id)"
+            Sql &= " values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8, @P9, @P10, @P11, @P12, @P13, @P14, @P15, @P16, @P17)"
+            For Each Line As String In Split(Paym_Result, "@$^*")
+                Dim F() As String = Split(Line, "!#%&")
+                If UBound(F) < 19 Then Continue For
+                Dim Tender As Double = Val(F(17)), Change As Double = If(UBound(F) >= 33, Val(F(33)), 0)
+                Dim Is_Cash As Boolean = is_Cash_Out And Val(F(2)) = TenderType.Cash
+                Dim Ledger As Long = Val(F(3))
+                If Ledger = 0 And (Val(F(2)) = TenderType.CreditSale Or Val(F(2)) = TenderType.DueBill) Then Ledger = Cust_Code
+                Con.Execute_Params(Sql, Tran_Type, Tran_No, Ctr_Code & "", Rec_Ref_No, Ledger, F(11) & "", _
+                                   If(IsDate(F(12)), CObj(CDate(F(12))), DBNull.Value), F(13) & "", Sess_Code, Val(F(2)), _
+                                   If(Is_Cash, Tender - Change, Tender), Val(F(19)), If(UBound(F) >= 16, Val(F(16)), 0), Change, _
+                                   If(Is_Cash, Tender, 0), If(Is_Cash, Change, 0), Tender, User_Id & "")
+            Next
+            Return String.Empty
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+    End Function
+#End Region
+
+End Module
