@@ -4,7 +4,7 @@ Partial Public Class FrmCustomer
     ''' <summary>
     ''' The column list of the new-customer insert, in the order UpdateData gives its values.
     ''' </summary>
-    Private Function Get_SqlCustomerMast() As String
+    Friend Shared Function Get_SqlCustomerMast() As String
         Dim Sql_Insert As String = "Insert into Mast_Customer (Cust_Code, Cust_Title, Cust_Id, Cust_TNGST, Cust_Name, Cust_Groups, Cust_Type, Cust_Area_Code"
         Sql_Insert += ", Cust_Address_1, Cust_Address_2, Cust_Address_3, Cust_Place, Cust_City, Cust_PinCode, Cust_Mobile, Cust_Phone_Res"
         Sql_Insert += ", Cust_Credit_Allowed, Cust_Credit_Limit, Cust_Credit_Days, Cust_DOB, Cust_MD"

@@ -368,10 +368,10 @@ Partial Public Class FrmDistItem
                     Sql &= " inner join (Select Maj_Code, Maj_Name from Mast_Category_Major) Maj on Maj_Code = Item_Cat_Major"
                     Sql &= " inner join (Select Min_Code, Min_Name from Mast_Category_Minor) Min on Min_Code = Item_Cat_Minor"
                     Sql &= " inner join (Select Int_Code, Int_Name from Mast_Category_Inter) Int on Int_Code = Item_Cat_Inter"
-                    Sql &= " Where Dist_Off_To_Date < '" & Format(DtpFrmdt.Value, "yyyyMMdd") & "'"
+                    Sql &= " Where Dist_Off_To_Date < @P0"
                     If Get_Default_Filter() <> "" Then Sql &= " and " & Get_Default_Filter()
                     Sql &= " Group by Dist_Off_Item_code, Item_Name"
-                    Show_Rows_Lov(Sql, ",Name,Off Price,Mrp,Qty", "0,0.5,0.15,0.15,0.1", "Dist_Off_Item_code")
+                    Show_Rows_Lov(Sql, ",Name,Off Price,Mrp,Qty", "0,0.5,0.15,0.15,0.1", "Dist_Off_Item_code", DtpFrmdt.Value.Date)
                 End If
             ElseIf sender Is ButNew Then
                 If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Dist_Acc_Dtl Then
@@ -554,8 +554,10 @@ Partial Public Class FrmDistItem
         Show_Lov(Lov_Edit, "", True)
     End Sub
 
-    ''' <summary>Opens Lov_Rows on Query; Insert ticks a row and Enter hands the ticked rows back.</summary>
-    Private Sub Show_Rows_Lov(ByVal Query As String, ByVal Caption As String, ByVal Width As String, ByVal Key As String)
+    ''' <summary>Opens Lov_Rows on the rows of Query (with its values as parameters); Insert ticks a row and Enter hands the ticked rows back.</summary>
+    Private Sub Show_Rows_Lov(ByVal Query As String, ByVal Caption As String, ByVal Width As String, ByVal Key As String, ByVal ParamArray Values() As Object)
+        Con.Remove_DataTable("DistItem_Rows_Lov", False)
+        Con.Fill_DataSet_Params(Query, "DistItem_Rows_Lov", Values)
         With Lov_Rows
             If .Parent Is Nothing Then
                 .Parent = Pan_Lov
@@ -569,7 +571,7 @@ Partial Public Class FrmDistItem
                 .SetTheme()
                 AddHandler .Selected_ByRow, AddressOf Lov_Rows_Selected
             End If
-            .Sql_Query = Query
+            .Sql_DataView = New DataView(Con.Con_DataSet.Tables("DistItem_Rows_Lov"))
             .Column_Caption = Caption
             .Column_Width = Width
             .Column_MultiSelect = Key

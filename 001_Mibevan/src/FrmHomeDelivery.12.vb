@@ -45,6 +45,8 @@ Partial Public Class FrmHomeDelivery
             Dim Ctl As Control = TryCast(F.GetValue(Me), Control)
             If Ctl IsNot Nothing AndAlso Ctl.Name = "" Then Ctl.Name = F.Name.TrimStart("_"c)
         Next
+        Lblformhead.ColorFillBlend = New CButtonLib.cBlendItems With {.iColor = New Color() {SystemColors.ActiveCaption, Color.White, Color.LightSteelBlue, Color.White}, .iPoint = New Single() {0.0!, 0.00310559!, 0.7267081!, 1.0!}}
+        Lblformhead.LabelType = True
         Lblformhead.Dock = DockStyle.Top
         Lblformhead.Height = 35
         Pan_Top.Dock = DockStyle.Top

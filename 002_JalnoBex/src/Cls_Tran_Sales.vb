@@ -5,11 +5,12 @@
 ''' </summary>
 Public Class Cls_Tran_Sales
 
-    ''' <summary>Inserts one row of Table_Name (column, value pairs, values as parameters) and a Ts of now.</summary>
-    Public Function Insert_Row(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Table_Name As String, ByVal Values As Dictionary(Of String, Object)) As String
+    ''' <summary>Inserts one row of Table_Name (column, value pairs, values as parameters), with a Ts of now where the table has one.</summary>
+    Public Function Insert_Row(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Table_Name As String, ByVal Values As Dictionary(Of String, Object), _
+                               Optional ByVal With_Ts As Boolean = True) As String
         Try
             Dim Params As String = String.Join(", ", Enumerable.Range(0, Values.Count).Select(Function(i) "@P" & i))
-            Con_Tran.Execute_Params("Insert into " & Table_Name & " (" & String.Join(", ", Values.Keys) & ", TS) values (" & Params & ", getdate())", Values.Values.ToArray)
+            Con_Tran.Execute_Params("Insert into " & Table_Name & " (" & String.Join(", ", Values.Keys) & If(With_Ts, ", TS", "") & ") values (" & Params & If(With_Ts, ", getdate())", ")"), Values.Values.ToArray)
         Catch ex As Exception
             Return ex.Message
         End Try

@@ -12,6 +12,23 @@ Module Methods_Common
     ''' <summary>The Tmp_Elvilin response that marks a job id as posted.</summary>
     Private Const Closed_Job_Response As String = "JOB CLOSED"
 
+#Region "Shared with the back office"
+    ''' <summary>
+    ''' Drops the price formulas Calc_Total keeps (Formula_Calc_*), so this save calculates with the
+    ''' formulas of Mast_Calc_Config as they are now.
+    ''' </summary>
+    Public Sub Assign_Formula_Content()
+        For Each Name As String In (From T As DataTable In Con_DataSet.Tables Where T.TableName.StartsWith("Formula_Calc_") Select T.TableName).ToList
+            Con.Remove_DataTable(Name, False)
+        Next
+    End Sub
+
+    ''' <summary>The column list of a new customer's insert: the back office's customer screen's.</summary>
+    Public Function Get_SqlCustomerMast() As String
+        Return FrmCustomer.Get_SqlCustomerMast()
+    End Function
+#End Region
+
 #Region "Configuration"
     ''' <summary>
     ''' The general settings of Mast_config the service's jobs read (round off, loyalty and print
@@ -122,7 +139,7 @@ Module Methods_Common
             {"User_Id", InvTotal.Item(1, 110).Value & ""}, {"Ctr_Code", InvTotal.Item(1, 98).Value & ""}}
         Dim Msg As String = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head", Head)
         If Msg = "" And Trim(Bill_Note & "") <> "" Then
-            Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head_Note", New Dictionary(Of String, Object) From {{"Bill_No", Bill_No}, {"Bill_Note", Bill_Note}})
+            Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head_Note", New Dictionary(Of String, Object) From {{"Bill_No", Bill_No}, {"Bill_Note", Bill_Note}}, False)
         End If
         Return Msg
     End Function
@@ -151,7 +168,7 @@ Module Methods_Common
         Dim Note As String = Row.Cells("Cust_Offer_Name").Tag & ""
         If Msg = "" And Trim(Note) <> "" Then
             Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Dtl_Note", New Dictionary(Of String, Object) From {
-                  {"Bill_No", Bill_No}, {"Bill_Ord_No", CLng(C("RefNo"))}, {"Bill_Sno", CInt(C("Sno"))}, {"Bill_Note", Note}})
+                  {"Bill_No", Bill_No}, {"Bill_Ord_No", CLng(C("RefNo"))}, {"Bill_Sno", CInt(C("Sno"))}, {"Bill_Note", Note}}, False)
         End If
         Return Msg
     End Function

@@ -1,4 +1,3 @@
-Imports System.Data
 Imports System.Data.SqlClient
 Imports System.ServiceModel.Web
 Imports Microsoft.VisualBasic.Interaction

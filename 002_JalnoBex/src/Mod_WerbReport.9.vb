@@ -35,10 +35,10 @@ Partial Module Mod_WerbReport
 
 #Region "Sales bill wise"
     ''' <summary>
-    ''' Rebuilds CursorName with one row per sales bill of FromDate to ToDate: its amounts, its net
+    ''' Rebuilds CursorName (named TmpRep_<till>_BillSales when empty) with one row per sales bill of FromDate to ToDate: its amounts, its net
     ''' amount per order type (Order_*) and its payments per tender (Tend_*). "" or the error text.
     ''' </summary>
-    Public Function Generate_Report_Sales_BillWise(ByVal CursorName As String, ByVal FromDate As Date, ByVal ToDate As Date, ByVal Ship_Flag As String, _
+    Public Function Generate_Report_Sales_BillWise(ByRef CursorName As String, ByVal FromDate As Date, ByVal ToDate As Date, ByVal Ship_Flag As String, _
                                                    ByVal Mon_Cal_St As Integer, ByVal Profit_Calc As String) As String
         Try
             Dim Orders As New List(Of String), Tenders As New List(Of String)
@@ -56,6 +56,7 @@ Partial Module Mod_WerbReport
             Con.Remove_DataTable("Report_Tenders", False)
             If Orders.Count = 0 Then Orders.Add(", 0 as Order_None")
             If Tenders.Count = 0 Then Tenders.Add(", 0 as Tend_None")
+            If CursorName = "" Then CursorName = "TmpRep_" & Till_Name & "_BillSales"
 
             Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & CursorName & "') and [Type] = 'U') Drop table " & CursorName)
             Sql = "Select h.Bill_No, min(h.Bill_Ref_No) as Bill_Ref_No, min(h.Bill_Date) as Bill_Date, min(h.Bill_Time) as Bill_Time, min(h.Bill_Book_Type) as Bill_Book_Type"
@@ -172,14 +173,15 @@ Partial Module Mod_WerbReport
 
 #Region "Sales item wise"
     ''' <summary>
-    ''' Rebuilds CursorName with one row per sales line of FromDate to ToDate, with its bill's head
+    ''' Rebuilds CursorName (named TmpRep_<till>_ItemSales when empty) with one row per sales line of FromDate to ToDate, with its bill's head
     ''' values and the item's name and categories. "" or the error text.
     ''' </summary>
-    Public Function Generate_Report_Sales_ItemWise(ByVal CursorName As String, ByVal FromDate As Date, ByVal ToDate As Date, ByVal Pro_Series As String, _
+    Public Function Generate_Report_Sales_ItemWise(ByRef CursorName As String, ByVal FromDate As Date, ByVal ToDate As Date, ByVal Pro_Series As String, _
                                                    ByVal Ser_Col As String, ByVal Revenue As String, ByVal Is_Var_Brand As Boolean, ByVal Is_Var_Style As Boolean, _
                                                    ByVal Is_Var_Size As Boolean, ByVal Is_Var_Design As Boolean, ByVal Is_Var_Colour As Boolean, _
                                                    ByVal Is_Var_Gender As Boolean, ByVal Is_Var_Material As Boolean) As String
         Try
+            If CursorName = "" Then CursorName = "TmpRep_" & Till_Name & "_ItemSales"
             Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & CursorName & "') and [Type] = 'U') Drop table " & CursorName)
             Sql = "Select d.*, h.Bill_Ref_No, h.Bill_Date, h.Bill_Time, h.Bill_Book_Type, h.Bill_Cust_Code, h.Ctr_Code, h.User_Id"
             Sql &= ", i.Item_Id, i.Item_Name, i.Item_Cat_Major, i.Item_Cat_Minor, i.Item_Cat_Inter"

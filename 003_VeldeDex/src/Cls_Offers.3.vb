@@ -33,7 +33,7 @@ Partial Public Class Cls_Offers
     ''' string. Without Get_Offer_Qty, the query lists the promotion's issue rows. Codes are
     ''' concatenated into the text, not passed as parameters.
     ''' </summary>
-    Private Function Get_Query_Offer_Apply(Promotion_Code As Long, Get_Offer_Qty As Boolean, Offer_Avail_Type As String, Optional Offer_Filt_Code As String = "") As String
+    Private Function Get_Query_Offer_Apply(Promotion_Code As Long, Get_Offer_Qty As Boolean, Optional Offer_Avail_Type As String = "", Optional Offer_Filt_Code As String = "") As String
         Dim strQuery As String = ""
         If Get_Offer_Qty = True Then
             If Offer_Avail_Type = "BILL" Then

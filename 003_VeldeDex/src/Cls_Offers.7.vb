@@ -63,10 +63,10 @@ Partial Public Class Cls_Offers
                             OfferAmt = Val(Tmp_Dv.Item(i)("Tran_Proc_Qty") & "") / OfferQtyBy1 * Promotion_Value
                         End If
 
-                        .Item("Offer_Details", Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1).Value = OfferId & "!#%&" & Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") & "!#%&" & OfferType & "!#%&" & OfferAmt
+                        .Item("Offer_Details", CInt(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1)).Value = OfferId & "!#%&" & Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") & "!#%&" & OfferType & "!#%&" & OfferAmt
 
                         If Offer_Family_Type = "RATION" Then
-                            .Item("Offer_Details", Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1).Value &= "!#%&<<RATION>>"
+                            .Item("Offer_Details", CInt(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1)).Value &= "!#%&<<RATION>>"
                         End If
 
                         Promotion_Offer_Qty = Promotion_Offer_Qty - GetItemQty
@@ -119,10 +119,10 @@ Partial Public Class Cls_Offers
 
                         End If
 
-                        .Item("Offer_Details", Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1).Value = OfferId & "!#%&" & Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") & "!#%&" & OfferType & "!#%&" & OfferAmt
+                        .Item("Offer_Details", CInt(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1)).Value = OfferId & "!#%&" & Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") & "!#%&" & OfferType & "!#%&" & OfferAmt
 
                         If Offer_Family_Type = "RATION" Then
-                            .Item("Offer_Details", Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1).Value &= "!#%&<<RATION>>"
+                            .Item("Offer_Details", CInt(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1)).Value &= "!#%&<<RATION>>"
                         End If
 
 

@@ -281,7 +281,7 @@ Partial Class Cls_Ticket
                 ' already rounded value and the round-off would drift.
                 .Item(1, 91).Value = Val(.Item(1, 91).Value) - Val(.Item(1, 90).Value)
                 .Item(1, 90).Value = 0
-                Round_Val = Mod_WebService.roundedoff(Val(Config_Var_RoundOff_Paise_Value), .Item(1, 91).Value, Val(Config_Var_RoundOff_Option_Value))
+                Round_Val = roundedoff(Val(Config_Var_RoundOff_Paise_Value), .Item(1, 91).Value, Val(Config_Var_RoundOff_Option_Value))
                 If Round_Val <> Val(.Item(1, 91).Value) Then
                     ' The round-off is stored as rounded minus raw. For example, if roundedoff
                     ' returns 100.00 for a raw 100.40, row 90 gets -0.40.

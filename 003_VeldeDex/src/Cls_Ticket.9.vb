@@ -14,7 +14,6 @@ Partial Public Class Cls_Ticket
     ''Center Panel
     ''Utilities
 
-    Public Property Bill_No As Long
 
 
     ''' <summary>

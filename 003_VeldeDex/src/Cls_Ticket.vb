@@ -560,13 +560,13 @@ Partial Public Class Cls_Ticket
     ''' Each read builds a new Panel with the given name and replaces Pan_Hold. It never returns an
     ''' earlier panel.
     ''' </summary>
-    Private ReadOnly Property _Pan_Hold(ByVal _Name As String) As Object
+    Default Friend ReadOnly Property Item(ByVal _Name As String) As Object
         Get
             Pan_Hold = New Panel
             With Pan_Hold
                 .Name = _Name
             End With
-            _Pan_Hold = Pan_Hold
+            Item = Pan_Hold
         End Get
     End Property
     <Category("BP Event"), Description("On form Save Selection Event")>

@@ -929,7 +929,7 @@ Public Class FrmLov
                 ' The values below are positional, so their order must match the column list
                 ' returned by Get_SqlCustomerMast. Adding or moving a column there means changing
                 ' this list in step.
-                Sql = Get_SqlCustomerMast()
+                Sql = FrmCustomer.Get_SqlCustomerMast()
                 Sql += " values "
                 Sql += "(" & Val(Txt_Code.Text)
                 Sql += ", '" & "'"

@@ -425,7 +425,6 @@ Partial Class FrmRegister
         Me.TxtSQLPassword.TextFocusForeColor = System.Drawing.Color.Black
         Me.TxtSQLPassword.TextForeColor = System.Drawing.Color.Black
         Me.TxtSQLPassword.UpKey_Move_NextControl = True
-        Me.TxtSQLPassword.Visible = False
         Me.TxtSQLPassword.WaterMark_Text = "<password>"
         '
         'Label8
@@ -438,7 +437,6 @@ Partial Class FrmRegister
         Me.Label8.TabIndex = 12
         Me.Label8.Text = "Password : "
         Me.Label8.TextAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.Label8.Visible = False
         '
         'TxtSQLServer
         '
@@ -546,7 +544,6 @@ Partial Class FrmRegister
         Me.TxtSqlServerPassword.TextFocusForeColor = System.Drawing.Color.Black
         Me.TxtSqlServerPassword.TextForeColor = System.Drawing.Color.Black
         Me.TxtSqlServerPassword.UpKey_Move_NextControl = True
-        Me.TxtSqlServerPassword.Visible = False
         Me.TxtSqlServerPassword.WaterMark_Text = "<password>"
         '
         'Label5
@@ -559,7 +556,6 @@ Partial Class FrmRegister
         Me.Label5.TabIndex = 22
         Me.Label5.Text = "Password : "
         Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleRight
-        Me.Label5.Visible = False
         '
         'Pan_Sub_Server
         '

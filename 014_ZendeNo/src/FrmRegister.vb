@@ -325,6 +325,8 @@ Public Class FrmRegister
             msg = Create_Regisrty()
             If msg <> "" Then Throw New Exception(msg)
 
+            ' OK tells the caller the registration is done (Cancel, 2, ends the program).
+            DialogResult = DialogResult.OK
             Close()
             Dispose()
 

@@ -147,6 +147,12 @@ CREATE TABLE [dbo].[Mast_Bank] (
   [Bank_Status] int NULL
 )
 GO
+CREATE TABLE [dbo].[Mast_Bank_Account_Type] (
+  [Acc_Typecode] bigint NULL,
+  [Acc_TypeName] varchar(250) NULL,
+  [Acc_Status] int NULL
+)
+GO
 CREATE TABLE [dbo].[Mast_Branch] (
   [Branch_Ip] varchar(250) NULL,
   [Branch_Type] varchar(10) NULL,
@@ -334,6 +340,8 @@ CREATE TABLE [dbo].[Mast_Cust_Type] (
 GO
 CREATE TABLE [dbo].[Mast_Customer] (
   [Cust_Code] bigint NULL,
+  [Cust_TNGST] varchar(250) NULL,
+  [Cust_Dis_Code] bigint NULL,
   [Cust_Id] varchar(100) NULL,
   [Cust_Mobile] varchar(250) NULL,
   [Cust_Name] varchar(250) NULL,
@@ -395,6 +403,19 @@ CREATE TABLE [dbo].[Mast_Discount] (
   [Dis_Name] varchar(250) NULL,
   [Dis_Perc] decimal(18,3) NULL,
   [Dis_Status] int NULL,
+  [TS] datetime NULL
+)
+GO
+CREATE TABLE [dbo].[Mast_Dist_Acc_Dtl] (
+  [Acc_Dist_Code] bigint NULL,
+  [Acc_Bank_Name] varchar(250) NULL,
+  [Acc_No] varchar(100) NULL,
+  [Acc_Ifsc_Code] varchar(50) NULL,
+  [Acc_Branch] varchar(250) NULL,
+  [Acc_Type_Code] bigint NULL,
+  [Acc_Status] int NULL,
+  [User_Id] varchar(100) NULL,
+  [Ctr_Code] varchar(250) NULL,
   [TS] datetime NULL
 )
 GO

@@ -1777,7 +1777,7 @@ CREATE TABLE [dbo].[Tran_SalesOrd_Head] (
 GO
 CREATE TABLE [dbo].[Tran_SalesOrd_Head_Note] (
   [SalOrd_No] varchar(250) NULL,
-  [SalOrd_Note] int NULL
+  [SalOrd_Note] varchar(max) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_SalesOrd_Head_ShipAdr] (

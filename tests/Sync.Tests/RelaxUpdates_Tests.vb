@@ -69,6 +69,8 @@ Public Class RelaxUpdates_Tests
         Directory.CreateDirectory(Pkg & "/Executables")
         File.WriteAllText(Pkg & "/Executables/Mibevan.exe.config", "new")
         File.WriteAllText(App & "/Mibevan.exe.config", "old")
+        ' No licence registered on this server (other tests may have registered one).
+        Run_Sql("If Object_Id('master..sysRbepnatrRxeal') Is Not Null Drop Table master..sysRbepnatrRxeal")
         File.WriteAllText(App & "/ConfigVar.ini", "Clear_Bill_Screen=1" & vbLf & "Touch_Pos=1" & vbLf)
         Using Frm As FrmServicePack = New_Form()
             GetType(FrmServicePack).GetField("App_Path", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, Pkg)
@@ -96,6 +98,8 @@ Public Class RelaxUpdates_Tests
         File.WriteAllText(Pkg & "/Executables/Mibevan.exe.config", "new")
         File.WriteAllText(Pkg & "/Relax_Updates.ini", "[Version]" & vbLf & "Number=9.9.9.9" & vbLf & "Relax_Base_Version=9.0.0.0" & vbLf)
         File.WriteAllText(App & "/Mibevan.exe.config", "old")
+        ' No licence registered on this server (other tests may have registered one).
+        Run_Sql("If Object_Id('master..sysRbepnatrRxeal') Is Not Null Drop Table master..sysRbepnatrRxeal")
         Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = App, .Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_DataSource = Data_Source, .Get_Server_Password = Sa_Password}
         Assert.Equal("", Register.Write())
         ' Started as 001 starts it (the installed folder as argument), it would apply the update

@@ -1,0 +1,43 @@
+Imports Xunit
+Imports Mibevan
+
+''' <summary>
+''' The transaction screens' item grid (Bp_dataGridView) against the SQL Server stand-in: setting its
+''' Transaction_type, as the screens' Set_GridStyle does, builds its columns from the seeded
+''' Mast_Transaction_Layout rows of that transaction.
+''' </summary>
+Public Class Grid_Layout_Tests
+
+    Shared Sub New()
+        Dim Config As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
+        Dim Setting = Function(Key As String, Env As String) If(Environment.GetEnvironmentVariable(Env),
+                          XDocument.Load(Config).Descendants("add").First(Function(E) E.@key = Key).@value)
+        Dim Ds As String = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")
+        Con = New ZendeNo.ClsConnection
+        Con.Build_Connection_Server_DataSource(Ds)
+        Con.Build_Connection_String(Ds, "BPartner", Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), "")
+    End Sub
+
+    <Theory>
+    <InlineData(ClsTransaction.Transaction.Nt_OpeningStock, "WS_Price1")>
+    <InlineData(ClsTransaction.Transaction.Nt_Purchase, "Addl_Price2")>
+    <InlineData(ClsTransaction.Transaction.nt_sales, "Cust_Offer_Name")>
+    Public Sub Transaction_Type_Builds_The_Columns_Of_Its_Layout(ByVal Tran_Type As ClsTransaction.Transaction, ByVal Screen_Column As String)
+        Dim Frm As New Form
+        Dim Grid As New Bp_dataGridView With {.Width = 1000, .Define_RowCount = 200}
+        Try
+            Frm.Controls.Add(Grid)
+            Frm.Show()
+            Grid.Transaction_type = Tran_Type
+            Assert.Equal(New String() {"Sno", "Code", "UD_Id", "Name"}, Grid.Columns.Cast(Of DataGridViewColumn).Take(4).Select(Function(C) C.Name).ToArray)
+            Assert.True(Grid.Get_Column_Index(Screen_Column) > 3)
+            Assert.False(Grid.Columns("Code").Visible)
+            Assert.Equal(200, Grid.RowCount)
+            Assert.Equal(1, CInt(Grid.Item("Sno", 0).Value))
+            ' The cursor starts on the first visible column after Sno, where an item is entered.
+            Assert.Equal("UD_Id", Grid.Columns(Grid.CurrentCell.ColumnIndex).Name)
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+End Class
