@@ -90,6 +90,9 @@ Partial Public Class FrmHomeDelivery
                 AddHandler Btn.Click, AddressOf Button_Click
             Next
             Dgv_Deliv.Dock = DockStyle.Fill
+            Setup_Lov(Lov_Dist, "Select Dist_Code as Code, Dist_Id as Id, Dist_Name as Name from Mast_Distributor where Dist_Status = 1", "Dist_Lov")
+            Setup_Lov(Lov_Item, "Select Item_Code as Code, Item_Id as Id, Item_Name as Name from Mast_Item where Item_Status = 1", "Item_Lov")
+            Setup_Lov(Lov_Gv, "Select Gv_Code as Code, Gv_Code as Id, Gv_Name as Name from Mast_Gift_Voucher where Gv_Status = 1", "Gv_Lov")
             Pan_Top.Controls.Add(New FlowLayoutPanel With {.Dock = DockStyle.Fill})
             Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(New Control() {Lbl_Type, CmbType, Lbl_Search, TxtDistName, Lbl_Item, TxtItemName, Lbl_Date, DtpDate})
             Lbl_Type.Text = "Type" : Lbl_Search.Text = "Name" : Lbl_Item.Text = "Product" : Lbl_Date.Text = "Date"
@@ -204,6 +207,24 @@ Partial Public Class FrmHomeDelivery
     End Sub
 
 #Region "Lookup lists"
+    ''' <summary>
+    ''' A master lookup list (code, id, name) in the lookup panel, hidden until it is shown.
+    ''' </summary>
+    Private Sub Setup_Lov(ByVal Lov As ZendeNo.Bp_Lov, ByVal Sql_Query As String, ByVal Table_Name As String)
+        With Lov
+            .Sql_Query = Sql_Query
+            .DataTableName = Table_Name
+            .Column_Caption = ",Id,Name"
+            .Column_Width = "0, 0.2, 0.8"
+            .Column_Sort = "Name"
+            .Parent = Pan_Lov
+            .Dock = DockStyle.Fill
+            .Visible = False
+        End With
+        Pan_Lov.Dock = DockStyle.Bottom
+        Pan_Lov.Height = Me.ClientSize.Height * 0.4
+    End Sub
+
     ''' <summary>
     ''' Hides a lookup list and gives the screen back: panels enabled, focus on the control that
     ''' had it before the list opened.

@@ -83,4 +83,24 @@ Module ModSession_Payment
     End Function
 #End Region
 
+#Region "Outstanding"
+    ''' <summary>
+    ''' A due bill of Amount × PlusMinus for customer Cust_Code against bill Bill_No (the back office's due
+    ''' adjustment and 003's ticket save): head and its own detail row, counter and user from
+    ''' rows 98 and 110 of InvTotal, payable Credit_Days after Bill_Date.
+    ''' </summary>
+    Public Function Insert_Due_Outstanding(ByVal Tran As Cls_Due_Customer, ByVal Voucher_Code As Integer, ByVal Book_Type As Integer, ByVal InvTotal As Bp_dataGridViewTotal, _
+                                            ByVal Bill_No As Long, ByVal Seq_No As Long, ByVal Ref_No As Long, ByVal Cust_Code As Long, ByVal Comp As Integer, ByVal Loca As Integer, _
+                                            ByVal Bill_Date As Date, ByVal Credit_Days As Integer, ByVal Amount As Double, ByVal PlusMinus As Integer) As String
+        With Tran
+            .Cust_Out_Cust_Code = Cust_Code : .Cust_Out_Tran_Type = Voucher_Code : .Cust_Out_Date = Bill_Date : .Cust_Out_No = Bill_No
+            .Cust_Out_Seq_No = Seq_No : .Cust_Out_Amt = Amount * PlusMinus : .Cust_Out_RefDt = Bill_Date : .Cust_Out_RefNo = Ref_No
+            .Cust_Out_RefAmt = Amount * PlusMinus : .Cust_Out_Paym_Type = 0 : .Cust_Out_Paym_RefNo = "" : .Cust_Out_Paym_RefDt = Bill_Date.AddDays(Credit_Days)
+            .Cust_Out_Paym_RefName = "Ctr : " & InvTotal(1, 98).Value : .Cust_Out_BookType = Book_Type : .Cust_Out_Comp_Code = Comp
+            .Cust_Out_Loca_Code = Loca : .Cust_Out_User_ID = InvTotal(1, 110).Value & "" : .Cust_Out_Ctr_Code = InvTotal(1, 98).Value & "" : .Cust_Out_Insert_Dtl = True
+            Return .Insert_Due_Outstanding(Con)
+        End With
+    End Function
+#End Region
+
 End Module

@@ -645,14 +645,20 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
                 Application.DoEvents()
             End With
         Else 'Wait for Form to loadModal from parent main thread
-            With MsgBox_Form
-                ' Blocks here until a button, Escape or the countdown closes the inner form.
-                ' The overlay then closes, which returns control to the caller's ShowDialog.
-                .ShowDialog()
-            End With
-            Exit_Screen(False)
+            ' Posted, so it runs once OnShown has returned: Mono marks a form as shown only after
+            ' OnShown, and a close inside it would leave the next Show_Msg without a Shown.
+            MyBase.BeginInvoke(New MyDelegate(AddressOf Show_Modal))
         End If
         MyBase.OnShown(e)
+    End Sub
+
+    Private Sub Show_Modal()
+        With MsgBox_Form
+            ' Blocks here until a button, Escape or the countdown closes the inner form.
+            ' The overlay then closes, which returns control to the caller's ShowDialog.
+            .ShowDialog()
+        End With
+        Exit_Screen(False)
     End Sub
 
     Public Sub Paint_Header(ByVal sender As Object, ByVal e As PaintEventArgs)

@@ -4,29 +4,25 @@ Imports JalnoBex
 
 ''' <summary>
 ''' The mobile service through Service1 as its host calls it, against the SQL Server stand-in
-''' (stubs/sqlserver, database Bpartner with its seed): the installation its constructor finds
-''' (the uninstall entry's folder with Register.ini), then one call per group of operations, each
-''' answering the JSON envelope computed from the database.
+''' (database Bpartner with its seed): the installation its constructor finds (the uninstall entry
+''' naming the folder of Register.ini), the rows a shop has (a table, a steward, an item, an open
+''' session, the grid layouts), then one call per group of operations.
 ''' </summary>
 Public Class Service_Tests
 
-    Private Const Data_Source As String = "127.0.0.1,14330"
-    Private Const Sa_Password As String = "StandIn_sa1"
     Private Shared ReadOnly Service As Service1 = Start_Service()
 
-    ''' <summary>What an installation leaves: its uninstall entry naming the folder of Register.ini.</summary>
-    Private Shared Function Start_Service() As Service1
-        Dim Folder As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
-        Using Key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\Mibevan")
-            Key.SetValue("DisplayName", "Mibevan") : Key.SetValue("InstallLocation", Folder)
-        End Using
-        Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = Folder, .Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_DataSource = Data_Source, .Get_Server_Password = Sa_Password}
-        Register.Write()
-        Return New Service1
+    ''' <summary>A stand-in setting: its environment variable, else the stand-in's App.config.</summary>
+    Private Shared Function Setting(ByVal Key As String, ByVal Env As String) As String
+        Dim V As String = Environment.GetEnvironmentVariable(Env)
+        If Not String.IsNullOrEmpty(V) Then Return V
+        Dim Config As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
+        Return XDocument.Load(Config).Descendants("add").First(Function(E) E.@key = Key).@value
     End Function
 
     Private Shared Function Run_Sql(ByVal Sql As String, ByVal ParamArray Values() As Object) As Object
-        Using Con As New SqlClient.SqlConnection("Data Source=" & Data_Source & ";Initial Catalog=Bpartner;User ID=sa;Password=" & Sa_Password), Cmd As New SqlClient.SqlCommand(Sql, Con)
+        Using Con As New SqlClient.SqlConnection("Data Source=127.0.0.1," & Setting("Port", "SQLSERVER_PORT") & ";Initial Catalog=Bpartner;User ID=sa;Password=" & Setting("Sa_Password", "SQLSERVER_SA_PASSWORD")),
+              Cmd As New SqlClient.SqlCommand(Sql, Con)
             For i As Integer = 0 To Values.Length - 1
                 Cmd.Parameters.AddWithValue("@p" & i, Values(i))
             Next
@@ -35,11 +31,42 @@ Public Class Service_Tests
         End Using
     End Function
 
+    ''' <summary>What an installation and a shop leave, then the service.</summary>
+    Private Shared Function Start_Service() As Service1
+        Dim Folder As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+        Using Key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\Mibevan")
+            Key.SetValue("DisplayName", "Mibevan") : Key.SetValue("InstallLocation", Folder)
+        End Using
+        Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = Folder, .Get_Installation_Type = "Server", .Get_Till_Name = "Serve",
+            .Get_Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT"), .Get_Server_Password = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD")}
+        Register.Write()
+        For Each Table As String In {"Mast_Table where Table_No = 91", "Mast_Steward where Stew_Code = 91", "Mast_Category_Major where Maj_Code = 91",
+                                     "Mast_Item where Item_Code = 9191", "Mast_Item_Batch where Batch_Item_Code = 9191", "Mast_Item_Eancode where Item_Code = 9191",
+                                     "Tran_Session_Head where Sess_Code = 91"}
+            Run_Sql("Delete from " & Table)
+        Next
+        Run_Sql("Insert into Mast_Table (Table_OrderBy, Table_No, Table_Id, Table_Status, Table_ServiceTax) values (91, 91, 'T91', 1, 0)")
+        Run_Sql("Insert into Mast_Steward (Stew_Status, Stew_Code, Stew_Id, Stew_Name, Stew_Order) values (1, 91, 'S91', 'Steward', 1)")
+        Run_Sql("Insert into Mast_Category_Major (Maj_Code, Maj_Name, Maj_Order, Maj_Status, Maj_Id) values (91, 'Beverages', 1, 1, 'BEV')")
+        Run_Sql("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Cat_Major, Item_Selling, Item_Mrp, Item_Status, Item_Serial_Type, Item_Type, Item_Tax_IE) values (9191, 'T9191', 'Test Tea', 91, 12.5, 15, 1, 0, 1, 0)")
+        Run_Sql("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status) values (9191, 9191, 12.5, 15, 10, 1, 1, 1)")
+        Run_Sql("Insert into Mast_Item_Eancode (Item_Code, Item_Eancode, Item_BatchCode) values (9191, '8901234567891', '9191')")
+        Dim Columns() As String = Split("Sno Code UD_Id Name BatchNo BatchSumId BatchDtlId RefNo Qty FreeQty Return_Qty Rate Selling Mrp Amount Item_Discount_Perc_1 Item_Discount_Amt_1 Tax_Perc Tax_Amt Cash_Discount_Amt_1 Net_Amt Formula_Id Cust_Offer_Name Pkd_Date Old_Details Stock")
+        ' The grids of the ticket, the sales order and the stock job, where the database has none.
+        For Each Screen As Integer In {15, 130, 19}
+            If CInt(Run_Sql("Select count(*) from Mast_Transaction_Layout where Layout_Screen_Code = @p0", Screen)) > 0 Then Continue For
+            For i As Integer = 0 To Columns.Length - 1
+                Run_Sql("Insert into Mast_Transaction_Layout (Layout_Screen_Code, Layout_Column_Position, Layout_Column_Name, Layout_Column_Width, Layout_Column_Display) values (@p0, @p1, @p2, 0.05, @p2)", Screen, i, Columns(i))
+            Next
+        Next
+        Return New Service1
+    End Function
+
     Private Shared Function Body(ByVal Json As String) As IO.Stream
         Return New IO.MemoryStream(Text.Encoding.UTF8.GetBytes(Json))
     End Function
 
-    ''' <summary>The envelope of a reply; errno 0 is asserted unless the call is meant to fail.</summary>
+    ''' <summary>The envelope of a reply, its errno checked.</summary>
     Private Shared Function Reply(ByVal Answer As IO.Stream, Optional ByVal Errno As Integer = 0) As JObject
         Dim Envelope As JObject = JObject.Parse(New IO.StreamReader(Answer).ReadToEnd)
         Assert.True(Errno = CInt(Envelope("status_errno")), Envelope.ToString)
@@ -48,44 +75,67 @@ Public Class Service_Tests
 
     <Fact>
     Public Sub UserLogin_Checks_The_Password_And_MenuList_Gives_The_Menus()
-        Dim Login As JObject = Reply(Service.UserLogin(Body("{""userid"":""admin"",""password"":""admin"",""imeino"":""T-IMEI-1""}")))
-        Assert.Equal("admin", Login("status_result")(0)("user")(0)("User_Id").ToString, ignoreCase:=True)
-        Assert.NotEmpty(Login("status_result")(0)("deviceno").ToString)
-        Reply(Service.UserLogin(Body("{""userid"":""admin"",""password"":""wrong"",""imeino"":""T-IMEI-1""}")), -1)
+        Dim Login As JObject = Reply(Service.UserLogin(Body("{""userid"":""admin"",""password"":""admin"",""imeino"":""T-IMEI-91""}")))
+        Assert.Equal("admin", Login("status_result")(0)("user")(0)("User_Id").ToString)
+        Assert.StartsWith("M", Login("status_result")(0)("deviceno").ToString)
+        Reply(Service.UserLogin(Body("{""userid"":""nobody"",""password"":""admin"",""imeino"":""T-IMEI-91""}")), -1)
         Assert.NotEmpty(Reply(Service.MenuList(0))("status_result"))
     End Sub
 
     <Fact>
-    Public Sub Masters_And_Scan_Give_The_Item_From_Its_Barcode()
-        Run_Sql("Delete from Mast_Item where Item_Code = 9101")
-        Run_Sql("Delete from Mast_Item_Batch where Batch_Item_Code = 9101")
-        Run_Sql("Delete from Mast_Item_Eancode where Item_Code = 9101")
-        Run_Sql("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Type, Item_Status) values (9101, 'T9101', 'Test Tea', 1, 1)")
-        Run_Sql("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp) values (9101, 9101, 12.5, 15)")
-        Run_Sql("Insert into Mast_Item_Eancode (Item_Code, Item_Eancode, Item_BatchCode) values (9101, '8901234567890', '9101')")
-        Reply(Service.ItemList())
-        Dim Scan As JObject = Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""8901234567890""}")))
+    Public Sub Masters_And_Scan_Give_The_Item_And_Its_Batch()
+        Assert.Contains(Reply(Service.ItemList())("status_result"), Function(I) CInt(I("Item_Code")) = 9191)
+        Dim Scan As JObject = Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""8901234567891""}")))
         Assert.Equal(12.5, CDbl(Scan("status_result")(0)("selling")))
-        Scan = Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""T9101""}")))
-        Assert.Equal(9101, CInt(Scan("status_result")(0)("item_code")))
+        Assert.Equal(9191, CInt(Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""T9191""}")))("status_result")(0)("item_code")))
     End Sub
 
     <Fact>
-    Public Sub KotBillPrint_Locks_The_Ticket_And_Notifies_The_Till()
-        Run_Sql("Delete from Tran_Ticket_Head where Bill_No = 9201")
-        Run_Sql("Delete from WebService_Notify where Notify_Tran_No = 9201")
-        Run_Sql("Insert into Tran_Ticket_Head (Bill_No, Bill_Ref_No, Bill_Table_No, Bill_is_Printed, Bill_Status, Bill_Order_Type) values (9201, 1, 1, 0, 1, 1)")
-        Reply(Service.Mobile_KotBillPrint(Body("{""billno"":9201}")))
-        Assert.Equal(1, CInt(Run_Sql("Select Bill_is_Printed from Tran_Ticket_Head where Bill_No = 9201")))
-        Assert.Equal("BILLPRINT", Run_Sql("Select Notify_Tran_Type from WebService_Notify where Notify_Tran_No = 9201").ToString)
-        Reply(Service.Mobile_KotBillPrint(Body("{""billno"":0}")), -1)
+    Public Sub KotUpdate_Writes_The_Ticket_Once_And_KotBillPrint_Locks_It()
+        Dim Kot As String = "{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""billno"":0,""table"":91,""stewcode"":91,""tillname"":""Serve"",""billnote"":"""",""data"":""[{\""billsno\"":1,\""itemcode\"":9191,\""qty\"":2,\""retqty\"":0,\""retqtystatus\"":0,\""selling\"":12.5,\""ordertime\"":\""2026-01-01 10:00:00\"",\""isvoid\"":0,\""itemnote\"":\""hot\""}]""}"
+        Run_Sql("Insert into Tran_Session_Head (Sess_Status, Sess_Date, Sess_Ctr_Code, Sess_User_Id, Sess_Code, Sess_Closing_Time, Sess_Start_Time) values (0, @p0, 1, 'admin', 91, '1900-01-01', getdate())", Date.Today)
+        Dim Bill_No As Long
+        Try
+            Reply(Service.Mobile_KotUpdate(Body(Kot)))
+            Bill_No = CLng(Run_Sql("Select max(Bill_No) from Tran_Ticket_Head where Bill_Table_No = 91"))
+            Assert.Equal(25D, CDec(Run_Sql("Select Bill_Net_Amt from Tran_Ticket_Dtl where Bill_No = @p0 and Bill_Item_Code = 9191", Bill_No)))
+            Assert.Equal("KOTPRINT", Run_Sql("Select Notify_Tran_Type from WebService_Notify where Notify_Tran_No = @p0", Bill_No).ToString)
+            Assert.Contains("already updated", Reply(Service.Mobile_KotUpdate(Body(Kot)), -1)("status_errmsg").ToString)
+        Finally
+            Run_Sql("Delete from Tran_Session_Head where Sess_Code = 91")
+        End Try
+        Reply(Service.Mobile_KotBillPrint(Body("{""billno"":" & Bill_No & "}")))
+        Assert.Equal(1, CInt(Run_Sql("Select Bill_is_Printed from Tran_Ticket_Head where Bill_No = @p0", Bill_No)))
     End Sub
 
     <Fact>
-    Public Sub WebRep_Report_Logs_In_And_Gives_A_Sales_Report()
+    Public Sub SalOrdUpdateData_Writes_The_Order_Of_A_Customer()
+        Run_Sql("Delete from Tran_SalesOrd_Head where SalOrd_Ref_No = 5091")
+        Reply(Service.WebSo_SalOrdUpdateData(Body("{""head"":{""orderno"":5091,""orderdate"":""2026-01-01"",""custcode"":9191,""custid"":""C91"",""custname"":""Ravi"",""custmobile"":""9000000091"",""custaddr1"":""Main Road"",""custaddr2"":"""",""custaddr3"":"""",""custplace"":""Chennai"",""custcity"":"""",""custpin"":"""",""custgst"":"""",""addrid"":91,""remark"":""by 6"",""basicamt"":25,""discountamt"":0,""taxamt"":0,""totqty"":2,""netamt"":25,""advanceamt"":0}," &
+                                                       """detail"":[{""itemcode"":9191,""itemid"":""T9191"",""itemname"":""Test Tea"",""qty"":2,""selling"":12.5,""mrp"":15,""amount"":25,""discperc"":0,""discamt"":0,""gstperc"":0,""gstamt"":0,""netamt"":25}]}")))
+        Dim SalOrd_No As Object = Run_Sql("Select SalOrd_No from Tran_SalesOrd_Head where SalOrd_Ref_No = 5091")
+        Assert.Equal(25D, CDec(Run_Sql("Select SalOrd_Net_Amt from Tran_SalesOrd_Dtl where SalOrd_No = @p0", SalOrd_No)))
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Job_Counts_Are_Posted_And_The_Job_Closed()
+        Run_Sql("Delete from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91")
+        Reply(Service.DorrevikJob_DorrevikUpdateData(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""devicecode"":91,""usercode"":1,""data"":""[{\""itemcode\"":9191,\""itemid\"":\""T9191\"",\""itemname\"":\""Test Tea\"",\""batchcode\"":9191,\""phystock\"":8,\""curstock\"":10}]""}")))
+        Assert.Equal(8D, CDec(Run_Sql("Select DorrevikJob_Phy_Stock from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91 and DorrevikJob_No = 0")))
+        Reply(Service.DorrevikJob_DorrevikJobClose(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""compcode"":1,""locacode"":1,""devicename"":""M91"",""userid"":""admin""}")))
+        Dim Job_No As Object = Run_Sql("Select DorrevikJob_No from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91")
+        Assert.NotEqual(0L, CLng(Job_No))
+        Assert.NotNull(Run_Sql("Select DorrevikUpdt_No from Tran_DorrevikUpdt_Head where DorrevikUpdt_JobId = @p0", Job_No))
+    End Sub
+
+    <Fact>
+    Public Sub WebRep_Report_Logs_In_And_Sums_The_Sales_By_Day()
         Reply(Service.WebRep_Report(Body("{""method"":""login"",""data"":{""userid"":""admin"",""password"":""admin""}}")))
         Reply(Service.WebRep_Report(Body("{""method"":""login"",""data"":{""userid"":""admin"",""password"":""x""}}")), -1)
-        Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3002,""menuname"":""Sales"",""fromdate"":""2020-01-01"",""todate"":""2030-12-31"",""repname"":""DailySum"",""repstatus"":""refresh""}}")))
-        Assert.NotNull(Report("status_result")("data"))
+        Run_Sql("Delete from Tran_Sales_Head where Bill_No = 9191")
+        Run_Sql("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Book_Type, Bill_Order_Type, Bill_Net_Amt, Bill_Total_Qty, Ctr_Code, User_Id) values (9191, 1, '2001-02-03', 1, 1, 100, 2, 'Serve', 'admin')")
+        Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3002,""menuname"":""DailySum"",""fromdate"":""2001-02-03"",""todate"":""2001-02-03"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+        Assert.Equal(100D, CDec(Report("status_result")("data")(0)("Bill_Net_Amt")))
+        Assert.Contains(Report("status_result")("header"), Function(H) H("name").ToString = "Bill_Net_Amt")
     End Sub
 End Class

@@ -1,0 +1,151 @@
+''' <summary>
+''' The start of the touch POS: registration and connection (Get_App_Details, which ends with
+''' Get_License_Details), ConfigVar.ini (Touch_Pos), the start-up loads of ModConnect.main (with the
+''' touch-till tables), the configuration and the till's print profiles, then the host window, which
+''' opens the PIN login (FrmLoginTouch, which runs MyLic.Check_Validity).
+''' </summary>
+Module ModStart_Touch
+
+    <STAThread()>
+    Public Sub Main()
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        Try
+            Get_App_Details()
+            Get_Config_Variable_Details()
+            ModConnect.main()
+            Get_Config_data()
+            Get_Global_config_values()
+            Get_Sales_Print_Config()
+            Get_KOT_Print_Config()
+            Get_Session_Print_Config()
+            Application.Run(New FrmTouch_Host)
+        Catch ex As Exception
+            ShowErrorMsg("ModStart_Touch", "Main", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+End Module
+
+''' <summary>
+''' The till's window: it opens the PIN login, then holds the table screen (FrmTable) and, for the
+''' table, delivery or take-away chosen there, the sales screen (FrmSalesTouch), and goes back to
+''' the tables when the sale is left, or to the login when the tables go back to the menu.
+''' </summary>
+Public Class FrmTouch_Host
+    Inherits Form
+
+    Private WithEvents Login_Form As FrmLoginTouch
+    Private WithEvents Table_Form As FrmTable
+    Private WithEvents Sales_Form As FrmSalesTouch
+
+    Public Sub New()
+        Text = "Touch POS - " & Till_Name
+        WindowState = FormWindowState.Maximized
+    End Sub
+
+    ''' <summary>The table screen, once a user has logged in; Nothing before.</summary>
+    Public ReadOnly Property Tables As FrmTable
+        Get
+            Return Table_Form
+        End Get
+    End Property
+
+    ''' <summary>The sales screen while a sale is open; Nothing otherwise.</summary>
+    Public ReadOnly Property Sales As FrmSalesTouch
+        Get
+            Return Sales_Form
+        End Get
+    End Property
+
+    Protected Overrides Sub OnShown(ByVal e As EventArgs)
+        MyBase.OnShown(e)
+        Show_Login()
+    End Sub
+
+#Region "Login"
+    Private Sub Show_Login()
+        Try
+            Login_Form = New FrmLoginTouch
+            If Login_Form.ShowDialog(Me) <> DialogResult.OK Then Close()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Login", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub Login_Form_User_Selected(ByVal Dv As DataView) Handles Login_Form.User_Selected
+        Try
+            Table_Form = New FrmTable
+            Show_Child(Table_Form)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Login_Form_User_Selected", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub Login_Form_Exit_Selected() Handles Login_Form.Exit_Selected
+        Close()
+    End Sub
+#End Region
+
+#Region "Tables"
+    Private Sub Table_Form_Table_Selected(ByVal Dv As DataView, ByVal Stew_Dv As DataView, ByVal Order_Type_Code As Integer) Handles Table_Form.Table_Selected
+        CreateCusTable(Val(Dv(0)("Bill_Cust_Code") & ""), "")
+        Open_Sales(Dv, Stew_Dv, Con_DataSet.Tables("Dinein_Bills_Cust").DefaultView, Enum_Order_Type.OT_Dinein, Order_Type_Code)
+    End Sub
+
+    Private Sub Table_Form_Delivery_Selected(ByVal Dv As DataView, ByVal Order_Type_Code As Integer) Handles Table_Form.Delivery_Selected
+        Open_Sales(Dv, New DataView(New DataTable), Dv, Enum_Order_Type.OT_Delivery, Order_Type_Code)
+    End Sub
+
+    Private Sub Table_Form_TakeAway_Selected(ByVal Dv As DataView, ByVal Order_Type_Code As Integer) Handles Table_Form.TakeAway_Selected
+        Open_Sales(Dv, New DataView(New DataTable), Dv, Enum_Order_Type.OT_Takeaway, Order_Type_Code)
+    End Sub
+
+    ''' <summary>Back to the menu: the tables close and the next user logs in.</summary>
+    Private Sub Table_Form_Table_BacktoMenu() Handles Table_Form.Table_BacktoMenu
+        Table_Form.Close()
+        Table_Form = Nothing
+        Show_Login()
+    End Sub
+#End Region
+
+#Region "Sales"
+    Private Sub Open_Sales(ByVal Table_Dv As DataView, ByVal Steward_Dv As DataView, ByVal Cust_Dv As DataView,
+                           ByVal Order_Type As Integer, ByVal Order_Type_Code As Integer)
+        Try
+            Sales_Form = New FrmSalesTouch
+            With Sales_Form
+                .Table_Dv = Table_Dv
+                .Steward_Dv = Steward_Dv
+                .Cust_Dv = Cust_Dv
+                .Order_Type = Order_Type
+                .Order_Type_Code = Order_Type_Code
+                .Load_Prev_Bill = True
+            End With
+            Table_Form.Hide()
+            Show_Child(Sales_Form)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Open_Sales", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The sale is left (done, or to pick another table or customer): back to the tables, refreshed.</summary>
+    Private Sub Close_Sales() Handles Sales_Form.Sales_Exit, Sales_Form.Sales_ChangeTable, Sales_Form.Sales_ChangeCustomer
+        Sales_Form.Close()
+        Sales_Form = Nothing
+        Table_Form.Show()
+        Table_Form.RefreshOrderType()
+    End Sub
+#End Region
+
+    ''' <summary>Shows a screen inside this window, filling it.</summary>
+    Private Sub Show_Child(ByVal Child As Form)
+        Child.TopLevel = False
+        Child.FormBorderStyle = FormBorderStyle.None
+        Child.Dock = DockStyle.Fill
+        Controls.Add(Child)
+        Child.Show()
+        Child.BringToFront()
+    End Sub
+
+End Class
