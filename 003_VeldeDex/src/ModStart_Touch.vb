@@ -11,18 +11,23 @@ Module ModStart_Touch
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         Try
-            Get_App_Details()
-            Get_Config_Variable_Details()
-            ModConnect.main()
-            Get_Config_data()
-            Get_Global_config_values()
-            Get_Sales_Print_Config()
-            Get_KOT_Print_Config()
-            Get_Session_Print_Config()
+            Start_Up()
             Application.Run(New FrmTouch_Host)
         Catch ex As Exception
             ShowErrorMsg("ModStart_Touch", "Main", ex, "", MsgBoxStyle.Critical)
         End Try
+    End Sub
+
+    ''' <summary>Everything the till loads before its window opens.</summary>
+    Public Sub Start_Up()
+        Get_App_Details()
+        Get_Config_Variable_Details()
+        ModConnect.main()
+        Get_Config_data()
+        Get_Global_config_values()
+        Get_Sales_Print_Config()
+        Get_KOT_Print_Config()
+        Get_Session_Print_Config()
     End Sub
 
 End Module
