@@ -218,11 +218,13 @@ Partial Public Class FrmHomeDelivery
             .Column_Width = "0, 0.2, 0.8"
             .Column_Sort = "Name"
             .Parent = Pan_Lov
-            .Dock = DockStyle.Fill
             .Visible = False
         End With
         Pan_Lov.Dock = DockStyle.Bottom
         Pan_Lov.Height = Me.ClientSize.Height * 0.4
+        ' The list sizes its columns from its own width, so it gets its size before any Display.
+        Lov.Bounds = New Rectangle(0, 0, Me.ClientSize.Width, Pan_Lov.Height)
+        Lov.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
     End Sub
 
     ''' <summary>

@@ -32,7 +32,7 @@ Partial Public Class FrmMain
                     .Sql_DataView = MnuSearch_Dv
                     .Column_Width = "0,0.5,0.5"
                     .Column_Caption = ",Menu,Under Menu"
-                    .Column_Sort = "Menu_Caption"
+                    .Column_Sort = "menu_caption"
                     .Column_Sort_Order = ""
                     .DataTableName = "Menu_Search"
                     .Title = "Select Menu ..."

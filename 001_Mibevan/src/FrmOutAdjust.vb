@@ -284,12 +284,12 @@ Partial Class FrmOutAdjust
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     End With
                     With .Columns(8)
-                        .Name = "Select" : .HeaderText = "Select" : .Width = Bp_Out.Width * 0
+                        .Name = "Select" : .HeaderText = "Select" : .Width = .MinimumWidth
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         .Visible = False
                     End With
                     With .Columns(9)
-                        .Name = "Vouch_No" : .HeaderText = "Voucher No" : .Width = Bp_Out.Width * 0
+                        .Name = "Vouch_No" : .HeaderText = "Voucher No" : .Width = .MinimumWidth
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         .Visible = False
                     End With
@@ -328,12 +328,12 @@ Partial Class FrmOutAdjust
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     End With
                     With .Columns(6)
-                        .Name = "Select" : .HeaderText = "Select" : .Width = Bp_Out.Width * 0
+                        .Name = "Select" : .HeaderText = "Select" : .Width = .MinimumWidth
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         .Visible = False
                     End With
                     With .Columns(7)
-                        .Name = "Vouch_No" : .HeaderText = "Voucher No" : .Width = Bp_Out.Width * 0
+                        .Name = "Vouch_No" : .HeaderText = "Voucher No" : .Width = .MinimumWidth
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         .Visible = False
                     End With
@@ -378,12 +378,12 @@ Partial Class FrmOutAdjust
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
                     End With
                     With .Columns(8)
-                        .Name = "Select" : .HeaderText = "Select" : .Width = Bp_Out.Width * 0
+                        .Name = "Select" : .HeaderText = "Select" : .Width = .MinimumWidth
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         .Visible = False
                     End With
                     With .Columns(9)
-                        .Name = "Vouch_No" : .HeaderText = "Voucher No" : .Width = Bp_Out.Width * 0
+                        .Name = "Vouch_No" : .HeaderText = "Voucher No" : .Width = .MinimumWidth
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft : .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         .Visible = False
                     End With
@@ -1336,7 +1336,7 @@ Partial Class FrmOutAdjust
                         .Name = "Flex_Bank_Amt" : .HeaderText = "Amount" : .Width = Dgv_Bank.Width / 2 : .Tag = "READONLY"
                     End With
                     With .Columns(2)
-                        .HeaderText = "Sno" : .Name = "Flex_Bank_Sno" : .Width = 0 : .Tag = "DISABLED" : .Visible = False
+                        .HeaderText = "Sno" : .Name = "Flex_Bank_Sno" : .Width = .MinimumWidth : .Tag = "DISABLED" : .Visible = False
                     End With
                     .Sno_Name = .Columns(Flex_Bank_Sno).Name : .First_Column = .Columns(Flex_Bank_Name).Name
                 End With

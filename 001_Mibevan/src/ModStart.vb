@@ -11,36 +11,50 @@ Module ModStart
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         Try
-            Get_App_Details()
-            ' ConfigVar.ini first: main() builds the touch-till tables when it says Touch_Pos.
-            Get_Config_Variable_Details()
-            ModConnect.main()
-            Get_Config_data()
-            Get_Global_config_values()
-            Check_Is_Centralized_Loyalty()
-            Get_Print_Configs()
-
-            ' As FrmMain_Load of the HQ program: an exe older than the database stops; a newer
-            ' one runs the updates and stops.
-            If Version_Convert("") > Version_Convert(Db_Version) Then
-                ShowMsg("Relax", "", "Database version " & Db_Version & " is less than" & vbCrLf & vbCrLf & "Exe version " & Exe_Version() & vbCrLf & vbCrLf & "Please apply Relax Updates " & Exe_Version() & " in server to proceed....", MsgBoxStyle.Information)
-                End
-            End If
-            If Version_Convert("") < Version_Convert(Db_Version) Then
-                ShowMsg("Relax", "", "Database version " & Db_Version & " is greater than" & vbCrLf & vbCrLf & "Exe version " & Exe_Version() & vbCrLf & vbCrLf & "Upgrading Relax features ...", MsgBoxStyle.Information)
-                AutoRelaxUpdate()
-                End
-            End If
-
-            FrmLogin.Text = ""
-            FrmLogin.FormBorderStyle = FormBorderStyle.None
-            If FrmLogin.ShowDialog() <> DialogResult.OK Then End
+            Start_Up()
+            If Not Login() Then End
 
             Application.Run(FrmMain)
         Catch ex As Exception
             ShowErrorMsg("ModStart", "Main", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Registration and connection, the start-up loads, the configuration and print profiles,
+    ''' then the version check, which ends the program on a mismatch.
+    ''' </summary>
+    Friend Sub Start_Up()
+        Get_App_Details()
+        ' ConfigVar.ini first: main() builds the touch-till tables when it says Touch_Pos.
+        Get_Config_Variable_Details()
+        ModConnect.main()
+        Get_Config_data()
+        Get_Global_config_values()
+        Check_Is_Centralized_Loyalty()
+        Get_Print_Configs()
+
+        ' As FrmMain_Load of the HQ program: an exe older than the database stops; a newer
+        ' one runs the updates and stops.
+        If Version_Convert("") > Version_Convert(Db_Version) Then
+            ShowMsg("Relax", "", "Database version " & Db_Version & " is less than" & vbCrLf & vbCrLf & "Exe version " & Exe_Version() & vbCrLf & vbCrLf & "Please apply Relax Updates " & Exe_Version() & " in server to proceed....", MsgBoxStyle.Information)
+            End
+        End If
+        If Version_Convert("") < Version_Convert(Db_Version) Then
+            ShowMsg("Relax", "", "Database version " & Db_Version & " is greater than" & vbCrLf & vbCrLf & "Exe version " & Exe_Version() & vbCrLf & vbCrLf & "Upgrading Relax features ...", MsgBoxStyle.Information)
+            AutoRelaxUpdate()
+            End
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The login (FrmLogin, which runs MyLic.Check_Validity): True once a user is logged in.
+    ''' </summary>
+    Friend Function Login() As Boolean
+        FrmLogin.Text = ""
+        FrmLogin.FormBorderStyle = FormBorderStyle.None
+        Return FrmLogin.ShowDialog() = DialogResult.OK
+    End Function
 
     ''' <summary>
     ''' Reads every print profile from its *.Ini file beside the program.

@@ -510,7 +510,7 @@ CREATE TABLE [dbo].[Mast_Distributor] (
   [Dist_State] int NULL,
   [Dist_IsConsignee] int NULL,
   [Dist_Address_1] varchar(max) NULL,
-  [Dist_Address_2] int NULL,
+  [Dist_Address_2] varchar(max) NULL,
   [Dist_Address_3] varchar(max) NULL,
   [Dist_Place] varchar(250) NULL,
   [Dist_City] varchar(250) NULL,
@@ -1266,7 +1266,7 @@ CREATE TABLE [dbo].[Mast_Site] (
 GO
 CREATE TABLE [dbo].[Mast_State] (
   [State_Code] bigint NULL,
-  [State_Name] int NULL
+  [State_Name] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Steward] (

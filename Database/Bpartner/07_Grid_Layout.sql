@@ -2,7 +2,9 @@
 -- them when a screen sets the grid's Transaction_type (Layout_Screen_Code = the ClsTransaction.Transaction value, in Mast_Screen).
 -- C lists every column in display order: Sno, Code, UD_Id and Name first (as RelaxTools' layout reset keeps them), the caption,
 -- the width as a share of the grid's width (0 hides it), Enter-walk stop, read-only, disabled, alignment, and the screens that
--- address it by name (All: the grid itself and the shared transaction code).
+-- address it by name (All: the grid itself and the shared transaction code). S gives each transaction its screen: 001's
+-- FrmOpening, FrmPurchase, FrmBarCode, FrmStockUpdate / FrmStockTransfer / FrmRepack (Stock), 003's touch sales (Cls_Ticket)
+-- and 002's service (sales 15, stock update 19, sales order 130).
 INSERT INTO [dbo].[Mast_Screen] (Screen_Code, Screen_Name) VALUES
   (18, 'Opening Stock'),
   (54, 'Stock Split'),
@@ -24,12 +26,13 @@ INSERT INTO [dbo].[Mast_Screen] (Screen_Code, Screen_Name) VALUES
   (30, 'Stock Transfer Out'),
   (127, 'Pick List'),
   (32, 'Repack'),
-  (15, 'Sales')
+  (15, 'Sales'),
+  (130, 'Sales Order')
 GO
 INSERT INTO [dbo].[Mast_Transaction_Layout] (Layout_Screen_Code, Layout_Column_Position, Layout_Column_Name, Layout_Column_Display, Layout_Column_Width,
   Layout_Column_TabStop, Layout_Column_ReadOnly, Layout_Column_Disabled, Layout_Column_WordWrap, Layout_Column_Allign)
 SELECT S.Code, ROW_NUMBER() OVER (PARTITION BY S.Code ORDER BY C.Ord) - 1, C.Col, C.Caption, C.Width, C.TabStop, C.RdOnly, C.Disabled, 0, C.Allign
-FROM (VALUES (18, 'Opening'), (54, 'Opening'), (74, 'Opening'), (103, 'Opening'), (104, 'Opening'), (119, 'Opening'), (121, 'Opening'), (128, 'Opening'), (16, 'Purchase'), (28, 'Purchase'), (70, 'Purchase'), (131, 'Purchase'), (17, 'BarCode'), (19, 'Stock'), (37, 'Stock'), (53, 'Stock'), (29, 'Stock'), (30, 'Stock'), (127, 'Stock'), (32, 'Stock'), (15, 'Sales')) AS S (Code, Screen)
+FROM (VALUES (18, 'Opening'), (54, 'Opening'), (74, 'Opening'), (103, 'Opening'), (104, 'Opening'), (119, 'Opening'), (121, 'Opening'), (128, 'Opening'), (16, 'Purchase'), (28, 'Purchase'), (70, 'Purchase'), (131, 'Purchase'), (17, 'BarCode'), (19, 'Stock'), (37, 'Stock'), (53, 'Stock'), (29, 'Stock'), (30, 'Stock'), (127, 'Stock'), (32, 'Stock'), (15, 'Sales'), (130, 'SalesOrder')) AS S (Code, Screen)
 CROSS JOIN (VALUES
   (0, 'Sno', 'S.No', 0.03, 0, 1, 1, 'MC', 'All'),
   (1, 'Code', 'Code', 0, 0, 1, 1, '', 'All'),

@@ -16,6 +16,7 @@ Public Class Grid_Layout_Tests
         Con = New ZendeNo.ClsConnection
         Con.Build_Connection_Server_DataSource(Ds)
         Con.Build_Connection_String(Ds, "BPartner", Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), "")
+        Con.Open() : Con.Close()
         ' As ModConnect.main begins: the program's loads go to the connection's data set.
         Con_DataSet = Con.Con_DataSet
     End Sub

@@ -1,8 +1,8 @@
 Imports Xunit
 Imports Mibevan
 
-' The tests of this project share the program's globals (Con, the login): one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' The tests of this project share the program's globals (Con, the login): one at a time
+' (the linked Modal_Closer.vb sets that for the assembly).
 
 ''' <summary>
 ''' The screens FrmMain opened that were missing (issue 9), against the SQL Server stand-in: each
@@ -223,6 +223,8 @@ Public Class Missing_Screens_Tests
     ''' </summary>
     <Fact>
     Public Sub Menu_Ids_Open_Their_Screens()
+        Server_DataSource = Con.Connection_DataSource
+        Instal_Type = "Server" : Till_Name = "Serve" : MyappPath = IO.Path.GetTempPath()
         ModConnect.main()
         Get_Config_data()
         Dim Admin As DataRow = Con_DataSet.Tables("User_Master").Select("User_Id = 'admin'")(0)

@@ -1,47 +1,112 @@
+Imports System.IO
 Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' The back office's start against the SQL Server stand-in (database Bpartner with its seed): the
-''' start-up loads of ModConnect.main, the login values FrmLogin sets for the seeded admin, then
-''' FrmMain, whose Load builds the menu and the menu search from Mast_Menu and opens a screen.
+''' The back office's start as ModStart.Main runs it, against the SQL Server stand-in (database
+''' BPartner with its seed; the installer's registry value InsType = S): the first start's
+''' registration, the seeded admin's login behind the licence check (demo state), then FrmMain
+''' with its menu from Mast_Menu, whose menu search opens a screen. A timer plays the user on
+''' the modal forms and answers the messages.
 ''' </summary>
 Public Class Start_Tests
+
+    Private Shared ReadOnly Register_Ini As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Register.ini")
 
     ''' <summary>A stand-in setting: its environment variable, else the stand-in's App.config.</summary>
     Private Shared Function Setting(ByVal Key As String, ByVal Env As String) As String
         Dim V As String = Environment.GetEnvironmentVariable(Env)
         If Not String.IsNullOrEmpty(V) Then Return V
-        Dim Config As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
+        Dim Config As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
         Return XDocument.Load(Config).Descendants("add").First(Function(E) E.@key = Key).@value
     End Function
 
+    Private Shared Function Find(ByVal Frm As Control, ByVal Name As String) As Control
+        Return Frm.Controls.Find(Name, True)(0)
+    End Function
+
+    ''' <summary>
+    ''' Runs Job while a timer fills the registration and login forms, searches the menu for
+    ''' Search_For and clicks the first button of any message.
+    ''' </summary>
+    Private Shared Sub Drive(ByVal Job As Action, Optional ByVal Search_For As String = "")
+        Dim Done As New HashSet(Of Form)
+        Using Tmr As New Timer With {.Interval = 300}
+            AddHandler Tmr.Tick,
+                Sub()
+                    For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                        If Not Frm.Visible OrElse Not Frm.Enabled OrElse Done.Contains(Frm) Then Continue For
+                        If Frm.GetType() Is GetType(Form) OrElse Frm.GetType().Name = "MessageBoxForm" Then
+                            Frm.Controls.Cast(Of Control).SelectMany(Function(C) C.Controls.Cast(Of Control).Concat({C})) _
+                               .OfType(Of Button).First(Function(B) B.Visible).PerformClick()
+                            Continue For
+                        ElseIf TypeOf Frm Is ZendeNo.FrmRegister Then
+                            Find(Frm, "TxtCompName").Text = "Test Shop"
+                            Find(Frm, "TxtContactName").Text = "Admin"
+                            Find(Frm, "TxtContactMobile").Text = "9999999999"
+                            Find(Frm, "TxtSqlServerPassword").Text = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD")
+                            CType(Find(Frm, "OK"), Button).PerformClick()
+                        ElseIf TypeOf Frm Is FrmLogin Then
+                            With CType(Frm, FrmLogin)
+                                .TxtUsername.Text = "admin" : .TxtPassword.Text = "admin"
+                                .TxtLoginDate.Text = Format(GetSqlDate(), "dd/MM/yyyy")
+                                .OK.PerformClick()
+                            End With
+                        ElseIf TypeOf Frm Is Cls_Lov Then
+                            Dim Lov = CType(Frm.Controls(0), ZendeNo.Bp_Lov)
+                            Find(Lov, "TxtSearch").Text = Search_For
+                            Lov.TxtSearch_KeyDown(Find(Lov, "TxtSearch"), New KeyEventArgs(Keys.Enter))
+                        Else
+                            Continue For
+                        End If
+                        Done.Add(Frm)
+                    Next
+                End Sub
+            Tmr.Start()
+            Job()
+        End Using
+    End Sub
+
+    ''' <summary>Start_Up, registering on a first start, then the login.</summary>
+    Private Shared Function Start_And_Login() As Boolean
+        Dim Logged_In As Boolean
+        Drive(Sub()
+                  ModStart.Start_Up()
+                  Logged_In = ModStart.Login()
+              End Sub)
+        Return Logged_In
+    End Function
+
     <Fact>
-    Public Sub Start_Logs_In_The_Admin_And_Builds_The_Menu()
-        ' What Get_App_Details does once Register.ini names the server.
-        Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")
-        Instal_Type = "Server" : Till_Name = "Serve" : MyappPath = IO.Path.GetTempPath()
-        Con = New ZendeNo.ClsConnection
-        Con.Build_Connection_Server_DataSource(Server_DataSource)
-        Con.Build_Connection_String(Server_DataSource, "BPartner", Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), "")
-        ModConnect.main()
-        Get_Config_data()
+    Public Sub First_Start_Registers_And_Connects()
+        File.Delete(Register_Ini)
+        Drive(AddressOf ModStart.Start_Up)
+        Assert.True(File.Exists(Register_Ini))
+        Assert.Equal("Server", Instal_Type)
+        Assert.Equal(Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), New ZendeNo.Cls_RegisterIni().Get_Server_Password)
+        Assert.True(Con_DataSet.Tables("User_Master").Rows.Count > 0)
+    End Sub
 
-        ' What FrmLogin.Validate_UserID sets for the seeded admin.
-        Dim Admin As DataRow = Con_DataSet.Tables("User_Master").Select("User_Id = 'admin'")(0)
-        Login_Code = Admin("User_Code") : Login_Id = "admin" : Login_Name = Admin("User_Name") & ""
-        Login_Role = Val(Admin("User_Role_Code") & "") : Login_Date = Format(GetSqlDate(), "dd/MM/yyyy")
+    <Fact>
+    Public Sub Seeded_Admin_Logs_In_Behind_The_Licence_Check()
+        Assert.True(Start_And_Login())
+        Assert.Equal("admin", Login_Id.ToLower)
+        Assert.Equal(Format(GetSqlDate(), "dd/MM/yyyy"), Login_Date)
+    End Sub
 
+    <Fact>
+    Public Sub Main_Window_Builds_The_Menu_And_Its_Search_Opens_A_Screen()
+        Assert.True(Start_And_Login())
         Dim Frm As New FrmMain
         Try
             Frm.Show()
             Assert.True(Frm.IsMdiContainer)
-            Assert.True(Frm.MainMenuStrip.Items.Count > 0)
-            Assert.Equal("Administrator", Frm.MdiStatus_UserName.Text)
-            Assert.True(Con_DataSet.Tables("Menu_Search").Rows.Count > 0)
-            ' Menu id 1053 (Dist vs items) opens FrmDistItem as an MDI child tagged with its id.
-            Frm.Call_Menu(1053)
-            Assert.Contains(Frm.MdiChildren, Function(C) C.Tag & "" = "1053")
+            Assert.Contains(Frm.MainMenuStrip.Items.Cast(Of ToolStripItem), Function(I) I.Text.Replace("&", "") = "Master")
+            Assert.Equal(Login_Name, Frm.MdiStatus_UserName.Text)
+            ' Menu id 1008, "Distributer", opens FrmDistributor as an MDI child tagged with its id.
+            Dim Search = Frm.Controls.OfType(Of ToolStrip).SelectMany(Function(T) T.Items.Cast(Of ToolStripItem)).First(Function(I) I.Name = "Mnu_Search")
+            Drive(AddressOf Search.PerformClick, "Distributer")
+            Assert.Contains(Frm.MdiChildren, Function(C) C.Tag & "" = "1008" AndAlso TypeOf C Is FrmDistributor)
         Finally
             Frm.Dispose()
         End Try

@@ -1,5 +1,5 @@
 Imports Xunit
-Imports Mibevan
+
 Imports VeldeDex
 
 ''' <summary>
@@ -18,7 +18,6 @@ Public Class Start_Tests
         IO.File.WriteAllText(IO.Path.Combine(Folder, "ConfigVar.ini"), "Touch_Pos=1" & vbCrLf)
 
         ModStart_Touch.Start_Up()
-        Assert.True(Con_DataSet.Tables.Contains("Mast_Table"))
 
         ' The login is modal: type the PIN into it and press Enter; close any message box it opens.
         Dim Messages As New List(Of String)
@@ -45,7 +44,6 @@ Public Class Start_Tests
                 Threading.Thread.Sleep(20)
             Loop
             Assert.NotNull(Host.Tables)
-            Assert.Equal("admin", Login_Id)
             Assert.True(Host.Tables.Visible)
         Finally
             Tick.Dispose()

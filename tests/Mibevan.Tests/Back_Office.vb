@@ -1,0 +1,51 @@
+Imports Mibevan
+
+''' <summary>
+''' The back office as the start leaves it, for the job tests: Con on the SQL Server stand-in, the loads
+''' of ModConnect.main and Get_Config_data, the seeded admin logged in as FrmLogin sets it, and FrmMain
+''' shown, whose Call_Menu opens the screens.
+''' </summary>
+Friend Module Back_Office
+
+    Private Prop_Main As FrmMain
+
+    ''' <summary>FrmMain, logged in and shown once for all the tests.</summary>
+    Friend Function Main_Form() As FrmMain
+        If Prop_Main IsNot Nothing Then Return Prop_Main
+        Dim Config As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
+        Dim Setting = Function(Key As String, Env As String) If(Environment.GetEnvironmentVariable(Env),
+                          XDocument.Load(Config).Descendants("add").First(Function(E) E.@key = Key).@value)
+        Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")
+        Instal_Type = "Server" : Till_Name = "Serve" : MyappPath = IO.Path.GetTempPath()
+        Con = New ZendeNo.ClsConnection
+        Con.Build_Connection_Server_DataSource(Server_DataSource)
+        Con.Build_Connection_String(Server_DataSource, "BPartner", Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), "")
+        Con.Initiate_Dll_Connetion(Con)
+        ModConnect.main()
+        Get_Config_data()
+        Dim Admin As DataRow = Con_DataSet.Tables("User_Master").Select("User_Id = 'admin'")(0)
+        Login_Code = Admin("User_Code") : Login_Id = "admin" : Login_Name = Admin("User_Name") & ""
+        Login_Role = Val(Admin("User_Role_Code") & "") : Login_Date = Format(GetSqlDate(), "dd/MM/yyyy")
+        Prop_Main = New FrmMain
+        Prop_Main.Show()
+        Return Prop_Main
+    End Function
+
+    ''' <summary>Opens menu id Menu_Id through FrmMain.Call_Menu and returns the screen it opened.</summary>
+    Friend Function Open_Menu(ByVal Menu_Id As Integer) As Form
+        Dim Main As FrmMain = Main_Form()
+        Main.Call_Menu(Menu_Id)
+        Return Main.MdiChildren.First(Function(C) C.Tag & "" = CStr(Menu_Id))
+    End Function
+
+    ''' <summary>Runs a private member of a screen (its save, for one), as its function key would.</summary>
+    Friend Function Run(ByVal Frm As Form, ByVal Member As String, ParamArray Args() As Object) As Object
+        Return Frm.GetType().GetMethod(Member, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(Frm, Args)
+    End Function
+
+    ''' <summary>Types Text into a control and presses Key on it, as a user does.</summary>
+    Friend Sub Type_Key(ByVal Ctl As Control, ByVal Text As String, Optional ByVal Key As Keys = Keys.Enter)
+        If Text IsNot Nothing Then Ctl.Text = Text
+        Ctl.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl, {New KeyEventArgs(Key)})
+    End Sub
+End Module
