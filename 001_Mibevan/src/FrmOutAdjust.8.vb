@@ -359,7 +359,7 @@ Partial Public Class FrmOutAdjust
     End Function
 
     ''' <summary>
-    ''' Cash, bank and journal entries: one Acc_Voucher line per ledger row (debit less credit)
+    ''' Cash, bank and journal entries: one Acc_Voucher line per ledger row (credit less debit: a debit is negative, as the ledger reports read it)
     ''' against the book ledger, then the book's own line for the balance.
     ''' </summary>
     Private Function Insert_AccVoucher_Transaction(ByVal Tran As Cls_Tran_AccVoucher, ByVal Tran_No As Long, ByVal Ref_No As Long, ByVal Paym_No As Long, ByVal Book_Ledger As Long, ByVal Comp As Integer, ByVal Loca As Integer) As String
@@ -370,7 +370,7 @@ Partial Public Class FrmOutAdjust
             For Each L As Object() In Voucher_Lines()
                 Sno += 1
                 .Voucher_SNo = Sno : .Voucher_Ledger_Code = L(0) : .Voucher_Opp_Ledger_Code = Book_Ledger
-                .Voucher_Amt = CDbl(L(1)) - CDbl(L(2)) : .Voucher_Remarks = L(3) : .Voucher_DefEntry = 0
+                .Voucher_Amt = CDbl(L(2)) - CDbl(L(1)) : .Voucher_Remarks = L(3) : .Voucher_DefEntry = 0
                 .Voucher_ChequeDate = L(4) : .Voucher_ChequeNumber = L(5)
                 Total += .Voucher_Amt
                 Ms = .Insert_AccVoucher(Con)
@@ -382,7 +382,7 @@ Partial Public Class FrmOutAdjust
         End With
     End Function
 
-    ''' <summary>Voucher entry: the lines of Bp_Voucher (ledger, debit as plus, credit as minus) posted as one balanced voucher.</summary>
+    ''' <summary>Voucher entry: the lines of Bp_Voucher (ledger, debit as minus, credit as plus) posted as one balanced voucher.</summary>
     Private Function Insert_AccVoucher_Transaction_MultiEntry(ByVal Tran As Cls_Tran_AccVoucher, ByVal Tran_No As Long, ByVal Ref_No As Long, ByVal Paym_No As Long, ByVal Comp As Integer, ByVal Loca As Integer) As String
         Dim Ms As String = String.Empty, Sno As Integer
         With Tran
@@ -393,7 +393,7 @@ Partial Public Class FrmOutAdjust
                 If Val(Bp_Voucher.Item(FlexVou_LedgerCode, R).Value & "") = 0 Then Continue For
                 Sno += 1
                 .Voucher_SNo = Sno : .Voucher_Ledger_Code = Val(Bp_Voucher.Item(FlexVou_LedgerCode, R).Value) : .Voucher_Opp_Ledger_Code = 0
-                .Voucher_Amt = Val(Replace(Bp_Voucher.Item(FlexVou_Debit, R).Value & "", ",", "")) - Val(Replace(Bp_Voucher.Item(FlexVou_Credit, R).Value & "", ",", ""))
+                .Voucher_Amt = Val(Replace(Bp_Voucher.Item(FlexVou_Credit, R).Value & "", ",", "")) - Val(Replace(Bp_Voucher.Item(FlexVou_Debit, R).Value & "", ",", ""))
                 .Voucher_DefEntry = If(Sno = 1, 1, 0)
                 Ms = .Insert_AccVoucher(Con)
                 If Ms <> "" Then Return Ms

@@ -771,6 +771,10 @@ Partial Class FrmOutAdjust
                 End If
                 AddHandler .TextChanged, AddressOf TextBox_Changed : AddHandler .KeyDown, AddressOf TextBox_KeyDown
             End With
+            ' Enter on the amount, remark and cheque boxes moves on or adds the ledger line (TextBox_KeyDown).
+            For Each Box As Control In New Control() {TxtAmtRecd, TxtAmtCredit, TxtRemark, TxtChqNo}
+                AddHandler Box.KeyDown, AddressOf TextBox_KeyDown
+            Next
 
             With LblBookEntry
                 If Prop_Tran_Type = Transaction.Nt_CashBook_Entry Or Prop_Tran_Type = Transaction.Nt_BankBook_Entry Or Prop_Tran_Type = Transaction.Nt_Journal_Entry Or Prop_Tran_Type = Transaction.Nt_voucher_Entry Then

@@ -27,9 +27,7 @@ Partial Public Class FrmPurchase
             With Bp_Item
                 AddHandler .Item_Calculation, AddressOf Bp_Item_Calculation
                 AddHandler .Item_Selected, AddressOf Bp_Item_Selected
-                .Transaction_type = Prop_Tran_Type
             End With
-            Con.Fill_DataSet("Select * from Mast_Tran_Process where 1=-1", Tmp_Tran_Table_Name, False)
 
             Lov_Item.Sql_Query = "Select Item_Code, Item_Id, Item_Name, Item_Mrp, Item_Selling, Item_Basic_Cost, Item_Net_Cost, Item_Type" &
                 ", Item_Pur_TaxCode, Item_Sal_TaxCode, Item_Selling_Type, isnull(Tax_Perc, 0) as Tax_Perc" &
@@ -44,9 +42,19 @@ Partial Public Class FrmPurchase
             Next
             AddHandler TxtDistName.KeyDown, AddressOf TxtDistName_KeyDown
 
-            ClearAll(True)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmPurchase_Load", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The item grid takes its layout once the form has its size (as FrmOpening's Shown); then a clear screen for a new entry.</summary>
+    Private Sub FrmPurchase_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        Try
+            Bp_Item.Transaction_type = Prop_Tran_Type
+            Con.Fill_DataSet("Select * from Mast_Tran_Process where 1=-1", Tmp_Tran_Table_Name, False)
+            ClearAll(True)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FrmPurchase_Shown", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region

@@ -379,7 +379,7 @@ CREATE TABLE [dbo].[Mast_Customer] (
   [Cust_Sales_Type] int NULL,
   [Cust_Addr] varchar(max) NULL,
   [Cust_Tcs_Perc] decimal(18,3) NULL,
-  [Cust_Bond_No] bigint NULL,
+  [Cust_Bond_No] varchar(250) NULL,
   [TS] datetime NULL
 )
 GO

@@ -29,18 +29,16 @@ Public Class Accounts_Tests
         Add_Ledgers()
         Dim Frm As FrmOutAdjust = Nothing
         Dim Closer As New Modal_Closer
-        AddHandler AppDomain.CurrentDomain.FirstChanceException, Sub(s, e) If TypeOf e.Exception Is ArgumentOutOfRangeException Then Console.WriteLine("FCE " & e.Exception.ToString & Environment.StackTrace)
         Try
             Frm = CType(Back_Office.Open_Menu(11011), FrmOutAdjust)
             Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Cash_Ledger)
             ' Saving with no ledger line is the mistake the screen checks.
             Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
             Back_Office.Type_Key(Frm.TxtCustName, "Test rent 987602")
-            Console.WriteLine("DBG " & String.Join(" / ", Closer.Texts) & " lov=" & Frm.Lov_Cust.Mast_Lov.RowCount)
             Assert.Equal(CStr(Rent_Ledger), Frm.TxtCustCode.Text)
             Frm.TxtAmtRecd.Text = "250"
             Back_Office.Type_Key(Frm.TxtRemark, "April rent")
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")))
+            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
             Assert.Equal(250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Rent_Ledger)))
             Assert.Equal(-250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Cash_Ledger)))
         Finally

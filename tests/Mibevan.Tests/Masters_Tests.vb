@@ -31,7 +31,6 @@ Public Class Masters_Tests
         Dim Frm As FrmDistributor = Nothing
         Try
             Frm = Open(Of FrmDistributor)(1008)
-            Assert.Equal("x", Frm.FuncKey_2.Tag & "|" & Frm.FuncKey_2.Text & "|" & Frm.CmbPurcType.Items.Count & "|" & Con_DataSet.Tables.Contains("Function_Key"))
             Using Closer As New Modal_Closer
                 Frm.FuncKey_2.PerformClick()
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Distributor Name cannot be empty"))
@@ -49,6 +48,66 @@ Public Class Masters_Tests
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Con.Execute_Params("Delete from Mast_Distributor where Dist_Name = @P0", Name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Customer_Is_Added_Found_And_Edited_With_A_Mobile_Of_Its_Own()
+        Dim Mobile As String = "98" & (Now.Ticks Mod 100000000).ToString("00000000")
+        Dim Frm As FrmCustomer = Nothing
+        Try
+            Frm = Open(Of FrmCustomer)(1009)
+            Using Closer As New Modal_Closer
+                Frm.TxtCustName.Text = "Test customer " & Mobile
+                Frm.TxtCustMobile.Text = Mobile
+                Frm.TxtCustCity.Text = "Kochi"
+                Frm.FuncKey_2.PerformClick()
+                Assert.Equal("Kochi", Con.GetValue_Params("Select Cust_City from Mast_Customer where Cust_Mobile = @P0", Mobile) & "")
+                ' A second customer with the same mobile is the mistake the screen checks.
+                Frm.TxtCustName.Text = "Another " & Mobile
+                Frm.TxtCustMobile.Text = Mobile
+                Frm.FuncKey_2.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("[" & Mobile & "] already exists"))
+                Frm.FuncKey_3.PerformClick()
+                Frm.FuncKey_1.PerformClick()
+                Pick(Frm.Cust_Lov, "Test customer " & Mobile)
+                Assert.Equal(Mobile, Frm.TxtCustMobile.Text)
+                Frm.TxtCustCity.Text = "Chennai"
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal("Chennai", Con.GetValue_Params("Select Cust_City from Mast_Customer where Cust_Mobile = @P0", Mobile) & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Mobile = @P0", Mobile)
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData(1087, "Mast_Steward", "Stew_Name")> <InlineData(1088, "Mast_Kitchen_Notes", "Kn_Name")> <InlineData(1089, "Mast_Kitchen", "Kn_Name")>
+    <InlineData(1090, "Mast_Table", "Table_Id")> <InlineData(1091, "Mast_Discount", "Dis_Name")>
+    Public Sub Sub_Master_Is_Added_Found_And_Edited(ByVal Menu_Id As Integer, ByVal Table As String, ByVal Name_Column As String)
+        Dim Name As String = "Sub " & (Now.Ticks Mod 1000000)
+        Dim Frm As FrmSubMaster = Nothing
+        Try
+            Frm = Open(Of FrmSubMaster)(Menu_Id)
+            ' A table is named by its id, the other masters by their name.
+            Dim Box As TextBox = If(Menu_Id = 1090, Frm.TxtMajId, Frm.TxtMajName)
+            Using Closer As New Modal_Closer
+                Frm.FuncKey_2.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("cannot be empty"))
+            End Using
+            Box.Text = Name
+            Frm.FuncKey_2.PerformClick()
+            Assert.Equal(1, CInt(Con.GetValue_Params("Select count(*) from " & Table & " where " & Name_Column & " = @P0", Name)))
+            Frm.FuncKey_1.PerformClick()
+            Pick(Frm.CatMajor_Lov, Name)
+            Assert.Equal(Name, Box.Text)
+            Box.Text = Name & "x"
+            Frm.FuncKey_2.PerformClick()
+            Assert.Equal(1, CInt(Con.GetValue_Params("Select count(*) from " & Table & " where " & Name_Column & " = @P0", Name & "x")))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from " & Table & " where " & Name_Column & " like @P0", Name & "%")
         End Try
     End Sub
 End Class

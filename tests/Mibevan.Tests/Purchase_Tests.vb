@@ -34,7 +34,6 @@ Public Class Purchase_Tests
             Using Closer As New Modal_Closer
                 Frm = CType(Back_Office.Open_Menu(2001), FrmPurchase)
                 Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
-                Assert.True(False, Frm.Lov_Dist.Visible & " " & Frm.Lov_Dist.Mast_Lov.RowCount & " " & Frm.Pan_Lov.Visible & Con.Con_DataSet.Tables.Contains("Purchase_Lov_Dist") & Con.Con_DataSet.Tables.Contains("Purchase_Lov_Item") & String.Join(" | ", Closer.Texts))
                 Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
                 Assert.Equal(CStr(Dist), Frm.TxtDistCode.Text)
                 Enter_Line(Frm, 0, "P987701", 5)

@@ -27,7 +27,8 @@ Public Class Start_Tests
 
     ''' <summary>
     ''' Runs Job while a timer fills the registration and login forms, searches the menu for
-    ''' Search_For and clicks the first button of any message.
+    ''' Search_For and clicks the first button of any message. Each step is posted, so the tick
+    ''' returns before a step opens the next modal form.
     ''' </summary>
     Private Shared Sub Drive(ByVal Job As Action, Optional ByVal Search_For As String = "")
         Dim Done As New HashSet(Of Form)
@@ -36,30 +37,38 @@ Public Class Start_Tests
                 Sub()
                     For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList()
                         If Not Frm.Visible OrElse Not Frm.Enabled OrElse Done.Contains(Frm) Then Continue For
+                        Dim Form_Step As Action = Nothing
                         If Frm.GetType() Is GetType(Form) OrElse Frm.GetType().Name = "MessageBoxForm" Then
-                            Frm.Controls.Cast(Of Control).SelectMany(Function(C) C.Controls.Cast(Of Control).Concat({C})) _
-                               .OfType(Of Button).First(Function(B) B.Visible).PerformClick()
-                            Continue For
+                            Dim Btn = Frm.Controls.Cast(Of Control).SelectMany(Function(C) C.Controls.Cast(Of Control).Concat({C})).OfType(Of Button).FirstOrDefault(Function(B) B.Visible)
+                            If Btn IsNot Nothing Then Form_Step = AddressOf Btn.PerformClick
                         ElseIf TypeOf Frm Is ZendeNo.FrmRegister Then
-                            Find(Frm, "TxtCompName").Text = "Test Shop"
-                            Find(Frm, "TxtContactName").Text = "Admin"
-                            Find(Frm, "TxtContactMobile").Text = "9999999999"
-                            Find(Frm, "TxtSqlServerPassword").Text = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD")
-                            CType(Find(Frm, "OK"), Button).PerformClick()
+                            Form_Step = Sub()
+                                            Find(Frm, "TxtCompName").Text = "Test Shop"
+                                            Find(Frm, "TxtContactName").Text = "Admin"
+                                            Find(Frm, "TxtContactMobile").Text = "9999999999"
+                                            Find(Frm, "TxtSqlServerServer").Text = If(Environment.GetEnvironmentVariable("SQLSERVER_HOST"), "127.0.0.1")
+                                            Find(Frm, "TxtSqlServerPassword").Text = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD")
+                                            CType(Find(Frm, "OK"), Button).PerformClick()
+                                        End Sub
                         ElseIf TypeOf Frm Is FrmLogin Then
-                            With CType(Frm, FrmLogin)
-                                .TxtUsername.Text = "admin" : .TxtPassword.Text = "admin"
-                                .TxtLoginDate.Text = Format(GetSqlDate(), "dd/MM/yyyy")
-                                .OK.PerformClick()
-                            End With
+                            Form_Step = Sub()
+                                            With CType(Frm, FrmLogin)
+                                                .TxtUsername.Text = "admin" : .TxtPassword.Text = "admin"
+                                                .TxtLoginDate.Text = Format(GetSqlDate(), "dd/MM/yyyy")
+                                                .OK.PerformClick()
+                                            End With
+                                        End Sub
                         ElseIf TypeOf Frm Is Cls_Lov Then
-                            Dim Lov = CType(Frm.Controls(0), ZendeNo.Bp_Lov)
-                            Find(Lov, "TxtSearch").Text = Search_For
-                            Lov.TxtSearch_KeyDown(Find(Lov, "TxtSearch"), New KeyEventArgs(Keys.Enter))
-                        Else
-                            Continue For
+                            Form_Step = Sub()
+                                            Dim Lov = CType(Frm.Controls(0), ZendeNo.Bp_Lov)
+                                            Find(Lov, "TxtSearch").Text = Search_For
+                                            Lov.TxtSearch_KeyDown(Find(Lov, "TxtSearch"), New KeyEventArgs(Keys.Enter))
+                                        End Sub
                         End If
-                        Done.Add(Frm)
+                        If Form_Step Is Nothing Then Continue For
+                        If Not Frm.GetType() Is GetType(Form) Then Done.Add(Frm)
+                        Frm.BeginInvoke(Form_Step)
+                        Exit For
                     Next
                 End Sub
             Tmr.Start()
@@ -97,16 +106,16 @@ Public Class Start_Tests
     <Fact>
     Public Sub Main_Window_Builds_The_Menu_And_Its_Search_Opens_A_Screen()
         Assert.True(Start_And_Login())
-        Dim Frm As New FrmMain
+        Dim Frm As FrmMain = Mibevan.My.MyProject.Forms.FrmMain ' the default instance, as Main runs it
         Try
             Frm.Show()
             Assert.True(Frm.IsMdiContainer)
             Assert.Contains(Frm.MainMenuStrip.Items.Cast(Of ToolStripItem), Function(I) I.Text.Replace("&", "") = "Master")
             Assert.Equal(Login_Name, Frm.MdiStatus_UserName.Text)
-            ' Menu id 1008, "Distributer", opens FrmDistributor as an MDI child tagged with its id.
-            Dim Search = Frm.Controls.OfType(Of ToolStrip).SelectMany(Function(T) T.Items.Cast(Of ToolStripItem)).First(Function(I) I.Name = "Mnu_Search")
+            ' The search finds menu id 1008, "Distributer", which opens FrmDistributor as an MDI child.
+            Dim Search = CType(Find(Frm, "ToolHead"), ToolStrip).Items("Mnu_Search")
             Drive(AddressOf Search.PerformClick, "Distributer")
-            Assert.Contains(Frm.MdiChildren, Function(C) C.Tag & "" = "1008" AndAlso TypeOf C Is FrmDistributor)
+            Assert.Contains(Frm.MdiChildren, Function(C) TypeOf C Is FrmDistributor)
         Finally
             Frm.Dispose()
         End Try

@@ -1,11 +1,10 @@
 Imports Xunit
-
 Imports VeldeDex
 
 ''' <summary>
 ''' The touch POS's start against the SQL Server stand-in: Register.ini and ConfigVar.ini (Touch_Pos)
-''' beside the program, the start-up loads with the touch-till tables, the PIN login of the seeded
-''' admin (licence check in its demo state), then the table screen in the till's window.
+''' beside the program, the start-up loads with the touch-till tables, the
+''' PIN login of the seeded admin behind the licence check, then the table screen in the till's window.
 ''' </summary>
 Public Class Start_Tests
 
@@ -13,41 +12,45 @@ Public Class Start_Tests
     Public Sub Pin_Login_Opens_The_Tables()
         Dim Folder As String = AppDomain.CurrentDomain.BaseDirectory
         Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = Folder, .Get_Installation_Type = "Server",
-            .Get_Till_Name = "Till1", .Get_Server_DataSource = "127.0.0.1,14330", .Get_Server_Password = "StandIn_sa1"}
+            .Get_Till_Name = "Till1", .Get_Server_DataSource = "localhost,14330", .Get_Server_Password = "StandIn_sa1"}
         Assert.Equal("", Register.Write())
         IO.File.WriteAllText(IO.Path.Combine(Folder, "ConfigVar.ini"), "Touch_Pos=1" & vbCrLf)
 
-        ModStart_Touch.Start_Up()
-
-        ' The login is modal: type the PIN into it and press Enter; close any message box it opens.
+        ' The login is modal: type the PIN into it and press Enter; close any other dialog, keeping its caption.
+        ' The Enter is posted, so this timer keeps closing the dialogs the login's licence check opens.
         Dim Messages As New List(Of String)
+        Dim Typed As Boolean
         Dim Tick As New Timer With {.Interval = 200}
         AddHandler Tick.Tick, Sub()
                                   For Each Frm As Form In Application.OpenForms.Cast(Of Form).ToList
-                                      If TypeOf Frm Is FrmLoginTouch AndAlso Frm.Visible Then
+                                      If TypeOf Frm Is FrmLoginTouch Then
+                                          If Typed Or Not Frm.Visible Then Continue For
+                                          Typed = True
                                           Dim Pin As Control = Frm.Controls.Find("Txt_Pin", True)(0)
                                           Pin.Text = "1234"
-                                          GetType(FrmLoginTouch).GetMethod("Obj_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
-                                              .Invoke(Frm, {Pin, New KeyEventArgs(Keys.Enter)})
-                                      ElseIf Frm.Modal AndAlso Not TypeOf Frm Is FrmLoginTouch Then
+                                          Frm.BeginInvoke(Sub() GetType(FrmLoginTouch).GetMethod("Obj_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+                                              .Invoke(Frm, {Pin, New KeyEventArgs(Keys.Enter)}))
+                                      ElseIf Frm.Modal Then
                                           Messages.Add(Frm.Text) : Frm.Close()
                                       End If
                                   Next
                               End Sub
         Tick.Start()
-        Dim Host As New FrmTouch_Host
+        Dim Host As FrmTouch_Host = Nothing
         Try
+            ModStart_Touch.Start_Up()
+            Host = New FrmTouch_Host
             Host.Show()
             Dim Until As Date = Now.AddSeconds(60)
             Do While Host.Tables Is Nothing And Now < Until
                 Application.DoEvents()
                 Threading.Thread.Sleep(20)
             Loop
-            Assert.NotNull(Host.Tables)
+            Assert.True(Host.Tables IsNot Nothing, "No table screen; dialogs: " & String.Join(" | ", Messages))
             Assert.True(Host.Tables.Visible)
         Finally
             Tick.Dispose()
-            Host.Dispose()
+            Host?.Dispose()
         End Try
     End Sub
 End Class
