@@ -120,6 +120,7 @@ Partial Public Class FrmHomeDelivery
                     AddHandler Dgv_Deliv.CellValueChanged, AddressOf Obj_CellValueChanged
                 Case ClsTransaction.Transaction.Nt_Ledger_Opening_Balance
                     Design_Flex_Grid(Dgv_Deliv, FlexOb_Sno, FlexOb_LedgerCode, FlexOb_LedgerName, FlexOb_Amount, FlexOb_DrCr, FlexOb_Adjusted)
+                    CmbDrCr.Items.AddRange(New Object() {"Dr", "Cr"})
                 Case ClsTransaction.Transaction.Nt_WeighingScale_DataUpload
                     Design_Flex_Grid(Dgv_Deliv, FlexWu_Sno, FlexWu_Code, FlexWu_Id, FlexWu_Alias, FlexWu_Name, FlexWu_PrintName, FlexWu_is_Weight, FlexWu_Selling, FlexWu_MRP)
                 Case ClsTransaction.Transaction.Nt_WeighingScale_DataUpload_Config
@@ -131,10 +132,19 @@ Partial Public Class FrmHomeDelivery
                     AddHandler Dgv_Address.CellValueChanged, AddressOf Obj_CellValueChanged
                 Case ClsTransaction.Transaction.Nt_Cheque_Book
                     Design_Flex_Grid(Dgv_Deliv, FlexCb_Sno, FlexCb_Book_No, FlexCb_StartNo, FlexCb_EndNo, FlexCb_Count, FlexCb_Cancel, FlexCb_Bounced)
+                    Design_Flex_Grid(Dgv_Pending, FlexCd_Sno, FlexCd_ChqNo, FlexCd_ChqDate, FlexCd_ChqAmt, FlexCd_Status, FlexCd_ClrDate, FlexCd_Status_Name, FlexCd_Remarks, FlexCd_LedgerName)
+                    Dgv_Pending.Dock = DockStyle.Bottom
                 Case ClsTransaction.Transaction.Nt_Cheque_Deposit
                     Design_Flex_Grid(Dgv_Deliv, FlexChq_Deposit_sno, FlexChq_Deposit_ChqNo, FlexChq_Deposit_ChqAmt, FlexChq_Deposit_ChqDate, FlexChq_Deposit_ChqBank, FlexChq_Deposit_Select, FlexChq_Deposit_Tran_No, FlexChq_Deposit_PartyCode)
                 Case ClsTransaction.Transaction.Nt_Gift_Voucher_Creation
                     Design_Flex_Grid(Dgv_Deliv, FlexGv_Sno, FlexGv_Startno, FlexGv_EndNo, FlexGv_Count, FlexGv_Issued, FlexGv_Value, FlexGv_Redeemed, FlexGv_FrmDt, FlexGv_ToDt, FlexGv_Gvh_No, FlexGv_Prefix)
+                    Design_Flex_Grid(Dgv_Pending, FlexGvd_Sno, FlexGvd_Head_No, FlexGvd_Serial_No, FlexGvd_Serial_Status, FlexGvd_Value, FlexGvd_gvs_code, FlexGvd_Prefix)
+                    Dgv_Pending.Dock = DockStyle.Bottom
+                    ' Validity by a number of days (Txt_Days) or by a period (DtpFrmDt to DtptoDt).
+                    CmbValid.Items.AddRange(New Object() {"Days", "Period"})
+                Case ClsTransaction.Transaction.Nt_Gondola_Management
+                    ' Agreement by months (Txt_GndMonths) or for a period (Dt_GndFrmdt to Dt_GndTodt).
+                    Cmb_GndType.Items.AddRange(New Object() {"Monthly", "Period"})
                 Case ClsTransaction.Transaction.Nt_Price_Confirm
                     Design_Flex_Grid(Dgv_Pending, FlexPch_Sno, FlexPch_Purc_No, FlexPch_Purc_Ref_No, FlexPch_Purc_Dt, FlexPch_Purc_Amt, FlexPch_Dist_Code, FlexPch_Dist_Name, FlexPch_Inv_No, FlexPch_Inv_Dt, FlexPch_Inv_Amt, FlexPch_Book_Type, FlexPch_Approved)
                     Dgv_Pending.Dock = DockStyle.Top
@@ -223,7 +233,10 @@ Partial Public Class FrmHomeDelivery
         Pan_Lov.Dock = DockStyle.Bottom
         Pan_Lov.Height = Me.ClientSize.Height * 0.4
         ' The list sizes its columns from its own width, so it gets its size before any Display.
-        Lov.Bounds = New Rectangle(0, 0, Me.ClientSize.Width, Pan_Lov.Height)
+        Lov.Left = 0
+        Lov.Top = 0
+        Lov.Width = Me.ClientSize.Width
+        Lov.Height = Pan_Lov.Height
         Lov.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
     End Sub
 

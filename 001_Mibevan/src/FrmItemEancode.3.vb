@@ -336,7 +336,7 @@ Partial Class FrmItemEancode
 
         ' Val turns a non-numeric config value into 0, so only a value of exactly 1 adds the extra
         ' pricing height below.
-        Cfg_WholeSale = Get_Config_Value(0, 1)
+        Cfg_WholeSale = Val(Get_Config_Value(0, 1))
         With Dgv_ProdEancode
           .Visible = False
         End With

@@ -690,3 +690,15 @@ INSERT INTO [dbo].[Mast_Tender] (TID_Pk, Description, Print_Name, TenderType, Te
   (5, 'Coupon', 'Coupon', 5, 'CP', 0, 3, 0),
   (6, 'Credit', 'Credit', 6, 'CR', 0, 4, 0)
 GO
+-- The touch POS (003): its order types (function keys F1-F3 as key codes 112-114) and four dine-in tables.
+INSERT INTO [dbo].[Mast_Order_Type] (Order_Type_status, Order_Type_Code, Order_Type_Id, Order_Type_Name, Order_Parent_Type, Order_Print_Copies, Order_Func_Key) VALUES
+  (1, 1, 'DI', 'DINE IN', 1, '1', '112'),
+  (1, 2, 'DL', 'DELIVERY', 2, '1', '113'),
+  (1, 3, 'TA', 'TAKE AWAY', 3, '1', '114')
+GO
+INSERT INTO [dbo].[Mast_Table] (Table_OrderBy, Table_No, Table_Id, Table_Status, Table_PriceLevel, Table_ServiceTax, TS) VALUES
+  (1, 1, 'T1', 1, 0, 0, GETDATE()),
+  (2, 2, 'T2', 1, 0, 0, GETDATE()),
+  (3, 3, 'T3', 1, 0, 0, GETDATE()),
+  (4, 4, 'T4', 1, 0, 0, GETDATE())
+GO

@@ -195,7 +195,7 @@ BEGIN
   SET NOCOUNT ON
   SELECT v.Vouch_No, v.Vouch_Date, v.Vouch_Ref_No, v.Vouch_Tran_Type, v.Vouch_Tran_Type AS Out_Tran_Type, v.Vouch_Ledger_Code, v.Vouch_Amt
     , v.Vouch_Remarks, v.Vouch_Book_Type, v.Vouch_Comp, v.Vouch_Loca, v.User_Id, v.Ctr_Code, v.User_Id AS Vouch_User_Id, v.Ctr_Code AS Vouch_Ctr_Code
-    , p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, p.Bill_Paym_Ref_Date, isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount
+    , p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, isnull(convert(varchar(10), p.Bill_Paym_Ref_Date, 120), '') AS Bill_Paym_Ref_Date, isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount
     , isnull(g.Ledger_Gst_Perc, 0) AS Ledger_Gst_Perc, isnull(g.Ledger_Sgst_Amt, 0) AS Ledger_Sgst_Amt, isnull(g.Ledger_Cgst_Amt, 0) AS Ledger_Cgst_Amt, isnull(g.Ledger_Igst_Amt, 0) AS Ledger_Igst_Amt
   FROM Tran_Voucher v LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_Tran_No = v.Vouch_No AND p.Bill_Paym_Tran_Type = v.Vouch_Tran_Type
   LEFT OUTER JOIN Tran_Voucher_Gst_Dtl g ON g.Voucher_No = v.Vouch_No AND g.Ledger_Code = v.Vouch_Ledger_Code

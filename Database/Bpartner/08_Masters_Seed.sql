@@ -27,6 +27,7 @@ INSERT INTO [dbo].[Mast_Price_Level] (Pl_Code, Pl_Id, Pl_Name, Pl_Status) VALUES
 INSERT INTO [dbo].[Mast_Discount] (Dis_Code, Dis_Id, Dis_Name, Dis_Perc, Dis_Status, TS) VALUES
   (1, 'D1', 'No Discount', 0, 1, GETDATE())
 UPDATE [dbo].[Ref_Number] SET Ref_Number = 1 WHERE Ref_Type IN ('Area Master', 'Discount Master')
+UPDATE [dbo].[Ref_Number] SET Ref_Number = (SELECT ISNULL(MAX(Table_No), 0) FROM [dbo].[Mast_Table]) WHERE Ref_Type = 'Table Master'
 INSERT INTO [dbo].[Mast_Func_Prog_Value] (Prg_Screen_Code, Prg_Code, Prg_Name_Display, Prg_Desc, Prg_Name, Prg_Display_Order) VALUES
   (1009, 10091, 'List', 'Customer list', 'List', 1), (1009, 10092, 'Save', 'Save', 'Save', 2), (1009, 10093, 'Clear', 'Clear', 'Clear', 3), (1009, 10094, 'Exit', 'Exit', 'Exit', 4)
 INSERT INTO [dbo].[mast_func_key_value] (Fk_Screen_Code, Fk_Code, Fk_Shift_Value, Fk_Key_Value) VALUES

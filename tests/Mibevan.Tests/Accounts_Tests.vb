@@ -8,24 +8,27 @@ Imports Mibevan
 ''' </summary>
 Public Class Accounts_Tests
 
-    Private Const Cash_Ledger As Long = 987601, Rent_Ledger As Long = 987602
+    Private Const Cash_Ledger As Long = 987601, Rent_Ledger As Long = 987602, Cash_Group As Long = -987603, Rent_Group As Long = -987604
 
     Shared Sub New()
         Back_Office.Main_Form()
     End Sub
 
     Private Shared Sub Add_Ledgers()
-        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent) values (@P0, 'Test cash 987601', 1, 1, '.-15.'), (@P1, 'Test rent 987602', 1, 1, '.-20.')", Cash_Ledger, Rent_Ledger)
+        ' Two top groups (parent code 0) and a ledger under each, as the group and ledger masters keep them.
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent, ledger_parent_code, Ledger_Division) values " &
+                           "(@P2, 'Test cash group', 1, 0, '.', 0, 1), (@P3, 'Test rent group', 1, 0, '.', 0, 2), " &
+                           "(@P0, 'Test cash 987601', 1, 1, '.-987603.', @P2, 1), (@P1, 'Test rent 987602', 1, 1, '.-987604.', @P3, 2)", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
     End Sub
 
     Private Shared Sub Remove_Ledgers()
         Con.Execute_Params("Delete from Acc_Voucher where Vouch_Ledger_Code in (@P0, @P1)", Cash_Ledger, Rent_Ledger)
         Con.Execute_Params("Delete from Tran_Voucher where Vouch_Ledger_Code in (@P0, @P1)", Cash_Ledger, Rent_Ledger)
-        Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1)", Cash_Ledger, Rent_Ledger)
+        Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1, @P2, @P3)", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
     End Sub
 
     <Fact>
-    Public Sub Journal_Entry_Posts_A_Balanced_Voucher()
+    Public Sub Journal_Entry_Is_Posted_And_Seen_In_The_Day_Book_And_Ledger()
         Add_Ledgers()
         Dim Frm As FrmOutAdjust = Nothing
         Dim Closer As New Modal_Closer
@@ -39,12 +42,49 @@ Public Class Accounts_Tests
             Frm.TxtAmtRecd.Text = "250"
             Back_Office.Type_Key(Frm.TxtRemark, "April rent")
             Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
-            Assert.Equal(250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Rent_Ledger)))
-            Assert.Equal(-250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Cash_Ledger)))
+            ' The day book (11013) lists the rent line, debited, against the cash book ledger credited.
+            Dim Book As FrmRep_Ledger = CType(Back_Office.Open_Menu(11013), FrmRep_Ledger)
+            Dim Line As DataGridViewRow = Book.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Remarks").Value & "" = "April rent")
+            Assert.Equal("Test rent 987602", Line.Cells("Ledger_Name").Value & "")
+            Assert.Equal("250.00", Line.Cells("Debit").Value & "")
+            Book.Dispose()
+            ' The rent ledger (11014), picked from its list, shows the debit against the cash book ledger.
+            Dim Ledger As FrmRep_Ledger = CType(Back_Office.Open_Menu(11014), FrmRep_Ledger)
+            Back_Office.Type_Key(Ledger.TxtLedgerName, "rent 987602")
+            Back_Office.Type_Key(Ledger.Lov_Cust.TxtSearch, Nothing)
+            Line = Ledger.Bp_OutSum.Rows(0)
+            Assert.Equal("Test cash 987601", Line.Cells("Ledger_Name").Value & "")
+            Assert.Equal("250.00", Line.Cells("Debit").Value & "")
+            Ledger.Dispose()
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Ledgers()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Expense_Entry_Paid_In_Cash_Is_Saved_As_A_Voucher()
+        Const Expense_Ledger As Long = 987605, Till_Ledger As Long = 987606
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent) values (@P0, 'Test power 987605', 1, 1, '.-5.'), (@P1, 'Test till 987606', 1, 1, '.-15.')", Expense_Ledger, Till_Ledger)
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As New Modal_Closer
+        Try
+            Frm = CType(Back_Office.Open_Menu(11003), FrmOutAdjust)
+            ' Saving with no ledger chosen is the mistake the screen checks.
+            Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+            Back_Office.Type_Key(Frm.TxtCustName, "Test power 987605")
+            Back_Office.Type_Key(Frm.TxtAmtRecd, "120")
+            Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Till_Ledger)
+            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+            Dim Paym_No As Long = CLng(Con.GetValue_Params("Select max(Vouch_Paym_Ref_No) from Tran_Voucher where Vouch_Ledger_Code = @P0 and Vouch_Amt = 120", Expense_Ledger))
+            Assert.Equal(120D, CDec(Con.GetValue_Params("Select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_No = @P0", Paym_No)))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Vouch_Paym_Ref_No from Tran_Voucher where Vouch_Ledger_Code = @P0)", Expense_Ledger)
+            Con.Execute_Params("Delete from Tran_Voucher where Vouch_Ledger_Code = @P0", Expense_Ledger)
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1)", Expense_Ledger, Till_Ledger)
         End Try
     End Sub
 End Class

@@ -12,14 +12,7 @@ Imports Mibevan
 Public Class Missing_Screens_Tests
 
     Shared Sub New()
-        Dim Config As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
-        Dim Setting = Function(Key As String, Env As String) If(Environment.GetEnvironmentVariable(Env),
-                          XDocument.Load(Config).Descendants("add").First(Function(E) E.@key = Key).@value)
-        Dim Ds As String = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")
-        Con = New ZendeNo.ClsConnection
-        Con.Build_Connection_Server_DataSource(Ds)
-        Con.Build_Connection_String(Ds, "BPartner", Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), "")
-        Con.Open() : Con.Close()
+        Back_Office.Main_Form()
     End Sub
 
     Private Shared Function Master_Screen(ByVal Screen As String, ByVal Mode As Integer) As FrmMastBase
@@ -217,19 +210,41 @@ Public Class Missing_Screens_Tests
         Assert.Equal("", Posting.Post_Accounts(#1/1/1991#, #1/1/1991#))
     End Sub
 
+    ''' <summary>The masters FrmSubMaster serves under their own names: a row saved by the screen is in its lookup.</summary>
+    <Theory>
+    <InlineData(1004, "Mast_Category_Major", "Maj_Name")> <InlineData(1005, "Mast_Category_Minor", "Min_Name")>
+    <InlineData(1006, "Mast_Category_Inter", "Int_Name")> <InlineData(1026, "Mast_Delivery_Boy", "DelBoy_Name")>
+    Public Sub Sub_Master_Screen_Saves_A_Row_Its_Lookup_Lists(ByVal Menu_Id As Integer, ByVal Table As String, ByVal Column As String)
+        Dim Main As FrmMain = Back_Office.Main_Form()
+        Dim Before As List(Of Form) = Main.MdiChildren.ToList
+        Main.Call_Menu(Menu_Id)
+        Dim Frm As FrmSubMaster = Main.MdiChildren.Except(Before).OfType(Of FrmSubMaster).Single
+        Dim Value As String = "S" & (1000 + Now.Millisecond)
+        ' The category masters are kept at the head office: an outlet (the seed's Info_Outlet) may not save them.
+        Dim Outlet_Type As String = Inst_Module_Outlet_Type
+        Try
+            Inst_Module_Outlet_Type = ""
+            Frm.TxtMajName.Text = Value
+            Frm.TxtMajMobile.Text = "9999999999"
+            Using Closer As New Modal_Closer
+                Dim Saved As Boolean = GetType(FrmSubMaster).GetMethod("UpdateData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm, Nothing)
+                Assert.True(Saved, String.Join(" | ", Closer.Texts))
+            End Using
+            Frm.CatMajor_Lov.Display()
+            Assert.Contains(Frm.CatMajor_Lov.Mast_Lov.Rows.Cast(Of DataGridViewRow), Function(R) R.Cells("Maj_Name").Value & "" = Value)
+        Finally
+            Inst_Module_Outlet_Type = Outlet_Type
+            Frm.Close()
+            Con.Execute_Params("Delete from " & Table & " where " & Column & " = @P0", Value)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Each menu id of the missing screens opens its screen from FrmMain (the modal ones are closed
-    ''' by a timer as they show), logged in as the seeded admin as FrmLogin does.
+    ''' by a timer as they show), logged in as the seeded admin as FrmLogin does (Back_Office).
     ''' </summary>
     <Fact>
     Public Sub Menu_Ids_Open_Their_Screens()
-        Server_DataSource = Con.Connection_DataSource
-        Instal_Type = "Server" : Till_Name = "Serve" : MyappPath = IO.Path.GetTempPath()
-        ModConnect.main()
-        Get_Config_data()
-        Dim Admin As DataRow = Con_DataSet.Tables("User_Master").Select("User_Id = 'admin'")(0)
-        Login_Code = Admin("User_Code") : Login_Id = "admin" : Login_Name = Admin("User_Name") & ""
-        Login_Role = Val(Admin("User_Role_Code") & "") : Login_Date = Format(GetSqlDate(), "dd/MM/yyyy")
         Dim Ids(,) As Object = {
             {1001, "FrmMfr"}, {1002, "FrmBrand"}, {1004, "FrmCatMajor"}, {1005, "FrmCatMinor"}, {1006, "FrmCatInter"}, {1011, "FrmArea"},
             {1012, "FrmCustType"}, {1013, "FrmTax"}, {1016, "FrmCoupon"}, {1017, "FrmUser"}, {1018, "FrmUserRole"}, {1020, "FrmPurge"},
@@ -251,22 +266,21 @@ Public Class Missing_Screens_Tests
                                         Shown.Add(F.GetType.Name) : F.Close()
                                     Next
                                 End Sub
-        Dim Main As New FrmMain
+        Dim Main As FrmMain = Back_Office.Main_Form()
         Try
-            Main.Show()
             Closer.Start()
             For i As Integer = 0 To Ids.GetUpperBound(0)
                 Shown.Clear()
+                Dim Before As List(Of Form) = Main.MdiChildren.ToList
                 Main.Call_Menu(Ids(i, 0))
                 Shown.AddRange(Main.MdiChildren.Select(Function(C) C.GetType.Name))
                 Assert.True(Shown.Contains(Ids(i, 1)), Ids(i, 0) & " did not open " & Ids(i, 1))
-                For Each C As Form In Main.MdiChildren
+                For Each C As Form In Main.MdiChildren.Except(Before).ToList
                     C.Close()
                 Next
             Next
         Finally
             Closer.Dispose()
-            Main.Dispose()
         End Try
     End Sub
 End Class

@@ -33,6 +33,7 @@ Public Class Purchase_Tests
         Try
             Using Closer As New Modal_Closer
                 Frm = CType(Back_Office.Open_Menu(2001), FrmPurchase)
+                Application.DoEvents()
                 Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
                 Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
                 Assert.Equal(CStr(Dist), Frm.TxtDistCode.Text)

@@ -13,6 +13,11 @@ Public Class Start_Tests
 
     Private Shared ReadOnly Register_Ini As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Register.ini")
 
+    Shared Sub New()
+        ' What the installer writes for a server installation (FrmRegister reads it; run as root).
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\ellera_pos").SetValue("InsType", "S")
+    End Sub
+
     ''' <summary>A stand-in setting: its environment variable, else the stand-in's App.config.</summary>
     Private Shared Function Setting(ByVal Key As String, ByVal Env As String) As String
         Dim V As String = Environment.GetEnvironmentVariable(Env)

@@ -3,8 +3,8 @@ Imports VeldeDex
 
 ''' <summary>
 ''' The touch POS's start against the SQL Server stand-in: Register.ini and ConfigVar.ini (Touch_Pos)
-''' beside the program, the start-up loads with the touch-till tables, the
-''' PIN login of the seeded admin behind the licence check, then the table screen in the till's window.
+''' beside the program, the start-up loads with the touch-till tables, the PIN login of the seeded
+''' admin behind the licence check (demo state), then the table screen in the till's window.
 ''' </summary>
 Public Class Start_Tests
 
@@ -16,8 +16,8 @@ Public Class Start_Tests
         Assert.Equal("", Register.Write())
         IO.File.WriteAllText(IO.Path.Combine(Folder, "ConfigVar.ini"), "Touch_Pos=1" & vbCrLf)
 
-        ' The login is modal: type the PIN into it and press Enter; close any other dialog, keeping its caption.
-        ' The Enter is posted, so this timer keeps closing the dialogs the login's licence check opens.
+        ' The login is modal: type the PIN into it and post an Enter, so that this timer keeps closing
+        ' the other dialogs (the licence check's), keeping their text.
         Dim Messages As New List(Of String)
         Dim Typed As Boolean
         Dim Tick As New Timer With {.Interval = 200}
@@ -31,7 +31,7 @@ Public Class Start_Tests
                                           Frm.BeginInvoke(Sub() GetType(FrmLoginTouch).GetMethod("Obj_KeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
                                               .Invoke(Frm, {Pin, New KeyEventArgs(Keys.Enter)}))
                                       ElseIf Frm.Modal Then
-                                          Messages.Add(Frm.Text) : Frm.Close()
+                                          Messages.Add(Frm.Text & ": " & Frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Frm)) : Frm.Close()
                                       End If
                                   Next
                               End Sub
@@ -48,6 +48,9 @@ Public Class Start_Tests
             Loop
             Assert.True(Host.Tables IsNot Nothing, "No table screen; dialogs: " & String.Join(" | ", Messages))
             Assert.True(Host.Tables.Visible)
+            ' Its order-type bar (Dine In is order type 1) with Back to Menu, and the tables.
+            Assert.NotEmpty(Host.Tables.Controls.Find("1", True))
+            Assert.Single(Host.Tables.Controls.Find("Btn_Back", True))
         Finally
             Tick.Dispose()
             Host?.Dispose()
