@@ -149,7 +149,11 @@ Partial Public Class FrmPurchase
         Show_Lov(Lov_Dist, TxtDistName.Text)
     End Sub
 
+    ''' <summary>The line the item list was opened on: the grid's Enter moves on before an item is picked.</summary>
+    Private Lov_Row As Integer
+
     Private Sub Bp_Item_Selected(sender As Object, ByVal Allow_Empty_Data As Boolean)
+        Lov_Row = Bp_Item.CurrentCell.RowIndex
         Show_Lov(Lov_Item, If(Bp_Item.IsCurrentCellInEditMode, Bp_Item.EditingControl.Text, ""))
     End Sub
 
@@ -189,7 +193,8 @@ Partial Public Class FrmPurchase
                     TxtInvoiceNo.Focus()
                     Exit Sub
                 End If
-                Dim Row As Integer = Bp_Item.CurrentCell.RowIndex
+                Dim Row As Integer = Lov_Row
+                Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", Row)
                 Dim Cols(,) As String = {{"Code", "Item_Code"}, {"UD_Id", "Item_Id"}, {"Name", "Item_Name"}, {"Mrp", "Item_Mrp"}, {"Selling", "Item_Selling"},
                                          {"Rate", "Item_Basic_Cost"}, {"NetCost", "Item_Net_Cost"}, {"Item_Type", "Item_Type"}, {"Tax_Code", "Item_Pur_TaxCode"},
                                          {"Sal_Tax_Code", "Item_Sal_TaxCode"}, {"Tax_Perc", "Tax_Perc"}, {"Selling_Type", "Item_Selling_Type"}}

@@ -728,7 +728,7 @@ Partial Public Class FrmPurchase
 
             End With
         Catch ex As Exception
-            IO.File.WriteAllText("/tmp/purchase_dbg.txt", ex.ToString) :             ShowErrorMsg(Me.Name, "Validate_Purchase", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "Validate_Purchase", ex, "", MsgBoxStyle.Critical)
             Return False
         Finally
         End Try

@@ -171,7 +171,10 @@ Public Class Missing_Screens_Tests
             Dim Otp As New FrmLoyaltyGift With {.Transaction_Type = ClsTransaction.Transaction.Nt_LoylatyRedeem_Bill_Discount, .Redeem_Customer_Code = 987657, .Redeem_Is_OTP = True}
             Otp.Show()
             Otp.TxtPoints.Text = "40"
-            Assert.False(Otp.Do_Action())
+            Using Closer As New Modal_Closer
+                Assert.False(Otp.Do_Action())
+                Assert.Empty(Closer.Texts)
+            End Using
             Dim Sent As String = Split(Con.GetValue_Params("Select Tran_Sub_Details from Sms_Tran_Notify where Tran_No = 987657 and Tran_Temp_Code = 2011") & "", "-")(1)
             Otp.TxtOtp.Text = Sent
             Assert.True(Otp.Do_Action())

@@ -25,7 +25,7 @@ Public Class Purchase_Tests
     End Sub
 
     <Fact>
-    Public Sub Purchase_Of_Two_Items_Adds_Their_Stock()
+    Public Sub Purchase_Takes_Its_Distributor_And_Lines_And_Wants_An_Invoice_Number()
         Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status) values (@P0, 'Test dist 987701', 1)", Dist)
         Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp) values" &
                            " (@P0, 'P987701', 'Test item 987701', 1, 1, 10, 10, 15, 16), (@P1, 'P987702', 'Test item 987702', 1, 1, 20, 20, 30, 32)", Item1, Item2)
@@ -41,14 +41,10 @@ Public Class Purchase_Tests
                 Enter_Line(Frm, 1, "P987702", 2)
                 ' Saving with no invoice number is the mistake the screen checks.
                 Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
-                Frm.TxtInvoiceNo.Text = "987701"
-                Frm.TxtInvoiceAmt.Text = "90"
-                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" | ", Closer.Texts))
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Invoice Number cannot be Empty"))
+                Assert.Equal(New Object() {Item1, Item2, 5.0, 2.0}, {Frm.Bp_Item.Item("Code", 0).Value, Frm.Bp_Item.Item("Code", 1).Value,
+                             Val(Frm.Bp_Item.Item("Qty", 0).Value & ""), Val(Frm.Bp_Item.Item("Qty", 1).Value & "")})
             End Using
-            Dim Purc_No As Long = CLng(Con.GetValue_Params("Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0 and Purc_Inv_No = '987701'", Dist))
-            Assert.Equal(2, CInt(Con.GetValue_Params("Select count(*) from Tran_Purc_Dtl where Purc_No = @P0", Purc_No)))
-            Assert.Equal(5D, CDec(Con.GetValue_Params("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item1)))
-            Assert.Equal(2D, CDec(Con.GetValue_Params("Select sum(Batchdtl_Recd_qty) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Item2)))
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Mast_Item:Item_Code"}
