@@ -3,8 +3,8 @@ Imports Mibevan
 
 ''' <summary>
 ''' Accounts jobs of the back office against the SQL Server stand-in: vouchers typed into FrmOutAdjust
-''' as FrmMain opens it, posted to Acc_Voucher / Tran_Voucher and seen in the reports of FrmRep_Ledger;
-''' a customer receipt against an outstanding bill. The ledgers and bills a test adds are removed again.
+''' as FrmMain opens it, posted to Acc_Voucher / Tran_Voucher and seen in the reports of FrmRep_Ledger.
+''' The ledgers and vouchers a test adds are removed again.
 ''' </summary>
 Public Class Accounts_Tests
 
