@@ -164,14 +164,6 @@ Partial Public Class FrmOpening
     End Sub
 
     ''' <summary>
-    ''' Loads this screen's price formulas afresh, so a change in Mast_Calc_Config shows on the next
-    ''' open (Calc_Total keeps the table it finds).
-    ''' </summary>
-    Private Sub Assign_Formula_Content()
-        Con.Remove_DataTable("Formula_Calc_0", False)
-    End Sub
-
-    ''' <summary>
     ''' Recalculates the lines (all of them with RefreshTotal) and shows the net amount below.
     ''' </summary>
     Private Sub CalcTotal(ByVal Sender As Object, ByVal ColIndex As Integer, ByVal RowIndex As Integer,

@@ -35,6 +35,9 @@ Partial Module ModConnect
         MyappName = Path.GetFileName(AppPath)
         MyLocalDataPath = MyappPath & "\Runtime\Local_Data"
         Create_Dir(MyLocalDataPath)
+        ' The offline copies (Off_*.XML) are kept with the local data.
+        Offline_XML_Path = MyLocalDataPath
+        Con.Offline_XML_Path = Offline_XML_Path
         ' Default till name, replaced once the register file is read.
         Till_Name = "Serve"
         'check if register file exists

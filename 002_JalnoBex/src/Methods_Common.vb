@@ -2,8 +2,9 @@ Imports Newtonsoft.Json
 
 ''' <summary>
 ''' The common methods the service's jobs call: the configuration it loads at start, the mobile job
-''' ids (one request posted once), the ticket (KOT) rows, the sales order rows,
-''' the stock job rows, the barcode lookups and the web report login. Each insert returns "" on
+''' ids (one request posted once), the ticket (KOT) grid rows, the sales order rows,
+''' the stock job rows, the barcode lookups and the web report login (the ticket's save, reload and
+''' print flag, the price formulas and the EAN lookup are 001's ModSales_Shared, shared with 003). Each insert returns "" on
 ''' success or the error text, as the back office's Cls_Tran_* inserts do; new SQL takes its values
 ''' as parameters.
 ''' </summary>
@@ -13,16 +14,6 @@ Module Methods_Common
     Private Const Closed_Job_Response As String = "JOB CLOSED"
 
 #Region "Shared with the back office"
-    ''' <summary>
-    ''' Drops the price formulas Calc_Total keeps (Formula_Calc_*), so this save calculates with the
-    ''' formulas of Mast_Calc_Config as they are now.
-    ''' </summary>
-    Public Sub Assign_Formula_Content()
-        For Each Name As String In (From T As DataTable In Con_DataSet.Tables Where T.TableName.StartsWith("Formula_Calc_") Select T.TableName).ToList
-            Con.Remove_DataTable(Name, False)
-        Next
-    End Sub
-
     ''' <summary>The column list of a new customer's insert: the back office's customer screen's.</summary>
     Public Function Get_SqlCustomerMast() As String
         Return FrmCustomer.Get_SqlCustomerMast()
@@ -78,26 +69,6 @@ Module Methods_Common
 
 #Region "Tickets"
     ''' <summary>
-    ''' The saved lines of ticket Bill_No with their head, their notes and the item's master row
-    ''' (Item_Master of the till), in line order, for reloading the ticket into the grid.
-    ''' </summary>
-    Public Function Fill_Bill_Data_KOT(ByVal Head_Table As String, ByVal Dtl_Table As String, ByVal Head_Note_Table As String, _
-                                       ByVal Dtl_Note_Table As String, ByVal Bill_No As Long) As DataView
-        Sql = "Select d.*, h.Bill_Ref_No, h.Bill_is_Printed, h.Bill_Time, h.Bill_Table_No, h.Bill_Steward_Code, h.Bill_Cust_Code"
-        Sql &= ", isnull(n.Bill_Note, '') as Bill_Note, isnull(hn.Bill_Note, '') as Bill_Head_Note"
-        Sql &= ", i.Item_Code, i.Item_Id, i.Item_Name, i.Item_Selling, i.Item_Mrp, d.Bill_Batch_Code as Batch_Code"
-        Sql &= " from " & Dtl_Table & " d with (nolock)"
-        Sql &= " inner join " & Head_Table & " h with (nolock) on h.Bill_No = d.Bill_No"
-        Sql &= " left outer join " & Dtl_Note_Table & " n with (nolock) on n.Bill_No = d.Bill_No and n.Bill_Ord_No = d.Bill_Ord_No and n.Bill_Sno = d.Bill_Sno"
-        Sql &= " left outer join " & Head_Note_Table & " hn with (nolock) on hn.Bill_No = d.Bill_No"
-        Sql &= " inner join Mast_Item i with (nolock) on i.Item_Code = d.Bill_Item_Code"
-        Sql &= " where d.Bill_No = @P0 order by d.Bill_Sno"
-        Con.Remove_DataTable("Bill_Data_KOT", False)
-        Con.Fill_DataSet_Params(Sql, "Bill_Data_KOT", Bill_No)
-        Return New DataView(Con_DataSet.Tables("Bill_Data_KOT"), "", "", DataViewRowState.CurrentRows)
-    End Function
-
-    ''' <summary>
     ''' Fills the item's columns of grid row Row from its master row (Item_Dv(0)): code, id, name,
     ''' tax and the formula (tax inclusive or exclusive); the caller sets quantity and rates.
     ''' </summary>
@@ -116,74 +87,6 @@ Module Methods_Common
         End With
     End Sub
 
-    ''' <summary>
-    ''' Writes the ticket head (Tran_Ticket_Head, and its note) from the totals grid: a KOT has no
-    ''' sales voucher yet, the bill is made from it at settlement.
-    ''' </summary>
-    Public Function Insert_Sales_Head(ByVal Sales_Tran As Cls_Tran_Sales, ByVal InvTotal As Bp_dataGridViewTotal, ByVal Voucher_Code As Long, _
-                                      ByVal Voucher_Book_Code As Long, ByVal Voucher_Ref_Code As Long, ByVal Bill_No As Long, ByVal Bill_Ref_No As Long, _
-                                      ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal Bill_Prefix As Integer, ByVal Book_Type As Integer, _
-                                      ByVal Invoice_Type As Integer, ByVal Purchase_Type As Mod_EnumTypes.Enum_Purchase_Type, ByVal Bill_Date As Date, _
-                                      ByVal Cust_Code As Long, ByVal Bill_Note As String, ByVal Order_Type As Integer, ByVal Table_No As Long, _
-                                      ByVal Steward_Code As Long, ByVal Cash_Disc_Perc As Double, ByVal Printed_Status As String, ByVal Is_Ticket As Boolean, _
-                                      ByVal Order_Type_Code As Integer, ByRef Ref_Order_Status As String) As String
-        Dim T As Func(Of Integer, Double) = Function(R) Val(InvTotal.Item(1, R).Value & "")
-        Dim Head As New Dictionary(Of String, Object) From {
-            {"Bill_No", Bill_No}, {"Bill_Ref_No", Bill_Ref_No}, {"Bill_Prefix", Bill_Prefix}, {"Bill_Date", Bill_Date},
-            {"Bill_Order_Type", Order_Type}, {"Bill_Table_No", Table_No}, {"Bill_Steward_Code", Steward_Code}, {"Bill_Cust_Code", Cust_Code},
-            {"Bill_Net_Amt", T(91)}, {"Bill_Basic_Amt", T(40)}, {"Bill_Item_Disc_Amt", T(41)}, {"Bill_Vat_Amt", T(54)},
-            {"Bill_Cash_Disc1_Perc", Cash_Disc_Perc}, {"Bill_Cash_Disc1_Amt", T(44)}, {"Bill_SrvTax_Perc", T(57)}, {"Bill_SrvTax_Amt", T(58)},
-            {"Bill_SrvChrg_Perc", T(77)}, {"Bill_SrvChrg_Amt", T(78)}, {"Bill_Round_Off_Amt", T(90)}, {"Bill_Total_Qty", T(109)},
-            {"Bill_is_Compliment", 0}, {"Bill_is_Printed", CInt(Val(Printed_Status & ""))}, {"Bill_Time", CDate(InvTotal.Item(1, 112).Value)},
-            {"Bill_Status", 1}, {"Bill_Comp", Comp_Code}, {"Bill_Loca", Loca_Code},
-            {"User_Id", InvTotal.Item(1, 110).Value & ""}, {"Ctr_Code", InvTotal.Item(1, 98).Value & ""}}
-        Dim Msg As String = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head", Head)
-        If Msg = "" And Trim(Bill_Note & "") <> "" Then
-            Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Head_Note", New Dictionary(Of String, Object) From {{"Bill_No", Bill_No}, {"Bill_Note", Bill_Note}}, False)
-        End If
-        Return Msg
-    End Function
-
-    ''' <summary>
-    ''' Writes one ticket line (Tran_Ticket_Dtl, and its kitchen note) from grid row Row; Void_No
-    ''' numbers the save, Pkd_Date holds the order time and its tag the void flag.
-    ''' </summary>
-    Public Function Insert_Sales_Dtl(ByVal Sales_Tran As Cls_Tran_Sales, ByVal Row As DataGridViewRow, ByVal Row_Index As Integer, _
-                                     ByVal Voucher_Code As Long, ByVal Voucher_Book_Code As Long, ByVal Bill_No As Long, ByVal Bill_Prefix As Integer, _
-                                     ByVal Book_Type As Integer, ByVal Is_Compliment As Integer, ByVal Void_No As Integer, _
-                                     ByVal Comp_Code As Integer, ByVal Loca_Code As Integer, ByVal Is_Ticket As Boolean) As String
-        Dim C As Func(Of String, Double) = Function(Name) Val(Row.Cells(Name).Value & "")
-        Dim Ord_Time As Object = Row.Cells("Pkd_Date").Value
-        Dim Dtl As New Dictionary(Of String, Object) From {
-            {"Bill_Is_Void", If(Val(Row.Cells("Pkd_Date").Tag & "") <> 0, Void_No, 0)}, {"Bill_No", Bill_No},
-            {"Bill_Batch_Code", CLng(C("BatchSumId"))}, {"Bill_Ord_No", CLng(C("RefNo"))}, {"Bill_Sno", CInt(C("Sno"))},
-            {"Bill_Item_Code", CLng(C("Code"))}, {"Bill_Qty", C("Qty")}, {"Bill_Void_Qty", C("Return_Qty")}, {"Bill_Free_Qty", C("FreeQty")},
-            {"Bill_Selling", C("Rate")}, {"Bill_Mast_Selling", C("Selling")}, {"Bill_Mrp", C("Mrp")}, {"Bill_Formula_Id", CLng(C("Formula_Id"))},
-            {"Bill_Basic_Amt", C("Amount")}, {"Bill_Item_Disc_Perc", C("Item_Discount_Perc_1")}, {"Bill_Item_Disc_Amt", C("Item_Discount_Amt_1")},
-            {"Bill_Vat_Perc", C("Tax_Perc")}, {"Bill_Vat_Amt", C("Tax_Amt")}, {"Bill_Cash_Disc1_Amt", C("Cash_Discount_Amt_1")},
-            {"Bill_Net_Amt", C("Net_Amt")}, {"Bill_Item_Name", Row.Cells("Name").Value & ""},
-            {"Bill_Ord_Time", If(IsDate(Ord_Time), CDate(Ord_Time), Now)}, {"Bill_is_Compliment", Is_Compliment},
-            {"Bill_Comp", Comp_Code}, {"Bill_Loca", Loca_Code}}
-        Dim Msg As String = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Dtl", Dtl)
-        Dim Note As String = Row.Cells("Cust_Offer_Name").Tag & ""
-        If Msg = "" And Trim(Note) <> "" Then
-            Msg = Sales_Tran.Insert_Row(Con, "Tran_Ticket_Dtl_Note", New Dictionary(Of String, Object) From {
-                  {"Bill_No", Bill_No}, {"Bill_Ord_No", CLng(C("RefNo"))}, {"Bill_Sno", CInt(C("Sno"))}, {"Bill_Note", Note}}, False)
-        End If
-        Return Msg
-    End Function
-
-    ''' <summary>The bill print of a ticket locks it: Bill_is_Printed 1.</summary>
-    Public Function Update_KotBillPrint(ByVal Bill_No As Long) As String
-        Try
-            If Val(Con.Execute_Params("Update Tran_Ticket_Head set Bill_is_Printed = 1 where Bill_No = @P0", Bill_No) & "") = 0 Then
-                Return "Ticket not found : " & Bill_No
-            End If
-        Catch ex As Exception
-            Return ex.Message
-        End Try
-        Return ""
-    End Function
 #End Region
 
 #Region "Sales order"
@@ -308,28 +211,6 @@ Module Methods_Common
             Var.Var_Scanned_ItemCode = Row("ibar_Item_Code") & ""
             Var.Var_Scanned_BatchSum = Val(Row("ibar_Batch_Code") & "")
             Var.Var_Scanned_Weighing_Scale_Rate = Row("ibar_Selling") & ""
-            Return Val(Var.Var_Scanned_ItemCode)
-        Next
-        Return 0
-    End Function
-
-    ''' <summary>
-    ''' An EAN code: a weighing-scale label (the configured prefix and widths give the item code
-    ''' and the weight), else the item (and batch) of Mast_Item_Eancode; the item code, or 0.
-    ''' </summary>
-    Public Function Check_Eancode(ByVal Cell_Data As String, ByVal Var As Cls_Variable, ByVal Batch_Code As String) As Long
-        If Config_Var_Weight_Prefix & "" <> "" AndAlso Cell_Data.Length = Val(Config_Var_Weight_Total_Width) _
-           AndAlso Mid(Cell_Data, Val(Config_Var_Weight_Prefix_Position), Val(Config_Var_Weight_Prefix_Width)) = Config_Var_Weight_Prefix Then
-            Var.Var_Scanned_ItemCode = Val(Mid(Cell_Data, Val(Config_Var_Weight_ItemCode_Position), Val(Config_Var_Weight_ItemCode_Width))).ToString
-            Var.Var_Scanned_Weighing_Scale = (Val(Mid(Cell_Data, Val(Config_Var_Weight_Weight_Position), Val(Config_Var_Weight_Weight_Width))) / 10 ^ Val(Config_Var_Weight_Weight_Precision)).ToString
-            Return Val(Var.Var_Scanned_ItemCode)
-        End If
-        Sql = "Select Item_Code, Item_BatchCode from Mast_Item_Eancode with (nolock) where Item_Eancode = @P0"
-        Con.Remove_DataTable("Scan_Eancode", False)
-        Con.Fill_DataSet_Params(Sql, "Scan_Eancode", Cell_Data)
-        For Each Row As DataRow In Con_DataSet.Tables("Scan_Eancode").Rows
-            Var.Var_Scanned_ItemCode = Row("Item_Code") & ""
-            Var.Var_Scanned_BatchSum = Val(Row("Item_BatchCode") & "")
             Return Val(Var.Var_Scanned_ItemCode)
         Next
         Return 0

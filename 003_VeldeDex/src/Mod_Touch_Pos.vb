@@ -1,39 +1,12 @@
 ''' <summary>
-''' The till's own helpers that its screens call beside 001's modules: the price formulas, the
-''' barcode lookup, the ticket reload and print flag, the dine-in customer, the insert column lists
+''' The till's own helpers that its screens call beside 001's modules (the price formulas, barcode
+''' lookup, ticket reload, print flag and online save are 001's ModSales_Shared): the dine-in customer, the insert column lists
 ''' of the session and delivery rows, and the offline bill's payment and coupon rows for the sync.
 ''' New SQL takes its values as parameters; the callers' own SQL stays as it is.
 ''' </summary>
 Module Mod_Touch_Pos
 
 #Region "Selling"
-    ''' <summary>
-    ''' Drops the price formulas Calc_Total keeps (Formula_Calc_*), so the ticket calculates with
-    ''' the formulas of Mast_Calc_Config as they are when the sales screen opens.
-    ''' </summary>
-    Public Sub Assign_Formula_Content()
-        For Each Name As String In (From T As DataTable In Con_DataSet.Tables Where T.TableName.StartsWith("Formula_Calc_") Select T.TableName).ToList
-            Con.Remove_DataTable(Name, False)
-        Next
-    End Sub
-
-    ''' <summary>
-    ''' The item code of a scanned barcode: a weighing-scale label (the weight goes to Var), else the
-    ''' item of Mast_Item_Eancode with that EAN code (its batch in Var); 0 when none.
-    ''' </summary>
-    Public Function Check_Eancode(ByVal Cell_Data As String, ByVal Var As Cls_Variable, ByVal Batch_Code As String) As Long
-        Dim Item_Code As Long = Check_WeighingScale_Weight(Cell_Data, Var)
-        If Item_Code > 0 Then Return Item_Code
-        Con.Remove_DataTable("Scan_Eancode", False)
-        Con.Fill_DataSet_Params("Select Item_Code, Item_BatchCode from Mast_Item_Eancode with (nolock) where Item_Eancode = @P0", "Scan_Eancode", Cell_Data)
-        For Each Row As DataRow In Con_DataSet.Tables("Scan_Eancode").Rows
-            Var.Var_Scanned_ItemCode = Row("Item_Code") & ""
-            Var.Var_Scanned_BatchSum = Val(Row("Item_BatchCode") & "")
-            Return Val(Var.Var_Scanned_ItemCode)
-        Next
-        Return 0
-    End Function
-
     ''' <summary>The dine-in customer of a reloaded ticket: its Mast_Customer row as Dinein_Bills_Cust.</summary>
     Public Sub CreateCusTable(ByVal Cust_Code As Long, ByVal Cust_Name As String)
         Con.Remove_DataTable("Dinein_Bills_Cust", False)
@@ -42,34 +15,6 @@ Module Mod_Touch_Pos
 #End Region
 
 #Region "Tickets"
-    ''' <summary>
-    ''' The saved lines of ticket (or bill) Bill_No with their head's table, steward and customer,
-    ''' their notes and the item's master row, in line order, for reloading it into the ticket.
-    ''' </summary>
-    Public Function Fill_Bill_Data_KOT(ByVal Head_Table As String, ByVal Dtl_Table As String, ByVal Head_Note_Table As String,
-                                       ByVal Dtl_Note_Table As String, ByVal Bill_No As Long) As DataView
-        Sql = "Select d.*, h.Bill_Ref_No, h.Bill_is_Printed, h.Bill_Time, h.Bill_Table_No, h.Bill_Steward_Code, h.Bill_Cust_Code, h.Bill_Order_Type"
-        Sql &= ", isnull(n.Bill_Note, '') as Bill_Note, isnull(hn.Bill_Note, '') as Bill_Head_Note, i.*"
-        Sql &= " from " & Dtl_Table & " d with (nolock)"
-        Sql &= " inner join " & Head_Table & " h with (nolock) on h.Bill_No = d.Bill_No"
-        Sql &= " left outer join " & Dtl_Note_Table & " n with (nolock) on n.Bill_No = d.Bill_No and n.Bill_Sno = d.Bill_Sno"
-        Sql &= " left outer join " & Head_Note_Table & " hn with (nolock) on hn.Bill_No = d.Bill_No"
-        Sql &= " left outer join Mast_Item i with (nolock) on i.Item_Code = d.Bill_Item_Code"
-        Sql &= " where d.Bill_No = @P0 order by d.Bill_Sno"
-        Con.Remove_DataTable("Bill_Data_KOT", False)
-        Con.Fill_DataSet_Params(Sql, "Bill_Data_KOT", Bill_No)
-        Return New DataView(Con_DataSet.Tables("Bill_Data_KOT"), "", "", DataViewRowState.CurrentRows)
-    End Function
-
-    ''' <summary>The bill print of a ticket locks it: Bill_is_Printed 1. Returns "" or the error.</summary>
-    Public Function Update_KotBillPrint(ByVal Bill_No As Long) As String
-        Try
-            Con.Execute_Params("Update Tran_Ticket_Head set Bill_is_Printed = 1 where Bill_No = @P0", Bill_No)
-        Catch ex As Exception
-            Return ex.Message
-        End Try
-        Return ""
-    End Function
 #End Region
 
 #Region "Insert column lists"

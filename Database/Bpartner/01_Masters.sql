@@ -1330,7 +1330,21 @@ CREATE TABLE [dbo].[Mast_Tender] (
   [TenderType] int NULL,
   [Acc_Ledger_Fk] varchar(250) NULL,
   [Tid_Pk] bigint NULL,
-  [Print_Name] varchar(100) NULL
+  [Print_Name] varchar(100) NULL,
+  [Pop_Cash_Drawer] int NULL,
+  [Maximum_Amount] decimal(18,3) NULL,
+  [SurCharge] decimal(18,3) NULL,
+  [Prevent_excess_tender] int NULL,
+  [Den_Req] int NULL,
+  [surch_editable] int NULL,
+  [selectAcctLedger] int NULL,
+  [CcBankNameHide] int NULL,
+  [CcCustNameHide] int NULL,
+  [CcExpDateHide] int NULL,
+  [CcAuthNoHide] int NULL,
+  [CcSlipNoHide] int NULL,
+  [Denom_Valid] int NULL,
+  [Post_Date_Chq] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Till] (

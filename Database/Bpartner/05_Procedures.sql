@@ -457,11 +457,13 @@ CREATE PROCEDURE [dbo].[sp_table_status] @Table_No int
 AS
 BEGIN
   SET NOCOUNT ON
-  SELECT t.Table_No, t.Table_Id, count(h.Bill_No) AS Bill_Count, min(h.Bill_Time) AS Bill_Time
-    , case when count(h.Bill_No) = 0 then 1 when min(isnull(h.Bill_is_Printed, 0)) = 1 then 3 else 2 end AS Bill_Status
-  FROM Mast_Table t LEFT OUTER JOIN Tran_Ticket_Head h ON h.Bill_Table_No = t.Table_No AND isnull(h.Bill_Order_Type, 1) = 1
+  SELECT t.*, isnull(b.Bill_Count, 0) AS Bill_Count, b.Bill_Time, isnull(b.Bill_No, 0) AS Bill_No, isnull(b.Bill_Ref_No, 0) AS Bill_Ref_No
+    , case when b.Bill_Count is null then 1 when b.Printed = 1 then 3 else 2 end AS Bill_Status
+    , isnull(b.Bill_Steward_Code, 0) AS Bill_Steward_Code, isnull(b.Bill_Cust_Code, 0) AS Bill_Cust_Code, '' AS Bill_Cust_Name
+  FROM Mast_Table t LEFT OUTER JOIN (SELECT Bill_Table_No, count(Bill_No) AS Bill_Count, min(Bill_Time) AS Bill_Time, min(Bill_No) AS Bill_No
+      , min(Bill_Ref_No) AS Bill_Ref_No, min(isnull(Bill_is_Printed, 0)) AS Printed, min(Bill_Steward_Code) AS Bill_Steward_Code, min(Bill_Cust_Code) AS Bill_Cust_Code
+    FROM Tran_Ticket_Head WHERE isnull(Bill_Order_Type, 1) = 1 GROUP BY Bill_Table_No) b ON b.Bill_Table_No = t.Table_No
   WHERE @Table_No = 0 OR t.Table_No = @Table_No
-  GROUP BY t.Table_No, t.Table_Id
   ORDER BY t.Table_No
 END
 GO

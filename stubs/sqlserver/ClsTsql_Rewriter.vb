@@ -29,6 +29,8 @@ Public Class ClsTsql_Rewriter
     Public Table_Columns As Func(Of String, List(Of KeyValuePair(Of String, String)))
     Private Top_Select_Done As Boolean
     Private Noname_Count As Integer
+    ''' <summary>The token range of the select list that Select_Head read last.</summary>
+    Private List_At As Integer()
     Public Const Noname_Prefix As String = "__nc"
 
     Private Shared ReadOnly Pg_Reserved As New HashSet(Of String)(("analyse analyze array asymmetric both deferrable do false freeze ilike initially lateral leading limit " &
@@ -470,6 +472,7 @@ Public Class ClsTsql_Rewriter
     Public Function Range(ByVal A As Integer, ByVal B As Integer, ByVal Is_Top As Boolean) As String
         Dim Sb As New StringBuilder
         Dim Pending_Limit As String = Nothing
+        Dim First_List As Integer() = Nothing, In_Union As Boolean
         Dim I As Integer = A
         While I < B
             Dim Tk = T(I)
@@ -537,6 +540,7 @@ Public Class ClsTsql_Rewriter
                         Case "SELECT"
                             Emit(Sb, "SELECT")
                             I = Select_Head(I + 1, B, Sb, Pending_Limit, Is_Top AndAlso Not Top_Select_Done)
+                            If First_List Is Nothing Then First_List = List_At
                             If Is_Top Then Top_Select_Done = True
                         Case "WITH"
                             If I + 2 < B AndAlso T(I + 1).Is_Op("(") AndAlso Hint_Words.Contains(T(I + 2).Up) Then
@@ -561,7 +565,8 @@ Public Class ClsTsql_Rewriter
                                 Dim Items As New List(Of String)
                                 For Each R In Split_Commas(I + 2, E)
                                     Dim Desc As Boolean = T(R(1) - 1).Up = "DESC"
-                                    Items.Add(Range(R(0), R(1), False) & If(Desc, " NULLS LAST", " NULLS FIRST"))
+                                    Dim Out_Name As String = If(In_Union, Union_Order_Name(R(0), If(Desc OrElse T(R(1) - 1).Up = "ASC", R(1) - 1, R(1)), First_List), Nothing)
+                                    Items.Add(If(Out_Name Is Nothing, Range(R(0), R(1), False), Out_Name & If(Desc, " DESC", "")) & If(Desc, " NULLS LAST", " NULLS FIRST"))
                                 Next
                                 Emit(Sb, "ORDER BY " & String.Join(", ", Items))
                                 I = E
@@ -600,7 +605,7 @@ Public Class ClsTsql_Rewriter
                             End If
                         Case "UNION", "EXCEPT", "INTERSECT"
                             If Pending_Limit IsNot Nothing Then Emit(Sb, "LIMIT " & Pending_Limit) : Pending_Limit = Nothing
-                            Emit(Sb, U) : I += 1
+                            Emit(Sb, U) : I += 1 : In_Union = True
                         Case Else
                             If Tk.Kind = Tok_Kind.Word AndAlso Not (I + 1 < B AndAlso T(I + 1).Is_Op(".")) Then
                                 Note_Name(Tk.Text)
@@ -734,7 +739,24 @@ Public Class ClsTsql_Rewriter
             End If
         Next
         Emit(Sb, String.Join(", ", Items))
+        List_At = {I, E}
         Return E
+    End Function
+
+    ''' <summary>
+    ''' The output name of the first select list's column that a UNION's ORDER BY item q.col (S..F) names, or
+    ''' Nothing: SQL Server matches it to that column, PostgreSQL takes only the output column there.
+    ''' </summary>
+    Private Function Union_Order_Name(ByVal S As Integer, ByVal F As Integer, ByVal L As Integer()) As String
+        If F - S <> 3 OrElse Not T(S + 1).Is_Op(".") OrElse L Is Nothing Then Return Nothing
+        For Each R In Split_Commas(L(0), L(1))
+            Dim C As Integer = If(R(0) + 2 < R(1) AndAlso T(R(0) + 1).Is_Op("."), R(0) + 2, R(0))
+            Dim Rest As Integer = R(1) - C - 1
+            If T(C).Is_Name AndAlso T(C).Text.Equals(T(S + 2).Text, StringComparison.OrdinalIgnoreCase) AndAlso
+                (C = R(0) OrElse T(R(0)).Text.Equals(T(S).Text, StringComparison.OrdinalIgnoreCase)) AndAlso
+                T(R(1) - 1).Is_Name AndAlso (Rest < 2 OrElse (Rest = 2 AndAlso T(C + 1).Up = "AS")) Then Return Pg_Ident(T(R(1) - 1).Text)
+        Next
+        Return Nothing
     End Function
 
     Private Function Is_Plain_Column(ByVal S As Integer, ByVal F As Integer) As Boolean

@@ -28,7 +28,7 @@ Public Class Accounts_Tests
     End Sub
 
     <Fact>
-    Public Sub Journal_Entry_Is_Posted_And_Seen_In_The_Day_Book_And_Ledger()
+    Public Sub Journal_Entry_Is_Posted_And_Seen_In_The_Day_Book_Ledger_And_Trial_Balance()
         Add_Ledgers()
         Dim Frm As FrmOutAdjust = Nothing
         Dim Closer As New Modal_Closer
@@ -56,6 +56,12 @@ Public Class Accounts_Tests
             Assert.Equal("Test cash 987601", Line.Cells("Ledger_Name").Value & "")
             Assert.Equal("250.00", Line.Cells("Debit").Value & "")
             Ledger.Dispose()
+            ' The trial balance (11028) totals each ledger under its top group: rent debited, cash credited.
+            Dim Trial As FrmRep_Ledger = CType(Back_Office.Open_Menu(11028), FrmRep_Ledger)
+            Dim Group_Row = Function(Name As String) Trial.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Ledger_Name").Value & "" = Name)
+            Assert.Equal("250.00", Group_Row("Test rent group").Cells("Debit").Value & "")
+            Assert.Equal("250.00", Group_Row("Test cash group").Cells("Credit").Value & "")
+            Trial.Dispose()
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()

@@ -4,7 +4,8 @@ Imports VeldeDex
 ''' <summary>
 ''' The touch POS's start against the SQL Server stand-in: Register.ini and ConfigVar.ini (Touch_Pos)
 ''' beside the program, the start-up loads with the touch-till tables, the PIN login of the seeded
-''' admin behind the licence check (demo state), then the table screen in the till's window.
+''' admin behind the licence check (demo state), then the table screen in the till's window, where
+''' a steward and a table open the sales screen.
 ''' </summary>
 Public Class Start_Tests
 
@@ -51,9 +52,26 @@ Public Class Start_Tests
             ' Its order-type bar (Dine In is order type 1) with Back to Menu, and the tables.
             Assert.NotEmpty(Host.Tables.Controls.Find("1", True))
             Assert.Single(Host.Tables.Controls.Find("Btn_Back", True))
+
+            ' Picking a steward and a table opens the sales screen with its item buttons.
+            Messages.Clear()
+            Click(Buttons(Host.Tables.Controls.Find("Pan_Steward", True)(0)).First(Function(B) B.DView?.Count > 0))
+            Click(Buttons(Host.Tables.Controls.Find("Btn_Table", True)(0)).First(Function(B) B.DView?.Count > 0))
+            Application.DoEvents()
+            Assert.True(Host.Sales IsNot Nothing AndAlso Host.Sales.Visible, "No sales screen; dialogs: " & String.Join(" | ", Messages))
+            Assert.Contains(Buttons(Host.Sales.Controls.Find("ProdPanel", True)(0)), Function(B) B.DView?.Count > 0)
+            Assert.Empty(Messages)
         Finally
             Tick.Dispose()
             Host?.Dispose()
         End Try
     End Sub
+
+    Private Shared Sub Click(ByVal Button As Cls_Button)
+        GetType(Cls_Button).GetMethod("Obj_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Button, {Button, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Buttons(ByVal Parent As Control) As IEnumerable(Of Cls_Button)
+        Return Parent.Controls.Cast(Of Control).SelectMany(Function(C) If(TypeOf C Is Cls_Button, {DirectCast(C, Cls_Button)}, Buttons(C)))
+    End Function
 End Class

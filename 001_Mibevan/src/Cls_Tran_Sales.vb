@@ -2,7 +2,7 @@
 ''' One sale's head values and, one at a time, the values of a single line, written to Tran_Sales_Head,
 ''' Tran_Sales_Dtl and the salesman tables through the connection (and transaction) the caller supplies,
 ''' as the back office's Cls_Tran_* classes do. Each save returns "" on success or the error text;
-''' values go as parameters. The till (Cls_Ticket) and the offline sync (Mod_Offline) fill it.
+''' values go as parameters. The touch till (Cls_Ticket), its offline sync (Mod_Offline) and the mobile service's tickets fill it.
 ''' </summary>
 Public Class Cls_Tran_Sales
 #Region "Property Declaration : Sales Head"

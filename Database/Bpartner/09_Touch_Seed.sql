@@ -1,0 +1,41 @@
+-- The touch POS (003): the plainest rows its sales screen (FrmSalesTouch, screen 108) needs to open on a
+-- table: a steward, the cash customer (code 0) a new dine-in bill carries, the grid sizes of the category
+-- and product panels, the ticket and item functions, and one category with two items.
+INSERT INTO [dbo].[Mast_Steward] (Stew_Status, Stew_Code, Stew_Id, Stew_Name, Stew_Order, TS) VALUES
+  (1, 1, 'S1', 'Steward 1', 1, GETDATE())
+GO
+INSERT INTO [dbo].[Mast_Customer] (Cust_Code, Cust_Id, Cust_Name, Cust_Status) VALUES
+  (0, 'CASH', 'Cash Customer', 1)
+GO
+INSERT INTO [dbo].[Mast_Config] (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value, Cfg_Caption) VALUES
+  (108, 3, '1', 'Category columns'),
+  (108, 4, '8', 'Category rows'),
+  (108, 5, '3', 'Product columns'),
+  (108, 6, '5', 'Product rows')
+GO
+INSERT INTO [dbo].[Mast_Func_Prog_Value] (Prg_Screen_Code, Prg_Code, Prg_Name_Display, Prg_Desc, Prg_Name, Prg_Display_Order) VALUES
+  (108, 1082, 'Change Table', '', 'Change Table', 1),
+  (108, 1084, 'Change Customer', '', 'Change Customer', 2),
+  (108, 1085, 'Compliment', '', 'Compliment', 3),
+  (108, 1087, 'Ticket Note', '', 'Ticket Note', 4),
+  (108, 10825, 'RePrint', '', 'RePrint', 5),
+  (108, 10811, 'Qty +', '', 'Qty +', 6),
+  (108, 10812, 'Qty -', '', 'Qty -', 7),
+  (108, 10813, 'Qty', '', 'Qty', 8),
+  (108, 10816, 'Cancel', '', 'Cancel', 9),
+  (108, 10819, 'Item Note', '', 'Item Note', 10)
+GO
+INSERT INTO [dbo].[Mast_Category_Major] (Maj_Code, Maj_Name, Maj_Order, Maj_Status, Maj_Id, TS) VALUES
+  (1, 'Food', 1, 1, 'FD', GETDATE())
+GO
+INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status) VALUES
+  (1, 'TEA', 'Tea', 'Tea', 1, 10, '1', 0, 1),
+  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1)
+GO
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 1 WHERE Ref_Type IN ('CatMajor Master', 'Steward Master') AND Ref_Number < 1
+GO
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 2 WHERE Ref_Type = 'Item Master' AND Ref_Number < 2
+GO
+-- The tender panel reads each tender's ledger (for a card, its bank) as a number.
+UPDATE [dbo].[Mast_Tender] SET Acc_Ledger_Fk = '0' WHERE Acc_Ledger_Fk IS NULL
+GO
