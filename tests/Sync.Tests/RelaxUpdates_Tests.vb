@@ -69,22 +69,23 @@ Public Class RelaxUpdates_Tests
         Directory.CreateDirectory(Pkg & "/Executables")
         File.WriteAllText(Pkg & "/Executables/Mibevan.exe.config", "new")
         File.WriteAllText(App & "/Mibevan.exe.config", "old")
-        ' No licence registered on this server (other tests may have registered one).
-        Run_Sql("If Object_Id('master..sysRbepnatrRxeal') Is Not Null Drop Table master..sysRbepnatrRxeal")
-        File.WriteAllText(App & "/ConfigVar.ini", "Clear_Bill_Screen=1" & vbLf & "Touch_Pos=1" & vbLf)
-        Using Frm As FrmServicePack = New_Form()
-            GetType(FrmServicePack).GetField("App_Path", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, Pkg)
-            GetType(FrmServicePack).GetField("Relax_Data_Updates", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, False)
-            ModConnect.MyAppPath = App
-            Assert.True(Run(Frm, "Take_Backup_2_Revert"))
-            Run(Frm, "Replace_Executables", 0)
-            Run(Frm, "Update_Print_Ini_Files", App & "\ConfigVar.ini", "Edit_Qty=1", "Clear_Bill_Screen", False)
-            Run(Frm, "Update_Print_Ini_Files", App & "\ConfigVar.ini", "Touch_Pos=0", "", False)
-            Assert.Equal("old", File.ReadAllText(App & "/Revert_Patch/Mibevan.exe.config"))
-            Assert.Equal("new", File.ReadAllText(App & "/Mibevan.exe.config"))
-            Assert.Equal({"Clear_Bill_Screen=1", "Edit_Qty=1", "Touch_Pos=1"}, File.ReadAllLines(App & "/ConfigVar.ini"))
-            Run(Frm, "Remove_Revertpatch_Folder")
-            Assert.False(Directory.Exists(App & "/Revert_Patch"))
+        ' No licence registered on this server (other tests may have registered one) while it runs.
+        Using Unregistered As New No_Licence
+            File.WriteAllText(App & "/ConfigVar.ini", "Clear_Bill_Screen=1" & vbLf & "Touch_Pos=1" & vbLf)
+            Using Frm As FrmServicePack = New_Form()
+                GetType(FrmServicePack).GetField("App_Path", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, Pkg)
+                GetType(FrmServicePack).GetField("Relax_Data_Updates", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, False)
+                ModConnect.MyAppPath = App
+                Assert.True(Run(Frm, "Take_Backup_2_Revert"))
+                Run(Frm, "Replace_Executables", 0)
+                Run(Frm, "Update_Print_Ini_Files", App & "\ConfigVar.ini", "Edit_Qty=1", "Clear_Bill_Screen", False)
+                Run(Frm, "Update_Print_Ini_Files", App & "\ConfigVar.ini", "Touch_Pos=0", "", False)
+                Assert.Equal("old", File.ReadAllText(App & "/Revert_Patch/Mibevan.exe.config"))
+                Assert.Equal("new", File.ReadAllText(App & "/Mibevan.exe.config"))
+                Assert.Equal({"Clear_Bill_Screen=1", "Edit_Qty=1", "Touch_Pos=1"}, File.ReadAllLines(App & "/ConfigVar.ini"))
+                Run(Frm, "Remove_Revertpatch_Folder")
+                Assert.False(Directory.Exists(App & "/Revert_Patch"))
+            End Using
         End Using
     End Sub
 
@@ -98,17 +99,33 @@ Public Class RelaxUpdates_Tests
         File.WriteAllText(Pkg & "/Executables/Mibevan.exe.config", "new")
         File.WriteAllText(Pkg & "/Relax_Updates.ini", "[Version]" & vbLf & "Number=9.9.9.9" & vbLf & "Relax_Base_Version=9.0.0.0" & vbLf)
         File.WriteAllText(App & "/Mibevan.exe.config", "old")
-        ' No licence registered on this server (other tests may have registered one).
-        Run_Sql("If Object_Id('master..sysRbepnatrRxeal') Is Not Null Drop Table master..sysRbepnatrRxeal")
-        Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = App, .Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_DataSource = Data_Source, .Get_Server_Password = Sa_Password}
-        Assert.Equal("", Register.Write())
-        ' Started as 001 starts it (the installed folder as argument), it would apply the update
-        ' three seconds after its form loads.
-        Using Updates As Process = Process.Start(New ProcessStartInfo("mono", """" & Pkg & "/RelaxUpdates.exe"" """ & App & """") With {.UseShellExecute = False})
-            Updates.WaitForExit(12000)
-            If Not Updates.HasExited Then Updates.Kill()
+        ' No licence registered on this server (other tests may have registered one) while it runs.
+        Using Unregistered As New No_Licence
+            Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = App, .Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_DataSource = Data_Source, .Get_Server_Password = Sa_Password}
+            Assert.Equal("", Register.Write())
+            ' Started as 001 starts it (the installed folder as argument), it would apply the update
+            ' three seconds after its form loads.
+            Using Updates As Process = Process.Start(New ProcessStartInfo("mono", """" & Pkg & "/RelaxUpdates.exe"" """ & App & """") With {.UseShellExecute = False})
+                Updates.WaitForExit(12000)
+                If Not Updates.HasExited Then Updates.Kill()
+            End Using
+            Assert.Equal("old", File.ReadAllText(App & "/Mibevan.exe.config"))
         End Using
-        Assert.Equal("old", File.ReadAllText(App & "/Mibevan.exe.config"))
     End Sub
+
+    ''' <summary>
+    ''' Takes the licence registry table off the server while a test runs and puts it back after,
+    ''' so the tests that follow find the registration as they left it.
+    ''' </summary>
+    Private Class No_Licence
+        Implements IDisposable
+        Public Sub New()
+            Run_Sql("If Object_Id('Bpartner..Tmp_Licence_Keep') Is Not Null Drop Table Bpartner..Tmp_Licence_Keep")
+            Run_Sql("If Object_Id('master..sysRbepnatrRxeal') Is Not Null Begin Select * into Bpartner..Tmp_Licence_Keep from master..sysRbepnatrRxeal; Drop Table master..sysRbepnatrRxeal End")
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Run_Sql("If Object_Id('Bpartner..Tmp_Licence_Keep') Is Not Null Begin If Object_Id('master..sysRbepnatrRxeal') Is Not Null Drop Table master..sysRbepnatrRxeal; Select * into master..sysRbepnatrRxeal from Bpartner..Tmp_Licence_Keep; Drop Table Bpartner..Tmp_Licence_Keep End")
+        End Sub
+    End Class
 
 End Class
