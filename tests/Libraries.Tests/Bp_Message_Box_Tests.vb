@@ -6,9 +6,7 @@ Public Class Bp_Message_Box_Tests
 
     <Fact>
     Public Sub Tags_Are_Removed_And_Format_Their_Text()
-        Using Frm As New Form, Rtb As New RichTextBox
-            Frm.Controls.Add(Rtb)
-            Frm.Show()
+        Using Rtb As New RichTextBox
             Rtb.Text = "<SIZE=14>Big</SIZE> <COLOR=Red>red</COLOR> <B>bold</B> <FONT=Courier New>mono</FONT>" & vbLf & "<ALIGN=Center>mid</ALIGN>"
             Bp_Message_Box.Format_Message(Rtb)
             Assert.Equal("Big red bold mono" & vbLf & "mid", Rtb.Text)
