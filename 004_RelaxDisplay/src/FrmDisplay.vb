@@ -813,6 +813,10 @@ Public Class FrmDisplay
                     PrevTime_Elapsed = .FirstDisplayedScrollingRowIndex
                 End If
 
+                ' Leaving the current cell first: Mono raises RowLeave as the rows go, which would set
+                ' Last_Cell to a removed row.
+                .CurrentCell = Nothing
+                Last_Cell = Nothing
                 .RowCount = 0
 
                 If Kitchen_View.Count = 0 Then

@@ -950,6 +950,7 @@ ExitProc:
             ' A trailing backslash is dropped before the path is handed to the license.
             If Strings.Right(MyAppPath, 1) = "\" Then MyAppPath = Strings.Left(MyAppPath, MyAppPath.Length - 1)
             MyLic.License_File_Path = MyAppPath
+            MyLic.License_Connection = Con
             ' With no licensed company name, integration stays off. An edition type above 1 turns
             ' it on whatever the module flag says.
             If (MyLic.License_Comp_Name & "") <> "" Then

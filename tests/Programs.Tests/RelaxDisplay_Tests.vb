@@ -5,9 +5,10 @@ Imports Xunit
 Public Class RelaxDisplay_Tests
 
     <Fact>
-    Public Sub Shows_A_Pending_Order_And_Closes_It_From_The_Status_Menu()
+    Public Sub Shows_A_Pending_Order_Moves_It_On_And_Closes_It_From_The_Status_Menu()
         Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
-        Run_Sql("insert into Mast_Kitchen_Tracker (Track_Code, Track_Name, Track_isClosed) values (@p0, 'Test Served', 1)", CInt(Bill Mod 10000) + 900000)
+        Dim Served As Integer = CInt(Bill Mod 10000) + 900000
+        Run_Sql("insert into Mast_Kitchen_Tracker (Track_Code, Track_Name, Track_isClosed) values (@p0, 'Test Served', 1), (@p1, 'Test Cooking', 0)", Served, Served + 10000)
         Run_Sql("insert into Tran_Ticket_Head (Bill_No, Bill_Ref_No, Bill_Time, Bill_Date, Ctr_Code) values (@p0, 7, @p1, @p2, '1')", Bill, Date.Now, Date.Today)
         Run_Sql("insert into Tran_Ticket_Dtl (Bill_No, Bill_Sno, Bill_Item_Name, Bill_Qty) values (@p0, 1, 'Test Dosa', 2)", Bill)
         Try
@@ -22,17 +23,23 @@ Public Class RelaxDisplay_Tests
                 Loop
                 Assert.Equal("2", Bill_Row().Cells("FlexDisp_Qty").Value)
                 ' The bill's status stands on its first row, above its items.
-                Grid.CurrentCell = Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells("FlexDisp_No").Value & "") = Bill).Cells("FlexDisp_Status")
+                Dim Status = Function() Grid.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells("FlexDisp_No").Value & "") = Bill).Cells("FlexDisp_Status")
                 Dim Menu As ToolStrip = Grid.Controls("MnuHead")
-                Menu.Items(CStr(CInt(Bill Mod 10000) + 900000)).PerformClick()
+                ' A status that doesn't close the bill keeps it on the display under its new name.
+                Grid.CurrentCell = Status()
+                Menu.Items(CStr(Served + 10000)).PerformClick()
+                Assert.Equal("Test Cooking", Status().Value)
+                Grid.CurrentCell = Status()
+                Menu.Items(CStr(Served)).PerformClick()
                 Assert.Null(Bill_Row())
+                Assert.Empty(Closer.Texts)
             End Using
             Assert.Equal(1, CInt(Run_Sql("select Target_Tran_Qty from Tran_Track_Transaction where Source_Type = 'KOT' and Source_Tran_No = @p0", Bill)))
         Finally
             Run_Sql("delete from Tran_Track_Transaction where Source_Type = 'KOT' and Source_Tran_No = @p0", Bill)
             Run_Sql("delete from Tran_Ticket_Dtl where Bill_No = @p0", Bill)
             Run_Sql("delete from Tran_Ticket_Head where Bill_No = @p0", Bill)
-            Run_Sql("delete from Mast_Kitchen_Tracker where Track_Code = @p0", CInt(Bill Mod 10000) + 900000)
+            Run_Sql("delete from Mast_Kitchen_Tracker where Track_Code in (@p0, @p1)", Served, Served + 10000)
         End Try
     End Sub
 End Class

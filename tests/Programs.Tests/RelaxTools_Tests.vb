@@ -4,8 +4,11 @@ Imports Xunit
 ''' <summary>007: the tools of FrmTools' combo, run with its button.</summary>
 Public Class RelaxTools_Tests
 
-    ''' <summary>Runs a tool of the combo: Password answers its runtime password prompt, Day is its date range.</summary>
-    Private Function Run_Tool(ByVal Tool As String, Optional ByVal Password As String = Nothing, Optional ByVal Day As Date = Nothing) As List(Of String)
+    ''' <summary>
+    ''' Runs a tool of the combo: Password answers its runtime password prompt, Day (to To_Day) is
+    ''' its date range, Screen the layout it resets; gives the dialogs' texts and the status line.
+    ''' </summary>
+    Private Function Run_Tool(ByVal Tool As String, Optional ByVal Password As String = Nothing, Optional ByVal Day As Date = Nothing, Optional ByVal To_Day As Date = Nothing, Optional ByVal Screen As Long = 0) As List(Of String)
         Relax_Tools.My.MySettings.Default("ServerConnection") = "Data Source=" & Data_Source & ";Initial Catalog=Bpartner;User ID=sa;Password=" & Sa_Password
         Using Closer As New Modal_Closer With {.Answer = Password}, Frm As New FrmTools
             Frm.Show()
@@ -13,9 +16,12 @@ Public Class RelaxTools_Tests
             Tools.SelectedIndex = Tools.FindStringExact(Tool)
             If Day <> Nothing Then
                 CType(Frm.Controls("DtpFromDt"), DateTimePicker).Value = Day
-                CType(Frm.Controls("DtpToDt"), DateTimePicker).Value = Day
+                CType(Frm.Controls("DtpToDt"), DateTimePicker).Value = If(To_Day = Nothing, Day, To_Day)
             End If
+            If Screen <> 0 Then CType(Frm.Controls("Cmb_Box"), ComboBox).SelectedValue = Screen
             CType(Frm.Controls("Btn_Ok"), Button).PerformClick()
+            ' Accounts Posting puts its status line on the form.
+            Closer.Texts.AddRange(Frm.Controls.OfType(Of Label).Select(Function(L) L.Text))
             Return Closer.Texts
         End Using
     End Function
@@ -77,43 +83,36 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
-    Public Sub Posts_A_Distributor_Payment_As_A_Balanced_Voucher()
-        ' The posting of FrmTools' Accounts Posting, behind its licence check (a demo installation
-        ' has no integrated accounts): one payment of 1500 to distributor 501 from ledger 2001.
-        Dim Out_No As Long = 900000000 + Date.Now.Ticks Mod 100000000
-        Run_Sql("insert into Out_Distributor (Out_No, Out_Dist_Code, Out_Date, Out_Ref_No, Out_Ref_Amt, Out_Dis_Amt, Out_Tran_Type, Out_Book_Type, Out_Comp, Out_Loca, Out_AccVouc_No, User_Id, Ctr_Code, Out_Paym_Ref_Name) values (@p0, 501, @p1, 1, 1500, 0, 10, 1, '1', '1', 0, 'admin', '1', 'Test payment')", Out_No, Date.Today)
-        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_Amount, Bill_Paym_Ref_Number, Bill_Paym_Ref_Date) values (@p0, 10, 2001, -1500, '', @p1)", Out_No, Date.Today)
-        Try
-            Assert.Equal("", Post(Out_No, ClsTransaction.Transaction.Nt_DistributorPayment))
-            Dim Voucher As Long = CLng(Run_Sql("select Out_AccVouc_No from Out_Distributor where Out_No = @p0", Out_No))
-            Assert.NotEqual(0L, Voucher)
-            Assert.Equal(2, CInt(Run_Sql("select count(*) from Acc_Voucher where Vouch_No = @p0 and Vouch_Tran_No = @p1", Voucher, Out_No)))
-            Assert.Equal(0D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_No = @p0", Voucher)))
-        Finally
-            Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 10", Out_No)
-            Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_No = @p0", Out_No)
-            Run_Sql("delete from Out_Distributor where Out_No = @p0", Out_No)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub Purges_The_Sales_Of_The_Chosen_Days_After_The_Runtime_Password()
+        ' Bill: book 1 on Day; Bill + 1: book 1 the day after; Bill + 2: book 2 on Day.
         Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
         Dim Day As New Date(2002, 2, 2)
-        Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Book_Type, Bill_Status) values (@p0, @p1, 1, 1), (@p2, @p3, 1, 1)", Bill, Day, Bill + 1, Day.AddDays(1))
-        Run_Sql("insert into Tran_Sales_Dtl (Bill_No) values (@p0), (@p1)", Bill, Bill + 1)
-        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_Amount) values (15, @p0, 10), (15, @p1, 10)", Bill, Bill + 1)
+        Dim Bills = Function() CInt(Run_Sql("select count(*) from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 2))
+        Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Book_Type, Bill_Status) values (@p0, @p1, 1, 1), (@p2, @p3, 1, 1), (@p4, @p1, 2, 1)", Bill, Day, Bill + 1, Day.AddDays(1), Bill + 2)
+        Run_Sql("insert into Tran_Sales_Dtl (Bill_No) values (@p0), (@p1), (@p2)", Bill, Bill + 1, Bill + 2)
+        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_Amount) values (15, @p0, 10), (15, @p1, 10), (15, @p2, 10)", Bill, Bill + 1, Bill + 2)
+        Run_Sql("insert into Tran_Session_Head (Sess_Code, Sess_Date) values (@p0, @p1)", Bill, Day)
+        Run_Sql("insert into Tran_Sess_Denom_Dtl (SesDen_Sess_Code, SesDen_Amount) values (@p0, 100)", Bill)
         Try
+            Assert.Contains(Run_Tool("Purge_Sales_All_Data", Format(Date.Today, "yyyyMMdd"), Day.AddDays(1), Day), Function(T) T.EndsWith("From date cannot be greater than to date, Please check the date and proceed"))
             Assert.Contains(Run_Tool("Purge_Sales_All_Data", "wrong", Day), Function(T) T.EndsWith("Wrong Password, Purge cannot be done."))
-            Assert.Equal(2, CInt(Run_Sql("select count(*) from Tran_Sales_Head where Bill_No in (@p0, @p1)", Bill, Bill + 1)))
+            Assert.Equal(3, Bills())
+            Assert.Contains(Run_Tool("Purge_Sales_Book_2_Data", Format(Date.Today, "yyyyMMdd"), Day), Function(T) T.EndsWith("Purge data completed"))
+            Assert.Equal(2, Bills())
+            Assert.Equal(0, CInt(Run_Sql("select count(*) from Tran_Sales_Dtl where Bill_No = @p0", Bill + 2)))
+            ' The day's sessions go with any purge.
+            Assert.Equal(0, CInt(Run_Sql("select count(*) from Tran_Session_Head where Sess_Code = @p0", Bill)))
+            Assert.Equal(0, CInt(Run_Sql("select count(*) from Tran_Sess_Denom_Dtl where SesDen_Sess_Code = @p0", Bill)))
             Assert.Contains(Run_Tool("Purge_Sales_All_Data", Format(Date.Today, "yyyyMMdd"), Day), Function(T) T.EndsWith("Purge data completed"))
-            Assert.Equal(Bill + 1, CLng(Run_Sql("select Bill_No from Tran_Sales_Head where Bill_No in (@p0, @p1)", Bill, Bill + 1)))
-            Assert.Equal(1, CInt(Run_Sql("select count(*) from Tran_Sales_Dtl where Bill_No in (@p0, @p1)", Bill, Bill + 1)))
-            Assert.Equal(1, CInt(Run_Sql("select count(*) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No in (@p0, @p1)", Bill, Bill + 1)))
+            Assert.Equal(Bill + 1, CLng(Run_Sql("select Bill_No from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 2)))
+            Assert.Equal(1, CInt(Run_Sql("select count(*) from Tran_Sales_Dtl where Bill_No between @p0 and @p1", Bill, Bill + 2)))
+            Assert.Equal(1, CInt(Run_Sql("select count(*) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No between @p0 and @p1", Bill, Bill + 2)))
         Finally
-            Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No in (@p0, @p1)", Bill, Bill + 1)
-            Run_Sql("delete from Tran_Sales_Dtl where Bill_No in (@p0, @p1)", Bill, Bill + 1)
-            Run_Sql("delete from Tran_Sales_Head where Bill_No in (@p0, @p1)", Bill, Bill + 1)
+            Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No between @p0 and @p1", Bill, Bill + 2)
+            Run_Sql("delete from Tran_Sales_Dtl where Bill_No between @p0 and @p1", Bill, Bill + 2)
+            Run_Sql("delete from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 2)
+            Run_Sql("delete from Tran_Sess_Denom_Dtl where SesDen_Sess_Code = @p0", Bill)
+            Run_Sql("delete from Tran_Session_Head where Sess_Code = @p0", Bill)
         End Try
     End Sub
 
@@ -123,24 +122,41 @@ Public Class RelaxTools_Tests
         Dim Day As New Date(2003, 3, 3)
         Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Book_Type, Bill_Status) values (@p0, @p1, 1, 1)", Bill, Day)
         Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_TenderType, Bill_Paym_Amount) values (15, @p0, 1, 250.5)", Bill)
+        ' Counter 7's session: 100 opening cash; 250.50 due in cash, 240 counted, 10.50 short.
+        Run_Sql("insert into Tran_Session_Head (Sess_Code, Sess_Date, Sess_Ctr_Code, Sess_Status) values (@p0, @p1, '7', 2)", Bill, Day)
+        Run_Sql("insert into Tran_Sess_Denom_Dtl (SesDen_Sess_Code, SesDen_Tender_Code, SesDen_Amount) values (@p0, 9001, 100)", Bill)
+        Run_Sql("insert into Tran_Session_Dtl (Sess_Code, Sess_Tender_Type, Sess_Amount, Sess_Collection_Amount, Sess_Dif_Amount) values (@p0, 1, 250.5, 240, -10.5)", Bill)
         Try
             IO.File.Delete("Settlement.csv")
             Assert.Equal({"RelaxTools: Data exported sucessfully"}, Run_Tool("Export Settlement Sheet", Day:=Day))
-            Assert.Contains("03/03/2003,,Total Sales,250.50,", IO.File.ReadAllLines("Settlement.csv"))
+            Dim Sheet As String() = IO.File.ReadAllLines("Settlement.csv")
+            Assert.Contains("03/03/2003,,Total Sales,250.50,", Sheet)
+            Assert.Contains("03/03/2003,,Opening Cash - 7,100.00,", Sheet)
+            Assert.Contains(",,,350.50,0.00", Sheet)
+            Assert.Contains("03/03/2003,7,Short,,,250.50,240.00,-10.50", Sheet)
         Finally
+            Run_Sql("delete from Tran_Session_Dtl where Sess_Code = @p0", Bill)
+            Run_Sql("delete from Tran_Sess_Denom_Dtl where SesDen_Sess_Code = @p0", Bill)
+            Run_Sql("delete from Tran_Session_Head where Sess_Code = @p0", Bill)
             Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @p0", Bill)
             Run_Sql("delete from Tran_Sales_Head where Bill_No = @p0", Bill)
         End Try
     End Sub
 
     <Fact>
-    Public Sub Fixes_The_Bill_And_Item_Counters_To_The_Highest_Numbers()
+    Public Sub Fixes_The_Bill_Item_Batch_And_Audit_Counters_To_The_Highest_Numbers()
         Dim Bill As Long = 990000000 + Date.Now.Ticks Mod 1000000
-        Dim Counters = {"Sales transaction", "tender receipt", "item master"}.ToDictionary(Function(T) T, Function(T) Run_Sql("select Ref_Number from Ref_Number where Ref_Type = @p0", T))
+        Dim Counters = {"Sales transaction", "tender receipt", "item master", "Batch Dtl", "Audit"}.ToDictionary(Function(T) T, Function(T) Run_Sql("select Ref_Number from Ref_Number where Ref_Type = @p0", T))
         Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Status) values (@p0, @p1, 1)", Bill, Date.Today)
         Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_No, Bill_Paym_Tran_Type, Bill_Paym_Tran_No) values (@p0, 15, @p0)", Bill)
         Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, 'Test Item')", Bill, CStr(Bill + 1))
+        Run_Sql("insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Item_Code) values (@p0, @p0)", Bill)
+        Run_Sql("insert into Bpartner_Audit..Aud_Master (Aud_No, Aud_Tran_Name) values (@p0, 'Test audit')", Bill)
         Try
+            Assert.Contains(Run_Tool("Fix_Purchase_Batch_dtl"), Function(T) T.EndsWith("Purchase Batch dtl Seq Fixed Successfully"))
+            Assert.Contains(Run_Tool("Fix_Audit_Mismatch"), Function(T) T.EndsWith("Audit Seq Fixed Successfully"))
+            Assert.Equal(Bill, CLng(Run_Sql("select Ref_Number from Ref_Number where Ref_Type = 'Batch Dtl'")))
+            Assert.Equal(Bill, CLng(Run_Sql("select Ref_Number from Ref_Number where Ref_Type = 'Audit'")))
             Assert.Contains(Run_Tool("Fix Sales Seq Mismatch"), Function(T) T.EndsWith("Sales seq mismatch fixed sucessfully"))
             Assert.Contains(Run_Tool("Fix Item Code Mismatch"), Function(T) T.EndsWith("Item Master seq mismatch fixed sucessfully"))
             Assert.Equal(Bill, CLng(Run_Sql("select Ref_Number from Ref_Number where Ref_Type = 'Sales transaction'")))
@@ -149,6 +165,8 @@ Public Class RelaxTools_Tests
             Assert.Equal(Bill + 1, CLng(Run_Sql("select Ref_Number from Ref_Number where Ref_Type = 'item master'")))
         Finally
             Run_Sql("delete from Mast_Item where Item_Code = @p0", Bill)
+            Run_Sql("delete from Mast_Item_Batch_Dtl where BatchDtl_Code = @p0", Bill)
+            Run_Sql("delete from Bpartner_Audit..Aud_Master where Aud_No = @p0", Bill)
             Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_No = @p0", Bill)
             Run_Sql("delete from Tran_Sales_Head where Bill_No = @p0", Bill)
             For Each Counter In Counters
@@ -158,12 +176,16 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
-    Public Sub Hides_The_Coupon_Tender()
+    Public Sub Hides_The_Coupon_Tender_And_Asks_To_Confirm_The_Bill_Print()
         Dim Hidden = Run_Sql("select Hide from Mast_Tender where TenderType = 5")
+        Run_Sql("insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value, Cfg_Caption) values (15, 1, '0', 'Test confirm print')")
         Try
             Assert.Contains(Run_Tool("Tender Hide Coupon"), Function(T) T.EndsWith("Completed"))
             Assert.Equal(1, CInt(Run_Sql("select Hide from Mast_Tender where TenderType = 5")))
+            Assert.Contains(Run_Tool("Confirm Bill Print"), Function(T) T.EndsWith("Completed"))
+            Assert.Equal("1", Run_Sql("select Cfg_value from Mast_Config where Cfg_Caption = 'Test confirm print'"))
         Finally
+            Run_Sql("delete from Mast_Config where Cfg_Caption = 'Test confirm print'")
             Run_Sql("update Mast_Tender set Hide = @p0 where TenderType = 5", Hidden)
         End Try
     End Sub
@@ -186,5 +208,78 @@ Public Class RelaxTools_Tests
             Run_Sql("delete from Tran_Purc_Dtl where Purc_No = @p0", Purc)
             Run_Sql("delete from Tran_Purc_Head where Purc_No = @p0", Purc)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sets_The_Daily_Bill_Sequence_After_The_Runtime_Password()
+        Run_Sql("insert into Tran_Ref_Master (Tran_Ref_Tran_Id, Tran_Ref_Screen_Code, Tran_Ref_Book_Type, Tran_Ref_Gen_Seq, Tran_Ref_Desc) values (3, 3, 1, 'Y', 'Test daily sequence')")
+        Try
+            Run_Tool("Bill_Daily_Sequence", "wrong")
+            Assert.Equal("Y", Run_Sql("select Tran_Ref_Gen_Seq from Tran_Ref_Master where Tran_Ref_Desc = 'Test daily sequence'"))
+            Assert.Contains(Run_Tool("Bill_Daily_Sequence", Format(Date.Today, "yyyyMMdd")), Function(T) T.EndsWith("Bill Daily sequence changed"))
+            Assert.Equal("D", Run_Sql("select Tran_Ref_Gen_Seq from Tran_Ref_Master where Tran_Ref_Desc = 'Test daily sequence'"))
+        Finally
+            Run_Sql("delete from Tran_Ref_Master where Tran_Ref_Desc = 'Test daily sequence'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Resets_The_Grid_Layout_Of_The_Chosen_Screen()
+        ' Sno, Code (hidden), UD_Id and Name go first; the other columns follow in their old order.
+        Dim Screen As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Mast_Screen (Screen_Code, Screen_Name) values (@p0, 'Test Layout Screen')", Screen)
+        Run_Sql("insert into Mast_Transaction_Layout (Layout_Screen_Code, Layout_Column_Name, Layout_Column_Position, Layout_Column_Width) values (@p0, 'Amount', 1, 80), (@p0, 'Name', 2, 200), (@p0, 'Code', 3, 60), (@p0, 'Qty', 0, 50), (@p0, 'Sno', 4, 30), (@p0, 'UD_Id', 5, 90)", Screen)
+        Try
+            Assert.Contains(Run_Tool("Screen Layout_Reset", Format(Date.Today, "yyyyMMdd"), Screen:=Screen), Function(T) T.EndsWith("Screen Layout changed"))
+            Dim Position = Function(Column As String) CInt(Run_Sql("select Layout_Column_Position from Mast_Transaction_Layout where Layout_Screen_Code = @p0 and Layout_Column_Name = @p1", Screen, Column))
+            Assert.Equal({0, 1, 2, 3, 4, 5}, {"Sno", "Code", "UD_Id", "Name", "Qty", "Amount"}.Select(Position))
+            Assert.Equal(0D, CDec(Run_Sql("select Layout_Column_Width from Mast_Transaction_Layout where Layout_Screen_Code = @p0 and Layout_Column_Name = 'Code'", Screen)))
+        Finally
+            Run_Sql("delete from Mast_Transaction_Layout where Layout_Screen_Code = @p0", Screen)
+            Run_Sql("delete from Mast_Screen where Screen_Code = @p0", Screen)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Deletes_The_Hold_Bills_Of_Earlier_Days()
+        Dim Hold As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Tmp_Hs_15 (Hold_Screen_Code, Hold_No, Hold_Dt, Hold_Amount) values (15, @p0, @p1, 10), (15, @p2, @p3, 20)", Hold, Date.Today.AddDays(-1), Hold + 1, Date.Now)
+        Run_Sql("insert into Tmp_Hd_15 (Hold_Screen_Code, Hold_No, Hold_Sno) values (15, @p0, 1), (15, @p1, 1)", Hold, Hold + 1)
+        Try
+            Assert.Contains(Run_Tool("Delete Hold Bill"), Function(T) T.EndsWith("Previous date Hold Bills deleted"))
+            Assert.Equal(Hold + 1, CLng(Run_Sql("select Hold_No from Tmp_Hs_15 where Hold_No in (@p0, @p1)", Hold, Hold + 1)))
+            Assert.Equal(Hold + 1, CLng(Run_Sql("select Hold_No from Tmp_Hd_15 where Hold_No in (@p0, @p1)", Hold, Hold + 1)))
+        Finally
+            Run_Sql("delete from Tmp_Hd_15 where Hold_No in (@p0, @p1)", Hold, Hold + 1)
+            Run_Sql("delete from Tmp_Hs_15 where Hold_No in (@p0, @p1)", Hold, Hold + 1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Accounts_Posting_Posts_The_Unposted_Payments_As_The_Licence_Integrates_Accounts()
+        ' Every category runs; a payment is posted when the installation's licence integrates
+        ' the accounts (a licensed company with the module or a higher edition), else it stays at 0.
+        Dim Out_No As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Out_Distributor (Out_No, Out_Dist_Code, Out_Date, Out_Ref_No, Out_Ref_Amt, Out_Dis_Amt, Out_Tran_Type, Out_Book_Type, Out_Comp, Out_Loca, Out_AccVouc_No, User_Id, Ctr_Code, Out_Paym_Ref_Name) values (@p0, 501, @p1, 1, 1500, 0, 10, 1, '1', '1', 0, 'admin', '1', 'Test payment')", Out_No, Date.Today)
+        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_Amount, Bill_Paym_Ref_Number, Bill_Paym_Ref_Date) values (@p0, 10, 2001, -1500, '', @p1)", Out_No, Date.Today)
+        Try
+            Assert.Equal({"Posting Accounts Completed !!!"}, Run_Tool("Accounts Posting"))
+            Dim Lic As New ZendeNo.Cls_License With {.License_File_Path = "", .License_Connection = ModCommon.Con}
+            Dim Integrated As Boolean = Lic.License_Comp_Name <> "" AndAlso (Lic.License_Module_Integrated_Accounts Or Lic.License_Edition_Type > 1)
+            Dim Voucher As Long = CLng(Run_Sql("select Out_AccVouc_No from Out_Distributor where Out_No = @p0", Out_No))
+            Assert.Equal(Integrated, Voucher <> 0)
+            Assert.Equal(If(Integrated, 2, 0), CInt(Run_Sql("select count(*) from Acc_Voucher where Vouch_No = @p0 and Vouch_Tran_No = @p1 and Vouch_Tran_Type = 10", Voucher, Out_No)))
+            Assert.Equal(0D, CDec(Run_Sql("select isnull(sum(Vouch_Amt), 0) from Acc_Voucher where Vouch_No = @p0", Voucher)))
+        Finally
+            Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 10", Out_No)
+            Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_No = @p0", Out_No)
+            Run_Sql("delete from Out_Distributor where Out_No = @p0", Out_No)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Repairs_And_Shrinks_The_Database()
+        Assert.Contains(Run_Tool("Repair Database"), Function(T) T.EndsWith("Repair Database Completed"))
+        Assert.Contains(Run_Tool("Shrink Database"), Function(T) T.EndsWith("Shrink Database Completed"))
     End Sub
 End Class
