@@ -49,6 +49,11 @@ Public Class Frm_DashBoard
 
     End Sub
 
+    ''' <summary>The refresh stops with the form: a tick after it closed could not Invoke on it.</summary>
+    Private Sub Frm_DashBoard_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        ThreadTimer.Dispose()
+    End Sub
+
     Private Sub Frm_DashBoard_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Show_Sales_Rep(False)
 

@@ -69,8 +69,9 @@ Partial Public Class Bp_Report
 
     ''' <summary>
     ''' Raised by Enter on a body row when Report_Drill_Down_Query is set: Query is that filter with
-    ''' the row's Report_Drill_Down_Param value in its {0} slot, with the report type and book type
-    ''' of this report. RaiseEvent does nothing when no handler is attached.
+    ''' the row's values of the Report_Drill_Down_Param columns (a comma list) in its {0}, {1} ...
+    ''' slots, with the report type and book type of this report. RaiseEvent does nothing when no
+    ''' handler is attached.
     ''' </summary>
     Public Delegate Sub Drill_DownEventHandler(ByVal Query As String, ByVal Report_Type As String, ByVal Book_Type As Integer)
     Public Event Drill_Down As Drill_DownEventHandler
@@ -698,7 +699,7 @@ Partial Public Class Bp_Report
                 e.Handled = True
                 Dim Drv As DataRowView = Dgv_Body.CurrentRow.Tag
                 If Drv Is Nothing Or Prop_Drill_Down_Query & "" = "" Then Exit Sub
-                RaiseEvent Drill_Down(String.Format(Prop_Drill_Down_Query, Replace(Drv(Prop_Drill_Down_Param) & "", "'", "''")), Prop_Drill_Down_Report_Type, Prop_Report_Book_Type)
+                RaiseEvent Drill_Down(String.Format(Prop_Drill_Down_Query, Prop_Drill_Down_Param.Split(","c).Select(Function(P) CObj(Replace(Drv(P.Trim) & "", "'", "''"))).ToArray), Prop_Drill_Down_Report_Type, Prop_Report_Book_Type)
             ElseIf sender Is Dgv_Head And e.KeyCode = Keys.Escape Then
                 Dgv_Body.Focus()
             End If

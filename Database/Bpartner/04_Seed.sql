@@ -2,7 +2,7 @@
 INSERT INTO [dbo].[Info_Version] (Ver_Cur, Ver_New, Ver_Updates_Path, Ver_RelNotes_Path) VALUES
   ('9.0.5.6', '9.0.5.6', '', '')
 INSERT INTO [dbo].[Info_Outlet] (Outlet_Code, Outlet_Id, Outlet_Name, Outlet_Type, Outlet_Place, Outlet_Status, Outlet_Hq_Sql_IP) VALUES
-  (1, '1', 'Main Outlet', 'O', 'Main', 1, '127.0.0.1,14330')
+  (1, 'MAIN', 'Main Outlet', 'O', 'Main', 1, '127.0.0.1,14330')
 INSERT INTO [dbo].[Mast_Company] (Comp_Code, Comp_Name, Comp_Status) VALUES
   (1, 'Company', 1)
 INSERT INTO [dbo].[Mast_Location] (Loca_Code, Loca_Comp_Code, Loca_Name, Loca_Status) VALUES

@@ -14,12 +14,10 @@ SELECT b.*,
 FROM [dbo].[Mast_Item_Variant_Dtl] b
 LEFT JOIN [dbo].[Mast_Brand] j1 ON j1.[brand_code] = b.[Var_Brand_Code]
 GO
+-- The latest batch of each item per outlet: the keys 012's stock report joins on (its amounts come
+-- from Tmp_Stock_ledger).
 CREATE VIEW [dbo].[Vw_Batch_Stock_Age] AS
-SELECT b.*,
-  CAST(NULL AS bigint) AS [BatchDtl_Outlet_Code],
-  CAST(NULL AS bigint) AS [BatchDtl_Batch_Code],
-  CAST(NULL AS bigint) AS [BatchDtl_Code],
-  CAST(NULL AS decimal(18,3)) AS [BatchDtl_Pur_Net_WTHOUT_Tax],
-  CAST(NULL AS decimal(18,3)) AS [BatchDtl_Pur_Net_WTH_Tax]
-FROM [dbo].[mast_item_batch] b
+SELECT b.[Batch_Outlet_Code] AS [Max_BatchDtl_Outlet_Code], max(b.[Batch_Code]) AS [Max_BatchDtl_Code]
+FROM [dbo].[Mast_Item_Batch] b
+GROUP BY b.[Batch_Outlet_Code], b.[Batch_Item_Code]
 GO

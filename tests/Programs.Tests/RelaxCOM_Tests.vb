@@ -2,24 +2,66 @@ Imports Relax_COM
 Imports Xunit
 
 ''' <summary>
-''' 012: the HQ dashboard and reports, behind the login and its licence check: the globals as
-''' Get_App_Details sets them from Register.ini, then the forms over a test branch's sales.
+''' 012: the HQ dashboard and reports with the globals as Get_App_Details sets them from
+''' Register.ini, over a test branch's rows. The login stays out: in its demo state the licence
+''' check ends the process once the databases hold more than a demo's data. The reports fall in
+''' five paths: bill-wise per branch row (daily, monthly), bill-wise with a column per branch (cash,
+''' card), item-wise with a column per branch or the totals of the branches picked (product ...
+''' inter, and their group sums), stock from Sp_Stock_Ledger, and its non-moving part.
 ''' </summary>
 Public Class RelaxCOM_Tests
 
-    ''' <summary>Runs Check with a branch of two bills (100.50 and 20.25) on Day in MibeVan_HQ.</summary>
-    Private Sub With_Branch_Sales(ByVal Day As Date, ByVal Check As Action(Of String))
-        Dim Branch As Long = 900000 + Date.Now.Ticks Mod 100000
-        Run_Sql("insert into MibeVan_HQ..Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@p0, @p1, @p1, 1)", Branch, "T" & Branch)
-        Run_Sql("insert into MibeVan_HQ..Tran_Sales_Head (Bill_No, Bill_Outlet_Code, Bill_Date, Bill_Net_Amt, Bill_Cash_Amt, Bill_Book_Type, Bill_Status) values (1, @p0, @p1, 100.5, 100.5, 1, 1), (2, @p0, @p1, 20.25, 20.25, 1, 1)", Branch, Day)
+    ''' <summary>
+    ''' Runs Check with a branch (code, id) in MibeVan_HQ and in Bpartner's branch list that the
+    ''' reports read; its code is also its item's code. Its rows go again afterwards.
+    ''' </summary>
+    Private Sub With_Branch(ByVal Check As Action(Of Long, String))
+        Dim Branch As Long = 900000 + (Date.Now.Ticks \ 10) Mod 99999
+        For Each Db In {"MibeVan_HQ", "Bpartner"}
+            Run_Sql("insert into " & Db & "..Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@p0, @p1, @p1, 1)", Branch, "T" & Branch)
+        Next
         Try
             Write_Register_Ini()
             Get_App_Details()
-            Check("T" & Branch)
+            Check(Branch, "T" & Branch)
         Finally
-            Run_Sql("delete from MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code = @p0", Branch)
-            Run_Sql("delete from MibeVan_HQ..Mast_Branch where Branch_Code = @p0", Branch)
+            For Each Rows In {"MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
+                              "Bpartner_Hq..Tran_Stock_Ledger where Stkled_Batchdtl_Code", "Bpartner..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Branch where Branch_Code", "Bpartner..Mast_Branch where Branch_Code"}
+                Run_Sql("delete from " & Rows & " in (@p0, @p1)", Branch, Branch + 1)
+            Next
         End Try
+    End Sub
+
+    ''' <summary>Two cash bills of the branch, 100.50 and 20.25, on Day.</summary>
+    Private Sub Two_Bills(ByVal Branch As Long, ByVal Day As Date)
+        Run_Sql("insert into MibeVan_HQ..Tran_Sales_Head (Bill_No, Bill_Outlet_Code, Bill_Date, Bill_Net_Amt, Bill_Cash_Amt, Bill_Card_Amt, Bill_Book_Type, Bill_Status) values (1, @p0, @p1, 100.5, 100.5, 0, 1, 1), (2, @p0, @p1, 20.25, 20.25, 0, 1, 1)", Branch, Day)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the report of the tree node Key over From_Dt..To_Dt as a user does: Custom period,
+    ''' the dates, Go, then Enter on the node; returns the report it shows.
+    ''' </summary>
+    Private Function Open_Report(ByVal Frm As FrmReports, ByVal From_Dt As Date, ByVal To_Dt As Date, ByVal Key As String) As ZendeNo.Bp_Report
+        Frm.Show()
+        Frm.CmbPeriod.SelectedIndex = 3
+        Frm.DtpFromDt.Value = From_Dt
+        Frm.DtpToDt.Value = To_Dt
+        Frm.CmdGo.PerformClick()
+        Assert.True(Frm.Tv_RepBar.Enabled)
+        Frm.Tv_RepBar.SelectedNode = Frm.Tv_RepBar.Nodes.Find(Key, True).Last
+        Press_Enter(Frm.Tv_RepBar)
+        Return Frm.Pan_Rep.Controls.OfType(Of ZendeNo.Bp_Report).FirstOrDefault
+    End Function
+
+    Private Sub Press_Enter(ByVal Ctl As Control)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl, {New KeyEventArgs(Keys.Enter)})
+    End Sub
+
+    ''' <summary>Picks the branch in the report's branch filter as a user does: choose it, Enter.</summary>
+    Private Sub Pick_Branch(ByVal Frm As FrmReports, ByVal Branch As Long)
+        Dim Pick As ComboBox = Frm.Controls.Find("RepFilt_Branch", True).Single.Controls.Find("Cmb_Filter", True).Single
+        Pick.SelectedValue = Branch
+        Press_Enter(Pick)
     End Sub
 
     Private Function Report_Row(ByVal Report As ZendeNo.Bp_Report, ByVal Column As String, ByVal Value As String) As DataGridViewRow
@@ -27,35 +69,136 @@ Public Class RelaxCOM_Tests
     End Function
 
     <Fact>
-    Public Sub Dashboard_Shows_Todays_Sales_Per_Branch()
-        With_Branch_Sales(Date.Today,
-            Sub(Branch)
+    Public Sub Dashboard_Shows_Todays_Sales_Per_Branch_And_Refreshes_Them()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                Two_Bills(Branch, Date.Today)
                 ' The branch's 12-month chart is left out: Mono's chart control adds no chart areas.
                 Using Closer As New Modal_Closer, Frm As New Frm_DashBoard
                     Frm.Show()
                     For Each Grid In {"Rep_Sales_Data", "Rep_Sales_CellChart"}
                         Dim Sales As ZendeNo.Bp_Report = Frm.Controls.Find(Grid, True).Single
-                        Assert.Equal(120.75, CDbl(Report_Row(Sales, "Branch_Name", Branch).Cells("Today_TY").Value))
+                        Assert.Equal(120.75, CDbl(Report_Row(Sales, "Branch_Name", Branch_Id).Cells("Today_TY").Value))
                     Next
+                    ' A bill more, then Refresh (as its 60-second timer does).
+                    Run_Sql("insert into MibeVan_HQ..Tran_Sales_Head (Bill_No, Bill_Outlet_Code, Bill_Date, Bill_Net_Amt, Bill_Book_Type, Bill_Status) values (3, @p0, @p1, 9.25, 1, 1)", Branch, Date.Today)
+                    CType(Frm.Controls.Find("BtnRefresh", True).Single, Button).PerformClick()
+                    Assert.Equal(130, CDbl(Report_Row(Frm.Controls.Find("Rep_Sales_Data", True).Single, "Branch_Name", Branch_Id).Cells("Today_TY").Value))
+                    Frm.Close()
                 End Using
             End Sub)
     End Sub
 
     <Fact>
     Public Sub Daily_Summary_Sums_The_Sales_Of_The_Chosen_Days()
-        With_Branch_Sales(New Date(2001, 1, 1),
-            Sub(Branch)
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                Two_Bills(Branch, #1/1/2001#)
                 Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
-                    Frm.Show()
-                    Frm.DtpFromDt.Value = New Date(2001, 1, 1)
-                    Frm.DtpToDt.Value = New Date(2001, 1, 1)
-                    Frm.CmdGo.PerformClick()
-                    GetType(FrmReports).GetMethod("Show_Report", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm, {"DailySum"})
+                    Dim Row = Report_Row(Open_Report(Frm, #1/1/2001#, #1/1/2001#, "DailySum"), "Branch_Id", Branch_Id)
                     Assert.Empty(Closer.Texts)
-                    Dim Row = Report_Row(Frm.Pan_Rep.Controls.OfType(Of ZendeNo.Bp_Report).Single, "Branch_Id", Branch)
                     Assert.Equal(120.75, CDbl(Row.Cells("Bill_Net_Amt").Value))
                     Assert.Equal(2, CInt(Row.Cells("Total_Bills").Value))
+                    ' A changed date locks the tree until Go builds the sales of the new days.
+                    Frm.DtpToDt.Value = #1/2/2001#
+                    Assert.False(Frm.Tv_RepBar.Enabled)
                 End Using
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Monthly_Summary_Opens_The_Days_Of_A_Month_On_Enter()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                Two_Bills(Branch, #1/5/2001#)
+                Run_Sql("update MibeVan_HQ..Tran_Sales_Head set Bill_Date = @p1 where Bill_Outlet_Code = @p0 and Bill_No = 2", Branch, #1/6/2001#)
+                Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
+                    Dim Month = Open_Report(Frm, #1/1/2001#, #1/31/2001#, "MonSum")
+                    Month.Dgv_Body.CurrentCell = Report_Row(Month, "Branch_Id", Branch_Id).Cells("Bill_Net_Amt")
+                    Assert.Equal(120.75, CDbl(Month.Dgv_Body.CurrentCell.Value))
+                    Press_Enter(Month.Dgv_Body)
+                    Dim Days = Frm.Pan_Rep.Controls.OfType(Of ZendeNo.Bp_Report).First.Dgv_Body.Rows.Cast(Of DataGridViewRow).Where(Function(R) CStr(R.Cells("Branch_Id").Value) = Branch_Id)
+                    Assert.Equal({100.5, 20.25}, Days.Select(Function(R) CDbl(R.Cells("Bill_Net_Amt").Value)))
+                    Assert.Empty(Closer.Texts)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Cash_Report_Gives_Each_Branch_A_Column_And_The_Card_Report_Leaves_Cash_Bills_Out()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                Two_Bills(Branch, #1/3/2001#)
+                Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
+                    Dim Cash = Open_Report(Frm, #1/3/2001#, #1/3/2001#, "Cash")
+                    Assert.Equal(120.75, CDbl(Cash.Dgv_Body.Rows(0).Cells(Branch_Id).Value))
+                    Assert.Equal(0, Open_Report(Frm, #1/3/2001#, #1/3/2001#, "CreditCard").Dgv_Body.Rows.Cast(Of DataGridViewRow).Count(Function(R) Val(R.Cells(Branch_Id).Value & "") <> 0))
+                    Assert.Empty(Closer.Texts)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Product_Summary_Gives_Each_Branch_Its_Items_Sales_Or_The_Totals_Of_The_Branch_Picked()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                Run_Sql("insert into Bpartner..Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Branch, "I" & Branch)
+                Run_Sql("insert into MibeVan_HQ..Tran_Sales_Dtl (Bill_Outlet_Code, Bill_Date, Bill_Book_Type, Bill_Item_Code, Bill_Qty, Bill_Net_Amt, Bill_Vat_Amt, Bill_Profit_Amt) values (@p0, @p1, 1, @p0, 2, 50, 0, 5), (@p0, @p1, 1, @p0, 1, 25.5, 0, 2)", Branch, #1/4/2001#)
+                Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Item_Wise}
+                    Dim Row = Report_Row(Open_Report(Frm, #1/4/2001#, #1/4/2001#, "ProdSum"), "Item_Id", "I" & Branch)
+                    Assert.Empty(Closer.Texts)
+                    Assert.Equal(75.5, CDbl(Row.Cells(Branch_Id).Value))
+                    ' The branch picked in the filter gives its totals instead of a column per branch.
+                    Pick_Branch(Frm, Branch)
+                    Row = Report_Row(Open_Report(Frm, #1/4/2001#, #1/4/2001#, "ProdSum"), "Item_Id", "I" & Branch)
+                    Assert.Equal({3.0, 75.5}, {CDbl(Row.Cells("Bill_Qty").Value), CDbl(Row.Cells("Bill_Net_Amt").Value)})
+                    Assert.Empty(Closer.Texts)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Summary_Closes_Each_Branchs_Ledger_At_The_Chosen_Value_And_Non_Moving_Stock_Lists_Items_Not_Sold()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                ' Item Branch: 10 in before the period, 3 out in it. Item Branch + 1: 5 in, none out.
+                For Each Item In {Branch, Branch + 1}
+                    For Each Db In {"Bpartner", "MibeVan_HQ"}
+                        Run_Sql("insert into " & Db & "..Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Item, "I" & Item)
+                    Next
+                    Run_Sql("insert into Bpartner_Hq..Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Outlet_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt) values (@p0, @p0, @p0, @p1, 10, 1)", Item, Branch)
+                Next
+                Run_Sql("insert into Bpartner_Hq..Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, Stkled_Qty, Stkled_Tran_Dt) values (@p0, @p0, 10, @p2), (@p0, @p0, -3, @p3), (@p1, @p1, 5, @p2)", Branch, Branch + 1, #1/5/2001#, #2/10/2001#)
+                Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Stock_Wise}
+                    Dim Stock = Open_Report(Frm, #2/1/2001#, #2/28/2001#, "DorrevikProdSum")
+                    Assert.Equal(7, CDbl(Report_Row(Stock, "Item_Id", "I" & Branch).Cells(Branch_Id).Value))
+                    Assert.Equal(5, CDbl(Report_Row(Stock, "Item_Id", "I" & Branch + 1).Cells(Branch_Id).Value))
+                    Dim Non_Moving = Open_Report(Frm, #2/1/2001#, #2/28/2001#, "NonMovProdSum")
+                    Assert.Equal(5, CDbl(Report_Row(Non_Moving, "Item_Id", "I" & Branch + 1).Cells(Branch_Id).Value))
+                    Assert.DoesNotContain("I" & Branch, Non_Moving.Dgv_Body.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells("Item_Id").Value)))
+                    ' For the branch picked, the stock valued at the latest cost with tax: 7 x (10 + 1).
+                    Pick_Branch(Frm, Branch)
+                    Frm.CmbDorrevikOn.SelectedIndex = 3
+                    Assert.Equal(77, CDbl(Report_Row(Open_Report(Frm, #2/1/2001#, #2/28/2001#, "DorrevikProdSum"), "Item_Id", "I" & Branch).Cells("clo_amt").Value))
+                    Assert.Empty(Closer.Texts)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Menu_Opens_The_Three_Report_Screens_But_None_After_The_Login_Day()
+        Write_Register_Ini()
+        Get_App_Details()
+        Using Closer As New Modal_Closer, Main As New FrmMain
+            Login_Date = Format(GetSqlDate(), "dd/MM/yyyy")
+            For Each Menu_Id In {10001, 10002, 1002}
+                Main.Call_Menu(Menu_Id)
+            Next
+            Assert.Equal({FrmReports.Reports_Type.Bill_Wise, FrmReports.Reports_Type.Item_Wise, FrmReports.Reports_Type.Stock_Wise}, Main.MdiChildren.Cast(Of FrmReports).Select(Function(F) F.Report_Type).ToArray)
+            Login_Date = Format(GetSqlDate().AddDays(-1), "dd/MM/yyyy")
+            Main.Call_Menu(10001)
+            Assert.Equal(3, Main.MdiChildren.Count)
+            Assert.StartsWith("FrmMain - Date Mismatch: ", Closer.Texts.Single)
+        End Using
     End Sub
 End Class

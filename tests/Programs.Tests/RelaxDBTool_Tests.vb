@@ -1,7 +1,11 @@
 Imports Relax_DB_Tool
 Imports Xunit
 
-''' <summary>013: the databases of the server, their check and the restore of Mibevan (Load_details).</summary>
+''' <summary>
+''' 013 (Load_details): the databases of the server, their check, repair and shrink, the restore
+''' of Mibevan (the product database under its older name, here restored from a backup of
+''' Bpartner), its export to a backup and import back, and the attach of a data file.
+''' </summary>
 Public Class RelaxDBTool_Tests
 
     ''' <summary>Shows the tool on the stand-in with the database named Db_Name ticked.</summary>
@@ -65,5 +69,68 @@ Public Class RelaxDBTool_Tests
             Run_Sql("if db_id('" & Db & "') is not null drop database " & Db)
             IO.Directory.Delete(Folder, True)
         End Try
+    End Sub
+
+    ''' <summary>Runs Check with Mibevan restored from a backup of Bpartner, and a folder; drops both after.</summary>
+    Private Sub With_Mibevan(ByVal Check As Action(Of String))
+        Dim Folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, "RelaxDBTool_" & Guid.NewGuid.ToString("N"))).FullName
+        Run_Sql("backup database Bpartner to disk = @p0", Folder & "/Full.bak")
+        Run_Sql("restore database Mibevan from disk = @p0", Folder & "/Full.bak")
+        Try
+            Check(Folder)
+        Finally
+            Run_Sql("if db_id('Mibevan_live') is not null drop database Mibevan_live")
+            Run_Sql("if db_id('Mibevan') is not null drop database Mibevan")
+            IO.Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Shrinks_And_Repairs_The_Selected_Database_But_Never_Master()
+        With_Mibevan(
+            Sub(Folder)
+                Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("Mibevan")
+                    Frm.butshrink.PerformClick()
+                    Frm.butrepdb.PerformClick()
+                    Assert.Equal({"Shrink Database: Shrink Database Completed", "Repair Database: Repair Database Completed"}, Closer.Texts)
+                    Assert.Contains("0 consistency errors", Frm.pnldesc.Text)
+                End Using
+                Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("master")
+                    Frm.butrepdb.PerformClick()
+                    Assert.Equal({"RelaxDBTool: Master Data Can't be Repaired"}, Closer.Texts)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Exports_Mibevan_To_A_Backup_And_Imports_It_Back()
+        With_Mibevan(
+            Sub(Folder)
+                Using Closer As New Modal_Closer, Frm As Load_details = Show_Tool("Mibevan")
+                    Frm.butmigrate.PerformClick()
+                    Frm.txtfull.Text = Folder
+                    Frm.butrestore.PerformClick()
+                    Assert.Equal({"Export_Data: Data Exported Successfully"}, Closer.Texts)
+                    Run_Sql("delete from Mibevan..Info_Outlet")
+                    Frm.Radioimport.PerformClick()
+                    Frm.txtfull.Text = Folder & "\Mibevan_live.bak"
+                    Frm.butrestore.PerformClick()
+                    Assert.Equal("RelaxDBTool: Migrated Successfully", Closer.Texts.Last)
+                End Using
+                Assert.Equal("MAIN", Run_Sql("select Outlet_Id from Mibevan..Info_Outlet"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Refuses_To_Restore_A_Database_In_Use()
+        With_Mibevan(
+            Sub(Folder)
+                Using User As New SqlClient.SqlConnection("Data Source=" & Data_Source & ";Initial Catalog=Mibevan;User ID=sa;Password=" & Sa_Password & ";Pooling=false"), Closer As New Modal_Closer, Frm As Load_details = Show_Tool("Mibevan")
+                    User.Open()
+                    Frm.butrest.PerformClick()
+                    Frm.butrestore.PerformClick()
+                    Assert.Equal({"Restore Database: Cannot Restore Database Because Currently used this Database"}, Closer.Texts)
+                End Using
+            End Sub)
     End Sub
 End Class
