@@ -34,6 +34,10 @@ Partial Public Class Cls_Print
             Dv_Batch_Dtl = Load_Print_Dv("Select * From Mast_Item_Batch_Dtl with (nolock) where BatchDtl_Code in (Select Purc_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0 union Select Purc_Prev_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0)", "Purchase_Print_BatchDtl", "BatchDtl_Code", Val(Prop_Print_RefNo))
             Dv_Batch = Load_Print_Dv("Select * From Mast_Item_Batch with (nolock) where Batch_Code in (Select BatchDtl_Batch_Code From Mast_Item_Batch_Dtl where BatchDtl_Code in (Select Purc_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0 union Select Purc_Prev_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0))", "Purchase_Print_Batch", "Batch_Code", Val(Prop_Print_RefNo))
             Dv_PrvDtl = Load_Print_Dv("Select * From Tran_Purc_Dtl with (nolock) where Purc_BatchDtl_Code in (Select Purc_Prev_BatchDtl_Code From Tran_Purc_Dtl where Purc_No = @P0)", "Purchase_Print_PrvDtl", "Purc_BatchDtl_Code", Val(Prop_Print_RefNo))
+            ' The bill's margin: selling less purchase taxable value of its batches, as a share of cost (ROI) and of selling (profit).
+            Dv_Sales = Load_Print_Dv("Select Profit_Amt, Profit_Amt * 100 / case when Pur_Amt <> 0 then Pur_Amt else 1 end as ROI_Perc, Profit_Amt * 100 / case when Sal_Amt <> 0 then Sal_Amt else 1 end as Profit_Perc" &
+                " From (Select isnull(Sum((BatchDtl_Sal_Taxable - BatchDtl_Pur_Taxable) * (Purc_Recd_Qty + isnull(Purc_Free_Qty, 0))), 0) as Profit_Amt, isnull(Sum(BatchDtl_Pur_Taxable * (Purc_Recd_Qty + isnull(Purc_Free_Qty, 0))), 0) as Pur_Amt" &
+                ", isnull(Sum(BatchDtl_Sal_Taxable * (Purc_Recd_Qty + isnull(Purc_Free_Qty, 0))), 0) as Sal_Amt From Tran_Purc_Dtl inner join Mast_Item_Batch_Dtl on BatchDtl_Code = Purc_BatchDtl_Code where Purc_No = @P0) Margin", "Purchase_Print_Sales", "", Val(Prop_Print_RefNo))
             Dv_Item = Get_Item_Master_Print_Dv()
             If Dv_Head.Count > 0 Then Dv_Cust = Get_Dist_Master_Print_Dv(Val(Dv_Head(0)("Purc_Dist_Code") & ""))
             If Prop_DosMode_Print Then

@@ -63,9 +63,9 @@ Partial Public Class Cls_Print
         Return New DataView(Con.Con_DataSet.Tables(Table_Name), "", "", DataViewRowState.CurrentRows)
     End Function
 
-    ''' <summary>A view of the till's master table Table_Name, empty when the till has not loaded it.</summary>
-    Private Function Restaurant_Master_Dv(ByVal Table_Name As String) As DataView
-        If Con.Con_DataSet.Tables.Contains(Table_Name) Then Return Con.Con_DataSet.Tables(Table_Name).DefaultView
+    ''' <summary>A view of the till's master table Table_Name by its code Sort (the page looks rows up by it), empty when the till has not loaded it.</summary>
+    Private Function Restaurant_Master_Dv(ByVal Table_Name As String, ByVal Sort As String) As DataView
+        If Con.Con_DataSet.Tables.Contains(Table_Name) Then Return New DataView(Con.Con_DataSet.Tables(Table_Name), "", Sort, DataViewRowState.CurrentRows)
         Return New DataView(New DataTable(Table_Name))
     End Function
 
@@ -73,16 +73,22 @@ Partial Public Class Cls_Print
         Dim Bill_No As Long = Val(Prop_Print_RefNo & "")
         Dim Prefix As String = If(Val(Con.GetValue_Params("Select count(*) from Tran_Sales_Head where Bill_No = @P0", Bill_No) & "") > 0, "Tran_Sales", "Tran_Ticket")
         Dv_Head = Restaurant_Print_Dv("Select * from " & Prefix & "_Head where Bill_No = @P0", "Print_Restaurant_Head", Bill_No)
-        Dv_Dtl = Restaurant_Print_Dv("Select * from " & Prefix & "_Dtl where Bill_No = @P0 order by Bill_Sno", "Print_Restaurant_Dtl", Bill_No)
+        ' The lines with their item's inter group (Int_Name), by group for the group totals, and the
+        ' ticket's first and last order numbers (MinBno, MaxBno: a repeat order when they differ).
+        Dv_Dtl = Restaurant_Print_Dv("Select d.*, isnull(g.Int_Name, '') as Int_Name, o.MinBno, o.MaxBno from " & Prefix & "_Dtl d" &
+                                     " cross join " & If(Prefix = "Tran_Ticket", "(Select min(Bill_Ord_No) as MinBno, max(Bill_Ord_No) as MaxBno from Tran_Ticket_Dtl where Bill_No = @P0)", "(Select 0 as MinBno, 0 as MaxBno)") & " o" &
+                                     " left outer join Mast_Item i on i.Item_Code = d.Bill_Item_Code" &
+                                     " left outer join Mast_Category_Inter g on g.Int_Code = i.Item_Cat_Inter where d.Bill_No = @P0 order by Int_Name, d.Bill_Sno", "Print_Restaurant_Dtl", Bill_No)
         Dv_Note = Restaurant_Print_Dv("Select * from " & Prefix & "_Head_Note where Bill_No = @P0", "Print_Restaurant_Note", Bill_No)
         Dv_Dtl_Note = Restaurant_Print_Dv("Select * from " & Prefix & "_Dtl_Note where Bill_No = @P0", "Print_Restaurant_Dtl_Note", Bill_No)
+        Dv_Dtl_Note.Sort = "Bill_Sno"
         Dv_Paym = Restaurant_Print_Dv("Select * from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @P0", "Print_Restaurant_Paym", Bill_No)
         Dv_Item = Get_Item_Master_Print_Dv()
         Dv_Cust = Get_Cust_Master_Print_Dv(If(Dv_Head.Count > 0, CLng(Val(Dv_Head(0)("Bill_Cust_Code") & "")), 0))
         Dv_Tender = Get_Tender_Master_Print_Dv()
-        Dv_Table_Mast = Restaurant_Master_Dv("Mast_Table")
-        Dv_Order_Type = Restaurant_Master_Dv("Mast_Order_Type")
-        Dv_Steward_Mast = Restaurant_Master_Dv("Mast_Steward")
+        Dv_Table_Mast = Restaurant_Master_Dv("Mast_Table", "Table_No")
+        Dv_Order_Type = Restaurant_Master_Dv("Mast_Order_Type", "Order_Type_Code")
+        Dv_Steward_Mast = Restaurant_Master_Dv("Mast_Steward", "Stew_Code")
         Dv_TaxSum = New DataView(New DataTable("Print_Restaurant_TaxSum"))
         Dv_Loyprg_Head = New DataView(New DataTable("Print_Restaurant_Loyalty"))
         Dv_Loyprg_Dtl = New DataView(New DataTable("Print_Restaurant_Loyalty_Dtl"))

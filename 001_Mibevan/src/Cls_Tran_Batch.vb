@@ -446,7 +446,7 @@ Public Class Cls_Tran_Batch
             If Update_Selling Then Sql_Set &= ", Batch_Selling = @P3"
             If Update_Exp_Dt Then Sql_Set &= ", Batch_Exp_Dt = @P4"
             Con_Tran.Execute_Params("Update Mast_Item_Batch set " & Sql_Set & ", Ts = getdate() where Batch_Code = @P0",
-                Batch_Code, Batch_Head_StockPlusMinus * Batch_Head_Cur_Stock, Batch_Head_Mrp, Batch_Head_Selling, Batch_Head_Exp_Dt)
+                Batch_Code, Batch_Head_StockPlusMinus * Batch_Head_Cur_Stock, Batch_Head_Mrp, Batch_Head_Selling, If(Update_Exp_Dt, CObj(Batch_Head_Exp_Dt), Nothing))
             Return ""
         Catch ex As Exception
             Return ex.Message

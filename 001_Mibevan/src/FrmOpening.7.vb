@@ -59,6 +59,23 @@ Partial Public Class FrmOpening
 
             ' Opening stock is entered in the grid only; the other types name their item above it.
             Pan_Top.Visible = Prop_Tran_Type <> ClsTransaction.Transaction.Nt_OpeningStock
+            ' The panels take the screen's width: the item boxes under the title, the grid down to the
+            ' keys, and the lists over the grid.
+            For Each Pan As Panel In {Pan_Top, Pan_Fill, Pan_Lov}
+                Pan.Left = 0 : Pan.Width = Me.ClientSize.Width
+            Next
+            Pan_Top.Top = Lblformhead.Bottom
+            Pan_Fill.Top = If(Pan_Top.Visible, Pan_Top.Bottom, Lblformhead.Bottom)
+            Pan_Fill.Height = GrpFuncKey.Top - Pan_Fill.Top
+            Pan_Lov.Top = Pan_Fill.Top : Pan_Lov.Height = Pan_Fill.Height
+            Bp_Item.Dock = DockStyle.Fill
+            For Each Lov As Bp_Lov In {Lov_Item, Lov_Batch, Lov_Recipe}
+                Lov.Dock = DockStyle.Fill
+                Lov.DataTableName = "Opening_" & Lov.Name
+            Next
+            Lov_Item.Column_Caption = ",Id,Name,MRP,Selling" & StrDup(8, ",") : Lov_Item.Column_Width = "0,0.2,0.5,0.15,0.15,0,0,0,0,0,0,0,0" : Lov_Item.Column_Sort = "Item_Id"
+            Lov_Batch.Column_Caption = ",Batch No,MRP,Selling,Stock,Exp Date,Pkd Date" : Lov_Batch.Column_Width = "0,0.2,0.15,0.15,0.15,0.15,0.2" : Lov_Batch.Column_Sort = "Batch_Code"
+            Lov_Recipe.Column_Sort = "Item_Name" : Lov_Recipe.Column_Caption = ",Name,Plan No,Qty" : Lov_Recipe.Column_Width = "0,0.6,0.2,0.2"
             AddHandler TxtItemId.KeyDown, AddressOf Header_KeyDown
             AddHandler TxtItemName.KeyDown, AddressOf Header_KeyDown
 
@@ -79,6 +96,7 @@ Partial Public Class FrmOpening
             Select Case Prop_Tran_Type
                 Case ClsTransaction.Transaction.Nt_Recipe_Item_Dtl
                     Lov_Recipe.Sql_Query = "Select Item_Code, Item_Name from Mast_Item where isnull(Item_Status, 1) = 1"
+                    Lov_Recipe.Column_Caption = ",Name" : Lov_Recipe.Column_Width = "0,1"
                 Case ClsTransaction.Transaction.Nt_Bom_Issue
                     ' Plans still open (status 1) with their recipe item.
                     Lov_Recipe.Sql_Query = "Select Prd_Plan_Item_code as Item_code, Item_Name, Prd_Plan_No, Prd_Plan_Qty as Qty" &

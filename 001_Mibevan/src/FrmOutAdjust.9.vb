@@ -320,8 +320,9 @@ Partial Public Class FrmOutAdjust
                 If .Rows(R).ReadOnly Then Continue For
                 Dim Pending As Double = Val(Replace(.Item("Pending", R).Value & "", ",", ""))
                 Dim Adj As Double = If(Pending > 0, Math.Min(Pending, Math.Max(Amount, 0)), 0)
-                .Item("Adjust", R).Value = If(Adj = 0, "", Format(Adj, Format_AmtWithPaise))
+                ' Select first: ticking it pays the whole bill (Dgv_CellValueChanged), which the part paid then replaces.
                 .Item("Select", R).Value = (Adj <> 0)
+                .Item("Adjust", R).Value = If(Adj = 0, "", Format(Adj, Format_AmtWithPaise))
                 Amount -= Adj
             Next
         End With

@@ -43,22 +43,25 @@ Partial Public Class FrmPurchase
             If Val(Bp_Item.Item("Code", I).Value & "") <> 0 Then Sum_Item += Val(Bp_Item.Item(Column, I).Value & "")
         Next
     End Function
+    ''' <summary>A line's value of Column; a taxable cost no formula worked out (no Mast_Calc_Config formula) is the line's rate before tax.</summary>
     Private Function Item_Val(ByVal Column As String, ByVal Row As Integer, Optional ByVal Main_Row As DataGridViewRow = Nothing) As Double
         If Not Bp_Item.Columns.Contains(Column) Then Return 0
-        If Main_Row IsNot Nothing Then Return Val(Main_Row.Cells(Column).Value & "")
-        Return Val(Bp_Item.Item(Column, Row).Value & "")
+        Item_Val = Val(If(Main_Row IsNot Nothing, Main_Row.Cells(Column).Value, Bp_Item.Item(Column, Row).Value) & "")
+        If Item_Val = 0 And Column = "TaxableCost" Then Return Item_Val("Rate", Row, Main_Row)
     End Function
 #End Region
 
 #Region "Function keys"
-    ''' <summary>Program codes of the screen (ScreenCode * 10 +): 1 save, 3 exit.</summary>
+    ''' <summary>Program codes of the screen (ScreenCode * 10 + the key's place): 2 save, 3 clear, 4 exit.</summary>
     Private Sub FunctionKey_Action(ByVal shiftvalue As Object, ByVal keyvalue As Object)
         Try
             If shiftvalue <> 0 Then FuncKey_Type.Text = ""
             Select Case keyvalue - ScreenCode * 10
-                Case 1
+                Case 2
                     UpdateData()
                 Case 3
+                    ClearAll(False, True)
+                Case 4
                     If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Me.Close()
                     Exit Sub
             End Select
@@ -162,7 +165,7 @@ Partial Public Class FrmPurchase
             .Purc_Head_Loca_Code = Loca_Code
             .Purc_Head_User_ID = Login_Id
             .Purc_Head_Ctr_Code = Till_Name
-            .Purc_Head_LrNo = Trim(Txt_LR_No.Text)
+            .Purc_Head_LrNo = Val(Txt_LR_No.Text)
             .Purc_Head_Lr_Bundles_Count = Val(Txt_LR_Inv_Bundles.Text)
             .Purc_Head_AgentCode = Val(Txt_AgentCode.Text)
             .Purc_Head_Tcs_Amt = Sum_Item("Tcs_Amt")
@@ -651,6 +654,7 @@ Partial Public Class FrmPurchase
             Con.CommitTransaction()
             Con.Close()
             Show_RefNo(IIf(ActionType.ToUpper = "CANCEL", "Purchase return no " & Ref_No & " is Cancelled", "Please note the Purchase return no : " & Ref_No), "")
+            If ChkPrint.Checked And ActionType.ToUpper <> "CANCEL" Then PrintPurchaseReturn(No, False, False, PurchaseRet_Print_Ini.Dos_Mode)
             Return True
         Catch ex As Exception
             Con.RollBack()

@@ -31,9 +31,10 @@ Partial Public Class FrmPurchase
 
             Lov_Item.Sql_Query = "Select Item_Code, Item_Id, Item_Name, Item_Mrp, Item_Selling, Item_Basic_Cost, Item_Net_Cost, Item_Type" &
                 ", Item_Pur_TaxCode, Item_Sal_TaxCode, Item_Selling_Type, isnull(Tax_Perc, 0) as Tax_Perc" &
+                ", (Select max(Batch_Code) from Mast_Item_Batch where Batch_Item_Code = Item_Code) as Batch_Code" &
                 " from Mast_Item left join Mast_Tax on Tax_Code = Item_Pur_TaxCode where isnull(Item_Status, 1) = 1"
             Lov_Dist.Sql_Query = "Select Dist_Code, Dist_Name, Dist_Address_1, Dist_Phone_1, Dist_Gst_Number from Mast_Distributor where isnull(Dist_Status, 1) = 1"
-            For Each Lov As Object() In {New Object() {Lov_Item, ",Id,Name,MRP,Selling,Cost,,,,,,", "0,0.15,0.45,0.1,0.1,0.1,0,0,0,0,0,0", "Item_Id", "Select Item"},
+            For Each Lov As Object() In {New Object() {Lov_Item, ",Id,Name,MRP,Selling,Cost,,,,,,,", "0,0.15,0.45,0.1,0.1,0.1,0,0,0,0,0,0,0", "Item_Id", "Select Item"},
                                          New Object() {Lov_Dist, ",Name,Address,Phone,GST", "0,0.4,0.3,0.15,0.15", "Dist_Name", "Select Distributor"}}
                 With CType(Lov(0), ZendeNo.Bp_Lov)
                     .Column_Caption = Lov(1) : .Column_Width = Lov(2) : .Column_Sort = Lov(3) : .Column_Sort_Order = ""
@@ -41,6 +42,15 @@ Partial Public Class FrmPurchase
                 End With
             Next
             AddHandler TxtDistName.KeyDown, AddressOf TxtDistName_KeyDown
+            ' Payment types as the purchase outstanding stores them (1 credit / due, 2 cheque, 3 cash); banks from Mast_Bank.
+            CmbPayment.Items.AddRange({New ItemData("Credit", 1), New ItemData("Cheque", 2), New ItemData("Cash", 3)})
+            CmbPayment.SelectedIndex = 0
+            CmbPaymBank.Items.Add(New ItemData("", 0))
+            Con.Fill_DataSet("Select Bank_Name, Bank_Code from Mast_Bank where Bank_Status = 1", "Purchase_Bank")
+            For Each Dr As DataRow In Con_DataSet.Tables("Purchase_Bank").Rows
+                CmbPaymBank.Items.Add(New ItemData(Dr("Bank_Name") & "", Val(Dr("Bank_Code") & "")))
+            Next
+            CmbPaymBank.SelectedIndex = 0
 
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmPurchase_Load", ex, "", MsgBoxStyle.Critical)
@@ -201,6 +211,10 @@ Partial Public Class FrmPurchase
                 For Col As Integer = 0 To Cols.GetUpperBound(0)
                     If Bp_Item.Columns.Contains(Cols(Col, 0)) Then Bp_Item.Item(Cols(Col, 0), Row).Value = Dr(Cols(Col, 1))
                 Next
+                ' A return or a damage entry moves the stock of the item's latest batch.
+                If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Purchase_Return Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Damage_stock_Entry Then
+                    Bp_Item.Item("BatchSumId", Row).Value = Dr("Batch_Code")
+                End If
                 If Val(Bp_Item.Item("Sno", Row).Value & "") = 0 Then Bp_Item.Item("Sno", Row).Value = Row + 1
                 Lov_Canceled()
                 Bp_Item.Focus()

@@ -52,9 +52,8 @@ Partial Public Class FrmRep_Ledger
             FledLed_PL_Dr_Amt = .Columns.Add("PL_Dr_Amt", "Amount")
             FlexLed_PL_Cr_Name = .Columns.Add("PL_Cr_Name", "Particulars")
             FlexLed_PL_Cr_Amt = .Columns.Add("PL_Cr_Amt", "Amount")
-            FlexLed_BS_Dr_Name = .Columns.Add("BS_Name", "Particulars")
-            FlexLed_BS_Dr_Amount = .Columns.Add("BS_Dr_Amt", "Debit")
-            FlexLed_BS_Cr_Amount = .Columns.Add("BS_Cr_Amt", "Credit")
+            ' The trial balance and balance sheet list the groups in the ledger's own Particulars, Debit and Credit.
+            FlexLed_BS_Dr_Name = FlexLed_LedgerName : FlexLed_BS_Dr_Amount = FlexLed_Debit : FlexLed_BS_Cr_Amount = FlexLed_Credit
             FlexLed_VoucTranNo = .Columns.Add("Vouch_Tran_No", "")
             FlexLed_LedgerCode = .Columns.Add("Ledger_Code", "")
             FlexLed_VoucScreenCode = .Columns.Add("Screen_Code", "")
@@ -64,13 +63,12 @@ Partial Public Class FrmRep_Ledger
                 Col.SortMode = DataGridViewColumnSortMode.NotSortable
                 Col.Visible = (Col.HeaderText <> "")
                 If Col.Index >= FlexLed_PL_Dr_Name And Col.Index <= FlexLed_PL_Cr_Amt Then Col.Visible = Is_PL
-                If Col.Index >= FlexLed_BS_Dr_Name And Col.Index <= FlexLed_BS_Cr_Amount Then Col.Visible = Is_BS
-                If Col.Index >= FlexLed_VoucDate And Col.Index <= FlexLed_Remarks And Col.Index <> FlexLed_Sno Then Col.Visible = Not (Is_PL Or Is_BS)
+                If Col.Index >= FlexLed_VoucDate And Col.Index <= FlexLed_Remarks Then Col.Visible = Not (Is_PL Or Is_BS) Or (Is_BS And Col.Index >= FlexLed_LedgerName And Col.Index <= FlexLed_Credit)
             Next
             .Columns(FlexLed_Bal_CrDr).Visible = Not (Is_PL Or Is_BS)
             .Columns(FlexLed_ChqBookNo).Visible = Is_BRS
             .Columns(FlexLed_ClearDt).Visible = Is_BRS
-            For Each Col As Integer In New Integer() {FlexLed_Debit, FlexLed_Credit, FlexLed_Balance, FledLed_PL_Dr_Amt, FlexLed_PL_Cr_Amt, FlexLed_BS_Dr_Amount, FlexLed_BS_Cr_Amount}
+            For Each Col As Integer In New Integer() {FlexLed_Debit, FlexLed_Credit, FlexLed_Balance, FledLed_PL_Dr_Amt, FlexLed_PL_Cr_Amt}
                 .Columns(Col).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             Next
             .Columns(FlexLed_LedgerName).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill

@@ -267,6 +267,20 @@ Partial Public Class FrmRep_Purchase
         Try
             Select Case Rep_Type.ToUpper
                 Case "WhStatDistBranchFilterProdDtl".ToUpper : Report_PurcWhStatDistBranch_Filter_ProdDtl()
+                Case "Detail".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_BillWise_Detail_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Cfg_Dist_Name_Display_Type),
+                                         "Purchase Detail", Sub(R) Set_Report_Purchase_BillWise_Detail_Columns(R, "", Cfg_Dist_Name_Display_Type))
+                Case "ProdDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style,
+                                         Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Purchase Product Detail",
+                                         Sub(R) Set_Report_Purchase_ItemWise_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
+                Case "PRetDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcRet_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Cfg_Dist_Name_Display_Type),
+                                         "Purchase Return Detail", Sub(R) Set_Report_PurcRet_BillWise_Dtl_Columns(R, "", Cfg_Dist_Name_Display_Type))
+                Case "PRetProdDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcRet_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style,
+                                         Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Purchase Return Product Detail",
+                                         Sub(R) Set_Report_PurcRet_ItemWise_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
             End Select
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)

@@ -20,9 +20,9 @@ Partial Public Class FrmRoleRights
 
     ''' <summary>
     ''' Lays out the header, selectors and panels for the current Prop_Security_type; any exception
-    ''' is shown through ShowErrorMsg instead of being raised to the caller.
+    ''' is shown through ShowErrorMsg instead of being raised to the caller. Runs when the form loads.
     ''' </summary>
-    Private Sub DesignForm()
+    Private Sub DesignForm() Handles Me.Load
         Try
             Select Case Prop_Security_type
                 Case Role_Security_Type.Role_Based_Menu_Security
@@ -206,7 +206,7 @@ Partial Public Class FrmRoleRights
             Fill_Role_Menu(0)
             Txt_Search.Focus()
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
+            Console.Error.WriteLine("DBGX " & ex.ToString) : ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

@@ -87,6 +87,6 @@ Partial Public Class FrmTender
     ''' This field is declared without WithEvents, unlike the designer controls above, so no Handles
     ''' clause can attach to it; any handler for its events has to be wired with AddHandler.
     ''' </summary>
-    Private Chk_Disable_Print As System.Windows.Forms.CheckBox
+    Private Chk_Disable_Print As New System.Windows.Forms.CheckBox
 
 End Class

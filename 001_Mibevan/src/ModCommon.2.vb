@@ -20,7 +20,7 @@ Partial Module ModCommon
 
     ''' <summary>
     ''' The next voucher (reference) number of a transaction table for its voucher type, book type
-    ''' and company: one more than the highest Ref_No_Column among its rows. 0 when Tran_Ref_Master
+    ''' and company: one more than the highest Ref_No_Column (a number, kept as text in some tables) among its rows. 0 when Tran_Ref_Master
     ''' holds no row for this voucher and book type, which the callers report as "No Master settings
     ''' for this Transaction". Empty column names leave that condition out.
     ''' </summary>
@@ -37,7 +37,7 @@ Partial Module ModCommon
         If Loca_Column <> "" Then Sql_Where &= " and " & Loca_Column & " = @P3"
         If Till_Column <> "" Then Sql_Where &= " and " & Till_Column & " = @P4"
         If Tran_Type_Column <> "" Then Sql_Where &= " and " & Tran_Type_Column & " = @P0"
-        Return Val(Con_Tran.GetValue_Params("Select isnull(max(" & Ref_No_Column & "), 0) + 1 from " & Table_Name & Sql_Where,
+        Return Val(Con_Tran.GetValue_Params("Select isnull(max(cast(" & Ref_No_Column & " as bigint)), 0) + 1 from " & Table_Name & Sql_Where,
                                             Voucher_Code, Book_Type, Comp_Code, Loca_Code, Till) & "")
     End Function
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The screens' print calls (PrintPurchase, PrintPurchaseOrder, PrintReceipt, PrintPickList,
+''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintReceipt, PrintPickList,
 ''' PrintPayment_Approval): a Cls_Print with the company's details and the document's print profile,
 ''' then the document's entry point. Arguments: the document number, a duplicate (reprint), a
 ''' preview, and the DOS (text) mode.
@@ -32,6 +32,14 @@ Module ModPrintJobs
             New_Print(Tran_No, Purchase_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase()
         Catch ex As Exception
             ShowErrorMsg("ModPrintJobs", "PrintPurchase", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintPurchaseReturn(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, PurchaseRet_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase_Return()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintPurchaseReturn", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

@@ -43,7 +43,9 @@ Module ModSales_Shared
     Friend Function Fill_Bill_Data_KOT(ByVal Head_Table As String, ByVal Dtl_Table As String, ByVal Head_Note_Table As String,
                                        ByVal Dtl_Note_Table As String, ByVal Bill_No As Long) As DataView
         Sql = "Select d.*, h.Bill_Ref_No, h.Bill_is_Printed, h.Bill_Time, h.Bill_Table_No, h.Bill_Steward_Code, h.Bill_Cust_Code, h.Bill_Order_Type"
-        Sql &= ", isnull(n.Bill_Note, '') as Bill_Note, isnull(hn.Bill_Note, '') as Bill_Head_Note, i.*"
+        Sql &= ", h.Bill_Cash_Disc1_Perc, h.Bill_SrvTax_Perc, h.Bill_SrvChrg_Perc, h.Bill_Redeem_Dis_Amt, h.Bill_Redeem_Code, h.Bill_Redeem_Value, h.Bill_Redeem_Cust"
+        Sql &= ", '' as Unlock_Note, d.Bill_Batch_Code as Batch_Code, d.Bill_Vat_Perc as Sal_Tax_Perc"
+        Sql &= ", isnull(n.Bill_Note, '') as Bill_Note, isnull(hn.Bill_Note, '') as Head_Bill_Note, i.*"
         Sql &= " from " & Dtl_Table & " d with (nolock)"
         Sql &= " inner join " & Head_Table & " h with (nolock) on h.Bill_No = d.Bill_No"
         Sql &= " left outer join " & Dtl_Note_Table & " n with (nolock) on n.Bill_No = d.Bill_No and n.Bill_Sno = d.Bill_Sno"

@@ -196,9 +196,10 @@ Partial Public Class Cls_Ticket
                     Stew_Code = Val(Prop_Steward_Dv(0).Item("Stew_Code") & "")
                 End If
                 ''insert Tran_Sales_Head
+                ' A paid ticket becomes the sales bill (Ref_No) and leaves the tables; an unpaid one stays a ticket.
                 ErrStr = Insert_Sales_Head(Sales_Tran, Bp_InvTotal, Ref_No, 0, Bill_Book_Code, Sales_Ref_No, Receipt_Date_Condn, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, 1,
                 Prop_BookTypeCode, Prop_InvoiceTypeCode, Enum_Purchase_Type.PT_Local, DtpBillDt.Value, Val(Prop_Cust_Dv(0).Item("Cust_Code") & ""), Bot_Txt_Note.Text, Prop_Order_Type,
-                Val(Prop_Table_Dv(0).Item("Table_No") & ""), Val(Stew_Code), Prop_Cash_Disc_Perc, Top_Txt_Status.Tag, True, Prop_Order_Type_Code, S)
+                Val(Prop_Table_Dv(0).Item("Table_No") & ""), Val(Stew_Code), Prop_Cash_Disc_Perc, Top_Txt_Status.Tag, Ref_No = 0, Prop_Order_Type_Code, S)
                 If ErrStr <> String.Empty Then
                     Throw New Exception(ErrStr)
                 End If
@@ -254,7 +255,7 @@ Partial Public Class Cls_Ticket
                         Bp_Item.Item("RefNo", J).Value = Ref_No_Kot
                     End If
 
-                    ErrStr = Insert_Sales_Dtl(Sales_Tran, Bp_Item.Rows(J), J, Ref_No, 0, Sales_Ref_No, 1, 1, 0, Bill_Status, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, True)
+                    ErrStr = Insert_Sales_Dtl(Sales_Tran, Bp_Item.Rows(J), J, Ref_No, 0, Sales_Ref_No, 1, 1, 0, Bill_Status, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code, Ref_No = 0)
                     If ErrStr <> String.Empty Then
                         Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", J)
                         Throw New Exception(ErrStr)

@@ -53,7 +53,6 @@ Public Class FrmSessionTouch
         ' fields set by earlier getters. Cmb_Period reads Cmb_Type, Dtp_From_Date reads
         ' Cmb_Session, Btn_Refresh reads Btn_Print, and Pan_Right reads Pan_Left's width. The
         ' order of these Add calls is therefore required, and each getter must be read only once.
-        MyBase.OnCreateControl()
         'Load Theme
         MyTheme.UserColourTheme = Def_MyColour
 

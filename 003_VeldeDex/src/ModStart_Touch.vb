@@ -22,7 +22,14 @@ Module ModStart_Touch
     Public Sub Start_Up()
         Get_App_Details()
         Get_Config_Variable_Details()
+        ' A touch till is a POS: its connection may go offline (the Off_Tran_* tables) when the server is unreachable.
+        Isit_Pos = Is_TouchPOS
         ModConnect.main()
+        ' With the server reached again, the bills the till sold offline are posted first.
+        If Not ChkOffline() Then
+            Con.Check_Offline_Table()
+            If Con_DataSet.Tables("Off_Tran_Sales_Head").Rows.Count > 0 Then Offline_Sync()
+        End If
         Get_Config_data()
         Get_Global_config_values()
         Get_Sales_Print_Config()
@@ -80,6 +87,8 @@ Public Class FrmTouch_Host
 
     Private Sub Login_Form_User_Selected(ByVal Dv As DataView) Handles Login_Form.User_Selected
         Try
+            ' The user's rights, which the screens' actions ask Get_Role_Admin_Approval about.
+            Set_Role_Rights()
             Table_Form = New FrmTable
             Show_Child(Table_Form)
         Catch ex As Exception

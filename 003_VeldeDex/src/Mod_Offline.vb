@@ -364,6 +364,8 @@ Module Mod_Offline
             MyFlash_Msg.Exit_Screen(True)
             MyFlash_Msg.Close()
             MyFlash_Msg.Dispose()
+            ' A fresh progress box for the next sync of this run.
+            MyFlash_Msg = New ZendeNo.Bp_Message_Box
             Return True
         Catch ex As Exception
             ShowErrorMsg("Mod_Offline", "Offline_Sync", ex, "", vbCritical)

@@ -9,7 +9,12 @@ Module Mod_Touch_Pos
 #Region "Selling"
     ''' <summary>The dine-in customer of a reloaded ticket: its Mast_Customer row as Dinein_Bills_Cust.</summary>
     Public Sub CreateCusTable(ByVal Cust_Code As Long, ByVal Cust_Name As String)
-        Con.Remove_DataTable("Dinein_Bills_Cust", False)
+        Con.Remove_DataTable("Dinein_Bills_Cust", True)
+        If ChkOffline() Then
+            ' Offline, the customer comes from the downloaded customer list (Fill_Cust_Hdr).
+            Con.Add_DataTable(New DataView(Con_DataSet.Tables("Fill_Cust_Hdr"), "Cust_Code = " & Cust_Code, "", DataViewRowState.CurrentRows).ToTable("Dinein_Bills_Cust"))
+            Exit Sub
+        End If
         Con.Fill_DataSet_Params("Select * from Mast_Customer with (nolock) where Cust_Code = @P0", "Dinein_Bills_Cust", Cust_Code)
     End Sub
 #End Region

@@ -268,7 +268,7 @@ Public Class Bp_Dgv
                 Dim Step_Col As Integer
                 Dim bytCurrentRow As Integer
                 If Allow_RowCol_Change = False Then Exit Sub
-                If Prop_Sno_Name Is Nothing Then Exit Sub
+                If String.IsNullOrEmpty(Prop_Sno_Name) Then Exit Sub
                 ' A cell of a removed row is no position to move from (Mono forgets its column).
                 If PreviousCellPosition IsNot Nothing AndAlso PreviousCellPosition.DataGridView Is Nothing Then PreviousCellPosition = Nothing
 

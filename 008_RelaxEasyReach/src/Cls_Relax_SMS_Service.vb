@@ -20,7 +20,7 @@ Public Class Cls_Relax_SMS_Service
     Private Cls_Version As New Cls_VersionUpdate
 
     ''' <summary>
-    ''' Used by the SMS pass and the IP lookup. CRM sync and WhatsApp each use their own
+    ''' Used by the SMS pass and the IP lookup, one at a time (each holds its lock). CRM sync and WhatsApp each use their own
     ''' ClsConnection on the same connection string, so their DataSet tables and the CRM transaction
     ''' stay apart from this one.
     ''' </summary>
@@ -31,8 +31,8 @@ Public Class Cls_Relax_SMS_Service
     Private Prop_Base_URL_Type As String = "RELAX"
 
     ''' <summary>
-    ''' Written by methods called from both the SMS timer and the WhatsApp timer, which run on
-    ''' different threads.
+    ''' Written by the SMS timer's methods; the WhatsApp timer's methods, on another thread, keep
+    ''' their own.
     ''' </summary>
     Private Sql As String = String.Empty
 
@@ -714,6 +714,7 @@ Public Class Cls_Relax_SMS_Service
     ''' empty string when the transaction has no data, and otherwise the joined parameter values.
     ''' </summary>
     Private Function WhatsApp_GetJsonData(ByVal TranType As String, ByVal Tran_Temp_Code As String, ByVal Tran_no As Long, ByVal Tran_Refno As Long, ByVal Tran_Sub_Details As String, ByVal Template_Message As String, ByVal Template_UserDef_Message As String) As String
+        Dim Sql As String = String.Empty
         Dim Dv_Urls As New DataView
         Dim Dv As New DataView
         Dim Result As String = ""
@@ -894,6 +895,7 @@ Public Class Cls_Relax_SMS_Service
     End Function
 
     Private Function WhatsApp_Message(ByVal TranType As String, ByVal Tran_Temp_Code As String, ByVal Dat_JsonArray As String) As String
+        Dim Sql As String = String.Empty
         Dim Dv As New DataView
         Dim PayLoad As String = "", RetPayLoad As String = ""
         Dim RefNo As Long = 0
@@ -1206,6 +1208,7 @@ Public Class Cls_Relax_SMS_Service
         Dim Dv As New DataView
         Dim phpPort As String = "", WebServicePort As String = ""
         Dim LocalIP As String
+        SyncLock Db_Con
         Try
             Dim JsonArray As String
             Dim Data As Byte()
@@ -1326,6 +1329,7 @@ Public Class Cls_Relax_SMS_Service
             RaiseEvent Status("IP Lookup ..." & vbLf & ex.Message)
             ThreadTimerSendIP.Change(5000, 0)
         End Try
+        End SyncLock
 
     End Sub
 
@@ -1457,6 +1461,7 @@ Public Class Cls_Relax_SMS_Service
     ''' once with an error text; rows skipped for a different Api_Url remain pending.
     ''' </summary>
     Private Function Process_WhatsApp(ByVal WhatsAppProcess_Dv As DataView, ByVal TranType As String) As Boolean
+        Dim Sql As String = String.Empty
         Dim WhatsApp_Sno As Integer
         Dim JsonMessage As String = ""
         Dim WhatApp_Msg_Tomp_Json As String = ""
@@ -1543,6 +1548,7 @@ Public Class Cls_Relax_SMS_Service
     ''' this timer.
     ''' </summary>
     Private Sub Lookup_WhatsApp()
+        Dim Sql As String = String.Empty
         Dim Dv As New DataView
         Try
             Sql = WhatsApp_Sql(False)
@@ -1603,6 +1609,7 @@ Public Class Cls_Relax_SMS_Service
         Dim Dv As New DataView
         Dim LocalNetwork_Available As Boolean = False
 
+        SyncLock Db_Con
         Try
             Try
                 ' A network check that throws counts as no network.
@@ -1805,6 +1812,7 @@ Public Class Cls_Relax_SMS_Service
             Db_Con.Remove_DataTable("Pending_Sms_Trans", False)
             Dv.Dispose()
         End Try
+        End SyncLock
     End Sub
 
     ''' <summary>

@@ -7,6 +7,8 @@ Partial Public Class ClsConnection
     ''' connection and transaction, as Execute does; returns the affected row count as text.
     ''' </summary>
     Public Function Execute_Params(ByVal [Sql] As String, ByVal ParamArray Values() As Object) As String
+        ' An offline POS skips the server, as Execute and Fill_DataSet do.
+        If Isit_POS And Not Con_Server_Status Then Return Nothing
         Dim Toggle_Open As Boolean
         If Con_Server Is Nothing OrElse Con_Server.State = ConnectionState.Closed Then Open() : Toggle_Open = True
         Try
@@ -21,6 +23,7 @@ Partial Public Class ClsConnection
     ''' Nothing when there is no row.
     ''' </summary>
     Public Function GetValue_Params(ByVal [Sql] As String, ByVal ParamArray Values() As Object) As Object
+        If Isit_POS And Not Con_Server_Status Then Return Nothing
         Dim Toggle_Open As Boolean
         If Con_Server Is Nothing OrElse Con_Server.State = ConnectionState.Closed Then Open() : Toggle_Open = True
         Try
@@ -32,6 +35,7 @@ Partial Public Class ClsConnection
 
     ''' <summary>Fill_DataSet with its values as parameters @P0, @P1 ...: the rows go to table DataTableName of Con_DataSet.</summary>
     Public Sub Fill_DataSet_Params(ByVal Sql_Query As String, ByVal DataTableName As String, ByVal ParamArray Values() As Object)
+        If Isit_POS And Not Con_Server_Status Then Exit Sub
         Dim Toggle_Open As Boolean
         If Con_Server Is Nothing OrElse Con_Server.State = ConnectionState.Closed Then Open() : Toggle_Open = True
         Try

@@ -20,6 +20,7 @@ Public Class Cls_GetPublic_IP
             Dim wResp As WebResponse = wRemote.GetResponse()
             sr = New System.IO.StreamReader(wResp.GetResponseStream())
             sData = sr.ReadToEnd()
+            wResp.Close()
             strArr = sData.Split(":")
             Return strArr(strArr.Count - 1).Trim.Split("<")(0).ToString
         Catch ex As Exception

@@ -748,6 +748,9 @@ CREATE TABLE [dbo].[Mast_Item_Batch] (
   [Batch_Book_Type] int NULL,
   [Batch_Exp_Dt] datetime NULL,
   [Batch_Cust_Off] varchar(250) NULL,
+  [Batch_Cust_Off_SQ] varchar(250) NULL,
+  [Batch_Cust_Off_FQ] varchar(250) NULL,
+  [Batch_Stock_Class] int NULL,
   [Batch_WS_Price1] decimal(18,3) NULL,
   [Batch_Ws_Price2] decimal(18,3) NULL,
   [Batch_WS_Price3] decimal(18,3) NULL,
@@ -778,7 +781,14 @@ CREATE TABLE [dbo].[Mast_Item_Batch_Dtl] (
   [BatchDtl_Pur_Cost] decimal(18,3) NULL,
   [Batchdtl_comp] int NULL,
   [Batchdtl_loca] int NULL,
-  [BatchDtl_sal_Tax_Amt] decimal(18,3) NULL
+  [BatchDtl_sal_Tax_Amt] decimal(18,3) NULL,
+  [BatchDtl_Tran_Type] int NULL,
+  [BatchDtl_Tran_Dt] datetime NULL,
+  [BatchDtl_Tran_No] bigint NULL,
+  [BatchDtl_Tran_RefNo] bigint NULL,
+  [BatchDtl_Tran_Sno] int NULL,
+  [BatchDtl_Free_Qty] decimal(18,3) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Item_Eancode] (
@@ -1015,8 +1025,8 @@ GO
 CREATE TABLE [dbo].[Mast_Offer_Issue] (
   [Off_Iss_offer_Code] bigint NULL,
   [Off_Iss_Offer_Sl_No] bigint NULL,
-  [Off_Iss_Offer_On] int NULL,
-  [Off_Iss_offer_satisfied] int NULL,
+  [Off_Iss_Offer_On] varchar(100) NULL,
+  [Off_Iss_offer_satisfied] varchar(100) NULL,
   [Off_Iss_offer_type] int NULL,
   [Off_Iss_item_code] bigint NULL,
   [Off_Iss_offer_value] decimal(18,3) NULL,
@@ -1344,7 +1354,8 @@ CREATE TABLE [dbo].[Mast_Tender] (
   [CcAuthNoHide] int NULL,
   [CcSlipNoHide] int NULL,
   [Denom_Valid] int NULL,
-  [Post_Date_Chq] int NULL
+  [Post_Date_Chq] int NULL,
+  [Loyal_Exclude] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Till] (

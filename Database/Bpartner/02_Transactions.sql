@@ -42,7 +42,7 @@ CREATE TABLE [dbo].[chit_Customer] (
   [Chit_No] bigint NULL,
   [Chit_Date] datetime NULL,
   [chit_Ref_Date] datetime NULL,
-  [chit_Ref_No] bigint NULL,
+  [chit_Ref_No] varchar(100) NULL,
   [chit_Ref_Amt] decimal(18,3) NULL,
   [Chit_Paym_Ref_Dt] datetime NULL,
   [Chit_Cust_Code] bigint NULL,
@@ -71,7 +71,7 @@ CREATE TABLE [dbo].[Due_Customer] (
   [Due_Date] datetime NULL,
   [Due_Seq_No] bigint NULL,
   [Due_Ref_Date] datetime NULL,
-  [Due_Ref_No] bigint NULL,
+  [Due_Ref_No] varchar(100) NULL,
   [Due_Ref_Amt] decimal(18,3) NULL,
   [Due_Paym_Type] int NULL,
   [Due_Paym_Ref_Dt] datetime NULL,
@@ -194,7 +194,7 @@ CREATE TABLE [dbo].[Out_Customer] (
   [Out_Dis_Amt] decimal(18,3) NULL,
   [Out_Date] datetime NULL,
   [Out_Ref_Date] datetime NULL,
-  [Out_Ref_No] bigint NULL,
+  [Out_Ref_No] varchar(100) NULL,
   [Ctr_Code] varchar(250) NULL,
   [Out_Ref_Amt] decimal(18,3) NULL,
   [Out_Paym_Ref_Dt] datetime NULL,
@@ -229,7 +229,7 @@ CREATE TABLE [dbo].[Out_Distributor] (
   [Out_Book_Type] int NULL,
   [Out_Paym_Ref_No] bigint NULL,
   [Out_Ref_Date] datetime NULL,
-  [Out_Ref_No] bigint NULL,
+  [Out_Ref_No] varchar(100) NULL,
   [Out_Date] datetime NULL,
   [Out_Amt] decimal(18,3) NULL,
   [Out_Dis_Amt] decimal(18,3) NULL,
@@ -369,7 +369,7 @@ CREATE TABLE [dbo].[Tmp_Purchase_Po_Status] (
   [PO_Status] int NULL,
   [Dist_Code] bigint NULL,
   [Dist_Name] varchar(250) NULL,
-  [Purc_Inv_no] bigint NULL,
+  [Purc_Inv_no] varchar(100) NULL,
   [Purc_Inv_Dt] datetime NULL,
   [PurOrd_No] bigint NULL,
   [PurOrd_Ref_No] bigint NULL,
@@ -566,13 +566,26 @@ CREATE TABLE [dbo].[Tran_Delivery] (
   [Deliv_Bill_No] bigint NULL,
   [Min_Bill_No] bigint NULL,
   [Max_Bill_No] bigint NULL,
-  [Deliv_By] bigint NULL
+  [Deliv_By] bigint NULL,
+  [Deliv_Date] datetime NULL,
+  [Deliv_Return] varchar(250) NULL,
+  [Deliv_Remarks] varchar(250) NULL,
+  [Deliv_Status] int NULL,
+  [Deliv_Slip_No] bigint NULL,
+  [Ctr_Code] varchar(250) NULL,
+  [User_Id] varchar(250) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Delivery_Dtl] (
   [Deliv_Bill_No] bigint NULL,
   [Min_Bill_No] bigint NULL,
-  [Max_Bill_No] bigint NULL
+  [Max_Bill_No] bigint NULL,
+  [Deliv_Split_Bno_Pk] bigint NULL,
+  [Deliv_Bill_Sno] int NULL,
+  [Deliv_Item_Code] bigint NULL,
+  [Deliv_Qty] decimal(18,3) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Dist_Item_Offer] (
@@ -1036,7 +1049,7 @@ CREATE TABLE [dbo].[Tran_Purc_Head] (
   [Purc_Status] int NULL,
   [Purc_Ref_No] bigint NULL,
   [Purc_Dist_Code] bigint NULL,
-  [Purc_Inv_no] bigint NULL,
+  [Purc_Inv_no] varchar(100) NULL,
   [Purc_Inv_Dt] datetime NULL,
   [Purc_Net_Amt] decimal(18,3) NULL,
   [Purc_Book_Type] int NULL,
@@ -1176,19 +1189,6 @@ CREATE TABLE [dbo].[Tran_PurcRet_Dtl] (
   [PurRet_Comp] varchar(250) NULL,
   [PurRet_Loca] varchar(250) NULL,
   [Purret_Tcs_Amt] decimal(18,3) NULL,
-  [Var_Id] varchar(100) NULL,
-  [Item_Id] varchar(100) NULL,
-  [Item_Name] varchar(250) NULL,
-  [Batch_Selling] decimal(18,3) NULL,
-  [Batch_Mrp] decimal(18,3) NULL,
-  [Batch_Cust_Off] varchar(250) NULL,
-  [Var_Brand_Name] varchar(250) NULL,
-  [Var_Style_Name] varchar(250) NULL,
-  [Var_Design_Code] bigint NULL,
-  [Var_Colour_Name] varchar(250) NULL,
-  [Var_Size_Name] varchar(250) NULL,
-  [Var_Gender_Name] varchar(250) NULL,
-  [Var_Material_Name] varchar(250) NULL,
   [TS] datetime NULL
 )
 GO
@@ -1231,7 +1231,7 @@ CREATE TABLE [dbo].[Tran_PurcRet_Head] (
   [User_Id] varchar(100) NULL,
   [Ctr_Code] varchar(250) NULL,
   [PurRet_Cr_Date] datetime NULL,
-  [PurRet_Cr_No] bigint NULL,
+  [PurRet_Cr_No] varchar(100) NULL,
   [TS] datetime NULL
 )
 GO
@@ -1306,7 +1306,7 @@ CREATE TABLE [dbo].[Tran_PurcRn_Head] (
   [PurRn_Dist_Code] bigint NULL,
   [PurRn_Prefix] int NULL,
   [PurRn_Doc_Dt] datetime NULL,
-  [PurRn_Doc_no] bigint NULL,
+  [PurRn_Doc_no] varchar(100) NULL,
   [PurRn_Doc_Amt] decimal(18,3) NULL,
   [PurRn_Net_Amt] decimal(18,3) NULL,
   [PurRn_Basic_Amt] decimal(18,3) NULL,
@@ -1455,7 +1455,17 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl] (
   [Bill_Freight_Amt] decimal(18,3) NULL,
   [Bill_TCS_Amt] decimal(18,3) NULL,
   [Bill_Cess_Perc] decimal(18,3) NULL,
-  [Bill_To_Branch_Code] bigint NULL
+  [Bill_To_Branch_Code] bigint NULL,
+  [Bill_Mast_Selling] decimal(18,3) NULL,
+  [Bill_Taxable_Selling] decimal(18,3) NULL,
+  [Bill_Cust_Offer] varchar(250) NULL,
+  [Bill_OthCess_Perc] decimal(18,3) NULL,
+  [Bill_OthCess_Amt] decimal(18,3) NULL,
+  [Bill_Pl_Code] bigint NULL,
+  [Bill_Conv_Code] bigint NULL,
+  [Bill_Conv_Qty] decimal(18,3) NULL,
+  [Bill_Price_DiffAmt] decimal(18,3) NULL,
+  [Bill_Offer_Code] bigint NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Dtl_Note] (
@@ -1466,6 +1476,10 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl_Note] (
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Date] datetime NULL,
+  [Bill_Table_No] bigint NULL,
+  [Bill_Cash_Disc1_Perc] decimal(18,3) NULL,
+  [Bill_SrvTax_Perc] decimal(18,3) NULL,
+  [Bill_SrvChrg_Perc] decimal(18,3) NULL,
   [Bill_AccVouc_No] bigint NULL,
   [Bill_No] bigint NULL,
   [Bill_Cust_Code] bigint NULL,
@@ -1517,7 +1531,14 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Offer_Code] bigint NULL,
   [Bill_Cust_Name] varchar(250) NULL,
   [Bill_Comp] int NULL,
-  [Bill_Loca] int NULL
+  [Bill_Loca] int NULL,
+  [Bill_Steward_Code] bigint NULL,
+  [Bill_OthCess_Amt] decimal(18,3) NULL,
+  [Bill_Cash_Disc2_Perc] decimal(18,3) NULL,
+  [Bill_is_Compliment] int NULL,
+  [Bill_is_Printed] int NULL,
+  [Bill_Paym_Cash_Tender] decimal(18,3) NULL,
+  [Bill_Paym_Cash_Return] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head_Agent] (

@@ -118,30 +118,27 @@ CREATE VIEW [dbo].[view_tax] AS
 SELECT b.*
 FROM [dbo].[Mast_Tax] b
 GO
+-- The touch till's bills (pending 1: paid, Tran_Sales_*) and its open tickets (pending 0, Tran_Ticket_*),
+-- which the session settlement adds up.
 CREATE VIEW [dbo].[View_Ticket_Dtl] AS
-SELECT b.[Bill_no] AS [Bill_No],
-  b.[Bill_Qty] AS [Bill_Qty],
-  b.[Bill_Net_Amt] AS [Bill_Net_Amt],
-  CAST(NULL AS decimal(18,3)) AS [pending],
-  b.[Bill_Formula_Id] AS [Bill_Formula_Id],
-  b.[Bill_Vat_Amt] AS [Bill_Vat_Amt],
-  b.[Bill_Selling] AS [Bill_Selling],
-  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
-  b.[Bill_Item_Code] AS [Bill_Item_Code]
+SELECT b.[Bill_no] AS [Bill_No], b.[Bill_Qty] AS [Bill_Qty], b.[Bill_Net_Amt] AS [Bill_Net_Amt], CAST(1 AS decimal(18,3)) AS [pending],
+  b.[Bill_Formula_Id] AS [Bill_Formula_Id], b.[Bill_Vat_Amt] AS [Bill_Vat_Amt], b.[Bill_Selling] AS [Bill_Selling],
+  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt], b.[Bill_Item_Code] AS [Bill_Item_Code]
+FROM [dbo].[Tran_Sales_Dtl] b
+UNION ALL
+SELECT b.[Bill_no], b.[Bill_Qty], b.[Bill_Net_Amt], CAST(0 AS decimal(18,3)), b.[Bill_Formula_Id], b.[Bill_Vat_Amt], b.[Bill_Selling],
+  b.[Bill_Basic_Amt], b.[Bill_Item_Code]
 FROM [dbo].[Tran_Ticket_Dtl] b
 GO
 CREATE VIEW [dbo].[View_Ticket_Head] AS
-SELECT b.[Bill_no] AS [Bill_No],
-  b.[Bill_Net_Amt] AS [Bill_Net_Amt],
-  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
-  b.[Bill_Item_Disc_Amt] AS [Bill_Item_Disc_Amt],
-  b.[Bill_Cash_Disc1_Amt] AS [Bill_Cash_Disc1_Amt],
-  b.[Bill_SrvTax_Amt] AS [Bill_SrvTax_Amt],
-  b.[Bill_SrvChrg_Amt] AS [Bill_SrvChrg_Amt],
-  b.[Bill_Round_Off_Amt] AS [Bill_Round_Off_Amt],
-  CAST(NULL AS decimal(18,3)) AS [pending],
-  b.[User_Id] AS [User_Id],
-  b.[Bill_Item_Disc_Perc] AS [Bill_Item_Disc_Perc]
+SELECT b.[Bill_no] AS [Bill_No], b.[Bill_Net_Amt] AS [Bill_Net_Amt], b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
+  b.[Bill_Item_Disc_Amt] AS [Bill_Item_Disc_Amt], b.[Bill_Cash_Disc1_Amt] AS [Bill_Cash_Disc1_Amt], b.[Bill_SrvTax_Amt] AS [Bill_SrvTax_Amt],
+  b.[Bill_SrvChrg_Amt] AS [Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt] AS [Bill_Round_Off_Amt], CAST(1 AS decimal(18,3)) AS [pending],
+  b.[User_Id] AS [User_Id], CAST(0 AS decimal(18,3)) AS [Bill_Item_Disc_Perc]
+FROM [dbo].[Tran_Sales_Head] b
+UNION ALL
+SELECT b.[Bill_no], b.[Bill_Net_Amt], b.[Bill_Basic_Amt], b.[Bill_Item_Disc_Amt], b.[Bill_Cash_Disc1_Amt], b.[Bill_SrvTax_Amt],
+  b.[Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt], CAST(0 AS decimal(18,3)), b.[User_Id], b.[Bill_Item_Disc_Perc]
 FROM [dbo].[Tran_Ticket_Head] b
 GO
 CREATE VIEW [dbo].[Vw_Item_Variant_Dist] AS

@@ -114,7 +114,7 @@ BEGIN
   SELECT h.Purc_No, h.Purc_Date, h.Purc_Ref_No, h.Purc_Dist_Code, h.Purc_Inv_No, h.Purc_Inv_Dt, h.Purc_Type, h.Purc_Book_Type, h.Purc_Comp, h.Purc_Loca
     , h.Purc_Net_Amt, h.Purc_Round_Off_Amt, h.Purc_Freight_Payable, h.Purc_Packing_Payable, h.Purc_Remarks, h.User_Id, h.Ctr_Code
     , h.Purc_Manual_Disc1_Amt, h.Purc_Manual_Disc2_Amt, h.Purc_Manual_Disc3_Amt, h.Purc_Manual_Add1_Amt, h.Purc_Manual_Add2_Amt, h.Purc_Manual_Add3_Amt
-    , isnull(d.Purc_Vat_Perc, 0) AS Purc_Vat_Perc, isnull(o.Out_Tran_Type, 16) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
+    , isnull(d.Purc_Vat_Perc, 0) AS Purc_Vat_Perc, isnull(o.Out_Tran_Type, 1) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
     , isnull((SELECT sum(case when a.Mad_IsAdd = 1 then a.Mad_Amount else -a.Mad_Amount end) FROM Tran_Purc_Head_Add_Deduction a WHERE a.Mad_Purc_no = h.Purc_No), 0) AS Add_Amount
     , sum(d.Purc_Net_Amt - isnull(d.Purc_Vat_Amt, 0) - isnull(d.Purc_Cess_Amt, 0) - isnull(d.Purc_AddlCess_Amt, 0) - isnull(d.Purc_LevyTax_Amt, 0)
       - isnull(d.Purc_Freight_Amt, 0) - isnull(d.Purc_Packing_Amt, 0) - isnull(d.Purc_ExDuty_Amt, 0) - isnull(d.Purc_Tcs_Amt, 0)
@@ -124,7 +124,7 @@ BEGIN
     , sum(isnull(d.Purc_Freight_Amt, 0)) AS Purc_Freight_Amt, sum(isnull(d.Purc_Packing_Amt, 0)) AS Purc_Packing_Amt
     , sum(isnull(d.Purc_Cash_Disc1_Amt, 0) + isnull(d.Purc_Cash_Disc2_Amt, 0)) AS Purc_Disc_Amt, sum(isnull(d.Purc_ExDuty_Amt, 0)) AS Purc_ExDuty_Amt, sum(isnull(d.Purc_Tcs_Amt, 0)) AS Purc_Tcs_Amt
   FROM Tran_Purc_Head h INNER JOIN Tran_Purc_Dtl d ON d.Purc_No = h.Purc_No
-  LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.Purc_No AND o.Out_Tran_Type = 16
+  LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.Purc_No AND o.Out_Tran_Type IN (1, 2)
   WHERE h.Purc_No = @Tran_No
   GROUP BY h.Purc_No, h.Purc_Date, h.Purc_Ref_No, h.Purc_Dist_Code, h.Purc_Inv_No, h.Purc_Inv_Dt, h.Purc_Type, h.Purc_Book_Type, h.Purc_Comp, h.Purc_Loca
     , h.Purc_Net_Amt, h.Purc_Round_Off_Amt, h.Purc_Freight_Payable, h.Purc_Packing_Payable, h.Purc_Remarks, h.User_Id, h.Ctr_Code
@@ -138,11 +138,11 @@ BEGIN
   SELECT h.PurRet_No, h.PurRet_Date, h.PurRet_Ref_No, h.PurRet_Dist_Code, h.PurRet_Type, h.PurRet_Book_Type, h.PurRet_Comp, h.PurRet_Loca
     , h.PurRet_Net_Amt, h.PurRet_Round_Off_Amt, h.PurRet_Remarks, h.User_Id, h.Ctr_Code
     , h.PurRet_Manual_Disc1_Amt, h.PurRet_Manual_Disc2_Amt, h.PurRet_Manual_Disc3_Amt, isnull(d.PurRet_Vat_Perc, 0) AS PurRet_Vat_Perc
-    , isnull(o.Out_Tran_Type, 28) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
+    , isnull(o.Out_Tran_Type, 13) AS Out_Tran_Type, isnull(o.Out_Paym_Type, 0) AS Out_Paym_Type
     , sum(d.PurRet_Net_Amt - isnull(d.PurRet_Vat_Amt, 0)) AS PurRet_Basic_Amt, sum(isnull(d.PurRet_Vat_Amt, 0)) AS PurRet_Vat_Amt
     , sum(isnull(d.PurRet_Sgst_Amt, 0)) AS PurRet_SGST_Amt, sum(isnull(d.PurRet_CGST_Amt, 0)) AS PurRet_CGST_Amt
   FROM Tran_PurcRet_Head h INNER JOIN Tran_PurcRet_Dtl d ON d.PurRet_No = h.PurRet_No
-  LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.PurRet_No AND o.Out_Tran_Type = 28
+  LEFT OUTER JOIN Out_Distributor o ON o.Out_No = h.PurRet_No AND o.Out_Tran_Type = 13
   WHERE h.PurRet_No = @Tran_No
   GROUP BY h.PurRet_No, h.PurRet_Date, h.PurRet_Ref_No, h.PurRet_Dist_Code, h.PurRet_Type, h.PurRet_Book_Type, h.PurRet_Comp, h.PurRet_Loca
     , h.PurRet_Net_Amt, h.PurRet_Round_Off_Amt, h.PurRet_Remarks, h.User_Id, h.Ctr_Code
@@ -165,13 +165,13 @@ AS
 BEGIN
   SET NOCOUNT ON
   SELECT o.Out_No, o.Out_Cust_Code, o.Out_Date, o.Out_Ref_No, o.Out_Ref_Amt, o.Out_Dis_Amt, o.Out_Tran_Type, o.Out_Book_Type, o.Out_Paym_Ref_Name
-    , o.Out_Comp, o.Out_Loca, o.User_Id, o.Ctr_Code, p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, p.Bill_Paym_Ref_Date
+    , o.Out_Comp, o.Out_Loca, o.User_Id, o.Ctr_Code, p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, isnull(convert(varchar(10), p.Bill_Paym_Ref_Date, 120), '') AS Bill_Paym_Ref_Date
     , isnull(case when p.Bill_Paym_TenderType = 5 then c.Coupon_Name when p.Bill_Paym_TenderType = 4 then b.Bank_Name end, '') AS Master_Data_Name
     , isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount, isnull(p.Bill_Paym_Balance, 0) AS Bill_Paym_Balance, isnull(p.Bill_Paym_SrvAmt, 0) AS Bill_Paym_SrvAmt
-  FROM Out_Customer o LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_Tran_No = o.Out_No AND p.Bill_Paym_Tran_Type = o.Out_Tran_Type
+  FROM Out_Customer o LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_No = o.Out_Paym_Ref_No
   LEFT OUTER JOIN Mast_Coupon c ON c.Coupon_Code = p.Bill_Paym_Ledger AND p.Bill_Paym_TenderType = 5
   LEFT OUTER JOIN Mast_Bank b ON b.Bank_Code = p.Bill_Paym_Ledger AND p.Bill_Paym_TenderType = 4
-  WHERE o.Out_No = @Tran_No
+  WHERE o.Out_No = @Tran_No AND o.Out_Tran_Type IN (9, 31)
 END
 GO
 CREATE PROCEDURE [dbo].[Sp_Acc_DueReceipt] @Tran_No int
@@ -179,10 +179,10 @@ AS
 BEGIN
   SET NOCOUNT ON
   SELECT o.Due_No, o.Due_Cust_Code, o.Due_Date, o.Due_Ref_No, o.Due_Ref_Amt, o.Due_Dis_Amt, o.Due_Tran_Type, o.Due_Book_Type
-    , o.Due_Comp, o.Due_Loca, o.User_Id, o.Ctr_Code, p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, p.Bill_Paym_Ref_Date
+    , o.Due_Comp, o.Due_Loca, o.User_Id, o.Ctr_Code, p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, isnull(convert(varchar(10), p.Bill_Paym_Ref_Date, 120), '') AS Bill_Paym_Ref_Date
     , isnull(case when p.Bill_Paym_TenderType = 5 then c.Coupon_Name when p.Bill_Paym_TenderType = 4 then b.Bank_Name end, '') AS Master_Data_Name
     , isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount, isnull(p.Bill_Paym_Balance, 0) AS Bill_Paym_Balance, isnull(p.Bill_Paym_SrvAmt, 0) AS Bill_Paym_SrvAmt
-  FROM Due_Customer o LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_Tran_No = o.Due_No AND p.Bill_Paym_Tran_Type = o.Due_Tran_Type
+  FROM Due_Customer o LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_No = o.Due_Paym_Ref_No
   LEFT OUTER JOIN Mast_Coupon c ON c.Coupon_Code = p.Bill_Paym_Ledger AND p.Bill_Paym_TenderType = 5
   LEFT OUTER JOIN Mast_Bank b ON b.Bank_Code = p.Bill_Paym_Ledger AND p.Bill_Paym_TenderType = 4
   WHERE o.Due_No = @Tran_No

@@ -1,6 +1,6 @@
 -- The touch POS (003): the plainest rows its sales screen (FrmSalesTouch, screen 108) needs to open on a
 -- table: a steward, the cash customer (code 0) a new dine-in bill carries, the grid sizes of the category
--- and product panels, the ticket and item functions, and one category with two items.
+-- and product panels, KOT (a ticket is held and recalled), the ticket and item functions, and one category with two items.
 INSERT INTO [dbo].[Mast_Steward] (Stew_Status, Stew_Code, Stew_Id, Stew_Name, Stew_Order, TS) VALUES
   (1, 1, 'S1', 'Steward 1', 1, GETDATE())
 GO
@@ -11,7 +11,8 @@ INSERT INTO [dbo].[Mast_Config] (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value, Cfg_C
   (108, 3, '1', 'Category columns'),
   (108, 4, '8', 'Category rows'),
   (108, 5, '3', 'Product columns'),
-  (108, 6, '5', 'Product rows')
+  (108, 6, '5', 'Product rows'),
+  (108, 7, '1', 'With KOT')
 GO
 INSERT INTO [dbo].[Mast_Func_Prog_Value] (Prg_Screen_Code, Prg_Code, Prg_Name_Display, Prg_Desc, Prg_Name, Prg_Display_Order) VALUES
   (108, 1082, 'Change Table', '', 'Change Table', 1),
@@ -28,9 +29,16 @@ GO
 INSERT INTO [dbo].[Mast_Category_Major] (Maj_Code, Maj_Name, Maj_Order, Maj_Status, Maj_Id, TS) VALUES
   (1, 'Food', 1, 1, 'FD', GETDATE())
 GO
-INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status) VALUES
-  (1, 'TEA', 'Tea', 'Tea', 1, 10, '1', 0, 1),
-  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1)
+INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status, Item_Allow_Discount, Item_Decimal, Item_Is_Weighable) VALUES
+  (1, 'TEA', 'Tea', 'Tea', 1, 10, '1', 0, 1, 1, 0, 0),
+  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1, 1, 0, 0)
+GO
+-- Their price batches (a sale moves a batch's stock).
+INSERT INTO [dbo].[Mast_Item_Batch] (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status, TS) VALUES
+  (1, 1, 10, 10, 100, 1, 1, 1, GETDATE()),
+  (2, 2, 15, 15, 100, 1, 1, 1, GETDATE())
+GO
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 2 WHERE Ref_Type = 'Batch Sum' AND Ref_Number < 2
 GO
 UPDATE [dbo].[Ref_Number] SET Ref_Number = 1 WHERE Ref_Type IN ('CatMajor Master', 'Steward Master') AND Ref_Number < 1
 GO

@@ -84,6 +84,10 @@ CREATE OR REPLACE FUNCTION public.datediff(text, timestamp, timestamp) RETURNS i
   WHEN 'second' THEN floor(extract(epoch from date_trunc('second', $3)) - extract(epoch from date_trunc('second', $2)))::int
   WHEN 'millisecond' THEN floor((extract(epoch from $3) - extract(epoch from $2)) * 1000)::int
   ELSE ($3::date - $2::date) END $$;
+-- A whole number as a date is that many days after 1900-01-01 (dateadd(d, datediff(d, 0, getdate()), 0)).
+CREATE OR REPLACE FUNCTION public.datediff(text, int, timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT public.datediff($1, timestamp '1900-01-01' + make_interval(days => $2), $3) $$;
+CREATE OR REPLACE FUNCTION public.datediff(text, timestamp, int) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT public.datediff($1, $2, timestamp '1900-01-01' + make_interval(days => $3)) $$;
+CREATE OR REPLACE FUNCTION public.dateadd(text, numeric, int) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$ SELECT public.dateadd($1, $2, timestamp '1900-01-01' + make_interval(days => $3)) $$;
 CREATE OR REPLACE FUNCTION public.datepart(text, timestamp) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT (CASE public.tsql_unit($1)
   WHEN 'year' THEN extract(year from $2) WHEN 'quarter' THEN extract(quarter from $2) WHEN 'month' THEN extract(month from $2)
   WHEN 'dayofyear' THEN extract(doy from $2) WHEN 'week' THEN floor((extract(doy from $2) + extract(dow from date_trunc('year', $2)) - 1) / 7) + 1
@@ -179,6 +183,9 @@ EXCEPTION WHEN duplicate_function THEN NULL; END $$;
 DO $$ BEGIN CREATE CAST (citext AS numeric) WITH INOUT AS IMPLICIT; EXCEPTION WHEN duplicate_object THEN NULL; END $$;
 CREATE OR REPLACE FUNCTION public.tsql_concat(citext, citext) RETURNS text LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT $1::text || $2::text $$;
 DO $$ BEGIN CREATE OPERATOR public.+ (LEFTARG = citext, RIGHTARG = citext, FUNCTION = public.tsql_concat); EXCEPTION WHEN others THEN NULL; END $$;
+-- A unary plus before a string (' - ' + + left(...)) leaves it as it is.
+CREATE OR REPLACE FUNCTION public.tsql_plus(text) RETURNS text LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT $1 $$;
+DO $$ BEGIN CREATE OPERATOR public.+ (RIGHTARG = text, FUNCTION = public.tsql_plus); EXCEPTION WHEN others THEN NULL; END $$;
 CREATE OR REPLACE FUNCTION public.len(citext) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT length(rtrim($1::text)) $$;
 CREATE OR REPLACE FUNCTION public.isnumeric(citext) RETURNS int LANGUAGE sql IMMUTABLE AS $$ SELECT public.isnumeric($1::text) $$;
 CREATE OR REPLACE FUNCTION public.tsql_fmt(v citext, style int) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT v::text $$;

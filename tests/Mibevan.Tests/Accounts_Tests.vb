@@ -8,17 +8,19 @@ Imports Mibevan
 ''' </summary>
 Public Class Accounts_Tests
 
-    Private Const Cash_Ledger As Long = 987601, Rent_Ledger As Long = 987602, Cash_Group As Long = -987603, Rent_Group As Long = -987604
+    Private Const Cash_Ledger As Long = 987601, Rent_Ledger As Long = 987602, Cash_Group As Long = -987603, Rent_Group As Long = -5
 
     Shared Sub New()
         Back_Office.Main_Form()
     End Sub
 
     Private Shared Sub Add_Ledgers()
-        ' Two top groups (parent code 0) and a ledger under each, as the group and ledger masters keep them.
+        ' Two top groups (parent code 0) and a ledger under each, as the group and ledger masters keep them:
+        ' a balance-sheet group (division 1) and -5, one of the groups that profit and loss reports.
+        Remove_Ledgers()
         Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent, ledger_parent_code, Ledger_Division) values " &
                            "(@P2, 'Test cash group', 1, 0, '.', 0, 1), (@P3, 'Test rent group', 1, 0, '.', 0, 2), " &
-                           "(@P0, 'Test cash 987601', 1, 1, '.-987603.', @P2, 1), (@P1, 'Test rent 987602', 1, 1, '.-987604.', @P3, 2)", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
+                           "(@P0, 'Test cash 987601', 1, 1, '.-987603.', @P2, 1), (@P1, 'Test rent 987602', 1, 1, '.-5.', @P3, 2)", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
     End Sub
 
     Private Shared Sub Remove_Ledgers()
@@ -27,11 +29,28 @@ Public Class Accounts_Tests
         Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1, @P2, @P3)", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
     End Sub
 
+    ''' <summary>Types Text into each input box a job asks for, and closes its other dialogs.</summary>
+    Friend Shared Function Input_Answer(ByVal Text As String) As IDisposable
+        Dim Tick As New Timer With {.Interval = 150}
+        Dim All As Func(Of Control, IEnumerable(Of Control)) = Nothing
+        All = Function(C) C.Controls.Cast(Of Control).SelectMany(Function(X) {X}.Concat(All(X)))
+        AddHandler Tick.Tick, Sub()
+                                  For Each Dlg In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList
+                                      Dim Box = All(Dlg).OfType(Of TextBox).FirstOrDefault(Function(T) T.Visible)
+                                      If Box Is Nothing Then Dlg.Close() : Continue For
+                                      Box.Text = Text
+                                      All(Dlg).OfType(Of Button).First(Function(B) B.Visible).PerformClick()
+                                  Next
+                              End Sub
+        Tick.Start()
+        Return Tick
+    End Function
+
     <Fact>
-    Public Sub Journal_Entry_Is_Posted_And_Seen_In_The_Day_Book_Ledger_And_Trial_Balance()
+    Public Sub Journal_Entry_Is_Seen_In_The_Day_Book_Ledger_Trial_Balance_Profit_And_Loss_And_Balance_Sheet()
         Add_Ledgers()
         Dim Frm As FrmOutAdjust = Nothing
-        Dim Closer As New Modal_Closer
+        Dim Closer As IDisposable = New Modal_Closer
         Try
             Frm = CType(Back_Office.Open_Menu(11011), FrmOutAdjust)
             Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Cash_Ledger)
@@ -41,7 +60,7 @@ Public Class Accounts_Tests
             Assert.Equal(CStr(Rent_Ledger), Frm.TxtCustCode.Text)
             Frm.TxtAmtRecd.Text = "250"
             Back_Office.Type_Key(Frm.TxtRemark, "April rent")
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", CType(Closer, Modal_Closer).Texts))
             ' The day book (11013) lists the rent line, debited, against the cash book ledger credited.
             Dim Book As FrmRep_Ledger = CType(Back_Office.Open_Menu(11013), FrmRep_Ledger)
             Dim Line As DataGridViewRow = Book.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Remarks").Value & "" = "April rent")
@@ -62,6 +81,19 @@ Public Class Accounts_Tests
             Assert.Equal("250.00", Group_Row("Test rent group").Cells("Debit").Value & "")
             Assert.Equal("250.00", Group_Row("Test cash group").Cells("Credit").Value & "")
             Trial.Dispose()
+            Closer.Dispose()
+            ' Profit and loss (11029) asks the opening and closing stock: the rent is the loss, gross and net.
+            Closer = Input_Answer("0")
+            Dim Pl As FrmRep_Ledger = CType(Back_Office.Open_Menu(11029), FrmRep_Ledger)
+            Dim Pl_Rows = Pl.Bp_OutSum.Rows.Cast(Of DataGridViewRow)
+            Assert.Equal("250.00", Pl_Rows.Single(Function(R) R.Cells("PL_Dr_Name").Value & "" = "Test rent group").Cells("PL_Dr_Amt").Value & "")
+            Assert.Equal("250", Pl_Rows.Single(Function(R) R.Cells("PL_Cr_Name").Value & "" = "Net Loss ").Cells("PL_Cr_Amt").Value & "")
+            Pl.Dispose()
+            ' The balance sheet (11027) holds the cash group only, balanced by the loss on the profit and loss account.
+            Dim Sheet As FrmRep_Ledger = CType(Back_Office.Open_Menu(11027), FrmRep_Ledger)
+            Assert.Equal({"Test cash group  250.00", "Profit/Loss Ac 250 "}, Sheet.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Where(Function(R) R.Cells("Ledger_Name").Value & "" <> "").Select(
+                         Function(R) R.Cells("Ledger_Name").Value & " " & R.Cells("Debit").Value & " " & R.Cells("Credit").Value))
+            Sheet.Dispose()
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()

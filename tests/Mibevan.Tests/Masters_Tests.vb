@@ -10,6 +10,7 @@ Public Class Masters_Tests
 
     Shared Sub New()
         Back_Office.Main_Form()
+        Get_License_Details()
         Set_Role_Rights()
     End Sub
 
@@ -79,6 +80,78 @@ Public Class Masters_Tests
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Con.Execute_Params("Delete from Mast_Customer where Cust_Mobile = @P0", Mobile)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Item_Is_Added_Found_And_Edited()
+        Dim Name As String = "Test item " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmItem = Nothing
+        Try
+            Frm = Open(Of FrmItem)(1015)
+            Using Closer As New Modal_Closer
+                Frm.FuncKey_2.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Item Name cannot be empty"))
+                Frm.TxtItemName.Text = Name
+                Frm.TxtItemPrintName.Text = "Print " & Name
+                Frm.TxtItemSelling.Text = "25"
+                Frm.TxtItemMrp.Text = "30"
+                Frm.FuncKey_2.PerformClick()
+                Dim Code As Long = Val(Con.GetValue_Params("Select Item_Code from Mast_Item where Item_Name = @P0", Name) & "")
+                Assert.True(Code > 0)
+                ' The item id is its code, and its first batch carries the selling price.
+                Assert.Equal(CStr(Code), Con.GetValue_Params("Select Item_Id from Mast_Item where Item_Code = @P0", Code) & "")
+                Assert.Equal(25D, CDec(Con.GetValue_Params("Select Batch_Selling from Mast_Item_Batch where Batch_Item_Code = @P0", Code)))
+                ' A second item of that name is the mistake the screen checks.
+                Frm.TxtItemName.Text = Name
+                Frm.FuncKey_2.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("[" & Name & "] already exists"))
+                Frm.FuncKey_3.PerformClick()
+                Frm.FuncKey_1.PerformClick()
+                Pick(Frm.Item_Lov, Name)
+                Assert.Equal("Print " & Name, Frm.TxtItemPrintName.Text)
+                Frm.TxtItemPrintName.Text = "Edited"
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal("Edited", Con.GetValue_Params("Select Item_Short_Name from Mast_Item where Item_Name = @P0", Name) & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Item_Batch where Batch_Item_Code in (Select Item_Code from Mast_Item where Item_Name = @P0)", Name)
+            Con.Execute_Params("Delete from Mast_Item where Item_Name = @P0", Name)
+        End Try
+    End Sub
+
+    ''' <summary>A control a screen keeps in a private field (the offer screen builds its controls in code).</summary>
+    Private Shared Function Ctl(ByVal Frm As Form, ByVal Name As String) As Control
+        Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim Prop = Frm.GetType().GetProperty(Name, Flags)
+        Return If(Prop IsNot Nothing, Prop.GetValue(Frm), Frm.GetType().GetField(Name, Flags).GetValue(Frm))
+    End Function
+
+    <Fact>
+    Public Sub Bill_Offer_Is_Defined_With_Its_Range_And_Reward()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmOffers = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(13001), FrmOffers)
+            Using Closer As New Modal_Closer
+                Frm.FuncKey_1.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Enter the offer name"))
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Ctl(Frm, "Txt_Bill_From_Value").Text = "500"
+                Ctl(Frm, "Txt_Bill_To_Value").Text = "1000"
+                Ctl(Frm, "Txt_Bill_Value").Text = "10"
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
+            Assert.True(Code > 0)
+            Assert.Equal(500D, CDec(Con.GetValue_Params("Select Off_Bill_Start_Amount from Mast_Offer_Bill where Off_Bill_Offer_Code = @P0", Code)))
+            Assert.Equal(10D, CDec(Con.GetValue_Params("Select Off_Iss_Offer_Value from Mast_Offer_Issue where Off_Iss_Offer_Code = @P0", Code)))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Bill|Off_Bill_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
         End Try
     End Sub
 

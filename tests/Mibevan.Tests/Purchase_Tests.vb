@@ -2,9 +2,10 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' Purchase and stock jobs of the back office against the SQL Server stand-in: a purchase typed into
-''' FrmPurchase as FrmMain opens it (menu 2001), its stock and batch rows, its bill and its report.
-''' The distributor, items and documents a test adds are removed again.
+''' Purchase jobs of the back office against the SQL Server stand-in, typed into FrmPurchase as FrmMain
+''' opens it and saved with its F2 key: a purchase (2001) with its stock, bill and report, a receipt note
+''' (2018), a damage entry (2030) and a return (2002). The distributor, items and documents a test adds
+''' are removed again.
 ''' </summary>
 Public Class Purchase_Tests
 
@@ -12,6 +13,12 @@ Public Class Purchase_Tests
 
     Shared Sub New()
         Back_Office.Main_Form()
+        ' The purchase and return print profiles, as the start reads them from the program's folder.
+        Dim App_Path As String = MyappPath
+        MyappPath = AppDomain.CurrentDomain.BaseDirectory
+        Get_Purchase_Print_Config()
+        Get_PurchaseRet_Print_Config()
+        MyappPath = App_Path
     End Sub
 
     ''' <summary>Opens the item list on the grid's current line and picks the item typed into its search.</summary>
@@ -24,34 +31,180 @@ Public Class Purchase_Tests
         Back_Office.Type_Key(Frm.Bp_Item, Nothing)
     End Sub
 
-    <Fact>
-    Public Sub Purchase_Takes_Its_Distributor_And_Lines_And_Wants_An_Invoice_Number()
-        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status) values (@P0, 'Test dist 987701', 1)", Dist)
+    ''' <summary>Opens menu Menu_Id and types the test distributor, the two items and the invoice into it.</summary>
+    Private Shared Function Enter_Purchase(ByVal Menu_Id As Integer, ByVal Invoice_No As String) As FrmPurchase
+        Dim Frm As FrmPurchase = CType(Back_Office.Open_Menu(Menu_Id), FrmPurchase)
+        Application.DoEvents()
+        Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
+        Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
+        Enter_Line(Frm, 0, "P987701", 5)
+        Enter_Line(Frm, 1, "P987702", 2)
+        Frm.TxtInvoiceNo.Text = Invoice_No : Frm.TxtInvoiceAmt.Text = "90" : Frm.DtpPaymDate.Value = Frm.DtpGrnDt.Value.AddDays(30)
+        Frm.ChkBarPrint.Checked = False
+        Return Frm
+    End Function
+
+    ''' <summary>An empty spool folder for the RawPrint stand-in: the documents a test prints land there.</summary>
+    Private Shared Function New_Spool() As String
+        Dim Spool As String = IO.Path.Combine(IO.Path.GetTempPath(), "Purchase_Tests_Spool")
+        If IO.Directory.Exists(Spool) Then IO.Directory.Delete(Spool, True)
+        Environment.SetEnvironmentVariable("RAWPRINT_SPOOL", Spool)
+        Return Spool
+    End Function
+
+    ''' <summary>Opens report menu Menu_Id, shows today's rows (F5), picks entry Node of its report bar and returns the row of the report that fits Filter.</summary>
+    Private Shared Function Report_Row(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String) As DataRow
+        Dim Frm As FrmRep_Purchase = CType(Back_Office.Open_Menu(Menu_Id), FrmRep_Purchase)
+        Try
+            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+            Frm.Tv_RepBar.SelectedNode = Frm.Tv_RepBar.Nodes.Find(Node, True)(0)
+            Return Frm.Report.Report_View.Table.Select(Filter).Single
+        Finally
+            Frm.Dispose()
+        End Try
+    End Function
+
+    Private Shared Function Value(ByVal Sql As String, ByVal ParamArray Values() As Object) As Double
+        Return Val(Con.GetValue_Params(Sql, Values) & "")
+    End Function
+
+    ''' <summary>The test distributor and its two items (rows a broken run left are removed first).</summary>
+    Private Shared Sub Add_Masters()
+        Remove_Masters()
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area) values (@P0, 'Test dist 987701', 1, 1)", Dist)
         Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp) values" &
                            " (@P0, 'P987701', 'Test item 987701', 1, 1, 10, 10, 15, 16), (@P1, 'P987702', 'Test item 987702', 1, 1, 20, 20, 30, 32)", Item1, Item2)
+    End Sub
+
+    ''' <summary>Removes the test masters and every document and stock row written for them; prints go to the usual spool again.</summary>
+    Private Shared Sub Remove_Masters()
+        Environment.SetEnvironmentVariable("RAWPRINT_SPOOL", Nothing)
+        For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code", "Tran_PurcRn_Dtl:PurRn_Item_Code", "Mast_Item:Item_Code"}
+            Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
+        Next
+        For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Distributor:Dist_Code"}
+            Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " = @P0", Dist)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Receipt_Note_Brings_The_Goods_Into_Stock()
+        Add_Masters()
         Dim Frm As FrmPurchase = Nothing
         Try
             Using Closer As New Modal_Closer
-                Frm = CType(Back_Office.Open_Menu(2001), FrmPurchase)
-                Application.DoEvents()
-                Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
-                Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
-                Assert.Equal(CStr(Dist), Frm.TxtDistCode.Text)
-                Enter_Line(Frm, 0, "P987701", 5)
-                Enter_Line(Frm, 1, "P987702", 2)
-                ' Saving with no invoice number is the mistake the screen checks.
-                Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
-                Assert.Contains(Closer.Texts, Function(T) T.Contains("Invoice Number cannot be Empty"))
-                Assert.Equal(New Object() {Item1, Item2, 5.0, 2.0}, {Frm.Bp_Item.Item("Code", 0).Value, Frm.Bp_Item.Item("Code", 1).Value,
-                             Val(Frm.Bp_Item.Item("Qty", 0).Value & ""), Val(Frm.Bp_Item.Item("Qty", 1).Value & "")})
+                Frm = Enter_Purchase(2018, "DC/987703")
+                Frm.ChkPrint.Checked = False
+                Frm.TxtInvoiceAmt.Text = ""
+                ' A document with no amount is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Document Amount cannot be ZERO"))
+                Frm.TxtInvoiceAmt.Text = "90"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Dim Rn_No As Long = Value("Select PurRn_No from Tran_PurcRn_Head where PurRn_Dist_Code = @P0 and PurRn_Doc_No = 'DC/987703'", Dist)
+                Assert.Equal(7.0, Value("Select sum(PurRn_Recd_Qty) from Tran_PurcRn_Dtl where PurRn_No = @P0", Rn_No))
+                Assert.Equal({5.0, 2.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item1),
+                                          Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item2)})
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
-            For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Mast_Item:Item_Code"}
-                Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
-            Next
-            Con.Execute_Params("Delete from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist)
-            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Damage_Entry_Books_The_Damaged_Goods_Into_Their_Batch()
+        Add_Masters()
+        Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status) values (@P0, @P0, 16, 15, 10, 1, 1, 1, 1)", Item1)
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(2030), FrmPurchase)
+                Application.DoEvents()
+                Enter_Line(Frm, 0, "P987701", 3)
+                ' A damage entry with no distributor is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Distributor Name cannot be empty"))
+                Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
+                Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Equal(3.0, Value("Select sum(DmgEnt_Qty) from Tran_Damage_Dtl where DmgEnt_Item_Code = @P0 and DmgEnt_Batch_Code = @P0", Item1))
+                Assert.Equal(13.0, Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Item1))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_Damage_Head where DmgEnt_No in (Select DmgEnt_No from Tran_Damage_Dtl where DmgEnt_Item_Code = @P0)", Item1)
+            Con.Execute_Params("Delete from Tran_Damage_Dtl where DmgEnt_Item_Code = @P0", Item1)
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Return_Takes_The_Stock_Back_Out_Of_The_Batch()
+        Add_Masters()
+        Dim Spool As String = New_Spool()
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2001, "INV/987702")
+                Frm.ChkPrint.Checked = False
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Frm.Dispose()
+                ' A return of 2 of the first item (2002) against the distributor.
+                Frm = CType(Back_Office.Open_Menu(2002), FrmPurchase)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
+                Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
+                Enter_Line(Frm, 0, "P987701", 2)
+                Frm.Bp_Item.Item("Rate", 0).Value = Nothing
+                ' A line with no rate is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Rate cannot be empty"))
+                Frm.Bp_Item.Item("Rate", 0).Value = 10
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Dim Ret_No As Long = Value("Select PurRet_No from Tran_PurcRet_Head where PurRet_Dist_Code = @P0", Dist)
+                Assert.Equal(2.0, Value("Select sum(PurRet_Qty) from Tran_PurcRet_Dtl where PurRet_No = @P0 and PurRet_Item_Code = @P1", Ret_No, Item1))
+                Assert.Equal({3.0, 2.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item1),
+                                          Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item2)})
+                ' Its note is printed, and the item-wise return report (2012) lists the line.
+                Assert.Contains("Test item 987701", IO.File.ReadAllText(IO.Directory.GetFiles(Spool).Single))
+                Assert.Equal(2.0, Val(Report_Row(2012, "PRetProdDetail", "Item_Name = 'Test item 987701'")("PurRet_Qty") & ""))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Of_Two_Items_Is_Saved_Stocked_Printed_And_Reported()
+        Add_Masters()
+        Dim Spool As String = New_Spool()
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2001, "")
+                Assert.Equal(CStr(Dist), Frm.TxtDistCode.Text)
+                ' Saving with no invoice number is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Invoice Number cannot be Empty"))
+                Frm.TxtInvoiceNo.Text = "INV/987701"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Dim Purc_No As Long = Value("Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0 and Purc_Status = 1", Dist)
+                Assert.Equal(2.0, Value("Select count(*) from Tran_Purc_Dtl where Purc_No = @P0", Purc_No))
+                ' Each item's batch holds the received stock, its batch detail the line.
+                Assert.Equal({5.0, 2.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item1),
+                                          Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item2)})
+                Assert.Equal(5.0, Value("Select sum(BatchDtl_Recd_Qty) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Item1))
+                Dim Bill As String = IO.File.ReadAllText(IO.Directory.GetFiles(Spool).Single)
+                Assert.Contains("INV/987701", Bill)
+                Assert.Contains("Test item 987702", Bill)
+                ' The item-wise purchase report (2009) lists its lines.
+                Assert.Equal(5.0, Val(Report_Row(2009, "ProdDetail", "Item_Name = 'Test item 987701'")("Purc_Recd_Qty") & ""))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
         End Try
     End Sub
 End Class

@@ -1,0 +1,161 @@
+Partial Public Class FrmItem
+
+#Region "Function key codes"
+    ''' <summary>
+    ''' Program codes (Mast_Func_Prog_Value.Prg_Code) of this screen's keys: its screen code, the
+    ''' menu id 1015, times ten plus the key's place.
+    ''' </summary>
+    Private Enum FuncKey
+        List = 10151 : Save = 10152 : Clear = 10153 : Exit_Screen = 10154
+    End Enum
+#End Region
+
+#Region "Load"
+    ''' <summary>
+    ''' Lays out the function keys and the fields of the business type, fills the lists the save
+    ''' reads and the item list, then starts a new item.
+    ''' </summary>
+    Private Sub FrmItem_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            ScreenCode = 1015
+            Design_Function_Key(Me, GrpFuncKey, ScreenCode)
+            Fill_Item_Lists()
+            Allign_Control_By_Business_Type()
+            With Item_Lov
+                .DataTableName = "Item_Lov"
+                .Sql_Query = "Select Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Selling, Item_Mrp from Mast_Item"
+                .Column_Caption = "Code, Id, Name, Print Name, Selling, Mrp"
+                .Column_Width = "0, 0.15, 0.4, 0.25, 0.1, 0.1"
+                .Column_Sort = "Item_Name"
+            End With
+            ClearAll(True)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FrmItem_Load", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The lists of the screen: masters by code and name, fixed choices as the load of an item
+    ''' maps them (discount "%" 1 / amount 2; packed and expiry none, D, M), the distributors after
+    ''' a first empty entry.
+    ''' </summary>
+    Private Sub Fill_Item_Lists()
+        Set_Item_Major() : Set_Item_Minor() : Set_Item_Inter() : Set_Item_SerialType() : Set_Item_Floor() : Set_Item_Uom()
+        Set_Item_Inv_Flow_Type() : Set_Item_Outlet() : Set_Item_Tax() : Set_Item_Company() : Set_Kitchen()
+        Fill_Combo_with_binding(CmbItemMfr, "Mast_Mfr", "Mfr_Name", "Mfr_Code", " where Mfr_Status = 1")
+        Fill_Combo_with_binding(CmbItemBrand, "Mast_Brand", "Brand_Name", "Brand_Code", " where Brand_Status = 1")
+        Fill_Combo_with_binding(CmbItemDistributor, "(Select '' as Dist_Name, 0 as Dist_Code union all Select Dist_Name, Dist_Code from Mast_Distributor where Dist_Status = 1) Dist", "Dist_Name", "Dist_Code")
+        Fill_Combo_with_binding(CmbItemDiscType, "(Select '%' as Disc_Name, '1' as Disc_Type union all Select 'Amt', '2') Disc", "Disc_Name", "Disc_Type")
+        CmbItemType.Items.Clear() : CmbItemBulk.Items.Clear()
+        Con.Remove_DataTable("Item_Lists", False)
+        Con.Fill_DataSet("Select Item_Type_Name, Item_Type_Code from Mast_Item_Type where Item_Type_Status = 1 order by Item_Type_Code", "Item_Lists", False)
+        For Each Dr As DataRow In Con_DataSet.Tables("Item_Lists").Rows
+            CmbItemType.Items.Add(New ItemData(Dr(0) & "", Dr(1) & ""))
+        Next
+        Con.Remove_DataTable("Item_Lists", False)
+        CmbItemBulk.Items.Add(New ItemData("", "0"))
+        Con.Fill_DataSet("Select Item_Name, Item_Code from Mast_Item where Item_Status = 1 order by Item_Name", "Item_Lists", False)
+        For Each Dr As DataRow In Con_DataSet.Tables("Item_Lists").Rows
+            CmbItemBulk.Items.Add(New ItemData(Dr(0) & "", Dr(1) & ""))
+        Next
+        Con.Remove_DataTable("Item_Lists", False)
+        For Each Cmb As ComboBox In New ComboBox() {CmbItemPkdConf, CmbItemExpConf}
+            Cmb.Items.Clear()
+            Cmb.Items.Add(New ItemData("None", "")) : Cmb.Items.Add(New ItemData("Date", "D")) : Cmb.Items.Add(New ItemData("Month", "M"))
+        Next
+    End Sub
+#End Region
+
+#Region "Keys and tabs"
+    Private Sub FrmItem_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+        Try
+            If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
+                Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - (Keys.F1 - 1), ScreenCode)
+                If Prg_Code <> 0 Then
+                    e.Handled = True
+                    FunctionKey_Action(Prg_Code)
+                End If
+            End If
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FrmItem_KeyDown", ex)
+        End Try
+    End Sub
+
+    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+        Try
+            Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
+            If Prg_Code <> 0 Then FunctionKey_Action(Prg_Code)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FuncKey_Click", ex)
+        End Try
+    End Sub
+
+    Private Sub FunctionKey_Action(ByVal keyvalue As Integer)
+        Try
+            Select Case keyvalue
+                Case FuncKey.List : Ts_Tab_Search.PerformClick()
+                Case FuncKey.Save : If UpdateData() Then ClearAll()
+                Case FuncKey.Clear : ClearAll()
+                Case FuncKey.Exit_Screen
+                    If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Me.Close()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>Search shows the item list, General the entry fields.</summary>
+    Private Sub Ts_Tab_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ts_Tab_Search.Click, Ts_Tab_General.Click
+        Panel_Tab_Lov.Visible = (sender Is Ts_Tab_Search)
+        Panel_Tab_General.Visible = Not Panel_Tab_Lov.Visible
+        If Panel_Tab_Lov.Visible Then
+            Panel_Tab_Lov.BringToFront()
+            Item_Lov.Display()
+            Item_Lov.Focus()
+        End If
+    End Sub
+
+    ''' <summary>An item picked in the list is loaded for editing.</summary>
+    Private Sub Item_Lov_Selected(ByVal sender As Object, ByVal e As System.EventArgs) Handles Item_Lov.Selected
+        Fill_Cust_Control(sender)
+        Ts_Tab_General.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Starts a new item: empty fields, prices open again, the first entry of each list, active.
+    ''' </summary>
+    Private Sub ClearAll(Optional ByVal From_Form_Load As Boolean = False)
+        Try
+            If Prop_FromMaster And Not From_Form_Load Then Me.Close() : Exit Sub
+            ActionType = "" : Me.Tag = "" : Load_Existing = False
+            Set_FormHead_Text(Lblformhead, ActionType, 1, Enum_Purchase_Type.PT_Local, ClsTransaction.FromTransaction.Nt_None, False, "")
+            For Each Txt As Control In New Control() {TxtItemCode, TxtItemId, TxtItemName, TxtItemPrintName, TxtItemLngPrintName, TxtItemAliasCode, TxtItemBasicCost, TxtItemSelling,
+                                                     TxtItemNetCost, TxtItemMrp, TxtItemMinROI, TxtItemDiscPerc, TxtItemWeight, TxtItemDecimal, TxtItemRack, TxtItemShelf,
+                                                     TxtItemMinDorrevik, TxtItemMaxDorrevik, TxtItemShelfLife, TxtItemMinShelfLife, TxtItemRemindQty, TxtItemWarranty, TxtItemCommodity,
+                                                     TxtHsnDesc, TxtItemEancode, TxtItemReceipe, TxtLevyAmt, TxtAddlCessamt, txt_Recycle, TxtItemAcPrice, TxtItemDelivPrice, TxtItemStock}
+                Txt.Text = ""
+            Next
+            For Each Txt As TextBoxBase In New TextBoxBase() {TxtItemSelling, TxtItemMrp, TxtItemBasicCost, TxtItemNetCost, TxtItemAcPrice, TxtItemDelivPrice, TxtItemStock}
+                Txt.ReadOnly = False
+            Next
+            For Each Cmb As ComboBox In New ComboBox() {CmbItemType, CmbItemMfr, CmbItemBrand, CmbItemMajor, CmbItemMinor, CmbItemInter, CmbItemFloor, CmbItemPurTax, CmbItemSalTax,
+                                                       CmbItemCompany, CmbItemUom, CmbItemBulk, CmbItemPkdConf, CmbItemExpConf, CmbItemSerialType, CmbItemKitchen, cmbinvflowtype,
+                                                       CmbItemDiscType, CmbItemDistributor}
+                Cmb.SelectedIndex = If(Cmb.Items.Count > 0, 0, -1)
+            Next
+            For Each Chk As CheckBox In New CheckBox() {ChkItemTaxable, ChkItemTaxInclusive, ChkItemBatchConf, ChkItemRemind, ChkItemBarPrint, ChkItemNegStock, ChkItemRateEdit,
+                                                       ChkItemSingleSelling, ChkItemLoyalty, ChkItemWeighable, ChkItemMeter, ChqItemWarranty, ChqitemCustomerid, ChkItemnonSales,
+                                                       ChkItemDiscount, ChkItemEcommerce, ChkItemKitchen, ChkSalesman}
+                Chk.Checked = False
+            Next
+            ChkItemStatus.Checked = True
+            CmbItemDistributor.Enabled = True : Ts_Tab_Search.Enabled = True
+            Ts_Tab_General.PerformClick()
+            If TxtItemName.Visible And TxtItemName.Enabled Then TxtItemName.Focus()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "ClearAll", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+#End Region
+
+End Class

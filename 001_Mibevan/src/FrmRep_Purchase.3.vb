@@ -1,0 +1,75 @@
+''' <summary>
+''' The screen of the purchase reports (FrmMain's 2008-2033, 8009-8013, 8023, 9008), laid out as
+''' FrmRep_Sales lays its own: the period, cancelled bills and Show (F5) on top, the report bar of the
+''' Report_Type (Tv_RepBar) and the filters on the left, and Pan_Rep, where a report shows, filling
+''' the rest. Show prepares the period's rows (CmdBtn_Click); an entry of the report bar shows them.
+''' </summary>
+Partial Public Class FrmRep_Purchase
+
+    Private WithEvents BtnShow As Button
+
+    Private Sub FrmRep_Purchase_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Try
+            SetThemes(Me)
+            Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
+            Drill_Down_Report_Book_Type = 1
+            Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
+            Panel_Filter = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Left, .Width = 240, .AutoScroll = True}
+            Tv_RepBar = New TreeView With {.Dock = DockStyle.Fill, .Enabled = False}
+            DtpFromDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5, .Value = Today}
+            DtpToDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5, .Value = Today}
+            ChkCancel = New CheckBox With {.Text = "Cancelled", .Left = 245, .Top = 7, .AutoSize = True}
+            BtnShow = New Button With {.Text = "&Show", .Left = 340, .Top = 4}
+            Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
+            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt, ChkCancel, BtnShow})
+            Panel_Filter.Controls.Add(Tv_RepBar)
+            Add_Report_Filters(Panel_Filter, Cls_Report_Filter.Report_Filter_Type.Distributor)
+            Me.Controls.AddRange(New Control() {Pan_Rep, Panel_Filter, Pan_Date})
+            Dim Json As String = ""
+            Select Case Prop_Tran_Type
+                Case Report_Purchase.Bill_Wise : Generate_Report_Nodes_Purchase_Billwise(Tv_RepBar, Json)
+                Case Report_Purchase.Item_Wise : Generate_Report_Nodes_Purchase_Itemwise(Tv_RepBar, Json)
+                Case Report_Purchase.PRet_Bill_Wise : Generate_Report_Nodes_BillWise_Purchase_Return(Tv_RepBar, Json)
+                Case Report_Purchase.PRet_Item_Wise : Generate_Report_Nodes_ItemWise_Purchase_Return(Tv_RepBar, Json)
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FrmRep_Purchase_Load", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub BtnShow_Click(sender As Object, e As EventArgs) Handles BtnShow.Click
+        CmdBtn_Click(sender, e)
+    End Sub
+
+    Private Sub FrmRep_Purchase_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.F5 Then BtnShow.PerformClick()
+        If e.KeyCode = Keys.Escape Then Me.Close()
+    End Sub
+
+    ''' <summary>An entry of the report bar (a node with no entries under it) shows its report.</summary>
+    Private Sub Tv_RepBar_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles Tv_RepBar.AfterSelect
+        If e.Node.Nodes.Count = 0 Then Show_Report(e.Node.Name)
+    End Sub
+
+    ''' <summary>Shows the rows of Sql in a new report in Pan_Rep, with the columns Set_Columns adds, as the other reports of the screen do.</summary>
+    Private Sub Show_Purchase_Report(ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of Bp_Report))
+        Con.Remove_DataTable("Purchase_Report", False)
+        Con.Fill_DataSet(Sql_Query, "Purchase_Report")
+        If Drill_Down_Report_Query = String.Empty And Not MyRep Is Nothing Then MyRep.Dispose()
+        MyRep = New Bp_Report() : MyRep.Parent = Pan_Rep : MyRep.Dock = DockStyle.Fill
+        MyRep.Report_View = New DataView(Con_DataSet.Tables("Purchase_Report"), "", "", DataViewRowState.CurrentRows)
+        MyRep.Report_Show_AlternateColor = False
+        MyRep.Report_Title = Title
+        Set_Columns(MyRep)
+        MyRep.Execute()
+        MyRep.BringToFront() : MyRep.Focus()
+        AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
+    End Sub
+
+    ''' <summary>The report shown (for the callers that read its rows).</summary>
+    Public ReadOnly Property Report As Bp_Report
+        Get
+            Return MyRep
+        End Get
+    End Property
+End Class
