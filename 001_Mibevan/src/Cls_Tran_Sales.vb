@@ -144,6 +144,12 @@ Public Class Cls_Tran_Sales
     ''' <summary>Inserts one row of Table_Name: each Column=Property pair gives a column and its value.</summary>
     Private Function Insert_Row(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Table_Name As String, ByVal Columns() As String) As String
         Try
+            ' A sale taken offline goes to the offline copy of the table, marked offline, until the sync posts it.
+            If ChkOffline() And Not Sales_Head_Offline_Sync Then
+                Sales_Head_Offline_Status = 1
+                Con_Tran.Insert_Offline_Row(Table_Name, Columns.Select(Function(C) C.Split("="c)(0)).ToArray, Columns.Select(Function(C) CallByName(Me, C.Split("="c)(1), CallType.Get)).ToArray)
+                Return ""
+            End If
             If Not Table_Columns.ContainsKey(Table_Name) Then
                 Con_Tran.Remove_DataTable("Columns_" & Table_Name, False)
                 Con_Tran.Fill_DataSet_Params("Select top 0 * from " & Table_Name, "Columns_" & Table_Name)

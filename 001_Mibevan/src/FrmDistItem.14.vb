@@ -652,7 +652,7 @@ Partial Public Class FrmDistItem
             ElseIf Lov Is Lov_Production Then
                 Uom_Lov_Cancelled()
                 Txt_Uomname.Text = Cell("Fr_Name")
-                Txt_Uomcode.Text = Cell("Fr_Code")
+                Txt_Uomcode.Text = Cell("Fr_code")
                 Txt_Qty.Text = Cell("Fr_Qty")
                 Txt_Qty.Focus()
             ElseIf Lov Is Lov_Edit Then

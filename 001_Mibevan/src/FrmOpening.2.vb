@@ -191,7 +191,7 @@ Partial Public Class FrmOpening
             Bp_Item.Columns("WS_Price3").Visible = True
         End If
         ' The additional price columns exist only for opening stock. Config 65 and 66 supply their
-        ' headers. An empty value hides the column at zero width.
+        ' headers. An empty value hides the column.
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_OpeningStock Then
 
             If Not Trim(Get_Config_Value(0, 65) & "") = "" Then
@@ -202,7 +202,6 @@ Partial Public Class FrmOpening
                     Bp_Item.Columns("Addl_Price1").Visible = True
                 End If
             Else
-                Bp_Item.Columns("Addl_Price1").Width = 0
                 Bp_Item.Columns("Addl_Price1").Visible = False
             End If
             If Not Trim(Get_Config_Value(0, 66) & "") = "" Then
@@ -213,7 +212,6 @@ Partial Public Class FrmOpening
                     Bp_Item.Columns("Addl_Price2").Visible = True
                 End If
             Else
-                Bp_Item.Columns("Addl_Price2").Width = 0
                 Bp_Item.Columns("Addl_Price2").Visible = False
             End If
         End If

@@ -5,8 +5,8 @@ Partial Public Class FrmOutPending
 
     Private Cfg_UD_Date_Filter As Integer
     Private Lov_Search As New ZendeNo.Bp_Lov
-    Private DtpDueDate As System.Windows.Forms.DateTimePicker
-    Private DtpDueToDate As System.Windows.Forms.DateTimePicker
+    Private DtpDueDate As New System.Windows.Forms.DateTimePicker
+    Private DtpDueToDate As New System.Windows.Forms.DateTimePicker
 
     Private Sub Chk_StateChange(sender As Object, e As EventArgs)
         Try

@@ -188,7 +188,7 @@ Partial Public Class FrmOutPending
             TxtPendingSum.Text = String.Empty
 
             With Bp_OutSum
-                .DataSource = ""
+                .DataSource = Nothing
                 .DataSource = Dv_OutSum
                 ' Column 0 holds the party code. It is hidden but stays in the view.
                 .Columns(0).Visible = False

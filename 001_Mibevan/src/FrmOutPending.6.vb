@@ -1,7 +1,7 @@
 Partial Public Class FrmOutPending
     Inherits System.Windows.Forms.Form
 
-    Dim Prop_Multiple_Company_Code As Integer
+    Dim Prop_Multiple_Company_Code As Integer = Multiple_Company_Code
     Dim DueType_DueDate As Integer
     Dim DueType_DueDays As Integer
 #Region "Query"

@@ -27,7 +27,7 @@ Partial Public Class FrmOutPending
 
     Private Prop_Tran_Type As ClsTransaction.Transaction
     Private Prop_Voucher_Code As Integer
-    Private Prop_BookTypeCode As Integer
+    Private Prop_BookTypeCode As Integer = 1
     Private Prop_FromPOS As Boolean
     Private Dv_OutSum As DataView
     Private Dv_OutDtl As DataView
@@ -37,24 +37,24 @@ Partial Public Class FrmOutPending
 #End Region
 
     Private Approval_Lov As New ZendeNo.Bp_Lov
-    Private WithEvents Lbl_Loyalty As System.Windows.Forms.Label
-    Private WithEvents Cmb_Loyalty As System.Windows.Forms.ComboBox
-    Private WithEvents Lbl_PaymDays As System.Windows.Forms.Label
-    Private WithEvents Cmb_PaymDays As System.Windows.Forms.ComboBox
-    Private WithEvents Lbl_From As System.Windows.Forms.Label
-    Private WithEvents Lbl_To As System.Windows.Forms.Label
-    Private WithEvents Txt_From As ZendeNo.Bp_TextBox
-    Private WithEvents Txt_To As ZendeNo.Bp_TextBox
-    Private WithEvents Lbl_From_Dt As System.Windows.Forms.Label
-    Private WithEvents Lbl_To_Dt As System.Windows.Forms.Label
-    Private WithEvents Dtp_From As System.Windows.Forms.DateTimePicker
-    Private WithEvents Dtp_To As System.Windows.Forms.DateTimePicker
-    Private WithEvents Btn_Load As System.Windows.Forms.Button
-    Private Cmb_Duetype As System.Windows.Forms.ComboBox
-    Private TxtDueDays As ZendeNo.Bp_TextBox
-    Private chk_Select As System.Windows.Forms.CheckBox
-    Private Cmb_DistType As System.Windows.Forms.ComboBox
-    Private chk_Return As System.Windows.Forms.CheckBox
+    Private WithEvents Lbl_Loyalty As New System.Windows.Forms.Label
+    Private WithEvents Cmb_Loyalty As New System.Windows.Forms.ComboBox
+    Private WithEvents Lbl_PaymDays As New System.Windows.Forms.Label
+    Private WithEvents Cmb_PaymDays As New System.Windows.Forms.ComboBox
+    Private WithEvents Lbl_From As New System.Windows.Forms.Label
+    Private WithEvents Lbl_To As New System.Windows.Forms.Label
+    Private WithEvents Txt_From As New ZendeNo.Bp_TextBox
+    Private WithEvents Txt_To As New ZendeNo.Bp_TextBox
+    Private WithEvents Lbl_From_Dt As New System.Windows.Forms.Label
+    Private WithEvents Lbl_To_Dt As New System.Windows.Forms.Label
+    Private WithEvents Dtp_From As New System.Windows.Forms.DateTimePicker
+    Private WithEvents Dtp_To As New System.Windows.Forms.DateTimePicker
+    Private WithEvents Btn_Load As New System.Windows.Forms.Button
+    Private Cmb_Duetype As New System.Windows.Forms.ComboBox
+    Private TxtDueDays As New ZendeNo.Bp_TextBox
+    Private chk_Select As New System.Windows.Forms.CheckBox
+    Private Cmb_DistType As New System.Windows.Forms.ComboBox
+    Private chk_Return As New System.Windows.Forms.CheckBox
 
 
     Public Property FromPOS() As Boolean

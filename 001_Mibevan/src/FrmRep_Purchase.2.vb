@@ -277,6 +277,19 @@ Partial Public Class FrmRep_Purchase
                 Case "PRetDetail".ToUpper
                     Show_Purchase_Report(Get_Report_PurcRet_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Cfg_Dist_Name_Display_Type),
                                          "Purchase Return Detail", Sub(R) Set_Report_PurcRet_BillWise_Dtl_Columns(R, "", Cfg_Dist_Name_Display_Type))
+                Case "PurRnDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcRn_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Receipt Note Detail",
+                                         Sub(R) Set_Report_PurcRn_BillWise_Dtl_Columns(R, ""))
+                Case "PurRnProdDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcRn_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style,
+                                         Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Receipt Note Product Detail",
+                                         Sub(R) Set_Report_PurcRn_ItemWise_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
+                Case "PurcStatDistSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_DistSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Distributor Summary", Sub(R) Set_Report_Purchase_Stat_DistSum_Columns(R, ""))
+                Case "Annexure_Purchase".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Annexure_V3(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, "", "", Prop_Multiple_Company_Code, Cfg_Dist_Name_Display_Type, Cfg_Report_Date),
+                                         "Annexure Purchase", Sub(R) Set_Report_Purchase_Annexure_V3_Columns(R, "", Cfg_Dist_Name_Display_Type))
                 Case "PRetProdDetail".ToUpper
                     Show_Purchase_Report(Get_Report_PurcRet_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style,
                                          Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Purchase Return Product Detail",

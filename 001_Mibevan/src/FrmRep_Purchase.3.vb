@@ -31,6 +31,11 @@ Partial Public Class FrmRep_Purchase
                 Case Report_Purchase.Item_Wise : Generate_Report_Nodes_Purchase_Itemwise(Tv_RepBar, Json)
                 Case Report_Purchase.PRet_Bill_Wise : Generate_Report_Nodes_BillWise_Purchase_Return(Tv_RepBar, Json)
                 Case Report_Purchase.PRet_Item_Wise : Generate_Report_Nodes_ItemWise_Purchase_Return(Tv_RepBar, Json)
+                Case Report_Purchase.PurRn_Bill_Wise : Generate_Report_Nodes_PurcRn_Billwise(Tv_RepBar, Json)
+                Case Report_Purchase.PurRn_Item_Wise : Generate_Report_Nodes_PurcRn_Itemwise(Tv_RepBar, Json)
+                Case Report_Purchase.Purchase_Statistics : Generate_Report_Nodes_Purchase_Statistics(Tv_RepBar, Json)
+                Case Report_Purchase.PurchaseReturn_Request : Generate_Report_Nodes_Purchase_PRR(Tv_RepBar, Json)
+                Case Report_Purchase.Annexure : Generate_Report_Nodes_Purchase_Annexure(Tv_RepBar, Json)
             End Select
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRep_Purchase_Load", ex, "", MsgBoxStyle.Critical)

@@ -385,9 +385,10 @@ Partial Public Class FrmRep_Stock
     ''' FrmMain sets these on a new instance before it shows the form (Call_Menu).
     ''' </summary>
     ''' <summary>
-    ''' The stock reports FrmMain opens this form for (Report_Type).
+    ''' The stock reports FrmMain opens this form for (Report_Type); the current stock (4005) sets none.
     ''' </summary>
     Public Enum Report_Stock
+        Current_Stock
         Opening
         Wastage
         Stock_Update

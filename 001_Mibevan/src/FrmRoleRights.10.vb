@@ -14,6 +14,7 @@ Partial Public Class FrmRoleRights
         Name_Flex_Columns(Me)
         Me.Size = New Size(1000, 600) : Me.KeyPreview = True
         Lblformhead = New CButtonLib.CButton With {.Parent = Me}
+        Lblformhead.ColorFillBlend = New CButtonLib.cBlendItems With {.iColor = New Color() {Color.White, Color.White, Color.White, Color.White}, .iPoint = New Single() {0, 0.3, 0.7, 1}}
         Pan_Top.Height = 40 : Pan_Top.Parent = Me : Pan_Fill.Parent = Me : Pan_Bot.Parent = Me
         LblRole.SetBounds(10, 10, 80, 21) : LblRole.Text = "Role" : LblRole.Font = New Font("Verdana", 9, FontStyle.Bold) : LblRole.Parent = Pan_Top
         CmbRole.SetBounds(95, 8, 200, 21) : CmbRole.DropDownStyle = ComboBoxStyle.DropDownList

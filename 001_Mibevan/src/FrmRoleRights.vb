@@ -206,7 +206,7 @@ Partial Public Class FrmRoleRights
             Fill_Role_Menu(0)
             Txt_Search.Focus()
         Catch ex As Exception
-            Console.Error.WriteLine("DBGX " & ex.ToString) : ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

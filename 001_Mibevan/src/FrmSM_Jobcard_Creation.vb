@@ -53,10 +53,10 @@ Partial Public Class FrmSm_Jobcard_Creation
     Friend WithEvents FuncKey_5 As System.Windows.Forms.Button
     Friend WithEvents FuncKey_6 As System.Windows.Forms.Button
     Friend WithEvents SrvChqlistbox As System.Windows.Forms.CheckedListBox
-    Private WithEvents Chq_warranty As System.Windows.Forms.CheckBox
-    Private WithEvents Txtcomplaint As ZendeNo.Bp_TextBox
-    Private WithEvents TxtCustName As ZendeNo.Bp_TextBox
-    Private WithEvents Dttodate As System.Windows.Forms.DateTimePicker
+    Private WithEvents Chq_warranty As New System.Windows.Forms.CheckBox
+    Private WithEvents Txtcomplaint As New ZendeNo.Bp_TextBox
+    Private WithEvents TxtCustName As New ZendeNo.Bp_TextBox
+    Private WithEvents Dttodate As New System.Windows.Forms.DateTimePicker
 
 #Region " INNITIALISE VARIABLES FOR TRANSACTION AND BOOK TYPE CODE"
     ''' <summary>

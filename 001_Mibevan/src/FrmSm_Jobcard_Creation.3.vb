@@ -747,13 +747,21 @@ Partial Class FrmSm_Jobcard_Creation
     Private JobAdd_Complaint As String = "JobAdd_Complaint"
 
     ''' <summary>The service types (code, name, amount) behind CmbSrvCardtype and SrvChqlistbox.</summary>
-    Private WithEvents dgv_servicetype As New DataGridView
+    Private WithEvents dgv_servicetype As New DataGridView With {.AllowUserToAddRows = False}
 
     ''' <summary>
     ''' Lists the service types, held in dgv_servicetype, in the card type box and the check list.
     ''' </summary>
     Private Sub Set_Service_type()
         Try
+            ' The service types of the service type master (14007).
+            Con.Remove_DataTable("JobCard_Srv_Type", False)
+            Con.Fill_DataSet_Params("Select Eng_Code, Eng_Name from Srv_Mast_Engineer where Eng_Type = @P0 and Eng_Status = 1 order by Eng_Name",
+                                    "JobCard_Srv_Type", CInt(ClsTransaction.Transaction.Nt_SrvType_Master))
+            dgv_servicetype.Rows.Clear()
+            For Each Dr As DataRow In Con_DataSet.Tables("JobCard_Srv_Type").Rows
+                dgv_servicetype.Rows.Add(Dr("Eng_Code"), Dr("Eng_Name"), 0)
+            Next
             CmbSrvCardtype.Items.Clear()
             SrvChqlistbox.Items.Clear()
             For Each Row As DataGridViewRow In dgv_servicetype.Rows
@@ -821,17 +829,65 @@ Partial Class FrmSm_Jobcard_Creation
         sender.BackColor = Me.BackColor
     End Sub
 
-    ''' <summary>A function key with a modifier returns the key bar to its plain set.</summary>
+    ''' <summary>Program codes of this screen's keys (screen 79 times ten plus the key's place).</summary>
+    Private Enum FuncKey
+        Save = 792 : Clear = 793 : Exit_Screen = 794
+    End Enum
+
+    ''' <summary>Runs the key's job; a function key with a modifier returns the key bar to its plain set.</summary>
     Private Sub FunctionKey_Action(ByVal shiftvalue As Object, ByVal keyvalue As Object)
         Try
             If shiftvalue <> 0 Then
                 FuncKey_Type.Text = ""
                 Set_Function_Key(GrpFuncKey, SCreencode, 0)
             End If
+            Select Case keyvalue
+                Case FuncKey.Save, FuncKey.Clear
+                    If keyvalue = FuncKey.Save AndAlso Not Save_JobCard() Then Exit Sub
+                    Obj_click(ButQuickAdd, EventArgs.Empty)
+                    Txtitem.Text = "" : TxtEstAmt.Text = ""
+                Case FuncKey.Exit_Screen
+                    Exitscreen(False)
+            End Select
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Saves the job card (Srv_Tran_Job_Card_Head, numbered from Ref_Number 'JobCard', a group of its
+    ''' own) for the customer's mobile, the item, the service type and the estimate. The customer's
+    ''' name and mobile (starred) and the item are needed.
+    ''' </summary>
+    Private Function Save_JobCard() As Boolean
+        Dim JobCard_No As Long
+        Dim Needed() As Control = {TxtCustName, TxtMobile, Txtitem}
+        For i As Integer = 0 To Needed.Length - 1
+            If Trim(Needed(i).Text) = "" Then
+                Bp_Confirm({"Customer Name", "Mobile", "Item Name"}(i) & " cannot be empty", "Job Card", MessageBoxIcon.Information)
+                Needed(i).Focus()
+                Return False
+            End If
+        Next
+        Try
+            Con.Open()
+            Con.BeginTransaction()
+            JobCard_No = Get_RefNum("JobCard", True)
+            Con.Execute_Params("Insert into Srv_Tran_Job_Card_Head (JobCard_No, JobCard_Group_No, JobCard_Date, JobCard_Cust_Mobile, JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type)" &
+                               " values (@P0, @P0, @P1, @P2, @P3, @P4, @P5)", JobCard_No, Dtcarddate.Value.Date, Trim(TxtMobile.Text), Trim(Txtitem.Text), Val(TxtEstAmt.Text),
+                               If(CmbSrvCardtype.SelectedIndex < 0, 0, Val(dgv_servicetype.Item(0, CmbSrvCardtype.SelectedIndex).Value & "")))
+            Set_RefNum("JobCard", JobCard_No)
+            Con.CommitTransaction()
+        Catch ex As Exception
+            Con.RollBack()
+            ShowErrorMsg(Me.Name, "Save_JobCard", ex, "", MsgBoxStyle.Critical)
+            Return False
+        Finally
+            Con.Close()
+        End Try
+        Bp_Confirm("Please note the Job Card No : " & JobCard_No, "Job Card", MessageBoxIcon.Information)
+        Return True
+    End Function
 
     ''' <summary>Closes the screen, asking first unless Force_Exit.</summary>
     Private Sub Exitscreen(ByVal Force_Exit As Boolean)

@@ -30,6 +30,11 @@ Partial Module ModCommon
                              Optional ByVal Book_Type As Integer = 0, Optional ByVal Comp_Code As Integer = 0, Optional ByVal Loca_Code As Integer = 0,
                              Optional ByVal Till As String = "", Optional ByVal Tran_Date As Date = Nothing, Optional ByVal Invoice_Type_Column As String = "",
                              Optional ByVal Tran_Type_Column As String = "", Optional ByVal Extra_Condition As String = "") As Long
+        If ChkOffline() Then
+            ' Offline: the voucher's settings as downloaded, and the next number among the offline copy's rows.
+            If Con_DataSet.Tables("Tran_Ref_Master").Select("Tran_Ref_Tran_Id = " & Voucher_Code & " and Tran_Ref_Book_Type = " & Book_Type).Length = 0 Then Return 0
+            Return Val(Con_DataSet.Tables("Off_" & Table_Name).Compute("max(" & Ref_No_Column & ")", "") & "") + 1
+        End If
         If Val(Con_Tran.GetValue_Params("Select count(*) from Tran_Ref_Master where Tran_Ref_Tran_Id = @P0 and Tran_Ref_Book_Type = @P1", Voucher_Code, Book_Type) & "") = 0 Then Return 0
         Dim Sql_Where As String = " where 1 = 1"
         If Book_Type_Column <> "" Then Sql_Where &= " and " & Book_Type_Column & " = @P1"
@@ -48,6 +53,7 @@ Partial Module ModCommon
     Public Function SetSeqNo(ByVal Con_Tran As ZendeNo.ClsConnection, ByVal Voucher_Code As Integer, ByVal Book_Type As Integer, ByVal Comp_Code As Integer,
                              Optional ByVal Invoice_Type As Integer = 0, Optional ByVal Seq_No As Long = 0, Optional ByVal Tran_Date As Date = Nothing,
                              Optional ByVal Till As String = "", Optional ByVal Extra_Condition As String = "") As Long
+        If ChkOffline() Then Return If(Con_DataSet.Tables("Tran_Ref_Master").Select("Tran_Ref_Tran_Id = " & Voucher_Code & " and Tran_Ref_Book_Type = " & Book_Type).Length = 0, 0, Seq_No)
         If Val(Con_Tran.GetValue_Params("Select count(*) from Tran_Ref_Master where Tran_Ref_Tran_Id = @P0 and Tran_Ref_Book_Type = @P1", Voucher_Code, Book_Type) & "") = 0 Then Return 0
         Return Seq_No
     End Function

@@ -10,6 +10,8 @@ Module ModSession_Payment
     ''' oldest first. No row means no ticket or bill can be taken.
     ''' </summary>
     Public Function Check_Session_Exist() As DataView
+        ' Offline, the till's last session as its offline data was downloaded (Check_Session_Exist_Tab).
+        If ChkOffline() Then Return New DataView(Con_DataSet.Tables("Check_Session_Exist_Tab"), "Sess_Status = 0 and Sess_Closing_Time < #1/1/1901#", "", DataViewRowState.CurrentRows)
         Sql = "Select * from Tran_Session_Head with (nolock) where Sess_Status = 0 and year(Sess_Closing_Time) = 1900 order by Sess_Date, Sess_Code"
         Con.Remove_DataTable("Session_Exist", False)
         Con.Fill_DataSet(Sql, "Session_Exist", False)
@@ -71,10 +73,16 @@ Module ModSession_Payment
                 Dim Is_Cash As Boolean = is_Cash_Out And Val(F(2)) = TenderType.Cash
                 Dim Ledger As Long = Val(F(3))
                 If Ledger = 0 And (Val(F(2)) = TenderType.CreditSale Or Val(F(2)) = TenderType.DueBill) Then Ledger = Cust_Code
-                Con.Execute_Params(Sql, Tran_Type, Tran_No, Ctr_Code & "", Rec_Ref_No, Ledger, F(11) & "", _
+                Dim Values() As Object = {Tran_Type, Tran_No, Ctr_Code & "", Rec_Ref_No, Ledger, F(11) & "", _
                                    If(IsDate(F(12)), CObj(CDate(F(12))), DBNull.Value), F(13) & "", Sess_Code, Val(F(2)), _
                                    If(Is_Cash, Tender - Change, Tender), Val(F(19)), If(UBound(F) >= 16, Val(F(16)), 0), Change, _
-                                   If(Is_Cash, Tender, 0), If(Is_Cash, Change, 0), Tender, User_Id & "")
+                                   If(Is_Cash, Tender, 0), If(Is_Cash, Change, 0), Tender, User_Id & ""}
+                ' Offline, the tender lines go to the offline copy (Off_Tran_Paym_Dtl) for the sync.
+                If ChkOffline() Then
+                    Con.Insert_Offline_Row("Tran_Paym_Dtl", Split(Mid(Sql, InStr(Sql, "(") + 1, InStr(Sql, ")") - InStr(Sql, "(") - 1), ", "), Values)
+                Else
+                    Con.Execute_Params(Sql, Values)
+                End If
             Next
             Return String.Empty
         Catch ex As Exception

@@ -47,6 +47,20 @@ Partial Public Class ClsConnection
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Offline, a row of Table_Name goes to its offline copy Off_Table_Name (loaded by Check_Offline_Table) and that
+    ''' copy's file, where the offline sync finds it: Names and Values pair up; columns the copy lacks are left out.
+    ''' </summary>
+    Public Sub Insert_Offline_Row(ByVal Table_Name As String, ByVal Names() As String, ByVal Values() As Object)
+        Dim Dt As DataTable = Prop_Con_DataSet.Tables("Off_" & Table_Name)
+        Dim Row As DataRow = Dt.NewRow
+        For i As Integer = 0 To Names.Length - 1
+            If Dt.Columns.Contains(Names(i)) Then Row(Names(i)) = If(Values(i), DBNull.Value)
+        Next
+        Dt.Rows.Add(Row)
+        Dt.WriteXml(Prop_Offline_XML_Path & IO.Path.DirectorySeparatorChar & Dt.TableName & ".XML", XmlWriteMode.WriteSchema, False)
+    End Sub
+
     Private Function Param_Command(ByVal [Sql] As String, ByVal Values() As Object) As SqlCommand
         Dim Cmd As New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
         Cmd.CommandTimeout = 0

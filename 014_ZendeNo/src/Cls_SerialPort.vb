@@ -633,9 +633,10 @@ Public Class Cls_SerialPort
                 If Prop_Decimal_Required Then Raw_Data = Val(Raw_Data) / 1000
                 RaiseEvent Port_Read("Data after decimal validaion : " & Raw_Data & vbLf, "")
                 If Raw_Data <> String.Empty And Prop_Result <> Raw_Data Then
+                    ' The result is set before the timer starts Write_Data, which writes it.
+                    Prop_Result = Raw_Data
                     ThreadTimerCallBack = New Threading.TimerCallback(AddressOf Write_Data)
                     ThreadTimer = New Threading.Timer(ThreadTimerCallBack, Nothing, 0, 0)
-                    Prop_Result = Raw_Data
                 End If
                 RaiseEvent Port_Read("Redefine Data : " & Raw_Data & vbLf, Prop_Result)
                 Data_Received = String.Empty
@@ -648,9 +649,9 @@ Public Class Cls_SerialPort
                 Raw_Data = Prop_Raw_Data
                 Raw_Data = Raw_Data.Replace(vbCrLf, "").Replace(vbCr, "").Replace(vbLf, "")
                 If Raw_Data <> String.Empty Then
+                    Prop_Result = Raw_Data
                     ThreadTimerCallBack = New Threading.TimerCallback(AddressOf Write_Data)
                     ThreadTimer = New Threading.Timer(ThreadTimerCallBack, Nothing, 0, 0)
-                    Prop_Result = Raw_Data
                 End If
                 RaiseEvent Port_Read("Redefine Data : " & Prop_Raw_Data, Prop_Result)
                 Data_Received = String.Empty

@@ -34,6 +34,15 @@ Public Class ClsConnection
             Call main()
         End Set
     End Property
+    ''' <summary>
+    ''' The sa password parsed from ServerConnection (Register.ini's, on the local connection); the HQ
+    ''' and branch servers are reached with it.
+    ''' </summary>
+    Public ReadOnly Property Password() As String
+        Get
+            Return Con_Password
+        End Get
+    End Property
     Public Property Monitor_Log() As Boolean
         Get
             Return Monitor_Connection_Log

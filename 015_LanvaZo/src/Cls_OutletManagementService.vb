@@ -166,6 +166,8 @@ Public Class Cls_OutletManagementService
 
     Public Sub Start()
         Try
+            ' The timers' first runs wait here until the connections they use are open.
+            SyncLock Con_Local
             ThreadTimerCallBackLocal = AddressOf Send_Client_IP
             ThreadTimerCallBackhq = AddressOf Lookup_hq
             ThreadTimerCallBackRemote = AddressOf Process_Data
@@ -198,6 +200,7 @@ Public Class Cls_OutletManagementService
                 .ServerConnection = Prop_Local_ServerConnection
                 .Open()
             End With
+            End SyncLock
 
         Catch ex As Exception
             ShowErrorMsg("OMS", "Start", ex, "")
@@ -217,6 +220,7 @@ Public Class Cls_OutletManagementService
         Dim Connection As Boolean = False
         Dim SqlPort As String = String.Empty
 
+        SyncLock Con_Local
         Try
             Connection = My.Computer.Network.IsAvailable
         Catch ex As Exception
@@ -285,6 +289,7 @@ Public Class Cls_OutletManagementService
 
         ThreadTimerLocal.Change(5000, 0) 'Restart Timer
 
+        End SyncLock
     End Sub
 
 
@@ -322,7 +327,7 @@ Public Class Cls_OutletManagementService
             If Outlet_Hq_Sql_IP <> String.Empty And Valid_ip Then
                 With Con_Remote
                     .Close()
-                    .ServerConnection = "Data Source=" & Outlet_Hq_Sql_IP & ";Initial Catalog=BPartner;User ID=sa;Password=<password>"
+                    .ServerConnection = "Data Source=" & Outlet_Hq_Sql_IP & ";Initial Catalog=BPartner;User ID=sa;Password=" & Con_Local.Password
                     RaiseEvent Status_Hq(Prop_Index, Outlet_Hq_Sql_IP, "Checking Status")
                     Try
                         IsOnline = True
@@ -718,7 +723,7 @@ Public Class Cls_OutletManagementService
                                         With Con_Remote_Outlet
                                             .Close()
                                             'Outlet data Available
-                                            .ServerConnection = "Data Source=" & Remote_IP & ";Initial Catalog=" & "BPartner" & ";User ID=sa;Password=" & "<password>"
+                                            .ServerConnection = "Data Source=" & Remote_IP & ";Initial Catalog=" & "BPartner" & ";User ID=sa;Password=" & Con_Local.Password
                                             RaiseEvent Status_Hq(Prop_Index, Remote_IP, "Checking Status")
                                             Try
                                                 Source_IP = True
@@ -1080,6 +1085,7 @@ Public Class Cls_OutletManagementService
         Dim IsOnline As Boolean = True
         Dim Connection As Boolean = False
 
+        SyncLock Con_Local
         Try
             ThreadTimerGetRemoteData.Change(Timeout.Infinite, Timeout.Infinite)
 
@@ -1104,7 +1110,7 @@ Public Class Cls_OutletManagementService
                 If Outlet_Hq_Sql_IP <> String.Empty Then
                     With Con_Remote_Data
                         .Close()
-                        .ServerConnection = "Data Source=" & Outlet_Hq_Sql_IP & ";Initial Catalog=BPartner;User ID=sa;Password=<password>"
+                        .ServerConnection = "Data Source=" & Outlet_Hq_Sql_IP & ";Initial Catalog=BPartner;User ID=sa;Password=" & Con_Local.Password
                         RaiseEvent Status_Hq(Prop_Index, Outlet_Hq_Sql_IP, "Checking Status")
                         Try
                             IsOnline = True
@@ -1124,6 +1130,7 @@ Public Class Cls_OutletManagementService
         Catch ex As Exception
             RaiseEvent Status_Hq(Prop_Index, Prop_Remote_Ip_Address, ex.Message)
         End Try
+        End SyncLock
     End Sub
 
     Private Sub Collect_RemoteData()
@@ -1136,7 +1143,7 @@ Public Class Cls_OutletManagementService
         Dim Dv_Each_Date As New DataView
         Dim Dv_Tmp As New DataView
         Dim XML_File_Name As String = String.Empty
-        Const File_Name_Extn As String = ".XML"
+        Const File_Name_Extn As String = ".xml"
         Dim IsXMLFile_Exist As Boolean = False
 
         Try
@@ -1302,6 +1309,7 @@ Public Class Cls_OutletManagementService
         Dim N_Files() As FileInfo
         Dim F As FileInfo
 
+        SyncLock Con_Local
         Try
             ThreadTimerMergeRemoteData.Change(Timeout.Infinite, Timeout.Infinite)
 
@@ -1313,7 +1321,7 @@ Public Class Cls_OutletManagementService
 
             With Con_hq
                 .Close()
-                .ServerConnection = "Data Source=" & Outlet_Hq_Sql_IP & ";Initial Catalog=" & "BPartner_Hq" & ";User ID=sa;Password=" & "<password>"
+                .ServerConnection = "Data Source=" & Outlet_Hq_Sql_IP & ";Initial Catalog=" & "BPartner_Hq" & ";User ID=sa;Password=" & Con_Local.Password
                 .Open()
             End With
 
@@ -1462,6 +1470,7 @@ Public Class Cls_OutletManagementService
 
         ThreadTimerMergeRemoteData.Change(5000, 0) 'Restart Timer
 
+        End SyncLock
     End Sub
 
     Private Sub Archive_Data(ByVal Xml_File_Name As String)

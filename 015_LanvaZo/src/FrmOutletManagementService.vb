@@ -49,7 +49,7 @@ Public Class FrmOutletManagementService
             Loop
             Me.Text = "Relax Outlet Management Service"
             ModConnect.Get_Application_Path()
-            ModOutletManagementService.Prop_My_ServerConnection = "Data Source=.\BPS;Initial Catalog=BPartner;User ID=sa;Password=<password>"
+            ModOutletManagementService.Prop_My_ServerConnection = "Data Source=.\BPS;Initial Catalog=BPartner;User ID=sa;Password=YOUR_PASSWORD"
             ' Order matters here. Check_RegisterIni opens Con_Local, which Set_Connection queries.
             ' DesignForm must create the grid before Fill_Branch_List sizes it, and it reads
             ' Me.Text, set just above, for the menu title.

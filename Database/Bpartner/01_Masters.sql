@@ -271,6 +271,7 @@ CREATE TABLE [dbo].[Mast_Config] (
   [Cfg_KeyValue] int NULL,
   [Cfg_value] varchar(250) NULL,
   [Cfg_Group_Order] int NULL,
+  [Cfg_Detail_Order] int NULL,
   [Cfg_Group] varchar(250) NULL,
   [Cfg_Caption] varchar(250) NULL,
   [Cfg_datatype] varchar(250) NULL,

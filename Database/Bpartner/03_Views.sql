@@ -145,3 +145,8 @@ CREATE VIEW [dbo].[Vw_Item_Variant_Dist] AS
 SELECT b.*
 FROM [dbo].[Mast_Item_Variant_Dtl] b
 GO
+-- The age in days of each batch line (the current stock report's StockAge, joined on the line's code).
+CREATE VIEW [dbo].[Vw_Batch_Stock_Age] AS
+SELECT d.[BatchDtl_Code] AS [Max_BatchDtl_Code], datediff(day, d.[BatchDtl_Tran_Dt], getdate()) AS [StockAge]
+FROM [dbo].[Mast_Item_Batch_Dtl] d
+GO

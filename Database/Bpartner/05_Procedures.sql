@@ -284,7 +284,7 @@ BEGIN
   SET NOCOUNT ON
   IF OBJECT_ID('dbo.Tmp_Report_Stock_Ledger') IS NOT NULL DROP TABLE Tmp_Report_Stock_Ledger
   SELECT l.Stkled_Tran_Dt, l.Stkled_Tran_Dt AS Bill_Time
-    , isnull((SELECT max(r.Tran_Ref_Desc) FROM Tran_Ref_Master r WHERE r.Tran_Ref_Screen_Code = l.stkled_tran_type), 'Transaction ' + cast(l.stkled_tran_type AS varchar(10))) AS Tran_Ref_Desc
+    , isnull((SELECT max(r.Tran_Ref_Desc) FROM Tran_Ref_Master r WHERE r.Tran_Ref_Tran_Id = l.stkled_tran_type), 'Transaction ' + cast(l.stkled_tran_type AS varchar(10))) AS Tran_Ref_Desc
     , l.Stkled_Qty, cast('' AS varchar(250)) AS Ctr_Code, cast('' AS varchar(100)) AS User_Id, l.Stkled_Comp, l.Stkled_Loca
     , row_number() OVER (ORDER BY l.Stkled_Item_code, l.Stkled_Tran_Dt, l.stkled_tran_no) AS Sno, l.Stkled_Item_code, l.stkled_tran_no AS Ref_No
     , cast(l.stkled_tran_type AS varchar(10)) + '/' + cast(l.stkled_tran_no AS varchar(20)) AS stkled_autoid

@@ -1,6 +1,6 @@
 -- The touch POS (003): the plainest rows its sales screen (FrmSalesTouch, screen 108) needs to open on a
 -- table: a steward, the cash customer (code 0) a new dine-in bill carries, the grid sizes of the category
--- and product panels, KOT (a ticket is held and recalled), the ticket and item functions, and one category with two items.
+-- and product panels, KOT (a ticket is held and recalled), the ticket and item functions, and one category with three items (Rice is weighed).
 INSERT INTO [dbo].[Mast_Steward] (Stew_Status, Stew_Code, Stew_Id, Stew_Name, Stew_Order, TS) VALUES
   (1, 1, 'S1', 'Steward 1', 1, GETDATE())
 GO
@@ -24,25 +24,28 @@ INSERT INTO [dbo].[Mast_Func_Prog_Value] (Prg_Screen_Code, Prg_Code, Prg_Name_Di
   (108, 10812, 'Qty -', '', 'Qty -', 7),
   (108, 10813, 'Qty', '', 'Qty', 8),
   (108, 10816, 'Cancel', '', 'Cancel', 9),
-  (108, 10819, 'Item Note', '', 'Item Note', 10)
+  (108, 10819, 'Item Note', '', 'Item Note', 10),
+  (108, 10814, 'Void', '', 'Void', 11)
 GO
 INSERT INTO [dbo].[Mast_Category_Major] (Maj_Code, Maj_Name, Maj_Order, Maj_Status, Maj_Id, TS) VALUES
   (1, 'Food', 1, 1, 'FD', GETDATE())
 GO
 INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status, Item_Allow_Discount, Item_Decimal, Item_Is_Weighable) VALUES
   (1, 'TEA', 'Tea', 'Tea', 1, 10, '1', 0, 1, 1, 0, 0),
-  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1, 1, 0, 0)
+  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1, 1, 0, 0),
+  (3, 'RICE', 'Rice (kg)', 'Rice', 1, 40, '3', 0, 1, 1, 3, 1)
 GO
 -- Their price batches (a sale moves a batch's stock).
 INSERT INTO [dbo].[Mast_Item_Batch] (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status, TS) VALUES
   (1, 1, 10, 10, 100, 1, 1, 1, GETDATE()),
-  (2, 2, 15, 15, 100, 1, 1, 1, GETDATE())
+  (2, 2, 15, 15, 100, 1, 1, 1, GETDATE()),
+  (3, 3, 40, 40, 100, 1, 1, 1, GETDATE())
 GO
-UPDATE [dbo].[Ref_Number] SET Ref_Number = 2 WHERE Ref_Type = 'Batch Sum' AND Ref_Number < 2
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 3 WHERE Ref_Type = 'Batch Sum' AND Ref_Number < 3
 GO
 UPDATE [dbo].[Ref_Number] SET Ref_Number = 1 WHERE Ref_Type IN ('CatMajor Master', 'Steward Master') AND Ref_Number < 1
 GO
-UPDATE [dbo].[Ref_Number] SET Ref_Number = 2 WHERE Ref_Type = 'Item Master' AND Ref_Number < 2
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 3 WHERE Ref_Type = 'Item Master' AND Ref_Number < 3
 GO
 -- The tender panel reads each tender's ledger (for a card, its bank) as a number.
 UPDATE [dbo].[Mast_Tender] SET Acc_Ledger_Fk = '0' WHERE Acc_Ledger_Fk IS NULL

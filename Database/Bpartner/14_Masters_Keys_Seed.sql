@@ -65,3 +65,18 @@ IF NOT EXISTS (SELECT 1 FROM [dbo].[Mast_Offer_Operator]) INSERT INTO [dbo].[Mas
 IF NOT EXISTS (SELECT 1 FROM [dbo].[Mast_Offer_Type]) INSERT INTO [dbo].[Mast_Offer_Type] (MoT_code, MoT_Name) VALUES
   (1, 'Percentage Off'), (2, 'Rate Edit'), (3, 'Value Off'), (4, 'Free Item'), (7, 'Special Rate'), (8, 'Slab Rate'), (9, 'Volume Percentage Off'), (10, 'Free Slab'), (12, 'Balance Free')
 GO
+-- The screens whose keys are above, by name, for the function-key rights screen (menu 1033 lists Mast_Screen rows
+-- that have programs), and the touch sales screen whose settings the configuration screen (menu 1043) lists.
+INSERT INTO [dbo].[Mast_Screen] (Screen_Code, Screen_Name)
+SELECT S.Code, S.Name FROM (SELECT 1008 AS Code, 'Distributor' AS Name UNION ALL SELECT 1009, 'Customer' UNION ALL SELECT 1015, 'Item'
+  UNION ALL SELECT 109, 'Steward' UNION ALL SELECT 110, 'Kitchen Note' UNION ALL SELECT 111, 'Kitchen' UNION ALL SELECT 112, 'Table'
+  UNION ALL SELECT 113, 'Discount' UNION ALL SELECT 52, 'Distributor vs Item' UNION ALL SELECT 89, 'Item vs UOM'
+  UNION ALL SELECT 96, 'Item vs Schedule' UNION ALL SELECT 98, 'Item vs Salesman Commission' UNION ALL SELECT 116, 'Item vs Kitchen Note'
+  UNION ALL SELECT 120, 'Production Plan' UNION ALL SELECT 132, 'Item Analysis' UNION ALL SELECT 136, 'Tradable Product Price'
+  UNION ALL SELECT 145, 'Distributor Item Offer' UNION ALL SELECT 151, 'STO Vehicle Register' UNION ALL SELECT 69, 'Offer Master' UNION ALL SELECT 108, 'Touch Sales') S
+WHERE NOT EXISTS (SELECT 1 FROM [dbo].[Mast_Screen] M WHERE M.Screen_Code = S.Code)
+GO
+-- The touch screen's settings in one group, as the configuration screen (menu 1043) lists a screen's settings by group.
+UPDATE [dbo].[Mast_Config] SET Cfg_Group = 'Touch Screen', Cfg_Group_Order = 1, Cfg_Detail_Order = Cfg_KeyValue, Cfg_Datatype = 'Num'
+WHERE Cfg_Screen_Code = 108 AND Cfg_Group IS NULL
+GO

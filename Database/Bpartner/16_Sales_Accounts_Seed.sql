@@ -14,3 +14,6 @@ GO
 -- receipt web service read Out_Customer rows of type 9 (or 31, book 2).
 UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 9 WHERE Tran_Ref_Screen_Code = 21 AND Tran_Ref_Book_Type = 1
 GO
+-- A chit receipt is voucher type 21 (its print takes its title from Tran_Ref_Master row 21).
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 21 WHERE Tran_Ref_Screen_Code = 39 AND Tran_Ref_Book_Type = 1
+GO

@@ -1,8 +1,8 @@
 -- Offline selling of the touch POS (003, Mod_Offline): an item with a stock batch and its batch detail row, which
 -- a bill sold offline moves when it is synced, and the stock batch of an item withdrawn from Mast_Item (code 1702),
 -- whose offline bill cannot post.
-INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status, Item_Type, Item_Allow_Loyalty) VALUES
-  (1701, 'OFFTEA', 'Offline Tea', 'Offline Tea', 17, 12, '1', 0, 1, 1, 0)
+INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status, Item_Type, Item_Allow_Loyalty, Item_Allow_Discount, Item_Decimal, Item_Is_Weighable) VALUES
+  (1701, 'OFFTEA', 'Offline Tea', 'Offline Tea', 1, 12, '3', 0, 1, 1, 0, 1, 0, 0)
 GO
 INSERT INTO [dbo].[Mast_Item_Batch] (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status, TS) VALUES
   (1701, 1701, 12, 12, 50, 1, 1, 1, GETDATE()),
@@ -18,4 +18,7 @@ GO
 -- The dine-in table the offline sale is taken on.
 INSERT INTO [dbo].[Mast_Table] (Table_OrderBy, Table_No, Table_Id, Table_Status, Table_PriceLevel, Table_ServiceTax, TS) VALUES
   (17, 17, 'T17', 1, 0, 0, GETDATE())
+GO
+-- Items that earn no loyalty say so (the sync reads the flag as a number).
+UPDATE [dbo].[Mast_Item] SET Item_Allow_Loyalty = 0 WHERE Item_Allow_Loyalty IS NULL
 GO

@@ -74,7 +74,10 @@ CREATE TABLE [dbo].[Mast_Item_Batch] (
   [Batch_Pkd_Dt] datetime NULL,
   [Batch_Addl_Price1] decimal(18,3) NULL,
   [Batch_Addl_Price2] decimal(18,3) NULL,
-  [TS] datetime NULL
+  [TS] datetime NULL,
+  [Batch_Cust_Off_SQ] varchar(250) NULL,
+  [Batch_Cust_Off_FQ] varchar(250) NULL,
+  [Batch_Stock_Class] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Item_Batch_Dtl] (
@@ -93,7 +96,14 @@ CREATE TABLE [dbo].[Mast_Item_Batch_Dtl] (
   [BatchDtl_Pur_Cost] decimal(18,3) NULL,
   [Batchdtl_comp] int NULL,
   [Batchdtl_loca] int NULL,
-  [BatchDtl_sal_Tax_Amt] decimal(18,3) NULL
+  [BatchDtl_sal_Tax_Amt] decimal(18,3) NULL,
+  [BatchDtl_Tran_Type] int NULL,
+  [BatchDtl_Tran_Dt] datetime NULL,
+  [BatchDtl_Tran_No] bigint NULL,
+  [BatchDtl_Tran_RefNo] bigint NULL,
+  [BatchDtl_Tran_Sno] int NULL,
+  [BatchDtl_Free_Qty] decimal(18,3) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Item_Variant_Dtl] (

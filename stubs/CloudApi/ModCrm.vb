@@ -11,6 +11,8 @@ Public Module ModCrm
 
 #Region "Pages"
     Public Function Serve(ByVal Page As String, ByVal Req As JObject) As String
+        ' A page of a shop's copy without a shop (an installation with no licensed customer id) gets the API's failure answer.
+        If Str(Req("shopid")) = "" AndAlso Page <> "get_current_ip.php" Then Return Api_Error("No shopid: the shop is not registered with the cloud")
         Select Case Page
             Case "get_current_ip.php"
                 ' Nothing in the suite tells the cloud a server's SQL address (logimei.php carries the

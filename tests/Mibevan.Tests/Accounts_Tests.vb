@@ -75,6 +75,14 @@ Public Class Accounts_Tests
             Assert.Equal("Test cash 987601", Line.Cells("Ledger_Name").Value & "")
             Assert.Equal("250.00", Line.Cells("Debit").Value & "")
             Ledger.Dispose()
+            ' Its monthly (11017) and daily (11018) summaries total the month's and the day's debits.
+            For Each Summary In {New With {.Id = 11017, .Name = Format(Today, "MMMM yyyy")}, New With {.Id = 11018, .Name = Format(Today, "dd/MM/yyyy")}}
+                Ledger = CType(Back_Office.Open_Menu(Summary.Id), FrmRep_Ledger)
+                Back_Office.Type_Key(Ledger.TxtLedgerName, "rent 987602")
+                Back_Office.Type_Key(Ledger.Lov_Cust.TxtSearch, Nothing)
+                Assert.Equal(Summary.Name & " 250.00", Ledger.Bp_OutSum.Rows(0).Cells("Ledger_Name").Value & " " & Ledger.Bp_OutSum.Rows(0).Cells("Debit").Value)
+                Ledger.Dispose()
+            Next
             ' The trial balance (11028) totals each ledger under its top group: rent debited, cash credited.
             Dim Trial As FrmRep_Ledger = CType(Back_Office.Open_Menu(11028), FrmRep_Ledger)
             Dim Group_Row = Function(Name As String) Trial.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Ledger_Name").Value & "" = Name)

@@ -5,12 +5,12 @@ Imports Mibevan
 ''' Back-office jobs that call the outside services, run against their stand-ins (stubs/CloudApi on
 ''' 18080, stubs/SmsGateway on 18081) at the addresses of 001's App.config and Api_Config_Head rows:
 ''' the IFSC lookup of a distributor's bank account, a card payment at the tender screen, the download
-''' of an update package, and a loyalty programme's push to the central CRM.
+''' of an update package, and a loyalty programme's push and the loyalty upload to the central CRM.
 ''' </summary>
 Public Class Cloud_Tests
 
     Private Const Cloud As String = "http://127.0.0.1:18080/"
-    Private Const Terminal As String = "http://127.0.0.1:18081/razorpay/"
+    Private Const Terminals As String = "http://127.0.0.1:18081/"
 
     Shared Sub New()
         Back_Office.Main_Form()
@@ -62,22 +62,23 @@ Public Class Cloud_Tests
     End Sub
 
     ''' <summary>
-    ''' Tenders Amount by card at FrmTender with terminal option 3 (Mast_Config 15/16), while the
-    ''' device's user (the test) answers the payment with Action (pay or cancel) on the terminal.
-    ''' Returns the tender result the screen hands back (Paym_Result).
+    ''' Tenders Amount by card at FrmTender with terminal Terminal_Option (Mast_Config 15/16: 3 RazorPay,
+    ''' 5 Pine Labs), while the device's user (the test) answers the payment with Action (pay or cancel)
+    ''' and the card's Fields on the terminal. Returns the tender result the screen hands back (Paym_Result).
     ''' </summary>
-    Private Shared Function Pay_By_Card(ByVal Amount As Double, ByVal Action As String) As String
+    Private Shared Function Pay_By_Card(ByVal Terminal_Option As Integer, ByVal Amount As Double, ByVal Action As String, ByVal Fields As String) As String
+        Dim Terminal As String = Terminals & If(Terminal_Option = 5, "pinelabs/", "razorpay/")
         Dim Device As New Threading.Thread(Sub()
                                                For Try_No As Integer = 1 To 60
                                                    Threading.Thread.Sleep(500)
                                                    Try
-                                                       Call_Url(Terminal & "admin/" & Action, "POST", "{""authCode"":""AU1301"",""cardLastFourDigit"":""4242"",""customerName"":""Test Holder""}")
+                                                       Call_Url(Terminal & "admin/" & Action, "POST", Fields)
                                                        Exit For
                                                    Catch ex As Net.WebException
                                                    End Try
                                                Next
                                            End Sub) With {.IsBackground = True}
-        Con.Execute_Params("Insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value) values (@P0, @P1, @P2)", 15, 16, "3")
+        Con.Execute_Params("Insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value) values (@P0, @P1, @P2)", 15, 16, CStr(Terminal_Option))
         Try
             Get_Config_data()
             Config_Var_Card_AppKey_Value = "key1301" : Config_Var_Card_Username_Value = "till1301" : Config_Var_Card_Device_Value = "dev1301"
@@ -102,16 +103,21 @@ Public Class Cloud_Tests
     <Fact>
     Public Sub Card_Payment_Waits_For_The_Terminal_And_Takes_Its_Approval()
         Using Closer As New Modal_Closer
-            Dim Result As String = Pay_By_Card(250, "pay")
+            Dim Result As String = Pay_By_Card(3, 250, "pay", "{""authCode"":""AU1301"",""cardLastFourDigit"":""4242"",""customerName"":""Test Holder""}")
             Assert.Contains("AU1301", Result)
             Assert.Contains("4242", Result)
             ' A payment canceled on the device is refused and the tender stays open.
-            Assert.Equal("", Pay_By_Card(120, "cancel"))
+            Assert.Equal("", Pay_By_Card(3, 120, "cancel", "{}"))
             Assert.Contains(Closer.Texts, Function(T) T.Contains("Request canceled from device"))
+            ' Pine Labs answers in tags; the card's last four digits are kept.
+            Result = Pay_By_Card(5, 80, "pay", "{""ApprovalCode"":""AP1301"",""BatchNumber"":""7"",""Card Holder Name"":""Test Holder"",""Card Number"":""************1301""}")
+            Assert.Contains("AP1301", Result)
+            Assert.Contains("1301", Result.Replace("AP1301", ""))
         End Using
-        Dim Sent As String = Call_Url(Terminal & "messages", "GET", Nothing)
+        Dim Sent As String = Call_Url(Terminals & "razorpay/messages", "GET", Nothing)
         Assert.Contains("""appKey"":""key1301""", Sent)
         Assert.Contains("dev1301|ezetap_android", Sent)
+        Assert.Contains("""Amount"":8000", Call_Url(Terminals & "pinelabs/messages", "GET", Nothing))
     End Sub
 
     <Fact>
@@ -212,6 +218,78 @@ Public Class Cloud_Tests
             Con.Execute_Params("Delete from Mast_LoyaltyPrg_Dtl where LoyPrg_Code in (Select LoyPrg_Code from Mast_LoyaltyPrg where LoyPrg_ID = @P0)", Loy_Id)
             Con.Execute_Params("Delete from Mast_LoyaltyPrg where LoyPrg_ID = @P0", Loy_Id)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Loyalty_Download_And_Upload_The_Crm_Refuses_Keep_Their_Sync_Points()
+        Dim Main As FrmMain = Back_Office.Main_Form()
+        Dim Seen As New List(Of String)
+        Con.Execute_Params("Insert into Sync_Master (Sync_Table_Parent_Name, Sync_is_Hq, Sync_OrderBy, Sync_Table_Ts, Sync_Table_Name, Sync_Api_Name, Sync_Table_Pk_List, Sync_Table_Response_FieldList, Sync_Table_DispName) values ('', 2, '1', @P0, 'Mast_LoyaltyPrg', 'upload_loyalty_1301', 'LoyPrg_Code', 'LoyPrg_Code', 'Loyalty 1301')", New Date(2000, 1, 1))
+        Con.Execute_Params("Insert into Sync_Master (Sync_Table_Parent_Name, Sync_is_Hq, Sync_OrderBy, Sync_Table_Ts, Sync_Table_Name, Sync_Api_Name, Sync_Table_Query, Sync_Table_Pk_List, Sync_Table_DispName) values ('', 1, '1', @P0, 'Mast_LoyaltyPrg', 'download_loyalty_1301', @P1, 'LoyPrg_Code', 'Loyalty 1301')", New Date(2000, 1, 1), "select * from Mast_LoyaltyPrg where ts > '<<table_ts>>'")
+        Con.Execute_Params("Insert into Mast_LoyaltyPrg (LoyPrg_Code, LoyPrg_ID, LoyPrg_Name, TS) values (@P0, @P1, @P1, getdate())", 913001, "LU1301")
+        ' The sync screen is a dialog: Start is pressed in it, what it shows is kept, then it is closed.
+        Dim Driver As New Timer With {.Interval = 200}
+        AddHandler Driver.Tick, Sub()
+                                    For Each Dlg In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList
+                                        Dim Sync As FrmOutletSync = TryCast(Dlg, FrmOutletSync)
+                                        If Sync Is Nothing Then
+                                            Dim Msg = Dlg.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                            Seen.Add(Dlg.Text & ": " & If(Msg Is Nothing, String.Join(" ", Dlg.Controls.Cast(Of Control).Select(Function(C) C.Text)), Msg.GetValue(Dlg)))
+                                            Dlg.BeginInvoke(New Action(AddressOf Dlg.Close))
+                                        ElseIf Seen.Count = 0 OrElse Seen(0) <> "Started" Then
+                                            Seen.Insert(0, "Started")
+                                            Sync.BeginInvoke(Sub()
+                                                                 Sync.Btn_Sync.PerformClick()
+                                                                 Seen.Add(String.Join("|", Enumerable.Range(0, Sync.Dgv_Status.RowCount).Select(Function(R) Sync.Dgv_Status.Item("Disp_Name", R).Value & ":" & Sync.Dgv_Status.Item("Status", R).Value)))
+                                                                 Sync.Close()
+                                                             End Sub)
+                                        End If
+                                    Next
+                                End Sub
+        Try
+            Driver.Start()
+            ' Without centralized loyalty the menu refuses the upload.
+            Main.Call_Menu(7006)
+            Assert.Contains(Seen, Function(T) T.Contains("Centralized loyalty is diabled"))
+            Cfg_Centralized_Loyalty = True
+            Main.Call_Menu(7006)
+            ' This demo installation has no licensed customer id (its shop in the cloud), so the CRM refuses
+            ' the rows; the upload is undone and the table keeps its sync point for the next run.
+            Assert.Contains(Seen, Function(T) T.StartsWith("Loyalty 1301:") And Not T.Contains("Success"))
+            Assert.Contains(Seen, Function(T) T.Contains("Upload_2_HQ"))
+            Seen.Clear()
+            Main.Call_Menu(7005)
+            Assert.Contains(Seen, Function(T) T.StartsWith("Loyalty 1301:") And Not T.Contains("Success"))
+            Assert.Contains(Seen, Function(T) T.Contains("Outlet_Sync_Master") And T.Contains("No shopid"))
+            Assert.Equal(2, CInt(Con.GetValue_Params("Select count(*) from Sync_Master where Sync_Api_Name like @P0 and Sync_Table_Ts = @P1", "%_loyalty_1301", New Date(2000, 1, 1))))
+        Finally
+            Driver.Dispose()
+            Cfg_Centralized_Loyalty = False
+            Con.Execute_Params("Delete from Sync_Master where Sync_Api_Name like @P0", "%_loyalty_1301")
+            Con.Execute_Params("Delete from Mast_LoyaltyPrg where LoyPrg_Code = @P0", 913001)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Scratch_Other_Sync_Modes()
+        Dim Main As FrmMain = Back_Office.Main_Form()
+        Dim Seen As New List(Of String)
+        Dim Driver As New Timer With {.Interval = 300}
+        AddHandler Driver.Tick, Sub()
+                                    For Each Dlg In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList
+                                        Dim Msg = Dlg.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                        Dim Sync As FrmOutletSync = TryCast(Dlg, FrmOutletSync)
+                                        If Sync IsNot Nothing Then Seen.Add("SYNC " & Sync.Text & " rows=" & Sync.Dgv_Status.RowCount & " head=" & Sync.Dgv_Head.RowCount)
+                                        Seen.Add(Dlg.Text & ": " & If(Msg Is Nothing, "", Msg.GetValue(Dlg)))
+                                        Dlg.BeginInvoke(New Action(AddressOf Dlg.Close))
+                                    Next
+                                End Sub
+        Driver.Start()
+        For Each Id In {8007, 8015, 8020}
+            Main.Call_Menu(Id)
+        Next
+        Driver.Dispose()
+        Console.WriteLine("DBG " & String.Join(" || ", Seen))
     End Sub
 
 End Class

@@ -107,7 +107,8 @@ Public Class Masters_Tests
                 Frm.FuncKey_2.PerformClick()
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("[" & Name & "] already exists"))
                 Frm.FuncKey_3.PerformClick()
-                Frm.FuncKey_1.PerformClick()
+                ' F1 from the keyboard shows the item list.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F1)
                 Pick(Frm.Item_Lov, Name)
                 Assert.Equal("Print " & Name, Frm.TxtItemPrintName.Text)
                 Frm.TxtItemPrintName.Text = "Edited"

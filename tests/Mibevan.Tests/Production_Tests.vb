@@ -23,6 +23,12 @@ Public Class Production_Tests
         Return Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
     End Function
 
+    ''' <summary>Enter on the item box above the grid opens the screen's recipe (or plan) list; the cake is picked in it.</summary>
+    Private Shared Sub Pick_Cake(ByVal Frm As FrmOpening)
+        Back_Office.Type_Key(Frm.TxtItemName, "")
+        Back_Office.Type_Key(Frm.Lov_Recipe.TxtSearch, "Test cake 987801")
+    End Sub
+
     Private Shared Sub Remove_Items()
         Con.Execute_Params("Delete from Tran_Bom_Dtl where Bom_No in (Select Bom_No from Tran_Bom_Head where Bom_Prd_Item_code = @P0)", Cake)
         For Each Table_Key As String In {"Tran_Bom_Head:Bom_Prd_Item_code", "Tran_Production_Finished_Goods:Prd_Plan_Item_code", "Tran_Production_Plan_Dtl:Prd_Plan_Item_code",
@@ -39,6 +45,8 @@ Public Class Production_Tests
                            ", (@P2, 'S987803', 'Test sugar 987803', 1, 1, 60, 60, 65, 70, 1, 1)", Cake, Flour, Sugar)
         Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status) values" &
                            " (@P0, @P0, 50, 45, 10, 1, 1, 1, 1), (@P1, @P1, 70, 65, 5, 1, 1, 1, 1)", Flour, Sugar)
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values" &
+                           " (@P0, @P0, @P0, 10, 40, 40), (@P1, @P1, @P1, 5, 60, 60)", Flour, Sugar)
     End Sub
 
     <Fact>
@@ -50,28 +58,149 @@ Public Class Production_Tests
                 ' 16004: a cake (2 of them) takes 1 of flour and 0.5 of sugar.
                 Dim Recipe As FrmOpening = CType(Back_Office.Open_Menu(16004), FrmOpening) : Frm = Recipe
                 Application.DoEvents()
-                Back_Office.Type_Key(Recipe.TxtItemName, "")
-                Back_Office.Type_Key(Recipe.Lov_Recipe.TxtSearch, "Test cake 987801")
-                Console.WriteLine("DBG " & Recipe.Lov_Recipe.Visible & " " & Recipe.Lov_Recipe.Mast_Lov.RowCount & " " & Recipe.Lov_Recipe.Column_Sort & " " & String.Join(" | ", Closer.Texts))
+                Pick_Cake(Recipe)
                 Assert.Equal(CStr(Cake), Recipe.TxtItemCode.Text)
                 Recipe.TxtQty.Text = "2"
-                Console.WriteLine("DBG0 " & Recipe.Bp_Item.CurrentCell.OwningColumn.Name & " " & Recipe.Bp_Item.CurrentRow.Index)
+                ' Enter walks the grid to the item id, where it opens the item list.
                 For Each Line In {New With {.Id = "F987802", .Qty = 1.0}, New With {.Id = "S987803", .Qty = 0.5}}
-                    Dim Row As Integer = Recipe.Bp_Item.CurrentRow.Index
                     Back_Office.Type_Key(Recipe.Bp_Item, Nothing)
                     Back_Office.Type_Key(Recipe.Lov_Item.TxtSearch, Line.Id)
-                    Console.WriteLine("DBG2 " & String.Join(",", Enumerable.Range(0, 3).Select(Function(R) Recipe.Bp_Item.Item("Code", R).Value & ":" & Recipe.Bp_Item.Item("Name", R).Value & ":" & Recipe.Bp_Item.Item("Sno", R).Value)) & " " & Recipe.Bp_Item.CurrentCell.OwningColumn.Name & " " & Recipe.Bp_Item.CurrentRow.Index)
+                    Dim Row As Integer = Recipe.Bp_Item.CurrentRow.Index
                     Recipe.Bp_Item.Item("Qty", Row).Value = Line.Qty
                 Next
                 Back_Office.Type_Key(Recipe, Nothing, Keys.F10)
-                Console.WriteLine(String.Join(" | ", Closer.Texts))
                 Assert.Equal(2.0, Value("Select Fr_Qty from Mast_Food_Recipe_Head where Fr_code = @P0", Cake))
                 Assert.Equal(1.5, Value("Select sum(Fr_Item_Qty) from Mast_Food_Recipe_Dtl where Fr_code = @P0", Cake))
                 Recipe.Dispose()
+
+                ' 16005: 4 cakes planned.
+                Dim Plan As FrmDistItem = CType(Back_Office.Open_Menu(16005), FrmDistItem) : Frm = Plan
+                Application.DoEvents()
+                Field(Plan, "Txt_Uomname").Select()
+                Back_Office.Type_Key(Field(Plan, "Txt_Uomname"), "")
+                Back_Office.Type_Key(CType(Field(Plan, "Lov_Production"), ZendeNo.Bp_Lov).TxtSearch, "Test cake 987801")
+                Field(Plan, "Txt_Qty").Text = "4"
+                Field(Plan, "ButNew").GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Field(Plan, "ButNew"), {EventArgs.Empty})
+                Back_Office.Type_Key(Plan, Nothing, Keys.F3)
+                Dim Plan_No As Long = Value("Select Prd_Plan_No from Tran_Production_Plan_Dtl where Prd_Plan_Item_code = @P0 and Prd_Plan_Qty = 4 and Prd_Plan_Status = 1", Cake)
+                Assert.NotEqual(0L, Plan_No)
+                Plan.Dispose()
+
+                ' 16006: the plan's ingredients, twice the recipe, issued from their batches.
+                Dim Issue As FrmOpening = CType(Back_Office.Open_Menu(16006), FrmOpening) : Frm = Issue
+                Application.DoEvents()
+                Pick_Cake(Issue)
+                Back_Office.Type_Key(Issue, Nothing, Keys.F11)
+                Assert.Equal({8.0, 4.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Flour), Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Sugar)})
+                Assert.Equal(140.0, Value("Select sum(Bom_Item_Net_cost) from Tran_Bom_Dtl inner join Tran_Bom_Head on Tran_Bom_Head.Bom_No = Tran_Bom_Dtl.Bom_No where Bom_Prd_Plan_no = @P0", Plan_No))
+                Issue.Dispose()
+
+                ' 16007: the 4 cakes produced into a batch of their own, at the cost of what was issued.
+                Dim Produce As FrmOpening = CType(Back_Office.Open_Menu(16007), FrmOpening) : Frm = Produce
+                Application.DoEvents()
+                Pick_Cake(Produce)
+                Back_Office.Type_Key(Produce, Nothing, Keys.F12)
+                Assert.Equal(4.0, Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Cake))
+                Assert.Equal(35.0, Value("Select BatchDtl_Pur_Cost from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Cake))
+                Assert.Equal(4.0, Value("Select Prd_Plan_Finished_Qty from Tran_Production_Finished_Goods where Prd_Plan_No = @P0", Plan_No))
+                ' The plan is closed: no longer offered for issue or production.
+                Assert.Equal(2.0, Value("Select Prd_Plan_Status from Tran_Production_Plan_Dtl where Prd_Plan_No = @P0", Plan_No))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Items()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Each_Screen_Refuses_Its_Mistake()
+        Add_Items()
+        ' The cake's recipe, and a plan of 30 cakes: more flour (15) than the batch holds (10).
+        Con.Execute_Params("Insert into Mast_Food_Recipe_Head (Fr_code, Fr_Qty) values (@P0, 2)", Cake)
+        Con.Execute_Params("Insert into Mast_Food_Recipe_Dtl (Fr_code, Fr_Item_code, Fr_Item_Qty) values (@P0, @P1, 1), (@P0, @P2, 0.5)", Cake, Flour, Sugar)
+        Con.Execute_Params("Insert into Tran_Production_Plan_Dtl (Prd_Plan_No, Prd_Plan_Date, Prd_Plan_Status, Prd_Plan_Item_code, Prd_Plan_Qty) values" &
+                           " ((Select isnull(max(Prd_Plan_No), 0) + 1 from Tran_Production_Plan_Dtl), getdate(), 1, @P0, 30)", Cake)
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                ' A recipe saved with no item picked.
+                Frm = Back_Office.Open_Menu(16004)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm, Nothing, Keys.F10)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the item"))
+                Frm.Dispose()
+                ' A plan saved with no recipe added.
+                Frm = Back_Office.Open_Menu(16005)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm, Nothing, Keys.F3)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please add the Recipes"))
+                Frm.Dispose()
+                ' An issue beyond the batch's stock is refused whole.
+                Dim Issue As FrmOpening = CType(Back_Office.Open_Menu(16006), FrmOpening) : Frm = Issue
+                Application.DoEvents()
+                Pick_Cake(Issue)
+                Back_Office.Type_Key(Issue, Nothing, Keys.F11)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Stock not available in batch " & Flour))
+                Assert.Equal({10.0, 5.0, 0.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Flour), Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Sugar),
+                                                Value("Select count(*) from Tran_Bom_Head where Bom_Prd_Item_code = @P0", Cake)})
+                Issue.Dispose()
+                ' Finished goods come from a plan, not from an item typed into the grid.
+                Dim Produce As FrmOpening = CType(Back_Office.Open_Menu(16007), FrmOpening) : Frm = Produce
+                Application.DoEvents()
+                Back_Office.Type_Key(Produce.Bp_Item, Nothing)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Manual selection not allowed"))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' A service job card created (14009) for a customer's item, under a service type of the service type master.
+''' </summary>
+Public Class JobCard_Tests
+
+    Private Const Mobile As String = "9879870001"
+
+    Shared Sub New()
+        Back_Office.Main_Form()
+    End Sub
+
+    <Fact>
+    Public Sub Job_Card_Created_For_The_Customers_Item()
+        Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
+        Con.Execute_Params("Delete from Srv_Mast_Engineer where Eng_Code = 987801")
+        Con.Execute_Params("Insert into Srv_Mast_Engineer (Eng_Code, Eng_Type, Eng_Id, Eng_Name, Eng_Status) values (987801, @P0, 'R987801', 'Test repair 987801', 1)", CInt(ClsTransaction.Transaction.Nt_SrvType_Master))
+        Dim Frm As FrmSm_Jobcard_Creation = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(14009), FrmSm_Jobcard_Creation)
+                Application.DoEvents()
+                Dim Name_Box As Control = Frm.Controls.Find("TxtCustName", True).Single()
+                ' Saving with no customer is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Customer Name cannot be empty"))
+                Name_Box.Text = "Test customer 987801" : Frm.TxtMobile.Text = Mobile : Frm.Txtitem.Text = "Test phone 987801" : Frm.TxtEstAmt.Text = "250"
+                Frm.CmbSrvCardtype.SelectedItem = "Test repair 987801"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please note the Job Card No"))
+                Dim Card As DataRow = Get_Row("Select JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type, JobCard_Date from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
+                Assert.Equal({"Test phone 987801", "250", "987801", Today.ToString("d")}, {Card(0) & "", Val(Card(1) & "").ToString, Card(2) & "", CDate(Card(3)).ToString("d")})
+                ' The screen is cleared for the next card.
+                Assert.Equal("", Name_Box.Text)
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
+            Con.Execute_Params("Delete from Srv_Mast_Engineer where Eng_Code = 987801")
+        End Try
+    End Sub
+
+    Private Shared Function Get_Row(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataRow
+        Con.Remove_DataTable("JobCard_Test", False)
+        Con.Fill_DataSet_Params(Sql, "JobCard_Test", Values)
+        Return Con_DataSet.Tables("JobCard_Test").Rows(0)
+    End Function
 End Class

@@ -18,31 +18,43 @@ Public Class Reports_Tests
         Public Sub New()
             Back_Office.Main_Form()
             Remove_Rows()
-            Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area) values (@P0, 'Test dist 987801', 1, 1)", Dist)
-            Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp) values" &
-                               " (@P0, 'R987801', 'Test item 987801', 1, 1, 10, 10, 15, 16), (@P1, 'R987802', 'Test item 987802', 1, 1, 20, 20, 30, 32)", Item1, Item2)
+            Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area, Dist_State, Dist_Gst_Number) values (@P0, 'Test dist 987801', 1, 1, 1, '32ABCDE9878F1Z1')", Dist)
+            Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter) values" &
+                               " (@P0, 'R987801', 'Test item 987801', 1, 1, 10, 10, 15, 16, 1, 1, 1, 1), (@P1, 'R987802', 'Test item 987802', 1, 1, 20, 20, 30, 32, 1, 1, 1, 1)", Item1, Item2)
+            Enter_Document(2001, "INV/987801")
+            Assert.Equal(1.0, Value("Select count(*) from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist))
+            ' Nothing in the programs writes the stock ledger (the database keeps it): its rows of the purchase.
+            Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, Stkled_Qty, Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Comp, Stkled_Loca, stkled_tran_no)" &
+                               " Select BatchDtl_Item_Code, BatchDtl_Code, 1, BatchDtl_Recd_Qty, BatchDtl_Tran_Dt, BatchDtl_Tran_Dt, 1, 1, BatchDtl_Tran_No from Mast_Item_Batch_Dtl where BatchDtl_Item_Code in (@P0, @P1)", Item1, Item2)
+            Enter_Document(2018, "DC/987801")
+        End Sub
+
+        ''' <summary>Types the distributor and 5 of the first item at 10 and 2 of the second at 20 into menu Menu_Id's FrmPurchase and saves (F2).</summary>
+        Private Shared Sub Enter_Document(ByVal Menu_Id As Integer, ByVal Doc_No As String)
             Using Closer As New Modal_Closer
-                Dim Frm As FrmPurchase = CType(Back_Office.Open_Menu(2001), FrmPurchase)
+                Dim Frm As FrmPurchase = CType(Back_Office.Open_Menu(Menu_Id), FrmPurchase)
                 Try
                     Application.DoEvents()
                     Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987801")
                     Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987801")
-                    For Each Line In {({"R987801", 5}), ({"R987802", 2})}
+                    For Each Line In {({"R987801", 5, 10}), ({"R987802", 2, 20})}
                         Dim Row As Integer = If(Line(0) = "R987801", 0, 1)
                         Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", Row)
                         Back_Office.Type_Key(Frm.Bp_Item, Nothing)
                         Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, Line(0))
-                        Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", Row)
-                        Frm.Bp_Item.CurrentCell.Value = Line(1)
-                        Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                        For Each Col_Text In {({"Qty", Line(1)}), ({"Rate", Line(2)})}
+                            Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item(Col_Text(0), Row)
+                            Frm.Bp_Item.BeginEdit(True)
+                            Frm.Bp_Item.EditingControl.Text = CStr(Col_Text(1))
+                            Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                        Next
                     Next
-                    Frm.TxtInvoiceNo.Text = "INV/987801" : Frm.TxtInvoiceAmt.Text = "90" : Frm.DtpPaymDate.Value = Frm.DtpGrnDt.Value.AddDays(30)
+                    Frm.TxtInvoiceNo.Text = Doc_No : Frm.TxtInvoiceAmt.Text = "90" : Frm.DtpPaymDate.Value = Frm.DtpGrnDt.Value.AddDays(30)
                     Frm.ChkBarPrint.Checked = False : Frm.ChkPrint.Checked = False
                     Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Finally
                     Frm.Dispose()
                 End Try
-                Assert.True(Value("Select count(*) from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist) = 1, String.Join(" / ", Closer.Texts))
             End Using
         End Sub
 
@@ -70,11 +82,14 @@ Public Class Reports_Tests
     Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String) As DataRow()
         Dim Frm As Form = Back_Office.Open_Menu(Menu_Id)
         Try
+            Using Closer As New Modal_Closer
             Back_Office.Type_Key(Frm, Nothing, Keys.F5)
             Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
             Tree.SelectedNode = Tree.Nodes.Find(Node, True)(0)
             Dim Rep As ZendeNo.Bp_Report = CType(Frm.GetType().GetProperty("Report").GetValue(Frm), ZendeNo.Bp_Report)
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
             Return Rep.Report_View.Table.Select(Filter)
+            End Using
         Finally
             Frm.Dispose()
         End Try
@@ -83,9 +98,81 @@ Public Class Reports_Tests
     <Fact>
     Public Sub Bill_Wise_Purchase_Report_Lists_The_Bill_With_Its_Amounts()
         Dim Bill As DataRow = Report_Rows(2008, "Detail", "Purc_Dist_Code = " & Dist).Single
-        Console.WriteLine(String.Join("|", Bill.Table.Columns.Cast(Of DataColumn).Select(Function(C) C.ColumnName & "=" & Bill(C).ToString)))
-        Console.WriteLine(String.Join("|", Con.Get_DataTable_Params("Select * from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist).Rows(0).ItemArray))
         Assert.Equal("INV/987801", Bill("Purc_Inv_No") & "")
-        Assert.Equal(90.0, Val(Bill("Purc_Net_Amt") & ""))
+        Assert.Equal({90.0, 135.0, 45.0}, {Val(Bill("Purc_Net_Amt") & ""), Val(Bill("Taxable_Sales_Value") & ""), Val(Bill("Profit_Amt") & "")})
+    End Sub
+
+    <Fact>
+    Public Sub Current_Stock_Report_Shows_The_Purchased_Stock()
+        Dim Rows As DataRow() = Report_Rows(4005, "ProdSum", "Item_Code in (" & Item1 & ", " & Item2 & ")")
+        Assert.Equal({5.0, 2.0}, Rows.OrderBy(Function(R) R("Item_Code")).Select(Function(R) Val(R("clo_qty") & "")))
+        Assert.Equal({50.0, 40.0}, Rows.OrderBy(Function(R) R("Item_Code")).Select(Function(R) Val(R("clo_amt") & "")))
+    End Sub
+    <Fact>
+    Public Sub Purchase_Annexure_Lists_Each_Line_With_Its_Taxable_Value()
+        ' The GST annexure (9008, as 2014) reads the purchase lines of the period with their tax.
+        Dim Lines As DataRow() = Report_Rows(9008, "Annexure_Purchase", "Purc_Inv_No = 'INV/987801'")
+        Assert.Equal({"Test item 987801", "Test item 987802"}, Lines.Select(Function(R) R("Item_Name") & "").OrderBy(Function(N) N))
+        Assert.Equal(90.0, Lines.Sum(Function(R) Val(R("Purc_Taxable_cost") & "")))
+    End Sub
+
+    <Fact>
+    Public Sub Receipt_Note_Report_Lists_Its_Lines()
+        Dim Line As DataRow = Report_Rows(2021, "PurRnProdDetail", "Item_Name = 'Test item 987802'").Single
+        Assert.Equal({2.0, 20.0, 40.0}, {Val(Line("PurRn_Recd_Qty") & ""), Val(Line("PurRn_Cost") & ""), Val(Line("PurRn_Net_Amt") & "")})
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Statistics_Sum_The_Distributor_Purchases()
+        Dim Row As DataRow = Report_Rows(2024, "PurcStatDistSum", "Dist_code = " & Dist).Single
+        Assert.Equal({7.0, 90.0, 7.0, 90.0}, {Val(Row("Purchase_Stock") & ""), Val(Row("Purchase_Value") & ""), Val(Row("Closing_stock") & ""), Val(Row("Closing_Value") & "")})
+    End Sub
+    Private Shared Function Field(ByVal Frm As Form, ByVal Name As String) As Object
+        Return Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+    End Function
+
+    <Fact>
+    Public Sub Item_Stock_Ledger_Runs_From_Opening_To_Closing()
+        Dim Frm As Form = Back_Office.Open_Menu(4022)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Load_Button As Button = CType(Field(Frm, "But_Load"), Button)
+                ' Loading with no item picked is the mistake the screen checks.
+                Load_Button.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please select the Corret Item"))
+                Back_Office.Type_Key(CType(Field(Frm, "Txt_ItemName"), Control), "Test item 987801")
+                Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test item 987801")
+                Load_Button.PerformClick()
+                Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
+                Assert.Equal({"Opening Stock", "Purchase", "Closing Stock"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells("Tran_Type").Value & ""))
+                Assert.Equal(5.0, Val(Grid.Item("Clo_Qty", 2).Value & ""))
+            End Using
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub Gstr2A_Reconciliation_Matches_The_Purchase_With_The_Portal_Row()
+        ' The portal's B2B sheet as the screen's OleDb read gives it (no header text: F1 supplier GSTIN, F3 invoice
+        ' number, F6 invoice value, F9 rate, F10 taxable, F11 IGST, F12 CGST, F13 SGST). The ACE provider that reads
+        ' the file is Windows only, so the rows are handed to the screen as that read leaves them.
+        Dim Frm As Form = Back_Office.Open_Menu(9011)
+        Try
+            Dim Sheet As New DataTable
+            For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col) : Next
+            Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987801", "", "", "90", "", "", "0", "90", "0", "0", "0")
+            Frm.GetType().GetField("Dt_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, Sheet)
+            Frm.GetType().GetField("Dv_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, New DataView(Sheet))
+            Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
+            Dim Remark = Function() Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Inv_No").Value & "" = "INV/987801").Cells("Remarks").Value & ""
+            Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+            Assert.Equal("Matched", Remark())
+            ' A taxable value that differs from the bill's is the mismatch it reports.
+            Sheet.Rows(0)("F10") = "80"
+            Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+            Assert.Equal("Taxable Amount Mismatched", Remark())
+        Finally
+            Frm.Dispose()
+        End Try
     End Sub
 End Class

@@ -2,14 +2,16 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' Role rights set on FrmRoleRights (menu 1032, menu security) and their effect on the logged-in
-''' role: FrmMain's Call_Menu checks them (Get_Role_Admin_Approval) before it opens a screen. Rows a
-''' test adds are removed again.
+''' Role rights set on FrmRoleRights (menus 1032 and 1033, menu and function-key security) and their
+''' effect on the logged-in role: FrmMain's Call_Menu checks them (Get_Role_Admin_Approval) before it
+''' opens a screen, and a screen's key bar leaves out a key taken away. Then FrmMain's own colour
+''' theme. Rows a test adds are removed again.
 ''' </summary>
 Public Class Security_Tests
 
     Shared Sub New()
         Back_Office.Main_Form()
+        Get_License_Details()
     End Sub
 
     ''' <summary>A value a screen keeps in a private field (the grid's column names, its buttons).</summary>
@@ -32,31 +34,107 @@ Public Class Security_Tests
         Dim Closer As New Modal_Closer
         Try
             Frm = CType(Back_Office.Open_Menu(1032), FrmRoleRights)
-            Console.Error.WriteLine("DBG " & String.Join(" // ", Closer.Texts) & " items=" & Frm.CmbRole.Items.Count & " text=" & Frm.Text & " head=" & (Frm.Lblformhead Is Nothing) & " rows=" & Frm.Bp_Menu.RowCount)
-            Back_Office.Run(Frm, "DesignForm")
-            Console.Error.WriteLine("DBG " & String.Join(" // ", Closer.Texts) & " items=" & Frm.CmbRole.Items.Count & " text=" & Frm.Text & " head=" & (Frm.Lblformhead Is Nothing) & " rows=" & Frm.Bp_Menu.RowCount)
             With Frm.CmbRole
                 .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = Val(Login_Role))
             End With
             Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
-            ' Enter on the Master menu lists its screens; the steward master's Allow box is cleared.
+            ' Enter on the Master menu lists its screens; the Allow box of distributor vs items is cleared.
             Frm.Bp_Menu.CurrentCell = Menu_Row(Frm, 1).Cells(0)
             Back_Office.Type_Key(Frm.Bp_Menu, Nothing)
-            Dim Allow As DataGridViewCell = Menu_Row(Frm, 1087).Cells(CStr(Field(Frm, "FlexMnu_Rights_Allow")))
+            Dim Allow As DataGridViewCell = Menu_Row(Frm, 1053).Cells(CStr(Field(Frm, "FlexMnu_Rights_Allow")))
             Frm.Bp_Menu.CurrentCell = Allow
             Allow.Value = 0
-            Assert.Equal(0, CInt(Con.GetValue_Params("Select Rights_Allow from Mast_Role_rights where Rights_Menu_Id = 1087 and Rights_Role_Code = @P0", Val(Login_Role))))
+            Assert.Equal(0, CInt(Con.GetValue_Params("Select Rights_Allow from Mast_Role_rights where Rights_Menu_Id = 1053 and Rights_Role_Code = @P0", Val(Login_Role))))
             ' The role's rights as the login loads them; the menu then opens nothing.
             Set_Role_Rights()
-            Dim Before As Integer = Main.MdiChildren.OfType(Of FrmSubMaster).Count
-            Main.Call_Menu(1087)
-            Assert.Equal(Before, Main.MdiChildren.OfType(Of FrmSubMaster).Count)
+            Main.Call_Menu(1053)
+            Assert.DoesNotContain(Main.MdiChildren, Function(C) C.Tag & "" = "1053")
+            ' Given back on the screen, the menu opens its screen again.
+            Allow.Value = 1
+            Set_Role_Rights()
+            Back_Office.Open_Menu(1053).Dispose()
         Finally
-            Console.Error.WriteLine("DBG " & String.Join(" // ", Closer.Texts))
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
-            Con.Execute_Params("Delete from Mast_Role_rights where Rights_Menu_Id = 1087 and Rights_Role_Code = @P0", Val(Login_Role))
+            Con.Execute_Params("Delete from Mast_Role_rights where Rights_Menu_Id = 1053 and Rights_Role_Code = @P0", Val(Login_Role))
             Set_Role_Rights()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Function_Key_Taken_From_A_Role_Leaves_The_Screen()
+        Dim Frm As FrmRoleRights = Nothing
+        Dim Item As FrmItem = Nothing
+        Dim Closer As New Modal_Closer
+        Try
+            Frm = CType(Back_Office.Open_Menu(1033), FrmRoleRights)
+            With Frm.CmbRole
+                .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = Val(Login_Role))
+            End With
+            With CType(Field(Frm, "Cmb_Screen"), ComboBox)
+                .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = 1015)
+            End With
+            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            ' The item master's Save key (program 10152) is taken from the role.
+            Dim Prg_Column As String = Field(Frm, "FlexMnu_Rights_Prg_Code")
+            Dim Allow As DataGridViewCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Prg_Column).Value & "") = 10152).Cells(CStr(Field(Frm, "FlexMnu_Rights_Allow")))
+            Frm.Bp_Menu.CurrentCell = Allow
+            Allow.Value = 0
+            Set_Role_Rights()
+            Back_Office.Main_Form().Call_Menu(1015)
+            Item = Back_Office.Main_Form().MdiChildren.OfType(Of FrmItem).Last
+            Assert.Equal("10151", Item.FuncKey_1.Tag & "")
+            Assert.Equal("", Item.FuncKey_2.Tag & "")
+        Finally
+            Closer.Dispose()
+            If Item IsNot Nothing Then Item.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Role_rights where Rights_Screen_Code = 1015 and Rights_Role_Code = @P0", Val(Login_Role))
+            Set_Role_Rights()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Setting_Changed_On_The_Configuration_Screen_Is_Read_Back()
+        Dim Frm As FrmRoleRights = Nothing
+        Dim Before As String = Get_Config_Value(108, 3)
+        Dim Closer As New Modal_Closer
+        Try
+            Frm = CType(Back_Office.Open_Menu(1043), FrmRoleRights)
+            With CType(Field(Frm, "Cmb_Screen"), ComboBox)
+                .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = 108)
+            End With
+            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            ' The touch screen's category columns (key 3) set to 2.
+            Dim Key_Column As String = Field(Frm, "FlexCfg_KeyValue")
+            Dim Value As DataGridViewCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Key_Column).Value & "") = 3).Cells(CStr(Field(Frm, "FlexCfg_Value")))
+            Frm.Bp_Menu.CurrentCell = Value
+            Value.Value = "2"
+            Get_Config_data()
+            Assert.Equal("2", Get_Config_Value(108, 3))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Update Mast_Config set Cfg_value = @P0 where Cfg_Screen_Code = 108 and Cfg_KeyValue = 3", Before)
+            Get_Config_data()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Colour_Theme_Picked_Is_The_Next_Start_Default()
+        Dim Main As FrmMain = Back_Office.Main_Form()
+        Dim Colour As ToolStripSplitButton = Field(Main, "Mnu_Colour")
+        Dim Before As String = Con.GetValue("Select Cfg_value from Mast_Config_User where Cfg_KeyValue = 'DefColor'") & ""
+        Try
+            Dim Red As ToolStripItem = Colour.DropDownItems.Cast(Of ToolStripItem).First(Function(I) I.Text = "Red")
+            Red.PerformClick()
+            ' The start reads it back (ModConnect.main) as the user's colour theme.
+            ModConnect.main()
+            Assert.Equal(CInt(Red.Tag), CInt(UserColourTheme))
+        Finally
+            Con.Execute("Delete from Mast_Config_User where Cfg_KeyValue = 'DefColor'")
+            If Before <> "" Then Con.Execute_Params("Insert into Mast_Config_User (Cfg_User_Code, Cfg_Ctr_Code, Cfg_KeyValue, Cfg_value, ts) values (0, '', 'DefColor', @P0, getdate())", Before)
+            ModConnect.main()
         End Try
     End Sub
 End Class

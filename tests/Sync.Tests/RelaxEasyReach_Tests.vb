@@ -28,8 +28,9 @@ Public Class Easy_Reach_Running
                 "values (1, 'http://127.0.0.1:18081/sms/send?uid=<<uid>>&to=<<mobile>>&msg=<<msg>>', @p0, @p1, @p2, '', '', '', '', '', '91')", Encrypt("shop1"), Encrypt("pw"), Encrypt("RELAX"))
         Run_Sql("Insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value) values (0, 97, '1')")
         Run_Sql("Insert into Blive_imei_details (imei_imeinumber, imei_wamp_server_port, imei_webservice_port) values (@p0, '8080', '')", Encrypt(Imei))
-        AddHandler Service.Status, Sub(M) Console.Error.WriteLine("DBGSTATUS " & Now.ToString("HH:mm:ss.fff") & " " & M)
-        AddHandler Service.Local_Identification, Sub(A, B) Console.Error.WriteLine("DBGLOCAL " & Now.ToString("HH:mm:ss.fff") & " " & A & " " & B)
+        ' Under Mono, a blocking web request waits for its own completion on the thread's context: a
+        ' timer thread that made a Label (SendRequest does) must not get a WinForms context it never pumps.
+        WindowsFormsSynchronizationContext.AutoInstall = False
         Using Closer As New Modal_Closer
             Service.Start()
         End Using
@@ -37,6 +38,7 @@ Public Class Easy_Reach_Running
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Run_Sql("Delete from Mast_Config where Cfg_Screen_Code = 0 and Cfg_KeyValue = 97; Delete from Blive_imei_details")
+        WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 End Class
 

@@ -78,4 +78,60 @@ Public Class Sales_Tests
             Assert.Equal(Last_Bill, Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'"))
         End Using
     End Sub
+
+    ''' <summary>An item of a held ticket voided (returned) on its recall: the bill leaves it out and keeps it as returned.</summary>
+    <Fact>
+    Public Sub Returned_Item_Leaves_The_Bill()
+        Messages.Clear()
+        Free_Table(1)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Sell(Open_Table(Host, "T1"), "Tea", "Coffee")
+            Tender_Key(Host.Sales, "", Keys.F6)
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T1")
+            Run(Field(Sales, "Panel_Ticket"), "Obj_Item_Selected", "Pan_Item_1", 1, True)
+            Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "10814"))
+            Tender_Key(Sales, "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Assert.Equal(10D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(1D, CDec(Value("Select Bill_Void_Qty from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Item_Code = 2", Bill)))
+            Assert.Empty(Messages)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A weighed item takes its quantity from the scale. The scale's line reaches the accessories'
+    ''' Cls_SerialPort, which parses it and hands the weight to the till's ticket through
+    ''' PosAccessories\Weighing_Scale.xml. Mono's SerialPort can't open a pseudo-terminal (its modem-line
+    ''' ioctl fails there), so the test feeds the line as the port's received data.
+    ''' </summary>
+    <Fact>
+    Public Sub Weighed_Item_Takes_The_Scale_Reading()
+        Messages.Clear()
+        Free_Table(2)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T2")
+            IO.Directory.CreateDirectory(MyappPath & "\PosAccessories")
+            Using Scale As New ZendeNo.Cls_SerialPort With {.Pos_Accessories_Type = ZendeNo.Cls_SerialPort.Enum_Pos_Accessories_Type.Weighing_Scale,
+                    .Read_Line = False, .Write_Data_Path = MyappPath & "\PosAccessories", .Write_Data_FileName = "Weighing_Scale.xml"}
+                Run(Scale, "MyPort_DataReceived", New Scale_Line, Nothing)
+                Wait(Function() Val(Field(Field(Sales, "Panel_Ticket"), "My_GlobVar").Var_Scanned_Weighing_Scale) <> 0, 10)
+            End Using
+            Sell(Sales, "Rice (kg)")
+            Dim Lines As DataGridView = Field(Field(Sales, "Panel_Ticket"), "Bp_Item")
+            Assert.Equal("1.250", Lines.Rows(0).Cells("Qty").Value & "")
+            Tender_Key(Sales, "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Assert.Equal(50D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Empty(Messages)
+        End Using
+    End Sub
+
+    ''' <summary>The scale's end of the serial line: what the port has received.</summary>
+    Private Class Scale_Line
+        Public Function ReadExisting() As String
+            Return "ST,GS,  1.250kg" & vbCrLf
+        End Function
+    End Class
 End Class

@@ -35,4 +35,15 @@ Public Class Start_Tests
             Run(Frm, "Obj_KeyDown", Frm.Controls.Find("Txt_Pin", True)(0), New KeyEventArgs(Keys.Escape))
         End Using
     End Sub
+
+    ''' <summary>A table tapped before a steward is picked opens nothing and asks for the steward.</summary>
+    <Fact>
+    Public Sub Table_Needs_A_Steward()
+        Messages.Clear()
+        Using Host As FrmTouch_Host = Login()
+            Click(Buttons(Host.Tables.Controls.Find("Btn_Table", True)(0)).First(Function(B) B.DView?.Count > 0))
+            Assert.Null(Host.Sales)
+            Assert.Equal("Select steward to continue", DirectCast(Field(Host.Tables, "Btn_Steward"), Cls_Button).Label_Text)
+        End Using
+    End Sub
 End Class

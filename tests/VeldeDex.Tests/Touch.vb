@@ -12,8 +12,6 @@ Imports Mibevan
 Friend Module Touch
 
     Friend ReadOnly Messages As New List(Of String)
-    ''' <summary>The answer the next message boxes get (Nothing: closed, as Cancel).</summary>
-    Friend Answer As DialogResult?
     Private Started As Boolean
     Private Pin_Typed As Boolean
     Private Pin As String
@@ -69,8 +67,7 @@ Friend Module Touch
                                 End Sub)
             ElseIf Frm.Modal Then
                 Messages.Add(Frm.Text & ": " & Frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Frm) & String.Join(" ", Frm.Controls.Cast(Of Control).SelectMany(Function(C) C.Controls.Cast(Of Control).Concat({C})).Select(Function(C) C.Text)))
-                If Environment.GetEnvironmentVariable("TOUCH_TRACE") <> "" Then Console.WriteLine("MSG " & Messages.Last & vbLf & Environment.StackTrace)
-                If Answer.HasValue Then Frm.DialogResult = Answer.Value Else Frm.Close()
+                Frm.Close()
             End If
         Next
     End Sub
