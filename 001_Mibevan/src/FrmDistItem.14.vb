@@ -637,7 +637,7 @@ Partial Public Class FrmDistItem
             ElseIf Lov Is Lov_Uom Then
                 Uom_Lov_Cancelled()
                 Txt_Uomname.Text = Cell("Uom_Name")
-                Txt_Uomcode.Text = Cell("Uom_Code")
+                Txt_Uomcode.Text = Cell("Uom_code")
                 Fill_Uom_Exists()
                 Txt_Qty.Focus()
             ElseIf Lov Is Lov_Commission Then

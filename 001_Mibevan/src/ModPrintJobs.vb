@@ -1,5 +1,5 @@
 ''' <summary>
-''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintReceipt, PrintChitReceipt, PrintPickList,
+''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintReceipt, PrintChitReceipt, PrintPayment, PrintPickList,
 ''' PrintPayment_Approval): a Cls_Print with the company's details and the document's print profile,
 ''' then the document's entry point. Arguments: the document number, a duplicate (reprint), a
 ''' preview, and the DOS (text) mode.
@@ -64,6 +64,14 @@ Module ModPrintJobs
             New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Chit_Receipt()
         Catch ex As Exception
             ShowErrorMsg("ModPrintJobs", "PrintChitReceipt", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintPayment(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, Payment_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Payment()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintPayment", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

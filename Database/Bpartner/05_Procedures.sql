@@ -155,9 +155,9 @@ AS
 BEGIN
   SET NOCOUNT ON
   SELECT o.Out_No, o.Out_Dist_Code, o.Out_Date, o.Out_Ref_No, o.Out_Ref_Amt, o.Out_Dis_Amt, o.Out_Tran_Type, o.Out_Book_Type, o.Out_Paym_Ref_Name
-    , o.Out_Comp, o.Out_Loca, o.User_Id, o.Ctr_Code, p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, p.Bill_Paym_Ref_Date, isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount
-  FROM Out_Distributor o LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_Tran_No = o.Out_No AND p.Bill_Paym_Tran_Type = o.Out_Tran_Type
-  WHERE o.Out_No = @Tran_No
+    , o.Out_Comp, o.Out_Loca, o.User_Id, o.Ctr_Code, p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, isnull(convert(varchar(10), p.Bill_Paym_Ref_Date, 120), '') AS Bill_Paym_Ref_Date, isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount
+  FROM Out_Distributor o LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_No = o.Out_Paym_Ref_No
+  WHERE o.Out_No = @Tran_No AND o.Out_Tran_Type IN (10, 32)
 END
 GO
 CREATE PROCEDURE [dbo].[Sp_Acc_Receipt] @Tran_No int

@@ -17,3 +17,7 @@ GO
 -- A chit receipt is voucher type 21 (its print takes its title from Tran_Ref_Master row 21).
 UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 21 WHERE Tran_Ref_Screen_Code = 39 AND Tran_Ref_Book_Type = 1
 GO
+-- A distributor payment is voucher type 10 (book 1): its print, posting and reports read Out_Distributor rows of
+-- type 10 (or 32, book 2).
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 10 WHERE Tran_Ref_Screen_Code = 22 AND Tran_Ref_Book_Type = 1
+GO

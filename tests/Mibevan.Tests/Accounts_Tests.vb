@@ -2,9 +2,9 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' Accounts jobs of the back office against the SQL Server stand-in: vouchers typed into FrmOutAdjust
-''' as FrmMain opens it, posted to Acc_Voucher / Tran_Voucher and seen in the reports of FrmRep_Ledger.
-''' The ledgers and vouchers a test adds are removed again.
+''' Accounts jobs of the back office against the SQL Server stand-in: vouchers and distributor payments
+''' typed into FrmOutAdjust as FrmMain opens it, posted to Acc_Voucher / Tran_Voucher and seen in the
+''' reports of FrmRep_Ledger. The ledgers and vouchers a test adds are removed again.
 ''' </summary>
 Public Class Accounts_Tests
 
@@ -131,6 +131,37 @@ Public Class Accounts_Tests
             Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Vouch_Paym_Ref_No from Tran_Voucher where Vouch_Ledger_Code = @P0)", Expense_Ledger)
             Con.Execute_Params("Delete from Tran_Voucher where Vouch_Ledger_Code = @P0", Expense_Ledger)
             Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1)", Expense_Ledger, Till_Ledger)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub Distributor_Payment_In_Cash_Settles_Part_Of_A_Purchase_Bill_And_Is_Posted()
+        Const Dist As Long = 987661
+        ' A purchase bill of 800 outstanding to the distributor, and a cash ledger to pay it from.
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (@P0, 'DP987661', 'Test pay distributor', 1)", Dist)
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent) values (@P0, 'Test cash 987662', 1, 1, '.-15.')", Dist + 1)
+        Con.Execute_Params("Insert into Out_Distributor (Out_Dist_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt, Out_AccVouc_No) values (@P0, 800, @P0, 16, getdate(), getdate(), 'INV77', 'Serve', 800, getdate(), 1, 1, 0, 0)", Dist)
+        Con.Execute_Params("Insert into Out_Distributor_Dtl (Out_Dist_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 16, @P0, 800, @P0, 16, 1)", Dist)
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As New Modal_Closer
+        Try
+            Frm = CType(Back_Office.Open_Menu(5001), FrmOutAdjust)
+            Back_Office.Type_Key(Frm.TxtCustName, "DP987661")
+            Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
+            Assert.Equal("INV77 300.00", Frm.Bp_Out.Item("RefNo", 0).Value & " " & Frm.Bp_Out.Item("Adjust", 0).Value)
+            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+            Assert.Equal(500D, CDec(Con.GetValue_Params("Select sum(Out_Ref_Amt) from Out_Distributor_Dtl where Out_Dist_Code = @P0 and Out_Ref_No = @P0", Dist)))
+            ' Payment voucher 10: the distributor debited, the cash ledger credited.
+            Dim Paym_No As Long = CLng(Con.GetValue_Params("Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10", Dist))
+            Assert.Equal(-300D, CDec(Con.GetValue_Params("Select Vouch_Amt from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No = @P0 and Vouch_Ledger_Code = @P1", Paym_No, Dist)))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No in (Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+            Con.Execute_Params("Delete from Out_Distributor_Dtl where Out_Dist_Code = @P0", Dist)
+            Con.Execute_Params("Delete from Out_Distributor where Out_Dist_Code = @P0", Dist)
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Dist + 1)
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
         End Try
     End Sub
 End Class

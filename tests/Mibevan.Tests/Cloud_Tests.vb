@@ -270,26 +270,4 @@ Public Class Cloud_Tests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Scratch_Other_Sync_Modes()
-        Dim Main As FrmMain = Back_Office.Main_Form()
-        Dim Seen As New List(Of String)
-        Dim Driver As New Timer With {.Interval = 300}
-        AddHandler Driver.Tick, Sub()
-                                    For Each Dlg In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList
-                                        Dim Msg = Dlg.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                                        Dim Sync As FrmOutletSync = TryCast(Dlg, FrmOutletSync)
-                                        If Sync IsNot Nothing Then Seen.Add("SYNC " & Sync.Text & " rows=" & Sync.Dgv_Status.RowCount & " head=" & Sync.Dgv_Head.RowCount)
-                                        Seen.Add(Dlg.Text & ": " & If(Msg Is Nothing, "", Msg.GetValue(Dlg)))
-                                        Dlg.BeginInvoke(New Action(AddressOf Dlg.Close))
-                                    Next
-                                End Sub
-        Driver.Start()
-        For Each Id In {8007, 8015, 8020}
-            Main.Call_Menu(Id)
-        Next
-        Driver.Dispose()
-        Console.WriteLine("DBG " & String.Join(" || ", Seen))
-    End Sub
-
 End Class

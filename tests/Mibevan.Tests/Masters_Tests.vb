@@ -156,6 +156,31 @@ Public Class Masters_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Item_Is_Given_A_Unit_With_Its_Conversion()
+        Dim Item_Code As Long = Val(Con.GetValue("Select min(Item_Code) from Mast_Item where Item_Name = 'Tea'") & "")
+        Dim Uom_Code As Long = Val(Con.GetValue("Select min(Uom_Code) from Mast_Uom where Uom_Name = 'Nos'") & "")
+        Dim Frm As FrmDistItem = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(1068), FrmDistItem)
+            Using Closer As New Modal_Closer
+                Frm.FuncKey_2.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please select the Product"))
+                ' A name and Enter open each list; the row typed for is picked.
+                Back_Office.Type_Key(Ctl(Frm, "Txt_ItemName"), "Tea")
+                Pick(Ctl(Frm, "Lov_Item"), "Tea")
+                Back_Office.Type_Key(Ctl(Frm, "Txt_Uomname"), "Nos")
+                Pick(Ctl(Frm, "Lov_Uom"), "Nos")
+                Ctl(Frm, "Txt_Qty").Text = "12"
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal(12D, CDec(Con.GetValue_Params("Select Item_Uom_Qty from Mast_Item_Uom where Item_Code = @P0 and Item_Uom_Code = @P1", Item_Code, Uom_Code)))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Item_Uom where Item_Code = @P0 and Item_Uom_Code = @P1", Item_Code, Uom_Code)
+        End Try
+    End Sub
+
     <Theory>
     <InlineData(1087, "Mast_Steward", "Stew_Name")> <InlineData(1088, "Mast_Kitchen_Notes", "Kn_Name")> <InlineData(1089, "Mast_Kitchen", "Kn_Name")>
     <InlineData(1090, "Mast_Table", "Table_Id")> <InlineData(1091, "Mast_Discount", "Dis_Name")>

@@ -83,7 +83,7 @@ Public Class LanvaZo_Tests
         Run_Sql("Delete from Mast_Branch where Branch_Code in (1, 9703); Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (9703, 'DC 9703', '', 1, 'DC'), (1, 'Main Outlet', '', 0, 'O')")
         Try
             ModOutletManagementService.ShowDialog()
-            ' The outlet's public address (the stand-in's lookup) and its SQL port, in HQ's branch row of the outlet.
+            ' The outlet's public address (the stand-in's lookup) and its server's SQL port, in HQ's branch row of the outlet.
             ' The worker shows its state on the form through Invoke, so the form's thread takes messages meanwhile.
             Dim Ip As Object = Nothing
             For I As Integer = 1 To 40
@@ -92,7 +92,7 @@ Public Class LanvaZo_Tests
                 Threading.Thread.Sleep(250)
                 Application.DoEvents()
             Next
-            Assert.Equal("127.0.0.1,14330", Ip)
+            Assert.Equal("127.0.0.1," & Run_Sql("select local_tcp_port from sys.dm_exec_connections where local_tcp_port is not null"), Ip)
         Finally
             Run_Sql("Delete from Mast_Branch where Branch_Code in (1, 9703)")
         End Try

@@ -24,15 +24,13 @@ Public Class Start_Tests
         End Using
     End Sub
 
-    ''' <summary>A PIN that no user has is refused and the login stays.</summary>
+    ''' <summary>A PIN that no user has is refused: no table screen opens.</summary>
     <Fact>
     Public Sub Unknown_Pin_Is_Refused()
         Messages.Clear()
         Using Host As FrmTouch_Host = Login("9999")
             Assert.Contains(Messages, Function(M) M.Contains("User not found"))
             Assert.Null(Host.Tables)
-            Dim Frm As Form = Application.OpenForms.OfType(Of FrmLoginTouch).Single
-            Run(Frm, "Obj_KeyDown", Frm.Controls.Find("Txt_Pin", True)(0), New KeyEventArgs(Keys.Escape))
         End Using
     End Sub
 

@@ -68,6 +68,10 @@ Friend Module Touch
             ElseIf Frm.Modal Then
                 Messages.Add(Frm.Text & ": " & Frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Frm) & String.Join(" ", Frm.Controls.Cast(Of Control).SelectMany(Function(C) C.Controls.Cast(Of Control).Concat({C})).Select(Function(C) C.Text)))
                 Frm.Close()
+                ' A refused PIN: the user leaves the login (Escape), which closes the till's window.
+                For Each Pin_Form As FrmLoginTouch In Application.OpenForms.OfType(Of FrmLoginTouch).Where(Function(L) Pin_Typed And L.Visible).ToList
+                    Pin_Form.BeginInvoke(Sub() Run(Pin_Form, "Obj_KeyDown", Pin_Form.Controls.Find("Txt_Pin", True)(0), New KeyEventArgs(Keys.Escape)))
+                Next
             End If
         Next
     End Sub
