@@ -47,8 +47,6 @@ Partial Public Class FrmOutletSync
                     FlexSync_DispName = "Disp_Name" : FlexSync_Table_Name = "Table_Name" : FlexSync_Table_Pk = "Table_Pk" : FlexSync_Table_Exception = "Table_Exception"
                     FlexSync_Table_Ts = "Table_Ts" : FlexSync_Table_Is_Restrict_Update = "Is_Restrict_Update" : FlexSync_Table_Is_HQ = "Is_HQ" : FlexSync_Table_Is_Parent = "Is_Parent"
                     FlexSync_Api_Name = "Api_Name" : FlexSync_Table_Response = "Table_Response" : FlexSync_Table_Response_query = "Table_Response_Query" : FlexSync_Table_SQL = "Table_SQL" : FlexSync_Status = "Status"
-                    ' The list of tables starts empty (a Bp_Dgv starts with one row), so an empty list paints no dates.
-                    Dgv_Status.RowCount = 0
                     Add_Columns(Dgv_Status, "Sno|No,Disp_Name|Table,Table_Name|,Table_Pk|,Table_Exception|,Table_Ts|Last Sync,Is_Restrict_Update|,Is_HQ|,Is_Parent|,Api_Name|,Table_Response|,Table_Response_Query|,Table_SQL|,Status|Status")
                     Fill_Sync_MasterData()
             End Select

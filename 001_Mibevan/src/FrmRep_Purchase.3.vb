@@ -58,17 +58,7 @@ Partial Public Class FrmRep_Purchase
 
     ''' <summary>Shows the rows of Sql in a new report in Pan_Rep, with the columns Set_Columns adds, as the other reports of the screen do.</summary>
     Private Sub Show_Purchase_Report(ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of Bp_Report))
-        Con.Remove_DataTable("Purchase_Report", False)
-        Con.Fill_DataSet(Sql_Query, "Purchase_Report")
-        If Drill_Down_Report_Query = String.Empty And Not MyRep Is Nothing Then MyRep.Dispose()
-        MyRep = New Bp_Report() : MyRep.Parent = Pan_Rep : MyRep.Dock = DockStyle.Fill
-        MyRep.Report_View = New DataView(Con_DataSet.Tables("Purchase_Report"), "", "", DataViewRowState.CurrentRows)
-        MyRep.Report_Show_AlternateColor = False
-        MyRep.Report_Title = Title
-        Set_Columns(MyRep)
-        MyRep.Execute()
-        MyRep.BringToFront() : MyRep.Focus()
-        AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
+        MyRep = Show_Report_Rows(Pan_Rep, MyRep, Drill_Down_Report_Query, "Purchase_Report", Sql_Query, Title, Set_Columns, AddressOf Drill_Down_Report)
     End Sub
 
     ''' <summary>The report shown (for the callers that read its rows).</summary>

@@ -254,6 +254,7 @@ Partial Public Class FrmRep_Sales
 
         DesignForm()
         Designform_Filter()
+        Fill_Report_Bar()
 
         ' This hint is cleared again in ExitScreen.
         Show_Message_Status("Press Ctrl to toggle filter in reports")
@@ -304,9 +305,11 @@ Partial Public Class FrmRep_Sales
             TxtMatrixFilter = New Label With {.Dock = DockStyle.Bottom, .Height = 120, .Visible = False}
             DtpFromDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5}
             DtpToDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5}
+            Tv_RepBar = New TreeView With {.Dock = DockStyle.Fill, .Enabled = False}
+            BtnShow = New Button With {.Text = "&Show", .Left = 245, .Top = 4}
             Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
-            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt})
-            Panel_Filter.Controls.Add(TxtMatrixFilter)
+            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt, BtnShow})
+            Panel_Filter.Controls.AddRange(New Control() {Tv_RepBar, TxtMatrixFilter})
             Me.Controls.AddRange(New Control() {Pan_Rep, Panel_Filter, Pan_Date})
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
@@ -344,6 +347,10 @@ Partial Public Class FrmRep_Sales
                 Case "ProfitDetail".ToUpper : Report_ProfitDetail()
                 Case "ProfitProdDetail".ToUpper : Report_ProfitProdDtl()
                 Case "ProdMatSum".ToUpper : Report_ProdMatSum()
+                Case "EstMonSum".ToUpper : Show_Rows(Get_Report_SalEst_BillWise_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Estimate Monthly Summary", Sub(R) Set_Report_SalEst_BillWise_MonSum_Columns(R, ""))
+                Case "EstDailySum".ToUpper : Show_Rows(Get_Report_SalEst_BillWise_DailySum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Estimate Daily Summary", Sub(R) Set_Report_SalEst_BillWise_DailySum_Columns(R, ""))
+                Case "EstDetail".ToUpper : Show_Rows(Get_Report_SalEst_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Estimate Detail", Sub(R) Set_Report_SalEst_BillWise_Dtl_Columns(R, ""))
+                Case "EstPendingDtl".ToUpper : Show_Rows(Get_Report_SalEst_BillWise_PendingDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Pending Estimate Detail", Sub(R) Set_Report_SalEst_BillWise_PendingDtl_Columns(R, ""))
             End Select
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)

@@ -91,4 +91,28 @@ Public Module Mod_Report_Filter
     End Function
 #End Region
 
+#Region "Showing a report"
+    ''' <summary>
+    ''' Shows the rows of Sql_Query (kept in Con_DataSet as Table_Name) in a new report docked in Pan_Rep,
+    ''' titled Title, with the columns Set_Columns adds, and returns it. The report shown before (Old_Rep)
+    ''' goes, unless a drill-down (Drill_Down_Report_Query not empty) keeps it under the new one; the new
+    ''' report's drill-down goes to Drill_Down.
+    ''' </summary>
+    Public Function Show_Report_Rows(ByVal Pan_Rep As Control, ByVal Old_Rep As Bp_Report, ByVal Drill_Down_Report_Query As String, ByVal Table_Name As String,
+                                     ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of Bp_Report), ByVal Drill_Down As Bp_Report.Drill_DownEventHandler) As Bp_Report
+        Con.Remove_DataTable(Table_Name, False)
+        Con.Fill_DataSet(Sql_Query, Table_Name)
+        If Drill_Down_Report_Query = String.Empty And Not Old_Rep Is Nothing Then Old_Rep.Dispose()
+        Dim MyRep As New Bp_Report With {.Parent = Pan_Rep, .Dock = DockStyle.Fill}
+        MyRep.Report_View = New DataView(Con_DataSet.Tables(Table_Name), "", "", DataViewRowState.CurrentRows)
+        MyRep.Report_Show_AlternateColor = False
+        MyRep.Report_Title = Title
+        Set_Columns(MyRep)
+        MyRep.Execute()
+        MyRep.BringToFront() : MyRep.Focus()
+        AddHandler MyRep.Drill_Down, Drill_Down
+        Return MyRep
+    End Function
+#End Region
+
 End Module

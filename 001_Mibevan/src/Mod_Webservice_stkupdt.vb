@@ -93,7 +93,7 @@ Module Mod_Webservice_stkupdt
             Sql = "Select"
             Sql += " Case when Head.DorrevikUpdt_RealTimeUpdt=1 then Head.DorrevikUpdt_No else DorrevikUpdt_RealTimeUpdt end DorrevikUpdt_No"
             Sql += ", Case when Head.DorrevikUpdt_RealTimeUpdt=1 then Head.DorrevikUpdt_Ref_No else HeadMax.DorrevikUpdt_Ref_No end DorrevikUpdt_Ref_No"
-            Sql += ", Stkupdt_date"
+            Sql += ", DorrevikUpdt_Date"
             Sql += ", User_Id"
             Sql += ", Ctr_Code"
             Sql += ", DorrevikUpdt_Item_Code as Item_Code"

@@ -598,8 +598,8 @@ CREATE TABLE [dbo].[Tran_Dist_Item_Offer] (
 GO
 CREATE TABLE [dbo].[Tran_DorrevikUpdt_Dtl] (
   [DorrevikUpdt_BatchDtl_Code] bigint NULL,
-  [DorrevikUpdt_Batch_Code] varchar(250) NULL,
-  [DorrevikUpdt_No] varchar(250) NULL,
+  [DorrevikUpdt_Batch_Code] bigint NULL,
+  [DorrevikUpdt_No] bigint NULL,
   [DorrevikUpdt_Sno] int NULL,
   [DorrevikUpdt_Item_Code] bigint NULL,
   [DorrevikUpdt_Phy_Stock] decimal(18,3) NULL,
@@ -611,7 +611,7 @@ CREATE TABLE [dbo].[Tran_DorrevikUpdt_Dtl] (
 )
 GO
 CREATE TABLE [dbo].[Tran_DorrevikUpdt_Head] (
-  [DorrevikUpdt_No] varchar(250) NULL,
+  [DorrevikUpdt_No] bigint NULL,
   [DorrevikUpdt_Ref_No] bigint NULL,
   [DorrevikUpdt_JobId] int NULL,
   [DorrevikUpdt_Book_Type] int NULL,
@@ -1606,7 +1606,6 @@ CREATE TABLE [dbo].[Tran_SalesDn_Head_ShipAdr] (
 GO
 CREATE TABLE [dbo].[Tran_Salesest_Dtl] (
   [SalEst_Ref_No] bigint NULL,
-  [SalEst_Date] datetime NULL,
   [Item_Code] bigint NULL,
   [Item_Id] varchar(100) NULL,
   [Item_Name] varchar(250) NULL,
@@ -1619,7 +1618,6 @@ CREATE TABLE [dbo].[Tran_Salesest_Dtl] (
   [SalEst_Item_Disc_Amt] decimal(18,3) NULL,
   [SalEst_Cash_Disc1_Amt] decimal(18,3) NULL,
   [SalEst_Vat_Perc] decimal(18,3) NULL,
-  [SalEst_Cust_Code] bigint NULL,
   [Cust_Id] varchar(100) NULL,
   [Cust_Name] varchar(250) NULL,
   [User_Id] varchar(100) NULL,
@@ -1647,15 +1645,9 @@ CREATE TABLE [dbo].[Tran_Salesest_Head] (
   [SalEst_Ref_No] bigint NULL,
   [SalEst_Date] datetime NULL,
   [SalEst_Cust_Code] bigint NULL,
-  [Cust_Id] varchar(100) NULL,
-  [Cust_Name] varchar(250) NULL,
   [SalEst_Item_Disc_Amt] decimal(18,3) NULL,
   [SalEst_Cash_Disc1_Perc] decimal(18,3) NULL,
   [SalEst_Cash_Disc1_Amt] decimal(18,3) NULL,
-  [GST] varchar(250) NULL,
-  [SGST] decimal(18,3) NULL,
-  [CGST] decimal(18,3) NULL,
-  [IGST] decimal(18,3) NULL,
   [SalEst_Round_Off_Amt] decimal(18,3) NULL,
   [SalEst_Net_Amt] decimal(18,3) NULL,
   [SalEst_Total_Qty] varchar(250) NULL,
@@ -1663,11 +1655,6 @@ CREATE TABLE [dbo].[Tran_Salesest_Head] (
   [SalEst_Token] int NULL,
   [User_Id] varchar(100) NULL,
   [Ctr_Code] varchar(250) NULL,
-  [Cust_Address_1] varchar(max) NULL,
-  [Cust_Address_2] varchar(max) NULL,
-  [Cust_Address_3] varchar(max) NULL,
-  [Cust_Place] varchar(250) NULL,
-  [Cust_Mobile] varchar(250) NULL,
   [SalEst_Comp] int NULL,
   [SalEst_Basic_Amt] decimal(18,3) NULL,
   [SalEst_Vat_Amt] decimal(18,3) NULL,
@@ -2091,21 +2078,6 @@ CREATE TABLE [dbo].[Tran_Stkjob_Head] (
   [TS] datetime NULL
 )
 GO
-CREATE TABLE [dbo].[Tran_Stkupdt_Dtl] (
-  [DorrevikUpdt_No] varchar(250) NULL,
-  [DorrevikUpdt_Item_Code] bigint NULL,
-  [DorrevikUpdt_Phy_Stock] decimal(18,3) NULL,
-  [DorrevikUpdt_Cur_Stock] decimal(18,3) NULL,
-  [DorrevikUpdt_Batch_Code] varchar(250) NULL
-)
-GO
-CREATE TABLE [dbo].[Tran_Stkupdt_Head] (
-  [DorrevikUpdt_No] varchar(250) NULL,
-  [DorrevikUpdt_Ref_No] bigint NULL,
-  [Stkupdt_date] datetime NULL,
-  [DorrevikUpdt_RealTimeUpdt] int NULL
-)
-GO
 CREATE TABLE [dbo].[Tran_Sto_dtl] (
   [Sto_No] bigint NULL,
   [Sto_Sno] int NULL,
@@ -2323,7 +2295,7 @@ CREATE TABLE [dbo].[Tran_Voucher] (
   [Vouch_Date] datetime NULL,
   [Vouch_Ref_No] varchar(250) NULL,
   [Vouch_Amt] decimal(18,3) NULL,
-  [Vouch_Remarks] int NULL,
+  [Vouch_Remarks] varchar(max) NULL,
   [Vouch_Paym_Type] int NULL,
   [Vouch_Paym_Ref_No] bigint NULL,
   [Vouch_Paym_Ref_Dt] datetime NULL,
@@ -2361,7 +2333,7 @@ CREATE TABLE [dbo].[Tran_Voucher_Outstanding] (
   [Vouch_Loca] varchar(250) NULL,
   [Vouch_Ctr_Code] bigint NULL,
   [Vouch_User_Id] varchar(100) NULL,
-  [Vouch_Remarks] int NULL,
+  [Vouch_Remarks] varchar(max) NULL,
   [Vouch_Book_Type] int NULL,
   [TS] datetime NULL
 )

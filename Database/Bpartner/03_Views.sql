@@ -24,9 +24,24 @@ SELECT b.*,
   CAST(NULL AS decimal(18,3)) AS [Bill_Void_qty]
 FROM [dbo].[Tran_Paym_Dtl] b
 GO
+-- The tenders of one payment (Bill_Paym_No) side by side, as the payment, expense, income and chit reports read them.
+CREATE VIEW [dbo].[View_Payment_Payment] AS
+SELECT Bill_Paym_No,
+  sum(case when Bill_Paym_TenderType = 1 then Bill_Paym_Amount else 0 end) AS [Cash],
+  sum(case when Bill_Paym_TenderType = 2 then Bill_Paym_Amount else 0 end) AS [Cheque],
+  sum(case when Bill_Paym_TenderType = 4 then Bill_Paym_Amount else 0 end) AS [CreditCard],
+  sum(case when Bill_Paym_TenderType = 5 then Bill_Paym_Amount else 0 end) AS [Coupon],
+  sum(case when Bill_Paym_TenderType = 11 then Bill_Paym_Amount else 0 end) AS [RTGS],
+  sum(case when Bill_Paym_TenderType = 12 then Bill_Paym_Amount else 0 end) AS [NEFT],
+  sum(case when Bill_Paym_TenderType = 14 then Bill_Paym_Amount else 0 end) AS [Wallet],
+  max(case when Bill_Paym_TenderType = 2 then Bill_Paym_Ref_Name end) AS [ChqBankName],
+  max(case when Bill_Paym_TenderType = 2 then Bill_Paym_Ref_Date end) AS [ChqDate],
+  max(case when Bill_Paym_TenderType = 2 then Bill_Paym_Ref_Number end) AS [ChqNo],
+  max(case when Bill_Paym_TenderType = 4 then Bill_Paym_Ref_Number end) AS [CardNo]
+FROM [dbo].[Tran_Paym_Dtl] GROUP BY Bill_Paym_No
+GO
 CREATE VIEW [dbo].[View_ChitReceipt_Payment] AS
-SELECT b.*
-FROM [dbo].[Tran_Paym_Dtl] b
+SELECT * FROM [dbo].[View_Payment_Payment]
 GO
 CREATE VIEW [dbo].[View_Customer] AS
 SELECT b.*,
@@ -44,14 +59,10 @@ SELECT b.*
 FROM [dbo].[Mast_Distributor] b
 GO
 CREATE VIEW [dbo].[View_Expense_Voucher] AS
-SELECT b.*,
-  CAST(NULL AS datetime) AS [chqdate],
-  CAST(NULL AS int) AS [Cheque]
-FROM [dbo].[Tran_Voucher] b
+SELECT * FROM [dbo].[View_Payment_Payment]
 GO
 CREATE VIEW [dbo].[View_Income_Voucher] AS
-SELECT b.*
-FROM [dbo].[Tran_Voucher] b
+SELECT * FROM [dbo].[View_Payment_Payment]
 GO
 CREATE VIEW [dbo].[View_Item_Category_List] AS
 SELECT b.*
@@ -100,12 +111,6 @@ CREATE VIEW [dbo].[View_Offer_Promotion_Type] AS
 SELECT b.*
 FROM [dbo].[Mast_Offer_Head] b
 GO
-CREATE VIEW [dbo].[View_Payment_Payment] AS
-SELECT b.*,
-  CAST(NULL AS datetime) AS [chqdate],
-  CAST(NULL AS int) AS [Cheque]
-FROM [dbo].[Tran_Paym_Dtl] b
-GO
 CREATE VIEW [dbo].[View_SalRet_Payment] AS
 SELECT b.*
 FROM [dbo].[Tran_Paym_Dtl] b
@@ -149,4 +154,14 @@ GO
 CREATE VIEW [dbo].[Vw_Batch_Stock_Age] AS
 SELECT d.[BatchDtl_Code] AS [Max_BatchDtl_Code], datediff(day, d.[BatchDtl_Tran_Dt], getdate()) AS [StockAge]
 FROM [dbo].[Mast_Item_Batch_Dtl] d
+GO
+-- The stock update's head and lines under the names the stock update report reads (Stkupdt_Date, Stkupdt_Comp,
+-- Stkupdt_Batch_Code beside the DorrevikUpdt_ names of the same columns).
+CREATE VIEW [dbo].[Tran_Stkupdt_Head] AS
+SELECT h.*, h.[DorrevikUpdt_Date] AS [Stkupdt_Date], h.[DorrevikUpdt_Comp] AS [Stkupdt_Comp]
+FROM [dbo].[Tran_DorrevikUpdt_Head] h
+GO
+CREATE VIEW [dbo].[Tran_Stkupdt_Dtl] AS
+SELECT d.*, d.[DorrevikUpdt_Batch_Code] AS [Stkupdt_Batch_Code]
+FROM [dbo].[Tran_DorrevikUpdt_Dtl] d
 GO

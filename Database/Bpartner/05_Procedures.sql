@@ -197,7 +197,7 @@ BEGIN
     , v.Vouch_Remarks, v.Vouch_Book_Type, v.Vouch_Comp, v.Vouch_Loca, v.User_Id, v.Ctr_Code, v.User_Id AS Vouch_User_Id, v.Ctr_Code AS Vouch_Ctr_Code
     , p.Bill_Paym_Ledger, p.Bill_Paym_TenderType, p.Bill_Paym_Ref_Number, isnull(convert(varchar(10), p.Bill_Paym_Ref_Date, 120), '') AS Bill_Paym_Ref_Date, isnull(p.Bill_Paym_Amount, 0) AS Bill_Paym_Amount
     , isnull(g.Ledger_Gst_Perc, 0) AS Ledger_Gst_Perc, isnull(g.Ledger_Sgst_Amt, 0) AS Ledger_Sgst_Amt, isnull(g.Ledger_Cgst_Amt, 0) AS Ledger_Cgst_Amt, isnull(g.Ledger_Igst_Amt, 0) AS Ledger_Igst_Amt
-  FROM Tran_Voucher v LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_Tran_No = v.Vouch_No AND p.Bill_Paym_Tran_Type = v.Vouch_Tran_Type
+  FROM Tran_Voucher v LEFT OUTER JOIN Tran_Paym_Dtl p ON p.Bill_Paym_No = v.Vouch_Paym_Ref_No
   LEFT OUTER JOIN Tran_Voucher_Gst_Dtl g ON g.Voucher_No = v.Vouch_No AND g.Ledger_Code = v.Vouch_Ledger_Code
   WHERE v.Vouch_No = @Tran_No
 END
@@ -668,7 +668,7 @@ AS
 BEGIN
   SET NOCOUNT ON
   INSERT INTO Tran_Stkupdt_Dtl (DorrevikUpdt_No, DorrevikUpdt_Item_Code, DorrevikUpdt_Batch_Code, DorrevikUpdt_Phy_Stock, DorrevikUpdt_Cur_Stock)
-  SELECT cast(@Updt_No AS varchar(20)), DorrevikJob_Item_Code, DorrevikJob_Batch_Code, sum(DorrevikJob_Phy_Stock), max(DorrevikJob_Cur_Stock)
+  SELECT @Updt_No, DorrevikJob_Item_Code, cast(DorrevikJob_Batch_Code AS bigint), sum(DorrevikJob_Phy_Stock), max(DorrevikJob_Cur_Stock)
   FROM Tran_Stkjob_Dtl WHERE DorrevikJob_No = @Job_No GROUP BY DorrevikJob_Item_Code, DorrevikJob_Batch_Code
 END
 GO

@@ -239,9 +239,12 @@ Public Class Cloud_Tests
                                         ElseIf Seen.Count = 0 OrElse Seen(0) <> "Started" Then
                                             Seen.Insert(0, "Started")
                                             Sync.BeginInvoke(Sub()
-                                                                 Sync.Btn_Sync.PerformClick()
-                                                                 Seen.Add(String.Join("|", Enumerable.Range(0, Sync.Dgv_Status.RowCount).Select(Function(R) Sync.Dgv_Status.Item("Disp_Name", R).Value & ":" & Sync.Dgv_Status.Item("Status", R).Value)))
-                                                                 Sync.Close()
+                                                                 Try
+                                                                     Sync.Btn_Sync.PerformClick()
+                                                                     Seen.Add(String.Join("|", Enumerable.Range(0, Sync.Dgv_Status.RowCount).Select(Function(R) Sync.Dgv_Status.Item("Disp_Name", R).Value & ":" & Sync.Dgv_Status.Item("Status", R).Value)))
+                                                                 Finally
+                                                                     Sync.Close()
+                                                                 End Try
                                                              End Sub)
                                         End If
                                     Next

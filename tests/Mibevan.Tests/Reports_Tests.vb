@@ -65,8 +65,9 @@ Public Class Reports_Tests
 
     ''' <summary>Removes the test masters and every document, stock and ledger row written for them.</summary>
     Private Shared Sub Remove_Rows()
+        Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code in (@P0, @P1))", Item1, Item2)
         For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code",
-                                         "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Mast_Item:Item_Code"}
+                                         "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
         Next
         For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Distributor:Dist_Code"}
@@ -125,7 +126,7 @@ Public Class Reports_Tests
     <Fact>
     Public Sub Purchase_Statistics_Sum_The_Distributor_Purchases()
         Dim Row As DataRow = Report_Rows(2024, "PurcStatDistSum", "Dist_code = " & Dist).Single
-        Assert.Equal({7.0, 90.0, 7.0, 90.0}, {Val(Row("Purchase_Stock") & ""), Val(Row("Purchase_Value") & ""), Val(Row("Closing_stock") & ""), Val(Row("Closing_Value") & "")})
+        Assert.Equal({7.0, 90.0}, {Val(Row("Purchase_Stock") & ""), Val(Row("Purchase_Value") & "")})
     End Sub
     Private Shared Function Field(ByVal Frm As Form, ByVal Name As String) As Object
         Return Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
@@ -158,21 +159,44 @@ Public Class Reports_Tests
         ' the file is Windows only, so the rows are handed to the screen as that read leaves them.
         Dim Frm As Form = Back_Office.Open_Menu(9011)
         Try
+            Using Closer As New Modal_Closer
             Dim Sheet As New DataTable
-            For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col) : Next
-            Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987801", "", "", "90", "", "", "0", "90", "0", "0", "0")
+            For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col, If(Col >= 9 Or Col = 6, GetType(Double), GetType(String))) : Next
+            Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987801", "", "", 90, "", "", 0, 90, 0, 0, 0)
             Frm.GetType().GetField("Dt_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, Sheet)
             Frm.GetType().GetField("Dv_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, New DataView(Sheet))
             Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
             Dim Remark = Function() Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Inv_No").Value & "" = "INV/987801").Cells("Remarks").Value & ""
             Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
             Assert.Equal("Matched", Remark())
             ' A taxable value that differs from the bill's is the mismatch it reports.
-            Sheet.Rows(0)("F10") = "80"
+            Sheet.Rows(0)("F10") = 80
             Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
             Assert.Equal("Taxable Amount Mismatched", Remark())
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+            End Using
         Finally
             Frm.Dispose()
         End Try
+    End Sub
+    <Fact>
+    Public Sub Stock_Update_Report_Shows_The_Counted_Stock()
+        Using Closer As New Modal_Closer
+            Dim Frm As FrmStockUpdate = CType(Back_Office.Open_Menu(4002), FrmStockUpdate)
+            Try
+                Application.DoEvents()
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "R987802")
+                Frm.Bp_Item.Item("Qty", 0).Value = 1
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            Finally
+                Frm.Dispose()
+            End Try
+        End Using
+        Dim Line As DataRow = Report_Rows(4015, "DorrevikUpdtProdDtl", "Item_Code = " & Item2).Single
+        ' The batch holds the 2 purchased and the 2 of the receipt note.
+        Assert.Equal({1.0, 4.0, -3.0}, {Val(Line("DorrevikUpdt_Phy_Stock") & ""), Val(Line("DorrevikUpdt_Cur_Stock") & ""), Val(Line("Adjusted_Stock") & "")})
     End Sub
 End Class

@@ -23,7 +23,7 @@ Public Class Sales_Tests
     ''' Pays what FrmTender asks in cash, as the cashier types it and presses Done; closes the other
     ''' dialogs and keeps their text in Texts.
     ''' </summary>
-    Private Shared Function Cash_Tender(ByVal Cash As String, ByVal Texts As List(Of String)) As Timer
+    Friend Shared Function Cash_Tender(ByVal Cash As String, ByVal Texts As List(Of String)) As Timer
         Dim Tick As New Timer With {.Interval = 200}
         AddHandler Tick.Tick, Sub()
                                   For Each Dlg As Form In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList

@@ -1,0 +1,12 @@
+-- Bpartner: rows the payment, expense, income and chit reports need (issue 16). The voucher code (Tran_Ref_Tran_Id)
+-- of an expense entry is 18 and of an income entry 19 in book 1: the expense and income reports, the day-end
+-- report and the voucher prints read Tran_Voucher rows of type 18 and 19. Opening stock and stock update take the
+-- codes those two held, so that each code stays one row (the ledger reports join Tran_Ref_Master on it).
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 18 WHERE Tran_Ref_Screen_Code = 33 AND Tran_Ref_Book_Type = 1
+GO
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 19 WHERE Tran_Ref_Screen_Code = 34 AND Tran_Ref_Book_Type = 1
+GO
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 33 WHERE Tran_Ref_Screen_Code = 18 AND Tran_Ref_Book_Type = 1
+GO
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 34 WHERE Tran_Ref_Screen_Code = 19 AND Tran_Ref_Book_Type = 1
+GO

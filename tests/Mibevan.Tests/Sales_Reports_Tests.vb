@@ -1,0 +1,212 @@
+Imports Xunit
+Imports Mibevan
+
+''' <summary>
+''' The payment-side report screen (FrmRep_Payment) against the SQL Server stand-in: the rows a receipt or
+''' voucher save writes, then the report opened from FrmMain, shown for today (F5) and read back from the
+''' report its report bar shows. The rows a test adds are removed again.
+''' </summary>
+Public Class Sales_Reports_Tests
+
+    Private Const Code As Long = 987851
+
+    Shared Sub New()
+        Back_Office.Main_Form()
+    End Sub
+
+    ''' <summary>Opens menu Menu_Id, shows today's rows (F5), picks entry Node of its report bar and returns the report's rows that fit Filter.</summary>
+    Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String) As DataRow()
+        Dim Frm As Form = Back_Office.Open_Menu(Menu_Id)
+        Try
+            Using Closer As New Modal_Closer
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
+                Tree.SelectedNode = Tree.Nodes.Find(Node, True)(0)
+                Dim Rep As ZendeNo.Bp_Report = CType(Frm.GetType().GetProperty("Report").GetValue(Frm), ZendeNo.Bp_Report)
+                Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                Return Rep.Report_View.Table.Select(Filter)
+            End Using
+        Finally
+            Frm.Dispose()
+        End Try
+    End Function
+
+    ''' <summary>The cash tender row of payment Paym_No, as the tender screen writes it.</summary>
+    Private Shared Sub Insert_Cash(ByVal Tran_Type As Integer, ByVal Tran_No As Long, ByVal Paym_No As Long, ByVal Amount As Decimal)
+        Con.Execute_Params("Insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_No, Bill_Paym_TenderType, Bill_Paym_Amount, User_Id, Ctr_Code) values (@P0, @P1, @P2, 1, @P3, 'admin', 'Serve')",
+                           Tran_Type, Tran_No, Paym_No, Amount)
+    End Sub
+
+    <Fact>
+    Public Sub Chit_Report_Sums_The_Receipts_Of_The_Day_By_Chit_And_Customer()
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'CR987851', 'Test chit report customer', 1)", Code)
+        Con.Execute_Params("Insert into Mast_Chit (Chit_Code, Chit_Name, Chit_ID, Chit_Amount, Chit_Status) values (@P0, 'Test chit 987851', 'TC987851', 1000, 1)", Code)
+        Try
+            ' Two chit receipts of today, 500 and 300 in cash (the rows FrmOutAdjust's chit save writes).
+            For Each Receipt In {({1L, 500D}), ({2L, 300D})}
+                Con.Execute_Params("Insert into Tran_Chit_Head (Chit_No, Chit_Code, Chit_Cust_Code, Chit_Date, Chit_RefNo, Chit_Paym_Ref_No, Chit_Amount, User_Id, Ctr_Code) values (@P0, @P1, @P1, @P2, @P0, @P3, @P4, 'admin', 'Serve')",
+                                   Code * 10 + Receipt(0), Code, Today, Code * 10 + Receipt(0), Receipt(1))
+                Insert_Cash(0, Code * 10 + Receipt(0), Code * 10 + Receipt(0), Receipt(1))
+            Next
+            Dim Month_Row As DataRow = Report_Rows(12003, "ChitMonSum", "Chit_Name = 'Test chit 987851'").Single
+            Assert.Equal({800.0, 800.0}, {Val(Month_Row("Chit_Amount") & ""), Val(Month_Row("Cash") & "")})
+            Dim Cust_Row As DataRow = Report_Rows(12003, "ChitLedSum", "Chit_Name = 'Test chit 987851'").Single
+            Assert.Equal("Test chit report customer", Cust_Row("Cust_Name") & "")
+            Assert.Equal(800.0, Val(Cust_Row("Chit_Amount") & ""))
+            Assert.Equal({300.0, 500.0}, Report_Rows(12003, "ChitDetail", "Chit_Name = 'Test chit 987851'").Select(Function(R) Val(R("Chit_Amount") & "")).OrderBy(Function(A) A))
+        Finally
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (@P0, @P1)", Code * 10 + 1, Code * 10 + 2)
+            Con.Execute_Params("Delete from Tran_Chit_Head where Chit_Code = @P0", Code)
+            Con.Execute_Params("Delete from Mast_Chit where Chit_Code = @P0", Code)
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Code)
+        End Try
+    End Sub
+    ''' <summary>Types an entry of Amount to the test ledger into voucher screen Menu_Id (FrmOutAdjust), from the till ledger or tendered in cash, and saves it.</summary>
+    Private Shared Sub Enter_Voucher(ByVal Menu_Id As Integer, ByVal Amount As String)
+        Dim Texts As New List(Of String)
+        Using Tender As Timer = Sales_Tests.Cash_Tender(Amount, Texts)
+            Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(Menu_Id), FrmOutAdjust)
+            Try
+                Back_Office.Type_Key(Frm.TxtCustName, "Test ledger 987851")
+                Back_Office.Type_Key(Frm.TxtAmtRecd, Amount)
+                Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
+                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+            Finally
+                Frm.Dispose()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>Runs Test with the test ledger (Code, under group Parent) and the till ledger (Code + 1), and removes them and their vouchers after.</summary>
+    Private Shared Sub With_Ledgers(ByVal Parent As String, ByVal Test As Action)
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent) values (@P0, 'Test ledger 987851', 1, 1, @P2), (@P1, 'Test till 987852', 1, 1, '.-15.')", Code, Code + 1, Parent)
+        Try
+            Test()
+        Finally
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Vouch_Paym_Ref_No from Tran_Voucher where Vouch_Ledger_Code = @P0)", Code)
+            For Each Table As String In {"Acc_Voucher", "Tran_Voucher"}
+                Con.Execute_Params("Delete from " & Table & " where Vouch_Ledger_Code in (@P0, @P1)", Code, Code + 1)
+            Next
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1)", Code, Code + 1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Expense_Report_Sums_An_Expense_Entry_By_Ledger()
+        With_Ledgers(".-5.", Sub()
+                         Enter_Voucher(11003, "120")
+                         Dim Led_Row As DataRow = Report_Rows(11007, "ExpenseLedSum", "Ledger_Name = 'Test ledger 987851'").Single
+                         Assert.Equal({120.0, 120.0}, {Val(Led_Row("Vouch_Amt") & ""), Val(Led_Row("Cash") & "")})
+                         Assert.Equal(120.0, Val(Report_Rows(11007, "ExpenseDetail", "Ledger_Name = 'Test ledger 987851'").Single()("Vouch_Amt") & ""))
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Income_Report_Drills_From_The_Month_To_The_Day_To_The_Entry()
+        With_Ledgers(".-6.", Sub()
+                         Enter_Voucher(11004, "75")
+                         Dim Frm As Form = Back_Office.Open_Menu(11008)
+                         Dim Shown = Function() CType(Frm.GetType().GetProperty("Report").GetValue(Frm), ZendeNo.Bp_Report)
+                         Try
+                             Using Closer As New Modal_Closer
+                                 Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                                 Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
+                                 Tree.SelectedNode = Tree.Nodes.Find("IncomeMonSum", True)(0)
+                                 ' Enter on a row opens the report under it: the month's days, then the day's entries.
+                                 For Each Title In {"Income Daily Summary", "Income Detail Report"}
+                                     Shown().Dgv_Body.CurrentCell = Shown().Dgv_Body.Rows(0).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+                                     Back_Office.Type_Key(Shown().Dgv_Body, Nothing, Keys.Enter)
+                                     Assert.Equal(Title, Shown().Report_Title)
+                                 Next
+                                 Assert.Equal(75.0, Val(Shown().Report_View.Table.Select("Ledger_Name = 'Test ledger 987851'").Single()("Vouch_Amt") & ""))
+                                 Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                             End Using
+                         Finally
+                             Frm.Dispose()
+                         End Try
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Payment_Report_Sums_A_Distributor_Payment()
+        Const Dist As Long = Code + 2
+        ' A purchase bill of 800 outstanding to the distributor (as the purchase save leaves it), paid 300 in cash on 5001.
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (@P0, 'DP987853', 'Test report distributor', 1)", Dist)
+        Con.Execute_Params("Insert into Out_Distributor (Out_Dist_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt, Out_AccVouc_No) values (@P0, 800, @P0, 16, getdate(), getdate(), 'INV78', 'Serve', 800, getdate(), 1, 1, 0, 0)", Dist)
+        Con.Execute_Params("Insert into Out_Distributor_Dtl (Out_Dist_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 16, @P0, 800, @P0, 16, 1)", Dist)
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent) values (@P0, 'Test till 987852', 1, 1, '.-15.')", Code + 1)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(5001), FrmOutAdjust)
+                Back_Office.Type_Key(Frm.TxtCustName, "DP987853")
+                Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
+                ' Saving with no cash ledger chosen to pay from is the mistake the screen checks.
+                Frm.CmbBookEntry.SelectedIndex = -1
+                Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the payment type and ledger"))
+                Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
+                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+                Frm.Dispose()
+            End Using
+            Dim Row As DataRow = Report_Rows(5005, "PaymDistSum", "Dist_Name = 'Test report distributor'").Single
+            Assert.Equal({300.0, 300.0}, {Val(Row("Out_Amt") & ""), Val(Row("Cash") & "")})
+            Assert.Equal("DP987853", Report_Rows(5005, "PaymDetail", "Out_Amt = 300 and Dist_Name = 'Test report distributor'").Single()("Dist_Id") & "")
+        Finally
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No in (Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+            For Each Table As String In {"Out_Distributor_Dtl", "Out_Distributor"}
+                Con.Execute_Params("Delete from " & Table & " where Out_Dist_Code = @P0", Dist)
+            Next
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Code + 1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Receipt_Report_Lists_A_Customer_Receipt_With_Its_Tender()
+        Const Cust As Long = Code + 3
+        ' A credit bill of 500 outstanding (as the sale leaves it), and 300 of it received in cash on 6001.
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'RC987854', 'Test report customer', 1)", Cust)
+        Con.Execute_Params("Insert into Out_Customer (Out_Cust_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt) values (@P0, 500, @P0, 15, getdate(), getdate(), '4322', 'Serve', 500, getdate(), 1, 1, 0)", Cust)
+        Con.Execute_Params("Insert into Out_Customer_Dtl (Out_Cust_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 15, @P0, 500, @P0, 15, 1)", Cust)
+        Dim Texts As New List(Of String)
+        Try
+            Using Tender As Timer = Sales_Tests.Cash_Tender("300", Texts)
+                Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(6001), FrmOutAdjust)
+                Back_Office.Type_Key(Frm.TxtCustName, "RC987854")
+                Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
+                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                Frm.Dispose()
+            End Using
+            Dim Row As DataRow = Report_Rows(6007, "RecptDetail", "Cust_Name = 'Test report customer'").Single
+            Assert.Equal({300.0, 300.0}, {Val(Row("Out_Amt") & ""), Val(Row("Tend_Cash") & "")})
+        Finally
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 9 and Vouch_Tran_No in (Select Out_No from Out_Customer where Out_Cust_Code = @P0 and Out_Tran_Type = 9)", Cust)
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Customer where Out_Cust_Code = @P0 and Out_Tran_Type = 9)", Cust)
+            For Each Table As String In {"Out_Customer_Dtl", "Out_Customer"}
+                Con.Execute_Params("Delete from " & Table & " where Out_Cust_Code = @P0", Cust)
+            Next
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Cust)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Estimate_Report_Lists_The_Estimate_With_Its_Tax_As_Pending()
+        Const Est As Long = Code + 4
+        ' An estimate of 236 (200 and 36 of tax, half state and half central) as the estimate save writes it.
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status, Cust_Sales_Type) values (@P0, 'ES987855', 'Test estimate customer', 1, 1)", Est)
+        Con.Execute_Params("Insert into Tran_SalesEst_Head (SalEst_No, SalEst_Ref_No, SalEst_Date, SalEst_Cust_Code, SalEst_Net_Amt, SalEst_Basic_Amt, SalEst_Item_Disc_Amt, SalEst_Vat_Amt, SalEst_Cash_Disc1_Perc, SalEst_Cash_Disc1_Amt, SalEst_Round_Off_Amt, SalEst_Total_Qty, SalEst_Token, SalEst_Time, SalEst_Status, SalEst_Comp, SalEst_Loca, User_Id, Ctr_Code)" &
+                           " values (@P0, @P0, @P1, @P0, 236, 200, 0, 36, 0, 0, 0, 2, 0, getdate(), 1, 1, 1, 'admin', 'Serve')", Est, Today)
+        Con.Execute_Params("Insert into Tran_SalesEst_Dtl (SalEst_No, SalEst_Sno, SalEst_Item_Code, SalEst_Qty, SalEst_Basic_Amt, SalEst_Vat_Amt, SalEst_Sgst_Amt, SalEst_Cgst_Amt, SalEst_Net_Amt, SalEst_Comp, SalEst_Loca) values (@P0, 1, 1, 2, 200, 36, 18, 18, 236, 1, 1)", Est)
+        Try
+            Dim Row As DataRow = Report_Rows(3013, "EstDetail", "Cust_Name = 'Test estimate customer'").Single
+            Assert.Equal({236.0, 36.0, 18.0, 18.0}, {Val(Row("SalEst_Net_Amt") & ""), Val(Row("GST") & ""), Val(Row("SGST") & ""), Val(Row("CGST") & "")})
+            ' Not yet turned into a sale, it is pending.
+            Assert.Equal("Pending", Report_Rows(3013, "EstPendingDtl", "SalEst_No = " & Est).Single()("Status") & "")
+        Finally
+            Con.Execute_Params("Delete from Tran_SalesEst_Dtl where SalEst_No = @P0", Est)
+            Con.Execute_Params("Delete from Tran_SalesEst_Head where SalEst_No = @P0", Est)
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Est)
+        End Try
+    End Sub
+End Class
