@@ -12,6 +12,7 @@ Partial Public Class FrmRep_Sales
         Dim Json As String = ""
         Select Case Prop_Tran_Type
             Case Report_Sales.Estimate_BillWise : Generate_Report_Nodes_SalEst_Billwise(Tv_RepBar, Json)
+            Case Report_Sales.SRet_Bill_Wise : Generate_Report_Nodes_SalRet_Billwise(Tv_RepBar, Json)
         End Select
     End Sub
 
@@ -25,6 +26,8 @@ Partial Public Class FrmRep_Sales
             Select Case Prop_Tran_Type
                 Case Report_Sales.Estimate_BillWise
                     ErrMsg = Generate_Report_SalesEst_Billwise(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, Get_Default_Filter(), Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.SRet_Bill_Wise
+                    ErrMsg = Generate_Report_SalesRet_Billwise(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, Get_Default_Filter(), Prop_Multiple_Company_Code, Profit_Report_Query)
             End Select
             If ErrMsg <> "" Then Throw New Exception(ErrMsg)
             Tv_RepBar.Enabled = True

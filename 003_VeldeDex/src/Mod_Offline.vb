@@ -357,6 +357,9 @@ Module Mod_Offline
                 ' in this run is rolled back and the function returns False.
                 Con.RollBack()
                 ShowErrorMsg("Mod_Offline", "Offline_Sync", ex, "", vbCritical)
+                ' The progress box closes with the failed run too, and a fresh one waits for the next.
+                If MyFlash_Msg.Visible Then MyFlash_Msg.Exit_Screen(True)
+                MyFlash_Msg = New ZendeNo.Bp_Message_Box
                 Return False
             End Try
 
@@ -364,7 +367,6 @@ Module Mod_Offline
             MyFlash_Msg.Exit_Screen(True)
             MyFlash_Msg.Close()
             MyFlash_Msg.Dispose()
-            ' A fresh progress box for the next sync of this run.
             MyFlash_Msg = New ZendeNo.Bp_Message_Box
             Return True
         Catch ex As Exception

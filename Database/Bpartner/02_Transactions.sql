@@ -1834,7 +1834,6 @@ CREATE TABLE [dbo].[Tran_SalesRet_Head] (
   [SalRet_Loca] varchar(250) NULL,
   [SalRet_Type] int NULL,
   [User_Id] varchar(100) NULL,
-  [SalRet_Paym_Tran_no] bigint NULL,
   [TS] datetime NULL
 )
 GO

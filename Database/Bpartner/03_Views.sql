@@ -111,9 +111,13 @@ CREATE VIEW [dbo].[View_Offer_Promotion_Type] AS
 SELECT b.*
 FROM [dbo].[Mast_Offer_Head] b
 GO
+-- The tenders of each sales return (payment transaction type 27) side by side, as the sales return reports read them.
 CREATE VIEW [dbo].[View_SalRet_Payment] AS
-SELECT b.*
-FROM [dbo].[Tran_Paym_Dtl] b
+SELECT Bill_Paym_Tran_No AS [SalRet_Paym_Tran_No],
+  sum(case when Bill_Paym_TenderType = 1 then Bill_Paym_Amount else 0 end) AS [Cash],
+  sum(case when Bill_Paym_TenderType = 3 then Bill_Paym_Amount else 0 end) AS [Credit],
+  sum(case when Bill_Paym_TenderType = 13 then Bill_Paym_Amount else 0 end) AS [CreditNote]
+FROM [dbo].[Tran_Paym_Dtl] WHERE Bill_Paym_Tran_Type = 27 GROUP BY Bill_Paym_Tran_No
 GO
 CREATE VIEW [dbo].[View_ScrapRet_Payment] AS
 SELECT b.*

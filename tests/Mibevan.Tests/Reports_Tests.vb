@@ -21,24 +21,25 @@ Public Class Reports_Tests
             Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area, Dist_State, Dist_Gst_Number) values (@P0, 'Test dist 987801', 1, 1, 1, '32ABCDE9878F1Z1')", Dist)
             Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter) values" &
                                " (@P0, 'R987801', 'Test item 987801', 1, 1, 10, 10, 15, 16, 1, 1, 1, 1), (@P1, 'R987802', 'Test item 987802', 1, 1, 20, 20, 30, 32, 1, 1, 1, 1)", Item1, Item2)
-            Enter_Document(2001, "INV/987801")
+            Enter_Document(2001, "INV/987801", {({"R987801", 5, 10}), ({"R987802", 2, 20})})
             Assert.Equal(1.0, Value("Select count(*) from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist))
             ' Nothing in the programs writes the stock ledger (the database keeps it): its rows of the purchase.
             Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, Stkled_Qty, Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Comp, Stkled_Loca, stkled_tran_no)" &
                                " Select BatchDtl_Item_Code, BatchDtl_Code, 1, BatchDtl_Recd_Qty, BatchDtl_Tran_Dt, BatchDtl_Tran_Dt, 1, 1, BatchDtl_Tran_No from Mast_Item_Batch_Dtl where BatchDtl_Item_Code in (@P0, @P1)", Item1, Item2)
-            Enter_Document(2018, "DC/987801")
+            Enter_Document(2018, "DC/987801", {({"R987801", 5, 10}), ({"R987802", 2, 20})})
+            Enter_Document(2002, "", {({"R987801", 2, 10})})
         End Sub
 
-        ''' <summary>Types the distributor and 5 of the first item at 10 and 2 of the second at 20 into menu Menu_Id's FrmPurchase and saves (F2).</summary>
-        Private Shared Sub Enter_Document(ByVal Menu_Id As Integer, ByVal Doc_No As String)
+        ''' <summary>Types the distributor and the Lines (item id, quantity, rate) into menu Menu_Id's FrmPurchase and saves (F2).</summary>
+        Private Shared Sub Enter_Document(ByVal Menu_Id As Integer, ByVal Doc_No As String, ByVal Lines As Object()())
             Using Closer As New Modal_Closer
                 Dim Frm As FrmPurchase = CType(Back_Office.Open_Menu(Menu_Id), FrmPurchase)
                 Try
                     Application.DoEvents()
                     Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987801")
                     Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987801")
-                    For Each Line In {({"R987801", 5, 10}), ({"R987802", 2, 20})}
-                        Dim Row As Integer = If(Line(0) = "R987801", 0, 1)
+                    For Row As Integer = 0 To Lines.Length - 1
+                        Dim Line As Object() = Lines(Row)
                         Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", Row)
                         Back_Office.Type_Key(Frm.Bp_Item, Nothing)
                         Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, Line(0))
@@ -198,5 +199,11 @@ Public Class Reports_Tests
         Dim Line As DataRow = Report_Rows(4015, "DorrevikUpdtProdDtl", "Item_Code = " & Item2).Single
         ' The batch holds the 2 purchased and the 2 of the receipt note.
         Assert.Equal({1.0, 4.0, -3.0}, {Val(Line("DorrevikUpdt_Phy_Stock") & ""), Val(Line("DorrevikUpdt_Cur_Stock") & ""), Val(Line("Adjusted_Stock") & "")})
+    End Sub
+
+    <Fact>
+    Public Sub Bill_Wise_Return_Report_Lists_The_Return()
+        Dim Ret As DataRow = Report_Rows(2011, "PRetDetail", "PurRet_Dist_Code = " & Dist).Single
+        Assert.Equal(20.0, Val(Ret("PurRet_Net_Amt") & ""))
     End Sub
 End Class

@@ -209,4 +209,24 @@ Public Class Sales_Reports_Tests
             Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Est)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Sales_Return_Report_Lists_The_Return_With_Its_Cash_Refund_And_Tax()
+        Const Ret As Long = Code + 5
+        ' A return of 118 (100 and 18 of tax) refunded in cash, as the sales return save writes it (its tender as transaction type 27).
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status, Cust_Sales_Type) values (@P0, 'SR987856', 'Test return customer', 1, 1)", Ret)
+        Con.Execute_Params("Insert into Tran_SalesRet_Head (SalRet_No, SalRet_Ref_No, SalRet_Date, SalRet_Cust_Code, SalRet_Paym_Type, SalRet_Basic_Amt, SalRet_Item_Disc_Amt, SalRet_Cash_Disc1_Perc, SalRet_Cash_Disc1_Amt, SalRet_Round_Off_Amt, SalRet_Paym_SrvChrg_Amt, SalRet_Net_Amt, SalRet_Profit_Amt, SalRet_Total_Qty, SalRet_Time, SalRet_Book_Type, SalRet_Comp, User_Id, Ctr_Code)" &
+                           " values (@P0, @P0, @P1, @P0, '1', 100, 0, 0, 0, 0, 0, 118, 20, 1, getdate(), 1, 1, 'admin', 'Serve')", Ret, Today)
+        Con.Execute_Params("Insert into Tran_SalesRet_Dtl (SalRet_No, SalRet_Sno, SalRet_Item_Code, SalRet_Qty, SalRet_Basic_Amt, SalRet_Vat_Amt, SalRet_Sgst_Amt, SalRet_Cgst_Amt, SalRet_Cess_Amt, SalRet_Cess_Rate, SalRet_Net_Amt, SalRet_Comp) values (@P0, 1, 1, 1, 100, 18, 9, 9, 0, 0, 118, 1)", Ret)
+        Con.Execute_Params("Insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_No, Bill_Paym_TenderType, Bill_Paym_Amount, User_Id, Ctr_Code) values (27, @P0, @P0, 1, 118, 'admin', 'Serve')", Ret)
+        Try
+            Dim Row As DataRow = Report_Rows(3007, "SretDetail", "Cust_Name = 'Test return customer'").Single
+            Assert.Equal({118.0, 118.0, 18.0, 9.0, 9.0}, {Val(Row("SalRet_Net_Amt") & ""), Val(Row("Cash") & ""), Val(Row("GST") & ""), Val(Row("SGST") & ""), Val(Row("CGST") & "")})
+        Finally
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 27 and Bill_Paym_Tran_No = @P0", Ret)
+            Con.Execute_Params("Delete from Tran_SalesRet_Dtl where SalRet_No = @P0", Ret)
+            Con.Execute_Params("Delete from Tran_SalesRet_Head where SalRet_No = @P0", Ret)
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Ret)
+        End Try
+    End Sub
 End Class

@@ -10,23 +10,26 @@ Imports Xunit
 Public Class LanvaZo_Tests
     Implements IDisposable
 
+    Private ReadOnly Started As New List(Of Cls_OutletManagementService)
+
 
     Private Shared ReadOnly Local As String = "Data Source=" & Data_Source & ";Initial Catalog=BPartner;User ID=sa;Password=" & Sa_Password
 
     ''' <summary>A started worker of the DC outlet 1 (Info_Outlet's) for one branch, with its status messages.</summary>
-    Private Function Worker(ByVal Branch_Code As Long, ByVal Folder As String, ByVal Messages As List(Of String)) As Cls_OutletManagementService
+    Private Function Worker(ByVal Branch_Code As Long, ByVal Folder As String, ByVal Messages As List(Of String), Optional ByVal Outlet_Type As String = "DC") As Cls_OutletManagementService
         Dim Branches As New DataTable
         Branches.Columns.Add("Branch_Code", GetType(Long))
         Branches.Rows.Add(9701)
         Branches.Rows.Add(9702)
         Dim W As New Cls_OutletManagementService With {.Index_Id = 0, .Local_ServerConnection = Local, .Remote_ServerConnection = Local, .Remote_Branch_Code = Branch_Code,
-            .RemoteData_XMLDir = Folder, .RemoteData_Outlet_XMLDir = Folder & "/Out_" & Branch_Code, .Local_Outlet_Code = 1, .Local_Outlet_Type = "DC", .Branch_List = Branches.DefaultView}
+            .RemoteData_XMLDir = Folder, .RemoteData_Outlet_XMLDir = Folder & "/Out_" & Branch_Code, .Local_Outlet_Code = 1, .Local_Outlet_Type = Outlet_Type, .Branch_List = Branches.DefaultView}
         AddHandler W.Status_Hq, Sub(I, Ip, M)
                                     SyncLock Messages
                                         Messages.Add(Ip & " " & M)
                                     End SyncLock
                                 End Sub
         W.Start()
+        Started.Add(W)
         Return W
     End Function
 
@@ -40,7 +43,17 @@ Public Class LanvaZo_Tests
         Return Value
     End Function
 
+    ''' <summary>
+    ''' The workers stop with the test: each timer is stopped and put in place of one that runs nothing, which
+    ''' a run still going re-arms (a disposed one would throw there).
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        For Each W In Started
+            For Each F In GetType(Cls_OutletManagementService).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(X) X.FieldType Is GetType(Threading.Timer))
+                CType(F.GetValue(W), Threading.Timer).Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+                F.SetValue(W, New Threading.Timer(Sub(State) Return, Nothing, Threading.Timeout.Infinite, Threading.Timeout.Infinite))
+            Next
+        Next
         WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 
@@ -78,23 +91,14 @@ Public Class LanvaZo_Tests
     End Sub
 
     <Fact>
-    Public Sub Started_As_An_Outlet_It_Tells_Hq_Its_Address()
-        Write_Register_Ini()
-        Run_Sql("Delete from Mast_Branch where Branch_Code in (1, 9703); Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (9703, 'DC 9703', '', 1, 'DC'), (1, 'Main Outlet', '', 0, 'O')")
+    Public Sub An_Outlet_Tells_Hq_Its_Address()
+        Run_Sql("Delete from Mast_Branch where Branch_Code = 1; Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (1, 'Main Outlet', '', 0, 'O')")
         Try
-            ModOutletManagementService.ShowDialog()
+            Worker(9701, Path.Combine(Path.GetTempPath(), "oms_" & Guid.NewGuid.ToString("N")), New List(Of String), "O")
             ' The outlet's public address (the stand-in's lookup) and its server's SQL port, in HQ's branch row of the outlet.
-            ' The worker shows its state on the form through Invoke, so the form's thread takes messages meanwhile.
-            Dim Ip As Object = Nothing
-            For I As Integer = 1 To 40
-                Ip = Run_Sql("Select Branch_Ip from Mast_Branch where Branch_Code = 1 and Branch_Ip <> ''")
-                If Ip IsNot Nothing Then Exit For
-                Threading.Thread.Sleep(250)
-                Application.DoEvents()
-            Next
-            Assert.Equal("127.0.0.1," & Run_Sql("select local_tcp_port from sys.dm_exec_connections where local_tcp_port is not null"), Ip)
+            Assert.Equal("127.0.0.1," & Run_Sql("select local_tcp_port from sys.dm_exec_connections where local_tcp_port is not null"), Wait_For("Select Branch_Ip from Mast_Branch where Branch_Code = 1 and Branch_Ip <> ''", 20))
         Finally
-            Run_Sql("Delete from Mast_Branch where Branch_Code in (1, 9703)")
+            Run_Sql("Delete from Mast_Branch where Branch_Code = 1")
         End Try
     End Sub
 

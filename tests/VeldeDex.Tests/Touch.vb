@@ -7,7 +7,7 @@ Imports Mibevan
 ''' <summary>
 ''' The touch POS as a user reaches it, for the job tests: the till's registration beside the program,
 ''' the start-up loads, the PIN login of the seeded admin behind the licence check, the table screen and
-''' the sales screen of a table; a timer closes the modal messages (keeping their text) or answers them.
+''' the sales screen of a table; a timer closes the modal messages, keeping their text.
 ''' </summary>
 Friend Module Touch
 
