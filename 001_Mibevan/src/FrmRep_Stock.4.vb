@@ -579,7 +579,7 @@ Partial Public Class FrmRep_Stock
 
     Private Sub Report_PriceConfirmDtl()
         Show_Stock_Report(Get_Report_Stock_pricecnfm_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
-                          "PriceConfirm_ProdDtl_Report", "Item_Name", "Price Confirmation Detail", "", "", Sub(R) Set_Report_Stock_pricecnfm_ProdDtl_Columns(R, ""))
+                          "PriceConfirm_ProdDtl_Report", "Pc_No", "Price Confirmation Detail", "", "", Sub(R) Set_Report_Stock_pricecnfm_ProdDtl_Columns(R, ""))
     End Sub
 
     Private Sub Report_LocaTransSum()

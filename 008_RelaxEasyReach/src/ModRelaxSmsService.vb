@@ -3,6 +3,9 @@ Module ModRelaxSmsService
     Public Prop_My_ServerConnection As String = String.Empty
 
     Sub Main()
+        ' The timer threads post through SendRequest, which makes a Label: no WinForms context may be
+        ' installed on them, since Mono's blocking web request would wait on that never-pumped context.
+        WindowsFormsSynchronizationContext.AutoInstall = False
         Application.EnableVisualStyles()
         Application.Run(New Cls_Relax_SMS_ServiceMain)
     End Sub

@@ -10,3 +10,7 @@ UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 33 WHERE Tran_Ref_Screen_C
 GO
 UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 34 WHERE Tran_Ref_Screen_Code = 19 AND Tran_Ref_Book_Type = 1
 GO
+-- A due receipt is voucher type 11 in book 1: the due receipt reports and the receipt web service read Due_Customer
+-- rows of type 11 (or 33, book 2).
+UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 11 WHERE Tran_Ref_Screen_Code = 23 AND Tran_Ref_Book_Type = 1
+GO

@@ -2,32 +2,33 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' The purchase and stock reports of the back office against the SQL Server stand-in: one purchase of two items
-''' typed into FrmPurchase (2001) and saved with F2, then each report opened from FrmMain, shown for today (F5)
-''' and read back from the report its report bar shows. The distributor, items and documents are removed again.
+''' The purchase, stock and GST reports of the back office against the SQL Server stand-in: a purchase of two items,
+''' a receipt note and a return typed into FrmPurchase (2001, 2018, 2002) and saved with F2, then each report opened
+''' from FrmMain, shown for today (F5) and read back from the report its report bar shows. The distributor, items
+''' and documents are removed again.
 ''' </summary>
 Public Class Reports_Tests
     Implements IClassFixture(Of Reports_Tests.Purchase_Fixture)
 
-    Private Const Dist As Long = 987801, Item1 As Long = 987801, Item2 As Long = 987802
+    Private Const Dist As Long = 987901, Item1 As Long = 987901, Item2 As Long = 987902
 
-    ''' <summary>The test distributor, its two items and one purchase of 5 and 2 of them at 10 and 20, saved once for the class.</summary>
+    ''' <summary>The test distributor, its two items, a purchase and a receipt note of 5 and 2 of them at 10 and 20 and a return of 2 of the first, saved once for the class.</summary>
     Public Class Purchase_Fixture
         Implements IDisposable
 
         Public Sub New()
             Back_Office.Main_Form()
             Remove_Rows()
-            Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area, Dist_State, Dist_Gst_Number) values (@P0, 'Test dist 987801', 1, 1, 1, '32ABCDE9878F1Z1')", Dist)
+            Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area, Dist_State, Dist_Gst_Number) values (@P0, 'Test dist 987901', 1, 1, 1, '32ABCDE9878F1Z1')", Dist)
             Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter) values" &
-                               " (@P0, 'R987801', 'Test item 987801', 1, 1, 10, 10, 15, 16, 1, 1, 1, 1), (@P1, 'R987802', 'Test item 987802', 1, 1, 20, 20, 30, 32, 1, 1, 1, 1)", Item1, Item2)
-            Enter_Document(2001, "INV/987801", {({"R987801", 5, 10}), ({"R987802", 2, 20})})
+                               " (@P0, 'R987901', 'Test item 987901', 1, 1, 10, 10, 15, 16, 1, 1, 1, 1), (@P1, 'R987902', 'Test item 987902', 1, 1, 20, 20, 30, 32, 1, 1, 1, 1)", Item1, Item2)
+            Enter_Document(2001, "INV/987901", {({"R987901", 5, 10}), ({"R987902", 2, 20})})
             Assert.Equal(1.0, Value("Select count(*) from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist))
             ' Nothing in the programs writes the stock ledger (the database keeps it): its rows of the purchase.
             Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, Stkled_Qty, Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Comp, Stkled_Loca, stkled_tran_no)" &
                                " Select BatchDtl_Item_Code, BatchDtl_Code, 1, BatchDtl_Recd_Qty, BatchDtl_Tran_Dt, BatchDtl_Tran_Dt, 1, 1, BatchDtl_Tran_No from Mast_Item_Batch_Dtl where BatchDtl_Item_Code in (@P0, @P1)", Item1, Item2)
-            Enter_Document(2018, "DC/987801", {({"R987801", 5, 10}), ({"R987802", 2, 20})})
-            Enter_Document(2002, "", {({"R987801", 2, 10})})
+            Enter_Document(2018, "DC/987901", {({"R987901", 5, 10}), ({"R987902", 2, 20})})
+            Enter_Document(2002, "", {({"R987901", 2, 10})})
         End Sub
 
         ''' <summary>Types the distributor and the Lines (item id, quantity, rate) into menu Menu_Id's FrmPurchase and saves (F2).</summary>
@@ -36,8 +37,8 @@ Public Class Reports_Tests
                 Dim Frm As FrmPurchase = CType(Back_Office.Open_Menu(Menu_Id), FrmPurchase)
                 Try
                     Application.DoEvents()
-                    Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987801")
-                    Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987801")
+                    Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987901")
+                    Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987901")
                     For Row As Integer = 0 To Lines.Length - 1
                         Dim Line As Object() = Lines(Row)
                         Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", Row)
@@ -76,6 +77,10 @@ Public Class Reports_Tests
         Next
     End Sub
 
+    Private Shared Function Field(ByVal Frm As Form, ByVal Name As String) As Object
+        Return Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+    End Function
+
     Private Shared Function Value(ByVal Sql As String, ByVal ParamArray Values() As Object) As Double
         Return Val(Con.GetValue_Params(Sql, Values) & "")
     End Function
@@ -85,12 +90,12 @@ Public Class Reports_Tests
         Dim Frm As Form = Back_Office.Open_Menu(Menu_Id)
         Try
             Using Closer As New Modal_Closer
-            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
-            Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
-            Tree.SelectedNode = Tree.Nodes.Find(Node, True)(0)
-            Dim Rep As ZendeNo.Bp_Report = CType(Frm.GetType().GetProperty("Report").GetValue(Frm), ZendeNo.Bp_Report)
-            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
-            Return Rep.Report_View.Table.Select(Filter)
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
+                Tree.SelectedNode = Tree.Nodes.Find(Node, True)(0)
+                Dim Rep As ZendeNo.Bp_Report = CType(Frm.GetType().GetProperty("Report").GetValue(Frm), ZendeNo.Bp_Report)
+                Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                Return Rep.Report_View.Table.Select(Filter)
             End Using
         Finally
             Frm.Dispose()
@@ -100,7 +105,7 @@ Public Class Reports_Tests
     <Fact>
     Public Sub Bill_Wise_Purchase_Report_Lists_The_Bill_With_Its_Amounts()
         Dim Bill As DataRow = Report_Rows(2008, "Detail", "Purc_Dist_Code = " & Dist).Single
-        Assert.Equal("INV/987801", Bill("Purc_Inv_No") & "")
+        Assert.Equal("INV/987901", Bill("Purc_Inv_No") & "")
         Assert.Equal({90.0, 135.0, 45.0}, {Val(Bill("Purc_Net_Amt") & ""), Val(Bill("Taxable_Sales_Value") & ""), Val(Bill("Profit_Amt") & "")})
     End Sub
 
@@ -110,17 +115,18 @@ Public Class Reports_Tests
         Assert.Equal({5.0, 2.0}, Rows.OrderBy(Function(R) R("Item_Code")).Select(Function(R) Val(R("clo_qty") & "")))
         Assert.Equal({50.0, 40.0}, Rows.OrderBy(Function(R) R("Item_Code")).Select(Function(R) Val(R("clo_amt") & "")))
     End Sub
+
     <Fact>
     Public Sub Purchase_Annexure_Lists_Each_Line_With_Its_Taxable_Value()
         ' The GST annexure (9008, as 2014) reads the purchase lines of the period with their tax.
-        Dim Lines As DataRow() = Report_Rows(9008, "Annexure_Purchase", "Purc_Inv_No = 'INV/987801'")
-        Assert.Equal({"Test item 987801", "Test item 987802"}, Lines.Select(Function(R) R("Item_Name") & "").OrderBy(Function(N) N))
+        Dim Lines As DataRow() = Report_Rows(9008, "Annexure_Purchase", "Purc_Inv_No = 'INV/987901'")
+        Assert.Equal({"Test item 987901", "Test item 987902"}, Lines.Select(Function(R) R("Item_Name") & "").OrderBy(Function(N) N))
         Assert.Equal(90.0, Lines.Sum(Function(R) Val(R("Purc_Taxable_cost") & "")))
     End Sub
 
     <Fact>
     Public Sub Receipt_Note_Report_Lists_Its_Lines()
-        Dim Line As DataRow = Report_Rows(2021, "PurRnProdDetail", "Item_Name = 'Test item 987802'").Single
+        Dim Line As DataRow = Report_Rows(2021, "PurRnProdDetail", "Item_Name = 'Test item 987902'").Single
         Assert.Equal({2.0, 20.0, 40.0}, {Val(Line("PurRn_Recd_Qty") & ""), Val(Line("PurRn_Cost") & ""), Val(Line("PurRn_Net_Amt") & "")})
     End Sub
 
@@ -129,9 +135,6 @@ Public Class Reports_Tests
         Dim Row As DataRow = Report_Rows(2024, "PurcStatDistSum", "Dist_code = " & Dist).Single
         Assert.Equal({7.0, 90.0}, {Val(Row("Purchase_Stock") & ""), Val(Row("Purchase_Value") & "")})
     End Sub
-    Private Shared Function Field(ByVal Frm As Form, ByVal Name As String) As Object
-        Return Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
-    End Function
 
     <Fact>
     Public Sub Item_Stock_Ledger_Runs_From_Opening_To_Closing()
@@ -142,8 +145,8 @@ Public Class Reports_Tests
                 ' Loading with no item picked is the mistake the screen checks.
                 Load_Button.PerformClick()
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Please select the Corret Item"))
-                Back_Office.Type_Key(CType(Field(Frm, "Txt_ItemName"), Control), "Test item 987801")
-                Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test item 987801")
+                Back_Office.Type_Key(CType(Field(Frm, "Txt_ItemName"), Control), "Test item 987901")
+                Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test item 987901")
                 Load_Button.PerformClick()
                 Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
                 Assert.Equal({"Opening Stock", "Purchase", "Closing Stock"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells("Tran_Type").Value & ""))
@@ -153,6 +156,7 @@ Public Class Reports_Tests
             Frm.Dispose()
         End Try
     End Sub
+
     <Fact>
     Public Sub Gstr2A_Reconciliation_Matches_The_Purchase_With_The_Portal_Row()
         ' The portal's B2B sheet as the screen's OleDb read gives it (no header text: F1 supplier GSTIN, F3 invoice
@@ -161,26 +165,27 @@ Public Class Reports_Tests
         Dim Frm As Form = Back_Office.Open_Menu(9011)
         Try
             Using Closer As New Modal_Closer
-            Dim Sheet As New DataTable
-            For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col, If(Col >= 9 Or Col = 6, GetType(Double), GetType(String))) : Next
-            Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987801", "", "", 90, "", "", 0, 90, 0, 0, 0)
-            Frm.GetType().GetField("Dt_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, Sheet)
-            Frm.GetType().GetField("Dv_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, New DataView(Sheet))
-            Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
-            Dim Remark = Function() Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Inv_No").Value & "" = "INV/987801").Cells("Remarks").Value & ""
-            Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
-            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
-            Assert.Equal("Matched", Remark())
-            ' A taxable value that differs from the bill's is the mismatch it reports.
-            Sheet.Rows(0)("F10") = 80
-            Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
-            Assert.Equal("Taxable Amount Mismatched", Remark())
-            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                Dim Sheet As New DataTable
+                For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col, If(Col >= 9 Or Col = 6, GetType(Double), GetType(String))) : Next
+                Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987901", "", "", 90, "", "", 0, 90, 0, 0, 0)
+                Frm.GetType().GetField("Dt_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, Sheet)
+                Frm.GetType().GetField("Dv_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, New DataView(Sheet))
+                Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
+                Dim Remark = Function() Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Inv_No").Value & "" = "INV/987901").Cells("Remarks").Value & ""
+                Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+                Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                Assert.Equal("Matched", Remark())
+                ' A taxable value that differs from the bill's is the mismatch it reports.
+                Sheet.Rows(0)("F10") = 80
+                Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+                Assert.Equal("Taxable Amount Mismatched", Remark())
+                Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
             End Using
         Finally
             Frm.Dispose()
         End Try
     End Sub
+
     <Fact>
     Public Sub Stock_Update_Report_Shows_The_Counted_Stock()
         Using Closer As New Modal_Closer
@@ -189,7 +194,7 @@ Public Class Reports_Tests
                 Application.DoEvents()
                 Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
                 Back_Office.Type_Key(Frm.Bp_Item, Nothing)
-                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "R987802")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "R987902")
                 Frm.Bp_Item.Item("Qty", 0).Value = 1
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Finally

@@ -229,4 +229,31 @@ Public Class Sales_Reports_Tests
             Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Ret)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Due_Receipt_Report_Lists_A_Due_Receipt_With_Its_Tender()
+        Const Cust As Long = Code + 6
+        ' A due bill of 400 (as the sale leaves it), 150 of it received in cash on 6002.
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'DU987857', 'Test due report customer', 1)", Cust)
+        Con.Execute_Params("Insert into Due_Customer (Due_Cust_Code, Due_Amt, Due_No, Due_Tran_Type, Due_Date, Due_Ref_Date, Due_Ref_No, Ctr_Code, Due_Ref_Amt, Due_Paym_Ref_Dt, Due_Book_Type, Due_Comp) values (@P0, 400, @P0, 15, getdate(), getdate(), '5556', 'Serve', 400, getdate(), 1, 1)", Cust)
+        Con.Execute_Params("Insert into Due_Customer_Dtl (Due_Cust_Code, Due_Ref_Type, Due_Ref_No, Due_Ref_Amt, Due_Tran_No, Due_Tran_Type, Due_Comp) values (@P0, 15, @P0, 400, @P0, 15, 1)", Cust)
+        Dim Texts As New List(Of String)
+        Try
+            Using Tender As Timer = Sales_Tests.Cash_Tender("150", Texts)
+                Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(6002), FrmOutAdjust)
+                Back_Office.Type_Key(Frm.TxtCustName, "DU987857")
+                Back_Office.Type_Key(Frm.TxtAmtRecd, "150")
+                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                Frm.Dispose()
+            End Using
+            Dim Row As DataRow = Report_Rows(6008, "DueRecptDetail", "Cust_Name = 'Test due report customer'").Single
+            Assert.Equal({150.0, 150.0}, {Val(Row("Due_Amt") & ""), Val(Row("Tend_Cash") & "")})
+        Finally
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Due_Paym_Ref_No from Due_Customer where Due_Cust_Code = @P0 and Due_No <> @P0)", Cust)
+            For Each Table As String In {"Due_Customer_Dtl", "Due_Customer"}
+                Con.Execute_Params("Delete from " & Table & " where Due_Cust_Code = @P0", Cust)
+            Next
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Cust)
+        End Try
+    End Sub
 End Class

@@ -28,8 +28,7 @@ Public Class Easy_Reach_Running
                 "values (1, 'http://127.0.0.1:18081/sms/send?uid=<<uid>>&to=<<mobile>>&msg=<<msg>>', @p0, @p1, @p2, '', '', '', '', '', '91')", Encrypt("shop1"), Encrypt("pw"), Encrypt("RELAX"))
         Run_Sql("Insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value) values (0, 97, '1')")
         Run_Sql("Insert into Blive_imei_details (imei_imeinumber, imei_wamp_server_port, imei_webservice_port) values (@p0, '8080', '')", Encrypt(Imei))
-        ' Under Mono, a blocking web request waits for its own completion on the thread's context: a
-        ' timer thread that made a Label (SendRequest does) must not get a WinForms context it never pumps.
+        ' As 008's Sub Main sets it (no WinForms context on the timer threads).
         WindowsFormsSynchronizationContext.AutoInstall = False
         Using Closer As New Modal_Closer
             Service.Start()
