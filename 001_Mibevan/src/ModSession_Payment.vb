@@ -77,7 +77,7 @@ Module ModSession_Payment
                                    If(IsDate(F(12)), CObj(CDate(F(12))), DBNull.Value), F(13) & "", Sess_Code, Val(F(2)), _
                                    If(Is_Cash, Tender - Change, Tender), Val(F(19)), If(UBound(F) >= 16, Val(F(16)), 0), Change, _
                                    If(Is_Cash, Tender, 0), If(Is_Cash, Change, 0), Tender, User_Id & ""}
-                ' Offline, the tender lines go to the offline copy (Off_Tran_Paym_Dtl) for the sync.
+                ' Offline, the tender lines (the insert's columns and values) go to the offline copy Off_Tran_Paym_Dtl for the sync.
                 If ChkOffline() Then
                     Con.Insert_Offline_Row("Tran_Paym_Dtl", Split(Mid(Sql, InStr(Sql, "(") + 1, InStr(Sql, ")") - InStr(Sql, "(") - 1), ", "), Values)
                 Else

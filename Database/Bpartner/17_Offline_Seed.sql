@@ -19,6 +19,8 @@ GO
 INSERT INTO [dbo].[Mast_Table] (Table_OrderBy, Table_No, Table_Id, Table_Status, Table_PriceLevel, Table_ServiceTax, TS) VALUES
   (17, 17, 'T17', 1, 0, 0, GETDATE())
 GO
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 17 WHERE Ref_Type = 'Table Master' AND Ref_Number < 17
+GO
 -- Items that earn no loyalty say so (the sync reads the flag as a number).
 UPDATE [dbo].[Mast_Item] SET Item_Allow_Loyalty = 0 WHERE Item_Allow_Loyalty IS NULL
 GO

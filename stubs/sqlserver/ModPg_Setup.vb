@@ -202,6 +202,15 @@ CREATE OR REPLACE FUNCTION public.tsql_like_num(numeric, text) RETURNS boolean L
 CREATE OR REPLACE FUNCTION public.tsql_notlike_num(numeric, text) RETURNS boolean LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT $1::text NOT ILIKE $2 $$;
 DO $$ BEGIN CREATE OPERATOR public.~~* (LEFTARG = numeric, RIGHTARG = text, FUNCTION = public.tsql_like_num); EXCEPTION WHEN others THEN NULL; END $$;
 DO $$ BEGIN CREATE OPERATOR public.!~~* (LEFTARG = numeric, RIGHTARG = text, FUNCTION = public.tsql_notlike_num); EXCEPTION WHEN others THEN NULL; END $$;
+-- A string compared with a date is read as a date ('' as 1900-01-01), as SQL Server converts it.
+CREATE OR REPLACE FUNCTION public.tsql_text_ts(text) RETURNS timestamp LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN trim($1) = '' THEN timestamp '1900-01-01' ELSE $1::timestamp END $$;
+DO $$ DECLARE p text[]; BEGIN
+  FOREACH p SLICE 1 IN ARRAY ARRAY[['lt','<'],['le','<='],['gt','>'],['ge','>='],['eq','='],['ne','<>']] LOOP
+    EXECUTE format('CREATE OR REPLACE FUNCTION public.tsql_%s_text_ts(text, timestamp) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT public.tsql_text_ts($1) %s $2 $f$', p[1], p[2]);
+    EXECUTE format('CREATE OR REPLACE FUNCTION public.tsql_%s_ts_text(timestamp, text) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT $1 %s public.tsql_text_ts($2) $f$', p[1], p[2]);
+    BEGIN EXECUTE format('CREATE OPERATOR public.%s (LEFTARG = text, RIGHTARG = timestamp, FUNCTION = public.tsql_%s_text_ts)', p[2], p[1]); EXCEPTION WHEN others THEN NULL; END;
+    BEGIN EXECUTE format('CREATE OPERATOR public.%s (LEFTARG = timestamp, RIGHTARG = text, FUNCTION = public.tsql_%s_ts_text)', p[2], p[1]); EXCEPTION WHEN others THEN NULL; END;
+  END LOOP; END $$;
 CREATE OR REPLACE FUNCTION public.tsql_to_numeric(anyelement) RETURNS numeric LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN trim($1::text) = '' THEN 0 ELSE $1::text::numeric END $$;
 CREATE SCHEMA IF NOT EXISTS sys;
 DROP VIEW IF EXISTS sys.tables, sys.views, sys.procedures, sys.columns, sys.objects CASCADE;

@@ -30,13 +30,15 @@ Public Class Offline_Tests
             Dim Last As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head") & "")
             Dim Stock As Decimal = CDec(Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1701"))
             Go_Offline()
-            Assert.True(ChkOffline())
-            Dim Sales As FrmSalesTouch = Open_Table(Host, "T17")
-            Sell(Sales, "Offline Tea", "Coffee")
-            Tender_Key(Sales, "", Keys.F8)
-            Assert.True(Con_DataSet.Tables("Off_Tran_Sales_Head").Rows.Count > 0, "Not kept offline; dialogs: " & String.Join(" | ", Messages))
-
-            Restart()
+            Try
+                Assert.True(ChkOffline())
+                Dim Sales As FrmSalesTouch = Open_Table(Host, "T17")
+                Sell(Sales, "Offline Tea", "Coffee")
+                Tender_Key(Sales, "", Keys.F8)
+                Assert.True(Con_DataSet.Tables("Off_Tran_Sales_Head").Rows.Count > 0, "Not kept offline; dialogs: " & String.Join(" | ", Messages))
+            Finally
+                Restart()
+            End Try
             Dim Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
             Assert.True(Bill > Last, "Not synced; dialogs: " & String.Join(" | ", Messages))
             Assert.Equal(27D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0 and Bill_Offline_Status = 1", Bill)))
@@ -57,13 +59,16 @@ Public Class Offline_Tests
         Using Host As FrmTouch_Host = Login()
             Dim Last As Object = Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'TillOff'")
             Go_Offline()
-            Keep_Offline_Bill(1702, 1702, 1, 5)
-
-            Restart()
+            Try
+                Keep_Offline_Bill(1702, 1702, 1, 5)
+            Finally
+                Restart()
+            End Try
             Assert.Contains(Messages, Function(M) M.Contains("Offline_Sync") And M.Contains("Index -1"))
             Assert.Equal(Last, Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'TillOff'"))
             Con.Check_Offline_Table()
             Assert.Single(Con_DataSet.Tables("Off_Tran_Sales_Head").Rows)
+            ' Emptied again, so that the next start has nothing to post.
             For Each Name As String In {"Off_Tran_Sales_Head", "Off_Tran_Sales_Dtl", "Off_Tran_Paym_Dtl"}
                 Check_N_Delete_Offline_Table(Con_DataSet.Tables(Name), Name)
             Next
