@@ -56,8 +56,12 @@ Partial Public Class Cls_Print
         End If
     End Sub
 
-    ''' <summary>The rows of query Sql (value @P0 = the print's number) as a view.</summary>
-    Private Function Restaurant_Print_Dv(ByVal Sql_Query As String, ByVal Table_Name As String, ByVal Value As Object) As DataView
+    ''' <summary>
+    ''' The rows of query Sql (value @P0 = the print's number) as a view; offline (ChkOffline), the rows of the
+    ''' till's copy Off_Table whose Key column holds the number, as Cls_Print's sales bill reads them.
+    ''' </summary>
+    Private Function Restaurant_Print_Dv(ByVal Sql_Query As String, ByVal Table_Name As String, ByVal Value As Object, ByVal Off_Table As String, Optional ByVal Key As String = "Bill_No") As DataView
+        If ChkOffline() Then Return New DataView(Con.Con_DataSet.Tables("Off_" & Off_Table), Key & " = " & Val(Value & ""), "", DataViewRowState.CurrentRows)
         Con.Remove_DataTable(Table_Name, False)
         Con.Fill_DataSet_Params(Sql_Query, Table_Name, Value)
         Return New DataView(Con.Con_DataSet.Tables(Table_Name), "", "", DataViewRowState.CurrentRows)
@@ -71,18 +75,18 @@ Partial Public Class Cls_Print
 
     Private Sub Load_Restaurant_Print_Dv()
         Dim Bill_No As Long = Val(Prop_Print_RefNo & "")
-        Dim Prefix As String = If(Val(Con.GetValue_Params("Select count(*) from Tran_Sales_Head where Bill_No = @P0", Bill_No) & "") > 0, "Tran_Sales", "Tran_Ticket")
-        Dv_Head = Restaurant_Print_Dv("Select * from " & Prefix & "_Head where Bill_No = @P0", "Print_Restaurant_Head", Bill_No)
+        Dim Prefix As String = If(ChkOffline() OrElse Val(Con.GetValue_Params("Select count(*) from Tran_Sales_Head where Bill_No = @P0", Bill_No) & "") > 0, "Tran_Sales", "Tran_Ticket")
+        Dv_Head = Restaurant_Print_Dv("Select * from " & Prefix & "_Head where Bill_No = @P0", "Print_Restaurant_Head", Bill_No, Prefix & "_Head")
         ' The lines with their item's inter group (Int_Name), by group for the group totals, and the
         ' ticket's first and last order numbers (MinBno, MaxBno: a repeat order when they differ).
         Dv_Dtl = Restaurant_Print_Dv("Select d.*, isnull(g.Int_Name, '') as Int_Name, o.MinBno, o.MaxBno from " & Prefix & "_Dtl d" &
                                      " cross join " & If(Prefix = "Tran_Ticket", "(Select min(Bill_Ord_No) as MinBno, max(Bill_Ord_No) as MaxBno from Tran_Ticket_Dtl where Bill_No = @P0)", "(Select 0 as MinBno, 0 as MaxBno)") & " o" &
                                      " left outer join Mast_Item i on i.Item_Code = d.Bill_Item_Code" &
-                                     " left outer join Mast_Category_Inter g on g.Int_Code = i.Item_Cat_Inter where d.Bill_No = @P0 order by Int_Name, d.Bill_Sno", "Print_Restaurant_Dtl", Bill_No)
-        Dv_Note = Restaurant_Print_Dv("Select * from " & Prefix & "_Head_Note where Bill_No = @P0", "Print_Restaurant_Note", Bill_No)
-        Dv_Dtl_Note = Restaurant_Print_Dv("Select * from " & Prefix & "_Dtl_Note where Bill_No = @P0", "Print_Restaurant_Dtl_Note", Bill_No)
+                                     " left outer join Mast_Category_Inter g on g.Int_Code = i.Item_Cat_Inter where d.Bill_No = @P0 order by Int_Name, d.Bill_Sno", "Print_Restaurant_Dtl", Bill_No, Prefix & "_Dtl")
+        Dv_Note = Restaurant_Print_Dv("Select * from " & Prefix & "_Head_Note where Bill_No = @P0", "Print_Restaurant_Note", Bill_No, Prefix & "_Head_Note")
+        Dv_Dtl_Note = Restaurant_Print_Dv("Select * from " & Prefix & "_Dtl_Note where Bill_No = @P0", "Print_Restaurant_Dtl_Note", Bill_No, Prefix & "_Dtl_Note")
         Dv_Dtl_Note.Sort = "Bill_Sno"
-        Dv_Paym = Restaurant_Print_Dv("Select * from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @P0", "Print_Restaurant_Paym", Bill_No)
+        Dv_Paym = Restaurant_Print_Dv("Select * from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No = @P0", "Print_Restaurant_Paym", Bill_No, "Tran_Paym_Dtl", "Bill_Paym_Tran_Type = 15 and Bill_Paym_Tran_No")
         Dv_Item = Get_Item_Master_Print_Dv()
         Dv_Cust = Get_Cust_Master_Print_Dv(If(Dv_Head.Count > 0, CLng(Val(Dv_Head(0)("Bill_Cust_Code") & "")), 0))
         Dv_Tender = Get_Tender_Master_Print_Dv()

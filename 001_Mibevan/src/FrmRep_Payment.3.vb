@@ -13,6 +13,7 @@ Partial Public Class FrmRep_Payment
     Private Sub FrmRep_Payment_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             SetThemes(Me)
+            Me.KeyPreview = True
             Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
             Drill_Down_Report_Book_Type = 1
             Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}

@@ -300,6 +300,7 @@ Partial Public Class FrmRep_Sales
     ''' </summary>
     Private Sub DesignForm()
         Try
+            Me.KeyPreview = True
             Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
             Panel_Filter = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Left, .Width = 240, .AutoScroll = True}
             TxtMatrixFilter = New Label With {.Dock = DockStyle.Bottom, .Height = 120, .Visible = False}

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The six variant masters (brand 1045, style 1046, colour 1047, size 1048, gender 1080, material 1081): rows of Mast_Variant_Type_Dtl, one variant type each (VarTypeDtl_Type_Code 1 to 6).
+''' The six variant masters (brand 1045, style 1046, colour 1047, size 1048, gender 1080, material 1081): rows of Mast_Variant_Type_Dtl, one variant type each (VarTypeDtl_Type_Code as Enum_Variant_Type numbers them: 1-4, gender 6, material 7).
 ''' </summary>
 Public Class FrmVarMast
 
@@ -40,9 +40,9 @@ Public Class FrmVarMast
             Case ClsTransaction.Transaction.Nt_Variant_Size_Master
                 Set_Variant("Variant Size", 4)
             Case ClsTransaction.Transaction.Nt_Variant_Gender_Master
-                Set_Variant("Variant Gender", 5)
+                Set_Variant("Variant Gender", Enum_Variant_Type.Variant_Type_Gender)
             Case ClsTransaction.Transaction.Nt_Variant_Material_Master
-                Set_Variant("Variant Material", 6)
+                Set_Variant("Variant Material", Enum_Variant_Type.Variant_Type_Material)
             Case Else
                 Set_Variant("Variant Brand", 1)
         End Select

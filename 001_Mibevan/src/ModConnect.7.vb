@@ -25,6 +25,27 @@ Partial Module ModConnect
         If Not System.IO.File.Exists(Config_FileName) Then Exit Sub
         Assign_Print_Config_Unicode(Print_Cfg, Config_FileName, System.Text.Encoding.Default)
     End Sub
+
+    ''' <summary>
+    ''' The barcode label profile (BarPrint.Ini), read by FrmBarCode and Cls_Print.Print_BarCode: job 1,
+    ''' the sticker file sent raw unless the file says otherwise.
+    ''' </summary>
+    Public Sub Get_Bar_Print_Config()
+        Try
+            If System.IO.File.Exists(MyappPath & "\BarPrint.Ini") = False Then
+                ShowMsg("", "Barcode Print", "Barcode Print configuration file missing", vbCritical)
+                Exit Sub
+            End If
+            With Bar_Print_Ini
+                .Profile_Id = 1
+                .Dos_Mode = True
+                .RawPrint = True
+            End With
+            Assign_Print_Config(Bar_Print_Ini, MyappPath & "\BarPrint.Ini")
+        Catch Ex As Exception
+            ShowErrorMsg("ModConnect", "Get_Bar_Print_Config", Ex, "", vbCritical)
+        End Try
+    End Sub
 #End Region
 
 End Module

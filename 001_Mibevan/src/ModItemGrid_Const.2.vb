@@ -13,6 +13,19 @@ Partial Module ModItemGrid_Const
         Try
             Dim Var_Name As String = Trim(Bp_UserInput("Enter the new " & Var_Type.ToString.Replace("Variant_Type_", "") & " name", MessageBoxIcon.None, "Variant"))
             If Var_Name = "" Then Return 0
+            Return Add_Item_Variant(Var_Type, Item_Code, Var_Name)
+        Catch ex As Exception
+            ShowErrorMsg("ModItemGrid_Const", "Insert_Variant_Master_Data", ex, "", MsgBoxStyle.Critical)
+            Return 0
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Adds value Var_Name of variant type Var_Type (an existing name of that type is reused), linked
+    ''' to item Item_Code; returns its code.
+    ''' </summary>
+    Public Function Add_Item_Variant(ByVal Var_Type As Enum_Variant_Type, ByVal Item_Code As Long, ByVal Var_Name As String) As Long
+        Try
             Dim Var_Code As Long = Val(Con.GetValue_Params("Select max(VarTypeDtl_Code) from Mast_Variant_Type_Dtl where VarTypeDtl_Type_Code = @P0 and VarTypeDtl_Name = @P1",
                                                           CInt(Var_Type), Var_Name) & "")
             If Var_Code = 0 Then
@@ -26,7 +39,7 @@ Partial Module ModItemGrid_Const
             End If
             Return Var_Code
         Catch ex As Exception
-            ShowErrorMsg("ModItemGrid_Const", "Insert_Variant_Master_Data", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg("ModItemGrid_Const", "Add_Item_Variant", ex, "", MsgBoxStyle.Critical)
             Return 0
         End Try
     End Function

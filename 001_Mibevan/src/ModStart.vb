@@ -83,6 +83,7 @@ Module ModStart
         Get_PaymConfirmation_Print_Config()
         Get_RepackSch_Print_Config()
         Get_IndentReq_Print_Config()
+        Get_Bar_Print_Config()
     End Sub
 
 End Module

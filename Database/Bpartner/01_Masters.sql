@@ -860,7 +860,10 @@ CREATE TABLE [dbo].[Mast_Item_Variant_Head] (
   [Var_Style_Conf] int NULL,
   [Var_Design_Conf] int NULL,
   [Var_Colour_Conf] int NULL,
-  [Var_Size_Conf] int NULL
+  [Var_Size_Conf] int NULL,
+  [Var_Item_Code] bigint NULL,
+  [Var_Gender_Conf] int NULL,
+  [Var_Material_Conf] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Item_Variant_Type_Dtl] (
