@@ -28,7 +28,7 @@ Partial Public Class Cls_Print
 
     Public Sub Print_Kot()
         Try
-            Load_Restaurant_Print_Dv()
+            Load_Restaurant_Print_Dv(True)
             Print_Restaurant_Document(Restaurant_Document(KOT_Print_Ini, AddressOf Print_PrintPage_Kot_WinPrint_Job_01))
         Catch ex As Exception
             ShowErrorMsg("Printing", "Print_Kot", ex, "", MsgBoxStyle.Critical)
@@ -73,9 +73,10 @@ Partial Public Class Cls_Print
         Return New DataView(New DataTable(Table_Name))
     End Function
 
-    Private Sub Load_Restaurant_Print_Dv()
+    ''' <summary>The views of bill Print_RefNo; a KOT's are always its ticket's (a sales bill may hold the same number).</summary>
+    Private Sub Load_Restaurant_Print_Dv(Optional ByVal Kot As Boolean = False)
         Dim Bill_No As Long = Val(Prop_Print_RefNo & "")
-        Dim Prefix As String = If(ChkOffline() OrElse Val(Con.GetValue_Params("Select count(*) from Tran_Sales_Head where Bill_No = @P0", Bill_No) & "") > 0, "Tran_Sales", "Tran_Ticket")
+        Dim Prefix As String = If(Not Kot AndAlso (ChkOffline() OrElse Val(Con.GetValue_Params("Select count(*) from Tran_Sales_Head where Bill_No = @P0", Bill_No) & "") > 0), "Tran_Sales", "Tran_Ticket")
         Dv_Head = Restaurant_Print_Dv("Select * from " & Prefix & "_Head where Bill_No = @P0", "Print_Restaurant_Head", Bill_No, Prefix & "_Head")
         ' The lines with their item's inter group (Int_Name), by group for the group totals, and the
         ' ticket's first and last order numbers (MinBno, MaxBno: a repeat order when they differ).
