@@ -260,8 +260,8 @@ Public Class RelaxTools_Tests
         ' Every category runs; a payment is posted when the installation's licence integrates
         ' the accounts (a licensed company with the module or a higher edition), else it stays at 0.
         Dim Out_No As Long = 900000000 + Date.Now.Ticks Mod 100000000
-        Run_Sql("insert into Out_Distributor (Out_No, Out_Dist_Code, Out_Date, Out_Ref_No, Out_Ref_Amt, Out_Dis_Amt, Out_Tran_Type, Out_Book_Type, Out_Comp, Out_Loca, Out_AccVouc_No, User_Id, Ctr_Code, Out_Paym_Ref_Name) values (@p0, 501, @p1, 1, 1500, 0, 10, 1, '1', '1', 0, 'admin', '1', 'Test payment')", Out_No, Date.Today)
-        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_Amount, Bill_Paym_Ref_Number, Bill_Paym_Ref_Date) values (@p0, 10, 2001, -1500, '', @p1)", Out_No, Date.Today)
+        Run_Sql("insert into Out_Distributor (Out_No, Out_Dist_Code, Out_Date, Out_Ref_No, Out_Ref_Amt, Out_Dis_Amt, Out_Tran_Type, Out_Book_Type, Out_Comp, Out_Loca, Out_AccVouc_No, User_Id, Ctr_Code, Out_Paym_Ref_Name, Out_Paym_Ref_No) values (@p0, 501, @p1, 1, 1500, 0, 10, 1, '1', '1', 0, 'admin', '1', 'Test payment', @p0)", Out_No, Date.Today)
+        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_No, Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_Amount, Bill_Paym_Ref_Number, Bill_Paym_Ref_Date) values (@p0, @p0, 10, 2001, -1500, '', @p1)", Out_No, Date.Today)
         Try
             Assert.Equal({"Posting Accounts Completed !!!"}, Run_Tool("Accounts Posting"))
             Dim Lic As New ZendeNo.Cls_License With {.License_File_Path = "", .License_Connection = ModCommon.Con}
