@@ -143,11 +143,11 @@ CREATE VIEW [dbo].[View_Ticket_Head] AS
 SELECT b.[Bill_no] AS [Bill_No], b.[Bill_Net_Amt] AS [Bill_Net_Amt], b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
   b.[Bill_Item_Disc_Amt] AS [Bill_Item_Disc_Amt], b.[Bill_Cash_Disc1_Amt] AS [Bill_Cash_Disc1_Amt], b.[Bill_SrvTax_Amt] AS [Bill_SrvTax_Amt],
   b.[Bill_SrvChrg_Amt] AS [Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt] AS [Bill_Round_Off_Amt], CAST(1 AS decimal(18,3)) AS [pending],
-  b.[User_Id] AS [User_Id], CAST(0 AS decimal(18,3)) AS [Bill_Item_Disc_Perc]
+  b.[User_Id] AS [User_Id], CAST(0 AS decimal(18,3)) AS [Bill_Item_Disc_Perc], b.[Bill_Date] AS [Bill_Date]
 FROM [dbo].[Tran_Sales_Head] b
 UNION ALL
 SELECT b.[Bill_no], b.[Bill_Net_Amt], b.[Bill_Basic_Amt], b.[Bill_Item_Disc_Amt], b.[Bill_Cash_Disc1_Amt], b.[Bill_SrvTax_Amt],
-  b.[Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt], CAST(0 AS decimal(18,3)), b.[User_Id], b.[Bill_Item_Disc_Perc]
+  b.[Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt], CAST(0 AS decimal(18,3)), b.[User_Id], b.[Bill_Item_Disc_Perc], b.[Bill_Date]
 FROM [dbo].[Tran_Ticket_Head] b
 GO
 CREATE VIEW [dbo].[Vw_Item_Variant_Dist] AS

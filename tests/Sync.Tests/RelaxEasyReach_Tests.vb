@@ -36,7 +36,7 @@ Public Class Easy_Reach_Running
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Run_Sql("Delete from Mast_Config where Cfg_Screen_Code = 0 and Cfg_KeyValue = 97; Delete from Blive_imei_details")
+        Run_Sql("Delete from Mast_Config where Cfg_Screen_Code = 0 and Cfg_KeyValue = 97; Delete from Blive_imei_details; Delete from Tran_Sales_Head where Bill_No in (900401, 901401); Delete from Mast_Customer where Cust_Code between 9001 and 9099")
         WindowsFormsSynchronizationContext.AutoInstall = True
     End Sub
 End Class

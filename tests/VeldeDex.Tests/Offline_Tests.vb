@@ -27,7 +27,7 @@ Public Class Offline_Tests
             Dim Download As New OfflineDownload.SyncOffline With {.Download_Path = MyLocalDataPath,
                 .ServerConnection = "Data Source=" & Con.Connection_DataSource & ";Initial Catalog=BPartner;User ID=sa;Password=" & Con.Connection_Password}
             Download.Sync_with_Server()
-            Dim Last As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head") & "")
+            Dim Last As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
             Dim Stock As Decimal = CDec(Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1701"))
             Go_Offline()
             Try
