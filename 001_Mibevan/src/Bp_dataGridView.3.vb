@@ -28,14 +28,15 @@ Partial Public Class Bp_dataGridView
             ' Column names are compared with upper-case literals, so Get_Column_Name must return
             ' upper case for any branch to match.
             If Current_Column_Name = "Qty".ToUpper Then
-                If Me.Item(Current_Column_Name, Me.CurrentRow.Index).Tag & "" <> "" Then
+                ' The cell is named as its column is spelled: Mono's grid finds a column by the exact name.
+                If Me.Item("Qty", Me.CurrentRow.Index).Tag & "" <> "" Then
                     Dim Tb_tag As String()
                     ' Tag holds "min:max" for the quantity. Val gives 0 for an empty or
                     ' non-numeric part, and a zero bound is not checked. With tag "5:50", an entry
                     ' of 3 or 60 is rejected. Split runs first, but its parts are read only when
                     ' the tag holds ":", so Tb_tag(1) always exists here.
-                    Tb_tag = Split(Me.Item(Current_Column_Name, Me.CurrentRow.Index).Tag, ":")
-                    If Me.Item(Current_Column_Name, Me.CurrentRow.Index).Tag.ToString.Contains(":") Then
+                    Tb_tag = Split(Me.Item("Qty", Me.CurrentRow.Index).Tag, ":")
+                    If Me.Item("Qty", Me.CurrentRow.Index).Tag.ToString.Contains(":") Then
                         If Val(Tb_tag(0)) > 0 And Val(e.FormattedValue) < Val(Tb_tag(0)) Then
                             RaiseEvent Item_ShowMsg("Qty", "Entered Qty cannot be less than [" & Val(Tb_tag(0)) & "]", MessageBoxIcon.Error)
                             CancelEdit()

@@ -4,6 +4,26 @@ Imports C1.C1Report
 Partial Public Class Cls_Print
 
     ''' <summary>
+    ''' The Lr pickup memo: the Lr head with its distributor and transport (one row each, empty
+    ''' when none was given) and its invoices, drawn by Print_PrintPage_Lr_Entry_WinPrint_Job_01.
+    ''' </summary>
+    Public Sub Print_Lr_Entry()
+        Try
+            Dv_Head = Load_Print_Dv("Select * From Tran_Lr_Head with (nolock) where Lr_Seq_No = @P0", "Lr_Print_Head", "", Val(Prop_Print_RefNo))
+            Dv_Dtl = Load_Print_Dv("Select * From Tran_Lr_Dtl with (nolock) where Lr_Seq_No = @P0 order by Lr_Sno", "Lr_Print_Dtl", "", Val(Prop_Print_RefNo))
+            Dv_Cust = Load_Print_Dv("Select d.Dist_Name From Tran_Lr_Head h left outer join Mast_Distributor d on d.Dist_Code = h.Lr_Dist_Code where h.Lr_Seq_No = @P0", "Lr_Print_Dist", "", Val(Prop_Print_RefNo))
+            Dv_Trnspt = Load_Print_Dv("Select t.Transport_Name as Trnspt_Name, '' as Trnspt_Addr1, '' as Trnspt_Addr2, '' as Trnspt_PhoneRes, t.Transport_Mobile as Trnspt_Mobile" &
+                                      " From Tran_Lr_Head h left outer join Mast_Transport t on t.Transport_Code = h.Lr_Trnspt_Code where h.Lr_Seq_No = @P0", "Lr_Print_Trnspt", "", Val(Prop_Print_RefNo))
+            Dim Doc As New System.Drawing.Printing.PrintDocument
+            If PurcLr_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = PurcLr_Print_Ini.Printer_Name
+            AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Lr_Entry_WinPrint_Job_01
+            Print_Or_Preview(Doc)
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Print_Lr_Entry", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Draws the whole memo in a single PrintPage call; e.HasMorePages is never set, so exactly one
     ''' page prints. X positions start at the Graphics origin, and MarginBounds supplies only the
     ''' width.

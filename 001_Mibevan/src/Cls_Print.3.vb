@@ -3,6 +3,29 @@ Imports System.IO
 Partial Public Class Cls_Print
 
     ''' <summary>
+    ''' A due receipt (Due_Customer type 11, or another book's type): its rows, tender lines, the bills it
+    ''' pays, the customer and the customer's due still pending, printed by Due_Receipt_DosPrint_Job_01.
+    ''' </summary>
+    Public Sub Print_Due_Receipt()
+        Dim View = Function(Table As String, Query As String, Values As Object())
+                       Con.Remove_DataTable(Table)
+                       Con.Fill_DataSet_Params(Query, Table, Values)
+                       Return New DataView(Con_DataSet.Tables(Table))
+                   End Function
+        Dim No As Long = CLng(Val(Prop_Print_RefNo))
+        ' A sale's due (type 3 or 4) may hold the same number as the receipt.
+        Dv_Head = View("DueRecpt_Print_Head", "Select * from Due_Customer with (nolock) where Due_No = @P0 and Due_Tran_Type not in (3, 4)", {No})
+        Dv_Dtl = View("DueRecpt_Print_Dtl", "Select * from Due_Customer_Dtl with (nolock) where Due_Tran_No = @P0 and Due_Tran_Type = @P1", {No, Val(Dv_Head(0)("Due_Tran_Type") & "")})
+        Dv_Paym = View("DueRecpt_Print_Paym", "Select * from Tran_Paym_Dtl where Bill_Paym_No = @P0", {Val(Dv_Head(0)("Due_Paym_Ref_No") & "")})
+        Dv_AdjustTranDtl = View("DueRecpt_Print_TranDtl", "Select Due_Ref_Type as Tran_Type, Bill_No as No, Bill_Ref_No as Ref_No, Bill_Date as Date, Ctr_Code from Tran_Sales_Head inner join (Select Due_Ref_Type, Due_Ref_No from Due_Customer_Dtl where Due_Tran_No = @P0 and Due_Ref_Type in (3, 4)) Due on Due_Ref_No = Bill_No", {No})
+        Dv_Tender = Get_Tender_Master_Print_Dv()
+        Dv_Cust = Get_Cust_Master_Print_Dv(CLng(Val(Dv_Head(0)("Due_Cust_Code") & "")))
+        Dv_TranRefMast = Get_TranRef_Master_Print_Dv()
+        Dv_CustDue_Pend = Get_Sales_Print_CustDue_Dv(CLng(Val(Dv_Head(0)("Due_Cust_Code") & "")))
+        Due_Receipt_DosPrint_Job_01()
+    End Sub
+
+    ''' <summary>
     ''' Builds the due receipt from the views already loaded on the class and prints it. Any
     ''' exception is shown through ShowErrorMsg and does not reach the caller.
     ''' </summary>

@@ -743,4 +743,27 @@ Partial Public Class Cls_Print
 
     End Sub
 
+    ''' <summary>
+    ''' The delivery slip of sales bill Print_RefNo (the home delivery screen prints it as the bill
+    ''' leaves for delivery): its head, lines, payments, customer, items and tenders in the layout
+    ''' above, on the sales profile's delivery slip printer.
+    ''' </summary>
+    Public Sub Print_Sales_DeliverySlip()
+        Try
+            Dv_Head = Get_Sales_Print_Head_Dv()
+            Dv_Dtl = Get_Sales_Print_Dtl_Dv()
+            Dv_Paym = Get_Sales_Print_paym_Dv()
+            Dv_Item = Get_Item_Master_Print_Dv()
+            Dv_Tender = Get_Tender_Master_Print_Dv()
+            Dv_Cust = Get_Cust_Master_Print_Dv(Val(Dv_Head(0)("Bill_Cust_Code") & ""))
+            Dim Pd As New Drawing.Printing.PrintDocument
+            If Sales_Print_Ini.Print_DeliverySlip_PrinterName & "" <> "" Then Pd.PrinterSettings.PrinterName = Sales_Print_Ini.Print_DeliverySlip_PrinterName
+            Pd.PrintController = New Drawing.Printing.StandardPrintController
+            AddHandler Pd.PrintPage, AddressOf Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_01
+            Print_Or_Preview(Pd)
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Print_Sales_DeliverySlip", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
 End Class

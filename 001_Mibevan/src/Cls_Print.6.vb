@@ -485,6 +485,31 @@ Partial Public Class Cls_Print
         Dv_Cust.Dispose()
 
     End Sub
+    ''' <summary>
+    ''' An expense voucher (Tran_Voucher type 18) on its page (Print_PrintPage_Expense_WinPrint_Job_01), on the
+    ''' expense profile's printer or in a preview.
+    ''' </summary>
+    Public Sub Print_Expense()
+        con.Remove_DataTable("Expense_Print_Head")
+        con.Fill_DataSet_Params("Select * from Tran_Voucher with (nolock) where Vouch_No = @P0 and Vouch_Tran_Type = 18", "Expense_Print_Head", Val(Prop_Print_RefNo))
+        Dv_Head = New DataView(Con_DataSet.Tables("Expense_Print_Head"))
+        Dv_Paym = Get_Income_Print_paym_Dv()
+        Dv_Tender = Get_Tender_Master_Print_Dv()
+        Dv_Cust = Get_Ledger_Master_Print_Dv(Val(Dv_Head.Item(0)("Vouch_Ledger_Code").ToString))
+        Dv_TranRefMast = Get_TranRef_Master_Print_Dv()
+        Dim Doc As New PrintDocument With {.PrintController = New StandardPrintController()}
+        If Expense_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = Expense_Print_Ini.Printer_Name
+        AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Expense_WinPrint_Job_01
+        If Prop_Preview Then
+            Dim Preview As New PrintPreviewDialog With {.Document = Doc, .WindowState = FormWindowState.Maximized}
+            Preview.ShowDialog()
+        Else
+            Doc.Print()
+        End If
+        con.Remove_DataTable("Expense_Print_Head")
+        con.Remove_DataTable("Income_Print_Paym")
+    End Sub
+
     Private Function Get_Income_Print_Head_Dv() As DataView
 
         ' with (nolock) lets this read rows that are not yet committed.

@@ -25,6 +25,14 @@ Partial Public Class Cls_Print
         Triplicate = 3
     End Enum
 
+    ''' <summary>
+    ''' The area of the page the printer prints on. Mono never fills PageSettings.PrintableArea (it stays empty
+    ''' for every printer), so there the page within its margins stands for it.
+    ''' </summary>
+    Private Shared Function Printable_Area(ByVal Page As PageSettings) As RectangleF
+        Return If(Page.PrintableArea.Width > 0, Page.PrintableArea, CType(Page.Bounds, RectangleF))
+    End Function
+
     Private Plain_Title As String
     Private Plain_Captions As String()
     Private Plain_Rows As List(Of String())

@@ -88,6 +88,24 @@ Partial Public Class Cls_Print
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A stock transfer out (Tran_STO_Head/Dtl) with the branch it goes to, its batches, items and
+    ''' variants: the layout of job 1, or the plain layout in text mode.
+    ''' </summary>
+    Public Sub Print_Sto()
+        Try
+            Dv_Head = Load_Print_Dv("Select * From Tran_STO_Head with (nolock) where Sto_No = @P0", "Sto_Print_Head", "", Val(Prop_Print_RefNo))
+            Dv_Dtl = Load_Print_Dv("Select * From Tran_Sto_Dtl with (nolock) where Sto_No = @P0 order by Sto_Sno", "Sto_Print_Dtl", "", Val(Prop_Print_RefNo))
+            Dv_Batch = Load_Print_Dv("Select * From Mast_Item_Batch with (nolock) where Batch_Code in (Select Sto_Batch_Code From Tran_Sto_Dtl where Sto_No = @P0)", "Sto_Print_Batch", "Batch_Code", Val(Prop_Print_RefNo))
+            Dv_Branch = Load_Print_Dv("Select * From Mast_Branch with (nolock) where Branch_Code in (Select Sto_Branch_Code From Tran_STO_Head where Sto_No = @P0)", "Sto_Print_Branch", "", Val(Prop_Print_RefNo))
+            Dv_Variant = Get_Sto_Print_Variant_Dv()
+            Dv_Item = Get_Item_Master_Print_Dv()
+            If Prop_DosMode_Print Then Plain_DosPrint(Sto_Print_Ini, "STOCK TRANSFER OUT", "Sto.txt") Else Print_Or_Preview(Sto_WinPrint_Job_01())
+        Catch ex As Exception
+            ShowErrorMsg("Printing", "Print_Sto", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
 #End Region
 
 End Class

@@ -3,26 +3,6 @@
 ''' </summary>
 Public Class FrmAgent
 
-#Region "Declarations"
-    Private Prop_Transaction_Type As ClsTransaction.Transaction
-#End Region
-
-#Region "Properties set by the caller"
-    ''' <summary>
-    ''' Selects the table the screen works on. Set on an open screen (FrmMain reuses the default
-    ''' instance), the screen is built again for the new mode.
-    ''' </summary>
-    Public Property Transaction_Type As ClsTransaction.Transaction
-        Get
-            Return Prop_Transaction_Type
-        End Get
-        Set(ByVal value As ClsTransaction.Transaction)
-            Prop_Transaction_Type = value
-            If Me.Created Then Init_Screen()
-        End Set
-    End Property
-#End Region
-
     Protected Overrides Sub Set_Mode()
         Select Case Prop_Transaction_Type
             Case ClsTransaction.Transaction.Nt_Transport_Master

@@ -12,9 +12,7 @@ Partial Public Class FrmBarCode
 
     Private Sub FrmBarCode_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
-            SetThemes(Me, True)
-            Set_FormHead_Label(Lblformhead, Me.Width, "Bar Code Print")
-            Design_Function_Key(Me, GrpFuncKey, ScreenCode)
+            Entry_Screen_Load(Me, Lblformhead, "Bar Code Print", GrpFuncKey, ScreenCode)
             ' The label designs and mapping files beside the program; a combo with none stays hidden.
             For Each Cmb As ComboBox In {Cmb_BarDesign, Cmb_BarSource}
                 Cmb.Items.Clear()
@@ -41,9 +39,7 @@ Partial Public Class FrmBarCode
     ''' <summary>The grid takes its columns (Nt_BarCodePrint layout); a purchase's lines come in with their qty.</summary>
     Private Sub FrmBarCode_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Pan_Fill.SetBounds(0, Pan_Top.Bottom, ClientSize.Width, Math.Max(200, GrpFuncKey.Top - Pan_Top.Bottom))
-            Bp_Item.Dock = DockStyle.Fill
-            Bp_Item.Transaction_type = ScreenCode
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top, Bp_Item, ScreenCode)
             Bp_Item.Clear_Rows(-1)
             If FromMaster And Tran_Number <> 0 Then
                 Con.Fill_DataSet_Params(Item_Columns & ", Purc_Selling as Rate, Purc_Mrp as Mrp, Purc_Cost as NetCost, Purc_Recd_Qty + isnull(Purc_Free_Qty, 0) as Qty" &
@@ -60,39 +56,16 @@ Partial Public Class FrmBarCode
 #End Region
 
 #Region "Keys"
-    ''' <summary>Escape closes the list, else asks to exit; F1..F12 run the program code of the function-key panel.</summary>
+    ''' <summary>F2 prints the lines' stickers, then clears them.</summary>
     Private Sub FrmBarCode_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        Try
-            If e.KeyCode = Keys.Escape Then
-                e.Handled = True
-                If Lov_Item.Visible Then Lov_Item.Visible = False : Pan_Lov.Visible = False Else FunctionKey_Action(ScreenCode * 10 + 4)
-            ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 And Not (e.Shift Or e.Control Or e.Alt) Then
-                Dim Pgm_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - 111, ScreenCode)
-                If Pgm_Code <> 0 Then e.Handled = True : FunctionKey_Action(Pgm_Code)
-            End If
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FrmBarCode_KeyDown", ex)
-        End Try
-    End Sub
-
-    ''' <summary>Program codes (ScreenCode * 10 + the key's place): 2 print, 3 clear, 4 exit.</summary>
-    Private Sub FunctionKey_Action(ByVal Pgm_Code As Integer)
-        Select Case Pgm_Code - ScreenCode * 10
-            Case 2 : If UpdateData() Then Bp_Item.Clear_Rows(-1)
-            Case 3 : If Bp_Confirm("Do you want to clear the screen ?", "Clear Screen", MessageBoxIcon.Question, 2, "Yes", "No") = MsgBoxResult.Yes Then Bp_Item.Clear_Rows(-1)
-            Case 4 : If Bp_Confirm("Do you want to exit ?", "Exit", MessageBoxIcon.Question, 2, "Yes", "No") = MsgBoxResult.Yes Then Me.Close()
-        End Select
+        Entry_Screen_KeyDown(Me, e, GrpFuncKey, ScreenCode, Pan_Lov, Lov_Item, AddressOf UpdateData, Sub() Bp_Item.Clear_Rows(-1))
     End Sub
 #End Region
 
 #Region "Item list"
     Private Sub Bp_Item_Selected(sender As Object, ByVal Allow_Empty_Data As Boolean)
         Lov_Row = Bp_Item.CurrentCell.RowIndex
-        Pan_Lov.Visible = True : Pan_Lov.BringToFront()
-        Lov_Item.Visible = True
-        Lov_Item.Display()
-        Lov_Item.TxtSearch.Text = If(Bp_Item.IsCurrentCellInEditMode, Bp_Item.EditingControl.Text, "")
-        Lov_Item.Focus()
+        Open_Lov(Pan_Lov, Lov_Item, If(Bp_Item.IsCurrentCellInEditMode, Bp_Item.EditingControl.Text, ""))
     End Sub
 
     ''' <summary>The picked batch goes to the line with its price; the sticker count is typed into Qty.</summary>

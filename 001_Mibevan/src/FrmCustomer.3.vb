@@ -20,29 +20,11 @@ Partial Public Class FrmCustomer
     ''' </summary>
     Private Function Validateall_DistMast() As Boolean
         Try
-            If TxtCustName.Text.Trim = String.Empty Then
-                MsgBox("Customer Name cannot be empty", MsgBoxStyle.Critical)
-                If TxtCustName.Enabled And TxtCustName.Visible Then TxtCustName.Focus()
-                Return False
-            End If
-            If TxtCustMobile.Text.Trim = String.Empty Then
-                MsgBox("Customer Mobile cannot be empty", MsgBoxStyle.Critical)
-                If TxtCustMobile.Enabled And TxtCustMobile.Visible Then TxtCustMobile.Focus()
-                Return False
-            End If
-            For Each Cmb As ComboBox In New ComboBox() {CmbCustGroups, CmbCustType, CmbCustAreaCode, CmbCustPriceLevel, Cmb_Custsales_Type, CmbCustDiscount, CmbState}
-                If Cmb.SelectedIndex < 0 Then
-                    MsgBox("Select a value from the list", MsgBoxStyle.Critical)
-                    If Cmb.Enabled And Cmb.Visible Then Cmb.Focus()
-                    Return False
-                End If
-            Next
-            If Val(Con.GetValue_Params("Select count(*) from Mast_Customer where Cust_Mobile = @P0 and Cust_Code <> @P1", TxtCustMobile.Text.Trim, Val(TxtCustCode.Text)) & "") > 0 Then
-                MsgBox("Mobile number [" & TxtCustMobile.Text.Trim & "] already exists", MsgBoxStyle.Critical)
-                If TxtCustMobile.Enabled And TxtCustMobile.Visible Then TxtCustMobile.Focus()
-                Return False
-            End If
-            Return True
+            If Entry_Refused(TxtCustName.Text.Trim = String.Empty, TxtCustName, "Customer Name cannot be empty") Then Return False
+            If Entry_Refused(TxtCustMobile.Text.Trim = String.Empty, TxtCustMobile, "Customer Mobile cannot be empty") Then Return False
+            If List_Not_Chosen(CmbCustGroups, CmbCustType, CmbCustAreaCode, CmbCustPriceLevel, Cmb_Custsales_Type, CmbCustDiscount, CmbState) Then Return False
+            Return Not Entry_Refused(Val(Con.GetValue_Params("Select count(*) from Mast_Customer where Cust_Mobile = @P0 and Cust_Code <> @P1", TxtCustMobile.Text.Trim, Val(TxtCustCode.Text)) & "") > 0,
+                                     TxtCustMobile, "Mobile number [" & TxtCustMobile.Text.Trim & "] already exists")
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Validateall_DistMast", ex, "", MsgBoxStyle.Critical)
             Return False

@@ -2,16 +2,6 @@ Partial Public Class FrmCustomer
 
     Private ScreenCode As Integer
 
-#Region "Function key codes"
-    ''' <summary>
-    ''' Program codes (Mast_Func_Prog_Value.Prg_Code) of this screen's keys: its screen code, the
-    ''' menu id 1009, times ten plus the key's place.
-    ''' </summary>
-    Private Enum FuncKey
-        List = 10091 : Save = 10092 : Clear = 10093 : Exit_Screen = 10094
-    End Enum
-#End Region
-
 #Region "Load"
     ''' <summary>
     ''' Fills the lists the save reads (sales types by the codes Fill_Cust_Control maps), lays out
@@ -31,84 +21,31 @@ Partial Public Class FrmCustomer
                 Cmb_Custsales_Type.Items.Add(New ItemData(Sales_Type.Split("|")(1), Sales_Type.Split("|")(0)))
             Next
             AddHandler Cmb_Custsales_Type.SelectedIndexChanged, AddressOf Cmb_Custsales_Type_SelectedIndexChanged
-            With Cust_Lov
-                .DataTableName = "Cust_Lov"
-                .Sql_Query = "Select Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_City, Cust_Title, Cust_Type_Name, Cust_Status, Area_Name as Cust_Area_Name" &
+            Set_Lov(Cust_Lov, "Cust_Lov", "Select Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_City, Cust_Title, Cust_Type_Name, Cust_Status, Area_Name as Cust_Area_Name" &
                     ", Cust_Address_1, Cust_Address_2, Cust_Address_3, Cust_Place, Cust_PinCode, State_Name, Pl_Name as Cust_PriceLevel_Name, Dis_Name" &
                     ", Cust_Credit_Allowed, Cust_Credit_Limit, Cust_Credit_Days, Cust_HomeDeliv_Allowed, Cust_Discount_Allowed, Cust_Loyalty_Allowed" &
                     ", Cust_Offer_Allowed, Cust_Group_Name, Cust_DOB, Cust_MD, Cust_Emotion_Remark, Cust_Phone_Res, Cust_Tin_Number, Cust_Email" &
                     ", Cust_Gst_Number, Cust_Bond_No, Cust_Bond_From, Cust_Bond_To, Cust_Sales_Type, Cust_Tcs_Perc from Mast_Customer" &
                     " left outer join Mast_Cust_Type on Cust_Type_Code = Cust_Type left outer join Mast_Area on Area_Code = Cust_Area_Code" &
                     " left outer join Mast_State on State_Code = Cust_State_Code left outer join Mast_Price_Level on Pl_Code = Cust_Price_Level" &
-                    " left outer join Mast_Discount on Dis_Code = Cust_Dis_Code left outer join Mast_Cust_Groups on Cust_Group_Code = Cust_Groups"
-                .Column_Caption = "Code, Id, Name, Mobile, City" & StrDup(32, ",")
-                .Column_Width = "0, 0.15, 0.45, 0.2, 0.2" & Replace(StrDup(32, ","), ",", ", 0")
-                .Column_Sort = "Cust_Name"
-            End With
+                    " left outer join Mast_Discount on Dis_Code = Cust_Dis_Code left outer join Mast_Cust_Groups on Cust_Group_Code = Cust_Groups",
+                "Code, Id, Name, Mobile, City" & StrDup(32, ","), "0, 0.15, 0.45, 0.2, 0.2" & Replace(StrDup(32, ","), ",", ", 0"), "Cust_Name")
             ClearAll(True)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmCustomer_Load", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
-
-    ''' <summary>Fills a drop-down list with ItemData rows of a query: code first, name second.</summary>
-    Private Sub Fill_Combo_ItemData(ByVal Cmb As ComboBox, ByVal Query As String)
-        Cmb.Items.Clear()
-        Con.Remove_DataTable("Cust_Combo", False)
-        Con.Fill_DataSet(Query, "Cust_Combo", False)
-        For Each Dr As DataRow In Con_DataSet.Tables("Cust_Combo").Rows
-            Cmb.Items.Add(New ItemData(Dr(1) & "", Dr(0) & ""))
-        Next
-        Con.Remove_DataTable("Cust_Combo", False)
-    End Sub
 #End Region
 
 #Region "Keys and tabs"
-    Private Sub FrmCustomer_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Try
-            If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
-                Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - (Keys.F1 - 1), ScreenCode)
-                If Prg_Code <> 0 Then
-                    e.Handled = True
-                    FunctionKey_Action(Prg_Code)
-                End If
-            End If
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FrmCustomer_KeyDown", ex)
-        End Try
-    End Sub
-
-    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
-        Try
-            Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
-            If Prg_Code <> 0 Then FunctionKey_Action(Prg_Code)
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FuncKey_Click", ex)
-        End Try
-    End Sub
-
-    Private Sub FunctionKey_Action(ByVal keyvalue As Integer)
-        Try
-            Select Case keyvalue
-                Case FuncKey.List : Ts_Tab_Search.PerformClick()
-                Case FuncKey.Save : If UpdateData() Then ClearAll()
-                Case FuncKey.Clear : ClearAll()
-                Case FuncKey.Exit_Screen
-                    If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Me.Close()
-            End Select
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
-        End Try
+    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+        Master_Key_Action(Me, GrpFuncKey, ScreenCode, sender, e, Ts_Tab_Search, AddressOf UpdateData, Sub() ClearAll())
     End Sub
 
     ''' <summary>Search shows the customer list, General the entry fields.</summary>
     Private Sub Ts_Tab_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ts_Tab_Search.Click, Ts_Tab_General.Click
-        Cust_Lov.Parent.Visible = (sender Is Ts_Tab_Search)
-        If Cust_Lov.Parent.Visible Then
-            Cust_Lov.Parent.BringToFront()
-            Cust_Lov.Display()
-            Cust_Lov.Focus()
-        End If
+        Show_Lov_Tab(Cust_Lov, sender Is Ts_Tab_Search)
     End Sub
 
     ''' <summary>A customer picked in the list is loaded for editing.</summary>

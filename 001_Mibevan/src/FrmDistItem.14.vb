@@ -646,7 +646,7 @@ Partial Public Class FrmDistItem
             ElseIf Lov Is Lov_Kitchen Then
                 Kitchennote_Lov_cancelled()
                 Txt_KitchenNote.Text = Cell("Kn_Name")
-                Txt_Kitchenkode.Text = Cell("Kn_Code")
+                Txt_Kitchenkode.Text = Cell("Kn_code")
                 Fill_KitchenNote_Item_List()
                 Txt_ItemName.Focus()
             ElseIf Lov Is Lov_Production Then

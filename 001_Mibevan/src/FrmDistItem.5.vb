@@ -82,7 +82,7 @@ Partial Public Class FrmDistItem
                     .Item(FlexSman_Item_code, .CurrentRow.Index).Value = tmpdw(0)("Item_code") & ""
                     .Item(FlexSman_Tag_No, .CurrentRow.Index).Value = tmpdw(0)("Item_Name") & ""
                 Else
-                    .Item(FlexSman_Item_code, .CurrentRow.Index).Value = sender.Item("Item_code", sender.CurrentRow.Index).Value
+                    .Item(FlexSman_Item_code, .CurrentRow.Index).Value = sender.Item("Item_Code", sender.CurrentRow.Index).Value
                     .Item(FlexSman_Tag_No, .CurrentRow.Index).Value = sender.Item("Item_Name", sender.CurrentRow.Index).value
                 End If
                 ' The commission type and value come from the controls as they stand when the item

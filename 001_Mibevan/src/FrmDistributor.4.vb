@@ -53,24 +53,10 @@ Partial Public Class FrmDistributor
     ''' </summary>
     Private Function Validateall_DistMast() As Boolean
         Try
-            If TxtDistName.Text.Trim = String.Empty Then
-                MsgBox("Distributor Name cannot be empty", MsgBoxStyle.Critical)
-                If TxtDistName.Enabled And TxtDistName.Visible Then TxtDistName.Focus()
-                Return False
-            End If
-            For Each Cmb As ComboBox In New ComboBox() {CmbDistArea, CmbDistDefPayment, CmbDistType, CmbPurcType, CmbState}
-                If Cmb.SelectedIndex < 0 Then
-                    MsgBox("Select a value from the list", MsgBoxStyle.Critical)
-                    If Cmb.Enabled And Cmb.Visible Then Cmb.Focus()
-                    Return False
-                End If
-            Next
-            If TxtDistId.Text.Trim <> String.Empty AndAlso Val(Con.GetValue_Params("Select count(*) from Mast_Distributor where Dist_Id = @P0 and Dist_Code <> @P1", TxtDistId.Text.Trim, Val(TxtDistCode.Text)) & "") > 0 Then
-                MsgBox("Distributor ID [" & TxtDistId.Text.Trim & "] already exists", MsgBoxStyle.Critical)
-                If TxtDistId.Enabled And TxtDistId.Visible Then TxtDistId.Focus()
-                Return False
-            End If
-            Return True
+            If Entry_Refused(TxtDistName.Text.Trim = String.Empty, TxtDistName, "Distributor Name cannot be empty") Then Return False
+            If List_Not_Chosen(CmbDistArea, CmbDistDefPayment, CmbDistType, CmbPurcType, CmbState) Then Return False
+            Return Not Entry_Refused(TxtDistId.Text.Trim <> String.Empty AndAlso Val(Con.GetValue_Params("Select count(*) from Mast_Distributor where Dist_Id = @P0 and Dist_Code <> @P1", TxtDistId.Text.Trim, Val(TxtDistCode.Text)) & "") > 0,
+                                     TxtDistId, "Distributor ID [" & TxtDistId.Text.Trim & "] already exists")
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Validateall_DistMast", ex, "", MsgBoxStyle.Critical)
             Return False

@@ -1,15 +1,5 @@
 Partial Public Class FrmDistributor
 
-#Region "Function key codes"
-    ''' <summary>
-    ''' Program codes (Mast_Func_Prog_Value.Prg_Code) of this screen's keys: its screen code, the
-    ''' menu id 1008, times ten plus the key's place.
-    ''' </summary>
-    Private Enum FuncKey
-        List = 10081 : Save = 10082 : Clear = 10083 : Exit_Screen = 10084
-    End Enum
-#End Region
-
 #Region "Load"
     ''' <summary>
     ''' Fills the lists the save reads, lays out the function keys and the supplier list, then
@@ -25,85 +15,31 @@ Partial Public Class FrmDistributor
             Fill_Combo_ItemData(CmbDistArea, "Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area where Dist_Area_Status = 1 order by Dist_Area_Name")
             Fill_Combo_ItemData(CmbState, "Select State_Code, State_Name from Mast_State order by State_Name")
             Fill_Combo_with_binding(CmbCstTax, "Mast_Tax", "Tax_Name", "Tax_Code")
-            With Dist_Lov
-                .DataTableName = "Dist_Lov"
-                .Sql_Query = "Select Dist_Code, Dist_Id, Dist_Name, Dist_City, Dist_Mobile_1, Dist_Payable_Name, Dist_Credit_Days, Dist_Lead_Days" &
+            Set_Lov(Dist_Lov, "Dist_Lov", "Select Dist_Code, Dist_Id, Dist_Name, Dist_City, Dist_Mobile_1, Dist_Payable_Name, Dist_Credit_Days, Dist_Lead_Days" &
                     ", Purc_Type_Name, Dist_Type_Name, Dist_Area_Name, Dist_Paym_Name, State_Name, Dist_Status, Dist_IsConsignee, Dist_Cst_Tax_Code" &
                     ", Dist_Cform, Dist_Tin_Number, Dist_CST_Number, Dist_Formula, Dist_Address_1, Dist_Address_2, Dist_Address_3, Dist_Place" &
                     ", Dist_PinCode, Dist_Cont_Person, Dist_Phone_1, Dist_Phone_2, Dist_Mobile_2, Dist_Email, Dist_Gst_Number, Dist_With_PO" &
                     ", Dist_Reorder_Days, Dist_Order_Days, Dist_Tcs_Perc, Dist_ODays, Dist_PDays from Mast_Distributor" &
                     " left outer join Mast_Purc_Type on Purc_Type_Code = Dist_Purc_Type left outer join Mast_Dist_Type on Dist_Type_Code = Dist_Type" &
                     " left outer join Mast_Dist_Area on Dist_Area_Code = Dist_Area left outer join Mast_Dist_Paym on Dist_Paym_Code = Dist_Payment_Mode" &
-                    " left outer join Mast_State on State_Code = Dist_State"
-                .Column_Caption = "Code, Id, Name, City, Mobile" & StrDup(32, ",")
-                .Column_Width = "0, 0.15, 0.45, 0.2, 0.2" & Replace(StrDup(32, ","), ",", ", 0")
-                .Column_Sort = "Dist_Name"
-            End With
+                    " left outer join Mast_State on State_Code = Dist_State",
+                "Code, Id, Name, City, Mobile" & StrDup(32, ","), "0, 0.15, 0.45, 0.2, 0.2" & Replace(StrDup(32, ","), ",", ", 0"), "Dist_Name")
             ClearAll(True)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmDistributor_Load", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
-
-    ''' <summary>Fills a drop-down list with ItemData rows of a query: code first, name second.</summary>
-    Private Sub Fill_Combo_ItemData(ByVal Cmb As ComboBox, ByVal Query As String)
-        Cmb.Items.Clear()
-        Con.Remove_DataTable("Dist_Combo", False)
-        Con.Fill_DataSet(Query, "Dist_Combo", False)
-        For Each Dr As DataRow In Con_DataSet.Tables("Dist_Combo").Rows
-            Cmb.Items.Add(New ItemData(Dr(1) & "", Dr(0) & ""))
-        Next
-        Con.Remove_DataTable("Dist_Combo", False)
-    End Sub
 #End Region
 
 #Region "Keys and tabs"
-    Private Sub FrmDistributor_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Try
-            If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
-                Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - (Keys.F1 - 1), ScreenCode)
-                If Prg_Code <> 0 Then
-                    e.Handled = True
-                    FunctionKey_Action(0, Prg_Code)
-                End If
-            End If
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FrmDistributor_KeyDown", ex)
-        End Try
-    End Sub
-
-    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
-        Try
-            Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
-            If Prg_Code <> 0 Then FunctionKey_Action(0, Prg_Code)
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FuncKey_Click", ex)
-        End Try
-    End Sub
-
-    Private Sub FunctionKey_Action(ByVal shiftvalue As Integer, ByVal keyvalue As Integer)
-        Try
-            Select Case keyvalue
-                Case FuncKey.List : Ts_Tab_Search.PerformClick()
-                Case FuncKey.Save : If UpdateData() Then ClearAll()
-                Case FuncKey.Clear : ClearAll()
-                Case FuncKey.Exit_Screen
-                    If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Me.Close()
-            End Select
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
-        End Try
+    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+        Master_Key_Action(Me, GrpFuncKey, ScreenCode, sender, e, Ts_Tab_Search, AddressOf UpdateData, Sub() ClearAll())
     End Sub
 
     ''' <summary>Search shows the supplier list, General the entry fields.</summary>
     Private Sub Ts_Tab_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ts_Tab_Search.Click, Ts_Tab_General.Click
-        Panel_Tab_Lov.Visible = (sender Is Ts_Tab_Search)
-        Panel_Tab_General.Visible = Not Panel_Tab_Lov.Visible
-        If Panel_Tab_Lov.Visible Then
-            Panel_Tab_Lov.BringToFront()
-            Dist_Lov.Display()
-            Dist_Lov.Focus()
-        End If
+        Show_Lov_Tab(Dist_Lov, sender Is Ts_Tab_Search, Panel_Tab_General)
     End Sub
 
     ''' <summary>A supplier picked in the list is loaded for editing.</summary>

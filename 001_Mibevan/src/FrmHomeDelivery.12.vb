@@ -80,7 +80,7 @@ Partial Public Class FrmHomeDelivery
     Private Sub FrmHomeDelivery_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             Call SetThemes(Me, True, False)
-            ScreenCode = Val(Me.Tag & "")
+            ScreenCode = CInt(Prop_Tran_Type)
             Prop_Voucher_Code = Get_voucher_code(Prop_Tran_Type, Prop_BookTypeCode)
             Set_FormHead_Label(Lblformhead, Me.Width, Replace(Prop_Tran_Type.ToString, "_", " ").Substring(3))
             Set_Function_Key(GrpFuncKey, ScreenCode, 0)
@@ -114,6 +114,9 @@ Partial Public Class FrmHomeDelivery
                     Design_Flex_Grid(Dgv_Address, FlexAd_Sno, FlexAd_Label, FlexAd_Value)
                     Dgv_Address.RowCount = FlexAd_Rows
                     Dgv_Address.Dock = DockStyle.Top
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(New Control() {Lbl_Trnspt, Txt_Trnspt, lbl_Lrno, Txt_LrNo, Lbl_No_Of_Packages, Txt_No_of_Packages, Lbl_FreightAmt, Txt_FreightAmt})
+                    Lbl_Search.Text = "Distributor" : Lbl_Trnspt.Text = IIf(Prop_Tran_Type = ClsTransaction.Transaction.Nt_Lr_Entry, "Transport", "Picked by")
+                    lbl_Lrno.Text = "Lr No" : Lbl_No_Of_Packages.Text = "Packages" : Lbl_FreightAmt.Text = "Freight"
                 Case ClsTransaction.Transaction.Nt_AutoFix_Selling, ClsTransaction.Transaction.Nt_Repack_AutoFix_Selling, ClsTransaction.Transaction.Nt_Price_Level
                     Design_Flex_Grid(Dgv_Deliv, FlexFs_Sno, FlexFs_No, FlexFs_Code, FlexFs_Name, FlexFs_Action, FlexFs_On, FlexFs_Perc, FlexFs_Value, FlexFs_Extra_Perc_1, FlexFs_Extra_Value_1,
                                      FlexFs_Extra_Perc_2, FlexFs_Extra_Value_2, FlexFs_Extra_Perc_3, FlexFs_Extra_Value_3, FlexFs_RoundOff, FlexFs_RoundOpt, FlexFs_MRPSame)
@@ -134,14 +137,20 @@ Partial Public Class FrmHomeDelivery
                     Design_Flex_Grid(Dgv_Deliv, FlexCb_Sno, FlexCb_Book_No, FlexCb_StartNo, FlexCb_EndNo, FlexCb_Count, FlexCb_Cancel, FlexCb_Bounced)
                     Design_Flex_Grid(Dgv_Pending, FlexCd_Sno, FlexCd_ChqNo, FlexCd_ChqDate, FlexCd_ChqAmt, FlexCd_Status, FlexCd_ClrDate, FlexCd_Status_Name, FlexCd_Remarks, FlexCd_LedgerName)
                     Dgv_Pending.Dock = DockStyle.Bottom
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(New Control() {Lbl_Chq_StartNo, Txt_Chq_StartNo, Lbl_Chq_Count, Txt_Chq_Count})
+                    Lbl_Search.Text = "Bank" : Lbl_Chq_StartNo.Text = "First cheque" : Lbl_Chq_Count.Text = "Leaves"
                 Case ClsTransaction.Transaction.Nt_Cheque_Deposit
                     Design_Flex_Grid(Dgv_Deliv, FlexChq_Deposit_sno, FlexChq_Deposit_ChqNo, FlexChq_Deposit_ChqAmt, FlexChq_Deposit_ChqDate, FlexChq_Deposit_ChqBank, FlexChq_Deposit_Select, FlexChq_Deposit_Tran_No, FlexChq_Deposit_PartyCode)
+                    Lbl_Search.Text = "Bank"
                 Case ClsTransaction.Transaction.Nt_Gift_Voucher_Creation
                     Design_Flex_Grid(Dgv_Deliv, FlexGv_Sno, FlexGv_Startno, FlexGv_EndNo, FlexGv_Count, FlexGv_Issued, FlexGv_Value, FlexGv_Redeemed, FlexGv_FrmDt, FlexGv_ToDt, FlexGv_Gvh_No, FlexGv_Prefix)
                     Design_Flex_Grid(Dgv_Pending, FlexGvd_Sno, FlexGvd_Head_No, FlexGvd_Serial_No, FlexGvd_Serial_Status, FlexGvd_Value, FlexGvd_gvs_code, FlexGvd_Prefix)
                     Dgv_Pending.Dock = DockStyle.Bottom
                     ' Validity by a number of days (Txt_Days) or by a period (DtpFrmDt to DtptoDt).
                     CmbValid.Items.AddRange(New Object() {"Days", "Period"})
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(New Control() {LblgfitPrefix, Txt_Prefix, Lbl_Chq_StartNo, Txt_Chq_StartNo, Lbl_Chq_Count, Txt_Chq_Count, Txt_totlen,
+                                                                                   LblGiftValue, Txt_GiftValue, LblValid, CmbValid, Txt_Days, DtpFrmDt, DtptoDt})
+                    Lbl_Search.Text = "Gift voucher" : LblgfitPrefix.Text = "Prefix" : Lbl_Chq_StartNo.Text = "From no" : Lbl_Chq_Count.Text = "Count, length" : LblGiftValue.Text = "Value" : LblValid.Text = "Valid"
                 Case ClsTransaction.Transaction.Nt_Gondola_Management
                     ' Agreement by months (Txt_GndMonths) or for a period (Dt_GndFrmdt to Dt_GndTodt).
                     Cmb_GndType.Items.AddRange(New Object() {"Monthly", "Period"})
@@ -160,29 +169,62 @@ Partial Public Class FrmHomeDelivery
                     CmbType.SelectedIndex = 0
                 Case ClsTransaction.Transaction.Nt_Email_Settings
                     Design_Flex_Grid(Dgv_Deliv, FlexEs_Sno, FlexEs_DistCode, FlexEs_DistName, FlexEs_DistEmail, FlexEs_DistStatus)
+                    ' The screens that mail their document to the distributor, and whether he gets it.
+                    CmbType.DisplayMember = "ItemData_Name" : CmbType.ValueMember = "ItemData_Id" : CmbAction.DisplayMember = "ItemData_Name" : CmbAction.ValueMember = "ItemData_Id"
+                    CmbType.DataSource = New ItemData() {New ItemData("Purchase acknowledgement", ClsTransaction.Transaction.Nt_Purchase_Acknowledgement),
+                        New ItemData("Purchase return", ClsTransaction.Transaction.Nt_Purchase_Return), New ItemData("Purchase order", ClsTransaction.Transaction.Nt_PurchaseOrder)}
+                    CmbAction.DataSource = New ItemData() {New ItemData("No mail", 0), New ItemData("Mail", 1)}
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(New Control() {Lbl_Grn_Dt, Txt_Grn_Dt, Lbl_Inv_Dt, Txt_Inv_Dt, Lbl_Inv_No, Txt_Inv_No, Lbl_Inv_Amt, Txt_Inv_Amt, Lbl_Grn_Amt, Txt_Grn_Amt, Lbl_Action, CmbAction})
+                    Lbl_Item.Text = "E-mail" : Lbl_Grn_Dt.Text = "Smtp host" : Lbl_Inv_Dt.Text = "Port" : Lbl_Inv_No.Text = "User" : Lbl_Inv_Amt.Text = "Password"
+                    Lbl_Search.Text = "Distributor" : Lbl_Grn_Amt.Text = "His e-mail" : Lbl_Action.Text = "Send"
                 Case ClsTransaction.Transaction.Nt_Item_Slab
                     Design_Flex_Grid(Dgv_Deliv, FlexIPl_Sno, FlexIPl_ItemCode, FlexIPl_ItemId, FlexIPl_ItemName, FlexIPL_Select)
                 Case ClsTransaction.Transaction.Nt_Return_Request
                     Design_Flex_Grid(Dgv_Deliv, FlexRR_Sno, FlexRR_ItemCode, FlexRR_ItemId, FlexRR_ITemName, FlexRR_Distcode, FlexRR_DistId, FlexRR_DistName, FlexRR_ItemSelling, FlexRR_ItemMrp, FlexRR_ItemQty, FlexRR_ItemBasic, FlexRR_ItemNet, FlexRR_ITemBatch)
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.Add(ButNext)
+                    Lbl_Search.Text = "Distributor" : ButNext.Text = "Next"
+                    AddHandler ButNext.Click, AddressOf Button_Click
                 Case ClsTransaction.Transaction.Nt_StockUpdate
                     Dgv_Deliv.Visible = False
                     Dgv_Stock.Dock = DockStyle.Fill
                     AddHandler Dgv_Stock.CellFormatting, AddressOf Obj_CellFormatting
-                Case ClsTransaction.Transaction.Nt_BatchWise_Eancode : Design_Dgv_Batch_Wise_Eancode()
+                Case ClsTransaction.Transaction.Nt_BatchWise_Eancode
+                    Design_Dgv_Batch_Wise_Eancode()
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(New Control() {Lbl_Eancode, Txt_Eancode})
+                    Lbl_Eancode.Text = "Eancode"
                 Case ClsTransaction.Transaction.Nt_Batch_Status : Design_Dgv_Batch_Status()
-                Case ClsTransaction.Transaction.Nt_Gift_voucher_Issue : Design_Dgv_Gift_Issue()
-                Case ClsTransaction.Transaction.Nt_TOT : Design_Dgv_TOT()
-                Case ClsTransaction.Transaction.Nt_Variant_Inward : Design_Dgv_Variant_Inward()
-                Case ClsTransaction.Transaction.Nt_StockAllocation : Design_Dgv_Stock_Allocation()
-                Case ClsTransaction.Transaction.Nt_Home_Delivery
-                    CmbType.Items.Clear()
-                    For Each T As Home_Delivery_Type In [Enum].GetValues(GetType(Home_Delivery_Type))
-                        CmbType.Items.Add(New ItemData(Replace(T.ToString, "_", " "), T))
+                Case ClsTransaction.Transaction.Nt_Gift_voucher_Issue
+                    Design_Dgv_Gift_Issue()
+                    Lbl_Search.Text = "Gift voucher"
+                Case ClsTransaction.Transaction.Nt_TOT
+                    Design_Dgv_TOT()
+                    Lbl_Search.Text = "Distributor"
+                    For Each Pair As Control() In New Control()() {New Control() {Lbl_Tot_Addr1, Txt_Tot_Addr1}, New Control() {Lbl_Tot_Addr2, Txt_Tot_Addr2}, New Control() {Lbl_Tot_Addr3, Txt_Tot_Addr3},
+                            New Control() {Lbl_Tot_Place, Txt_Tot_Place}, New Control() {Lbl_Tot_City, Txt_Tot_City}, New Control() {Lbl_Tot_Phone, Txt_Tot_Phone}, New Control() {Lbl_Tot_Tin, Txt_Tot_Tin},
+                            New Control() {Lbl_Tot_PaymentMode, Txt_Tot_PaymentMode}, New Control() {Lbl_Tot_CreditDays, Txt_Tot_CreditDays}, New Control() {Lbl_Tot_OrderDay, Txt_Tot_OrderDay},
+                            New Control() {Lbl_Tot_SupplyDay, Txt_Tot_SupplyDay}, New Control() {Lbl_Tot_Margin, Txt_Tot_Margin}, New Control() {Lbl_Tot_RetPolicy, Txt_Tot_RetPolicy}, New Control() {Lbl_Tot_Tc, Txt_Tot_Tc}}
+                        Pair(0).Text = Mid(Pair(0).Name, 9)
+                        Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.AddRange(Pair)
                     Next
-                    CmbType.SelectedIndex = 0
-                    Pan_Top.Controls.Add(CmbType)
-                    AddHandler CmbType.SelectedIndexChanged, AddressOf Obj_SelectedValueChanged
+                Case ClsTransaction.Transaction.Nt_Variant_Inward : Design_Dgv_Variant_Inward()
+                Case ClsTransaction.Transaction.Nt_StockAllocation
+                    ' The branches to allocate to, one column each once ticked.
+                    Con.Remove_DataTable("Alloc_Branch", False)
+                    Con.Fill_DataSet_Params("Select Branch_Code, Branch_Name from Mast_Branch where Branch_Status = 1 order by Branch_Code", "Alloc_Branch")
+                    For Each Row As DataRow In Con_DataSet.Tables("Alloc_Branch").Rows
+                        Clb_Branch.Items.Add(New ItemData(Row("Branch_Name") & "", Row("Branch_Code")))
+                    Next
+                    Pan_Top.Controls(Pan_Top.Controls.Count - 1).Controls.Add(Clb_Branch)
+                    Design_Dgv_Stock_Allocation()
             End Select
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Home_Delivery Then
+                CmbType.Items.Clear()
+                For Each T As Home_Delivery_Type In [Enum].GetValues(GetType(Home_Delivery_Type))
+                    CmbType.Items.Add(New ItemData(Replace(T.ToString, "_", " "), T))
+                Next
+                CmbType.SelectedIndex = 0
+                AddHandler CmbType.SelectedIndexChanged, AddressOf Obj_SelectedValueChanged
+            End If
             ClearAll(False, False)
             If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Home_Delivery Then Fill_Deliv_Bills(0)
             If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Cheque_Deposit Then Fill_Cheque_Deposit()
@@ -399,27 +441,34 @@ Partial Public Class FrmHomeDelivery
 
 #Region "Fill"
     ''' <summary>
-    ''' Home delivery bills of the chosen stage (Tran_Delivery holds the delivery boy of a bill).
+    ''' Home delivery bills at the stage chosen in CmbType (Tran_Delivery.Deliv_Status, a new bill
+    ''' counting as Deliv_New) with their customer, delivery boy and remarks.
     ''' </summary>
     Private Sub Fill_Deliv_Bills(ByVal Bill_No As Long)
         Try
+            If CmbType.SelectedIndex < 0 Then Exit Sub
             Con.Remove_DataTable("Deliv_Bills", False)
-            Con.Fill_DataSet_Params("Select h.Bill_No, h.Bill_Ref_No, h.Bill_Date, h.Ctr_Code, h.Bill_Net_Amt, isnull(h.Bill_Due_Amt, 0) As Bill_Due_Amt, d.Deliv_By" &
-                                    " from Tran_Sales_Head h inner join Tran_Delivery d on d.Deliv_Bill_No = h.Bill_No where (@P0 = 0 or h.Bill_No = @P0) order by h.Bill_No",
-                                    "Deliv_Bills", Bill_No)
+            Con.Fill_DataSet_Params("Select h.Bill_No, h.Bill_Ref_No, h.Bill_Date, h.Ctr_Code, h.Bill_Net_Amt, isnull(h.Bill_Due_Amt, 0) As Bill_Due_Amt, c.Cust_Name, d.Deliv_Remarks, d.Deliv_Date, b.DelBoy_Name" &
+                                    " from Tran_Sales_Head h inner join Tran_Delivery d on d.Deliv_Bill_No = h.Bill_No left outer join Mast_Customer c on c.Cust_Code = h.Bill_Cust_Code" &
+                                    " left outer join Mast_Delivery_Boy b on b.DelBoy_Code = d.Deliv_By where isnull(d.Deliv_Status, 1) = @P1 and (@P0 = 0 or h.Bill_No = @P0) order by h.Bill_No",
+                                    "Deliv_Bills", Bill_No, Val(CmbType.Items(CmbType.SelectedIndex).itemdata_id))
             Dim Dv As New DataView(Con_DataSet.Tables("Deliv_Bills"), "", "", DataViewRowState.CurrentRows)
             With Dgv_Deliv
                 If Not .Columns.Contains(FlexHd_Bill_No) Then Exit Sub
                 .RowCount = Dv.Count
                 For i As Integer = 0 To Dv.Count - 1
                     .Item(FlexHd_Sno, i).Value = i + 1
+                    .Item(FlexHd_Cust_Name, i).Value = Dv(i)("Cust_Name") & ""
                     .Item(FlexHd_Bill_No, i).Value = Dv(i)("Bill_No") & ""
                     .Item(FlexHd_Bill_RefNo, i).Value = Dv(i)("Bill_Ref_No") & ""
                     .Item(FlexHd_Bill_Time, i).Value = Format(Dv(i)("Bill_Date"), "dd/MM/yyyy")
                     .Item(FlexHd_Ctr_Code, i).Value = Dv(i)("Ctr_Code") & ""
                     .Item(FlexHd_Bill_Amount, i).Value = Format(Val(Dv(i)("Bill_Net_Amt") & ""), Format_AmtWithPaise)
                     .Item(FlexHd_Due_Amount, i).Value = Format(Val(Dv(i)("Bill_Due_Amt") & ""), Format_AmtWithPaise)
-                    .Item(FlexHd_Deliv_Boy_Name, i).Value = Dv(i)("Deliv_By") & ""
+                    .Item(FlexHd_Deliv_Remarks, i).Value = Dv(i)("Deliv_Remarks") & ""
+                    .Item(FlexHd_Deliv_Boy_Name, i).Value = Dv(i)("DelBoy_Name") & ""
+                    .Item(FlexHd_Deliv_Time, i).Value = If(IsDate(Dv(i)("Deliv_Date")), Format(Dv(i)("Deliv_Date"), "dd/MM/yyyy HH:mm"), "")
+                    .Item(FlexHd_Deliv_Status, i).Value = CmbType.Text
                 Next
             End With
         Catch ex As Exception
@@ -581,9 +630,12 @@ Partial Public Class FrmHomeDelivery
     Private Sub Fill_Price_Confirm()
         Try
             Con.Remove_DataTable("Price_Confirm", False)
+            ' Pending price: no price confirmation yet (Audit_Price_Confirm); pending accounts: prices confirmed, accounts not.
             Con.Fill_DataSet_Params("Select h.Purc_No, h.Purc_Ref_No, h.Purc_Date, h.Purc_Net_Amt, h.Purc_Dist_Code, d.Dist_Name, h.Purc_Inv_Amt" &
-                                    " from Tran_Purc_Head h left outer join Mast_Distributor d on d.Dist_Code = h.Purc_Dist_Code where h.Purc_Book_Type = @P0 order by h.Purc_No desc",
-                                    "Price_Confirm", Prop_BookTypeCode)
+                                    " from Tran_Purc_Head h left outer join Mast_Distributor d on d.Dist_Code = h.Purc_Dist_Code where h.Purc_Book_Type = @P0" &
+                                    " and (Select count(*) from Audit_Price_Confirm where Pc_Tran_No = h.Purc_No and Pc_Stock_Conf = 1) = @P1" &
+                                    " and not exists (Select * from Audit_Price_Confirm where Pc_Tran_No = h.Purc_No and Pc_Out_Conf = 1) order by h.Purc_No desc",
+                                    "Price_Confirm", Prop_BookTypeCode, IIf(CmbType.SelectedIndex = 1, 1, 0))
             Dim Dv As New DataView(Con_DataSet.Tables("Price_Confirm"), "", "", DataViewRowState.CurrentRows)
             With Dgv_Pending
                 If Not .Columns.Contains(FlexPch_Purc_No) Then Exit Sub
@@ -641,6 +693,8 @@ Partial Public Class FrmHomeDelivery
             Con.Fill_DataSet_Params("Select e.Email_Ledger_Code, d.Dist_Name, e.Email_Id, e.Email_Status from Mast_Email_Dtl e left outer join Mast_Distributor d on d.Dist_Code = e.Email_Ledger_Code where e.Email_Screen_Code = @P0",
                                     "Email_Dtl", Val(CmbType.SelectedValue))
             Email_Dv = New DataView(Con_DataSet.Tables("Email_Dtl"), "", "", DataViewRowState.CurrentRows)
+            ' Loaded: the distributors' rows may now be changed (Update_Email_Setting_Dtl).
+            Dgv_Deliv.Tag = Email_Dv.Count
             With Dgv_Deliv
                 If Not .Columns.Contains(FlexEs_DistCode) Then Exit Sub
                 .RowCount = Email_Dv.Count
@@ -713,6 +767,7 @@ Partial Public Class FrmHomeDelivery
                     .Item(FlexSa_Selling, i).Value = Val(Dv(i)("Batch_Selling") & "")
                     .Item(FlexSa_MRP, i).Value = Val(Dv(i)("Batch_Mrp") & "")
                     .Item(FlexSa_Stock, i).Value = Val(Dv(i)("Batch_Cur_Stock") & "")
+                    .Item(FlexSa_Qty, i).Value = .Item(FlexSa_Stock, i).Value
                 Next
             End With
         Catch ex As Exception
@@ -763,7 +818,7 @@ Partial Public Class FrmHomeDelivery
                     .Item(FlexRR_ItemSelling, i).Value = Val(Dv(i)("Batch_Selling") & "")
                     .Item(FlexRR_ItemMrp, i).Value = Val(Dv(i)("Batch_Mrp") & "")
                     .Item(FlexRR_ItemQty, i).Value = Val(Dv(i)("Batch_Damage_Stock") & "")
-                    .Item(FlexRR_ItemNet, i).Value = Val(Dv(i)("Batch_Damage_Stock") & "") * Val(Dv(i)("Batch_Selling") & "")
+                    .Item(FlexRR_ItemNet, i).Value = Val(Dv(i)("Batch_Selling") & "")
                     .Item(FlexRR_ITemBatch, i).Value = Dv(i)("Batch_Code") & ""
                 Next
             End With
@@ -818,6 +873,357 @@ Partial Public Class FrmHomeDelivery
             ShowErrorMsg(Me.Name, "Check_Chq_Avail_Status", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
+#End Region
+
+#Region "Lr entry, pickup and receiving"
+    ''' <summary>
+    ''' Lr entry keeps the consignment typed (distributor, transport, Lr number, packages, freight
+    ''' and its invoices in the grid) in Tran_Lr_Head/Tran_Lr_Dtl and prints its pickup memo.
+    ''' Pickup and receiving move the Lr whose number is typed on (Lr_Status 0 to 1 to 2), the
+    ''' pickup with who took it.
+    ''' </summary>
+    Private Function UpdateData_Lr() As Boolean
+        Dim Code As Long
+        Try
+            If Prop_Tran_Type <> ClsTransaction.Transaction.Nt_Lr_Entry Then
+                Dim Status As Integer = IIf(Prop_Tran_Type = ClsTransaction.Transaction.Nt_Lr_Pickup, 1, 2)
+                Code = Val(Con.GetValue_Params("Select max(Lr_Seq_No) from Tran_Lr_Head where Lr_Lr_No = @P0 and Lr_Status = @P1", Val(Txt_LrNo.Text), Status - 1) & "")
+                If Code = 0 Then
+                    Bp_Confirm("Lr number not found", Lblformhead.Text, MessageBoxIcon.Information)
+                    Txt_LrNo.Focus()
+                    Return False
+                End If
+                Con.Execute_Params("Update Tran_Lr_Head set Lr_Status = @P1 where Lr_Seq_No = @P0", Code, Status)
+                If Status = 1 Then Con.Execute_Params("Update Tran_Lr_Head set Lr_PickedBy = @P1 where Lr_Seq_No = @P0", Code, Trim(Txt_Trnspt.Text))
+                Show_RefNo(Lblformhead.Text & " saved", "")
+                Return True
+            End If
+            If Val(TxtDistCode.Text) = 0 Then
+                Bp_Confirm("Distributor cannot be empty", "Lr Entry", MessageBoxIcon.Information)
+                TxtDistName.Focus()
+                Return False
+            End If
+            Con.Open()
+            Con.BeginTransaction()
+            Code = Val(Con.GetValue("Select isnull(max(Lr_Seq_No), 0) + 1 from Tran_Lr_Head") & "")
+            Dim Ref_No As Long = GetSeqNo(Con, "Tran_Lr_Head", "", "", "", "", "Lr_Seq_Ref_No", "Lr_Date", Prop_Voucher_Code, Prop_BookTypeCode)
+            If Ref_No = 0 Then Throw New Exception("No Master settings for this Transaction")
+            Con.Execute_Params("Insert into Tran_Lr_Head (Lr_Seq_No, Lr_Seq_Ref_No, Lr_Date, Lr_Status, Lr_No_Of_Packages, Lr_Dist_Code, Lr_Lr_No, Lr_Trnspt_Code, Lr_Freight_Amt, Lr_User_Id, TS)" &
+                               " values (@P0, @P1, @P2, 0, @P3, @P4, @P5, @P6, @P7, @P8, getdate())", Code, Ref_No, Prop_SystemDate, Val(Txt_No_of_Packages.Text), Val(TxtDistCode.Text),
+                               Val(Txt_LrNo.Text), Val(Txt_Trnsptcode.Text), Val(Txt_FreightAmt.Text), Login_Id)
+            Dim Sno As Integer = 0
+            For i As Integer = 0 To Dgv_Deliv.RowCount - 1
+                If Trim(Dgv_Deliv.Item(FlexLr_Inv_No, i).Value & "") = "" Then Continue For
+                Sno += 1
+                Dim Msg As String = Insert_Lr_Entry(i, Code, Ref_No, Sno)
+                If Msg <> "" Then Throw New Exception(Msg)
+            Next
+            Con.CommitTransaction()
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Lr", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+        PrintLrEntry(Code)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Enter on the transport box takes the transport typed (name or id) into Txt_Trnsptcode.
+    ''' </summary>
+    Private Sub Txt_Trnspt_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_Trnspt.KeyDown
+        Try
+            If e.KeyCode <> Keys.Enter Or Prop_Tran_Type <> ClsTransaction.Transaction.Nt_Lr_Entry Then Exit Sub
+            e.Handled = True
+            Txt_Trnsptcode.Text = Con.GetValue_Params("Select Transport_Code from Mast_Transport where Transport_Name = @P0 or Transport_Id = @P0", Trim(Txt_Trnspt.Text)) & ""
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Txt_Trnspt_KeyDown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+#End Region
+
+#Region "Price change approval"
+    ''' <summary>
+    ''' Enter on a purchase of the pending list shows its lines, with the selling price to approve
+    ''' in New Selling.
+    ''' </summary>
+    Private Sub Dgv_Pending_KeyDown(sender As Object, e As KeyEventArgs) Handles Dgv_Pending.KeyDown
+        Try
+            If e.KeyCode <> Keys.Enter Or Prop_Tran_Type <> ClsTransaction.Transaction.Nt_Price_Confirm Or Dgv_Pending.CurrentRow Is Nothing Then Exit Sub
+            e.Handled = True
+            Con.Remove_DataTable("Price_Confirm_Dtl", False)
+            Con.Fill_DataSet_Params("Select p.Purc_No, p.Purc_Sno, p.Purc_Item_Code, i.Item_Id, i.Item_Name, p.Purc_Recd_Qty, p.Purc_Free_Qty, p.Purc_Selling, p.Purc_Mrp, b.BatchDtl_Batch_Code" &
+                                    " from Tran_Purc_Dtl p left outer join Mast_Item i on i.Item_Code = p.Purc_Item_Code left outer join Mast_Item_Batch_Dtl b on b.BatchDtl_Code = p.Purc_BatchDtl_Code" &
+                                    " where p.Purc_No = @P0 order by p.Purc_Sno", "Price_Confirm_Dtl", Val(Dgv_Pending.Item(FlexPch_Purc_No, Dgv_Pending.CurrentRow.Index).Value & ""))
+            Dim Dt As DataTable = Con_DataSet.Tables("Price_Confirm_Dtl")
+            Dgv_Deliv.RowCount = Math.Max(Dt.Rows.Count, 1)
+            For i As Integer = 0 To Dt.Rows.Count - 1
+                For Each Pair As String() In {New String() {FlexPcd_Purc_No, "Purc_No"}, New String() {FlexPcd_Purc_Sno, "Purc_Sno"}, New String() {FlexPcd_Item_Code, "Purc_Item_Code"}, New String() {FlexPcd_Item_Id, "Item_Id"},
+                                              New String() {FlexPcd_Item_Name, "Item_Name"}, New String() {FlexPcd_Qty, "Purc_Recd_Qty"}, New String() {FlexPcd_FreeQty, "Purc_Free_Qty"}, New String() {FlexPcd_Selling, "Purc_Selling"},
+                                              New String() {FlexPcd_NewSelling, "Purc_Selling"}, New String() {FlexPcd_MRP, "Purc_Mrp"}, New String() {FlexPcd_Batch_Code, "BatchDtl_Batch_Code"}}
+                    Dgv_Deliv.Item(Pair(0), i).Value = Dt.Rows(i)(Pair(1)) & ""
+                Next
+                Dgv_Deliv.Item(FlexPcd_Sno, i).Value = i + 1
+            Next
+            Dgv_Deliv.Tag = Dgv_Pending.Item(FlexPch_Purc_No, Dgv_Pending.CurrentRow.Index).Value & ""
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Dgv_Pending_KeyDown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Approves the purchase shown: its new selling prices go to the batches and the approval is
+    ''' kept (Insert_Audit_Price_Confirm: prices confirmed; in the pending-accounts list, accounts too).
+    ''' </summary>
+    Private Function UpdateData_Price_Confirm() As Boolean
+        Dim Purc_No As Long = Val(Dgv_Deliv.Tag & "")
+        Try
+            If Purc_No = 0 Then
+                Bp_Confirm("Select the purchase to approve", "Approve price change", MessageBoxIcon.Information)
+                Dgv_Pending.Focus()
+                Return False
+            End If
+            Con.Open()
+            Con.BeginTransaction()
+            Dim Accounts As Boolean = CmbType.SelectedIndex = 1
+            For i As Integer = 0 To Dgv_Deliv.RowCount - 1
+                If Accounts Or Val(Dgv_Deliv.Item(FlexPcd_NewSelling, i).Value & "") = 0 Then Continue For
+                Con.Execute_Params("Update Mast_Item_Batch set Batch_Selling = @P1 where Batch_Code = @P0", Val(Dgv_Deliv.Item(FlexPcd_Batch_Code, i).Value & ""), Val(Dgv_Deliv.Item(FlexPcd_NewSelling, i).Value & ""))
+            Next
+            Dim Msg As String = Insert_Audit_Price_Confirm(Val(Con.GetValue("Select isnull(max(Pc_No), 0) + 1 from Audit_Price_Confirm") & ""), Prop_SystemDate, Purc_No, 1, IIf(Accounts, 1, 0), Login_Id, Till_Name)
+            If Msg <> "" Then Throw New Exception(Msg)
+            Con.CommitTransaction()
+            Dgv_Deliv.Tag = ""
+            Fill_Price_Confirm()
+            Return True
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Price_Confirm", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
+#End Region
+
+#Region "Gift vouchers"
+    ''' <summary>
+    ''' Creation: a book of the gift voucher typed (Mast_Gift_Voucher_Head) with Count serials from
+    ''' the first number, each the prefix and the number padded to the total length, of the value
+    ''' typed and valid for the days or the period chosen. Issue: the serials listed are issued
+    ''' (Insert_Gift_Issue_Data), which marks each one issued.
+    ''' </summary>
+    Private Function UpdateData_Gift_Voucher() As Boolean
+        Dim Gv_Code As Long = Val(TxtDistCode.Text)
+        Try
+            If Gv_Code = 0 Then
+                Bp_Confirm("Gift voucher cannot be empty", Lblformhead.Text, MessageBoxIcon.Information)
+                TxtDistName.Focus()
+                Return False
+            End If
+            Con.Open()
+            Con.BeginTransaction()
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Gift_voucher_Issue Then
+                Dim Rows As List(Of DataGridViewRow) = Dgv_Deliv.Rows.Cast(Of DataGridViewRow).Where(Function(R) Val(R.Cells(FlexGVI_SerialCode).Value & "") <> 0).ToList
+                If Rows.Count = 0 Then Throw New Exception("No gift voucher to issue")
+                Dim Msg As String = Insert_Gift_Issue_Data(Enum_Gift_voucher_Status.Issue_r_sold, Enum_GiftVoucher_SerialType.Required, String.Join(",", Rows.Select(Function(R) R.Cells(FlexGVI_SerialNo).Value & "")),
+                                                           String.Join(",", Rows.Select(Function(R) R.Cells(FlexGVI_SerialCode).Value & "")), Gv_Code, String.Join(",", Rows.Select(Function(R) Val(R.Cells(FlexGVI_Value).Value & ""))),
+                                                           Rows(0).Cells(FlexGvI_Head_code).Value & "", Prop_Tran_Type, 0, 0, Prop_SystemDate, Rows.Sum(Function(R) Val(R.Cells(FlexGVI_Value).Value & "")))
+                If Msg <> "" Then Throw New Exception(Msg)
+            Else
+                Dim Head As Long = Val(Con.GetValue("Select isnull(max(Gvh_Code), 0) + 1 from Mast_Gift_Voucher_Head") & "")
+                Con.Execute_Params("Insert into Mast_Gift_Voucher_Head (Gvh_Code, Gvh_Gv_code, Gvh_Value) values (@P0, @P1, @P2)", Head, Gv_Code, Val(Txt_GiftValue.Text))
+                Dim Valid_From As Date = IIf(CmbValid.SelectedIndex = 1, DtpFrmDt.Value.Date, Prop_SystemDate.Date)
+                Dim Valid_To As Date = IIf(CmbValid.SelectedIndex = 1, DtptoDt.Value.Date, Prop_SystemDate.Date.AddDays(Val(Txt_Days.Text)))
+                For No As Long = Val(Txt_Chq_StartNo.Text) To Val(Txt_Chq_StartNo.Text) + Val(Txt_Chq_Count.Text) - 1
+                    Dim Serial_Code As Long = Get_RefNum("Giftvoucher Serial", True)
+                    Con.Execute_Params("Insert into Mast_Gift_Voucher_Serial (Gvs_Code, Gvs_Gv_Code, Gvs_Gvh_Code, Gvs_Serial_no, Gvs_Status, Gvs_Value, Gvs_Value_Used, Gvs_Valid_From, Gvs_Valid_To, TS)" &
+                                       " values (@P0, @P1, @P2, @P3, 0, @P4, 0, @P5, @P6, getdate())", Serial_Code, Gv_Code, Head,
+                                       Trim(Txt_Prefix.Text) & CStr(No).PadLeft(Math.Max(0, Val(Txt_totlen.Text) - Len(Trim(Txt_Prefix.Text))), "0"c), Val(Txt_GiftValue.Text), Valid_From, Valid_To)
+                    Set_RefNum("Giftvoucher Serial", Serial_Code)
+                Next
+            End If
+            Con.CommitTransaction()
+            Return True
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Gift_Voucher", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The gift voucher's serials not yet issued, to issue.
+    ''' </summary>
+    Private Sub Fill_Gift_Issue()
+        Con.Remove_DataTable("Gift_Issue", False)
+        Con.Fill_DataSet_Params("Select * from Mast_Gift_Voucher_Serial where Gvs_Gv_Code = @P0 and isnull(Gvs_Status, 0) = 0 order by Gvs_Serial_no", "Gift_Issue", Val(TxtDistCode.Text))
+        With Dgv_Deliv
+            .RowCount = Con_DataSet.Tables("Gift_Issue").Rows.Count
+            For i As Integer = 0 To .RowCount - 1
+                Dim Row As DataRow = Con_DataSet.Tables("Gift_Issue").Rows(i)
+                .Item(FlexGVI_sno, i).Value = i + 1
+                .Item(FlexGVI_SerialCode, i).Value = Row("Gvs_Code") & ""
+                .Item(FlexGVI_SerialNo, i).Value = Row("Gvs_Serial_no") & ""
+                .Item(FlexGVI_Value, i).Value = Val(Row("Gvs_Value") & "")
+                .Item(FlexGVI_ValidFrm, i).Value = Format(Row("Gvs_Valid_From"), "dd/MM/yyyy")
+                .Item(FlexGVI_ValidTo, i).Value = Format(Row("Gvs_Valid_To"), "dd/MM/yyyy")
+                .Item(FlexGvI_Head_code, i).Value = Row("Gvs_Gvh_Code") & ""
+                .Item(FlexGVI_Master_code, i).Value = Row("Gvs_Gv_Code") & ""
+            Next
+        End With
+    End Sub
+#End Region
+
+#Region "Party and product typed, cheque books"
+    ''' <summary>
+    ''' Enter on the name box takes the party typed there (name or id): the bank ledger of a cheque
+    ''' book or deposit, the price level of the price level rules, the distributor in the other
+    ''' modes. Its code goes into TxtDistCode (empty when none fits); a cheque book then lists the
+    ''' bank's books.
+    ''' </summary>
+    Private Sub TxtDistName_KeyDown(sender As Object, e As KeyEventArgs) Handles TxtDistName.KeyDown
+        Try
+            If e.KeyCode <> Keys.Enter Then Exit Sub
+            e.Handled = True
+            Dim Sql_Query As String = "Select Dist_Code from Mast_Distributor where Dist_Name = @P0 or Dist_Id = @P0"
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Cheque_Book Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Cheque_Deposit Then Sql_Query = "Select Ledger_Code from Mast_Acc_Ledger where Ledger_Name = @P0"
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Price_Level Then Sql_Query = "Select Pl_Code from Mast_Price_Level where Pl_Name = @P0 or Pl_Id = @P0"
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Gift_Voucher_Creation Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Gift_voucher_Issue Then Sql_Query = "Select Gv_Code from Mast_Gift_Voucher where Gv_Name = @P0"
+            TxtDistCode.Text = Con.GetValue_Params(Sql_Query, Trim(TxtDistName.Text)) & ""
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Cheque_Book Then Fill_Cheque_Books()
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Gift_voucher_Issue Then Fill_Gift_Issue()
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_TOT Then Fill_TOT()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "TxtDistName_KeyDown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Enter on the product box takes the item typed there (name or id) into TxtItemCode (empty when
+    ''' none fits); the batch status and batch eancode modes then list its batches, the repack
+    ''' auto-fix its selling rule.
+    ''' </summary>
+    Private Sub TxtItemName_KeyDown(sender As Object, e As KeyEventArgs) Handles TxtItemName.KeyDown
+        Try
+            If e.KeyCode <> Keys.Enter Then Exit Sub
+            e.Handled = True
+            TxtItemCode.Text = Con.GetValue_Params("Select Item_Code from Mast_Item where Item_Name = @P0 or Item_Id = @P0", Trim(TxtItemName.Text)) & ""
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Batch_Status Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_BatchWise_Eancode Then Fill_Item_Batches()
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Repack_AutoFix_Selling And Val(TxtItemCode.Text) <> 0 Then
+                ' The item's saved rule, or a new row for it.
+                Check_AutoFix_Data("")
+                With Dgv_Deliv
+                    If Val(.Item(FlexFs_No, 0).Value & "") = 0 Then .Item(FlexFs_Code, 0).Value = TxtItemCode.Text
+                    .Item(FlexFs_Name, 0).Value = TxtItemName.Text
+                End With
+            End If
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "TxtItemName_KeyDown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The batches of the item in TxtItemCode (Mast_Item_Batch) in the mode's grid: prices, batch
+    ''' number, dates, and the stock and status (batch status) or eancode (batch eancode).
+    ''' </summary>
+    Private Sub Fill_Item_Batches()
+        Con.Remove_DataTable("Item_Batches", False)
+        Con.Fill_DataSet_Params("Select b.Batch_Code, b.Batch_Batch_No, b.Batch_Selling, b.Batch_Mrp, b.Batch_Pkd_Dt, b.Batch_Exp_Dt, b.Batch_Cur_Stock, isnull(b.Batch_Status, 1) as Batch_Status," &
+                                " (Select max(Item_Eancode) from Mast_Item_Eancode e where e.Item_Code = b.Batch_Item_Code and e.Item_BatchCode = cast(b.Batch_Code as varchar(250))) as Eancode" &
+                                " from Mast_Item_Batch b where b.Batch_Item_Code = @P0 order by b.Batch_Code", "Item_Batches", Val(TxtItemCode.Text))
+        Dim Dv As New DataView(Con_DataSet.Tables("Item_Batches"), "", "", DataViewRowState.CurrentRows)
+        Dim Eancode As Boolean = Prop_Tran_Type = ClsTransaction.Transaction.Nt_BatchWise_Eancode
+        With Dgv_Deliv
+            .RowCount = Math.Max(Dv.Count, 1)
+            For i As Integer = 0 To Dv.Count - 1
+                Dim Values As Object() = {i + 1, Val(Dv(i)("Batch_Selling") & ""), Val(Dv(i)("Batch_Mrp") & ""), Dv(i)("Batch_Batch_No") & "",
+                                          If(IsDate(Dv(i)("Batch_Pkd_Dt")), Format(Dv(i)("Batch_Pkd_Dt"), "dd/MM/yyyy"), ""), Dv(i)("Batch_Code") & ""}
+                Dim Cols As String() = If(Eancode, {FlexBE_Sno, FlexBE_Cur_Selling, FlexBE_Cur_Mrp, FlexBE_Batch_Number, FlexBE_Pkd_Date, FlexBE_Batch_Code},
+                                          {FlexBs_Sno, FlexBs_Selling, FlexBs_Mrp, FlexBs_Batch_No, FlexBs_Pkd_Date, FlexBs_Batch_Code})
+                For c As Integer = 0 To Cols.Length - 1
+                    .Item(Cols(c), i).Value = Values(c)
+                Next
+                If Eancode Then
+                    .Item(FlexBE_Eancode, i).Value = Dv(i)("Eancode") & ""
+                Else
+                    .Item(FlexBs_Exp_Date, i).Value = If(IsDate(Dv(i)("Batch_Exp_Dt")), Format(Dv(i)("Batch_Exp_Dt"), "dd/MM/yyyy"), "")
+                    .Item(FlexBs_Stock, i).Value = Val(Dv(i)("Batch_Cur_Stock") & "")
+                    .Item(FlexBs_Status, i).Value = Dv(i)("Batch_Status") & ""
+                    .Item(FlexBs_Status_Code, i).Value = Dv(i)("Batch_Status") & ""
+                End If
+            Next
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' The cheque books of the bank in TxtDistCode (Tran_ChqBook_Dtl): first and last leaf, leaves,
+    ''' cancelled and bounced ones.
+    ''' </summary>
+    Private Sub Fill_Cheque_Books()
+        Con.Remove_DataTable("Chq_Books", False)
+        Con.Fill_DataSet_Params("Select Chq_Book_No, min(Chq_No) as Start_No, max(Chq_No) as End_No, count(*) as Leaves, sum(case when Chq_Status = @P1 then 1 else 0 end) as Cancelled," &
+                                " sum(case when Chq_Status = @P2 then 1 else 0 end) as Bounced from Tran_ChqBook_Dtl where Chq_Ledger = @P0 and Chq_Book_No > 0 group by Chq_Book_No order by Chq_Book_No",
+                                "Chq_Books", Val(TxtDistCode.Text), Enum_Cheque_Status.Cancelled, Enum_Cheque_Status.Bounced)
+        Dim Dv As New DataView(Con_DataSet.Tables("Chq_Books"), "", "", DataViewRowState.CurrentRows)
+        With Dgv_Deliv
+            .RowCount = Math.Max(Dv.Count, 1)
+            For i As Integer = 0 To Dv.Count - 1
+                .Item(FlexCb_Sno, i).Value = i + 1
+                .Item(FlexCb_Book_No, i).Value = Dv(i)("Chq_Book_No") & ""
+                .Item(FlexCb_StartNo, i).Value = Dv(i)("Start_No") & ""
+                .Item(FlexCb_EndNo, i).Value = Dv(i)("End_No") & ""
+                .Item(FlexCb_Count, i).Value = Dv(i)("Leaves") & ""
+                .Item(FlexCb_Cancel, i).Value = Dv(i)("Cancelled") & ""
+                .Item(FlexCb_Bounced, i).Value = Dv(i)("Bounced") & ""
+            Next
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' A new cheque book of the bank in TxtDistCode: Txt_Chq_Count leaves numbered on from
+    ''' Txt_Chq_StartNo (its width kept), each an available leaf of the next book number, written
+    ''' through Chq_Tran.
+    ''' </summary>
+    Private Function UpdateData_Cheque_Book() As Boolean
+        Try
+            Dim Msg As String = ""
+            If Val(TxtDistCode.Text) = 0 Then
+                Msg = "Bank cannot be empty"
+            ElseIf Val(Txt_Chq_StartNo.Text) = 0 Or Val(Txt_Chq_Count.Text) <= 0 Then
+                Msg = "Enter the first cheque number and the number of leaves"
+            ElseIf Val(Con.GetValue_Params("Select count(*) from Tran_ChqBook_Dtl where Chq_Ledger = @P0 and Chq_No = @P1", Val(TxtDistCode.Text), Trim(Txt_Chq_StartNo.Text)) & "") > 0 Then
+                Msg = "Cheque " & Trim(Txt_Chq_StartNo.Text) & " is already in a cheque book of this bank"
+            End If
+            If Msg <> "" Then
+                Bp_Confirm(Msg, "Cheque Book", MessageBoxIcon.Information)
+                Return False
+            End If
+            Dim Book_No As Long = Val(Con.GetValue_Params("Select isnull(max(Chq_Book_No), 0) + 1 from Tran_ChqBook_Dtl where Chq_Ledger = @P0", Val(TxtDistCode.Text)) & "")
+            Con.Open()
+            Con.BeginTransaction()
+            For i As Integer = 0 To CInt(Val(Txt_Chq_Count.Text)) - 1
+                With Chq_Tran
+                    .Purc_Out_Chq_Ledger = Val(TxtDistCode.Text)
+                    .Purc_Out_Chq_book = Book_No
+                    .Purc_Out_Chq_No = Format(Val(Txt_Chq_StartNo.Text) + i, New String("0"c, Trim(Txt_Chq_StartNo.Text).Length))
+                    .Purc_Out_chq_Date = Prop_SystemDate
+                    .Purc_Out_Chq_Status = Enum_Cheque_Status.Available
+                    Msg = .Insert_NEFT_Chq_book_Dtl(Con, 0)
+                End With
+                If Msg <> "" Then Throw New Exception(Msg)
+            Next
+            Con.CommitTransaction()
+            Fill_Cheque_Books()
+            Return True
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Cheque_Book", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
 #End Region
 
 #Region "Validate and save"
@@ -884,21 +1290,27 @@ Partial Public Class FrmHomeDelivery
                         ElseIf Saved Then
                             Msg = Delete_Repack_AutoFix_Selling(i) & ""
                         ElseIf Val(Dgv_Deliv.Item(FlexFs_Perc, i).Value & "") <> 0 Or Val(Dgv_Deliv.Item(FlexFs_Value, i).Value & "") <> 0 Then
+                            ' A new price level rule takes the next rule number.
+                            If Not Repack Then Dgv_Deliv.Item(FlexFs_No, i).Value = Val(Con.GetValue("Select isnull(max(Pl_No), 0) + 1 from Mast_Price_Level_Dtl") & "")
                             Msg = IIf(Repack, Insert_Repack_AutoFix_Selling(i), Insert_AutoFix_PriceLevel(i)) & ""
                         End If
                         If Msg <> "" Then Return False
                     Next
                     Return True
                 Case ClsTransaction.Transaction.Nt_Email_Settings
-                    Dim Msg As String
-                    If Tmp_Email_Dv.Count = 0 Then
-                        Msg = Insert_Email_Settings() & Insert_Email_Settings_Dtl()
-                    Else
-                        Update_Email_Setting()
-                        Msg = Update_Email_Setting_Dtl() & ""
-                    End If
-                    Return Msg = ""
+                    If Tmp_Email_Dv.Count = 0 Then Return Insert_Email_Settings() & Insert_Email_Settings_Dtl() = ""
+                    Update_Email_Setting()
+                    ' A distributor not yet on the screen's list gets his row first.
+                    If Val(Con.GetValue_Params("Select count(*) from Mast_Email_Dtl where Email_Screen_Code = @P0 and Email_Ledger_Code = @P1", Val(CmbType.SelectedValue), Val(TxtDistCode.Text)) & "") = 0 And
+                       Val(TxtDistCode.Text) <> 0 Then Insert_Email_Settings_Dtl()
+                    Return Update_Email_Setting_Dtl() = True
                 Case ClsTransaction.Transaction.Nt_Cheque_Deposit : Return UpdateData_Cheque_Deposit()
+                Case ClsTransaction.Transaction.Nt_Home_Delivery : Return UpdateData_Home_Delivery()
+                Case ClsTransaction.Transaction.Nt_Cheque_Book : Return UpdateData_Cheque_Book()
+                Case ClsTransaction.Transaction.Nt_Purchase_Acknowledgement : Return UpdateData_Purchase_Acknowledgement()
+                Case ClsTransaction.Transaction.Nt_Lr_Entry, ClsTransaction.Transaction.Nt_Lr_Pickup, ClsTransaction.Transaction.Nt_Lr_Receiving : Return UpdateData_Lr()
+                Case ClsTransaction.Transaction.Nt_Gift_Voucher_Creation, ClsTransaction.Transaction.Nt_Gift_voucher_Issue : Return UpdateData_Gift_Voucher()
+                Case ClsTransaction.Transaction.Nt_Price_Confirm : Return UpdateData_Price_Confirm()
             End Select
             Return False
         Catch ex As Exception
@@ -943,6 +1355,127 @@ Partial Public Class FrmHomeDelivery
             ShowErrorMsg(Me.Name, "UpdateData_Cheque_Deposit", ex, "", MsgBoxStyle.Critical)
             Return False
         End Try
+    End Function
+
+    ''' <summary>
+    ''' Moves the bills selected in the list on to the next delivery stage (slip printed, in transit,
+    ''' delivered) with the delivery boy (his id or name) and the remarks typed in their rows; the
+    ''' slips of bills leaving the slip stage are printed.
+    ''' </summary>
+    Private Function UpdateData_Home_Delivery() As Boolean
+        Try
+            Dim Stage As Integer = Val(CmbType.Items(CmbType.SelectedIndex).itemdata_id)
+            Dim Rows As List(Of Integer) = Dgv_Deliv.SelectedCells.Cast(Of DataGridViewCell).Select(Function(C) C.RowIndex).Distinct.OrderBy(Function(R) R).ToList
+            If Stage = Home_Delivery_Type.Delivered Or Rows.Count = 0 Then
+                Bp_Confirm("Select the bills to move to the next stage", "Home Delivery", MessageBoxIcon.Information)
+                Return False
+            End If
+            Dim Boys As New List(Of Long)
+            For Each Row As Integer In Rows
+                Boys.Add(Val(Con.GetValue_Params("Select DelBoy_Code from Mast_Delivery_Boy where DelBoy_Id = @P0 or DelBoy_Name = @P0", Trim(Dgv_Deliv.Item(FlexHd_Deliv_Boy_Name, Row).Value & "")) & ""))
+                If Boys.Last = 0 Then
+                    Bp_Confirm("Delivery boy cannot be empty", "Home Delivery", MessageBoxIcon.Information)
+                    Dgv_Deliv.CurrentCell = Dgv_Deliv.Item(FlexHd_Deliv_Boy_Name, Row)
+                    Return False
+                End If
+            Next
+            Dim Next_Stage As Integer = If(Stage = Home_Delivery_Type.In_Transit, Enum_Delivery_Status.Deliv_Delivered, Stage + 1)
+            Con.Open()
+            Con.BeginTransaction()
+            For i As Integer = 0 To Rows.Count - 1
+                Con.Execute_Params("Update Tran_Delivery set Deliv_By = @P0, Deliv_Remarks = @P1, Deliv_Status = @P2, Deliv_Date = getdate(), User_Id = @P3, TS = getdate() where Deliv_Bill_No = @P4",
+                                   Boys(i), Dgv_Deliv.Item(FlexHd_Deliv_Remarks, Rows(i)).Value & "", Next_Stage, Login_Id, Val(Dgv_Deliv.Item(FlexHd_Bill_No, Rows(i)).Value & ""))
+            Next
+            Con.CommitTransaction()
+            If Stage = Home_Delivery_Type.Delivery_Slip Then
+                For Each Row As Integer In Rows
+                    Print_Delivery_Slip(Val(Dgv_Deliv.Item(FlexHd_Bill_No, Row).Value & ""))
+                Next
+            End If
+            Return True
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Home_Delivery", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The delivery slip of a home delivery bill through Bill_PrintCls, on the sales print profile.
+    ''' </summary>
+    Private Sub Print_Delivery_Slip(ByVal Bill_No As Long)
+        If Bill_No = 0 Then Exit Sub
+        With Bill_PrintCls
+            .Print_CompName = InstComp_Name
+            .Print_CompAddr1 = InstComp_Address_Print
+            .Print_RefNo = Bill_No
+            .Print_SplitNo = 0
+            .Print_Preview = False
+            .Print_Sales_DeliverySlip()
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' The invoices typed for the distributor in TxtDistCode (date dd/MM/yyyy, number, amount,
+    ''' order number) as one acknowledgement, the next PurAck_No, written through PurcAck_Tran and
+    ''' printed on the acknowledgement profile; it then waits in the pending list for its purchase.
+    ''' </summary>
+    Private Function UpdateData_Purchase_Acknowledgement() As Boolean
+        Dim PurAck_Print_No As Long
+        Try
+            Dim Rows As List(Of Integer) = Enumerable.Range(0, Dgv_Deliv.RowCount).Where(Function(R) Trim(Dgv_Deliv.Item(FlexPa_Inv_No, R).Value & "") <> "" And Val(Dgv_Deliv.Item(FlexPa_Inv_Amt, R).Value & "") <> 0).ToList
+            If Val(TxtDistCode.Text) = 0 Or Rows.Count = 0 Then
+                Bp_Confirm(If(Val(TxtDistCode.Text) = 0, "Distributor cannot be empty", "Enter the invoices received"), "Purchase Acknowledgement", MessageBoxIcon.Information)
+                Return False
+            End If
+            Con.Open()
+            Con.BeginTransaction()
+            Dim Ack_No As Long = Val(Con.GetValue("Select isnull(max(PurAck_No), 0) + 1 from Tran_PurAck_Dtl") & "")
+            For i As Integer = 0 To Rows.Count - 1
+                Dim Inv_Date As Date = Prop_SystemDate
+                Date.TryParseExact(Dgv_Deliv.Item(FlexPa_Inv_Date, Rows(i)).Value & "", "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, Inv_Date)
+                With PurcAck_Tran
+                    .PurAck_Dtl_No = Ack_No
+                    .PurAck_Dtl_RefNo = Ack_No
+                    .PurAck_Dtl_Date = Prop_SystemDate
+                    .PurAck_Dtl_Sno = i + 1
+                    .PurAck_Dtl_Dist_Code = Val(TxtDistCode.Text)
+                    .PurAck_Dtl_Inv_Date = Inv_Date
+                    .PurAck_Dtl_Inv_No = Trim(Dgv_Deliv.Item(FlexPa_Inv_No, Rows(i)).Value & "")
+                    .PurAck_Dtl_Inv_Amt = Val(Dgv_Deliv.Item(FlexPa_Inv_Amt, Rows(i)).Value & "")
+                    .PurAck_Dtl_Purc_No = 0
+                    .PurAck_Dtl_PO_No = Val(Dgv_Deliv.Item(FlexPa_Po_No, Rows(i)).Value & "")
+                    .PurAck_Dtl_Comp_Code = Val(Prop_Multiple_Company_Code)
+                    .PurAck_Dtl_Loca_Code = Val(Prop_Multiple_Location_Code)
+                    .PurAck_Dtl_User_ID = Login_Id
+                    .PurAck_Dtl_Ctr_Code = Till_Name
+                    Dim Msg As String = .Insert_Purchase_Acknowledgement_Detail(Con)
+                    If Msg <> "" Then Throw New Exception(Msg)
+                End With
+            Next
+            Con.CommitTransaction()
+            PurAck_Print_No = Ack_No
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Purchase_Acknowledgement", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+        Try
+            With Bill_PrintCls
+                .Print_CompName = InstComp_Name
+                .Print_CompAddr1 = InstComp_Address_Print
+                .Print_Job_Id = PurchaseAck_Print_Ini.Profile_Id
+                .DosMode_Print = PurchaseAck_Print_Ini.Dos_Mode
+                .Print_RefNo = PurAck_Print_No
+                .Print_Preview = False
+                .Print_Purchase_Acknowledgement()
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Print_Purchase_Acknowledgement", ex, "", MsgBoxStyle.Critical)
+        End Try
+        Return True
     End Function
 
     ''' <summary>
@@ -1029,6 +1562,21 @@ Partial Public Class FrmHomeDelivery
             Return Pick.Insert_PickList_Detail(Con)
         End With
     End Function
+
+    ''' <summary>
+    ''' Terms of trade: the distributor's own details from his master, the rest typed.
+    ''' </summary>
+    Private Sub Fill_TOT()
+        Con.Remove_DataTable("Dist_TOT", False)
+        Con.Fill_DataSet_Params("Select * from Mast_Distributor where Dist_Code = @P0", "Dist_TOT", Val(TxtDistCode.Text))
+        If Con_DataSet.Tables("Dist_TOT").Rows.Count = 0 Then Exit Sub
+        Dim Row As DataRow = Con_DataSet.Tables("Dist_TOT").Rows(0)
+        For Each Pair As Object() In {New Object() {Txt_Tot_Addr1, "Dist_Address_1"}, New Object() {Txt_Tot_Addr2, "Dist_Address_2"}, New Object() {Txt_Tot_Addr3, "Dist_Address_3"}, New Object() {Txt_Tot_Place, "Dist_Place"},
+                                      New Object() {Txt_Tot_City, "Dist_City"}, New Object() {Txt_Tot_Phone, "Dist_Phone_1"}, New Object() {Txt_Tot_Tin, "Dist_Gst_Number"}, New Object() {Txt_Tot_CreditDays, "Dist_Credit_Days"},
+                                      New Object() {Txt_Tot_OrderDay, "Dist_ODays"}, New Object() {Txt_Tot_SupplyDay, "Dist_PDays"}}
+            CType(Pair(0), Control).Text = Row(CStr(Pair(1))) & ""
+        Next
+    End Sub
 
     ''' <summary>
     ''' Prints the distributor's terms of trade as entered on the screen (Cls_Print's plain text

@@ -166,6 +166,10 @@ Partial Public Class FrmHomeDelivery
                                 Fill_Deliv_Bills(0)
                             End If
                         End With
+                    ElseIf .name = Btn_Update.Name Then
+                        If UpdateData() = True Then Fill_Deliv_Bills(0)
+                    ElseIf .name = Btn_Print.Name And Prop_Tran_Type = ClsTransaction.Transaction.Nt_Home_Delivery And Dgv_Deliv.CurrentRow IsNot Nothing Then
+                        Print_Delivery_Slip(Val(Dgv_Deliv.Item(FlexHd_Bill_No, Dgv_Deliv.CurrentRow.Index).Value & ""))
                     End If
                 End If
             End With

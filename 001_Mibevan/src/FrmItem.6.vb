@@ -55,26 +55,11 @@ Partial Public Class FrmItem
     ''' </summary>
     Private Function Validateall_ItemMast() As Boolean
         Try
-            If TxtItemName.Text.Trim = String.Empty Then
-                MsgBox("Item Name cannot be empty", MsgBoxStyle.Critical)
-                If TxtItemName.Enabled And TxtItemName.Visible Then TxtItemName.Focus()
-                Return False
-            End If
-            For Each Cmb As ComboBox In New ComboBox() {CmbItemType, CmbItemCompany, CmbItemFloor, CmbItemPurTax, CmbItemSalTax, CmbItemUom, CmbItemBulk,
-                                                         CmbItemPkdConf, CmbItemExpConf, CmbItemSerialType, CmbItemKitchen, cmbinvflowtype}
-                If Cmb.SelectedIndex < 0 Then
-                    MsgBox("Select a value from the list", MsgBoxStyle.Critical)
-                    If Cmb.Enabled And Cmb.Visible Then Cmb.Focus()
-                    Return False
-                End If
-            Next
+            If Entry_Refused(TxtItemName.Text.Trim = String.Empty, TxtItemName, "Item Name cannot be empty") Then Return False
+            If List_Not_Chosen(CmbItemType, CmbItemCompany, CmbItemFloor, CmbItemPurTax, CmbItemSalTax, CmbItemUom, CmbItemBulk,
+                               CmbItemPkdConf, CmbItemExpConf, CmbItemSerialType, CmbItemKitchen, cmbinvflowtype) Then Return False
             Dim Msg As String = Validate_Item_Exist(0)
-            If Msg <> String.Empty Then
-                MsgBox(Msg, MsgBoxStyle.Critical)
-                If TxtItemId.Enabled And TxtItemId.Visible Then TxtItemId.Focus()
-                Return False
-            End If
-            Return True
+            Return Not Entry_Refused(Msg <> String.Empty, TxtItemId, Msg)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Validateall_ItemMast", ex, "", MsgBoxStyle.Critical)
             Return False

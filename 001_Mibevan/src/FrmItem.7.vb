@@ -1,15 +1,5 @@
 Partial Public Class FrmItem
 
-#Region "Function key codes"
-    ''' <summary>
-    ''' Program codes (Mast_Func_Prog_Value.Prg_Code) of this screen's keys: its screen code, the
-    ''' menu id 1015, times ten plus the key's place.
-    ''' </summary>
-    Private Enum FuncKey
-        List = 10151 : Save = 10152 : Clear = 10153 : Exit_Screen = 10154
-    End Enum
-#End Region
-
 #Region "Load"
     ''' <summary>
     ''' Lays out the function keys and the fields of the business type, fills the lists the save
@@ -21,13 +11,8 @@ Partial Public Class FrmItem
             Design_Function_Key(Me, GrpFuncKey, ScreenCode)
             Fill_Item_Lists()
             Allign_Control_By_Business_Type()
-            With Item_Lov
-                .DataTableName = "Item_Lov"
-                .Sql_Query = "Select Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Selling, Item_Mrp from Mast_Item"
-                .Column_Caption = "Code, Id, Name, Print Name, Selling, Mrp"
-                .Column_Width = "0, 0.15, 0.4, 0.25, 0.1, 0.1"
-                .Column_Sort = "Item_Name"
-            End With
+            Set_Lov(Item_Lov, "Item_Lov", "Select Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Selling, Item_Mrp from Mast_Item",
+                    "Code, Id, Name, Print Name, Selling, Mrp", "0, 0.15, 0.4, 0.25, 0.1, 0.1", "Item_Name")
             ClearAll(True)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmItem_Load", ex, "", MsgBoxStyle.Critical)
@@ -67,52 +52,14 @@ Partial Public Class FrmItem
 #End Region
 
 #Region "Keys and tabs"
-    Private Sub FrmItem_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        Try
-            If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
-                Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - (Keys.F1 - 1), ScreenCode)
-                If Prg_Code <> 0 Then
-                    e.Handled = True
-                    FunctionKey_Action(Prg_Code)
-                End If
-            End If
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FrmItem_KeyDown", ex)
-        End Try
-    End Sub
-
-    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
-        Try
-            Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
-            If Prg_Code <> 0 Then FunctionKey_Action(Prg_Code)
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FuncKey_Click", ex)
-        End Try
-    End Sub
-
-    Private Sub FunctionKey_Action(ByVal keyvalue As Integer)
-        Try
-            Select Case keyvalue
-                Case FuncKey.List : Ts_Tab_Search.PerformClick()
-                Case FuncKey.Save : If UpdateData() Then ClearAll()
-                Case FuncKey.Clear : ClearAll()
-                Case FuncKey.Exit_Screen
-                    If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Me.Close()
-            End Select
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
-        End Try
+    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+        Master_Key_Action(Me, GrpFuncKey, ScreenCode, sender, e, Ts_Tab_Search, AddressOf UpdateData, Sub() ClearAll())
     End Sub
 
     ''' <summary>Search shows the item list, General the entry fields.</summary>
     Private Sub Ts_Tab_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ts_Tab_Search.Click, Ts_Tab_General.Click
-        Panel_Tab_Lov.Visible = (sender Is Ts_Tab_Search)
-        Panel_Tab_General.Visible = Not Panel_Tab_Lov.Visible
-        If Panel_Tab_Lov.Visible Then
-            Panel_Tab_Lov.BringToFront()
-            Item_Lov.Display()
-            Item_Lov.Focus()
-        End If
+        Show_Lov_Tab(Item_Lov, sender Is Ts_Tab_Search, Panel_Tab_General)
     End Sub
 
     ''' <summary>An item picked in the list is loaded for editing.</summary>

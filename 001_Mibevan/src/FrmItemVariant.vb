@@ -7,10 +7,6 @@
 Partial Public Class FrmItemVariant
 
 #Region "Declarations"
-    ''' <summary>Program codes of this screen's keys: menu id 1049 times ten plus the key's place.</summary>
-    Private Enum FuncKey
-        Save = 10492 : Clear = 10493 : Exit_Screen = 10494
-    End Enum
     Private Const ScreenCode As Integer = 1049
     ''' <summary>The settings of Mast_Item_Variant_Head in Enum_Variant_Type order (brand 1 ... material 7).</summary>
     Private ReadOnly Conf_Columns() As String = {"Var_Brand_Conf", "Var_Style_Conf", "Var_Colour_Conf", "Var_Size_Conf", "Var_Design_Conf", "Var_Gender_Conf", "Var_Material_Conf"}
@@ -33,13 +29,7 @@ Partial Public Class FrmItemVariant
             For Each Var_Type As Enum_Variant_Type In [Enum].GetValues(GetType(Enum_Variant_Type))
                 CmbVarType.Items.Add(New ItemData(Var_Type.ToString.Replace("Variant_Type_", ""), CInt(Var_Type)))
             Next
-            With Lov_Bp
-                .DataTableName = "Variant_Item_Lov"
-                .Sql_Query = "Select Item_Code, Item_Id, Item_Name from Mast_Item where Item_Status = 1"
-                .Column_Caption = "Code, Id, Name"
-                .Column_Width = "0, 0.3, 0.7"
-                .Column_Sort = "Item_Name"
-            End With
+            Set_Lov(Lov_Bp, "Variant_Item_Lov", "Select Item_Code, Item_Id, Item_Name from Mast_Item where Item_Status = 1", "Code, Id, Name", "0, 0.3, 0.7", "Item_Name")
             If FromMaster And Product_Ud_Id <> 0 Then
                 TxtItemCode.Text = Product_Ud_Id
                 TxtItemName.Text = Con.GetValue_Params("Select Item_Name from Mast_Item where Item_Code = @P0", Product_Ud_Id) & ""
@@ -54,28 +44,9 @@ Partial Public Class FrmItemVariant
 #End Region
 
 #Region "Keys"
-    Private Sub FrmItemVariant_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode < Keys.F1 Or e.KeyCode > Keys.F12 Then Exit Sub
-        Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - (Keys.F1 - 1), ScreenCode)
-        If Prg_Code <> 0 Then e.Handled = True : FunctionKey_Action(Prg_Code)
-    End Sub
-
-    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
-        Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
-        If Prg_Code <> 0 Then FunctionKey_Action(Prg_Code)
-    End Sub
-
-    Private Sub FunctionKey_Action(ByVal keyvalue As Integer)
-        Try
-            Select Case keyvalue
-                Case FuncKey.Save : If UpdateData() Then ClearAll()
-                Case FuncKey.Clear : ClearAll()
-                Case FuncKey.Exit_Screen
-                    If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Me.Close()
-            End Select
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
-        End Try
+    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+        Master_Key_Action(Me, GrpFuncKey, ScreenCode, sender, e, Nothing, AddressOf UpdateData, Sub() ClearAll())
     End Sub
 
     ''' <summary>Enter on the item name shows the item list; on the variant name adds or renames the value.</summary>

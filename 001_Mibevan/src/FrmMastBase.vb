@@ -20,6 +20,8 @@ Public Class FrmMastBase
     End Class
 
     Private Prop_FromMaster As Boolean
+    ''' <summary>The master a screen of several works on (its Set_Mode reads it).</summary>
+    Protected Prop_Transaction_Type As ClsTransaction.Transaction
     Protected Mast_Title As String = ""
     Protected Mast_Table As String = ""
     Protected Mast_Code_Column As String = ""
@@ -49,6 +51,20 @@ Public Class FrmMastBase
         End Get
         Set(ByVal value As Boolean)
             Prop_FromMaster = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Selects the table a screen of several masters works on. Set on an open screen (FrmMain reuses
+    ''' the default instance), the screen is built again for the new mode.
+    ''' </summary>
+    Public Property Transaction_Type As ClsTransaction.Transaction
+        Get
+            Return Prop_Transaction_Type
+        End Get
+        Set(ByVal value As ClsTransaction.Transaction)
+            Prop_Transaction_Type = value
+            If Me.Created Then Init_Screen()
         End Set
     End Property
 #End Region

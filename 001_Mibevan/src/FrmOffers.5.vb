@@ -21,12 +21,7 @@ Partial Public Class FrmOffers
     ''' <summary>Fills a combo with Code / Name rows of a master table, first row selected.</summary>
     Private Sub Fill_Combo_Master(Cmb As ComboBox, Sql As String)
         Try
-            Cmb.Items.Clear()
-            Con.Remove_DataTable("Offer_Combo", False)
-            Con.Fill_DataSet(Sql, "Offer_Combo")
-            For Each Dr As DataRow In Con.Con_DataSet.Tables("Offer_Combo").Rows
-                Cmb.Items.Add(New ItemData(Dr(1).ToString, Dr(0).ToString))
-            Next
+            Fill_Combo_ItemData(Cmb, Sql)
             If Cmb.Items.Count > 0 Then Cmb.SelectedIndex = 0
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Fill_Combo_Master", ex, "", MsgBoxStyle.Critical)

@@ -3,7 +3,7 @@ Imports Mibevan.ClsTransaction
 Partial Public Class FrmOutPending
     Inherits System.Windows.Forms.Form
 
-    Private Prop_SystemDate As Date
+    Private Prop_SystemDate As Date = GetSqlDate()
 
     ''' <summary>
     ''' Dispatches on the sender's Tag, compared in upper case, so Tag casing does not matter. The

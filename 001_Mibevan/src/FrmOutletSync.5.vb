@@ -20,7 +20,8 @@ Partial Public Class FrmOutletSync
         Try
 
             Db = "BPartner"
-            DbName = "DB_PASSWORD_PLACEHOLDER"
+            ' The sa password of this installation's own server (Register.ini).
+            DbName = My_Sync.Get_Server_Password
             ' Appending "" turns a Nothing result into an empty string when no outlet row is
             ' active.
             Db_Source = Con.GetValue("Select Outlet_Hq_Sql_IP from Info_Outlet with (nolock) where Outlet_Status = 1") & ""

@@ -39,8 +39,9 @@ Partial Public Class FrmOutletSync
 
         Dim ItemStr As String
         Try
-            Username = "YOUR_SQL_USER"
-            Password = "YOUR_SQL_PASSWORD"
+            ' HQ's database, with the sa password of this installation's own server (Register.ini).
+            Username = "BPartner"
+            Password = Reg_ini.Get_Server_Password
             ' The appended "" turns a missing or null server address into an empty string rather
             ' than Nothing.
             servername = ModCommon_Variables.Con.GetValue("Select Outlet_Hq_Sql_IP from Info_Outlet with (nolock) where Outlet_Status = 1") & ""

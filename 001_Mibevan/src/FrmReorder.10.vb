@@ -6,9 +6,9 @@ Imports Mibevan.ClsTransaction
 Partial Public Class FrmReorder
     Inherits System.Windows.Forms.Form
 
-    Private Radio_Zero_Stock As RadioButton
-    Private Radio_Ord_Less_Stock As RadioButton
-    Private Radio_Ord_Great_Stock As RadioButton
+    Private Radio_Zero_Stock As New RadioButton
+    Private Radio_Ord_Less_Stock As New RadioButton
+    Private Radio_Ord_Great_Stock As New RadioButton
     ''' <summary>
     ''' The repack members reuse the reorder values, so Reschedule_Qty equals Reorder_Qty and a
     ''' Select Case cannot tell them apart. Weekdays start above None (100) to stay clear of the
@@ -43,7 +43,7 @@ Partial Public Class FrmReorder
         Saturday = 107
     End Enum
     Private Visible_rows_count As Integer
-    Private Chk_QtySet As CheckBox
+    Private Chk_QtySet As New CheckBox
 
 
     Private FlexRord_Cur_Stock As String

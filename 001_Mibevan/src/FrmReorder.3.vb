@@ -178,8 +178,8 @@ Partial Public Class FrmReorder
                     .Tag = "DISABLED"
                     .Name = FlexSch_Item_Qty_send
                     .HeaderText = "Qty Send"
-                    ' A factor of 0 gives this column a width of 0 while it stays visible.
-                    .Width = Dgv_Item.Width * 0.0
+                    ' At its minimum width (5): the upload key widens it (Mono refuses a width below the minimum).
+                    .Width = .MinimumWidth
                     .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 

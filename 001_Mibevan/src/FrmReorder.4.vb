@@ -2,27 +2,27 @@ Partial Public Class FrmReorder
     Inherits System.Windows.Forms.Form
 
     Private Prop_Tran_Type As ClsTransaction.Transaction
-    Private CmbFloor As System.Windows.Forms.ComboBox
+    Private CmbFloor As New System.Windows.Forms.ComboBox
     Private Reorder_Dv As DataView
     Private Hold_TableName_Head As String
-    Private Pan_Lov As System.Windows.Forms.Panel
-    Private Txt_DistCode As ZendeNo.Bp_TextBox
-    Private Txt_DistName As ZendeNo.Bp_TextBox
-    Private Cmb_OutletName As System.Windows.Forms.ComboBox
-    Private Dtp_FromDt As System.Windows.Forms.DateTimePicker
-    Private Dtp_ToDt As System.Windows.Forms.DateTimePicker
-    Private TxtReOrderDays As ZendeNo.Bp_TextBox
-    Private TxtOrderDays As ZendeNo.Bp_TextBox
-    Private Cmb_SugQty As System.Windows.Forms.ComboBox
-    Private Cmb_Days As System.Windows.Forms.ComboBox
-    Private Clb_Dept As System.Windows.Forms.CheckedListBox
-    Private Txt_Search As ZendeNo.Bp_TextBox
-    Private Lov_Search As ZendeNo.Bp_Lov
+    Private Pan_Lov As New System.Windows.Forms.Panel
+    Private Txt_DistCode As New ZendeNo.Bp_TextBox
+    Private Txt_DistName As New ZendeNo.Bp_TextBox
+    Private Cmb_OutletName As New System.Windows.Forms.ComboBox
+    Private Dtp_FromDt As New System.Windows.Forms.DateTimePicker
+    Private Dtp_ToDt As New System.Windows.Forms.DateTimePicker
+    Private TxtReOrderDays As New ZendeNo.Bp_TextBox
+    Private TxtOrderDays As New ZendeNo.Bp_TextBox
+    Private Cmb_SugQty As New System.Windows.Forms.ComboBox
+    Private Cmb_Days As New System.Windows.Forms.ComboBox
+    Private Clb_Dept As New System.Windows.Forms.CheckedListBox
+    Private Txt_Search As New ZendeNo.Bp_TextBox
+    Private Lov_Search As New ZendeNo.Bp_Lov
     Private Dgv_Item As New Bp_Dgv
-    Private Lov_Dist As ZendeNo.Bp_Lov
-    Private Lov_Reprint As ZendeNo.Bp_Lov
-    Private Lov_HoldTran As ZendeNo.Bp_Lov
-    Private Lov_HoldTran_Dtl As DataGridView
+    Private Lov_Dist As New ZendeNo.Bp_Lov
+    Private Lov_Reprint As New ZendeNo.Bp_Lov
+    Private Lov_HoldTran As New ZendeNo.Bp_Lov
+    Private Lov_HoldTran_Dtl As New DataGridView
     Dim FlexRord_Item_Name As String
     Dim FlexRord_Ord_Qty As String
 

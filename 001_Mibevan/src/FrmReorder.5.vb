@@ -8,9 +8,9 @@ Partial Public Class FrmReorder
     Inherits System.Windows.Forms.Form
 #Region "Frmreorder"
 #Region "Panel"
-    Private Pan_Top As Bp_Panel.Bp_Panel
-    Private Pan_Fill As Bp_Panel.Bp_Panel
-    Private Pan_Bot As Bp_Panel.Bp_Panel
+    Private Pan_Top As New Bp_Panel.Bp_Panel
+    Private Pan_Fill As New Bp_Panel.Bp_Panel
+    Private Pan_Bot As New Bp_Panel.Bp_Panel
 #End Region
 #End Region
 
@@ -20,7 +20,7 @@ Partial Public Class FrmReorder
 #Region "ReprintLov"
 #End Region
 #Region "Edit Lov"
-    Private Lov_Edit As ZendeNo.Bp_Lov
+    Private Lov_Edit As New ZendeNo.Bp_Lov
 #End Region
 #Region "Holding Transaction Data"
     Private Hold_TableName_Dtl As String
@@ -35,7 +35,7 @@ Partial Public Class FrmReorder
 
 #End Region
 #Region "Lov_Schedule"
-    Private Lov_Schedule As ZendeNo.Bp_Lov
+    Private Lov_Schedule As New ZendeNo.Bp_Lov
 #End Region
 #End Region
     Private Edit_Dw As DataView
@@ -188,7 +188,7 @@ Partial Public Class FrmReorder
                     Dist_Lov_Canceled()
 
 
-                    Load_Damage_Stock_Details(Val(.item(.columns("Dist_code").index, .currentrow.index).Value), Me)
+                    Load_Damage_Stock_Details(Val(.item(.columns("Dist_Code").index, .currentrow.index).Value), Me)
 
                     SendKeys.Send("{tab}") ' To call the Cellvaluechange event at Dgv_Item (for updating total row_count)
 

@@ -2,7 +2,7 @@ Partial Public Class FrmReorder
     Inherits System.Windows.Forms.Form
 
     Private Obj_Bfr_Lov As Object
-    Private Grpfilter As System.Windows.Forms.Panel
+    Private Grpfilter As New System.Windows.Forms.Panel
 
     Private Sub Hide_Panel_ForFilter()
         Try

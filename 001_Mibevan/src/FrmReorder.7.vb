@@ -19,13 +19,13 @@ Partial Public Class FrmReorder
     Dim Prop_Multiple_Location_Code As Integer
     Dim Sug_Dv As DataView
 
-    Dim PurcOrd_Tran As Cls_Tran_PurchaseOrder
-    Dim RepkSch_Tran As Cls_Tran_RepackScheduler
-    Dim IndentReq_Tran As Cls_Tran_IndentRequest
-    Dim Tracking_Tran As Cls_Tran_Tracking
+    Dim PurcOrd_Tran As New Cls_Tran_PurchaseOrder
+    Dim RepkSch_Tran As New Cls_Tran_RepackScheduler
+    Dim IndentReq_Tran As New Cls_Tran_IndentRequest
+    Dim Tracking_Tran As New Cls_Tran_Tracking
     Dim Tmp_Dv As DataView
 
-    Dim Txt_BranchCode As Label
+    Dim Txt_BranchCode As New Label
 
     Dim FlexRord_Sug_Qty As String
 

@@ -18,8 +18,8 @@ Partial Public Class FrmReorder
 
 #Region " Designer "
 
-    Private Dtp_Expiry As System.Windows.Forms.DateTimePicker
-    Private Lbl_ordvalue As System.Windows.Forms.Label
+    Private Dtp_Expiry As New System.Windows.Forms.DateTimePicker
+    Private Lbl_ordvalue As New System.Windows.Forms.Label
 
 #End Region
 

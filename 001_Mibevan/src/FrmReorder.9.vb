@@ -30,9 +30,9 @@ Partial Public Class FrmReorder
     Private FlexPrv_NetCost As Integer
     Private FlexSch_Item_code, FlexSch_Item_SugQty, FlexSch_Item_Qty_send As String
     Private Sch_Print As Cls_Print
-    Private Dgv_Prvdtl As DataGridView
+    Private Dgv_Prvdtl As New DataGridView
     Private It_Code As Integer
-    Private BtnHistory As Button
+    Private BtnHistory As New Button
 
     Private Sub Fill_Previous_Purc_Data(ByVal Code As Integer, ByVal Show_History As Boolean)
         Dim Dv_Purctran As New DataView
@@ -391,8 +391,8 @@ Partial Public Class FrmReorder
                     With .Columns(C)
                         .Name = Cols(C, 0)
                         .HeaderText = Cols(C, 1)
-                        .Width = Dgv_Item.Width * Val(Cols(C, 2))
                         .Visible = Val(Cols(C, 2)) > 0
+                        If .Visible Then .Width = Dgv_Item.Width * Val(Cols(C, 2))
                         .Tag = If(.Name = FlexRord_Ord_Qty, "", "DISABLED")
                         .DefaultCellStyle.Alignment = If(Cols(C, 3) = "R", DataGridViewContentAlignment.MiddleRight, DataGridViewContentAlignment.MiddleLeft)
                         .ReadOnly = .Name <> FlexRord_Ord_Qty

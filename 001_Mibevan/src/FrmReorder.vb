@@ -272,6 +272,8 @@ Partial Public Class FrmReorder
 
     Private Sub FrmReorder_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Check_Temp_Save(Hold_TableName_Head, Hold_TableName_Dtl, Prop_Tran_Type)
+        ' The day, book and company of the entry, as the other entry screens take them.
+        Prop_SystemDate = GetSqlDate() : Prop_BookTypeCode = 1 : Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Reorder Then
             Cfg_Show_Floor = Val(Get_Config_Value(51, 6))
         End If
@@ -303,6 +305,7 @@ Partial Public Class FrmReorder
     End Sub
     Private Sub FrmReorder_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Design_Dgv()
+        ClearAll()
     End Sub
 
     Private Sub FrmReorder_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

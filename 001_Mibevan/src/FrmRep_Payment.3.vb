@@ -13,17 +13,9 @@ Partial Public Class FrmRep_Payment
     Private Sub FrmRep_Payment_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             SetThemes(Me)
-            Me.KeyPreview = True
             Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
             Drill_Down_Report_Book_Type = 1
-            Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
-            Tv_RepBar = New TreeView With {.Dock = DockStyle.Left, .Width = 240, .Enabled = False}
-            DtpFromDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5, .Value = Today}
-            DtpToDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5, .Value = Today}
-            BtnShow = New Button With {.Text = "&Show", .Left = 245, .Top = 4}
-            Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
-            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt, BtnShow})
-            Me.Controls.AddRange(New Control() {Pan_Rep, Tv_RepBar, Pan_Date})
+            Build_Report_Screen(Me, Pan_Rep, Tv_RepBar, DtpFromDt, DtpToDt, BtnShow, Nothing, AddressOf Show_Report, True)
             Dim Json As String = ""
             Select Case Prop_Tran_Type
                 Case Report_Payment.Payment : Generate_Report_Nodes_Payment(Tv_RepBar, Json)
@@ -57,16 +49,6 @@ Partial Public Class FrmRep_Payment
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "BtnShow_Click", ex, "", MsgBoxStyle.Critical)
         End Try
-    End Sub
-
-    Private Sub FrmRep_Payment_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.F5 Then BtnShow.PerformClick()
-        If e.KeyCode = Keys.Escape Then Me.Close()
-    End Sub
-
-    ''' <summary>An entry of the report bar (a node with no entries under it) shows its report.</summary>
-    Private Sub Tv_RepBar_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles Tv_RepBar.AfterSelect
-        If e.Node.Nodes.Count = 0 Then Show_Report(e.Node.Name)
     End Sub
 
     ''' <summary>Shows the rows of Sql_Query in a new report in Pan_Rep, with the columns Set_Columns adds.</summary>

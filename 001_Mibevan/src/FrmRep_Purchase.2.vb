@@ -294,6 +294,41 @@ Partial Public Class FrmRep_Purchase
                     Show_Purchase_Report(Get_Report_PurcRet_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style,
                                          Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Purchase Return Product Detail",
                                          Sub(R) Set_Report_PurcRet_ItemWise_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
+                Case "StoDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_Sto_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Stock Transfer Out Detail", Sub(R) Set_Report_Sto_BillWise_Dtl_Columns(R, ""))
+                Case "StoProdDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_Sto_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size,
+                                         Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Stock Transfer Out Product Detail",
+                                         Sub(R) Set_Report_Sto_ItemWise_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
+                Case "StiDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_Sti_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Stock Transfer In Detail", Sub(R) Set_Report_Sti_BillWise_Dtl_Columns(R, ""))
+                Case "StiProdDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_Sti_ItemWise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size,
+                                         Is_Var_Design, Is_Var_Gender, Is_Var_Material), "Stock Transfer In Product Detail",
+                                         Sub(R) Set_Report_Sti_ItemWise_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
+                ' The audit of purchases, receipt notes and returns edited (Generate_Report_Purchase_Audit's table).
+                Case "PurcAuditSum".ToUpper : Show_Purchase_Report(Get_Report_Purchase_AudSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Purchase Audit Summary", Sub(R) Set_Report_Purchase_Audum_Columns(R, ""))
+                Case "PurcAuditDtl".ToUpper : Show_Purchase_Report(Get_Report_Purchase_AudDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Purchase Audit Detail", Sub(R) Set_Report_Purchase_AudDtl_Columns(R, ""))
+                Case "RNAuditSum".ToUpper : Show_Purchase_Report(Get_Report_PurcRn_AudSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Receipt Note Audit Summary", Sub(R) Set_Report_PurcRn_Audum_Columns(R, ""))
+                Case "RNAuditDtl".ToUpper : Show_Purchase_Report(Get_Report_PurcRn_AudDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Receipt Note Audit Detail", Sub(R) Set_Report_PurcRn_AudDtl_Columns(R, ""))
+                Case "PRAuditSum".ToUpper : Show_Purchase_Report(Get_Report_PurcRet_AudSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Purchase Return Audit Summary", Sub(R) Set_Report_PurcRet_Audsum_Columns(R, ""))
+                Case "PRAuditDtl".ToUpper : Show_Purchase_Report(Get_Report_PurcRet_AudDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Purchase Return Audit Detail", Sub(R) Set_Report_PurcRet_AudDtl_Columns(R, ""))
+                ' The purchase damage (return request) reports read the damage entries of the period.
+                Case "PrrBillDeail".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcPRR_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Get_Default_Filter(), Prop_Multiple_Company_Code, DtpFromDt.Value.Date, DtpToDt.Value.Date),
+                                         "PRR Bill Detail", Sub(R) Set_Report_PurcPRR_BillWise_Dtl_Columns(R, ""))
+                Case "PrrItemSum".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcPRR_Itemwise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Get_Default_Filter(), Prop_Multiple_Company_Code, DtpFromDt.Value.Date, DtpToDt.Value.Date),
+                                         "PRR Item Summary", Sub(R) Set_Report_PurcPRR_Itemwise_ProdSum_Columns(R, ""))
+                Case "PrrItemDtl".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcPRR_Itemwise_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Get_Default_Filter(), Prop_Multiple_Company_Code, DtpFromDt.Value.Date, DtpToDt.Value.Date),
+                                         "PRR Item Detail", Sub(R) Set_Report_PurcPRR_Itemwise_ProdDtl_Columns(R, ""))
+                Case "PrrItemStatus".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcPRR_Status_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Get_Default_Filter(), Prop_Multiple_Company_Code, DtpFromDt.Value.Date, DtpToDt.Value.Date),
+                                         "PRR Item Status", Sub(R) Set_Report_PurcPRR_Status_Columns(R, ""))
+                Case "PrrItemRetDetail".ToUpper
+                    Show_Purchase_Report(Get_Report_PurcPRR_Detail_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Get_Default_Filter(), Prop_Multiple_Company_Code, DtpFromDt.Value.Date, DtpToDt.Value.Date),
+                                         "PRR Returned Detail", Sub(R) Set_Report_PurcPRR_Detail_Columns(R, ""))
             End Select
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)

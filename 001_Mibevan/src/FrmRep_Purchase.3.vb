@@ -13,18 +13,10 @@ Partial Public Class FrmRep_Purchase
             SetThemes(Me)
             Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
             Drill_Down_Report_Book_Type = 1
-            Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
             Panel_Filter = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Left, .Width = 240, .AutoScroll = True}
-            Tv_RepBar = New TreeView With {.Dock = DockStyle.Fill, .Enabled = False}
-            DtpFromDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5, .Value = Today}
-            DtpToDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5, .Value = Today}
             ChkCancel = New CheckBox With {.Text = "Cancelled", .Left = 245, .Top = 7, .AutoSize = True}
-            BtnShow = New Button With {.Text = "&Show", .Left = 340, .Top = 4}
-            Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
-            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt, ChkCancel, BtnShow})
-            Panel_Filter.Controls.Add(Tv_RepBar)
+            Build_Report_Screen(Me, Pan_Rep, Tv_RepBar, DtpFromDt, DtpToDt, BtnShow, Panel_Filter, AddressOf Show_Report, True, ChkCancel)
             Add_Report_Filters(Panel_Filter, Cls_Report_Filter.Report_Filter_Type.Distributor)
-            Me.Controls.AddRange(New Control() {Pan_Rep, Panel_Filter, Pan_Date})
             Dim Json As String = ""
             Select Case Prop_Tran_Type
                 Case Report_Purchase.Bill_Wise : Generate_Report_Nodes_Purchase_Billwise(Tv_RepBar, Json)
@@ -35,7 +27,12 @@ Partial Public Class FrmRep_Purchase
                 Case Report_Purchase.PurRn_Item_Wise : Generate_Report_Nodes_PurcRn_Itemwise(Tv_RepBar, Json)
                 Case Report_Purchase.Purchase_Statistics : Generate_Report_Nodes_Purchase_Statistics(Tv_RepBar, Json)
                 Case Report_Purchase.PurchaseReturn_Request : Generate_Report_Nodes_Purchase_PRR(Tv_RepBar, Json)
+                Case Report_Purchase.Audit : Generate_Report_Nodes_Purchase_Audit(Tv_RepBar, Json)
                 Case Report_Purchase.Annexure : Generate_Report_Nodes_Purchase_Annexure(Tv_RepBar, Json)
+                Case Report_Purchase.Sto_Bill_Wise : Generate_Report_Nodes_Sto_Billwise(Tv_RepBar, Json)
+                Case Report_Purchase.Sto_Item_Wise : Generate_Report_Nodes_Sto_Itemwise(Tv_RepBar, Json)
+                Case Report_Purchase.Sti_Bill_Wise : Generate_Report_Nodes_Sti_Billwise(Tv_RepBar, Json)
+                Case Report_Purchase.Sti_Item_Wise : Generate_Report_Nodes_Sti_Itemwise(Tv_RepBar, Json)
             End Select
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRep_Purchase_Load", ex, "", MsgBoxStyle.Critical)
@@ -44,16 +41,6 @@ Partial Public Class FrmRep_Purchase
 
     Private Sub BtnShow_Click(sender As Object, e As EventArgs) Handles BtnShow.Click
         CmdBtn_Click(sender, e)
-    End Sub
-
-    Private Sub FrmRep_Purchase_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.F5 Then BtnShow.PerformClick()
-        If e.KeyCode = Keys.Escape Then Me.Close()
-    End Sub
-
-    ''' <summary>An entry of the report bar (a node with no entries under it) shows its report.</summary>
-    Private Sub Tv_RepBar_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles Tv_RepBar.AfterSelect
-        If e.Node.Nodes.Count = 0 Then Show_Report(e.Node.Name)
     End Sub
 
     ''' <summary>Shows the rows of Sql in a new report in Pan_Rep, with the columns Set_Columns adds, as the other reports of the screen do.</summary>

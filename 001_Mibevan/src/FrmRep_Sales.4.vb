@@ -13,6 +13,18 @@ Partial Public Class FrmRep_Sales
         Select Case Prop_Tran_Type
             Case Report_Sales.Estimate_BillWise : Generate_Report_Nodes_SalEst_Billwise(Tv_RepBar, Json)
             Case Report_Sales.SRet_Bill_Wise : Generate_Report_Nodes_SalRet_Billwise(Tv_RepBar, Json)
+            Case Report_Sales.Bill_Wise : Generate_Report_Sales_Fill_Nodes_Billwise(Tv_RepBar, Json, Cfg_Shipping_Address, Cfg_Central_collection)
+            Case Report_Sales.Item_Wise : Generate_Report_Sales_Fill_Nodes_ItemWise(Tv_RepBar, Json, Cfg_Shipping_Address)
+            Case Report_Sales.SRet_Item_Wise : Generate_Report_Nodes_SalRet_ItemWise(Tv_RepBar, Json)
+            Case Report_Sales.Estimate_Itemwise : Generate_Report_Nodes_SalEst_Itemwise(Tv_RepBar, Json)
+            Case Report_Sales.Dn_BillWise : Generate_Report_Nodes_SalDn_Billwise(Tv_RepBar, Json)
+            Case Report_Sales.Dn_ItemWise : Generate_Report_Nodes_SalDn_Itemwise(Tv_RepBar, Json)
+            Case Report_Sales.SO_Bill_Wise : Generate_Report_Nodes_SalOrd_Billwise(Tv_RepBar, Json)
+            Case Report_Sales.So_Item_Wise : Generate_Report_Nodes_SalOrd_Itemwise(Tv_RepBar, Json)
+            Case Report_Sales.ScrapRet_Billwise : Generate_Report_Nodes_ScrapRet_Billwise(Tv_RepBar, Json)
+            Case Report_Sales.ScrapRet_ItemWise : Generate_Report_Nodes_ScrapRet_ItemWise(Tv_RepBar, Json)
+            Case Report_Sales.Session_Report : Generate_Report_Nodes_Session(Tv_RepBar, Json)
+            Case Report_Sales.Audit : Generate_Report_Nodes_Audit(Tv_RepBar, Json)
         End Select
     End Sub
 
@@ -23,7 +35,23 @@ Partial Public Class FrmRep_Sales
             Drill_Down_Report_Book_Type = 1
             Check_Report_Temp_Table_Avail(TmpSqlTable)
             Dim ErrMsg As String = ""
+            ' Profit % is of the net sales, or of the sales less their tax, as the configuration says.
+            Profit_Report_Query = If(Cfg_Profit_percentage_by_NetSales = 1, "Bill_Net_Amt", "Bill_Net_Amt - Bill_Vat_Amt")
+            Dim From_Dt As Date = DtpFromDt.Value.Date, To_Dt As Date = DtpToDt.Value.Date, Filter As String = Get_Default_Filter()
+            Check_Variant_Avail(False, Is_Var_Brand, Is_Var_Style, Is_Var_Design, Is_Var_Colour, Is_Var_Size, Is_Var_Gender, Is_Var_Material)
             Select Case Prop_Tran_Type
+                Case Report_Sales.SRet_Item_Wise : ErrMsg = Generate_Report_SalRet_ItemWise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material)
+                Case Report_Sales.Estimate_Itemwise : ErrMsg = Generate_Report_SalEst_ItemWise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.Dn_BillWise : ErrMsg = Generate_Report_SalesDn_Billwise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.Dn_ItemWise : ErrMsg = Generate_Report_SalDn_ItemWise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.SO_Bill_Wise : ErrMsg = Generate_Report_SalesOrd_Billwise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.So_Item_Wise : ErrMsg = Generate_Report_SalOrd_ItemWise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material)
+                Case Report_Sales.ScrapRet_Billwise : ErrMsg = Generate_Report_ScrapRet_Billwise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.ScrapRet_ItemWise : ErrMsg = Generate_Report_ScrapRet_ItemWise(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material)
+                Case Report_Sales.Session_Report : ErrMsg = Generate_Report_Session(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.Audit : ErrMsg = Generate_Report_Sales_Audit(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
+                Case Report_Sales.Bill_Wise : ErrMsg = Generate_Report_Sales_BillWise(TmpSqlTable, From_Dt, To_Dt, "", 1, Profit_Report_Query)
+                Case Report_Sales.Item_Wise : ErrMsg = Generate_Report_Sales_ItemWise(TmpSqlTable, From_Dt, To_Dt, "", "", Profit_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material)
                 Case Report_Sales.Estimate_BillWise
                     ErrMsg = Generate_Report_SalesEst_Billwise(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, Get_Default_Filter(), Prop_Multiple_Company_Code, Profit_Report_Query)
                 Case Report_Sales.SRet_Bill_Wise
@@ -34,15 +62,6 @@ Partial Public Class FrmRep_Sales
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "BtnShow_Click", ex, "", MsgBoxStyle.Critical)
         End Try
-    End Sub
-
-    Private Sub FrmRep_Sales_Show_Key(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.F5 Then BtnShow.PerformClick()
-    End Sub
-
-    ''' <summary>An entry of the report bar (a node with no entries under it) shows its report.</summary>
-    Private Sub Tv_RepBar_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles Tv_RepBar.AfterSelect
-        If e.Node.Nodes.Count = 0 Then Show_Report(e.Node.Name)
     End Sub
 
     ''' <summary>Shows the rows of Sql_Query in a new report in Pan_Rep, with the columns Set_Columns adds.</summary>

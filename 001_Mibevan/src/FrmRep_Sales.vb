@@ -274,11 +274,11 @@ Partial Public Class FrmRep_Sales
     End Property
 #End Region
     ''' <summary>
-    ''' The sales reports FrmMain opens this form for (Report_Type).
+    ''' The sales reports FrmMain opens this form for (Report_Type); bill-wise (3002) sets none.
     ''' </summary>
     Public Enum Report_Sales
-        Item_Wise
         Bill_Wise
+        Item_Wise
         SRet_Bill_Wise
         SRet_Item_Wise
         Estimate_BillWise
@@ -300,18 +300,11 @@ Partial Public Class FrmRep_Sales
     ''' </summary>
     Private Sub DesignForm()
         Try
-            Me.KeyPreview = True
-            Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
             Panel_Filter = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Left, .Width = 240, .AutoScroll = True}
             TxtMatrixFilter = New Label With {.Dock = DockStyle.Bottom, .Height = 120, .Visible = False}
-            DtpFromDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5}
-            DtpToDt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5}
-            Tv_RepBar = New TreeView With {.Dock = DockStyle.Fill, .Enabled = False}
-            BtnShow = New Button With {.Text = "&Show", .Left = 245, .Top = 4}
-            Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
-            Pan_Date.Controls.AddRange(New Control() {DtpFromDt, DtpToDt, BtnShow})
-            Panel_Filter.Controls.AddRange(New Control() {Tv_RepBar, TxtMatrixFilter})
-            Me.Controls.AddRange(New Control() {Pan_Rep, Panel_Filter, Pan_Date})
+            ' Escape goes back one report at a time (ExitScreen).
+            Build_Report_Screen(Me, Pan_Rep, Tv_RepBar, DtpFromDt, DtpToDt, BtnShow, Panel_Filter, AddressOf Show_Report, False)
+            Panel_Filter.Controls.Add(TxtMatrixFilter)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
         End Try
@@ -341,7 +334,32 @@ Partial Public Class FrmRep_Sales
     ''' </summary>
     Private Sub Show_Report(ByVal Rep_Type As String)
         Try
+            Dim Orders As String = Get_OrderType_Names("Generate", "Order"), Tenders As String = Get_Tender_Names("Generate", 0)
+            Dim Order_Cols() As String = Split(Get_OrderType_Names("Add", "Order"), ","), Tend_Cols() As String = Split(Get_Tender_Names("Add", 0), ",")
             Select Case Rep_Type.ToUpper
+                Case "MonSum".ToUpper : Show_Rows(Get_Report_Sales_BillWise_MonSum_Query(TmpSqlTable, Orders, Tenders, Drill_Down_Report_Book_Type, Profit_Report_Query), "Sales Monthly Summary", Sub(R) Set_Report_Sales_BillWise_MonSum_Columns(R, "", Order_Cols, Tend_Cols))
+                Case "DailySum".ToUpper : Show_Rows(Get_Report_Sales_BillWise_DailySum_Query(TmpSqlTable, Orders, Tenders, Drill_Down_Report_Book_Type, Profit_Report_Query, ""), "Sales Daily Summary", Sub(R) Set_Report_Sales_BillWise_DailySum_Columns(R, "", Order_Cols, Tend_Cols))
+                Case "CtrUserSum".ToUpper : Show_Rows(Get_Report_Sales_BillWise_CtrUser_Query(TmpSqlTable, Orders, Tenders, Drill_Down_Report_Book_Type, Profit_Report_Query, ""), "Sales Counter & User Summary", Sub(R) Set_Report_Sales_BillWise_CtrUser_Columns(R, "", Order_Cols, Tend_Cols))
+                Case "Detail".ToUpper : Show_Rows(Get_Report_Sales_BillWise_Detail_Query(TmpSqlTable, Orders, Tenders, Drill_Down_Report_Book_Type, Profit_Report_Query, "", "", ""), "Bill wise Sales", Sub(R) Set_Report_Sales_BillWise_Detail_Columns(R, "", Order_Cols, Tend_Cols))
+                Case "ProfitMonSum".ToUpper : Report_ProfitMonSum()
+                Case "ProdSum".ToUpper : Show_Rows(Get_Report_Sales_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Get_Default_Filter(), "", Orders, Profit_Report_Query), "Sales Product Summary", Sub(R) Set_Report_Sales_ItemWise_ProdSum_Columns(R, "", Order_Cols))
+                Case "TaxSum".ToUpper : Report_TaxSum()
+                Case "ScrapretProdSum".ToUpper : Show_Rows(Get_Report_ScrapRet_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Scrap Return Product Summary", Sub(R) Set_Report_ScrapRet_ItemWise_ProdSum_Columns(R, ""))
+                Case "SretProdSum".ToUpper : Show_Rows(Get_Report_SalRet_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Sales Return Product Summary", Sub(R) Set_Report_SalRet_ItemWise_ProdSum_Columns(R, ""))
+                Case "EstProdSum".ToUpper : Show_Rows(Get_Report_SalEstt_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Estimate Product Summary", Sub(R) Set_Report_SalEst_ItemWise_ProdSum_Columns(R, ""))
+                Case "DnMonSum".ToUpper : Show_Rows(Get_Report_SalDn_BillWise_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Delivery Note Monthly Summary", Sub(R) Set_Report_SalDn_BillWise_MonSum_Columns(R, ""))
+                Case "DnDetail".ToUpper : Show_Rows(Get_Report_SalDn_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Delivery Note Detail", Sub(R) Set_Report_SalDn_BillWise_Dtl_Columns(R, ""))
+                Case "DnProdSum".ToUpper : Show_Rows(Get_Report_SalDn_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Delivery Note Product Summary", Sub(R) Set_Report_SalDn_ItemWise_ProdSum_Columns(R, ""))
+                Case "SoMonSum".ToUpper : Show_Rows(Get_Report_SalOrd_BillWise_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Sales Order Monthly Summary", Sub(R) Set_Report_SalOrd_BillWise_MonSum_Columns(R, ""))
+                Case "SoDetail".ToUpper : Show_Rows(Get_Report_SalOrd_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Sales Order Detail", Sub(R) Set_Report_SalOrd_BillWise_Dtl_Columns(R, ""))
+                Case "SoProdSum".ToUpper : Show_Rows(Get_Report_SalOrd_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Sales Order Product Summary", Sub(R) Set_Report_SalOrd_ItemWise_ProdSum_Columns(R, ""))
+                Case "ScrapretMonSum".ToUpper : Show_Rows(Get_Report_ScrapRet_BillWise_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Scrap Return Monthly Summary", Sub(R) Set_Report_ScrapRet_BillWise_MonSum_Columns(R, ""))
+                Case "ScrapretDetail".ToUpper : Show_Rows(Get_Report_ScrapRet_BillWise_Detail_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Scrap Return Detail", Sub(R) Set_Report_ScrapRet_BillWise_Detail_Columns(R, ""))
+                Case "SessMonSum".ToUpper : Show_Rows(Get_Report_Session_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Session Monthly Summary", Sub(R) Set_Report_Session_MonSum_Columns(R, ""))
+                Case "SalAuditSum".ToUpper : Show_Rows(Get_Report_Sales_AudSalSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Sales Audit Summary", Sub(R) Set_Report_Sales_Aud_SalSum_Columns(R, ""))
+                Case "SalAuditDtl".ToUpper : Show_Rows(Get_Report_Sales_AudSalDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query), "Sales Audit Detail", Sub(R) Set_Report_Sales_Aud_SalDtl_Columns(R, ""))
+                Case "VoidSum".ToUpper : Show_Rows(Get_Report_Sales_Aud_VoidSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, DtpFromDt.Value.Date, DtpToDt.Value.Date), "Void Summary", Sub(R) Set_Report_Sales_Aud_VoidSum_Columns(R, ""))
+                Case "SessDetail".ToUpper : Show_Rows(Get_Report_Session_DailySum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Session Daily Summary", Sub(R) Set_Report_Session_DailySum_Columns(R, ""))
                 Case "SManItemWiseSum".ToUpper : Report_SalesManItem_ItemSum()
                 Case "TimeDailySum".ToUpper : Report_TimeDailySum()
                 Case "ProfitDailySum".ToUpper : Report_ProfitDailySum()

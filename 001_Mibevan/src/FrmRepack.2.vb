@@ -10,10 +10,8 @@ Partial Public Class FrmRepack
 #Region "Load"
     Private Sub FrmRepack_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
-            SetThemes(Me, True)
             ScreenCode = CInt(Prop_Tran_Type)
-            Set_FormHead_Label(Lblformhead, Me.Width, "Repack Entry")
-            Design_Function_Key(Me, GrpFuncKey, ScreenCode)
+            Entry_Screen_Load(Me, Lblformhead, "Repack Entry", GrpFuncKey, ScreenCode)
             Prop_BookTypeCode = 1
             Prop_Voucher_Code = Get_voucher_code(Prop_Tran_Type, Prop_BookTypeCode)
             Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
@@ -22,15 +20,7 @@ Partial Public Class FrmRepack
             AddHandler Bp_Item.Item_Selected, AddressOf Bp_Item_Selected
             AddHandler Bp_Item.CurrentCellChanged, AddressOf Show_Repack_Items
             ' The bulk items: those some item is repacked from, with their latest batch.
-            Lov_Item.Sql_Query = "Select Item_Code, Item_Id, Item_Name, Batch_Code, isnull(Batch_Cur_Stock, 0) as Batch_Cur_Stock, Batch_Selling, Batch_Mrp, Item_Net_Cost, Item_Type" &
-                " from Mast_Item inner join (Select Batch_Item_Code, max(Batch_Code) as Max_Batch from Mast_Item_Batch group by Batch_Item_Code) Mb on Batch_Item_Code = Item_Code" &
-                " inner join Mast_Item_Batch on Batch_Code = Max_Batch where isnull(Item_Status, 1) = 1 and Item_Code in (Select Item_Bulk_Code from Mast_Item)"
-            With Lov_Item
-                .Column_Caption = ",Id,Name,,Stock,Selling,MRP,,"
-                .Column_Width = "0,0.2,0.5,0,0.1,0.1,0.1,0,0"
-                .Column_Sort = "Item_Id" : .Column_Sort_Order = ""
-                .DataTableName = "Repack_Lov_Item"
-            End With
+            Latest_Batch_Lov(Lov_Item, " and Item_Code in (Select Item_Bulk_Code from Mast_Item)", "Repack_Lov_Item")
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRepack_Load", ex, "", MsgBoxStyle.Critical)
         End Try
@@ -39,9 +29,7 @@ Partial Public Class FrmRepack
     ''' <summary>The lines fill the form between the header and the repack items once it has its size.</summary>
     Private Sub FrmRepack_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Pan_Fill.SetBounds(0, Pan_Top.Bottom, ClientSize.Width, Math.Max(200, GrpFuncKey.Top - Pan_Bot.Height - Pan_Top.Bottom))
-            Bp_Item.Dock = DockStyle.Fill
-            Bp_Item.Transaction_type = Prop_Tran_Type
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type)
             ClearAll()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRepack_Shown", ex, "", MsgBoxStyle.Critical)
@@ -50,28 +38,8 @@ Partial Public Class FrmRepack
 #End Region
 
 #Region "Keys"
-    ''' <summary>Escape closes the list, else asks to exit; F1..F12 run the program code of the function-key panel.</summary>
     Private Sub FrmRepack_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        Try
-            If e.KeyCode = Keys.Escape Then
-                e.Handled = True
-                If Lov_Item.Visible Then Lov_Item.Visible = False : Pan_Lov.Visible = False Else FunctionKey_Action(ScreenCode * 10 + 4)
-            ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 And Not (e.Shift Or e.Control Or e.Alt) Then
-                Dim Pgm_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - 111, ScreenCode)
-                If Pgm_Code <> 0 Then e.Handled = True : FunctionKey_Action(Pgm_Code)
-            End If
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FrmRepack_KeyDown", ex)
-        End Try
-    End Sub
-
-    ''' <summary>Program codes (ScreenCode * 10 + the key's place): 2 save, 3 clear, 4 exit.</summary>
-    Private Sub FunctionKey_Action(ByVal Pgm_Code As Integer)
-        Select Case Pgm_Code - ScreenCode * 10
-            Case 2 : If UpdateData() Then ClearAll()
-            Case 3 : If Bp_Confirm("Do you want to clear the screen ?", "Clear Screen", MessageBoxIcon.Question, 2, "Yes", "No") = MsgBoxResult.Yes Then ClearAll()
-            Case 4 : If Bp_Confirm("Do you want to exit ?", "Exit", MessageBoxIcon.Question, 2, "Yes", "No") = MsgBoxResult.Yes Then Me.Close()
-        End Select
+        Entry_Screen_KeyDown(Me, e, GrpFuncKey, ScreenCode, Pan_Lov, Lov_Item, AddressOf UpdateData, AddressOf ClearAll)
     End Sub
 
     Private Sub ClearAll()
@@ -92,11 +60,7 @@ Partial Public Class FrmRepack
 
     Private Sub Bp_Item_Selected(sender As Object, ByVal Allow_Empty_Data As Boolean)
         Lov_Row = Bp_Item.CurrentCell.RowIndex
-        Pan_Lov.Visible = True : Pan_Lov.BringToFront()
-        Lov_Item.Visible = True
-        Lov_Item.Display()
-        Lov_Item.TxtSearch.Text = If(Bp_Item.IsCurrentCellInEditMode, Bp_Item.EditingControl.Text, "")
-        Lov_Item.Focus()
+        Open_Lov(Pan_Lov, Lov_Item, If(Bp_Item.IsCurrentCellInEditMode, Bp_Item.EditingControl.Text, ""))
     End Sub
 
     ''' <summary>The picked bulk item goes to the line with its batch; its repack items (weight, packs) to Dgv_RepackItem.</summary>
@@ -198,25 +162,9 @@ Partial Public Class FrmRepack
                     Dim Unit_Cost As Double = Math.Round(Cost * Val(Pack("Weight") & "") / 1000, 2), Qty As Double = Val(Pack("Qty") & "")
                     Packed += Qty * Val(Pack("Weight") & "") / 1000
                     Sno += 1 : Batch_Seq_No += 1
-                    With Batch_Tran
-                        .Batch_Head_Item_Code = Pack("Code") : .Batch_Head_ItemType = Val(Pack("Item_Type") & "") : .Batch_Head_Mrp = Val(Pack("Mrp") & "")
-                        .Batch_Head_Selling = Val(Pack("Selling") & "") : .Batch_Head_Variant_Code = 0 : .Batch_Head_Batch_No = ""
-                        .Batch_Head_Exp_Dt = DatePharse("01/01/1900", True) : .Batch_Head_Pkd_Dt = Prop_SystemDate.Date : .Batch_Head_Cur_Stock = Qty
-                        .Batch_Head_Cust_Off = "" : .Batch_Head_Stock_Class = 1 : .Batch_Head_Book_type = Prop_BookTypeCode : .Batch_Head_StockPlusMinus = 1
-                        .Batch_Head_Comp_Code = Prop_Multiple_Company_Code : .Batch_Head_Loca_Code = Prop_Multiple_Location_Code
-                        Msg = .Find_Batch_Summary_Code(Con)
-                        If Msg <> "" Then Throw New Exception(Msg)
-                        .Batch_Dtl_Code = Batch_Seq_No : .Batch_Dtl_Batch_Code = .Batch_Head_Code : .Batch_Dtl_Item_Code = Pack("Code")
-                        .Batch_Dtl_Tran_Type = Prop_Voucher_Code : .Batch_Dtl_Tran_Dt = Prop_SystemDate.Date : .Batch_Dtl_Tran_No = No : .Batch_Dtl_Tran_RefNo = Ref_No
-                        .Batch_Dtl_Tran_Sno = Sno : .Batch_Dtl_Recd_Qty = Qty : .Batch_Dtl_Free_Qty = 0 : .Batch_Dtl_StockPlusMinus = 1
-                        .Batch_Dtl_Pur_Cost = Unit_Cost : .Batch_Dtl_Pur_Taxable = Unit_Cost : .Batch_Dtl_Pur_Tax_Amt = 0
-                        .Batch_Dtl_Sal_Taxable = .Batch_Head_Selling : .Batch_Dtl_Sal_Tax_Amt = 0
-                        .Batch_Dtl_Profit = If(.Batch_Head_Selling <> 0, Math.Round((.Batch_Head_Selling - Unit_Cost) * 100 / .Batch_Head_Selling, 2), 0)
-                        .Batch_Dtl_ROI = If(Unit_Cost <> 0, Math.Round((.Batch_Head_Selling - Unit_Cost) * 100 / Unit_Cost, 2), 0)
-                        .Batch_Dtl_Comp_Code = Prop_Multiple_Company_Code : .Batch_Dtl_Loca_Code = Prop_Multiple_Location_Code
-                        Msg = .Insert_Batch_Detail(Con, True)
-                        If Msg <> "" Then Throw New Exception(Msg)
-                    End With
+                    Msg = Receive_Into_Batch(Batch_Tran, Batch_Seq_No, Pack("Code"), Val(Pack("Item_Type") & ""), Val(Pack("Mrp") & ""), Val(Pack("Selling") & ""), Qty, Unit_Cost,
+                                             Prop_Voucher_Code, Prop_SystemDate, No, Ref_No, Sno, Prop_BookTypeCode, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code)
+                    If Msg <> "" Then Throw New Exception(Msg)
                     With Rpk
                         .Repack_Dtl_Tran_Id = Batch_Seq_No : .Repack_Dtl_No = No : .Repack_Dtl_Sno = Sno : .Repack_Dtl_Bulk_Sno = R + 1
                         .Repack_Dtl_Item_Code = Pack("Code") : .Repack_Dtl_Qty = Qty : .Repack_Dtl_Cost = Unit_Cost : .Repack_Dtl_Taxable_Cost = Unit_Cost

@@ -60,9 +60,9 @@ Partial Public Class FrmRoleRights
 
             ElseIf Prop_Security_type = Role_Security_Type.SetPassword_4_Menu Then
                 If Dgv.CurrentCell.ColumnIndex = Dgv.Columns(FlexMnu_Rights_Menu_Password).Index Then
-                    ' The password is read from the cell's Tag, not its Value; appending "" turns
-                    ' a missing Tag into an empty string before trimming.
-                    Call Update_SetPassword(Val(Dgv.Item(FlexMnu_Rights_Menu_Code, Dgv.CurrentRow.Index).Value), Trim(Dgv.Item(FlexMnu_Rights_Menu_Password, Dgv.CurrentRow.Index).tag & ""))
+                    ' The password typed is the cell's Value (the grid shows it masked); appending
+                    ' "" turns an empty cell into an empty string before trimming.
+                    Call Update_SetPassword(Val(Dgv.Item(FlexMnu_Rights_Menu_Code, Dgv.CurrentRow.Index).Value), Trim(Dgv.Item(FlexMnu_Rights_Menu_Password, Dgv.CurrentRow.Index).Value & ""))
                 End If
             Else
                 If Dgv.CurrentCell.ColumnIndex = Dgv.Columns(FlexMnu_Rights_Allow).Index Or Dgv.CurrentCell.ColumnIndex = Dgv.Columns(FlexMnu_Rights_Admin_Approval).Index Then

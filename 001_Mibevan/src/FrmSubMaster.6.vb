@@ -11,6 +11,13 @@ Partial Public Class FrmSubMaster
             Dim Title As String = "Major Category", Query As String = "Select Maj_Code, Maj_Id, Maj_Name, Maj_Order, Maj_Status from Mast_Category_Major"
             ScreenCode = ClsTransaction.Transaction.Nt_Master_Major_Cat
             Select Case Prop_Master_Type
+                Case Screen_Type.Minor_Cat
+                    Title = "Minor Category" : Query = "Select Min_Code as Maj_Code, Min_Id as Maj_Id, Min_Name as Maj_Name, 0 as Maj_Order, Min_Status as Maj_Status from Mast_Category_Minor"
+                Case Screen_Type.Inter_Cat
+                    Title = "Item Category" : Query = "Select Int_Code as Maj_Code, Int_Id as Maj_Id, Int_Name as Maj_Name, 0 as Maj_Order, Int_Status as Maj_Status from Mast_Category_Inter"
+                Case Screen_Type.DeliveryBoy
+                    Title = "Delivery Boy"
+                    Query = "Select DelBoy_Code as Maj_Code, DelBoy_Id as Maj_Id, DelBoy_Name as Maj_Name, 0 as Maj_Order, DelBoy_Status as Maj_Status, DelBoy_Mobile as Maj_Mobile from Mast_Delivery_Boy"
                 Case Screen_Type.Steward
                     ScreenCode = ClsTransaction.Transaction.Nt_Master_Steward : Title = "Steward"
                     Query = "Select Stew_Code as Maj_Code, Stew_Id as Maj_Id, Stew_Name as Maj_Name, Stew_Order as Maj_Order, Stew_Status as Maj_Status from Mast_Steward"
@@ -45,13 +52,7 @@ Partial Public Class FrmSubMaster
                 Cmbprinter.Items.Add(Printer_Name)
             Next
             If Prop_Master_Type = Screen_Type.Table Then Fill_Combo_with_binding(CmbMajPriceLevel, "Mast_Price_Level", "Pl_Name", "Pl_Code", " where Pl_Status = 1")
-            With CatMajor_Lov
-                .DataTableName = "SubMaster_Lov"
-                .Sql_Query = Query
-                .Column_Caption = "Code, Id, Name, Order, Status, , "
-                .Column_Width = "0, 0.3, 0.6, 0, 0, 0, 0"
-                .Column_Sort = "Maj_Name"
-            End With
+            Set_Lov(CatMajor_Lov, "SubMaster_Lov", Query, "Code, Id, Name, Order, Status, , ", "0, 0.3, 0.6, 0, 0, 0, 0", "Maj_Name")
             Design_Function_Key(Me, GrpFuncKey, ScreenCode)
             ClearAll(True)
         Catch ex As Exception
@@ -61,32 +62,18 @@ Partial Public Class FrmSubMaster
 #End Region
 
 #Region "Keys and list"
-    Private Sub FrmSubMaster_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
         Try
-            If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
-                Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, e.KeyCode - (Keys.F1 - 1), ScreenCode)
-                If Prg_Code <> 0 Then
-                    e.Handled = True
-                    FunctionKey_Action(0, Prg_Code)
-                End If
-            End If
+            FunctionKey_Action(0, FuncKey_Prg_Code(GrpFuncKey, ScreenCode, sender, e))
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FrmSubMaster_KeyDown", ex)
-        End Try
-    End Sub
-
-    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
-        Try
-            Dim Prg_Code As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
-            If Prg_Code <> 0 Then FunctionKey_Action(0, Prg_Code)
-        Catch ex As Exception
-            ShowErrorMsg(Me.Name, "FuncKey_Click", ex)
+            ShowErrorMsg(Me.Name, "FuncKey_Press", ex)
         End Try
     End Sub
 
     ''' <summary>
     ''' A row picked in the list is loaded for editing, with the fields of its type that
-    ''' Fill_CatMajor_Control leaves: the discount or service tax, price level and printer.
+    ''' Fill_CatMajor_Control leaves: the discount or service tax, price level, printer and mobile.
     ''' </summary>
     Private Sub CatMajor_Lov_Selected(ByVal sender As Object, ByVal e As System.EventArgs) Handles CatMajor_Lov.Selected
         Try
@@ -96,6 +83,7 @@ Partial Public Class FrmSubMaster
                 If .Columns.Contains("Maj_Discount") Then TxtMajDiscount.Text = Val(.CurrentRow.Cells("Maj_Discount").Value & "")
                 If .Columns.Contains("Maj_Price_Level") Then CmbMajPriceLevel.SelectedValue = .CurrentRow.Cells("Maj_Price_Level").Value
                 If .Columns.Contains("Maj_Printer") Then Cmbprinter.SelectedItem = .CurrentRow.Cells("Maj_Printer").Value & ""
+                If .Columns.Contains("Maj_Mobile") Then TxtMajMobile.Text = .CurrentRow.Cells("Maj_Mobile").Value & ""
             End With
             If TxtMajName.Visible And TxtMajName.Enabled Then TxtMajName.Focus()
         Catch ex As Exception

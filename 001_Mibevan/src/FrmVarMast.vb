@@ -4,8 +4,6 @@
 Public Class FrmVarMast
 
 #Region "Declarations"
-    Private Prop_Transaction_Type As ClsTransaction.Transaction
-
     ''' <summary>One variant type: its rows carry Type_Code in VarTypeDtl_Type_Code.</summary>
     Private Sub Set_Variant(ByVal Title As String, ByVal Type_Code As Integer)
         Set_Master(Title, "Mast_Variant_Type_Dtl", "VarTypeDtl_Code", "Variant Master", "", "", "VarTypeDtl_Name", "VarTypeDtl_Status")
@@ -13,22 +11,6 @@ Public Class FrmVarMast
         Mast_Filter_Column = "VarTypeDtl_Type_Code"
         Mast_Filter_Value = Type_Code
     End Sub
-#End Region
-
-#Region "Properties set by the caller"
-    ''' <summary>
-    ''' Selects the table the screen works on. Set on an open screen (FrmMain reuses the default
-    ''' instance), the screen is built again for the new mode.
-    ''' </summary>
-    Public Property Transaction_Type As ClsTransaction.Transaction
-        Get
-            Return Prop_Transaction_Type
-        End Get
-        Set(ByVal value As ClsTransaction.Transaction)
-            Prop_Transaction_Type = value
-            If Me.Created Then Init_Screen()
-        End Set
-    End Property
 #End Region
 
     Protected Overrides Sub Set_Mode()

@@ -89,4 +89,75 @@ Partial Module ModCommon
     End Function
 #End Region
 
+#Region "Master screens"
+    ''' <summary>Fills a drop-down list with ItemData rows of a query: code first, name second.</summary>
+    Public Sub Fill_Combo_ItemData(ByVal Cmb As ComboBox, ByVal Query As String)
+        Cmb.Items.Clear()
+        Con.Remove_DataTable("Combo_ItemData", False)
+        Con.Fill_DataSet(Query, "Combo_ItemData", False)
+        For Each Dr As DataRow In Con_DataSet.Tables("Combo_ItemData").Rows
+            Cmb.Items.Add(New ItemData(Dr(1) & "", Dr(0) & ""))
+        Next
+        Con.Remove_DataTable("Combo_ItemData", False)
+    End Sub
+
+    ''' <summary>Sets a screen's list: its table name, query, column captions and widths, and sort column.</summary>
+    Public Sub Set_Lov(ByVal Lov As ZendeNo.Bp_Lov, ByVal Table_Name As String, ByVal Query As String, ByVal Captions As String, ByVal Widths As String, ByVal Sort As String)
+        Lov.DataTableName = Table_Name : Lov.Sql_Query = Query : Lov.Column_Caption = Captions : Lov.Column_Width = Widths : Lov.Column_Sort = Sort
+    End Sub
+
+    ''' <summary>A master screen's tabs: Search shows its list, filled again, over the entry fields (General hidden when given).</summary>
+    Public Sub Show_Lov_Tab(ByVal Lov As ZendeNo.Bp_Lov, ByVal Show As Boolean, Optional ByVal General As Control = Nothing)
+        Lov.Parent.Visible = Show
+        If General IsNot Nothing Then General.Visible = Not Show
+        If Not Show Then Exit Sub
+        Lov.Parent.BringToFront() : Lov.Display() : Lov.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' The program code of the function key a screen's user pressed (F1 to F12, then marked handled)
+    ''' or clicked (its FuncKey_N button); 0 for another key, a hidden key or a refused approval.
+    ''' </summary>
+    Public Function FuncKey_Prg_Code(ByVal MyPanel As Panel, ByVal ScreenCode As Integer, ByVal sender As Object, ByVal e As EventArgs) As Integer
+        Dim Key_E As KeyEventArgs = TryCast(e, KeyEventArgs)
+        If Key_E Is Nothing Then Return Get_Function_Prg_Code(MyPanel, Val(Replace(sender.Name, "FuncKey_", "")), ScreenCode)
+        If Key_E.KeyCode < Keys.F1 Or Key_E.KeyCode > Keys.F12 Then Return 0
+        Dim Prg_Code As Integer = Get_Function_Prg_Code(MyPanel, Key_E.KeyCode - (Keys.F1 - 1), ScreenCode)
+        If Prg_Code <> 0 Then Key_E.Handled = True
+        Return Prg_Code
+    End Function
+
+    ''' <summary>A master's entry check: True, with the message shown and the field focused, when Failed.</summary>
+    Public Function Entry_Refused(ByVal Failed As Boolean, ByVal Ctl As Control, ByVal Message As String) As Boolean
+        If Not Failed Then Return False
+        MsgBox(Message, MsgBoxStyle.Critical)
+        If Ctl.Enabled And Ctl.Visible Then Ctl.Focus()
+        Return True
+    End Function
+
+    ''' <summary>True, with the first list left without a choice focused, when a list the save reads has none.</summary>
+    Public Function List_Not_Chosen(ByVal ParamArray Cmbs() As ComboBox) As Boolean
+        Return Cmbs.Any(Function(Cmb) Entry_Refused(Cmb.SelectedIndex < 0, Cmb, "Select a value from the list"))
+    End Function
+
+    ''' <summary>
+    ''' The function key pressed or clicked on a master screen (see FuncKey_Prg_Code), by its place (program code:
+    ''' screen code times ten plus the place): 1 shows the list, 2 saves and starts a new entry, 3 starts a new entry,
+    ''' 4 closes the screen once confirmed.
+    ''' </summary>
+    Public Sub Master_Key_Action(ByVal Frm As Form, ByVal MyPanel As Panel, ByVal ScreenCode As Integer, ByVal sender As Object, ByVal e As EventArgs,
+                                 ByVal List_Tab As ToolStripItem, ByVal Save As Func(Of Boolean), ByVal Clear As Action)
+        Try
+            Select Case FuncKey_Prg_Code(MyPanel, ScreenCode, sender, e) - ScreenCode * 10
+                Case 1 : If List_Tab IsNot Nothing Then List_Tab.PerformClick()
+                Case 2 : If Save() Then Clear()
+                Case 3 : Clear()
+                Case 4 : If Bp_Confirm("Do you want to exit ?", "Exit Screen", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then Frm.Close()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Frm.Name, "Master_Key_Action", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+#End Region
+
 End Module

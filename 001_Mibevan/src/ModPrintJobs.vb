@@ -1,6 +1,6 @@
 ''' <summary>
-''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintReceipt, PrintChitReceipt, PrintPayment, PrintPickList,
-''' PrintPayment_Approval): a Cls_Print with the company's details and the document's print profile,
+''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintReceipt, PrintDueReceipt, PrintChitReceipt, PrintPayment, PrintVoucher, PrintPickList,
+''' PrintPayment_Approval, PrintSto): a Cls_Print with the company's details and the document's print profile,
 ''' then the document's entry point. Arguments: the document number, a duplicate (reprint), a
 ''' preview, and the DOS (text) mode.
 ''' </summary>
@@ -59,6 +59,14 @@ Module ModPrintJobs
         End Try
     End Sub
 
+    Public Sub PrintDueReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Due_Receipt()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintDueReceipt", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
     Public Sub PrintChitReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
         Try
             New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Chit_Receipt()
@@ -75,11 +83,38 @@ Module ModPrintJobs
         End Try
     End Sub
 
+    ''' <summary>An expense voucher (Expense True) or an income voucher.</summary>
+    Public Sub PrintVoucher(ByVal Expense As Boolean, ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            Dim Doc_Print As Cls_Print = New_Print(Tran_No, Expense_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode)
+            If Expense Then Doc_Print.Print_Expense() Else Doc_Print.Print_Income()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintVoucher", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
     Public Sub PrintPickList(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
         Try
             New_Print(Tran_No, PickList_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_PickList()
         Catch ex As Exception
             ShowErrorMsg("ModPrintJobs", "PrintPickList", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Public Sub PrintSto(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Try
+            New_Print(Tran_No, Sto_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Sto()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintSto", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The pickup memo of an Lr entry (Tran_Lr_Head.Lr_Seq_No).</summary>
+    Public Sub PrintLrEntry(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False)
+        Try
+            New_Print(Tran_No, PurcLr_Print_Ini, Print_Duplicate, Print_Preview, False).Print_Lr_Entry()
+        Catch ex As Exception
+            ShowErrorMsg("ModPrintJobs", "PrintLrEntry", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

@@ -43,14 +43,20 @@ Module ModSales_Shared
     Friend Function Fill_Bill_Data_KOT(ByVal Head_Table As String, ByVal Dtl_Table As String, ByVal Head_Note_Table As String,
                                        ByVal Dtl_Note_Table As String, ByVal Bill_No As Long) As DataView
         Sql = "Select d.*, h.Bill_Ref_No, h.Bill_is_Printed, h.Bill_Time, h.Bill_Table_No, h.Bill_Steward_Code, h.Bill_Cust_Code, h.Bill_Order_Type"
-        Sql &= ", h.Bill_Cash_Disc1_Perc, h.Bill_SrvTax_Perc, h.Bill_SrvChrg_Perc, h.Bill_Redeem_Dis_Amt, h.Bill_Redeem_Code, h.Bill_Redeem_Value, h.Bill_Redeem_Cust"
+        Sql &= ", h.Bill_Cash_Disc1_Perc, h.Bill_SrvTax_Perc, h.Bill_SrvChrg_Perc, h.Bill_Redeem_Dis_Amt"
+        ' A ticket keeps its loyalty redemption on its head; a bill reopened to edit reads it from its loyalty rows,
+        ' and its lines were ordered at the bill's time.
+        If Head_Table = "Tran_Sales_Head" Then Sql &= ", h.Bill_Time as Bill_Ord_Time" Else Sql &= ", h.Bill_Redeem_Code, h.Bill_Redeem_Value, h.Bill_Redeem_Cust"
         Sql &= ", '' as Unlock_Note, d.Bill_Batch_Code as Batch_Code, d.Bill_Vat_Perc as Sal_Tax_Perc"
         Sql &= ", isnull(n.Bill_Note, '') as Bill_Note, isnull(hn.Bill_Note, '') as Head_Bill_Note, i.*"
+        ' The line's batch gives the price levels (Item_WS_1..3) as the item list does.
+        Sql &= ", b.Batch_WS_Price1 as Item_WS_1, b.Batch_WS_Price2 as Item_WS_2, b.Batch_WS_Price3 as Item_WS_3"
         Sql &= " from " & Dtl_Table & " d with (nolock)"
         Sql &= " inner join " & Head_Table & " h with (nolock) on h.Bill_No = d.Bill_No"
         Sql &= " left outer join " & Dtl_Note_Table & " n with (nolock) on n.Bill_No = d.Bill_No and n.Bill_Sno = d.Bill_Sno"
         Sql &= " left outer join " & Head_Note_Table & " hn with (nolock) on hn.Bill_No = d.Bill_No"
         Sql &= " left outer join Mast_Item i with (nolock) on i.Item_Code = d.Bill_Item_Code"
+        Sql &= " left outer join Mast_Item_Batch b with (nolock) on b.Batch_Code = d.Bill_Batch_Code"
         Sql &= " where d.Bill_No = @P0 order by d.Bill_Sno"
         Con.Remove_DataTable("Bill_Data_KOT", False)
         Con.Fill_DataSet_Params(Sql, "Bill_Data_KOT", Bill_No)
@@ -144,6 +150,8 @@ Module ModSales_Shared
             .Sales_Dtl_Cash_Disc1_Amt = Cell_Val(Row, "Cash_Discount_Amt_1") : .Sales_Dtl_Net_Amt = Cell_Val(Row, "Net_Amt")
             .Sales_Dtl_Profit_Amt = .Sales_Dtl_Net_Amt - .Sales_Dtl_Vat_Amt - .Sales_Dtl_Taxable_PurcAmt
             .Sales_Dtl_Ord_No = Cell_Val(Row, "RefNo") : .Sales_Dtl_Is_Compliment = Is_Compliment
+            ' The offer a line earned: its Offer_Details begin with the offer's code (Cls_Offers).
+            .Sales_Dtl_Offer_Code = Cell_Val(Row, "Offer_Details")
             .Sales_Dtl_Ord_Time = If(IsDate(Row.Cells("Pkd_Date").Value), CDate(Row.Cells("Pkd_Date").Value), Now)
             .Sales_Dtl_Is_Void = If(Val(Row.Cells("Pkd_Date").Tag & "") <> 0, Void_No, 0)
             .Sales_Dtl_Comp_Code = Comp_Code : .Sales_Dtl_Loca_Code = Loca_Code

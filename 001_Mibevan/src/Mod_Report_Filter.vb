@@ -1,6 +1,6 @@
 ''' <summary>
 ''' What the report screens (FrmRep_Sales, FrmRep_Purchase, FrmRep_Stock, FrmRep_Payment) share: the
-''' variant flags, the work table check, and the product filters of a filter panel.
+''' variant flags, the work table check, the product filters of a filter panel, the screen's layout and showing a report.
 ''' </summary>
 Public Module Mod_Report_Filter
 
@@ -89,6 +89,36 @@ Public Module Mod_Report_Filter
         If Str_Filter <> "" Then Str_Filter = "(" & Str_Filter & ")"
         Return Str_Filter
     End Function
+#End Region
+
+#Region "Report screen"
+    ''' <summary>
+    ''' Lays out a report screen: the period (From_Dt, To_Dt, today), the Extra controls and Show on a panel on
+    ''' top, the report bar (a tree, enabled by Show) filling Bar_Host or, with none, docked on the left, and
+    ''' Pan_Rep, where a report shows, filling the rest. F5 shows, Escape closes the screen unless the screen
+    ''' takes it itself, and an entry of the report bar (a node with no entries under it) shows its report.
+    ''' </summary>
+    Public Sub Build_Report_Screen(ByVal Frm As Form, ByRef Pan_Rep As Bp_Panel.Bp_Panel, ByRef Report_Bar As TreeView, ByRef From_Dt As DateTimePicker, ByRef To_Dt As DateTimePicker,
+                                   ByRef Show As Button, ByVal Bar_Host As Control, ByVal Show_Report As Action(Of String), ByVal Escape_Closes As Boolean, ByVal ParamArray Extra() As Control)
+        Pan_Rep = New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Fill}
+        Report_Bar = New TreeView With {.Dock = If(Bar_Host Is Nothing, DockStyle.Left, DockStyle.Fill), .Width = 240, .Enabled = False}
+        From_Dt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 10, .Top = 5, .Value = Today}
+        To_Dt = New DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "dd/MM/yyyy", .Width = 110, .Left = 125, .Top = 5, .Value = Today}
+        Show = New Button With {.Text = "&Show", .Left = 245 + 95 * Extra.Length, .Top = 4}
+        Dim Pan_Date As New Bp_Panel.Bp_Panel With {.Dock = DockStyle.Top, .Height = 32}
+        Pan_Date.Controls.AddRange(New Control() {From_Dt, To_Dt}.Concat(Extra).Concat({Show}).ToArray)
+        If Bar_Host IsNot Nothing Then Bar_Host.Controls.Add(Report_Bar)
+        Frm.Controls.AddRange(New Control() {Pan_Rep, If(Bar_Host, Report_Bar), Pan_Date})
+        Frm.KeyPreview = True
+        Dim Show_Button As Button = Show, Bar As TreeView = Report_Bar
+        AddHandler Frm.KeyDown, Sub(sender As Object, e As KeyEventArgs)
+                                    If e.KeyCode = Keys.F5 Then Show_Button.PerformClick()
+                                    If e.KeyCode = Keys.Escape AndAlso Escape_Closes Then Frm.Close()
+                                End Sub
+        AddHandler Bar.AfterSelect, Sub(sender As Object, e As TreeViewEventArgs)
+                                        If e.Node.Nodes.Count = 0 Then Show_Report(e.Node.Name)
+                                    End Sub
+    End Sub
 #End Region
 
 #Region "Showing a report"

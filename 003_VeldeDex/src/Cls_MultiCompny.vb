@@ -222,12 +222,12 @@ Public Class Cls_MultiCompny : Inherits Form
 
                 Call Fill_Company_Details(Prop_Comp_Code)
                 Call Fill_Location_Details(Prop_Loca_Code)
-                ' The pick is written to user settings only when the box is ticked. Otherwise it
-                ' lasts only for this form instance.
+                ' The pick is written to user settings (001's, which the login reads) only when the
+                ' box is ticked. Otherwise it lasts only for this form instance.
                 If ChkDefault_Comp.Checked = True Then
-                    My.Settings.Comp_Code = Prop_Comp_Code
-                    My.Settings.Loca_Code = Prop_Loca_Code
-                    My.Settings.Save()
+                    Mibevan.My.Settings.Comp_Code = Prop_Comp_Code
+                    Mibevan.My.Settings.Loca_Code = Prop_Loca_Code
+                    Mibevan.My.Settings.Save()
                 End If
                 Call ExitScreen()
             End With

@@ -120,6 +120,7 @@ Partial Class Cls_Ticket
                 If Val(Bill_Ord_No) > 0 Then .Item("BatchNo", .RowCount - 1).Value = "SUBMITTED"
                 If Bill_Ord_No = 0 Then  'SUBMIT ORDER AFTER QUANTITY
                     CalcTotal(Bp_Item, .Get_Column_Index("Qty"), .RowCount - 1, "", Bp_InvTotal, False, False, 2)
+                    Apply_Ticket_Offers()
                     Check_Selected(True)
                 End If
 
@@ -162,6 +163,7 @@ Partial Class Cls_Ticket
                         .Item("Return_Qty", Ro).Tag = ""
                     End If
                     CalcTotal(Bp_Item, .Get_Column_Index("Qty"), Ro, "", Bp_InvTotal, False, False, 2)
+                    Apply_Ticket_Offers()
                     Exit For
                 Next
             End With

@@ -477,7 +477,10 @@ Public Class FrmItemCatalouge
                     With ppicb
                         ' Each box must hold a loaded Image. If one does not, the error goes to
                         ' the catch, and any files after it are not written.
-                        .Image.Save(sTarget_Image & "\" & Prop_Target_FileName & "_" & i & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                        ' Written through a file stream, whose path the program's file system maps (GDI+ takes a path as it is).
+                        Using Jpg As New IO.FileStream(sTarget_Image & "\" & Prop_Target_FileName & "_" & i & ".jpg", IO.FileMode.Create)
+                            .Image.Save(Jpg, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        End Using
                     End With
                 End If
             Next

@@ -187,8 +187,8 @@ Public Class FrmSalesTouch
                 Dim Lov_Dt As DataTable = Lov_Dv.ToTable("Select_ItemLOV", True, "Item_Code", "Item_Id", "Item_Name")
 
                 ' A DataSet refuses two tables with the same name, so any earlier Select_ItemLOV
-                ' is removed before the new one is added.
-                Con.Remove_DataTable("Select_ItemLOV", False)
+                ' is removed before the new one is added (offline too, where tables are kept by default).
+                Con.Remove_DataTable("Select_ItemLOV", True)
                 Con.Con_DataSet.Tables.Add(Lov_Dt)
 
                 Lov_Prod = New ZendeNo.Bp_Lov

@@ -50,6 +50,7 @@ Public Class FrmTouch_Host
     Private WithEvents Login_Form As FrmLoginTouch
     Private WithEvents Table_Form As FrmTable
     Private WithEvents Sales_Form As FrmSalesTouch
+    Private WithEvents Cust_Form As FrmLov
 
     Public Sub New()
         Text = "Touch POS - " & Till_Name
@@ -143,12 +144,35 @@ Public Class FrmTouch_Host
         End Try
     End Sub
 
-    ''' <summary>The sale is left (done, or to pick another table or customer): back to the tables, refreshed.</summary>
-    Private Sub Close_Sales() Handles Sales_Form.Sales_Exit, Sales_Form.Sales_ChangeTable, Sales_Form.Sales_ChangeCustomer
+    ''' <summary>The sale is left (done, or to pick another table): back to the tables, refreshed.</summary>
+    Private Sub Close_Sales() Handles Sales_Form.Sales_Exit, Sales_Form.Sales_ChangeTable
         Sales_Form.Close()
         Sales_Form = Nothing
         Table_Form.Show()
         Table_Form.RefreshOrderType()
+    End Sub
+
+    ''' <summary>Change Customer: the customer is picked on FrmLov, as the tables pick one for a delivery.</summary>
+    Private Sub Sales_Form_Sales_ChangeCustomer() Handles Sales_Form.Sales_ChangeCustomer
+        Cust_Form = New FrmLov With {.Lov_Screen_Type = FrmLov.Lov_Type.Customer_Select, .WindowState = FormWindowState.Maximized}
+        Cust_Form.Show()
+    End Sub
+
+    ''' <summary>The sale opens again on its table with the customer picked (its Mast_Customer row, as a table's own customer).</summary>
+    Private Sub Cust_Form_Customer_Selected(ByVal Dv As DataView) Handles Cust_Form.Customer_Selected
+        Try
+            Cust_Form.Close()
+            Dim Sale As FrmSalesTouch = Sales_Form
+            Close_Sales()
+            CreateCusTable(Val(Dv(0)("Cust_Code") & ""), Dv(0)("Cust_Name") & "")
+            Open_Sales(Sale.Table_Dv, Sale.Steward_Dv, Con_DataSet.Tables("Dinein_Bills_Cust").DefaultView, Sale.Order_Type, Sale.Order_Type_Code)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Cust_Form_Customer_Selected", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub Cust_Form_Customer_Exit(ByVal Is_Exit As Boolean) Handles Cust_Form.Customer_Exit
+        Cust_Form.Close()
     End Sub
 #End Region
 

@@ -369,7 +369,9 @@ Public Class Cls_SerialPort
     Public Sub Read_Port()
         Try
             ThreadTimerRead = New Threading.TimerCallback(AddressOf Read_Data)
-            ThreadTimer = New Threading.Timer(ThreadTimerRead, Nothing, 0, 0)
+            ' Started once the field holds it: Read_Data reschedules it through ThreadTimer.
+            ThreadTimer = New Threading.Timer(ThreadTimerRead, Nothing, -1, 0)
+            ThreadTimer.Change(0, 0)
         Catch ex As Exception
             ShowErrorMsg("Port", "Read_Port", ex)
         End Try

@@ -118,7 +118,7 @@ Public Class FrmManualBackup
             Dim Bak_Name_Full As String = ""
             Dim Bak_Name_Diff As String = ""
             Dim Backup_TimeSpan_Ex, Backup_TimeSpan As TimeSpan
-            Dim strQuery As String = "Select * from Mibevan..Info_Backup with (nolock)"
+            Dim strQuery As String = "Select * from Bpartner..Info_Backup with (nolock)"
             Con.Remove_DataTable("Info_Backup_status", False)
             Con.Fill_DataSet(strQuery, "Info_Backup_status", False)
             Dv = New DataView(Con.Con_DataSet.Tables("Info_Backup_status"), "", "", DataViewRowState.CurrentRows)
@@ -223,7 +223,7 @@ Public Class FrmManualBackup
         Dim DV As New DataView
         Try
             With Cmb_External
-                strSQLQuery = "Select * from Mibevan..Info_Backup with (nolock)"
+                strSQLQuery = "Select * from Bpartner..Info_Backup with (nolock)"
                 Con.Remove_DataTable("Info_Backup_status", False)
                 Con.Fill_DataSet(strSQLQuery, "Info_Backup_status", False)
                 DV = New DataView(Con.Con_DataSet.Tables("Info_Backup_status"), "", "", DataViewRowState.CurrentRows)
@@ -343,7 +343,7 @@ Public Class FrmManualBackup
 
             ' With no WHERE clause, every row gets the new time; the reads above use only the
             ' first row.
-            strSQLQuery = "Update Mibevan..Info_Backup set "
+            strSQLQuery = "Update Bpartner..Info_Backup set "
             strSQLQuery = strSQLQuery & "Bak_Manual = GETDATE()"
             Con.Execute(strSQLQuery)
             LblStatus.Text = "External Backup to " & Backup_Path & " is Completed !!!"

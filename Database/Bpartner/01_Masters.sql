@@ -986,7 +986,7 @@ CREATE TABLE [dbo].[Mast_Offer_Bill] (
   [Off_Bill_offer_Code] bigint NULL,
   [Off_Bill_Offer_Satisfied] int NULL,
   [Off_Bill_Offer_Condition] int NULL,
-  [Off_Bill_start_amount] varchar(250) NULL,
+  [Off_Bill_start_amount] decimal(18,3) NULL,
   [Off_Bill_End_Amount] decimal(18,3) NULL,
   [Off_Bill_notify_amount] decimal(18,3) NULL,
   [TS] datetime NULL
@@ -1034,8 +1034,8 @@ CREATE TABLE [dbo].[Mast_Offer_Issue] (
   [Off_Iss_offer_type] int NULL,
   [Off_Iss_item_code] bigint NULL,
   [Off_Iss_offer_value] decimal(18,3) NULL,
-  [Off_Iss_offer_extra_condition] varchar(max) NULL,
-  [Off_Iss_offer_extra_condition_qty] varchar(max) NULL,
+  [Off_Iss_offer_extra_condition] int NULL,
+  [Off_Iss_offer_extra_condition_qty] decimal(18,3) NULL,
   [TS] datetime NULL
 )
 GO
@@ -1053,12 +1053,12 @@ CREATE TABLE [dbo].[Mast_Offer_Product] (
   [Off_Pro_offer_Code] bigint NULL,
   [Off_Pro_offer_sl_no] bigint NULL,
   [Off_Pro_item_code] bigint NULL,
-  [Off_Pro_offer_on] int NULL,
+  [Off_Pro_offer_on] varchar(100) NULL,
   [Off_Pro_offer_based_on] int NULL,
   [Off_Pro_offer_condition] int NULL,
   [Off_Pro_offer_start_value] decimal(18,3) NULL,
   [Off_Pro_offer_end_value] decimal(18,3) NULL,
-  [Off_Pro_offer_exception] varchar(250) NULL,
+  [Off_Pro_offer_exception] int NULL,
   [TS] datetime NULL
 )
 GO

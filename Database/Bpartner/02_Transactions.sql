@@ -28,10 +28,10 @@ CREATE TABLE [dbo].[Acc_Voucher] (
 )
 GO
 CREATE TABLE [dbo].[Ack_Tran_Dtl] (
-  [Ack_Tran_Type] int NULL,
+  [Ack_Tran_Type] varchar(10) NULL,
   [Ack_Tran_No] bigint NULL,
   [Ack_Tran_Sno] int NULL,
-  [Ack_Source_Tran_Type] int NULL,
+  [Ack_Source_Tran_Type] varchar(10) NULL,
   [Ack_Source_Tran_No] bigint NULL,
   [Ack_Source_Tran_Sno] int NULL,
   [TS] datetime NULL
@@ -134,7 +134,11 @@ GO
 CREATE TABLE [dbo].[Oms_Tran_STO_Head] (
   [Sto_Source_Branch_Code] bigint NULL,
   [Sto_No] bigint NULL,
-  [Notify_Source_Outlet_Code] bigint NULL
+  [Notify_Source_Outlet_Code] bigint NULL,
+  [Sto_Branch_Code] bigint NULL,
+  [Sto_Ref_No] bigint NULL,
+  [Sto_Date] datetime NULL,
+  [Sto_Net_Amt] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Out_Agent] (
@@ -556,8 +560,6 @@ CREATE TABLE [dbo].[Tran_Damage_Head] (
   [DmgEnt_Book_Type] int NULL,
   [DmgEnt_Loca] int NULL,
   [DmgEnt_Stock_Type] int NULL,
-  [DmgEnt_qty] decimal(18,3) NULL,
-  [DmgEnt_Mrp] decimal(18,3) NULL,
   [TS] datetime NULL
 )
 GO
@@ -765,7 +767,12 @@ CREATE TABLE [dbo].[Tran_Lr_Head] (
   [Lr_No_Of_Packages] int NULL,
   [Lr_Dist_Code] bigint NULL,
   [Lr_Seq_Ref_No] bigint NULL,
-  [LR_Lr_No] bigint NULL
+  [LR_Lr_No] bigint NULL,
+  [Lr_Trnspt_Code] bigint NULL,
+  [Lr_Freight_Amt] decimal(18,3) NULL,
+  [Lr_PickedBy] varchar(250) NULL,
+  [Lr_User_Id] varchar(100) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_MaterialIss_Dtl] (
@@ -1405,7 +1412,10 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl] (
   [Bill_Conv_Code] bigint NULL,
   [Bill_Conv_Qty] decimal(18,3) NULL,
   [Bill_Price_DiffAmt] decimal(18,3) NULL,
-  [Bill_Offer_Code] bigint NULL
+  [Bill_Offer_Code] bigint NULL,
+  [Bill_Ord_No] bigint NULL,
+  [Bill_Is_Void] int NULL,
+  [Bill_is_Compliment] int NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Dtl_Note] (
@@ -1577,10 +1587,6 @@ CREATE TABLE [dbo].[Tran_SalesDn_Head_ShipAdr] (
 )
 GO
 CREATE TABLE [dbo].[Tran_Salesest_Dtl] (
-  [SalEst_Ref_No] bigint NULL,
-  [Item_Code] bigint NULL,
-  [Item_Id] varchar(100) NULL,
-  [Item_Name] varchar(250) NULL,
   [SalEst_Selling] decimal(18,3) NULL,
   [SalEst_Mrp] decimal(18,3) NULL,
   [SalEst_Basic_Amt] decimal(18,3) NULL,
@@ -1590,10 +1596,6 @@ CREATE TABLE [dbo].[Tran_Salesest_Dtl] (
   [SalEst_Item_Disc_Amt] decimal(18,3) NULL,
   [SalEst_Cash_Disc1_Amt] decimal(18,3) NULL,
   [SalEst_Vat_Perc] decimal(18,3) NULL,
-  [Cust_Id] varchar(100) NULL,
-  [Cust_Name] varchar(250) NULL,
-  [User_Id] varchar(100) NULL,
-  [Ctr_Code] varchar(250) NULL,
   [SalEst_Batch_Code] bigint NULL,
   [SalEst_No] bigint NULL,
   [SalEst_Sno] int NULL,
@@ -1889,7 +1891,6 @@ CREATE TABLE [dbo].[Tran_ScrapRet_Head] (
   [ScrRet_AccVouc_No] bigint NULL,
   [ScrRet_Type] int NULL,
   [User_Id] varchar(100) NULL,
-  [ScrRet_Paym_Tran_no] bigint NULL,
   [TS] datetime NULL
 )
 GO
@@ -1965,23 +1966,10 @@ CREATE TABLE [dbo].[Tran_Sti_Dtl] (
   [Sti_No] bigint NULL,
   [Sti_Sno] int NULL,
   [Sti_Item_Code] bigint NULL,
-  [Var_Id] varchar(100) NULL,
-  [Item_Id] varchar(100) NULL,
-  [Item_Name] varchar(250) NULL,
   [Sti_Qty] decimal(18,3) NULL,
   [Sti_Cost] decimal(18,3) NULL,
   [Sti_Taxable_Cost] decimal(18,3) NULL,
   [Sti_Net_Amt] decimal(18,3) NULL,
-  [Batch_Selling] decimal(18,3) NULL,
-  [Batch_Mrp] decimal(18,3) NULL,
-  [Batch_Cust_Off] varchar(250) NULL,
-  [Var_Brand_Name] varchar(250) NULL,
-  [Var_Style_Name] varchar(250) NULL,
-  [Var_Design_Code] bigint NULL,
-  [Var_Colour_Name] varchar(250) NULL,
-  [Var_Size_Name] varchar(250) NULL,
-  [Var_Gender_Name] varchar(250) NULL,
-  [Var_Material_Name] varchar(250) NULL,
   [Sti_BatchDtl_Code] bigint NULL,
   [Sti_Prev_BatchDtl_Code] bigint NULL,
   [Sti_Basic_Amt] decimal(18,3) NULL,
@@ -2053,20 +2041,17 @@ CREATE TABLE [dbo].[Tran_Sto_dtl] (
   [Sto_No] bigint NULL,
   [Sto_Sno] int NULL,
   [Sto_Item_Code] bigint NULL,
-  [Var_Id] varchar(100) NULL,
-  [Item_Id] varchar(100) NULL,
   [Sto_Qty] decimal(18,3) NULL,
   [Sto_Cost] decimal(18,3) NULL,
   [Sto_Taxable_Cost] decimal(18,3) NULL,
   [Sto_Net_Amt] decimal(18,3) NULL,
-  [Var_Brand_Name] varchar(250) NULL,
-  [Var_Style_Name] varchar(250) NULL,
-  [Var_Design_Code] bigint NULL,
-  [Var_Colour_Name] varchar(250) NULL,
-  [Var_Size_Name] varchar(250) NULL,
-  [Var_Gender_Name] varchar(250) NULL,
-  [Var_Material_Name] varchar(250) NULL,
-  [Sto_Batch_Code] bigint NULL
+  [Sto_Batch_Code] bigint NULL,
+  [Sto_Basic_Amt] decimal(18,3) NULL,
+  [Sto_Vat_Perc] decimal(18,3) NULL,
+  [Sto_Vat_Amt] decimal(18,3) NULL,
+  [Sto_Comp] int NULL,
+  [Sto_Loca] int NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_STO_Head] (
@@ -2074,7 +2059,16 @@ CREATE TABLE [dbo].[Tran_STO_Head] (
   [Sto_Branch_Code] bigint NULL,
   [Sto_Ref_No] bigint NULL,
   [Sto_Date] datetime NULL,
-  [Sto_Net_Amt] decimal(18,3) NULL
+  [Sto_Net_Amt] decimal(18,3) NULL,
+  [Sto_Book_Type] int NULL,
+  [Sto_Basic_Amt] decimal(18,3) NULL,
+  [Sto_Vat_Amt] decimal(18,3) NULL,
+  [Sto_Status] int NULL,
+  [Sto_Comp] int NULL,
+  [Sto_Loca] int NULL,
+  [User_Id] varchar(100) NULL,
+  [Ctr_Code] varchar(250) NULL,
+  [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sto_Transport_Dtl] (

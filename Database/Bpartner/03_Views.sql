@@ -48,14 +48,19 @@ SELECT b.*,
   CAST(NULL AS bigint) AS [Branch_Code]
 FROM [dbo].[Mast_Customer] b
 GO
+-- The damage lines not yet returned (DmgEnt_Item_Status 0 is returned), each under its line's distributor (a return
+-- request's head has none), with the item.
 CREATE VIEW [dbo].[View_Damage_Pending] AS
-SELECT b.*,
-  CAST(NULL AS varchar(100)) AS [Item_id],
-  CAST(NULL AS varchar(250)) AS [Item_Name]
-FROM [dbo].[tran_damage_head] b
+SELECT h.DmgEnt_No, h.DmgEnt_Ref_No, h.DmgEnt_Date, h.DmgEnt_Comp, d.DmgEnt_Item_Code, i.Item_Id, i.Item_Name, d.DmgEnt_Qty, d.DmgEnt_Mrp, d.DmgEnt_Net_Amt,
+  CASE WHEN isnull(d.DmgEnt_Dist_Code, 0) = 0 THEN h.DmgEnt_Dist_Code ELSE d.DmgEnt_Dist_Code END AS DmgEnt_Dist_Code
+FROM [dbo].[Tran_Damage_Head] h
+INNER JOIN [dbo].[Tran_Damage_Dtl] d ON d.DmgEnt_No = h.DmgEnt_No
+INNER JOIN [dbo].[Mast_Item] i ON i.Item_Code = d.DmgEnt_Item_Code
+WHERE isnull(d.DmgEnt_Item_Status, 1) <> 0
 GO
 CREATE VIEW [dbo].[View_Distributor] AS
-SELECT b.*
+SELECT b.*,
+  CAST(NULL AS bigint) AS [Branch_Code]
 FROM [dbo].[Mast_Distributor] b
 GO
 CREATE VIEW [dbo].[View_Expense_Voucher] AS
@@ -83,9 +88,16 @@ CREATE VIEW [dbo].[View_ItemKitchen] AS
 SELECT b.*
 FROM [dbo].[Mast_Item] b
 GO
+-- The offers the touch till's Cls_Offers reads: each active offer head with its happy days and hours (View_Offer_Eligible),
+-- its kinds (View_Offer_Promotion_Type: BILL for a bill range, else its products' Offer_On), its product rows with their
+-- kind and category level (View_Offer_Product; a category or variant row names the code of its sub-product) and its
+-- exception rows (View_Offer_Product_Exception), and the monthly ration offers.
 CREATE VIEW [dbo].[View_Offer_Eligible] AS
-SELECT b.*
+SELECT b.*, d.[Off_SD_Days], d.[Off_SD_Status], s.[Off_SH_From_Time], s.[Off_SH_To_Time]
 FROM [dbo].[Mast_Offer_Head] b
+LEFT JOIN [dbo].[Mast_Offer_Schedule_Days] d ON d.[Off_SD_Offer_Code] = b.[Off_Head_Code]
+LEFT JOIN [dbo].[Mast_Offer_Schedule_Hours] s ON s.[Off_SH_Offer_Code] = b.[Off_Head_Code]
+WHERE b.[Off_Head_Status] = 1
 GO
 CREATE VIEW [dbo].[View_Offer_Issue] AS
 SELECT b.*
@@ -96,20 +108,34 @@ SELECT b.*
 FROM [dbo].[Mast_Item] b
 GO
 CREATE VIEW [dbo].[View_Offer_MonthlyRation] AS
-SELECT b.*
-FROM [dbo].[Mast_Offer_Head] b
+SELECT DISTINCT i.[Off_Iss_Offer_Code] AS [Offer_MonthlyRation_Code]
+FROM [dbo].[Mast_Offer_Issue] i
+INNER JOIN [dbo].[Mast_Offer_Head] b ON b.[Off_Head_Code] = i.[Off_Iss_Offer_Code] AND b.[Off_Head_Status] = 1
+WHERE i.[Off_Iss_Offer_Satisfied] = 'MON RATION'
 GO
 CREATE VIEW [dbo].[View_Offer_Product] AS
-SELECT b.*
-FROM [dbo].[Mast_Offer_Product] b
+SELECT p.[Off_Pro_Offer_Code], p.[Off_Pro_Offer_Sl_No], isnull(s.[Off_SubPro_Item_Code], p.[Off_Pro_Item_Code]) AS [Off_Pro_Item_Code],
+  p.[Off_Pro_Offer_On], p.[Off_Pro_Offer_Based_On], p.[Off_Pro_Offer_Condition], p.[Off_Pro_Offer_Start_Value],
+  p.[Off_Pro_Offer_End_Value], p.[Off_Pro_Offer_Exception], upper(p.[Off_Pro_Offer_On]) AS [type],
+  isnull(s.[Off_SubPro_Category_Id], 0) AS [Off_SubPro_Category_Id]
+FROM [dbo].[Mast_Offer_Product] p
+LEFT JOIN [dbo].[Mast_Offer_Sub_Product] s ON s.[Off_SubPro_Offer_Code] = p.[Off_Pro_Offer_Code] AND s.[Off_SubPro_Sub_Code] = p.[Off_Pro_Item_Code]
+WHERE p.[Off_Pro_Offer_Exception] = 0
 GO
 CREATE VIEW [dbo].[View_Offer_Product_Exception] AS
-SELECT b.*
-FROM [dbo].[Mast_Offer_Product] b
+SELECT p.[Off_Pro_Offer_Code], isnull(s.[Off_SubPro_Item_Code], 0) AS [Off_Pro_Cat_Code],
+  CASE WHEN s.[Off_SubPro_Item_Code] IS NULL THEN p.[Off_Pro_Item_Code] ELSE 0 END AS [Off_Pro_Item_Code],
+  isnull(s.[Off_SubPro_Category_Id], 0) AS [Off_SubPro_Category_Id]
+FROM [dbo].[Mast_Offer_Product] p
+LEFT JOIN [dbo].[Mast_Offer_Sub_Product] s ON s.[Off_SubPro_Offer_Code] = p.[Off_Pro_Offer_Code] AND s.[Off_SubPro_Sub_Code] = p.[Off_Pro_Item_Code]
+WHERE p.[Off_Pro_Offer_Exception] = 1
 GO
 CREATE VIEW [dbo].[View_Offer_Promotion_Type] AS
-SELECT b.*
-FROM [dbo].[Mast_Offer_Head] b
+SELECT DISTINCT [Off_Bill_Offer_Code] AS [Offer_Promotion_Type_Code], 'BILL' AS [Offer_Type]
+FROM [dbo].[Mast_Offer_Bill]
+UNION
+SELECT DISTINCT [Off_Pro_Offer_Code], upper([Off_Pro_Offer_On])
+FROM [dbo].[Mast_Offer_Product] WHERE [Off_Pro_Offer_Exception] = 0
 GO
 -- The tenders of each sales return (payment transaction type 27) side by side, as the sales return reports read them.
 CREATE VIEW [dbo].[View_SalRet_Payment] AS
@@ -120,8 +146,11 @@ SELECT Bill_Paym_Tran_No AS [SalRet_Paym_Tran_No],
 FROM [dbo].[Tran_Paym_Dtl] WHERE Bill_Paym_Tran_Type = 27 GROUP BY Bill_Paym_Tran_No
 GO
 CREATE VIEW [dbo].[View_ScrapRet_Payment] AS
-SELECT b.*
-FROM [dbo].[Tran_Paym_Dtl] b
+SELECT Bill_Paym_Tran_No AS [ScrRet_Paym_Tran_No],
+  sum(case when Bill_Paym_TenderType = 1 then Bill_Paym_Amount else 0 end) AS [Cash],
+  sum(case when Bill_Paym_TenderType = 3 then Bill_Paym_Amount else 0 end) AS [Credit],
+  sum(case when Bill_Paym_TenderType = 13 then Bill_Paym_Amount else 0 end) AS [CreditNote]
+FROM [dbo].[Tran_Paym_Dtl] WHERE Bill_Paym_Tran_Type = 133 GROUP BY Bill_Paym_Tran_No
 GO
 CREATE VIEW [dbo].[view_tax] AS
 SELECT b.*

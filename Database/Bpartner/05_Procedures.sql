@@ -360,6 +360,8 @@ BEGIN
     SET @Sql = @Sql + ', sum(case when Bill_Paym_TenderCode = ' + cast(@Code AS varchar(20)) + ' then Bill_Paym_Amount else 0 end) as [Tend_' + @Name + ']'
   END
   IF OBJECT_ID('dbo.Tmp_Bill_Payment') IS NOT NULL DROP TABLE Tmp_Bill_Payment
+  -- A coupon tendered above the amount due is kept: its balance is the coupon excess.
+  SET @Sql = @Sql + ', sum(case when Bill_Paym_TenderType = 5 then isnull(Bill_Paym_Balance, 0) else 0 end) as Coupon_Excess'
   SET @Sql = @Sql + ' into Tmp_Bill_Payment from Tran_Paym_Dtl where Bill_Paym_Tran_Type = @Type group by Bill_Paym_Tran_No'
   EXEC sp_executesql @Sql, N'@Type int', @Tran_Type
 END
@@ -437,7 +439,7 @@ BEGIN
   SET NOCOUNT ON
   SELECT o.Out_No, o.Out_Ref_No, o.Out_Date, o.Out_Tran_Type, o.Out_Amt, isnull(o.Out_Dis_Amt, 0) AS Out_Dis_Amt
     , (SELECT sum(b.Out_Amt - isnull(b.Out_Dis_Amt, 0)) FROM Out_Customer b WHERE b.Out_Cust_Code = @Cust_Code AND (b.Out_Date < o.Out_Date OR (b.Out_Date = o.Out_Date AND b.Out_No <= o.Out_No))) AS Out_Balance
-  FROM Out_Customer o WHERE o.Out_Cust_Code = @Cust_Code AND (o.Out_No <> @Bill_No OR o.Out_Tran_Type <> 15)
+  FROM Out_Customer o WHERE o.Out_Cust_Code = @Cust_Code AND (o.Out_No <> @Bill_No OR o.Out_Tran_Type NOT IN (3, 4))
   ORDER BY o.Out_Date, o.Out_No
 END
 GO
@@ -452,7 +454,8 @@ BEGIN
 END
 GO
 -- Restaurant: a table's (0: every table's) open tickets (status 1 free, 2 occupied, 3 all printed,
--- pending payment), and the open delivery (order type 2) and take-away (3) tickets by customer.
+-- pending payment), and the open delivery (order type 2) and take-away (3) tickets by customer, with the columns
+-- the sales screen reads of its table and customer; a customer asked for who has none gets one row with no ticket (a new one).
 CREATE PROCEDURE [dbo].[sp_table_status] @Table_No int
 AS
 BEGIN
@@ -471,22 +474,32 @@ CREATE PROCEDURE [dbo].[sp_DeliveryOrder_status] @Cust_Code int, @Cust_Name varc
 AS
 BEGIN
   SET NOCOUNT ON
-  SELECT h.Bill_Cust_Code, isnull(max(c.Cust_Name), '') AS Cust_Name, count(*) AS Bill_Count, min(h.Bill_Time) AS Bill_Time
-    , case when min(isnull(h.Bill_is_Printed, 0)) = 1 then 3 else 2 end AS Bill_Status, row_number() OVER (ORDER BY min(h.Bill_Time)) AS Delivery_OrderBy
-  FROM Tran_Ticket_Head h LEFT OUTER JOIN Mast_Customer c ON c.Cust_Code = h.Bill_Cust_Code
-  WHERE h.Bill_Order_Type = 2 AND (@Cust_Code = 0 OR h.Bill_Cust_Code = @Cust_Code) AND (isnull(@Cust_Name, '') = '' OR c.Cust_Name LIKE '%' + @Cust_Name + '%')
-  GROUP BY h.Bill_Cust_Code
+  SELECT b.Bill_Cust_Code, coalesce(c.Cust_Name, @Cust_Name, '') AS Bill_Cust_Name, isnull(c.Cust_Code, 0) AS Cust_Code, coalesce(c.Cust_Name, @Cust_Name, '') AS Cust_Name
+    , c.Cust_Credit_Allowed, c.Cust_Credit_Days, c.Cust_Loyalty_Allowed, 0 AS Table_No, '' AS Table_Id, 0 AS Table_ServiceTax, 0 AS Table_PriceLevel
+    , b.Bill_Count, b.Bill_No, b.Bill_Time, case when b.Bill_Count = 0 then 1 when b.Printed = 1 then 3 else 2 end AS Bill_Status
+    , row_number() OVER (ORDER BY b.Bill_Time) AS Delivery_OrderBy
+  FROM (SELECT Bill_Cust_Code, count(*) AS Bill_Count, min(Bill_No) AS Bill_No, min(Bill_Time) AS Bill_Time, min(isnull(Bill_is_Printed, 0)) AS Printed
+      FROM Tran_Ticket_Head WHERE Bill_Order_Type = 2 AND (@Cust_Code = 0 OR Bill_Cust_Code = @Cust_Code) GROUP BY Bill_Cust_Code
+    UNION ALL
+    SELECT @Cust_Code, 0, 0, NULL, 0 WHERE @Cust_Code <> 0 AND NOT EXISTS (SELECT * FROM Tran_Ticket_Head WHERE Bill_Order_Type = 2 AND Bill_Cust_Code = @Cust_Code)) b
+  LEFT OUTER JOIN Mast_Customer c ON c.Cust_Code = b.Bill_Cust_Code
+  WHERE isnull(@Cust_Name, '') = '' OR @Cust_Code <> 0 OR c.Cust_Name LIKE '%' + @Cust_Name + '%'
 END
 GO
 CREATE PROCEDURE [dbo].[sp_TakeAwayOrder_status] @Cust_Code int, @Cust_Name varchar(250) = ''
 AS
 BEGIN
   SET NOCOUNT ON
-  SELECT h.Bill_Cust_Code, isnull(max(c.Cust_Name), '') AS Cust_Name, count(*) AS Bill_Count, min(h.Bill_Time) AS Bill_Time
-    , case when min(isnull(h.Bill_is_Printed, 0)) = 1 then 3 else 2 end AS Bill_Status, row_number() OVER (ORDER BY min(h.Bill_Time)) AS TakeAway_OrderBy
-  FROM Tran_Ticket_Head h LEFT OUTER JOIN Mast_Customer c ON c.Cust_Code = h.Bill_Cust_Code
-  WHERE h.Bill_Order_Type = 3 AND (@Cust_Code = 0 OR h.Bill_Cust_Code = @Cust_Code) AND (isnull(@Cust_Name, '') = '' OR c.Cust_Name LIKE '%' + @Cust_Name + '%')
-  GROUP BY h.Bill_Cust_Code
+  SELECT b.Bill_Cust_Code, coalesce(c.Cust_Name, @Cust_Name, '') AS Bill_Cust_Name, isnull(c.Cust_Code, 0) AS Cust_Code, coalesce(c.Cust_Name, @Cust_Name, '') AS Cust_Name
+    , c.Cust_Credit_Allowed, c.Cust_Credit_Days, c.Cust_Loyalty_Allowed, 0 AS Table_No, '' AS Table_Id, 0 AS Table_ServiceTax, 0 AS Table_PriceLevel
+    , b.Bill_Count, b.Bill_No, b.Bill_Time, case when b.Bill_Count = 0 then 1 when b.Printed = 1 then 3 else 2 end AS Bill_Status
+    , row_number() OVER (ORDER BY b.Bill_Time) AS TakeAway_OrderBy
+  FROM (SELECT Bill_Cust_Code, count(*) AS Bill_Count, min(Bill_No) AS Bill_No, min(Bill_Time) AS Bill_Time, min(isnull(Bill_is_Printed, 0)) AS Printed
+      FROM Tran_Ticket_Head WHERE Bill_Order_Type = 3 AND (@Cust_Code = 0 OR Bill_Cust_Code = @Cust_Code) GROUP BY Bill_Cust_Code
+    UNION ALL
+    SELECT @Cust_Code, 0, 0, NULL, 0 WHERE @Cust_Code <> 0 AND NOT EXISTS (SELECT * FROM Tran_Ticket_Head WHERE Bill_Order_Type = 3 AND Bill_Cust_Code = @Cust_Code)) b
+  LEFT OUTER JOIN Mast_Customer c ON c.Cust_Code = b.Bill_Cust_Code
+  WHERE isnull(@Cust_Name, '') = '' OR @Cust_Code <> 0 OR c.Cust_Name LIKE '%' + @Cust_Name + '%'
 END
 GO
 -- 004's kitchen display: the open tickets of the counters in @Ctr (comma list, empty for all) not

@@ -4,7 +4,13 @@ CREATE TABLE [dbo].[Oms_Tran_STO_Dtl] (
   [Sto_Source_Branch_Code] bigint NULL,
   [Sto_No] bigint NULL,
   [Notify_Source_Outlet_Code] bigint NULL,
-  [Notify_Tran_No] bigint NULL
+  [Notify_Tran_No] bigint NULL,
+  [Sto_Sno] int NULL,
+  [Sto_Item_Code] bigint NULL,
+  [Sto_Qty] decimal(18,3) NULL,
+  [Sto_Cost] decimal(18,3) NULL,
+  [Sto_Net_Amt] decimal(18,3) NULL,
+  [Sto_Batch_Code] bigint NULL
 )
 GO
 CREATE TABLE [dbo].[Oms_Notify_transaction] (

@@ -832,6 +832,10 @@ Public Class ClsTsql_Rewriter
             Case "ISNULL"
                 ' The result has the first argument's type, as in SQL Server (public.isnull converts the second).
                 Dim Simple As Boolean = Args(0)(1) - Args(0)(0) = 1 AndAlso T(Args(0)(0)).Kind <> Tok_Kind.Word AndAlso T(Args(0)(0)).Kind <> Tok_Kind.Quoted
+                ' ISNULL(x, '') = '' (or <> ''): SQL Server turns '' into 0 for a number x, so it holds for NULL and 0 alike.
+                Dim Is_Blank = Function(N As Integer) N < B AndAlso T(N).Kind = Tok_Kind.Str AndAlso T(N).Text = ""
+                If Args.Count = 2 AndAlso Args(1)(1) - Args(1)(0) = 1 AndAlso Is_Blank(Args(1)(0)) AndAlso M + 2 < B AndAlso
+                   (T(M + 1).Is_Op("=") OrElse T(M + 1).Is_Op("<>") OrElse T(M + 1).Is_Op("!=")) AndAlso Is_Blank(M + 2) Then Return "public.isnull_blank(" & Arg(0) & ")"
                 Return If(Simple, "COALESCE(", "public.isnull(") & Arg(0) & ", " & Arg(1) & ")"
             Case "IIF"
                 Return "(CASE WHEN " & Arg(0) & " THEN " & Arg(1) & " ELSE " & Arg(2) & " END)"

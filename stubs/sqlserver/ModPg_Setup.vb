@@ -249,6 +249,13 @@ BEGIN
   END;
   RETURN r;
 END $$;
+CREATE OR REPLACE FUNCTION public.isnull_blank(a anyelement) RETURNS text LANGUAGE plpgsql IMMUTABLE AS $$
+BEGIN
+  IF a IS NULL THEN RETURN ''; END IF;
+  IF pg_typeof(a) IN ('smallint'::regtype, 'integer'::regtype, 'bigint'::regtype, 'numeric'::regtype, 'real'::regtype, 'double precision'::regtype) AND a::text::numeric = 0 THEN RETURN ''; END IF;
+  RETURN a::text;
+END $$;
+CREATE OR REPLACE FUNCTION public.isnull_blank(a text) RETURNS text LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, '') $$;
 CREATE OR REPLACE FUNCTION public.serverproperty(p text) RETURNS text LANGUAGE sql STABLE AS $$ SELECT CASE lower(p)
   WHEN 'productversion' THEN '12.0.2000.8' WHEN 'productlevel' THEN 'RTM' WHEN 'edition' THEN 'Express Edition (64-bit)'
   WHEN 'engineedition' THEN '4' WHEN 'machinename' THEN 'STANDIN' WHEN 'servername' THEN 'STANDIN' WHEN 'instancename' THEN NULL

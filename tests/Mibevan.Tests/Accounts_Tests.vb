@@ -164,4 +164,39 @@ Public Class Accounts_Tests
             Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Payment_Approval_Approves_A_Distributor_Bill_Which_Is_Then_Listed_No_More()
+        Const Dist As Long = 987611
+        ' A purchase bill of 800 (voucher type 1) due today to the distributor, as the purchase save leaves it.
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (@P0, 'DA987611', 'Test approval distributor', 1)", Dist)
+        Con.Execute_Params("Insert into Out_Distributor (Out_Dist_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt, Out_AccVouc_No) values (@P0, 800, @P0, 1, @P1, @P1, 'INV11', 'Serve', 800, @P1, 1, 1, 0, 0)", Dist, Today)
+        Con.Execute_Params("Insert into Out_Distributor_Dtl (Out_Dist_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 1, @P0, 800, @P0, 1, 1)", Dist)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Frm As FrmOutPending = CType(Back_Office.Open_Menu(5008), FrmOutPending)
+                Dim Bill_Rows = Function() Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Where(Function(R) Val(R.Cells("Code").Value & "") = Dist).ToList
+                Try
+                    Back_Office.Run(Frm, "Fill_Outstanding_Dtl", 0L, True)
+                    Assert.True(Bill_Rows().Count = 1, String.Join(" / ", Closer.Texts))
+                    ' The bill is ticked and approved (F-key 1431).
+                    Bill_Rows().Single.Cells(0).Value = 1
+                    Back_Office.Run(Frm, "FunctionKey_Action", 0, 1431)
+                    Assert.Equal(800D, CDec(Con.GetValue_Params("Select Out_App_RefAmt from Tran_Out_Distributor_Approval where Out_App_Distcode = @P0", Dist)))
+                    Assert.Contains(Closer.Texts, Function(T) T.Contains("payment approval no"))
+                    ' Approved, the bill is listed no more.
+                    Back_Office.Run(Frm, "Fill_Outstanding_Dtl", 0L, True)
+                    Assert.Empty(Bill_Rows())
+                Finally
+                    Frm.Dispose()
+                End Try
+            End Using
+        Finally
+            Con.Execute_Params("Delete from Tran_Out_Distributor_Approval where Out_App_Distcode = @P0", Dist)
+            For Each Table As String In {"Out_Distributor_Dtl", "Out_Distributor"}
+                Con.Execute_Params("Delete from " & Table & " where Out_Dist_Code = @P0", Dist)
+            Next
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+        End Try
+    End Sub
 End Class

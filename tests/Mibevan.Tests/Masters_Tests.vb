@@ -98,7 +98,7 @@ Public Class Masters_Tests
                 Frm.TxtItemMrp.Text = "30"
                 Frm.FuncKey_2.PerformClick()
                 Dim Code As Long = Val(Con.GetValue_Params("Select Item_Code from Mast_Item where Item_Name = @P0", Name) & "")
-                Assert.True(Code > 0)
+                Assert.True(Code > 0, String.Join(" | ", Closer.Texts))
                 ' The item id is its code, and its first batch carries the selling price.
                 Assert.Equal(CStr(Code), Con.GetValue_Params("Select Item_Id from Mast_Item where Item_Code = @P0", Code) & "")
                 Assert.Equal(25D, CDec(Con.GetValue_Params("Select Batch_Selling from Mast_Item_Batch where Batch_Item_Code = @P0", Code)))

@@ -4,8 +4,8 @@ Imports Mibevan
 ''' <summary>
 ''' Purchase jobs of the back office against the SQL Server stand-in, typed into FrmPurchase as FrmMain
 ''' opens it and saved with its F2 key: a purchase (2001) with its stock, bill and report, a receipt note
-''' (2018), a damage entry (2030) and a return (2002). The distributor, items and documents a test adds
-''' are removed again.
+''' (2018), a damage entry (2030) and a return (2002); the auto reorder (2003); the purchase damage
+''' (2033) and audit (2022) reports. The distributor, items and documents a test adds are removed again.
 ''' </summary>
 Public Class Purchase_Tests
 
@@ -21,14 +21,15 @@ Public Class Purchase_Tests
         MyappPath = App_Path
     End Sub
 
-    ''' <summary>Opens the item list on the grid's current line and picks the item typed into its search.</summary>
+    ''' <summary>Opens the item list on the grid's current line, picks the item typed into its search and types the quantity into its cell.</summary>
     Private Shared Sub Enter_Line(ByVal Frm As FrmPurchase, ByVal Row As Integer, ByVal Item_Id As String, ByVal Qty As Double)
         Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", Row)
         Back_Office.Type_Key(Frm.Bp_Item, Nothing)
         Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, Item_Id)
         Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", Row)
-        Frm.Bp_Item.CurrentCell.Value = Qty
-        Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+        Frm.Bp_Item.BeginEdit(True)
+        Back_Office.Type_Key(Frm.Bp_Item.EditingControl, CStr(Qty))
+        Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Rate", Row)
     End Sub
 
     ''' <summary>Opens menu Menu_Id and types the test distributor, the two items and the invoice into it.</summary>
@@ -82,7 +83,7 @@ Public Class Purchase_Tests
         For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code", "Tran_PurcRn_Dtl:PurRn_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
         Next
-        For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Distributor:Dist_Code"}
+        For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Dist_Item_Dtl:DistItem_Dist_Code", "Mast_Distributor:Dist_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " = @P0", Dist)
         Next
     End Sub
@@ -140,6 +141,81 @@ Public Class Purchase_Tests
     End Sub
 
     <Fact>
+    Public Sub Purchase_Damage_Report_Lists_A_Return_Request_By_Its_Distributor()
+        Add_Masters()
+        ' A return request (2031) as it is kept: a damage head with no distributor, its line naming the distributor.
+        Con.Execute_Params("Insert into Tran_Damage_Head (DmgEnt_No, DmgEnt_Ref_No, DmgEnt_Date, DmgEnt_Dist_Code, DmgEnt_Book_Type, User_Id, Ctr_Code, DmgEnt_Comp, DmgEnt_Loca, DmgEnt_Net_Amt)" &
+                           " values (@P0, @P0, @P1, 0, 1, 'admin', 'Serve', 1, 1, 40)", Dist, Today)
+        Con.Execute_Params("Insert into Tran_Damage_Dtl (DmgEnt_No, DmgEnt_SlNo, DmgEnt_Item_Code, DmgEnt_Qty, DmgEnt_Cost, DmgEnt_Selling, DmgEnt_Mrp, DmgEnt_Net_Amt, DmgEnt_Comp, DmgEnt_Loca, DmgEnt_Dist_Code, DmgEnt_Item_Status)" &
+                           " values (@P0, 1, @P1, 4, 10, 15, 16, 40, 1, 1, @P0, 1)", Dist, Item1)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Row As DataRow = Report_Row(2033, "PrrItemStatus", "Item_Name = 'Test item 987701'")
+                Assert.Equal({"Test dist 987701", "4", "Pending"}, {Row("Dist_Name") & "", Val(Row("DmgEnt_qty") & "").ToString, Row("Status") & ""})
+            End Using
+        Finally
+            Con.Execute_Params("Delete from Tran_Damage_Dtl where DmgEnt_No = @P0", Dist)
+            Con.Execute_Params("Delete from Tran_Damage_Head where DmgEnt_No = @P0", Dist)
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Audit_Report_Lists_An_Edited_Purchase()
+        ' An edit of a purchase as its save audits it: the audit master, its head and a line (Bpartner_Audit).
+        Dim Audit As String = "Bpartner_Audit..Aud_Master:Aud_No, Aud_Date, Aud_Tran_No, Aud_Tran_Id, Aud_Tran_Type, Aud_Tran_Name, Aud_Tran_Action, Aud_Ctr_Code, Aud_Login:@P0, @P1, @P0, 'PUR-1', 'Transaction', 'Purchase Entry', 'Edit', 'Serve', 'admin'" &
+                              "|Bpartner_Audit..Aud_Tran_Head:Aud_No, Aud_Party_Name, Aud_Net_Amt:@P0, 'Test dist 987701', 90|Bpartner_Audit..Aud_Tran_Dtl:Aud_No, Aud_Item_Code, Aud_Qty, Aud_Net_Amt:@P0, @P0, 5, 90"
+        For Each Table As String() In Audit.Split("|"c).Select(Function(T) T.Split(":"c))
+            Con.Execute_Params("Delete from " & Table(0) & " where Aud_No = @P0", Dist)
+            Con.Execute_Params("Insert into " & Table(0) & " (" & Table(1) & ") values (" & Table(2) & ")", Dist, Now)
+        Next
+        Try
+            Using Closer As New Modal_Closer
+                Dim Row As DataRow = Report_Row(2022, "PurcAuditSum", "Aud_Tran_No = " & Dist)
+                Assert.Equal({"Test dist 987701", "90", "Edit"}, {Row("Aud_Party_Name") & "", Val(Row("Aud_Net_Amt") & "").ToString, Row("Aud_Tran_Action") & ""})
+            End Using
+        Finally
+            For Each Table As String In Audit.Split("|"c).Select(Function(T) T.Split(":"c)(0))
+                Con.Execute_Params("Delete from " & Table & " where Aud_No = @P0", Dist)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Auto_Reorder_Orders_The_Distributors_Items()
+        Add_Masters()
+        ' The distributor's items (1053), the second with 4 in stock.
+        Con.Execute_Params("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Cost, DistItem_Mrp) values (@P0, @P1, 10, 16), (@P0, @P2, 20, 32)", Dist, Item1, Item2)
+        Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status) values (@P0, @P0, 32, 30, 4, 1, 1, 1, 1)", Item2)
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Back_Office.Open_Menu(2003)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                ' An order with no distributor is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Distributor cannot be empty"))
+                Frm.ActiveControl = CType(Field("Txt_DistName"), Control)
+                Back_Office.Type_Key(Frm.ActiveControl, "Test dist 987701")
+                Back_Office.Type_Key(CType(Field("Lov_Dist"), ZendeNo.Bp_Lov).TxtSearch, Nothing)
+                CType(Field("_Btn_Load"), Button).PerformClick()
+                Dim Grid As DataGridView = CType(Field("Dgv_Item"), DataGridView)
+                Dim Line As DataGridViewRow = Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Item_Code").Value & "") = Item2)
+                Assert.Equal(4.0, Val(Line.Cells("Cur_Stock").Value & ""))
+                Line.Cells("Ord_Qty").Value = 6
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Equal(6.0, Value("Select sum(PurOrd_Qty) from Tran_PurcOrd_Dtl where PurOrd_Item_Code = @P1 and PurOrd_No in (Select PurOrd_No from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0)", Dist, Item2))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_PurcOrd_Dtl where PurOrd_No in (Select PurOrd_No from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0)", Dist)
+            Con.Execute_Params("Delete from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0", Dist)
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Purchase_Return_Takes_The_Stock_Back_Out_Of_The_Batch()
         Add_Masters()
         Dim Spool As String = New_Spool()
@@ -188,9 +264,12 @@ Public Class Purchase_Tests
                 ' Saving with no invoice number is the mistake the screen checks.
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Invoice Number cannot be Empty"))
+                ' The lines typed in give the bill's net (5 x 10 + 2 x 20), which its head keeps.
+                Assert.Equal("90.00", Frm.TxtGrnAmt.Text)
                 Frm.TxtInvoiceNo.Text = "INV/987701"
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
-                Dim Purc_No As Long = Value("Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0 and Purc_Status = 1", Dist)
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("out of range"))
+                Dim Purc_No As Long = Value("Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0 and Purc_Status = 1 and Purc_Net_Amt = 90", Dist)
                 Assert.Equal(2.0, Value("Select count(*) from Tran_Purc_Dtl where Purc_No = @P0", Purc_No))
                 ' Each item's batch holds the received stock, its batch detail the line.
                 Assert.Equal({5.0, 2.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item1),

@@ -2,9 +2,9 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' The payment-side report screen (FrmRep_Payment) against the SQL Server stand-in: the rows a receipt or
-''' voucher save writes, then the report opened from FrmMain, shown for today (F5) and read back from the
-''' report its report bar shows. The rows a test adds are removed again.
+''' The report screens of sales (FrmRep_Sales) and payments (FrmRep_Payment) against the SQL Server stand-in: the
+''' rows a sale, receipt or voucher save writes, then the report opened from FrmMain, shown for its day (F5) and read
+''' back from the report its report bar shows. The rows a test adds are removed again.
 ''' </summary>
 Public Class Sales_Reports_Tests
 
@@ -15,13 +15,16 @@ Public Class Sales_Reports_Tests
     End Sub
 
     ''' <summary>Opens menu Menu_Id, shows today's rows (F5), picks entry Node of its report bar and returns the report's rows that fit Filter.</summary>
-    Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String) As DataRow()
+    Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String, Optional ByVal Day As Date = Nothing) As DataRow()
         Dim Frm As Form = Back_Office.Open_Menu(Menu_Id)
         Try
             Using Closer As New Modal_Closer
+                For Each Dtp As String In If(Day = Nothing, {}, {"DtpFromDt", "DtpToDt"})
+                    CType(Frm.GetType().GetProperty(Dtp, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), DateTimePicker).Value = Day
+                Next
                 Back_Office.Type_Key(Frm, Nothing, Keys.F5)
                 Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
-                Tree.SelectedNode = Tree.Nodes.Find(Node, True)(0)
+                Tree.SelectedNode = Tree.Nodes.Find(Node, True).First(Function(N) N.Nodes.Count = 0)
                 Dim Rep As ZendeNo.Bp_Report = CType(Frm.GetType().GetProperty("Report").GetValue(Frm), ZendeNo.Bp_Report)
                 Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
                 Return Rep.Report_View.Table.Select(Filter)
@@ -71,6 +74,8 @@ Public Class Sales_Reports_Tests
                 Back_Office.Type_Key(Frm.TxtAmtRecd, Amount)
                 Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
                 Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                ' The entry is printed as itself (an expense or income voucher).
+                Assert.False(Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Texts))
             Finally
                 Frm.Dispose()
             End Try
@@ -146,6 +151,8 @@ Public Class Sales_Reports_Tests
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the payment type and ledger"))
                 Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
                 Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+                ' The payment is printed on the default printer (Mono reports no printable area for it).
+                Assert.False(Closer.Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Closer.Texts))
                 Frm.Dispose()
             End Using
             Dim Row As DataRow = Report_Rows(5005, "PaymDistSum", "Dist_Name = 'Test report distributor'").Single
@@ -167,8 +174,8 @@ Public Class Sales_Reports_Tests
         Const Cust As Long = Code + 3
         ' A credit bill of 500 outstanding (as the sale leaves it), and 300 of it received in cash on 6001.
         Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'RC987854', 'Test report customer', 1)", Cust)
-        Con.Execute_Params("Insert into Out_Customer (Out_Cust_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt) values (@P0, 500, @P0, 15, getdate(), getdate(), '4322', 'Serve', 500, getdate(), 1, 1, 0)", Cust)
-        Con.Execute_Params("Insert into Out_Customer_Dtl (Out_Cust_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 15, @P0, 500, @P0, 15, 1)", Cust)
+        Con.Execute_Params("Insert into Out_Customer (Out_Cust_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt) values (@P0, 500, @P0, 3, getdate(), getdate(), '4322', 'Serve', 500, getdate(), 1, 1, 0)", Cust)
+        Con.Execute_Params("Insert into Out_Customer_Dtl (Out_Cust_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 3, @P0, 500, @P0, 3, 1)", Cust)
         Dim Texts As New List(Of String)
         Try
             Using Tender As Timer = Sales_Tests.Cash_Tender("300", Texts)
@@ -180,6 +187,9 @@ Public Class Sales_Reports_Tests
             End Using
             Dim Row As DataRow = Report_Rows(6007, "RecptDetail", "Cust_Name = 'Test report customer'").Single
             Assert.Equal({300.0, 300.0}, {Val(Row("Out_Amt") & ""), Val(Row("Tend_Cash") & "")})
+            ' The month's summary sums the day's receipts, with no coupon tendered above its due.
+            Dim Month_Row As DataRow = Report_Rows(6007, "RecptMonSum", "").Single
+            Assert.Equal({Report_Rows(6007, "RecptDetail", "").Sum(Function(R) Val(R("Out_Amt") & "")), 0.0}, {Val(Month_Row("Out_Amt") & ""), Val(Month_Row("Coupon_Excess") & "")})
         Finally
             Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 9 and Vouch_Tran_No in (Select Out_No from Out_Customer where Out_Cust_Code = @P0 and Out_Tran_Type = 9)", Cust)
             Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Customer where Out_Cust_Code = @P0 and Out_Tran_Type = 9)", Cust)
@@ -193,16 +203,20 @@ Public Class Sales_Reports_Tests
     <Fact>
     Public Sub Estimate_Report_Lists_The_Estimate_With_Its_Tax_As_Pending()
         Const Est As Long = Code + 4
+        Dim Day As New Date(2020, 1, 16)
         ' An estimate of 236 (200 and 36 of tax, half state and half central) as the estimate save writes it.
         Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status, Cust_Sales_Type) values (@P0, 'ES987855', 'Test estimate customer', 1, 1)", Est)
         Con.Execute_Params("Insert into Tran_SalesEst_Head (SalEst_No, SalEst_Ref_No, SalEst_Date, SalEst_Cust_Code, SalEst_Net_Amt, SalEst_Basic_Amt, SalEst_Item_Disc_Amt, SalEst_Vat_Amt, SalEst_Cash_Disc1_Perc, SalEst_Cash_Disc1_Amt, SalEst_Round_Off_Amt, SalEst_Total_Qty, SalEst_Token, SalEst_Time, SalEst_Status, SalEst_Comp, SalEst_Loca, User_Id, Ctr_Code)" &
-                           " values (@P0, @P0, @P1, @P0, 236, 200, 0, 36, 0, 0, 0, 2, 0, getdate(), 1, 1, 1, 'admin', 'Serve')", Est, Today)
+                           " values (@P0, @P0, @P1, @P0, 236, 200, 0, 36, 0, 0, 0, 2, 0, getdate(), 1, 1, 1, 'admin', 'Serve')", Est, Day)
         Con.Execute_Params("Insert into Tran_SalesEst_Dtl (SalEst_No, SalEst_Sno, SalEst_Item_Code, SalEst_Qty, SalEst_Basic_Amt, SalEst_Vat_Amt, SalEst_Sgst_Amt, SalEst_Cgst_Amt, SalEst_Net_Amt, SalEst_Comp, SalEst_Loca) values (@P0, 1, 1, 2, 200, 36, 18, 18, 236, 1, 1)", Est)
         Try
-            Dim Row As DataRow = Report_Rows(3013, "EstDetail", "Cust_Name = 'Test estimate customer'").Single
+            Dim Row As DataRow = Report_Rows(3013, "EstDetail", "Cust_Name = 'Test estimate customer'", Day).Single
             Assert.Equal({236.0, 36.0, 18.0, 18.0}, {Val(Row("SalEst_Net_Amt") & ""), Val(Row("GST") & ""), Val(Row("SGST") & ""), Val(Row("CGST") & "")})
             ' Not yet turned into a sale, it is pending.
-            Assert.Equal("Pending", Report_Rows(3013, "EstPendingDtl", "SalEst_No = " & Est).Single()("Status") & "")
+            Assert.Equal("Pending", Report_Rows(3013, "EstPendingDtl", "SalEst_No = " & Est, Day).Single()("Status") & "")
+            ' Its lines by product (3014): the 2 Tea for 236 with their tax.
+            Dim Prod As DataRow = Report_Rows(3014, "EstProdSum", "", Day).Single
+            Assert.Equal({2.0, 236.0, 36.0, 18.0}, {"SalEst_Qty", "SalEst_Net_Amt", "GST", "SGST"}.Select(Function(C) Val(Prod(C) & "")))
         Finally
             Con.Execute_Params("Delete from Tran_SalesEst_Dtl where SalEst_No = @P0", Est)
             Con.Execute_Params("Delete from Tran_SalesEst_Head where SalEst_No = @P0", Est)
@@ -235,8 +249,8 @@ Public Class Sales_Reports_Tests
         Const Cust As Long = Code + 6
         ' A due bill of 400 (as the sale leaves it), 150 of it received in cash on 6002.
         Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'DU987857', 'Test due report customer', 1)", Cust)
-        Con.Execute_Params("Insert into Due_Customer (Due_Cust_Code, Due_Amt, Due_No, Due_Tran_Type, Due_Date, Due_Ref_Date, Due_Ref_No, Ctr_Code, Due_Ref_Amt, Due_Paym_Ref_Dt, Due_Book_Type, Due_Comp) values (@P0, 400, @P0, 15, getdate(), getdate(), '5556', 'Serve', 400, getdate(), 1, 1)", Cust)
-        Con.Execute_Params("Insert into Due_Customer_Dtl (Due_Cust_Code, Due_Ref_Type, Due_Ref_No, Due_Ref_Amt, Due_Tran_No, Due_Tran_Type, Due_Comp) values (@P0, 15, @P0, 400, @P0, 15, 1)", Cust)
+        Con.Execute_Params("Insert into Due_Customer (Due_Cust_Code, Due_Amt, Due_No, Due_Tran_Type, Due_Date, Due_Ref_Date, Due_Ref_No, Ctr_Code, Due_Ref_Amt, Due_Paym_Ref_Dt, Due_Book_Type, Due_Comp) values (@P0, 400, @P0, 3, getdate(), getdate(), '5556', 'Serve', 400, getdate(), 1, 1)", Cust)
+        Con.Execute_Params("Insert into Due_Customer_Dtl (Due_Cust_Code, Due_Ref_Type, Due_Ref_No, Due_Ref_Amt, Due_Tran_No, Due_Tran_Type, Due_Comp) values (@P0, 3, @P0, 400, @P0, 3, 1)", Cust)
         Dim Texts As New List(Of String)
         Try
             Using Tender As Timer = Sales_Tests.Cash_Tender("150", Texts)
@@ -244,16 +258,80 @@ Public Class Sales_Reports_Tests
                 Back_Office.Type_Key(Frm.TxtCustName, "DU987857")
                 Back_Office.Type_Key(Frm.TxtAmtRecd, "150")
                 Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                Assert.False(Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Texts))
                 Frm.Dispose()
             End Using
             Dim Row As DataRow = Report_Rows(6008, "DueRecptDetail", "Cust_Name = 'Test due report customer'").Single
             Assert.Equal({150.0, 150.0}, {Val(Row("Due_Amt") & ""), Val(Row("Tend_Cash") & "")})
+            Assert.Equal(Report_Rows(6008, "DueRecptDetail", "").Sum(Function(R) Val(R("Due_Amt") & "")), Val(Report_Rows(6008, "DueRecptMonSum", "").Single()("Due_Amt") & ""))
         Finally
             Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Due_Paym_Ref_No from Due_Customer where Due_Cust_Code = @P0 and Due_No <> @P0)", Cust)
             For Each Table As String In {"Due_Customer_Dtl", "Due_Customer"}
                 Con.Execute_Params("Delete from " & Table & " where Due_Cust_Code = @P0", Cust)
             Next
             Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Cust)
+        End Try
+    End Sub
+
+    ''' <summary>Runs Test with two sales bills of 15 Jan 2020 as the sale writes them: 118 (2 Tea, 100 and 18 of tax, 20 profit) dine-in in cash, 236 (1 Coffee, 200 and 36, 40) take-away by card; removes them after.</summary>
+    Private Shared Sub With_Sales(ByVal Test As Action)
+        Dim Day As New Date(2020, 1, 15)
+        For Each Bill In {({Code + 7, 1, 1, 1, 2, 100, 18, 20}), ({Code + 8, 3, 4, 2, 1, 200, 36, 40})}
+            Con.Execute_Params("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Time, Bill_Book_Type, Bill_Type, Bill_Status, Bill_Order_Type, Bill_Cust_Code, Bill_Net_Amt, Bill_Basic_Amt, Bill_Vat_Amt, Bill_Profit_Amt, Bill_Total_Qty, Bill_Comp, User_Id, Ctr_Code)" &
+                               " values (@P0, @P0, @P1, getdate(), 1, 1, 1, @P2, 0, @P3, @P4, @P5, @P6, @P7, 1, 'admin', 'Serve')", Bill(0), Day, Bill(1), Bill(5) + Bill(6), Bill(5), Bill(6), Bill(7), Bill(4))
+            Con.Execute_Params("Insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Item_Code, Bill_Qty, Bill_Selling, Bill_Basic_Amt, Bill_Vat_Perc, Bill_Vat_Amt, Bill_Sgst_Amt, Bill_Cgst_Amt, Bill_Net_Amt, Bill_Profit_Amt, Bill_Comp)" &
+                               " values (@P0, 1, @P1, @P2, @P3, @P3, 18, @P4, @P5, @P5, @P6, @P7, 1)", Bill(0), Bill(3), Bill(4), Bill(5), Bill(6), Bill(6) / 2, Bill(5) + Bill(6), Bill(7))
+            Con.Execute_Params("Insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_No, Bill_Paym_TenderType, Bill_Paym_TenderCode, Bill_Paym_Amount, User_Id, Ctr_Code) values (@P0, @P1, @P1, @P2, @P2, @P3, 'admin', 'Serve')",
+                               CInt(ClsTransaction.Transaction.nt_sales), Bill(0), Bill(2), Bill(5) + Bill(6))
+        Next
+        Try
+            Test()
+        Finally
+            For Each Table As String In {"Tran_Sales_Dtl", "Tran_Sales_Head"}
+                Con.Execute_Params("Delete from " & Table & " where Bill_No in (@P0, @P1)", Code + 7, Code + 8)
+            Next
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = @P0 and Bill_Paym_Tran_No in (@P1, @P2)", CInt(ClsTransaction.Transaction.nt_sales), Code + 7, Code + 8)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Bill_Wise_Sales_Report_Sums_The_Bills_By_Month_Order_Type_And_Tender()
+        With_Sales(Sub()
+                       Dim Day As New Date(2020, 1, 15)
+                       Dim Month_Row As DataRow = Report_Rows(3002, "MonSum", "", Day).Single
+                       Assert.Equal({354.0, 118.0, 236.0, 118.0, 236.0, 54.0, 2.0}, {"Bill_Net_Amt", "Order_DINEIN", "Order_TAKEAWAY", "Tend_Cash", "Tend_Card", "GST", "Total_Bills"}.Select(Function(C) Val(Month_Row(C) & "")))
+                       Assert.Equal({118.0, 236.0}, Report_Rows(3002, "Detail", "", Day).Select(Function(R) Val(R("Bill_Net_Amt") & "")).OrderBy(Function(A) A))
+                       Dim Profit_Row As DataRow = Report_Rows(3002, "ProfitMonSum", "", Day).Single
+                       ' Profit % is of the sales less their tax unless the configuration says of the net sales.
+                       Assert.Equal({60.0, Math.Round(6000 / If(Cfg_Profit_percentage_by_NetSales = 1, 354, 300), 2)}, {Val(Profit_Row("Bill_Profit_Amt") & ""), Math.Round(Val(Profit_Row("Bill_Profit_Perc") & ""), 2)})
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Item_Wise_Sales_Report_Sums_The_Lines_By_Product_And_Tax_Rate()
+        With_Sales(Sub()
+                       Dim Day As New Date(2020, 1, 15)
+                       Dim Tea As DataRow = Report_Rows(3005, "ProdSum", "Item_Name = 'Tea'", Day).Single
+                       Assert.Equal({2.0, 118.0, 9.0, 9.0}, {"Bill_Qty", "Bill_Net_Amt", "SGST", "CGST"}.Select(Function(C) Val(Tea(C) & "")))
+                       Dim Tax As DataRow = Report_Rows(3005, "TaxSum", "", Day).Single
+                       Assert.Equal({300.0, 18.0, 54.0, 27.0, 27.0}, {"Amount", "Bill_Vat_Perc", "GST", "SGST", "CGST"}.Select(Function(C) Val(Tax(C) & "")))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Session_Report_Sums_A_Closed_Sessions_Short_Cash_By_User_And_Month()
+        Const Sess As Long = Code + 9
+        Dim Day As New Date(2020, 1, 17)
+        ' A session closed with 480 of the 500 cash counted, as the session close writes it.
+        Con.Execute_Params("Insert into Tran_Session_Head (Sess_Code, Sess_Date, Sess_Ctr_Code, Sess_User_Id, Sess_Start_Time, Sess_Closing_Time, Sess_Status) values (@P0, @P1, 'Serve', 'Test session user', @P1, @P1, 1)", Sess, Day)
+        Con.Execute_Params("Insert into Tran_Session_Dtl (Sess_Code, Sess_Tender_Type, Sess_Tender_Code, Sess_Amount, Sess_Collection_Amount, Sess_Dif_Amount) values (@P0, 1, 1, 500, 480, -20)", Sess)
+        Try
+            Dim Row As DataRow = Report_Rows(3028, "SessMonSum", "Sess_User_Id = 'Test session user'", Day).Single
+            Assert.Equal({500.0, 480.0, -20.0}, {"Actual_Amt", "Collection_Amt", "Diff_Amt"}.Select(Function(C) Val(Row(C) & "")))
+            Assert.Equal("Short", Row("Short_Excess") & "")
+        Finally
+            Con.Execute_Params("Delete from Tran_Session_Dtl where Sess_Code = @P0", Sess)
+            Con.Execute_Params("Delete from Tran_Session_Head where Sess_Code = @P0", Sess)
         End Try
     End Sub
 End Class

@@ -53,8 +53,8 @@ Public Class Sales_Tests
     Public Sub Customer_Receipt_Against_An_Outstanding_Bill_Is_Paid_In_Cash_Posted_And_Printed()
         ' A credit bill of 500 outstanding for the customer, as the sale leaves it in Out_Customer.
         Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'RC987621', 'Test receipt customer', 1)", Cust)
-        Con.Execute_Params("Insert into Out_Customer (Out_Cust_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt) values (@P0, 500, @P0, 15, getdate(), getdate(), '4321', 'Serve', 500, getdate(), 1, 1, 0)", Cust)
-        Con.Execute_Params("Insert into Out_Customer_Dtl (Out_Cust_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 15, @P0, 500, @P0, 15, 1)", Cust)
+        Con.Execute_Params("Insert into Out_Customer (Out_Cust_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt) values (@P0, 500, @P0, 3, getdate(), getdate(), '4321', 'Serve', 500, getdate(), 1, 1, 0)", Cust)
+        Con.Execute_Params("Insert into Out_Customer_Dtl (Out_Cust_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 3, @P0, 500, @P0, 3, 1)", Cust)
         Dim Texts As New List(Of String)
         Dim Tender As Timer = Cash_Tender("300", Texts)
         Dim Frm As FrmOutAdjust = Nothing
@@ -95,8 +95,8 @@ Public Class Sales_Tests
     Public Sub Due_Receipt_Pays_Part_Of_A_Due_Bill_In_Cash()
         Const Due_Cust As Long = 987651
         Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'DU987651', 'Test due customer', 1)", Due_Cust)
-        Con.Execute_Params("Insert into Due_Customer (Due_Cust_Code, Due_Amt, Due_No, Due_Tran_Type, Due_Date, Due_Ref_Date, Due_Ref_No, Ctr_Code, Due_Ref_Amt, Due_Paym_Ref_Dt, Due_Book_Type, Due_Comp) values (@P0, 400, @P0, 15, getdate(), getdate(), '5555', 'Serve', 400, getdate(), 1, 1)", Due_Cust)
-        Con.Execute_Params("Insert into Due_Customer_Dtl (Due_Cust_Code, Due_Ref_Type, Due_Ref_No, Due_Ref_Amt, Due_Tran_No, Due_Tran_Type, Due_Comp) values (@P0, 15, @P0, 400, @P0, 15, 1)", Due_Cust)
+        Con.Execute_Params("Insert into Due_Customer (Due_Cust_Code, Due_Amt, Due_No, Due_Tran_Type, Due_Date, Due_Ref_Date, Due_Ref_No, Ctr_Code, Due_Ref_Amt, Due_Paym_Ref_Dt, Due_Book_Type, Due_Comp) values (@P0, 400, @P0, 3, getdate(), getdate(), '5555', 'Serve', 400, getdate(), 1, 1)", Due_Cust)
+        Con.Execute_Params("Insert into Due_Customer_Dtl (Due_Cust_Code, Due_Ref_Type, Due_Ref_No, Due_Ref_Amt, Due_Tran_No, Due_Tran_Type, Due_Comp) values (@P0, 3, @P0, 400, @P0, 3, 1)", Due_Cust)
         Dim Texts As New List(Of String)
         Dim Tender As Timer = Cash_Tender("150", Texts)
         Dim Frm As FrmOutAdjust = Nothing

@@ -1,0 +1,94 @@
+Imports Xunit
+Imports VeldeDex
+Imports Mibevan
+
+''' <summary>
+''' An offer defined on the back office's product offer screen (FrmOffers, menu 13003) and applied at
+''' the touch till (Cls_Offers on the ticket's lines): "two Coffee or more: 10 off Coffee" earned on
+''' the bill and saved with its lines; an offer past its period gives nothing.
+''' </summary>
+Public Class Offer_Tests
+
+    Private Const Offer_Name As String = "Test coffee offer"
+
+    ''' <summary>A control the offer screen builds in code (a WithEvents property or a field).</summary>
+    Private Shared Function Ctl(ByVal Frm As Form, ByVal Name As String) As Object
+        Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim Prop = Frm.GetType().GetProperty(Name, Flags)
+        Return If(Prop IsNot Nothing, Prop.GetValue(Frm), Field(Frm, Name))
+    End Function
+
+    ''' <summary>
+    ''' The offer typed into the product offer screen and saved (its F1 save): Coffee bought from 2, Coffee
+    ''' given 10 (the first reward type, Percentage Off), no confirmation at the till, valid until To_Date.
+    ''' </summary>
+    Private Shared Sub Define_Offer(ByVal To_Date As Date)
+        Start()
+        Remove_Offer()
+        Using Frm As New FrmOffers With {.Transaction_Type = ClsTransaction.Transaction.Nt_Offer_Master, .Offer_Offer_Type = FrmOffers.Enum_Offer_Type.OT_Product}
+            Frm.Show()
+            Ctl(Frm, "Txt_Offer_Name").Text = Offer_Name
+            Ctl(Frm, "Chk_Confirm").Checked = False
+            Ctl(Frm, "Chk_Period").Checked = True
+            Ctl(Frm, "Dtp_From_Date").Value = Today.AddDays(-10)
+            Ctl(Frm, "Dtp_To_Date").Value = To_Date
+            For Each Box As String In {"Txt_Buy_Prod_Name", "Txt_Get_Prod_Name"}
+                Ctl(Frm, Box).Text = "Coffee"
+                Run(Frm, "Obj_KeyDown", Ctl(Frm, Box), New KeyEventArgs(Keys.Enter))
+            Next
+            Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
+            Ctl(Frm, "Txt_Get_Qty").Text = "10"
+            Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+            ' F1's save (program 691); the till's process has no back office function-key rows.
+            Assert.True(CBool(Run(Frm, "UpdateData")), String.Join(" | ", Messages))
+        End Using
+    End Sub
+
+    Private Shared Sub Remove_Offer()
+        For Each Table As String In {"Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+            Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Offer_Name)
+        Next
+    End Sub
+
+    ''' <summary>Two Coffee on table 4 paid in cash: the bill number (the offer valid until To_Date).</summary>
+    Private Shared Function Sell_Two_Coffee(ByVal To_Date As Date) As Long
+        Define_Offer(To_Date)
+        Messages.Clear()
+        Free_Table(4)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Dim Last_Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T4")
+            Sell(Sales, "Coffee", "Coffee")
+            Tender_Key(Sales, "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Assert.True(Bill > Last_Bill, "No bill; dialogs: " & String.Join(" | ", Messages))
+            Assert.Empty(Messages)
+            Return Bill
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Offer_Gives_Its_Discount_On_The_Bill()
+        Try
+            Dim Bill As Long = Sell_Two_Coffee(Today.AddDays(10))
+            ' The 10 is shared by the two Coffee the rule counts: 5% off each 15.00, 1.50 in all.
+            Dim Code As Long = CLng(Value("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Offer_Name))
+            Assert.Equal(2, CInt(Value("Select count(*) from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Offer_Code = @P1 and Bill_Item_Disc_Perc = 5", Bill, Code)))
+            Assert.Equal(28.5D, CDec(Value("Select sum(Bill_Net_Amt) from Tran_Sales_Dtl where Bill_No = @P0", Bill)))
+        Finally
+            Remove_Offer()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Offer_Past_Its_Period_Gives_Nothing()
+        Try
+            Dim Bill As Long = Sell_Two_Coffee(Today.AddDays(-1))
+            Assert.Equal(0, CInt(Value("Select count(*) from Tran_Sales_Dtl where Bill_No = @P0 and isnull(Bill_Offer_Code, 0) <> 0", Bill)))
+            Assert.Equal(30D, CDec(Value("Select sum(Bill_Net_Amt) from Tran_Sales_Dtl where Bill_No = @P0", Bill)))
+        Finally
+            Remove_Offer()
+        End Try
+    End Sub
+End Class
