@@ -27,103 +27,65 @@ Module ModPrintJobs
         Return Doc_Print
     End Function
 
-    Public Sub PrintPurchase(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+    ''' <summary>Runs the document's entry point (Print_Doc) on a Cls_Print of New_Print; an error is shown under Sub_Name.</summary>
+    Private Sub Print_Job(ByVal Sub_Name As String, ByVal Tran_No As Long, ByVal Print_Ini As Print_Configuration, ByVal Print_Duplicate As Boolean,
+                          ByVal Print_Preview As Boolean, ByVal Dos_Mode As Boolean, ByVal Print_Doc As Action(Of Cls_Print))
         Try
-            New_Print(Tran_No, Purchase_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase()
+            Print_Doc(New_Print(Tran_No, Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode))
         Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintPurchase", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg("ModPrintJobs", Sub_Name, ex, "", MsgBoxStyle.Critical)
         End Try
+    End Sub
+
+    Public Sub PrintPurchase(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Print_Job("PrintPurchase", Tran_No, Purchase_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Purchase())
     End Sub
 
     Public Sub PrintPurchaseReturn(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, PurchaseRet_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase_Return()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintPurchaseReturn", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintPurchaseReturn", Tran_No, PurchaseRet_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Purchase_Return())
     End Sub
 
     Public Sub PrintPurchaseOrder(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, PurchaseOrd_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Purchase_Order()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintPurchaseOrder", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintPurchaseOrder", Tran_No, PurchaseOrd_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Purchase_Order())
     End Sub
 
     Public Sub PrintReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Receipt()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintReceipt", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintReceipt", Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Receipt())
     End Sub
 
     Public Sub PrintDueReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Due_Receipt()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintDueReceipt", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintDueReceipt", Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Due_Receipt())
     End Sub
 
     Public Sub PrintChitReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Chit_Receipt()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintChitReceipt", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintChitReceipt", Tran_No, Receipt_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Chit_Receipt())
     End Sub
 
     Public Sub PrintPayment(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, Payment_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Payment()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintPayment", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintPayment", Tran_No, Payment_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Payment())
     End Sub
 
     ''' <summary>An expense voucher (Expense True) or an income voucher.</summary>
     Public Sub PrintVoucher(ByVal Expense As Boolean, ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            Dim Doc_Print As Cls_Print = New_Print(Tran_No, Expense_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode)
-            If Expense Then Doc_Print.Print_Expense() Else Doc_Print.Print_Income()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintVoucher", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintVoucher", Tran_No, Expense_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode,
+                  Sub(Doc_Print) If Expense Then Doc_Print.Print_Expense() Else Doc_Print.Print_Income())
     End Sub
 
     Public Sub PrintPickList(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, PickList_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_PickList()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintPickList", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintPickList", Tran_No, PickList_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_PickList())
     End Sub
 
     Public Sub PrintSto(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, Sto_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Sto()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintSto", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintSto", Tran_No, Sto_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Sto())
     End Sub
 
     ''' <summary>The pickup memo of an Lr entry (Tran_Lr_Head.Lr_Seq_No).</summary>
     Public Sub PrintLrEntry(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False)
-        Try
-            New_Print(Tran_No, PurcLr_Print_Ini, Print_Duplicate, Print_Preview, False).Print_Lr_Entry()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintLrEntry", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintLrEntry", Tran_No, PurcLr_Print_Ini, Print_Duplicate, Print_Preview, False, Sub(Doc_Print) Doc_Print.Print_Lr_Entry())
     End Sub
 
     Public Sub PrintPayment_Approval(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Try
-            New_Print(Tran_No, PaymentConfirmation_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode).Print_Payment_Approval()
-        Catch ex As Exception
-            ShowErrorMsg("ModPrintJobs", "PrintPayment_Approval", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Job("PrintPayment_Approval", Tran_No, PaymentConfirmation_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Payment_Approval())
     End Sub
 
 End Module
