@@ -82,6 +82,8 @@ Friend Module Touch
         Sess.Show()
         Dim Start As Cls_Button = Field(Sess, "Btn_Start")
         If Start.Enabled Then Run(Sess, "Obj_Button_Selected", Start, New DataView) Else Sess.Close()
+        ' The start's own "Session started successfully" is no dialog of the job under test.
+        Messages.Clear()
     End Sub
 
     ''' <summary>No open ticket on dine-in table Table_No (what an earlier run left there).</summary>
