@@ -1,6 +1,26 @@
 Partial Public Class Cls_Print
 
     ''' <summary>
+    ''' Prints sales order Print_RefNo (Tran_SalesOrd_Head.SalOrd_No) on its slip: its lines, the advance
+    ''' paid on it, its customer and shipping address, and its note.
+    ''' </summary>
+    Public Sub Print_Sales_Order()
+        Dim No As String = CStr(Val(Prop_Print_RefNo))
+        Dv_Head = Load_Print_Dv("Select * from Tran_SalesOrd_Head with (nolock) where SalOrd_No = @P0", "SalesOrd_Print_Head", "", No)
+        Dv_Dtl = Load_Print_Dv("Select * from Tran_SalesOrd_Dtl with (nolock) where SalOrd_No = @P0 order by SalOrd_Sno", "SalesOrd_Print_Dtl", "", No)
+        Dv_Item = Get_Item_Master_Print_Dv()
+        Dv_Paym = Load_Print_Dv("Select p.Bill_Paym_Amount, t.Description from Tran_Paym_Dtl p with (nolock) left outer join Mast_Tender t with (nolock) on t.Tid_Pk = p.Bill_Paym_TenderCode" &
+                                " where p.Bill_Paym_Tran_Type = @P0 and p.Bill_Paym_Tran_No = @P1", "SalesOrd_Print_Paym", "", CInt(ClsTransaction.Transaction.Nt_Sales_Order), Val(Dv_Head(0)("SalOrd_Ref_No") & ""))
+        Dv_Cust = Get_Cust_Master_Print_Dv(Val(Dv_Head(0)("SalOrd_Cust_Code") & ""))
+        Dv_Ship_Adress = Load_Print_Dv("Select * from Tran_SalesOrd_Head_ShipAdr s with (nolock) inner join Mast_Cust_ShipAdr a with (nolock) on a.CustShip_Code = s.SalOrd_Ship_Code where s.SalOrd_No = @P0", "SalesOrd_Print_ShipAdr", "", No)
+        Dv_Note = Load_Print_Dv("Select * from Tran_SalesOrd_Head_Note with (nolock) where SalOrd_No = @P0", "SalesOrd_Print_Note", "", No)
+        Dim Doc As New System.Drawing.Printing.PrintDocument
+        If SalesOrd_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = SalesOrd_Print_Ini.Printer_Name
+        AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Sales_Order_WinPrint_Job_01
+        Print_Or_Preview(Doc)
+    End Sub
+
+    ''' <summary>
     ''' Draws one sales order slip top to bottom on a single page. r is the running y position, and
     ''' each section moves it down before drawing.
     ''' </summary>

@@ -406,14 +406,14 @@ Partial Public Class Cls_Print
 
             End If
 
-            ' Every file in Save_Print_Path is attached, not only the ones printed by this call.
+            ' The pages of this document that the export print saved in Save_Print_Path are attached.
             ' If the folder does not exist the list stays empty and the email is still sent with
             ' no attachment.
             If Prop_Print_Email_Status > 0 Then
                 Dim PdfFiles As New ArrayList
                 If IO.Directory.Exists(Save_Print_Path) Then
                     DirInfo = New IO.DirectoryInfo(Save_Print_Path)
-                    DirFileInfo = DirInfo.GetFiles
+                    DirFileInfo = DirInfo.GetFiles("BILL_" & Save_Print_DocNo & "_*")
                     For Each DirFileListInfo In DirFileInfo
                         PdfFiles.Add(DirFileListInfo.FullName)
                     Next

@@ -63,13 +63,28 @@ Partial Public Class Cls_Print
     End Function
 
 
+    ''' <summary>
+    ''' Prints the acknowledgement of job card Print_RefNo (customer and engineer copies): the card with
+    ''' its customer (by the card's mobile), its item and its service type.
+    ''' </summary>
+    Public Sub Print_JobCard_Acknowledgement()
+        Dim Card As String = " From Srv_Tran_Job_Card_Head h with (nolock)"
+        Dv_Job_Detail = Load_Print_Dv("Select h.JobCard_No as JobCard_Ref_No, h.JobCard_Date, h.JobCard_Date as JobCard_Delivery_Date, h.JobCard_Est_Amt as JobCard_Amount," &
+                                      " isnull((Select top 1 Cust_Name from Mast_Customer where Cust_Mobile = h.JobCard_Cust_Mobile), '') as Cust_Name, h.JobCard_Cust_Mobile as Cust_Mobile," &
+                                      " isnull(h.JobCard_Srv_Type, 0) as JobCard_Item_Code, h.JobCard_Item as Item_Name, 1 as Jobcard_Qty, '' as JobCard_Complaint" & Card & " where h.JobCard_No = @P0",
+                                      "JobCard_Ack_Detail", "", Val(Prop_Print_RefNo))
+        Dv_Job_Serive_Type = Load_Print_Dv("Select h.JobCard_Srv_Type as JobCard_Item_Code, s.Eng_Name as Srvtype_Name, h.JobCard_Est_Amt as JobCard_Srv_Amount" & Card &
+                                           " inner join Srv_Mast_Engineer s with (nolock) on s.Eng_Code = h.JobCard_Srv_Type where h.JobCard_No = @P0", "JobCard_Ack_SrvType", "", Val(Prop_Print_RefNo))
+        Print_Or_Preview(JobCard_AckPrint_Job_01())
+    End Sub
+
     Private Function JobCard_AckPrint_Job_01() As PrintDocument
         Dim Pdoc As New PrintDocument
         If JobCard_Print_Ini.Printer_Name <> String.Empty Then
             Pdoc.PrinterSettings.PrinterName = JobCard_Print_Ini.Printer_Name
         End If
 
-        Dim ppaper As RectangleF = Pdoc.DefaultPageSettings.PrintableArea
+        Dim ppaper As RectangleF = Printable_Area(Pdoc.DefaultPageSettings)
         Dim pimage As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(ppaper.Width)), Convert.ToInt32(Math.Floor(ppaper.Height)))
         Dim pg As Graphics = Graphics.FromImage(pimage)
 

@@ -208,6 +208,9 @@ Partial Public Class Cls_Print
         Email_Port = CInt(Val(Dv(0)("Email_Smtp_Port") & ""))
         Email_UserName = Trim(Dv(0)("Email_Smtp_UserName") & "")
         Email_Password = Trim(Dv(0)("Email_Smtp_Password") & "")
+        ' The export print saves the document's pages here (Save_PrintPage_Sales); the mail attaches them.
+        Save_Print_Path = MyappPath & "\Images\BILL"
+        IO.Directory.CreateDirectory(Save_Print_Path)
 
     End Sub
 

@@ -260,14 +260,14 @@ Partial Public Class Cls_Print
 
             End If
 
-            ' The email attaches every file in Save_Print_Path, not only this document's output.
+            ' The email attaches the pages of this document that the export print saved in Save_Print_Path.
             ' If the folder is missing, the list is empty and the email is still sent without
             ' attachments.
             If Prop_Print_Email_Status > 0 Then
                 Dim Files_List As New ArrayList
                 If Directory.Exists(Save_Print_Path) Then
                     DirInfo = New System.IO.DirectoryInfo(Save_Print_Path)
-                    DirFileInfo = DirInfo.GetFiles
+                    DirFileInfo = DirInfo.GetFiles("BILL_" & Save_Print_DocNo & "_*")
                     For Each DirFileListInfo In DirFileInfo
                         Files_List.Add(DirFileListInfo.FullName)
                     Next

@@ -311,7 +311,10 @@ Partial Public Class Cls_Print
         For i = 0 To info.Length - 1
             ' Files are named from Save_Print_DocNo and a 1-based page number, so the PDF step
             ' below must build the same paths. The Images\BILL folder must already exist.
-            info(i).Image.Save(MyappPath + "\Images\BILL\BILL_" + Save_Print_DocNo + "_Page_" & (i + 1) & ".jpg")
+            ' Written through a FileStream: the program's paths reach the file system as the runtime maps them.
+            Using Page_File As New IO.FileStream(MyappPath + "\Images\BILL\BILL_" + Save_Print_DocNo + "_Page_" & (i + 1) & ".jpg", IO.FileMode.Create)
+                info(i).Image.Save(Page_File, Imaging.ImageFormat.Jpeg)
+            End Using
         Next i
 
         If Prop_Print_Pdf_FileName <> "" Then

@@ -114,7 +114,7 @@ Partial Public Class FrmDistItem
                     Col.Width = Math.Max(CInt(.Width * Val(Cols(C, 2))), 10)
                     Col.Visible = Val(Cols(C, 2)) > 0
                     Col.ReadOnly = Cols(C, 3) = ""
-                    Col.Tag = If(Cols(C, 3) = "", "DISABLED", "")
+                    Col.Tag = If(Cols(C, 3) = "", "DISABLED", "TABSTOP")
                     Col.SortMode = DataGridViewColumnSortMode.NotSortable
                     .Columns.Add(Col)
                 Next

@@ -48,8 +48,8 @@ Partial Public Class FrmDistItem
 
                     .RowCount = Tmp_dv.Count
                     ' Every row shares the one Trans_no filtered on, so the first row supplies the
-                    ' driver, vehicle and date.
-                    CmbDriver.SelectedValue = Tmp_dv.Item(0)("Trans_Driver_id") & ""
+                    ' driver (its code as stored: Mono's combo finds only a value of the same type), vehicle and date.
+                    CmbDriver.SelectedValue = Tmp_dv.Item(0)("Trans_Driver_id")
                     Txt_Veichle.Text = Tmp_dv.Item(0)("Trans_Veichle_No") & ""
                     ' The text is turned into a date by late binding under Option Strict Off.
                     DtpFrmdt.Value = (Tmp_dv.Item(0)("Trans_Date") & "")
@@ -123,7 +123,8 @@ Partial Public Class FrmDistItem
         ' When nothing matches, the grid keeps whatever rows it already held.
         If Tmp_dv.Count > 0 Then
             With Dgv_Item
-                .RowCount = Tmp_dv.Count
+                ' The grid keeps its new row below the items.
+                .RowCount = Tmp_dv.Count + 1
                 For i As Integer = 0 To Tmp_dv.Count - 1
                     .Item(FlexSm_Sno, i).Value = i + 1
                     .Item(FlexSman_Item_code, i).Value = Tmp_dv.Item(i)("Item_code") & ""

@@ -277,7 +277,8 @@ Partial Public Class FrmDistItem
                 ' Every row shares this Scom_No, because the query filters on it.
                 Scomcode = CInt(Dv(0)("Scom_No"))
                 With Dgv_Item
-                    .RowCount = Dv.Count
+                    ' The grid keeps its new row below the commission's rows.
+                    .RowCount = Dv.Count + 1
                     For RowNo As Integer = 0 To Dv.Count - 1
                         .Item(FlexSman_Sno, RowNo).Value = RowNo + 1
                         .Item(FlexSman_Batch_code, RowNo).Value = Val(Dv(RowNo)("Scom_Batch_code") & "")

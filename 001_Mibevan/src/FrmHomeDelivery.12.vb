@@ -1466,10 +1466,15 @@ Partial Public Class FrmHomeDelivery
             With Bill_PrintCls
                 .Print_CompName = InstComp_Name
                 .Print_CompAddr1 = InstComp_Address_Print
+                .Print_CompAddr = InstComp_Address : .Print_CompPlace = InstComp_Place : .Print_CompCity = InstComp_City
+                .Print_CompPin = InstComp_Pin : .Print_CompPhone = InstComp_Phone : .Print_CompTin = InstComp_Tin
                 .Print_Job_Id = PurchaseAck_Print_Ini.Profile_Id
                 .DosMode_Print = PurchaseAck_Print_Ini.Dos_Mode
                 .Print_RefNo = PurAck_Print_No
                 .Print_Preview = False
+                ' A distributor set to get his mail (Mast_Email_Dtl of this screen) is mailed the acknowledgement.
+                Email_Status = Val(Con.GetValue_Params("Select Email_Status from Mast_Email_Dtl with (nolock) where Email_Screen_Code = @P0 and Email_Ledger_Code = @P1", ClsTransaction.Transaction.Nt_Purchase_Acknowledgement, Val(TxtDistCode.Text)) & "")
+                .Print_Email_Status = Email_Status
                 .Print_Purchase_Acknowledgement()
             End With
         Catch ex As Exception

@@ -263,13 +263,14 @@ Partial Public Class FrmOpening
         Try
             Dim Item_Code As Long = If(sender Is Bp_Item, Val(Bp_Item.Item("Code", Bp_Item.CurrentRow.Index).Value & ""), Val(TxtItemCode.Text))
             If Item_Code = 0 Then Exit Sub
-            Con.Remove_DataTable("Opening_Batch_Lov", False)
+            ' The list reads its column types from the table it is named after.
+            Con.Remove_DataTable(Lov_Batch.DataTableName, False)
             Con.Fill_DataSet_Params("Select Batch_Code, Batch_Batch_No, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Exp_Dt, Batch_Pkd_Dt" &
-                                    " from Mast_Item_Batch where Batch_Item_Code = @P0 and Batch_Cur_Stock > 0 Order by Batch_Code", "Opening_Batch_Lov", Item_Code)
+                                    " from Mast_Item_Batch where Batch_Item_Code = @P0 and Batch_Cur_Stock > 0 Order by Batch_Code", Lov_Batch.DataTableName, Item_Code)
             If Not Lov_Item.Visible Then Hide_Panel_ForLov()
             Pan_Lov.Visible = True
             With Lov_Batch
-                .Sql_DataView = New DataView(Con_DataSet.Tables("Opening_Batch_Lov"))
+                .Sql_DataView = New DataView(Con_DataSet.Tables(.DataTableName))
                 .Visible = True
                 .BringToFront()
                 .Display()

@@ -264,7 +264,8 @@ Partial Public Class FrmOpening
     End Function
 
     ''' <summary>
-    ''' A split line: with Source the item taken (Sno 0, its batch TxtBatchCode, the split's value),
+    ''' A split line: with Source the item taken (Sno 100001, after every line, as the split report reads it;
+    ''' its batch TxtBatchCode, the split's value),
     ''' else grid line i.
     ''' </summary>
     Private Function Insert_Split_Dtl(ByVal Obj As Cls_Tran_Split, ByVal i As Integer, ByVal Tran_No As Long, ByVal Comp_Code As Integer,
@@ -272,7 +273,7 @@ Partial Public Class FrmOpening
         With Obj
             .Split_Dtl_No = CInt(Tran_No) : .Split_Dtl_Comp_Code = Comp_Code : .Split_Dtl_Loca_Code = Loca_Code
             If Source Then
-                .Split_Dtl_Tran_Id = CInt(Val(TxtBatchCode.Text)) : .Split_Dtl_Sno = 0 : .Split_Dtl_Item_Code = CInt(Val(TxtItemCode.Text)) : .Split_Dtl_Qty = Val(TxtQty.Text)
+                .Split_Dtl_Tran_Id = CInt(Val(TxtBatchCode.Text)) : .Split_Dtl_Sno = 100001 : .Split_Dtl_Item_Code = CInt(Val(TxtItemCode.Text)) : .Split_Dtl_Qty = Val(TxtQty.Text)
                 .Split_Dtl_Cost = Val(TxtNetCost.Text) : .Split_Dtl_Taxable_Cost = Val(TxtNetCost.Text) : .Split_Dtl_Vat_Perc = 0 : .Split_Dtl_Vat_Amt = 0
             Else
                 .Split_Dtl_Tran_Id = CInt(Cell(i, "BatchDtlId")) : .Split_Dtl_Sno = CInt(Cell(i, "Sno")) : .Split_Dtl_Item_Code = CInt(Cell(i, "Code")) : .Split_Dtl_Qty = Cell(i, "Qty")

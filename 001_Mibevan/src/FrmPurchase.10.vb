@@ -8,10 +8,11 @@ Partial Public Class FrmPurchase
 
     ''' <summary>
     ''' Recalculates the lines by the formula and rounds the net: row 90 of the totals grid holds
-    ''' the round off, row 91 the rounded net (as the sales screens do).
+    ''' the round off, row 91 the rounded net (as the sales screens do). The formulas are those of
+    ''' the purchase category 156 (Mast_Formula_Cat_Dtl), as the variant lines' call passes it.
     ''' </summary>
     Private Sub CalcTotal(ByVal Sender As Object, ByVal ColIndex As Integer, ByVal RowIndex As Integer, ByVal EditingText As String, ByVal Tot_Grid As Bp_dataGridViewTotal,
-                          Optional ByVal RefreshTotal As Boolean = False, Optional ByVal HeaderCalculation As Boolean = False, Optional ByVal Formula_Cat_Code As Integer = 0,
+                          Optional ByVal RefreshTotal As Boolean = False, Optional ByVal HeaderCalculation As Boolean = False, Optional ByVal Formula_Cat_Code As Integer = 156,
                           Optional ByVal InvTot_EditMode As Boolean = False, Optional ByVal InvTot_EditingText As String = "")
         Try
             Calc_Total(Sender, ColIndex, RowIndex, EditingText, Tot_Grid, Prop_Tran_Type, XmlDir, XmlFileName, Tmp_Tran_Table_Name, RefreshTotal, HeaderCalculation, Formula_Cat_Code, Recall_TmpData(ActionType, Prop_From_Tran_Type))

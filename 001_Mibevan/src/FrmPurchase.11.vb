@@ -23,6 +23,7 @@ Partial Public Class FrmPurchase
             Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
             Prop_Multiple_Location_Code = 1
             Check_Temp_Data_XML_Dir(XmlDir, XmlFileName, Prop_Tran_Type)
+            Assign_Formula_Content()
 
             With Bp_Item
                 AddHandler .Item_Calculation, AddressOf Bp_Item_Calculation
@@ -33,9 +34,9 @@ Partial Public Class FrmPurchase
                 ", Item_Pur_TaxCode, Item_Sal_TaxCode, Item_Selling_Type, isnull(Tax_Perc, 0) as Tax_Perc" &
                 ", (Select max(Batch_Code) from Mast_Item_Batch where Batch_Item_Code = Item_Code) as Batch_Code" &
                 " from Mast_Item left join Mast_Tax on Tax_Code = Item_Pur_TaxCode where isnull(Item_Status, 1) = 1"
-            Lov_Dist.Sql_Query = "Select Dist_Code, Dist_Name, Dist_Address_1, Dist_Phone_1, Dist_Gst_Number from Mast_Distributor where isnull(Dist_Status, 1) = 1"
+            Lov_Dist.Sql_Query = "Select Dist_Code, Dist_Name, Dist_Address_1, Dist_Phone_1, Dist_Gst_Number, isnull(Dist_Formula, 0) as Dist_Formula from Mast_Distributor where isnull(Dist_Status, 1) = 1"
             For Each Lov As Object() In {New Object() {Lov_Item, ",Id,Name,MRP,Selling,Cost,,,,,,,", "0,0.15,0.45,0.1,0.1,0.1,0,0,0,0,0,0,0", "Item_Id", "Select Item"},
-                                         New Object() {Lov_Dist, ",Name,Address,Phone,GST", "0,0.4,0.3,0.15,0.15", "Dist_Name", "Select Distributor"}}
+                                         New Object() {Lov_Dist, ",Name,Address,Phone,GST,", "0,0.4,0.3,0.15,0.15,0", "Dist_Name", "Select Distributor"}}
                 With CType(Lov(0), ZendeNo.Bp_Lov)
                     .Column_Caption = Lov(1) : .Column_Width = Lov(2) : .Column_Sort = Lov(3) : .Column_Sort_Order = ""
                     .DataTableName = "Purchase_" & .Name
@@ -199,6 +200,7 @@ Partial Public Class FrmPurchase
                     TxtDistAddr.Text = Dr("Dist_Address_1") & ""
                     TxtDistPhone.Text = Dr("Dist_Phone_1") & ""
                     TxtDistVat.Text = Dr("Dist_Gst_Number") & ""
+                    Formul_Id = Val(Dr("Dist_Formula") & "")
                     Lov_Canceled()
                     TxtInvoiceNo.Focus()
                     Exit Sub
@@ -215,6 +217,8 @@ Partial Public Class FrmPurchase
                 If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Purchase_Return Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Damage_stock_Entry Then
                     Bp_Item.Item("BatchSumId", Row).Value = Dr("Batch_Code")
                 End If
+                ' The line is worked out by the distributor's purchase formula.
+                Bp_Item.Item("Formula_Id", Row).Value = Formul_Id
                 If Val(Bp_Item.Item("Sno", Row).Value & "") = 0 Then Bp_Item.Item("Sno", Row).Value = Row + 1
                 Lov_Canceled()
                 Bp_Item.Focus()

@@ -133,6 +133,13 @@ Partial Public Class FrmRateEdit
             If Entry_Refused(Val(TxtNewSelling.Text) > Val(TxtNewMrp.Text), TxtNewMrp, "New Selling must be less than or equal to New Mrp") Then Return False
             ' A single price product (Item_Selling_Type 1) sells every batch at one price: all its batches change.
             Dim Single_Price As Boolean = Val(Con.GetValue_Params("Select Item_Selling_Type from Mast_Item where Item_Code = @P0", Val(TxtItemCode.Text)) & "") = 1
+            ' The change is kept for the price change report (4017), with the batch's prices before it.
+            Dim Old As DataRow = Con_DataSet.Tables("RateEdit_Batch").Rows(0)
+            Dim Msg As String = Insert_Audit_Change_Selling(Val(Con.GetValue("Select isnull(max(RE_No), 0) + 1 from Audit_Rate_Edit") & ""), Val(TxtItemCode.Text), Val(TxtBatchCode.Text),
+                                                            Val(TxtSelling.Text), Val(TxtMrp.Text), Val(TxtBatchCode.Text), Val(TxtNewSelling.Text), Val(TxtNewMrp.Text), Login_Id, Till_Name,
+                                                            Val(Old("Batch_WS_Price1") & ""), Val(TxtWsPrice1.Text), Val(Old("Batch_Ws_Price2") & ""), Val(TxtWsPrice2.Text),
+                                                            Val(Old("Batch_WS_Price3") & ""), Val(TxtWsPrice3.Text))
+            If Msg <> "" Then Throw New Exception(Msg)
             Con.Execute_Params("Update Mast_Item_Batch set Batch_Selling = @P0, Batch_Mrp = @P1, Batch_WS_Price1 = @P2, Batch_Ws_Price2 = @P3, Batch_WS_Price3 = @P4 where " & If(Single_Price, "Batch_Item_Code = @P6", "Batch_Code = @P5"),
                                Val(TxtNewSelling.Text), Val(TxtNewMrp.Text), Val(TxtWsPrice1.Text), Val(TxtWsPrice2.Text), Val(TxtWsPrice3.Text), Val(TxtBatchCode.Text), Val(TxtItemCode.Text))
             Con.Execute_Params("Update Mast_Item set Item_Selling = @P0, Item_Mrp = @P1 where Item_Code = @P2", Val(TxtNewSelling.Text), Val(TxtNewMrp.Text), Val(TxtItemCode.Text))

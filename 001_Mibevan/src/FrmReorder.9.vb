@@ -28,8 +28,8 @@ Partial Public Class FrmReorder
     Private FlexPrv_Profit As Integer
     Private FlexPrv_Roi As Integer
     Private FlexPrv_NetCost As Integer
-    Private FlexSch_Item_code, FlexSch_Item_SugQty, FlexSch_Item_Qty_send As String
-    Private Sch_Print As Cls_Print
+    Private FlexSch_Item_code As String = "FlexSch_Item_code", FlexSch_Item_SugQty As String = "FlexSch_Item_SugQty", FlexSch_Item_Qty_send As String = "FlexSch_Item_Qty_send"
+    Private Sch_Print As New Cls_Print
     Private Dgv_Prvdtl As New DataGridView
     Private It_Code As Integer
     Private BtnHistory As New Button
@@ -447,7 +447,9 @@ Partial Public Class FrmReorder
             If Code = 0 AndAlso Lov_Dv IsNot Nothing AndAlso Row_Index < Lov_Dv.Count Then Code = Val(Lov_Dv(Row_Index)("Dist_Code") & "")
             If Code = 0 Then Exit Sub
             Txt_DistCode.Text = Code
-            Txt_DistName.Text = Con.GetValue_Params("Select Dist_Name From Mast_Distributor with (nolock) where Dist_Code = @P0", Code) & ""
+            ' An indent request (8016) is a branch's: its name is the branch's, and its list every active item at the item's cost.
+            Dim Indent As Boolean = Prop_Tran_Type = ClsTransaction.Transaction.Nt_IndentRequest
+            Txt_DistName.Text = Con.GetValue_Params(If(Indent, "Select Branch_Name From Mast_Branch with (nolock) where Branch_Code = @P0", "Select Dist_Name From Mast_Distributor with (nolock) where Dist_Code = @P0"), Code) & ""
             If Not Load_Items Then Exit Sub
             Dim Months As Integer = Math.Max(Cfg_Reorder_Average_Month_Sales, 1)
             Con.Remove_DataTable("Reorder_Dist_Items", False)
@@ -455,7 +457,7 @@ Partial Public Class FrmReorder
                                     ", isnull((Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = D.DistItem_Item_Code), D.DistItem_Mrp) As Mrp" &
                                     ", isnull((Select sum(Batch_Cur_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = D.DistItem_Item_Code), 0) As Cur_Stock" &
                                     ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl S where S.Bill_Item_Code = D.DistItem_Item_Code and S.Bill_Date >= @P1), 0) As Sales_Qty" &
-                                    " From Mast_Dist_Item_Dtl D with (nolock) Inner join Mast_Item I with (nolock) on I.Item_Code = D.DistItem_Item_Code and I.Item_Status = 1" &
+                                    " From " & If(Indent, "(Select Item_Code As DistItem_Item_Code, Item_Net_Cost As DistItem_Cost, Item_Mrp As DistItem_Mrp, @P0 As DistItem_Dist_Code From Mast_Item)", "Mast_Dist_Item_Dtl") & " D Inner join Mast_Item I with (nolock) on I.Item_Code = D.DistItem_Item_Code and I.Item_Status = 1" &
                                     " where D.DistItem_Dist_Code = @P0 Order by Item_Name", "Reorder_Dist_Items", Code, Prop_SystemDate.AddMonths(-Months))
             Dim Items As DataTable = Con_DataSet.Tables("Reorder_Dist_Items")
             With Dgv_Item
@@ -538,35 +540,47 @@ Partial Public Class FrmReorder
 
     ''' <summary>
     ''' The items of a stock schedule (Mast_Schedule_Item_Dtl, any of its four schedules) in the
-    ''' schedule grid, with their stock, prices and last quantities; Show_Empty tells when none.
+    ''' schedule grid, with their stock, prices, last quantities and the quantity sold since their
+    ''' last refill, which is suggested. Upload (the upload key) shows the quantity to send, the
+    ''' suggested one, which Accept then saves; the Load button hides it again.
     ''' </summary>
-    Private Sub Fill_Item_Schedule(ByVal Sch_Code As Long, ByVal Show_Empty As Boolean)
+    Private Sub Fill_Item_Schedule(ByVal Sch_Code As Long, ByVal Upload As Boolean)
         Try
-            Con.Remove_DataTable("Reorder_Schedule_Items", False)
-            Con.Fill_DataSet_Params("Select S.*, Item_Id, Item_Name, (Select sum(Batch_Cur_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Cur_Stock" &
-                                    ", (Select sum(Batch_Damage_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Damage_Stock" &
-                                    ", (Select max(Batch_Selling) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Selling" &
-                                    ", (Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Mrp" &
-                                    " From Mast_Schedule_Item_Dtl S Inner join Mast_Item I on I.Item_Code = S.SchItem_Item_Code" &
-                                    " where @P0 in (S.SchItem_sch1, S.SchItem_sch2, S.SchItem_sch3, S.SchItem_sch4) Order by Item_Name", "Reorder_Schedule_Items", Sch_Code)
-            Dim Items As DataTable = Con_DataSet.Tables("Reorder_Schedule_Items")
-            If Items.Rows.Count = 0 AndAlso Show_Empty Then Bp_Confirm("No items in this schedule", "Schedule", MessageBoxIcon.Information)
+            If Not Upload OrElse Dgv_Item.RowCount = 0 OrElse Dgv_Item.Item(FlexSch_Item_code, 0).Value & "" = "" Then
+                Con.Remove_DataTable("Reorder_Schedule_Items", False)
+                Con.Fill_DataSet_Params("Select S.*, Item_Id, Item_Name, (Select sum(Batch_Cur_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Cur_Stock" &
+                                        ", (Select sum(Batch_Damage_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Damage_Stock" &
+                                        ", (Select max(Batch_Selling) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Selling" &
+                                        ", (Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Mrp" &
+                                        ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl D where D.Bill_Item_Code = S.SchItem_Item_Code and D.Bill_Date >= Cast(S.SchItem_LastUpdt_Time As Date)), 0) As Sold_Qty" &
+                                        " From Mast_Schedule_Item_Dtl S Inner join Mast_Item I on I.Item_Code = S.SchItem_Item_Code" &
+                                        " where @P0 in (S.SchItem_sch1, S.SchItem_sch2, S.SchItem_sch3, S.SchItem_sch4) Order by Item_Name", "Reorder_Schedule_Items", Sch_Code)
+                Dim Items As DataTable = Con_DataSet.Tables("Reorder_Schedule_Items")
+                If Items.Rows.Count = 0 Then Bp_Confirm("No items in this schedule", "Schedule", MessageBoxIcon.Information)
+                With Dgv_Item
+                    .RowCount = 0
+                    .RowCount = Items.Rows.Count
+                    For R As Integer = 0 To Items.Rows.Count - 1
+                        Dim Row As DataRow = Items.Rows(R)
+                        .Item(FlexSch_Sno, R).Value = R + 1
+                        .Item(FlexSch_Item_code, R).Value = Row("SchItem_Item_Code")
+                        .Item(FlexSch_Item_Id, R).Value = Row("Item_Id")
+                        .Item(FlexSch_Item_Name, R).Value = Row("Item_Name")
+                        .Item(FlexSch_Lastupdt_Date, R).Value = Row("SchItem_LastUpdt_Time")
+                        .Item(FlexSch_Sch1_Qty, R).Value = Row("SchItem_Sch1_Qty") & "" : .Item(FlexSch_Sch2_Qty, R).Value = Row("SchItem_Sch2_Qty") & ""
+                        .Item(FlexSch_Sch3_Qty, R).Value = Row("SchItem_Sch3_Qty") & "" : .Item(FlexSch_Sch4_Qty, R).Value = Row("SchItem_Sch4_Qty") & ""
+                        .Item(FlexSch_Item_SoldQty, R).Value = Row("Sold_Qty") : .Item(FlexSch_Item_SugQty, R).Value = Row("Sold_Qty")
+                        .Item(FlexSch_Item_Selling, R).Value = Row("Selling") & "" : .Item(FlexSch_Item_Mrp, R).Value = Row("Mrp") & ""
+                        .Item(FlexSch_Item_Stock, R).Value = Row("Cur_Stock") & "" : .Item(FlexSch_Damage_Stock, R).Value = Row("Damage_Stock") & ""
+                        .Item(FlexSch_Item_LastTransQty, R).Value = Row("SchItem_LastTrans_Qty") & ""
+                        .Item(Flexsch_Item_LastSug_qty, R).Value = Row("SchItem_Last_Suggest_Qty") & ""
+                    Next
+                End With
+            End If
             With Dgv_Item
-                .RowCount = 0
-                .RowCount = Items.Rows.Count
-                For R As Integer = 0 To Items.Rows.Count - 1
-                    Dim Row As DataRow = Items.Rows(R)
-                    .Item(FlexSch_Sno, R).Value = R + 1
-                    .Item(FlexSch_Item_code, R).Value = Row("SchItem_Item_Code")
-                    .Item(FlexSch_Item_Id, R).Value = Row("Item_Id")
-                    .Item(FlexSch_Item_Name, R).Value = Row("Item_Name")
-                    .Item(FlexSch_Lastupdt_Date, R).Value = Row("SchItem_LastUpdt_Time")
-                    .Item(FlexSch_Sch1_Qty, R).Value = Row("SchItem_Sch1_Qty") : .Item(FlexSch_Sch2_Qty, R).Value = Row("SchItem_Sch2_Qty")
-                    .Item(FlexSch_Sch3_Qty, R).Value = Row("SchItem_Sch3_Qty") : .Item(FlexSch_Sch4_Qty, R).Value = Row("SchItem_Sch4_Qty")
-                    .Item(FlexSch_Item_Selling, R).Value = Row("Selling") : .Item(FlexSch_Item_Mrp, R).Value = Row("Mrp")
-                    .Item(FlexSch_Item_Stock, R).Value = Row("Cur_Stock") : .Item(FlexSch_Damage_Stock, R).Value = Row("Damage_Stock")
-                    .Item(FlexSch_Item_LastTransQty, R).Value = Row("SchItem_LastTrans_Qty")
-                    .Item(Flexsch_Item_LastSug_qty, R).Value = Row("SchItem_Last_Suggest_Qty")
+                .Columns(FlexSch_Item_Qty_send).Width = If(Upload, .Width * 0.06, .Columns(FlexSch_Item_Qty_send).MinimumWidth)
+                For R As Integer = 0 To If(Upload, .RowCount - 1, -1)
+                    .Item(FlexSch_Item_Qty_send, R).Value = Val(.Item(FlexSch_Item_SugQty, R).Value & "")
                 Next
             End With
         Catch ex As Exception

@@ -25,6 +25,7 @@ Partial Public Class FrmRep_Sales
             Case Report_Sales.ScrapRet_ItemWise : Generate_Report_Nodes_ScrapRet_ItemWise(Tv_RepBar, Json)
             Case Report_Sales.Session_Report : Generate_Report_Nodes_Session(Tv_RepBar, Json)
             Case Report_Sales.Audit : Generate_Report_Nodes_Audit(Tv_RepBar, Json)
+            Case Report_Sales.Matrix_Sales : Generate_Report_Sales_Fill_Nodes_Matrix(Tv_RepBar, Json)
         End Select
     End Sub
 
@@ -51,7 +52,7 @@ Partial Public Class FrmRep_Sales
                 Case Report_Sales.Session_Report : ErrMsg = Generate_Report_Session(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
                 Case Report_Sales.Audit : ErrMsg = Generate_Report_Sales_Audit(TmpSqlTable, From_Dt, To_Dt, Filter, Prop_Multiple_Company_Code, Profit_Report_Query)
                 Case Report_Sales.Bill_Wise : ErrMsg = Generate_Report_Sales_BillWise(TmpSqlTable, From_Dt, To_Dt, "", 1, Profit_Report_Query)
-                Case Report_Sales.Item_Wise : ErrMsg = Generate_Report_Sales_ItemWise(TmpSqlTable, From_Dt, To_Dt, "", "", Profit_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material)
+                Case Report_Sales.Item_Wise, Report_Sales.Matrix_Sales : ErrMsg = Generate_Report_Sales_ItemWise(TmpSqlTable, From_Dt, To_Dt, "", "", Profit_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material)
                 Case Report_Sales.Estimate_BillWise
                     ErrMsg = Generate_Report_SalesEst_Billwise(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, Get_Default_Filter(), Prop_Multiple_Company_Code, Profit_Report_Query)
                 Case Report_Sales.SRet_Bill_Wise

@@ -344,6 +344,7 @@ Partial Public Class FrmRep_Sales
                 Case "ProfitMonSum".ToUpper : Report_ProfitMonSum()
                 Case "ProdSum".ToUpper : Show_Rows(Get_Report_Sales_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Get_Default_Filter(), "", Orders, Profit_Report_Query), "Sales Product Summary", Sub(R) Set_Report_Sales_ItemWise_ProdSum_Columns(R, "", Order_Cols))
                 Case "TaxSum".ToUpper : Report_TaxSum()
+                Case "TaxDtl".ToUpper : Report_TaxDtl()
                 Case "ScrapretProdSum".ToUpper : Show_Rows(Get_Report_ScrapRet_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Scrap Return Product Summary", Sub(R) Set_Report_ScrapRet_ItemWise_ProdSum_Columns(R, ""))
                 Case "SretProdSum".ToUpper : Show_Rows(Get_Report_SalRet_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Sales Return Product Summary", Sub(R) Set_Report_SalRet_ItemWise_ProdSum_Columns(R, ""))
                 Case "EstProdSum".ToUpper : Show_Rows(Get_Report_SalEstt_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Estimate Product Summary", Sub(R) Set_Report_SalEst_ItemWise_ProdSum_Columns(R, ""))
@@ -351,7 +352,16 @@ Partial Public Class FrmRep_Sales
                 Case "DnDetail".ToUpper : Show_Rows(Get_Report_SalDn_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Delivery Note Detail", Sub(R) Set_Report_SalDn_BillWise_Dtl_Columns(R, ""))
                 Case "DnProdSum".ToUpper : Show_Rows(Get_Report_SalDn_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Delivery Note Product Summary", Sub(R) Set_Report_SalDn_ItemWise_ProdSum_Columns(R, ""))
                 Case "SoMonSum".ToUpper : Show_Rows(Get_Report_SalOrd_BillWise_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Sales Order Monthly Summary", Sub(R) Set_Report_SalOrd_BillWise_MonSum_Columns(R, ""))
-                Case "SoDetail".ToUpper : Show_Rows(Get_Report_SalOrd_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Sales Order Detail", Sub(R) Set_Report_SalOrd_BillWise_Dtl_Columns(R, ""))
+                Case "SoDailySum".ToUpper : Show_Rows(Get_Report_SalOrd_BillWise_DailySum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Sales Order Daily Summary", Sub(R) Set_Report_SalOrd_BillWise_DailySum_Columns(R, ""))
+                Case "SoDetail".ToUpper, "SoPendingDtl".ToUpper
+                    If Rep_Type.ToUpper = "SoDetail".ToUpper Then
+                        Show_Rows(Get_Report_SalOrd_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Sales Order Detail", Sub(R) Set_Report_SalOrd_BillWise_Dtl_Columns(R, ""))
+                    Else
+                        Show_Rows(Get_Report_SalOrd_BillWise_PendDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query, Drill_Down_Report_Query), "Pending Sales Order Detail", Sub(R) Set_Report_SalOrd_BillWise_PendDtl_Columns(R, ""))
+                    End If
+                    ' Enter on an order prints it on its slip (SalesOrdPrint.Ini).
+                    MyRep.Report_Drill_Down_Query = "{0}" : MyRep.Report_Drill_Down_Param = "SalOrd_No" : MyRep.Report_Drill_Down_Report_Type = "SoPrint"
+                Case "SoPrint".ToUpper : PrintSalesOrder(Val(Drill_Down_Report_Query))
                 Case "SoProdSum".ToUpper : Show_Rows(Get_Report_SalOrd_ItemWise_ProdSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Profit_Report_Query), "Sales Order Product Summary", Sub(R) Set_Report_SalOrd_ItemWise_ProdSum_Columns(R, ""))
                 Case "ScrapretMonSum".ToUpper : Show_Rows(Get_Report_ScrapRet_BillWise_MonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Scrap Return Monthly Summary", Sub(R) Set_Report_ScrapRet_BillWise_MonSum_Columns(R, ""))
                 Case "ScrapretDetail".ToUpper : Show_Rows(Get_Report_ScrapRet_BillWise_Detail_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Scrap Return Detail", Sub(R) Set_Report_ScrapRet_BillWise_Detail_Columns(R, ""))
@@ -366,6 +376,8 @@ Partial Public Class FrmRep_Sales
                 Case "ProfitDetail".ToUpper : Report_ProfitDetail()
                 Case "ProfitProdDetail".ToUpper : Report_ProfitProdDtl()
                 Case "ProdMatSum".ToUpper : Report_ProdMatSum()
+                Case "MfrMatSum".ToUpper : Report_MfrMatSum()
+                Case "BrandMatSum".ToUpper, "MajorMatSum".ToUpper, "MinorMatSum".ToUpper, "InterMatSum".ToUpper, "FloorMatSum".ToUpper : Report_Group_MatSum(Rep_Type.ToUpper)
                 Case "SretMonSum".ToUpper : Report_SretMonSum()
                 Case "SretDailySum".ToUpper : Show_Rows(Get_Report_SalRet_BillWise_DailySum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Sales Return Daily Summary", Sub(R) Set_Report_SalRet_BillWise_DailySum_Columns(R, ""))
                 Case "SretDetail".ToUpper : Show_Rows(Get_Report_SalRet_BillWise_Dtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Profit_Report_Query), "Sales Return Detail", Sub(R) Set_Report_SalRet_BillWise_Dtl_Columns(R, ""))
@@ -377,6 +389,22 @@ Partial Public Class FrmRep_Sales
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Show_Report", ex, "", MsgBoxStyle.Critical)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The matrix summary by brand, major, minor, inter or floor (3009); a row drills into the product matrix
+    ''' summary of its group, as the manufacturer summary does.
+    ''' </summary>
+    Private Sub Report_Group_MatSum(ByVal Rep_Type As String)
+        Dim Filter As String = Get_Default_Filter(), Group As String = ""
+        Select Case Rep_Type
+            Case "BRANDMATSUM" : Group = "Brand" : Show_Rows(Get_Report_Sales_Matrix_BrandSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Filter, "", Profit_Report_Query), "Matrix Brand Sales Summary", Sub(R) Set_Report_Sales_Matrix_BrandSum_Columns(R, ""))
+            Case "MAJORMATSUM" : Group = "Maj" : Show_Rows(Get_Report_Sales_Matrix_MajorSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Filter, "", Profit_Report_Query), "Matrix Major Sales Summary", Sub(R) Set_Report_Sales_Matrix_MajorSum_Columns(R, ""))
+            Case "MINORMATSUM" : Group = "Min" : Show_Rows(Get_Report_Sales_Matrix_MinorSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Filter, "", Profit_Report_Query), "Matrix Minor Sales Summary", Sub(R) Set_Report_Sales_Matrix_MinorSum_Columns(R, ""))
+            Case "INTERMATSUM" : Group = "Int" : Show_Rows(Get_Report_Sales_Matrix_InterSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Filter, "", Profit_Report_Query), "Matrix Inter Sales Summary", Sub(R) Set_Report_Sales_Matrix_InterSum_Columns(R, ""))
+            Case "FLOORMATSUM" : Group = "Floor" : Show_Rows(Get_Report_Sales_Matrix_FloorSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Filter, "", Profit_Report_Query), "Matrix Floor Sales Summary", Sub(R) Set_Report_Sales_Matrix_FloorSum_Columns(R, ""))
+        End Select
+        MyRep.Report_Drill_Down_Query = Group & "_Name = '{0}'" : MyRep.Report_Drill_Down_Param = Group & "_Name" : MyRep.Report_Drill_Down_Report_Type = "ProdMatSum"
     End Sub
 
     ''' <summary>

@@ -857,7 +857,7 @@ Partial Class FrmSm_Jobcard_Creation
     ''' <summary>
     ''' Saves the job card (Srv_Tran_Job_Card_Head, numbered from Ref_Number 'JobCard', a group of its
     ''' own) for the customer's mobile, the item, the service type and the estimate. The customer's
-    ''' name and mobile (starred) and the item are needed.
+    ''' name and mobile (starred) and the item are needed. The card's acknowledgement is printed.
     ''' </summary>
     Private Function Save_JobCard() As Boolean
         Dim JobCard_No As Long
@@ -886,6 +886,7 @@ Partial Class FrmSm_Jobcard_Creation
             Con.Close()
         End Try
         Bp_Confirm("Please note the Job Card No : " & JobCard_No, "Job Card", MessageBoxIcon.Information)
+        PrintJobCard(JobCard_No)
         Return True
     End Function
 

@@ -3,6 +3,7 @@
 ''' current stock, and the physical stock counted is typed into Qty. Saving posts the difference to
 ''' the batch at once (a real-time update: Tran_DorrevikUpdt_Head / Dtl, Cls_Tran_StockUpdt).
 ''' Wastage entry (menu 4006, Nt_Wastage_entry): the quantity typed is written off the batch.
+''' Location transfer (menu 4011, Nt_StockTransferLocation): the quantity typed moves to the target location.
 ''' </summary>
 Partial Public Class FrmStockUpdate
 
@@ -10,13 +11,15 @@ Partial Public Class FrmStockUpdate
     Private Sub FrmStockUpdate_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             ScreenCode = CInt(Prop_Tran_Type)
-            Entry_Screen_Load(Me, Lblformhead, If(Prop_Tran_Type = ClsTransaction.Transaction.Nt_Wastage_entry, "Wastage Entry", "Stock Update"), GrpFuncKey, ScreenCode)
+            Entry_Screen_Load(Me, Lblformhead, If(Prop_Tran_Type = ClsTransaction.Transaction.Nt_Wastage_entry, "Wastage Entry",
+                              If(Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockTransferLocation, "Location Transfer", "Stock Update")), GrpFuncKey, ScreenCode)
             Prop_BookTypeCode = 1
             Prop_Voucher_Code = Get_voucher_code(Prop_Tran_Type, Prop_BookTypeCode)
             Prop_Multiple_Company_Code = If(Login_Comp = 0, 1, Login_Comp)
             Prop_Multiple_Location_Code = 1
             AddHandler Bp_Item.Item_Selected, AddressOf Bp_Item_Selected
             Latest_Batch_Lov(Lov_Item, "", "StockUpdate_Lov_Item")
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockTransferLocation Then Show_Locations()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmStockUpdate_Load", ex, "", MsgBoxStyle.Critical)
         End Try
@@ -87,6 +90,7 @@ Partial Public Class FrmStockUpdate
             Return False
         End If
         If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Wastage_entry Then Return UpdateData_Wastage(Lines)
+        If Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockTransferLocation Then Return UpdateData_Location(Lines)
         Dim Updt As New Cls_Tran_StockUpdt, Batch_Tran As New Cls_Tran_Batch, Msg As String = "", No As Long, Ref_No As Long
         Try
             Con.Open()
@@ -167,6 +171,86 @@ Partial Public Class FrmStockUpdate
             Con.RollBack()
             Con.Close()
             ShowErrorMsg(Me.Name, "UpdateData_Wastage", ex, "", MsgBoxStyle.Critical)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>The location transfer's source and target locations (Mast_Location), shown above the grid.</summary>
+    Private Sub Show_Locations()
+        Con.Remove_DataTable("StockUpdate_Location", False)
+        Con.Fill_DataSet("Select Loca_Code, Loca_Name from Mast_Location where isnull(Loca_Status, 1) = 1 order by Loca_Code", "StockUpdate_Location", False)
+        For Each Cmb As ComboBox In {CmbFromLoca, CmbToLoca}
+            Cmb.Items.Clear()
+            For Each Dr As DataRow In Con_DataSet.Tables("StockUpdate_Location").Rows
+                Cmb.Items.Add(New ItemData(Dr("Loca_Name") & "", Dr("Loca_Code") & ""))
+            Next
+            If Cmb.Items.Count > 0 Then Cmb.SelectedIndex = 0
+        Next
+        For Each Ctl As Control In {CmbFromLoca, CmbToLoca, LblFromLoca, LblToLoca}
+            Ctl.Visible = True
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Moves the quantity of each line from its batch to the item's batch of the same prices at the
+    ''' target location (found, or made, by Find_Batch_Summary_Code): a head and a line each
+    ''' (Tran_Location_Transfer_Head / Dtl, Cls_Tran_LocationTransfer), in one transaction.
+    ''' </summary>
+    Private Function UpdateData_Location(ByVal Lines As List(Of Integer)) As Boolean
+        Dim Loca As New Cls_Tran_LocationTransfer, Batch_Tran As New Cls_Tran_Batch, Msg As String = "", No As Long, Ref_No As Long
+        Dim From_Loca As Integer = Val(CmbFromLoca.SelectedItem?.ItemData_Id & ""), To_Loca As Integer = Val(CmbToLoca.SelectedItem?.ItemData_Id & "")
+        If From_Loca = To_Loca Then
+            ShowMsg(Me.Name, "Location", "Source and target location cannot be the same", MsgBoxStyle.Critical)
+            Return False
+        End If
+        Try
+            Con.Open()
+            Con.BeginTransaction()
+            No = Get_RefNum("Location Transfer", True)
+            Ref_No = GetSeqNo(Con, "Tran_Location_Transfer_Head", "", "Loca_Comp", "", "", "Loca_Ref_No", "Loca_Date", Prop_Voucher_Code,
+                              Prop_BookTypeCode, Prop_Multiple_Company_Code, 0, Till_Name, Prop_SystemDate, "", "", "")
+            If Ref_No = 0 Then Throw New Exception("No Master settings for this Transaction")
+            With Loca
+                .Location_Transfer_Head_No = No : .Location_Transfer_Head_RefNo = Ref_No : .Location_Transfer_Head_Date = Prop_SystemDate.Date
+                .Location_Transfer_Head_Comp_Code = Prop_Multiple_Company_Code : .Location_Transfer_Head_Source_Loca_Code = From_Loca
+                .Location_Transfer_Head_Target_Loca_Code = To_Loca : .Location_Transfer_Head_User_ID = Login_Id : .Location_Transfer_Head_Ctr_Code = Till_Name
+                Msg = .Insert_Location_Transfer_Header(Con)
+                If Msg <> "" Then Throw New Exception(Msg)
+                For Each R As Integer In Lines
+                    Dim Qty As Double = Val(Bp_Item.Item("Qty", R).Value & ""), Sum_Id As Long = Val(Bp_Item.Item("BatchSumId", R).Value & "")
+                    If Qty <= 0 Or Qty > Val(Bp_Item.Item("Stock", R).Value & "") Then
+                        Bp_Item.CurrentCell = Bp_Item.Item("Qty", R)
+                        Throw New Exception("Quantity of " & Bp_Item.Item("Name", R).Value & " must be more than 0 and within its stock")
+                    End If
+                    Msg = UpdateEdit_Batch_Sum(Batch_Tran, Sum_Id, Qty, -1)
+                    If Msg <> "" Then Throw New Exception(Msg)
+                    With Batch_Tran
+                        .Batch_Head_Item_Code = Val(Bp_Item.Item("Code", R).Value & "") : .Batch_Head_Mrp = Val(Bp_Item.Item("Mrp", R).Value & "")
+                        .Batch_Head_Selling = Val(Bp_Item.Item("Selling", R).Value & "") : .Batch_Head_Variant_Code = 0 : .Batch_Head_Batch_No = ""
+                        .Batch_Head_Exp_Dt = DatePharse("01/01/1900", True) : .Batch_Head_Pkd_Dt = Prop_SystemDate.Date : .Batch_Head_Cur_Stock = Qty
+                        .Batch_Head_Cust_Off = "" : .Batch_Head_Stock_Class = 1 : .Batch_Head_Book_type = Prop_BookTypeCode : .Batch_Head_StockPlusMinus = 1
+                        .Batch_Head_Comp_Code = Prop_Multiple_Company_Code : .Batch_Head_Loca_Code = To_Loca
+                        Msg = .Find_Batch_Summary_Code(Con)
+                    End With
+                    If Msg <> "" Then Throw New Exception(Msg)
+                    .Location_Transfer_Dtl_No = No : .Location_Transfer_Dtl_Sno = R + 1 : .Location_Transfer_Dtl_Item_Code = Val(Bp_Item.Item("Code", R).Value & "")
+                    .Location_Transfer_Dtl_Source_Tran_Sum_Id = Sum_Id : .Location_Transfer_Dtl_Target_Tran_Sum_Id = Batch_Tran.Batch_Head_Code : .Location_Transfer_Dtl_Qty = Qty
+                    .Location_Transfer_Dtl_Taxable_Amt = Qty * Val(Bp_Item.Item("Rate", R).Value & "") : .Location_Transfer_Dtl_Net_Amt = .Location_Transfer_Dtl_Taxable_Amt
+                    .Location_Transfer_Dtl_Comp_Code = Prop_Multiple_Company_Code : .Location_Transfer_Dtl_Loca_Code = From_Loca
+                    Msg = .Insert_Location_Transfer_Detail(Con)
+                    If Msg <> "" Then Throw New Exception(Msg)
+                Next
+            End With
+            Set_RefNum("Location Transfer", No)
+            If SetSeqNo(Con, Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, 0, Ref_No, Prop_SystemDate, Till_Name, "") = 0 Then Throw New Exception("No Master settings for this Transaction")
+            Con.CommitTransaction()
+            Con.Close()
+            Show_RefNo("Please note the Location transfer no : " & Ref_No, "")
+            Return True
+        Catch ex As Exception
+            Con.RollBack()
+            Con.Close()
+            ShowErrorMsg(Me.Name, "UpdateData_Location", ex, "", MsgBoxStyle.Critical)
             Return False
         End Try
     End Function

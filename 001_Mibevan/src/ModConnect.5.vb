@@ -225,6 +225,13 @@ Partial Module ModConnect
                 Config_Var_BarCode_PkdDt_Format_Value = Enum_Text_YearFormat.MM_YYYY
             End If
             Config_Var_Leave_Blank_Columns_Value = Val(Get_Config_Value(17, 5))
+
+            ' Centralized loyalty is general parameter 76, the "centralized CRM" whose cloud sync
+            ' 008's service runs and the loyalty download and upload (7005, 7006) run by hand.
+            Cfg_Centralized_Loyalty = Not (Val(Get_Config_Value(0, 76)) = 0)
+            ' The touch sales screen's (108) service and delivery charges, as 002's KOT screen reads them.
+            Cfg_Service_Charge_Perc = Val(Get_Config_Value(108, 11))
+            Cfg_Delivery_Charge_Perc = Val(Get_Config_Value(108, 12))
         Catch ex As Exception
         End Try
     End Sub

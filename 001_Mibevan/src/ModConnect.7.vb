@@ -46,6 +46,24 @@ Partial Module ModConnect
             ShowErrorMsg("ModConnect", "Get_Bar_Print_Config", Ex, "", vbCritical)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The job card profile (JobCardPrint.Ini, where there is one), read by the job card acknowledgement: a
+    ''' Windows print with the company's name and address in Times New Roman.
+    ''' </summary>
+    Public Sub Get_JobCard_Print_Config()
+        Try
+            With JobCard_Print_Ini
+                .Profile_Id = 1
+                .CompName_Height = 24 : .CompName_Font_Name = "Times New Roman" : .CompName_Font_Size = 12 : .CompName_Font_Bold = 1
+                .CompAddr1_Height = 15 : .CompAddr1_Font_Name = "Times New Roman" : .CompAddr1_Font_Size = 9
+                .CompAddr2_Height = 15 : .CompAddr2_Font_Name = "Times New Roman" : .CompAddr2_Font_Size = 9
+            End With
+            Assign_Print_Config(JobCard_Print_Ini, MyappPath & "\JobCardPrint.Ini")
+        Catch Ex As Exception
+            ShowErrorMsg("ModConnect", "Get_JobCard_Print_Config", Ex, "", vbCritical)
+        End Try
+    End Sub
 #End Region
 
 End Module

@@ -84,6 +84,7 @@ Module ModStart
         Get_RepackSch_Print_Config()
         Get_IndentReq_Print_Config()
         Get_Bar_Print_Config()
+        Get_JobCard_Print_Config()
     End Sub
 
 End Module

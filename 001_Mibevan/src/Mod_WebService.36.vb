@@ -157,8 +157,10 @@ Partial Module Mod_WebService
 
     ''' <summary>
     ''' The value of a formula of Mast_Calc_Config for the line: the words Qty, Selling, Mrp, Amt,
-    ''' Tax and Taxable stand for the line's values, [Column] for a grid cell and C(n) for the
-    ''' amount of formula n; the rest is arithmetic. An empty formula is 0.
+    ''' Tax and Taxable stand for the line's values, [Column] for a grid cell and C(n) or <<n>> (as
+    ''' the reports read Calc_Formula) for the amount of formula n; the rest is arithmetic. An empty
+    ''' formula is 0. A percentage formula (Calc_Perc 1) is the line's percentage of that value
+    ''' (FormulaContent column 1), taken out of it when the formula is part of the rate.
     ''' </summary>
     Private Function Replace_Formula_2_Value(ByVal Sender As Object, ByVal ColIndex As Integer, ByVal RowIndex As Integer, ByVal EditingText As String,
                                              ByVal Row As Integer, ByVal Formula_DT As DataView, ByVal Formula_DT_Calc As DataView, ByVal Formula As String,
@@ -171,15 +173,19 @@ Partial Module Mod_WebService
             Dim Col_Name As String = Grid.Columns(ColIndex).Name
             Dim Expr As String = Text.RegularExpressions.Regex.Replace(Formula, "\[([A-Za-z_0-9]+)\]",
                 Function(M) Val(Get_Item_Grid_Value(Sender, RowIndex, Col_Name, EditingText, Row, M.Groups(1).Value)).ToString(Globalization.CultureInfo.InvariantCulture))
-            Expr = Text.RegularExpressions.Regex.Replace(Expr, "C\((\d+)\)",
+            Expr = Text.RegularExpressions.Regex.Replace(Expr, "(?:C\(|<<)(\d+)(?:\)|>>)",
                 Function(M) Val(Get_Item_Grid_Value(Sender, RowIndex, Col_Name, EditingText, Row, FormulaContent(CInt(M.Groups(1).Value), 2))).ToString(Globalization.CultureInfo.InvariantCulture))
             For Each Word As KeyValuePair(Of String, Double) In New Dictionary(Of String, Double) From {
                     {"Taxable", TaxableAmt}, {"Selling", SellingPrice}, {"Qty", Qty}, {"Mrp", Mrp}, {"Amt", Amt}, {"Tax", TaxAmount}}
                 Expr = Text.RegularExpressions.Regex.Replace(Expr, "\b" & Word.Key & "\b", Word.Value.ToString(Globalization.CultureInfo.InvariantCulture), Text.RegularExpressions.RegexOptions.IgnoreCase)
             Next
+            Dim Value As Double
             Using Calc As New DataTable
-                Return Val(Convert.ToString(Calc.Compute(Expr, ""), Globalization.CultureInfo.InvariantCulture))
+                Value = Val(Convert.ToString(Calc.Compute(Expr, ""), Globalization.CultureInfo.InvariantCulture))
             End Using
+            If Val(Formula_DT(Formula_Index)("Calc_Perc") & "") <> 1 Then Return Value
+            Dim Perc As Double = Val(Get_Item_Grid_Value(Sender, RowIndex, Col_Name, EditingText, Row, FormulaContent(CInt(Val(Formula_DT(Formula_Index)("Calc_No") & "")), 1)))
+            Return If(Val(Formula_DT(Formula_Index)("Calc_PartOfRate") & "") = 1, Value * Perc / (100 + Perc), Value * Perc / 100)
         Catch ex As Exception
             ShowErrorMsg("Mod_WebService", "Replace_Formula_2_Value", ex, "", MsgBoxStyle.Critical)
             Return 0

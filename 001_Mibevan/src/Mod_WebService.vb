@@ -113,7 +113,9 @@ Partial Module Mod_WebService
                                     LevyTax = Qty * Val(Get_Item_Grid_Value(Sender, RowIndex, m_ColName, EditingText, Row, "LevyTax"))
                                     TaxAmount = Calculate_formulaBased_TaxAmount(Sender, ColIndex, RowIndex, EditingText, Row, Amt, 4, Formula_DT, True, i)
                                     TaxableAmt = Amt - LevyTax
-                                    .Item("Net_Amt", Row).Value = 0
+                                    ' The line's net starts from its amount, as the bill's net (row 91 of
+                                    ' Calculate_formulaBased_Header_Total) does; the formulas add to it.
+                                    .Item("Net_Amt", Row).Value = Amt
                                     For i = 0 To Formula_DT.Count - 1
                                         TotalCalc = 0
                                         Calc_No = Val(Formula_DT(i)("Calc_No").ToString)

@@ -197,10 +197,16 @@ Module Mod_Webservice_Sales
             Sql &= ", i.Item_Id, i.Item_Name, i.Item_Cat_Major, i.Item_Cat_Minor, i.Item_Cat_Inter"
             ' The columns the product filters of the report screen select on (Get_Report_Filter).
             Sql &= ", i.Item_Type, i.Item_Mfr, i.Item_Brand as Brand_Code, i.Item_Cat_Major as Maj_Code, i.Item_Cat_Minor as Min_Code, i.Item_Cat_Inter as Int_Code"
+            ' The matrix summaries (3009) group by the item's id, its manufacturer, brand, categories and floor.
+            Sql &= ", i.Item_Id as Item_IdOrg, i.Item_Mfr as Mfr_Code, m.Mfr_Id, m.Mfr_Name, b.Brand_Id, b.Brand_Name, mj.Maj_Id, mj.Maj_Name"
+            Sql &= ", mn.Min_Id, mn.Min_Name, n.Int_Id, n.Int_Name, i.Item_Floor as Floor_Code, f.Floor_Id, f.Floor_Name"
             Sql &= " into " & CursorName
             Sql &= " from Tran_Sales_Dtl d with (nolock)"
             Sql &= " inner join Tran_Sales_Head h with (nolock) on h.Bill_No = d.Bill_No"
             Sql &= " inner join Mast_Item i with (nolock) on i.Item_Code = d.Bill_Item_Code"
+            Sql &= " left outer join Mast_Mfr m with (nolock) on m.Mfr_Code = i.Item_Mfr left outer join Mast_Brand b with (nolock) on b.Brand_Code = i.Item_Brand"
+            Sql &= " left outer join Mast_Category_Major mj with (nolock) on mj.Maj_Code = i.Item_Cat_Major left outer join Mast_Category_Minor mn with (nolock) on mn.Min_Code = i.Item_Cat_Minor"
+            Sql &= " left outer join Mast_Category_Inter n with (nolock) on n.Int_Code = i.Item_Cat_Inter left outer join Mast_Floor f with (nolock) on f.Floor_Code = i.Item_Floor"
             Sql &= " where h.Bill_Date >= @P0 and h.Bill_Date < @P1"
             Con.Execute_Params(Sql, FromDate.Date, ToDate.Date.AddDays(1))
         Catch ex As Exception

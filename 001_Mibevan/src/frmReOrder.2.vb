@@ -1011,7 +1011,7 @@ Partial Public Class FrmReorder
                 ' handling can read them.
                 .Column_Width = "0, 0.2, 0.55, 0.25,0 "
                 .DataTableName = "Scheduler_List_Lov"
-                .Column_Sort = "Sch_Id"
+                .Column_Sort = "Sch_id"
                 .Display_SearchFilter = True
                 .SetTheme()
                 .Display()

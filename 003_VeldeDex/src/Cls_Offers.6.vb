@@ -198,6 +198,19 @@ Partial Public Class Cls_Offers
                     Con.Fill_DataSet(SqlQry, "Apply_Offers_Extent")
                     View_Apply_Offers_Extent = New DataView(Con_DataSet.Tables("Apply_Offers_Extent"), "", "", DataViewRowState.CurrentRows)
                     Dim IsExtant As Integer = Val(View_Apply_Offers_Extent.Item(0).Item(0) & "")
+                    ' A bill offer's reward stands on item 0 (FrmOffers' bill issue): a percentage or a value off
+                    ' the whole bill, the value once per multiple of the bill's amount when the offer allows them.
+                    Dim Bill_Offer_Value As Double = Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_value") & "")
+                    If Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_Item_Code") & "") = 0 Then
+                        Select Case Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_type") & "")
+                            Case Cls_Offer_Type.m_Amt_Perc_Off
+                                RaiseEvent Offer_Cash_Dis_Perc(Bill_Offer_Value)
+                                Continue For
+                            Case Cls_Offer_Type.m_Value_Perc_Off
+                                RaiseEvent Offer_Cash_Dis_Amt(If(IsExtant = 0, 1, Pro_Max_Qty) * Bill_Offer_Value)
+                                Continue For
+                        End Select
+                    End If
 
                     SqlQry = "Select "
                     ' The first column is 1 when the issue's offerqty is larger than that bill

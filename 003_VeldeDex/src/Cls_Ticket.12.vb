@@ -54,6 +54,20 @@ Partial Public Class Cls_Ticket
             End Select
         End With
     End Sub
+
+    ''' <summary>
+    ''' A bill offer's reward (13001): a percentage or a value off the whole bill, the ticket's cash discount
+    ''' as the tender's discount key gives it (the one excludes the other); the totals follow in Apply_Ticket_Offers.
+    ''' </summary>
+    Private Sub Ticket_Offers_Offer_Cash_Dis_Perc(ByVal Cash_Disc_Perc As Double) Handles Ticket_Offers.Offer_Cash_Dis_Perc
+        Ticket_Dis_Amt = 0
+        Ticket_Dis_Perc = Cash_Disc_Perc
+    End Sub
+
+    Private Sub Ticket_Offers_Offer_Cash_Dis_Amt(ByVal Cash_Disc_Amt As Double) Handles Ticket_Offers.Offer_Cash_Dis_Amt
+        Ticket_Dis_Perc = 0
+        Ticket_Dis_Amt = Cash_Disc_Amt
+    End Sub
 #End Region
 
 End Class

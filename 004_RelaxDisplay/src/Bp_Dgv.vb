@@ -649,7 +649,8 @@ Public Class Bp_Dgv
     End Sub
     Protected Overrides Sub OnGotFocus(ByVal e As System.EventArgs)
         Try
-            If Me.RowCount = 0 Then Exit Sub
+            ' A grid whose rows were cleared has no current cell to return to.
+            If Me.RowCount = 0 OrElse CurrentCell Is Nothing Then Exit Sub
             Dim cellType As Type
             Dim cmbcell As DataGridViewComboBoxCell
             Dim chkcell As DataGridViewCheckBoxCell

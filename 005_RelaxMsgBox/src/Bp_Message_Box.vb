@@ -712,6 +712,8 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
         Dim tColor As Color
 
         cRTB = Rtb
+        ' Lines end in vbLf alone: Mono's RichTextBox fails to lay out a formatted text whose lines end in a bare vbCr.
+        cRTB.Text = cRTB.Text.Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
         'check to see if we have any of our tags, if we do set the bit
         If InStr(1, cRTB.Text, "<FONT=") > 0 Then HasTxt = True
         If InStr(1, cRTB.Text, "<SIZE=") > 0 Then HasTxt = True

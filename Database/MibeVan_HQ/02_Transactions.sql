@@ -66,7 +66,7 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Time] datetime NULL,
   [Bill_Status] int NULL,
   [User_Id] varchar(100) NULL,
-  [Bill_Paym_Type] int NULL,
+  [Bill_Paym_Type] varchar(250) NULL,
   [Bill_Outlet_Code] bigint NULL,
   [Bill_Cash_Amt] decimal(18,3) NULL,
   [Bill_Cheque_Amt] decimal(18,3) NULL,

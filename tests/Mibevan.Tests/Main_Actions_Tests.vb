@@ -4,7 +4,7 @@ Imports Mibevan
 ''' <summary>
 ''' FrmMain's own actions and the screens its menu opens beside the masters, driven as a user drives
 ''' them: the menu password (1072), favourites, outlet login (8017), exit (9), FrmDistItem's modes
-''' (1053, 1074, 1093, 1103, 1105), export/import (1066), external backup (1084) and the price change
+''' (1053, 1073, 1074, 1093, 1103, 1105), export/import (1066), external backup (1084) and the price change
 ''' entry (4004). Rows a test adds are removed again.
 ''' </summary>
 Public Class Main_Actions_Tests
@@ -465,6 +465,60 @@ Public Class Main_Actions_Tests
             Con.Execute_Params("Update Ref_Number set Ref_Number = @P0 where Ref_Type = 'Dist Offer Item'", Ref)
             Con.Execute("Update Mast_Config set Cfg_Value = '' where Cfg_Screen_Code = 15 and Cfg_KeyValue = 39")
             Get_Config_data()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Salesman_Commission_Of_An_Item_Picked_In_The_Grid_Is_Saved_And_Edited()
+        Dim Frm As FrmDistItem = Nothing
+        Dim Texts As New List(Of String)
+        Dim Commission = Function() Con.GetValue("Select cast(Scom_Type as varchar) + '|' + cast(Scom_Value as varchar) + '|' + cast(Scom_Status as varchar) from Mast_Item_vs_SalesCom where Scom_Code = 98807") & ""
+        Try
+            Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Selling, Item_Mrp, Item_Status) values (98807, '98807', 'Test commission 98807', 20, 25, 1)")
+            Using Typist As Timer = Answering(Texts)
+                Frm = CType(Back_Office.Open_Menu(1073), FrmDistItem)
+                ' Saved with no product, the screen asks for one.
+                Frm.FuncKey_2.PerformClick()
+                Assert.Equal("Please add the Products", Texts.Single)
+                ' 5 per cent; Enter on the product cell opens the item list, the item picked lands on that row.
+                Field(Frm, "TxtCmbValues").Text = "5"
+                Dim Grid As DataGridView = Field(Frm, "Dgv_Item")
+                Grid.CurrentCell = Grid.Item(CStr(Field(Frm, "FlexSman_Tag_No")), 0)
+                Back_Office.Type_Key(Grid, Nothing)
+                Pick(Field(Frm, "Lov_Item"), "Test commission 98807")
+                Assert.Equal("Test commission 98807|5", Grid.Item(CStr(Field(Frm, "FlexSman_Tag_No")), 0).Value & "|" & Grid.Item(CStr(Field(Frm, "FlexSman_Comm_Values")), 0).Value)
+                Frm.FuncKey_2.PerformClick()
+                Assert.Equal("0|5.000|1", Commission())
+                ' Found again through Edit and its list, the value changed to 7 and saved in its place.
+                Frm.FuncKey_1.PerformClick()
+                Pick(Field(Frm, "Lov_Commission"), Con.GetValue("Select Scom_No from Mast_Item_vs_SalesCom where Scom_Code = 98807") & "")
+                Assert.Equal("Test commission 98807", Grid.Item(CStr(Field(Frm, "FlexSman_Tag_No")), 0).Value & "")
+                Grid.Item(CStr(Field(Frm, "FlexSman_Comm_Values")), 0).Value = "7"
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal("0|7.000|1", Commission())
+            Assert.True(Texts.Count = 3 And Texts.Last.Contains("Updated Successfully"), String.Join("|", Texts))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute("Delete from Mast_Item_vs_SalesCom where Scom_Code = 98807")
+            Con.Execute("Delete from Mast_Item where Item_Code = 98807")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Salesman_Commission_Filter_Lists_Each_Matching_Item_On_A_Row_Of_Its_Own()
+        Dim Frm As FrmDistItem = Nothing
+        Try
+            Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter, Item_Floor) values (98808, '98808', 'Test commission 98808', 1, 1, 1, 1, 1, 1, 1)")
+            Frm = CType(Back_Office.Open_Menu(1073), FrmDistItem)
+            ' The filter button opens the filters; pressed again it lists the items they match, the last one too.
+            Field(Frm, "CmdFilter").PerformClick()
+            Field(Frm, "CmdFilter").PerformClick()
+            Dim Grid As DataGridView = Field(Frm, "Dgv_Item")
+            Assert.Contains(Grid.Rows.Cast(Of DataGridViewRow), Function(R) Not R.IsNewRow And R.Cells(CStr(Field(Frm, "FlexSman_Item_code"))).Value & "" = "98808")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute("Delete from Mast_Item where Item_Code = 98808")
         End Try
     End Sub
 End Class

@@ -209,4 +209,38 @@ Public Class Masters_Tests
             Con.Execute_Params("Delete from " & Table & " where " & Name_Column & " like @P0", Name & "%")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Category_Offer_Is_Defined_On_A_Major_Category()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Food As Long = Val(Con.GetValue("Select min(Maj_Code) from Mast_Category_Major where Maj_Name = 'Food'") & "")
+        Dim Frm As FrmOffers = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(13004), FrmOffers)
+            Using Closer As New Modal_Closer
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Frm.FuncKey_1.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Add at least one offer to the list"))
+                ' Buy 3 or more of the major category Food (typed and Enter), get 5 off it.
+                For Each Box As String In {"Txt_Buy_Prod_Name", "Txt_Get_Prod_Name"}
+                    Ctl(Frm, Box).Text = "Food"
+                    Back_Office.Run(Frm, "Obj_KeyDown", Ctl(Frm, Box), New KeyEventArgs(Keys.Enter))
+                Next
+                Ctl(Frm, "Txt_Buy_From_Qty").Text = "3"
+                Ctl(Frm, "Txt_Get_Qty").Text = "5"
+                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            ' The line names the category through its sub rows (major category id 1, the category's code).
+            Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
+            Assert.Equal("CATEGORY|3", Con.GetValue_Params("Select Off_Pro_Offer_On + '|' + cast(cast(Off_Pro_Offer_Start_Value as int) as varchar) from Mast_Offer_Product where Off_Pro_Offer_Code = @P0", Code) & "")
+            Assert.Equal("1|" & Food, Con.GetValue_Params("Select cast(Off_SubPro_Category_Id as varchar) + '|' + cast(Off_SubPro_Item_Code as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
+            Assert.Equal(5D, CDec(Con.GetValue_Params("Select Off_Iss_Offer_Value from Mast_Offer_Issue where Off_Iss_Offer_Code = @P0", Code)))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Sub_Issue|Off_SubIss_Offer_Code", "Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Sub_Product|Off_SubPro_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
+        End Try
+    End Sub
 End Class

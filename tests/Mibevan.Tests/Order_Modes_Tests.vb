@@ -258,6 +258,16 @@ Public Class Order_Modes_Tests
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Assert.Equal(1, CInt(Con.GetValue_Params("Select count(*) from Audit_Price_Confirm where Pc_Tran_No = @P0 and Pc_Out_Conf = 1", Code + 8)))
             Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("rror"))
+            ' The approved price change report (4019) lists the purchase, confirmed by both.
+            Dim Report As FrmRep_Stock = CType(Back_Office.Open_Menu(4019), FrmRep_Stock)
+            Back_Office.Type_Key(Report, Nothing, Keys.F5)
+            Report.Tv_RepBar.SelectedNode = Report.Tv_RepBar.Nodes.Find("PriceConfirmDtl", True)(0)
+            Dim Seen As New List(Of String)
+            For Each Row As DataRow In Report.Report.Report_View.Table.Select("Purc_No = " & (Code + 8))
+                Seen.Add(CStr(Row.Item("Price_Confirmed")) & "|" & CStr(Row.Item("Out_Confirmed")))
+            Next
+            Report.Dispose()
+            Assert.True(Seen.Contains("Yes|Yes"), String.Join(" / ", Seen))
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()

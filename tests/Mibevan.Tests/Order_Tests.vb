@@ -4,7 +4,8 @@ Imports Mibevan
 ''' <summary>
 ''' FrmHomeDelivery's modes as FrmMain opens them, against the SQL Server stand-in: a home delivery
 ''' bill (3004) as the till leaves it goes through its stages on what is typed into the list, its
-''' slip printed. The rows a test adds are removed again.
+''' slip printed; a sales order listed by its report (3022) and printed from it. The rows a test adds are
+''' removed again.
 ''' </summary>
 Public Class Order_Tests
 
@@ -19,6 +20,7 @@ Public Class Order_Tests
         MyappPath = AppDomain.CurrentDomain.BaseDirectory
         Get_Sales_Print_Config()
         Get_PurchaseAck_Print_Config()
+        Get_SalesOrd_Print_Config()
         MyappPath = App_Path
     End Sub
 
@@ -27,7 +29,8 @@ Public Class Order_Tests
         Return Frm.GetType().GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(Frm)
     End Function
 
-    Private Shared Function Printouts() As Integer
+    ''' <summary>The printouts the CUPS PDF printer has written so far.</summary>
+    Friend Shared Function Printouts() As Integer
         Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Return If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder, "*.pdf").Length, 0)
     End Function
@@ -307,6 +310,48 @@ Public Class Order_Tests
             Con.Execute_Params("Delete from Mast_Price_Level_Dtl where Pl_Code = @P0", Code + 9)
             Con.Execute_Params("Delete from Mast_Price_Level where Pl_Code = @P0", Code + 9)
             Remove_Batches()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Sales_Order_Is_Listed_Pending_In_Its_Report_And_Printed_From_It()
+        Const Ord As Long = Bill + 50
+        Dim Day As New Date(2020, 1, 18)
+        ' The order of 2 Tea for 236 (200 and 36 of tax) with a note, as the mobile service's save writes it.
+        Dim Order As New Cls_Tran_SalesOrder With {.SalesOrd_Head_No = Ord, .SalesOrd_Head_RefNo = Ord, .SalesOrd_Head_Date = Day, .SalesOrd_Head_Net_Amt = 236, .SalesOrd_Head_Basic_Amt = 200,
+            .SalesOrd_Head_Vat_Amt = 36, .SalesOrd_Head_Total_Qty = 2, .SalesOrd_Head_Paym_Type = "", .SalesOrd_Head_Time = "2020-01-18 10:00:00", .SalesOrd_Head_Note = "Deliver by 6",
+            .SalesOrd_Head_Status = 1, .SalesOrd_Head_User_ID = "admin", .SalesOrd_Head_Ctr_Code = "Serve", .SalesOrd_Dtl_No = Ord, .SalesOrd_Dtl_Sno = 1, .SalesOrd_Dtl_Item_Code = 1,
+            .SalesOrd_Dtl_Qty = 2, .SalesOrd_Dtl_Selling = 100, .SalesOrd_Dtl_BasicAmt = 200, .SalesOrd_Dtl_Vat_Perc = 18, .SalesOrd_Dtl_Vat_Amt = 36, .SalesOrd_Dtl_Net_Amt = 236, .SalesOrd_Dtl_Cust_Offer = ""}
+        Dim Closer As New Modal_Closer, Frm As Form = Nothing
+        Try
+            Assert.Equal("", Order.Insert_SalesOrd_Header(Con) & Order.Insert_SalesOrd_Detail(Con))
+            ' 3022 for its day (F5): the pending orders list it with its amount and tax.
+            Frm = Back_Office.Open_Menu(3022)
+            For Each Dtp As String In {"DtpFromDt", "DtpToDt"}
+                CType(Field(Frm, Dtp), DateTimePicker).Value = Day
+            Next
+            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+            Dim Tree As TreeView = Field(Frm, "Tv_RepBar")
+            Tree.SelectedNode = Tree.Nodes.Find("SoPendingDtl", True)(0)
+            Dim Rep As ZendeNo.Bp_Report = CType(Frm, FrmRep_Sales).Report
+            Dim Row As DataRow = Rep.Report_View.Table.Select("SalOrd_No = '" & Ord & "'").Single
+            Assert.Equal({236.0, 36.0}, {Val(Row("SalOrd_Net_Amt") & ""), Val(Row("GST") & "")})
+            Assert.Equal("Pending", Row("Status") & "")
+            ' Enter on it prints the order on its slip.
+            Dim Prints As Integer = Printouts(), Until As Date = Now.AddSeconds(20)
+            Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView).Row Is Row).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+            Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+            Do While Printouts() = Prints And Now < Until
+                Application.DoEvents() : Threading.Thread.Sleep(50)
+            Loop
+            Assert.True(Printouts() > Prints, "No sales order printout / " & String.Join(" / ", Closer.Texts))
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Tran_SalesOrd_Head_Note", "Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+                Con.Execute_Params("Delete from " & Table & " where SalOrd_No = @P0", CStr(Ord))
+            Next
         End Try
     End Sub
 End Class

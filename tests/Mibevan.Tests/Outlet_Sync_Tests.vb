@@ -181,4 +181,91 @@ Public Class Outlet_Sync_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Indent_Request_Asks_The_Branches_Quantities_And_Notifies_It()
+        Const Outlet As Long = 98777, Indent_Item As Long = 987765
+        Dim Indent_No As String = "(Select IndReq_No from Tran_IndentReq_Dtl where IndReq_Item_Code = @P1)"
+        Dim Remove = Sub()
+                         For Each Sql As String In {"Delete from Notify_Transaction where Notify_Tran_Type = 'INDREQ' and Notify_Tran_No in " & Indent_No, "Delete from Tran_IndentReq_Head where IndReq_No in " & Indent_No,
+                                                    "Delete from Tran_IndentReq_Dtl where IndReq_Item_Code = @P1", "Delete from Mast_Item where Item_Code = @P1", "Delete from Mast_Branch where Branch_Code = @P0"}
+                             Con.Execute_Params(Sql, Outlet, Indent_Item)
+                         Next
+                     End Sub
+        Remove()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Net_Cost, Item_Mrp) values (@P0, 'C987765', 'Test indent 987765', 1, 1, 10, 16)", Indent_Item)
+        Con.Execute_Params("Insert into Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@P0, 'B98777', 'Test branch 98777', 1)", Outlet)
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Back_Office.Open_Menu(8016)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                ' A request with no branch is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Distributor cannot be empty"))
+                Frm.ActiveControl = CType(Field("Txt_DistName"), Control)
+                Back_Office.Type_Key(Frm.ActiveControl, "Test branch 98777")
+                Back_Office.Type_Key(CType(Field("Lov_Dist"), ZendeNo.Bp_Lov).TxtSearch, Nothing)
+                Assert.Equal("Test branch 98777", CType(Field("Txt_DistName"), Control).Text)
+                CType(Field("_Btn_Load"), Button).PerformClick()
+                Dim Grid As DataGridView = Field("Dgv_Item")
+                Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Item_Code").Value & "") = Indent_Item).Cells("Ord_Qty").Value = 7
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Dim No As Long = Val(Value("Select IndReq_No from Tran_IndentReq_Dtl where IndReq_Item_Code = @P0 and IndReq_Qty = 7", Indent_Item) & "")
+                Assert.Equal({Outlet, Outlet}, {CLng(Value("Select IndReq_Branch_Code from Tran_IndentReq_Head where IndReq_No = @P0", No)),
+                                                CLng(Value("Select Notify_Outlet_Code from Notify_Transaction where Notify_Tran_Type = 'INDREQ' and Notify_Tran_No = @P0", No))})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Transport_Register_Records_The_Vehicle_Of_A_Transfer_And_Edits_It()
+        Const Outlet As Long = 98778, Sto As Long = 987767
+        Dim Remove = Sub()
+                         For Each Sql As String In {"Delete from Tran_Sto_Transport_Dtl where Trans_Sto_No = @P1", "Delete from Tran_STO_Head where Sto_No = @P1",
+                                                    "Delete from Mast_Branch where Branch_Code = @P0", "Delete from Mast_Delivery_Boy where DelBoy_Code = @P0"}
+                             Con.Execute_Params(Sql, Outlet, Sto)
+                         Next
+                     End Sub
+        Remove()
+        Con.Execute_Params("Insert into Mast_Delivery_Boy (DelBoy_Code, DelBoy_Id, DelBoy_Name, DelBoy_Status) values (@P0, 'DB98778', 'Test driver 98778', 1)", Outlet)
+        Con.Execute_Params("Insert into Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@P0, 'B98778', 'Test branch 98778', 1)", Outlet)
+        Con.Execute_Params("Insert into Tran_STO_Head (Sto_No, Sto_Branch_Code, Sto_Ref_No, Sto_Date, Sto_Net_Amt) values (@P1, @P0, @P1, getdate(), 140)", Outlet, Sto)
+        Dim Frm As FrmDistItem = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(8021), FrmDistItem)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                ' Saved with no vehicle number, the register is refused.
+                Frm.FuncKey_1.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Veichle No Can't be empty"))
+                CType(Field("CmbDriver"), ComboBox).Text = "Test driver 98778"
+                CType(Field("Txt_Veichle"), Control).Text = "KL-07-AB-1234"
+                ' The transfers not yet carried: this one ticked (Insert) and taken (Enter), its boxes typed.
+                CType(Field("ButSto"), Button).PerformClick()
+                Dim Lov As ZendeNo.Bp_Lov = Field("Lov_Rows")
+                Lov.TxtSearch.Text = CStr(Sto)
+                Back_Office.Type_Key(Lov.TxtSearch, Nothing, Keys.Insert)
+                Back_Office.Type_Key(Lov.TxtSearch, Nothing)
+                Dim Grid As DataGridView = Field("Dgv_Item")
+                Grid.Item("Box", 0).Value = 3
+                Frm.FuncKey_1.PerformClick()
+                Assert.Equal("KL-07-AB-1234|98778|3.000", Con.GetValue_Params("Select Trans_Veichle_No + '|' + cast(Trans_Driver_Id as varchar) + '|' + cast(Trans_Box as varchar) from Tran_Sto_Transport_Dtl where Trans_Sto_No = @P0", Sto) & "")
+                ' Edited (F4, the register picked by its number): 5 boxes.
+                Dim Trans_No As String = Con.GetValue_Params("Select Trans_No from Tran_Sto_Transport_Dtl where Trans_Sto_No = @P0", Sto) & ""
+                Frm.FuncKey_4.PerformClick()
+                Back_Office.Type_Key(CType(Field("Lov_Edit"), ZendeNo.Bp_Lov).TxtSearch, Trans_No)
+                Grid.Item("Box", 0).Value = 5
+                Frm.FuncKey_1.PerformClick()
+                Assert.Equal(5.0, Val(Con.GetValue_Params("Select Trans_Box from Tran_Sto_Transport_Dtl where Trans_Sto_No = @P0 and Trans_No = @P1", Sto, Val(Trans_No)) & ""))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove()
+        End Try
+    End Sub
 End Class

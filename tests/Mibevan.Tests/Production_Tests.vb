@@ -184,8 +184,16 @@ Public Class JobCard_Tests
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Customer Name cannot be empty"))
                 Name_Box.Text = "Test customer 987801" : Frm.TxtMobile.Text = Mobile : Frm.Txtitem.Text = "Test phone 987801" : Frm.TxtEstAmt.Text = "250"
                 Frm.CmbSrvCardtype.SelectedItem = "Test repair 987801"
+                ' Saved, the card's acknowledgement is printed (CUPS PDF printer).
+                Get_JobCard_Print_Config()
+                Dim Prints As Integer = Order_Tests.Printouts(), Until As Date = Now.AddSeconds(20)
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Please note the Job Card No"))
+                Do While Order_Tests.Printouts() = Prints And Now < Until
+                    Application.DoEvents() : Threading.Thread.Sleep(50)
+                Loop
+                Assert.True(Order_Tests.Printouts() > Prints, "No job card printout / " & String.Join(" / ", Closer.Texts))
+                Assert.False(Closer.Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Closer.Texts))
                 Dim Card As DataRow = Get_Row("Select JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type, JobCard_Date from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
                 Assert.Equal({"Test phone 987801", "250", "987801", Today.ToString("d")}, {Card(0) & "", Val(Card(1) & "").ToString, Card(2) & "", CDate(Card(3)).ToString("d")})
                 ' The screen is cleared for the next card.

@@ -4,8 +4,9 @@ Imports Mibevan
 ''' <summary>
 ''' Purchase jobs of the back office against the SQL Server stand-in, typed into FrmPurchase as FrmMain
 ''' opens it and saved with its F2 key: a purchase (2001) with its stock, bill and report, a receipt note
-''' (2018), a damage entry (2030) and a return (2002); the auto reorder (2003); the purchase damage
-''' (2033) and audit (2022) reports. The distributor, items and documents a test adds are removed again.
+''' (2018), a damage entry (2030) and a return (2002); the distributor's purchase formula (tax added to the bill
+''' or included in the rate); the auto reorder (2003); the purchase damage (2033) and audit (2022) reports.
+''' The distributor, items and documents a test adds are removed again.
 ''' </summary>
 Public Class Purchase_Tests
 
@@ -280,6 +281,65 @@ Public Class Purchase_Tests
                 Assert.Contains("Test item 987702", Bill)
                 ' The item-wise purchase report (2009) lists its lines.
                 Assert.Equal(5.0, Val(Report_Row(2009, "ProdDetail", "Item_Name = 'Test item 987701'")("Purc_Recd_Qty") & ""))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    ''' <summary>Gives the test distributor purchase formula Formula (34_Purchase_Formula_Seed) and its items the 5% purchase tax.</summary>
+    Private Shared Sub Set_Formula(ByVal Formula As Integer)
+        Con.Execute_Params("Update Mast_Distributor set Dist_Formula = @P1 where Dist_Code = @P0", Dist, Formula)
+        Con.Execute_Params("Update Mast_Item set Item_Pur_TaxCode = 2 where Item_Code in (@P0, @P1)", Item1, Item2)
+    End Sub
+
+    ''' <summary>Types Text into the Column cell of line Row, as a user edits a line.</summary>
+    Private Shared Sub Type_Cell(ByVal Frm As FrmPurchase, ByVal Column As String, ByVal Row As Integer, ByVal Text As String)
+        Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item(Column, Row)
+        Frm.Bp_Item.BeginEdit(True)
+        Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Text)
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Formula_Adds_Each_Lines_Tax_To_The_Bill()
+        Add_Masters()
+        Set_Formula(1)
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2001, "INV/987704")
+                Frm.ChkPrint.Checked = False
+                ' 5% of 5 x 10 and of 2 x 20 on the lines, added to the bill's 90 (before its round off).
+                Assert.Equal({2.5, 2.0}, {Val(Frm.Bp_Item.Item("Tax_Amt", 0).Value & ""), Val(Frm.Bp_Item.Item("Tax_Amt", 1).Value & "")})
+                Assert.Equal(94.5, Val(Frm.TxtGrnAmt.Text) - Val(Frm.Bp_InvTotal.Item(1, 90).Value & ""))
+                ' A rate whose cost before tax passes the selling price (16 against 15) is the mistake the screen checks.
+                Type_Cell(Frm, "Rate", 0, "16")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Selling price cannot be less than Net Cost"))
+                Type_Cell(Frm, "Rate", 0, "10")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Dim Purc_No As Long = Value("Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0 and Purc_Inv_No = 'INV/987704'", Dist)
+                Assert.Equal(4.5, Value("Select Purc_Vat_Amt from Tran_Purc_Head where Purc_No = @P0", Purc_No))
+                Assert.Equal(4.5, Value("Select sum(Purc_Vat_Amt) from Tran_Purc_Dtl where Purc_No = @P0 and Purc_Formula_Id = 1", Purc_No))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Formula_Takes_A_Tax_Included_In_The_Rate_Out_Of_The_Amount()
+        Add_Masters()
+        Set_Formula(2)
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2001, "INV/987705")
+                ' 5 / 105 of 50 and of 40; the bill stays at the lines' 90.
+                Assert.Equal({2.38, 1.9}, {Val(Frm.Bp_Item.Item("Tax_Amt", 0).Value & ""), Val(Frm.Bp_Item.Item("Tax_Amt", 1).Value & "")})
+                Assert.Equal({"4.28", "90.00"}, {Format(Val(Frm.Bp_InvTotal.Item(1, 54).Value & ""), "0.00"), Frm.TxtGrnAmt.Text})
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()

@@ -131,6 +131,13 @@ Public Class Reports_Tests
     End Sub
 
     <Fact>
+    Public Sub Bill_Wise_Receipt_Note_Report_Lists_The_Note()
+        Dim Note As DataRow = Report_Rows(2020, "PurRnDetail", "PurRn_Dist_Code = " & Dist).Single
+        Assert.Equal("DC/987901", Note("PurRn_Doc_no") & "")
+        Assert.Equal({90.0, 135.0}, {Val(Note("PurRn_Net_Amt") & ""), Val(Note("Taxable_Sales_Value") & "")})
+    End Sub
+
+    <Fact>
     Public Sub Purchase_Statistics_Sum_The_Distributor_Purchases()
         Dim Row As DataRow = Report_Rows(2024, "PurcStatDistSum", "Dist_code = " & Dist).Single
         Assert.Equal({7.0, 90.0}, {Val(Row("Purchase_Stock") & ""), Val(Row("Purchase_Value") & "")})

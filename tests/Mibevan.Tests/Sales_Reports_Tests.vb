@@ -315,6 +315,39 @@ Public Class Sales_Reports_Tests
                        Assert.Equal({2.0, 118.0, 9.0, 9.0}, {"Bill_Qty", "Bill_Net_Amt", "SGST", "CGST"}.Select(Function(C) Val(Tea(C) & "")))
                        Dim Tax As DataRow = Report_Rows(3005, "TaxSum", "", Day).Single
                        Assert.Equal({300.0, 18.0, 54.0, 27.0, 27.0}, {"Amount", "Bill_Vat_Perc", "GST", "SGST", "CGST"}.Select(Function(C) Val(Tax(C) & "")))
+                       ' The tax detail: a row per bill and rate, its number after the bill's payment type.
+                       Dim Tax_Dtl As DataRow = Report_Rows(3005, "TaxDtl", "Bill_No = " & Code + 8, Day).Single
+                       Assert.Equal({200.0, 36.0}, {Val(Tax_Dtl("Amount") & ""), Val(Tax_Dtl("GST") & "")})
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Matrix_Sales_Report_Sums_The_Lines_By_Product_And_Drills_From_A_Group()
+        With_Sales(Sub()
+                       Dim Day As New Date(2020, 1, 15)
+                       Dim Tea As DataRow = Report_Rows(3009, "ProdMatSum", "Item_Name = 'Tea'", Day).Single
+                       Assert.Equal({2.0, 118.0, 18.0}, {"Bill_Qty", "Bill_Net_Amt", "Bill_Vat_Amt"}.Select(Function(C) Val(Tea(C) & "")))
+                       Assert.Equal(354.0, Report_Rows(3009, "MfrMatSum", "", Day).Sum(Function(R) Val(R("Bill_Net_Amt") & "")))
+                       ' Enter on the major summary's row of Food (both items) shows the products of Food.
+                       Dim Frm As Form = Back_Office.Open_Menu(3009), Closer As New Modal_Closer
+                       Try
+                           For Each Dtp As String In {"DtpFromDt", "DtpToDt"}
+                               CType(Frm.GetType().GetProperty(Dtp, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), DateTimePicker).Value = Day
+                           Next
+                           Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                           Dim Tree As TreeView = CType(Frm, FrmRep_Sales).Tv_RepBar
+                           Tree.SelectedNode = Tree.Nodes.Find("MajorMatSum", True)(0)
+                           Dim Rep As ZendeNo.Bp_Report = CType(Frm, FrmRep_Sales).Report
+                           Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView)("Maj_Name") & "" = "Food").Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+                           Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+                           Rep = CType(Frm, FrmRep_Sales).Report
+                           Assert.Equal("Matrix Product Sales Summary", Rep.Report_Title)
+                           Assert.Equal({"Coffee", "Tea"}, Rep.Report_View.Table.Rows.Cast(Of DataRow).Select(Function(R) R("Item_Name") & "").OrderBy(Function(N) N))
+                           Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                       Finally
+                           Closer.Dispose()
+                           Frm.Dispose()
+                       End Try
                    End Sub)
     End Sub
 

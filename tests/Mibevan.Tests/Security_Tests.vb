@@ -2,10 +2,11 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' Role rights set on FrmRoleRights (menus 1032 and 1033, menu and function-key security) and their
-''' effect on the logged-in role: FrmMain's Call_Menu checks them (Get_Role_Admin_Approval) before it
-''' opens a screen, and a screen's key bar leaves out a key taken away. Then FrmMain's own colour
-''' theme. Rows a test adds are removed again.
+''' Role rights set on FrmRoleRights (menus 1032, 1033 and 1034, menu, function-key and privilege
+''' security) and their effect on the logged-in role: FrmMain's Call_Menu checks them (Get_Role_Admin_Approval)
+''' and the login date before it opens a screen, a screen's key bar leaves out a key taken away, a
+''' privilege behind an admin's approval asks the password. Then FrmMain's own colour theme and quick
+''' access buttons. Rows a test adds are removed again.
 ''' </summary>
 Public Class Security_Tests
 
@@ -135,6 +136,91 @@ Public Class Security_Tests
             Con.Execute("Delete from Mast_Config_User where Cfg_KeyValue = 'DefColor'")
             If Before <> "" Then Con.Execute_Params("Insert into Mast_Config_User (Cfg_User_Code, Cfg_Ctr_Code, Cfg_KeyValue, Cfg_value, ts) values (0, '', 'DefColor', @P0, getdate())", Before)
             ModConnect.main()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Plays the user on the password boxes (Bp_UserInput) a job opens: each gets the next of Answers
+    ''' typed in; a message without a box is closed. Keeps the messages in Texts.
+    ''' </summary>
+    Private Shared Function Typing(ByVal Texts As List(Of String), ParamArray Answers() As String) As Timer
+        Dim Queue As New Queue(Of String)(Answers)
+        Dim Tick As New Timer With {.Interval = 200}
+        Dim Part = Function(Box As Object, Name As String) GetType(Relax_MsgBox.Bp_Message_Box).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box)
+        AddHandler Tick.Tick, Sub()
+                                  For Each Box In Application.OpenForms.OfType(Of Relax_MsgBox.Bp_Message_Box).Where(Function(B) CType(Part(B, "MsgBox_Form"), Form).Modal).ToList
+                                      Texts.Add(Part(Box, "LblBox").Text & Part(Box, "Rtb").Text)
+                                      If CType(Part(Box, "TxtBox"), Control).Visible And Queue.Count > 0 Then Part(Box, "TxtBox").Text = Queue.Dequeue()
+                                      CType(Part(Box, "MsgBox_Form"), Form).Close()
+                                  Next
+                              End Sub
+        Tick.Start()
+        Return Tick
+    End Function
+
+    <Fact>
+    Public Sub Privilege_Taken_Is_Refused_And_One_Behind_Admin_Approval_Asks_The_Password()
+        Dim Frm As FrmRoleRights = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(1034), FrmRoleRights)
+            With Frm.CmbRole
+                .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = Val(Login_Role))
+            End With
+            ' The purchase screen's privileges: ordering more than the reorder suggests (1000006).
+            With CType(Field(Frm, "Cmb_Screen"), ComboBox)
+                .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = 16)
+            End With
+            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            Dim Prg_Column As String = Field(Frm, "FlexMnu_Rights_Prg_Code")
+            Dim Row As DataGridViewRow = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Prg_Column).Value & "") = 1000006)
+            Dim Allowed = Function() Get_Role_Admin_Approval(0, 16, 1000006, Role_Rights_Dv, True, "", "", MessageBoxIcon.None)
+            Frm.Bp_Menu.CurrentCell = Row.Cells(CStr(Field(Frm, "FlexMnu_Rights_Allow")))
+            Frm.Bp_Menu.CurrentCell.Value = 0
+            Set_Role_Rights()
+            Assert.False(Allowed())
+            ' Put behind an admin's approval: a wrong password is refused and asked again, an admin's passes.
+            Frm.Bp_Menu.CurrentCell = Row.Cells(CStr(Field(Frm, "FlexMnu_Rights_Admin_Approval")))
+            Frm.Bp_Menu.CurrentCell.Value = 1
+            Set_Role_Rights()
+            Dim Texts As New List(Of String)
+            Using Typist As Timer = Typing(Texts, "Nope", CStr(Con.GetValue("Select User_Password from Mast_User where User_Id = 'admin'")))
+                Assert.True(Allowed())
+            End Using
+            Assert.Contains(Texts, Function(T) T.Contains("Invalid Password"))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Role_rights where Rights_Screen_Code = 16 and Rights_Prg_Code = 1000006 and Rights_Role_Code = @P0", Val(Login_Role))
+            Set_Role_Rights()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Menu_Opens_Nothing_When_The_Login_Date_Is_Not_Todays()
+        Dim Main As FrmMain = Back_Office.Main_Form()
+        Dim Day As String = Login_Date
+        Try
+            Using Closer As New Modal_Closer
+                Login_Date = Format(GetSqlDate().AddDays(-1), "dd/MM/yyyy")
+                Main.Call_Menu(1053)
+                Assert.DoesNotContain(Main.MdiChildren, Function(C) C.Tag & "" = "1053")
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("System Date not matched with Login Date"))
+            End Using
+        Finally
+            Login_Date = Day
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Quick_Access_Button_Opens_Its_Screen()
+        ' A main window of the test's own: the menus marked for quick access get a button on its toolbar.
+        Dim Main As New FrmMain
+        Try
+            Main.Show()
+            Dim Button As ToolStripItem = CType(Field(Main, "ToolHead"), ToolStrip).Items.Cast(Of ToolStripItem).Single(Function(I) Val(I.Tag & "") = 2001)
+            Button.PerformClick()
+            Assert.Contains(Main.MdiChildren, Function(C) TypeOf C Is FrmPurchase And C.Tag & "" = "2001")
+        Finally
+            Main.Dispose()
         End Try
     End Sub
 End Class

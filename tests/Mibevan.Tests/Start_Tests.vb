@@ -125,4 +125,47 @@ Public Class Start_Tests
             Frm.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Centralized_Loyalty_Set_On_The_Configuration_Screen_Holds_From_The_Next_Start()
+        Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Assert.True(Start_And_Login())
+        Dim Frm As FrmMain = Mibevan.My.MyProject.Forms.FrmMain
+        Try
+            Using Closer As New Modal_Closer
+                Frm.Show()
+                ' Shipped off: the loyalty upload (7006) is refused.
+                Frm.Call_Menu(7006)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Centralized loyalty is diabled"))
+                ' Set to 1 on the configuration screen (1043): <<Configuration>>, its Loyalty group.
+                Frm.Call_Menu(1043)
+                Dim Cfg As FrmRoleRights = Frm.MdiChildren.OfType(Of FrmRoleRights).Last
+                Dim Member = Function(Name As String) If(Cfg.GetType().GetProperty(Name, Flags), CObj(Cfg.GetType().GetField(Name, Flags))).GetValue(Cfg)
+                For Each Pick In {"Cmb_Screen|0", "Cmb_Screen_Group|Loyalty"}
+                    Dim Cmb As ComboBox = Member(Pick.Split("|"c)(0))
+                    Cmb.SelectedIndex = Enumerable.Range(0, Cmb.Items.Count).First(Function(I) Cmb.Items(I).ItemData_Id & "" = Pick.Split("|"c)(1))
+                    Cfg.GetType().GetMethod("ComboBox_SelectionChangeCommitted", Flags).Invoke(Cfg, {Cmb, EventArgs.Empty})
+                Next
+                CType(Member("Btn_Load"), Button).PerformClick()
+                Dim Value As DataGridViewCell = Cfg.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(CStr(Member("FlexCfg_KeyValue"))).Value & "") = 76).Cells(CStr(Member("FlexCfg_Value")))
+                Cfg.Bp_Menu.CurrentCell = Value
+                Value.Value = "1"
+                Cfg.Dispose()
+            End Using
+            Frm.Dispose()
+            ' The next start loads it: the upload opens its sync screen.
+            Assert.True(Start_And_Login())
+            Assert.True(Cfg_Centralized_Loyalty)
+            Frm = Mibevan.My.MyProject.Forms.FrmMain
+            Using Closer As New Modal_Closer
+                Frm.Show()
+                Frm.Call_Menu(7006)
+                Assert.Contains(Closer.Texts, Function(T) T.StartsWith("Loyalty Data Upload"))
+            End Using
+        Finally
+            Frm.Dispose()
+            Con.Execute("Update Mast_Config set Cfg_value = '0' where Cfg_Screen_Code = 0 and Cfg_KeyValue = 76")
+            Cfg_Centralized_Loyalty = False
+        End Try
+    End Sub
 End Class

@@ -3,8 +3,10 @@ Imports Mibevan
 
 ''' <summary>
 ''' Stock jobs of the back office against the SQL Server stand-in, typed into their screens as FrmMain
-''' opens them: a stock update (4002), a wastage entry (4006) and a repack (9001) of a bulk item into
-''' its packs. The items and rows a test adds are removed.
+''' opens them: a stock update (4002), a wastage entry (4006), a repack (9001) of a bulk item into
+''' its packs, opening stock (4001), a stock split (4012), a combo pack (4016), a price change (4004) and
+''' a location transfer (4011), with their reports.
+''' The items and rows a test adds are removed.
 ''' </summary>
 Public Class Stock_Tests
 
@@ -22,6 +24,11 @@ Public Class Stock_Tests
         Con.Execute_Params("Delete from Tran_Repack_Head where Rpk_No in (Select Rpk_No from Tran_Bulk_Dtl where Bulk_Item_Code = @P0)", Bulk)
         Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0)", Bulk)
         Con.Execute_Params("Delete from Tran_Wastage_Head where Wast_No in (Select Wast_No from Tran_Wastage_Dtl where Wast_Item_Code = @P0)", Bulk)
+        For Each Head_Dtl As String In {"Tran_Open_Head:Open_No:Tran_Open_Dtl:Open_Item_Code", "Tran_Split_Head:Split_No:Tran_Split_Dtl:Split_Item_Code", "Tran_Combo_Head:Combo_No:Tran_Combo_Dtl:Combo_Item_Code"}
+            Dim P() As String = Split(Head_Dtl, ":")
+            Con.Execute_Params("Delete from " & P(0) & " where " & P(1) & " in (Select " & P(1) & " from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2))", Bulk, Pack1, Pack2)
+            Con.Execute_Params("Delete from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
+        Next
         For Each Table_Key As String In {"Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Tran_Bulk_Dtl:Bulk_Item_Code", "Tran_Repack_Dtl:Rpk_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
         Next
@@ -131,6 +138,288 @@ Public Class Stock_Tests
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Opening_Stock_Brings_The_Item_Into_A_Batch_And_Is_Reported()
+        Remove_Items()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Pur_TaxCode, Item_Sal_TaxCode)" &
+                           " values (@P0, 'B987711', 'Test bulk 987711', 1, 1, 40, 40, 50, 55, 1, 1)", Bulk)
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4001), FrmOpening)
+                Application.DoEvents()
+                ' Saving with no line is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("No item to save"))
+                ' Enter on the first line opens the item list; the item typed for is picked.
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                For Each Col_Text In {({"Qty", "6"}), ({"Rate", "40"})}
+                    Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item(Col_Text(0), 0)
+                    Frm.Bp_Item.BeginEdit(True)
+                    Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Col_Text(1))
+                Next
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                ' 6 at 40 come into a batch of the item.
+                Assert.Equal({6.0, 6.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
+                                         Value("Select sum(Open_Qty) from Tran_Open_Dtl where Open_Item_Code = @P0", Bulk)})
+                Dim Report As FrmRep_Stock = CType(Back_Office.Open_Menu(4010), FrmRep_Stock)
+                Back_Office.Type_Key(Report, Nothing, Keys.F5)
+                Report.Tv_RepBar.SelectedNode = Report.Tv_RepBar.Nodes.Find("OpenProdSum", True)(0)
+                ' The opening report (4010) lists the 6 at their cost of 40.
+                Dim Row As DataRow = Report.Report.Report_View.Table.Select("Item_Name = 'Test bulk 987711'").Single()
+                Report.Dispose()
+                Assert.Equal({6.0, 240.0}, {Val(Row("Open_Qty") & ""), Val(Row("Open_Net_Amt") & "")})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    ''' <summary>The bulk item with 10 in a batch bought at 40, and its two packs.</summary>
+    Private Shared Sub Add_Bulk_And_Packs()
+        Remove_Items()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Pur_TaxCode, Item_Sal_TaxCode) values" &
+                           " (@P0, 'B987711', 'Test bulk 987711', 1, 1, 40, 40, 50, 55, 1, 1), (@P1, 'K987712', 'Test pack 987712', 1, 1, 20, 20, 30, 32, 1, 1)" &
+                           ", (@P2, 'K987713', 'Test pack 987713', 1, 1, 60, 60, 90, 95, 1, 1)", Bulk, Pack1, Pack2)
+        Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status, Batch_Exp_Dt, Batch_Pkd_Dt) values (@P0, @P0, 55, 50, 10, 1, 1, 1, 1, '1900-01-01', '1900-01-01')", Bulk)
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P0, @P0, @P0, 10, 40, 40)", Bulk)
+    End Sub
+
+    ''' <summary>Enter on the first line of Frm's grid opens the item list (then its batch list); Item_Id is picked and Qty typed.</summary>
+    Private Shared Sub Enter_Line(ByVal Frm As FrmOpening, ByVal Item_Id As String, ByVal Qty As String)
+        Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+        Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, Item_Id)
+        If Frm.Lov_Batch.Visible Then Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+        Dim Row As Integer = Frm.Bp_Item.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("UD_Id").Value & "" = Item_Id).Index
+        Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", Row)
+        Frm.Bp_Item.BeginEdit(True)
+        Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Qty)
+    End Sub
+
+    ''' <summary>Ctrl+Key pressed and released on Frm: the key bar shows the Ctrl keys while Ctrl is down.</summary>
+    Private Shared Sub Ctrl_Key(ByVal Frm As Form, ByVal Key As Keys)
+        Back_Office.Type_Key(Frm, Nothing, Keys.Control Or Key)
+        Frm.GetType().GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm, {New KeyEventArgs(Keys.ControlKey)})
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Split_Takes_The_Bulk_Batch_Into_Its_Packs_And_Is_Reported()
+        Add_Bulk_And_Packs()
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4012), FrmOpening)
+                Application.DoEvents()
+                ' Saving (Ctrl+F5) with no item to split is the mistake the screen checks.
+                Ctrl_Key(Frm, Keys.F5)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the item"))
+                ' The item split: its id and Enter open the item list, then its batch list.
+                Back_Office.Type_Key(Frm.TxtItemId, "B987711")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+                Assert.Equal({CStr(Bulk), "40"}, {Frm.TxtBatchCode.Text, Frm.TxtNetCost.Text})
+                Frm.TxtQty.Text = "2"
+                Enter_Line(Frm, "K987712", "4")
+                Ctrl_Key(Frm, Keys.F5)
+                ' 2 of the bulk batch become 4 packs.
+                Assert.Equal({8.0, 4.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
+                                         Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack1)})
+                Dim Report As FrmRep_Stock = CType(Back_Office.Open_Menu(4021), FrmRep_Stock)
+                Back_Office.Type_Key(Report, Nothing, Keys.F5)
+                Report.Tv_RepBar.SelectedNode = Report.Tv_RepBar.Nodes.Find("SplitStockDetail", True)(0)
+                ' The split report (4021) lists the pack against the bulk item it came from, at its share of the cost (2 x 40 / 4).
+                Dim Row As DataRow = Report.Report.Report_View.Table.Select("Item_Name = 'Test pack 987712'").Single()
+                Report.Dispose()
+                Assert.Equal({"Test bulk 987711", "2", "4", "20"}, {Row("Main_Name") & "", Val(Row("Main_Qty") & "").ToString, Val(Row("Split_Qty") & "").ToString, Val(Row("Split_Cost") & "").ToString})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Combo_Packs_Its_Items_Out_Of_Their_Batches()
+        Add_Bulk_And_Packs()
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4016), FrmOpening)
+                Application.DoEvents()
+                Enter_Line(Frm, "B987711", "3")
+                ' The combo pack: its id and Enter open the item list.
+                Back_Office.Type_Key(Frm.TxtItemId, "K987713")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "K987713")
+                ' Saving (F9) with no quantity is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F9)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Quantity cannot be empty"))
+                Frm.TxtQty.Text = "1"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F9)
+                ' 3 of the bulk item go out of its batch into one pack, which comes in at their cost (3 x 40).
+                Assert.Equal({7.0, 1.0, 120.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
+                                                Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack2),
+                                                Value("Select sum(Combo_Taxable_Cost) from Tran_Combo_Dtl where Combo_Item_Code = @P0", Pack2)})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Price_Change_Of_A_Batch_Is_Listed_By_The_Price_Change_Report()
+        Add_Bulk_And_Packs()
+        Dim Frm As FrmRateEdit = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Back_Office.Main_Form().Call_Menu(4004)
+                Frm = Back_Office.Main_Form().MdiChildren.OfType(Of FrmRateEdit).Last
+                ' The item typed and Enter show the item list, then its batches.
+                Back_Office.Type_Key(Frm.TxtItemName, "Test bulk 987711")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "Test bulk 987711")
+                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+                Frm.TxtNewSelling.Text = "52" : Frm.TxtNewMrp.Text = "56"
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal(52.0, Value("Select Batch_Selling from Mast_Item_Batch where Batch_Code = @P0", Bulk))
+            ' The price change report (4017) lists the batch's old and new prices.
+            Dim Report As FrmRep_Stock = CType(Back_Office.Open_Menu(4017), FrmRep_Stock)
+            Back_Office.Type_Key(Report, Nothing, Keys.F5)
+            Report.Tv_RepBar.SelectedNode = Report.Tv_RepBar.Nodes.Find("SPUpdtProdDtl", True)(0)
+            Dim Row As DataRow = Report.Report.Report_View.Table.Select("Item_Name = 'Test bulk 987711'").Single()
+            Report.Dispose()
+            Assert.Equal({50.0, 52.0, 55.0, 56.0}, {Val(Row("Old_Selling") & ""), Val(Row("New_Selling") & ""), Val(Row("Old_Mrp") & ""), Val(Row("New_Mrp") & "")})
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Audit_Rate_Edit where RE_Item_Code = @P0", Bulk)
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Location_Transfer_Moves_The_Stock_To_The_Target_Location_And_Is_Reported()
+        Add_Bulk_And_Packs()
+        Con.Execute_Params("Insert into Mast_Location (Loca_Code, Loca_Comp_Code, Loca_Name, Loca_Status) values (@P0, 1, 'Test store 987711', 1)", Bulk)
+        Dim Frm As FrmStockUpdate = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4011), FrmStockUpdate)
+                Application.DoEvents()
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 0)
+                Frm.Bp_Item.BeginEdit(True)
+                Back_Office.Type_Key(Frm.Bp_Item.EditingControl, "4")
+                ' From the main location to itself is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Source and target location cannot be the same"))
+                Frm.CmbToLoca.SelectedIndex = Frm.CmbToLoca.FindStringExact("Test store 987711")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            End Using
+            ' 4 leave the batch for a batch of the store.
+            Assert.Equal({6.0, 4.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Bulk),
+                                     Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0 and Batch_Loca = @P0", Bulk)})
+            Dim Report As FrmRep_Stock = CType(Back_Office.Open_Menu(4020), FrmRep_Stock)
+            Back_Office.Type_Key(Report, Nothing, Keys.F5)
+            Report.Tv_RepBar.SelectedNode = Report.Tv_RepBar.Nodes.Find("LocaTransDetail", True)(0)
+            ' The location transfer report (4020) lists the line from the main location to the store, at its cost.
+            Dim Row As DataRow = Report.Report.Report_View.Table.Select("Item_Name = 'Test bulk 987711'").Single()
+            Report.Dispose()
+            Assert.Equal({"Main", "Test store 987711", "4", "160"}, {Row("From_Location") & "", Row("Destination_Location") & "", Val(Row("Loca_Qty") & "").ToString, Val(Row("Loca_Net_Amt") & "").ToString})
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_Location_Transfer_Head where Loca_No in (Select Loca_No from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0)", Bulk)
+            Con.Execute_Params("Delete from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0", Bulk)
+            Con.Execute_Params("Delete from Mast_Location where Loca_Code = @P0", Bulk)
+            Remove_Items()
+        End Try
+    End Sub
+
+    ''' <summary>Removes the counter refill's rows of Items (schedule, transfers, sales, items).</summary>
+    Private Shared Sub Remove_Refill(ByVal ParamArray Items() As Object)
+        For Each Table_Key As String In {"Tran_Sales_Dtl:Bill_Item_Code", "Tran_Schedule_Item_Dtl:Sch_Item_Code", "Mast_Schedule_Item_Dtl:SchItem_Item_Code", "Mast_Item:Item_Code"}
+            Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Items)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Counter_Refill_Uploads_And_Sends_What_The_Schedule_Sold()
+        Const Item1 As Long = 987761, Item2 As Long = 987762
+        Remove_Refill(Item1, Item2)
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Selling, Item_Mrp) values (@P0, 'C987761', 'Test refill 987761', 1, 1, 50, 55), (@P1, 'C987762', 'Test refill 987762', 1, 1, 30, 32)", Item1, Item2)
+        ' Both items on the morning schedule (1), refilled today; 3 of the first sold since.
+        Con.Execute_Params("Insert into Mast_Schedule_Item_Dtl (SchItem_Item_Code, SchItem_sch1, SchItem_LastUpdt_Time) values (@P0, '1', getdate()), (@P1, '1', getdate())", Item1, Item2)
+        Con.Execute_Params("Insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Item_Code, Bill_Qty, Bill_Date) values (@P0, 1, @P0, 3, getdate())", Item1)
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Back_Office.Open_Menu(2029)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                Frm.ActiveControl = CType(Field("Txt_DistName"), Control)
+                Back_Office.Type_Key(Frm.ActiveControl, "")
+                Back_Office.Type_Key(CType(Field("Lov_Schedule"), ZendeNo.Bp_Lov).TxtSearch, "S1")
+                CType(Field("_Btn_Load"), Button).PerformClick()
+                Dim Grid As DataGridView = Field("Dgv_Item")
+                Dim Sugg = Function(Code As Long) Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("FlexSch_Item_code").Value & "") = Code).Cells("FlexSch_Item_SugQty")
+                Assert.Equal(3.0, Val(Sugg(Item1).Value & ""))
+                ' Accepted (F1) before the upload key (F2) shows the quantities to send, the refill is refused.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F1)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please Use Upload Key"))
+                Sugg(Item2).Value = 2
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Back_Office.Type_Key(Frm, Nothing, Keys.F1)
+                Assert.Equal({3.0, 2.0}, {Value("Select Sch_Qty from Tran_Schedule_Item_Dtl where Sch_Item_Code = @P0 and Sch_Dist_Code = 1", Item1),
+                                          Value("Select SchItem_Sch1_Qty from Mast_Schedule_Item_Dtl where SchItem_Item_Code = @P0", Item2)})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Refill(Item1, Item2)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Repack_Scheduler_Schedules_The_Quantities_Typed_For_The_Distributors_Items()
+        Const Dist As Long = 98776, Item1 As Long = 987763, Item2 As Long = 987764
+        Dim Remove = Sub()
+                         Con.Execute_Params("Delete from Tran_RepackSch_Head where RpkSch_No in (Select RpkSch_No from Tran_RepackSch_Dtl where RpkSch_Item_Code in (@P0, @P1))", Item1, Item2)
+                         Con.Execute_Params("Delete from Tran_RepackSch_Dtl where RpkSch_Item_Code in (@P0, @P1)", Item1, Item2)
+                         Con.Execute_Params("Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = @P0", Dist)
+                         Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+                         Remove_Refill(Item1, Item2)
+                     End Sub
+        Remove()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Net_Cost, Item_Mrp) values (@P0, 'C987763', 'Test repack 987763', 1, 1, 10, 16), (@P1, 'C987764', 'Test repack 987764', 1, 1, 20, 32)", Item1, Item2)
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status, Dist_Area) values (@P0, 'D98776', 'Test dist 98776', 1, 1)", Dist)
+        Con.Execute_Params("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Cost, DistItem_Mrp) values (@P0, @P1, 10, 16), (@P0, @P2, 20, 32)", Dist, Item1, Item2)
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Back_Office.Open_Menu(9006)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                ' A schedule with no distributor is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Distributor cannot be empty"))
+                Frm.ActiveControl = CType(Field("Txt_DistName"), Control)
+                Back_Office.Type_Key(Frm.ActiveControl, "Test dist 98776")
+                Back_Office.Type_Key(CType(Field("Lov_Dist"), ZendeNo.Bp_Lov).TxtSearch, Nothing)
+                CType(Field("_Btn_Load"), Button).PerformClick()
+                Dim Grid As DataGridView = Field("Dgv_Item")
+                Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Item_Code").Value & "") = Item2).Cells("Ord_Qty").Value = 4
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please note the Repack Scheduler no"))
+                Assert.Equal({0.0, 4.0}, {Value("Select count(*) from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item1), Value("Select RpkSch_Qty from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item2)})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove()
         End Try
     End Sub
 End Class

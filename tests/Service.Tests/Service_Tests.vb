@@ -111,10 +111,17 @@ Public Class Service_Tests
     <Fact>
     Public Sub SalOrdUpdateData_Writes_The_Order_Of_A_Customer()
         Run_Sql("Delete from Tran_SalesOrd_Head where SalOrd_Ref_No = 5091")
-        Reply(Service.WebSo_SalOrdUpdateData(Body("{""head"":{""orderno"":5091,""orderdate"":""2026-01-01"",""custcode"":9191,""custid"":""C91"",""custname"":""Ravi"",""custmobile"":""9000000091"",""custaddr1"":""Main Road"",""custaddr2"":"""",""custaddr3"":"""",""custplace"":""Chennai"",""custcity"":"""",""custpin"":"""",""custgst"":"""",""addrid"":91,""remark"":""by 6"",""basicamt"":25,""discountamt"":0,""taxamt"":0,""totqty"":2,""netamt"":25,""advanceamt"":0}," &
-                                                       """detail"":[{""itemcode"":9191,""itemid"":""T9191"",""itemname"":""Test Tea"",""qty"":2,""selling"":12.5,""mrp"":15,""amount"":25,""discperc"":0,""discamt"":0,""gstperc"":0,""gstamt"":0,""netamt"":25}]}")))
+        Dim Order = Function(Item_Name As String) Body("{""head"":{""orderno"":5091,""orderdate"":""2026-01-01"",""custcode"":9191,""custid"":""C91"",""custname"":""Ravi"",""custmobile"":""9000000091"",""custaddr1"":""Main Road"",""custaddr2"":"""",""custaddr3"":"""",""custplace"":""Chennai"",""custcity"":"""",""custpin"":"""",""custgst"":"""",""addrid"":91,""remark"":""by 6"",""basicamt"":25,""discountamt"":0,""taxamt"":0,""totqty"":2,""netamt"":25,""advanceamt"":0}," &
+                                                       """detail"":[{""itemcode"":9191,""itemid"":""T9191"",""itemname"":""" & Item_Name & """,""qty"":2,""selling"":12.5,""mrp"":15,""amount"":25,""discperc"":0,""discamt"":0,""gstperc"":0,""gstamt"":0,""netamt"":25}]}")
+        ' A line with no item name is the mistake the save checks: nothing is written.
+        Assert.Contains("Empty data cannot be saved", Reply(Service.WebSo_SalOrdUpdateData(Order(" ")), -1)("status_errmsg").ToString)
+        Assert.Equal(0, CInt(Run_Sql("Select count(*) from Tran_SalesOrd_Head where SalOrd_Ref_No = 5091")))
+        Reply(Service.WebSo_SalOrdUpdateData(Order("Test Tea")))
         Dim SalOrd_No As Object = Run_Sql("Select SalOrd_No from Tran_SalesOrd_Head where SalOrd_Ref_No = 5091")
         Assert.Equal(25D, CDec(Run_Sql("Select SalOrd_Net_Amt from Tran_SalesOrd_Dtl where SalOrd_No = @p0", SalOrd_No)))
+        For Each Table As String In {"Tran_SalesOrd_Head_ShipAdr", "Tran_SalesOrd_Head_Note", "Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+            Run_Sql("Delete from " & Table & " where SalOrd_No = @p0", SalOrd_No)
+        Next
     End Sub
 
     <Fact>

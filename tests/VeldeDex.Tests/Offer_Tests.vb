@@ -5,11 +5,13 @@ Imports Mibevan
 ''' <summary>
 ''' An offer defined on the back office's product offer screen (FrmOffers, menu 13003) and applied at
 ''' the touch till (Cls_Offers on the ticket's lines): "two Coffee or more: 10 off Coffee" earned on
-''' the bill and saved with its lines; an offer past its period gives nothing.
+''' the bill and saved with its lines; an offer past its period gives nothing. A bill offer (menu 13001)
+''' gives the bill's cash discount from its amount on; a smaller bill gets none.
 ''' </summary>
 Public Class Offer_Tests
 
     Private Const Offer_Name As String = "Test coffee offer"
+    Private Const Bill_Offer_Name As String = "Test bill offer"
 
     ''' <summary>A control the offer screen builds in code (a WithEvents property or a field).</summary>
     Private Shared Function Ctl(ByVal Frm As Form, ByVal Name As String) As Object
@@ -44,22 +46,45 @@ Public Class Offer_Tests
         End Using
     End Sub
 
-    Private Shared Sub Remove_Offer()
-        For Each Table As String In {"Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
-            Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Offer_Name)
+    Private Shared Sub Remove_Offer(Optional ByVal Name As String = Offer_Name)
+        For Each Table As String In {"Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Bill|Off_Bill_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+            Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
         Next
+    End Sub
+
+    ''' <summary>
+    ''' The offer typed into the bill offer screen (13001) and saved: a bill from 40.00 gets Value of the
+    ''' reward Reward (Percentage Off, Value Off), multiples allowed, no confirmation at the till.
+    ''' </summary>
+    Private Shared Sub Define_Bill_Offer(Optional ByVal Reward As String = "Percentage Off", Optional ByVal Value As String = "10")
+        Start()
+        Remove_Offer(Bill_Offer_Name)
+        Using Frm As New FrmOffers With {.Transaction_Type = ClsTransaction.Transaction.Nt_Offer_Master, .Offer_Offer_Type = FrmOffers.Enum_Offer_Type.OT_Bill}
+            Frm.Show()
+            Ctl(Frm, "Txt_Offer_Name").Text = Bill_Offer_Name
+            Ctl(Frm, "Chk_Confirm").Checked = False
+            Ctl(Frm, "Txt_Bill_From_Value").Text = "40"
+            Ctl(Frm, "Txt_Bill_Value").Text = Value
+            Ctl(Frm, "Cmb_Bill_Offer_Type").SelectedIndex = Ctl(Frm, "Cmb_Bill_Offer_Type").FindStringExact(Reward)
+            Assert.True(CBool(Run(Frm, "UpdateData")), String.Join(" | ", Messages))
+        End Using
     End Sub
 
     ''' <summary>Two Coffee on table 4 paid in cash: the bill number (the offer valid until To_Date).</summary>
     Private Shared Function Sell_Two_Coffee(ByVal To_Date As Date) As Long
         Define_Offer(To_Date)
+        Return Sell_Bill("Coffee", "Coffee")
+    End Function
+
+    ''' <summary>Items on table 4 paid in cash: the bill number.</summary>
+    Private Shared Function Sell_Bill(ParamArray Items() As String) As Long
         Messages.Clear()
         Free_Table(4)
         Using Host As FrmTouch_Host = Login()
             Start_Session()
             Dim Last_Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
             Dim Sales As FrmSalesTouch = Open_Table(Host, "T4")
-            Sell(Sales, "Coffee", "Coffee")
+            Sell(Sales, Items)
             Tender_Key(Sales, "", Keys.F8)
             Dim Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
             Assert.True(Bill > Last_Bill, "No bill; dialogs: " & String.Join(" | ", Messages))
@@ -89,6 +114,43 @@ Public Class Offer_Tests
             Assert.Equal(30D, CDec(Value("Select sum(Bill_Net_Amt) from Tran_Sales_Dtl where Bill_No = @P0", Bill)))
         Finally
             Remove_Offer()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Bill_Offer_Gives_Its_Discount_On_The_Bill()
+        Try
+            Define_Bill_Offer()
+            ' Three Coffee, 45.00 from 40.00: 10% off the bill, the bill's cash discount (its amount is the
+            ' price formulas' work, and the till's formulas 19 / 20 have no cash discount line).
+            Dim Bill As Long = Sell_Bill("Coffee", "Coffee", "Coffee")
+            Assert.Equal(10D, CDec(Value("Select Bill_Cash_Disc1_Perc from Tran_Sales_Head where Bill_No = @P0", Bill)))
+        Finally
+            Remove_Offer(Bill_Offer_Name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Bill_Value_Offer_Is_Given_Once_Per_Multiple_Of_Its_Amount()
+        Try
+            Define_Bill_Offer("Value Off", "5")
+            ' Six Coffee, 90.00: two times 40.00, 5.00 off twice.
+            Dim Bill As Long = Sell_Bill("Coffee", "Coffee", "Coffee", "Coffee", "Coffee", "Coffee")
+            Assert.Equal(10D, CDec(Value("Select Bill_Cash_Disc1_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+        Finally
+            Remove_Offer(Bill_Offer_Name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Bill_Below_The_Offer_Gives_Nothing()
+        Try
+            Define_Bill_Offer()
+            Dim Bill As Long = Sell_Bill("Coffee", "Coffee")
+            Assert.Equal(0D, CDec(Value("Select Bill_Cash_Disc1_Perc from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(30D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+        Finally
+            Remove_Offer(Bill_Offer_Name)
         End Try
     End Sub
 End Class
