@@ -227,7 +227,7 @@ Partial Public Class Cls_Print
 
         If PurchaseRet_Print_Ini.Printer_Name <> String.Empty Then PD.PrinterSettings.PrinterName = PurchaseRet_Print_Ini.Printer_Name
 
-        Dim printArea As RectangleF = PD.DefaultPageSettings.PrintableArea
+        Dim printArea As RectangleF = Printable_Area(PD.DefaultPageSettings)
         Dim bitmapImage As New Bitmap(Convert.ToInt32(Math.Floor(printArea.Width)), Convert.ToInt32(Math.Floor(printArea.Height)))
         Dim g As Graphics = Graphics.FromImage(bitmapImage)
 
@@ -257,6 +257,7 @@ Partial Public Class Cls_Print
         PD.OriginAtMargins = True
 
         AddHandler PD.PrintPage, AddressOf Print_PrintPage_Purchase_Return_WinPrint_Job_01
+        AddHandler PD.EndPrint, AddressOf Save_PrintPage_Sales
         Purchase_Return_WinPrint_Job_01 = PD
     End Function
 End Class

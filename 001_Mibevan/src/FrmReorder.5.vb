@@ -194,7 +194,8 @@ Partial Public Class FrmReorder
 
 
                 ElseIf sender.parent.name.ToString.ToUpper = Lov_Reprint.Name.ToUpper Then
-                    Reprint_Lov_Canceled(Val(.Item("purord_no", .CurrentRow.Index).value))
+                    ' The column as the reprint lists alias it (Mono's grid finds a column by its exact name).
+                    Reprint_Lov_Canceled(Val(.Item("PurOrd_no", .CurrentRow.Index).value))
 
 
                 ElseIf sender.parent.name.ToString.ToUpper = Lov_HoldTran.Name.ToUpper Then
@@ -325,7 +326,11 @@ Partial Public Class FrmReorder
                     End Select
                 End If
 
-                PrintPurchaseOrder(PurcOrd_No, True, False, True)
+                If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Repack_scheduler Then
+                    PrintRepackScheduler(PurcOrd_No, True, False, True)
+                Else
+                    PrintPurchaseOrder(PurcOrd_No, True, False, True)
+                End If
 
             End If
             Pan_Lov.Visible = False

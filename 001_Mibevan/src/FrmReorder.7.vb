@@ -372,7 +372,7 @@ Partial Public Class FrmReorder
             ' Displays the internal reference number.
             Show_RefNo("Please note the Repack Scheduler no :" & _RefNo, "")
             If Bp_Confirm("Do you want to print Repack Scheduler ?", "Print", MessageBoxIcon.Question, 2, "&Yes", "&No") = MsgBoxResult.Yes Then
-                PrintPurchaseOrder(_RefNo, False, False, True)
+                PrintRepackScheduler(_RefNo, False, False, True)
             End If
 
         Catch ex As Exception

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintReceipt, PrintDueReceipt, PrintChitReceipt, PrintPayment, PrintVoucher, PrintPickList,
+''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintRepackScheduler, PrintReceipt, PrintDueReceipt, PrintChitReceipt, PrintPayment, PrintVoucher, PrintPickList,
 ''' PrintPayment_Approval, PrintSto, PrintSalesOrder, PrintJobCard): a Cls_Print with the company's details and the document's print profile,
 ''' then the document's entry point. Arguments: the document number, a duplicate (reprint), a
 ''' preview, and the DOS (text) mode.
@@ -42,11 +42,21 @@ Module ModPrintJobs
     End Sub
 
     Public Sub PrintPurchaseReturn(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
-        Print_Job("PrintPurchaseReturn", Tran_No, PurchaseRet_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Purchase_Return())
+        ' A distributor set to get his mail (Mast_Email_Dtl of the return) is mailed the return.
+        Print_Job("PrintPurchaseReturn", Tran_No, PurchaseRet_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode,
+                  Sub(Doc_Print)
+                      Doc_Print.Print_Email_Status = Val(Con.GetValue_Params("Select e.Email_Status from Mast_Email_Dtl e inner join Tran_PurcRet_Head h on h.PurRet_Dist_Code = e.Email_Ledger_Code where e.Email_Screen_Code = @P0 and h.PurRet_No = @P1",
+                                                                             ClsTransaction.Transaction.Nt_Purchase_Return, Tran_No) & "")
+                      Doc_Print.Print_Purchase_Return()
+                  End Sub)
     End Sub
 
     Public Sub PrintPurchaseOrder(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
         Print_Job("PrintPurchaseOrder", Tran_No, PurchaseOrd_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Purchase_Order())
+    End Sub
+
+    Public Sub PrintRepackScheduler(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
+        Print_Job("PrintRepackScheduler", Tran_No, RepackSch_Print_Ini, Print_Duplicate, Print_Preview, Dos_Mode, Sub(Doc_Print) Doc_Print.Print_Repack_Scheduler())
     End Sub
 
     Public Sub PrintReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)

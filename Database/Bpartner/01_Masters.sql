@@ -394,7 +394,7 @@ CREATE TABLE [dbo].[Mast_Delivery_Boy] (
 )
 GO
 CREATE TABLE [dbo].[Mast_Denomination] (
-  [Denom] decimal(18,3) NULL,
+  [Denom_Amt] decimal(18,3) NULL,
   [Denom_Valid] int NULL
 )
 GO

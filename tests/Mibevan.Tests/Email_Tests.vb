@@ -2,7 +2,7 @@ Imports Xunit
 Imports Mibevan
 
 ''' <summary>
-''' The e-mail of a document (Cls_Email, as Cls_Print sends it): a purchase acknowledgement (2016) saved for a
+''' The e-mail of a document (Cls_Email, as Cls_Print sends it): a purchase acknowledgement (2016) or return (2002) saved for a
 ''' distributor set to get his mail is mailed to him with its pages, through a local SMTP receiver that the
 ''' screen's mail settings (Mast_Email_Head) point at. The rows a test adds are removed again.
 ''' </summary>
@@ -68,9 +68,14 @@ Public Class Email_Tests
         Return Val(Con.GetValue_Params("Select PurAck_Ref_No from Tran_PurAck_Dtl where PurAck_Dist_Code = @P0", Code) & "")
     End Function
 
-    Private Shared Sub Remove_Rows()
+    ''' <summary>The page images the export print saved for document Doc_No.</summary>
+    Private Shared Sub Remove_Pages(ByVal Doc_No As String)
         Dim Pages As String = IO.Path.Combine(MyappPath, "Images", "BILL")
-        If IO.Directory.Exists(Pages) Then Array.ForEach(IO.Directory.GetFiles(Pages, "BILL_" & Ack_No() & "_*"), AddressOf IO.File.Delete)
+        If IO.Directory.Exists(Pages) Then Array.ForEach(IO.Directory.GetFiles(Pages, "BILL_" & Doc_No & "_*"), AddressOf IO.File.Delete)
+    End Sub
+
+    Private Shared Sub Remove_Rows()
+        Remove_Pages(CStr(Ack_No()))
         Con.Execute_Params("Delete from Tran_PurAck_Dtl where PurAck_Dist_Code = @P0", Code)
         Con.Execute_Params("Delete from Mast_Email_Head where Email_Screen_Code = 55 and Email_Id = 'shop987951@example.test'")
         Con.Execute_Params("Delete from Mast_Email_Dtl where Email_Screen_Code = 55 and Email_Ledger_Code = @P0", Code)
@@ -113,6 +118,42 @@ Public Class Email_Tests
             Finally
                 Closer.Dispose()
                 Remove_Rows()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Return_Is_Mailed_To_The_Distributor_With_Its_Pages()
+        Purchase_Tests.Add_Masters()
+        Dim Closer As New Modal_Closer, Frm As FrmPurchase = Nothing, Dos_Mode As Boolean = PurchaseRet_Print_Ini.Dos_Mode
+        Dim Ret_Ref = Function() Con.GetValue_Params("Select PurRet_Ref_No from Tran_PurcRet_Head where PurRet_Dist_Code = @P0", Purchase_Tests.Dist) & ""
+        Using Smtp As New Smtp_Receiver
+            Try
+                Con.Execute_Params("Insert into Mast_Email_Head (Email_Screen_Code, Email_Id, Email_Smtp_Host, Email_Smtp_Port) values (28, 'shop987951@example.test', '127.0.0.1', @P0)", Smtp.Port)
+                Con.Execute_Params("Insert into Mast_Email_Dtl (Email_Screen_Code, Email_Ledger_Code, Email_Id, Email_Status) values (28, @P0, 'dist987701@example.test', 1)", Purchase_Tests.Dist)
+                Frm = Purchase_Tests.Enter_Purchase(2001, "INV/987951")
+                Frm.ChkPrint.Checked = False
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Frm.Dispose()
+                ' A return of 2 of the first item (2002), printed on the windows layout 1.
+                Frm = CType(Back_Office.Open_Menu(2002), FrmPurchase)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
+                Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
+                Purchase_Tests.Enter_Line(Frm, 0, "P987701", 2)
+                Frm.Bp_Item.Item("Rate", 0).Value = 10
+                PurchaseRet_Print_Ini.Dos_Mode = False : PurchaseRet_Print_Ini.Profile_Id = 1
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.True(Smtp.Mails.Count = 1, String.Join(" | ", Closer.Texts))
+                Assert.Matches("(?ism)^To: dist987701@example\.test.*^Subject: Purchase Return from.*content-type: image/jpeg; name=BILL_" & Ret_Ref() & "_Page_1\.jpg.*^/9j/", Smtp.Mails.First())
+            Finally
+                PurchaseRet_Print_Ini.Dos_Mode = Dos_Mode
+                Closer.Dispose()
+                If Frm IsNot Nothing Then Frm.Dispose()
+                Remove_Pages(Ret_Ref())
+                Con.Execute_Params("Delete from Mast_Email_Head where Email_Screen_Code = 28 and Email_Id = 'shop987951@example.test'")
+                Con.Execute_Params("Delete from Mast_Email_Dtl where Email_Screen_Code = 28 and Email_Ledger_Code = @P0", Purchase_Tests.Dist)
+                Purchase_Tests.Remove_Masters()
             End Try
         End Using
     End Sub

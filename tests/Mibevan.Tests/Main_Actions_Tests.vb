@@ -404,6 +404,7 @@ Public Class Main_Actions_Tests
             Assert.Equal(2, CInt(Con.GetValue("Select count(*) from Mast_Item_Batch where Batch_Item_Code = 98804 and Batch_Selling = 30 and Batch_Mrp = 32")))
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute("Delete from Audit_Rate_Edit where RE_Item_Code = 98804")
             Con.Execute("Delete from Mast_Item_Batch where Batch_Item_Code = 98804")
             Con.Execute("Delete from Mast_Item where Item_Code = 98804")
         End Try

@@ -4,7 +4,8 @@ Imports Mibevan
 ''' <summary>
 ''' Master screens of the back office opened from FrmMain's menu against the SQL Server stand-in:
 ''' a row typed in and saved with the screen's function key, found again in its list, edited, and
-''' the one mistake the screen checks. Rows a test adds are removed again.
+''' the one mistake the screen checks; the bill, category and customized offers (13001, 13004, 13006)
+''' defined. Rows a test adds are removed again.
 ''' </summary>
 Public Class Masters_Tests
 
@@ -236,6 +237,38 @@ Public Class Masters_Tests
             Assert.Equal("CATEGORY|3", Con.GetValue_Params("Select Off_Pro_Offer_On + '|' + cast(cast(Off_Pro_Offer_Start_Value as int) as varchar) from Mast_Offer_Product where Off_Pro_Offer_Code = @P0", Code) & "")
             Assert.Equal("1|" & Food, Con.GetValue_Params("Select cast(Off_SubPro_Category_Id as varchar) + '|' + cast(Off_SubPro_Item_Code as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
             Assert.Equal(5D, CDec(Con.GetValue_Params("Select Off_Iss_Offer_Value from Mast_Offer_Issue where Off_Iss_Offer_Code = @P0", Code)))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Sub_Issue|Off_SubIss_Offer_Code", "Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Sub_Product|Off_SubPro_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Customized_Offer_Is_Defined_On_Any_Product_With_Its_Reward()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Coffee As Long = Val(Con.GetValue("Select min(Item_Code) from Mast_Item where Item_Name = 'Coffee'") & "")
+        Dim Frm As FrmOffers = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(13006), FrmOffers)
+            Using Closer As New Modal_Closer
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Frm.FuncKey_1.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Add at least one offer to the list"))
+                ' Buy 2 or more of any product (none named), get Coffee (typed and Enter) at 10 off.
+                Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
+                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Buy_Next"), EventArgs.Empty)
+                Ctl(Frm, "Txt_Get_Prod_Name").Text = "Coffee"
+                Back_Office.Run(Frm, "Obj_KeyDown", Ctl(Frm, "Txt_Get_Prod_Name"), New KeyEventArgs(Keys.Enter))
+                Ctl(Frm, "Txt_Get_Qty").Text = "10"
+                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            ' The buy line is on all products from 2; the reward 10 on Coffee.
+            Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
+            Assert.Equal("ALL|2", Con.GetValue_Params("Select Off_Pro_Offer_On + '|' + cast(cast(Off_Pro_Offer_Start_Value as int) as varchar) from Mast_Offer_Product where Off_Pro_Offer_Code = @P0", Code) & "")
+            Assert.Equal(Coffee & "|10", Con.GetValue_Params("Select cast(Off_Iss_Item_Code as varchar) + '|' + cast(cast(Off_Iss_Offer_Value as int) as varchar) from Mast_Offer_Issue where Off_Iss_Offer_Code = @P0", Code) & "")
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             For Each Table As String In {"Mast_Offer_Sub_Issue|Off_SubIss_Offer_Code", "Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Sub_Product|Off_SubPro_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}

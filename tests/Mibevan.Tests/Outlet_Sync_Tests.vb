@@ -4,7 +4,8 @@ Imports Mibevan
 ''' <summary>
 ''' FrmOutletSync as FrmMain opens it (a dialog) against the SQL Server stand-in, whose HQ (Info_Outlet's
 ''' Outlet_Hq_Sql_IP, with the sa password of Register.ini) is the same server and database: upload data (8015)
-''' of a transfer out saved on 8004's screen, master download (8007), price update (8020), an unreachable HQ.
+''' of a transfer out saved on 8004's screen, master download (8007), price update (8020), an unreachable HQ;
+''' and the branch screens beside them: indent request (8016), outlet reorder (8019), transport register (8021).
 ''' </summary>
 Public Class Outlet_Sync_Tests
     Implements IDisposable
@@ -262,6 +263,47 @@ Public Class Outlet_Sync_Tests
                 Grid.Item("Box", 0).Value = 5
                 Frm.FuncKey_1.PerformClick()
                 Assert.Equal(5.0, Val(Con.GetValue_Params("Select Trans_Box from Tran_Sto_Transport_Dtl where Trans_Sto_No = @P0 and Trans_No = @P1", Sto, Val(Trans_No)) & ""))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Outlet_Reorder_Orders_For_The_Outlet_Picked()
+        Const Code As Long = 98779, Order_Item As Long = 987769
+        Dim Remove = Sub()
+                         For Each Sql As String In {"Delete from Tran_PurcOrd_Dtl where PurOrd_No in (Select PurOrd_No from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0)", "Delete from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0",
+                                                    "Delete from Tran_Purc_Ord_Outlet_Dtl where Purc_Outlet_Code = @P0", "Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = @P0",
+                                                    "Delete from Mast_Distributor where Dist_Code = @P0", "Delete from Mast_Branch where Branch_Code = @P0", "Delete from Mast_Item where Item_Code = @P1"}
+                             Con.Execute_Params(Sql, Code, Order_Item)
+                         Next
+                     End Sub
+        Remove()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Net_Cost, Item_Mrp) values (@P0, 'C987769', 'Test outlet item 987769', 1, 1, 10, 16)", Order_Item)
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status, Dist_Area) values (@P0, 'D98779', 'Test dist 98779', 1, 1)", Code)
+        Con.Execute_Params("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Cost, DistItem_Mrp) values (@P0, @P1, 10, 16)", Code, Order_Item)
+        Con.Execute_Params("Insert into Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@P0, 'B98779', 'Test branch 98779', 1)", Code)
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Back_Office.Open_Menu(8019)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                ' An order with no distributor is the mistake the screen checks.
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Distributor cannot be empty"))
+                CType(Field("Cmb_OutletName"), ComboBox).SelectedValue = Code
+                Frm.ActiveControl = CType(Field("Txt_DistName"), Control)
+                Back_Office.Type_Key(Frm.ActiveControl, "Test dist 98779")
+                Back_Office.Type_Key(CType(Field("Lov_Dist"), ZendeNo.Bp_Lov).TxtSearch, Nothing)
+                CType(Field("_Btn_Load"), Button).PerformClick()
+                CType(Field("Dgv_Item"), DataGridView).Item("Ord_Qty", 0).Value = 6
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Dim Order_No As Long = Val(Value("Select PurOrd_No from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0", Code) & "")
+                Assert.Equal({6.0, 1.0}, {Val(Value("Select PurOrd_Qty from Tran_PurcOrd_Dtl where PurOrd_No = @P0 and PurOrd_Item_Code = @P1", Order_No, Order_Item) & ""),
+                                          Val(Value("Select count(*) from Tran_Purc_Ord_Outlet_Dtl where Purc_Ord_No = @P0 and Purc_Outlet_Code = @P1", Order_No, Code) & "")})
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()

@@ -10,7 +10,7 @@ Imports Mibevan
 ''' </summary>
 Public Class Purchase_Tests
 
-    Private Const Dist As Long = 987701, Item1 As Long = 987701, Item2 As Long = 987702
+    Friend Const Dist As Long = 987701, Item1 As Long = 987701, Item2 As Long = 987702
 
     Shared Sub New()
         Back_Office.Main_Form()
@@ -23,7 +23,7 @@ Public Class Purchase_Tests
     End Sub
 
     ''' <summary>Opens the item list on the grid's current line, picks the item typed into its search and types the quantity into its cell.</summary>
-    Private Shared Sub Enter_Line(ByVal Frm As FrmPurchase, ByVal Row As Integer, ByVal Item_Id As String, ByVal Qty As Double)
+    Friend Shared Sub Enter_Line(ByVal Frm As FrmPurchase, ByVal Row As Integer, ByVal Item_Id As String, ByVal Qty As Double)
         Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", Row)
         Back_Office.Type_Key(Frm.Bp_Item, Nothing)
         Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, Item_Id)
@@ -34,7 +34,7 @@ Public Class Purchase_Tests
     End Sub
 
     ''' <summary>Opens menu Menu_Id and types the test distributor, the two items and the invoice into it.</summary>
-    Private Shared Function Enter_Purchase(ByVal Menu_Id As Integer, ByVal Invoice_No As String) As FrmPurchase
+    Friend Shared Function Enter_Purchase(ByVal Menu_Id As Integer, ByVal Invoice_No As String) As FrmPurchase
         Dim Frm As FrmPurchase = CType(Back_Office.Open_Menu(Menu_Id), FrmPurchase)
         Application.DoEvents()
         Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
@@ -71,7 +71,7 @@ Public Class Purchase_Tests
     End Function
 
     ''' <summary>The test distributor and its two items (rows a broken run left are removed first).</summary>
-    Private Shared Sub Add_Masters()
+    Friend Shared Sub Add_Masters()
         Remove_Masters()
         Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status, Dist_Area) values (@P0, 'Test dist 987701', 1, 1)", Dist)
         Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp) values" &
@@ -79,7 +79,7 @@ Public Class Purchase_Tests
     End Sub
 
     ''' <summary>Removes the test masters and every document and stock row written for them; prints go to the usual spool again.</summary>
-    Private Shared Sub Remove_Masters()
+    Friend Shared Sub Remove_Masters()
         Environment.SetEnvironmentVariable("RAWPRINT_SPOOL", Nothing)
         For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code", "Tran_PurcRn_Dtl:PurRn_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)

@@ -5,8 +5,8 @@ Imports Mibevan
 ''' Stock jobs of the back office against the SQL Server stand-in, typed into their screens as FrmMain
 ''' opens them: a stock update (4002), a wastage entry (4006), a repack (9001) of a bulk item into
 ''' its packs, opening stock (4001), a stock split (4012), a combo pack (4016), a price change (4004) and
-''' a location transfer (4011), with their reports.
-''' The items and rows a test adds are removed.
+''' a location transfer (4011), with their reports;
+''' a counter refill (2029) and a repack schedule (9006). The items and rows a test adds are removed.
 ''' </summary>
 Public Class Stock_Tests
 
@@ -377,6 +377,20 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(Frm, Nothing, Keys.F1)
                 Assert.Equal({3.0, 2.0}, {Value("Select Sch_Qty from Tran_Schedule_Item_Dtl where Sch_Item_Code = @P0 and Sch_Dist_Code = 1", Item1),
                                           Value("Select SchItem_Sch1_Qty from Mast_Schedule_Item_Dtl where SchItem_Item_Code = @P0", Item2)})
+                ' The schedule picked and loaded again, its sheet is printed (F5).
+                Frm.ActiveControl = CType(Field("Txt_DistName"), Control)
+                Back_Office.Type_Key(Frm.ActiveControl, "")
+                Back_Office.Type_Key(CType(Field("Lov_Schedule"), ZendeNo.Bp_Lov).TxtSearch, "S1")
+                CType(Field("_Btn_Load"), Button).PerformClick()
+                Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+                Dim Printouts = Function() If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder, "*.pdf").Length, 0)
+                Dim Prints As Integer = Printouts()
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                Dim Until As Date = Now.AddSeconds(20)
+                Do While Printouts() = Prints And Now < Until
+                    Threading.Thread.Sleep(200)
+                Loop
+                Assert.True(Printouts() > Prints, "No schedule printout " & String.Join(" | ", Closer.Texts))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
@@ -392,11 +406,13 @@ Public Class Stock_Tests
                          Con.Execute_Params("Delete from Tran_RepackSch_Dtl where RpkSch_Item_Code in (@P0, @P1)", Item1, Item2)
                          Con.Execute_Params("Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = @P0", Dist)
                          Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+                         Con.Execute_Params("Delete from Mast_Item_Batch where Batch_Item_Code in (@P0, @P1)", Item1, Item2)
                          Remove_Refill(Item1, Item2)
                      End Sub
         Remove()
         Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Net_Cost, Item_Mrp) values (@P0, 'C987763', 'Test repack 987763', 1, 1, 10, 16), (@P1, 'C987764', 'Test repack 987764', 1, 1, 20, 32)", Item1, Item2)
         Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status, Dist_Area) values (@P0, 'D98776', 'Test dist 98776', 1, 1)", Dist)
+        Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Status) values (@P0, @P0, 32, 30, 9, 1)", Item2)
         Con.Execute_Params("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Cost, DistItem_Mrp) values (@P0, @P1, 10, 16), (@P0, @P2, 20, 32)", Dist, Item1, Item2)
         Dim Frm As Form = Nothing
         Try
@@ -416,6 +432,12 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Please note the Repack Scheduler no"))
                 Assert.Equal({0.0, 4.0}, {Value("Select count(*) from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item1), Value("Select RpkSch_Qty from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item2)})
+                ' Reprinted (F5, the schedule picked by its number): the repack schedule's own note, in text mode.
+                Dim Note As String = IO.Path.Combine(MyappPath, "RepackSchPrint.txt")
+                If IO.File.Exists(Note) Then IO.File.Delete(Note)
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                Back_Office.Type_Key(CType(Field("Lov_Reprint"), ZendeNo.Bp_Lov).TxtSearch, CStr(Value("Select RpkSch_No from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item2)))
+                Assert.Contains("Test repack 987764", IO.File.ReadAllText(Note))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()

@@ -121,10 +121,13 @@ Public Class Offer_Tests
     Public Sub Bill_Offer_Gives_Its_Discount_On_The_Bill()
         Try
             Define_Bill_Offer()
-            ' Three Coffee, 45.00 from 40.00: 10% off the bill, the bill's cash discount (its amount is the
-            ' price formulas' work, and the till's formulas 19 / 20 have no cash discount line).
+            ' Three Coffee, 45.00 from 40.00: 10% off the bill, its cash discount taken off
+            ' the net (40.50, rounded to the rupee as the till's round-off says) and the cash tendered.
             Dim Bill As Long = Sell_Bill("Coffee", "Coffee", "Coffee")
             Assert.Equal(10D, CDec(Value("Select Bill_Cash_Disc1_Perc from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(4.5D, CDec(Value("Select Bill_Cash_Disc1_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(40.5D, CDec(Value("Select Bill_Net_Amt - Bill_Round_Off_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)), CDec(Value("Select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_No = @P0 and Bill_Paym_TenderType = 1", Bill)))
         Finally
             Remove_Offer(Bill_Offer_Name)
         End Try
@@ -137,6 +140,7 @@ Public Class Offer_Tests
             ' Six Coffee, 90.00: two times 40.00, 5.00 off twice.
             Dim Bill As Long = Sell_Bill("Coffee", "Coffee", "Coffee", "Coffee", "Coffee", "Coffee")
             Assert.Equal(10D, CDec(Value("Select Bill_Cash_Disc1_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(80D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
         Finally
             Remove_Offer(Bill_Offer_Name)
         End Try

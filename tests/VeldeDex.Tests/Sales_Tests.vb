@@ -128,6 +128,41 @@ Public Class Sales_Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The tender's discount key: 10% keyed on a 20.00 bill takes 2.00 off, saved as the bill's cash discount and
+    ''' tendered as 18.00 in cash; once a payment is collected the key is refused and the bill keeps its total.
+    ''' </summary>
+    <Fact>
+    Public Sub Discount_Key_Takes_Its_Share_Off_The_Bill()
+        Messages.Clear()
+        Free_Table(2)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T2")
+            Sell(Sales, "Tea", "Tea")
+            Click(Field(Field(Sales, "Panel_Ticket"), "Bot_Btn_Settle"))
+            Dim Tender As Cls_Tender = Field(Sales, "Panel_Tender")
+            Field(Tender, "Txt_Search").Text = "10"
+            Click(Field(Tender, "Btn_Dis_Perc"))
+            Tender_Key(Sales, "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Assert.Equal(2D, CDec(Value("Select Bill_Cash_Disc1_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(18D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(18D, CDec(Value("Select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_No = @P0 and Bill_Paym_TenderType = 1", Bill)))
+            Assert.Empty(Messages)
+
+            Sales = Open_Table(Host, "T2")
+            Sell(Sales, "Tea")
+            Click(Field(Field(Sales, "Panel_Ticket"), "Bot_Btn_Settle"))
+            Tender = Field(Sales, "Panel_Tender")
+            Tender_Key(Sales, "4", Keys.F9)
+            Field(Tender, "Txt_Search").Text = "10"
+            Click(Field(Tender, "Btn_Dis_Perc"))
+            Assert.Contains(Messages, Function(M) M.Contains("Discount cannot be applied"))
+            Assert.Equal(0D, CDec(Field(Sales, "Panel_Ticket").Ticket_Dis_Perc))
+        End Using
+    End Sub
+
     ''' <summary>The scale's end of the serial line: what the port has received.</summary>
     Private Class Scale_Line
         Public Function ReadExisting() As String
