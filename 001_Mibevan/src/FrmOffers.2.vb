@@ -1880,6 +1880,7 @@ Partial Public Class FrmOffers
                 ' read after Dgv_Buy was shortened, so this block must stay after the one above.
                 With Dgv_Variant
                     .Parent = Dgv_Buy.Parent
+                    .Visible = True
                     .Top = Dgv_Buy.Top + Dgv_Buy.Height + 5
                     .Height = .Parent.ClientSize.Height - .Top
                     .RowCount = 1

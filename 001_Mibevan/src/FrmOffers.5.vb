@@ -392,9 +392,12 @@ Partial Public Class FrmOffers
     End Sub
     ''' <summary>Fills a variant row from its tag (Var_Id): batch, stock, selling, net cost and the variant names.</summary>
     Private Sub Obj_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs)
+        ' A tag typed into the new-row line is only committed once CellEndEdit returns (Mono), so
+        ' the row is filled after it.
+        If e.ColumnIndex = FlexVar_Tag_No Then Me.BeginInvoke(New Action(Of Integer)(AddressOf Fill_Variant_Row), e.RowIndex)
+    End Sub
+    Private Sub Fill_Variant_Row(Rw As Integer)
         Try
-            If e.ColumnIndex <> FlexVar_Tag_No Then Exit Sub
-            Dim Rw As Integer = e.RowIndex
             Dim Sql As String = "Select Var_BatchSum_Code, isnull(BatchDtl_Cur_Stock, 0), isnull(Batch_Selling, 0), isnull(BatchDtl_Pur_Cost, 0)"
             For Each V As String In {"Brand", "Style", "Design", "Colour", "Size"}
                 Sql &= ", (Select VarTypeDtl_Name from Mast_Variant_Type_Dtl where VarTypeDtl_Code = Var_" & V & "_Code)"
@@ -410,7 +413,7 @@ Partial Public Class FrmOffers
             Dgv_Variant.Item(FlexVar_Sno, Rw).Value = Rw + 1
             If Dt.Rows.Count = 0 And Trim(Dgv_Variant.Item(FlexVar_Tag_No, Rw).Value & "") <> "" Then Bp_Confirm("Tag not found", "Offer", MessageBoxIcon.Information)
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "Obj_CellEndEdit", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "Fill_Variant_Row", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region

@@ -47,8 +47,8 @@ Partial Public Class FrmRoleRights
                                   Dgv.Item(FlexCfg_Old_Value, Dgv.CurrentRow.Index).value, Dgv.Item(FlexCfg_Caption, Dgv.CurrentRow.Index).value, Dgv.CurrentCell)
 
                     ' The saved value becomes this row's old value, so the next edit of the row
-                    ' passes it as the previous value.
-                    Dgv.Item(FlexCfg_Old_Value, Dgv.CurrentRow.Index).Value = Vallue_set
+                    ' passes it as the previous value (set only when it differs: Mono raises this event again for an equal value).
+                    If Dgv.Item(FlexCfg_Old_Value, Dgv.CurrentRow.Index).Value & "" <> Vallue_set Then Dgv.Item(FlexCfg_Old_Value, Dgv.CurrentRow.Index).Value = Vallue_set
 
                 End If
 

@@ -183,13 +183,15 @@ Module Mod_Webservice_Sales
                                                    ByVal Is_Var_Gender As Boolean, ByVal Is_Var_Material As Boolean) As String
         Try
             If CursorName = "" Then CursorName = "TmpRep_" & Till_Name & "_ItemSales"
+            ' A line's profit % is of the Revenue the configuration names (the line's net, or net less tax).
+            Dim Rev As String = "(" & Replace(If(Revenue = "", "Bill_Net_Amt", Revenue), "Bill_", "d.Bill_", , , CompareMethod.Text) & ")"
             Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & CursorName & "') and [Type] = 'U') Drop table " & CursorName)
             ' The line's own Bill_Date and Bill_Book_Type stay empty on a sale: the bill's head gives them.
             Sql = "Select h.Bill_Ref_No, h.Bill_Date, h.Bill_Time, h.Bill_Book_Type, h.Bill_Cust_Code, h.Ctr_Code, h.User_Id"
             For Each Col As String In {"Bill_No", "Bill_Sno", "Bill_Item_Code", "Bill_Formula_Id", "Bill_Mrp", "Bill_Selling", "Bill_Vat_Perc", "Bill_Item_Disc_Perc", _
                                        "Bill_Qty", "Bill_Free_Qty", "Bill_Void_Qty", "Bill_Void_Amt", "Bill_Net_Amt", "Bill_Basic_Amt", "Bill_Item_Disc_Amt", "Bill_Item_Disc2_Amt", _
                                        "Bill_Cash_Disc1_Amt", "Bill_Cash_Disc2_Amt", "Bill_Exchange_amt", "Bill_Vat_Amt", "Bill_Sgst_Amt", "Bill_Cgst_Amt", "Bill_Cess_Amt", _
-                                       "Bill_Cess_Rate", "Bill_Taxable_Selling", "Bill_Taxable_PurcAmt", "Bill_Profit_Amt"}
+                                       "Bill_Cess_Rate", "Bill_Taxable_Selling", "Bill_Taxable_PurcAmt", "Bill_Profit_Amt", "Bill_Conv_Qty", "Bill_Item_Disc2_Perc"}
                 Sql &= ", isnull(d." & Col & ", 0) as " & Col
             Next
             Sql &= ", case when h.Bill_Type = 2 then 0 else isnull(d.Bill_Sgst_Amt, 0) end as SGST, case when h.Bill_Type = 2 then 0 else isnull(d.Bill_Cgst_Amt, 0) end as CGST"
@@ -200,6 +202,11 @@ Module Mod_Webservice_Sales
             ' The matrix summaries (3009) group by the item's id, its manufacturer, brand, categories and floor.
             Sql &= ", i.Item_Id as Item_IdOrg, i.Item_Mfr as Mfr_Code, m.Mfr_Id, m.Mfr_Name, b.Brand_Id, b.Brand_Name, mj.Maj_Id, mj.Maj_Name"
             Sql &= ", mn.Min_Id, mn.Min_Name, n.Int_Id, n.Int_Name, i.Item_Floor as Floor_Code, f.Floor_Id, f.Floor_Name"
+            ' The group, customer, rack and detail summaries of 3005 read the line's tax as GST and these names.
+            Sql &= ", isnull(d.Bill_Vat_Amt, 0) as GST, isnull(d.Bill_Void_Amt, 0) as Void_Amt, isnull(d.Bill_Profit_Amt, 0) * 100 / case when isnull(" & Rev & ", 0) <> 0 then " & Rev & " else 1 end as Bill_Profit_Perc"
+            Sql &= ", i.Item_Short_Name, i.Item_Rack, i.Item_Shelf, u.Uom_Name, c.Cust_Id, c.Cust_Name, c.Cust_Mobile, d.Bill_Pl_Code as Pl_Code, p.Pl_Name, o.Off_Head_Name"
+            ' The salesman of the line (Tran_SalesMan_Dtl) and the item's commission of the bill's day.
+            Sql &= ", isnull(sd.SalesMan_Code, 0) as SalesMan_Code, sm.SalesMan_Id, sm.SalesMan_Name, sc.Scom_Type, sc.Scom_Value"
             Sql &= " into " & CursorName
             Sql &= " from Tran_Sales_Dtl d with (nolock)"
             Sql &= " inner join Tran_Sales_Head h with (nolock) on h.Bill_No = d.Bill_No"
@@ -207,6 +214,10 @@ Module Mod_Webservice_Sales
             Sql &= " left outer join Mast_Mfr m with (nolock) on m.Mfr_Code = i.Item_Mfr left outer join Mast_Brand b with (nolock) on b.Brand_Code = i.Item_Brand"
             Sql &= " left outer join Mast_Category_Major mj with (nolock) on mj.Maj_Code = i.Item_Cat_Major left outer join Mast_Category_Minor mn with (nolock) on mn.Min_Code = i.Item_Cat_Minor"
             Sql &= " left outer join Mast_Category_Inter n with (nolock) on n.Int_Code = i.Item_Cat_Inter left outer join Mast_Floor f with (nolock) on f.Floor_Code = i.Item_Floor"
+            Sql &= " left outer join Mast_Uom u with (nolock) on u.Uom_Code = i.Item_Uom left outer join Mast_Customer c with (nolock) on c.Cust_Code = h.Bill_Cust_Code"
+            Sql &= " left outer join Mast_Price_Level p with (nolock) on p.Pl_Code = d.Bill_Pl_Code left outer join Mast_Offer_Head o with (nolock) on o.Off_Head_Code = d.Bill_Offer_Code"
+            Sql &= " left outer join Tran_SalesMan_Dtl sd with (nolock) on sd.SalesMan_Bill_No = d.Bill_No and sd.SalesMan_Bill_Sno = d.Bill_Sno left outer join Mast_Sales_Man sm with (nolock) on sm.SalesMan_Code = sd.SalesMan_Code"
+            Sql &= " left outer join Mast_Item_Vs_SalesCom sc with (nolock) on sc.Scom_Code = d.Bill_Item_Code and sc.Scom_Batch_Code = d.Bill_Batch_Code and sc.Scom_Status = 1 and h.Bill_Date between sc.Scom_FrmDate and sc.Scom_Todate"
             Sql &= " where h.Bill_Date >= @P0 and h.Bill_Date < @P1"
             Con.Execute_Params(Sql, FromDate.Date, ToDate.Date.AddDays(1))
         Catch ex As Exception

@@ -320,8 +320,11 @@ Partial Public Class Cls_Ticket
             Prop_Bill_time = Dv(0)("Bill_Time")
             Ticket_Note = Dv(0)("Head_Bill_Note") & ""
             Ticket_Unlock_Reason = Dv(0)("Unlock_Note") & ""
-            Ticket_Dis_Amt = Val(Dv(0)("Bill_Cash_Disc1_Amt") & "")
-            Ticket_Dis_Perc = Val(Dv(0)("Bill_Cash_Disc1_Perc") & "")
+            ' A flat discount (no percentage) is its lines' cash discounts, and keeps the percentage it gives them
+            ' (row 43): its share of the bill's amount (row 40), so the lines are totalled first.
+            CalcTotal(Bp_Item, Bp_Item.Get_Column_Index("Qty"), 0, "", Bp_InvTotal, True, True, 2)
+            Ticket_Dis_Amt = Val(Dv.Table.Compute("Sum(Bill_Cash_Disc1_Amt)", "") & "")
+            If Val(Dv(0)("Bill_Cash_Disc1_Perc") & "") <> 0 Then Ticket_Dis_Perc = Val(Dv(0)("Bill_Cash_Disc1_Perc") & "")
 
             '----
             Ticket_Redeem_Dis = Val(Dv(0)("Bill_Redeem_Dis_amt") & "")

@@ -276,4 +276,72 @@ Public Class Masters_Tests
             Next
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Variant_Offer_Is_Defined_On_A_Tag_Typed_Into_Its_List()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmOffers = Nothing
+        Try
+            ' A variant of Coffee with its own tag, batch 990801 (selling 150, stock 4).
+            Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling) values (990801, 1, 150)")
+            Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost) values (990801, 990801, 4, 90)")
+            Con.Execute_Params("Insert into Mast_Item_Variant_Dtl (Var_Code, Var_Id, Var_BatchSum_Code, Var_Batchdtl_Code) values (990801, 'TAG990801', 990801, 990801)")
+            Frm = CType(Back_Office.Open_Menu(13008), FrmOffers)
+            Using Closer As New Modal_Closer
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Frm.FuncKey_1.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Add at least one offer to the list"))
+                ' The tag typed into the variant list is looked up; buy 2 or more of it, get 10 off.
+                Dim Dgv As DataGridView = Ctl(Frm, "Dgv_Variant")
+                Dgv.CurrentCell = Dgv(2, 0)
+                Dgv.BeginEdit(True)
+                Dgv.EditingControl.Text = "TAG990801"
+                Dgv.EndEdit()
+                Application.DoEvents()
+                Assert.Equal("990801|150", Dgv(1, 0).Value & "|" & Val(Dgv(4, 0).Value))
+                Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
+                Ctl(Frm, "Txt_Get_Qty").Text = "10"
+                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
+            Assert.Equal("6|990801", Con.GetValue_Params("Select cast(Off_SubPro_Category_Id as varchar) + '|' + cast(Off_SubPro_Item_Code as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
+            Assert.Equal(10D, CDec(Con.GetValue_Params("Select Off_Iss_Offer_Value from Mast_Offer_Issue where Off_Iss_Offer_Code = @P0", Code)))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Sub_Issue|Off_SubIss_Offer_Code", "Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Sub_Product|Off_SubPro_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
+            For Each Table As String In {"Mast_Item_Variant_Dtl|Var_Code", "Mast_Item_Batch_Dtl|BatchDtl_Code", "Mast_Item_Batch|Batch_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " = 990801")
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Shortcut_Key_Pressed_On_A_Menu_Row_Is_Saved_And_A_Reserved_One_Refused()
+        Dim Frm As FrmRoleRights = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(1101), FrmRoleRights)
+            Back_Office.Run(Frm, "Button_Click", Ctl(Frm, "Btn_Load"), EventArgs.Empty)
+            ' The key combination pressed on the menu's row (column 11, the shortcut) is captured.
+            Dim Row As DataGridViewRow = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053)
+            Frm.Bp_Menu.CurrentCell = Row.Cells(11)
+            Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.Shift Or Keys.Q)
+            Assert.Equal("Ctrl+Shift+Q|" & CInt(Keys.Control Or Keys.Shift Or Keys.Q), Con.GetValue("Select Menu_ShortKey_Disp + '|' + cast(Menu_ShortKey_Value as varchar) from Mast_Menu where Menu_Id = 1053") & "")
+            Assert.Equal("Ctrl+Shift+Q", Row.Cells(11).Value & "")
+            ' Ctrl+S is kept for the screens' own use: refused, the saved key stays.
+            Using Closer As New Modal_Closer
+                Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.S)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("reserved"))
+            End Using
+            Assert.Equal("Ctrl+Shift+Q", Con.GetValue("Select Menu_ShortKey_Disp from Mast_Menu where Menu_Id = 1053") & "")
+            ' Delete clears it.
+            Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Delete)
+            Assert.Equal("0", Con.GetValue("Select cast(Menu_ShortKey_Value as varchar) from Mast_Menu where Menu_Id = 1053") & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
+        End Try
+    End Sub
 End Class

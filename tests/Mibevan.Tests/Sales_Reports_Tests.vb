@@ -321,6 +321,37 @@ Public Class Sales_Reports_Tests
                    End Sub)
     End Sub
 
+    <Theory>
+    <InlineData("MfrSum")> <InlineData("BrandSum")> <InlineData("MajorSum")> <InlineData("MinorSum")> <InlineData("InterSum")> <InlineData("FloorSum")> <InlineData("FloorMonSum")>
+    <InlineData("MfrGrpSum")> <InlineData("BrandGrpSum")> <InlineData("MajorGrpSum")> <InlineData("MinorGrpSum")> <InlineData("InterGrpSum")> <InlineData("ProdDetail")>
+    <InlineData("RackWise")> <InlineData("ShelfWise")> <InlineData("ProfitProdSum")> <InlineData("ProfitProdMajor")> <InlineData("ProfitProdMinor")> <InlineData("ProfitProdInter")>
+    Public Sub Item_Wise_Sales_Summaries_By_Group_Rack_And_Profit_Total_The_Lines(ByVal Node As String)
+        With_Sales(Sub() Assert.Equal(354.0, Report_Rows(3005, Node, "", New Date(2020, 1, 15)).Sum(Function(R) Val(R("Bill_Net_Amt") & ""))))
+    End Sub
+
+    <Fact>
+    Public Sub Item_Wise_Profit_Summary_Drills_From_A_Product_To_Its_Lines()
+        With_Sales(Sub()
+                       Dim Frm As FrmRep_Sales = CType(Back_Office.Open_Menu(3005), FrmRep_Sales), Closer As New Modal_Closer
+                       Try
+                           Frm.DtpFromDt.Value = New Date(2020, 1, 15) : Frm.DtpToDt.Value = New Date(2020, 1, 15)
+                           Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                           Frm.Tv_RepBar.SelectedNode = Frm.Tv_RepBar.Nodes.Find("ProfitProdSum", True).First(Function(N) N.Nodes.Count = 0)
+                           ' Enter on Tea's row shows the lines of Tea alone.
+                           Dim Rep As ZendeNo.Bp_Report = Frm.Report
+                           Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView)("Item_Name") & "" = "Tea").Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+                           Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+                           Rep = Frm.Report
+                           Assert.Equal("Product wise Profit Detail Report", Rep.Report_Title)
+                           Assert.Equal({"Tea|118"}, Rep.Report_View.Table.Rows.Cast(Of DataRow).Select(Function(R) R("Item_Name") & "|" & Val(R("Bill_Net_Amt") & "")))
+                           Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                       Finally
+                           Closer.Dispose()
+                           Frm.Dispose()
+                       End Try
+                   End Sub)
+    End Sub
+
     <Fact>
     Public Sub Matrix_Sales_Report_Sums_The_Lines_By_Product_And_Drills_From_A_Group()
         With_Sales(Sub()
@@ -366,5 +397,39 @@ Public Class Sales_Reports_Tests
             Con.Execute_Params("Delete from Tran_Session_Dtl where Sess_Code = @P0", Sess)
             Con.Execute_Params("Delete from Tran_Session_Head where Sess_Code = @P0", Sess)
         End Try
+    End Sub
+End Class
+Public Class Zz_Explore_Tests
+    <Fact>
+    Public Sub Explore()
+        Dim Out As New System.Text.StringBuilder
+        Dim T = GetType(Sales_Reports_Tests)
+        Dim WS = T.GetMethod("With_Sales", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim RR = T.GetMethod("Report_Rows", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Out.AppendLine("Type " & Installed_Business_Type.ToString & " SMan " & Inst_Module_SalesMan)
+        Dim OldT = Installed_Business_Type : Inst_Module_SalesMan = True
+        WS.Invoke(Nothing, {New Action(Sub()
+            For Each N In "SManItemSum SManItemMonSum SManItemDailySum SManItemBillSummary SmanSummary OrdProdSum OrdMajsum OrdMajGrpSum TimeProdSummary".Split(" "c)
+                If N = "OrdProdSum" Then Installed_Business_Type = Relax_Business_Type.Restaurant
+                Try
+                    Dim Rows As DataRow() = RR.Invoke(Nothing, {3005, N, "", New Date(2020, 1, 15)})
+                    Out.AppendLine(N & ": " & Rows.Length)
+                Catch ex As Exception
+                    Out.AppendLine(N & ": FAIL " & If(ex.InnerException, ex).Message.Replace(vbLf, " "))
+                End Try
+            Next
+            Installed_Business_Type = OldT : Inst_Module_SalesMan = False
+            For Each N In "MfrSum BrandSum MajorSum MinorSum InterSum FloorSum FloorMonSum MfrGrpSum BrandGrpSum MajorGrpSum MinorGrpSum InterGrpSum ProdDetail SerializedProdDtl CustProSum CustProDtl RackWise ShelfWise SManItemSum SManItemMonSum SManItemDailySum SManItemBillSummary SmanSummary DistSum DistProdSum DistInvSum DistInvProdSum ProfitProdSum ProfitProdMajor ProfitProdMinor ProfitProdInter OrdProdSum OrdMajsum OrdMajGrpSum TimeProdSummary".Split(" "c)
+                Try
+                    Dim Rows As DataRow() = RR.Invoke(Nothing, {3005, N, "", New Date(2020, 1, 15)})
+                    Dim Cols = If(Rows.Length > 0, Rows(0).Table.Columns.Cast(Of DataColumn).Select(Function(C) C.ColumnName).ToArray, {})
+                    Out.AppendLine(N & ": " & Rows.Length & " rows; " & String.Join("|", Rows.Select(Function(R) String.Join(",", Cols.Take(4).Select(Function(C) R(C) & "")) & If(Cols.Contains("Bill_Net_Amt"), " net=" & R("Bill_Net_Amt"), ""))))
+                Catch ex As Exception
+                    Out.AppendLine(N & ": FAIL " & If(ex.InnerException, ex).Message.Replace(vbLf, " "))
+                End Try
+            Next
+        End Sub)})
+        Out.AppendLine("LEN " & Len(Sql))
+        IO.File.WriteAllText("/tmp/explore11.txt", Out.ToString)
     End Sub
 End Class

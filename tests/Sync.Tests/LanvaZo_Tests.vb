@@ -55,6 +55,7 @@ Public Class LanvaZo_Tests
             Next
         Next
         WindowsFormsSynchronizationContext.AutoInstall = True
+        Run_Sql("Delete from Mast_Branch where Branch_Code in (9701, 9702)")
     End Sub
 
     Public Sub New()

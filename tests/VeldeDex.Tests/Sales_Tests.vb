@@ -140,10 +140,7 @@ Public Class Sales_Tests
             Start_Session()
             Dim Sales As FrmSalesTouch = Open_Table(Host, "T2")
             Sell(Sales, "Tea", "Tea")
-            Click(Field(Field(Sales, "Panel_Ticket"), "Bot_Btn_Settle"))
-            Dim Tender As Cls_Tender = Field(Sales, "Panel_Tender")
-            Field(Tender, "Txt_Search").Text = "10"
-            Click(Field(Tender, "Btn_Dis_Perc"))
+            Key_Discount(Sales, "Btn_Dis_Perc", "10")
             Tender_Key(Sales, "", Keys.F8)
             Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
             Assert.Equal(2D, CDec(Value("Select Bill_Cash_Disc1_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
@@ -154,13 +151,37 @@ Public Class Sales_Tests
             Sales = Open_Table(Host, "T2")
             Sell(Sales, "Tea")
             Click(Field(Field(Sales, "Panel_Ticket"), "Bot_Btn_Settle"))
-            Tender = Field(Sales, "Panel_Tender")
             Tender_Key(Sales, "4", Keys.F9)
-            Field(Tender, "Txt_Search").Text = "10"
-            Click(Field(Tender, "Btn_Dis_Perc"))
+            Key_Discount(Sales, "Btn_Dis_Perc", "10")
             Assert.Contains(Messages, Function(M) M.Contains("Discount cannot be applied"))
             Assert.Equal(0D, CDec(Field(Sales, "Panel_Ticket").Ticket_Dis_Perc))
         End Using
+    End Sub
+
+    ''' <summary>A flat discount keyed on a held ticket (7.00 off 50.00) stays on it when the table is opened again and paid.</summary>
+    <Fact>
+    Public Sub Held_Ticket_Keeps_Its_Flat_Discount()
+        Messages.Clear()
+        Free_Table(3)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T3")
+            Sell(Sales, "Tea", "Coffee", "Tea", "Coffee")
+            Key_Discount(Sales, "Btn_Dis_Amt", "7")
+            Tender_Key(Sales, "", Keys.F6)
+            Tender_Key(Open_Table(Host, "T3"), "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Assert.Equal(7D, CDec(Value("Select Bill_Cash_Disc1_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(43D, CDec(Value("Select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_No = @P0 and Bill_Paym_TenderType = 1", Bill)))
+            Assert.Empty(Messages)
+        End Using
+    End Sub
+
+    ''' <summary>The ticket's Settle opens the full tender (if not open yet); Text typed there and its discount key pressed.</summary>
+    Private Shared Sub Key_Discount(ByVal Sales As FrmSalesTouch, ByVal Key As String, ByVal Text As String)
+        If Field(Field(Sales, "Panel_Tender"), Key) Is Nothing Then Click(Field(Field(Sales, "Panel_Ticket"), "Bot_Btn_Settle"))
+        Field(Field(Sales, "Panel_Tender"), "Txt_Search").Text = Text
+        Click(Field(Field(Sales, "Panel_Tender"), Key))
     End Sub
 
     ''' <summary>The scale's end of the serial line: what the port has received.</summary>
