@@ -39,7 +39,7 @@ Partial Public Class Cls_Print
         End If
 
         ' Read after the printer is chosen, because the printable area depends on that printer.
-        Dim ppaper As RectangleF = Pdoc.DefaultPageSettings.PrintableArea
+        Dim ppaper As RectangleF = Printable_Area(Pdoc.DefaultPageSettings)
         Dim pimage As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(ppaper.Width)), Convert.ToInt32(Math.Floor(ppaper.Height)))
         Dim pg As Graphics = Graphics.FromImage(pimage)
 
@@ -62,6 +62,21 @@ Partial Public Class Cls_Print
         Return Pdoc
     End Function
 
+
+    ''' <summary>
+    ''' Prints the bill of job card bill Print_RefNo (Srv_Tran_Job_Card_Head.JobCard_Bill_No): the card with its
+    ''' customer (by the card's mobile), its service (the estimate) and spares amounts, the bill's net amount, and
+    ''' the spares of the card's group. Labour, service charge, discount and advance are not kept on a card: 0.
+    ''' </summary>
+    Public Sub Print_JobCard_Bill()
+        Dv_Job_Head = Load_Print_Dv("Select h.JobCard_No, h.JobCard_No as JobCard_Ref_No, h.JobCard_Date, h.JobCard_Bill_Date as Bill_Date, h.JobCard_Bill_No as Bill_RefNo," &
+                                    " isnull((Select top 1 Cust_Name from Mast_Customer where Cust_Mobile = h.JobCard_Cust_Mobile), '') as Cust_Name, h.JobCard_Cust_Mobile as Cust_Mobile," &
+                                    " isnull(h.JobCard_Est_Amt, 0) as Bill_Srv_Amount, h.JobCard_Bill_Amt - isnull(h.JobCard_Est_Amt, 0) as Bill_Spare_Amount, h.JobCard_Bill_Amt as Bill_Net_Amount," &
+                                    " 0 as Bill_Labour_Amount, 0 as Bill_SrvCharge_Perc, 0 as Bill_SrvCharge_Amount, 0 as Bill_Dis_Amount, 0 as JobCard_Adv_amt" &
+                                    " From Srv_Tran_Job_Card_Head h with (nolock) where h.JobCard_Bill_No = @P0", "JobCard_Bill_Head", "", Val(Prop_Print_RefNo))
+        Dv_Job_Spares = Get_JobCard_Spares_Dv()
+        Print_Or_Preview(JobCard_WinPrint_Job_01())
+    End Sub
 
     ''' <summary>
     ''' Prints the acknowledgement of job card Print_RefNo (customer and engineer copies): the card with

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Job card billing (menu 14014): the checked-out job cards not billed yet; OK bills the card picked
-''' (its estimate and spares), numbering the bill from Ref_Number and marking its spares.
+''' (its estimate and spares), numbering the bill from Ref_Number and marking its spares; the bill is printed.
 ''' </summary>
 Public Class FrmViewJobcard
 
@@ -33,7 +33,9 @@ Public Class FrmViewJobcard
 
     Public Overrides Function Do_Action() As Boolean
         If DgvList.CurrentRow Is Nothing Then Return False
-        If Bill_JobCard(CLng(DgvList.CurrentRow.Cells("JobCard_No").Value)) = 0 Then Return False
+        Dim Bill_No As Long = Bill_JobCard(CLng(DgvList.CurrentRow.Cells("JobCard_No").Value))
+        If Bill_No = 0 Then Return False
+        PrintJobCardBill(Bill_No)
         Load_List()
         Return True
     End Function
@@ -49,7 +51,7 @@ Public Class FrmViewJobcard
                 Con.Execute_Params("Insert into Ref_Number (Ref_Type, Ref_Number) values (@P0, 0)", "JobCard Bill")
                 Bill_No = Get_RefNum("JobCard Bill", True)
             End If
-            Con.Execute_Params("Update Srv_Tran_Job_Card_Head set JobCard_Bill_No = @P1, JobCard_Bill_Amt = isnull(JobCard_Est_Amt, 0)" &
+            Con.Execute_Params("Update Srv_Tran_Job_Card_Head set JobCard_Bill_No = @P1, JobCard_Bill_Date = getdate(), JobCard_Bill_Amt = isnull(JobCard_Est_Amt, 0)" &
                                " + (Select isnull(sum(Spares_Amount), 0) from Srv_Tran_Job_Card_Spares where Spares_JobCard_No = @P0) where JobCard_No = @P0", JobCard_No, Bill_No)
             Con.Execute_Params("Update Srv_Tran_Job_Card_Spares set Spares_BillNo = @P1 where Spares_JobCard_No = @P0", JobCard_No, Bill_No)
             Set_RefNum("JobCard Bill", Bill_No)

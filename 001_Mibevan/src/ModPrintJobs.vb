@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The screens' print calls (PrintPurchase, PrintPurchaseReturn, PrintPurchaseOrder, PrintRepackScheduler, PrintReceipt, PrintDueReceipt, PrintChitReceipt, PrintPayment, PrintVoucher, PrintPickList,
-''' PrintPayment_Approval, PrintSto, PrintSalesOrder, PrintJobCard): a Cls_Print with the company's details and the document's print profile,
+''' PrintPayment_Approval, PrintSto, PrintSalesOrder, PrintJobCard, PrintJobCardBill): a Cls_Print with the company's details and the document's print profile,
 ''' then the document's entry point. Arguments: the document number, a duplicate (reprint), a
 ''' preview, and the DOS (text) mode.
 ''' </summary>
@@ -102,6 +102,11 @@ Module ModPrintJobs
     ''' <summary>The acknowledgement of a job card (Srv_Tran_Job_Card_Head.JobCard_No).</summary>
     Public Sub PrintJobCard(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False)
         Print_Job("PrintJobCard", Tran_No, JobCard_Print_Ini, Print_Duplicate, Print_Preview, False, Sub(Doc_Print) Doc_Print.Print_JobCard_Acknowledgement())
+    End Sub
+
+    ''' <summary>The bill of a job card (Srv_Tran_Job_Card_Head.JobCard_Bill_No).</summary>
+    Public Sub PrintJobCardBill(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False)
+        Print_Job("PrintJobCardBill", Tran_No, JobCard_Print_Ini, Print_Duplicate, Print_Preview, False, Sub(Doc_Print) Doc_Print.Print_JobCard_Bill())
     End Sub
 
     Public Sub PrintPayment_Approval(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)

@@ -185,7 +185,13 @@ Module Mod_Webservice_Sales
             If CursorName = "" Then CursorName = "TmpRep_" & Till_Name & "_ItemSales"
             ' A line's profit % is of the Revenue the configuration names (the line's net, or net less tax).
             Dim Rev As String = "(" & Replace(If(Revenue = "", "Bill_Net_Amt", Revenue), "Bill_", "d.Bill_", , , CompareMethod.Text) & ")"
-            Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & CursorName & "') and [Type] = 'U') Drop table " & CursorName)
+            ' The period's bills go first into Bills and the lines join them, so the statement that takes the dates as parameters stays
+            ' short (the SQL Server stand-in reads no parameterised statement of over 4000 characters).
+            Dim Bills As String = CursorName & "_Bills"
+            For Each Tbl As String In {CursorName, Bills}
+                Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & Tbl & "') and [Type] = 'U') Drop table " & Tbl)
+            Next
+            Con.Execute_Params("Select Bill_No into " & Bills & " from Tran_Sales_Head with (nolock) where Bill_Date >= @P0 and Bill_Date < @P1", FromDate.Date, ToDate.Date.AddDays(1))
             ' The line's own Bill_Date and Bill_Book_Type stay empty on a sale: the bill's head gives them.
             Sql = "Select h.Bill_Ref_No, h.Bill_Date, h.Bill_Time, h.Bill_Book_Type, h.Bill_Cust_Code, h.Ctr_Code, h.User_Id"
             For Each Col As String In {"Bill_No", "Bill_Sno", "Bill_Item_Code", "Bill_Formula_Id", "Bill_Mrp", "Bill_Selling", "Bill_Vat_Perc", "Bill_Item_Disc_Perc", _
@@ -203,10 +209,16 @@ Module Mod_Webservice_Sales
             Sql &= ", i.Item_Id as Item_IdOrg, i.Item_Mfr as Mfr_Code, m.Mfr_Id, m.Mfr_Name, b.Brand_Id, b.Brand_Name, mj.Maj_Id, mj.Maj_Name"
             Sql &= ", mn.Min_Id, mn.Min_Name, n.Int_Id, n.Int_Name, i.Item_Floor as Floor_Code, f.Floor_Id, f.Floor_Name"
             ' The group, customer, rack and detail summaries of 3005 read the line's tax as GST and these names.
-            Sql &= ", isnull(d.Bill_Vat_Amt, 0) as GST, isnull(d.Bill_Void_Amt, 0) as Void_Amt, isnull(d.Bill_Profit_Amt, 0) * 100 / case when isnull(" & Rev & ", 0) <> 0 then " & Rev & " else 1 end as Bill_Profit_Perc"
+            Sql &= ", isnull(d.Bill_Vat_Amt, 0) as GST, isnull(d.Bill_Void_Amt, 0) as Void_Amt, isnull(d.Bill_Profit_Amt * 100 / isnull(nullif(" & Rev & ", 0), 1), 0) as Bill_Profit_Perc"
             Sql &= ", i.Item_Short_Name, i.Item_Rack, i.Item_Shelf, u.Uom_Name, c.Cust_Id, c.Cust_Name, c.Cust_Mobile, d.Bill_Pl_Code as Pl_Code, p.Pl_Name, o.Off_Head_Name"
-            ' The salesman of the line (Tran_SalesMan_Dtl) and the item's commission of the bill's day.
+            ' The line's salesman (Tran_SalesMan_Dtl), the item's sales commission of the bill's day and the line's quantity per order type (Order_*).
             Sql &= ", isnull(sd.SalesMan_Code, 0) as SalesMan_Code, sm.SalesMan_Id, sm.SalesMan_Name, sc.Scom_Type, sc.Scom_Value"
+            Con.Remove_DataTable("Report_Order_Types", False)
+            Con.Fill_DataSet("Select Order_Type_Code, Order_Type_Name from Mast_Order_Type with (nolock) where Order_Type_status = 1", "Report_Order_Types", False)
+            For Each R As DataRow In Con_DataSet.Tables("Report_Order_Types").Rows
+                Sql &= ", case when h.Bill_Order_Type = " & Val(R(0) & "") & " then isnull(d.Bill_Qty, 0) else 0 end as " & Report_Column("Order", R(1) & "")
+            Next
+            If Con_DataSet.Tables("Report_Order_Types").Rows.Count = 0 Then Sql &= ", 0 as Order_None"
             Sql &= " into " & CursorName
             Sql &= " from Tran_Sales_Dtl d with (nolock)"
             Sql &= " inner join Tran_Sales_Head h with (nolock) on h.Bill_No = d.Bill_No"
@@ -218,8 +230,9 @@ Module Mod_Webservice_Sales
             Sql &= " left outer join Mast_Price_Level p with (nolock) on p.Pl_Code = d.Bill_Pl_Code left outer join Mast_Offer_Head o with (nolock) on o.Off_Head_Code = d.Bill_Offer_Code"
             Sql &= " left outer join Tran_SalesMan_Dtl sd with (nolock) on sd.SalesMan_Bill_No = d.Bill_No and sd.SalesMan_Bill_Sno = d.Bill_Sno left outer join Mast_Sales_Man sm with (nolock) on sm.SalesMan_Code = sd.SalesMan_Code"
             Sql &= " left outer join Mast_Item_Vs_SalesCom sc with (nolock) on sc.Scom_Code = d.Bill_Item_Code and sc.Scom_Batch_Code = d.Bill_Batch_Code and sc.Scom_Status = 1 and h.Bill_Date between sc.Scom_FrmDate and sc.Scom_Todate"
-            Sql &= " where h.Bill_Date >= @P0 and h.Bill_Date < @P1"
-            Con.Execute_Params(Sql, FromDate.Date, ToDate.Date.AddDays(1))
+            Sql &= " inner join " & Bills & " x on x.Bill_No = h.Bill_No"
+            Con.Execute(Sql)
+            Con.Execute("Drop table " & Bills)
         Catch ex As Exception
             Return ex.Message
         End Try

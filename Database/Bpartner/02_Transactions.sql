@@ -276,7 +276,8 @@ CREATE TABLE [dbo].[Srv_Tran_Job_Card_Head] (
   [JobCard_Checkin_Time] datetime NULL,
   [JobCard_Checkout_Time] datetime NULL,
   [JobCard_Bill_No] bigint NULL,
-  [JobCard_Bill_Amt] decimal(18,3) NULL
+  [JobCard_Bill_Amt] decimal(18,3) NULL,
+  [JobCard_Bill_Date] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Srv_Tran_Job_Card_Spares] (

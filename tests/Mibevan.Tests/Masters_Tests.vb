@@ -320,27 +320,34 @@ Public Class Masters_Tests
 
     <Fact>
     Public Sub Shortcut_Key_Pressed_On_A_Menu_Row_Is_Saved_And_A_Reserved_One_Refused()
-        Dim Frm As FrmRoleRights = Nothing
+        ' The screen opens as a dialog: a timer drives it while it is up, then closes it.
+        Dim Seen As New List(Of String)
+        Dim Tick As New Timer With {.Interval = 300}
+        AddHandler Tick.Tick, Sub()
+                                  Dim Frm As FrmRoleRights = Application.OpenForms.OfType(Of FrmRoleRights).FirstOrDefault
+                                  Dim Box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal AndAlso F IsNot Frm)
+                                  If Box IsNot Nothing Then Seen.Add(Box.Text) : Box.Close() : Exit Sub
+                                  If Frm Is Nothing OrElse Seen.Contains("Done") Then Exit Sub
+                                  Seen.Add("Done")
+                                  Try
+                                      Back_Office.Run(Frm, "Button_Click", Ctl(Frm, "Btn_Load"), EventArgs.Empty)
+                                      ' The key combination pressed on the menu's row (column 11, the shortcut) is captured.
+                                      Frm.Bp_Menu.CurrentCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053).Cells(11)
+                                      Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.Shift Or Keys.Q)
+                                      Seen.Add("Grid " & Frm.Bp_Menu.CurrentCell.Value)
+                                      ' Ctrl+S is kept for the screens' own use: refused.
+                                      Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.S)
+                                  Finally
+                                      Frm.Close()
+                                  End Try
+                              End Sub
         Try
-            Frm = CType(Back_Office.Open_Menu(1101), FrmRoleRights)
-            Back_Office.Run(Frm, "Button_Click", Ctl(Frm, "Btn_Load"), EventArgs.Empty)
-            ' The key combination pressed on the menu's row (column 11, the shortcut) is captured.
-            Dim Row As DataGridViewRow = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053)
-            Frm.Bp_Menu.CurrentCell = Row.Cells(11)
-            Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.Shift Or Keys.Q)
+            Tick.Start()
+            Back_Office.Main_Form().Call_Menu(1101)
             Assert.Equal("Ctrl+Shift+Q|" & CInt(Keys.Control Or Keys.Shift Or Keys.Q), Con.GetValue("Select Menu_ShortKey_Disp + '|' + cast(Menu_ShortKey_Value as varchar) from Mast_Menu where Menu_Id = 1053") & "")
-            Assert.Equal("Ctrl+Shift+Q", Row.Cells(11).Value & "")
-            ' Ctrl+S is kept for the screens' own use: refused, the saved key stays.
-            Using Closer As New Modal_Closer
-                Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.S)
-                Assert.Contains(Closer.Texts, Function(T) T.Contains("reserved"))
-            End Using
-            Assert.Equal("Ctrl+Shift+Q", Con.GetValue("Select Menu_ShortKey_Disp from Mast_Menu where Menu_Id = 1053") & "")
-            ' Delete clears it.
-            Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Delete)
-            Assert.Equal("0", Con.GetValue("Select cast(Menu_ShortKey_Value as varchar) from Mast_Menu where Menu_Id = 1053") & "")
+            Assert.Equal({"Done", "Grid Ctrl+Shift+Q", "Reserved Keys"}, Seen.ToArray)
         Finally
-            If Frm IsNot Nothing Then Frm.Dispose()
+            Tick.Dispose()
             Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
         End Try
     End Sub

@@ -129,19 +129,30 @@ Public Class Missing_Screens_Tests
     Public Sub Job_Card_Is_Checked_In_Checked_Out_And_Billed()
         Con.Execute_Params("Insert into Srv_Tran_Job_Card_Head (JobCard_No, JobCard_Date, JobCard_Est_Amt) values (987656, getdate(), 100)")
         Con.Execute_Params("Insert into Srv_Tran_Job_Card_Spares (Spares_JobCard_No, Spares_Amount) values (987656, 25)")
+        Dim Bill As FrmViewJobcard = Nothing
         Try
             Dim Check_In As New FrmCheckin With {.Transaction_Type = FrmCheckin.Srv_Job_Eng_Type.Srv_Trantype_Checkin}
             Dim Check_Out As New FrmCheckin With {.Transaction_Type = FrmCheckin.Srv_Job_Eng_Type.Srv_Trantype_Checkout}
             Assert.True(Check_In.Save_Checkin(987656, 3))
             Assert.True(Check_Out.Save_Checkin(987656, 4))
-            Dim Bill As New FrmViewJobcard
-            Bill.Show()
-            Assert.Contains(CType(Bill.DgvList.DataSource, DataView).Cast(Of DataRowView), Function(R) Val(R("JobCard_No") & "") = 987656)
-            Dim Bill_No As Long = Bill.Bill_JobCard(987656)
-            Bill.Dispose()
-            Assert.True(Bill_No > 0)
-            Assert.Equal(125D, CDec(Con.GetValue_Params("Select JobCard_Bill_Amt from Srv_Tran_Job_Card_Head where JobCard_No = 987656 and JobCard_Eng_Code = 3 and JobCard_Status = 4")))
+            ' F2 on the card picked in 14014's list bills it, prints its bill (CUPS PDF printer) and lists it no more.
+            Using Closer As New Modal_Closer
+                Bill = CType(Back_Office.Open_Menu(14014), FrmViewJobcard)
+                Dim Listed = Function() Bill.DgvList.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(R) Val(R.Cells("JobCard_No").Value & "") = 987656)
+                Bill.DgvList.CurrentCell = Listed().Cells("JobCard_No")
+                Get_JobCard_Print_Config()
+                Dim Prints As Integer = Order_Tests.Printouts(), Until As Date = Now.AddSeconds(20)
+                Back_Office.Type_Key(Bill, Nothing, Keys.F2)
+                Do While Order_Tests.Printouts() = Prints And Now < Until
+                    Application.DoEvents() : Threading.Thread.Sleep(50)
+                Loop
+                Assert.True(Order_Tests.Printouts() > Prints, "No job card bill printout / " & String.Join(" / ", Closer.Texts))
+                Assert.Empty(Closer.Texts)
+                Assert.Null(Listed())
+            End Using
+            Assert.Equal(125D, CDec(Con.GetValue_Params("Select JobCard_Bill_Amt from Srv_Tran_Job_Card_Head where JobCard_No = 987656 and JobCard_Eng_Code = 3 and JobCard_Status = 4 and JobCard_Bill_No > 0 and JobCard_Bill_Date is not null")))
         Finally
+            If Bill IsNot Nothing Then Bill.Dispose()
             Con.Execute_Params("Delete from Srv_Tran_Job_Card_Spares where Spares_JobCard_No = 987656")
             Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_No = 987656")
         End Try

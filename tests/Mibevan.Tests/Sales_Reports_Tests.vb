@@ -353,6 +353,30 @@ Public Class Sales_Reports_Tests
     End Sub
 
     <Fact>
+    Public Sub Item_Wise_Salesman_And_Order_Type_Summaries_Follow_The_Module_And_The_Business_Type()
+        Con.Execute_Params("Insert into Mast_Sales_Man (SalesMan_Code, SalesMan_Id, SalesMan_Name, SalesMan_Status) values (@P0, 'SM987851', 'Test report salesman', 1)", Code)
+        Try
+            With_Sales(Sub()
+                           ' Both bills' lines are the salesman's, as the sale saves them (Tran_SalesMan_Dtl).
+                           For Each Bill As Long In {Code + 7, Code + 8}
+                               Con.Execute_Params("Insert into Tran_SalesMan_Dtl (SalesMan_Bill_No, SalesMan_Code, SalesMan_Bill_Sno) values (@P0, @P1, 1)", Bill, Code)
+                           Next
+                           Inst_Module_SalesMan = True
+                           Dim Man As DataRow = Report_Rows(3005, "SManItemSum", "SalesMan_Name = 'Test report salesman'", New Date(2020, 1, 15)).Single
+                           Assert.Equal(354.0, Val(Man("Bill_Net_Amt") & ""))
+                           ' A restaurant's order type summary: Tea came as dine-in (2), Coffee as take-away (1).
+                           Installed_Business_Type = Relax_Business_Type.Restaurant
+                           Dim Rows As DataRow() = Report_Rows(3005, "OrdProdSum", "", New Date(2020, 1, 15))
+                           Assert.Equal({"Coffee|0|1", "Tea|2|0"}, Rows.Select(Function(R) R("Item_Name") & "|" & Val(R("Order_DINEIN") & "") & "|" & Val(R("Order_TAKEAWAY") & "")).OrderBy(Function(T) T))
+                       End Sub)
+        Finally
+            Inst_Module_SalesMan = False : Installed_Business_Type = Relax_Business_Type.Super_Market
+            Con.Execute_Params("Delete from Tran_SalesMan_Dtl where SalesMan_Code = @P0", Code)
+            Con.Execute_Params("Delete from Mast_Sales_Man where SalesMan_Code = @P0", Code)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Matrix_Sales_Report_Sums_The_Lines_By_Product_And_Drills_From_A_Group()
         With_Sales(Sub()
                        Dim Day As New Date(2020, 1, 15)
@@ -397,39 +421,5 @@ Public Class Sales_Reports_Tests
             Con.Execute_Params("Delete from Tran_Session_Dtl where Sess_Code = @P0", Sess)
             Con.Execute_Params("Delete from Tran_Session_Head where Sess_Code = @P0", Sess)
         End Try
-    End Sub
-End Class
-Public Class Zz_Explore_Tests
-    <Fact>
-    Public Sub Explore()
-        Dim Out As New System.Text.StringBuilder
-        Dim T = GetType(Sales_Reports_Tests)
-        Dim WS = T.GetMethod("With_Sales", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        Dim RR = T.GetMethod("Report_Rows", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        Out.AppendLine("Type " & Installed_Business_Type.ToString & " SMan " & Inst_Module_SalesMan)
-        Dim OldT = Installed_Business_Type : Inst_Module_SalesMan = True
-        WS.Invoke(Nothing, {New Action(Sub()
-            For Each N In "SManItemSum SManItemMonSum SManItemDailySum SManItemBillSummary SmanSummary OrdProdSum OrdMajsum OrdMajGrpSum TimeProdSummary".Split(" "c)
-                If N = "OrdProdSum" Then Installed_Business_Type = Relax_Business_Type.Restaurant
-                Try
-                    Dim Rows As DataRow() = RR.Invoke(Nothing, {3005, N, "", New Date(2020, 1, 15)})
-                    Out.AppendLine(N & ": " & Rows.Length)
-                Catch ex As Exception
-                    Out.AppendLine(N & ": FAIL " & If(ex.InnerException, ex).Message.Replace(vbLf, " "))
-                End Try
-            Next
-            Installed_Business_Type = OldT : Inst_Module_SalesMan = False
-            For Each N In "MfrSum BrandSum MajorSum MinorSum InterSum FloorSum FloorMonSum MfrGrpSum BrandGrpSum MajorGrpSum MinorGrpSum InterGrpSum ProdDetail SerializedProdDtl CustProSum CustProDtl RackWise ShelfWise SManItemSum SManItemMonSum SManItemDailySum SManItemBillSummary SmanSummary DistSum DistProdSum DistInvSum DistInvProdSum ProfitProdSum ProfitProdMajor ProfitProdMinor ProfitProdInter OrdProdSum OrdMajsum OrdMajGrpSum TimeProdSummary".Split(" "c)
-                Try
-                    Dim Rows As DataRow() = RR.Invoke(Nothing, {3005, N, "", New Date(2020, 1, 15)})
-                    Dim Cols = If(Rows.Length > 0, Rows(0).Table.Columns.Cast(Of DataColumn).Select(Function(C) C.ColumnName).ToArray, {})
-                    Out.AppendLine(N & ": " & Rows.Length & " rows; " & String.Join("|", Rows.Select(Function(R) String.Join(",", Cols.Take(4).Select(Function(C) R(C) & "")) & If(Cols.Contains("Bill_Net_Amt"), " net=" & R("Bill_Net_Amt"), ""))))
-                Catch ex As Exception
-                    Out.AppendLine(N & ": FAIL " & If(ex.InnerException, ex).Message.Replace(vbLf, " "))
-                End Try
-            Next
-        End Sub)})
-        Out.AppendLine("LEN " & Len(Sql))
-        IO.File.WriteAllText("/tmp/explore11.txt", Out.ToString)
     End Sub
 End Class
