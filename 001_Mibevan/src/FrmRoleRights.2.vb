@@ -438,7 +438,9 @@ Partial Public Class FrmRoleRights
                     With .Columns(11)
                         .Name = FlexMnu_Rights_Menu_ShortCutKeyDisply
                         .HeaderText = "ShortCut Keys : Use Ctrl/Shift/Alt combination, Ctrl key is mandatory"
-                        .Tag = "Disabled ReadOnly"
+                        ' Read-only, not disabled: the grid keeps the cursor out of a disabled column, and
+                        ' the pressed key combination is captured on this column (Dgv_KeyDown).
+                        .Tag = "ReadOnly"
                         .Visible = False
                         .SortMode = DataGridViewColumnSortMode.NotSortable
                         .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter

@@ -81,7 +81,8 @@ Partial Public Class FrmRoleRights
                     If .CurrentCell.ColumnIndex = .Columns.Item(FlexMnu_Rights_Menu_ShortCutKeyDisply).Index Then
                         ' Modifier state is captured per key press, since the shortcut is built
                         ' from this single event.
-                        is_KeyValue = e.KeyValue
+                        ' The key's code without its modifiers (Mono's KeyValue keeps them).
+                        is_KeyValue = e.KeyCode
                         is_Ctrl = e.Control
                         is_Alt = e.Alt
                         is_Shift = e.Shift

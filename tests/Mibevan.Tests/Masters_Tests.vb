@@ -282,8 +282,8 @@ Public Class Masters_Tests
         Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
         Dim Frm As FrmOffers = Nothing
         Try
-            ' A variant of Coffee with its own tag, batch 990801 (selling 150, stock 4).
-            Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling) values (990801, 1, 150)")
+            ' A variant with its own tag, batch 990801 (selling 150, stock 4), of no item's latest batch.
+            Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling) values (990801, 0, 150)")
             Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost) values (990801, 990801, 4, 90)")
             Con.Execute_Params("Insert into Mast_Item_Variant_Dtl (Var_Code, Var_Id, Var_BatchSum_Code, Var_Batchdtl_Code) values (990801, 'TAG990801', 990801, 990801)")
             Frm = CType(Back_Office.Open_Menu(13008), FrmOffers)
@@ -293,11 +293,15 @@ Public Class Masters_Tests
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Add at least one offer to the list"))
                 ' The tag typed into the variant list is looked up; buy 2 or more of it, get 10 off.
                 Dim Dgv As DataGridView = Ctl(Frm, "Dgv_Variant")
-                Dgv.CurrentCell = Dgv(2, 0)
-                Dgv.BeginEdit(True)
-                Dgv.EditingControl.Text = "TAG990801"
-                Dgv.EndEdit()
-                Application.DoEvents()
+                ' A tag no variant carries is told; the one typed over it fills the row.
+                For Each Tag As String In {"NOTAG990801", "TAG990801"}
+                    Dgv.CurrentCell = Dgv(2, 0)
+                    Dgv.BeginEdit(True)
+                    Dgv.EditingControl.Text = Tag
+                    Dgv.EndEdit()
+                    Application.DoEvents()
+                    If Tag.StartsWith("NO") Then Assert.Contains(Closer.Texts, Function(T) T.Contains("Tag not found"))
+                Next
                 Assert.Equal("990801|150", Dgv(1, 0).Value & "|" & Val(Dgv(4, 0).Value))
                 Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
                 Ctl(Frm, "Txt_Get_Qty").Text = "10"
@@ -305,7 +309,7 @@ Public Class Masters_Tests
                 Frm.FuncKey_1.PerformClick()
             End Using
             Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
-            Assert.Equal("6|990801", Con.GetValue_Params("Select cast(Off_SubPro_Category_Id as varchar) + '|' + cast(Off_SubPro_Item_Code as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
+            Assert.Equal("6|990801|1", Con.GetValue_Params("Select cast(min(Off_SubPro_Category_Id) as varchar) + '|' + cast(min(Off_SubPro_Item_Code) as varchar) + '|' + cast(count(*) as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
             Assert.Equal(10D, CDec(Con.GetValue_Params("Select Off_Iss_Offer_Value from Mast_Offer_Issue where Off_Iss_Offer_Code = @P0", Code)))
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
@@ -320,35 +324,51 @@ Public Class Masters_Tests
 
     <Fact>
     Public Sub Shortcut_Key_Pressed_On_A_Menu_Row_Is_Saved_And_A_Reserved_One_Refused()
-        ' The screen opens as a dialog: a timer drives it while it is up, then closes it.
+        ' The screen opens as a dialog: a timer drives it while it is up, then closes it; another closes its messages.
         Dim Seen As New List(Of String)
+        Dim Boxes As New Timer With {.Interval = 200}
+        AddHandler Boxes.Tick, Sub()
+                                   For Each Box As Form In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal AndAlso F.Visible AndAlso Not TypeOf F Is FrmRoleRights).ToList
+                                       Seen.Add(If(Texts(Box).Contains("reserved"), "Reserved", Texts(Box))) : Box.Close()
+                                   Next
+                               End Sub
         Dim Tick As New Timer With {.Interval = 300}
         AddHandler Tick.Tick, Sub()
-                                  Dim Frm As FrmRoleRights = Application.OpenForms.OfType(Of FrmRoleRights).FirstOrDefault
-                                  Dim Box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal AndAlso F IsNot Frm)
-                                  If Box IsNot Nothing Then Seen.Add(Box.Text) : Box.Close() : Exit Sub
-                                  If Frm Is Nothing OrElse Seen.Contains("Done") Then Exit Sub
-                                  Seen.Add("Done")
+                                  Tick.Stop()
+                                  Dim Frm As FrmRoleRights = Application.OpenForms.OfType(Of FrmRoleRights).First
                                   Try
                                       Back_Office.Run(Frm, "Button_Click", Ctl(Frm, "Btn_Load"), EventArgs.Empty)
-                                      ' The key combination pressed on the menu's row (column 11, the shortcut) is captured.
+                                      ' The key combination pressed on the menu's row is captured in its shortcut column.
                                       Frm.Bp_Menu.CurrentCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053).Cells(11)
                                       Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.Shift Or Keys.Q)
                                       Seen.Add("Grid " & Frm.Bp_Menu.CurrentCell.Value)
-                                      ' Ctrl+S is kept for the screens' own use: refused.
+                                      ' Ctrl+S is kept for the screens' own use: refused, the saved key stays.
                                       Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.S)
                                   Finally
                                       Frm.Close()
                                   End Try
                               End Sub
         Try
-            Tick.Start()
+            Tick.Start() : Boxes.Start()
             Back_Office.Main_Form().Call_Menu(1101)
             Assert.Equal("Ctrl+Shift+Q|" & CInt(Keys.Control Or Keys.Shift Or Keys.Q), Con.GetValue("Select Menu_ShortKey_Disp + '|' + cast(Menu_ShortKey_Value as varchar) from Mast_Menu where Menu_Id = 1053") & "")
-            Assert.Equal({"Done", "Grid Ctrl+Shift+Q", "Reserved Keys"}, Seen.ToArray)
+            Assert.Equal("Grid Ctrl+Shift+Q", Seen(0))
+            Assert.Contains("Reserved", Seen)
+            ' FrmMain's menu items carry the saved key (its favourites are built from the same rows).
+            Con.Execute_Params("Insert into Mast_Config_User (Cfg_User_Code, Cfg_KeyValue, Cfg_Value) values (@P0, 'FavMenu', '1053')", Login_Code)
+            Back_Office.Run(Back_Office.Main_Form(), "Refill_FavMenu")
+            Dim Favourite As ToolStripSplitButton = GetType(FrmMain).GetField("Mnu_Favourite", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Back_Office.Main_Form())
+            Assert.Equal(Keys.Control Or Keys.Shift Or Keys.Q, Favourite.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(I) Val(I.Tag & "") = 1053).ShortcutKeys)
         Finally
-            Tick.Dispose()
+            Tick.Dispose() : Boxes.Dispose()
             Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
+            Con.Execute_Params("Delete from Mast_Config_User where Cfg_User_Code = @P0 and Cfg_KeyValue = 'FavMenu'", Login_Code)
+            Back_Office.Run(Back_Office.Main_Form(), "Refill_FavMenu")
         End Try
     End Sub
+
+    ''' <summary>The texts a message box shows, in its controls and theirs.</summary>
+    Private Shared Function Texts(ByVal Ctl As Control) As String
+        Return Ctl.Text & " " & String.Join(" ", Ctl.Controls.Cast(Of Control).Select(Function(C) Texts(C)))
+    End Function
 End Class
