@@ -174,6 +174,8 @@ Public Class Security_Tests
             Dim Prg_Column As String = Field(Frm, "FlexMnu_Rights_Prg_Code")
             Dim Row As DataGridViewRow = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Prg_Column).Value & "") = 1000006)
             Dim Allowed = Function() Get_Role_Admin_Approval(0, 16, 1000006, Role_Rights_Dv, True, "", "", MessageBoxIcon.None)
+            ' The users the approval checks, as the login loads them (another test's outlet login may have changed the connection).
+            Set_User_DataSet()
             Frm.Bp_Menu.CurrentCell = Row.Cells(CStr(Field(Frm, "FlexMnu_Rights_Allow")))
             Frm.Bp_Menu.CurrentCell.Value = 0
             Set_Role_Rights()
