@@ -53,13 +53,13 @@ Partial Module Mod_EnumTypes
         CollectionManagement = 23
     End Enum
 
-    ''' <summary>Mast_Config.Cfg_Keyvalue of general parameters (94 is the WhatsApp receipt).</summary>
+    ''' <summary>Mast_Config.Cfg_Keyvalue of general parameters (94 is the WhatsApp receipt; 96 and 97 are 003's and 008's WhatsApp keys).</summary>
     Public Enum Others
         SMS_ON_DISTRIBUTOR_RECEIPT = 92
         SMS_ON_DISTRIBUTOR_PAYMENT = 93
         WHATSAPP_ON_DISTRIBUTOR_PAYMENT = 95
-        Show_Discount_Button_In_Bill_wise_Receipt = 96
-        SHOW_ADJUST_FORMS_RAISED_FROM_RETURN_FIRST = 97
+        Show_Discount_Button_In_Bill_wise_Receipt = 98
+        SHOW_ADJUST_FORMS_RAISED_FROM_RETURN_FIRST = 99
     End Enum
 
     ''' <summary>Mast_Config.Cfg_Keyvalue of the due receipt collection settings.</summary>
