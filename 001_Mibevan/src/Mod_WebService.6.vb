@@ -71,10 +71,10 @@ Partial Module Mod_WebService
         Sql += " Bill_No, Bill_Ref_No, Bill_Date, Bill_Net_Amt, Bill_Cust_Code"
         ' Coupon_Name is aliased to Description so the coupon report uses the same column key as
         ' the card report's bank name.
-        Sql += ", Coupon, Coupon_Name As Description,Coupon_Excess"
+        Sql += ", Coupon, Coupon_Name As Description, D.Coupon_Excess"
         ' Bill_Vat_Amt is aliased to GST because the column setup below refers to the GST key.
         Sql += ", Bill_Basic_Amt, Bill_Item_Disc_Amt, Bill_Item_Disc2_Amt, Bill_Cash_Disc1_Perc, Bill_Cash_Disc1_Amt, Bill_Cash_Disc2_Perc, Bill_Cash_Disc2_Amt, Bill_Redeem_Dis_amt, Bill_Exchange_amt, Bill_Vat_Amt as GST,SGST,CGST,IGST"
-        Sql += ", Bill_Round_Off_Amt, Bill_Paym_SrvChrg_Amt"
+        Sql += ", Bill_Round_Off_Amt, D.Bill_Paym_SrvChrg_Amt"
         Sql += ", Bill_Cess_Amt,Bill_AddlCess_Amt"
         Sql += ", Bill_Packing_Amt, Bill_Freight_Amt"
         Sql += ", Cust_Id, Cust_Name"

@@ -59,24 +59,50 @@ Module Mod_Webservice_Sales
             If Tenders.Count = 0 Then Tenders.Add(", 0 as Tend_None")
             If CursorName = "" Then CursorName = "TmpRep_" & Till_Name & "_BillSales"
 
-            Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & CursorName & "') and [Type] = 'U') Drop table " & CursorName)
+            ' The period's bills go first into Bills, so the statement that takes the dates as parameters stays short (as the item-wise one).
+            Dim Bills As String = CursorName & "_Bills"
+            For Each Tbl As String In {CursorName, Bills}
+                Con.Execute("if exists (select * from dbo.sysobjects where id = object_id(N'dbo." & Tbl & "') and [Type] = 'U') Drop table " & Tbl)
+            Next
+            Con.Execute_Params("Select Bill_No into " & Bills & " from Tran_Sales_Head with (nolock) where Bill_Date >= @P0 and Bill_Date < @P1", FromDate.Date, ToDate.Date.AddDays(1))
             Sql = "Select h.Bill_No, min(h.Bill_Ref_No) as Bill_Ref_No, min(h.Bill_Date) as Bill_Date, min(h.Bill_Time) as Bill_Time, min(h.Bill_Book_Type) as Bill_Book_Type"
             Sql &= ", min(h.Ctr_Code) as Ctr_Code, min(h.User_Id) as User_Id, min(h.Ctr_Code) as Paym_Ctr, min(h.User_Id) as Paym_User, min(h.Bill_Cust_Code) as Bill_Cust_Code"
             For Each Col As String In {"Bill_Net_Amt", "Bill_Basic_Amt", "Bill_Item_Disc_Amt", "Bill_Item_Disc2_Amt", "Bill_Cash_Disc1_Amt", "Bill_Cash_Disc2_Amt", "Bill_Redeem_Dis_amt", _
-                                       "Bill_Cess_Amt", "Bill_AddlCess_Amt", "Bill_Packing_Amt", "Bill_Freight_Amt", "Bill_Exchange_amt", "Bill_Vat_Amt", "Bill_Round_Off_Amt", "Bill_Profit_Amt"}
+                                       "Bill_Cess_Amt", "Bill_AddlCess_Amt", "Bill_Packing_Amt", "Bill_Freight_Amt", "Bill_Exchange_amt", "Bill_Vat_Amt", "Bill_Round_Off_Amt", "Bill_Profit_Amt", _
+                                       "Bill_Cash_Disc1_Perc", "Bill_Cash_Disc2_Perc", "Bill_Paym_SrvChrg_Amt", "Bill_Total_Qty", "Bill_Paym_Cash_Tender", "Bill_Paym_Cash_Return"}
                 Sql &= ", min(isnull(h." & Col & ", 0)) as " & Col
             Next
             Sql &= ", min(isnull(h.Bill_Vat_Amt, 0)) / 2 as SGST, min(isnull(h.Bill_Vat_Amt, 0)) / 2 as CGST, 0 as IGST, 0 as Coupon_Excess"
             Sql &= ", min(isnull(h.Bill_SrvChrg_Amt, 0)) as Addl_Price_SrvChg_Amt, min(isnull(h.Bill_Total_Qty, 0)) as No_Of_Items"
+            Sql &= ", isnull(min(h.Bill_Profit_Amt) * 100 / nullif(min(" & Replace(Profit_Calc, "Bill_", "h.Bill_", , , CompareMethod.Text) & "), 0), 0) as Bill_Profit_Perc, h.Bill_No as Bill_Paym_Tran_No, min(h.Bill_Paym_Type) as Bill_Paym_Type"
+            ' The payment-type, customer and salesman reports of 3002 read the bill's tender per type, its cheque, card or wallet reference, its customer and its salesman.
+            For Each Tend In {({"Cash", 1}), ({"Cheque", 2}), ({"Credit", 3}), ({"CreditCard", 4}), ({"Coupon", 5}), ({"DueBill", 6}), ({"CreditNote", 13}), ({"Wallet", 14})}
+                Sql &= ", Sum(case when p.Bill_Paym_TenderType = " & Tend(1) & " then isnull(p.Bill_Paym_Amount, 0) else 0 end) as " & Tend(0)
+            Next
+            Sql &= ", max(case when p.Bill_Paym_TenderType = 2 then p.Bill_Paym_Ref_Name end) as ChqBankName, max(case when p.Bill_Paym_TenderType = 2 then p.Bill_Paym_Ref_Date end) as ChqDate"
+            For Each Ref In {({"ChqNo", 2}), ({"CardNo", 4}), ({"Mobileno", 14})}
+                Sql &= ", max(case when p.Bill_Paym_TenderType = " & Ref(1) & " then p.Bill_Paym_Ref_Number end) as " & Ref(0)
+            Next
+            For Each Col As String In {"Cust_Id", "Cust_Name", "Cust_Mobile", "Cust_Address_1", "Cust_Address_2", "Cust_Address_3", "Cust_Place"}
+                Sql &= ", min(c." & Col & ") as " & Col
+            Next
+            Sql &= ", isnull(min(sd.SalesMan_Code), 0) as SalesMan_Code, min(sm.SalesMan_Name) as SalesMan_Name"
+            Sql &= ", min(h.Bill_Offline_Status) as Bill_Offline_Status, min(pl.Pl_Name) as Pl_Name, min(n.Bill_Note) as Bill_Note, isnull(min(dl.Deliv_Bill_No), 0) as Deliv_Bill_No"
             ' A bill's head values stand once per payment row: min takes them once.
             Sql &= String.Join("", Orders)
             Sql &= String.Join("", Tenders)
             Sql &= " into " & CursorName
             Sql &= " from Tran_Sales_Head h with (nolock)"
             Sql &= " left outer join Tran_Paym_Dtl p with (nolock) on p.Bill_Paym_Tran_No = h.Bill_No and p.Bill_Paym_Tran_Type = " & CInt(ClsTransaction.Transaction.nt_sales)
-            Sql &= " where h.Bill_Date >= @P0 and h.Bill_Date < @P1"
+            Sql &= " left outer join Mast_Customer c with (nolock) on c.Cust_Code = h.Bill_Cust_Code"
+            Sql &= " left outer join (Select SalesMan_Bill_No, min(SalesMan_Code) as SalesMan_Code from Tran_SalesMan_Dtl with (nolock) group by SalesMan_Bill_No) sd on sd.SalesMan_Bill_No = h.Bill_No"
+            Sql &= " left outer join Mast_Sales_Man sm with (nolock) on sm.SalesMan_Code = sd.SalesMan_Code"
+            Sql &= " left outer join Mast_Price_Level pl with (nolock) on pl.Pl_Code = h.Bill_Pl_Code left outer join (Select distinct Deliv_Bill_No from Tran_Delivery with (nolock)) dl on dl.Deliv_Bill_No = h.Bill_No"
+            Sql &= " left outer join (Select Bill_No, max(Bill_Note) as Bill_Note from Tran_Sales_Head_Note with (nolock) group by Bill_No) n on n.Bill_No = h.Bill_No"
+            Sql &= " inner join " & Bills & " x on x.Bill_No = h.Bill_No"
             Sql &= " group by h.Bill_No"
-            Con.Execute_Params(Sql, FromDate.Date, ToDate.Date.AddDays(1))
+            Con.Execute(Sql)
+            Con.Execute("Drop table " & Bills)
         Catch ex As Exception
             Return ex.Message
         End Try

@@ -1509,7 +1509,7 @@ CREATE TABLE [dbo].[Tran_Sales_Head_Note] (
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head_ShipAdr] (
   [Bill_No] bigint NULL,
-  [Bill_Ship_Code] bigint NULL
+  [Bill_Ship_Code] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head_Vehicle] (

@@ -376,6 +376,68 @@ Public Class Sales_Reports_Tests
         End Try
     End Sub
 
+    ''' <summary>Runs Test with a bill of 250 of 20 Jan 2020 to the test customer, paid by tender Tender (ledger Ledger) and sold by the test salesman; removes it after.</summary>
+    Private Shared Sub With_Customer_Bill(ByVal Tender As Integer, ByVal Ledger As Long, ByVal Test As Action)
+        Const Bill As Long = Code + 10
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Status) values (@P0, 'BW987861', 'Test bill-wise customer', '9000987861', 1)", Bill)
+        Con.Execute_Params("Insert into Mast_Sales_Man (SalesMan_Code, SalesMan_Id, SalesMan_Name, SalesMan_Status) values (@P0, 'SM987861', 'Test bill-wise salesman', 1)", Bill)
+        Con.Execute_Params("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Time, Bill_Book_Type, Bill_Type, Bill_Status, Bill_Order_Type, Bill_Cust_Code, Bill_Net_Amt, Bill_Basic_Amt, Bill_Vat_Amt, Bill_Profit_Amt, Bill_Total_Qty, Bill_Comp, User_Id, Ctr_Code, Bill_Paym_Type)" &
+                           " values (@P0, @P0, @P1, @P2, 1, 1, 1, 1, @P0, 250, 250, 0, 50, 3, 1, 'admin', 'Serve', 'CA')", Bill, New Date(2020, 1, 20), New Date(2020, 1, 20, 10, 15, 0))
+        Con.Execute_Params("Insert into Tran_SalesMan_Dtl (SalesMan_Bill_No, SalesMan_Code, SalesMan_Bill_Sno) values (@P0, @P0, 1)", Bill)
+        Con.Execute_Params("Insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_No, Bill_Paym_TenderType, Bill_Paym_TenderCode, Bill_Paym_Ledger, Bill_Paym_Ref_Number, Bill_Paym_Amount, User_Id, Ctr_Code) values (@P0, @P1, @P1, @P2, @P2, @P3, 'REF861', 250, 'admin', 'Serve')",
+                           CInt(ClsTransaction.Transaction.nt_sales), Bill, Tender, Ledger)
+        Try
+            Test()
+        Finally
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = @P0 and Bill_Paym_Tran_No = @P1", CInt(ClsTransaction.Transaction.nt_sales), Bill)
+            For Each Sql As String In {"Delete from Tran_SalesMan_Dtl where SalesMan_Bill_No = @P0", "Delete from Tran_Sales_Head where Bill_No = @P0", "Delete from Mast_Sales_Man where SalesMan_Code = @P0", "Delete from Mast_Customer where Cust_Code = @P0"}
+                Con.Execute_Params(Sql, Bill)
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>Each payment-type list of 3002 shows the bill paid by its tender (card, coupon and wallet by the payment's bank, coupon or wallet) with its customer.</summary>
+    <Theory>
+    <InlineData("Cheque", 2, 0, "Cheque")> <InlineData("Credit", 3, 0, "Credit")> <InlineData("DateCredit", 3, 0, "Credit")> <InlineData("Due", 6, 0, "DueBill")> <InlineData("CreditNote", 13, 0, "CreditNote")>
+    <InlineData("CreditCard", 4, 10000008, "CreditCard")> <InlineData("Coupon", 5, Code + 10, "Coupon")> <InlineData("Wallet", 14, Code + 10, "Wallet")>
+    Public Sub Bill_Wise_Payment_Type_Lists_Show_The_Bill_Paid_By_That_Tender(ByVal Node As String, ByVal Tender As Integer, ByVal Ledger As Long, ByVal Column As String)
+        Con.Execute_Params("Insert into Mast_Coupon (Coupon_Code, Coupon_Name, Coupon_Status) values (@P0, 'Test coupon 987861', 1)", Code + 10)
+        Con.Execute_Params("Insert into Mast_Wallet (Wallet_Code, Wallet_Name, Wallet_Status) values (@P0, 'Test wallet 987861', 1)", Code + 10)
+        Try
+            With_Customer_Bill(Tender, Ledger, Sub()
+                                                   Dim Row As DataRow = Report_Rows(3002, Node, "", New Date(2020, 1, 20)).Single
+                                                   Assert.Equal({"250", "250", "Test bill-wise customer"}, {Val(Row("Bill_Net_Amt") & "").ToString, Val(Row(Column) & "").ToString, Row("Cust_Name") & ""})
+                                               End Sub)
+        Finally
+            Con.Execute_Params("Delete from Mast_Coupon where Coupon_Code = @P0", Code + 10)
+            Con.Execute_Params("Delete from Mast_Wallet where Wallet_Code = @P0", Code + 10)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Bill_Wise_Customer_Salesman_And_Collection_Reports_Sum_A_Customers_Bill()
+        Dim Collection As Integer = Cfg_Central_Collection
+        Inst_Module_SalesMan = True : Cfg_Central_Collection = 1
+        Try
+            With_Customer_Bill(1, 0, Sub()
+                                         Dim Day As New Date(2020, 1, 20)
+                                         Dim Cust As DataRow = Report_Rows(3002, "CustSum", "", Day).Single
+                                         Assert.Equal({"Test bill-wise customer", "250", "3"}, {Cust("Cust_Name") & "", Val(Cust("Total_Amount") & "").ToString, Val(Cust("Total_Qty") & "").ToString})
+                                         Assert.Equal("9000987861", Report_Rows(3002, "CustBillWise", "", Day).Single()("Cust_Mobile") & "")
+                                         For Each Node As String In {"SManSum", "SManMonSum", "SManDailySum", "SManDetail"}
+                                             Assert.Equal({"Test bill-wise salesman|250"}, Report_Rows(3002, Node, "", Day).Select(Function(R) R("SalesMan_Name") & "|" & Val(R("Bill_Net_Amt") & "")))
+                                         Next
+                                         ' A bill with no shipping address of its own ships to the customer's.
+                                         Assert.Equal("Test bill-wise customer|9000987861", Report_Rows(3002, "ShippBillDtl", "Bill_No = " & Code + 10, Day).Select(Function(R) R("Cust_Name") & "|" & R("Mobile")).Single)
+                                         ' The central collection's bill-wise detail lists the bill with its tender.
+                                         Dim Collect As DataRow = Report_Rows(3002, "Collectbill", "", Day).Single
+                                         Assert.Equal({250.0, 250.0}, {Val(Collect("Bill_Net_Amt") & ""), Val(Collect("Tend_Cash") & "")})
+                                     End Sub)
+        Finally
+            Inst_Module_SalesMan = False : Cfg_Central_Collection = Collection
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Matrix_Sales_Report_Sums_The_Lines_By_Product_And_Drills_From_A_Group()
         With_Sales(Sub()
