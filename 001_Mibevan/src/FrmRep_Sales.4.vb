@@ -65,9 +65,9 @@ Partial Public Class FrmRep_Sales
         End Try
     End Sub
 
-    ''' <summary>Shows the rows of Sql_Query in a new report in Pan_Rep, with the columns Set_Columns adds.</summary>
-    Private Sub Show_Rows(ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of ZendeNo.Bp_Report))
-        MyRep = Show_Report_Rows(Pan_Rep, MyRep, Drill_Down_Report_Query, "Sales_Report", Sql_Query, Title, Set_Columns, AddressOf Drill_Down_Report)
+    ''' <summary>Shows the rows of Sql_Query (its parameters @P0, @P1 ... Values) in a new report in Pan_Rep, with the columns Set_Columns adds.</summary>
+    Private Sub Show_Rows(ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of ZendeNo.Bp_Report), ByVal ParamArray Values() As Object)
+        MyRep = Show_Report_Rows(Pan_Rep, MyRep, Drill_Down_Report_Query, "Sales_Report", Sql_Query, Title, Set_Columns, AddressOf Drill_Down_Report, Values)
         MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
     End Sub
 

@@ -126,12 +126,12 @@ Public Module Mod_Report_Filter
     ''' Shows the rows of Sql_Query (kept in Con_DataSet as Table_Name) in a new report docked in Pan_Rep,
     ''' titled Title, with the columns Set_Columns adds, and returns it. The report shown before (Old_Rep)
     ''' goes, unless a drill-down (Drill_Down_Report_Query not empty) keeps it under the new one; the new
-    ''' report's drill-down goes to Drill_Down.
+    ''' report's drill-down goes to Drill_Down. Values, when given, are Sql_Query's parameters @P0, @P1 ...
     ''' </summary>
     Public Function Show_Report_Rows(ByVal Pan_Rep As Control, ByVal Old_Rep As Bp_Report, ByVal Drill_Down_Report_Query As String, ByVal Table_Name As String,
-                                     ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of Bp_Report), ByVal Drill_Down As Bp_Report.Drill_DownEventHandler) As Bp_Report
+                                     ByVal Sql_Query As String, ByVal Title As String, ByVal Set_Columns As Action(Of Bp_Report), ByVal Drill_Down As Bp_Report.Drill_DownEventHandler, ByVal ParamArray Values() As Object) As Bp_Report
         Con.Remove_DataTable(Table_Name, False)
-        Con.Fill_DataSet(Sql_Query, Table_Name)
+        If Values.Length = 0 Then Con.Fill_DataSet(Sql_Query, Table_Name) Else Con.Fill_DataSet_Params(Sql_Query, Table_Name, Values)
         If Drill_Down_Report_Query = String.Empty And Not Old_Rep Is Nothing Then Old_Rep.Dispose()
         Dim MyRep As New Bp_Report With {.Parent = Pan_Rep, .Dock = DockStyle.Fill}
         MyRep.Report_View = New DataView(Con_DataSet.Tables(Table_Name), "", "", DataViewRowState.CurrentRows)

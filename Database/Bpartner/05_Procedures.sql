@@ -420,16 +420,20 @@ BEGIN
   GROUP BY Bill_Item_Code, year(Bill_Date), month(Bill_Date)
 END
 GO
--- Customers with their billing: first and last bill, count, total, smallest, largest and average.
-CREATE PROCEDURE [dbo].[Sp_Cust_BI]
+-- Customers with their billing up to @Period_To: first and last bill, count, total, smallest, largest and average.
+-- @Type 1: the new customers (first bill in the period), by name; 2: the customers not repeated (no bill in the
+-- period, their last one before it), the longest missed first.
+CREATE PROCEDURE [dbo].[Sp_Cust_BI] @Period_From datetime, @Period_To datetime, @Type int
 AS
 BEGIN
   SET NOCOUNT ON
   SELECT c.Cust_Code, c.Cust_Id, c.Cust_Name, c.Cust_Mobile, min(h.Bill_Date) AS First_Bill_Date, max(h.Bill_Date) AS Last_Bill_Date
     , count(*) AS Tot_Bills, sum(h.Bill_Net_Amt) AS Tot_Amt, min(h.Bill_Net_Amt) AS Min_Amt, max(h.Bill_Net_Amt) AS Max_Amt, avg(h.Bill_Net_Amt) AS Avg_Amt
     , c.Cust_Phone_Res, c.Cust_Address_1, c.Cust_Address_2, c.Cust_Address_3, c.Cust_Place
-  FROM Mast_Customer c INNER JOIN Tran_Sales_Head h ON h.Bill_Cust_Code = c.Cust_Code AND h.Bill_Status = 1
+  FROM Mast_Customer c INNER JOIN Tran_Sales_Head h ON h.Bill_Cust_Code = c.Cust_Code AND h.Bill_Status = 1 AND h.Bill_Date < dateadd(day, 1, @Period_To)
   GROUP BY c.Cust_Code, c.Cust_Id, c.Cust_Name, c.Cust_Mobile, c.Cust_Phone_Res, c.Cust_Address_1, c.Cust_Address_2, c.Cust_Address_3, c.Cust_Place
+  HAVING (@Type = 1 AND min(h.Bill_Date) >= @Period_From) OR (@Type = 2 AND max(h.Bill_Date) < @Period_From)
+  ORDER BY CASE WHEN @Type = 2 THEN max(h.Bill_Date) END, c.Cust_Name
 END
 GO
 -- A customer's outstanding and crate rows for the bill print, with the running balance.

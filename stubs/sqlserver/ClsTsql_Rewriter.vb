@@ -515,6 +515,10 @@ Public Class ClsTsql_Rewriter
                             If I + 2 < B AndAlso T(I).Is_Op(".") AndAlso T(I + 1).Up = "VALUE" Then I = Match(I + 2) + 1
                             Continue While
                         End If
+                        Dim P As Integer = If(M + 1 < B AndAlso T(M + 1).Up = "AS", M + 2, M + 1)
+                        If P + 2 < B AndAlso T(I + 1).Up = "SELECT" AndAlso T(P).Is_Name AndAlso T(P + 1).Up = "PIVOT" AndAlso T(P + 2).Is_Op("(") Then
+                            Emit(Sb, Pivot(I, P, B, I)) : Continue While
+                        End If
                         Emit(Sb, "(" & Range(I + 1, M, False) & ")")
                         I = M + 1
                     ElseIf Tk.Text = "^" Then
@@ -620,6 +624,34 @@ Public Class ClsTsql_Rewriter
         End While
         If Pending_Limit IsNot Nothing Then Emit(Sb, "LIMIT " & Pending_Limit)
         Return Sb.ToString()
+    End Function
+
+    ''' <summary>
+    ''' (SELECT ..) d PIVOT (agg(v) FOR p IN ([a], ..)) piv as a grouped select on the derived table: its
+    ''' other columns are the keys, each IN item an agg(CASE WHEN p = 'a' THEN v END) column. Next_At is
+    ''' set after the pivot's alias.
+    ''' </summary>
+    Private Function Pivot(ByVal Open_At As Integer, ByVal Alias_At As Integer, ByVal B As Integer, ByRef Next_At As Integer) As String
+        Dim Close_At As Integer = Match(Alias_At + 2), Agg_At As Integer = Alias_At + 3
+        Dim Arg_End As Integer = Match(Agg_At + 1)
+        Dim In_At As Integer = Find_Word(Arg_End + 1, Close_At, "IN")
+        Dim Pivot_Col As String = Range(Arg_End + 2, In_At, False), Value As String = Range(Agg_At + 2, Arg_End, False)
+        Dim Keys As New List(Of String), Cols As New List(Of String)
+        Dim S0 As Integer = If(T(Open_At + 2).Up = "DISTINCT", Open_At + 3, Open_At + 2)
+        For Each R In Split_Commas(S0, Find_Word(S0, Match(Open_At), "FROM"))
+            Dim Name As String = If(T(R(0) + 1).Is_Op("="), T(R(0)).Text, T(R(1) - 1).Text)
+            If Not {T(Arg_End - 1).Text, T(In_At - 1).Text}.Contains(Name, StringComparer.OrdinalIgnoreCase) Then Keys.Add(Pg_Ident(Name))
+        Next
+        For Each R In Split_Commas(In_At + 2, Match(In_At + 1))
+            Note_Name(T(R(0)).Text)
+            Cols.Add(T(Agg_At).Text & "(CASE WHEN CAST(" & Pivot_Col & " AS text) = '" & T(R(0)).Text.Replace("'", "''") & "' THEN " & Value & " END) AS " & Pg_Ident(T(R(0)).Text))
+        Next
+        Next_At = Close_At + 1
+        If Next_At < B AndAlso T(Next_At).Up = "AS" Then Next_At += 1
+        Dim Piv As String = " AS __piv"
+        If Next_At < B AndAlso T(Next_At).Is_Name AndAlso Not Select_List_End.Contains(T(Next_At).Up) Then Piv = " AS " & Pg_Ident(T(Next_At).Text) : Next_At += 1
+        Return "(SELECT " & String.Join(", ", Keys.Concat(Cols)) & " FROM " & Range(Open_At, Alias_At + 1, False) &
+            If(Keys.Count > 0, " GROUP BY " & String.Join(", ", Keys), "") & ")" & Piv
     End Function
 
     ''' <summary>The END of the CASE at I.</summary>

@@ -83,6 +83,20 @@ Public Class ClsConnection_Tests
     End Sub
 
     <Fact>
+    Public Sub Pivot_Sums_Each_In_Item_Into_Its_Column_By_The_Other_Columns()
+        Dim Con = Connect("tempdb")
+        Make_Items(Con)
+        Con.Execute("Insert into Tst_Item (Item_Name, Rate, Qty) values ('Tea', 5, 4)")
+        Dim T = Fill(Con, "Select Active, [Tea], [Milk], [Coffee] from (Select Active, Item_Name, Qty from Tst_Item) d " &
+                          "pivot (sum(Qty) for Item_Name in ([Tea], [Milk], [Coffee])) piv order by Active")
+        Assert.Equal({"Active", "Tea", "Milk", "Coffee"}, T.Columns.Cast(Of DataColumn).Select(Function(C) C.ColumnName).ToArray())
+        Assert.Equal(2, T.Rows.Count)
+        Assert.Equal({DBNull.Value, DBNull.Value, CObj(1D)}, {T.Rows(0)("Tea"), T.Rows(0)("Milk"), T.Rows(0)("Coffee")})
+        Assert.Equal({CObj(6D), CObj(3D), DBNull.Value}, {T.Rows(1)("Tea"), T.Rows(1)("Milk"), T.Rows(1)("Coffee")})
+        Con.Close()
+    End Sub
+
+    <Fact>
     Public Sub Transaction_Commits_Or_Rolls_Back()
         Dim Con = Connect("tempdb")
         Make_Items(Con)

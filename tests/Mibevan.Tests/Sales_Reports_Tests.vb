@@ -321,6 +321,27 @@ Public Class Sales_Reports_Tests
                    End Sub)
     End Sub
 
+    ''' <summary>The hourly reports (PIVOT on the bill's hour): the 10-11 bill and the 11-12 bill each in its hour's column, with its count.</summary>
+    <Theory>
+    <InlineData(3002, "TimeMonSum", "")> <InlineData(3002, "TimeDailySum", "")> <InlineData(3005, "TimeProdSummary", "Item_Name = 'Tea'")>
+    Public Sub Hourly_Sales_Reports_Sum_Each_Hours_Bills_In_Its_Column(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String)
+        With_Sales(Sub()
+                       Dim Day As New Date(2020, 1, 15)
+                       Con.Execute_Params("Update Tran_Sales_Head set Bill_Time = @P1 where Bill_No = @P0", Code + 7, Day.AddHours(10.25))
+                       Con.Execute_Params("Update Tran_Sales_Head set Bill_Time = @P1 where Bill_No = @P0", Code + 8, Day.AddHours(11.5))
+                       ' The product hourly summary is a restaurant's report.
+                       Dim Business As Relax_Business_Type = Installed_Business_Type
+                       If Menu_Id = 3005 Then Installed_Business_Type = Relax_Business_Type.Restaurant
+                       Try
+                           Dim Row As DataRow = Report_Rows(Menu_Id, Node, Filter, Day).Single
+                           Assert.Equal({118.0, If(Filter = "", 236.0, 0.0)}, {Val(Row("Hrs_10_11") & ""), Val(Row("Hrs_11_12") & "")})
+                           If Filter = "" Then Assert.Equal(1.0, Val(Row("Hrs_Bills_10_11") & ""))
+                       Finally
+                           Installed_Business_Type = Business
+                       End Try
+                   End Sub)
+    End Sub
+
     <Theory>
     <InlineData("MfrSum")> <InlineData("BrandSum")> <InlineData("MajorSum")> <InlineData("MinorSum")> <InlineData("InterSum")> <InlineData("FloorSum")> <InlineData("FloorMonSum")>
     <InlineData("MfrGrpSum")> <InlineData("BrandGrpSum")> <InlineData("MajorGrpSum")> <InlineData("MinorGrpSum")> <InlineData("InterGrpSum")> <InlineData("ProdDetail")>
@@ -436,6 +457,17 @@ Public Class Sales_Reports_Tests
         Finally
             Inst_Module_SalesMan = False : Cfg_Central_Collection = Collection
         End Try
+    End Sub
+
+    ''' <summary>3002's customer reports (Sp_Cust_BI): the customer first billed on 20 Jan 2020 is new on that day and not after; not repeated after it, and not on it.</summary>
+    <Theory>
+    <InlineData("CustNew", 20, 21)> <InlineData("CustMis", 21, 20)>
+    Public Sub Bill_Wise_New_And_Not_Repeated_Customers_Go_By_Their_Bills_In_The_Period(ByVal Node As String, ByVal Listed_Day As Integer, ByVal Unlisted_Day As Integer)
+        With_Customer_Bill(1, 0, Sub()
+                                     Dim Row As DataRow = Report_Rows(3002, Node, "Cust_Code = " & Code + 10, New Date(2020, 1, Listed_Day)).Single
+                                     Assert.Equal({"Test bill-wise customer", "9000987861", "1", "250", "20/01/2020"}, {Row("Cust_Name") & "", Row("Cust_Mobile") & "", Val(Row("Tot_Bills") & "").ToString, Val(Row("Tot_Amt") & "").ToString, Format(Row("Last_Bill_Date"), "dd/MM/yyyy")})
+                                     Assert.Empty(Report_Rows(3002, Node, "Cust_Code = " & Code + 10, New Date(2020, 1, Unlisted_Day)))
+                                 End Sub)
     End Sub
 
     <Fact>
