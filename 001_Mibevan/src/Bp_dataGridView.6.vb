@@ -155,7 +155,7 @@ Partial Public Class Bp_dataGridView
         Try
             If CurrentCell Is Nothing Then Exit Sub
             Current_Column_Name = Get_Column_Name
-            Dim Col_Tag As String = (Columns(Current_Column_Name).Tag & "").ToString.ToUpper
+            Dim Col_Tag As String = (Columns(CurrentCell.ColumnIndex).Tag & "").ToString.ToUpper
             Dim Allow_Negative As Boolean = Col_Tag.Contains("ALLOWNEG")
             If Col_Tag.Contains("ALPHA") Then
                 If ChkAlphaNumeric(Asc(e.KeyChar), sender.Text) = False Then e.Handled = True

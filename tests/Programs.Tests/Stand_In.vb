@@ -5,7 +5,7 @@ Imports Xunit
 ''' settings and Register.ini point at in the tests.
 ''' </summary>
 Public Module Stand_In
-    Public Const Data_Source As String = "localhost,14330"
+    Public ReadOnly Data_Source As String = "localhost," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "14330")
     Public Const Sa_Password As String = "StandIn_sa1"
 
     ''' <summary>

@@ -34,7 +34,7 @@ Friend Module Touch
         If Not Started Then
             Dim Folder As String = AppDomain.CurrentDomain.BaseDirectory
             Dim Register As New ZendeNo.Cls_RegisterIni With {.Registry_File_Path = Folder, .Get_Installation_Type = "Server",
-                .Get_Till_Name = "Till1", .Get_Server_DataSource = "localhost,14330", .Get_Server_Password = "StandIn_sa1"}
+                .Get_Till_Name = "Till1", .Get_Server_DataSource = "localhost," & If(Environment.GetEnvironmentVariable("SQLSERVER_PORT"), "14330"), .Get_Server_Password = "StandIn_sa1"}
             Assert.Equal("", Register.Write())
             IO.File.WriteAllText(IO.Path.Combine(Folder, "ConfigVar.ini"), "Touch_Pos=1" & vbCrLf)
             Tick = New Timer With {.Interval = 150}
