@@ -407,6 +407,16 @@ Partial Public Class FrmItem
             Call ShowErrorMsg(Me.Name, "TextBox_LostFocus", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
+    ''' <summary>Enter on a list or a check box moves to the next field, as it does on the text boxes.</summary>
+    Private Sub Obj_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ChkItemStatus.KeyDown, ChkItemTaxInclusive.KeyDown, ChkItemTaxable.KeyDown, CmbItemInter.KeyDown, CmbItemPurTax.KeyDown, CmbItemSalTax.KeyDown, CmbItemType.KeyDown
+        Try
+            If e.KeyCode <> Keys.Enter Then Exit Sub
+            e.Handled = True : e.SuppressKeyPress = True
+            Me.SelectNextControl(sender, True, True, True, True)
+        Catch ex As Exception
+            Call ShowErrorMsg(Me.Name, "Obj_KeyDown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
 #End Region
 
 

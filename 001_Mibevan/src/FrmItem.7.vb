@@ -52,14 +52,22 @@ Partial Public Class FrmItem
 #End Region
 
 #Region "Keys and tabs"
-    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
-    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+    ''' <summary>F1 to F12, or a function key's button: its action (the modifier button FuncKey_Type has none).</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
         Master_Key_Action(Me, GrpFuncKey, ScreenCode, sender, e, Ts_Tab_Search, AddressOf UpdateData, Sub() ClearAll())
     End Sub
 
     ''' <summary>Search shows the item list, General the entry fields.</summary>
     Private Sub Ts_Tab_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ts_Tab_Search.Click, Ts_Tab_General.Click
         Show_Lov_Tab(Item_Lov, sender Is Ts_Tab_Search, Panel_Tab_General)
+    End Sub
+
+    ''' <summary>
+    ''' The list raises Scrolling after each fill and row move (Bp_Lov.Fill_Lov: so that its host sizes it
+    ''' to the grid): its panel holds the whole list under the search bar.
+    ''' </summary>
+    Private Sub Item_Lov_Scrolling(ByVal sender As Object) Handles Item_Lov.Scrolling
+        Fit_Lov_Panel(Item_Lov)
     End Sub
 
     ''' <summary>An item picked in the list is loaded for editing.</summary>
@@ -102,6 +110,28 @@ Partial Public Class FrmItem
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "ClearAll", ex, "", MsgBoxStyle.Critical)
         End Try
+    End Sub
+#End Region
+
+#Region "Type and tax"
+    ''' <summary>
+    ''' The item type chosen lays the fields out again: type 13 in the Electronics layout, any other
+    ''' in the licensed business type's.
+    ''' </summary>
+    Private Sub CmbItemType_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CmbItemType.SelectedIndexChanged, CmbItemType.SelectionChangeCommitted
+        Try
+            If CmbItemType.SelectedIndex < 0 Then Exit Sub
+            Allign_Control_By_Business_Type(Val(CmbItemType.Items(CmbItemType.SelectedIndex).itemdata_id))
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "CmbItemType_SelectedIndexChanged", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>Only a taxable item takes the tax inclusive flag and its purchase and sales taxes.</summary>
+    Private Sub ChkItemTaxable_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ChkItemTaxable.CheckedChanged
+        For Each Ctl As Control In New Control() {ChkItemTaxInclusive, CmbItemPurTax, CmbItemSalTax}
+            Ctl.Enabled = ChkItemTaxable.Checked
+        Next
     End Sub
 #End Region
 

@@ -44,8 +44,8 @@ Partial Public Class FrmItemVariant
 #End Region
 
 #Region "Keys"
-    ''' <summary>F1 to F12, or a function key's button: its action.</summary>
-    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click
+    ''' <summary>F1 to F12, or a function key's button: its action (the modifier button FuncKey_Type has none).</summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
         Master_Key_Action(Me, GrpFuncKey, ScreenCode, sender, e, Nothing, AddressOf UpdateData, Sub() ClearAll())
     End Sub
 

@@ -227,6 +227,17 @@ Partial Public Class FrmOutPending
             ShowErrorMsg(Me.Name, "TextBox_KeyDown", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
+    ''' <summary>
+    ''' The name search box takes the focus with its text selected, so that the name typed next starts
+    ''' a new search instead of adding to the last one.
+    ''' </summary>
+    Private Sub TxtCustName_GotFocus(sender As Object, e As EventArgs) Handles TxtCustName.GotFocus
+        Try
+            TxtCustName.SelectAll()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "TxtCustName_GotFocus", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
     Private Sub TextBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs)
         Try
             With sender

@@ -111,7 +111,16 @@ Partial Module ModCommon
         Lov.Parent.Visible = Show
         If General IsNot Nothing Then General.Visible = Not Show
         If Not Show Then Exit Sub
+        Fit_Lov_Panel(Lov)
         Lov.Parent.BringToFront() : Lov.Display() : Lov.Focus()
+    End Sub
+
+    ''' <summary>
+    ''' A list's panel, drawn as high as its search bar, made to hold the whole list under the bar
+    ''' (with the list's own margin below it).
+    ''' </summary>
+    Public Sub Fit_Lov_Panel(ByVal Lov As ZendeNo.Bp_Lov)
+        Lov.Parent.Height = Lov.Top + Lov.Height + Lov.Top
     End Sub
 
     ''' <summary>

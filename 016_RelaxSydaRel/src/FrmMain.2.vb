@@ -704,6 +704,45 @@ Partial Public Class FrmMain
         End Try
     End Sub
 
+    ''' <summary>
+    ''' "Sync Images": each item shown without an image is given the one put in the shop's folder on the
+    ''' FTP host under the name "Update Data" gives an item's image (item_code.jpg), sent with its
+    ''' categories as the Set panel's upload sends them.
+    ''' </summary>
+    Private Sub Btn_MapImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Btn_MapImage.Click
+        Dim Rows As New List(Of Dictionary(Of String, String))
+        Try
+            For Each Row As DataGridViewRow In Dgv.Rows
+                If Get_Cell(Row, "item_image") <> "" Then Continue For
+                Dim File_Name As String = "item_" & Get_Cell(Row, "item_code") & ".jpg"
+                If Not Ftp_File_Exists(File_Name) Then Continue For
+                Row.Cells("item_image").Value = File_Name
+                Rows.Add(New Dictionary(Of String, String) From {{"item_code", Get_Cell(Row, "item_code")}, {"major_code", CStr(Val(Get_Cell(Row, "major_code")))},
+                         {"minor_code", CStr(Val(Get_Cell(Row, "minor_code")))}, {"inter_code", CStr(Val(Get_Cell(Row, "inter_code")))},
+                         {"offer_code", CStr(Val(Get_Cell(Row, "offer_code")))}, {"item_image", File_Name}})
+            Next
+            If Rows.Count = 0 Then
+                Sb_UploadStatus.Text = "0"
+                Exit Sub
+            End If
+            Send_Data(JsonConvert.SerializeObject(New Dictionary(Of String, Object) From {{"shopid", Shop_id}, {"data", Rows}}), baseURL & Apiurl & "/update_category.php")
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Btn_MapImage_Click", ex)
+        End Try
+    End Sub
+
+    ''' <summary>True when the shop's folder on the FTP host holds a file of that name.</summary>
+    Private Function Ftp_File_Exists(ByVal File_Name As String) As Boolean
+        Dim Request As Net.FtpWebRequest = CType(Net.WebRequest.Create("ftp://" & host & remoteFolder & shopFolder & "/" & File_Name), Net.FtpWebRequest)
+        Request.Method = Net.WebRequestMethods.Ftp.GetFileSize
+        Try
+            Request.GetResponse().Close()
+            Return True
+        Catch ex As Net.WebException
+            Return False
+        End Try
+    End Function
+
 #End Region
 
 End Class
