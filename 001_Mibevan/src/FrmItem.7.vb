@@ -104,6 +104,8 @@ Partial Public Class FrmItem
                 Chk.Checked = False
             Next
             ChkItemStatus.Checked = True
+            ' A new item is not taxable: its tax fields start as the unticked box leaves them.
+            ChkItemTaxable_CheckedChanged(ChkItemTaxable, EventArgs.Empty)
             CmbItemDistributor.Enabled = True : Ts_Tab_Search.Enabled = True
             Ts_Tab_General.PerformClick()
             If TxtItemName.Visible And TxtItemName.Enabled Then TxtItemName.Focus()

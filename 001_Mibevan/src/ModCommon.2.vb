@@ -117,10 +117,13 @@ Partial Module ModCommon
 
     ''' <summary>
     ''' A list's panel, drawn as high as its search bar, made to hold the whole list under the bar
-    ''' (with the list's own margin below it).
+    ''' (with the list's own margin below it), its right edge kept within the screen.
     ''' </summary>
     Public Sub Fit_Lov_Panel(ByVal Lov As ZendeNo.Bp_Lov)
-        Lov.Parent.Height = Lov.Top + Lov.Height + Lov.Top
+        With Lov.Parent
+            .Height = Lov.Top + Lov.Height + Lov.Top
+            .Left = Math.Max(0, Math.Min(.Left, .Parent.ClientSize.Width - .Width))
+        End With
     End Sub
 
     ''' <summary>
