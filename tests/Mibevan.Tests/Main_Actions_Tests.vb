@@ -92,7 +92,7 @@ Public Class Main_Actions_Tests
         Dim Frm As FrmRoleRights = Nothing
         Try
             Frm = CType(Back_Office.Open_Menu(1072), FrmRoleRights)
-            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            CType(Field(Frm, "Btn_Load"), Button).PerformClick()
             Dim Code_Column As String = Field(Frm, "FlexMnu_Rights_Menu_Code")
             Dim Row = Function(Id As Integer) Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Code_Column).Value & "") = Id)
             Frm.Bp_Menu.CurrentCell = Row(1).Cells(0)

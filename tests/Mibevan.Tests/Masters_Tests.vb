@@ -123,6 +123,63 @@ Public Class Masters_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Item_Typed_Through_Its_Keys_Is_Saved_With_Its_Tax_Flags()
+        Dim Name As String = "Keyed item " & (Now.Ticks Mod 100000)
+        Dim Five As Long = Val(Con.GetValue("Select min(Tax_Code) from Mast_Tax where Tax_Name = '5%'") & "")
+        Dim Frm As FrmItem = Nothing
+        Try
+            Frm = Open(Of FrmItem)(1015)
+            Using Closer As New Modal_Closer
+                Back_Office.Type_Key(Frm.TxtItemName, Name)
+                Frm.TxtItemPrintName.Text = Name
+                ' Enter on the type list moves on; the tax lists wait for the Taxable box.
+                Frm.CmbItemType.Select()
+                Back_Office.Type_Key(Frm.CmbItemType, Nothing)
+                Assert.NotSame(Frm.CmbItemType, Frm.ActiveControl)
+                Assert.False(Frm.CmbItemPurTax.Enabled)
+                Frm.ChkItemTaxable.Select()
+                Frm.ChkItemTaxable.Checked = True
+                Frm.ChkItemTaxInclusive.Checked = True
+                ' Enter goes from the box through the purchase and sales tax, each set to 5%.
+                Back_Office.Type_Key(Frm.ChkItemTaxable, Nothing)
+                For Each Cmb As ComboBox In {Frm.CmbItemPurTax, Frm.CmbItemSalTax}
+                    Assert.Same(Cmb, Frm.ActiveControl)
+                    Cmb.SelectedIndex = Cmb.FindStringExact("5%")
+                    Back_Office.Type_Key(Cmb, Nothing)
+                Next
+                Assert.NotSame(Frm.CmbItemSalTax, Frm.ActiveControl)
+                Frm.TxtItemSelling.Text = "48"
+                Frm.TxtItemMrp.Text = "50"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Equal("1|1|" & Five & "|" & Five, Con.GetValue_Params("Select cast(Item_Tax_Excempted as varchar) + '|' + cast(Item_Tax_IE as varchar) + '|' + cast(Item_Pur_TaxCode as varchar) + '|' + cast(Item_Sal_TaxCode as varchar) from Mast_Item where Item_Name = @P0", Name) & "")
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Item_Batch where Batch_Item_Code in (Select Item_Code from Mast_Item where Item_Name = @P0)", Name)
+            Con.Execute_Params("Delete from Mast_Item where Item_Name = @P0", Name)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Item_List_Is_Seen_Under_Its_Search_Bar_And_Picked_By_Enter()
+        Dim Frm As FrmItem = Nothing
+        Try
+            Frm = Open(Of FrmItem)(1015)
+            Back_Office.Type_Key(Frm, Nothing, Keys.F1)
+            ' The list's panel holds the whole list under the search bar, within the screen.
+            Dim Panel As Control = Frm.Item_Lov.Parent
+            Assert.True(Panel.Visible)
+            Assert.True(Panel.ClientRectangle.Contains(Frm.Item_Lov.Bounds), Panel.Size.ToString)
+            Assert.True(Frm.ClientRectangle.Contains(Panel.Bounds), Panel.Bounds.ToString)
+            Pick(Frm.Item_Lov, "Coffee")
+            Assert.Equal("Coffee", Frm.TxtItemName.Text)
+            Assert.False(Panel.Visible)
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+        End Try
+    End Sub
+
     ''' <summary>A control a screen keeps in a private field (the offer screen builds its controls in code).</summary>
     Private Shared Function Ctl(ByVal Frm As Form, ByVal Name As String) As Control
         Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
@@ -224,12 +281,11 @@ Public Class Masters_Tests
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Add at least one offer to the list"))
                 ' Buy 3 or more of the major category Food (typed and Enter), get 5 off it.
                 For Each Box As String In {"Txt_Buy_Prod_Name", "Txt_Get_Prod_Name"}
-                    Ctl(Frm, Box).Text = "Food"
-                    Back_Office.Run(Frm, "Obj_KeyDown", Ctl(Frm, Box), New KeyEventArgs(Keys.Enter))
+                    Back_Office.Type_Key(Ctl(Frm, Box), "Food")
                 Next
                 Ctl(Frm, "Txt_Buy_From_Qty").Text = "3"
                 Ctl(Frm, "Txt_Get_Qty").Text = "5"
-                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+                CType(Ctl(Frm, "Btn_Get_Next"), Button).PerformClick()
                 Frm.FuncKey_1.PerformClick()
             End Using
             ' The line names the category through its sub rows (major category id 1, the category's code).
@@ -258,11 +314,10 @@ Public Class Masters_Tests
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Add at least one offer to the list"))
                 ' Buy 2 or more of any product (none named), get Coffee (typed and Enter) at 10 off.
                 Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
-                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Buy_Next"), EventArgs.Empty)
-                Ctl(Frm, "Txt_Get_Prod_Name").Text = "Coffee"
-                Back_Office.Run(Frm, "Obj_KeyDown", Ctl(Frm, "Txt_Get_Prod_Name"), New KeyEventArgs(Keys.Enter))
+                CType(Ctl(Frm, "Btn_Buy_Next"), Button).PerformClick()
+                Back_Office.Type_Key(Ctl(Frm, "Txt_Get_Prod_Name"), "Coffee")
                 Ctl(Frm, "Txt_Get_Qty").Text = "10"
-                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+                CType(Ctl(Frm, "Btn_Get_Next"), Button).PerformClick()
                 Frm.FuncKey_1.PerformClick()
             End Using
             ' The buy line is on all products from 2; the reward 10 on Coffee.
@@ -305,7 +360,7 @@ Public Class Masters_Tests
                 Assert.Equal("990801|150", Dgv(1, 0).Value & "|" & Val(Dgv(4, 0).Value))
                 Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
                 Ctl(Frm, "Txt_Get_Qty").Text = "10"
-                Back_Office.Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
+                CType(Ctl(Frm, "Btn_Get_Next"), Button).PerformClick()
                 Frm.FuncKey_1.PerformClick()
             End Using
             Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
@@ -337,7 +392,7 @@ Public Class Masters_Tests
                                   Tick.Stop()
                                   Dim Frm As FrmRoleRights = Application.OpenForms.OfType(Of FrmRoleRights).First
                                   Try
-                                      Back_Office.Run(Frm, "Button_Click", Ctl(Frm, "Btn_Load"), EventArgs.Empty)
+                                      CType(Ctl(Frm, "Btn_Load"), Button).PerformClick()
                                       ' The key combination pressed on the menu's row is captured in its shortcut column.
                                       Frm.Bp_Menu.CurrentCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053).Cells(11)
                                       Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.Shift Or Keys.Q)

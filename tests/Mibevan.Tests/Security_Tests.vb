@@ -38,7 +38,7 @@ Public Class Security_Tests
             With Frm.CmbRole
                 .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = Val(Login_Role))
             End With
-            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            CType(Field(Frm, "Btn_Load"), Button).PerformClick()
             ' Enter on the Master menu lists its screens; the Allow box of distributor vs items is cleared.
             Frm.Bp_Menu.CurrentCell = Menu_Row(Frm, 1).Cells(0)
             Back_Office.Type_Key(Frm.Bp_Menu, Nothing)
@@ -75,7 +75,7 @@ Public Class Security_Tests
             With CType(Field(Frm, "Cmb_Screen"), ComboBox)
                 .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = 1015)
             End With
-            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            CType(Field(Frm, "Btn_Load"), Button).PerformClick()
             ' The item master's Save key (program 10152) is taken from the role.
             Dim Prg_Column As String = Field(Frm, "FlexMnu_Rights_Prg_Code")
             Dim Allow As DataGridViewCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Prg_Column).Value & "") = 10152).Cells(CStr(Field(Frm, "FlexMnu_Rights_Allow")))
@@ -105,7 +105,7 @@ Public Class Security_Tests
             With CType(Field(Frm, "Cmb_Screen"), ComboBox)
                 .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = 108)
             End With
-            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            CType(Field(Frm, "Btn_Load"), Button).PerformClick()
             ' The touch screen's category columns (key 3) set to 2.
             Dim Key_Column As String = Field(Frm, "FlexCfg_KeyValue")
             Dim Value As DataGridViewCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Key_Column).Value & "") = 3).Cells(CStr(Field(Frm, "FlexCfg_Value")))
@@ -170,7 +170,7 @@ Public Class Security_Tests
             With CType(Field(Frm, "Cmb_Screen"), ComboBox)
                 .SelectedIndex = Enumerable.Range(0, .Items.Count).First(Function(I) Val(.Items(I).ItemData_Id) = 16)
             End With
-            Back_Office.Run(Frm, "Button_Click", Field(Frm, "Btn_Load"), EventArgs.Empty)
+            CType(Field(Frm, "Btn_Load"), Button).PerformClick()
             Dim Prg_Column As String = Field(Frm, "FlexMnu_Rights_Prg_Code")
             Dim Row As DataGridViewRow = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(Prg_Column).Value & "") = 1000006)
             Dim Allowed = Function() Get_Role_Admin_Approval(0, 16, 1000006, Role_Rights_Dv, True, "", "", MessageBoxIcon.None)

@@ -54,4 +54,30 @@ Public Class RelaxSydaRel_Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Sync_Images_Gives_The_Items_The_Images_Put_In_The_Shops_Folder()
+        Dim Shop As String = CStr(800000 + Date.Now.Ticks Mod 100000)
+        Catalogue("add_shop.php", New With {.code = Shop, .name = "Shop " & Shop, .password = "", .expdate = "2099-12-31"})
+        Catalogue("sync_item.php", New With {.shopid = Shop, .data = {Item("21", "Apple", 1, "Fruits"), Item("22", "Apricot", 1, "Fruits")}})
+        Catalogue("update_master.php", New With {.shopid = Shop, .type = "slider", .code = 1, .name = "Welcome"})
+        ' Item 21's image put on the FTP host in the shop's folder, under the name Update Data gives it.
+        Using Web As New WebClient
+            Web.UploadData("ftp://127.0.0.1:18021/public_html/images/shop_" & Shop & "/item_21.jpg", New Byte() {1, 2, 3})
+        End Using
+        Write_Register_Ini()
+        Using Closer As New Modal_Closer, Frm As New FrmMain
+            Frm.Show()
+            Frm.Cmb_Shop.SelectedValue = Shop
+            Frm.CmbType.SelectedIndex = 1
+            Frm.TxtFilter.Text = "Ap"
+            Frm.BtnRefresh.PerformClick()
+            ' The button a shop's own installation shows (its licence file beside the program).
+            Frm.Btn_MapImage.Visible = True
+            Frm.Btn_MapImage.PerformClick()
+            Assert.Equal("1", Frm.Sb_UploadStatus.Text)
+        End Using
+        Dim Items = Catalogue("get_master.php", New With {.shopid = Shop, .filter = ""})("item").ToDictionary(Function(I) CStr(I("item_code")))
+        Assert.Equal({"item_21.jpg", ""}, {"21", "22"}.Select(Function(Code) CStr(Items(Code)("item_image"))))
+    End Sub
+
 End Class
