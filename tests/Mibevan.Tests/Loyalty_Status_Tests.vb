@@ -46,4 +46,20 @@ Public Class Loyalty_Status_Tests
             Remove_Rows()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Name_Typed_Is_Selected_When_The_Search_Box_Takes_The_Focus_Again()
+        Dim Closer As New Modal_Closer, Frm As FrmOutPending = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(7002), FrmOutPending)
+            Frm.TxtCustName.Text = "Test loyal"
+            Frm.TxtCustName.SelectionStart = Frm.TxtCustName.TextLength
+            ' The focus coming back to the name box (as Load gives it back) selects the name: the next one typed replaces it.
+            GetType(Control).GetMethod("OnGotFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm.TxtCustName, {EventArgs.Empty})
+            Assert.Equal("Test loyal".Length, Frm.TxtCustName.SelectionLength)
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+        End Try
+    End Sub
 End Class
