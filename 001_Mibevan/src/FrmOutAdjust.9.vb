@@ -22,6 +22,38 @@ Partial Public Class FrmOutAdjust
     End Sub
 #End Region
 
+#Region "Function keys"
+    ''' <summary>
+    ''' F1..F12, or a function key's button: the program code of the key (ScreenCode * 10 + its
+    ''' place) runs 2 save (and a new entry once saved), 3 a new entry, 4 exit.
+    ''' </summary>
+    Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
+        Try
+            Select Case FuncKey_Prg_Code(GrpFuncKey, ScreenCode, sender, e) - ScreenCode * 10
+                Case 2
+                    If UpdateData() Then ClearAll()
+                Case 3
+                    If Bp_Confirm("Do you want to clear the screen ?", "Clear Screen", MessageBoxIcon.Question, 2, "Yes", "No") = MsgBoxResult.Yes Then ClearAll()
+                Case 4
+                    If Bp_Confirm("Do you want to exit ?", "Exit", MessageBoxIcon.Question, Default_Exit_Screen, "Yes", "No") = MsgBoxResult.Yes Then Me.Close()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FuncKey_Press", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>A new entry: the party, amounts, remark and cheque emptied, the lines dropped (a voucher entry restarts its two lines).</summary>
+    Private Sub ClearAll()
+        ActionType = ""
+        For Each Box As Control In New Control() {TxtCustName, TxtCustCode, TxtAmtRecd, TxtAmtCredit, TxtRemark, TxtChqNo, TxtAdjust, TxtPending}
+            Box.Text = ""
+        Next
+        Bp_Out.Rows.Clear() : Bp_Out.RowCount = 1
+        If Prop_Tran_Type = Transaction.Nt_voucher_Entry And CmbBookEntry.SelectedIndex >= 0 Then Set_Voucher_Entry()
+        If TxtCustName.Visible And TxtCustName.Enabled Then TxtCustName.Focus()
+    End Sub
+#End Region
+
 #Region "Fill lists"
     ''' <summary>The payment types an expense or payment can be made in: the Mast_Tender rows of cash, cheque, RTGS, NEFT and wallet (id = tender type).</summary>
     Private Sub Fill_PaymType()

@@ -44,7 +44,7 @@ Partial Public Class FrmSubMaster
             Select Case keyvalue
                 ' Each case lists one code from each block of ten, so the same action runs
                 ' whichever block the key arrives in.
-                Case 1091, 1101, 1111, 1121, 1131
+                Case 31, 1091, 1101, 1111, 1121, 1131
                     ' Pressing the lookup key while the lookup already has focus does nothing, so
                     ' its list is not refilled.
                     If Me.ActiveControl.Name <> CatMajor_Lov.Name Then
@@ -54,13 +54,13 @@ Partial Public Class FrmSubMaster
                             Fill_CatMajor_Control(CatMajor_Lov.Mast_Lov)
                         End With
                     End If
-                Case 1092, 1102, 1112, 1122, 1132
+                Case 32, 1092, 1102, 1112, 1122, 1132
                     ' The fields are cleared only after a successful save, so a rejected save
                     ' keeps the entered values for correction.
                     If UpdateData() Then ClearAll()
-                Case 1093, 1103, 1113, 1123, 1133
+                Case 33, 1093, 1103, 1113, 1123, 1133
                     ClearAll()
-                Case 1094, 1104, 1114, 1124, 1134
+                Case 34, 1094, 1104, 1114, 1124, 1134
                     ExitScreen()
             End Select
         Catch ex As Exception

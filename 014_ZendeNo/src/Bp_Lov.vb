@@ -870,7 +870,7 @@ Public Class Bp_Lov
             If Sort_FieldName <> "" Then
                 ' Writing CmbSearch.Text here must not count as a user choice.
                 Allow_Combo_Selection = False
-                CmbSearch.Text = Mast_Lov.Columns(Sort_FieldName).HeaderText
+                CmbSearch.Text = Mast_Lov.Columns.Cast(Of DataGridViewColumn).First(Function(Col) String.Compare(Col.Name, Sort_FieldName, True) = 0).HeaderText
                 Allow_Combo_Selection = True
             End If
         Catch ex As Exception
