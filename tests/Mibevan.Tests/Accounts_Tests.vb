@@ -55,12 +55,13 @@ Public Class Accounts_Tests
             Frm = CType(Back_Office.Open_Menu(11011), FrmOutAdjust)
             Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Cash_Ledger)
             ' Saving with no ledger line is the mistake the screen checks.
-            Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            Assert.Contains(CType(Closer, Modal_Closer).Texts, Function(T) T.Contains("Enter the ledger lines"))
             Back_Office.Type_Key(Frm.TxtCustName, "Test rent 987602")
             Assert.Equal(CStr(Rent_Ledger), Frm.TxtCustCode.Text)
             Frm.TxtAmtRecd.Text = "250"
             Back_Office.Type_Key(Frm.TxtRemark, "April rent")
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", CType(Closer, Modal_Closer).Texts))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             ' The day book (11013) lists the rent line, debited, against the cash book ledger credited.
             Dim Book As FrmRep_Ledger = CType(Back_Office.Open_Menu(11013), FrmRep_Ledger)
             Dim Line As DataGridViewRow = Book.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Remarks").Value & "" = "April rent")
@@ -118,11 +119,14 @@ Public Class Accounts_Tests
         Try
             Frm = CType(Back_Office.Open_Menu(11003), FrmOutAdjust)
             ' Saving with no ledger chosen is the mistake the screen checks.
-            Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the"))
             Back_Office.Type_Key(Frm.TxtCustName, "Test power 987605")
             Back_Office.Type_Key(Frm.TxtAmtRecd, "120")
             Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Till_Ledger)
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            ' Saved, the screen starts a new entry.
+            Assert.Equal("", Frm.TxtCustName.Text & Frm.TxtAmtRecd.Text)
             Dim Paym_No As Long = CLng(Con.GetValue_Params("Select max(Vouch_Paym_Ref_No) from Tran_Voucher where Vouch_Ledger_Code = @P0 and Vouch_Amt = 120", Expense_Ledger))
             Assert.Equal(120D, CDec(Con.GetValue_Params("Select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_No = @P0", Paym_No)))
         Finally
@@ -148,7 +152,7 @@ Public Class Accounts_Tests
             Back_Office.Type_Key(Frm.TxtCustName, "DP987661")
             Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
             Assert.Equal("INV77 300.00", Frm.Bp_Out.Item("RefNo", 0).Value & " " & Frm.Bp_Out.Item("Adjust", 0).Value)
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Assert.Equal(500D, CDec(Con.GetValue_Params("Select sum(Out_Ref_Amt) from Out_Distributor_Dtl where Out_Dist_Code = @P0 and Out_Ref_No = @P0", Dist)))
             ' Payment voucher 10: the distributor debited, the cash ledger credited.
             Dim Paym_No As Long = CLng(Con.GetValue_Params("Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10", Dist))

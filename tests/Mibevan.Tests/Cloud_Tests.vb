@@ -199,17 +199,17 @@ Public Class Cloud_Tests
                 Field(Of Control)(Frm, "Txt_Recur_Period").Text = "12"
                 For Each Grid In {"Dgv_Loyalty|FlexLoy_Every|FlexLoy_RewardPoint", "Dgv_Redeem|FlexRedeem_Every|FlexRedeem_RewardAmt"}
                     Dim Part() As String = Grid.Split("|"c)
-                    Field(Of DataGridView)(Frm, Part(0)).Item(Field(Of Object)(Frm, Part(1)), 0).Value = 100
-                    Field(Of DataGridView)(Frm, Part(0)).Item(Field(Of Object)(Frm, Part(2)), 0).Value = 1
+                    Back_Office.Type_Cell(Field(Of DataGridView)(Frm, Part(0)), Field(Of Object)(Frm, Part(1)), 0, "100")
+                    Back_Office.Type_Cell(Field(Of DataGridView)(Frm, Part(0)), Field(Of Object)(Frm, Part(2)), 0, "1")
                 Next
                 ' With centralized loyalty the CRM must take the programme first; this demo installation
                 ' has no licensed customer id (its shop in the cloud), so the CRM refuses it and nothing is kept.
                 Cfg_Centralized_Loyalty = True
-                Assert.False(CBool(Back_Office.Run(Frm, "Updatedata")))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.StartsWith("FrmLoyaltyMast - Updatedata"))
                 Assert.Equal(0, CInt(Con.GetValue_Params("Select count(*) from Mast_LoyaltyPrg where LoyPrg_ID = @P0", Loy_Id)))
                 Cfg_Centralized_Loyalty = False
-                Assert.True(CBool(Back_Office.Run(Frm, "Updatedata")))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Equal(1, CInt(Con.GetValue_Params("Select count(*) from Mast_LoyaltyPrg where LoyPrg_ID = @P0", Loy_Id)))
             End Using
         Finally

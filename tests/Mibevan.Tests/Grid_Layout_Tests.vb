@@ -43,4 +43,24 @@ Public Class Grid_Layout_Tests
             Frm.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Quantities_Typed_Into_The_Lines_Raise_No_Error()
+        Dim Frm As New Form
+        Dim Grid As New Bp_dataGridView With {.Width = 1000, .Define_RowCount = 10}
+        Try
+            Frm.Controls.Add(Grid)
+            Frm.Show()
+            Grid.Transaction_type = ClsTransaction.Transaction.Nt_Purchase
+            Using Closer As New Modal_Closer
+                ' Each key goes through the grid's key filter, which finds the column's tag by the current column.
+                Back_Office.Type_Cell(Grid, "Qty", 0, "12")
+                Back_Office.Type_Cell(Grid, "Qty", 1, "3.5")
+                Assert.Empty(Closer.Texts)
+            End Using
+            Assert.Equal({"12", "3.5"}, {Grid.Item("Qty", 0).Value & "", Grid.Item("Qty", 1).Value & ""})
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
 End Class

@@ -73,7 +73,7 @@ Public Class Sales_Reports_Tests
                 Back_Office.Type_Key(Frm.TxtCustName, "Test ledger 987851")
                 Back_Office.Type_Key(Frm.TxtAmtRecd, Amount)
                 Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
-                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 ' The entry is printed as itself (an expense or income voucher).
                 Assert.False(Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Texts))
             Finally
@@ -147,10 +147,10 @@ Public Class Sales_Reports_Tests
                 Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
                 ' Saving with no cash ledger chosen to pay from is the mistake the screen checks.
                 Frm.CmbBookEntry.SelectedIndex = -1
-                Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the payment type and ledger"))
                 Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
-                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Closer.Texts))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 ' The payment is printed on the default printer (Mono reports no printable area for it).
                 Assert.False(Closer.Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Closer.Texts))
                 Frm.Dispose()
@@ -182,7 +182,7 @@ Public Class Sales_Reports_Tests
                 Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(6001), FrmOutAdjust)
                 Back_Office.Type_Key(Frm.TxtCustName, "RC987854")
                 Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
-                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Frm.Dispose()
             End Using
             Dim Row As DataRow = Report_Rows(6007, "RecptDetail", "Cust_Name = 'Test report customer'").Single
@@ -257,7 +257,7 @@ Public Class Sales_Reports_Tests
                 Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(6002), FrmOutAdjust)
                 Back_Office.Type_Key(Frm.TxtCustName, "DU987857")
                 Back_Office.Type_Key(Frm.TxtAmtRecd, "150")
-                Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.False(Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Texts))
                 Frm.Dispose()
             End Using

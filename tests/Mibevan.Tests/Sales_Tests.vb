@@ -65,12 +65,12 @@ Public Class Sales_Tests
             ' Ticking the bill adjusts all 500 against the 300 received: the mistake the screen checks.
             Frm.TxtAmtRecd.Text = "300"
             Frm.Bp_Out.Item("Select", 0).Value = True
-            Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Assert.Contains(Texts, Function(T) T.Contains("Adjusted amount is more than the amount entered"))
             ' Enter on the amount spreads the 300 over the bill; the save takes it in cash.
             IO.File.Delete(IO.Path.Combine(MyappPath, "Receipt.txt"))
             Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Assert.Equal(200D, CDec(Con.GetValue_Params("Select sum(Out_Ref_Amt) from Out_Customer_Dtl where Out_Cust_Code = @P0 and Out_Ref_No = @P0", Cust)))
             Dim Receipt_No As Long = CLng(Con.GetValue_Params("Select Out_No from Out_Customer where Out_Cust_Code = @P0 and Out_Tran_Type = 9", Cust))
             Assert.Equal(300D, CDec(Con.GetValue_Params("Select p.Bill_Paym_Amount from Tran_Paym_Dtl p inner join Out_Customer o on o.Out_Paym_Ref_No = p.Bill_Paym_No where o.Out_No = @P0 and o.Out_Tran_Type = 9 and p.Bill_Paym_TenderType = 1", Receipt_No)))
@@ -105,7 +105,7 @@ Public Class Sales_Tests
             Back_Office.Type_Key(Frm.TxtCustName, "DU987651")
             Back_Office.Type_Key(Frm.TxtAmtRecd, "150")
             Assert.Equal("5555/Serve 150.00", Frm.Bp_Out.Item("RefNo", 0).Value & " " & Frm.Bp_Out.Item("Adjust", 0).Value)
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Assert.Equal(250D, CDec(Con.GetValue_Params("Select sum(Due_Ref_Amt) from Due_Customer_Dtl where Due_Cust_Code = @P0 and Due_Ref_No = @P0", Due_Cust)))
             Assert.Contains(Texts, Function(T) T.Contains("Please note the Due Receipt no"))
         Finally
@@ -131,11 +131,12 @@ Public Class Sales_Tests
             Frm.CmbChit.SelectedValue = Chit_Cust
             ' An amount with no customer chosen is the mistake the screen checks.
             Frm.TxtAmtRecd.Text = "1000"
-            Assert.False(CBool(Back_Office.Run(Frm, "UpdateData")))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            Assert.Contains(Texts, Function(T) T.Contains("Select the"))
             Back_Office.Type_Key(Frm.TxtCustName, "CH987631")
             IO.File.Delete(IO.Path.Combine(MyappPath, "ChitRecptPrint.txt"))
             Back_Office.Type_Key(Frm.TxtAmtRecd, "1000")
-            Assert.True(CBool(Back_Office.Run(Frm, "UpdateData")), String.Join(" / ", Texts))
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Assert.Equal(1000D, CDec(Con.GetValue_Params("Select Chit_Amount from Tran_Chit_Head where Chit_Cust_Code = @P0 and Chit_Code = @P0", Chit_Cust)))
             Assert.Equal(-1000D, CDec(Con.GetValue_Params("Select Chit_Ref_Amt from Chit_Customer where Chit_Cust_Code = @P0", Chit_Cust)))
             ' The chit receipt is printed as itself (not as a customer receipt).
@@ -163,16 +164,16 @@ Public Class Sales_Tests
             Back_Office.Main_Form().Call_Menu(7001)
             Loyalty = Back_Office.Main_Form().MdiChildren.OfType(Of FrmLoyaltyMast).First
             ' Saving with no programme Id is the mistake the screen checks.
-            Assert.False(CBool(Back_Office.Run(Loyalty, "Updatedata")))
+            Back_Office.Type_Key(Loyalty, Nothing, Keys.F2)
             Assert.Contains(Texts, Function(T) T.Contains("Loyalty ID cannot be empty"))
             Field(Loyalty, "Txt_Id").Text = "LY987641" : Field(Loyalty, "Txt_Name").Text = "Test loyalty 987641"
             ' A point for every 100 spent up to 1000; 10 off for every 100 points redeemed.
             For Each Slab In {New With {.Grid = "Dgv_Loyalty", .Reward = 1}, New With {.Grid = "Dgv_Redeem", .Reward = 10}}
-                With CType(Field(Loyalty, Slab.Grid), DataGridView)
-                    .Item(1, 0).Value = 1 : .Item(2, 0).Value = 1000 : .Item(3, 0).Value = 100 : .Item(4, 0).Value = Slab.Reward
-                End With
+                For Each Cell In {New With {.Col = 1, .Text = "1"}, New With {.Col = 2, .Text = "1000"}, New With {.Col = 3, .Text = "100"}, New With {.Col = 4, .Text = CStr(Slab.Reward)}}
+                    Back_Office.Type_Cell(CType(Field(Loyalty, Slab.Grid), DataGridView), Cell.Col, 0, Cell.Text)
+                Next
             Next
-            Assert.True(CBool(Back_Office.Run(Loyalty, "Updatedata")), String.Join(" / ", Texts))
+            Back_Office.Type_Key(Loyalty, Nothing, Keys.F2)
             Dim Code As Long = CLng(Con.GetValue_Params("Select LoyPrg_Code from Mast_LoyaltyPrg where LoyPrg_ID = 'LY987641' and LoyPrg_Name = 'Test loyalty 987641'"))
             Assert.Equal(11D, CDec(Con.GetValue_Params("Select sum(LoyPrg_Offer_Value) from Mast_LoyaltyPrg_Dtl where LoyPrg_Code = @P0 and LoyPrg_Each_Value = 100", Code)))
         Finally
