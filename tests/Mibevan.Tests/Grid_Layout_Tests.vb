@@ -63,4 +63,26 @@ Public Class Grid_Layout_Tests
             Frm.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub A_List_Sorted_By_Another_Column_Names_That_Column_In_Its_Search_Box()
+        Back_Office.Main_Form()
+        Dim Frm As New Form
+        Dim Lov As New ZendeNo.Bp_Lov With {.Sql_Query = "Select Item_Code, Item_Id, Item_Name from Mast_Item", .Column_Caption = "Code,Id,Name",
+                                            .Column_Width = "0,0.3,0.6", .Column_Sort = "Item_Name", .Column_Sort_Order = "", .DataTableName = "Grid_Lov_Sort"}
+        Try
+            Frm.Controls.Add(Lov)
+            Frm.Show()
+            Lov.Display()
+            Using Closer As New Modal_Closer
+                ' Sorted by the Id column (as a pick in the search box leaves the list), the next row entered records that sort.
+                Lov.Get_DataView.Sort = "Item_Id"
+                Lov.Mast_Lov.CurrentCell = Lov.Mast_Lov.Item(1, 1)
+                Assert.Empty(Closer.Texts)
+            End Using
+            Assert.Equal("Id", Lov.Controls.Find("CmbSearch", True).Single.Text)
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
 End Class
