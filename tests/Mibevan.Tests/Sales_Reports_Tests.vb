@@ -150,7 +150,8 @@ Public Class Sales_Reports_Tests
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the payment type and ledger"))
                 Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Code + 1)
-                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                ' Saved with the Save button of the key bar.
+                Frm.FuncKey_2.PerformClick()
                 ' The payment is printed on the default printer (Mono reports no printable area for it).
                 Assert.False(Closer.Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Closer.Texts))
                 Frm.Dispose()
