@@ -43,4 +43,46 @@ Public Class Grid_Layout_Tests
             Frm.Dispose()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Quantities_Typed_Into_The_Lines_Raise_No_Error()
+        Dim Frm As New Form
+        Dim Grid As New Bp_dataGridView With {.Width = 1000, .Define_RowCount = 10}
+        Try
+            Frm.Controls.Add(Grid)
+            Frm.Show()
+            Grid.Transaction_type = ClsTransaction.Transaction.Nt_Purchase
+            Using Closer As New Modal_Closer
+                ' Each key goes through the grid's key filter, which finds the column's tag by the current column.
+                Back_Office.Type_Cell(Grid, "Qty", 0, "12")
+                Back_Office.Type_Cell(Grid, "Qty", 1, "3.5")
+                Assert.Empty(Closer.Texts)
+            End Using
+            Assert.Equal({"12", "3.5"}, {Grid.Item("Qty", 0).Value & "", Grid.Item("Qty", 1).Value & ""})
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A_List_Sorted_By_Another_Column_Names_That_Column_In_Its_Search_Box()
+        Back_Office.Main_Form()
+        Dim Frm As New Form
+        Dim Lov As New ZendeNo.Bp_Lov With {.Sql_Query = "Select Item_Code, Item_Id, Item_Name from Mast_Item", .Column_Caption = "Code,Id,Name",
+                                            .Column_Width = "0,0.3,0.6", .Column_Sort = "Item_Name", .Column_Sort_Order = "", .DataTableName = "Grid_Lov_Sort"}
+        Try
+            Frm.Controls.Add(Lov)
+            Frm.Show()
+            Lov.Display()
+            Using Closer As New Modal_Closer
+                ' Sorted by the Id column (as a pick in the search box leaves the list), the next row entered records that sort.
+                Lov.Get_DataView.Sort = "Item_Id"
+                Lov.Mast_Lov.CurrentCell = Lov.Mast_Lov.Item(1, 1)
+                Assert.Empty(Closer.Texts)
+            End Using
+            Assert.Equal("Id", Lov.Controls.Find("CmbSearch", True).Single.Text)
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
 End Class
