@@ -33,6 +33,18 @@ Partial Public Class Cls_Print
         Return If(Page.PrintableArea.Width > 0, Page.PrintableArea, CType(Page.Bounds, RectangleF))
     End Function
 
+    ''' <summary>
+    ''' Before a layout draws its page: Mono's printer page (libgdiplus) places a string's layout rectangle in points
+    ''' but lines and boxes in the page's 1/100 inch, and clips the string to that box, so the rows' text came out
+    ''' blank. There (told by its empty PrintableArea, as in Printable_Area) the page is drawn in points scaled to
+    ''' 1/100 inch, in which both meet.
+    ''' </summary>
+    Private Shared Sub Page_In_Hundredths(ByVal sender As Object, ByVal e As PrintPageEventArgs)
+        If e.PageSettings.PrintableArea.Width > 0 Then Exit Sub
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ScaleTransform(0.72F, 0.72F)
+    End Sub
+
     Private Plain_Title As String
     Private Plain_Captions As String()
     Private Plain_Rows As List(Of String())

@@ -41,6 +41,7 @@ Partial Public Class Cls_Print
         If Print_Ini.Printer_Name <> String.Empty Then pd.PrinterSettings.PrinterName = Print_Ini.Printer_Name
         If Prop_Print_TakeAway_PrinterName <> "" Then pd.PrinterSettings.PrinterName = Prop_Print_TakeAway_PrinterName
         pd.PrintController = New StandardPrintController()
+        AddHandler pd.PrintPage, AddressOf Page_In_Hundredths
         AddHandler pd.PrintPage, Page_Handler
         Return pd
     End Function
