@@ -215,7 +215,7 @@ Partial Public Class Cls_Print
             End If
             ' Place, city and pin are joined with single spaces, so blank parts leave extra
             ' spaces.
-            strtmp = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
+            strtmp = Trim(Prop_CompPlace) & " " & Trim(Prop_CompCity) & " " & Trim(Prop_CompPin)
             If Sales_Print_Ini.CompAddr2_Width = 0 Then
                 Sales_Print_Ini.CompAddr2_Width = intwidth - Sales_Print_Ini.CompAddr2_Left
             End If
@@ -236,9 +236,9 @@ Partial Public Class Cls_Print
             Dim objFontTaxdtl As New Font(strFontName, intFontSize, FontStyle.Regular)
 
             ' GSTIN shows only when a number is set and Prop_Print_Vat_Details is on.
-            strtmp = "GSTIN : " & Prop_CompTin.Trim
+            strtmp = "GSTIN : " & Trim(Prop_CompTin)
 
-            If Prop_CompTin.Trim = "" Then
+            If Trim(Prop_CompTin) = "" Then
                 strtmp = ""
             End If
 
@@ -250,8 +250,8 @@ Partial Public Class Cls_Print
             rectWork = New Rectangle(intTotWidth, intTotHeight, intwidth, intHeight)
             e.Graphics.DrawString(strtmp, objFontTaxdtl, Brushes.Black, rectWork, sf_Left)
 
-            strtmp = "Ph " & Prop_CompPhone.Trim
-            If Prop_CompPhone.Trim = "" Then
+            strtmp = "Ph " & Trim(Prop_CompPhone)
+            If Trim(Prop_CompPhone) = "" Then
                 strtmp = ""
             End If
 

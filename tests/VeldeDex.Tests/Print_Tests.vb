@@ -15,8 +15,6 @@ Public Class Print_Tests
         Free_Table(4)
         Using Host As FrmTouch_Host = Login()
             Start_Session()
-            ' The shop's address as the registration (FrmRegister) writes it into the licence; the test's till has none.
-            InstComp_Place = "MG Road" : InstComp_City = "Kochi" : InstComp_Pin = "682001" : InstComp_Phone = "9847012345" : InstComp_Tin = ""
             Dim Since As Date = Now
             Dim Sales As FrmSalesTouch = Open_Table(Host, "T4")
             Sell(Sales, "Tea", "Coffee", "Tea")
