@@ -7,7 +7,7 @@ Partial Public Class Cls_Print
         ' An empty printer name keeps the default printer.
         If Purchase_Print_Ini.Printer_Name <> String.Empty Then MyPrintDoc.PrinterSettings.PrinterName = Purchase_Print_Ini.Printer_Name
         Dim area As RectangleF
-        area = MyPrintDoc.DefaultPageSettings.PrintableArea
+        area = Printable_Area(MyPrintDoc)
         Dim BM As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(area.Width)), Convert.ToInt32(Math.Floor(area.Height)))
         Dim MyG As Graphics = Graphics.FromImage(BM)
         Dim RecBound As New Rectangle(area.X, area.Y, area.Width, area.Height)
@@ -464,7 +464,7 @@ Partial Public Class Cls_Print
         Dim MyPrintDoc As New PrintDocument
         If Purchase_Print_Ini.Printer_Name <> String.Empty Then MyPrintDoc.PrinterSettings.PrinterName = Purchase_Print_Ini.Printer_Name
         Dim area As RectangleF
-        area = MyPrintDoc.DefaultPageSettings.PrintableArea
+        area = Printable_Area(MyPrintDoc)
         Dim BM As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(area.Width)), Convert.ToInt32(Math.Floor(area.Height)))
         Dim MyG As Graphics = Graphics.FromImage(BM)
         Dim RecBound As New Rectangle(area.X, area.Y, area.Width, area.Height)

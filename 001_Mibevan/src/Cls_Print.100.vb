@@ -17,7 +17,7 @@ Partial Public Class Cls_Print
         ' An empty name keeps the system default printer. This must run before the printable area
         ' is read, so the area belongs to the chosen printer.
         If SalesEst_Print_Ini.Printer_Name <> String.Empty Then Sales_Print.PrinterSettings.PrinterName = SalesEst_Print_Ini.Printer_Name
-        Dim PrintArea As Drawing.RectangleF = Sales_Print.DefaultPageSettings.PrintableArea
+        Dim PrintArea As Drawing.RectangleF = Printable_Area(Sales_Print)
         Dim PrintImage As Bitmap = New Bitmap(CInt(Floor(PrintArea.Width)), CInt(Floor(PrintArea.Height)))
         Dim ModelG As Graphics = Graphics.FromImage(PrintImage)
         Dim rect_modelG As New Rectangle(CInt(PrintArea.X), CInt(PrintArea.Y), CInt(PrintArea.Width), CInt(PrintArea.Height))

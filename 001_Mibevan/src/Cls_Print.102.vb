@@ -10,7 +10,7 @@ Partial Public Class Cls_Print
         End If
 
         'Select Page Size For Printing
-        Dim P_Area As RectangleF = Print_Doc.DefaultPageSettings.PrintableArea
+        Dim P_Area As RectangleF = Printable_Area(Print_Doc)
         Dim Print_Bound As New Bitmap(Convert.ToInt32(Math.Floor(P_Area.Width)), Convert.ToInt32(Math.Floor(P_Area.Height)))
         Dim cGraph As Graphics = Graphics.FromImage(Print_Bound)
         Dim myMarginBounds As New Rectangle(CInt(P_Area.X), CInt(P_Area.Y), CInt(P_Area.Width), CInt(P_Area.Height))

@@ -14,7 +14,7 @@ Partial Public Class Cls_Print
         End If
         ' Read before margins and orientation are applied, so this reflects the chosen
         ' printer's default page.
-        Dim pr As RectangleF = WinPrint.DefaultPageSettings.PrintableArea
+        Dim pr As RectangleF = Printable_Area(WinPrint)
 
         Dim raw_printer As New Bitmap(Convert.ToInt32(Math.Floor(pr.Width)), Convert.ToInt32(Math.Floor(pr.Height)))
         Dim g As Graphics = Graphics.FromImage(raw_printer)

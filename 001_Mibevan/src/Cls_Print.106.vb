@@ -14,7 +14,7 @@ Partial Public Class Cls_Print
             CPrint.PrinterSettings.PrinterName = ModPrintVariables.Sales_Print_Ini.Printer_Name
         End If
         Dim ps As Drawing.Printing.PageSettings = CPrint.DefaultPageSettings
-        Dim prnArea As RectangleF = ps.PrintableArea
+        Dim prnArea As RectangleF = Printable_Area(CPrint)
         Dim MyBM = New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(prnArea.Width)), Convert.ToInt32(Math.Floor(prnArea.Height)))
         Dim grfx = Graphics.FromImage(MyBM)
         Dim rectSource As New Rectangle(prnArea.X, prnArea.Y, prnArea.Width, prnArea.Height)

@@ -25,7 +25,7 @@ Partial Public Class Cls_Print
             A4Printing.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
         ' Read after the printer is chosen, so the area belongs to that printer.
-        Dim PaperArea As RectangleF = A4Printing.DefaultPageSettings.PrintableArea 'To set our width and height
+        Dim PaperArea As RectangleF = Printable_Area(A4Printing) 'To set our width and height
         Dim img As New Bitmap(CInt(Math.Floor(PaperArea.Width)), CInt(Math.Floor(PaperArea.Height)))     'Now we Create New Bmp image 
         Dim Grap As Graphics = Graphics.FromImage(img)  'Now we get Graphics from bitmap to use it for drawing our document
 

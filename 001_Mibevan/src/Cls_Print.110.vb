@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
         ' printable area matches the chosen printer.
         If Sales_Print_Ini.Printer_Name <> String.Empty Then PrintDoc_void.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         Dim pSet As PageSettings = PrintDoc_void.DefaultPageSettings
-        Dim bounds As RectangleF = pSet.PrintableArea
+        Dim bounds As RectangleF = Printable_Area(PrintDoc_void)
         bitmap = New Bitmap(Convert.ToInt32(Math.Floor(bounds.Width)), Convert.ToInt32(Math.Floor(bounds.Height)))
         gg = Graphics.FromImage(bitmap)
         rectScreen = New Rectangle(CInt(bounds.X), CInt(bounds.Y), CInt(bounds.Width), CInt(bounds.Height))

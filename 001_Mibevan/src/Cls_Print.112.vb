@@ -25,7 +25,7 @@ Partial Public Class Cls_Print
         End If
 
 
-        Dim margin = pDoc.DefaultPageSettings.PrintableArea
+        Dim margin = Printable_Area(pDoc)
         Dim bm As New Bitmap(Convert.ToInt32(Math.Floor(margin.Width)), Convert.ToInt32(Math.Floor(margin.Height)))
         Dim gh As Graphics = Graphics.FromImage(bm)
         Dim destRect As New Rectangle(margin.X, margin.Y, margin.Width, margin.Height)

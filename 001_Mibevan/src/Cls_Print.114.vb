@@ -31,7 +31,7 @@ Partial Public Class Cls_Print
         Dim g As Graphics
 
         ' Get the printableArea from the default page settings:
-        Dim printableArea As System.Drawing.RectangleF = Win_print.DefaultPageSettings.PrintableArea
+        Dim printableArea As System.Drawing.RectangleF = Printable_Area(Win_print)
 
 
         ' Create an image the same size of the printable area.

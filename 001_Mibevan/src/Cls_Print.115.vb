@@ -48,7 +48,7 @@ Partial Public Class Cls_Print
         End If
 
         ' Read after the printer is chosen, so the area matches that printer.
-        Dim pagesize1 As RectangleF = Printer.DefaultPageSettings.PrintableArea
+        Dim pagesize1 As RectangleF = Printable_Area(Printer)
         Dim bmpPic As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(pagesize1.Width)), Convert.ToInt32(Math.Floor(pagesize1.Height)))
         Dim g As Graphics = Graphics.FromImage(bmpPic)
         Dim r As New Rectangle(CInt(pagesize1.X), CInt(pagesize1.Y), CInt(pagesize1.Width), CInt(pagesize1.Height))

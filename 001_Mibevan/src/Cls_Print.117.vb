@@ -44,7 +44,7 @@ Partial Public Class Cls_Print
 
 
         '--- Dimensions of the Printable Area on the Printer
-        Dim PrintableArea As RectangleF = Sales_WinPrint_Job_36.DefaultPageSettings.PrintableArea
+        Dim PrintableArea As RectangleF = Printable_Area(Sales_WinPrint_Job_36)
 
         '--- Create the Memory Bitmap Buffer to draw into 
         Dim MemoryBitmap As New Bitmap(Convert.ToInt32(Math.Floor(PrintableArea.Width)), Convert.ToInt32(Math.Floor(PrintableArea.Height)))

@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
         If Sales_Print_Ini.Printer_Name <> String.Empty Then PrintDoc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
         '''''''''''''''''''' IMAGE FOR GRAPHICS '''''''''''''''''''''
-        Dim pt As RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+        Dim pt As RectangleF = Printable_Area(PrintDoc)
         ' Bitmap matches the selected printer's printable area, truncated to whole units.
         Dim bmap As New Bitmap(Convert.ToInt32(Math.Floor(pt.Width)), Convert.ToInt32(Math.Floor(pt.Height)))
         Dim g As Graphics = Graphics.FromImage(bmap)

@@ -11,7 +11,7 @@ Partial Public Class Cls_Print
 
         If Sales_Print_Ini.Printer_Name <> String.Empty Then Prnt_Dcument.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
-        Dim cur_width As Drawing.RectangleF = Prnt_Dcument.DefaultPageSettings.PrintableArea
+        Dim cur_width As Drawing.RectangleF = Printable_Area(Prnt_Dcument)
 
         Dim BMP As New Bitmap(CType(Math.Floor(cur_width.Width), Integer), CType(Math.Floor(cur_width.Height), Integer))
 

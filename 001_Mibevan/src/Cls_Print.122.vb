@@ -23,7 +23,7 @@ Partial Public Class Cls_Print
         End If
 
         Dim psArea As System.Drawing.RectangleF
-        psArea = Pd.DefaultPageSettings.PrintableArea
+        psArea = Printable_Area(Pd)
         Dim MyBitmap As New Bitmap(Convert.ToInt32(Math.Floor(psArea.Width)), Convert.ToInt32(Math.Floor(psArea.Height)))
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
         Dim MyRectangle = New System.Drawing.Rectangle(CInt(psArea.X), CInt(psArea.Y), CInt(psArea.Width), CInt(psArea.Height))

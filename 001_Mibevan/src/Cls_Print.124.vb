@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
 
         ' This area is read before the margins and landscape setting below are applied, so it
         ' reflects the printer's default page.
-        Dim pagearea As RectangleF = WinPrint.DefaultPageSettings.PrintableArea
+        Dim pagearea As RectangleF = Printable_Area(WinPrint)
         Dim bit As New Bitmap(CInt(Math.Floor(pagearea.Width)), CInt(Math.Floor(pagearea.Height))) 'create printing area
         Dim g_Graphic As Graphics = Nothing
         g_Graphic = Graphics.FromImage(bit)

@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
         ' Empty name keeps the system default printer.
         If Sales_Print_Ini.Printer_Name <> String.Empty Then printDoc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
-        Dim userPageArea As RectangleF = printDoc.DefaultPageSettings.PrintableArea
+        Dim userPageArea As RectangleF = Printable_Area(printDoc)
         Dim bmp As New Bitmap(CInt(Math.Floor(userPageArea.Width)), CInt(Math.Floor(userPageArea.Height)))
         Dim gh = Graphics.FromImage(bmp)
         Dim picr = New Rectangle(CInt(userPageArea.X), CInt(userPageArea.Y), CInt(userPageArea.Width), CInt(userPageArea.Height))

@@ -12,7 +12,7 @@ Partial Public Class Cls_Print
             POD.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
 
-        Dim bnds = POD.DefaultPageSettings.PrintableArea
+        Dim bnds = Printable_Area(POD)
         Dim myimage As New Bitmap(Convert.ToInt32(Math.Floor(bnds.Width)), Convert.ToInt32(Math.Floor(bnds.Height)))
         Dim DrawArea As Graphics = Graphics.FromImage(myimage)
         Dim Rec As Rectangle = New Rectangle(bnds.X, bnds.Y, bnds.Width, bnds.Height)

@@ -16,7 +16,7 @@ Partial Public Class Cls_Print
         If Sales_Print_Ini.Printer_Name <> String.Empty Then pdoc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
         '// Printable area of the default page settings
-        Dim X As System.Drawing.RectangleF = pdoc.DefaultPageSettings.PrintableArea
+        Dim X As System.Drawing.RectangleF = Printable_Area(pdoc)
 
         Dim pic As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(X.Width)), Convert.ToInt32(Math.Floor(X.Height)))
         Dim objGraphics As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(pic)

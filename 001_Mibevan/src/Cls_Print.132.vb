@@ -15,7 +15,7 @@ Partial Public Class Cls_Print
         Dim rootPaperSize As Rectangle
         ' The printer is chosen first, so this area belongs to that printer, but it is read before
         ' the margins and landscape below take effect.
-        Dim pageArea As RectangleF = m_document.DefaultPageSettings.PrintableArea
+        Dim pageArea As RectangleF = Printable_Area(m_document)
 
         Dim bitMap As New Bitmap(Convert.ToInt32(Math.Floor(pageArea.Width)), Convert.ToInt32(Math.Floor(pageArea.Height)))
         Dim G_bitmap As Graphics = Graphics.FromImage(bitMap)

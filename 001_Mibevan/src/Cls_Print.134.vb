@@ -9,7 +9,7 @@ Partial Public Class Cls_Print
         More_Page_Sno = 0
         ' An empty name keeps the system default printer.
         If Sales_Print_Ini.Printer_Name <> String.Empty Then objPrintDocument_DO.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
-        Dim recPrint = objPrintDocument_DO.DefaultPageSettings.PrintableArea
+        Dim recPrint = Printable_Area(objPrintDocument_DO)
         Dim PrnBitmap As New Bitmap(Convert.ToInt32(Math.Floor(recPrint.Width)), Convert.ToInt32(Math.Floor(recPrint.Height)))
         Dim printgraphic = Graphics.FromImage(PrnBitmap)
         Dim rectDest = New Rectangle(CInt(recPrint.X), CInt(recPrint.Y), CInt(recPrint.Width), CInt(recPrint.Height))

@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
 
             If Sales_Print_Ini.Printer_Name <> String.Empty Then .PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
-            Dim PB_free As RectangleF = .DefaultPageSettings.PrintableArea
+            Dim PB_free As RectangleF = Printable_Area(Pic_Document)
             Dim Borderbitmap As Bitmap = New Bitmap(CInt(Math.Floor(PB_free.Width)), CInt(Math.Floor(PB_free.Height)))
             Dim Borderbitmap_Buffer As Graphics = Graphics.FromImage(CType(Borderbitmap, Image))
             Dim Canvas As Rectangle = New Rectangle(PB_free.X, PB_free.Y, PB_free.Width, PB_free.Height)

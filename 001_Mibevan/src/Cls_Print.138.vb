@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
             WPrint.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
 
-        Dim MyPageArea As RectangleF = WPrint.DefaultPageSettings.PrintableArea
+        Dim MyPageArea As RectangleF = Printable_Area(WPrint)
         Dim MyBitmap As Bitmap = New Bitmap(CInt(Math.Floor(MyPageArea.Width)), CInt(Math.Floor(MyPageArea.Height)))
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
         Dim paperRectangle As Rectangle = New Rectangle(CInt(Math.Round(MyPageArea.X)), CInt(Math.Round(MyPageArea.Y)), CInt(Math.Round(MyPageArea.Width)), CInt(Math.Round(MyPageArea.Height)))

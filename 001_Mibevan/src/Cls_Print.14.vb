@@ -207,7 +207,7 @@ Partial Public Class Cls_Print
             Doc_PrintDocument.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
         End If
         ' The printable area is read before the margins below are applied.
-        Dim PrintableArea As RectangleF = Doc_PrintDocument.DefaultPageSettings.PrintableArea
+        Dim PrintableArea As RectangleF = Printable_Area(Doc_PrintDocument)
         Dim myBitmap = New Bitmap(Convert.ToInt32(Math.Floor(PrintableArea.Width)), Convert.ToInt32(Math.Floor(PrintableArea.Height)))
         Dim myGraphics = Graphics.FromImage(myBitmap)
         Dim clipRect As Rectangle = New Rectangle(CInt(PrintableArea.X), CInt(PrintableArea.Y), CInt(PrintableArea.Width), CInt(PrintableArea.Height))

@@ -12,7 +12,7 @@ Partial Public Class Cls_Print
         If Not TaxInvoice_Print_Ini.Printer_Name = String.Empty Then
             ThisPrintDocument.PrinterSettings.PrinterName = TaxInvoice_Print_Ini.Printer_Name
         End If
-        Dim ThisPrintDocument_PrintableArea As RectangleF = ThisPrintDocument.DefaultPageSettings.PrintableArea
+        Dim ThisPrintDocument_PrintableArea As RectangleF = Printable_Area(ThisPrintDocument)
         Dim ThisPrintDocument_Bitmap = New Bitmap(CInt(Floor(ThisPrintDocument_PrintableArea.Width)), CInt(Floor(ThisPrintDocument_PrintableArea.Height)))
         Dim ThisPrintDocument_Graphics As Graphics = Graphics.FromImage(ThisPrintDocument_Bitmap)
         Dim ThisPrintDocument_PageBounds As New Rectangle(ThisPrintDocument_PrintableArea.X, ThisPrintDocument_PrintableArea.Y, ThisPrintDocument_PrintableArea.Width, ThisPrintDocument_PrintableArea.Height)

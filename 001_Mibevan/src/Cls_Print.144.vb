@@ -17,7 +17,7 @@ Partial Public Class Cls_Print
         If SalesRet_Print_Ini.Printer_Name <> String.Empty Then
             PrintDoc.PrinterSettings.PrinterName = SalesRet_Print_Ini.Printer_Name
         End If
-        Dim ThisPageImageArea1 As RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+        Dim ThisPageImageArea1 As RectangleF = Printable_Area(PrintDoc)
         Dim MyBitmap1 As New Bitmap(CInt(Floor(ThisPageImageArea1.Width)), CInt(Floor(ThisPageImageArea1.Height)))
         Dim pnl1 As Graphics = Graphics.FromImage(MyBitmap1)
         Dim MyBitmap2 As Rectangle = New Rectangle(CInt(ThisPageImageArea1.X), CInt(ThisPageImageArea1.Y), CInt(ThisPageImageArea1.Width), CInt(ThisPageImageArea1.Height))

@@ -5,7 +5,7 @@ Partial Public Class Cls_Print
     Private Function Sales_Estimate_WinPrint_Job_02() As Printing.PrintDocument
         Dim m_PrintDocument As New Printing.PrintDocument
         If SalesEst_Print_Ini.Printer_Name <> String.Empty Then m_PrintDocument.PrinterSettings.PrinterName = SalesEst_Print_Ini.Printer_Name
-        Dim pm As RectangleF = m_PrintDocument.DefaultPageSettings.PrintableArea
+        Dim pm As RectangleF = Printable_Area(m_PrintDocument)
         Dim a2 As New Bitmap(Convert.ToInt32(Math.Floor(pm.Width)), Convert.ToInt32(Math.Floor(pm.Height)))
         Dim m_Graphic As Graphics = Graphics.FromImage(a2)
         Dim m_Rectangle As New Rectangle(CInt(pm.X), CInt(pm.Y), CInt(pm.Width), CInt(pm.Height))

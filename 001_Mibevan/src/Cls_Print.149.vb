@@ -20,7 +20,7 @@ Partial Public Class Cls_Print
 
 
         Dim Original_Printable_Area As RectangleF
-        Original_Printable_Area = S_Print_Document.DefaultPageSettings.PrintableArea
+        Original_Printable_Area = Printable_Area(S_Print_Document)
 
         ' Create the bitmap with the same height and width
         ' as the printable area.

@@ -263,7 +263,7 @@ Partial Public Class Cls_Print
         If PriceLabel_Print_Ini.Printer_Name <> String.Empty Then
             Doc.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
         End If
-        Dim PrintLayOut As System.Drawing.RectangleF = Doc.DefaultPageSettings.PrintableArea
+        Dim PrintLayOut As System.Drawing.RectangleF = Printable_Area(Doc)
         Dim PrintImage As New Bitmap(Convert.ToInt32((Math.Floor(PrintLayOut.Width))), Convert.ToInt32((Math.Floor(PrintLayOut.Height))))
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(PrintImage)
         Dim ItemDef_rect = New Rectangle(PrintLayOut.X, PrintLayOut.Y, PrintLayOut.Width, PrintLayOut.Height)
@@ -451,7 +451,7 @@ Partial Public Class Cls_Print
         If PriceLabel_Print_Ini.Printer_Name <> String.Empty Then
             Doc.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
         End If
-        Dim PrintLayOut As System.Drawing.RectangleF = Doc.DefaultPageSettings.PrintableArea
+        Dim PrintLayOut As System.Drawing.RectangleF = Printable_Area(Doc)
         Dim PrintImage As New Bitmap(Convert.ToInt32((Math.Floor(PrintLayOut.Width))), Convert.ToInt32((Math.Floor(PrintLayOut.Height))))
         Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(PrintImage)
         Dim ItemDef_rect = New Rectangle(PrintLayOut.X, PrintLayOut.Y, PrintLayOut.Width, PrintLayOut.Height)

@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
          RawPrint.PrinterSettings.PrinterName = SalesEst_Print_Ini.Printer_Name
       End If
 
-      Dim PA As RectangleF = RawPrint.DefaultPageSettings.PrintableArea
+      Dim PA As RectangleF = Printable_Area(RawPrint)
       Dim mIMG As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(PA.Width)), Convert.ToInt32(Math.Floor(PA.Height)))
       Dim mG As Graphics = Graphics.FromImage(mIMG)
       Dim k1 As System.Drawing.Rectangle = New System.Drawing.Rectangle(PA.X, PA.Y, PA.Width, PA.Height)

@@ -22,7 +22,7 @@ Partial Public Class Cls_Print
             Print_Doc.PrinterSettings.PrinterName = SalesEst_Print_Ini.Printer_Name
         End If
 
-        Dim PageBound As RectangleF = Print_Doc.DefaultPageSettings.PrintableArea
+        Dim PageBound As RectangleF = Printable_Area(Print_Doc)
         Dim curImage As Bitmap = New Bitmap(ToInt32(Math.Floor(PageBound.Width)), ToInt32(Math.Floor(PageBound.Height)))
         Dim g1 As Graphics = Graphics.FromImage(curImage)
         Dim bounds As Rectangle = New Rectangle(PageBound.X, PageBound.Y, PageBound.Width, PageBound.Height)

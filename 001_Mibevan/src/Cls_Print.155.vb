@@ -8,7 +8,7 @@ Partial Public Class Cls_Print
         ' Empty keeps the default printer; set before reading PrintableArea so it matches this
         ' printer.
         If SalesEst_Print_Ini.Printer_Name <> String.Empty Then pprint.PrinterSettings.PrinterName = SalesEst_Print_Ini.Printer_Name
-        Dim rf As RectangleF = pprint.DefaultPageSettings.PrintableArea
+        Dim rf As RectangleF = Printable_Area(pprint)
 
         Dim bm As New Bitmap(Convert.ToInt32(Math.Floor(rf.Width)), _
         Convert.ToInt32(Math.Floor(rf.Height)))

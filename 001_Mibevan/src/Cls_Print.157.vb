@@ -19,7 +19,7 @@ Partial Public Class Cls_Print
 			Print_Document.PrinterSettings.PrinterName = SalesEst_Print_Ini.Printer_Name
 		End If
 
-		Dim PrintRect As RectangleF = Print_Document.DefaultPageSettings.PrintableArea
+		Dim PrintRect As RectangleF = Printable_Area(Print_Document)
 		Dim bitmap As New Bitmap(Convert.ToInt32(Math.Floor(PrintRect.Width)), Convert.ToInt32(Math.Floor(PrintRect.Height)))
 		Dim graphicsForImage As Graphics = Graphics.FromImage(bitmap)
 

@@ -171,7 +171,7 @@ Partial Public Class Cls_Print
         If SalesDn_Print_Ini.Printer_Name <> String.Empty Then SaleInvPri.PrinterSettings.PrinterName = SalesDn_Print_Ini.Printer_Name
 
         Dim marg As System.Drawing.RectangleF
-        marg = SaleInvPri.DefaultPageSettings.PrintableArea
+        marg = Printable_Area(SaleInvPri)
         ' This bitmap is only a drawing surface for measuring. Its pixel size is the printable
         ' area in hundredths of an inch, for example 827 x 1169 for A4.
         Dim b As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(marg.Width)), Convert.ToInt32(Math.Floor(marg.Height)))

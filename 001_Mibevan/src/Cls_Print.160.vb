@@ -16,7 +16,7 @@ Partial Public Class Cls_Print
             Document.PrinterSettings.PrinterName = ModPrintVariables.SalesDn_Print_Ini.Printer_Name
         End If
         Dim pagebounds As RectangleF
-        pagebounds = Document.DefaultPageSettings.PrintableArea
+        pagebounds = Printable_Area(Document)
 
         ' The bitmap is sized to the printable area, so the measuring pass can draw without a
         ' printer.

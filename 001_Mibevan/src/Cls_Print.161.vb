@@ -15,7 +15,7 @@ Partial Public Class Cls_Print
 
         Dim defaultPageSettings As Drawing.Printing.PageSettings = pd.DefaultPageSettings
 
-        Dim printableArea As Drawing.RectangleF = defaultPageSettings.PrintableArea
+        Dim printableArea As Drawing.RectangleF = Printable_Area(pd)
 
         Dim bm As System.Drawing.Bitmap = New System.Drawing.Bitmap(Convert.ToInt32(Floor(printableArea.Width)), Convert.ToInt32(Floor(printableArea.Height)))
         Dim gfx As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bm)

@@ -348,7 +348,7 @@ Partial Public Class Cls_Print
 
         If Bar_Print_Ini.Printer_Name <> String.Empty Then printDoc.PrinterSettings.PrinterName = Bar_Print_Ini.Printer_Name
 
-        Dim pageBounds As RectangleF = printDoc.DefaultPageSettings.PrintableArea
+        Dim pageBounds As RectangleF = Printable_Area(printDoc)
 
         Dim memoryImage As New Bitmap(Convert.ToInt32(Math.Floor(pageBounds.Width)), Convert.ToInt32(Math.Floor(pageBounds.Height)))
         Dim g As Graphics = Graphics.FromImage(memoryImage)

@@ -7,7 +7,7 @@ Partial Public Class Cls_Print
         If Sto_Print_Ini.Printer_Name <> String.Empty Then
             Pr.PrinterSettings.PrinterName = Sto_Print_Ini.Printer_Name
         End If
-        Dim Page_Area As RectangleF = Printable_Area(Pr.DefaultPageSettings)
+        Dim Page_Area As RectangleF = Printable_Area(Pr)
         Dim Item_Bitmap As New Bitmap(Convert.ToInt32(Math.Floor(Page_Area.Width)), Convert.ToInt32(Math.Floor(Page_Area.Height)))
         Dim Item_Graphics As Graphics = Graphics.FromImage(Item_Bitmap)
         Dim ClientRect As New Rectangle(CInt(Page_Area.X), CInt(Page_Area.Y), CInt(Page_Area.Width), CInt(Page_Area.Height))

@@ -180,7 +180,7 @@ Partial Public Class Cls_Print
 
         If PurchaseAck_Print_Ini.Printer_Name <> String.Empty Then MyPrintDocument.PrinterSettings.PrinterName = PurchaseAck_Print_Ini.Printer_Name
 
-        Dim A = Printable_Area(MyPrintDocument.DefaultPageSettings)
+        Dim A = Printable_Area(MyPrintDocument)
         Dim B As New Bitmap(Convert.ToInt32(Math.Floor(A.Width)), Convert.ToInt32(Math.Floor(A.Height)))
         Dim C As Graphics = Graphics.FromImage(B)
         Dim RectF As New Rectangle(A.X, A.Y, A.Width, A.Height)

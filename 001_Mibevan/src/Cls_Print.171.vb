@@ -19,7 +19,7 @@ Partial Public Class Cls_Print
             Ps.PrinterSettings.PrinterName = Sto_Print_Ini.Printer_Name
         End If
 
-        Dim pageBounds As System.Drawing.RectangleF = Ps.DefaultPageSettings.PrintableArea
+        Dim pageBounds As System.Drawing.RectangleF = Printable_Area(Ps)
 
 #End Region
 

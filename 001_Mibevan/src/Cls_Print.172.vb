@@ -16,7 +16,7 @@ Partial Public Class Cls_Print
             pd.PrinterSettings.PrinterName = Sto_Print_Ini.Printer_Name
         End If
 
-        Dim fullPage As RectangleF = pd.DefaultPageSettings.PrintableArea
+        Dim fullPage As RectangleF = Printable_Area(pd)
         Dim PrintImg As New Bitmap(Convert.ToInt32(Math.Floor(fullPage.Width)), Convert.ToInt32(Math.Floor(fullPage.Height)))
 
         Dim g As Graphics = Graphics.FromImage(PrintImg)

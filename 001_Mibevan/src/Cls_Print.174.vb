@@ -39,7 +39,7 @@ Partial Public Class Cls_Print
         End If
 
         ' Read after the printer is chosen, because the printable area depends on that printer.
-        Dim ppaper As RectangleF = Printable_Area(Pdoc.DefaultPageSettings)
+        Dim ppaper As RectangleF = Printable_Area(Pdoc)
         Dim pimage As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(ppaper.Width)), Convert.ToInt32(Math.Floor(ppaper.Height)))
         Dim pg As Graphics = Graphics.FromImage(pimage)
 
@@ -99,7 +99,7 @@ Partial Public Class Cls_Print
             Pdoc.PrinterSettings.PrinterName = JobCard_Print_Ini.Printer_Name
         End If
 
-        Dim ppaper As RectangleF = Printable_Area(Pdoc.DefaultPageSettings)
+        Dim ppaper As RectangleF = Printable_Area(Pdoc)
         Dim pimage As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(ppaper.Width)), Convert.ToInt32(Math.Floor(ppaper.Height)))
         Dim pg As Graphics = Graphics.FromImage(pimage)
 

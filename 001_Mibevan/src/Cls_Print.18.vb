@@ -436,7 +436,7 @@ Partial Public Class Cls_Print
         If PurchaseAck_Print_Ini.Printer_Name <> String.Empty Then
             pPrintDoc.PrinterSettings.PrinterName = PurchaseAck_Print_Ini.Printer_Name
         End If
-        Dim pPrintPageArea As Drawing.RectangleF = pPrintDoc.DefaultPageSettings.PrintableArea
+        Dim pPrintPageArea As Drawing.RectangleF = Printable_Area(pPrintDoc)
         Dim pWinPrintBmp As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(pPrintPageArea.Width)), Convert.ToInt32(Math.Floor(pPrintPageArea.Height)))
         Dim pPrintGraphic As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(pWinPrintBmp)
         Dim pMarginBoundsMain As New System.Drawing.Rectangle(pPrintPageArea.X, pPrintPageArea.Y, pPrintPageArea.Width, pPrintPageArea.Height)

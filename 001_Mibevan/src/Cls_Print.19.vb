@@ -521,7 +521,7 @@ Partial Public Class Cls_Print
         ' The printer is only switched when the settings name one. Otherwise the system default
         ' printer is used.
         If PurchaseAck_Print_Ini.Printer_Name <> String.Empty Then document.PrinterSettings.PrinterName = PurchaseAck_Print_Ini.Printer_Name
-        Dim pagearea As RectangleF = document.DefaultPageSettings.PrintableArea
+        Dim pagearea As RectangleF = Printable_Area(document)
         ' Off-screen bitmap the size of the printable area, rounded down. The measuring pass draws
         ' into it and not onto the printer.
         Dim bmap As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(pagearea.Width)), Convert.ToInt32(Math.Floor(pagearea.Height)))

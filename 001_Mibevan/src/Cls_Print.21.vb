@@ -227,7 +227,7 @@ Partial Public Class Cls_Print
 
         If PurchaseRet_Print_Ini.Printer_Name <> String.Empty Then PD.PrinterSettings.PrinterName = PurchaseRet_Print_Ini.Printer_Name
 
-        Dim printArea As RectangleF = Printable_Area(PD.DefaultPageSettings)
+        Dim printArea As RectangleF = Printable_Area(PD)
         Dim bitmapImage As New Bitmap(Convert.ToInt32(Math.Floor(printArea.Width)), Convert.ToInt32(Math.Floor(printArea.Height)))
         Dim g As Graphics = Graphics.FromImage(bitmapImage)
 

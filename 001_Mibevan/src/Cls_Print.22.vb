@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
 
         ' Read after the printer name is set, because the printable area comes from the selected
         ' printer.
-        Dim PkSize1 As RectangleF = PpDoc.DefaultPageSettings.PrintableArea()
+        Dim PkSize1 As RectangleF = Printable_Area(PpDoc)
 
         Dim bm As New Bitmap(CInt(Floor(PkSize1.Width)), CInt(Floor(PkSize1.Height)))
         Dim dg As Graphics = Graphics.FromImage(bm)

@@ -22,7 +22,7 @@ Partial Public Class Cls_Print
         If PurchaseRet_Print_Ini.Printer_Name <> String.Empty Then
             PrintDoc.PrinterSettings.PrinterName = PurchaseRet_Print_Ini.Printer_Name
         End If
-        Dim PrintArea As System.Drawing.RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+        Dim PrintArea As System.Drawing.RectangleF = Printable_Area(PrintDoc)
         Dim bmap As New Bitmap(Convert.ToInt32(Math.Floor(PrintArea.Width)), Convert.ToInt32(Math.Floor(PrintArea.Height)))
         Dim g As Graphics = Graphics.FromImage(bmap)
 

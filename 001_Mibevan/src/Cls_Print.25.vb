@@ -12,7 +12,7 @@ Partial Public Class Cls_Print
         End If
 
         ' Read after the printer is chosen, so the area reflects that printer's page.
-        Dim PrintAreaBounds_NoMargin As RectangleF = WinPrintDoc.DefaultPageSettings.PrintableArea
+        Dim PrintAreaBounds_NoMargin As RectangleF = Printable_Area(WinPrintDoc)
         Dim BitMap As New Bitmap(CInt(Math.Floor(PrintAreaBounds_NoMargin.Width)), CInt(Math.Floor(PrintAreaBounds_NoMargin.Height)))
         Dim g As Graphics = Graphics.FromImage(BitMap)
         Dim PrinterBounds As New Rectangle(CInt(PrintAreaBounds_NoMargin.X),

@@ -339,7 +339,7 @@ Partial Public Class Cls_Print
             PDoc.PrinterSettings.PrinterName = PurchaseOrd_Print_Ini.Printer_Name
         End If
 
-        Dim printArea As RectangleF = PDoc.DefaultPageSettings.PrintableArea
+        Dim printArea As RectangleF = Printable_Area(PDoc)
         '  Assigning the Values to Bitmap
         Dim pagebmp As New Bitmap(Convert.ToInt32(Math.Floor(printArea.Width)), Convert.ToInt32(Math.Floor(printArea.Height)))
         Dim g As Graphics = Graphics.FromImage(pagebmp)

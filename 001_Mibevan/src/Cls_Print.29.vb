@@ -28,7 +28,7 @@ Partial Public Class Cls_Print
             pr.PrinterSettings.PrinterName = ModPrintVariables.PurchaseOrd_Print_Ini.Printer_Name
         End If
 
-        Dim prArea As RectangleF = pr.DefaultPageSettings.PrintableArea
+        Dim prArea As RectangleF = Printable_Area(pr)
         Dim bmp As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(prArea.Width)), Convert.ToInt32(Math.Floor(prArea.Height)))
         Dim tgr As Graphics = Graphics.FromImage(bmp)
         Dim pSrc As Rectangle = New Rectangle(CInt(prArea.X), CInt(prArea.Y), CInt(prArea.Width), CInt(prArea.Height))

@@ -28,7 +28,7 @@ Partial Public Class Cls_Print
 
 
         Dim A4PAPER As RectangleF
-        A4PAPER = winprint.DefaultPageSettings.PrintableArea
+        A4PAPER = Printable_Area(winprint)
         Dim Bmp As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(A4PAPER.Width)), Convert.ToInt32(Math.Floor(A4PAPER.Height)))
         Dim g As Graphics = Graphics.FromImage(Bmp)
 

@@ -46,7 +46,7 @@ Partial Public Class Cls_Print
         If DamageStock_Print_Ini.Printer_Name <> String.Empty Then
             PrintDocument_DamageStockWinPrintJOb_01.PrinterSettings.PrinterName = DamageStock_Print_Ini.Printer_Name
         End If
-        Dim PrintablearaF As RectangleF = PrintDocument_DamageStockWinPrintJOb_01.DefaultPageSettings.PrintableArea
+        Dim PrintablearaF As RectangleF = Printable_Area(PrintDocument_DamageStockWinPrintJOb_01)
         Dim BitMap_Object As New Bitmap(Convert.ToInt32(Math.Floor(PrintablearaF.Width)), Convert.ToInt32(Math.Floor(PrintablearaF.Height)))
         Dim Graphics_Obj As Graphics = Graphics.FromImage(BitMap_Object)
         Dim Target_Rectangle_A As New Rectangle(CInt(PrintablearaF.X), CInt(PrintablearaF.Y), CInt(PrintablearaF.Width), CInt(PrintablearaF.Height))

@@ -135,7 +135,7 @@ Partial Public Class Cls_Print
     Private Function Repack_Scheduler_WinPrint_Job_01() As Printing.PrintDocument
         Dim m_PrintDoc As New Printing.PrintDocument
         If RepackSch_Print_Ini.Printer_Name <> String.Empty Then m_PrintDoc.PrinterSettings.PrinterName = RepackSch_Print_Ini.Printer_Name
-        Dim formerPrintSize As Drawing.RectangleF = m_PrintDoc.DefaultPageSettings.PrintableArea
+        Dim formerPrintSize As Drawing.RectangleF = Printable_Area(m_PrintDoc)
         Dim Bmp As New Drawing.Bitmap(Convert.ToInt32(Math.Floor(formerPrintSize.Width)), Convert.ToInt32(Math.Floor(formerPrintSize.Height)))
         Dim ozg As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp)
         Dim r1 As New Rectangle(formerPrintSize.X, formerPrintSize.Y, formerPrintSize.Width, formerPrintSize.Height)
@@ -395,7 +395,7 @@ Partial Public Class Cls_Print
     Private Function Repack_Scheduler_WinPrint_Job_02() As Printing.PrintDocument
         Dim m_PrintDoc As New Printing.PrintDocument
         If RepackSch_Print_Ini.Printer_Name <> String.Empty Then m_PrintDoc.PrinterSettings.PrinterName = RepackSch_Print_Ini.Printer_Name
-        Dim formerPrintSize As Drawing.RectangleF = m_PrintDoc.DefaultPageSettings.PrintableArea
+        Dim formerPrintSize As Drawing.RectangleF = Printable_Area(m_PrintDoc)
         Dim Bmp As New Drawing.Bitmap(Convert.ToInt32(Math.Floor(formerPrintSize.Width)), Convert.ToInt32(Math.Floor(formerPrintSize.Height)))
         Dim ozg As Drawing.Graphics = Drawing.Graphics.FromImage(Bmp)
         Dim r1 As New Rectangle(formerPrintSize.X, formerPrintSize.Y, formerPrintSize.Width, formerPrintSize.Height)

@@ -364,7 +364,7 @@ Partial Public Class Cls_Print
             Payment_Approval_WinPrint_Job_01.PrinterSettings.PrinterName = PaymentConfirmation_Print_Ini.Printer_Name
         End If
 
-        Dim paperSize As System.Drawing.RectangleF = Payment_Approval_WinPrint_Job_01.DefaultPageSettings.PrintableArea
+        Dim paperSize As System.Drawing.RectangleF = Printable_Area(Payment_Approval_WinPrint_Job_01)
 
 
         Dim bm As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(paperSize.Width)), Convert.ToInt32(Math.Floor(paperSize.Height)))

@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
         ' to several kitchens; an empty name keeps the configured one.
         If Prop_Print_Multiple_Kitchen And _Printer_Name <> "" Then _PrintDocument_1.PrinterSettings.PrinterName = _Printer_Name
 
-        Dim _RectF As RectangleF = _PrintDocument_1.DefaultPageSettings.PrintableArea
+        Dim _RectF As RectangleF = Printable_Area(_PrintDocument_1)
         Dim _Bmp As New Bitmap(Convert.ToInt32(Math.Floor(_RectF.Width)), Convert.ToInt32(Math.Floor(_RectF.Height)))
         Dim _Gr As Graphics = System.Drawing.Graphics.FromImage(_Bmp)
         Dim _Rec1 As New Rectangle(_RectF.X, _RectF.Y, _RectF.Width, _RectF.Height)

@@ -17,7 +17,7 @@ Partial Public Class Cls_Print
             PrintDoc.PrinterSettings.PrinterName = _Printer_Name
         End If
         ' Read after the printer is chosen, since the printable area depends on it.
-        Dim Area As System.Drawing.RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+        Dim Area As System.Drawing.RectangleF = Printable_Area(PrintDoc)
 
         Dim _Bitmap As New Bitmap(Convert.ToInt32(Math.Floor(Area.Width)), Convert.ToInt32(Math.Floor(Area.Height)))
         Dim _grp As Graphics = Graphics.FromImage(_Bitmap)

@@ -331,7 +331,7 @@ Partial Public Class Cls_Print
 
         ' Builds an off-screen bitmap and page arguments the size of the printable area, so the
         ' page handler can be run once without a printer.
-        Dim _Print_Area As RectangleF = Printable_Area(_Print_Document.DefaultPageSettings)
+        Dim _Print_Area As RectangleF = Printable_Area(_Print_Document)
         Dim _Bitmap As New Bitmap(Convert.ToInt32(Math.Floor(_Print_Area.Width)), Convert.ToInt32(Math.Floor(_Print_Area.Height)))
         Dim _Graphics As Graphics = Graphics.FromImage(_Bitmap)
         Dim _PrintPageEventArgs As New PrintPageEventArgs(_Graphics, New Rectangle(CInt(_Print_Area.X), CInt(_Print_Area.Y), CInt(_Print_Area.Width), CInt(_Print_Area.Height)), New Rectangle(CInt(_Print_Area.X), CInt(_Print_Area.Y), CInt(_Print_Area.Width), CInt(_Print_Area.Height)), New PageSettings)

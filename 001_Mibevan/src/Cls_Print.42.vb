@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
         If Sales_Print_Ini.Printer_Name <> String.Empty Then
             RetDoc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
-        Dim MyRectangleF As RectangleF = RetDoc.DefaultPageSettings.PrintableArea
+        Dim MyRectangleF As RectangleF = Printable_Area(RetDoc)
         Dim MyWidth As Integer = Math.Floor(MyRectangleF.Width)
         Dim MyHeight As Integer = Math.Floor(MyRectangleF.Height)
         Dim MyImage As Bitmap = New Bitmap(MyWidth, MyHeight)

@@ -344,7 +344,7 @@ Partial Public Class Cls_Print
 
         ' This is read before the margins and paper size change below, so the bitmap and the
         ' dry-run bounds follow the printer's default paper.
-        Dim m As System.Drawing.RectangleF = document.DefaultPageSettings.PrintableArea
+        Dim m As System.Drawing.RectangleF = Printable_Area(document)
         Dim newBitmap As Bitmap = New Bitmap(System.Convert.ToInt32(System.Math.Floor(m.Width)), System.Convert.ToInt32(System.Math.Floor(m.Height)))
         Dim GFx As Graphics = Graphics.FromImage(newBitmap)
 

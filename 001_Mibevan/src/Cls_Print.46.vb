@@ -334,7 +334,7 @@ Partial Public Class Cls_Print
 		If Sales_Print_Ini.Print_DeliverySlip_PrinterName <> String.Empty Then PrintDoc.PrinterSettings.PrinterName = Sales_Print_Ini.Print_DeliverySlip_PrinterName
 		' Read after the printer is chosen, so the area reflects that printer. A zero-sized area
 		' makes the Bitmap constructor throw, and there is no Catch here.
-		Dim PrnArea As RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+		Dim PrnArea As RectangleF = Printable_Area(PrintDoc)
 		Dim PrnBitmap As New Bitmap(Convert.ToInt32(Math.Floor(PrnArea.Width)), Convert.ToInt32(Math.Floor(PrnArea.Height)))
 		Dim PrnGraphics As Graphics = Graphics.FromImage(PrnBitmap)
 		Dim MarginRect As New Rectangle(PrnArea.X, PrnArea.Y, PrnArea.Width, PrnArea.Height)

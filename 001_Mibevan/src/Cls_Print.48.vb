@@ -25,7 +25,7 @@ Partial Public Class Cls_Print
         '---------- To get Printable area of Printer ----
 
         Dim paperBounds As Rectangle
-        Dim area As RectangleF = Pd.DefaultPageSettings.PrintableArea
+        Dim area As RectangleF = Printable_Area(Pd)
         ' The bitmap serves only as a drawing surface for the measuring pass. Bitmap throws if
         ' either floored dimension of the printable area is zero.
         Dim b As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(area.Width)), Convert.ToInt32(Math.Floor(area.Height)))
@@ -631,7 +631,7 @@ Partial Public Class Cls_Print
         '---------- To get Printable area of Printer ----
 
         Dim paperBounds As Rectangle
-        Dim area As RectangleF = Pd.DefaultPageSettings.PrintableArea
+        Dim area As RectangleF = Printable_Area(Pd)
         Dim b As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(area.Width)), Convert.ToInt32(Math.Floor(area.Height)))
         Dim g As Graphics = Graphics.FromImage(b)
         Dim prnBounds As New Rectangle(area.X, area.Y, area.Width, area.Height)

@@ -11,7 +11,7 @@ Partial Public Class Cls_Print
     Private Function Sales_WinPrint_Job_01() As PrintDocument
         Dim doc As New PrintDocument
         If Sales_Print_Ini.Printer_Name <> String.Empty Then doc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
-        Dim Page_Bounds As RectangleF = doc.DefaultPageSettings.PrintableArea
+        Dim Page_Bounds As RectangleF = Printable_Area(doc)
         Dim bmp As New Bitmap(CInt(Math.Floor(Page_Bounds.Width)), CInt(Math.Floor(Page_Bounds.Height)))
         Dim Graph As System.Drawing.Graphics = Graphics.FromImage(bmp)
         Dim Rectangle_01 As Rectangle = New Rectangle(CInt(Page_Bounds.X), CInt(Page_Bounds.Y), CInt(Page_Bounds.Width), CInt(Page_Bounds.Height))

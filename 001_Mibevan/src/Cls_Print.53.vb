@@ -9,7 +9,7 @@ Partial Public Class Cls_Print
         If (Sales_Print_Ini.Printer_Name <> String.Empty) Then
             pd.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
-        Dim pr As RectangleF = pd.DefaultPageSettings.PrintableArea
+        Dim pr As RectangleF = Printable_Area(pd)
         Dim bm As New Bitmap(Convert.ToInt32(Math.Floor(pr.Width)), Convert.ToInt32(Math.Floor(pr.Height)))
 
         Dim gType As Graphics = Graphics.FromImage(bm)

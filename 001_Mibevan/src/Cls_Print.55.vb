@@ -12,7 +12,7 @@ Partial Public Class Cls_Print
         Dim Printer As New PrintDocument()
         ' An empty name keeps the system default printer.
         If Sales_Print_Ini.Printer_Name <> String.Empty Then Printer.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
-        Dim PaperArea As RectangleF = Printer.DefaultPageSettings.PrintableArea
+        Dim PaperArea As RectangleF = Printable_Area(Printer)
         Dim img As New Bitmap(Convert.ToInt32(Math.Floor(PaperArea.Width)), Convert.ToInt32(Math.Floor(PaperArea.Height)))
         Dim g As Graphics = Graphics.FromImage(img)
         Dim PageRect As New Rectangle(PaperArea.X, PaperArea.Y, PaperArea.Width, PaperArea.Height)

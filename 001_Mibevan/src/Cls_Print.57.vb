@@ -11,7 +11,7 @@ Partial Public Class Cls_Print
             Print_Document.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
 
-        Dim PSA As RectangleF = Print_Document.DefaultPageSettings.PrintableArea
+        Dim PSA As RectangleF = Printable_Area(Print_Document)
         Dim bm As New Bitmap(Convert.ToInt32(Math.Floor(PSA.Width)), Convert.ToInt32(Math.Floor(PSA.Height)))
 
         Dim g As Graphics = Graphics.FromImage(bm)

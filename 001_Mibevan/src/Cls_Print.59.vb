@@ -6,7 +6,7 @@ Partial Public Class Cls_Print
     Private Function Sales_WinPrint_Job_05() As System.Drawing.Printing.PrintDocument
         Dim pd As New System.Drawing.Printing.PrintDocument
         If Not Sales_Print_Ini.Printer_Name = String.Empty Then pd.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
-        Dim DefaultPrinterPa_Per_AreaF As System.Drawing.RectangleF = pd.DefaultPageSettings.PrintableArea
+        Dim DefaultPrinterPa_Per_AreaF As System.Drawing.RectangleF = Printable_Area(pd)
         Dim bmap As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(DefaultPrinterPa_Per_AreaF.Width)), Convert.ToInt32(Math.Floor(DefaultPrinterPa_Per_AreaF.Height)))
         Dim graphc_01 As System.Drawing.Graphics = Graphics.FromImage(bmap)
         Dim clientrect_01 As New System.Drawing.Rectangle(DefaultPrinterPa_Per_AreaF.X, DefaultPrinterPa_Per_AreaF.Y, DefaultPrinterPa_Per_AreaF.Width, DefaultPrinterPa_Per_AreaF.Height)

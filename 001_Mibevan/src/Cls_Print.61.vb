@@ -10,7 +10,7 @@ Partial Public Class Cls_Print
         If Sales_Print_Ini.Printer_Name <> String.Empty Then
             prnDoc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
-        Dim area = prnDoc.DefaultPageSettings.PrintableArea
+        Dim area = Printable_Area(prnDoc)
         Dim PrintSurface As New Bitmap(CInt(Math.Floor(area.Width)), CInt(Math.Floor(area.Height)))
         Dim grfx As Graphics = Graphics.FromImage(PrintSurface)
         Dim marginBounds As New Rectangle(area.X, area.Y, area.Width, area.Height)

@@ -22,7 +22,7 @@ Partial Public Class Cls_Print
         'Set printable area.
         Dim pa As RectangleF
         ' This is read after the printer name is set, so it reflects the chosen printer.
-        pa = Printdoc.DefaultPageSettings.PrintableArea
+        pa = Printable_Area(Printdoc)
 
         'Set bit map by printable area.
         Dim bmp As New Bitmap(Convert.ToInt32(Math.Floor(pa.Width)), Convert.ToInt32(Math.Floor(pa.Height)))

@@ -19,7 +19,7 @@ Partial Public Class Cls_Print
             pd.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
 
-        Dim _bounds As RectangleF = pd.DefaultPageSettings.PrintableArea
+        Dim _bounds As RectangleF = Printable_Area(pd)
         Dim backBuffer As New Bitmap(Convert.ToInt32(Math.Floor(_bounds.Width)), _
                                      Convert.ToInt32(Math.Floor(_bounds.Height)))
         Dim backBuffer1 As Graphics = Graphics.FromImage(backBuffer)

@@ -19,7 +19,7 @@ Partial Public Class Cls_Print
         End If
 
         Dim mGrObj As Graphics
-        Dim Myrec As RectangleF : Myrec = Mydoc.DefaultPageSettings.PrintableArea
+        Dim Myrec As RectangleF : Myrec = Printable_Area(Mydoc)
         Dim infile As Bitmap
         ' Sized from the printable area in hundredths of an inch; an empty area makes the Bitmap
         ' constructor throw.

@@ -29,7 +29,7 @@ Partial Public Class Cls_Print
 
         Dim Rectangle_Page_Area As RectangleF
 
-        Rectangle_Page_Area = Ord_Prt_Doc.DefaultPageSettings.PrintableArea
+        Rectangle_Page_Area = Printable_Area(Ord_Prt_Doc)
 
 
         bmp = New Bitmap(Convert.ToInt32(Math.Floor(Rectangle_Page_Area.Width)), _

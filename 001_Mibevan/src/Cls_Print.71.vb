@@ -14,7 +14,7 @@ Partial Public Class Cls_Print
             Win_PrintDocument.PrinterSettings.PrinterName = ModPrintVariables.Sales_Print_Ini.Printer_Name
         End If
 
-        Dim pagearea As RectangleF = Win_PrintDocument.DefaultPageSettings.PrintableArea
+        Dim pagearea As RectangleF = Printable_Area(Win_PrintDocument)
         ' Off-screen surface for the measuring pass. A zero printable width or height makes Bitmap
         ' throw.
         Dim bmpA4 As New Bitmap(Convert.ToInt32(Math.Floor(pagearea.Width)), Convert.ToInt32(Math.Floor(pagearea.Height)))

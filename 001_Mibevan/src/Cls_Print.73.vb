@@ -16,7 +16,7 @@ Partial Public Class Cls_Print
         ' read, since that area comes from the selected printer.
         If Sales_Print_Ini.Printer_Name <> String.Empty Then objPrintDocument1.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
-        Dim R As RectangleF = objPrintDocument1.DefaultPageSettings.PrintableArea
+        Dim R As RectangleF = Printable_Area(objPrintDocument1)
 
         Dim bmp As New System.Drawing.Bitmap(CInt(Floor(R.Width)), CInt(Floor(R.Height)))
 

@@ -14,7 +14,7 @@ Partial Public Class Cls_Print
         Dim marginRect As Rectangle
         Dim marginPage As Rectangle
         'PrintPageEventArgs.MarginBounds 属性返回页面 或边距内部的矩形部分。它从页面边缘向内偏移用户指定的边距 pd.DefaultPageSettings.PrintableArea()
-        origRect = pd.DefaultPageSettings.PrintableArea()
+        origRect = Printable_Area(pd)
         marginBitmap = New Bitmap(CInt(Math.Floor(origRect.Width)), CInt(Math.Floor(origRect.Height)))
         marginGraph = Graphics.FromImage(marginBitmap)
         marginRect = New Rectangle(CInt(origRect.X), CInt(origRect.Y), CInt(origRect.Width), CInt(origRect.Height))

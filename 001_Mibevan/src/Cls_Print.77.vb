@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
 			Prt_Desc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 		End If
 
-		Dim Margin_bounds As RectangleF = Prt_Desc.DefaultPageSettings.PrintableArea
+		Dim Margin_bounds As RectangleF = Printable_Area(Prt_Desc)
 		Dim Prt_Document As New Bitmap(CInt(Math.Floor(Margin_bounds.Width)), CInt(Math.Floor(Margin_bounds.Height)))
 		Dim e_Graphic As Graphics = Graphics.FromImage(Prt_Document)
 

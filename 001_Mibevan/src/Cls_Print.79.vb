@@ -7,7 +7,7 @@ Partial Public Class Cls_Print
 
         Dim PD As PrintDocument = New PrintDocument
         If Sales_Print_Ini.Printer_Name <> String.Empty Then PD.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
-        Dim bounds As Drawing.RectangleF = PD.DefaultPageSettings.PrintableArea
+        Dim bounds As Drawing.RectangleF = Printable_Area(PD)
         Dim img As Bitmap = New Bitmap(Convert.ToInt32(Math.Floor(bounds.Width)), Convert.ToInt32(Math.Floor(bounds.Height)))
         Dim Printgraph As Graphics = Graphics.FromImage(img)
         Dim pbounds As Rectangle = New Rectangle(bounds.X, bounds.Y, bounds.Width, bounds.Height)

@@ -20,7 +20,7 @@ Partial Public Class Cls_Print
 
         ' Read before the margins and paper size change, so the bitmap matches the printer's
         ' default page.
-        Dim printableArea As RectangleF = Pd.DefaultPageSettings.PrintableArea
+        Dim printableArea As RectangleF = Printable_Area(Pd)
 
         bmp = New Bitmap( _
                   Convert.ToInt32(Math.Floor(printableArea.Width)), _

@@ -23,7 +23,7 @@ Partial Public Class Cls_Print
         If Sales_Print_Ini.Printer_Name <> String.Empty Then PrintDoc.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 
         ' Create bitmap.
-        Dim Pagebound As RectangleF = PrintDoc.DefaultPageSettings.PrintableArea
+        Dim Pagebound As RectangleF = Printable_Area(PrintDoc)
         Dim WinPrintBitmap As New Bitmap(Convert.ToInt32(Math.Floor(Pagebound.Width)), Convert.ToInt32(Math.Floor(Pagebound.Height)))
         Dim WinPrintGraphic As Graphics = Graphics.FromImage(WinPrintBitmap)
         Dim WinPrintRect As New Rectangle(CInt(Pagebound.X), CInt(Pagebound.Y), CInt(Pagebound.Width), CInt(Pagebound.Height))

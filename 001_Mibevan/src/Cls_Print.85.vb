@@ -8,7 +8,7 @@ Partial Public Class Cls_Print
             MyPrintDocument.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name 'Setting the selected printer
         End If
 
-        Dim MyPrintableArea As System.Drawing.RectangleF = MyPrintDocument.DefaultPageSettings.PrintableArea
+        Dim MyPrintableArea As System.Drawing.RectangleF = Printable_Area(MyPrintDocument)
         Dim MyGraphicsImageObject As Bitmap = New Bitmap(CInt(System.Math.Floor(MyPrintableArea.Width)), CInt(System.Math.Floor(MyPrintableArea.Height)))
         Dim MyGraphics As Graphics = Graphics.FromImage(MyGraphicsImageObject)
         Dim PrintPageEventArguments_Object As PrintPageEventArgs

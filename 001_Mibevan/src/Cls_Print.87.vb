@@ -19,7 +19,7 @@ Partial Public Class Cls_Print
         End If
 
         ' prepare sized bitmap
-        Dim visibleClipBounds As RectangleF = pd.DefaultPageSettings.PrintableArea
+        Dim visibleClipBounds As RectangleF = Printable_Area(pd)
         Dim img As New Drawing.Bitmap(CInt(Math.Floor(visibleClipBounds.Width)), CInt(Math.Floor(visibleClipBounds.Height)))
         Dim g As Graphics = Graphics.FromImage(img)
         Dim visibleClipBounds1 As Rectangle = New Rectangle(visibleClipBounds.X, visibleClipBounds.Y, visibleClipBounds.Width, visibleClipBounds.Height)

@@ -11,7 +11,7 @@ Partial Public Class Cls_Print
         If Sales_Print_Ini.Printer_Name <> String.Empty Then
             docToPrint.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
         End If
-        Dim pagebounds As RectangleF = docToPrint.DefaultPageSettings.PrintableArea
+        Dim pagebounds As RectangleF = Printable_Area(docToPrint)
         Dim printbitmap As New Bitmap(Convert.ToInt32(Math.Floor(pagebounds.Width)), Convert.ToInt32(Math.Floor(pagebounds.Height)))
         Dim bmpGraphics As Graphics = Graphics.FromImage(printbitmap)
         Dim rect As New Rectangle(CInt(pagebounds.X), CInt(pagebounds.Y), CInt(pagebounds.Width), CInt(pagebounds.Height))

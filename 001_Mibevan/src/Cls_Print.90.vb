@@ -24,7 +24,7 @@ Partial Public Class Cls_Print
 
         Dim My_Print_area As New System.Drawing.RectangleF
         ' Read after the printer is chosen, so the area matches that printer.
-        My_Print_area = docToPrint.DefaultPageSettings.PrintableArea
+        My_Print_area = Printable_Area(docToPrint)
 
 
         ' Bitmap needs whole pixels, so 827.9 becomes 827.

@@ -12,7 +12,7 @@ Partial Public Class Cls_Print
 
         End If
 
-        Dim area As System.Drawing.RectangleF = Sales_Print_Doc.DefaultPageSettings.PrintableArea
+        Dim area As System.Drawing.RectangleF = Printable_Area(Sales_Print_Doc)
         ' Measuring pass draws onto a bitmap the size of the printable area, so nothing reaches
         ' the printer. The area is read after the printer name is set so it matches that printer.
         Dim bmp As New System.Drawing.Bitmap(CInt(Math.Floor(area.Width)), CInt(Math.Floor(area.Height)))

@@ -22,7 +22,7 @@ Partial Public Class Cls_Print
         End If
 
         Dim pagesetup = Gm.DefaultPageSettings
-        Dim area = pagesetup.PrintableArea
+        Dim area = Printable_Area(Gm)
 
         Dim bitmap = New Bitmap(Convert.ToInt32(Math.Floor(area.Width)), Convert.ToInt32(Math.Floor(area.Height)))
         Dim Grap = Graphics.FromImage(bitmap)

@@ -14,7 +14,7 @@ Partial Public Class Cls_Print
         End If
 
         ' Read after the printer name is set, so this area belongs to the chosen printer.
-        Dim rect As RectangleF = Sales_WinPrint_Job_24.DefaultPageSettings.PrintableArea
+        Dim rect As RectangleF = Printable_Area(Sales_WinPrint_Job_24)
         Dim bmp As New Bitmap(Convert.ToInt32(Math.Floor(rect.Width)), Convert.ToInt32(Math.Floor(rect.Height)))
         Dim G As Graphics = Graphics.FromImage(bmp)
         Dim rect1 = New Rectangle(CType(rect.X, Integer), CType(rect.Y, Integer), CType(rect.Width, Integer), CType(rect.Height, Integer))

@@ -23,7 +23,7 @@ Partial Public Class Cls_Print
         End If
 
 
-        Dim PageBounds As RectangleF = Print_Document.DefaultPageSettings.PrintableArea
+        Dim PageBounds As RectangleF = Printable_Area(Print_Document)
 
 
         Dim bit As New Bitmap(CInt(Math.Floor(PageBounds.Width)), CInt(Math.Floor(PageBounds.Height)))

@@ -10,7 +10,7 @@ Partial Public Class Cls_Print
 1:      If Sales_Print_Ini.Printer_Name <> String.Empty Then
 2:          Sales_Job.PrinterSettings.PrinterName = Sales_Print_Ini.Printer_Name
 3:      End If
-        Dim bounds As RectangleF = Sales_Job.DefaultPageSettings.PrintableArea
+        Dim bounds As RectangleF = Printable_Area(Sales_Job)
         Dim pageImage As New Bitmap(Convert.ToInt32(Math.Floor(bounds.Width)), Convert.ToInt32(Math.Floor(bounds.Height)))
         Dim G As Graphics = Graphics.FromImage(pageImage)
         '显示内容大小

@@ -34,6 +34,16 @@ Partial Public Class Cls_Print
     End Function
 
     ''' <summary>
+    ''' Printable_Area of Doc's page, for the layouts that read it before they join their page handler: Doc's pages
+    ''' are then drawn through Page_In_Hundredths first (once), so that under Mono their text meets their boxes.
+    ''' </summary>
+    Private Shared Function Printable_Area(ByVal Doc As PrintDocument) As RectangleF
+        RemoveHandler Doc.PrintPage, AddressOf Page_In_Hundredths
+        AddHandler Doc.PrintPage, AddressOf Page_In_Hundredths
+        Return Printable_Area(Doc.DefaultPageSettings)
+    End Function
+
+    ''' <summary>
     ''' Before a layout draws its page: Mono's printer page (libgdiplus) places a string's layout rectangle in points
     ''' but lines and boxes in the page's 1/100 inch, and clips the string to that box, so the rows' text came out
     ''' blank. There (told by its empty PrintableArea, as in Printable_Area) the page is drawn in points scaled to

@@ -21,7 +21,7 @@ Partial Public Class Cls_Print
         If PriceLabel_Print_Ini.Printer_Name <> String.Empty Then
             Pd.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
         End If
-        Dim pagesetup As System.Drawing.RectangleF = Pd.DefaultPageSettings.PrintableArea
+        Dim pagesetup As System.Drawing.RectangleF = Printable_Area(Pd)
         Dim bmp As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(pagesetup.Width)), Convert.ToInt32(Math.Floor(pagesetup.Height)))
         Dim mygraph As System.Drawing.Graphics = Graphics.FromImage(bmp)
         Dim scr As System.Drawing.Rectangle = New System.Drawing.Rectangle(pagesetup.X, _
@@ -225,7 +225,7 @@ Partial Public Class Cls_Print
         If PriceLabel_Print_Ini.Printer_Name <> String.Empty Then
             Pd.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
         End If
-        Dim pagesetup As System.Drawing.RectangleF = Pd.DefaultPageSettings.PrintableArea
+        Dim pagesetup As System.Drawing.RectangleF = Printable_Area(Pd)
         Dim bmp As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(pagesetup.Width)), Convert.ToInt32(Math.Floor(pagesetup.Height)))
         Dim mygraph As System.Drawing.Graphics = Graphics.FromImage(bmp)
         Dim scr As System.Drawing.Rectangle = New System.Drawing.Rectangle(pagesetup.X, _
@@ -582,7 +582,7 @@ Partial Public Class Cls_Print
         If PriceLabel_Print_Ini.Printer_Name <> String.Empty Then
             Pd.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
         End If
-        Dim pagesetup As System.Drawing.RectangleF = Pd.DefaultPageSettings.PrintableArea
+        Dim pagesetup As System.Drawing.RectangleF = Printable_Area(Pd)
         Dim bmp As New System.Drawing.Bitmap(Convert.ToInt32(Math.Floor(pagesetup.Width)), Convert.ToInt32(Math.Floor(pagesetup.Height)))
         Dim mygraph As System.Drawing.Graphics = Graphics.FromImage(bmp)
         Dim scr As System.Drawing.Rectangle = New System.Drawing.Rectangle(pagesetup.X, _
