@@ -16,6 +16,7 @@ Partial Public Class Cls_Print
         Dv_Note = Load_Print_Dv("Select * from Tran_SalesOrd_Head_Note with (nolock) where SalOrd_No = @P0", "SalesOrd_Print_Note", "", No)
         Dim Doc As New System.Drawing.Printing.PrintDocument
         If SalesOrd_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = SalesOrd_Print_Ini.Printer_Name
+        AddHandler Doc.PrintPage, AddressOf Page_In_Hundredths
         AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Sales_Order_WinPrint_Job_01
         Print_Or_Preview(Doc)
     End Sub

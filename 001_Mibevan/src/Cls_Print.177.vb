@@ -16,6 +16,7 @@ Partial Public Class Cls_Print
                                       " From Tran_Lr_Head h left outer join Mast_Transport t on t.Transport_Code = h.Lr_Trnspt_Code where h.Lr_Seq_No = @P0", "Lr_Print_Trnspt", "", Val(Prop_Print_RefNo))
             Dim Doc As New System.Drawing.Printing.PrintDocument
             If PurcLr_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = PurcLr_Print_Ini.Printer_Name
+            AddHandler Doc.PrintPage, AddressOf Page_In_Hundredths
             AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Lr_Entry_WinPrint_Job_01
             Print_Or_Preview(Doc)
         Catch ex As Exception

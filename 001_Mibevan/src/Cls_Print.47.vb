@@ -759,6 +759,7 @@ Partial Public Class Cls_Print
             Dim Pd As New Drawing.Printing.PrintDocument
             If Sales_Print_Ini.Print_DeliverySlip_PrinterName & "" <> "" Then Pd.PrinterSettings.PrinterName = Sales_Print_Ini.Print_DeliverySlip_PrinterName
             Pd.PrintController = New Drawing.Printing.StandardPrintController
+            AddHandler Pd.PrintPage, AddressOf Page_In_Hundredths
             AddHandler Pd.PrintPage, AddressOf Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_01
             Print_Or_Preview(Pd)
         Catch ex As Exception

@@ -499,6 +499,7 @@ Partial Public Class Cls_Print
         Dv_TranRefMast = Get_TranRef_Master_Print_Dv()
         Dim Doc As New PrintDocument With {.PrintController = New StandardPrintController()}
         If Expense_Print_Ini.Printer_Name <> String.Empty Then Doc.PrinterSettings.PrinterName = Expense_Print_Ini.Printer_Name
+        AddHandler Doc.PrintPage, AddressOf Page_In_Hundredths
         AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Expense_WinPrint_Job_01
         If Prop_Preview Then
             Dim Preview As New PrintPreviewDialog With {.Document = Doc, .WindowState = FormWindowState.Maximized}

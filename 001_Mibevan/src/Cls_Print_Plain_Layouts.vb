@@ -151,6 +151,7 @@ Partial Public Class Cls_Print
         Pd.PrintController = New StandardPrintController
         Pd.OriginAtMargins = True
         Plain_Row = 0
+        AddHandler Pd.PrintPage, AddressOf Page_In_Hundredths
         AddHandler Pd.PrintPage, Sub(Sender As Object, e As PrintPageEventArgs) Print_Plain_Page(Title, e)
         Return Pd
     End Function
