@@ -4,13 +4,15 @@ Imports Xunit
 
 ''' <summary>
 ''' 015 at a DC outlet: workers made as its form's Fill_Branch_List makes them, one per branch row, on
-''' the local connection of Register.ini. HQ and the branch are the SQL Server stand-in, reached as the
-''' database rows name them (Info_Outlet.Outlet_Hq_Sql_IP, Mast_Branch.Branch_Ip = 127.0.0.1\BRANCH).
+''' the local connection of Register.ini. HQ and the branch are the test's own SQL Server stand-in, reached as the
+''' database rows name them (Info_Outlet.Outlet_Hq_Sql_IP, Mast_Branch.Branch_Ip): by its port, as a named
+''' instance (127.0.0.1\BRANCH) is looked up on UDP 1434, which every stand-in on the machine answers.
 ''' </summary>
 Public Class LanvaZo_Tests
     Implements IDisposable
 
     Private ReadOnly Started As New List(Of Cls_OutletManagementService)
+    Private ReadOnly Hq_Ip As Object = Run_Sql("Select Outlet_Hq_Sql_IP from Info_Outlet where Outlet_Status = 1")
 
 
     Private Shared ReadOnly Local As String = "Data Source=" & Data_Source & ";Initial Catalog=BPartner;User ID=sa;Password=" & Sa_Password
@@ -56,12 +58,14 @@ Public Class LanvaZo_Tests
         Next
         WindowsFormsSynchronizationContext.AutoInstall = True
         Run_Sql("Delete from Mast_Branch where Branch_Code in (9701, 9702)")
+        Run_Sql("Update Info_Outlet set Outlet_Hq_Sql_IP = @p0 where Outlet_Status = 1", Hq_Ip)
     End Sub
 
     Public Sub New()
         ' As in 008's tests: no WinForms context on the timer threads, on which Mono's blocking web request would wait.
         WindowsFormsSynchronizationContext.AutoInstall = False
-        Run_Sql("Delete from Mast_Branch where Branch_Code = 9701; Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (9701, 'Branch 9701', '127.0.0.1\BRANCH', 1, 'O')")
+        Run_Sql("Update Info_Outlet set Outlet_Hq_Sql_IP = @p0 where Outlet_Status = 1", Data_Source)
+        Run_Sql("Delete from Mast_Branch where Branch_Code = 9701; Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (9701, 'Branch 9701', @p0, 1, 'O')", Data_Source)
         Run_Sql("Delete from Mast_Branch where Branch_Code = 9702; Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (9702, 'Branch 9702', '127.0.0.1,1', 1, 'O')")
     End Sub
 
