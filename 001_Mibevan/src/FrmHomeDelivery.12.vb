@@ -1081,7 +1081,7 @@ Partial Public Class FrmHomeDelivery
     ''' Enter on the name box takes the party typed there (name or id): the bank ledger of a cheque
     ''' book or deposit, the price level of the price level rules, the distributor in the other
     ''' modes. Its code goes into TxtDistCode (empty when none fits); a cheque book then lists the
-    ''' bank's books.
+    ''' bank's books, an acknowledgement shows its invoice grid.
     ''' </summary>
     Private Sub TxtDistName_KeyDown(sender As Object, e As KeyEventArgs) Handles TxtDistName.KeyDown
         Try
@@ -1095,6 +1095,8 @@ Partial Public Class FrmHomeDelivery
             If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Cheque_Book Then Fill_Cheque_Books()
             If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Gift_voucher_Issue Then Fill_Gift_Issue()
             If Prop_Tran_Type = ClsTransaction.Transaction.Nt_TOT Then Fill_TOT()
+            ' An acknowledgement's invoices are entered in the grid under the distributor.
+            If Prop_Tran_Type = ClsTransaction.Transaction.Nt_Purchase_Acknowledgement And Val(TxtDistCode.Text) <> 0 Then Visible_Gridview(False) : Dgv_Deliv.Focus()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "TxtDistName_KeyDown", ex, "", MsgBoxStyle.Critical)
         End Try

@@ -290,6 +290,9 @@ Partial Public Class FrmOpening
         CalcTotal(sender, ColIndex, RowIndex, EditingText)
     End Sub
 
+    ''' <summary>The line the item list was opened on: the grid's Enter moves on before an item is picked.</summary>
+    Private Lov_Row As Integer
+
     Private Sub Bp_Item_Selected(sender As Object, ByVal Allow_Empty_Data As Boolean)
         ' For BOM finished goods, a row without an item name cannot be picked by hand. UD_Id is
         ' cleared and focus returns to the item-name box.
@@ -308,6 +311,7 @@ Partial Public Class FrmOpening
             ' Other types mark the lookup as opened from the grid, not from the text box.
             Lov_From_TextBox = False
         End If
+        Lov_Row = Bp_Item.CurrentCell.RowIndex
         Show_Item_Lov(sender, Allow_Empty_Data)
     End Sub
 

@@ -59,6 +59,16 @@ Partial Public Class FrmOpening
 
             ' Opening stock is entered in the grid only; the other types name their item above it.
             Pan_Top.Visible = Prop_Tran_Type <> ClsTransaction.Transaction.Nt_OpeningStock
+            ' Its boxes where the type uses them: the item (recipe, plan) and its quantity; a split's or a combo's item by id,
+            ' with its prices, value and cost; the stock of the batch a split takes from.
+            Dim Split_Combo As Boolean = Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockCombo
+            For Each Ctrl As Control In {LblName, TxtItemName, LblQty, TxtQty}
+                Ctrl.Visible = Pan_Top.Visible
+            Next
+            For Each Ctrl As Control In {LblUdId, TxtItemId, LblSelling, TxtSelling, LblMRP, TxtMrp, LblNetAmt, TxtNetAmt, LblNetCost, TxtNetCost}
+                Ctrl.Visible = Split_Combo
+            Next
+            LblStock.Visible = Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit : TxtStock.Visible = LblStock.Visible
             ' The panels take the screen's width: the item boxes under the title, the grid down to the
             ' keys, and the lists over the grid.
             For Each Pan As Panel In {Pan_Top, Pan_Fill, Pan_Lov}
@@ -385,8 +395,9 @@ Partial Public Class FrmOpening
 
 #Region "Fill"
     ''' <summary>
-    ''' The picked item goes to the boxes above the grid (Lov_From_TextBox) or to the current line;
-    ''' lines that take stock out (combo, material issue) then pick their batch.
+    ''' The picked item goes to the boxes above the grid (Lov_From_TextBox) or to the line the list
+    ''' was opened on (Lov_Row; the grid's Enter has moved on by then); lines that take stock out
+    ''' (combo, material issue) then pick their batch.
     ''' </summary>
     Private Sub Fill_Item_Data(ByVal RowIndex As Integer, ByVal Lov_Dv As DataView, Optional ByVal Code As Long = 0)
         Try
@@ -404,7 +415,8 @@ Partial Public Class FrmOpening
                 If Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit Then Show_Batch(TxtItemId)
                 Exit Sub
             End If
-            Dim Row As Integer = Bp_Item.CurrentRow.Index
+            Dim Row As Integer = Lov_Row
+            Bp_Item.CurrentCell = Bp_Item.Item(Bp_Item.CurrentCell.ColumnIndex, Row)
             Set_Cell(Row, "Code", Dr("Item_Code"))
             Set_Cell(Row, "UD_Id", Dr("Item_Id"))
             Set_Cell(Row, "Name", Dr("Item_Name"))

@@ -58,11 +58,12 @@ Partial Public Class FrmPurchase
         End Try
     End Sub
 
-    ''' <summary>The item grid takes its layout once the form has its size (as FrmOpening's Shown); then a clear screen for a new entry.</summary>
+    ''' <summary>The item grid takes its layout once the form has its size (as FrmOpening's Shown), the totals and payment panel under it; then a clear screen for a new entry.</summary>
     Private Sub FrmPurchase_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
             ' The lines fill the form's width between the header and the totals.
             Pan_Fill.SetBounds(0, Pan_Top.Bottom, ClientSize.Width, Math.Max(200, GrpFuncKey.Top - Pan_Bot.Height - Pan_Top.Bottom))
+            Pan_Bot.Location = New Point(0, Pan_Fill.Bottom)
             Bp_Item.Dock = DockStyle.Fill
             Bp_Item.Transaction_type = Prop_Tran_Type
             Con.Fill_DataSet("Select * from Mast_Tran_Process where 1=-1", Tmp_Tran_Table_Name, False)

@@ -29,7 +29,7 @@ Partial Public Class FrmRepack
     ''' <summary>The lines fill the form between the header and the repack items once it has its size.</summary>
     Private Sub FrmRepack_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type)
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type, Pan_Bot)
             ClearAll()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRepack_Shown", ex, "", MsgBoxStyle.Critical)
@@ -94,6 +94,7 @@ Partial Public Class FrmRepack
         If Bp_Item.CurrentCell Is Nothing Then Exit Sub
         Dim Packs As DataTable = TryCast(Bp_Item.Rows(Bp_Item.CurrentCell.RowIndex).Tag, DataTable)
         If Packs Is Dgv_RepackItem.DataSource Then Exit Sub
+        Dgv_RepackItem.DataSource = Nothing
         Dgv_RepackItem.Columns.Clear()
         Dgv_RepackItem.DataSource = Packs
         LblBulkItem.Text = If(Packs Is Nothing, "", Bp_Item.Item("Name", Bp_Item.CurrentCell.RowIndex).Value & "")

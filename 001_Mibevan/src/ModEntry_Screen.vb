@@ -23,9 +23,11 @@ Module ModEntry_Screen
         End With
     End Sub
 
-    ''' <summary>The lines fill the form between the header and the bottom panel (Bottom: its top), in the grid's layout of the transaction.</summary>
-    Public Sub Entry_Screen_Fill(ByVal Frm As Form, ByVal Pan_Fill As Panel, ByVal Top As Integer, ByVal Bottom As Integer, ByVal Bp_Item As Bp_dataGridView, ByVal Tran_Type As ClsTransaction.Transaction)
+    ''' <summary>The lines fill the form between the header and the bottom panel (Bottom: its top, where Pan_Bot goes), in the grid's layout of the transaction.</summary>
+    Public Sub Entry_Screen_Fill(ByVal Frm As Form, ByVal Pan_Fill As Panel, ByVal Top As Integer, ByVal Bottom As Integer, ByVal Bp_Item As Bp_dataGridView, ByVal Tran_Type As ClsTransaction.Transaction,
+                                 Optional ByVal Pan_Bot As Panel = Nothing)
         Pan_Fill.SetBounds(0, Top, Frm.ClientSize.Width, Math.Max(200, Bottom - Top))
+        If Pan_Bot IsNot Nothing Then Pan_Bot.Location = New Point(0, Pan_Fill.Bottom)
         Bp_Item.Dock = DockStyle.Fill
         Bp_Item.Transaction_type = Tran_Type
     End Sub

@@ -30,10 +30,13 @@ GO
 INSERT INTO [dbo].[Mast_Category_Major] (Maj_Code, Maj_Name, Maj_Order, Maj_Status, Maj_Id, TS) VALUES
   (1, 'Food', 1, 1, 'FD', GETDATE())
 GO
-INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status, Item_Allow_Discount, Item_Decimal, Item_Is_Weighable) VALUES
-  (1, 'TEA', 'Tea', 'Tea', 1, 10, '1', 0, 1, 1, 0, 0),
-  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1, 1, 0, 0),
-  (3, 'RICE', 'Rice (kg)', 'Rice', 1, 40, '3', 0, 1, 1, 3, 1)
+-- As the item master saves an item: its type, maker, brand, categories, floor, costs, MRP, taxes, unit and batch.
+INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, Item_Cat_Major, Item_Selling, Item_Order, Item_Serial_Type, Item_Status, Item_Allow_Discount, Item_Decimal, Item_Is_Weighable,
+  Item_Type, Item_Mfr, Item_Brand, Item_Cat_Minor, Item_Cat_Inter, Item_Floor, Item_Basic_Cost, Item_Net_Cost, Item_Mrp, Item_Disc_Perc, Item_Tax_Excempted, Item_Tax_IE,
+  Item_Pur_TaxCode, Item_Sal_TaxCode, Item_Uom, Item_Bulk_Code, Item_Comp, Item_Batch_Code, Item_Inv_Flow_Type) VALUES
+  (1, 'TEA', 'Tea', 'Tea', 1, 10, '1', 0, 1, 1, 0, 0, 1, 1, 1, 1, 1, 1, 8, 8, 10, 0, 0, 0, 1, 1, 1, 0, 1, 1, 1),
+  (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1, 1, 0, 0, 1, 1, 1, 1, 1, 1, 12, 12, 15, 0, 0, 0, 1, 1, 1, 0, 1, 2, 1),
+  (3, 'RICE', 'Rice (kg)', 'Rice', 1, 40, '3', 0, 1, 1, 3, 1, 1, 1, 1, 1, 1, 1, 35, 35, 40, 0, 0, 0, 1, 1, 1, 0, 1, 3, 1)
 GO
 -- Their price batches (a sale moves a batch's stock).
 INSERT INTO [dbo].[Mast_Item_Batch] (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status, TS) VALUES
