@@ -81,6 +81,8 @@ Partial Public Class FrmOpening
             Bp_Item.Dock = DockStyle.Fill
             For Each Lov As Bp_Lov In {Lov_Item, Lov_Batch, Lov_Recipe}
                 Lov.Dock = DockStyle.Fill
+                ' The list lays out its search bar and lines by its own Width and Height (the docking sets neither).
+                Lov.Width = Pan_Lov.ClientSize.Width : Lov.Height = Pan_Lov.ClientSize.Height
                 Lov.DataTableName = "Opening_" & Lov.Name
             Next
             Lov_Item.Column_Caption = ",Id,Name,MRP,Selling" & StrDup(8, ",") : Lov_Item.Column_Width = "0,0.2,0.5,0.15,0.15,0,0,0,0,0,0,0,0" : Lov_Item.Column_Sort = "Item_Id"

@@ -174,8 +174,12 @@ Partial Public Class FrmPurchase
     End Sub
 
     Private Sub Show_Lov(ByVal Lov As ZendeNo.Bp_Lov, ByVal Search As String)
+        ' The list opens over the lines, laid out to their size (its own Width and Height).
+        Pan_Lov.Bounds = Pan_Fill.Bounds
         Pan_Lov.Visible = True
         Pan_Lov.BringToFront()
+        Lov.Location = Point.Empty : Lov.Width = Pan_Lov.ClientSize.Width : Lov.Height = Pan_Lov.ClientSize.Height
+        Lov.BringToFront()
         Lov.Visible = True
         Lov.Display()
         Lov.TxtSearch.Text = Search

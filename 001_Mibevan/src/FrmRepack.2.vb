@@ -29,7 +29,7 @@ Partial Public Class FrmRepack
     ''' <summary>The lines fill the form between the header and the repack items once it has its size.</summary>
     Private Sub FrmRepack_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type, Pan_Bot)
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type, Pan_Bot, Pan_Lov)
             ClearAll()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRepack_Shown", ex, "", MsgBoxStyle.Critical)

@@ -72,7 +72,7 @@ Partial Public Class FrmStockTransfer
     ''' <summary>The lines fill the form between the header and the totals once it has its size.</summary>
     Private Sub FrmStockTransfer_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Transaction_Type, Pan_Bot)
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Transaction_Type, Pan_Bot, Pan_Lov)
             ClearAll()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmStockTransfer_Shown", ex, "", MsgBoxStyle.Critical)

@@ -27,7 +27,7 @@ Partial Public Class FrmStockUpdate
 
     Private Sub FrmStockUpdate_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type, Pan_Bot)
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type, Pan_Bot, Pan_Lov)
             ClearAll()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmStockUpdate_Shown", ex, "", MsgBoxStyle.Critical)

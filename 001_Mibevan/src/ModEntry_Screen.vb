@@ -23,11 +23,15 @@ Module ModEntry_Screen
         End With
     End Sub
 
-    ''' <summary>The lines fill the form between the header and the bottom panel (Bottom: its top, where Pan_Bot goes), in the grid's layout of the transaction.</summary>
+    ''' <summary>
+    ''' The lines fill the form between the header and the bottom panel (Bottom: its top, where Pan_Bot goes), in the
+    ''' grid's layout of the transaction; the lists (Pan_Lov) open over them.
+    ''' </summary>
     Public Sub Entry_Screen_Fill(ByVal Frm As Form, ByVal Pan_Fill As Panel, ByVal Top As Integer, ByVal Bottom As Integer, ByVal Bp_Item As Bp_dataGridView, ByVal Tran_Type As ClsTransaction.Transaction,
-                                 Optional ByVal Pan_Bot As Panel = Nothing)
+                                 Optional ByVal Pan_Bot As Panel = Nothing, Optional ByVal Pan_Lov As Panel = Nothing)
         Pan_Fill.SetBounds(0, Top, Frm.ClientSize.Width, Math.Max(200, Bottom - Top))
         If Pan_Bot IsNot Nothing Then Pan_Bot.Location = New Point(0, Pan_Fill.Bottom)
+        If Pan_Lov IsNot Nothing Then Pan_Lov.Bounds = Pan_Fill.Bounds
         Bp_Item.Dock = DockStyle.Fill
         Bp_Item.Transaction_type = Tran_Type
     End Sub
@@ -63,9 +67,10 @@ Module ModEntry_Screen
         " from Mast_Item inner join (Select Batch_Item_Code, max(Batch_Code) as Max_Batch from Mast_Item_Batch group by Batch_Item_Code) Mb on Batch_Item_Code = Item_Code" &
         " inner join Mast_Item_Batch on Batch_Code = Max_Batch where isnull(Item_Status, 1) = 1"
 
-    ''' <summary>Shows a list alone on its panel, searched for what was typed.</summary>
+    ''' <summary>Shows a list alone on its panel, laid out to the panel's size (its own Width and Height), searched for what was typed.</summary>
     Public Sub Open_Lov(ByVal Pan_Lov As Panel, ByVal Lov As ZendeNo.Bp_Lov, ByVal Search As String)
         Pan_Lov.Visible = True : Pan_Lov.BringToFront()
+        Lov.Location = Point.Empty : Lov.Width = Pan_Lov.ClientSize.Width : Lov.Height = Pan_Lov.ClientSize.Height
         For Each Other As ZendeNo.Bp_Lov In Pan_Lov.Controls.OfType(Of ZendeNo.Bp_Lov)()
             Other.Visible = Other Is Lov
         Next
