@@ -24,6 +24,23 @@ Partial Public Class FrmHomeDelivery
     End Sub
 
     ''' <summary>
+    ''' Once the form is shown, the box the clear screen starts from takes the focus (Load's ClearAll
+    ''' gives it before the form can take it): the type for home delivery, the product for the repack
+    ''' selling prices, else the name box.
+    ''' </summary>
+    Private Sub FrmHomeDelivery_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        Try
+            Select Case Prop_Tran_Type
+                Case ClsTransaction.Transaction.Nt_Home_Delivery : CmbType.Focus()
+                Case ClsTransaction.Transaction.Nt_Repack_AutoFix_Selling : TxtItemName.Focus()
+                Case Else : TxtDistName.Focus()
+            End Select
+        Catch ex As Exception
+            Call ShowErrorMsg(Me.Name, "FrmHomeDelivery_Shown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Resets the screen for the current Prop_Tran_Type. Confirm asks first and, in some modes,
     ''' also resets CmbType. Clear_Grid only matters for return requests and stock allocation.
     ''' </summary>

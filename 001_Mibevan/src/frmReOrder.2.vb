@@ -282,18 +282,6 @@ Partial Public Class FrmReorder
 
                 End If
 
-                ' Load lists the picked distributor's items (Button_Click).
-                With Btn_Load
-                    .Parent = Lbl_Dist.Parent
-                    .Name = "Btn_Load"
-                    .Top = Lbl_Dist.Top
-                    .Left = Dtp_Expiry.Right + Column_Space
-                    .Height = Lbl_Dist.Height + 2
-                    .Text = "Load"
-                    .Font = New Font("Verdana", 8, FontStyle.Regular)
-                    AddHandler .Click, AddressOf Button_Click
-                End With
-
             End If
 
             'code for Menuitem Rightclick 

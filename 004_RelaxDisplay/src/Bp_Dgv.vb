@@ -766,38 +766,38 @@ Public Class Bp_Dgv
             If Me.CurrentCell Is Nothing Then
                 Exit Sub
             End If
-            ' The upper-cased name still finds the column, because the grid looks up column names
-            ' ignoring case.
+            ' The column is taken by its index: Mono's grid finds a column by its exact name, not the upper-cased one.
             Current_Column_Name = Get_Column_Name
-            If Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("ALLOWNEG") Then
+            Dim Col_Tag As String = (Columns(Me.CurrentCell.ColumnIndex).Tag & "").ToString.ToUpper
+            If Col_Tag.Contains("ALLOWNEG") Then
                 Allow_Negative_Values = True
             End If
-            If Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("ALPHA") Then
+            If Col_Tag.Contains("ALPHA") Then
                 If ChkAlphaNumeric(Asc(e.KeyChar), sender.Text) = False Then
                     e.Handled = True
                 End If
-            ElseIf Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("CAP") Then
+            ElseIf Col_Tag.Contains("CAP") Then
                 If ChkAlphaNumeric(Asc(e.KeyChar), sender.Text) = False Then
                     e.Handled = True
                     e.KeyChar = UCase(e.KeyChar)
                 End If
-            ElseIf Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("NUMERIC") Then
-                If ChkNumericValue(Enum_Text_Format.Numeric, Asc(e.KeyChar), sender.Text, sender.SelectionStart, 0, 1, Allow_Negative_Values, Val(Maximum_Value(Current_Column_Name))) = False Then
+            ElseIf Col_Tag.Contains("NUMERIC") Then
+                If ChkNumericValue(Enum_Text_Format.Numeric, Asc(e.KeyChar), sender.Text, sender.SelectionStart, 0, 1, Allow_Negative_Values, Val(Maximum_Value(Columns(Me.CurrentCell.ColumnIndex).Name))) = False Then
                     e.Handled = True
                 End If
-            ElseIf Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("MONEY") Then
-                If ChkNumericValue(Enum_Text_Format.Money, Asc(e.KeyChar), sender.Text, sender.SelectionStart, 2, 1, Allow_Negative_Values, Val(Maximum_Value(Current_Column_Name))) = False Then
+            ElseIf Col_Tag.Contains("MONEY") Then
+                If ChkNumericValue(Enum_Text_Format.Money, Asc(e.KeyChar), sender.Text, sender.SelectionStart, 2, 1, Allow_Negative_Values, Val(Maximum_Value(Columns(Me.CurrentCell.ColumnIndex).Name))) = False Then
                     e.Handled = True
                 End If
-            ElseIf Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("DDMMYYYY") Then
+            ElseIf Col_Tag.Contains("DDMMYYYY") Then
                 If ChkDateValue(sender, Asc(e.KeyChar), sender.text, -1, -1, Enum_Text_YearFormat.DD_MM_YYYY) = False Then
                     e.Handled = True
                 End If
-            ElseIf Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("MMYYYY") Then
+            ElseIf Col_Tag.Contains("MMYYYY") Then
                 If ChkDateValue(sender, Asc(e.KeyChar), sender.text, -1, -1, Enum_Text_YearFormat.MM_YYYY) = False Then
                     e.Handled = True
                 End If
-            ElseIf Columns(Current_Column_Name).Tag.ToString.ToUpper.Contains("TIME") Then
+            ElseIf Col_Tag.Contains("TIME") Then
                 If ChkTimeValue(sender, Asc(e.KeyChar), sender.text) = False Then
                     e.Handled = True
                 End If

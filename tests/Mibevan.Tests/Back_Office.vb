@@ -48,4 +48,21 @@ Friend Module Back_Office
         If Text IsNot Nothing Then Ctl.Text = Text
         Ctl.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl, {New KeyEventArgs(Key)})
     End Sub
+
+    ''' <summary>
+    ''' Types Text into a grid's cell as a user does: the cell made current and edited, each key pressed
+    ''' on its editing control (through the grid's key filter) and landing unless the filter takes it,
+    ''' then the edit ended.
+    ''' </summary>
+    Friend Sub Type_Cell(ByVal Grid As DataGridView, ByVal Column As Object, ByVal Row As Integer, ByVal Text As String)
+        Grid.CurrentCell = Grid.Item(Column, Row)
+        Grid.BeginEdit(True)
+        Dim Box As TextBox = CType(Grid.EditingControl, TextBox)
+        For Each Key_Char As Char In Text
+            Dim Press As New KeyPressEventArgs(Key_Char)
+            Box.GetType().GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {Press})
+            If Not Press.Handled Then Box.SelectedText = Press.KeyChar
+        Next
+        Grid.EndEdit()
+    End Sub
 End Module

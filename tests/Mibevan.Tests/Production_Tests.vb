@@ -25,6 +25,7 @@ Public Class Production_Tests
 
     ''' <summary>Enter on the item box above the grid opens the screen's recipe (or plan) list; the cake is picked in it.</summary>
     Private Shared Sub Pick_Cake(ByVal Frm As FrmOpening)
+        Assert.True(Frm.TxtItemName.Visible And Frm.TxtQty.Visible)
         Back_Office.Type_Key(Frm.TxtItemName, "")
         Back_Office.Type_Key(Frm.Lov_Recipe.TxtSearch, "Test cake 987801")
     End Sub
@@ -61,12 +62,12 @@ Public Class Production_Tests
                 Pick_Cake(Recipe)
                 Assert.Equal(CStr(Cake), Recipe.TxtItemCode.Text)
                 Recipe.TxtQty.Text = "2"
-                ' Enter walks the grid to the item id, where it opens the item list.
-                For Each Line In {New With {.Id = "F987802", .Qty = 1.0}, New With {.Id = "S987803", .Qty = 0.5}}
+                ' Enter on a line's item id opens the item list; the quantity is typed into the line.
+                For Each Line In {New With {.Row = 0, .Id = "F987802", .Qty = "1"}, New With {.Row = 1, .Id = "S987803", .Qty = "0.5"}}
+                    Recipe.Bp_Item.CurrentCell = Recipe.Bp_Item.Item("UD_Id", Line.Row)
                     Back_Office.Type_Key(Recipe.Bp_Item, Nothing)
                     Back_Office.Type_Key(Recipe.Lov_Item.TxtSearch, Line.Id)
-                    Dim Row As Integer = Recipe.Bp_Item.CurrentRow.Index
-                    Recipe.Bp_Item.Item("Qty", Row).Value = Line.Qty
+                    Back_Office.Type_Cell(Recipe.Bp_Item, "Qty", Line.Row, Line.Qty)
                 Next
                 Back_Office.Type_Key(Recipe, Nothing, Keys.F10)
                 Assert.Equal(2.0, Value("Select Fr_Qty from Mast_Food_Recipe_Head where Fr_code = @P0", Cake))
@@ -99,6 +100,8 @@ Public Class Production_Tests
                 Dim Produce As FrmOpening = CType(Back_Office.Open_Menu(16007), FrmOpening) : Frm = Produce
                 Application.DoEvents()
                 Pick_Cake(Produce)
+                ' The plan picked shows its number beside the item.
+                Assert.True(CType(Field(Produce, "Txt_PlanNo"), TextBox).Visible And CType(Field(Produce, "Txt_PlanNo"), TextBox).Text = CStr(Plan_No))
                 Back_Office.Type_Key(Produce, Nothing, Keys.F12)
                 Assert.Equal(4.0, Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Cake))
                 Assert.Equal(35.0, Value("Select BatchDtl_Pur_Cost from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Cake))

@@ -204,7 +204,7 @@ Public Class Purchase_Tests
                 Dim Grid As DataGridView = CType(Field("Dgv_Item"), DataGridView)
                 Dim Line As DataGridViewRow = Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Item_Code").Value & "") = Item2)
                 Assert.Equal(4.0, Val(Line.Cells("Cur_Stock").Value & ""))
-                Line.Cells("Ord_Qty").Value = 6
+                Back_Office.Type_Cell(Grid, "Ord_Qty", Line.Index, "6")
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Equal(6.0, Value("Select sum(PurOrd_Qty) from Tran_PurcOrd_Dtl where PurOrd_Item_Code = @P1 and PurOrd_No in (Select PurOrd_No from Tran_PurcOrd_Head where PurOrd_Dist_Code = @P0)", Dist, Item2))
             End Using
@@ -284,6 +284,68 @@ Public Class Purchase_Tests
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Credit_Purchase_Of_The_Seeded_Items_Leaves_Its_Due_With_The_Distributor()
+        Add_Masters()
+        Dim Last_Batch As Long = CLng(Value("Select isnull(max(Batch_Code), 0) from Mast_Item_Batch"))
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                ' Tea and Coffee as the seed gives them (the item master's type, cost and MRP), on the screen's credit payment.
+                Frm = CType(Back_Office.Open_Menu(2001), FrmPurchase)
+                Application.DoEvents()
+                ' The payment type, due date and totals show under the lines, not behind them.
+                Assert.True(Frm.Pan_Bot.Top >= Frm.Pan_Fill.Bottom And Frm.Pan_Bot.Bottom <= Frm.ClientSize.Height, Frm.Pan_Bot.Bounds.ToString & " " & Frm.Pan_Fill.Bounds.ToString)
+                Back_Office.Type_Key(Frm.TxtDistName, "Test dist 987701")
+                Back_Office.Type_Key(Frm.Lov_Dist.TxtSearch, "Test dist 987701")
+                Enter_Line(Frm, 0, "TEA", 10)
+                Enter_Line(Frm, 1, "COFFEE", 2)
+                Frm.TxtInvoiceNo.Text = "INV/987706" : Frm.TxtInvoiceAmt.Text = "104" : Frm.ChkPrint.Checked = False : Frm.ChkBarPrint.Checked = False
+                Assert.Equal("Credit", Frm.CmbPayment.Text)
+                Frm.DtpPaymDate.Value = Frm.DtpGrnDt.Value.AddDays(30).Date
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("DBNull"))
+                ' 10 x 8 + 2 x 12 owed to the distributor until the due date typed.
+                Dim Purc_No As Long = CLng(Value("Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0 and Purc_Inv_No = 'INV/987706'", Dist))
+                Assert.Equal(2.0, Value("Select count(*) from Tran_Purc_Dtl where Purc_No = @P0 and Purc_Item_Code in (1, 2)", Purc_No))
+                Assert.Equal(104.0, Value("Select sum(Out_Amt) from Out_Distributor where Out_Dist_Code = @P0", Dist))
+                Assert.Equal(Frm.DtpGrnDt.Value.AddDays(30).Date, CDate(Con.GetValue_Params("Select max(Out_Paym_Ref_Dt) from Out_Distributor where Out_Dist_Code = @P0", Dist)).Date)
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_Purc_Dtl where Purc_No in (Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0)", Dist)
+            Con.Execute_Params("Delete from Mast_Item_Batch_Dtl where BatchDtl_Batch_Code > @P0 and BatchDtl_Item_Code in (1, 2)", Last_Batch)
+            Con.Execute_Params("Delete from Mast_Item_Batch where Batch_Code > @P0 and Batch_Item_Code in (1, 2)", Last_Batch)
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Purchase_Acknowledgement_Takes_The_Invoices_Typed_For_The_Distributor()
+        Add_Masters()
+        Dim Frm As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Back_Office.Open_Menu(2016)
+                Application.DoEvents()
+                Dim Invoices As DataGridView = CType(Frm.GetType().GetField("_Dgv_Deliv", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), DataGridView)
+                ' The distributor typed and Enter show the invoice grid; an invoice typed into it is acknowledged (F2).
+                Back_Office.Type_Key(Frm.Controls.Find("TxtDistName", True).Single, "Test dist 987701")
+                Assert.True(Invoices.Visible)
+                For Each Col_Text As String() In {({"FlexPa_Inv_Date", Today.ToString("dd/MM/yyyy")}), ({"FlexPa_Inv_No", "AK/987701"}), ({"FlexPa_Inv_Amt", "90"})}
+                    Back_Office.Type_Cell(Invoices, Col_Text(0), 0, Col_Text(1))
+                Next
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("TextKeypress"))
+                Assert.Equal(90.0, Value("Select sum(PurAck_Inv_Amt) from Tran_PurAck_Dtl where PurAck_Dist_Code = @P0 and PurAck_Inv_No = 'AK/987701'", Dist))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_PurAck_Dtl where PurAck_Dist_Code = @P0", Dist)
             Remove_Masters()
         End Try
     End Sub

@@ -115,13 +115,16 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(Frm.Bp_Item, Nothing)
                 Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
                 Assert.Equal({"Test bulk 987711", "10"}, {Frm.LblBulkItem.Text, Val(Frm.Bp_Item.Item("Stock", 0).Value & "").ToString})
+                ' The repack items show under the lines, their grid filled for the bulk item picked.
+                Assert.True(Frm.Pan_Bot.Top >= Frm.Pan_Fill.Bottom And Frm.Dgv_RepackItem.RowCount = 2, Frm.Pan_Bot.Bounds.ToString & " " & Frm.Pan_Fill.Bounds.ToString)
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("DataSource"))
                 ' Saving with no bulk quantity is the mistake the screen checks.
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Item quantity cannot be empty"))
-                Frm.Bp_Item.Item("Qty", 0).Value = 3
+                Back_Office.Type_Cell(Frm.Bp_Item, "Qty", 0, "3")
                 ' Packs typed into the repack items: 4 x 500 g and 1 x 1000 g.
                 For Each Row As DataGridViewRow In Frm.Dgv_RepackItem.Rows
-                    Row.Cells("Qty").Value = If(CLng(Row.Cells("Code").Value) = Pack1, 4, 1)
+                    Back_Office.Type_Cell(Frm.Dgv_RepackItem, "Qty", Row.Index, If(CLng(Row.Cells("Code").Value) = Pack1, "4", "1"))
                 Next
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Equal({7.0, 4.0, 1.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
@@ -154,9 +157,12 @@ Public Class Stock_Tests
                 ' Saving with no line is the mistake the screen checks.
                 Back_Office.Type_Key(Frm, Nothing, Keys.F5)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("No item to save"))
-                ' Enter on the first line opens the item list; the item typed for is picked.
+                ' Enter on the first line opens the item list and the grid's Enter moves on to the next line; the item typed for is
+                ' picked onto the line the list was opened on.
                 Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                If Frm.Bp_Item.CurrentCell.RowIndex = 0 Then Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 1)
                 Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                Assert.Equal({"B987711", ""}, {Frm.Bp_Item.Item("UD_Id", 0).Value & "", Frm.Bp_Item.Item("UD_Id", 1).Value & ""})
                 For Each Col_Text In {({"Qty", "6"}), ({"Rate", "40"})}
                     Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item(Col_Text(0), 0)
                     Frm.Bp_Item.BeginEdit(True)
@@ -218,6 +224,8 @@ Public Class Stock_Tests
                 ' Saving (Ctrl+F5) with no item to split is the mistake the screen checks.
                 Ctrl_Key(Frm, Keys.F5)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Select the item"))
+                ' The item split, its quantity and its batch's stock have their boxes above the lines.
+                Assert.True(Frm.TxtItemId.Visible And Frm.TxtQty.Visible And Frm.TxtStock.Visible And Frm.TxtNetCost.Visible)
                 ' The item split: its id and Enter open the item list, then its batch list.
                 Back_Office.Type_Key(Frm.TxtItemId, "B987711")
                 Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
@@ -252,7 +260,8 @@ Public Class Stock_Tests
                 Frm = CType(Back_Office.Open_Menu(4016), FrmOpening)
                 Application.DoEvents()
                 Enter_Line(Frm, "B987711", "3")
-                ' The combo pack: its id and Enter open the item list.
+                ' The combo pack: its id and Enter open the item list (its boxes above the lines).
+                Assert.True(Frm.TxtItemId.Visible And Frm.TxtQty.Visible And Frm.TxtMrp.Visible)
                 Back_Office.Type_Key(Frm.TxtItemId, "K987713")
                 Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "K987713")
                 ' Saving (F9) with no quantity is the mistake the screen checks.
@@ -428,7 +437,7 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(CType(Field("Lov_Dist"), ZendeNo.Bp_Lov).TxtSearch, Nothing)
                 CType(Field("_Btn_Load"), Button).PerformClick()
                 Dim Grid As DataGridView = Field("Dgv_Item")
-                Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Item_Code").Value & "") = Item2).Cells("Ord_Qty").Value = 4
+                Back_Office.Type_Cell(Grid, "Ord_Qty", Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Item_Code").Value & "") = Item2).Index, "4")
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Please note the Repack Scheduler no"))
                 Assert.Equal({0.0, 4.0}, {Value("Select count(*) from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item1), Value("Select RpkSch_Qty from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Item2)})
