@@ -103,6 +103,11 @@ Partial Public Class FrmRepack
                 Col.ReadOnly = Col.Name <> "Qty"
                 Col.Visible = Col.Name <> "Code" And Col.Name <> "Item_Type"
             Next
+            ' The packs' columns share the grid's width, so their quantity is in sight to be typed.
+            Dim Shown As List(Of DataGridViewColumn) = Dgv_RepackItem.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).ToList
+            For Each Col As DataGridViewColumn In Shown
+                Col.Width = Dgv_RepackItem.ClientSize.Width \ Shown.Count
+            Next
         End If
     End Sub
 #End Region

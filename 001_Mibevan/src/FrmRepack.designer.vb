@@ -229,7 +229,7 @@ Partial Class FrmRepack
         Me.Dgv_RepackItem.Location = New System.Drawing.Point(5, 8)
         Me.Dgv_RepackItem.Name = "Dgv_RepackItem"
         Me.Dgv_RepackItem.Redraw = True
-        Me.Dgv_RepackItem.Restrict_New_Rows = False
+        Me.Dgv_RepackItem.Restrict_New_Rows = True
         Me.Dgv_RepackItem.RowHeadersVisible = False
         Me.Dgv_RepackItem.Size = New System.Drawing.Size(240, 142)
         Me.Dgv_RepackItem.Sno_Name = Nothing

@@ -716,7 +716,7 @@ Public Class Bp_Dgv
                 e.CellStyle.BackColor = UserColourGridBackSelectColor
                 e.CellStyle.ForeColor = UserColourGridForeSelectColor
 
-                If Me.Columns(CurrentCell.ColumnIndex).Tag.ToString.ToUpper.Contains("PASSWORD") Then
+                If (Me.Columns(CurrentCell.ColumnIndex).Tag & "").ToString.ToUpper.Contains("PASSWORD") Then
                     dgvEdit.PasswordChar = "*"
                 End If
                 ' The editing control is reused between cells. Removing before adding keeps

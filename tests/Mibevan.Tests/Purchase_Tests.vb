@@ -339,8 +339,9 @@ Public Class Purchase_Tests
                 For Each Col_Text As String() In {({"FlexPa_Inv_Date", Today.ToString("dd/MM/yyyy")}), ({"FlexPa_Inv_No", "AK/987701"}), ({"FlexPa_Inv_Amt", "90"})}
                     Back_Office.Type_Cell(Invoices, Col_Text(0), 0, Col_Text(1))
                 Next
+                ' Typed with no error box from the grid.
+                Assert.Empty(Closer.Texts)
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
-                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("TextKeypress"))
                 Assert.Equal(90.0, Value("Select sum(PurAck_Inv_Amt) from Tran_PurAck_Dtl where PurAck_Dist_Code = @P0 and PurAck_Inv_No = 'AK/987701'", Dist))
             End Using
         Finally

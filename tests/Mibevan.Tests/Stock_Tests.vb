@@ -126,6 +126,7 @@ Public Class Stock_Tests
                 For Each Row As DataGridViewRow In Frm.Dgv_RepackItem.Rows
                     Back_Office.Type_Cell(Frm.Dgv_RepackItem, "Qty", Row.Index, If(CLng(Row.Cells("Code").Value) = Pack1, "4", "1"))
                 Next
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Object reference"))
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Equal({7.0, 4.0, 1.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
                                                Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack1),
