@@ -63,7 +63,8 @@ Partial Public Class FrmOpening
             ' with its prices, value and cost; the stock of the batch a split takes from.
             Dim Split_Combo As Boolean = Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockCombo
             For Each Ctrl As Control In {LblName, TxtItemName, LblQty, TxtQty}
-                Ctrl.Visible = Pan_Top.Visible
+                Ctrl.Visible = Split_Combo Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Recipe_Item_Dtl Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Bom_Issue Or
+                               Prop_Tran_Type = ClsTransaction.Transaction.Nt_Bom_Finished_Goods
             Next
             For Each Ctrl As Control In {LblUdId, TxtItemId, LblSelling, TxtSelling, LblMRP, TxtMrp, LblNetAmt, TxtNetAmt, LblNetCost, TxtNetCost}
                 Ctrl.Visible = Split_Combo
