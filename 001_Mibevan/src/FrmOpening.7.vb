@@ -59,6 +59,17 @@ Partial Public Class FrmOpening
 
             ' Opening stock is entered in the grid only; the other types name their item above it.
             Pan_Top.Visible = Prop_Tran_Type <> ClsTransaction.Transaction.Nt_OpeningStock
+            ' Its boxes where the type uses them: the item (recipe, plan) and its quantity; a split's or a combo's item by id,
+            ' with its prices, value and cost; the stock of the batch a split takes from.
+            Dim Split_Combo As Boolean = Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockCombo
+            For Each Ctrl As Control In {LblName, TxtItemName, LblQty, TxtQty}
+                Ctrl.Visible = Split_Combo Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Recipe_Item_Dtl Or Prop_Tran_Type = ClsTransaction.Transaction.Nt_Bom_Issue Or
+                               Prop_Tran_Type = ClsTransaction.Transaction.Nt_Bom_Finished_Goods
+            Next
+            For Each Ctrl As Control In {LblUdId, TxtItemId, LblSelling, TxtSelling, LblMRP, TxtMrp, LblNetAmt, TxtNetAmt, LblNetCost, TxtNetCost}
+                Ctrl.Visible = Split_Combo
+            Next
+            LblStock.Visible = Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit : TxtStock.Visible = LblStock.Visible
             ' The panels take the screen's width: the item boxes under the title, the grid down to the
             ' keys, and the lists over the grid.
             For Each Pan As Panel In {Pan_Top, Pan_Fill, Pan_Lov}
@@ -71,6 +82,8 @@ Partial Public Class FrmOpening
             Bp_Item.Dock = DockStyle.Fill
             For Each Lov As Bp_Lov In {Lov_Item, Lov_Batch, Lov_Recipe}
                 Lov.Dock = DockStyle.Fill
+                ' The list lays out its search bar and lines by its own Width and Height (the docking sets neither).
+                Lov.Width = Pan_Lov.ClientSize.Width : Lov.Height = Pan_Lov.ClientSize.Height
                 Lov.DataTableName = "Opening_" & Lov.Name
             Next
             Lov_Item.Column_Caption = ",Id,Name,MRP,Selling" & StrDup(8, ",") : Lov_Item.Column_Width = "0,0.2,0.5,0.15,0.15,0,0,0,0,0,0,0,0" : Lov_Item.Column_Sort = "Item_Id"
@@ -385,8 +398,9 @@ Partial Public Class FrmOpening
 
 #Region "Fill"
     ''' <summary>
-    ''' The picked item goes to the boxes above the grid (Lov_From_TextBox) or to the current line;
-    ''' lines that take stock out (combo, material issue) then pick their batch.
+    ''' The picked item goes to the boxes above the grid (Lov_From_TextBox) or to the line the list
+    ''' was opened on (Lov_Row; the grid's Enter has moved on by then); lines that take stock out
+    ''' (combo, material issue) then pick their batch.
     ''' </summary>
     Private Sub Fill_Item_Data(ByVal RowIndex As Integer, ByVal Lov_Dv As DataView, Optional ByVal Code As Long = 0)
         Try
@@ -404,7 +418,8 @@ Partial Public Class FrmOpening
                 If Prop_Tran_Type = ClsTransaction.Transaction.Nt_StockSplit Then Show_Batch(TxtItemId)
                 Exit Sub
             End If
-            Dim Row As Integer = Bp_Item.CurrentRow.Index
+            Dim Row As Integer = Lov_Row
+            Bp_Item.CurrentCell = Bp_Item.Item(Bp_Item.CurrentCell.ColumnIndex, Row)
             Set_Cell(Row, "Code", Dr("Item_Code"))
             Set_Cell(Row, "UD_Id", Dr("Item_Id"))
             Set_Cell(Row, "Name", Dr("Item_Name"))

@@ -29,7 +29,7 @@ Partial Public Class FrmRepack
     ''' <summary>The lines fill the form between the header and the repack items once it has its size.</summary>
     Private Sub FrmRepack_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
-            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type)
+            Entry_Screen_Fill(Me, Pan_Fill, Pan_Top.Bottom, GrpFuncKey.Top - Pan_Bot.Height, Bp_Item, Prop_Tran_Type, Pan_Bot, Pan_Lov)
             ClearAll()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRepack_Shown", ex, "", MsgBoxStyle.Critical)
@@ -94,6 +94,7 @@ Partial Public Class FrmRepack
         If Bp_Item.CurrentCell Is Nothing Then Exit Sub
         Dim Packs As DataTable = TryCast(Bp_Item.Rows(Bp_Item.CurrentCell.RowIndex).Tag, DataTable)
         If Packs Is Dgv_RepackItem.DataSource Then Exit Sub
+        Dgv_RepackItem.DataSource = Nothing
         Dgv_RepackItem.Columns.Clear()
         Dgv_RepackItem.DataSource = Packs
         LblBulkItem.Text = If(Packs Is Nothing, "", Bp_Item.Item("Name", Bp_Item.CurrentCell.RowIndex).Value & "")
@@ -101,6 +102,11 @@ Partial Public Class FrmRepack
             For Each Col As DataGridViewColumn In Dgv_RepackItem.Columns
                 Col.ReadOnly = Col.Name <> "Qty"
                 Col.Visible = Col.Name <> "Code" And Col.Name <> "Item_Type"
+            Next
+            ' The packs' columns share the grid's width, so their quantity is in sight to be typed.
+            Dim Shown As List(Of DataGridViewColumn) = Dgv_RepackItem.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).ToList
+            For Each Col As DataGridViewColumn In Shown
+                Col.Width = Dgv_RepackItem.ClientSize.Width \ Shown.Count
             Next
         End If
     End Sub
