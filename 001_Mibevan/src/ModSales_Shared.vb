@@ -124,6 +124,8 @@ Module ModSales_Shared
             End If
             If Msg = "" And Bill_No <> 0 Then
                 .Sales_Head_No = Bill_No : .Sales_Head_RefNo = Book_Code
+                ' The bill's cash and card as its tender lines (Get_Tender_Details of Paym_Result) give them.
+                .Sales_Head_Cash_Amt = PaymTypeCash : .Sales_Head_Card_Amt = PaymTypeCard
                 Msg = .Insert_Sales_Header(Con)
                 If Msg = "" Then Msg = Insert_Head_Note("Tran_Sales_Head_Note", Bill_No, Bill_Note)
             End If

@@ -42,7 +42,9 @@ End Module
 ''' <summary>
 ''' The till's window: it opens the PIN login, then holds the table screen (FrmTable) and, for the
 ''' table, delivery or take-away chosen there, the sales screen (FrmSalesTouch), and goes back to
-''' the tables when the sale is left, or to the login when the tables go back to the menu.
+''' the tables when the sale is left. The tables' Back to Menu opens the till's menu: the tables,
+''' the session (FrmSessionTouch: start, end, its report), the settlement (FrmSettlement) and the
+''' next user's login.
 ''' </summary>
 Public Class FrmTouch_Host
     Inherits Form
@@ -51,6 +53,7 @@ Public Class FrmTouch_Host
     Private WithEvents Table_Form As FrmTable
     Private WithEvents Sales_Form As FrmSalesTouch
     Private WithEvents Cust_Form As FrmLov
+    Private Menu_Panel As FlowLayoutPanel
 
     Public Sub New()
         Text = "Touch POS - " & Till_Name
@@ -116,11 +119,57 @@ Public Class FrmTouch_Host
         Open_Sales(Dv, New DataView(New DataTable), Dv, Enum_Order_Type.OT_Takeaway, Order_Type_Code)
     End Sub
 
-    ''' <summary>Back to the menu: the tables close and the next user logs in.</summary>
+    ''' <summary>Back to the menu: the tables stay behind it.</summary>
     Private Sub Table_Form_Table_BacktoMenu() Handles Table_Form.Table_BacktoMenu
-        Table_Form.Close()
-        Table_Form = Nothing
-        Show_Login()
+        Table_Form.Hide()
+        Show_Menu()
+    End Sub
+#End Region
+
+#Region "Menu"
+    ''' <summary>The menu's buttons, each opening its screen over it; a screen that closes shows the menu again.</summary>
+    Private Sub Show_Menu()
+        Try
+            If Menu_Panel Is Nothing Then
+                Menu_Panel = New FlowLayoutPanel With {.Name = "Pan_Menu", .Dock = DockStyle.Fill, .Padding = New Padding(20)}
+                Controls.Add(Menu_Panel)
+                For Each Item As String In {"Tables", "Session", "Settlement", "Logout"}
+                    Dim Btn As New Cls_Button With {.Name = "Btn_" & Item, .Width = 250, .Height = 120, .Margin = New Padding(10),
+                        .Button_Type = Enum_ButtonType.Normal, .Item_Position = Enum_Item_Position.Middle, .Label_Text = Item,
+                        .Font = New Font("Arial", 16, FontStyle.Regular), .IsGradient = True,
+                        .BackColour_1 = Color.DarkGoldenrod, .BackColour_2 = Color.White, .ForeColour = Color.Black}
+                    AddHandler Btn.Button_Selected, AddressOf Menu_Button_Selected
+                    Menu_Panel.Controls.Add(Btn)
+                    Btn.On_CreateControl()
+                Next
+            End If
+            Menu_Panel.Show()
+            Menu_Panel.BringToFront()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Menu", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    Private Sub Menu_Button_Selected(ByVal Sender As Object, ByVal Dv As DataView)
+        Try
+            Select Case Sender.Name
+                Case "Btn_Tables"
+                    Menu_Panel.Hide()
+                    Table_Form.Show()
+                    Table_Form.RefreshOrderType()
+                Case "Btn_Session"
+                    Show_Child(New FrmSessionTouch)
+                Case "Btn_Settlement"
+                    Show_Child(New FrmSettlement)
+                Case "Btn_Logout"
+                    Menu_Panel.Hide()
+                    Table_Form.Close()
+                    Table_Form = Nothing
+                    Show_Login()
+            End Select
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Menu_Button_Selected", ex, "", MsgBoxStyle.Critical)
+        End Try
     End Sub
 #End Region
 

@@ -506,8 +506,9 @@ BEGIN
   WHERE isnull(@Cust_Name, '') = '' OR @Cust_Code <> 0 OR c.Cust_Name LIKE '%' + @Cust_Name + '%'
 END
 GO
--- 004's kitchen display: the open tickets of the counters in @Ctr (comma list, empty for all) not
--- yet closed in the kitchen, one row per item. Each ticket gets its 'KOT' row in
+-- 004's kitchen display: the open tickets of the counters in @Ctr (comma list of the tills' names, as the till
+-- writes Ctr_Code; empty for all) not yet closed in the kitchen, one row per item still ordered (a voided line has
+-- quantity 0). Each ticket gets its 'KOT' row in
 -- Tran_Track_Transaction (Source_Tran_Sno the Mast_Kitchen_Tracker code, Target_Tran_Qty its
 -- closed flag) at the first track code, which the display's status buttons then update.
 CREATE PROCEDURE [dbo].[sp_kitchen_display] @Ctr varchar(max) = ''
@@ -520,7 +521,7 @@ BEGIN
   SELECT h.Bill_No, h.Bill_Ref_No, t.Source_Type, h.Bill_Time, isnull(c.Cust_Name, '') AS Cust_Name, isnull(o.Order_Type_Name, '') AS Order_Type_Name
     , isnull(k.Track_Name, '') AS Track_Name, t.Source_Tran_Sno AS Track_Code, d.Bill_Sno, d.Bill_Item_Name AS Item_Name, d.Bill_Qty, isnull(n.Bill_Note, '') AS DBill_Note
   FROM Tran_Track_Transaction t INNER JOIN Tran_Ticket_Head h ON h.Bill_No = t.Source_Tran_No
-  INNER JOIN Tran_Ticket_Dtl d ON d.Bill_No = h.Bill_No AND isnull(d.Bill_Is_Void, 0) = 0
+  INNER JOIN Tran_Ticket_Dtl d ON d.Bill_No = h.Bill_No AND isnull(d.Bill_Is_Void, 0) = 0 AND isnull(d.Bill_Qty, 0) <> 0
   LEFT OUTER JOIN Tran_Ticket_Dtl_Note n ON n.Bill_No = d.Bill_No AND n.Bill_Sno = d.Bill_Sno
   LEFT OUTER JOIN Mast_Customer c ON c.Cust_Code = h.Bill_Cust_Code
   LEFT OUTER JOIN Mast_Order_Type o ON o.Order_Type_Code = h.Bill_Order_Type
