@@ -1077,6 +1077,9 @@ Public Class FrmDisplay
 
                 Next
 
+                ' Mono doesn't size an AutoSize strip that isn't docked: it takes the size its items ask for.
+                .Size = .GetPreferredSize(Size.Empty)
+
             End With
 
         Catch ex As Exception
