@@ -256,9 +256,10 @@ Public Class FrmSettlement
                 .ReadOnly = True
                 .StandardTab = True
                 ' The hidden navigator grid gets one row per session and carries keyboard
-                ' movement. The coloured panels only mirror its current row.
-                If SEGS_Dv.Count > 0 Then .RowCount = SEGS_Dv.Count
+                ' movement. The coloured panels only mirror its current row. Its columns come
+                ' first: Mono gives rows made before a column no cell in it.
                 .ColumnCount = 5
+                If SEGS_Dv.Count > 0 Then .RowCount = SEGS_Dv.Count
                 .CurrentCell = .Item(1, 0)
                 .TabIndex = 0
                 ' The navigator grid is kept behind the session panels.
@@ -908,8 +909,8 @@ Public Class FrmSettlement
                 .RowTemplate.Height = 26
 
                 .Font = New Font("Verdana", 9)
-                .RowCount = 1
                 .ColumnCount = 7
+                .RowCount = 1
                 .ReadOnly = True
 
                 With .Columns(0)
@@ -951,11 +952,11 @@ Public Class FrmSettlement
                     .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                 End With
 
-                ' The column fractions add up to the full grid width: 0.08 + 0.3 + 0 + 3 × 0.18 +
-                ' 0.08 = 1.0. The hidden TenderCode column gets no width.
+                ' The column fractions add up to the full grid width: 0.08 + 0.3 + 3 × 0.18 +
+                ' 0.08 = 1.0. The hidden TenderCode column keeps its width (a width below its
+                ' minimum is refused).
                 .Columns(0).Width = Dgv_Tender.Width * 0.08
                 .Columns(1).Width = Dgv_Tender.Width * 0.3
-                .Columns(2).Width = Dgv_Tender.Width * 0
                 .Columns(3).Width = Dgv_Tender.Width * 0.18
                 .Columns(4).Width = Dgv_Tender.Width * 0.18
                 .Columns(5).Width = Dgv_Tender.Width * 0.18
@@ -996,10 +997,10 @@ Public Class FrmSettlement
                 .RowTemplate.Height = 26
 
                 .Font = New Font("Verdana", 9)
-                .RowCount = 1
                 ' Setting ColumnCount back to 3 drops any transaction-type columns added for a
                 ' previously viewed session, before Fill_TenderDtl_Status adds the new ones.
                 .ColumnCount = 3
+                .RowCount = 1
                 .ReadOnly = True
 
                 With .Columns(0)
@@ -1261,13 +1262,14 @@ Public Class FrmSettlement
             SEGS_Dv = New DataView(Con_DataSet.Tables("Settlement_Tender_Status"), "", "", DataViewRowState.CurrentRows)
 
             With Dgv_Tender_Dtl
-                If SEGS_Dv.Count > 0 Then .RowCount = SEGS_Dv.Count
                 ' The three fixed columns come first, so the per-transaction-type columns start at
                 ' index 3. For two transaction types the grid ends with 5 columns.
                 Dim StartIndex As Integer = .ColumnCount
                 ' One column is added for each distinct transaction type found in tran_paym_dtl
-                ' for the selected sessions. Its header comes from Screen_Name.
+                ' for the selected sessions. Its header comes from Screen_Name. The rows follow
+                ' the columns: Mono gives rows made before a column no cell in it.
                 .ColumnCount = .ColumnCount + LGS_Dv.Count
+                If SEGS_Dv.Count > 0 Then .RowCount = SEGS_Dv.Count
                 For R As Integer = 0 To SEGS_Dv.Count - 1
                     .Item("Sno", R).Value = R + 1
                     .Item("Desc", R).Value = SEGS_Dv(R)("Description")

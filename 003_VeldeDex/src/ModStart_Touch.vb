@@ -229,6 +229,8 @@ Public Class FrmTouch_Host
     Private Sub Show_Child(ByVal Child As Form)
         Child.TopLevel = False
         Child.FormBorderStyle = FormBorderStyle.None
+        ' The screens lay themselves out from their size as they load, which comes before Mono docks them.
+        Child.Size = ClientSize
         Child.Dock = DockStyle.Fill
         Controls.Add(Child)
         Child.Show()

@@ -18,3 +18,8 @@ INSERT INTO [dbo].[Mast_Kitchen_Tracker] (Track_Code, Track_Name, Track_isClosed
   (3, 'Ready', 0),
   (4, 'Served', 1)
 GO
+-- The session settlement (FrmSettlement) lists every cash ledger's tender (key 41, its default 1): the till's cash
+-- lines carry the tender's ledger (0 here), not the cash ledger 10000001 the setting 0 keeps to.
+INSERT INTO [dbo].[Mast_Config] (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value, Cfg_Caption, Cfg_Group, Cfg_Group_Order, Cfg_Detail_Order, Cfg_Datatype) VALUES
+  (0, 41, '1', 'Settlement: all cash ledgers, 1 on', 'Session', 1, 41, 'Num')
+GO

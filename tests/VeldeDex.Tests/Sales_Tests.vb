@@ -63,6 +63,27 @@ Public Class Sales_Tests
         End Using
     End Sub
 
+    ''' <summary>F7 on a held ticket prints its bill (the sales screen's Print Bill, 1088) and locks the ticket.</summary>
+    <Fact>
+    Public Sub F7_Prints_The_Bill_Of_A_Held_Ticket()
+        Messages.Clear()
+        Free_Table(3)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Sell(Open_Table(Host, "T3"), "Tea")
+            Tender_Key(Host.Sales, "", Keys.F6)
+            Dim Ticket As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Ticket_Head where Bill_Table_No = 3") & "")
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T3")
+            Dim Prints As Integer = Printouts()
+            Tender_Key(Sales, "", Keys.F7)
+            Assert.Equal(1, CInt(Value("Select Bill_is_Printed from Tran_Ticket_Head where Bill_No = @P0", Ticket)))
+            Wait(Function() Printouts() > Prints, 20)
+            Assert.True(Printouts() > Prints, "No bill printout; dialogs: " & String.Join(" | ", Messages))
+            Assert.Empty(Messages)
+        End Using
+        Free_Table(3)
+    End Sub
+
     ''' <summary>A card amount above the bill is refused ("Excess tender not allowed") and nothing is saved.</summary>
     <Fact>
     Public Sub Card_Above_The_Bill_Is_Refused()

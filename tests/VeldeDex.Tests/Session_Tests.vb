@@ -3,13 +3,19 @@ Imports VeldeDex
 Imports Mibevan
 
 ''' <summary>
-''' The till's session on FrmSessionTouch: started, the day's bills paid in it, its settlement printed
-''' (raw, to the printer's spool) and ended; an open ticket keeps it from ending.
+''' The till's session from its menu (the tables' Back to Menu) on FrmSessionTouch: started, the day's
+''' bills paid in it, its report printed (raw, to the printer's spool) and ended, then settled on
+''' FrmSettlement; an open ticket keeps it from ending.
 ''' </summary>
 Public Class Session_Tests
 
+    ''' <summary>
+    ''' Started from the menu, a cash bill with change and a card bill taken in it (the bill heads carry
+    ''' their cash and card), its report printed, the session ended; the settlement screen prints its
+    ''' settlement and settles it.
+    ''' </summary>
     <Fact>
-    Public Sub Session_Starts_Takes_Bills_And_Ends_With_Its_Settlement()
+    Public Sub Session_From_The_Menu_Takes_Bills_Ends_And_Is_Settled()
         Messages.Clear()
         Start()
         ' The day begins with no open session and no open ticket.
@@ -18,31 +24,47 @@ Public Class Session_Tests
             Con.Execute("Delete from " & Tbl)
         Next
         Using Host As FrmTouch_Host = Login()
-            Dim Sess As New FrmSessionTouch
-            Sess.Show()
-            Run(Sess, "Obj_Button_Selected", Field(Sess, "Btn_Start"), New DataView)
+            Dim Sess As FrmSessionTouch = Menu(Host, "Btn_Session")
+            Click(Field(Sess, "Btn_Start"))
             Assert.Contains(Messages, Function(M) M.Contains("Session started successfully"))
             Dim Code As Long = Val(Value("Select Sess_Code from Tran_Session_Head where Sess_Ctr_Code = 'Till1' and year(Sess_Closing_Time) = 1900") & "")
             Assert.NotEqual(0L, Code)
 
+            Menu(Host, "Btn_Tables")
             Sell(Open_Table(Host, "T1"), "Tea")
-            Tender_Key(Host.Sales, "", Keys.F8)
+            Tender_Key(Host.Sales, "50", Keys.F8)
             Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
             Assert.Equal(Code, CLng(Value("Select Bill_Paym_Sess_Code from Tran_Paym_Dtl where Bill_Paym_Tran_No = @P0 and Bill_Paym_TenderType = 1", Bill)))
+            Assert.Equal(10D, CDec(Value("Select Bill_Cash_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Sell(Open_Table(Host, "T2"), "Coffee")
+            Tender_Key(Host.Sales, "", Keys.F9)
+            Assert.Equal(15D, CDec(Value("Select Bill_Card_Amt from Tran_Sales_Head where Bill_No = @P0", Bill + 1)))
 
             Messages.Clear()
-            Sess = New FrmSessionTouch
-            Sess.Show()
+            Sess = Menu(Host, "Btn_Session")
             Dim Spool As String = IO.Path.Combine(IO.Path.GetTempPath(), "RawPrint")
             Dim Spooled As Integer = If(IO.Directory.Exists(Spool), IO.Directory.GetFiles(Spool).Length, 0)
-            Run(Sess, "Obj_Button_Selected", Field(Sess, "Btn_Print"), New DataView)
+            Click(Field(Sess, "Btn_Print"))
             Dim Printed As String() = IO.Directory.GetFiles(Spool).OrderBy(Function(F) IO.File.GetLastWriteTime(F)).ToArray
             Assert.Equal(Spooled + 1, Printed.Length)
-            Assert.Matches("Total Sales +10\.00", IO.File.ReadAllText(Printed.Last))
+            Assert.Matches("Total Sales +25\.00", IO.File.ReadAllText(Printed.Last))
             Assert.True(DirectCast(Field(Sess, "Btn_End"), Cls_Button).Enabled)
-            Run(Sess, "Obj_Button_Selected", Field(Sess, "Btn_End"), New DataView)
+            Click(Field(Sess, "Btn_End"))
             Assert.Contains(Messages, Function(M) M.Contains("Session end successfully"))
             Assert.NotEqual(1900, CDate(Value("Select Sess_Closing_Time from Tran_Session_Head where Sess_Code = @P0", Code)).Year)
+
+            ' The newest session stands first: Enter shows it, Print prints its settlement, Settlement settles it.
+            Messages.Clear()
+            Dim Settle As FrmSettlement = Menu(Host, "Btn_Settlement")
+            Run(Settle.DgvNavigator, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.True(Settle.PanDtl.Visible, "No session shown; dialogs: " & String.Join(" | ", Messages))
+            Settle.BtnPrint.PerformClick()
+            Printed = IO.Directory.GetFiles(Spool).OrderBy(Function(F) IO.File.GetLastWriteTime(F)).ToArray
+            Assert.Equal(Spooled + 2, Printed.Length)
+            Assert.Matches("Total Sales : +25\.00(.|\n)*Cash +10\.00(.|\n)*Card +15\.00", IO.File.ReadAllText(Printed.Last))
+            Settle.BtnSettlement.PerformClick()
+            Assert.Equal(2, CInt(Value("Select Sess_Status from Tran_Session_Head where Sess_Code = @P0", Code)))
+            Assert.Empty(Messages)
         End Using
     End Sub
 
@@ -55,8 +77,7 @@ Public Class Session_Tests
             Start_Session()
             Sell(Open_Table(Host, "T4"), "Coffee")
             Tender_Key(Host.Sales, "", Keys.F6)
-            Dim Sess As New FrmSessionTouch
-            Sess.Show()
+            Dim Sess As FrmSessionTouch = Menu(Host, "Btn_Session")
             Assert.False(DirectCast(Field(Sess, "Btn_End"), Cls_Button).Enabled)
             Assert.Contains("open ticket", DirectCast(Field(Sess, "Lbl_Pend"), Label).Text)
             Sess.Close()

@@ -86,6 +86,17 @@ Friend Module Touch
         Messages.Clear()
     End Sub
 
+    ''' <summary>
+    ''' The tables' Back to Menu, then the menu's button Name: the screen it opens over the menu (Nothing
+    ''' when it opens none).
+    ''' </summary>
+    Friend Function Menu(ByVal Host As FrmTouch_Host, ByVal Name As String) As Form
+        If Host.Tables.Visible Then Click(Host.Tables.Controls.Find("Btn_Back", True)(0))
+        Click(Host.Controls.Find(Name, True)(0))
+        Application.DoEvents()
+        Return Host.Controls.OfType(Of Form).FirstOrDefault(Function(F) F IsNot Host.Tables AndAlso F.Visible)
+    End Function
+
     ''' <summary>No open ticket on dine-in table Table_No (what an earlier run left there).</summary>
     Friend Sub Free_Table(ByVal Table_No As Integer)
         Start()
