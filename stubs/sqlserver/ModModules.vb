@@ -1,6 +1,7 @@
 ' Stand-in for SQL Server (not the real product): stored procedures and functions of the SQL Server stand-in.
 ' CREATE PROCEDURE keeps the T-SQL text in the database's tsql_modules table and ClsExecutor runs the body
-' when it is called; CREATE FUNCTION (scalar) becomes a PL/pgSQL function that queries can call.
+' when it is called; CREATE FUNCTION (scalar) becomes a PL/pgSQL function that queries can call; CREATE TRIGGER
+' (AFTER INSERT / DELETE) becomes a PostgreSQL statement trigger whose transition tables are named inserted / deleted.
 Imports System.Collections.Concurrent
 Imports System.Text
 
@@ -19,6 +20,8 @@ Public Class ClsModule
     Public Params As New List(Of ClsParam)
     Public Body As List(Of ClsTsql_Stmt)
     Public Body_Start As Integer
+    Public Table_Name As String = ""
+    Public Events As New List(Of String)
     Public Returns_A As Integer = -1
     Public Returns_B As Integer = -1
     Public Ctx As ClsCtx
@@ -41,6 +44,15 @@ Public Module ModModules
         M.Name = Parts(Parts.Length - 1)
         If Parts.Length >= 3 Then M.Db = Parts(0)
         If I < T.Count AndAlso T(I).Is_Op(";") Then I += 2
+        If M.Kind = "TR" AndAlso I < T.Count AndAlso T(I).Up = "ON" Then
+            I += 1
+            Dim Tbl = ClsExecutor.Read_Raw_Name(T, I).Split("."c)
+            M.Table_Name = Tbl(Tbl.Length - 1)
+            While I < T.Count AndAlso T(I).Up <> "AS"
+                If {"INSERT", "DELETE", "UPDATE"}.Contains(T(I).Up) Then M.Events.Add(T(I).Up)
+                I += 1
+            End While
+        End If
         Dim P_A As Integer = I, P_B As Integer
         If I < T.Count AndAlso T(I).Is_Op("(") Then
             P_A = I + 1 : P_B = Rw.Match(I) : I = P_B + 1
@@ -95,6 +107,7 @@ Public Module ModModules
         Dim M As ClsModule = Parse_Module(Def)
         Dim Sch As String = Schema_Of(Exe, M)
         If M.Kind = "FN" Then Create_Pg_Function(Exe, M, Sch)
+        If M.Kind = "TR" Then Create_Pg_Trigger(Exe, M, Sch)
         Using Cmd = Exe.Command("INSERT INTO " & Sch & ".tsql_modules (name, kind, definition) VALUES (@n, @k, @d) " &
                                 "ON CONFLICT (name) DO UPDATE SET kind = excluded.kind, definition = excluded.definition, modified = localtimestamp")
             Cmd.Parameters.AddWithValue("n", M.Name)
@@ -122,6 +135,7 @@ Public Module ModModules
                 N = Cmd.ExecuteNonQuery()
             End Using
             If T(S.A + 1).Up = "FUNCTION" Then Exe.Pg_Exec("DROP FUNCTION IF EXISTS " & Sch & "." & ClsTsql_Rewriter.Pg_Ident(M.Name))
+            If T(S.A + 1).Up = "TRIGGER" Then Exe.Pg_Exec("DROP FUNCTION IF EXISTS " & Sch & "." & ClsTsql_Rewriter.Pg_Ident("tsql_tr_" & M.Name) & " CASCADE")
             If N = 0 AndAlso Not If_Exists Then Throw New ClsTsql_Error(3701, 11, "Cannot drop the " & T(S.A + 1).Text.ToLowerInvariant() & " '" & M.Name & "', because it does not exist or you do not have permission.")
         Next
     End Sub
@@ -166,6 +180,25 @@ Public Module ModModules
             " LANGUAGE plpgsql AS $tsqlfn$ DECLARE " & Decls.ToString() & " BEGIN " & Body.ToString() & " RETURN NULL; END $tsqlfn$"
         Exe.Pg_Exec("DROP FUNCTION IF EXISTS " & Sch & "." & ClsTsql_Rewriter.Pg_Ident(M.Name))
         Exe.Pg_Exec(Sql)
+    End Sub
+
+    ''' <summary>
+    ''' A trigger's body as a PL/pgSQL function run once a statement after each event it names (one PostgreSQL
+    ''' trigger an event, as transition tables allow only one event a trigger); inserted / deleted are its rows.
+    ''' </summary>
+    Private Sub Create_Pg_Trigger(ByVal Exe As ClsExecutor, ByVal M As ClsModule, ByVal Sch As String)
+        Dim Decls As New StringBuilder
+        Dim Body As New StringBuilder
+        Translate_List(M.Body, M.Ctx.T, Decls, Body)
+        Dim Fn As String = Sch & "." & ClsTsql_Rewriter.Pg_Ident("tsql_tr_" & M.Name)
+        Exe.Pg_Exec("DROP FUNCTION IF EXISTS " & Fn & " CASCADE")
+        Exe.Pg_Exec("CREATE FUNCTION " & Fn & "() RETURNS trigger LANGUAGE plpgsql SET search_path FROM CURRENT AS $tsqltr$ DECLARE " &
+                    Decls.ToString() & " BEGIN " & Body.ToString() & " RETURN NULL; END $tsqltr$")
+        For Each Ev In M.Events
+            Exe.Pg_Exec("CREATE TRIGGER " & ClsTsql_Rewriter.Pg_Ident(M.Name & "_" & Ev) & " AFTER " & Ev & " ON " & Sch & "." & ClsTsql_Rewriter.Pg_Ident(M.Table_Name) &
+                        If(Ev = "INSERT", " REFERENCING NEW TABLE AS inserted", If(Ev = "DELETE", " REFERENCING OLD TABLE AS deleted", " REFERENCING OLD TABLE AS deleted NEW TABLE AS inserted")) &
+                        " FOR EACH STATEMENT EXECUTE FUNCTION " & Fn & "()")
+        Next
     End Sub
 
     Private Sub Translate_List(ByVal Stmts As List(Of ClsTsql_Stmt), ByVal T As List(Of ClsTsql_Token), ByVal Decls As StringBuilder, ByVal Body As StringBuilder)

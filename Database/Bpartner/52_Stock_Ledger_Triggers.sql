@@ -1,0 +1,94 @@
+-- Bpartner: the database keeps Tran_Stock_Ledger (issue 26). The programs move stock by writing the lines of their
+-- stock entries and read the movements back from the ledger (current stock and stock ledger reports, bill edit and
+-- cancel, the purchase and sales reports): each line table's insert adds its lines to the ledger, a quantity in as
+-- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master.
+
+-- Purchase: types 1 / 2 by book, received and free quantity in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Purchase] ON [dbo].[Tran_Purc_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Purc_Date, getdate()), isnull(h.Purc_Date, getdate()), cast(d.Purc_Item_Code AS bigint), cast(d.Purc_BatchDtl_Code AS bigint), cast(d.Purc_BatchDtl_Code AS bigint), CASE WHEN h.Purc_Book_Type = 2 THEN 2 ELSE 1 END, CASE WHEN h.Purc_Book_Type = 2 THEN 2 ELSE 1 END, cast(d.Purc_No AS bigint), cast(d.Purc_No AS bigint), cast(d.Purc_Sno AS varchar(250)), isnull(d.Purc_Recd_Qty, 0) + isnull(d.Purc_Free_Qty, 0), isnull(d.Purc_Recd_Qty, 0) + isnull(d.Purc_Free_Qty, 0), cast(d.Purc_Comp AS int), cast(d.Purc_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Purc_Head h ON h.Purc_No = d.Purc_No
+END
+GO
+
+-- Purchase return: type 13, out.
+CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Return] ON [dbo].[Tran_PurcRet_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), cast(d.PurRet_Batch_Code AS bigint), cast(d.PurRet_Batch_Code AS bigint), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -isnull(d.PurRet_Qty, 0), -isnull(d.PurRet_Qty, 0), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_PurcRet_Head h ON h.PurRet_No = d.PurRet_No
+END
+GO
+
+-- Receipt note: type 70, received and free quantity in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Receipt_Note] ON [dbo].[Tran_PurcRn_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.PurRn_Date, getdate()), isnull(h.PurRn_Date, getdate()), cast(d.PurRn_Item_Code AS bigint), cast(d.PurRn_BatchDtl_Code AS bigint), cast(d.PurRn_BatchDtl_Code AS bigint), 70, 70, cast(d.PurRn_No AS bigint), cast(d.PurRn_No AS bigint), cast(d.PurRn_Sno AS varchar(250)), isnull(d.PurRn_Recd_Qty, 0) + isnull(d.PurRn_Free_Qty, 0), isnull(d.PurRn_Recd_Qty, 0) + isnull(d.PurRn_Free_Qty, 0), cast(d.PurRn_Comp AS int), cast(d.PurRn_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_PurcRn_Head h ON h.PurRn_No = d.PurRn_No
+END
+GO
+
+-- Damage stock entry: type 131, in (the entry adds to the batch).
+CREATE TRIGGER [dbo].[Trg_Stkled_Damage] ON [dbo].[Tran_Damage_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.DmgEnt_Date, getdate()), isnull(h.DmgEnt_Date, getdate()), cast(d.DmgEnt_Item_code AS bigint), cast(d.Dmgent_Batch_Code AS bigint), cast(d.Dmgent_Batch_Code AS bigint), 131, 131, cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_SlNo AS varchar(250)), isnull(d.DmgEnt_qty, 0), isnull(d.DmgEnt_qty, 0), cast(d.DmgEnt_Comp AS int), cast(d.DmgEnt_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Damage_Head h ON h.DmgEnt_No = d.DmgEnt_No
+END
+GO
+
+-- Stock update: type 34, the adjustment (physical less current).
+CREATE TRIGGER [dbo].[Trg_Stkled_Stock_Update] ON [dbo].[Tran_DorrevikUpdt_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.DorrevikUpdt_Date, getdate()), isnull(h.DorrevikUpdt_Date, getdate()), cast(d.DorrevikUpdt_Item_Code AS bigint), cast(d.DorrevikUpdt_BatchDtl_Code AS bigint), cast(d.DorrevikUpdt_BatchDtl_Code AS bigint), 34, 34, cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_Sno AS varchar(250)), isnull(d.DorrevikUpdt_Adj_Stock, 0), isnull(d.DorrevikUpdt_Adj_Stock, 0), cast(d.DorrevikUpdt_Comp AS int), cast(d.DorrevikUpdt_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_DorrevikUpdt_Head h ON h.DorrevikUpdt_No = d.DorrevikUpdt_No
+END
+GO
+
+-- Wastage: type 37, out.
+CREATE TRIGGER [dbo].[Trg_Stkled_Wastage] ON [dbo].[Tran_Wastage_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), cast(d.Wast_Batch_Code AS bigint), cast(d.Wast_Batch_Code AS bigint), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -isnull(d.Wast_Qty, 0), -isnull(d.Wast_Qty, 0), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Wastage_Head h ON h.Wast_No = d.Wast_No
+END
+GO
+
+-- Opening stock: type 33, in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Opening] ON [dbo].[Tran_Open_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Open_Date, getdate()), isnull(h.Open_Date, getdate()), cast(d.Open_Item_Code AS bigint), cast(d.Open_BatchDtl_Code AS bigint), cast(d.Open_BatchDtl_Code AS bigint), 33, 33, cast(d.Open_No AS bigint), cast(d.Open_No AS bigint), cast(d.Open_Sno AS varchar(250)), isnull(d.Open_Qty, 0), isnull(d.Open_Qty, 0), cast(d.Open_Comp AS int), cast(d.Open_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Open_Head h ON h.Open_No = d.Open_No
+END
+GO
+
+-- Sales: types 3 / 4 by book, sold and free quantity out.
+CREATE TRIGGER [dbo].[Trg_Stkled_Sales] ON [dbo].[Tran_Sales_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(d.Bill_Date, getdate()), isnull(d.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), cast(d.Bill_Batch_Code AS bigint), cast(d.Bill_Batch_Code AS bigint), CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
+  FROM inserted d
+END
+GO
+
+-- Sales return: type 27, in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Sales_Return] ON [dbo].[Tran_SalesRet_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.SalRet_Date, getdate()), isnull(h.SalRet_Date, getdate()), cast(d.SalRet_Item_Code AS bigint), cast(d.SalRet_Batch_Code AS bigint), cast(d.SalRet_Batch_Code AS bigint), 27, 27, cast(d.SalRet_No AS bigint), cast(d.SalRet_No AS bigint), cast(d.SalRet_Sno AS varchar(250)), isnull(d.SalRet_Qty, 0), isnull(d.SalRet_Qty, 0), cast(d.SalRet_Comp AS int), cast(d.SalRet_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_SalesRet_Head h ON h.SalRet_No = d.SalRet_No
+END
+GO
