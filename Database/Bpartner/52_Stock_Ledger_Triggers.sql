@@ -1,7 +1,8 @@
 -- Bpartner: the database keeps Tran_Stock_Ledger (issue 26). The programs move stock by writing the lines of their
 -- stock entries and read the movements back from the ledger (current stock and stock ledger reports, bill edit and
 -- cancel, the purchase and sales reports): each line table's insert adds its lines to the ledger, a quantity in as
--- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master.
+-- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master. Lines that name the
+-- batch (Mast_Item_Batch) post to its latest batch detail. A head saved after its lines gives them its date (and book).
 
 -- Purchase: types 1 / 2 by book, received and free quantity in.
 CREATE TRIGGER [dbo].[Trg_Stkled_Purchase] ON [dbo].[Tran_Purc_Dtl] AFTER INSERT
@@ -18,7 +19,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Return] ON [dbo].[Tran_PurcRet_Dtl] AF
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), cast(d.PurRet_Batch_Code AS bigint), cast(d.PurRet_Batch_Code AS bigint), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -isnull(d.PurRet_Qty, 0), -isnull(d.PurRet_Qty, 0), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
+  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -isnull(d.PurRet_Qty, 0), -isnull(d.PurRet_Qty, 0), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_PurcRet_Head h ON h.PurRet_No = d.PurRet_No
 END
 GO
@@ -38,7 +39,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Damage] ON [dbo].[Tran_Damage_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.DmgEnt_Date, getdate()), isnull(h.DmgEnt_Date, getdate()), cast(d.DmgEnt_Item_code AS bigint), cast(d.Dmgent_Batch_Code AS bigint), cast(d.Dmgent_Batch_Code AS bigint), 131, 131, cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_SlNo AS varchar(250)), isnull(d.DmgEnt_qty, 0), isnull(d.DmgEnt_qty, 0), cast(d.DmgEnt_Comp AS int), cast(d.DmgEnt_Loca AS int)
+  SELECT isnull(h.DmgEnt_Date, getdate()), isnull(h.DmgEnt_Date, getdate()), cast(d.DmgEnt_Item_code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Dmgent_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Dmgent_Batch_Code), 131, 131, cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_SlNo AS varchar(250)), isnull(d.DmgEnt_qty, 0), isnull(d.DmgEnt_qty, 0), cast(d.DmgEnt_Comp AS int), cast(d.DmgEnt_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Damage_Head h ON h.DmgEnt_No = d.DmgEnt_No
 END
 GO
@@ -58,7 +59,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Wastage] ON [dbo].[Tran_Wastage_Dtl] AFTER INSE
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), cast(d.Wast_Batch_Code AS bigint), cast(d.Wast_Batch_Code AS bigint), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -isnull(d.Wast_Qty, 0), -isnull(d.Wast_Qty, 0), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
+  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -isnull(d.Wast_Qty, 0), -isnull(d.Wast_Qty, 0), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Wastage_Head h ON h.Wast_No = d.Wast_No
 END
 GO
@@ -78,7 +79,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Sales] ON [dbo].[Tran_Sales_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(d.Bill_Date, getdate()), isnull(d.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), cast(d.Bill_Batch_Code AS bigint), cast(d.Bill_Batch_Code AS bigint), CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
+  SELECT isnull(d.Bill_Date, getdate()), isnull(d.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
   FROM inserted d
 END
 GO
@@ -88,7 +89,63 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Sales_Return] ON [dbo].[Tran_SalesRet_Dtl] AFTE
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.SalRet_Date, getdate()), isnull(h.SalRet_Date, getdate()), cast(d.SalRet_Item_Code AS bigint), cast(d.SalRet_Batch_Code AS bigint), cast(d.SalRet_Batch_Code AS bigint), 27, 27, cast(d.SalRet_No AS bigint), cast(d.SalRet_No AS bigint), cast(d.SalRet_Sno AS varchar(250)), isnull(d.SalRet_Qty, 0), isnull(d.SalRet_Qty, 0), cast(d.SalRet_Comp AS int), cast(d.SalRet_Loca AS int)
+  SELECT isnull(h.SalRet_Date, getdate()), isnull(h.SalRet_Date, getdate()), cast(d.SalRet_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), 27, 27, cast(d.SalRet_No AS bigint), cast(d.SalRet_No AS bigint), cast(d.SalRet_Sno AS varchar(250)), isnull(d.SalRet_Qty, 0), isnull(d.SalRet_Qty, 0), cast(d.SalRet_Comp AS int), cast(d.SalRet_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_SalesRet_Head h ON h.SalRet_No = d.SalRet_No
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Head] ON [dbo].[Tran_Purc_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.Purc_Date, DorrevikLed_Tran_Dt = i.Purc_Date, stkled_tran_type = CASE WHEN i.Purc_Book_Type = 2 THEN 2 ELSE 1 END, DorrevikLed_Tran_Type = CASE WHEN i.Purc_Book_Type = 2 THEN 2 ELSE 1 END
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.Purc_No AND Tran_Stock_Ledger.stkled_tran_type IN (1, 2)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Return_Head] ON [dbo].[Tran_PurcRet_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.PurRet_Date, DorrevikLed_Tran_Dt = i.PurRet_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.PurRet_No AND Tran_Stock_Ledger.stkled_tran_type IN (13)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Receipt_Note_Head] ON [dbo].[Tran_PurcRn_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.PurRn_Date, DorrevikLed_Tran_Dt = i.PurRn_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.PurRn_No AND Tran_Stock_Ledger.stkled_tran_type IN (70)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Damage_Head] ON [dbo].[Tran_Damage_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.DmgEnt_Date, DorrevikLed_Tran_Dt = i.DmgEnt_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.DmgEnt_No AND Tran_Stock_Ledger.stkled_tran_type IN (131)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Stock_Update_Head] ON [dbo].[Tran_DorrevikUpdt_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.DorrevikUpdt_Date, DorrevikLed_Tran_Dt = i.DorrevikUpdt_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.DorrevikUpdt_No AND Tran_Stock_Ledger.stkled_tran_type IN (34)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Wastage_Head] ON [dbo].[Tran_Wastage_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.Wast_Date, DorrevikLed_Tran_Dt = i.Wast_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.Wast_No AND Tran_Stock_Ledger.stkled_tran_type IN (37)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Opening_Head] ON [dbo].[Tran_Open_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.Open_Date, DorrevikLed_Tran_Dt = i.Open_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.Open_No AND Tran_Stock_Ledger.stkled_tran_type IN (33)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Sales_Return_Head] ON [dbo].[Tran_SalesRet_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.SalRet_Date, DorrevikLed_Tran_Dt = i.SalRet_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.SalRet_No AND Tran_Stock_Ledger.stkled_tran_type IN (27)
 END
 GO

@@ -3,7 +3,7 @@ Imports Mibevan
 
 ''' <summary>
 ''' The purchase, stock and GST reports of the back office against the SQL Server stand-in: a purchase of two items,
-''' a receipt note and a return typed into FrmPurchase (2001, 2018, 2002) and saved with F2, then each report opened
+''' a receipt note and a return typed into FrmPurchase (2001, 2018, 2002) and saved with F2 and a wastage (4006), then each report opened
 ''' from FrmMain, shown for today (F5) and read back from the report its report bar shows. The distributor, items
 ''' and documents are removed again.
 ''' </summary>
@@ -24,11 +24,28 @@ Public Class Reports_Tests
                                " (@P0, 'R987901', 'Test item 987901', 1, 1, 10, 10, 15, 16, 1, 1, 1, 1), (@P1, 'R987902', 'Test item 987902', 1, 1, 20, 20, 30, 32, 1, 1, 1, 1)", Item1, Item2)
             Enter_Document(2001, "INV/987901", {({"R987901", 5, 10}), ({"R987902", 2, 20})})
             Assert.Equal(1.0, Value("Select count(*) from Tran_Purc_Head where Purc_Dist_Code = @P0", Dist))
-            ' Nothing in the programs writes the stock ledger (the database keeps it): its rows of the purchase.
-            Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, Stkled_Qty, Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Comp, Stkled_Loca, stkled_tran_no)" &
-                               " Select BatchDtl_Item_Code, BatchDtl_Code, 1, BatchDtl_Recd_Qty, BatchDtl_Tran_Dt, BatchDtl_Tran_Dt, 1, 1, BatchDtl_Tran_No from Mast_Item_Batch_Dtl where BatchDtl_Item_Code in (@P0, @P1)", Item1, Item2)
             Enter_Document(2018, "DC/987901", {({"R987901", 5, 10}), ({"R987902", 2, 20})})
             Enter_Document(2002, "", {({"R987901", 2, 10})})
+            Enter_Wastage("R987901", "1")
+        End Sub
+
+        ''' <summary>Types Qty of item Item_Id into the wastage entry (4006) and saves (F2).</summary>
+        Private Shared Sub Enter_Wastage(ByVal Item_Id As String, ByVal Qty As String)
+            Using Closer As New Modal_Closer
+                Dim Frm As FrmStockUpdate = CType(Back_Office.Open_Menu(4006), FrmStockUpdate)
+                Try
+                    Application.DoEvents()
+                    Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+                    Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                    Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, Item_Id)
+                    Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 0)
+                    Frm.Bp_Item.BeginEdit(True)
+                    Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Qty)
+                    Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Finally
+                    Frm.Dispose()
+                End Try
+            End Using
         End Sub
 
         ''' <summary>Types the distributor and the Lines (item id, quantity, rate) into menu Menu_Id's FrmPurchase and saves (F2).</summary>
@@ -68,8 +85,9 @@ Public Class Reports_Tests
     ''' <summary>Removes the test masters and every document, stock and ledger row written for them.</summary>
     Private Shared Sub Remove_Rows()
         Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code in (@P0, @P1))", Item1, Item2)
+        Con.Execute_Params("Delete from Tran_Wastage_Head where Wast_No in (Select Wast_No from Tran_Wastage_Dtl where Wast_Item_Code in (@P0, @P1))", Item1, Item2)
         For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code",
-                                         "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Mast_Item:Item_Code"}
+                                         "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
         Next
         For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Distributor:Dist_Code"}
@@ -111,9 +129,9 @@ Public Class Reports_Tests
 
     <Fact>
     Public Sub Current_Stock_Report_Shows_The_Purchased_Stock()
-        Dim Rows As DataRow() = Report_Rows(4005, "ProdSum", "Item_Code in (" & Item1 & ", " & Item2 & ")")
-        Assert.Equal({5.0, 2.0}, Rows.OrderBy(Function(R) R("Item_Code")).Select(Function(R) Val(R("clo_qty") & "")))
-        Assert.Equal({50.0, 40.0}, Rows.OrderBy(Function(R) R("Item_Code")).Select(Function(R) Val(R("clo_amt") & "")))
+        ' The first item: 5 purchased, 5 received (its own batch), 2 returned and 1 wasted, at its cost of 10.
+        Dim Rows As DataRow() = Report_Rows(4005, "ProdSum", "Item_Code = " & Item1)
+        Assert.Equal({7.0, 70.0}, {Rows.Sum(Function(R) Val(R("clo_qty") & "")), Rows.Sum(Function(R) Val(R("clo_amt") & ""))})
     End Sub
 
     <Fact>
@@ -156,8 +174,8 @@ Public Class Reports_Tests
                 Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test item 987901")
                 Load_Button.PerformClick()
                 Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
-                Assert.Equal({"Opening Stock", "Purchase", "Closing Stock"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells("Tran_Type").Value & ""))
-                Assert.Equal(5.0, Val(Grid.Item("Clo_Qty", 2).Value & ""))
+                Assert.Equal({"Opening Stock", "Purchase", "Receipt Note", "Purchase Return", "Wastage entry", "Closing Stock"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells("Tran_Type").Value & ""))
+                Assert.Equal({5.0, 10.0, 8.0, 7.0, 7.0}, Enumerable.Range(1, 5).Select(Function(R) Val(Grid.Item("Clo_Qty", R).Value & "")))
             End Using
         Finally
             Frm.Dispose()

@@ -29,7 +29,7 @@ Public Class Stock_Tests
             Con.Execute_Params("Delete from " & P(0) & " where " & P(1) & " in (Select " & P(1) & " from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2))", Bulk, Pack1, Pack2)
             Con.Execute_Params("Delete from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
         Next
-        For Each Table_Key As String In {"Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Tran_Bulk_Dtl:Bulk_Item_Code", "Tran_Repack_Dtl:Rpk_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
+        For Each Table_Key As String In {"Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Tran_Bulk_Dtl:Bulk_Item_Code", "Tran_Repack_Dtl:Rpk_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
         Next
     End Sub
