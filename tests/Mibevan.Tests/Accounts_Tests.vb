@@ -26,7 +26,7 @@ Public Class Accounts_Tests
     Private Shared Sub Remove_Ledgers()
         Con.Execute_Params("Delete from Acc_Voucher where Vouch_Ledger_Code in (@P0, @P1)", Cash_Ledger, Rent_Ledger)
         Con.Execute_Params("Delete from Tran_Voucher where Vouch_Ledger_Code in (@P0, @P1)", Cash_Ledger, Rent_Ledger)
-        Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1, @P2, @P3)", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
+        Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1, @P2) or (Ledger_Code = @P3 and Ledger_Name = 'Test rent group')", Cash_Ledger, Rent_Ledger, Cash_Group, Rent_Group)
     End Sub
 
     ''' <summary>Types Text into each input box a job asks for, and closes its other dialogs.</summary>
