@@ -80,13 +80,13 @@ Partial Public Class Cls_Print
 
     ''' <summary>
     ''' Prints the acknowledgement of job card Print_RefNo (customer and engineer copies): the card with
-    ''' its customer (by the card's mobile), its item and its service type.
+    ''' its customer (by the card's mobile), its item, quantity, delivery date and complaint, and its service type.
     ''' </summary>
     Public Sub Print_JobCard_Acknowledgement()
         Dim Card As String = " From Srv_Tran_Job_Card_Head h with (nolock)"
-        Dv_Job_Detail = Load_Print_Dv("Select h.JobCard_No as JobCard_Ref_No, h.JobCard_Date, h.JobCard_Date as JobCard_Delivery_Date, h.JobCard_Est_Amt as JobCard_Amount," &
+        Dv_Job_Detail = Load_Print_Dv("Select h.JobCard_No as JobCard_Ref_No, h.JobCard_Date, isnull(h.JobCard_Delivery_Date, h.JobCard_Date) as JobCard_Delivery_Date, h.JobCard_Est_Amt as JobCard_Amount," &
                                       " isnull((Select top 1 Cust_Name from Mast_Customer where Cust_Mobile = h.JobCard_Cust_Mobile), '') as Cust_Name, h.JobCard_Cust_Mobile as Cust_Mobile," &
-                                      " isnull(h.JobCard_Srv_Type, 0) as JobCard_Item_Code, h.JobCard_Item as Item_Name, 1 as Jobcard_Qty, '' as JobCard_Complaint" & Card & " where h.JobCard_No = @P0",
+                                      " isnull(h.JobCard_Srv_Type, 0) as JobCard_Item_Code, h.JobCard_Item as Item_Name, isnull(h.Jobcard_Qty, 1) as Jobcard_Qty, isnull(h.JobCard_Complaint, '') as JobCard_Complaint" & Card & " where h.JobCard_No = @P0",
                                       "JobCard_Ack_Detail", "", Val(Prop_Print_RefNo))
         Dv_Job_Serive_Type = Load_Print_Dv("Select h.JobCard_Srv_Type as JobCard_Item_Code, s.Eng_Name as Srvtype_Name, h.JobCard_Est_Amt as JobCard_Srv_Amount" & Card &
                                            " inner join Srv_Mast_Engineer s with (nolock) on s.Eng_Code = h.JobCard_Srv_Type where h.JobCard_No = @P0", "JobCard_Ack_SrvType", "", Val(Prop_Print_RefNo))

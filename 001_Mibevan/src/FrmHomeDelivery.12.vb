@@ -441,16 +441,18 @@ Partial Public Class FrmHomeDelivery
 
 #Region "Fill"
     ''' <summary>
-    ''' Home delivery bills at the stage chosen in CmbType (Tran_Delivery.Deliv_Status, a new bill
-    ''' counting as Deliv_New) with their customer, delivery boy and remarks.
+    ''' Home delivery bills at the stage chosen in CmbType (Tran_Delivery.Deliv_Status; a bill of a
+    ''' delivery order type with no delivery row yet counting as Deliv_New) with their customer,
+    ''' delivery boy and remarks.
     ''' </summary>
     Private Sub Fill_Deliv_Bills(ByVal Bill_No As Long)
         Try
             If CmbType.SelectedIndex < 0 Then Exit Sub
             Con.Remove_DataTable("Deliv_Bills", False)
             Con.Fill_DataSet_Params("Select h.Bill_No, h.Bill_Ref_No, h.Bill_Date, h.Ctr_Code, h.Bill_Net_Amt, isnull(h.Bill_Due_Amt, 0) As Bill_Due_Amt, c.Cust_Name, d.Deliv_Remarks, d.Deliv_Date, b.DelBoy_Name" &
-                                    " from Tran_Sales_Head h inner join Tran_Delivery d on d.Deliv_Bill_No = h.Bill_No left outer join Mast_Customer c on c.Cust_Code = h.Bill_Cust_Code" &
-                                    " left outer join Mast_Delivery_Boy b on b.DelBoy_Code = d.Deliv_By where isnull(d.Deliv_Status, 1) = @P1 and (@P0 = 0 or h.Bill_No = @P0) order by h.Bill_No",
+                                    " from Tran_Sales_Head h left outer join Tran_Delivery d on d.Deliv_Bill_No = h.Bill_No left outer join Mast_Customer c on c.Cust_Code = h.Bill_Cust_Code" &
+                                    " left outer join Mast_Delivery_Boy b on b.DelBoy_Code = d.Deliv_By where isnull(d.Deliv_Status, 1) = @P1 and (@P0 = 0 or h.Bill_No = @P0)" &
+                                    " and (d.Deliv_Bill_No is not null or (h.Bill_Status = 1 and h.Bill_Order_Type in (Select Order_Type_Code from Mast_Order_Type where Order_Parent_Type = 2))) order by h.Bill_No",
                                     "Deliv_Bills", Bill_No, Val(CmbType.Items(CmbType.SelectedIndex).itemdata_id))
             Dim Dv As New DataView(Con_DataSet.Tables("Deliv_Bills"), "", "", DataViewRowState.CurrentRows)
             With Dgv_Deliv
@@ -1383,8 +1385,12 @@ Partial Public Class FrmHomeDelivery
             Con.Open()
             Con.BeginTransaction()
             For i As Integer = 0 To Rows.Count - 1
-                Con.Execute_Params("Update Tran_Delivery set Deliv_By = @P0, Deliv_Remarks = @P1, Deliv_Status = @P2, Deliv_Date = getdate(), User_Id = @P3, TS = getdate() where Deliv_Bill_No = @P4",
-                                   Boys(i), Dgv_Deliv.Item(FlexHd_Deliv_Remarks, Rows(i)).Value & "", Next_Stage, Login_Id, Val(Dgv_Deliv.Item(FlexHd_Bill_No, Rows(i)).Value & ""))
+                If Val(Con.Execute_Params("Update Tran_Delivery set Deliv_By = @P0, Deliv_Remarks = @P1, Deliv_Status = @P2, Deliv_Date = getdate(), User_Id = @P3, TS = getdate() where Deliv_Bill_No = @P4",
+                                   Boys(i), Dgv_Deliv.Item(FlexHd_Deliv_Remarks, Rows(i)).Value & "", Next_Stage, Login_Id, Val(Dgv_Deliv.Item(FlexHd_Bill_No, Rows(i)).Value & ""))) = 0 Then
+                    ' A bill made at the till has no delivery row until its first stage.
+                    Con.Execute_Params("Insert into Tran_Delivery (Deliv_Bill_No, Deliv_By, Deliv_Date, Deliv_Remarks, Deliv_Status, Ctr_Code, User_Id, TS) values (@P4, @P0, getdate(), @P1, @P2, @P5, @P3, getdate())",
+                                       Boys(i), Dgv_Deliv.Item(FlexHd_Deliv_Remarks, Rows(i)).Value & "", Next_Stage, Login_Id, Val(Dgv_Deliv.Item(FlexHd_Bill_No, Rows(i)).Value & ""), Dgv_Deliv.Item(FlexHd_Ctr_Code, Rows(i)).Value & "")
+                End If
             Next
             Con.CommitTransaction()
             If Stage = Home_Delivery_Type.Delivery_Slip Then

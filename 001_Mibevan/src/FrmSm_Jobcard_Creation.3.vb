@@ -856,8 +856,11 @@ Partial Class FrmSm_Jobcard_Creation
 
     ''' <summary>
     ''' Saves the job card (Srv_Tran_Job_Card_Head, numbered from Ref_Number 'JobCard', a group of its
-    ''' own) for the customer's mobile, the item, the service type and the estimate. The customer's
-    ''' name and mobile (starred) and the item are needed. The card's acknowledgement is printed.
+    ''' own) for the customer's mobile: the item, its quantity, warranty, service type, estimate,
+    ''' delivery date and complaint. A customer not yet known by that mobile is added to the customers
+    ''' (numbered from 'Ledger Master' as the customer master numbers them) with the name and address
+    ''' typed, where the card's prints read them. The customer's name and mobile (starred) and the item
+    ''' are needed. The card's acknowledgement is printed.
     ''' </summary>
     Private Function Save_JobCard() As Boolean
         Dim JobCard_No As Long
@@ -872,10 +875,19 @@ Partial Class FrmSm_Jobcard_Creation
         Try
             Con.Open()
             Con.BeginTransaction()
+            If Val(Con.GetValue_Params("Select count(*) from Mast_Customer where Cust_Mobile = @P0", Trim(TxtMobile.Text)) & "") = 0 Then
+                Dim Cust_Code As Long = Get_RefNum("Ledger Master", True)
+                Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Address_1, Cust_Address_2, Cust_Place, Cust_Status, Ts)" &
+                                   " values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, 1, getdate())", Cust_Code, "C" & Format(Cust_Code, "00000"), Trim(TxtCustName.Text),
+                                   Trim(TxtMobile.Text), Trim(TxtAddress1.Text), Trim(TxtAddress2.Text), Trim(TxtPlace.Text))
+                Set_RefNum("Ledger Master", Cust_Code)
+            End If
             JobCard_No = Get_RefNum("JobCard", True)
-            Con.Execute_Params("Insert into Srv_Tran_Job_Card_Head (JobCard_No, JobCard_Group_No, JobCard_Date, JobCard_Cust_Mobile, JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type)" &
-                               " values (@P0, @P0, @P1, @P2, @P3, @P4, @P5)", JobCard_No, Dtcarddate.Value.Date, Trim(TxtMobile.Text), Trim(Txtitem.Text), Val(TxtEstAmt.Text),
-                               If(CmbSrvCardtype.SelectedIndex < 0, 0, Val(dgv_servicetype.Item(0, CmbSrvCardtype.SelectedIndex).Value & "")))
+            Con.Execute_Params("Insert into Srv_Tran_Job_Card_Head (JobCard_No, JobCard_Group_No, JobCard_Date, JobCard_Cust_Mobile, JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type," &
+                               " Jobcard_Qty, JobCard_Warranty, JobCard_Delivery_Date, JobCard_Complaint) values (@P0, @P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8, @P9)",
+                               JobCard_No, Dtcarddate.Value.Date, Trim(TxtMobile.Text), Trim(Txtitem.Text), Val(TxtEstAmt.Text),
+                               If(CmbSrvCardtype.SelectedIndex < 0, 0, Val(dgv_servicetype.Item(0, CmbSrvCardtype.SelectedIndex).Value & "")),
+                               Val(txt_qty.Text), If(Chq_warranty.Checked, 1, 0), Dttodate.Value.Date, Trim(Txtcomplaint.Text))
             Set_RefNum("JobCard", JobCard_No)
             Con.CommitTransaction()
         Catch ex As Exception
@@ -889,6 +901,52 @@ Partial Class FrmSm_Jobcard_Creation
         PrintJobCard(JobCard_No)
         Return True
     End Function
+
+    ''' <summary>The key bar's buttons run their keys' jobs as the function keys do.</summary>
+    Private Sub FuncKey_Click(ByVal sender As Object, ByVal e As EventArgs) Handles FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
+        Try
+            If sender Is FuncKey_Type Then Exit Sub
+            Dim KeyValue As Integer = Get_Function_Prg_Code(GrpFuncKey, Val(Replace(sender.Name, "FuncKey_", "")), SCreencode)
+            If KeyValue <> 0 Then FunctionKey_Action(functkeypost, KeyValue)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FuncKey_Click", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>Enter moves on to the next box in the screen's order.</summary>
+    Private Sub Obj_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Chq_warranty.KeyDown, CmbSrvCardtype.KeyDown, Dtcarddate.KeyDown, Dttodate.KeyDown, TxtBillno.KeyDown, TxtCustName.KeyDown, TxtMobile.KeyDown, Txtitem.KeyDown
+        Try
+            If e.KeyCode <> Keys.Enter Then Exit Sub
+            e.Handled = True
+            Me.SelectNextControl(sender, True, True, True, True)
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Obj_KeyDown", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The Enter that moves on from the name is not typed into it.</summary>
+    Private Sub TxtCustName_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles TxtCustName.KeyPress
+        If e.KeyChar = vbCr Then e.Handled = True
+    End Sub
+
+    ''' <summary>A name cleared starts a new customer: the mobile and address of the one before go too.</summary>
+    Private Sub TxtCustName_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TxtCustName.TextChanged
+        If TxtCustName.Text <> "" Then Exit Sub
+        For Each Txt As Control In New Control() {TxtMobile, TxtAddress1, TxtAddress2, TxtPlace}
+            Txt.Text = ""
+        Next
+    End Sub
+
+    ''' <summary>An item cleared starts a new one: a quantity of one, no warranty, no complaint.</summary>
+    Private Sub Txtitem_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Txtitem.TextChanged
+        If Txtitem.Text <> "" Then Exit Sub
+        txt_qty.Text = "1" : Chq_warranty.Checked = False : Txtcomplaint.Text = ""
+    End Sub
+
+    ''' <summary>A service type ticked in the list is the card's service type.</summary>
+    Private Sub SrvChqlistbox_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles SrvChqlistbox.ItemCheck
+        If e.NewValue = CheckState.Checked AndAlso e.Index < CmbSrvCardtype.Items.Count Then CmbSrvCardtype.SelectedIndex = e.Index
+    End Sub
 
     ''' <summary>Closes the screen, asking first unless Force_Exit.</summary>
     Private Sub Exitscreen(ByVal Force_Exit As Boolean)

@@ -158,7 +158,8 @@ Public Class Production_Tests
 End Class
 
 ''' <summary>
-''' A service job card created (14009) for a customer's item, under a service type of the service type master.
+''' A service job card created (14009) for a customer's item, under a service type of the service type master, typed into
+''' the screen and saved with its key bar's Save button.
 ''' </summary>
 Public Class JobCard_Tests
 
@@ -170,40 +171,61 @@ Public Class JobCard_Tests
 
     <Fact>
     Public Sub Job_Card_Created_For_The_Customers_Item()
-        Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
-        Con.Execute_Params("Delete from Srv_Mast_Engineer where Eng_Code = 987801")
+        Remove_Card()
         Con.Execute_Params("Insert into Srv_Mast_Engineer (Eng_Code, Eng_Type, Eng_Id, Eng_Name, Eng_Status) values (987801, @P0, 'R987801', 'Test repair 987801', 1)", CInt(ClsTransaction.Transaction.Nt_SrvType_Master))
         Dim Frm As FrmSm_Jobcard_Creation = Nothing
         Try
             Using Closer As New Modal_Closer
                 Frm = CType(Back_Office.Open_Menu(14009), FrmSm_Jobcard_Creation)
                 Application.DoEvents()
-                Dim Name_Box As Control = Frm.Controls.Find("TxtCustName", True).Single()
+                Dim Box = Function(Name As String) CType(GetType(FrmSm_Jobcard_Creation).GetProperty(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), Control)
                 ' Saving with no customer is the mistake the screen checks.
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Customer Name cannot be empty"))
-                Name_Box.Text = "Test customer 987801" : Frm.TxtMobile.Text = Mobile : Frm.Txtitem.Text = "Test phone 987801" : Frm.TxtEstAmt.Text = "250"
-                Frm.CmbSrvCardtype.SelectedItem = "Test repair 987801"
-                ' Saved, the card's acknowledgement is printed (CUPS PDF printer).
+                ' The customer, the item with its quantity, warranty, service, dates, estimate and complaint, each box left with Enter.
+                Back_Office.Type_Key(Box("TxtCustName"), "Test customer 987801")
+                Back_Office.Type_Key(Frm.TxtMobile, Mobile)
+                Back_Office.Type_Key(Frm.TxtAddress1, "12 Test Street")
+                Back_Office.Type_Key(Frm.TxtPlace, "Kochi")
+                Back_Office.Type_Key(Frm.Txtitem, "Test phone 987801")
+                Back_Office.Type_Key(Box("txt_qty"), "2")
+                CType(Box("Chq_warranty"), CheckBox).Checked = True
+                Back_Office.Type_Key(Box("Chq_warranty"), Nothing)
+                Frm.SrvChqlistbox.SetItemChecked(Frm.SrvChqlistbox.Items.IndexOf("Test repair 987801"), True)
+                CType(Box("Dttodate"), DateTimePicker).Value = Today.AddDays(3)
+                Back_Office.Type_Key(Box("Dttodate"), Nothing)
+                Back_Office.Type_Key(Frm.TxtEstAmt, "250")
+                Box("Txtcomplaint").Text = "No display"
+                ' Saved with the key bar's Save (F2) button, the card's acknowledgement is printed (CUPS PDF printer).
                 Get_JobCard_Print_Config()
                 Dim Prints As Integer = Order_Tests.Printouts(), Until As Date = Now.AddSeconds(20)
-                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Frm.FuncKey_2.PerformClick()
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Please note the Job Card No"))
                 Do While Order_Tests.Printouts() = Prints And Now < Until
                     Application.DoEvents() : Threading.Thread.Sleep(50)
                 Loop
                 Assert.True(Order_Tests.Printouts() > Prints, "No job card printout / " & String.Join(" / ", Closer.Texts))
                 Assert.False(Closer.Texts.Any(Function(T) T.Contains("Print")), String.Join(" / ", Closer.Texts))
-                Dim Card As DataRow = Get_Row("Select JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type, JobCard_Date from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
-                Assert.Equal({"Test phone 987801", "250", "987801", Today.ToString("d")}, {Card(0) & "", Val(Card(1) & "").ToString, Card(2) & "", CDate(Card(3)).ToString("d")})
+                Dim Card As DataRow = Get_Row("Select JobCard_Item, JobCard_Est_Amt, JobCard_Srv_Type, JobCard_Date, Jobcard_Qty, JobCard_Warranty, JobCard_Delivery_Date, JobCard_Complaint from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
+                Assert.Equal({"Test phone 987801", "250", "987801", Today.ToString("d"), "2", "1", Today.AddDays(3).ToString("d"), "No display"},
+                             {Card(0) & "", Val(Card(1) & "").ToString, Card(2) & "", CDate(Card(3)).ToString("d"), Val(Card(4) & "").ToString, Card(5) & "", CDate(Card(6)).ToString("d"), Card(7) & ""})
+                ' The new customer is kept by the mobile, with the name and address the card's prints read.
+                Dim Cust As DataRow = Get_Row("Select Cust_Name, Cust_Address_1, Cust_Place from Mast_Customer where Cust_Mobile = @P0", Mobile)
+                Assert.Equal({"Test customer 987801", "12 Test Street", "Kochi"}, {Cust(0) & "", Cust(1) & "", Cust(2) & ""})
                 ' The screen is cleared for the next card.
-                Assert.Equal("", Name_Box.Text)
+                Assert.Equal({"", "1", ""}, {Box("TxtCustName").Text, Box("txt_qty").Text, Box("Txtcomplaint").Text})
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
-            Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
-            Con.Execute_Params("Delete from Srv_Mast_Engineer where Eng_Code = 987801")
+            Remove_Card()
         End Try
+    End Sub
+
+    Private Shared Sub Remove_Card()
+        Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
+        Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (Select Cust_Code from Mast_Customer where Cust_Mobile = @P0)", Mobile)
+        Con.Execute_Params("Delete from Mast_Customer where Cust_Mobile = @P0", Mobile)
+        Con.Execute_Params("Delete from Srv_Mast_Engineer where Eng_Code = 987801")
     End Sub
 
     Private Shared Function Get_Row(ByVal Sql As String, ByVal ParamArray Values() As Object) As DataRow

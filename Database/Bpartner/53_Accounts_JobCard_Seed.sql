@@ -64,3 +64,7 @@ BEGIN
   WHERE i.Dist_Code > 0 AND NOT EXISTS (SELECT 1 FROM Mast_Acc_Ledger l WHERE l.Ledger_Code = i.Dist_Code)
 END
 GO
+-- A job card keeps the quantity, warranty, delivery date and complaint typed for its item (14009), which its
+-- acknowledgement prints (Cls_Print.Print_JobCard_Acknowledgement).
+ALTER TABLE [dbo].[Srv_Tran_Job_Card_Head] ADD [Jobcard_Qty] decimal(18,3) NULL, [JobCard_Warranty] int NULL, [JobCard_Delivery_Date] datetime NULL, [JobCard_Complaint] varchar(max) NULL
+GO
