@@ -44,6 +44,17 @@ GO
 -- The cash tender posts to the Cash ledger.
 UPDATE [dbo].[Mast_Tender] SET Acc_Ledger_Fk = '10000001' WHERE TenderType = 1
 GO
+-- The till's tender list shows five tenders: the credit sale (type 3, offered to a customer allowed credit, kept as
+-- the outstanding the customer receipt 6001 takes) among them, and type 6 under the name the code gives it, the due
+-- bill (kept as the due the due receipt 6002 takes).
+UPDATE [dbo].[Mast_Tender] SET DisplayOrder = '3' WHERE TID_Pk = 3
+GO
+UPDATE [dbo].[Mast_Tender] SET Description = 'Due Bill', Print_Name = 'Due Bill', Tender_Prefix = 'DU', DisplayOrder = '4' WHERE TID_Pk = 6
+GO
+UPDATE [dbo].[Mast_Tender] SET DisplayOrder = '5' WHERE TID_Pk = 5
+GO
+UPDATE [dbo].[Mast_Tender] SET DisplayOrder = '6' WHERE TID_Pk = 2
+GO
 -- Distributor codes start above the customers' and ledgers' (the outlet sync sets the counter so).
 UPDATE [dbo].[Ref_Number] SET Ref_Number = 1000000 WHERE Ref_Type = 'Dist Master' AND Ref_Number < 1000000
 GO
