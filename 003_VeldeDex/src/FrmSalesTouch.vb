@@ -1185,8 +1185,10 @@ Public Class FrmSalesTouch
 
         End If
 
-        ' This opens the full tender, using the same discount precedence as the compact one.
+        ' This opens the full tender, using the same discount precedence as the compact one. Its credit
+        ' sale is the customer's (the ledger the credit is posted to).
         Me.Controls.Add(_Panel_Tender_Full)
+        Panel_Tender.Tender_Customer_Code = Val(Prop_Cust_Dv.Item(0)("Cust_Code") & "")
         Panel_Tender.On_CreateControl()
 
         Panel_Tender.Tender_Cash_Disc_Perc = Val(Panel_Ticket.Ticket_Dis_Perc)

@@ -3,8 +3,9 @@ Imports VeldeDex
 Imports Mibevan
 
 ''' <summary>
-''' Bills made at the till taken up by the back office: a delivery bill through the home delivery stages (3004) and
-''' a credit sale received against in the customer receipt (6001), each screen opened as FrmMain opens it.
+''' Bills made at the till taken up by the back office: a delivery bill through the home delivery stages (3004),
+''' a credit sale received against in the customer receipt (6001) and a cash bill posted to the accounts (11022) and
+''' seen in the account reports, each screen opened as FrmMain opens it.
 ''' </summary>
 Public Class Back_Office_Jobs_Tests
 
@@ -106,5 +107,47 @@ Public Class Back_Office_Jobs_Tests
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Rows()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' A cash bill of the till posted by the manual accounts posting (11022, F2) is seen under the ledgers the posting
+    ''' names: the day book lists its cash line, the trial balance its sales group, and the balance sheet its cash in
+    ''' the current assets.
+    ''' </summary>
+    <Fact>
+    Public Sub Till_Sale_Posted_Is_Seen_In_The_Account_Reports()
+        Messages.Clear()
+        Free_Table(27)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session() : Messages.Clear()
+            Sell(Open_Table(Host, "T27"), "Tea")
+            Tender_Key(Host.Sales, "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Dim Posting As New FrmAccPosting
+            Posting.Show()
+            Posting.DtpFromDt.Value = CDate(Value("Select Bill_Date from Tran_Sales_Head where Bill_No = @P0", Bill))
+            Posting.DtpToDt.Value = Posting.DtpFromDt.Value
+            Run(Posting, "OnKeyDown", New KeyEventArgs(Keys.F2))
+            Posting.Dispose()
+            Dim Voucher As Long = Val(Value("Select Bill_AccVouc_No from Tran_Sales_Head where Bill_No = @P0", Bill) & "")
+            Assert.True(Voucher <> 0, "Not posted; dialogs: " & String.Join(" | ", Messages))
+            Dim Posted = Function(Ledger As String) Format(Math.Abs(CDec(Value("Select sum(Vouch_Amt) from Acc_Voucher v inner join Mast_Acc_Ledger l on l.Ledger_Code = v.Vouch_Ledger_Code where v.Vouch_No = @P0 and l.Ledger_Name = @P1", Voucher, Ledger))), "0.00")
+            Dim Rows = Function(Frm As FrmRep_Ledger) Frm.Bp_OutSum.Rows.Cast(Of DataGridViewRow)
+            For Each Report In {FrmRep_Ledger.Bp_Leder_Report.LedRep_DayBook, FrmRep_Ledger.Bp_Leder_Report.LedRep_Trial_Balance, FrmRep_Ledger.Bp_Leder_Report.LedRep_Balance_Sheet}
+                Dim Frm As New FrmRep_Ledger With {.Transaction_Type = Report}
+                Frm.Show()
+                Select Case Report
+                    Case FrmRep_Ledger.Bp_Leder_Report.LedRep_DayBook
+                        ' The day's sales voucher against the sales ledger: its cash line, debited with the day's cash.
+                        Assert.Contains(Rows(Frm), Function(R) R.Cells("Ledger_Name").Value & "" = "Cash" And R.Cells("Debit").Value & "" = Posted("Cash"))
+                    Case FrmRep_Ledger.Bp_Leder_Report.LedRep_Trial_Balance
+                        Assert.Contains(Rows(Frm), Function(R) R.Cells("Ledger_Name").Value & "" = "Sales Accounts" And Val(R.Cells("Credit").Value & "") > 0)
+                        Assert.Contains(Rows(Frm), Function(R) R.Cells("Ledger_Name").Value & "" = "Current Assets")
+                    Case Else
+                        Assert.Contains(Rows(Frm), Function(R) R.Cells("Ledger_Name").Value & "" = "Current Assets")
+                End Select
+                Frm.Dispose()
+            Next
+        End Using
     End Sub
 End Class
