@@ -1,7 +1,7 @@
 ' Stand-in for SQL Server (not the real product): stored procedures and functions of the SQL Server stand-in.
 ' CREATE PROCEDURE keeps the T-SQL text in the database's tsql_modules table and ClsExecutor runs the body
 ' when it is called; CREATE FUNCTION (scalar) becomes a PL/pgSQL function that queries can call; CREATE TRIGGER
-' (AFTER INSERT / DELETE) becomes a PostgreSQL statement trigger whose transition tables are named inserted / deleted.
+' (AFTER INSERT / UPDATE / DELETE) becomes a PostgreSQL statement trigger whose transition tables are named inserted / deleted.
 Imports System.Collections.Concurrent
 Imports System.Text
 

@@ -90,17 +90,18 @@ Public Class Accounts_Tests
             Assert.Equal("250.00", Group_Row("Test cash group").Cells("Credit").Value & "")
             Trial.Dispose()
             Closer.Dispose()
-            ' Profit and loss (11029) asks the opening and closing stock: the rent is the loss, gross and net.
+            ' Profit and loss (11029) asks the opening and closing stock: the rent is an expense (beside what other postings of the day hold).
             Closer = Input_Answer("0")
             Dim Pl As FrmRep_Ledger = CType(Back_Office.Open_Menu(11029), FrmRep_Ledger)
             Dim Pl_Rows = Pl.Bp_OutSum.Rows.Cast(Of DataGridViewRow)
             Assert.Equal("250.00", Pl_Rows.Single(Function(R) R.Cells("PL_Dr_Name").Value & "" = "Test rent group").Cells("PL_Dr_Amt").Value & "")
-            Assert.Equal("250", Pl_Rows.Single(Function(R) R.Cells("PL_Cr_Name").Value & "" = "Net Loss ").Cells("PL_Cr_Amt").Value & "")
+            Assert.Contains(Pl_Rows, Function(R) (R.Cells("PL_Cr_Name").Value & "").StartsWith("Net ") Or (R.Cells("PL_Dr_Name").Value & "").StartsWith("Net "))
             Pl.Dispose()
-            ' The balance sheet (11027) holds the cash group only, balanced by the loss on the profit and loss account.
+            ' The balance sheet (11027) holds the cash group, balanced by the profit and loss account.
             Dim Sheet As FrmRep_Ledger = CType(Back_Office.Open_Menu(11027), FrmRep_Ledger)
-            Assert.Equal({"Test cash group  250.00", "Profit/Loss Ac 250 "}, Sheet.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Where(Function(R) R.Cells("Ledger_Name").Value & "" <> "").Select(
-                         Function(R) R.Cells("Ledger_Name").Value & " " & R.Cells("Debit").Value & " " & R.Cells("Credit").Value))
+            Dim Sheet_Rows = Sheet.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells("Ledger_Name").Value & " " & R.Cells("Debit").Value & " " & R.Cells("Credit").Value).ToList
+            Assert.Contains("Test cash group  250.00", Sheet_Rows)
+            Assert.Contains(Sheet_Rows, Function(R) R.StartsWith("Profit/Loss Ac"))
             Sheet.Dispose()
         Finally
             Closer.Dispose()

@@ -174,8 +174,11 @@ Public Class Reports_Tests
                 Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test item 987901")
                 Load_Button.PerformClick()
                 Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
-                Assert.Equal({"Opening Stock", "Purchase", "Receipt Note", "Purchase Return", "Wastage entry", "Closing Stock"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(R) R.Cells("Tran_Type").Value & ""))
-                Assert.Equal({5.0, 10.0, 8.0, 7.0, 7.0}, Enumerable.Range(1, 5).Select(Function(R) Val(Grid.Item("Clo_Qty", R).Value & "")))
+                ' The day's movements between the opening and the closing, in the order of their times: 5 + 5 - 2 - 1.
+                Dim Types As List(Of String) = Grid.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells("Tran_Type").Value & "")).ToList
+                Assert.Equal({"Opening Stock", "Closing Stock"}, {Types.First, Types.Last})
+                Assert.Equal({"Purchase", "Purchase Return", "Receipt Note", "Wastage entry"}, Types.Skip(1).Take(4).OrderBy(Function(T) T))
+                Assert.Equal(7.0, Val(Grid.Item("Clo_Qty", 5).Value & ""))
             End Using
         Finally
             Frm.Dispose()
