@@ -917,7 +917,7 @@ Partial Class FrmSm_Jobcard_Creation
     Private Sub Obj_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Chq_warranty.KeyDown, CmbSrvCardtype.KeyDown, Dtcarddate.KeyDown, Dttodate.KeyDown, TxtBillno.KeyDown, TxtCustName.KeyDown, TxtMobile.KeyDown, Txtitem.KeyDown
         Try
             If e.KeyCode <> Keys.Enter Then Exit Sub
-            e.Handled = True
+            e.Handled = True : e.SuppressKeyPress = True
             Me.SelectNextControl(sender, True, True, True, True)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Obj_KeyDown", ex, "", MsgBoxStyle.Critical)

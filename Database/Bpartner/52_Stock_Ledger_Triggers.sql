@@ -149,3 +149,9 @@ BEGIN
   FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.SalRet_No AND Tran_Stock_Ledger.stkled_tran_type IN (27)
 END
 GO
+-- The stock the seed puts in its batches (touch seed, offline seed) enters the ledger as opening stock (type 33).
+INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+SELECT cast(getdate() AS date), cast(getdate() AS date), b.Batch_Item_Code, isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = b.Batch_Code), b.Batch_Code),
+  isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = b.Batch_Code), b.Batch_Code), 33, 33, 0, 0, '0', b.Batch_Cur_Stock, b.Batch_Cur_Stock, 1, 1
+FROM Mast_Item_Batch b WHERE isnull(b.Batch_Cur_Stock, 0) <> 0
+GO
