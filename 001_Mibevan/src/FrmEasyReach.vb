@@ -68,8 +68,8 @@ Public Class FrmEasyReach
             End If
             Dim Customers As String = " from Mast_Customer where isnull(Cust_Status, 1) = 1 and isnull(Cust_Mobile, '') <> '' and (@P1 = 0 or Cust_Area_Code = @P1)"
             Count = CInt(Val(Con.GetValue_Params("Select count(*)" & Customers, Template_Code, Area_Code) & ""))
-            Con.Execute_Params("Insert into Sms_Tran_Notify (Tran_Status, Tran_Temp_Code, Tran_No, Tran_RefNo, Tran_Ctr_Code, Tran_User_Id, TS)" &
-                               " Select 0, @P0, Cust_Code, Cust_Code, @P2, @P3, getdate()" & Customers, Template_Code, Area_Code, Till_Name & "", Login_Id & "")
+            Con.Execute_Params("Insert into Sms_Tran_Notify (Tran_Status, Tran_Temp_Code, Tran_No, Tran_Ctr_Code, Tran_User_Id, TS)" &
+                               " Select 0, @P0, Cust_Code, @P2, @P3, getdate()" & Customers, Template_Code, Area_Code, Till_Name & "", Login_Id & "")
             Con.CommitTransaction()
         Catch ex As Exception
             Con.RollBack()

@@ -78,7 +78,7 @@ CREATE TABLE [dbo].[Info_Backup] (
   [Bak_Name_Diff] varchar(250) NULL,
   [Bak_Name_Full] varchar(250) NULL,
   [Bak_DateTime] datetime NULL,
-  [Bak_Manual] varchar(250) NULL
+  [Bak_Manual] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Info_Outlet] (
@@ -105,7 +105,7 @@ CREATE TABLE [dbo].[Info_Version_History] (
   [His_Status] int NULL,
   [His_Remarks] varchar(max) NULL,
   [His_Ts] datetime NULL,
-  [His_Id] varchar(100) NULL
+  [His_Id] bigint IDENTITY(1,1)
 )
 GO
 CREATE TABLE [dbo].[Mast_Acc_Ledger] (
@@ -1492,8 +1492,8 @@ CREATE TABLE [dbo].[Sms_Tran_Notify] (
   [Tran_Status] int NULL,
   [Tran_Response] varchar(max) NULL,
   [Tran_Temp_Code] bigint NULL,
-  [Tran_No] bigint NULL,
-  [Tran_RefNo] bigint NULL,
+  [Tran_No] varchar(50) NULL,
+  [Tran_RefNo] bigint IDENTITY(1,1),
   [Tran_Sub_Details] varchar(max) NULL,
   [Tran_Ctr_Code] varchar(50) NULL,
   [Tran_User_Id] varchar(100) NULL,
