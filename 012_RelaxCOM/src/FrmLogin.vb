@@ -52,7 +52,7 @@ Public Class FrmLogin
             If IO.File.Exists("Relax_Backup.exe") Then
                 If Not Check_Application_Running("Relax_Backup", "") Then
                     Dim Backup_Proc As New Process()
-                    Process.Start("Relax_Backup")
+                    Process.Start("Relax_Backup.exe")
                 End If
             Else
                 ShowMsg("", "", "Relax_Backup.exe not found", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
