@@ -201,7 +201,8 @@ Partial Public Class Bp_Report
     ''' <summary>
     ''' Fills the body and total grids again from Report_View (new data, a filter or a sort). With
     ''' group-by columns a subtotal row follows each group, the group's value standing on its first
-    ''' row only; the total grid holds the aggregates of every row.
+    ''' row only; the total grid holds the aggregates of every row. As the rows come back the grid
+    ''' makes a cell current again, from which the dashboard's refresh re-selects its row.
     ''' </summary>
     Public Sub ReFill()
         Try
@@ -244,7 +245,6 @@ Partial Public Class Bp_Report
                     FieldCellChart_MaxValue(i) = Max_Value
                 End If
             Next
-            Dgv_Body.CurrentCell = Nothing
             Lbl_Status.Text = Prop_Report_View.Count & " Records"
             If Pan_Chart.Visible Then Show_Chart()
         Catch ex As Exception
