@@ -73,17 +73,19 @@ Public Class RelaxCOM_Tests
         With_Branch(
             Sub(Branch, Branch_Id)
                 Two_Bills(Branch, Date.Today)
-                ' The branch's 12-month chart is left out: Mono's chart control adds no chart areas.
+                ' The branch's 12-month chart is left out: Mono's chart control adds no chart areas (a box at each drawing).
                 Using Closer As New Modal_Closer, Frm As New Frm_DashBoard
                     Frm.Show()
                     For Each Grid In {"Rep_Sales_Data", "Rep_Sales_CellChart"}
                         Dim Sales As ZendeNo.Bp_Report = Frm.Controls.Find(Grid, True).Single
                         Assert.Equal(120.75, CDbl(Report_Row(Sales, "Branch_Name", Branch_Id).Cells("Today_TY").Value))
                     Next
-                    ' A bill more, then Refresh (as its 60-second timer does).
-                    Run_Sql("insert into MibeVan_HQ..Tran_Sales_Head (Bill_No, Bill_Outlet_Code, Bill_Date, Bill_Net_Amt, Bill_Book_Type, Bill_Status) values (3, @p0, @p1, 9.25, 1, 1)", Branch, Date.Today)
-                    CType(Frm.Controls.Find("BtnRefresh", True).Single, Button).PerformClick()
-                    Assert.Equal(130, CDbl(Report_Row(Frm.Controls.Find("Rep_Sales_Data", True).Single, "Branch_Name", Branch_Id).Cells("Today_TY").Value))
+                    ' A bill more, then Refresh (as its 60-second timer does); again, after the first refresh.
+                    For Each Bill In {New With {.No = 3, .Amt = 9.25, .Total = 130.0}, New With {.No = 4, .Amt = 5.0, .Total = 135.0}}
+                        Run_Sql("insert into MibeVan_HQ..Tran_Sales_Head (Bill_No, Bill_Outlet_Code, Bill_Date, Bill_Net_Amt, Bill_Book_Type, Bill_Status) values (@p2, @p0, @p1, @p3, 1, 1)", Branch, Date.Today, Bill.No, Bill.Amt)
+                        CType(Frm.Controls.Find("BtnRefresh", True).Single, Button).PerformClick()
+                        Assert.Equal(Bill.Total, CDbl(Report_Row(Frm.Controls.Find("Rep_Sales_Data", True).Single, "Branch_Name", Branch_Id).Cells("Today_TY").Value))
+                    Next
                     Frm.Close()
                 End Using
             End Sub)
