@@ -44,15 +44,23 @@ End Class
 Public Class RelaxEasyReach_Tests
     Implements IClassFixture(Of Easy_Reach_Running)
 
-    ''' <summary>Puts one pending notification (a new one: its earlier rows are gone) and waits until the service closes it.</summary>
+    ''' <summary>
+    ''' Puts one pending notification as 001's Insert_SMS_Notify queues it (a new one: its earlier rows
+    ''' are gone; its Tran_RefNo the table's identity) and waits until the service closes it.
+    ''' </summary>
     Private Shared Function Notify(ByVal Temp_Code As Integer, ByVal Tran_No As Long, ByVal Sub_Details As String, Optional ByVal Seconds As Integer = 20) As String
-        Run_Sql("Delete from Sms_Tran_Notify where Tran_RefNo = @p0", Tran_No)
-        Run_Sql("Insert into Sms_Tran_Notify (Tran_Status, Tran_Temp_Code, Tran_No, Tran_RefNo, Tran_Sub_Details, TS) values (0, @p0, @p1, @p1, @p2, getdate())", Temp_Code, Tran_No, Sub_Details)
+        Run_Sql("Delete from Sms_Tran_Notify where Tran_Temp_Code = @p0 and Tran_No = @p1", Temp_Code, Tran_No)
+        Run_Sql("Insert into Sms_Tran_Notify (Tran_Status, Tran_Temp_Code, Tran_No, Tran_Sub_Details, TS) values (0, @p0, @p1, @p2, getdate())", Temp_Code, Tran_No, Sub_Details)
+        Return Closed(Temp_Code, Tran_No, Seconds)
+    End Function
+
+    ''' <summary>The response of the notification once the service has closed it ("" while it stays pending).</summary>
+    Private Shared Function Closed(ByVal Temp_Code As Integer, ByVal Tran_No As Long, Optional ByVal Seconds As Integer = 20) As String
         For I As Integer = 1 To Seconds * 2
-            If Val(Run_Sql("Select Tran_Status from Sms_Tran_Notify where Tran_RefNo = @p0", Tran_No) & "") = 1 Then Exit For
+            If Val(Run_Sql("Select Tran_Status from Sms_Tran_Notify where Tran_Temp_Code = @p0 and Tran_No = @p1", Temp_Code, Tran_No) & "") = 1 Then Exit For
             Threading.Thread.Sleep(500)
         Next
-        Return Run_Sql("Select Tran_Response from Sms_Tran_Notify where Tran_RefNo = @p0 and Tran_Status = 1", Tran_No) & ""
+        Return Run_Sql("Select Tran_Response from Sms_Tran_Notify where Tran_Temp_Code = @p0 and Tran_No = @p1 and Tran_Status = 1", Temp_Code, Tran_No) & ""
     End Function
 
     Private Shared Sub Customer(ByVal Code As Long, ByVal Name As String, ByVal Mobile As String)
@@ -85,6 +93,21 @@ Public Class RelaxEasyReach_Tests
     End Sub
 
     <Fact>
+    Public Sub Sends_The_Promotional_Sms_Easy_Reach_Queued_To_Its_Customers_And_The_Rest_Of_The_Queue()
+        Run_Sql("Delete from Sms_Mast_Template where Temp_Code in (999999, 2002); Insert into Sms_Mast_Template (Temp_Code, Temp_Message, Temp_UD_Message) values (2002, 'Welcome <<Cust_Name>>', ''); Insert into Sms_Mast_Template (Temp_Code, Temp_Message) values (999999, 'Sale today')")
+        Customer(9021, "Gita", "9876500021")
+        Customer(9022, "Hari", "9876500022")
+        ' As 001's Easy Reach (FrmEasyReach.Queue_Message) queues it: a row a customer, Tran_No its code.
+        Run_Sql("Delete from Sms_Tran_Notify where Tran_Temp_Code = 999999; Insert into Sms_Tran_Notify (Tran_Status, Tran_Temp_Code, Tran_No, Tran_Ctr_Code, Tran_User_Id, TS) Select 0, 999999, Cust_Code, 'Serve', 'admin', getdate() from Mast_Customer where Cust_Code in (9021, 9022)")
+        Assert.StartsWith("Sent to 919876500022", Notify(2002, 9022, ""))
+        Dim Response As String = Closed(999999, 9021)
+        Dim Sent = Kept("sms")
+        Dim Message = Sent.Last(Function(M) CStr(M("message")) = "Sale today")
+        Assert.Equal("919876500021,9876500022", CStr(Message("mobile")))
+        Assert.Equal({"Sent to 919876500021,9876500022, message id " & (Sent.IndexOf(Message) + 1), Response}, {Response, Closed(999999, 9022)})
+    End Sub
+
+    <Fact>
     Public Sub Sends_A_WhatsApp_Batch_And_Records_Each_Messages_Result_A_Bad_Mobile_Is_Closed_Unsent()
         Api(4002, "http://127.0.0.1:18081/whatsapp", "application/json", "={""refno"":""<<refno>>"",""mobile"":""<<custmobile>>"",""name"":""<<custname>>""}")
         Customer(9002, "Bina", "9876500002")
@@ -92,7 +115,7 @@ Public Class RelaxEasyReach_Tests
         Dim Response As String = Notify(4002, 9002, "")
         Dim Sent = Kept("whatsapp")
         Dim Message = Sent.Last(Function(M) CStr(M("mobile")) = "9876500002")
-        Assert.Equal({"9002", "Bina"}, {CStr(Message("refno")), CStr(Message("name"))})
+        Assert.Equal({Run_Sql("Select Tran_RefNo from Sms_Tran_Notify where Tran_Temp_Code = 4002 and Tran_No = '9002'") & "", "Bina"}, {CStr(Message("refno")), CStr(Message("name"))})
         Assert.Equal("Queued as message " & (Sent.IndexOf(Message) + 1), Response)
         Assert.Equal("Error:Invalid Mobile number 12345", Notify(4002, 9012, ""))
         Assert.DoesNotContain(Kept("whatsapp"), Function(M) CStr(M("mobile")) = "12345")

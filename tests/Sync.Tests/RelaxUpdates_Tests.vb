@@ -56,6 +56,8 @@ Public Class RelaxUpdates_Tests
                 Assert.Equal("9.9.9.9", Con.GetValue("Select Ver_Cur from Info_Version"))
                 Assert.Equal("Script 01", Con.GetValue("Select Ver_RelNotes_Path from Info_Version"))
                 Assert.Equal(Old_Version & ">9.9.9.9:Relax Updates applied", Con.GetValue("Select top 1 His_Ver_From + '>' + His_Ver_To + ':' + His_Remarks from Info_Version_History order by His_Id desc"))
+                ' The run keeps its history row's id, which the database gives it.
+                Assert.Equal("9.9.9.9", Con.GetValue("Select His_Ver_To from Info_Version_History where His_Id = " & CLng(Member(Frm, "Patch_His_Id"))))
                 Assert.Contains("Running Scripts\01.sql", File.ReadAllText(Pkg & "/Patch_Log/Relax_Updates.log"))
             Finally
                 Con.Execute("Update Info_Version set Ver_Cur = '" & Old_Version & "', Ver_RelNotes_Path = ''")
