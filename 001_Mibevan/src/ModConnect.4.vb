@@ -57,6 +57,12 @@ Partial Module ModConnect
 
         Try
 
+            ' The licence is given its folder and the registered server's connection before its
+            ' customer id is read below; the connection follows a new address when one comes back.
+            Con.Build_Connection_Server_DataSource(Server_DataSource)
+            Con.Build_Connection_String(Server_DataSource, Database_Name, Server_Password, "")
+            MyLic.License_File_Path = MyappPath
+            MyLic.License_Connection = Con
             If InStr(Server_DataSource, ".", CompareMethod.Binary) > 0 And InStr(Server_DataSource, ",", CompareMethod.Binary) > 0 Then
                 Dim New_Server_IP As String
                 New_Server_IP = MyApi.Get_Current_IP(MyLic.License_Customer_Id)

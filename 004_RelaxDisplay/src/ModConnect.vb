@@ -94,11 +94,20 @@ Module ModConnect
 
         Try
 
+            ' The licence is given its folder and the registered server's connection before its
+            ' customer id is read below; the connection follows a new address when one comes back.
+            Con.Build_Connection_Server_DataSource(Server_DataSource)
+            Con.Build_Connection_String(Server_DataSource, Till_User_id, Till_password, "")
+            MyLic.License_File_Path = MyappPath
+            MyLic.License_Connection = Con
             ' A data source with both a dot and a comma, such as host.name,1433, is replaced by
             ' the address Get_Current_IP returns for the licence customer id.
             If InStr(Server_DataSource, ".") > 0 And InStr(Server_DataSource, ",") > 0 Then
                 Dim get_ip As New Cls_API
-                Server_DataSource = get_ip.Get_Current_IP(MyLic.License_Customer_Id)
+                ' Cls_API answers "" when the cloud keeps no address for the customer: the registered
+                ' one stays then, as 001 keeps it.
+                Dim New_Server_IP As String = get_ip.Get_Current_IP(MyLic.License_Customer_Id)
+                If New_Server_IP <> "" Then Server_DataSource = New_Server_IP
             End If
             ' Keep this order: data source, connection string, handing Con to the library, then
             ' Open. Only configuration errors are caught here, and any other exception reaches the
