@@ -182,7 +182,7 @@ Partial Public Class FrmLoginTouch
                     If System.IO.File.Exists("Relax_Backup.exe") Then
                         If Not Check_Application_Running("Relax_Backup", "") Then
                             BackupPrcs = New Process
-                            Process.Start("Relax_Backup")
+                            Process.Start("Relax_Backup.exe")
                         End If
                     End If
 

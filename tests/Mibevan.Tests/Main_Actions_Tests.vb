@@ -417,14 +417,13 @@ Public Class Main_Actions_Tests
         Con.Fill_DataSet("Select * from Info_Backup", "Info_Backup_Before", False)
         Before = Con_DataSet.Tables("Info_Backup_Before").Rows(0)
         Try
-            ' As 011's backup records it: the full and differential files of an hour ago.
-            Con.Execute_Params("Update Info_Backup set Bak_Name_Full = 'Full\Bak_98884.bak', Bak_Name_Diff = 'Diff\Bak_1_98884.bak', Bak_DateTime = @P0, Bak_Manual = '1900-01-01'", Now.AddHours(-1))
+            ' As 011's backup records a full one (an hour ago), the external backup's time as the seed has it (none yet).
+            Con.Execute_Params("Update Info_Backup set Bak_Name_Full = 'Full\Bak_98884.bak', Bak_DateTime = @P0", Now.AddHours(-1))
             Using Typist As Timer = Answering(Texts), Frm As New ZendeNo.FrmManualBackup With {.Tag = "1084"}
                 ' As Mnu_External_Backup (1084) opens it, shown without its modal loop; it first asks for the disk.
                 Frm.Show()
-                Assert.Contains("USB/Removable Hard Disk", Texts(0))
+                Assert.Contains("USB/Removable Hard Disk", Texts.Single)
                 Assert.Equal("Full\Bak_98884.bak", Field(Frm, "LblFullBackup").Text)
-                Assert.Equal("Diff\Bak_1_98884.bak", Field(Frm, "LblDiffBackup").Text)
                 Assert.StartsWith(" 1 Hours", Field(Frm, "LblBackup").Text)
                 Assert.Equal("", Field(Frm, "LblManBackup").Text)
             End Using

@@ -101,6 +101,46 @@ Public Class Start_Tests
         Assert.True(Con_DataSet.Tables("User_Master").Rows.Count > 0)
     End Sub
 
+    ''' <summary>The processes whose command line runs 011's backup tray (Mono names every program "mono").</summary>
+    Private Shared Function Backup_Trays() As List(Of Integer)
+        Dim Trays As New List(Of Integer)
+        For Each Pid As String In Directory.GetDirectories("/proc").Select(Function(D) Path.GetFileName(D)).Where(Function(N) N.All(AddressOf Char.IsDigit))
+            Try
+                If File.ReadAllText("/proc/" & Pid & "/cmdline").Contains("Relax_Backup.exe") Then Trays.Add(CInt(Pid))
+            Catch ex As Exception
+            End Try
+        Next
+        Return Trays
+    End Function
+
+    <Fact>
+    Public Sub Start_On_An_Address_And_Port_Shows_No_Connection_Box_And_The_Login_Starts_The_Backup_Tray()
+        ' Registered as "address,port", which the start looks up in the cloud by the licence's customer id.
+        Assert.Equal("", New ZendeNo.Cls_RegisterIni With {.Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_Password = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"),
+                                                           .Get_Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")}.Write())
+        Using Closer As New Modal_Closer
+            ModStart.Start_Up()
+            Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Server connection failed"))
+        End Using
+        ' The login starts the backup tray beside the program (the current folder), which takes its first backup.
+        Dim Folder As String = Environment.CurrentDirectory, Running As List(Of Integer) = Backup_Trays()
+        Dim Last_Backup As String = Con.GetValue("Select Bak_DateTime from Info_Backup") & ""
+        Try
+            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+            Assert.True(Start_And_Login())
+            For I As Integer = 1 To 60
+                If Con.GetValue("Select Bak_DateTime from Info_Backup") & "" <> Last_Backup Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Assert.NotEqual(Last_Backup, Con.GetValue("Select Bak_DateTime from Info_Backup") & "")
+        Finally
+            Environment.CurrentDirectory = Folder
+            For Each Pid As Integer In Backup_Trays().Except(Running)
+                Process.GetProcessById(Pid).Kill()
+            Next
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Seeded_Admin_Logs_In_Behind_The_Licence_Check()
         Assert.True(Start_And_Login())

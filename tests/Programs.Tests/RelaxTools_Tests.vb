@@ -178,14 +178,15 @@ Public Class RelaxTools_Tests
     <Fact>
     Public Sub Hides_The_Coupon_Tender_And_Asks_To_Confirm_The_Bill_Print()
         Dim Hidden = Run_Sql("select Hide from Mast_Tender where TenderType = 5")
-        Run_Sql("insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value, Cfg_Caption) values (15, 1, '0', 'Test confirm print')")
+        ' The sales screen's confirmation to print (15/1), as the seed ships it.
+        Dim Confirm = Run_Sql("select Cfg_value from Mast_Config where Cfg_Screen_Code = 15 and Cfg_KeyValue = 1")
         Try
             Assert.Contains(Run_Tool("Tender Hide Coupon"), Function(T) T.EndsWith("Completed"))
             Assert.Equal(1, CInt(Run_Sql("select Hide from Mast_Tender where TenderType = 5")))
             Assert.Contains(Run_Tool("Confirm Bill Print"), Function(T) T.EndsWith("Completed"))
-            Assert.Equal("1", Run_Sql("select Cfg_value from Mast_Config where Cfg_Caption = 'Test confirm print'"))
+            Assert.Equal("1", Run_Sql("select Cfg_value from Mast_Config where Cfg_Screen_Code = 15 and Cfg_KeyValue = 1"))
         Finally
-            Run_Sql("delete from Mast_Config where Cfg_Caption = 'Test confirm print'")
+            Run_Sql("update Mast_Config set Cfg_value = @p0 where Cfg_Screen_Code = 15 and Cfg_KeyValue = 1", Confirm)
             Run_Sql("update Mast_Tender set Hide = @p0 where TenderType = 5", Hidden)
         End Try
     End Sub
