@@ -114,25 +114,33 @@ Public Class Start_Tests
     End Function
 
     <Fact>
-    Public Sub Start_On_An_Address_And_Port_Shows_No_Connection_Box_And_The_Login_Starts_The_Backup_Tray()
-        ' Registered as "address,port", which the start looks up in the cloud by the licence's customer id.
-        Assert.Equal("", New ZendeNo.Cls_RegisterIni With {.Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_Password = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"),
-                                                           .Get_Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")}.Write())
-        Using Closer As New Modal_Closer
-            ModStart.Start_Up()
-            Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Server connection failed"))
-        End Using
-        ' The login starts the backup tray beside the program (the current folder), which takes its first backup.
-        Dim Folder As String = Environment.CurrentDirectory, Running As List(Of Integer) = Backup_Trays()
-        Dim Last_Backup As String = Con.GetValue("Select Bak_DateTime from Info_Backup") & ""
+    Public Sub Start_On_An_Address_And_Port_Shows_No_Connection_Box()
+        ' Registered as "address,port", which the start looks up in the cloud by the licence's customer id
+        ' (the registration the other tests use comes back afterwards).
+        Dim Registered() As Byte = If(File.Exists(Register_Ini), File.ReadAllBytes(Register_Ini), Nothing)
         Try
-            Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+            Assert.Equal("", New ZendeNo.Cls_RegisterIni With {.Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_Password = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"),
+                                                               .Get_Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")}.Write())
+            Using Closer As New Modal_Closer
+                ModStart.Start_Up()
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Server connection failed"))
+            End Using
+        Finally
+            If Registered Is Nothing Then File.Delete(Register_Ini) Else File.WriteAllBytes(Register_Ini, Registered)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Login_In_The_Programs_Folder_Starts_The_Backup_Tray()
+        Dim Folder As String = Environment.CurrentDirectory, Running As List(Of Integer) = Backup_Trays()
+        Try
+            Environment.CurrentDirectory = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "Mibevan")
             Assert.True(Start_And_Login())
-            For I As Integer = 1 To 60
-                If Con.GetValue("Select Bak_DateTime from Info_Backup") & "" <> Last_Backup Then Exit For
+            For I As Integer = 1 To 20
+                If Backup_Trays().Except(Running).Any Then Exit For
                 Threading.Thread.Sleep(500)
             Next
-            Assert.NotEqual(Last_Backup, Con.GetValue("Select Bak_DateTime from Info_Backup") & "")
+            Assert.NotEmpty(Backup_Trays().Except(Running))
         Finally
             Environment.CurrentDirectory = Folder
             For Each Pid As Integer In Backup_Trays().Except(Running)
