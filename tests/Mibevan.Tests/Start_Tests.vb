@@ -101,6 +101,54 @@ Public Class Start_Tests
         Assert.True(Con_DataSet.Tables("User_Master").Rows.Count > 0)
     End Sub
 
+    ''' <summary>The processes whose command line runs 011's backup tray (Mono names every program "mono").</summary>
+    Private Shared Function Backup_Trays() As List(Of Integer)
+        Dim Trays As New List(Of Integer)
+        For Each Pid As String In Directory.GetDirectories("/proc").Select(Function(D) Path.GetFileName(D)).Where(Function(N) N.All(AddressOf Char.IsDigit))
+            Try
+                If File.ReadAllText("/proc/" & Pid & "/cmdline").Contains("Relax_Backup.exe") Then Trays.Add(CInt(Pid))
+            Catch ex As Exception
+            End Try
+        Next
+        Return Trays
+    End Function
+
+    <Fact>
+    Public Sub Start_On_An_Address_And_Port_Shows_No_Connection_Box()
+        ' Registered as "address,port", which the start looks up in the cloud by the licence's customer id
+        ' (the registration the other tests use comes back afterwards).
+        Dim Registered() As Byte = If(File.Exists(Register_Ini), File.ReadAllBytes(Register_Ini), Nothing)
+        Try
+            Assert.Equal("", New ZendeNo.Cls_RegisterIni With {.Get_Installation_Type = "Server", .Get_Till_Name = "Serve", .Get_Server_Password = Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"),
+                                                               .Get_Server_DataSource = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")}.Write())
+            Using Closer As New Modal_Closer
+                ModStart.Start_Up()
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Server connection failed"))
+            End Using
+        Finally
+            If Registered Is Nothing Then File.Delete(Register_Ini) Else File.WriteAllBytes(Register_Ini, Registered)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Login_In_The_Programs_Folder_Starts_The_Backup_Tray()
+        Dim Folder As String = Environment.CurrentDirectory, Running As List(Of Integer) = Backup_Trays()
+        Try
+            Environment.CurrentDirectory = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "Mibevan")
+            Assert.True(Start_And_Login())
+            For I As Integer = 1 To 20
+                If Backup_Trays().Except(Running).Any Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+            Assert.NotEmpty(Backup_Trays().Except(Running))
+        Finally
+            Environment.CurrentDirectory = Folder
+            For Each Pid As Integer In Backup_Trays().Except(Running)
+                Process.GetProcessById(Pid).Kill()
+            Next
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Seeded_Admin_Logs_In_Behind_The_Licence_Check()
         Assert.True(Start_And_Login())
