@@ -156,6 +156,9 @@ Module Mod_Webservice_Sti
 
             TmpSqlTable = "TmpRep_" & Till_Name & "_Sti"
 
+            Sql = "if exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo." & TmpSqlTable & "') and [Type] = 'U') Drop table " & TmpSqlTable
+            Con.Execute(Sql)
+
             Sql = "Select"
             Sql = Sql & " Sti_No, Sti_Ref_No, Sti_Date"
             Sql = Sql & ", STI_Branch_Code, Branch_Id, Branch_Name"
