@@ -611,9 +611,9 @@ Partial Public Class FrmOutPending
     ''' </summary>
     Private Function Insert_Dist_Payment_Approval(ByVal Seq As Long, ByVal No As Long, ByVal Tran_No As Long, ByVal Ref_No As String, ByVal Tran_Type As Integer, ByVal Amount As Double, ByVal Dist_Code As Long, ByVal Ref_Date As String) As String
         Try
-            Con.Execute_Params("Insert into Tran_Out_Distributor_Approval (Out_App_No, Out_App_Ref_No, Out_App_Date, Out_App_Distcode, Out_app_trantype, Out_App_Tranno, Out_App_Refno, Out_App_RefAmt, Out_App_Refdate)" &
-                               " values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8)", Seq, No, Prop_SystemDate, Dist_Code, Tran_Type, Tran_No, Ref_No, Amount,
-                               If(IsDate(Ref_Date), CDate(Ref_Date), CObj(DBNull.Value)))
+            Con.Execute_Params("Insert into Tran_Out_Distributor_Approval (Out_App_No, Out_App_Ref_No, Out_App_Date, Out_App_Distcode, Out_app_trantype, Out_App_Tranno, Out_App_Refno, Out_App_RefAmt, Out_App_Refdate, User_Id)" &
+                               " values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, @P8, @P9)", Seq, No, Prop_SystemDate, Dist_Code, Tran_Type, Tran_No, Ref_No, Amount,
+                               If(IsDate(Ref_Date), CDate(Ref_Date), CObj(DBNull.Value)), Login_Id)
             Return String.Empty
         Catch ex As Exception
             Return ex.Message

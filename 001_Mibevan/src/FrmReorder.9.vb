@@ -456,7 +456,7 @@ Partial Public Class FrmReorder
             Con.Fill_DataSet_Params("Select D.DistItem_Item_Code As Item_Code, Item_Name, isnull(D.DistItem_Cost, 0) As Net_Cost" &
                                     ", isnull((Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = D.DistItem_Item_Code), D.DistItem_Mrp) As Mrp" &
                                     ", isnull((Select sum(Batch_Cur_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = D.DistItem_Item_Code), 0) As Cur_Stock" &
-                                    ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl S where S.Bill_Item_Code = D.DistItem_Item_Code and S.Bill_Date >= @P1), 0) As Sales_Qty" &
+                                    ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl S where S.Bill_Item_Code = D.DistItem_Item_Code and S.Bill_No in (Select Bill_No from Tran_Sales_Head where Bill_Date >= @P1)), 0) As Sales_Qty" &
                                     " From " & If(Indent, "(Select Item_Code As DistItem_Item_Code, Item_Net_Cost As DistItem_Cost, Item_Mrp As DistItem_Mrp, @P0 As DistItem_Dist_Code From Mast_Item)", "Mast_Dist_Item_Dtl") & " D Inner join Mast_Item I with (nolock) on I.Item_Code = D.DistItem_Item_Code and I.Item_Status = 1" &
                                     " where D.DistItem_Dist_Code = @P0 Order by Item_Name", "Reorder_Dist_Items", Code, Prop_SystemDate.AddMonths(-Months))
             Dim Items As DataTable = Con_DataSet.Tables("Reorder_Dist_Items")
@@ -552,7 +552,7 @@ Partial Public Class FrmReorder
                                         ", (Select sum(Batch_Damage_Stock) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Damage_Stock" &
                                         ", (Select max(Batch_Selling) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Selling" &
                                         ", (Select max(Batch_Mrp) From Mast_Item_Batch B where B.Batch_Item_Code = S.SchItem_Item_Code) As Mrp" &
-                                        ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl D where D.Bill_Item_Code = S.SchItem_Item_Code and D.Bill_Date >= Cast(S.SchItem_LastUpdt_Time As Date)), 0) As Sold_Qty" &
+                                        ", isnull((Select sum(Bill_Qty) From Tran_Sales_Dtl D where D.Bill_Item_Code = S.SchItem_Item_Code and D.Bill_No in (Select Bill_No from Tran_Sales_Head where Bill_Date >= Cast(S.SchItem_LastUpdt_Time As Date))), 0) As Sold_Qty" &
                                         " From Mast_Schedule_Item_Dtl S Inner join Mast_Item I on I.Item_Code = S.SchItem_Item_Code" &
                                         " where @P0 in (S.SchItem_sch1, S.SchItem_sch2, S.SchItem_sch3, S.SchItem_sch4) Order by Item_Name", "Reorder_Schedule_Items", Sch_Code)
                 Dim Items As DataTable = Con_DataSet.Tables("Reorder_Schedule_Items")

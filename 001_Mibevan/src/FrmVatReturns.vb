@@ -42,7 +42,7 @@ Public Class FrmVatReturns
             Case Report_GstReturns.GstReturns_Returns
                 Sql = "Select Bill_Vat_Perc Tax_Perc, count(distinct Bill_No) Bills, sum(Bill_Net_Amt - Bill_Vat_Amt - isnull(Bill_Cess_Amt, 0)) Taxable_Amt"
                 Sql &= ", sum(isnull(Bill_Sgst_Amt, 0)) Sgst_Amt, sum(isnull(Bill_cgst_Amt, 0)) Cgst_Amt, sum(Bill_Vat_Amt) Tax_Amt, sum(isnull(Bill_Cess_Amt, 0)) Cess_Amt, sum(Bill_Net_Amt) Net_Amt"
-                Sql &= " from Tran_Sales_Dtl where Bill_Date >= @P0 and Bill_Date < @P1 group by Bill_Vat_Perc order by Bill_Vat_Perc"
+                Sql &= " from Tran_Sales_Dtl where Bill_No in (Select Bill_No from Tran_Sales_Head where Bill_Date >= @P0 and Bill_Date < @P1) group by Bill_Vat_Perc order by Bill_Vat_Perc"
                 MyRep.Report_View = Get_View(Sql, "Gstr1_Report", From_Dt, To_Dt)
                 Add_Tax_Columns()
             Case Report_GstReturns.Session_Report

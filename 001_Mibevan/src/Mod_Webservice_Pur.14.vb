@@ -117,7 +117,7 @@ Partial Module Mod_Webservice_Pur
         Sql += " where DorrevikLed_Tran_Dt between '" & DtpFromDt & "' and '" & DtpToDt & "'"
         Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type                      "
 
-        Sql += ") stkled on DorrevikLed_Item_Code=BatchDtl_Item_Code and DorrevikLed_BatchDtl_Code=BatchDtl_Code"
+        Sql += ") stkled on Stkled_Item_Code=BatchDtl_Item_Code and Stkled_BatchDtl_Code=BatchDtl_Code"
         Sql += " Where "
         If Drill_Down_Report_Book_Type > 0 Then
             Sql += " Purc_Book_Type = " & Drill_Down_Report_Book_Type

@@ -391,6 +391,11 @@ Module Mod_SalOrdUpdateData
                 If SalOrdNo = 0 Then Throw New Exception("Sales order number cannot be empty")
 
                 If Val(Bp_InvTotal.Item(1, 93).Value) <> 0 Then
+                    ' The advance the request carries, taken in cash: the one tender line Insert_Payment writes.
+                    Dim Advance_Line(19) As String
+                    Advance_Line(0) = "A. Cash" : Advance_Line(1) = Val(Bp_InvTotal.Item(1, 93).Value) : Advance_Line(2) = TenderType.Cash
+                    Advance_Line(17) = Advance_Line(1) : Advance_Line(19) = TenderType.Cash
+                    Paym_Result = String.Join("!#%&", Advance_Line)
                     str_Error = Insert_Payment(ReceiptNo, Prop_Tran_Type, SalOrdRefNo, Val(Bp_InvTotal.Item(1, 111).Value), Bp_InvTotal.Item(1, 98).Value, Bp_InvTotal.Item(1, 110).Value, False, 0)
                     If str_Error <> String.Empty Then Throw New Exception(str_Error)
                 End If

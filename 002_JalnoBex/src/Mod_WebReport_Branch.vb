@@ -105,7 +105,7 @@ Module Mod_WebReport_Branch
                         ' The sort column must appear in the query result, or building the view
                         ' fails and the error path is taken. The rows are serialized in this
                         ' sorted order.
-                        dv = New DataView(Con_DataSet.Tables("Sti_MonSum_Report"), "", "Sti_Date", DataViewRowState.CurrentRows)
+                        dv = New DataView(Con_DataSet.Tables("Sti_MonSum_Report"), "", "Sto_Date", DataViewRowState.CurrentRows)
                         ' Json.NET writes a DataTable as an array of row objects keyed by column
                         ' name, so "data" is a JSON array.
                         jsonDate = """data"":" + JsonConvert.SerializeObject(dv.ToTable)

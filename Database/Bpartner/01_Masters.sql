@@ -1407,7 +1407,7 @@ CREATE TABLE [dbo].[Mast_User] (
   [User_Admin] int NULL,
   [User_Code] int NULL,
   [User_Id] varchar(50) NULL,
-  [User_Pin] int NULL,
+  [User_Pin] varchar(10) NULL,
   [User_Password] varchar(50) NULL,
   [TS] datetime NULL
 )

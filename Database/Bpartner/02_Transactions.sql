@@ -629,7 +629,10 @@ CREATE TABLE [dbo].[Tran_DorrevikUpdt_Head] (
 GO
 CREATE TABLE [dbo].[Tran_Einvoice_Head] (
   [Einv_Type] varchar(250) NULL,
-  [Bill_No] bigint NULL
+  [Bill_No] bigint NULL,
+  [IRN] varchar(250) NULL,
+  [AckNo] varchar(250) NULL,
+  [AckDate] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Gift_Voucher_Dtl] (
@@ -872,7 +875,8 @@ CREATE TABLE [dbo].[Tran_Out_Distributor_Approval] (
   [Out_App_RefAmt] decimal(18,3) NULL,
   [Out_App_Refdate] datetime NULL,
   [Out_App_Ref_No] bigint NULL,
-  [Out_App_Date] datetime NULL
+  [Out_App_Date] datetime NULL,
+  [User_Id] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Paym_Dtl] (
@@ -1383,7 +1387,6 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl] (
   [Bill_Exchange_amt] decimal(18,3) NULL,
   [Bill_Outlet_Code] bigint NULL,
   [Bill_Batch_Code] bigint NULL,
-  [Bill_Date] datetime NULL,
   [Bill_Book_Type] int NULL,
   [Bill_Qty] decimal(18,3) NULL,
   [Bill_Free_Qty] decimal(18,3) NULL,

@@ -24,7 +24,7 @@ SELECT b.*,
   CAST(NULL AS decimal(18,3)) AS [Bill_Void_qty]
 FROM [dbo].[Tran_Paym_Dtl] b
 GO
--- The tenders of one payment (Bill_Paym_No) side by side, as the payment, expense, income and chit reports read them.
+-- The tenders of one payment (Bill_Paym_No) side by side, and the ledger of its bank tender (cheque, NEFT ...), as the payment, expense, income and chit reports read them.
 CREATE VIEW [dbo].[View_Payment_Payment] AS
 SELECT Bill_Paym_No,
   sum(case when Bill_Paym_TenderType = 1 then Bill_Paym_Amount else 0 end) AS [Cash],
@@ -37,7 +37,8 @@ SELECT Bill_Paym_No,
   max(case when Bill_Paym_TenderType = 2 then Bill_Paym_Ref_Name end) AS [ChqBankName],
   max(case when Bill_Paym_TenderType = 2 then Bill_Paym_Ref_Date end) AS [ChqDate],
   max(case when Bill_Paym_TenderType = 2 then Bill_Paym_Ref_Number end) AS [ChqNo],
-  max(case when Bill_Paym_TenderType = 4 then Bill_Paym_Ref_Number end) AS [CardNo]
+  max(case when Bill_Paym_TenderType = 4 then Bill_Paym_Ref_Number end) AS [CardNo],
+  max(case when Bill_Paym_TenderType <> 1 then Bill_Paym_Ledger end) AS [Bill_Paym_Ledger]
 FROM [dbo].[Tran_Paym_Dtl] GROUP BY Bill_Paym_No
 GO
 CREATE VIEW [dbo].[View_ChitReceipt_Payment] AS

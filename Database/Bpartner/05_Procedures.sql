@@ -356,7 +356,8 @@ BEGIN
   WHILE EXISTS (SELECT * FROM Mast_Tender WHERE Tid_Pk > @Code)
   BEGIN
     SELECT @Code = min(Tid_Pk) FROM Mast_Tender WHERE Tid_Pk > @Code
-    SELECT @Name = replace(isnull(Print_Name, cast(Tid_Pk AS varchar(20))), ' ', '_') FROM Mast_Tender WHERE Tid_Pk = @Code
+    -- Named as the reports name a tender's column (Get_Tender_Names: its Description, letters and digits only).
+    SELECT @Name = replace(replace(replace(replace(isnull(Description, cast(Tid_Pk AS varchar(20))), ' ', ''), '-', ''), '.', ''), '/', '') FROM Mast_Tender WHERE Tid_Pk = @Code
     SET @Sql = @Sql + ', sum(case when Bill_Paym_TenderCode = ' + cast(@Code AS varchar(20)) + ' then Bill_Paym_Amount else 0 end) as [Tend_' + @Name + ']'
   END
   IF OBJECT_ID('dbo.Tmp_Bill_Payment') IS NOT NULL DROP TABLE Tmp_Bill_Payment
@@ -399,7 +400,7 @@ BEGIN
     , s.Sal_Qty, isnull(st.Cur_Stock, 0) AS Cur_Stock
   FROM Mast_Dist_Item_Dtl di INNER JOIN Mast_Item i ON i.Item_Code = di.DistItem_Item_Code
   INNER JOIN Mast_Distributor d ON d.Dist_Code = di.DistItem_Dist_Code
-  INNER JOIN (SELECT Bill_Item_Code, sum(Bill_Qty) AS Sal_Qty FROM Tran_Sales_Dtl WHERE Bill_Date >= dateadd(day, -30, getdate()) GROUP BY Bill_Item_Code) s ON s.Bill_Item_Code = i.Item_Code
+  INNER JOIN (SELECT Bill_Item_Code, sum(Bill_Qty) AS Sal_Qty FROM Tran_Sales_Dtl WHERE Bill_No IN (SELECT Bill_No FROM Tran_Sales_Head WHERE Bill_Date >= dateadd(day, -30, getdate())) GROUP BY Bill_Item_Code) s ON s.Bill_Item_Code = i.Item_Code
   LEFT OUTER JOIN (SELECT Batch_Item_Code, sum(Batch_Cur_Stock) AS Cur_Stock FROM Mast_Item_Batch GROUP BY Batch_Item_Code) st ON st.Batch_Item_Code = i.Item_Code
   WHERE isnull(st.Cur_Stock, 0) < s.Sal_Qty
   ORDER BY d.Dist_Name, i.Item_Name
@@ -416,7 +417,7 @@ BEGIN
     , sum(case when day(Bill_Date) between 15 and 21 then Bill_Qty else 0 end) AS Week_3, sum(case when day(Bill_Date) between 22 and 28 then Bill_Qty else 0 end) AS Week_4
     , sum(case when day(Bill_Date) > 28 then Bill_Qty else 0 end) AS Week_5, sum(Bill_Qty) AS Month_Qty
   INTO Tmp_Stock_Sales
-  FROM Tran_Sales_Dtl WHERE Bill_Date >= dateadd(month, -3, getdate())
+  FROM Tran_Sales_Dtl INNER JOIN (SELECT Bill_No AS Head_No, Bill_Date FROM Tran_Sales_Head) h ON h.Head_No = Bill_No WHERE Bill_Date >= dateadd(month, -3, getdate())
   GROUP BY Bill_Item_Code, year(Bill_Date), month(Bill_Date)
 END
 GO

@@ -345,6 +345,10 @@ Public Class ClsExecutor
             Rw = New_Rewriter(T, Scope)
             Rw.Case_Numeric = True
             Run_Sql(Rw.Rewrite_Statement(A, B), Rw, Scope, First)
+        Catch ex As ClsTsql_Error When (ex.Pg_State = "22P02" OrElse ex.Pg_State = "22007") AndAlso ex.Message.EndsWith(": """"")
+            Rw = New_Rewriter(T, Scope)
+            Rw.Blank_Typed = True
+            Run_Sql(Rw.Rewrite_Statement(A, B), Rw, Scope, First)
         End Try
         If First = "CREATE" OrElse First = "ALTER" OrElse First = "DROP" OrElse (First = "SELECT" AndAlso Rw.Find_Word(A, B, "INTO") > 0) Then
             ModMain.Learn_Names(Rw.Names)

@@ -23,6 +23,12 @@ Public Class ClsTsql_Rewriter
     ''' values are taken as numbers in a CASE that has a number among its results.
     ''' </summary>
     Public Case_Numeric As Boolean
+    ''' <summary>
+    ''' Set after PostgreSQL found an empty string where a number or date was wanted: as in SQL Server, an
+    ''' empty string compared with a date is 1900-01-01 (text, compared through the text/date operators), and
+    ''' one beside a number or date among a CASE's results is 0 or 1900-01-01 (public.tsql_blank_as).
+    ''' </summary>
+    Public Blank_Typed As Boolean
     ''' <summary>The table variables in scope (lower case, without @).</summary>
     Public Table_Vars As ICollection(Of String)
     ''' <summary>The columns of a table in order: name → PostgreSQL type category (N number, D date ...).</summary>
@@ -478,7 +484,7 @@ Public Class ClsTsql_Rewriter
             Dim Tk = T(I)
             Select Case Tk.Kind
                 Case Tok_Kind.Str
-                    Emit(Sb, "'" & Tk.Text.Replace("'", "''") & "'")
+                    Emit(Sb, "'" & Tk.Text.Replace("'", "''") & "'" & If(Blank_Typed AndAlso Tk.Text = "", "::text", ""))
                     I += 1
                 Case Tok_Kind.Num
                     If Tk.Text.StartsWith("0x", StringComparison.OrdinalIgnoreCase) Then
@@ -600,7 +606,7 @@ Public Class ClsTsql_Rewriter
                         Case "FOR"
                             If I + 1 < B AndAlso T(I + 1).Up = "XML" Then I = B Else Emit(Sb, "FOR") : I += 1
                         Case "CASE"
-                            If Case_Numeric Then
+                            If Case_Numeric OrElse Blank_Typed Then
                                 Dim E As Integer = Case_End(I, B)
                                 Emit(Sb, Rewrite_Case(I, E))
                                 I = E + 1
@@ -686,11 +692,19 @@ Public Class ClsTsql_Rewriter
         For K As Integer = 0 To Marks.Count - 2
             If T(Marks(K)).Up <> "WHEN" AndAlso Marks(K + 1) - Marks(K) = 2 AndAlso T(Marks(K) + 1).Kind = Tok_Kind.Num Then Has_Number = True
         Next
+        ' A result that is no string literal gives the type an empty string among the results takes.
+        Dim Typed_Part As String = Nothing
+        For K As Integer = 0 To Marks.Count - 2
+            If Blank_Typed AndAlso Typed_Part Is Nothing AndAlso T(Marks(K)).Up <> "WHEN" AndAlso Not (Marks(K + 1) - Marks(K) = 2 AndAlso T(Marks(K) + 1).Kind = Tok_Kind.Str) Then
+                Typed_Part = Range(Marks(K) + 1, Marks(K + 1), False)
+            End If
+        Next
         Dim Sb As New StringBuilder("CASE " & Range(I + 1, Marks(0), False))
         For K As Integer = 0 To Marks.Count - 2
             Dim A As Integer = Marks(K) + 1, Bb As Integer = Marks(K + 1)
             Dim Part As String = Range(A, Bb, False)
-            If Has_Number AndAlso T(Marks(K)).Up <> "WHEN" AndAlso Is_Plain_Column(A, Bb) Then Part = "public.tsql_to_numeric(" & Part & ")"
+            If Case_Numeric AndAlso Has_Number AndAlso T(Marks(K)).Up <> "WHEN" AndAlso Is_Plain_Column(A, Bb) Then Part = "public.tsql_to_numeric(" & Part & ")"
+            If Typed_Part IsNot Nothing AndAlso T(Marks(K)).Up <> "WHEN" AndAlso Bb - A = 1 AndAlso T(A).Kind = Tok_Kind.Str AndAlso T(A).Text = "" Then Part = "public.tsql_blank_as(" & Typed_Part & ")"
             Sb.Append(" " & T(Marks(K)).Up & " " & Part)
         Next
         Return Sb.ToString() & " END"

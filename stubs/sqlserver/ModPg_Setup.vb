@@ -204,6 +204,9 @@ DO $$ BEGIN CREATE OPERATOR public.~~* (LEFTARG = numeric, RIGHTARG = text, FUNC
 DO $$ BEGIN CREATE OPERATOR public.!~~* (LEFTARG = numeric, RIGHTARG = text, FUNCTION = public.tsql_notlike_num); EXCEPTION WHEN others THEN NULL; END $$;
 -- A string compared with a date is read as a date ('' as 1900-01-01), as SQL Server converts it.
 CREATE OR REPLACE FUNCTION public.tsql_text_ts(text) RETURNS timestamp LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN trim($1) = '' THEN timestamp '1900-01-01' ELSE $1::timestamp END $$;
+-- Text given to a date column (CONVERT(varchar, d, 101), a date typed as text) is read as a date, as SQL Server converts it.
+CREATE OR REPLACE FUNCTION public.tsql_text_to_ts(text) RETURNS timestamp LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN trim($1) = '' THEN timestamp '1900-01-01' ELSE timestamp_in($1::cstring, 0, -1) END $$;
+DO $$ BEGIN CREATE CAST (text AS timestamp) WITH FUNCTION public.tsql_text_to_ts(text) AS ASSIGNMENT; EXCEPTION WHEN duplicate_object THEN NULL; END $$;
 DO $$ DECLARE p text[]; BEGIN
   FOREACH p SLICE 1 IN ARRAY ARRAY[['lt','<'],['le','<='],['gt','>'],['ge','>='],['eq','='],['ne','<>']] LOOP
     EXECUTE format('CREATE OR REPLACE FUNCTION public.tsql_%s_text_ts(text, timestamp) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT public.tsql_text_ts($1) %s $2 $f$', p[1], p[2]);
@@ -245,6 +248,15 @@ BEGIN
     r := b;
   EXCEPTION WHEN others THEN
     IF b::text <> '' THEN RAISE; END IF;
+    BEGIN r := 0; EXCEPTION WHEN others THEN r := '1900-01-01'; END;
+  END;
+  RETURN r;
+END $$;
+-- An empty string in the type of a: '' for text, 0 for a number, 1900-01-01 for a date (SQL Server's conversions of '').
+CREATE OR REPLACE FUNCTION public.tsql_blank_as(a anyelement) RETURNS anyelement LANGUAGE plpgsql IMMUTABLE AS $$
+DECLARE r ALIAS FOR $0;
+BEGIN
+  BEGIN r := ''; EXCEPTION WHEN others THEN
     BEGIN r := 0; EXCEPTION WHEN others THEN r := '1900-01-01'; END;
   END;
   RETURN r;

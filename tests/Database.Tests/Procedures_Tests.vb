@@ -60,7 +60,7 @@ Public Class Procedures_Tests
             End If
         Next
         Run(Con, "insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Type, Bill_Book_Type, Bill_Comp, Bill_Loca, Bill_Status, Bill_AccVouc_No, Bill_Net_Amt, Bill_Cust_Code, User_Id, Ctr_Code) values (@p0, 1, @p1, 1, 1, 1, 1, 1, 0, 105, 0, 'admin', 'Tst')", Code, Day)
-        Run(Con, "insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Date, Bill_Comp, Bill_Loca, Bill_Qty, Bill_Vat_Perc, Bill_Vat_Amt, Bill_Sgst_Amt, Bill_cgst_Amt, Bill_Net_Amt) values (@p0, 1, @p1, 1, 1, 2, 5, 5, 2.5, 2.5, 105)", Code, Day)
+        Run(Con, "insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Comp, Bill_Loca, Bill_Qty, Bill_Vat_Perc, Bill_Vat_Amt, Bill_Sgst_Amt, Bill_cgst_Amt, Bill_Net_Amt) values (@p0, 1, 1, 1, 2, 5, 5, 2.5, 2.5, 105)", Code, Day)
         Run(Con, "insert into Tran_Paym_Dtl (Bill_Paym_Tran_Type, Bill_Paym_Tran_No, Bill_Paym_TenderType, Bill_Paym_TenderCode, Bill_Paym_Ledger, Bill_Paym_Amount, Bill_Paym_Balance, Bill_Paym_SrvAmt) values (15, @p0, 1, 1, 9, 105, 0, 0)", Code)
         Try
             Relax_Tools.ModCommon.Con = Con

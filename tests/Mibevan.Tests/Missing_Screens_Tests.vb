@@ -77,7 +77,7 @@ Public Class Missing_Screens_Tests
             "Insert into Tran_Bulk_Dtl (Bulk_No, Bulk_Sno, Bulk_Item_Code, Bulk_Qty) values (@P0, 1, @P0, 1)",
             "Insert into Mast_Item (Item_Code, Item_Name, Item_Status) values (@P0, 'Repack test', 1)",
             "Insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Net_Amt, Bill_Vat_Amt) values (@P0, @P1, 105, 5)",
-            "Insert into Tran_Sales_Dtl (Bill_No, Bill_Date, Bill_Vat_Perc, Bill_Net_Amt, Bill_Vat_Amt) values (@P0, @P1, 5, 105, 5)",
+            "Insert into Tran_Sales_Dtl (Bill_No, Bill_Vat_Perc, Bill_Net_Amt, Bill_Vat_Amt) values (@P0, 5, 105, 5)",
             "Insert into Tran_Purc_Head (Purc_No, Purc_Date) values (@P0, @P1)",
             "Insert into Tran_Purc_Dtl (Purc_No, Purc_Vat_Perc, Purc_Net_Amt, Purc_Vat_Amt) values (@P0, 5, 105, 5)",
             "Insert into Tran_Session_Head (Sess_Code, Sess_Date) values (@P0, @P1)",

@@ -343,7 +343,7 @@ Public Class Stock_Tests
 
     ''' <summary>Removes the counter refill's rows of Items (schedule, transfers, sales, items).</summary>
     Private Shared Sub Remove_Refill(ByVal ParamArray Items() As Object)
-        For Each Table_Key As String In {"Tran_Sales_Dtl:Bill_Item_Code", "Tran_Schedule_Item_Dtl:Sch_Item_Code", "Mast_Schedule_Item_Dtl:SchItem_Item_Code", "Mast_Item:Item_Code"}
+        For Each Table_Key As String In {"Tran_Sales_Dtl:Bill_Item_Code", "Tran_Sales_Head:Bill_No", "Tran_Schedule_Item_Dtl:Sch_Item_Code", "Mast_Schedule_Item_Dtl:SchItem_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Items)
         Next
     End Sub
@@ -355,7 +355,8 @@ Public Class Stock_Tests
         Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Selling, Item_Mrp) values (@P0, 'C987761', 'Test refill 987761', 1, 1, 50, 55), (@P1, 'C987762', 'Test refill 987762', 1, 1, 30, 32)", Item1, Item2)
         ' Both items on the morning schedule (1), refilled today; 3 of the first sold since.
         Con.Execute_Params("Insert into Mast_Schedule_Item_Dtl (SchItem_Item_Code, SchItem_sch1, SchItem_LastUpdt_Time) values (@P0, '1', getdate()), (@P1, '1', getdate())", Item1, Item2)
-        Con.Execute_Params("Insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Item_Code, Bill_Qty, Bill_Date) values (@P0, 1, @P0, 3, getdate())", Item1)
+        Con.Execute_Params("Insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Item_Code, Bill_Qty) values (@P0, 1, @P0, 3)", Item1)
+        Con.Execute_Params("Insert into Tran_Sales_Head (Bill_No, Bill_Date) values (@P0, getdate())", Item1)
         Dim Frm As Form = Nothing
         Try
             Using Closer As New Modal_Closer
