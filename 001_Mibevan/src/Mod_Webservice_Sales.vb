@@ -97,7 +97,7 @@ Module Mod_Webservice_Sales
             Sql &= " left outer join Mast_Customer c with (nolock) on c.Cust_Code = h.Bill_Cust_Code"
             Sql &= " left outer join (Select SalesMan_Bill_No, min(SalesMan_Code) as SalesMan_Code from Tran_SalesMan_Dtl with (nolock) group by SalesMan_Bill_No) sd on sd.SalesMan_Bill_No = h.Bill_No"
             Sql &= " left outer join Mast_Sales_Man sm with (nolock) on sm.SalesMan_Code = sd.SalesMan_Code"
-            Sql &= " left outer join Mast_Price_Level pl with (nolock) on pl.Pl_Code = h.Bill_Pl_Code left outer join (Select distinct Deliv_Bill_No from Tran_Delivery with (nolock)) dl on dl.Deliv_Bill_No = h.Bill_No"
+            Sql &= " left outer join Mast_Price_Level pl with (nolock) on pl.Pl_Code = (Select max(x.Bill_Pl_Code) from Tran_Sales_Dtl x with (nolock) where x.Bill_No = h.Bill_No) left outer join (Select distinct Deliv_Bill_No from Tran_Delivery with (nolock)) dl on dl.Deliv_Bill_No = h.Bill_No"
             Sql &= " left outer join (Select Bill_No, max(Bill_Note) as Bill_Note from Tran_Sales_Head_Note with (nolock) group by Bill_No) n on n.Bill_No = h.Bill_No"
             Sql &= " inner join " & Bills & " x on x.Bill_No = h.Bill_No"
             Sql &= " group by h.Bill_No"

@@ -79,6 +79,7 @@ Public Class Service_Tests
         Assert.Equal("admin", Login("status_result")(0)("user")(0)("User_Id").ToString)
         Assert.StartsWith("M", Login("status_result")(0)("deviceno").ToString)
         Reply(Service.UserLogin(Body("{""userid"":""nobody"",""password"":""admin"",""imeino"":""T-IMEI-91""}")), -1)
+        Assert.Contains("Incorrect password", Reply(Service.UserLogin(Body("{""userid"":""admin"",""password"":""wrong"",""imeino"":""T-IMEI-91""}")), -1)("status_errmsg").ToString)
         Assert.NotEmpty(Reply(Service.MenuList(0))("status_result"))
     End Sub
 
@@ -125,6 +126,22 @@ Public Class Service_Tests
     End Sub
 
     <Fact>
+    Public Sub SalOrdUpdateData_Adds_A_New_Customer_And_Records_The_Advance()
+        Run_Sql("Delete from Mast_Customer where Cust_Mobile = '9000000092'")
+        Run_Sql("Delete from Tran_SalesOrd_Head where SalOrd_Ref_No = 5092")
+        Reply(Service.WebSo_SalOrdUpdateData(Body("{""head"":{""orderno"":5092,""orderdate"":""2026-01-01"",""custcode"":0,""custid"":"""",""custname"":""Meera"",""custmobile"":""9000000092"",""custaddr1"":""MG Road"",""custaddr2"":"""",""custaddr3"":"""",""custplace"":""Kochi"",""custcity"":"""",""custpin"":"""",""custgst"":"""",""addrid"":92,""remark"":"""",""basicamt"":25,""discountamt"":0,""taxamt"":0,""totqty"":2,""netamt"":25,""advanceamt"":10}," &
+                                                          """detail"":[{""itemcode"":9191,""itemid"":""T9191"",""itemname"":""Test Tea"",""qty"":2,""selling"":12.5,""mrp"":15,""amount"":25,""discperc"":0,""discamt"":0,""gstperc"":0,""gstamt"":0,""netamt"":25}]}")))
+        Dim Cust_Code As Object = Run_Sql("Select Cust_Code from Mast_Customer where Cust_Mobile = '9000000092'")
+        Dim SalOrd_No As Object = Run_Sql("Select SalOrd_No from Tran_SalesOrd_Head where SalOrd_Ref_No = 5092 and SalOrd_Cust_Code = @p0", Cust_Code)
+        Assert.Equal(10D, CDec(Run_Sql("Select sum(Bill_Paym_Amount) from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 130 and Bill_Paym_Tran_No = @p0", SalOrd_No)))
+        Run_Sql("Delete from Tran_Paym_Dtl where Bill_Paym_Tran_Type = 130 and Bill_Paym_Tran_No = @p0", SalOrd_No)
+        For Each Table As String In {"Tran_SalesOrd_Head_ShipAdr", "Tran_SalesOrd_Head_Note", "Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+            Run_Sql("Delete from " & Table & " where SalOrd_No = @p0", SalOrd_No)
+        Next
+        Run_Sql("Delete from Mast_Customer where Cust_Code = @p0", Cust_Code)
+    End Sub
+
+    <Fact>
     Public Sub Stock_Job_Counts_Are_Posted_And_The_Job_Closed()
         Run_Sql("Delete from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91")
         Reply(Service.DorrevikJob_DorrevikUpdateData(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""devicecode"":91,""usercode"":1,""data"":""[{\""itemcode\"":9191,\""itemid\"":\""T9191\"",\""itemname\"":\""Test Tea\"",\""batchcode\"":9191,\""phystock\"":8,\""curstock\"":10}]""}")))
@@ -144,5 +161,27 @@ Public Class Service_Tests
         Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3002,""menuname"":""DailySum"",""fromdate"":""2001-02-03"",""todate"":""2001-02-03"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
         Assert.Equal(100D, CDec(Report("status_result")("data")(0)("Bill_Net_Amt")))
         Assert.Contains(Report("status_result")("header"), Function(H) H("name").ToString = "Bill_Net_Amt")
+    End Sub
+
+    ''' <summary>
+    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out,
+    ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics, GST annexures.
+    ''' </summary>
+    <Theory>
+    <InlineData(8009, "StiDailySum")>
+    <InlineData(8012, "StoMonSum")>
+    <InlineData(6007, "RecptDailySum")>
+    <InlineData(6008, "DueRecptCustSum")>
+    <InlineData(1037, "offerstatus")>
+    <InlineData(5005, "PaymOutUncleared")>
+    <InlineData(5005, "PaymChqPending")>
+    <InlineData(5005, "PaymApprovDtl")>
+    <InlineData(2024, "PurcStatDistSoldSum")>
+    <InlineData(2014, "Annexure15")>
+    <InlineData(3019, "SellingOvwrDtl")>
+    Public Sub WebRep_Report_Refreshes_The_Report(ByVal Menu_Id As Integer, ByVal Name As String)
+        For Each Pass As Integer In {1, 2}
+            Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":" & Menu_Id & ",""menuname"":""" & Name & """,""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+        Next
     End Sub
 End Class
