@@ -1008,9 +1008,8 @@ Module Mod_WebReport_Purc
 
                     ' Stored-procedure fill. Parameter names, SQL types and values go in as three
                     ' comma lists that must keep the same length and order. With the values here
-                    ' the value list is ",1,1", with the @distcode entry empty because
-                    ' Favouite_Opt is empty.
-                    ModCommon_Variables.Con.Fill_DataSet_Sp(Sql, "Purchase_Reorder_Report", "@distcode,@compcode,@locacode", "int,int,int", Favouite_Opt & "," & Profile_Option_Type & "," & Loca_Code)
+                    ' the value list is "0,1,1": no favourite distributor, so @distcode 0 (all).
+                    ModCommon_Variables.Con.Fill_DataSet_Sp(Sql, "Purchase_Reorder_Report", "@distcode,@compcode,@locacode", "int,int,int", Val(Favouite_Opt) & "," & Profile_Option_Type & "," & Loca_Code)
 
                     ' Two-key sort: by distcode first, then by Item_Name within each distcode.
                     view_data = New DataView(Con_DataSet.Tables("Purchase_Reorder_Report"), "", "distitem_dist_code, Item_Name", DataViewRowState.CurrentRows)

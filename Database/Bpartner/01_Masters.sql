@@ -255,7 +255,7 @@ CREATE TABLE [dbo].[Mast_Chit] (
 GO
 CREATE TABLE [dbo].[Mast_Commodity] (
   [commodity_code] bigint NULL,
-  [Commodity_Schedule] int NULL
+  [Commodity_Schedule] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Company] (

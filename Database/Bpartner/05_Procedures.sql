@@ -389,8 +389,8 @@ BEGIN
 END
 GO
 -- Items to reorder: each distributor item whose stock is below its sales of the last 30 days,
--- with its last purchase.
-CREATE PROCEDURE [dbo].[sp_reorder]
+-- with its last purchase; of one distributor (@distcode, 0 all), stock of one company and location (0 all).
+CREATE PROCEDURE [dbo].[sp_reorder] @distcode int = 0, @compcode int = 0, @locacode int = 0
 AS
 BEGIN
   SET NOCOUNT ON
@@ -401,8 +401,9 @@ BEGIN
   FROM Mast_Dist_Item_Dtl di INNER JOIN Mast_Item i ON i.Item_Code = di.DistItem_Item_Code
   INNER JOIN Mast_Distributor d ON d.Dist_Code = di.DistItem_Dist_Code
   INNER JOIN (SELECT Bill_Item_Code, sum(Bill_Qty) AS Sal_Qty FROM Tran_Sales_Dtl WHERE Bill_No IN (SELECT Bill_No FROM Tran_Sales_Head WHERE Bill_Date >= dateadd(day, -30, getdate())) GROUP BY Bill_Item_Code) s ON s.Bill_Item_Code = i.Item_Code
-  LEFT OUTER JOIN (SELECT Batch_Item_Code, sum(Batch_Cur_Stock) AS Cur_Stock FROM Mast_Item_Batch GROUP BY Batch_Item_Code) st ON st.Batch_Item_Code = i.Item_Code
-  WHERE isnull(st.Cur_Stock, 0) < s.Sal_Qty
+  LEFT OUTER JOIN (SELECT Batch_Item_Code, sum(Batch_Cur_Stock) AS Cur_Stock FROM Mast_Item_Batch WHERE (@compcode = 0 OR Batch_Comp = @compcode) AND (@locacode = 0 OR Batch_Loca = @locacode)
+    GROUP BY Batch_Item_Code) st ON st.Batch_Item_Code = i.Item_Code
+  WHERE isnull(st.Cur_Stock, 0) < s.Sal_Qty AND (@distcode = 0 OR di.DistItem_Dist_Code = @distcode)
   ORDER BY d.Dist_Name, i.Item_Name
 END
 GO

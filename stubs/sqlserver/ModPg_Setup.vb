@@ -207,6 +207,8 @@ CREATE OR REPLACE FUNCTION public.tsql_text_ts(text) RETURNS timestamp LANGUAGE 
 -- Text given to a date column (CONVERT(varchar, d, 101), a date typed as text) is read as a date, as SQL Server converts it.
 CREATE OR REPLACE FUNCTION public.tsql_text_to_ts(text) RETURNS timestamp LANGUAGE sql IMMUTABLE STRICT AS $$ SELECT CASE WHEN trim($1) = '' THEN timestamp '1900-01-01' ELSE timestamp_in($1::cstring, 0, -1) END $$;
 DO $$ BEGIN CREATE CAST (text AS timestamp) WITH FUNCTION public.tsql_text_to_ts(text) AS ASSIGNMENT; EXCEPTION WHEN duplicate_object THEN NULL; END $$;
+-- A date given as a string literal ('12/31/2026') is read as a date.
+CREATE OR REPLACE FUNCTION public.dateadd(text, numeric, text) RETURNS timestamp LANGUAGE sql IMMUTABLE AS $$ SELECT public.dateadd($1, $2, public.tsql_text_ts($3)) $$;
 DO $$ DECLARE p text[]; BEGIN
   FOREACH p SLICE 1 IN ARRAY ARRAY[['lt','<'],['le','<='],['gt','>'],['ge','>='],['eq','='],['ne','<>']] LOOP
     EXECUTE format('CREATE OR REPLACE FUNCTION public.tsql_%s_text_ts(text, timestamp) RETURNS boolean LANGUAGE sql IMMUTABLE AS $f$ SELECT public.tsql_text_ts($1) %s $2 $f$', p[1], p[2]);
