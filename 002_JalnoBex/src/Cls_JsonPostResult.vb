@@ -10,6 +10,7 @@ Public Class Cls_JsonRegister
         Me.imeino = _imeino
     End Sub
 
+    <Newtonsoft.Json.JsonProperty("machine")>
     Public Property Status_ErrMsg() As String
         Set(ByVal value As String)
             Machine = value
@@ -19,6 +20,7 @@ Public Class Cls_JsonRegister
         End Get
     End Property
 
+    <Newtonsoft.Json.JsonProperty("imeino")>
     Public Property Status_Result() As String
         Set(ByVal value As String)
             imeino = value

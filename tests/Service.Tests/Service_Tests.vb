@@ -84,6 +84,14 @@ Public Class Service_Tests
     End Sub
 
     <Fact>
+    Public Sub Mobile_Registernew_Registers_The_Device_Of_Its_Typed_Body()
+        Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-92'")
+        Reply(Service.Mobile_Registernew(New Cls_JsonRegister With {.Status_ErrMsg = "Tab-T92", .Status_Result = "T-IMEI-92"}))
+        Assert.Equal("Tab-T92", Run_Sql("Select Mobile_Name from Mast_Mobile where Mobile_Imei = 'T-IMEI-92'").ToString)
+        Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-92'")
+    End Sub
+
+    <Fact>
     Public Sub Masters_And_Scan_Give_The_Item_And_Its_Batch()
         Assert.Contains(Reply(Service.ItemList())("status_result"), Function(I) CInt(I("Item_Code")) = 9191)
         Dim Scan As JObject = Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""8901234567891""}")))
