@@ -56,12 +56,18 @@ Module Mod_Host
         End Function
     End Class
 
-    Sub Main()
-        Dim Address As New Uri(System.Configuration.ConfigurationManager.AppSettings("Service_Address"))
+    ''' <summary>Service1 opened at Address.</summary>
+    Friend Function Open_Host(ByVal Address As Uri) As WebServiceHost
         Dim Binding As New WebHttpBinding With {.ContentTypeMapper = New Raw_Content_Type_Mapper, .MaxReceivedMessageSize = Integer.MaxValue}
         Dim Host As New WebServiceHost(GetType(JalnoBex.Service1), Address)
         Host.AddServiceEndpoint(GetType(JalnoBex.IService1), Binding, "").Behaviors.Add(New Typed_Body_Behavior)
         Host.Open()
+        Return Host
+    End Function
+
+    Sub Main()
+        Dim Address As New Uri(System.Configuration.ConfigurationManager.AppSettings("Service_Address"))
+        Open_Host(Address)
         Console.WriteLine("Service1 answers on " & Address.ToString)
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub

@@ -84,6 +84,25 @@ Public Class Service_Tests
     End Sub
 
     <Fact>
+    Public Sub Host_Hands_A_Typed_Body_And_A_Raw_Body_To_Their_Operations()
+        Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        Free.Start() : Dim Port As Integer = CType(Free.LocalEndpoint, Net.IPEndPoint).Port : Free.Stop()
+        Dim Address As String = "http://127.0.0.1:" & Port & "/JalnoBex/"
+        Dim Host = JalnoBexHost.Mod_Host.Open_Host(New Uri(Address))
+        Try
+            Using Web As New Net.WebClient
+                Web.Headers(Net.HttpRequestHeader.ContentType) = "application/json"
+                Assert.Contains("abcSuffix", Web.UploadString(Address & "GetDataUsingDataContract", "{""BoolValue"":true,""StringValue"":""abc""}"))
+                Web.Headers(Net.HttpRequestHeader.ContentType) = "application/json"
+                Assert.Contains("Device is registered", Web.UploadString(Address & "Mobile_Register", "{""machine"":""Tab-T93"",""imeino"":""T-IMEI-93""}"))
+            End Using
+        Finally
+            Host.Close()
+            Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-93'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Mobile_Registernew_Registers_The_Device_Of_Its_Typed_Body()
         Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-92'")
         Reply(Service.Mobile_Registernew(New Cls_JsonRegister With {.Status_ErrMsg = "Tab-T92", .Status_Result = "T-IMEI-92"}))
