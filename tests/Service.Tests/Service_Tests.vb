@@ -192,7 +192,8 @@ Public Class Service_Tests
 
     ''' <summary>
     ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out,
-    ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics, GST annexures.
+    ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
+    ''' and e-invoices, sales frequency.
     ''' </summary>
     <Theory>
     <InlineData(8009, "StiDailySum")>
@@ -206,6 +207,11 @@ Public Class Service_Tests
     <InlineData(2024, "PurcStatDistSoldSum")>
     <InlineData(2014, "Annexure15")>
     <InlineData(3019, "SellingOvwrDtl")>
+    <InlineData(3010, "SalFreProdSum")>
+    <InlineData(2009, "ReorderDist")>
+    <InlineData(2014, "Einvoice")>
+    <InlineData(2014, "Annexure_Sales")>
+    <InlineData(2014, "Annexure3")>
     Public Sub WebRep_Report_Refreshes_The_Report(ByVal Menu_Id As Integer, ByVal Name As String)
         For Each Pass As Integer In {1, 2}
             Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":" & Menu_Id & ",""menuname"":""" & Name & """,""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
