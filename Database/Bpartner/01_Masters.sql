@@ -255,7 +255,7 @@ CREATE TABLE [dbo].[Mast_Chit] (
 GO
 CREATE TABLE [dbo].[Mast_Commodity] (
   [commodity_code] bigint NULL,
-  [Commodity_Schedule] int NULL
+  [Commodity_Schedule] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Company] (
@@ -1407,7 +1407,7 @@ CREATE TABLE [dbo].[Mast_User] (
   [User_Admin] int NULL,
   [User_Code] int NULL,
   [User_Id] varchar(50) NULL,
-  [User_Pin] int NULL,
+  [User_Pin] varchar(10) NULL,
   [User_Password] varchar(50) NULL,
   [TS] datetime NULL
 )

@@ -629,7 +629,10 @@ CREATE TABLE [dbo].[Tran_DorrevikUpdt_Head] (
 GO
 CREATE TABLE [dbo].[Tran_Einvoice_Head] (
   [Einv_Type] varchar(250) NULL,
-  [Bill_No] bigint NULL
+  [Bill_No] bigint NULL,
+  [IRN] varchar(250) NULL,
+  [AckNo] varchar(250) NULL,
+  [AckDate] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Gift_Voucher_Dtl] (
@@ -872,7 +875,8 @@ CREATE TABLE [dbo].[Tran_Out_Distributor_Approval] (
   [Out_App_RefAmt] decimal(18,3) NULL,
   [Out_App_Refdate] datetime NULL,
   [Out_App_Ref_No] bigint NULL,
-  [Out_App_Date] datetime NULL
+  [Out_App_Date] datetime NULL,
+  [User_Id] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Paym_Dtl] (
@@ -1383,8 +1387,6 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl] (
   [Bill_Exchange_amt] decimal(18,3) NULL,
   [Bill_Outlet_Code] bigint NULL,
   [Bill_Batch_Code] bigint NULL,
-  [Bill_Date] datetime NULL,
-  [Bill_Book_Type] int NULL,
   [Bill_Qty] decimal(18,3) NULL,
   [Bill_Free_Qty] decimal(18,3) NULL,
   [Bill_Profit_Amt] decimal(18,3) NULL,
@@ -1464,7 +1466,7 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Paym_SrvChrg_Amt] decimal(18,3) NULL,
   [Bill_Profit_Amt] decimal(18,3) NULL,
   [Bill_Total_Qty] decimal(18,3) NULL,
-  [Bill_Prefix] int NULL,
+  [Bill_Prefix] varchar(10) NULL,
   [Bill_Cess_Amt] decimal(18,3) NULL,
   [Bill_AddlCess_Amt] decimal(18,3) NULL,
   [Bill_SrvTax_Amt] decimal(18,3) NULL,
@@ -1476,10 +1478,8 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Cust_Offer] varchar(250) NULL,
   [Bill_Conv_Code] bigint NULL,
   [Bill_Conv_Qty] decimal(18,3) NULL,
-  [Bill_Pl_Code] bigint NULL,
   [Bill_Invoice_Type] int NULL,
   [Bill_Offline_Status] int NULL,
-  [Bill_Offer_Code] bigint NULL,
   [Bill_Cust_Name] varchar(250) NULL,
   [Bill_Comp] int NULL,
   [Bill_Loca] int NULL,
@@ -2198,7 +2198,7 @@ CREATE TABLE [dbo].[Tran_Ticket_Head] (
   [Bill_Steward_Code] bigint NULL,
   [Bill_Order_Type] int NULL,
   [Bill_Ref_No] bigint NULL,
-  [Bill_Prefix] int NULL,
+  [Bill_Prefix] varchar(10) NULL,
   [Bill_Date] datetime NULL,
   [Bill_Cust_Code] bigint NULL,
   [Bill_Net_Amt] decimal(18,3) NULL,
