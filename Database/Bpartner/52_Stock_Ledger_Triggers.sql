@@ -79,8 +79,8 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Sales] ON [dbo].[Tran_Sales_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(d.Bill_Date, getdate()), isnull(d.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN d.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
-  FROM inserted d
+  SELECT isnull(h.Bill_Date, getdate()), isnull(h.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), CASE WHEN h.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN h.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Sales_Head h ON h.Bill_No = d.Bill_No
 END
 GO
 
