@@ -419,6 +419,7 @@ Public Class Main_Actions_Tests
         Try
             ' As 011's backup records a full one (an hour ago), the external backup's time as the seed has it (none yet).
             Con.Execute_Params("Update Info_Backup set Bak_Name_Full = 'Full\Bak_98884.bak', Bak_DateTime = @P0", Now.AddHours(-1))
+            IO.Directory.CreateDirectory(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Backup"))
             Using Typist As Timer = Answering(Texts), Frm As New ZendeNo.FrmManualBackup With {.Tag = "1084"}
                 ' As Mnu_External_Backup (1084) opens it, shown without its modal loop; it first asks for the disk.
                 Frm.Show()
