@@ -464,6 +464,9 @@ Partial Public Class FrmOutAdjust
                 If (e.KeyCode = Keys.Insert Or e.KeyCode = Keys.Enter) And .Columns(.CurrentCell.ColumnIndex).Name = FlexVou_LedgerName Then
                     e.SuppressKeyPress = True
                     Show_Voucher_Ledger(.CurrentCell.Value & "")
+                    ' Mono leaves the focus on no control when the list closes: the grid takes it back (and the keys
+                    ' typed next) once this Enter has moved its cursor on.
+                    .BeginInvoke(New MethodInvoker(Sub() Bp_Voucher.Focus()))
                 ElseIf e.KeyCode = Keys.Delete And e.Control And .CurrentRow.Index > 1 Then
                     .Rows.RemoveAt(.CurrentRow.Index)
                     Set_Voucher_Entry_Line(0)

@@ -1301,7 +1301,7 @@ CREATE TABLE [dbo].[Tran_Ref_Master] (
   [Tran_Ref_Screen_Code] int NULL,
   [Tran_ref_Book_Type] int NULL,
   [Tran_Ref_Gen_Seq] varchar(10) NULL,
-  [Is_Dr_Cr] int NULL,
+  [Is_Dr_Cr] varchar(2) NULL,
   [Tran_Ref_Desc] varchar(250) NULL
 )
 GO
