@@ -46,6 +46,18 @@ Public Class Accounts_Tests
         Return Tick
     End Function
 
+    ''' <summary>Picks the first row of each pick list (Cls_Lov) a job opens, with Enter in its search box.</summary>
+    Private Shared Function Pick_List() As IDisposable
+        Dim Tick As New Timer With {.Interval = 100}
+        AddHandler Tick.Tick, Sub()
+                                  For Each Dlg In Application.OpenForms.OfType(Of Cls_Lov).Where(Function(F) F.Modal).ToList
+                                      Back_Office.Type_Key(Dlg.Controls.OfType(Of ZendeNo.Bp_Lov).First.TxtSearch, Nothing)
+                                  Next
+                              End Sub
+        Tick.Start()
+        Return Tick
+    End Function
+
     <Fact>
     Public Sub Journal_Entry_Is_Seen_In_The_Day_Book_Ledger_Trial_Balance_Profit_And_Loss_And_Balance_Sheet()
         Add_Ledgers()
@@ -105,6 +117,43 @@ Public Class Accounts_Tests
             Sheet.Dispose()
         Finally
             Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Ledgers()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Journal_Voucher_Typed_Into_The_Voucher_Entry_Lines_Is_Saved_With_F2()
+        Add_Ledgers()
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As IDisposable = Nothing
+        Try
+            ' Voucher Entry Basic (11019) with the journal type: line 1 on the debit side, line 2 on the credit side.
+            Frm = CType(Back_Office.Open_Menu(11019), FrmOutAdjust)
+            Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) I.ToString = "Journal Entry")
+            ' Each line's ledger is typed into its name, then Enter on the name picks it from the ledger list, which
+            ' leaves the cursor on the line's amount (line 1's is clicked); the amount is typed, with Enter, as the
+            ' keyboard does: to the control that has the focus once the list has closed.
+            Closer = Pick_List()
+            Dim Grid As DataGridView = Frm.Bp_Voucher
+            Grid.Focus() : Application.DoEvents()
+            For Each Entry In {New With {.Row = 0, .Name = "Test rent 987602"}, New With {.Row = 1, .Name = "Test cash 987601"}}
+                Grid.CurrentCell = Grid.Item(3, Entry.Row)
+                Back_Office.Press_Keys(Frm, Entry.Name)
+                Grid.CurrentCell = Grid.Item(3, Entry.Row)
+                Back_Office.Press_Keys(Frm, "")
+                If Entry.Row = 0 Then Grid.CurrentCell = Grid.Item(5, 0)
+                Back_Office.Press_Keys(Frm, "250")
+            Next
+            Assert.Equal("Dr Test rent 987602 250 | Cr Test cash 987601 250", String.Join(" | ", From R In {0, 1} Select Grid.Item(1, R).Value & " " & Grid.Item(3, R).Value & " " & Grid.Item(5, R).Value & Grid.Item(6, R).Value))
+            Closer.Dispose()
+            Closer = New Modal_Closer
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            ' One voucher: the rent debited (minus), the cash credited.
+            Assert.Equal(-250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Rent_Ledger)))
+            Assert.Equal(250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Cash_Ledger)))
+        Finally
+            If Closer IsNot Nothing Then Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Ledgers()
         End Try

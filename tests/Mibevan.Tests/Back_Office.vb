@@ -65,4 +65,29 @@ Friend Module Back_Office
         Next
         Grid.EndEdit()
     End Sub
+
+    ''' <summary>
+    ''' Types Text and then presses Key as the keyboard does: each key goes to the control of Frm that has
+    ''' the focus (and is lost when none has it) as its key-down message, through PreProcessMessage (the
+    ''' dialog keys, a grid's Enter) and else WndProc, then as its character message to the same control;
+    ''' the messages posted meanwhile are handled between keys. A grid's current cell starts its edit on
+    ''' the first character and hands the keys on to its editing control.
+    ''' </summary>
+    Friend Sub Press_Keys(ByVal Frm As Form, ByVal Text As String, Optional ByVal Key As Keys = Keys.Enter)
+        Dim All As Func(Of Control, IEnumerable(Of Control)) = Nothing
+        All = Function(C) C.Controls.Cast(Of Control).SelectMany(Function(X) {X}.Concat(All(X)))
+        Dim WndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim Press = Sub(Code As Integer, Key_Char As Char)
+                        Dim Target As Control = All(Frm).FirstOrDefault(Function(C) C.Focused)
+                        If Target Is Nothing Then Exit Sub
+                        Dim M As Message = Message.Create(Target.Handle, &H100, New IntPtr(Code), IntPtr.Zero)
+                        If Not Target.PreProcessMessage(M) Then WndProc.Invoke(Target, {M})
+                        If Key_Char <> Nothing Then WndProc.Invoke(Target, {Message.Create(Target.Handle, &H102, New IntPtr(AscW(Key_Char)), IntPtr.Zero)})
+                        Application.DoEvents()
+                    End Sub
+        For Each Key_Char As Char In Text
+            Press(AscW(Char.ToUpper(Key_Char)), Key_Char)
+        Next
+        Press(Key, Nothing)
+    End Sub
 End Module
