@@ -127,6 +127,31 @@ Partial Public Class Bp_dataGridView
 #End Region
 
 #Region "Editing control"
+    ''' <summary>
+    ''' A key pressed in an editing cell goes first to the form's KeyPreview (its F-key actions), as on Windows:
+    ''' Mono's grid keeps from the form each key its editing control takes.
+    ''' </summary>
+    Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+        Dim Edit_Ctrl As IDataGridViewEditingControl = TryCast(EditingControl, IDataGridViewEditingControl)
+        If m.Msg = &H100 AndAlso IsCurrentCellInEditMode AndAlso Edit_Ctrl IsNot Nothing AndAlso Parent IsNot Nothing AndAlso
+                Edit_Ctrl.EditingControlWantsInputKey(CType(m.WParam.ToInt32, Keys) Or ModifierKeys, False) Then
+            Return CBool(GetType(Control).GetMethod("ProcessKeyPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Parent, New Object() {m}))
+        End If
+        Return MyBase.ProcessKeyPreview(m)
+    End Function
+
+    ''' <summary>
+    ''' Enter in an editing cell does what Enter does on the grid (OnKeyDown: the item list on UD_Id, the walk to the
+    ''' next column); the grid's own dialog-key handling would only commit and move down.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
+        If keyData = Keys.Enter AndAlso IsCurrentCellInEditMode Then
+            OnKeyDown(New KeyEventArgs(keyData))
+            Return True
+        End If
+        Return MyBase.ProcessDialogKey(keyData)
+    End Function
+
     Private Sub edtctrlOnTextChanged(ByVal sender As Object, ByVal e As EventArgs)
         Try
             If CurrentCell Is Nothing Then Exit Sub

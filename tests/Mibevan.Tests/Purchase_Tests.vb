@@ -254,6 +254,27 @@ Public Class Purchase_Tests
     End Sub
 
     <Fact>
+    Public Sub Purchase_Saves_With_F2_Pressed_In_A_Line_Being_Typed()
+        Add_Masters()
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2001, "INV/987704")
+                Frm.ChkPrint.Checked = False
+                ' The second line's quantity is being typed (3 for 2) when F2 is pressed in its cell.
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 1)
+                Frm.Bp_Item.BeginEdit(True)
+                Frm.Bp_Item.EditingControl.Text = "3"
+                Back_Office.Press_Key(Frm.Bp_Item.EditingControl, Keys.F2)
+                Assert.Equal(3.0, Value("Select sum(Purc_Recd_Qty) from Tran_Purc_Dtl where Purc_Item_Code = @P0", Item2))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Purchase_Of_Two_Items_Is_Saved_Stocked_Printed_And_Reported()
         Add_Masters()
         Dim Spool As String = New_Spool()
