@@ -748,6 +748,18 @@ Public Class Bp_Dgv
             ShowErrorMsg(Me.Name, "DataGridView_TextChanged", ex)
         End Try
     End Sub
+    ''' <summary>
+    ''' A key pressed in an editing cell goes first to the form's KeyPreview (its F-key actions), as on Windows:
+    ''' Mono's grid keeps from the form each key its editing control takes.
+    ''' </summary>
+    Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
+        Dim Edit_Ctrl As IDataGridViewEditingControl = TryCast(EditingControl, IDataGridViewEditingControl)
+        If m.Msg = &H100 AndAlso IsCurrentCellInEditMode AndAlso Edit_Ctrl IsNot Nothing AndAlso Parent IsNot Nothing AndAlso
+                Edit_Ctrl.EditingControlWantsInputKey(CType(m.WParam.ToInt32, Keys) Or ModifierKeys, False) Then
+            Return CBool(GetType(Control).GetMethod("ProcessKeyPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Parent, New Object() {m}))
+        End If
+        Return MyBase.ProcessKeyPreview(m)
+    End Function
     Private Sub edtctrlOnTextKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         Try
             If Me.CurrentCell Is Nothing Then Exit Sub
