@@ -435,7 +435,7 @@ Partial Public Class FrmOutAdjust
 #End Region
 
 #Region "Printing"
-    ''' <summary>The entry just saved, printed as its own document: a chit receipt from Tran_Chit_Head, a distributor payment from Out_Distributor, a due receipt from Due_Customer, an expense or income from Tran_Voucher, the others by ModPrintJobs.PrintReceipt.</summary>
+    ''' <summary>The entry just saved, printed as its own document: a chit receipt from Tran_Chit_Head, a distributor payment from Out_Distributor, a due receipt from Due_Customer, an expense or income from Tran_Voucher, a customer receipt (Out_Customer) by ModPrintJobs.PrintReceipt; the vouchers (Acc_Voucher) have no receipt layout and print nothing.</summary>
     Private Sub PrintReceipt(ByVal Tran_No As Long, Optional ByVal Print_Duplicate As Boolean = False, Optional ByVal Print_Preview As Boolean = False, Optional ByVal Dos_Mode As Boolean = False)
         If Prop_Tran_Type = Transaction.Nt_ChitReceipt Then
             PrintChitReceipt(Tran_No, Print_Duplicate, Print_Preview, Dos_Mode)
@@ -445,7 +445,7 @@ Partial Public Class FrmOutAdjust
             PrintDueReceipt(Tran_No, Print_Duplicate, Print_Preview, Dos_Mode)
         ElseIf Prop_Tran_Type = Transaction.Nt_Expenses Or Prop_Tran_Type = Transaction.Nt_Income Then
             PrintVoucher(Prop_Tran_Type = Transaction.Nt_Expenses, Tran_No, Print_Duplicate, Print_Preview, Dos_Mode)
-        Else
+        ElseIf Prop_Tran_Type = Transaction.Nt_CustomerReceipt Then
             ModPrintJobs.PrintReceipt(Tran_No, Print_Duplicate, Print_Preview, Dos_Mode)
         End If
     End Sub

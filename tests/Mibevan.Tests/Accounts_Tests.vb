@@ -150,6 +150,8 @@ Public Class Accounts_Tests
             ' One voucher: the rent debited (minus), the cash credited.
             Assert.Equal(-250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Rent_Ledger)))
             Assert.Equal(250D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Cash_Ledger)))
+            ' No error box from the print after the save.
+            Assert.DoesNotContain(CType(Closer, Modal_Closer).Texts, Function(T) T.Contains("ModPrintJobs"))
         Finally
             If Closer IsNot Nothing Then Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
