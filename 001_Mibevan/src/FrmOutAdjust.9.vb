@@ -42,10 +42,10 @@ Partial Public Class FrmOutAdjust
         End Try
     End Sub
 
-    ''' <summary>A new entry: the party, amounts, remark and cheque emptied, the lines dropped (a voucher entry restarts its two lines).</summary>
+    ''' <summary>A new entry: its number, the party, amounts, remark and cheque emptied, the lines dropped (a voucher entry restarts its two lines).</summary>
     Private Sub ClearAll()
         ActionType = ""
-        For Each Box As Control In New Control() {TxtCustName, TxtCustCode, TxtAmtRecd, TxtAmtCredit, TxtRemark, TxtChqNo, TxtAdjust, TxtPending}
+        For Each Box As Control In New Control() {TxtAdjustRefNo, TxtCustName, TxtCustCode, TxtAmtRecd, TxtAmtCredit, TxtRemark, TxtChqNo, TxtAdjust, TxtPending}
             Box.Text = ""
         Next
         Bp_Out.Rows.Clear() : Bp_Out.RowCount = 1

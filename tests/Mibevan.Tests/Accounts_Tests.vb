@@ -200,6 +200,8 @@ Public Class Accounts_Tests
             Back_Office.Type_Key(Frm.TxtAmtRecd, "300")
             Assert.Equal("INV77 300.00", Frm.Bp_Out.Item("RefNo", 0).Value & " " & Frm.Bp_Out.Item("Adjust", 0).Value)
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            ' Saved, the screen starts a new entry, which shows no payment number of its own yet.
+            Assert.Equal("", Frm.TxtAdjustRefNo.Text)
             Assert.Equal(500D, CDec(Con.GetValue_Params("Select sum(Out_Ref_Amt) from Out_Distributor_Dtl where Out_Dist_Code = @P0 and Out_Ref_No = @P0", Dist)))
             ' Payment voucher 10: the distributor debited, the cash ledger credited.
             Dim Paym_No As Long = CLng(Con.GetValue_Params("Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10", Dist))
