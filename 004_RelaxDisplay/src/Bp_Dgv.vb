@@ -659,7 +659,8 @@ Public Class Bp_Dgv
             cmbcell = TryCast(CurrentCell, DataGridViewComboBoxCell)
             chkcell = TryCast(CurrentCell, DataGridViewCheckBoxCell)
 
-            If PreviousCellPosition Is Nothing = True Then Exit Sub
+            ' A cell of rows since refilled is no cell to return to.
+            If PreviousCellPosition Is Nothing = True OrElse PreviousCellPosition.DataGridView IsNot Me Then Exit Sub
             If PreviousCellPosition.RowIndex < 0 Then Exit Sub
 
             ' Returns to the cell that was current when focus was lost.

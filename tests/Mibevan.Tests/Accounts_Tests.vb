@@ -102,6 +102,8 @@ Public Class Accounts_Tests
             Assert.Equal("250.00", Group_Row("Test rent group").Cells("Debit").Value & "")
             Assert.Equal("250.00", Group_Row("Test cash group").Cells("Credit").Value & "")
             Trial.Dispose()
+            ' Each report's grid, refilled, takes the focus with no error box (a cell of the rows it dropped is no cell to go back to).
+            Assert.DoesNotContain(CType(Closer, Modal_Closer).Texts, Function(T) T.Contains("not in this DataGridView"))
             Closer.Dispose()
             ' Profit and loss (11029) asks the opening and closing stock: the rent is an expense (beside what other postings of the day hold).
             Closer = Input_Answer("0")
