@@ -3,7 +3,7 @@
 -- "P.-3.-1." under group -1 under group -3) that Get_Ledger_Code and the ledger reports roll up by.
 -- Group codes as the code reads them: -15 sales and -14 purchase (and expense) ledgers, -30 duties and taxes,
 -- -9 and -8 the round-off, discount, freight and packing ledgers, -5 agent commission, -3 the cash and bank
--- ledgers of the tenders (-1 cash in hand, -17 bank), -28 advances from customers; P&L takes -15, -14, -5, -6,
+-- ledgers of the tenders (-1 cash in hand, -17 bank; a card's bank ledger has the Mast_Bank name), -28 advances from customers; P&L takes -15, -14, -5, -6,
 -- -9 and -8 (division 2), the balance sheet the division 1 groups. Customers and distributors are ledgers under
 -- their code (the sales posting credits the customer's code, the purchase posting the distributor's).
 INSERT INTO [dbo].[Mast_Acc_Ledger] (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent, ledger_parent_code, Ledger_Division, Ledger_Parent_NAme) VALUES
@@ -39,7 +39,8 @@ INSERT INTO [dbo].[Mast_Acc_Ledger] (Ledger_Code, Ledger_Name, Ledger_Status, Le
   (10000016, 'Freight Amount', 1, 1, 'P.-8.', -8, 2, 'Direct Expenses'),
   (10000017, 'Packing Amount', 1, 1, 'P.-8.', -8, 2, 'Direct Expenses'),
   (10000018, 'Agent Commission', 1, 1, 'P.-5.', -5, 2, 'Indirect Expenses'),
-  (10000019, 'Advance from Customers', 1, 1, 'P.-2.-28.', -28, 1, 'Advance from Customers')
+  (10000019, 'Advance from Customers', 1, 1, 'P.-2.-28.', -28, 1, 'Advance from Customers'),
+  (10000020, 'Card Bank', 1, 1, 'P.-3.-17.', -17, 1, 'Bank Accounts')
 GO
 -- The cash tender posts to the Cash ledger.
 UPDATE [dbo].[Mast_Tender] SET Acc_Ledger_Fk = '10000001' WHERE TenderType = 1
