@@ -335,6 +335,15 @@ Partial Public Class Cls_Ticket
         Check_Loyalty_Avail()
     End Sub
 
+    ''' <summary>
+    ''' The weighing scale's reading, started by On_CreateControl, ends with the ticket (the till closes
+    ''' its sales screen each time it goes back to the tables).
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then ClsWeighingScale.Close_Port()
+        MyBase.Dispose(disposing)
+    End Sub
+
     Public Sub On_CreateControl()
         MyTheme.UserColourTheme = ModCommon_Variables.Def_MyColour
         ' The condition 1=-1 never matches, so this fills an empty table with only the

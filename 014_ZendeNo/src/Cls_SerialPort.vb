@@ -79,6 +79,8 @@ Public Class Cls_SerialPort
     Dim ThreadTimerCallBack As System.Threading.TimerCallback
     Dim ThreadTimerRead As System.Threading.TimerCallback
     Dim ThreadTimer As System.Threading.Timer
+    ' Set by Close_Port: Read_Data no longer reschedules itself.
+    Dim Reading_Stopped As Boolean
     Private Delegate Sub MyDelegate()
     Public Event Port_Opened()
     Public Event Port_Closed()
@@ -354,6 +356,8 @@ Public Class Cls_SerialPort
     End Sub
     Public Sub Close_Port()
         Try
+            Reading_Stopped = True
+            If ThreadTimer IsNot Nothing Then ThreadTimer.Change(-1, -1)
             If Me.IsOpen = True Then
                 Me.Close()
                 RaiseEvent Port_Closed()
@@ -368,6 +372,7 @@ Public Class Cls_SerialPort
 
     Public Sub Read_Port()
         Try
+            Reading_Stopped = False
             ThreadTimerRead = New Threading.TimerCallback(AddressOf Read_Data)
             ' Started once the field holds it: Read_Data reschedules it through ThreadTimer.
             ThreadTimer = New Threading.Timer(ThreadTimerRead, Nothing, -1, 0)
@@ -735,6 +740,7 @@ Public Class Cls_SerialPort
     End Sub
     Public Sub Read_Data()
         Try
+            If Reading_Stopped Then Exit Sub
             Dt_Port.Clear()
             Dt_Port.Dispose()
             If System.IO.File.Exists(Prop_Write_Data_Path & "\" & Prop_Write_Data_FileName) Then
