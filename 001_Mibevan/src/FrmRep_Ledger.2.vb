@@ -143,8 +143,6 @@ Partial Public Class FrmRep_Ledger
                 .Column_Width = "0, 1, 0"
                 .Column_Sort = "Ledger_Name"
                 Pan_Lov.Visible = True
-                ' Bp_Lov sizes itself only through its own Width and Height: the list fills its panel.
-                .Location = Point.Empty : .Width = Pan_Lov.ClientSize.Width : .Height = Pan_Lov.ClientSize.Height
                 .Visible = True
                 .Display()
                 .Get_DataView.RowFilter = "Ledger_Name like '%" & TxtLedgerName.Text.Replace("'", "''") & "%'"
