@@ -127,17 +127,9 @@ Partial Public Class Bp_dataGridView
 #End Region
 
 #Region "Editing control"
-    ''' <summary>
-    ''' A key pressed in an editing cell goes first to the form's KeyPreview (its F-key actions), as on Windows:
-    ''' Mono's grid keeps from the form each key its editing control takes.
-    ''' </summary>
+    ''' <summary>A key pressed in an editing cell goes first to the form's KeyPreview, as in Bp_Dgv (Mono keeps it from the form).</summary>
     Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
-        Dim Edit_Ctrl As IDataGridViewEditingControl = TryCast(EditingControl, IDataGridViewEditingControl)
-        If m.Msg = &H100 AndAlso IsCurrentCellInEditMode AndAlso Edit_Ctrl IsNot Nothing AndAlso Parent IsNot Nothing AndAlso
-                Edit_Ctrl.EditingControlWantsInputKey(CType(m.WParam.ToInt32, Keys) Or ModifierKeys, False) Then
-            Return CBool(GetType(Control).GetMethod("ProcessKeyPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Parent, New Object() {m}))
-        End If
-        Return MyBase.ProcessKeyPreview(m)
+        Return If(Bp_Dgv.Edit_Key_Preview(Me, m), MyBase.ProcessKeyPreview(m))
     End Function
 
     ''' <summary>

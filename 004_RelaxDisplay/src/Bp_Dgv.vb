@@ -754,12 +754,16 @@ Public Class Bp_Dgv
     ''' Mono's grid keeps from the form each key its editing control takes.
     ''' </summary>
     Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean
-        Dim Edit_Ctrl As IDataGridViewEditingControl = TryCast(EditingControl, IDataGridViewEditingControl)
-        If m.Msg = &H100 AndAlso IsCurrentCellInEditMode AndAlso Edit_Ctrl IsNot Nothing AndAlso Parent IsNot Nothing AndAlso
+        Return If(Edit_Key_Preview(Me, m), MyBase.ProcessKeyPreview(m))
+    End Function
+    ''' <summary>ProcessKeyPreview's part (here and in 001's Bp_dataGridView): Grid's parent's answer, or Nothing for the grid's own.</summary>
+    Public Shared Function Edit_Key_Preview(ByVal Grid As DataGridView, ByVal m As Message) As Boolean?
+        Dim Edit_Ctrl As IDataGridViewEditingControl = TryCast(Grid.EditingControl, IDataGridViewEditingControl)
+        If m.Msg = &H100 AndAlso Grid.IsCurrentCellInEditMode AndAlso Edit_Ctrl IsNot Nothing AndAlso Grid.Parent IsNot Nothing AndAlso
                 Edit_Ctrl.EditingControlWantsInputKey(CType(m.WParam.ToInt32, Keys) Or ModifierKeys, False) Then
-            Return CBool(GetType(Control).GetMethod("ProcessKeyPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Parent, New Object() {m}))
+            Return CBool(GetType(Control).GetMethod("ProcessKeyPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid.Parent, New Object() {m}))
         End If
-        Return MyBase.ProcessKeyPreview(m)
+        Return Nothing
     End Function
     Private Sub edtctrlOnTextKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         Try
