@@ -50,16 +50,6 @@ Friend Module Back_Office
     End Sub
 
     ''' <summary>
-    ''' Presses Key on a control as the message loop hands it a key: its pre-processing (command and dialog
-    ''' keys up its parents), then its own key message, which its parents and a form's KeyPreview see first.
-    ''' </summary>
-    Friend Sub Press_Key(ByVal Ctl As Control, ByVal Key As Keys)
-        Dim Msg As Message = Message.Create(Ctl.Handle, &H100, New IntPtr(Key), IntPtr.Zero)
-        If Ctl.PreProcessControlMessage(Msg) = PreProcessControlState.MessageProcessed Then Exit Sub
-        Ctl.GetType().GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl, {Msg})
-    End Sub
-
-    ''' <summary>
     ''' Types Text into a grid's cell as a user does: the cell made current and edited, each key pressed
     ''' on its editing control (through the grid's key filter) and landing unless the filter takes it,
     ''' then the edit ended.

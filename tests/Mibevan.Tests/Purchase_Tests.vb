@@ -265,7 +265,7 @@ Public Class Purchase_Tests
                 Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 1)
                 Frm.Bp_Item.BeginEdit(True)
                 Frm.Bp_Item.EditingControl.Text = "3"
-                Back_Office.Press_Key(Frm.Bp_Item.EditingControl, Keys.F2)
+                Back_Office.Press_Keys(Frm, "", Keys.F2)
                 Assert.Equal(3.0, Value("Select sum(Purc_Recd_Qty) from Tran_Purc_Dtl where Purc_Item_Code = @P0", Item2))
             End Using
         Finally
