@@ -71,7 +71,9 @@ Partial Public Class FrmRep_Ledger
             For Each Col As Integer In New Integer() {FlexLed_Debit, FlexLed_Credit, FlexLed_Balance, FledLed_PL_Dr_Amt, FlexLed_PL_Cr_Amt}
                 .Columns(Col).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             Next
-            .Columns(FlexLed_LedgerName).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+            ' The columns share the grid's width (the names three shares), so each report's columns fit on screen.
+            .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            .Columns(FlexLed_LedgerName).FillWeight = 300 : .Columns(FlexLed_PL_Dr_Name).FillWeight = 300 : .Columns(FlexLed_PL_Cr_Name).FillWeight = 300
         End With
 
         ChkBankStatement.Text = "Bank Statement" : ChkBankStatement.AutoSize = True
@@ -112,6 +114,20 @@ Partial Public Class FrmRep_Ledger
             If TxtLedgerName.Enabled = False Then Fill_AccVoucher()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FrmRep_Ledger_Load", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Once the form has its size, the grid fills it between the period panel and the totals panel under it
+    ''' (the designer leaves both at their drawn size, the grid 161 wide).
+    ''' </summary>
+    Private Sub FrmRep_Ledger_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        Try
+            Pan_Fill.SetBounds(0, Pan_Top.Bottom, ClientSize.Width, Math.Max(200, ClientSize.Height - Pan_Top.Bottom - Pan_Bot.Height))
+            Pan_Bot.SetBounds(0, Pan_Fill.Bottom, ClientSize.Width, Pan_Bot.Height)
+            Bp_OutSum.Dock = DockStyle.Fill
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "FrmRep_Ledger_Shown", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 
