@@ -122,6 +122,20 @@ Public Class Accounts_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Account_Report_Grid_Fills_The_Screen_With_Its_Columns_In_View()
+        Dim Trial As FrmRep_Ledger = CType(Back_Office.Open_Menu(11028), FrmRep_Ledger)
+        Try
+            Application.DoEvents()
+            ' Shown, the trial balance's grid spans the screen and its particulars, debit and credit fit in it (none scrolled off or cut).
+            Assert.Equal(Trial.ClientSize.Width, Trial.Pan_Fill.Width)
+            Assert.InRange(Trial.Bp_OutSum.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).Sum(Function(C) C.Width), 1, Trial.Bp_OutSum.ClientSize.Width)
+            Assert.True(Trial.Bp_OutSum.Columns("Ledger_Name").Width > 200)
+        Finally
+            Trial.Dispose()
+        End Try
+    End Sub
+
     <Fact(Skip:="In the full run the voucher ledger list now and then fails in ZendeNo ModGridView.Fill_DataView_DG (Object reference) and its error box hangs the run; cause not yet found")>
     Public Sub Journal_Voucher_Typed_Into_The_Voucher_Entry_Lines_Is_Saved_With_F2()
         Add_Ledgers()
