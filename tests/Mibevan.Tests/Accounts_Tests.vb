@@ -122,7 +122,7 @@ Public Class Accounts_Tests
         End Try
     End Sub
 
-    <Fact(Skip:="In the full run the voucher ledger list now and then fails in ZendeNo ModGridView.Fill_DataView_DG (Object reference) and its error box hangs the run; cause not yet found")>
+    <Fact>
     Public Sub Journal_Voucher_Typed_Into_The_Voucher_Entry_Lines_Is_Saved_With_F2()
         Add_Ledgers()
         Dim Frm As FrmOutAdjust = Nothing

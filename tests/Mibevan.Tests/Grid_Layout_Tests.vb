@@ -9,16 +9,9 @@ Imports Mibevan
 Public Class Grid_Layout_Tests
 
     Shared Sub New()
-        Dim Config As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "SqlServerStandIn", "SqlServerStandIn.exe.config")
-        Dim Setting = Function(Key As String, Env As String) If(Environment.GetEnvironmentVariable(Env),
-                          XDocument.Load(Config).Descendants("add").First(Function(E) E.@key = Key).@value)
-        Dim Ds As String = "127.0.0.1," & Setting("Port", "SQLSERVER_PORT")
-        Con = New ZendeNo.ClsConnection
-        Con.Build_Connection_Server_DataSource(Ds)
-        Con.Build_Connection_String(Ds, "BPartner", Setting("Sa_Password", "SQLSERVER_SA_PASSWORD"), "")
-        Con.Open() : Con.Close()
-        ' As ModConnect.main begins: the program's loads go to the connection's data set.
-        Con_DataSet = Con.Con_DataSet
+        ' The back office as the start leaves it: its Con handed to ZendeNo's lists too (a connection of the
+        ' test's own, not handed over, left the lists of later tests reading another connection's data set).
+        Back_Office.Main_Form()
     End Sub
 
     <Theory>
@@ -66,7 +59,6 @@ Public Class Grid_Layout_Tests
 
     <Fact>
     Public Sub A_List_Sorted_By_Another_Column_Names_That_Column_In_Its_Search_Box()
-        Back_Office.Main_Form()
         Dim Frm As New Form
         Dim Lov As New ZendeNo.Bp_Lov With {.Sql_Query = "Select Item_Code, Item_Id, Item_Name from Mast_Item", .Column_Caption = "Code,Id,Name",
                                             .Column_Width = "0,0.3,0.6", .Column_Sort = "Item_Name", .Column_Sort_Order = "", .DataTableName = "Grid_Lov_Sort"}
