@@ -105,6 +105,7 @@ Partial Public Class FrmRep_Ledger
             Call SetThemes(Me, True, False)
             Design_Grid()
             Lov_Cust.Visible = False
+            Lov_Cust.Location = Point.Empty : Lov_Cust.Width = Pan_Lov.ClientSize.Width : Lov_Cust.Height = Pan_Lov.ClientSize.Height
             Pan_Lov.Visible = False
             ' Balances and the day's book start on today; the account statements from the first of the month.
             DtpEndDt.Value = Today
@@ -135,6 +136,8 @@ Partial Public Class FrmRep_Ledger
     ''' </summary>
     Private Sub TxtLedgerName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TxtLedgerName.KeyDown
         If e.KeyCode <> Keys.Enter Then Exit Sub
+        ' Taken here, so the box's Enter does not move the focus on past the list.
+        e.SuppressKeyPress = True : e.Handled = True
         Try
             With Lov_Cust
                 .Sql_Query = "Select Ledger_Code, Ledger_Name, Ledger_Division from Mast_Acc_Ledger where Ledger_Code > 0"

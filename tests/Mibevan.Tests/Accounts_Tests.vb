@@ -80,10 +80,11 @@ Public Class Accounts_Tests
             Assert.Equal("Test rent 987602", Line.Cells("Ledger_Name").Value & "")
             Assert.Equal("250.00", Line.Cells("Debit").Value & "")
             Book.Dispose()
-            ' The rent ledger (11014), picked from its list, shows the debit against the cash book ledger.
+            ' The rent ledger (11014), picked from its list with Enter (to the control the list leaves focused), shows
+            ' the debit against the cash book ledger.
             Dim Ledger As FrmRep_Ledger = CType(Back_Office.Open_Menu(11014), FrmRep_Ledger)
             Back_Office.Type_Key(Ledger.TxtLedgerName, "rent 987602")
-            Back_Office.Type_Key(Ledger.Lov_Cust.TxtSearch, Nothing)
+            Back_Office.Press_Keys(Ledger, "")
             Line = Ledger.Bp_OutSum.Rows(0)
             Assert.Equal("Test cash 987601", Line.Cells("Ledger_Name").Value & "")
             Assert.Equal("250.00", Line.Cells("Debit").Value & "")
