@@ -626,7 +626,7 @@ Partial Public Class FrmDistItem
                         ElseIf Prop_Tran_Type = ClsTransaction.Transaction.Nt_Item_Vs_Tradable Then
                             Fill_Trade_Item_Exists(Code)
                         ElseIf Prop_Tran_Type = ClsTransaction.Transaction.Nt_Item_Stock_Ledger Then
-                            Txt_Selling.Text = Format(Val(Cell("Item_Selling")), Format_AmtWithPaise)
+                            Txt_Selling.Text = Format(Val(Cell("Item_selling")), Format_AmtWithPaise)
                             Txt_Mrp.Text = Format(Val(Cell("Item_Mrp")), Format_AmtWithPaise)
                             But_Load.Focus()
                         ElseIf Prop_Tran_Type = ClsTransaction.Transaction.Nt_Dist_Item_Offer Then

@@ -172,6 +172,8 @@ Public Class Reports_Tests
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Please select the Corret Item"))
                 Back_Office.Type_Key(CType(Field(Frm, "Txt_ItemName"), Control), "Test item 987901")
                 Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test item 987901")
+                ' The pick shows the item's selling price and MRP.
+                Assert.Equal({"15.00", "16.00"}, {CType(Field(Frm, "Txt_Selling"), Control).Text, CType(Field(Frm, "Txt_Mrp"), Control).Text})
                 Load_Button.PerformClick()
                 Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
                 ' The day's movements between the opening and the closing, in the order of their times: 5 + 5 - 2 - 1.
