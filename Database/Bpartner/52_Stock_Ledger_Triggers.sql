@@ -2,7 +2,8 @@
 -- stock entries and read the movements back from the ledger (current stock and stock ledger reports, bill edit and
 -- cancel, the purchase and sales reports): each line table's insert adds its lines to the ledger, a quantity in as
 -- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master. Lines that name the
--- batch (Mast_Item_Batch) post to its latest batch detail. A head saved after its lines gives them its date (and book).
+-- batch (Mast_Item_Batch) post to its latest batch detail (a seeded batch with none, to its own code, as its opening
+-- row). A head saved after its lines gives them its date (and book).
 
 -- Purchase: types 1 / 2 by book, received and free quantity in.
 CREATE TRIGGER [dbo].[Trg_Stkled_Purchase] ON [dbo].[Tran_Purc_Dtl] AFTER INSERT
@@ -19,7 +20,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Return] ON [dbo].[Tran_PurcRet_Dtl] AF
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -isnull(d.PurRet_Qty, 0), -isnull(d.PurRet_Qty, 0), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
+  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), d.PurRet_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), d.PurRet_Batch_Code), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -isnull(d.PurRet_Qty, 0), -isnull(d.PurRet_Qty, 0), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_PurcRet_Head h ON h.PurRet_No = d.PurRet_No
 END
 GO
@@ -39,7 +40,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Damage] ON [dbo].[Tran_Damage_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.DmgEnt_Date, getdate()), isnull(h.DmgEnt_Date, getdate()), cast(d.DmgEnt_Item_code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Dmgent_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Dmgent_Batch_Code), 131, 131, cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_SlNo AS varchar(250)), isnull(d.DmgEnt_qty, 0), isnull(d.DmgEnt_qty, 0), cast(d.DmgEnt_Comp AS int), cast(d.DmgEnt_Loca AS int)
+  SELECT isnull(h.DmgEnt_Date, getdate()), isnull(h.DmgEnt_Date, getdate()), cast(d.DmgEnt_Item_code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Dmgent_Batch_Code), d.Dmgent_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Dmgent_Batch_Code), d.Dmgent_Batch_Code), 131, 131, cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_No AS bigint), cast(d.DmgEnt_SlNo AS varchar(250)), isnull(d.DmgEnt_qty, 0), isnull(d.DmgEnt_qty, 0), cast(d.DmgEnt_Comp AS int), cast(d.DmgEnt_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Damage_Head h ON h.DmgEnt_No = d.DmgEnt_No
 END
 GO
@@ -59,7 +60,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Wastage] ON [dbo].[Tran_Wastage_Dtl] AFTER INSE
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -isnull(d.Wast_Qty, 0), -isnull(d.Wast_Qty, 0), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
+  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), d.Wast_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), d.Wast_Batch_Code), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -isnull(d.Wast_Qty, 0), -isnull(d.Wast_Qty, 0), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Wastage_Head h ON h.Wast_No = d.Wast_No
 END
 GO
@@ -79,7 +80,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Sales] ON [dbo].[Tran_Sales_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Bill_Date, getdate()), isnull(h.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), CASE WHEN h.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN h.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
+  SELECT isnull(h.Bill_Date, getdate()), isnull(h.Bill_Date, getdate()), cast(d.Bill_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), d.Bill_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bill_Batch_Code), d.Bill_Batch_Code), CASE WHEN h.Bill_Book_Type = 2 THEN 4 ELSE 3 END, CASE WHEN h.Bill_Book_Type = 2 THEN 4 ELSE 3 END, cast(d.Bill_No AS bigint), cast(d.Bill_No AS bigint), cast(d.Bill_Sno AS varchar(250)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), -(isnull(d.Bill_Qty, 0) + isnull(d.Bill_Free_Qty, 0)), cast(d.Bill_Comp AS int), cast(d.Bill_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Sales_Head h ON h.Bill_No = d.Bill_No
 END
 GO
@@ -89,7 +90,7 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Sales_Return] ON [dbo].[Tran_SalesRet_Dtl] AFTE
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.SalRet_Date, getdate()), isnull(h.SalRet_Date, getdate()), cast(d.SalRet_Item_Code AS bigint), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), (SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), 27, 27, cast(d.SalRet_No AS bigint), cast(d.SalRet_No AS bigint), cast(d.SalRet_Sno AS varchar(250)), isnull(d.SalRet_Qty, 0), isnull(d.SalRet_Qty, 0), cast(d.SalRet_Comp AS int), cast(d.SalRet_Loca AS int)
+  SELECT isnull(h.SalRet_Date, getdate()), isnull(h.SalRet_Date, getdate()), cast(d.SalRet_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), d.SalRet_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), d.SalRet_Batch_Code), 27, 27, cast(d.SalRet_No AS bigint), cast(d.SalRet_No AS bigint), cast(d.SalRet_Sno AS varchar(250)), isnull(d.SalRet_Qty, 0), isnull(d.SalRet_Qty, 0), cast(d.SalRet_Comp AS int), cast(d.SalRet_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_SalesRet_Head h ON h.SalRet_No = d.SalRet_No
 END
 GO

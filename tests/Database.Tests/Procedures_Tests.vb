@@ -159,4 +159,23 @@ Public Class Procedures_Tests
                 "delete from Mast_Item_Batch where Batch_Code = @p0; delete from Mast_Item where Item_Code = @p0", Code)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Sale_Of_A_Batch_Without_Detail_Posts_To_Its_Opening_Row()
+        ' A batch as the seed makes it (no Mast_Item_Batch_Dtl row) with its opening 10 posted to its own code, as the seed
+        ' posts it, and a till sale line of 3 on it: the batch ledger keeps one row for the batch.
+        Dim Con = Connect()
+        Run(Con, "insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status) values (@p0, 'Tsb', 'Test Salt', 1); " &
+            "insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp) values (@p0, @p0, 15, 16); " &
+            "insert into Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Tran_Dt, Stkled_Comp, Stkled_Loca) values (@p0, @p0, 33, 0, 10, '2026-03-01', 1, 1); " &
+            "insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Item_Code, Bill_Batch_Code, Bill_Qty, Bill_Comp, Bill_Loca) values (@p0, 1, @p0, @p0, 3, 1, 1)", Code)
+        Try
+            Con.Execute("Sp_Stock_Ledger_Batch '03/01/2026', '12/31/2099', 0, 0")
+            Dim Rows = Run(Con, "Select clo_qty from Tmp_Stock_ledger_Batch where Item_Code = @p0", Code).Rows.Cast(Of DataRow)
+            Assert.Equal({7D}, Rows.Select(Function(X) CDec(X("clo_qty"))).ToArray())
+        Finally
+            Run(Con, "delete from Tran_Stock_Ledger where Stkled_Item_code = @p0; delete from Tran_Sales_Dtl where Bill_No = @p0; " &
+                "delete from Mast_Item_Batch where Batch_Code = @p0; delete from Mast_Item where Item_Code = @p0", Code)
+        End Try
+    End Sub
 End Class
