@@ -105,6 +105,8 @@ Partial Public Class FrmRep_Ledger
     Private Sub FrmRep_Ledger_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Call SetThemes(Me, True, False)
+            ' The head names the report, e.g. "Trial Balance" (the designer leaves "CButton1").
+            Set_FormHead_Label(Lblformhead, Me.Width, Prop_Tran_Type.ToString.Replace("LedRep_", "").Replace("_", " "))
             Design_Grid()
             Lov_Cust.Visible = False
             Lov_Cust.Location = Point.Empty : Lov_Cust.Width = Pan_Lov.ClientSize.Width : Lov_Cust.Height = Pan_Lov.ClientSize.Height
