@@ -33,9 +33,9 @@ Public Class Sales_Tests
                                           Texts.Add(Dlg.Text & ": " & If(Msg Is Nothing, All_Text(Dlg), Msg.GetValue(Dlg)))
                                           Dlg.Close()
                                       ElseIf Tender.Tag Is Nothing Then
-                                          ' Xvfb has no window manager to activate the dialog: its first activation shows the cash frame.
+                                          ' Xvfb has no window manager to activate the dialog: it is activated as Windows does, and its first activation shows the cash frame.
                                           Tender.Tag = "Paid"
-                                          If Not Tender.PanCash.Visible Then Back_Office.Run(Tender, "FrmTender_Activated", Tender, EventArgs.Empty)
+                                          If Not Tender.PanCash.Visible Then GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tender, {EventArgs.Empty})
                                           Tender.TxtCashRecd.Text = Cash
                                           Tender.BeginInvoke(New Action(AddressOf Tender.CmdYes_01.PerformClick))
                                       End If
