@@ -38,7 +38,7 @@ Public Class Variant_Tests
                 Pick_Tea()
                 Assert.Equal(1, Frm.CmbColourConf.SelectedIndex)
                 Dim Row As Integer = Frm.Dgv_Colour.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("VarTypeDtl_Name").Value & "" = Name).Index
-                Back_Office.Run(Frm, "Dgv_CellDoubleClick", Frm.Dgv_Colour, New DataGridViewCellEventArgs(1, Row))
+                GetType(DataGridView).GetMethod("OnCellDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm.Dgv_Colour, {New DataGridViewCellEventArgs(1, Row)})
                 Back_Office.Type_Key(Frm.TxtVariantName, Name & " edited")
             End Using
             Assert.Equal(1, Val(Con.GetValue_Params("Select count(*) from Mast_Item_Variant_Type_Dtl I inner join Mast_Variant_Type_Dtl T on T.VarTypeDtl_Code = I.VarTypeDtl_Code" &
