@@ -241,8 +241,9 @@ Public Class Missing_Screens_Tests
             Frm.TxtMajName.Text = Value
             Frm.TxtMajMobile.Text = "9999999999"
             Using Closer As New Modal_Closer
-                Dim Saved As Boolean = GetType(FrmSubMaster).GetMethod("UpdateData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm, Nothing)
-                Assert.True(Saved, String.Join(" | ", Closer.Texts))
+                ' F2 saves; saved, the screen starts a new entry.
+                Back_Office.Press_Keys(Frm, "", Keys.F2)
+                Assert.True(Frm.TxtMajName.Text = "", String.Join(" | ", Closer.Texts))
             End Using
             Frm.CatMajor_Lov.Display()
             Assert.Contains(Frm.CatMajor_Lov.Mast_Lov.Rows.Cast(Of DataGridViewRow), Function(R) R.Cells("Maj_Name").Value & "" = Value)
