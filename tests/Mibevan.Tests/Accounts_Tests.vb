@@ -249,15 +249,13 @@ Public Class Accounts_Tests
                 Dim Frm As FrmOutPending = CType(Back_Office.Open_Menu(5008), FrmOutPending)
                 Dim Bill_Rows = Function() Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Where(Function(R) Val(R.Cells("Code").Value & "") = Dist).ToList
                 Try
-                    Back_Office.Run(Frm, "Fill_Outstanding_Dtl", 0L, True)
                     Assert.True(Bill_Rows().Count = 1, String.Join(" / ", Closer.Texts))
                     ' The bill is ticked and approved (F-key 1431).
                     Bill_Rows().Single.Cells(0).Value = 1
                     Back_Office.Run(Frm, "FunctionKey_Action", 0, 1431)
                     Assert.Equal(800D, CDec(Con.GetValue_Params("Select Out_App_RefAmt from Tran_Out_Distributor_Approval where Out_App_Distcode = @P0", Dist)))
                     Assert.Contains(Closer.Texts, Function(T) T.Contains("payment approval no"))
-                    ' Approved, the bill is listed no more.
-                    Back_Office.Run(Frm, "Fill_Outstanding_Dtl", 0L, True)
+                    ' Approved, the screen lists the bill no more.
                     Assert.Empty(Bill_Rows())
                 Finally
                     Frm.Dispose()
