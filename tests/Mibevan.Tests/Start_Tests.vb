@@ -192,7 +192,7 @@ Public Class Start_Tests
                 For Each Pick In {"Cmb_Screen|0", "Cmb_Screen_Group|Loyalty"}
                     Dim Cmb As ComboBox = Member(Pick.Split("|"c)(0))
                     Cmb.SelectedIndex = Enumerable.Range(0, Cmb.Items.Count).First(Function(I) Cmb.Items(I).ItemData_Id & "" = Pick.Split("|"c)(1))
-                    Cfg.GetType().GetMethod("ComboBox_SelectionChangeCommitted", Flags).Invoke(Cfg, {Cmb, EventArgs.Empty})
+                    GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Flags).Invoke(Cmb, {EventArgs.Empty})
                 Next
                 CType(Member("Btn_Load"), Button).PerformClick()
                 Dim Value As DataGridViewCell = Cfg.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(CStr(Member("FlexCfg_KeyValue"))).Value & "") = 76).Cells(CStr(Member("FlexCfg_Value")))
