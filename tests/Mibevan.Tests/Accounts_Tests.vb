@@ -250,9 +250,9 @@ Public Class Accounts_Tests
                 Dim Bill_Rows = Function() Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Where(Function(R) Val(R.Cells("Code").Value & "") = Dist).ToList
                 Try
                     Assert.True(Bill_Rows().Count = 1, String.Join(" / ", Closer.Texts))
-                    ' The bill is ticked and approved (F-key 1431).
+                    ' The bill is ticked and approved with F1.
                     Bill_Rows().Single.Cells(0).Value = 1
-                    Back_Office.Run(Frm, "FunctionKey_Action", 0, 1431)
+                    Back_Office.Type_Key(Frm, Nothing, Keys.F1)
                     Assert.Equal(800D, CDec(Con.GetValue_Params("Select Out_App_RefAmt from Tran_Out_Distributor_Approval where Out_App_Distcode = @P0", Dist)))
                     Assert.Contains(Closer.Texts, Function(T) T.Contains("payment approval no"))
                     ' Approved, the screen lists the bill no more.
