@@ -26,6 +26,8 @@ Friend Module Touch
         Host = New FrmTouch_Host
         Host.Show()
         Wait(Function() Host.Tables IsNot Nothing Or (Pin_Typed And Messages.Count > 0), 30)
+        ' A login that opens the tables shows the licence check's notice of the demo's days left, no dialog of the job under test.
+        If Host.Tables IsNot Nothing Then Messages.Clear()
         Return Host
     End Function
 
@@ -58,19 +60,17 @@ Friend Module Touch
             If TypeOf Frm Is FrmLoginTouch Then
                 If Pin_Typed Or Not Frm.Visible Then Continue For
                 Pin_Typed = True
-                Frm.Controls.Find("Txt_Pin", True)(0).Text = Pin
-                ' The PIN's Enter as Obj_KeyDown takes it, behind the licence check (MyLic.Check_Validity).
-                Frm.BeginInvoke(Sub()
-                                    If Not Run(Frm, "Validate_UserID") Then Return
-                                    Frm.DialogResult = DialogResult.OK : Frm.Close()
-                                    Run(Host, "Login_Form_User_Selected", Con_DataSet.Tables("User_Master").DefaultView)
-                                End Sub)
+                Dim Pin_Box As Control = Frm.Controls.Find("Txt_Pin", True)(0)
+                Pin_Box.Text = Pin
+                ' The PIN's Enter on its box takes it, behind the licence check (MyLic.Check_Validity).
+                Frm.BeginInvoke(Sub() Run(Pin_Box, "OnKeyDown", New KeyEventArgs(Keys.Enter)))
             ElseIf Frm.Modal Then
                 Messages.Add(Frm.Text & ": " & Frm.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(Frm) & String.Join(" ", Frm.Controls.Cast(Of Control).SelectMany(Function(C) C.Controls.Cast(Of Control).Concat({C})).Select(Function(C) C.Text)))
                 Frm.Close()
                 ' A refused PIN: the user leaves the login (Escape), which closes the till's window.
+                If Not Messages.Last.Contains("User not found") Then Continue For
                 For Each Pin_Form As FrmLoginTouch In Application.OpenForms.OfType(Of FrmLoginTouch).Where(Function(L) Pin_Typed And L.Visible).ToList
-                    Pin_Form.BeginInvoke(Sub() Run(Pin_Form, "Obj_KeyDown", Pin_Form.Controls.Find("Txt_Pin", True)(0), New KeyEventArgs(Keys.Escape)))
+                    Pin_Form.BeginInvoke(Sub() Run(Pin_Form.Controls.Find("Txt_Pin", True)(0), "OnKeyDown", New KeyEventArgs(Keys.Escape)))
                 Next
             End If
         Next
@@ -81,7 +81,7 @@ Friend Module Touch
         Dim Sess As New FrmSessionTouch
         Sess.Show()
         Dim Start As Cls_Button = Field(Sess, "Btn_Start")
-        If Start.Enabled Then Run(Sess, "Obj_Button_Selected", Start, New DataView) Else Sess.Close()
+        If Start.Enabled Then Click(Start) Else Sess.Close()
         ' The start's own "Session started successfully" is no dialog of the job under test.
         Messages.Clear()
     End Sub
@@ -118,7 +118,7 @@ Friend Module Touch
         Dim Tender As Cls_Tender = Field(Sales, "Panel_Tender")
         Dim Box As Control = Field(Tender, "Txt_Search")
         Box.Text = Text
-        Run(Tender, "Obj_KeyDown", Box, New KeyEventArgs(Key))
+        Run(Box, "OnKeyDown", New KeyEventArgs(Key))
         Application.DoEvents()
     End Sub
 
@@ -137,12 +137,17 @@ Friend Module Touch
         Loop
     End Sub
 
-    ''' <summary>Taps a touch button: pressed, let go (a table's button reads its status then), clicked.</summary>
+    ''' <summary>Taps a touch button on its face (its item label, which covers it; the button itself without one).</summary>
     Friend Sub Click(ByVal Button As Cls_Button)
-        Dim Tap As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-        Run(Button, "Obj_MouseDown", Button, Tap)
-        Run(Button, "Obj_MouseUp", Button, Tap)
-        Run(Button, "Obj_Click", Button, EventArgs.Empty)
+        Tap(If(Button.Controls.Find("Lbl_Item", False).FirstOrDefault, Button))
+    End Sub
+
+    ''' <summary>A finger on a control: pressed, let go (a table's button reads its status then), clicked.</summary>
+    Friend Sub Tap(ByVal Ctl As Control)
+        Dim Finger As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        Run(Ctl, "OnMouseDown", Finger)
+        Run(Ctl, "OnMouseUp", Finger)
+        Run(Ctl, "OnClick", Finger)
     End Sub
 
     ''' <summary>The touch buttons inside Parent.</summary>
