@@ -250,7 +250,8 @@ Partial Public Class FrmOffers
     Friend WithEvents GrpFuncKey As System.Windows.Forms.Panel
 
 #Region "CLASS LEVEL VARIABLES"
-    Private ActionType As String
+    ''' <summary>The screen opens adding an offer, as ClearAll leaves it.</summary>
+    Private ActionType As String = "Add"
     Private ScreenCode As Integer
     Private User_Input As String
 
@@ -338,8 +339,6 @@ Partial Public Class FrmOffers
                 Exit Sub
             End If
 
-            ' ActionType must be set before keys arrive. If it is Nothing, ToUpper throws and the
-            ' error goes to ShowErrorMsg.
             If Prop_Offer_Type = Enum_Offer_Type.OT_Variant And ActionType.ToUpper = "Edit".ToUpper Then
                 If e.Control And e.KeyCode = Keys.F Then
                     ' The search is only offered when the grid has more than one row.

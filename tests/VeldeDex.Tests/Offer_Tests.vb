@@ -36,14 +36,19 @@ Public Class Offer_Tests
             Ctl(Frm, "Dtp_To_Date").Value = To_Date
             For Each Box As String In {"Txt_Buy_Prod_Name", "Txt_Get_Prod_Name"}
                 Ctl(Frm, Box).Text = "Coffee"
-                Run(Frm, "Obj_KeyDown", Ctl(Frm, Box), New KeyEventArgs(Keys.Enter))
+                Run(Ctl(Frm, Box), "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Next
             Ctl(Frm, "Txt_Buy_From_Qty").Text = "2"
             Ctl(Frm, "Txt_Get_Qty").Text = "10"
-            Run(Frm, "Obj_Click", Ctl(Frm, "Btn_Get_Next"), EventArgs.Empty)
-            ' F1's save (program 691); the till's process has no back office function-key rows.
-            Assert.True(CBool(Run(Frm, "UpdateData")), String.Join(" | ", Messages))
+            Ctl(Frm, "Btn_Get_Next").PerformClick()
+            Save(Frm, Offer_Name)
         End Using
+    End Sub
+
+    ''' <summary>F1 on the offer screen (its save, program 691 of screen 69): the offer Name is kept.</summary>
+    Private Shared Sub Save(ByVal Frm As Form, ByVal Name As String)
+        Run(Frm, "OnKeyDown", New KeyEventArgs(Keys.F1))
+        Assert.True(CInt(Value("Select count(*) from Mast_Offer_Head where Off_Head_Name = @P0", Name)) = 1, String.Join(" | ", Messages))
     End Sub
 
     Private Shared Sub Remove_Offer(Optional ByVal Name As String = Offer_Name)
@@ -66,7 +71,7 @@ Public Class Offer_Tests
             Ctl(Frm, "Txt_Bill_From_Value").Text = "40"
             Ctl(Frm, "Txt_Bill_Value").Text = Value
             Ctl(Frm, "Cmb_Bill_Offer_Type").SelectedIndex = Ctl(Frm, "Cmb_Bill_Offer_Type").FindStringExact(Reward)
-            Assert.True(CBool(Run(Frm, "UpdateData")), String.Join(" | ", Messages))
+            Save(Frm, Bill_Offer_Name)
         End Using
     End Sub
 
