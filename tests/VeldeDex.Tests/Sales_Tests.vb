@@ -110,7 +110,7 @@ Public Class Sales_Tests
             Sell(Open_Table(Host, "T1"), "Tea", "Coffee")
             Tender_Key(Host.Sales, "", Keys.F6)
             Dim Sales As FrmSalesTouch = Open_Table(Host, "T1")
-            Run(Field(Sales, "Panel_Ticket"), "Obj_Item_Selected", "Pan_Item_1", 1, True)
+            Tap(Field(Sales, "Panel_Ticket").Controls.Find("Pan_Item_1", True)(0))
             Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "10814"))
             Tender_Key(Sales, "", Keys.F8)
             Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")

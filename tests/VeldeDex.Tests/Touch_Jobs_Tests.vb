@@ -179,7 +179,7 @@ Public Class Touch_Jobs_Tests
             For Each Move As String() In {({"Txt_Iss", "5", "Issued"}), ({"Txt_Rec", "2", "Returned"}), ({"Txt_Iss", "4", ""})}
                 DirectCast(Field(Crates, Move(0)), Control).Text = Move(1)
                 DirectCast(Field(Crates, "Txt_Remark"), Control).Text = Move(2)
-                Run(Crates, "Obj_Click", Update, EventArgs.Empty)
+                Update.PerformClick()
             Next
             Assert.Contains(Messages, Function(M) M.Contains("Remarks cannot be empty"))
             Assert.Equal(3D, CDec(Value("Select sum(Out_Qty) from Out_Crate where Out_Cust_Code = @P0", 2703)))
@@ -243,7 +243,7 @@ Public Class Touch_Jobs_Tests
             Catalogue.Show()
             Application.DoEvents()
             Assert.Equal(2, DirectCast(Field(Catalogue, "_pnlimages"), Panel).Controls.Count)
-            Run(Catalogue, "Butupdt_Click", Nothing, EventArgs.Empty)
+            CType(Catalogue.Controls.Find("Butupdt", True)(0), Button).PerformClick()
             Assert.Equal({"Tea_1.jpg", "Tea_2.jpg"}, IO.Directory.GetFiles(IO.Path.Combine(Folder, "TEA")).Select(Function(F) IO.Path.GetFileName(F)).OrderBy(Function(F) F).ToArray)
             Assert.Contains(Messages, Function(M) M.Contains("Images Updated Successfully"))
         Finally
@@ -265,9 +265,12 @@ Public Class Touch_Jobs_Tests
             Dim Calc As New FrmAlpha_Calc With {.Multi_Setting_type = FrmAlpha_Calc.Setting_Transaction.Setting_Alpha_Calculator}
             Calc.Show()
             Dim Grid As DataGridView = Calc.Dgv_Total
-            Grid.Item("Denom", 0).Value = "KE"
-            Grid.Item("Count", 0).Value = "3"
-            Run(Calc, "Dgv_CellEndEdit", Grid, New DataGridViewCellEventArgs(2, 0))
+            For Each Cell As String() In {({"Denom", "KE"}), ({"Count", "3"})}
+                Grid.CurrentCell = Grid.Item(Cell(0), 0)
+                Grid.BeginEdit(True)
+                Grid.EditingControl.Text = Cell(1)
+                Grid.EndEdit()
+            Next
             Assert.Equal(150D, CDec(Grid.Item("Amount", 0).Value))
             Assert.Equal(150D, CDec(Calc.Lbl_total_Txt.Text))
             Calc.Close()
@@ -338,8 +341,8 @@ Public Class Touch_Jobs_Tests
             Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "10826"))
             Dim List As Control = Field(Sales, "Panel_Show_Ticket")
             Dim Row As Control = Find_All(List).First(Function(C) C.Name = "Lbl_Item" And C.Tag & "" = Bill.ToString)
-            Run(List, "Obj_Click", Row, EventArgs.Empty)
-            Run(Field(Sales, "Panel_Ticket"), "Obj_Item_Selected", "Pan_Item_1", 1, True)
+            Tap(Row)
+            Tap(Field(Sales, "Panel_Ticket").Controls.Find("Pan_Item_1", True)(0))
             Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "10814"))
             Tender_Key(Sales, "", Keys.F8)
             ' The edited bill is saved under the next bill number in place of the old one.
