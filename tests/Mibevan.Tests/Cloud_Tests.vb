@@ -36,7 +36,10 @@ Public Class Cloud_Tests
         Try
             Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status) values (@P0, @P1, 1)", Dist_Code, "Ifsc supplier " & Dist_Code)
             Frm = CType(Back_Office.Open_Menu(1075), FrmDistItem)
-            Back_Office.Run(Frm, "Fill_Dist_Data", 0, Nothing, CInt(Dist_Code), True)
+            ' The supplier's name typed in its box and Enter opens the list; Enter on its row picks it.
+            Field(Of Control)(Frm, "Txt_DistName").Select()
+            Back_Office.Type_Key(Field(Of Control)(Frm, "Txt_DistName"), "Ifsc supplier " & Dist_Code)
+            Back_Office.Type_Key(Field(Of ZendeNo.Bp_Lov)(Frm, "Lov_Dist").TxtSearch, "Ifsc supplier " & Dist_Code)
             Using Closer As New Modal_Closer
                 Field(Of Button)(Frm, "ButNew").PerformClick()
                 Field(Of Control)(Frm, "Txt_AccNo").Text = "000123456789"
@@ -85,9 +88,8 @@ Public Class Cloud_Tests
             PaymTotalAmt = Amount
             Dim Frm As New FrmTender With {.Tender_Hide_Tender_List = "3,7,8,9,10", .Tender_Customer_Code = 0}
             Frm.Show()
-            ' The card row, as its letter key picks it: the cash row is kept and the card frame shown.
-            Dim Card_Row As Integer = Enumerable.Range(0, Frm.DgvTender.RowCount).First(Function(R) Val(Frm.DgvTender.Item(2, R).Value & "") = 4)
-            Back_Office.Run(Frm, "Exitscreen", False, 1, Card_Row, True)
+            ' Down from the cash row (display order 1) to the card row (2): the cash row is kept and the card frame shown.
+            Back_Office.Type_Key(Frm, Nothing, Keys.Down)
             Frm.TxtCardAmount.Text = CStr(Amount)
             Device.Start()
             Frm.CmdYes_04.PerformClick()
@@ -136,14 +138,14 @@ Public Class Cloud_Tests
             Con.Remove_DataTable("Info_Version_Master", False)
             Set_Db_Version()
             Assert.Equal(Cloud & "updates/" & Package, New_Updates_Path)
-            Updates.Text = New_Version : Updates.Tag = New_Updates_Path
+            Updates.Text = New_Version : Updates.Tag = New_Updates_Path : Updates.Visible = True
             For Each Frm In Application.OpenForms.Cast(Of Form).Where(Function(F) F IsNot Main).ToList
                 Frm.Close()
             Next
             Using Closer As New Modal_Closer
                 ' Updates run on the server only.
                 Instal_Type = "Client"
-                Back_Office.Run(Main, "Obj_Click", Updates, EventArgs.Empty)
+                Updates.PerformButtonClick()
                 Instal_Type = "Server"
                 Assert.Contains(Closer.Texts, Function(T) T.Contains("Updates cannot be done in client machine"))
             End Using
@@ -169,7 +171,7 @@ Public Class Cloud_Tests
                                         Next
                                     End Sub
             Answer.Start()
-            Back_Office.Run(Main, "Obj_Click", Updates, EventArgs.Empty)
+            Updates.PerformButtonClick()
             Dim Until As Date = Now.AddSeconds(20)
             Do While Downloaded Is Nothing And Now < Until
                 Application.DoEvents()

@@ -387,6 +387,8 @@ Public Class Masters_Tests
                                        Seen.Add(If(Texts(Box).Contains("reserved"), "Reserved", Texts(Box))) : Box.Close()
                                    Next
                                End Sub
+        Dim Favourite As ToolStripSplitButton = GetType(FrmMain).GetField("Mnu_Favourite", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Back_Office.Main_Form())
+        Dim Screen As Form = Nothing
         Dim Tick As New Timer With {.Interval = 300}
         AddHandler Tick.Tick, Sub()
                                   Tick.Stop()
@@ -409,16 +411,19 @@ Public Class Masters_Tests
             Assert.Equal("Ctrl+Shift+Q|" & CInt(Keys.Control Or Keys.Shift Or Keys.Q), Con.GetValue("Select Menu_ShortKey_Disp + '|' + cast(Menu_ShortKey_Value as varchar) from Mast_Menu where Menu_Id = 1053") & "")
             Assert.Equal("Grid Ctrl+Shift+Q", Seen(0))
             Assert.Contains("Reserved", Seen)
-            ' FrmMain's menu items carry the saved key (its favourites are built from the same rows).
-            Con.Execute_Params("Insert into Mast_Config_User (Cfg_User_Code, Cfg_KeyValue, Cfg_Value) values (@P0, 'FavMenu', '1053')", Login_Code)
-            Back_Office.Run(Back_Office.Main_Form(), "Refill_FavMenu")
-            Dim Favourite As ToolStripSplitButton = GetType(FrmMain).GetField("Mnu_Favourite", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Back_Office.Main_Form())
+            ' FrmMain's menu items carry the saved key (its favourites are built from the same rows): the
+            ' screen, open and active, is added to the favourites by their button.
+            Screen = Back_Office.Open_Menu(1053)
+            Screen.Activate()
+            Favourite.PerformButtonClick()
             Assert.Equal(Keys.Control Or Keys.Shift Or Keys.Q, Favourite.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(I) Val(I.Tag & "") = 1053).ShortcutKeys)
         Finally
+            ' Clicked again on the same screen, it leaves the favourites.
+            If Screen IsNot Nothing AndAlso Favourite.DropDownItems.Count > 0 Then Screen.Activate() : Favourite.PerformButtonClick()
+            If Screen IsNot Nothing Then Screen.Dispose()
             Tick.Dispose() : Boxes.Dispose()
             Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
             Con.Execute_Params("Delete from Mast_Config_User where Cfg_User_Code = @P0 and Cfg_KeyValue = 'FavMenu'", Login_Code)
-            Back_Office.Run(Back_Office.Main_Form(), "Refill_FavMenu")
         End Try
     End Sub
 
