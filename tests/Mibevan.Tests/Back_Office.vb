@@ -43,6 +43,20 @@ Friend Module Back_Office
         Return Frm.GetType().GetMethod(Member, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(Frm, Args)
     End Function
 
+    <Runtime.InteropServices.DllImport("libX11")>
+    Private Function XSetInputFocus(ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal Revert_To As Integer, ByVal Time As IntPtr) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Gives Frm the X input focus, as a window manager does for the window a user clicks (Xvfb runs
+    ''' none): Mono's Form.ActiveForm reads it.
+    ''' </summary>
+    Friend Sub Focus_Window(ByVal Frm As Form)
+        Dim X11 As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
+        Dim Display As IntPtr = X11.GetField("DisplayHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        XSetInputFocus(Display, Frm.Handle, 1, IntPtr.Zero)
+    End Sub
+
     ''' <summary>Types Text into a control and presses Key on it, as a user does.</summary>
     Friend Sub Type_Key(ByVal Ctl As Control, ByVal Text As String, Optional ByVal Key As Keys = Keys.Enter)
         If Text IsNot Nothing Then Ctl.Text = Text

@@ -414,6 +414,7 @@ Public Class Masters_Tests
             ' FrmMain's menu items carry the saved key (its favourites are built from the same rows): the
             ' screen, open and active, is added to the favourites by their button.
             Screen = Back_Office.Open_Menu(1053)
+            Back_Office.Focus_Window(Back_Office.Main_Form())
             Screen.Activate()
             Favourite.PerformButtonClick()
             Assert.Equal(Keys.Control Or Keys.Shift Or Keys.Q, Favourite.DropDownItems.OfType(Of ToolStripMenuItem).Single(Function(I) Val(I.Tag & "") = 1053).ShortcutKeys)
