@@ -65,20 +65,6 @@ Public Class Main_Actions_Tests
         Back_Office.Type_Key(Lov.TxtSearch, Nothing)
     End Sub
 
-    <Runtime.InteropServices.DllImport("libX11")>
-    Private Shared Function XSetInputFocus(ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal Revert_To As Integer, ByVal Time As IntPtr) As Integer
-    End Function
-
-    ''' <summary>
-    ''' Gives Frm the X input focus, as a window manager does for the window a user clicks (Xvfb runs
-    ''' none): Mono's Form.ActiveForm reads it.
-    ''' </summary>
-    Private Shared Sub Focus_Window(ByVal Frm As Form)
-        Dim X11 As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
-        Dim Display As IntPtr = X11.GetField("DisplayHandle", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
-        XSetInputFocus(Display, Frm.Handle, 1, IntPtr.Zero)
-    End Sub
-
     ''' <summary>A FrmMain of the test's own, logged in as the shared one: what ends it leaves the others.</summary>
     Private Shared Function Own_Main() As FrmMain
         Dim Main As New FrmMain
@@ -128,7 +114,7 @@ Public Class Main_Actions_Tests
         Try
             Frm = Back_Office.Open_Menu(1053)
             ' The screen the user works on is the active child of the window that has the focus.
-            Focus_Window(Main)
+            Back_Office.Focus_Window(Main)
             Frm.Activate()
             Favourite.PerformButtonClick()
             Assert.Empty(Closer.Texts)
