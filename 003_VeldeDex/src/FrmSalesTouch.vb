@@ -377,6 +377,8 @@ Public Class FrmSalesTouch
         End Get
         Set(ByVal Value As DataView)
             Prop_Table_Dv = Value
+            ' An open ticket moves to the table (Change Table): its save writes this table.
+            If Panel_Ticket IsNot Nothing Then Panel_Ticket.Table_Dv = Value
 
         End Set
     End Property
@@ -389,6 +391,8 @@ Public Class FrmSalesTouch
         End Get
         Set(ByVal Value As DataView)
             Prop_Cust_Dv = Value
+            ' An open ticket takes the customer with its lines kept (Change Customer).
+            If Panel_Ticket IsNot Nothing Then Panel_Ticket.Cust_Dv = Value
 
         End Set
     End Property

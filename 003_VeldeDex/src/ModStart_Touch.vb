@@ -107,6 +107,13 @@ Public Class FrmTouch_Host
 
 #Region "Tables"
     Private Sub Table_Form_Table_Selected(ByVal Dv As DataView, ByVal Stew_Dv As DataView, ByVal Order_Type_Code As Integer) Handles Table_Form.Table_Selected
+        If Sales_Form IsNot Nothing Then
+            ' Change Table: the sale waiting behind the tables moves its ticket to this table and opens there.
+            Sales_Form.Table_Dv = Dv
+            Table_Form.Hide()
+            Sales_Form.Show()
+            Exit Sub
+        End If
         CreateCusTable(Val(Dv(0)("Bill_Cust_Code") & ""), "")
         Open_Sales(Dv, Stew_Dv, Con_DataSet.Tables("Dinein_Bills_Cust").DefaultView, Enum_Order_Type.OT_Dinein, Order_Type_Code)
     End Sub
@@ -119,8 +126,9 @@ Public Class FrmTouch_Host
         Open_Sales(Dv, New DataView(New DataTable), Dv, Enum_Order_Type.OT_Takeaway, Order_Type_Code)
     End Sub
 
-    ''' <summary>Back to the menu: the tables stay behind it.</summary>
+    ''' <summary>Back to the menu: the tables stay behind it; a sale waiting for its new table is left.</summary>
     Private Sub Table_Form_Table_BacktoMenu() Handles Table_Form.Table_BacktoMenu
+        Drop_Waiting_Sale()
         Table_Form.Hide()
         Show_Menu()
     End Sub
@@ -177,6 +185,7 @@ Public Class FrmTouch_Host
     Private Sub Open_Sales(ByVal Table_Dv As DataView, ByVal Steward_Dv As DataView, ByVal Cust_Dv As DataView,
                            ByVal Order_Type As Integer, ByVal Order_Type_Code As Integer)
         Try
+            Drop_Waiting_Sale()
             Sales_Form = New FrmSalesTouch
             With Sales_Form
                 .Table_Dv = Table_Dv
@@ -193,12 +202,26 @@ Public Class FrmTouch_Host
         End Try
     End Sub
 
-    ''' <summary>The sale is left (done, or to pick another table): back to the tables, refreshed.</summary>
-    Private Sub Close_Sales() Handles Sales_Form.Sales_Exit, Sales_Form.Sales_ChangeTable
+    ''' <summary>The sale is left (done): back to the tables, refreshed.</summary>
+    Private Sub Close_Sales() Handles Sales_Form.Sales_Exit
         Sales_Form.Close()
         Sales_Form = Nothing
         Table_Form.Show()
         Table_Form.RefreshOrderType()
+    End Sub
+
+    ''' <summary>Change Table: the sale waits behind the tables, refreshed, for the table its ticket moves to.</summary>
+    Private Sub Sales_Form_Sales_ChangeTable() Handles Sales_Form.Sales_ChangeTable
+        Sales_Form.Hide()
+        Table_Form.Show()
+        Table_Form.RefreshOrderType()
+    End Sub
+
+    ''' <summary>A sale waiting for its new table is left, as Exit leaves it, when the tables are left another way.</summary>
+    Private Sub Drop_Waiting_Sale()
+        If Sales_Form Is Nothing Then Exit Sub
+        Sales_Form.Close()
+        Sales_Form = Nothing
     End Sub
 
     ''' <summary>Change Customer: the customer is picked on FrmLov, as the tables pick one for a delivery.</summary>
@@ -207,14 +230,12 @@ Public Class FrmTouch_Host
         Cust_Form.Show()
     End Sub
 
-    ''' <summary>The sale opens again on its table with the customer picked (its Mast_Customer row, as a table's own customer).</summary>
+    ''' <summary>The open ticket takes the customer picked (its Mast_Customer row, as a table's own customer), keeping its lines.</summary>
     Private Sub Cust_Form_Customer_Selected(ByVal Dv As DataView) Handles Cust_Form.Customer_Selected
         Try
             Cust_Form.Close()
-            Dim Sale As FrmSalesTouch = Sales_Form
-            Close_Sales()
             CreateCusTable(Val(Dv(0)("Cust_Code") & ""), Dv(0)("Cust_Name") & "")
-            Open_Sales(Sale.Table_Dv, Sale.Steward_Dv, Con_DataSet.Tables("Dinein_Bills_Cust").DefaultView, Sale.Order_Type, Sale.Order_Type_Code)
+            Sales_Form.Cust_Dv = Con_DataSet.Tables("Dinein_Bills_Cust").DefaultView
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Cust_Form_Customer_Selected", ex, "", MsgBoxStyle.Critical)
         End Try
