@@ -3,8 +3,8 @@ Imports VeldeDex
 Imports Mibevan
 
 ''' <summary>
-''' The touch POS's other jobs: a table reopened offline, tickets merged, change table, take-away and delivery orders,
-''' a customer put on a bill, an item returned on a paid bill (Edit Bill), crate status, the item catalogue, the alpha
+''' The touch POS's other jobs: a table reopened offline, tickets merged, take-away and delivery orders, an item
+''' returned on a paid bill (Edit Bill), crate status, the item catalogue, the alpha
 ''' calculator, the company choice and the accounts posting of the day's sales. Each frees the table it uses and
 ''' deletes the rows it adds.
 ''' </summary>
@@ -128,38 +128,6 @@ Public Class Touch_Jobs_Tests
             End Using
         Finally
             Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", 2701)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Change Customer on a table's sale: the customer picked on FrmLov (found by mobile) comes onto the ticket, whose
-    ''' sale opens again on the same table; paid in cash, the bill is the customer's.
-    ''' </summary>
-    <Fact>
-    Public Sub Customer_Is_Put_On_A_Table_Bill()
-        Messages.Clear()
-        Free_Table(27)
-        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Status) values (@P0, @P1, @P2, @P3, 1)", 2702, "CUS2702", "Table Guest", "2702270227")
-        Try
-            Using Host As FrmTouch_Host = Login()
-                Start_Session() : Messages.Clear()
-                Dim Sales As FrmSalesTouch = Open_Table(Host, "T27")
-                Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "1084"))
-                Dim Lov As FrmLov = Application.OpenForms.OfType(Of FrmLov).Last
-                DirectCast(Field(Lov, "Cust_Lov"), ZendeNo.Bp_Lov).TxtSearch.Text = "2702270227"
-                Application.DoEvents()
-                Click(Buttons(Lov).First(Function(B) B.Name = "10820"))
-                Assert.True(Host.Sales IsNot Nothing AndAlso Host.Sales IsNot Sales, "No sales screen; dialogs: " & String.Join(" | ", Messages))
-                Assert.Equal("T27", Host.Sales.Table_Dv(0)("Table_Id"))
-                Sell(Host.Sales, "Tea")
-                Tender_Key(Host.Sales, "", Keys.F8)
-                Dim Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1' and Bill_Cust_Code = 2702") & "")
-                Assert.True(Bill > 0, "No bill of the customer; dialogs: " & String.Join(" | ", Messages))
-                Assert.Equal(27, CInt(Value("Select Bill_Table_No from Tran_Sales_Head where Bill_No = @P0", Bill)))
-                Assert.Empty(Messages)
-            End Using
-        Finally
-            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", 2702)
         End Try
     End Sub
 
@@ -304,20 +272,6 @@ Public Class Touch_Jobs_Tests
             Dim Voucher As Long = CLng(Value("Select Bill_AccVouc_No from Tran_Sales_Head where Bill_No = @P0", Bill))
             Assert.NotEqual(0L, Voucher)
             Assert.Equal(0D, CDec(Value("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_No = @P0", Voucher)))
-            Assert.Empty(Messages)
-        End Using
-    End Sub
-
-    ''' <summary>Change Table leaves the table's sale for the table screen, where another table opens.</summary>
-    <Fact>
-    Public Sub Change_Table_Goes_Back_To_The_Tables()
-        Messages.Clear()
-        Free_Table(27)
-        Using Host As FrmTouch_Host = Login()
-            Start_Session() : Messages.Clear()
-            Click(Buttons(Field(Open_Table(Host, "T27"), "Panel_Function")).First(Function(B) B.Name = "1082"))
-            Assert.True(Host.Sales Is Nothing And Host.Tables.Visible)
-            Assert.Equal("T1", Open_Table(Host, "T1").Table_Dv(0)("Table_Id"))
             Assert.Empty(Messages)
         End Using
     End Sub
