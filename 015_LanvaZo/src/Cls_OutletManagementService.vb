@@ -1435,7 +1435,7 @@ Public Class Cls_OutletManagementService
                         Sql = "Select * into Hq_Tran_Sales_Head from Tran_Sales_Head where 1 = -1"
                         Con_hq.Execute(Sql)
                         Merge_Temp_Data(F.FullName, "Hq_Tran_Sales_Head")
-                        MyErrMsg = Merge_Data("Hq_Tran_Sales_Head", "Tran_Sales_Head", "Bill_Outlet_Code", "Bill_Outlet_Code, Bill_Date, Bill_Book_Type", "Bill_Date", "Bill_Date", True)
+                        MyErrMsg = Merge_Data("Hq_Tran_Sales_Head", "Tran_Sales_Head", "Bill_Outlet_Code", "Bill_Outlet_Code, Bill_Date, Bill_Book_Type, Bill_No", "Bill_Date", "Bill_Date", True)
                         If MyErrMsg = "" Then
                             Archive_Data(F.FullName)
                         Else
@@ -1452,7 +1452,7 @@ Public Class Cls_OutletManagementService
                         Sql = "Select * into Hq_Tran_Sales_Dtl from Tran_Sales_Dtl where 1 = -1"
                         Con_hq.Execute(Sql)
                         Merge_Temp_Data(F.FullName, "Hq_Tran_Sales_Dtl")
-                        MyErrMsg = Merge_Data("Hq_Tran_Sales_Dtl", "Tran_Sales_Dtl", "Bill_Outlet_Code", "Bill_Outlet_Code, Bill_Date, Bill_Book_Type, Bill_Batch_Code, Bill_Item_Code", "Bill_Date", "Bill_Date", True)
+                        MyErrMsg = Merge_Data("Hq_Tran_Sales_Dtl", "Tran_Sales_Dtl", "Bill_Outlet_Code", "Bill_Outlet_Code, Bill_Date, Bill_Book_Type, Bill_Batch_Code, Bill_Item_Code, Bill_No, Bill_Sno", "Bill_Date", "Bill_Date", True)
                         If MyErrMsg = "" Then
                             Archive_Data(F.FullName)
                         Else

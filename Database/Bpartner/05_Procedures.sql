@@ -796,7 +796,8 @@ BEGIN
   SELECT @Ts = Sync_Ts FROM Sync_Tran WHERE Sync_Type = 1
   SELECT * FROM Mast_Item_Batch WHERE isnull(TS, getdate()) > @Ts
   SELECT d.* FROM Mast_Item_Batch_Dtl d INNER JOIN Mast_Item_Batch b ON b.Batch_Code = d.BatchDtl_Batch_Code WHERE isnull(b.TS, getdate()) > @Ts
-  SELECT * FROM Tran_Stock_Ledger WHERE DorrevikLed_Tran_Dt >= cast(@Ts AS date)
+  -- The ledger lines under this outlet's code, which the HQ merges them by.
+  SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS DorrevikLed_Outlet_Code, l.* FROM Tran_Stock_Ledger l WHERE l.DorrevikLed_Tran_Dt >= cast(@Ts AS date)
   SELECT getdate() AS Cur_Ts, 1 AS Sync_Type
 END
 GO
@@ -807,7 +808,8 @@ BEGIN
   DECLARE @Ts datetime
   IF NOT EXISTS (SELECT * FROM Sync_Tran WHERE Sync_Type = 2) INSERT INTO Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) VALUES (2, '1900-01-01', 0)
   SELECT @Ts = Sync_Ts FROM Sync_Tran WHERE Sync_Type = 2
-  SELECT * FROM Audit_Mast_Item_Batch WHERE isnull(TS, getdate()) > @Ts
+  -- The deleted batches under this outlet's code, which the HQ removes them by.
+  SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS Batch_Outlet_Code, a.* FROM Audit_Mast_Item_Batch a WHERE isnull(a.TS, getdate()) > @Ts
   SELECT getdate() AS Cur_Ts, 2 AS Sync_Type
 END
 GO
@@ -839,9 +841,14 @@ BEGIN
   DECLARE @No bigint
   IF NOT EXISTS (SELECT * FROM Sync_Tran WHERE Sync_Type = 5) INSERT INTO Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) VALUES (5, '1900-01-01', 0)
   SELECT @No = isnull(Sync_Max_No, 0) FROM Sync_Tran WHERE Sync_Type = 5
+  -- The bills go under this outlet's code (the tills leave it empty), each day with a new bill whole (015 files
+  -- and merges an outlet's sales a day at a time, replacing the day); the lines with their bill's date and book.
+  UPDATE Tran_Sales_Head SET Bill_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE Bill_Outlet_Code IS NULL
+  UPDATE Tran_Sales_Dtl SET Bill_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE Bill_Outlet_Code IS NULL
   SELECT isnull(max(Bill_No), @No) AS Max_No, 5 AS Sync_Type FROM Tran_Sales_Head
-  SELECT * FROM Tran_Sales_Head WHERE Bill_No > @No
-  SELECT * FROM Tran_Sales_Dtl WHERE Bill_No > @No
+  SELECT * FROM Tran_Sales_Head WHERE Bill_Date IN (SELECT Bill_Date FROM Tran_Sales_Head WHERE Bill_No > @No)
+  SELECT h.Bill_Date, h.Bill_Book_Type, d.* FROM Tran_Sales_Dtl d INNER JOIN Tran_Sales_Head h ON h.Bill_No = d.Bill_No
+  WHERE h.Bill_Date IN (SELECT Bill_Date FROM Tran_Sales_Head WHERE Bill_No > @No)
   SELECT getdate() AS Cur_Ts, 5 AS Sync_Type
 END
 GO

@@ -20,7 +20,8 @@ CREATE TABLE [dbo].[Audit_Mast_Item_Batch] (
   [Batch_Status] int NULL,
   [Batch_Comp] int NULL,
   [Batch_Loca] int NULL,
-  [TS] datetime NULL
+  [TS] datetime NULL,
+  [Batch_Outlet_Code] bigint NULL
 )
 GO
 CREATE TABLE [dbo].[Info_Outlet] (

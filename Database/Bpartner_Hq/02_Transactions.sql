@@ -136,7 +136,20 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl] (
   [Bill_Freight_Amt] decimal(18,3) NULL,
   [Bill_TCS_Amt] decimal(18,3) NULL,
   [Bill_Cess_Perc] decimal(18,3) NULL,
-  [Bill_To_Branch_Code] bigint NULL
+  [Bill_To_Branch_Code] bigint NULL,
+  [Bill_OthCess_Amt] decimal(18,3) NULL,
+  [Bill_Price_DiffAmt] decimal(18,3) NULL,
+  [Bill_is_Compliment] int NULL,
+  [Bill_Pl_Code] bigint NULL,
+  [Bill_Is_Void] int NULL,
+  [Bill_Mast_Selling] decimal(18,3) NULL,
+  [Bill_Ord_No] bigint NULL,
+  [Bill_Taxable_Selling] decimal(18,3) NULL,
+  [Bill_Cust_Offer] varchar(250) NULL,
+  [Bill_Offer_Code] bigint NULL,
+  [Bill_OthCess_Perc] decimal(18,3) NULL,
+  [Bill_Conv_Code] bigint NULL,
+  [Bill_Conv_Qty] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head] (
@@ -190,7 +203,20 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Invoice_Type] int NULL,
   [Bill_Offline_Status] int NULL,
   [Bill_Offer_Code] bigint NULL,
-  [Bill_Cust_Name] varchar(250) NULL
+  [Bill_Cust_Name] varchar(250) NULL,
+  [Bill_Loca] int NULL,
+  [Bill_Cash_Disc1_Perc] decimal(18,3) NULL,
+  [Bill_OthCess_Amt] decimal(18,3) NULL,
+  [Bill_is_Compliment] int NULL,
+  [Bill_SrvChrg_Perc] decimal(18,3) NULL,
+  [Bill_is_Printed] int NULL,
+  [Bill_Steward_Code] bigint NULL,
+  [Bill_Comp] int NULL,
+  [Bill_Cash_Disc2_Perc] decimal(18,3) NULL,
+  [Bill_Paym_Cash_Return] decimal(18,3) NULL,
+  [Bill_Paym_Cash_Tender] decimal(18,3) NULL,
+  [Bill_Table_No] bigint NULL,
+  [Bill_SrvTax_Perc] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Stock_Ledger] (
@@ -207,6 +233,7 @@ CREATE TABLE [dbo].[Tran_Stock_Ledger] (
   [DorrevikLed_Tran_No] bigint NULL,
   [DorrevikLed_Tran_Type] int NULL,
   [DorrevikLed_Tran_Slno] varchar(250) NULL,
-  [stkled_tran_no] bigint NULL
+  [stkled_tran_no] bigint NULL,
+  [DorrevikLed_Outlet_Code] bigint NULL
 )
 GO

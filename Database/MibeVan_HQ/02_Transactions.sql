@@ -102,7 +102,20 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
   [Bill_Invoice_Type] int NULL,
   [Bill_Offline_Status] int NULL,
   [Bill_Offer_Code] bigint NULL,
-  [Bill_Cust_Name] varchar(250) NULL
+  [Bill_Cust_Name] varchar(250) NULL,
+  [Bill_Loca] int NULL,
+  [Bill_Cash_Disc1_Perc] decimal(18,3) NULL,
+  [Bill_OthCess_Amt] decimal(18,3) NULL,
+  [Bill_is_Compliment] int NULL,
+  [Bill_SrvChrg_Perc] decimal(18,3) NULL,
+  [Bill_is_Printed] int NULL,
+  [Bill_Steward_Code] bigint NULL,
+  [Bill_Comp] int NULL,
+  [Bill_Cash_Disc2_Perc] decimal(18,3) NULL,
+  [Bill_Paym_Cash_Return] decimal(18,3) NULL,
+  [Bill_Paym_Cash_Tender] decimal(18,3) NULL,
+  [Bill_Table_No] bigint NULL,
+  [Bill_SrvTax_Perc] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_SalesRet_Dtl] (

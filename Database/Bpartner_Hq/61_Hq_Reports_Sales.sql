@@ -1,0 +1,10 @@
+-- Bpartner_Hq: the bills the HQ collects from its outlets (015 merges them into Tran_Sales_Head here) are the
+-- sales the HQ reports program (012, on MibeVan_HQ) reads: each change brings MibeVan_HQ's bills of those outlets
+-- up to this table's (the two tables have the same columns).
+CREATE TRIGGER [dbo].[Trg_Hq_Reports_Sales] ON [dbo].[Tran_Sales_Head] AFTER INSERT, UPDATE, DELETE
+AS
+BEGIN
+  DELETE FROM MibeVan_HQ..Tran_Sales_Head WHERE Bill_Outlet_Code IN (SELECT Bill_Outlet_Code FROM Tran_Sales_Head)
+  INSERT INTO MibeVan_HQ..Tran_Sales_Head SELECT * FROM Tran_Sales_Head
+END
+GO
