@@ -97,7 +97,7 @@ Partial Public Class FrmReports
                 ' division by zero, so the result is then profit * 100.
                 Sql &= ", (Bill_Profit_Amt * 100) / case when (Bill_Net_Amt-Bill_Vat_Amt) <> 0 then (Bill_Net_Amt-Bill_Vat_Amt) else 1 end as Bill_Profit_Perc"
                 Sql &= ", Bill_Profit_Amt, Bill_Total_Qty"
-                Sql &= ", Bill_Book_Type"
+                Sql &= ", Bill_Book_Type, Bill_No, Bill_Ref_No, Bill_Time, User_Id, Ctr_Code"
                 Sql &= " into " & TmpSqlTable
                 Sql &= " from tran_sales_head with (nolock) "
                 Sql &= " inner join view_branch on Branch_code = Bill_Outlet_Code"

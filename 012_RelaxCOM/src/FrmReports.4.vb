@@ -182,6 +182,8 @@ Partial Public Class FrmReports
 
                 Case "DailySum".ToUpper
                     Call Report_DailySum()
+                Case "Detail".ToUpper
+                    Call Report_Detail()
 
                 Case "MonCash".ToUpper
                     Call Report_MonCash()

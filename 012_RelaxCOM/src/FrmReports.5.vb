@@ -110,6 +110,63 @@ Partial Public Class FrmReports
     End Sub
 
     ''' <summary>
+    ''' The bills a daily summary row drills down to (its Bill_Date condition), one row per bill
+    ''' with its branch, number, time, payments and amounts.
+    ''' </summary>
+    Private Sub Report_Detail()
+        Dim MyView As New DataView
+        Try
+            Dim Branch_Filter As String = Get_Branch_Filter()
+            Sql = "Select Branch_Id, Bill_No, Bill_Ref_No, Bill_Date, Bill_Time, Bill_Net_Amt, Cash, Cheque, Credit, CreditCard, Coupon, DueBill"
+            Sql &= ", Bill_Basic_Amt, Bill_Item_Disc_Amt, Bill_Cash_Disc1_Amt, Bill_Vat_Amt, Bill_Round_Off_Amt, Bill_Profit_Amt, User_Id, Ctr_Code"
+            Sql &= " from " & TmpSqlTable
+            Sql &= " where " & If(Branch_Filter = "", "outlet_code = outlet_code", Branch_Filter)
+            If Not Drill_Down_Report_Query = String.Empty Then Sql &= " and " & Drill_Down_Report_Query
+            If Drill_Down_Report_Book_Type > 0 Then Sql &= " and Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            con.Remove_DataTable("Sales_Detail_Report", False)
+            con.Fill_DataSet(Sql, "Sales_Detail_Report", False)
+            MyView = New DataView(Con_DataSet.Tables("Sales_Detail_Report"), "", "Branch_Id,Bill_No", DataViewRowState.CurrentRows)
+            If Drill_Down_Report_Query = String.Empty And Not MyRep Is Nothing Then MyRep.Dispose()
+            MyRep = New Bp_Report
+            MyRep.Parent = Pan_Rep
+            MyRep.Dock = DockStyle.Fill
+            MyRep.Report_Query = Replace(Sql, "Bill_Book_Type = " & Drill_Down_Report_Book_Type, "Bill_Book_Type = @Book@")
+            MyRep.Report_Book_Type_Column = "Bill_Book_Type"
+            MyRep.Report_Book_Type = Drill_Down_Report_Book_Type
+            MyRep.Report_View = MyView
+            MyRep.Report_Show_AlternateColor = False
+            MyRep.Report_Title = "Sales Bill wise Detail"
+            MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
+            MyRep.Name = MyRep.Report_Title
+            MyRep.Add("Branch_Id", "Branch", 100, False, "", "", "L", True)
+            MyRep.Add("Bill_No", "Bill Number", 0, True, "", "", "L")
+            MyRep.Add("Bill_Ref_No", "Bill No", 70, False, "", "", "L")
+            MyRep.Add("Bill_Date", "Date", 80, False, "dd/MM/yyyy", "", "L")
+            MyRep.Add("Bill_Time", "Bill Time", 130, False, "dd/MM/yyyy HH:mm:ss", "", "L")
+            MyRep.Add("Bill_Net_Amt", "Bill Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Cash", "Cash Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Cheque", "Cheque Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Credit", "Credit Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("CreditCard", "CreditCard Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Coupon", "Coupon Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("DueBill", "DueBill Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Bill_Basic_Amt", "Basic Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Bill_Item_Disc_Amt", "Item Disc Amt", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Bill_Cash_Disc1_Amt", "Cash Disc Amt", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Bill_Vat_Amt", "Vat Amount", 100, False, "#0.00", "Sum", "R")
+            MyRep.Add("Bill_Round_Off_Amt", "Round Off", 70, False, "#0.00", "Sum", "R")
+            MyRep.Add("Bill_Profit_Amt", "Profit Amt", 80, False, "#0.00", "Sum", "R")
+            MyRep.Add("User_Id", "User", 70, False, "", "", "L")
+            MyRep.Add("Ctr_Code", "Ctr Code", 70, False, "", "", "L")
+            MyRep.Execute()
+            MyRep.BringToFront()
+            MyRep.Focus()
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Report_Detail", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' This builds cash totals per calendar month, with one column per branch in Branch_Dv. A month
     ''' drills down to the daily "Cash" report.
     ''' </summary>

@@ -72,10 +72,6 @@ Public Class Frm_DashBoard
             With Pan_Fill
                 .Name = "Pan_Fill"
                 .Parent = Me
-                .Top = 0
-                .Width = 0
-                .Width = .Parent.ClientSize.Width
-                .Height = .Parent.ClientSize.Height
                 .AutoScroll = True
             End With
 
@@ -84,9 +80,6 @@ Public Class Frm_DashBoard
                 .Parent = Pan_Fill
                 .Top = 2
                 .Width = 100
-                ' The button's Top of 2 doubles as its right margin. With a client width of 644,
-                ' Left is 644 - 100 - 2 = 542.
-                .Left = .Parent.ClientSize.Width - .Width - .Top
                 .BackColor = Color.White
                 .Font = New Font("verdana", 8, FontStyle.Bold)
                 .Text = "&1. Refresh"
@@ -95,38 +88,13 @@ Public Class Frm_DashBoard
                 AddHandler .Click, AddressOf Obj_Click
             End With
 
-            With Pan_Sales
-                .Name = "Pan_Sales"
-                .Parent = Pan_Fill
-                ' Leaves a 2 px gap above and below the button. With the default button height of
-                ' 23, Top is 2 * 2 + 23 = 27.
-                .Top = BtnRefresh.Top * 2 + BtnRefresh.Height
-                .Left = 2
-                ' With a client height of 494, 494 * 0.35 = 172.9 is stored as 173. The cell-chart
-                ' panel takes the same height.
-                .Height = Pan_Fill.ClientSize.Height * 0.35
-                .Width = Pan_Fill.ClientSize.Width - .Left
-            End With
-
-            With Pan_Sales_CellChart
-                .Name = "Pan_Sales_CellChart"
-                .Parent = Pan_Fill
-                .Top = Pan_Sales.Top + Pan_Sales.Height
-                .Left = Pan_Sales.Left
-                .Height = Pan_Sales.Height
-                .Width = Pan_Sales.Width
-            End With
-
-            With Pan_Sales_Chart
-                .Name = "Pan_Sales_Chart"
-                .Parent = Pan_Fill
-                .Top = Pan_Sales_CellChart.Top + Pan_Sales_CellChart.Height
-                .Left = Pan_Sales_CellChart.Left
-                .Width = Pan_Sales_CellChart.Width
-                ' The month chart takes whatever height is left. With the numbers above, it starts
-                ' at 27 + 173 + 173 = 373 and is 494 - 373 = 121 high.
-                .Height = .Parent.ClientSize.Height - .Top
-            End With
+            Pan_Sales.Name = "Pan_Sales"
+            Pan_Sales.Parent = Pan_Fill
+            Pan_Sales_CellChart.Name = "Pan_Sales_CellChart"
+            Pan_Sales_CellChart.Parent = Pan_Fill
+            Pan_Sales_Chart.Name = "Pan_Sales_Chart"
+            Pan_Sales_Chart.Parent = Pan_Fill
+            Size_Panels()
 
             With Rep_Sales_Data
                 .Name = "Rep_Sales_Data"
@@ -150,6 +118,55 @@ Public Class Frm_DashBoard
         Catch ex As Exception
             Mod_Message.ShowErrorMsg(Me.Name, "DesignForm", ex, "", MsgBoxStyle.Critical)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sizes the panels to the form, when it is designed and on each resize: a maximized MDI child
+    ''' gets its full size after Load where the parent is maximized later (Mono under a window
+    ''' manager), and panels left at the first size hid the branch rows.
+    ''' </summary>
+    Private Sub Size_Panels()
+        With Pan_Fill
+            .Top = 0
+            .Width = 0
+            .Width = .Parent.ClientSize.Width
+            .Height = .Parent.ClientSize.Height
+        End With
+
+        ' The button's Top of 2 doubles as its right margin. With a client width of 644,
+        ' Left is 644 - 100 - 2 = 542.
+        BtnRefresh.Left = Pan_Fill.ClientSize.Width - BtnRefresh.Width - BtnRefresh.Top
+
+        With Pan_Sales
+            ' Leaves a 2 px gap above and below the button. With the default button height of
+            ' 23, Top is 2 * 2 + 23 = 27.
+            .Top = BtnRefresh.Top * 2 + BtnRefresh.Height
+            .Left = 2
+            ' With a client height of 494, 494 * 0.35 = 172.9 is stored as 173. The cell-chart
+            ' panel takes the same height.
+            .Height = Pan_Fill.ClientSize.Height * 0.35
+            .Width = Pan_Fill.ClientSize.Width - .Left
+        End With
+
+        With Pan_Sales_CellChart
+            .Top = Pan_Sales.Top + Pan_Sales.Height
+            .Left = Pan_Sales.Left
+            .Height = Pan_Sales.Height
+            .Width = Pan_Sales.Width
+        End With
+
+        With Pan_Sales_Chart
+            .Top = Pan_Sales_CellChart.Top + Pan_Sales_CellChart.Height
+            .Left = Pan_Sales_CellChart.Left
+            .Width = Pan_Sales_CellChart.Width
+            ' The month chart takes whatever height is left. With the numbers above, it starts
+            ' at 27 + 173 + 173 = 373 and is 494 - 373 = 121 high.
+            .Height = .Parent.ClientSize.Height - .Top
+        End With
+    End Sub
+
+    Private Sub Frm_DashBoard_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        If Pan_Fill.Parent Is Me Then Size_Panels()
     End Sub
     Private Sub Obj_RowEnter(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
         Try
@@ -240,8 +257,8 @@ Public Class Frm_DashBoard
             If Refresh Then
                 ' The position is kept as a row index, not a branch. Rows are sorted by
                 ' Branch_Name, so the same branch is reselected only if the branch list is
-                ' unchanged.
-                TmpRow = Rep_Sales_Data.Dgv_Body.CurrentRow.Index
+                ' unchanged. A dashboard opened with no rows has no current row: the first is taken.
+                If Rep_Sales_Data.Dgv_Body.CurrentRow IsNot Nothing Then TmpRow = Rep_Sales_Data.Dgv_Body.CurrentRow.Index
 
                 Rep_Sales_Data.Report_View = Tmp_DV
                 Rep_Sales_CellChart.Report_View = Tmp_DV
@@ -253,8 +270,10 @@ Public Class Frm_DashBoard
                 Rep_Sales_CellChart.ReFill()
                 Rep_Sales_Chart.ReFill()
 
-                Rep_Sales_Data.Dgv_Body.CurrentCell = Rep_Sales_Data.Dgv_Body(Rep_Sales_Data.Dgv_Body.CurrentCell.ColumnIndex, TmpRow)
-                Rep_Sales_Data.Dgv_Body.CurrentCell.Selected = True
+                If Rep_Sales_Data.Dgv_Body.CurrentCell IsNot Nothing And TmpRow < Rep_Sales_Data.Dgv_Body.RowCount Then
+                    Rep_Sales_Data.Dgv_Body.CurrentCell = Rep_Sales_Data.Dgv_Body(Rep_Sales_Data.Dgv_Body.CurrentCell.ColumnIndex, TmpRow)
+                    Rep_Sales_Data.Dgv_Body.CurrentCell.Selected = True
+                End If
                 Rep_Sales_Data.Dgv_Body.Focus()
 
                 Exit Sub

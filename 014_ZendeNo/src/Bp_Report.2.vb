@@ -165,9 +165,9 @@ Partial Public Class Bp_Report
         End Get
         Set(ByVal value As Boolean)
             Prop_Graph_3D = value
-            ' The chart area "ChartArea1" must already exist on Chart_Report when this setter
-            ' runs, because it is looked up by that name.
-            Chart_Report.ChartAreas("ChartArea1").Area3DStyle.Enable3D = Prop_Graph_3D
+            ' The chart area "ChartArea1" is looked up by that name; a chart without it (Mono's
+            ' chart control adds none, see the design of Chart_Report) keeps only the setting.
+            If Chart_Report.ChartAreas.Count > 0 Then Chart_Report.ChartAreas("ChartArea1").Area3DStyle.Enable3D = Prop_Graph_3D
         End Set
     End Property
 

@@ -9,6 +9,9 @@ Partial Public Class Bp_Report
         Try
             Dim temp1, temp2 As String
             With Chart_Report
+                ' A chart without its area (Mono's chart control adds none) has nothing to draw on:
+                ' the report keeps its figures in the grids.
+                If .ChartAreas.Count = 0 Then Exit Sub
                 .Series.Clear()
                 .ChartAreas("ChartArea1").RecalculateAxesScale()
                 For j = 0 To UBound(FieldIsChart)
