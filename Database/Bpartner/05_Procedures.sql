@@ -843,8 +843,10 @@ BEGIN
   SELECT @No = isnull(Sync_Max_No, 0) FROM Sync_Tran WHERE Sync_Type = 5
   -- The bills go under this outlet's code (the tills leave it empty), each day with a new bill whole (015 files
   -- and merges an outlet's sales a day at a time, replacing the day); the lines with their bill's date and book.
-  UPDATE Tran_Sales_Head SET Bill_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE Bill_Outlet_Code IS NULL
-  UPDATE Tran_Sales_Dtl SET Bill_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE Bill_Outlet_Code IS NULL
+  UPDATE Tran_Sales_Head SET Bill_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet)
+  WHERE Bill_Outlet_Code IS NULL AND Bill_Date IN (SELECT Bill_Date FROM Tran_Sales_Head WHERE Bill_No > @No)
+  UPDATE Tran_Sales_Dtl SET Bill_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet)
+  WHERE Bill_Outlet_Code IS NULL AND Bill_No IN (SELECT Bill_No FROM Tran_Sales_Head WHERE Bill_Date IN (SELECT Bill_Date FROM Tran_Sales_Head WHERE Bill_No > @No))
   SELECT isnull(max(Bill_No), @No) AS Max_No, 5 AS Sync_Type FROM Tran_Sales_Head
   SELECT * FROM Tran_Sales_Head WHERE Bill_Date IN (SELECT Bill_Date FROM Tran_Sales_Head WHERE Bill_No > @No)
   SELECT h.Bill_Date, h.Bill_Book_Type, d.* FROM Tran_Sales_Dtl d INNER JOIN Tran_Sales_Head h ON h.Bill_No = d.Bill_No

@@ -101,12 +101,18 @@ Public Class Start_Tests
         Assert.True(Con_DataSet.Tables("User_Master").Rows.Count > 0)
     End Sub
 
-    ''' <summary>The processes whose command line runs 011's backup tray (Mono names every program "mono").</summary>
-    Private Shared Function Backup_Trays() As List(Of Integer)
+    ''' <summary>
+    ''' The processes whose command line runs 011's backup tray (Mono names every program "mono") in
+    ''' Folder, so that only the trays this test starts are ended.
+    ''' </summary>
+    Private Shared Function Backup_Trays(ByVal Folder As String) As List(Of Integer)
         Dim Trays As New List(Of Integer)
         For Each Pid As String In Directory.GetDirectories("/proc").Select(Function(D) Path.GetFileName(D)).Where(Function(N) N.All(AddressOf Char.IsDigit))
             Try
-                If File.ReadAllText("/proc/" & Pid & "/cmdline").Contains("Relax_Backup.exe") Then Trays.Add(CInt(Pid))
+                If Not File.ReadAllText("/proc/" & Pid & "/cmdline").Contains("Relax_Backup.exe") Then Continue For
+                Using Link As Process = Process.Start(New ProcessStartInfo("readlink", "-f /proc/" & Pid & "/cwd") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    If Link.StandardOutput.ReadToEnd.Trim = Path.GetFullPath(Folder) Then Trays.Add(CInt(Pid))
+                End Using
             Catch ex As Exception
             End Try
         Next
@@ -130,23 +136,27 @@ Public Class Start_Tests
         End Try
     End Sub
 
+    ''' <summary>The login (012's FrmLogin) in the back office's folder and in the HQ program's (012) starts the tray beside it.</summary>
     <Fact>
     Public Sub Login_In_The_Programs_Folder_Starts_The_Backup_Tray()
-        Dim Folder As String = Environment.CurrentDirectory, Running As List(Of Integer) = Backup_Trays()
-        Try
-            Environment.CurrentDirectory = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "Mibevan")
-            Assert.True(Start_And_Login())
-            For I As Integer = 1 To 20
-                If Backup_Trays().Except(Running).Any Then Exit For
-                Threading.Thread.Sleep(500)
-            Next
-            Assert.NotEmpty(Backup_Trays().Except(Running))
-        Finally
-            Environment.CurrentDirectory = Folder
-            For Each Pid As Integer In Backup_Trays().Except(Running)
-                Process.GetProcessById(Pid).Kill()
-            Next
-        End Try
+        Dim Folder As String = Environment.CurrentDirectory
+        For Each Program In {"Mibevan", "RelaxCOM"}
+            Dim Program_Folder As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", Program), Running As List(Of Integer) = Backup_Trays(Program_Folder)
+            Try
+                Environment.CurrentDirectory = Program_Folder
+                Assert.True(Start_And_Login())
+                For I As Integer = 1 To 20
+                    If Backup_Trays(Program_Folder).Except(Running).Any Then Exit For
+                    Threading.Thread.Sleep(500)
+                Next
+                Assert.NotEmpty(Backup_Trays(Program_Folder).Except(Running))
+            Finally
+                Environment.CurrentDirectory = Folder
+                For Each Pid As Integer In Backup_Trays(Program_Folder).Except(Running)
+                    Process.GetProcessById(Pid).Kill()
+                Next
+            End Try
+        Next
     End Sub
 
     <Fact>

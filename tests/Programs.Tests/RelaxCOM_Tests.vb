@@ -25,7 +25,7 @@ Public Class RelaxCOM_Tests
             Get_App_Details()
             Check(Branch, "T" & Branch)
         Finally
-            For Each Rows In {"MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
+            For Each Rows In {"Bpartner_Hq..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
                               "Bpartner_Hq..Tran_Stock_Ledger where Stkled_Batchdtl_Code", "Bpartner..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Branch where Branch_Code", "Bpartner..Mast_Branch where Branch_Code"}
                 Run_Sql("delete from " & Rows & " in (@p0, @p1)", Branch, Branch + 1)
             Next
@@ -88,6 +88,93 @@ Public Class RelaxCOM_Tests
                     Next
                     Frm.Close()
                 End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Dashboard_Opened_Empty_Refreshes_And_Its_Branch_Rows_Follow_The_Window()
+        Write_Register_Ini()
+        Get_App_Details()
+        Using Closer As New Modal_Closer, Frm As New Frm_DashBoard With {.ClientSize = New Size(644, 300)}
+            Frm.Show()
+            Dim Sales As ZendeNo.Bp_Report = Frm.Controls.Find("Rep_Sales_Data", True).Single
+            Dim Refresh As Button = Frm.Controls.Find("BtnRefresh", True).Single
+            Assert.Equal(0, Sales.Dgv_Body.RowCount)
+            Refresh.PerformClick()
+            With_Branch(
+                Sub(Branch, Branch_Id)
+                    Two_Bills(Branch, Date.Today)
+                    Refresh.PerformClick()
+                    Assert.Equal(120.75, CDbl(Report_Row(Sales, "Branch_Name", Branch_Id).Cells("Today_TY").Value))
+                    ' Laid out at 300 high the rows have no room; the window made larger (as the HQ window is
+                    ' maximized after the dashboard's Load under Mono) brings them into view.
+                    Frm.ClientSize = New Size(1200, 700)
+                    Assert.True(Sales.Dgv_Body.DisplayedRowCount(False) >= 1)
+                End Sub)
+            ' No "Object reference" box from the empty refresh, no chart box from the filled one.
+            Assert.Empty(Closer.Texts)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 015 at this server as the DC outlet Branch (Info_Outlet under that code, its HQ this server) collects
+    ''' the outlet's new bills and merges them into the HQ, until MibeVan_HQ holds Count of them; its worker
+    ''' is stopped afterwards as LanvaZo_Tests stop theirs.
+    ''' </summary>
+    Private Sub Sync_To_Hq(ByVal Branch As Long, ByVal Count As Integer)
+        Dim Branches As New DataTable
+        Branches.Columns.Add("Branch_Code", GetType(Long))
+        Branches.Rows.Add(Branch)
+        Dim Local As String = "Data Source=" & Data_Source & ";Initial Catalog=BPartner;User ID=sa;Password=" & Sa_Password
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "oms_" & Guid.NewGuid.ToString("N"))
+        WindowsFormsSynchronizationContext.AutoInstall = False
+        Dim W As New LanvaZo.Cls_OutletManagementService With {.Index_Id = 0, .Local_ServerConnection = Local, .Remote_ServerConnection = Local, .Remote_Branch_Code = Branch,
+            .RemoteData_XMLDir = Folder, .RemoteData_Outlet_XMLDir = Folder & "/Out_" & Branch, .Local_Outlet_Code = Branch, .Local_Outlet_Type = "DC", .Branch_List = Branches.DefaultView}
+        Try
+            W.Start()
+            For I As Integer = 1 To 120
+                If CInt(Run_Sql("select count(*) from MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code = @p0", Branch)) >= Count Then Exit For
+                Threading.Thread.Sleep(500)
+            Next
+        Finally
+            For Each F In GetType(LanvaZo.Cls_OutletManagementService).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Where(Function(X) X.FieldType Is GetType(Threading.Timer))
+                CType(F.GetValue(W), Threading.Timer).Change(Threading.Timeout.Infinite, Threading.Timeout.Infinite)
+                F.SetValue(W, New Threading.Timer(Sub(State) Return, Nothing, Threading.Timeout.Infinite, Threading.Timeout.Infinite))
+            Next
+            WindowsFormsSynchronizationContext.AutoInstall = True
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Daily_Summary_Lists_The_Bills_015_Brings_From_An_Outlet_And_Opens_Them_On_Enter()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                Dim Outlet = Run_Sql("select Outlet_Code from Info_Outlet where Outlet_Status = 1"), Hq_Ip = Run_Sql("select Outlet_Hq_Sql_IP from Info_Outlet where Outlet_Status = 1")
+                Dim Collected = Run_Sql("select Sync_Max_No from Sync_Tran where Sync_Type = 5")
+                Dim First_No As Long = CLng(Run_Sql("select isnull(max(Bill_No), 0) + 1 from Tran_Sales_Head"))
+                ' The outlet's earlier bills are collected; two new bills of a day as its till leaves them (no outlet code).
+                Run_Sql("update Info_Outlet set Outlet_Code = @p0, Outlet_Hq_Sql_IP = @p1 where Outlet_Status = 1", Branch, Data_Source)
+                Run_Sql("delete from Sync_Tran where Sync_Type = 5; insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (5, '1900-01-01', @p0)", First_No - 1)
+                Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Net_Amt, Bill_Cash_Amt, Bill_Card_Amt, Bill_Book_Type, Bill_Status) values (@p0, 1, @p2, 100.5, 100.5, 0, 1, 1), (@p1, 2, @p2, 20.25, 0, 20.25, 1, 1)", First_No, First_No + 1, #1/8/2001#)
+                Try
+                    Sync_To_Hq(Branch, 2)
+                    Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
+                        Dim Day = Open_Report(Frm, #1/8/2001#, #1/8/2001#, "DailySum")
+                        Dim Row = Report_Row(Day, "Branch_Id", Branch_Id)
+                        Assert.Equal({120.75, 100.5, 20.25, 2}, {CDbl(Row.Cells("Bill_Net_Amt").Value), CDbl(Row.Cells("Cash").Value), CDbl(Row.Cells("CreditCard").Value), CDbl(Row.Cells("Total_Bills").Value)})
+                        ' Enter on the day opens its bills.
+                        Day.Dgv_Body.CurrentCell = Row.Cells("Bill_Net_Amt")
+                        Press_Enter(Day.Dgv_Body)
+                        Dim Bills = Frm.Pan_Rep.Controls.OfType(Of ZendeNo.Bp_Report).First.Dgv_Body.Rows.Cast(Of DataGridViewRow).Where(Function(R) CStr(R.Cells("Branch_Id").Value) = Branch_Id)
+                        Assert.Equal({100.5, 20.25}, Bills.Select(Function(R) CDbl(R.Cells("Bill_Net_Amt").Value)))
+                        Assert.Empty(Closer.Texts)
+                    End Using
+                Finally
+                    Run_Sql("update Info_Outlet set Outlet_Code = @p0, Outlet_Hq_Sql_IP = @p1 where Outlet_Status = 1", Outlet, Hq_Ip)
+                    Run_Sql("delete from Sync_Tran where Sync_Type = 5")
+                    If Collected IsNot Nothing Then Run_Sql("insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (5, '1900-01-01', @p0)", Collected)
+                    Run_Sql("delete from Tran_Sales_Head where Bill_No in (@p0, @p1)", First_No, First_No + 1)
+                End Try
             End Sub)
     End Sub
 
