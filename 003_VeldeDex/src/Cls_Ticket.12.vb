@@ -31,10 +31,9 @@ Partial Public Class Cls_Ticket
     End Sub
 
     ''' <summary>
-    ''' One reward of an offer on line Sno (0-based). The till prices a line without discount formulas
-    ''' (Calc_Total: Amount = Qty * Rate), so a percentage or value off and a special rate give the
-    ''' line its offer rate from its master price (Selling), the percentage kept in its discount
-    ''' column; a free item gives free quantity. The engine's other signals (negative Sno or type:
+    ''' One reward of an offer on line Sno (0-based). A percentage off is the line's item discount, which
+    ''' its price formula (Calc_No 2) takes off its amount; a value off and a special rate give the line
+    ''' its offer rate from its master price (Selling); a free item gives free quantity. The engine's other signals (negative Sno or type:
     ''' token and flyer prints, header and footer text, line splits) change no line here.
     ''' </summary>
     Private Sub Ticket_Offers_Offer_Apply(ByVal Sno As Integer, ByVal OfferType As Integer, ByVal Offer_Value As Double, ByVal LastSno As Integer) Handles Ticket_Offers.Offer_Apply
@@ -44,7 +43,6 @@ Partial Public Class Cls_Ticket
             Select Case OfferType
                 Case Cls_Offer_Type.m_Amt_Perc_Off
                     .Item("Item_Discount_Perc_1", Sno).Value = Format(Offer_Value, "#0.00")
-                    .Item("Rate", Sno).Value = Format(Selling * (100 - Offer_Value) / 100, Format_AmtWithPaise)
                 Case Cls_Offer_Type.m_Value_Perc_Off
                     .Item("Rate", Sno).Value = Format(Selling - Offer_Value / Math.Max(Val(.Item("Qty", Sno).Value & ""), 1), Format_AmtWithPaise)
                 Case Cls_Offer_Type.m_SpecialRate
