@@ -896,6 +896,9 @@ Public Class FrmSettlement
                 .Width = PanDtl.ClientSize.Width * 0.65
                 .Height = PanDtl.ClientSize.Height * 0.3
                 .ScrollBars = ScrollBars.None
+                ' No row for new records: its rows are the tenders set through RowCount (Mono keeps no
+                ' value in a new-record row, so the last tender would show empty).
+                .AllowUserToAddRows = False
                 .StandardTab = True
                 .RowHeadersVisible = False
                 .AllowUserToResizeRows = False
@@ -984,6 +987,7 @@ Public Class FrmSettlement
                 ' Settlement button, so the button must be placed first.
                 .Height = BtnSettlement.Top - .Top
                 .ScrollBars = ScrollBars.Both
+                .AllowUserToAddRows = False
                 .StandardTab = True
                 .RowHeadersVisible = False
                 .AllowUserToResizeRows = False

@@ -19,10 +19,13 @@ SELECT b.*,
   CAST(NULL AS varchar(250)) AS [Agent_Group_Name]
 FROM [dbo].[Mast_Agent] b
 GO
+-- A sales bill's payment session, one row per bill and session, as the session reports join it to a bill
+-- (Bill_Paym_Tran_no = Bill_No): the tender lines of a bill and the receipts numbered like it stay out.
 CREATE VIEW [dbo].[View_Bill_Payment] AS
-SELECT b.*,
-  CAST(NULL AS decimal(18,3)) AS [Bill_Void_qty]
+SELECT b.[Bill_Paym_Tran_No] AS [Bill_Paym_Tran_No], b.[Bill_Paym_Sess_Code] AS [Bill_Paym_Sess_Code]
 FROM [dbo].[Tran_Paym_Dtl] b
+WHERE b.[Bill_Paym_Tran_Type] = 15
+GROUP BY b.[Bill_Paym_Tran_No], b.[Bill_Paym_Sess_Code]
 GO
 -- The tenders of one payment (Bill_Paym_No) side by side, and the ledger of its bank tender (cheque, NEFT ...), as the payment, expense, income and chit reports read them.
 CREATE VIEW [dbo].[View_Payment_Payment] AS
@@ -158,26 +161,27 @@ SELECT b.*
 FROM [dbo].[Mast_Tax] b
 GO
 -- The touch till's bills (pending 1: paid, Tran_Sales_*) and its open tickets (pending 0, Tran_Ticket_*),
--- which the session settlement adds up.
+-- which the session settlement adds up; a line's void quantity and item discount (100: complimented) are its own.
 CREATE VIEW [dbo].[View_Ticket_Dtl] AS
 SELECT b.[Bill_no] AS [Bill_No], b.[Bill_Qty] AS [Bill_Qty], b.[Bill_Net_Amt] AS [Bill_Net_Amt], CAST(1 AS decimal(18,3)) AS [pending],
   b.[Bill_Formula_Id] AS [Bill_Formula_Id], b.[Bill_Vat_Amt] AS [Bill_Vat_Amt], b.[Bill_Selling] AS [Bill_Selling],
-  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt], b.[Bill_Item_Code] AS [Bill_Item_Code]
+  b.[Bill_Basic_Amt] AS [Bill_Basic_Amt], b.[Bill_Item_Code] AS [Bill_Item_Code], b.[Bill_Void_Qty] AS [Bill_Void_Qty],
+  b.[Bill_Item_Disc_Perc] AS [Bill_Item_Disc_Perc]
 FROM [dbo].[Tran_Sales_Dtl] b
 UNION ALL
 SELECT b.[Bill_no], b.[Bill_Qty], b.[Bill_Net_Amt], CAST(0 AS decimal(18,3)), b.[Bill_Formula_Id], b.[Bill_Vat_Amt], b.[Bill_Selling],
-  b.[Bill_Basic_Amt], b.[Bill_Item_Code]
+  b.[Bill_Basic_Amt], b.[Bill_Item_Code], b.[Bill_Void_Qty], b.[Bill_Item_Disc_Perc]
 FROM [dbo].[Tran_Ticket_Dtl] b
 GO
 CREATE VIEW [dbo].[View_Ticket_Head] AS
 SELECT b.[Bill_no] AS [Bill_No], b.[Bill_Net_Amt] AS [Bill_Net_Amt], b.[Bill_Basic_Amt] AS [Bill_Basic_Amt],
   b.[Bill_Item_Disc_Amt] AS [Bill_Item_Disc_Amt], b.[Bill_Cash_Disc1_Amt] AS [Bill_Cash_Disc1_Amt], b.[Bill_SrvTax_Amt] AS [Bill_SrvTax_Amt],
   b.[Bill_SrvChrg_Amt] AS [Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt] AS [Bill_Round_Off_Amt], CAST(1 AS decimal(18,3)) AS [pending],
-  b.[User_Id] AS [User_Id], CAST(0 AS decimal(18,3)) AS [Bill_Item_Disc_Perc], b.[Bill_Date] AS [Bill_Date]
+  b.[User_Id] AS [User_Id], b.[Bill_Date] AS [Bill_Date]
 FROM [dbo].[Tran_Sales_Head] b
 UNION ALL
 SELECT b.[Bill_no], b.[Bill_Net_Amt], b.[Bill_Basic_Amt], b.[Bill_Item_Disc_Amt], b.[Bill_Cash_Disc1_Amt], b.[Bill_SrvTax_Amt],
-  b.[Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt], CAST(0 AS decimal(18,3)), b.[User_Id], b.[Bill_Item_Disc_Perc], b.[Bill_Date]
+  b.[Bill_SrvChrg_Amt], b.[Bill_Round_Off_Amt], CAST(0 AS decimal(18,3)), b.[User_Id], b.[Bill_Date]
 FROM [dbo].[Tran_Ticket_Head] b
 GO
 CREATE VIEW [dbo].[Vw_Item_Variant_Dist] AS
