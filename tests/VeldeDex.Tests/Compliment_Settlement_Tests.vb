@@ -1,0 +1,72 @@
+Imports Xunit
+Imports VeldeDex
+Imports Mibevan
+
+''' <summary>
+''' The till's figures: a complimented line (Item Compliment, 100% item discount through the price formula) billed at
+''' nothing, and a session of a cash bill and a bill paid part cash, part card, whose report (FrmSessionTouch) and
+''' settlement (FrmSettlement) add up to its bills.
+''' </summary>
+Public Class Compliment_Settlement_Tests
+
+    ''' <summary>The Tea line complimented: the bill charges the Coffee alone, the Tea line at 0.</summary>
+    <Fact>
+    Public Sub Item_Compliment_Bills_The_Line_At_Nothing()
+        Messages.Clear()
+        Free_Table(3)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T3")
+            ' A line just sold stands picked: its Item Compliment key, then the Coffee.
+            Sell(Sales, "Tea")
+            Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "10817"))
+            Sell(Sales, "Coffee")
+            Tender_Key(Sales, "", Keys.F8)
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+            Assert.Equal(15D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+            Assert.Equal(0D, CDec(Value("Select Bill_Net_Amt from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Item_Code = 1", Bill)))
+            Assert.Equal(100D, CDec(Value("Select Bill_Item_Disc_Perc from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Item_Code = 1", Bill)))
+            Assert.Empty(Messages)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A Tea paid in cash and a Tea and Coffee paid 10 in cash, 15 by card: the session report counts two bills of
+    ''' 35.00, and the ended session's settlement lists both tenders with their sales and prints the bills' total.
+    ''' </summary>
+    <Fact>
+    Public Sub Session_Of_Cash_And_Card_Bills_Adds_Up_To_Its_Bills()
+        Messages.Clear()
+        Start()
+        ' A session of its own, begun with no open ticket.
+        Con.Execute("Update Tran_Session_Head set Sess_Closing_Time = getdate() where year(Sess_Closing_Time) = 1900")
+        For Each Tbl As String In {"Tran_Ticket_Dtl", "Tran_Ticket_Head_Note", "Tran_Ticket_Dtl_Note", "Tran_Ticket_Head"}
+            Con.Execute("Delete from " & Tbl)
+        Next
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Sell(Open_Table(Host, "T1"), "Tea")
+            Tender_Key(Host.Sales, "", Keys.F8)
+            Sell(Open_Table(Host, "T2"), "Tea", "Coffee")
+            Tender_Key(Host.Sales, "10", Keys.F8)
+            Tender_Key(Host.Sales, "", Keys.F9)
+            Assert.Empty(Messages)
+
+            Dim Sess As FrmSessionTouch = Menu(Host, "Btn_Session")
+            Dim Report As String = DirectCast(Field(Sess, "Rtb_Preview"), RichTextBox).Text
+            Assert.Matches("Total Sales +35\.00", Report)
+            Assert.Matches("KOT Count +2\s", Report)
+            Click(Field(Sess, "Btn_End"))
+            Messages.Clear()
+
+            Dim Settle As FrmSettlement = Menu(Host, "Btn_Settlement")
+            Run(Settle.DgvNavigator, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Dim Tenders = Settle.Dgv_Tender_Dtl.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(R) R.Cells("Desc").Value & "", Function(R) R.Cells("Sales").Value & "")
+            Assert.Equal("20.00", Tenders("Cash"))
+            Assert.Equal("15.00", Tenders("Card"))
+            Assert.Matches("Total Sales : +35\.00", Settle.Rtb_Print.Text)
+            Assert.Empty(Messages)
+            Settle.Close()
+        End Using
+    End Sub
+End Class
