@@ -31,8 +31,9 @@ Public Class Compliment_Settlement_Tests
     End Sub
 
     ''' <summary>
-    ''' A Tea paid in cash and a Tea and Coffee paid 10 in cash, 15 by card: the session report counts two bills of
-    ''' 35.00, and the ended session's settlement lists both tenders with their sales and prints the bills' total.
+    ''' A Tea paid in cash and a Tea and Coffee paid 10 in cash, 15 by card, and a back-office expense on the counter:
+    ''' the session report counts two bills of 35.00, and the ended session's settlement lists both tenders with their
+    ''' sales, the expense under its own heading, and prints the bills' total.
     ''' </summary>
     <Fact>
     Public Sub Session_Of_Cash_And_Card_Bills_Adds_Up_To_Its_Bills()
@@ -51,6 +52,16 @@ Public Class Compliment_Settlement_Tests
             Tender_Key(Host.Sales, "10", Keys.F8)
             Tender_Key(Host.Sales, "", Keys.F9)
             Assert.Empty(Messages)
+            ' An expense of 40 paid in cash at the back office (11003) on the same counter joins the session.
+            Using Expense As New FrmOutAdjust With {.Transaction_Type = ClsTransaction.Transaction.Nt_Expenses}
+                Expense.Show()
+                Expense.TxtCustName.Text = "Freight Amount"
+                Run(Expense.TxtCustName, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                Expense.TxtAmtRecd.Text = "40"
+                Run(Expense, "OnKeyDown", New KeyEventArgs(Keys.F2))
+            End Using
+            Assert.Contains(Messages, Function(M) M.Contains("Expenses Reference no"))
+            Messages.Clear()
 
             Dim Sess As FrmSessionTouch = Menu(Host, "Btn_Session")
             Dim Report As String = DirectCast(Field(Sess, "Rtb_Preview"), RichTextBox).Text
@@ -64,6 +75,8 @@ Public Class Compliment_Settlement_Tests
             Dim Tenders = Settle.Dgv_Tender_Dtl.Rows.Cast(Of DataGridViewRow).ToDictionary(Function(R) R.Cells("Desc").Value & "", Function(R) R.Cells("Sales").Value & "")
             Assert.Equal("20.00", Tenders("Cash"))
             Assert.Equal("15.00", Tenders("Card"))
+            ' The expense has its column, headed by its transaction's screen name.
+            Assert.Equal("40.00", Settle.Dgv_Tender_Dtl.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("Desc").Value & "" = "Cash").Cells("Expenses").Value & "")
             Assert.Matches("Total Sales : +35\.00", Settle.Rtb_Print.Text)
             Assert.Empty(Messages)
             Settle.Close()
