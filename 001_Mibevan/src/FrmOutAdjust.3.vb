@@ -124,7 +124,7 @@ Partial Public Class FrmOutAdjust
                 TxtPending.Text = Format(Val(Total_Credit), Format_AmtWithPaise)
                 TxtAdjust.Text = Format(Val(Total_Debit), Format_AmtWithPaise)
                 ' Once any amount exists, the book entry type is locked, because the line sides
-                ' and ledger filters depend on it. Nothing in this method enables it again.
+                ' and ledger filters depend on it; ClearAll frees it for the next entry.
                 If (Val(Total_Credit) <> 0 Or Val(Total_Debit) <> 0) Then CmbBookEntry.Enabled = False
             End With
         Catch ex As Exception
@@ -204,6 +204,45 @@ Partial Public Class FrmOutAdjust
             ShowErrorMsg(Me.Name, "Show_Cust_Lov", ex, "", MsgBoxStyle.Critical)
         Finally
             Dv = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The reprint key (F5): the entries saved in this mode, newest first (number, reference, date,
+    ''' party or ledger, amount), to print one again with Enter (Lov_Selected); Scrolling tells the
+    ''' highlighted one in Rtb_Reprint. A mode that prints nothing lists nothing.
+    ''' </summary>
+    Private Sub Show_Reprint_Lov()
+        Try
+            Dim Sql_Reprint As String
+            Select Case Prop_Tran_Type
+                Case Transaction.Nt_CustomerReceipt
+                    Sql_Reprint = "Select Out_No, max(Out_Ref_No) as Ref_No, max(Out_Date) as Tran_Date, max(Cust_Name) as Name, sum(Out_Amt) as Amount from Out_Customer left outer join Mast_Customer on Cust_Code = Out_Cust_Code where Out_Tran_Type = @P0 group by Out_No"
+                Case Transaction.Nt_DistributorPayment
+                    Sql_Reprint = "Select Out_No, max(Out_Ref_No) as Ref_No, max(Out_Date) as Tran_Date, max(Dist_Name) as Name, sum(Out_Amt) as Amount from Out_Distributor left outer join Mast_Distributor on Dist_Code = Out_Dist_Code where Out_Tran_Type = @P0 group by Out_No"
+                Case Transaction.Nt_DueReceipt
+                    Sql_Reprint = "Select Due_No, max(Due_Ref_No) as Ref_No, max(Due_Date) as Tran_Date, max(Cust_Name) as Name, sum(Due_Amt) as Amount from Due_Customer left outer join Mast_Customer on Cust_Code = Due_Cust_Code where Due_Tran_Type = @P0 group by Due_No"
+                Case Transaction.Nt_Expenses, Transaction.Nt_Income
+                    Sql_Reprint = "Select Vouch_No, max(Vouch_Ref_No) as Ref_No, max(Vouch_Date) as Tran_Date, max(Ledger_Name) as Name, sum(Vouch_Amt) as Amount from Tran_Voucher left outer join Mast_Acc_Ledger on Ledger_Code = Vouch_Ledger_Code where Vouch_Tran_Type = @P0 group by Vouch_No"
+                Case Transaction.Nt_ChitReceipt
+                    Sql_Reprint = "Select Chit_No, max(Chit_RefNo) as Ref_No, max(Chit_Date) as Tran_Date, max(Cust_Name) as Name, sum(Chit_Amount) as Amount from Tran_Chit_Head left outer join Mast_Customer on Cust_Code = Chit_Cust_Code group by Chit_No"
+                Case Else
+                    Exit Sub
+            End Select
+            Con.Remove_DataTable("OutAdjust_Reprint_Lov", False)
+            Con.Fill_DataSet_Params(Sql_Reprint, "OutAdjust_Reprint_Lov", Prop_Voucher_Code)
+            Hide_Panel_ForLov()
+            With Lov_Reprint
+                .DataTableName = "OutAdjust_Reprint_Lov"
+                .Sql_DataView = New DataView(Con_DataSet.Tables(.DataTableName))
+                .Column_Caption = "No,Ref No,Date,Name,Amount" : .Column_Width = "0.1,0.15,0.2,0.35,0.2"
+                .Column_Sort = .Sql_DataView.Table.Columns(0).ColumnName : .Column_Sort_Order = "Desc"
+                .Visible = True : Rtb_Reprint.Visible = True : Pan_Lov.Visible = True
+                .Display()
+                .Focus()
+            End With
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Show_Reprint_Lov", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

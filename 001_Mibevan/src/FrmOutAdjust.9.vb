@@ -25,7 +25,7 @@ Partial Public Class FrmOutAdjust
 #Region "Function keys"
     ''' <summary>
     ''' F1..F12, or a function key's button: the program code of the key (ScreenCode * 10 + its
-    ''' place) runs 2 save (and a new entry once saved), 3 a new entry, 4 exit.
+    ''' place) runs 2 save (and a new entry once saved), 3 a new entry, 4 exit, 5 the reprint list.
     ''' </summary>
     Private Sub FuncKey_Press(ByVal sender As Object, ByVal e As EventArgs) Handles Me.KeyDown, FuncKey_1.Click, FuncKey_2.Click, FuncKey_3.Click, FuncKey_4.Click, FuncKey_5.Click, FuncKey_6.Click, FuncKey_7.Click, FuncKey_8.Click, FuncKey_9.Click, FuncKey_10.Click, FuncKey_11.Click, FuncKey_12.Click, FuncKey_Type.Click
         Try
@@ -36,7 +36,11 @@ Partial Public Class FrmOutAdjust
                     If Bp_Confirm("Do you want to clear the screen ?", "Clear Screen", MessageBoxIcon.Question, 2, "Yes", "No") = MsgBoxResult.Yes Then ClearAll()
                 Case 4
                     If Bp_Confirm("Do you want to exit ?", "Exit", MessageBoxIcon.Question, Default_Exit_Screen, "Yes", "No") = MsgBoxResult.Yes Then Me.Close()
+                Case 5
+                    Show_Reprint_Lov()
             End Select
+            ' Escape closes the reprint list.
+            If Lov_Reprint.Visible AndAlso TypeOf e Is KeyEventArgs AndAlso CType(e, KeyEventArgs).KeyCode = Keys.Escape Then Show_Panel_ForLov()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "FuncKey_Press", ex, "", MsgBoxStyle.Critical)
         End Try
@@ -49,6 +53,8 @@ Partial Public Class FrmOutAdjust
             Box.Text = ""
         Next
         Bp_Out.Rows.Clear() : Bp_Out.RowCount = 1
+        ' A new entry may be of another type: the type box, locked once the last voucher had an amount, is free again.
+        CmbBookEntry.Enabled = True
         If Prop_Tran_Type = Transaction.Nt_voucher_Entry And CmbBookEntry.SelectedIndex >= 0 Then Set_Voucher_Entry()
         If TxtCustName.Visible And TxtCustName.Enabled Then TxtCustName.Focus()
     End Sub
@@ -244,6 +250,18 @@ Partial Public Class FrmOutAdjust
             End With
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Lov_Selected", ex, "", MsgBoxStyle.Critical)
+        End Try
+    End Sub
+
+    ''' <summary>The entry highlighted in the reprint list, told in Rtb_Reprint: one "caption : value" line a column.</summary>
+    Private Sub Lov_Reprint_Scrolling(ByVal sender As Object) Handles Lov_Reprint.Scrolling
+        Try
+            Dim Dgv As DataGridView = sender
+            Rtb_Reprint.Text = ""
+            If Dgv.CurrentRow Is Nothing Then Exit Sub
+            Rtb_Reprint.Text = String.Join(vbLf, Dgv.Columns.Cast(Of DataGridViewColumn).Where(Function(C) C.Visible).Select(Function(C) C.HeaderText & " : " & Dgv.Item(C.Index, Dgv.CurrentRow.Index).FormattedValue))
+        Catch ex As Exception
+            ShowErrorMsg(Me.Name, "Lov_Reprint_Scrolling", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
