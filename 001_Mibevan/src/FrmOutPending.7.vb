@@ -626,6 +626,7 @@ Partial Public Class FrmOutPending
             With Approval_Lov
                 .Sql_Query = "Select Out_App_No, Out_App_Ref_No, Out_App_Date, Dist_Name, Sum(Out_App_RefAmt) As Amount From Tran_Out_Distributor_Approval with (nolock)" &
                              " Inner join Mast_Distributor with (nolock) on Dist_Code = Out_App_Distcode Group by Out_App_No, Out_App_Ref_No, Out_App_Date, Dist_Name Order by Out_App_No desc"
+                .DataTableName = "Payment_Approval_Lov"
                 Pan_Lov.Visible = True
                 .Visible = True
                 .Display()
