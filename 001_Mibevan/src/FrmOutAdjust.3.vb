@@ -217,15 +217,15 @@ Partial Public Class FrmOutAdjust
             Dim Sql_Reprint As String
             Select Case Prop_Tran_Type
                 Case Transaction.Nt_CustomerReceipt
-                    Sql_Reprint = "Select Out_No, max(Out_Ref_No) as Ref_No, max(Out_Date) as Tran_Date, max(Cust_Name) as Name, sum(Out_Amt) as Amount from Out_Customer left outer join Mast_Customer on Cust_Code = Out_Cust_Code where Out_Tran_Type = @P0 group by Out_No"
+                    Sql_Reprint = "Select Out_No, max(Out_Ref_No) as Ref_No, convert(varchar(10), max(Out_Date), 103) as Tran_Date, max(Cust_Name) as Name, abs(sum(Out_Amt)) as Amount from Out_Customer left outer join Mast_Customer on Cust_Code = Out_Cust_Code where Out_Tran_Type = @P0 group by Out_No"
                 Case Transaction.Nt_DistributorPayment
-                    Sql_Reprint = "Select Out_No, max(Out_Ref_No) as Ref_No, max(Out_Date) as Tran_Date, max(Dist_Name) as Name, sum(Out_Amt) as Amount from Out_Distributor left outer join Mast_Distributor on Dist_Code = Out_Dist_Code where Out_Tran_Type = @P0 group by Out_No"
+                    Sql_Reprint = "Select Out_No, max(Out_Ref_No) as Ref_No, convert(varchar(10), max(Out_Date), 103) as Tran_Date, max(Dist_Name) as Name, abs(sum(Out_Amt)) as Amount from Out_Distributor left outer join Mast_Distributor on Dist_Code = Out_Dist_Code where Out_Tran_Type = @P0 group by Out_No"
                 Case Transaction.Nt_DueReceipt
-                    Sql_Reprint = "Select Due_No, max(Due_Ref_No) as Ref_No, max(Due_Date) as Tran_Date, max(Cust_Name) as Name, sum(Due_Amt) as Amount from Due_Customer left outer join Mast_Customer on Cust_Code = Due_Cust_Code where Due_Tran_Type = @P0 group by Due_No"
+                    Sql_Reprint = "Select Due_No, max(Due_Ref_No) as Ref_No, convert(varchar(10), max(Due_Date), 103) as Tran_Date, max(Cust_Name) as Name, abs(sum(Due_Amt)) as Amount from Due_Customer left outer join Mast_Customer on Cust_Code = Due_Cust_Code where Due_Tran_Type = @P0 group by Due_No"
                 Case Transaction.Nt_Expenses, Transaction.Nt_Income
-                    Sql_Reprint = "Select Vouch_No, max(Vouch_Ref_No) as Ref_No, max(Vouch_Date) as Tran_Date, max(Ledger_Name) as Name, sum(Vouch_Amt) as Amount from Tran_Voucher left outer join Mast_Acc_Ledger on Ledger_Code = Vouch_Ledger_Code where Vouch_Tran_Type = @P0 group by Vouch_No"
+                    Sql_Reprint = "Select Vouch_No, max(Vouch_Ref_No) as Ref_No, convert(varchar(10), max(Vouch_Date), 103) as Tran_Date, max(Ledger_Name) as Name, abs(sum(Vouch_Amt)) as Amount from Tran_Voucher left outer join Mast_Acc_Ledger on Ledger_Code = Vouch_Ledger_Code where Vouch_Tran_Type = @P0 group by Vouch_No"
                 Case Transaction.Nt_ChitReceipt
-                    Sql_Reprint = "Select Chit_No, max(Chit_RefNo) as Ref_No, max(Chit_Date) as Tran_Date, max(Cust_Name) as Name, sum(Chit_Amount) as Amount from Tran_Chit_Head left outer join Mast_Customer on Cust_Code = Chit_Cust_Code group by Chit_No"
+                    Sql_Reprint = "Select Chit_No, max(Chit_RefNo) as Ref_No, convert(varchar(10), max(Chit_Date), 103) as Tran_Date, max(Cust_Name) as Name, abs(sum(Chit_Amount)) as Amount from Tran_Chit_Head left outer join Mast_Customer on Cust_Code = Chit_Cust_Code group by Chit_No"
                 Case Else
                     Exit Sub
             End Select
