@@ -53,9 +53,10 @@ Partial Public Class FrmOutAdjust
             Box.Text = ""
         Next
         Bp_Out.Rows.Clear() : Bp_Out.RowCount = 1
-        ' A new entry may be of another type: the type box, locked once the last voucher had an amount, is free again.
-        CmbBookEntry.Enabled = True
         If Prop_Tran_Type = Transaction.Nt_voucher_Entry And CmbBookEntry.SelectedIndex >= 0 Then Set_Voucher_Entry()
+        ' A new entry may be of another type: the type box, locked once the last voucher had an amount (and again while
+        ' Set_Voucher_Entry blanks the old line cell by cell), is free again.
+        CmbBookEntry.Enabled = True
         If TxtCustName.Visible And TxtCustName.Enabled Then TxtCustName.Focus()
     End Sub
 #End Region
