@@ -627,9 +627,12 @@ Partial Public Class FrmOutPending
                 .Sql_Query = "Select Out_App_No, Out_App_Ref_No, Out_App_Date, Dist_Name, Sum(Out_App_RefAmt) As Amount From Tran_Out_Distributor_Approval with (nolock)" &
                              " Inner join Mast_Distributor with (nolock) on Dist_Code = Out_App_Distcode Group by Out_App_No, Out_App_Ref_No, Out_App_Date, Dist_Name Order by Out_App_No desc"
                 .DataTableName = "Payment_Approval_Lov"
+                .Column_Caption = "No,Voucher No,Date,Distributor,Amount" : .Column_Width = "0.1,0.15,0.2,0.35,0.2"
+                .Column_Sort = "Out_App_No" : .Column_Sort_Order = "Desc"
                 Pan_Lov.Visible = True
                 .Visible = True
                 .Display()
+                .Focus()
             End With
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Show_Approval_Lov", ex, "", MsgBoxStyle.Critical)
