@@ -1370,6 +1370,8 @@ Partial Public Class FrmHomeDelivery
         Try
             Dim Stage As Integer = Val(CmbType.Items(CmbType.SelectedIndex).itemdata_id)
             Dim Rows As List(Of Integer) = Dgv_Deliv.SelectedCells.Cast(Of DataGridViewCell).Select(Function(C) C.RowIndex).Distinct.OrderBy(Function(R) R).ToList
+            ' The Update button takes the focus from the list, which (Bp_Dgv) then drops its selection: the bill its cursor is on is the one picked.
+            If Rows.Count = 0 AndAlso Dgv_Deliv.CurrentRow IsNot Nothing Then Rows.Add(Dgv_Deliv.CurrentRow.Index)
             If Stage = Home_Delivery_Type.Delivered Or Rows.Count = 0 Then
                 Bp_Confirm("Select the bills to move to the next stage", "Home Delivery", MessageBoxIcon.Information)
                 Return False
