@@ -137,20 +137,16 @@ Public Class Accounts_Tests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Journal_Voucher_Typed_Into_The_Voucher_Entry_Lines_Is_Saved_With_F2()
-        Add_Ledgers()
-        Dim Frm As FrmOutAdjust = Nothing
-        Dim Closer As IDisposable = Nothing
-        Try
-            ' Voucher Entry Basic (11019) with the journal type: line 1 on the debit side, line 2 on the credit side.
-            Frm = CType(Back_Office.Open_Menu(11019), FrmOutAdjust)
-            Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) I.ToString = "Journal Entry")
-            ' Each line's ledger is typed into its name, then Enter on the name picks it from the ledger list, which
-            ' leaves the cursor on the line's amount (line 1's is clicked); the amount is typed, with Enter, as the
-            ' keyboard does: to the control that has the focus once the list has closed.
-            Closer = Pick_List()
-            Dim Grid As DataGridView = Frm.Bp_Voucher
+    ''' <summary>
+    ''' Voucher Entry Basic (11019): Type picked in the Type box, then line 1 typed on the debit side (the rent) and line 2
+    ''' on the credit side (the cash), each for Amount. Each line's ledger is typed into its name, then Enter on the name
+    ''' picks it from the ledger list, which leaves the cursor on the line's amount (line 1's is clicked); the amount is
+    ''' typed, with Enter, as the keyboard does: to the control that has the focus once the list has closed.
+    ''' </summary>
+    Private Shared Function Type_Voucher(ByVal Frm As FrmOutAdjust, ByVal Type As String, ByVal Amount As String) As String
+        Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) I.ToString = Type)
+        Dim Grid As DataGridView = Frm.Bp_Voucher
+        Using Closer As IDisposable = Pick_List()
             Grid.Focus() : Application.DoEvents()
             For Each Entry In {New With {.Row = 0, .Name = "Test rent 987602"}, New With {.Row = 1, .Name = "Test cash 987601"}}
                 Grid.CurrentCell = Grid.Item(3, Entry.Row)
@@ -158,10 +154,20 @@ Public Class Accounts_Tests
                 Grid.CurrentCell = Grid.Item(3, Entry.Row)
                 Back_Office.Press_Keys(Frm, "")
                 If Entry.Row = 0 Then Grid.CurrentCell = Grid.Item(5, 0)
-                Back_Office.Press_Keys(Frm, "250")
+                Back_Office.Press_Keys(Frm, Amount)
             Next
-            Assert.Equal("Dr Test rent 987602 250 | Cr Test cash 987601 250", String.Join(" | ", From R In {0, 1} Select Grid.Item(1, R).Value & " " & Grid.Item(3, R).Value & " " & Grid.Item(5, R).Value & Grid.Item(6, R).Value))
-            Closer.Dispose()
+        End Using
+        Return String.Join(" | ", From R In {0, 1} Select Grid.Item(1, R).Value & " " & Grid.Item(3, R).Value & " " & Grid.Item(5, R).Value & Grid.Item(6, R).Value)
+    End Function
+
+    <Fact>
+    Public Sub Journal_Voucher_Typed_Into_The_Voucher_Entry_Lines_Is_Saved_With_F2()
+        Add_Ledgers()
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As IDisposable = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(11019), FrmOutAdjust)
+            Assert.Equal("Dr Test rent 987602 250 | Cr Test cash 987601 250", Type_Voucher(Frm, "Journal Entry", "250"))
             Closer = New Modal_Closer
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             ' One voucher: the rent debited (minus), the cash credited.
@@ -171,6 +177,33 @@ Public Class Accounts_Tests
             Assert.DoesNotContain(CType(Closer, Modal_Closer).Texts, Function(T) T.Contains("ModPrintJobs"))
         Finally
             If Closer IsNot Nothing Then Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Ledgers()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Voucher_Entry_Takes_A_Voucher_Of_Another_Type_After_A_Save_Without_Reopening()
+        Add_Ledgers()
+        Dim Frm As FrmOutAdjust = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(11019), FrmOutAdjust)
+            ' A bank book voucher: its amounts lock the Type box until it is saved.
+            Type_Voucher(Frm, "BankBook Entry", "100")
+            Assert.False(Frm.CmbBookEntry.Enabled)
+            Using New Modal_Closer
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            End Using
+            ' Saved: the new entry starts with the Type box free, and a journal is saved on the same screen.
+            Assert.True(Frm.CmbBookEntry.Enabled)
+            Type_Voucher(Frm, "Journal Entry", "40")
+            Using New Modal_Closer
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            End Using
+            ' Two vouchers, the rent debited (minus) 100 and 40.
+            Assert.Equal("2 -140", Con.GetValue_Params("Select count(*) from Acc_Voucher where Vouch_Ledger_Code = @P0", Rent_Ledger) & " " &
+                         CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Rent_Ledger)).ToString("0"))
+        Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Ledgers()
         End Try
@@ -257,6 +290,13 @@ Public Class Accounts_Tests
                     Assert.Contains(Closer.Texts, Function(T) T.Contains("payment approval no"))
                     ' Approved, the screen lists the bill no more.
                     Assert.Empty(Bill_Rows())
+                    ' F4 lists the approvals made, this one among them.
+                    Dim All As Func(Of Control, IEnumerable(Of Control)) = Nothing
+                    All = Function(C) C.Controls.Cast(Of Control).SelectMany(Function(X) {X}.Concat(All(X)))
+                    Back_Office.Type_Key(Frm, Nothing, Keys.F4)
+                    Dim Approvals As ZendeNo.Bp_Lov = All(Frm).OfType(Of ZendeNo.Bp_Lov).Single(Function(L) L.Name = "App_Lov")
+                    Assert.Contains(Approvals.Mast_Lov.Rows.Cast(Of DataGridViewRow), Function(R) R.Cells("Dist_Name").Value & "" = "Test approval distributor")
+                    Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("SourceTable"))
                 Finally
                     Frm.Dispose()
                 End Try

@@ -56,13 +56,18 @@ Public Class Order_Tests
         Return Val(Con.GetValue_Params("Select Deliv_Status from Tran_Delivery where Deliv_Bill_No = @P0", Bill) & "")
     End Function
 
-    <Fact>
-    Public Sub Home_Delivery_Bill_Gets_Its_Delivery_Boy_And_Slip_Then_Is_Delivered()
+    ''' <summary>The delivery boy and the test's delivery bill, as the till leaves it (at its first stage).</summary>
+    Private Shared Sub Add_Bill()
         Remove_Rows()
         Con.Execute_Params("Insert into Mast_Delivery_Boy (DelBoy_Code, DelBoy_Id, DelBoy_Name, DelBoy_Status) values (@P0, 'DB987681', 'Test delivery boy', 1)", Code)
         Con.Execute_Params("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Time, Bill_Book_Type, Bill_Net_Amt, Bill_Total_Qty, Bill_Cust_Code, Ctr_Code, User_Id) values (@P0, @P0, getdate(), getdate(), 1, 45, 3, 0, 'Serve', 'admin')", Bill)
         Con.Execute_Params("Insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Item_Code, Bill_Item_Name, Bill_Qty, Bill_Selling, Bill_Net_Amt) values (@P0, 1, @P0, 'Test delivered tea', 3, 15, 45)", Bill)
         Con.Execute_Params("Insert into Tran_Delivery (Deliv_Bill_No, Deliv_Status, Ctr_Code, User_Id, TS) values (@P0, 1, 'Serve', 'admin', getdate())", Bill)
+    End Sub
+
+    <Fact>
+    Public Sub Home_Delivery_Bill_Gets_Its_Delivery_Boy_And_Slip_Then_Is_Delivered()
+        Add_Bill()
         Dim Closer As New Modal_Closer, Frm As Form = Nothing
         Try
             Frm = Back_Office.Open_Menu(3004)
@@ -87,6 +92,29 @@ Public Class Order_Tests
             Assert.Equal("5 " & Code & " Ring twice", Status() & " " & Con.GetValue_Params("Select Deliv_By from Tran_Delivery where Deliv_Bill_No = @P0", Bill) & " " &
                          Con.GetValue_Params("Select Deliv_Remarks from Tran_Delivery where Deliv_Bill_No = @P0", Bill))
             Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("rror"))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Rows()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Home_Delivery_Bill_Picked_In_The_List_Is_Moved_On_By_The_Update_Button()
+        Add_Bill()
+        Dim Closer As New Modal_Closer, Frm As FrmHomeDelivery = Nothing
+        Try
+            Frm = Back_Office.Open_Menu(3004)
+            ' The bill picked in the list, its delivery boy typed.
+            Dim Dgv As DataGridView = Field(Frm, "Dgv_Deliv")
+            Dim Row As Integer = Dgv.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("FlexHd_Bill_No").Value & "" = CStr(Bill)).Index
+            Dgv.Item("FlexHd_Deliv_Boy_Name", Row).Value = "DB987681"
+            Dgv.CurrentCell = Dgv.Item("FlexHd_Bill_No", Row)
+            ' A click on Update: the list loses the focus to the button, then the button is clicked.
+            GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Dgv, {EventArgs.Empty})
+            Frm.Btn_Update.PerformClick()
+            Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Select the bills"))
+            Assert.Equal(2, Status())
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
