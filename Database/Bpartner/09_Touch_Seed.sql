@@ -38,13 +38,22 @@ INSERT INTO [dbo].[Mast_Item] (Item_Code, Item_Id, Item_Name, Item_Short_Name, I
   (2, 'COFFEE', 'Coffee', 'Coffee', 1, 15, '2', 0, 1, 1, 0, 0, 1, 1, 1, 1, 1, 1, 12, 12, 15, 0, 0, 0, 1, 1, 1, 0, 1, 2, 1),
   (3, 'RICE', 'Rice (kg)', 'Rice', 1, 40, '3', 0, 1, 1, 3, 1, 1, 1, 1, 1, 1, 1, 35, 35, 40, 0, 0, 0, 1, 1, 1, 0, 1, 3, 1)
 GO
--- Their price batches (a sale moves a batch's stock).
-INSERT INTO [dbo].[Mast_Item_Batch] (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status, TS) VALUES
-  (1, 1, 10, 10, 100, 1, 1, 1, GETDATE()),
-  (2, 2, 15, 15, 100, 1, 1, 1, GETDATE()),
-  (3, 3, 40, 40, 100, 1, 1, 1, GETDATE())
+-- Their price batches (a sale moves a batch's stock), each with its stock of 100 as opening stock (type 33) writes a
+-- batch (Cls_Tran_Batch): no batch no, expiry or packing date (01/01/1900), book 1, and a detail row at the item's cost.
+INSERT INTO [dbo].[Mast_Item_Batch] (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Comp, Batch_Loca, Batch_Status, TS,
+  Batch_Variant_Code, Batch_Batch_No, Batch_Exp_Dt, Batch_Pkd_Dt, Batch_Cust_Off, Batch_Cust_Off_SQ, Batch_Cust_Off_FQ, Batch_Stock_Class, Batch_Book_Type) VALUES
+  (1, 1, 10, 10, 100, 1, 1, 1, GETDATE(), 0, '', '1900-01-01', '1900-01-01', '', '0', '0', 1, 1),
+  (2, 2, 15, 15, 100, 1, 1, 1, GETDATE(), 0, '', '1900-01-01', '1900-01-01', '', '0', '0', 1, 1),
+  (3, 3, 40, 40, 100, 1, 1, 1, GETDATE(), 0, '', '1900-01-01', '1900-01-01', '', '0', '0', 1, 1)
 GO
-UPDATE [dbo].[Ref_Number] SET Ref_Number = 3 WHERE Ref_Type = 'Batch Sum' AND Ref_Number < 3
+INSERT INTO [dbo].[Mast_Item_Batch_Dtl] (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Tran_Type, BatchDtl_Tran_Dt, BatchDtl_Tran_No, BatchDtl_Tran_RefNo,
+  BatchDtl_Tran_Sno, Batchdtl_Recd_qty, BatchDtl_Free_Qty, BatchDtl_Cur_Stock, BatchDtl_Profit, BatchDtl_ROI, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt,
+  BatchDtl_Sal_Taxable, BatchDtl_sal_Tax_Amt, Batchdtl_comp, Batchdtl_loca, TS) VALUES
+  (1, 1, 1, 33, CAST(GETDATE() AS date), 0, 0, 1, 100, 0, 100, 20, 25, 8, 8, 0, 10, 0, 1, 1, GETDATE()),
+  (2, 2, 2, 33, CAST(GETDATE() AS date), 0, 0, 2, 100, 0, 100, 20, 25, 12, 12, 0, 15, 0, 1, 1, GETDATE()),
+  (3, 3, 3, 33, CAST(GETDATE() AS date), 0, 0, 3, 100, 0, 100, 12.5, 14.29, 35, 35, 0, 40, 0, 1, 1, GETDATE())
+GO
+UPDATE [dbo].[Ref_Number] SET Ref_Number = 3 WHERE Ref_Type IN ('Batch Sum', 'Batch Dtl') AND Ref_Number < 3
 GO
 UPDATE [dbo].[Ref_Number] SET Ref_Number = 1 WHERE Ref_Type IN ('CatMajor Master', 'Steward Master') AND Ref_Number < 1
 GO

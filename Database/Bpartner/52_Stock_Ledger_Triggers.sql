@@ -45,12 +45,12 @@ BEGIN
 END
 GO
 
--- Stock update: type 34, the adjustment (physical less current).
+-- Stock update: type 34, the adjustment (physical less current), on its batch (the line's batch detail is saved as 0).
 CREATE TRIGGER [dbo].[Trg_Stkled_Stock_Update] ON [dbo].[Tran_DorrevikUpdt_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.DorrevikUpdt_Date, getdate()), isnull(h.DorrevikUpdt_Date, getdate()), cast(d.DorrevikUpdt_Item_Code AS bigint), cast(d.DorrevikUpdt_BatchDtl_Code AS bigint), cast(d.DorrevikUpdt_BatchDtl_Code AS bigint), 34, 34, cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_Sno AS varchar(250)), isnull(d.DorrevikUpdt_Adj_Stock, 0), isnull(d.DorrevikUpdt_Adj_Stock, 0), cast(d.DorrevikUpdt_Comp AS int), cast(d.DorrevikUpdt_Loca AS int)
+  SELECT isnull(h.DorrevikUpdt_Date, getdate()), isnull(h.DorrevikUpdt_Date, getdate()), cast(d.DorrevikUpdt_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.DorrevikUpdt_Batch_Code), d.DorrevikUpdt_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.DorrevikUpdt_Batch_Code), d.DorrevikUpdt_Batch_Code), 34, 34, cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_Sno AS varchar(250)), isnull(d.DorrevikUpdt_Adj_Stock, 0), isnull(d.DorrevikUpdt_Adj_Stock, 0), cast(d.DorrevikUpdt_Comp AS int), cast(d.DorrevikUpdt_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_DorrevikUpdt_Head h ON h.DorrevikUpdt_No = d.DorrevikUpdt_No
 END
 GO
@@ -92,6 +92,78 @@ BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
   SELECT isnull(h.SalRet_Date, getdate()), isnull(h.SalRet_Date, getdate()), cast(d.SalRet_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), d.SalRet_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.SalRet_Batch_Code), d.SalRet_Batch_Code), 27, 27, cast(d.SalRet_No AS bigint), cast(d.SalRet_No AS bigint), cast(d.SalRet_Sno AS varchar(250)), isnull(d.SalRet_Qty, 0), isnull(d.SalRet_Qty, 0), cast(d.SalRet_Comp AS int), cast(d.SalRet_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_SalesRet_Head h ON h.SalRet_No = d.SalRet_No
+END
+GO
+-- Stock split: type 54, the item split (line 100001, on its batch) out, the items made in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Split] ON [dbo].[Tran_Split_dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Split_Date, getdate()), isnull(h.Split_Date, getdate()), cast(d.Split_Item_code AS bigint), CASE WHEN d.Split_Sno = 100001 THEN isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Split_BatchDtl_Code), d.Split_BatchDtl_Code) ELSE d.Split_BatchDtl_Code END, CASE WHEN d.Split_Sno = 100001 THEN isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Split_BatchDtl_Code), d.Split_BatchDtl_Code) ELSE d.Split_BatchDtl_Code END, 54, 54, cast(d.Split_No AS bigint), cast(d.Split_No AS bigint), cast(d.Split_Sno AS varchar(250)), CASE WHEN d.Split_Sno = 100001 THEN -isnull(d.Split_Qty, 0) ELSE isnull(d.Split_Qty, 0) END, CASE WHEN d.Split_Sno = 100001 THEN -isnull(d.Split_Qty, 0) ELSE isnull(d.Split_Qty, 0) END, cast(d.Split_Comp AS int), cast(d.Split_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Split_Head h ON h.Split_No = d.Split_No
+END
+GO
+-- Stock combo: type 74, the pack made (line 0) in, the items it takes (on their batches) out.
+CREATE TRIGGER [dbo].[Trg_Stkled_Combo] ON [dbo].[Tran_Combo_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Combo_Date, getdate()), isnull(h.Combo_Date, getdate()), cast(d.Combo_Item_Code AS bigint), CASE WHEN d.Combo_Sno = 0 THEN d.Combo_BatchDtl_Code ELSE isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Combo_BatchDtl_Code), d.Combo_BatchDtl_Code) END, CASE WHEN d.Combo_Sno = 0 THEN d.Combo_BatchDtl_Code ELSE isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Combo_BatchDtl_Code), d.Combo_BatchDtl_Code) END, 74, 74, cast(d.Combo_No AS bigint), cast(d.Combo_No AS bigint), cast(d.Combo_Sno AS varchar(250)), CASE WHEN d.Combo_Sno = 0 THEN isnull(d.Combo_Qty, 0) ELSE -isnull(d.Combo_Qty, 0) END, CASE WHEN d.Combo_Sno = 0 THEN isnull(d.Combo_Qty, 0) ELSE -isnull(d.Combo_Qty, 0) END, cast(d.Combo_Comp AS int), cast(d.Combo_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Combo_Head h ON h.Combo_No = d.Combo_No
+END
+GO
+-- Repack: type 32, the packs made in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Repack] ON [dbo].[Tran_Repack_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Rpk_Date, getdate()), isnull(h.Rpk_Date, getdate()), cast(d.Rpk_Item_Code AS bigint), d.Rpk_BatchDtl_Code, d.Rpk_BatchDtl_Code, 32, 32, cast(d.Rpk_No AS bigint), cast(d.Rpk_No AS bigint), cast(d.Rpk_Sno AS varchar(250)), isnull(d.Rpk_Qty, 0), isnull(d.Rpk_Qty, 0), cast(d.Rpk_Comp AS int), cast(d.Rpk_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Repack_Head h ON h.Rpk_No = d.Rpk_No
+END
+GO
+-- Repack: type 32, the bulk packed (on its batch) out.
+CREATE TRIGGER [dbo].[Trg_Stkled_Repack_Bulk] ON [dbo].[Tran_Bulk_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Rpk_Date, getdate()), isnull(h.Rpk_Date, getdate()), cast(d.Bulk_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bulk_Batch_Code), d.Bulk_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bulk_Batch_Code), d.Bulk_Batch_Code), 32, 32, cast(d.Bulk_No AS bigint), cast(d.Bulk_No AS bigint), cast(d.Bulk_Sno AS varchar(250)), -isnull(d.Bulk_Qty, 0), -isnull(d.Bulk_Qty, 0), cast(d.Bulk_Comp AS int), cast(d.Bulk_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Repack_Head h ON h.Rpk_No = d.Bulk_No
+END
+GO
+-- BOM issue: type 121, the ingredients issued out (its lines keep no batch: on the item's latest batch detail).
+CREATE TRIGGER [dbo].[Trg_Stkled_Bom_Issue] ON [dbo].[Tran_Bom_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Bom_Date, getdate()), isnull(h.Bom_Date, getdate()), cast(d.Bom_Item_code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Item_Code = d.Bom_Item_code), (SELECT max(Batch_Code) FROM Mast_Item_Batch WHERE Batch_Item_Code = d.Bom_Item_code)), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Item_Code = d.Bom_Item_code), (SELECT max(Batch_Code) FROM Mast_Item_Batch WHERE Batch_Item_Code = d.Bom_Item_code)), 121, 121, cast(d.Bom_No AS bigint), cast(d.Bom_No AS bigint), cast(d.Bom_Sno AS varchar(250)), -isnull(d.Bom_Item_Issued_Qty, 0), -isnull(d.Bom_Item_Issued_Qty, 0), cast(d.Bom_Comp AS int), cast(d.Bom_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Bom_Head h ON h.Bom_No = d.Bom_No
+END
+GO
+-- BOM finished goods: type 128, the quantity made in (the location of its batch detail).
+CREATE TRIGGER [dbo].[Trg_Stkled_Bom_Finished_Goods] ON [dbo].[Tran_Production_Finished_Goods] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(d.Prd_Finished_Date, getdate()), isnull(d.Prd_Finished_Date, getdate()), cast(d.Prd_Plan_Item_code AS bigint), d.Prd_Plan_Batchdtl_Code, d.Prd_Plan_Batchdtl_Code, 128, 128, cast(d.Prd_Finished_no AS bigint), cast(d.Prd_Finished_no AS bigint), cast(d.Prd_Plan_No AS varchar(250)), isnull(d.Prd_Plan_Finished_Qty, 0), isnull(d.Prd_Plan_Finished_Qty, 0), cast(d.Prd_Plan_Comp AS int), (SELECT max(Batchdtl_loca) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Code = d.Prd_Plan_Batchdtl_Code)
+  FROM inserted d
+END
+GO
+-- Stock transfer out: types 15 / 47 by book (the stock reports' STO), out of its batch.
+CREATE TRIGGER [dbo].[Trg_Stkled_Transfer_Out] ON [dbo].[Tran_Sto_dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Sto_Date, getdate()), isnull(h.Sto_Date, getdate()), cast(d.Sto_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Sto_Batch_Code), d.Sto_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Sto_Batch_Code), d.Sto_Batch_Code), CASE WHEN h.Sto_Book_Type = 2 THEN 47 ELSE 15 END, CASE WHEN h.Sto_Book_Type = 2 THEN 47 ELSE 15 END, cast(d.Sto_No AS bigint), cast(d.Sto_No AS bigint), cast(d.Sto_Sno AS varchar(250)), -isnull(d.Sto_Qty, 0), -isnull(d.Sto_Qty, 0), cast(d.Sto_Comp AS int), cast(d.Sto_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_STO_Head h ON h.Sto_No = d.Sto_No
+END
+GO
+-- Stock transfer in: types 14 / 46 by book (the stock reports' STI), in.
+CREATE TRIGGER [dbo].[Trg_Stkled_Transfer_In] ON [dbo].[Tran_Sti_Dtl] AFTER INSERT
+AS
+BEGIN
+  INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
+  SELECT isnull(h.Sti_Date, getdate()), isnull(h.Sti_Date, getdate()), cast(d.Sti_Item_Code AS bigint), d.Sti_BatchDtl_Code, d.Sti_BatchDtl_Code, CASE WHEN h.Sti_Book_Type = 2 THEN 46 ELSE 14 END, CASE WHEN h.Sti_Book_Type = 2 THEN 46 ELSE 14 END, cast(d.Sti_No AS bigint), cast(d.Sti_No AS bigint), cast(d.Sti_Sno AS varchar(250)), isnull(d.Sti_Qty, 0), isnull(d.Sti_Qty, 0), cast(d.Sti_Comp AS int), cast(d.Sti_Loca AS int)
+  FROM inserted d LEFT OUTER JOIN Tran_Sti_Head h ON h.Sti_No = d.Sti_No
 END
 GO
 CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Head] ON [dbo].[Tran_Purc_Head] AFTER INSERT
@@ -148,6 +220,27 @@ AS
 BEGIN
   UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.SalRet_Date, DorrevikLed_Tran_Dt = i.SalRet_Date
   FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.SalRet_No AND Tran_Stock_Ledger.stkled_tran_type IN (27)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Repack_Head] ON [dbo].[Tran_Repack_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.Rpk_Date, DorrevikLed_Tran_Dt = i.Rpk_Date
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.Rpk_No AND Tran_Stock_Ledger.stkled_tran_type IN (32)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Transfer_Out_Head] ON [dbo].[Tran_STO_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.Sto_Date, DorrevikLed_Tran_Dt = i.Sto_Date, stkled_tran_type = CASE WHEN i.Sto_Book_Type = 2 THEN 47 ELSE 15 END, DorrevikLed_Tran_Type = CASE WHEN i.Sto_Book_Type = 2 THEN 47 ELSE 15 END
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.Sto_No AND Tran_Stock_Ledger.stkled_tran_type IN (15, 47)
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Stkled_Transfer_In_Head] ON [dbo].[Tran_Sti_Head] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Tran_Dt = i.Sti_Date, DorrevikLed_Tran_Dt = i.Sti_Date, stkled_tran_type = CASE WHEN i.Sti_Book_Type = 2 THEN 46 ELSE 14 END, DorrevikLed_Tran_Type = CASE WHEN i.Sti_Book_Type = 2 THEN 46 ELSE 14 END
+  FROM inserted i WHERE Tran_Stock_Ledger.stkled_tran_no = i.Sti_No AND Tran_Stock_Ledger.stkled_tran_type IN (14, 46)
 END
 GO
 -- The stock the seed puts in its batches (touch seed, offline seed) enters the ledger as opening stock (type 33).
