@@ -2,7 +2,7 @@
 -- stock entries and read the movements back from the ledger (current stock and stock ledger reports, bill edit and
 -- cancel, the purchase and sales reports): each line table's insert adds its lines to the ledger, a quantity in as
 -- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master. Lines that name the
--- batch (Mast_Item_Batch) post to its latest batch detail (a seeded batch with none, to its own code, as its opening
+-- batch (Mast_Item_Batch) post to its latest batch detail (a batch with none, to its own code, as its opening
 -- row). A head saved after its lines gives them its date (and book).
 
 -- Purchase: types 1 / 2 by book, received and free quantity in.

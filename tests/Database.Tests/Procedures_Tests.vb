@@ -162,7 +162,7 @@ Public Class Procedures_Tests
 
     <Fact>
     Public Sub Sale_Of_A_Batch_Without_Detail_Posts_To_Its_Opening_Row()
-        ' A batch as the seed makes it (no Mast_Item_Batch_Dtl row) with its opening 10 posted to its own code, as the seed
+        ' A batch with no Mast_Item_Batch_Dtl row with its opening 10 posted to its own code, as the seed
         ' posts it, and a till sale line of 3 on it: the batch ledger keeps one row for the batch.
         Dim Con = Connect()
         Run(Con, "insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status) values (@p0, 'Tsb', 'Test Salt', 1); " &

@@ -33,7 +33,7 @@ Public Class Production_Tests
     Private Shared Sub Remove_Items()
         Con.Execute_Params("Delete from Tran_Bom_Dtl where Bom_No in (Select Bom_No from Tran_Bom_Head where Bom_Prd_Item_code = @P0)", Cake)
         For Each Table_Key As String In {"Tran_Bom_Head:Bom_Prd_Item_code", "Tran_Production_Finished_Goods:Prd_Plan_Item_code", "Tran_Production_Plan_Dtl:Prd_Plan_Item_code",
-                                         "Mast_Food_Recipe_Dtl:Fr_code", "Mast_Food_Recipe_Head:Fr_code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
+                                         "Mast_Food_Recipe_Dtl:Fr_code", "Mast_Food_Recipe_Head:Fr_code", "Tran_Stock_Ledger:Stkled_Item_code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1, @P2)", Cake, Flour, Sugar)
         Next
     End Sub
@@ -94,6 +94,8 @@ Public Class Production_Tests
                 Back_Office.Type_Key(Issue, Nothing, Keys.F11)
                 Assert.Equal({8.0, 4.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Flour), Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Sugar)})
                 Assert.Equal(140.0, Value("Select sum(Bom_Item_Net_cost) from Tran_Bom_Dtl inner join Tran_Bom_Head on Tran_Bom_Head.Bom_No = Tran_Bom_Dtl.Bom_No where Bom_Prd_Plan_no = @P0", Plan_No))
+                ' The stock ledger takes them out as a BOM issue (type 121).
+                Assert.Equal({-2.0, -1.0}, {Value("Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 121", Flour), Value("Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 121", Sugar)})
                 Issue.Dispose()
 
                 ' 16007: the 4 cakes produced into a batch of their own, at the cost of what was issued.
@@ -106,6 +108,8 @@ Public Class Production_Tests
                 Assert.Equal(4.0, Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Cake))
                 Assert.Equal(35.0, Value("Select BatchDtl_Pur_Cost from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Cake))
                 Assert.Equal(4.0, Value("Select Prd_Plan_Finished_Qty from Tran_Production_Finished_Goods where Prd_Plan_No = @P0", Plan_No))
+                ' ... and the cakes in as finished goods (type 128), on their batch detail row.
+                Assert.Equal({4.0, Value("Select BatchDtl_Code from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Cake)}, {Value("Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 128", Cake), Value("Select max(Stkled_Batchdtl_Code) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 128", Cake)})
                 ' The plan is closed: no longer offered for issue or production.
                 Assert.Equal(2.0, Value("Select Prd_Plan_Status from Tran_Production_Plan_Dtl where Prd_Plan_No = @P0", Plan_No))
             End Using

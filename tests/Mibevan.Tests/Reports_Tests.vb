@@ -120,6 +120,25 @@ Public Class Reports_Tests
         End Try
     End Function
 
+    ''' <summary>
+    ''' What the stock reports show of item Item_Code (named Item_Name) today: its closing stock in the current stock (4005)
+    ''' and in its stock ledger, and the quantity the item stock ledger (4022) lists as Tran_Type.
+    ''' </summary>
+    Friend Shared Function Stock_Reported(ByVal Item_Code As Long, ByVal Item_Name As String, ByVal Tran_Type As String) As Double()
+        Dim Closing() As Double = {"ProdSum", "ProdLedSum"}.Select(Function(Node) Report_Rows(4005, Node, "Item_Code = " & Item_Code).Sum(Function(R) Val(R("clo_qty") & ""))).ToArray
+        Dim Frm As Form = Back_Office.Open_Menu(4022)
+        Try
+            Application.DoEvents()
+            Back_Office.Type_Key(CType(Field(Frm, "Txt_ItemName"), Control), Item_Name)
+            Back_Office.Type_Key(CType(Field(Frm, "Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, Item_Name)
+            CType(Field(Frm, "But_Load"), Button).PerformClick()
+            Dim Lines = CType(Field(Frm, "Dgv_Item"), DataGridView).Rows.Cast(Of DataGridViewRow).Where(Function(R) R.Cells("Tran_Type").Value & "" = Tran_Type)
+            Return {Closing(0), Closing(1), Lines.Sum(Function(R) Val(R.Cells("Trans_Qty").Value & ""))}
+        Finally
+            Frm.Dispose()
+        End Try
+    End Function
+
     <Fact>
     Public Sub Bill_Wise_Purchase_Report_Lists_The_Bill_With_Its_Amounts()
         Dim Bill As DataRow = Report_Rows(2008, "Detail", "Purc_Dist_Code = " & Dist).Single

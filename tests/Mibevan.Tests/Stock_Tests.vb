@@ -4,7 +4,7 @@ Imports Mibevan
 ''' <summary>
 ''' Stock jobs of the back office against the SQL Server stand-in, typed into their screens as FrmMain
 ''' opens them: a stock update (4002), a wastage entry (4006), a repack (9001) of a bulk item into
-''' its packs, opening stock (4001), a stock split (4012), a combo pack (4016), a price change (4004) and
+''' its packs, opening stock (4001), a stock split (4012), a combo pack (4016, one from a seeded batch), a price change (4004) and
 ''' a location transfer (4011), with their reports;
 ''' a counter refill (2029) and a repack schedule (9006). The items and rows a test adds are removed.
 ''' </summary>
@@ -24,10 +24,12 @@ Public Class Stock_Tests
         Con.Execute_Params("Delete from Tran_Repack_Head where Rpk_No in (Select Rpk_No from Tran_Bulk_Dtl where Bulk_Item_Code = @P0)", Bulk)
         Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0)", Bulk)
         Con.Execute_Params("Delete from Tran_Wastage_Head where Wast_No in (Select Wast_No from Tran_Wastage_Dtl where Wast_Item_Code = @P0)", Bulk)
-        For Each Head_Dtl As String In {"Tran_Open_Head:Open_No:Tran_Open_Dtl:Open_Item_Code", "Tran_Split_Head:Split_No:Tran_Split_Dtl:Split_Item_Code", "Tran_Combo_Head:Combo_No:Tran_Combo_Dtl:Combo_Item_Code"}
-            Dim P() As String = Split(Head_Dtl, ":")
-            Con.Execute_Params("Delete from " & P(0) & " where " & P(1) & " in (Select " & P(1) & " from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2))", Bulk, Pack1, Pack2)
-            Con.Execute_Params("Delete from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
+        ' An opening, split or combo with a test item, all its lines (a seeded item's too) and their stock ledger rows.
+        For Each Head_Dtl As String In {"Tran_Open_Head:Open_No:Tran_Open_Dtl:Open_Item_Code:33", "Tran_Split_Head:Split_No:Tran_Split_Dtl:Split_Item_Code:54", "Tran_Combo_Head:Combo_No:Tran_Combo_Dtl:Combo_Item_Code:74"}
+            Dim P() As String = Split(Head_Dtl, ":"), Nos As String = "Select " & P(1) & " from " & P(2) & " where " & P(3) & " in (@P0, @P1, @P2)"
+            For Each Table As String In {"Tran_Stock_Ledger where stkled_tran_type = " & P(4) & " and stkled_tran_no", P(0) & " where " & P(1), P(2) & " where " & P(1)}
+                Con.Execute_Params("Delete from " & Table & " in (" & Nos & ")", Bulk, Pack1, Pack2)
+            Next
         Next
         For Each Table_Key As String In {"Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Tran_Bulk_Dtl:Bulk_Item_Code", "Tran_Repack_Dtl:Rpk_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
@@ -39,6 +41,7 @@ Public Class Stock_Tests
         Remove_Items()
         Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Selling, Item_Mrp) values (@P0, 'B987711', 'Test bulk 987711', 1, 1, 50, 55)", Bulk)
         Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status) values (@P0, @P0, 55, 50, 10, 1, 1, 1, 1)", Bulk)
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock) values (@P1, @P0, @P0, 10)", Bulk, Bulk * 100)
         Dim Frm As FrmStockUpdate = Nothing
         Try
             Using Closer As New Modal_Closer
@@ -56,6 +59,8 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Equal(8.0, Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Bulk))
                 Assert.Equal(-2.0, Value("Select DorrevikUpdt_Adj_Stock from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0", Bulk))
+                ' The stock ledger takes the 2 off the batch's detail row.
+                Assert.Equal(Bulk * 100, CLng(Value("Select Stkled_Batchdtl_Code from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 34", Bulk)))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
@@ -106,6 +111,7 @@ Public Class Stock_Tests
                            " (@P0, 'B987711', 'Test bulk 987711', 1, 1, 40, 50, 55, 0, 0, 1), (@P1, 'K987712', 'Test pack 987712', 1, 1, 0, 30, 32, 500, @P0, 1)" &
                            ", (@P2, 'K987713', 'Test pack 987713', 1, 1, 0, 55, 60, 1000, @P0, 1)", Bulk, Pack1, Pack2)
         Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status) values (@P0, @P0, 55, 50, 10, 1, 1, 1, 1)", Bulk)
+        Add_Opening_Ledger()
         Dim Frm As FrmRepack = Nothing
         Try
             Using Closer As New Modal_Closer
@@ -138,6 +144,10 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(Report, Nothing, Keys.F5)
                 Assert.Equal(4.0, Val(Report.Report.Report_View.Table.Select("Item_Name = 'Test pack 987712'").Single()("Rpk_Qty") & ""))
                 Report.Dispose()
+                Frm.Dispose()
+                ' Current stock (4005), the stock ledger and the item stock ledger (4022) show the repack.
+                Assert.Equal({7.0, 7.0, -3.0}, Reports_Tests.Stock_Reported(Bulk, "Test bulk 987711", "Repack"))
+                Assert.Equal({4.0, 4.0, 4.0}, Reports_Tests.Stock_Reported(Pack1, "Test pack 987712", "Repack"))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
@@ -195,6 +205,13 @@ Public Class Stock_Tests
                            ", (@P2, 'K987713', 'Test pack 987713', 1, 1, 60, 60, 90, 95, 1, 1)", Bulk, Pack1, Pack2)
         Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status, Batch_Exp_Dt, Batch_Pkd_Dt) values (@P0, @P0, 55, 50, 10, 1, 1, 1, 1, '1900-01-01', '1900-01-01')", Bulk)
         Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P0, @P0, @P0, 10, 40, 40)", Bulk)
+        Add_Opening_Ledger()
+    End Sub
+
+    ''' <summary>The bulk item's 10 in the stock ledger, as the seed enters its batches' stock (opening, type 33).</summary>
+    Private Shared Sub Add_Opening_Ledger()
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P0, 33, 0, 10, 1, 1)", Bulk)
     End Sub
 
     ''' <summary>Enter on the first line of Frm's grid opens the item list (then its batch list); Item_Id is picked and Qty typed.</summary>
@@ -245,6 +262,9 @@ Public Class Stock_Tests
                 Dim Row As DataRow = Report.Report.Report_View.Table.Select("Item_Name = 'Test pack 987712'").Single()
                 Report.Dispose()
                 Assert.Equal({"Test bulk 987711", "2", "4", "20"}, {Row("Main_Name") & "", Val(Row("Main_Qty") & "").ToString, Val(Row("Split_Qty") & "").ToString, Val(Row("Split_Cost") & "").ToString})
+                ' Current stock (4005), the stock ledger and the item stock ledger (4022) show the split.
+                Assert.Equal({8.0, 8.0, -2.0}, Reports_Tests.Stock_Reported(Bulk, "Test bulk 987711", "StockSplit"))
+                Assert.Equal({4.0, 4.0, 4.0}, Reports_Tests.Stock_Reported(Pack1, "Test pack 987712", "StockSplit"))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
@@ -274,9 +294,43 @@ Public Class Stock_Tests
                 Assert.Equal({7.0, 1.0, 120.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
                                                 Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack2),
                                                 Value("Select sum(Combo_Taxable_Cost) from Tran_Combo_Dtl where Combo_Item_Code = @P0", Pack2)})
+                ' Current stock (4005), the stock ledger and the item stock ledger (4022) show the combo.
+                Assert.Equal({7.0, 7.0, -3.0}, Reports_Tests.Stock_Reported(Bulk, "Test bulk 987711", "StockCombo"))
+                Assert.Equal({1.0, 1.0, 1.0}, Reports_Tests.Stock_Reported(Pack2, "Test pack 987713", "StockCombo"))
             End Using
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Combo_Is_Made_From_A_Seeded_Batch()
+        Add_Bulk_And_Packs()
+        ' Tea's seeded batch 1 and its detail row 1, put back as they were after the test.
+        Dim Stock As Double = Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1"), Dtl_Stock As Double = Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = 1")
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4016), FrmOpening)
+                Application.DoEvents()
+                Enter_Line(Frm, "TEA", "2")
+                Assert.Equal(1.0, Val(Frm.Bp_Item.Item("BatchSumId", 0).Value & ""))
+                Back_Office.Type_Key(Frm.TxtItemId, "K987713")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "K987713")
+                Frm.TxtQty.Text = "1"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F9)
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Stock not available"))
+                ' 2 of Tea leave the seeded batch and its detail row into one pack, at Tea's cost (2 x 8).
+                Assert.Equal({Stock - 2, Dtl_Stock - 2, 1.0, 16.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1"),
+                                                                    Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = 1"),
+                                                                    Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack2),
+                                                                    Value("Select sum(Combo_Taxable_Cost) from Tran_Combo_Dtl where Combo_Item_Code = @P0", Pack2)})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = @P0 where Batch_Code = 1", Stock)
+            Con.Execute_Params("Update Mast_Item_Batch_Dtl set BatchDtl_Cur_Stock = @P0 where BatchDtl_Code = 1", Dtl_Stock)
             Remove_Items()
         End Try
     End Sub

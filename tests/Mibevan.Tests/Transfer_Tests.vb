@@ -34,7 +34,7 @@ Public Class Transfer_Tests
                                    "Delete from Tran_PickList_Dtl where Pl_Item_Code in (@P0, @P1)", "Delete from Mast_Branch_Item_Dtl where DistItem_Item_Code in (@P0, @P1)"}
             Con.Execute_Params(Sql, Item1, Item2)
         Next
-        For Each Table_Key As String In {"Tran_Sto_Dtl:Sto_Item_Code", "Tran_Sti_Dtl:Sti_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
+        For Each Table_Key As String In {"Tran_Stock_Ledger:Stkled_Item_code", "Tran_Sto_Dtl:Sto_Item_Code", "Tran_Sti_Dtl:Sti_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
         Next
         Con.Execute_Params("Delete from Mast_Branch where Branch_Code = @P0", Branch)
@@ -110,6 +110,8 @@ Public Class Transfer_Tests
                 Assert.Equal({6.0, 4.0, 6.0, 4.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Item1), Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Item2),
                                                     Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = @P0", Item1), Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = @P0", Item2)})
                 Dim Sto_No As Long = Value("Select max(Sto_No) from Tran_Sto_Dtl where Sto_Item_Code = @P0", Item1)
+                ' The stock ledger takes the goods out as a transfer out (type 15, the stock reports' STO).
+                Assert.Equal(-4.0, Value("Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 15 and stkled_tran_no = @P1", Item1, Sto_No))
                 Assert.Equal(140.0, Value("Select Sto_Net_Amt from Tran_STO_Head where Sto_No = @P0 and Sto_Branch_Code = @P1", Sto_No, Branch))
                 Assert.Equal(99.0, Value("Select Notify_Action_Taken from Notify_Transaction where Notify_Tran_Type = 'STO' and Notify_Tran_No = @P0 and Notify_Outlet_Code = @P1", Sto_No, Branch))
                 Dim Until As Date = Now.AddSeconds(20)
@@ -139,6 +141,8 @@ Public Class Transfer_Tests
                 ' The goods are back in stock, each line linked to its STO line, and the transfer no longer waits.
                 Assert.Equal({10.0, 6.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item1), Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Item2)})
                 Dim Sti_No As Long = Value("Select max(Sti_No) from Tran_Sti_Dtl where Sti_Item_Code = @P0", Item1)
+                ' ... and back in as a transfer in (type 14, the stock reports' STI).
+                Assert.Equal(4.0, Value("Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 14 and stkled_tran_no = @P1", Item1, Sti_No))
                 Assert.Equal(2.0, Value("Select count(*) from Ack_Tran_Dtl where Ack_Tran_Type = 'STI' and Ack_Tran_No = @P0 and Ack_Source_Tran_No = @P1", Sti_No, Sto_No))
                 Assert.Equal(1.0, Value("Select Notify_Action_Taken from Notify_Transaction where Notify_Tran_Type = 'STI' and Notify_Tran_No = @P0", Sto_No))
                 Assert.Equal(4.0, Reported_Qty(8010, "StiProdDetail", "Sti_Qty"))
