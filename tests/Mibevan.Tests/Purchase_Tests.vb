@@ -312,7 +312,9 @@ Public Class Purchase_Tests
     <Fact>
     Public Sub Credit_Purchase_Of_The_Seeded_Items_Leaves_Its_Due_With_The_Distributor()
         Add_Masters()
-        Dim Last_Batch As Long = CLng(Value("Select isnull(max(Batch_Code), 0) from Mast_Item_Batch"))
+        Dim Last_Batch As Long = CLng(Value("Select isnull(max(Batch_Code), 0) from Mast_Item_Batch")), Last_Dtl As Long = CLng(Value("Select isnull(max(BatchDtl_Code), 0) from Mast_Item_Batch_Dtl"))
+        ' The purchase adds to the seeded batches of their prices (1 and 2): their stock is put back after the test.
+        Dim Seeded() As Double = {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1"), Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 2")}
         Dim Frm As FrmPurchase = Nothing
         Try
             Using Closer As New Modal_Closer
@@ -339,8 +341,9 @@ Public Class Purchase_Tests
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Con.Execute_Params("Delete from Tran_Purc_Dtl where Purc_No in (Select Purc_No from Tran_Purc_Head where Purc_Dist_Code = @P0)", Dist)
-            Con.Execute_Params("Delete from Mast_Item_Batch_Dtl where BatchDtl_Batch_Code > @P0 and BatchDtl_Item_Code in (1, 2)", Last_Batch)
+            Con.Execute_Params("Delete from Mast_Item_Batch_Dtl where BatchDtl_Code > @P0 and BatchDtl_Item_Code in (1, 2)", Last_Dtl)
             Con.Execute_Params("Delete from Mast_Item_Batch where Batch_Code > @P0 and Batch_Item_Code in (1, 2)", Last_Batch)
+            Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = case Batch_Code when 1 then @P0 else @P1 end where Batch_Code in (1, 2)", Seeded(0), Seeded(1))
             Remove_Masters()
         End Try
     End Sub
