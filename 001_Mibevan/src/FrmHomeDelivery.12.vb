@@ -104,6 +104,9 @@ Partial Public Class FrmHomeDelivery
                     Design_Flex_Grid(Dgv_Deliv, FlexHd_Sno, FlexHd_Cust_Name, FlexHd_Bill_Time, FlexHd_Bill_No, FlexHd_Ctr_Code, FlexHd_Bill_RefNo, FlexHd_Bill_Amount, FlexHd_Due_Amount, FlexHd_Deliv_Remarks, FlexHd_Deliv_Boy_Name, FlexHd_Deliv_Time, FlexHd_Deliv_Status)
                 Case ClsTransaction.Transaction.Nt_Purchase_Acknowledgement
                     Design_Flex_Grid(Dgv_Deliv, FlexPa_Sno, FlexPa_No, FlexPa_Inv_Date, FlexPa_Inv_No, FlexPa_Inv_Amt, FlexPa_Purc_No, FlexPa_Po_Ref_No, FlexPa_Po_No)
+                    ' An invoice's date, number and amount are typed with Enter between them, then the next line's.
+                    Dgv_Deliv.Columns(FlexPa_Sno).Tag = "DISABLED" : Dgv_Deliv.Columns(FlexPa_No).Tag = "DISABLED"
+                    For Each Col As String In {FlexPa_Inv_Date, FlexPa_Inv_No, FlexPa_Inv_Amt} : Dgv_Deliv.Columns(Col).Tag = "TABSTOP" : Next
                     Design_Flex_Grid(Dgv_AckDtl, FlexACk_Sno, FlexAck_No, FlexAck_RefNo, FlexAck_Date, FlexAck_DistName, FlexAcK_DistType, FlexAck_InvNo, FlexAck_InvDate, FlexAck_Amt, FlexAck_GrnNo, FlexAck_GrnREfNo, FlexAck_GrnDate, FlexAck_GrnAmt, FlexAck_GrnUser)
                     Dgv_AckDtl.Dock = DockStyle.Bottom
                     Design_Flex_Grid(Dgv_Address, FlexAd_Sno, FlexAd_Label, FlexAd_Value)

@@ -482,7 +482,8 @@ Public Class Bp_Dgv
                 Dim cellType As Type
                 Dim cmbcell As DataGridViewComboBoxCell
                 Dim chkcell As DataGridViewCheckBoxCell
-                If PreviousCellPosition Is Nothing = True Then Exit Sub
+                ' A grid without a Sno column has no Enter walk (Move_ColumnPosition).
+                If PreviousCellPosition Is Nothing = True OrElse String.IsNullOrEmpty(Prop_Sno_Name) Then Exit Sub
 
                 cellType = .Item(e.ColumnIndex, e.RowIndex).GetType()
                 cmbcell = TryCast(.CurrentCell, DataGridViewComboBoxCell)
@@ -687,7 +688,8 @@ Public Class Bp_Dgv
         Try
             ' Cleared first so the current cell replaces any older capture.
             PreviousCellPosition = Nothing
-            Capture_CurrentPosition()
+            ' Focus taken by the grid's own editing control is no leave: the edited cell is captured when it is left.
+            If IsCurrentCellInEditMode = False Then Capture_CurrentPosition()
             ' The grid shows no highlight while unfocused.
             Me.ClearSelection()
             MyBase.OnLostFocus(e)
@@ -764,6 +766,17 @@ Public Class Bp_Dgv
             Return CBool(GetType(Control).GetMethod("ProcessKeyPreview", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid.Parent, New Object() {m}))
         End If
         Return Nothing
+    End Function
+    ''' <summary>
+    ''' Enter in an editing cell does what Enter does on the grid (OnKeyDown: the walk to the next TABSTOP column
+    ''' or line), as in 001's Bp_dataGridView; the grid's own dialog-key handling would only commit and move down.
+    ''' </summary>
+    Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
+        If keyData = Keys.Enter AndAlso IsCurrentCellInEditMode Then
+            OnKeyDown(New KeyEventArgs(keyData))
+            Return True
+        End If
+        Return MyBase.ProcessDialogKey(keyData)
     End Function
     Private Sub edtctrlOnTextKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         Try
