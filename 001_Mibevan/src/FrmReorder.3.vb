@@ -548,8 +548,10 @@ Partial Public Class FrmReorder
                         Txt_DistName.Focus()
                     End If
                 Else
-                    ' Every other transaction type loads distributor data for the entered code.
+                    ' Every other transaction type loads distributor data for the entered code; the order is typed
+                    ' from the first line's Order Qty, where Fill_Dist_Data leaves the cursor.
                     Fill_Dist_Data(0, Lov_Dist.Get_DataView, True, Val(Txt_DistCode.Text), True)
+                    Dgv_Item.Focus()
                 End If
 
             ElseIf c.Name = But_apply.Name Then
