@@ -37,6 +37,15 @@ Partial Public Class FrmMain
         End If
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Alt+key presses the open screen's own button first (reorder's "&amp;1. Load"), as on Windows: Mono's top-level
+    ''' window tried the controls in tab order from the MDI client on, which is another open screen's first.
+    ''' </summary>
+    Protected Overrides Function ProcessMnemonic(charCode As Char) As Boolean
+        If ActiveMdiChild IsNot Nothing AndAlso CBool(GetType(Control).GetMethod("ProcessMnemonic", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ActiveMdiChild, New Object() {charCode})) Then Return True
+        Return MyBase.ProcessMnemonic(charCode)
+    End Function
 #End Region
 
 End Class
