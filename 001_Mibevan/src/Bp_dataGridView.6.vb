@@ -137,11 +137,7 @@ Partial Public Class Bp_dataGridView
     ''' next column); the grid's own dialog-key handling would only commit and move down.
     ''' </summary>
     Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
-        If keyData = Keys.Enter AndAlso IsCurrentCellInEditMode Then
-            OnKeyDown(New KeyEventArgs(keyData))
-            Return True
-        End If
-        Return MyBase.ProcessDialogKey(keyData)
+        Return Bp_Dgv.Edit_Enter(Me, keyData, AddressOf OnKeyDown) OrElse MyBase.ProcessDialogKey(keyData)
     End Function
 
     Private Sub edtctrlOnTextChanged(ByVal sender As Object, ByVal e As EventArgs)

@@ -772,11 +772,13 @@ Public Class Bp_Dgv
     ''' or line), as in 001's Bp_dataGridView; the grid's own dialog-key handling would only commit and move down.
     ''' </summary>
     Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
-        If keyData = Keys.Enter AndAlso IsCurrentCellInEditMode Then
-            OnKeyDown(New KeyEventArgs(keyData))
-            Return True
-        End If
-        Return MyBase.ProcessDialogKey(keyData)
+        Return Edit_Enter(Me, keyData, AddressOf OnKeyDown) OrElse MyBase.ProcessDialogKey(keyData)
+    End Function
+    ''' <summary>ProcessDialogKey's part (here and in 001's Bp_dataGridView): Enter in Grid's editing cell goes to Key_Down.</summary>
+    Public Shared Function Edit_Enter(ByVal Grid As DataGridView, ByVal keyData As Keys, ByVal Key_Down As Action(Of KeyEventArgs)) As Boolean
+        If keyData <> Keys.Enter OrElse Not Grid.IsCurrentCellInEditMode Then Return False
+        Key_Down(New KeyEventArgs(keyData))
+        Return True
     End Function
     Private Sub edtctrlOnTextKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         Try

@@ -165,6 +165,7 @@ Public Class Frm_DashBoard
         End With
     End Sub
 
+    ''' <summary>The panels follow the form once DesignForm has placed them.</summary>
     Private Sub Frm_DashBoard_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If Pan_Fill.Parent Is Me Then Size_Panels()
     End Sub
