@@ -71,4 +71,54 @@ Public Class Table_Customer_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The tables the host shows again after a sale: T27's ticket sent to the kitchen (F6) opens on the first tap on
+    ''' T27; paid in cash there, the next first tap opens a new ticket, whose order F6 saves on T27.
+    ''' </summary>
+    <Fact>
+    Public Sub Table_Opens_Its_Sent_Ticket_Then_A_New_One_Once_Billed()
+        Messages.Clear()
+        Free_Table(27)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session() : Messages.Clear()
+            Sell(Open_Table(Host, "T27"), "Tea")
+            Tender_Key(Host.Sales, "", Keys.F6)
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T27")
+            Assert.Equal(CLng(Value("Select Bill_No from Tran_Ticket_Head where Bill_Table_No = 27")), DirectCast(Field(Sales, "Panel_Ticket"), Cls_Ticket).Bill_No)
+            Tender_Key(Sales, "", Keys.F8)
+            Sales = Open_Table(Host, "T27")
+            Assert.Equal(0L, DirectCast(Field(Sales, "Panel_Ticket"), Cls_Ticket).Bill_No)
+            Sell(Sales, "Coffee")
+            Tender_Key(Sales, "", Keys.F6)
+            Assert.Equal(15D, CDec(Value("Select Bill_Net_Amt from Tran_Ticket_Head where Bill_Table_No = 27")))
+            Assert.Empty(Messages)
+        End Using
+        Free_Table(27)
+    End Sub
+
+    ''' <summary>
+    ''' T27's sent ticket moved by Change Table to T1 and paid there: the first tap on T27, which it left, opens a new
+    ''' ticket, whose order F6 saves on T27.
+    ''' </summary>
+    <Fact>
+    Public Sub Table_Left_By_Change_Table_Opens_A_New_Ticket()
+        Messages.Clear()
+        Free_Table(27) : Free_Table(1)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session() : Messages.Clear()
+            Sell(Open_Table(Host, "T27"), "Tea")
+            Tender_Key(Host.Sales, "", Keys.F6)
+            Dim Sales As FrmSalesTouch = Open_Table(Host, "T27")
+            Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "1082"))
+            Tender_Key(Open_Table(Host, "T1"), "", Keys.F8)
+            Sales = Open_Table(Host, "T27")
+            Assert.Equal(0L, DirectCast(Field(Sales, "Panel_Ticket"), Cls_Ticket).Bill_No)
+            Sell(Sales, "Coffee")
+            Tender_Key(Sales, "", Keys.F6)
+            Assert.Equal(15D, CDec(Value("Select Bill_Net_Amt from Tran_Ticket_Head where Bill_Table_No = 27")))
+            Assert.Empty(Messages)
+        End Using
+        Free_Table(27)
+    End Sub
+
 End Class

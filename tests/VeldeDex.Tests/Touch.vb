@@ -142,12 +142,15 @@ Friend Module Touch
         Tap(If(Button.Controls.Find("Lbl_Item", False).FirstOrDefault, Button))
     End Sub
 
-    ''' <summary>A finger on a control: pressed, let go (a table's button reads its status then), clicked.</summary>
+    ''' <summary>
+    ''' A finger on a control: pressed, then let go, which clicks it before its MouseUp, as WinForms raises them (a
+    ''' table's button reads its status at MouseUp).
+    ''' </summary>
     Friend Sub Tap(ByVal Ctl As Control)
         Dim Finger As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
         Run(Ctl, "OnMouseDown", Finger)
-        Run(Ctl, "OnMouseUp", Finger)
         Run(Ctl, "OnClick", Finger)
+        Run(Ctl, "OnMouseUp", Finger)
     End Sub
 
     ''' <summary>The touch buttons inside Parent.</summary>
