@@ -11,7 +11,8 @@ Module ModSales_Shared
     ''' the formulas of Mast_Calc_Config as they are now (the entry screens at their open, the
     ''' service at each save), and fills FormulaContent: for each Calc_No the grid columns of its
     ''' percentage and amount and the totals rows they add into (1 the line amount, 2 / 3 item and
-    ''' cash discount, 4 tax, 6 freight, 7 packing: the rows the purchase head is saved from; 20 the till's service charge).
+    ''' cash discount, 4 tax, 6 freight, 7 packing: the rows the purchase head is saved from; 20 the till's service charge,
+    ''' 21 its table's service tax).
     ''' </summary>
     Friend Sub Assign_Formula_Content()
         For Each Name As String In (From T As DataTable In Con_DataSet.Tables Where T.TableName.StartsWith("Formula_Calc_") Select T.TableName).ToList
@@ -19,7 +20,7 @@ Module ModSales_Shared
         Next
         For Each Calc As String In {"1,,Amount,0,40", "2,Item_Discount_Perc_1,Item_Discount_Amt_1,0,41", "3,Cash_Discount_Perc_1,Cash_Discount_Amt_1,43,44",
                                     "4,Tax_Perc,Tax_Amt,53,54", "6,,Freight,0,63", "7,,Packing_Amt,0,64",
-                                    "20,ServiceCharge,ServiceChargeAmt,77,78"}
+                                    "20,ServiceCharge,ServiceChargeAmt,77,78", "21,ServiceTax,ServiceTaxAmt,57,58"}
             Dim Part() As String = Calc.Split(","c)
             For Col As Integer = 1 To 4
                 FormulaContent(CInt(Part(0)), Col) = Part(Col)

@@ -377,8 +377,13 @@ Public Class FrmSalesTouch
         End Get
         Set(ByVal Value As DataView)
             Prop_Table_Dv = Value
-            ' An open ticket moves to the table (Change Table): its save writes this table.
-            If Panel_Ticket IsNot Nothing Then Panel_Ticket.Table_Dv = Value
+            ' An open ticket moves to the table (Change Table): its save writes this table, and it
+            ' takes the table's service tax, as a ticket opened there does (OnCreateControl).
+            If Panel_Ticket IsNot Nothing Then
+                Panel_Ticket.Table_Dv = Value
+                Panel_Ticket.Ticket_SrvTax_Perc = Val(Value.Item(0)("Table_ServiceTax") & "")
+                Panel_Ticket.Ticket_Calc_Header()
+            End If
 
         End Set
     End Property
