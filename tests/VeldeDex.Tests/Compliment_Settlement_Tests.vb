@@ -4,8 +4,8 @@ Imports Mibevan
 
 ''' <summary>
 ''' The till's figures: a complimented line (Item Compliment, 100% item discount through the price formula) billed at
-''' nothing, and a session of a cash bill and a bill paid part cash, part card, whose report (FrmSessionTouch) and
-''' settlement (FrmSettlement) add up to its bills.
+''' nothing, the item masters' discounts (a percentage or an amount) off their lines, and a session of a cash bill and
+''' a bill paid part cash, part card, whose report (FrmSessionTouch) and settlement (FrmSettlement) add up to its bills.
 ''' </summary>
 Public Class Compliment_Settlement_Tests
 
@@ -28,6 +28,35 @@ Public Class Compliment_Settlement_Tests
             Assert.Equal(100D, CDec(Value("Select Bill_Item_Disc_Perc from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Item_Code = 1", Bill)))
             Assert.Empty(Messages)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' The item masters' discounts, Tea's 10 percent and Coffee's 5.00 as an amount (discount type 2): each line is billed
+    ''' less its own, 9.00 and 10.00. The masters' discount fields are put back.
+    ''' </summary>
+    <Fact>
+    Public Sub Master_Discounts_Of_Percent_And_Amount_Come_Off_Their_Lines()
+        Messages.Clear()
+        Free_Table(3)
+        Try
+            Con.Execute("Update Mast_Item set Item_Disc_Perc = 10, Item_Disc_Type = 1 where Item_Code = 1")
+            Con.Execute("Update Mast_Item set Item_Disc_Perc = 5, Item_Disc_Type = 2 where Item_Code = 2")
+            ' What the till's start loads (ModConnect.main).
+            CreateItemTable()
+            Using Host As FrmTouch_Host = Login()
+                Start_Session()
+                Sell(Open_Table(Host, "T3"), "Tea", "Coffee")
+                Tender_Key(Host.Sales, "", Keys.F8)
+                Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'Till1'") & "")
+                Assert.Equal(19D, CDec(Value("Select Bill_Net_Amt - Bill_Round_Off_Amt from Tran_Sales_Head where Bill_No = @P0", Bill)))
+                Assert.Equal(1D, CDec(Value("Select Bill_Item_Disc_Amt from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Item_Code = 1", Bill)))
+                Assert.Equal(5D, CDec(Value("Select Bill_Item_Disc_Amt from Tran_Sales_Dtl where Bill_No = @P0 and Bill_Item_Code = 2", Bill)))
+                Assert.Empty(Messages)
+            End Using
+        Finally
+            Con.Execute("Update Mast_Item set Item_Disc_Perc = 0, Item_Disc_Type = NULL where Item_Code in (1, 2)")
+            CreateItemTable()
+        End Try
     End Sub
 
     ''' <summary>
