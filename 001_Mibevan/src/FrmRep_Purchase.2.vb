@@ -287,6 +287,32 @@ Partial Public Class FrmRep_Purchase
                 Case "PurcStatDistSum".ToUpper
                     Show_Purchase_Report(Get_Report_Purchase_Stat_DistSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
                                          "Statistics Distributor Summary", Sub(R) Set_Report_Purchase_Stat_DistSum_Columns(R, ""))
+                ' The other entries of the statistics report bar (Generate_Report_Nodes_Purchase_Statistics) read the same table.
+                Case "PurcStatDistmonSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_DistMonSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Distributor Monthly Summary", Sub(R) Set_Report_Purchase_Stat_DistMonSum_Columns(R, ""))
+                Case "PurcStatDistInvSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_DistInvSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Distributor Invoice Summary", Sub(R) Set_Report_Purchase_Stat_DistInvSum_Columns(R, ""))
+                Case "PurcStatDistSoldSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_SoldProdDtl_Query(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type, ChkCancel.Checked, Prop_Multiple_Company_Code),
+                                         "Statistics Distributor Sales Summary", Sub(R) Set_Report_Purchase_Stat_SoldProdDtl_Columns(R, ""))
+                Case "PurcStatDistInvProdDtl".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", "", "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size,
+                                         Is_Var_Design, Is_Var_Gender, Is_Var_Material, Cfg_Dist_Name_Display_Type), "Statistics Invoice Product Detail",
+                                         Sub(R) Set_Report_Purchase_Stat_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material))
+                Case "PurcStatbrandSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_BrandSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Brand Wise Summary", Sub(R) Set_Report_Purchase_Stat_BrandSum_Columns(R, ""))
+                Case "PurcStatmajorSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_MajSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Major Category Wise Summary", Sub(R) Set_Report_Purchase_Stat_MajSum_Columns(R, ""))
+                Case "PurcStatminorSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_MinSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Minor Category Wise Summary", Sub(R) Set_Report_Purchase_Stat_MinSum_Columns(R, ""))
+                Case "PurcStatInterSum".ToUpper
+                    Show_Purchase_Report(Get_Report_Purchase_Stat_IntSum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, "", "", Cfg_Dist_Name_Display_Type),
+                                         "Statistics Inter Category Wise Summary", Sub(R) Set_Report_Purchase_Stat_IntSum_Columns(R, ""))
                 Case "Annexure_Purchase".ToUpper
                     Show_Purchase_Report(Get_Report_Purchase_Annexure_V3(TmpSqlTable, DtpFromDt.Value.Date, DtpToDt.Value.Date, "", "", Prop_Multiple_Company_Code, Cfg_Dist_Name_Display_Type, Cfg_Report_Date),
                                          "Annexure Purchase", Sub(R) Set_Report_Purchase_Annexure_V3_Columns(R, "", Cfg_Dist_Name_Display_Type))

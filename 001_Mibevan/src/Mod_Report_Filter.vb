@@ -58,6 +58,8 @@ Public Module Mod_Report_Filter
             Panel_Filter.Controls.Item(Cnt).TabIndex = Panel_Filter.Controls.Count - 1 - Cnt
             If TypeOf Panel_Filter.Controls.Item(Cnt) Is Cls_Report_Filter Then CType(Panel_Filter.Controls.Item(Cnt), Cls_Report_Filter).Expand_Mode = False
         Next
+        ' A report bar filling the panel (Build_Report_Screen) docks last, in the room the filters leave, not under them.
+        For Each Bar As Control In Panel_Filter.Controls.Cast(Of Control).Where(Function(C) C.Dock = DockStyle.Fill).ToList : Bar.BringToFront() : Next
     End Sub
 
     ''' <summary>

@@ -110,11 +110,11 @@ Partial Module Mod_Webservice_Pur
             Sql += " left join ("
             Sql += " Select  Stkled_Item_code,stkled_batchdtl_code,"
             Sql += " case when stkled_tran_type in (3,4) and min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Sold_Out,"
-            Sql += " Case When stkled_tran_type not in (3,4,8) and min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Others_Out,"
+            Sql += " Case When stkled_tran_type not in (3,4,34) and min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Others_Out,"
             Sql += " Case When stkled_tran_type  in (1,2,14,46,42,43) and min(stkled_qty)>0 then sum(stkled_qty) else 0 end Purchase_Inn ,"
-            Sql += " Case When stkled_tran_type Not in (1,2,14,46,42,43,8) and min(stkled_qty)>0 then sum(stkled_qty) else 0 end as other_inn,"
+            Sql += " Case When stkled_tran_type Not in (1,2,14,46,42,43,34) and min(stkled_qty)>0 then sum(stkled_qty) else 0 end as other_inn,"
 
-            Sql += " Case When stkled_tran_type in (8) and min(stkled_qty)<>0 then sum(stkled_qty) else 0 end as Stkupdt"
+            Sql += " Case When stkled_tran_type in (34) and min(stkled_qty)<>0 then sum(stkled_qty) else 0 end as Stkupdt"
 
             Sql += " From Tran_stock_Ledger "
             If FromDt_Value <> ToDt_Value Then
@@ -257,12 +257,12 @@ Partial Module Mod_Webservice_Pur
             Sql += " case when stkled_tran_type in (3,4) And min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Sold_Out,"
             Sql += " case when stkled_tran_type in (15,47) And min(stkled_qty)<0 then sum(stkled_qty) *-1  else 0 end as STO,"
 
-            Sql += " Case When stkled_tran_type Not in (3,4,15,47,8) And min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Others_Out, "
+            Sql += " Case When stkled_tran_type Not in (3,4,15,47,34) And min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Others_Out, "
             Sql += " Case When stkled_tran_type  in (1,2,42,43) And min(stkled_qty)>0 then sum(stkled_qty) else 0 end Purchase_Inn ,"
             Sql += " Case When stkled_tran_type  in (14,46) And min(stkled_qty)>0 then sum(stkled_qty) else 0 end STI,"
-            Sql += " Case When stkled_tran_type Not in (1,2,42,43,14,46,8) And min(stkled_qty)>0 then sum(stkled_qty) else 0 end as other_inn,"
+            Sql += " Case When stkled_tran_type Not in (1,2,42,43,14,46,34) And min(stkled_qty)>0 then sum(stkled_qty) else 0 end as other_inn,"
 
-            Sql += " Case When stkled_tran_type in (8) and min(stkled_qty)<>0 then sum(stkled_qty) else 0 end as Stkupdt"
+            Sql += " Case When stkled_tran_type in (34) and min(stkled_qty)<>0 then sum(stkled_qty) else 0 end as Stkupdt"
             Sql += " From bpartner_hq..Tran_stock_Ledger "
 
             If FromDt_Value <> ToDt_Value Then
