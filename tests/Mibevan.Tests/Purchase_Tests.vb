@@ -433,4 +433,50 @@ Public Class Purchase_Tests
             Remove_Masters()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Purchase_Statistics_Shows_The_Purchase_And_Its_Stock_Update_In_Their_Columns()
+        Add_Masters()
+        ' The statistics read an item's brand and categories.
+        Con.Execute_Params("Update Mast_Item set Item_Brand = 1, Item_Cat_Major = 1, Item_Cat_Minor = 1, Item_Cat_Inter = 1 where Item_Code in (@P0, @P1)", Item1, Item2)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Frm As FrmPurchase = Enter_Purchase(2001, "INV/987706")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Frm.Dispose()
+                ' The first item counted 3 of the 5 bought: a stock update (4002) of -2.
+                Dim Upd As FrmStockUpdate = CType(Back_Office.Open_Menu(4002), FrmStockUpdate)
+                Application.DoEvents()
+                Upd.Bp_Item.CurrentCell = Upd.Bp_Item.Item("UD_Id", 0)
+                Back_Office.Type_Key(Upd.Bp_Item, Nothing)
+                Back_Office.Type_Key(Upd.Lov_Item.TxtSearch, "P987701")
+                Upd.Bp_Item.CurrentCell = Upd.Bp_Item.Item("Qty", 0)
+                Upd.Bp_Item.BeginEdit(True)
+                Back_Office.Type_Key(Upd.Bp_Item.EditingControl, "3")
+                Back_Office.Type_Key(Upd, Nothing, Keys.F2)
+                Upd.Dispose()
+            End Using
+            Dim Rep As FrmRep_Purchase = CType(Back_Office.Open_Menu(2024), FrmRep_Purchase)
+            Try
+                Back_Office.Type_Key(Rep, Nothing, Keys.F5)
+                ' The report bar lies below the distributor filter, so its first entries can be clicked.
+                Assert.True(Rep.Tv_RepBar.Top >= Rep.Tv_RepBar.Parent.Controls.OfType(Of Cls_Report_Filter).Single.Bottom)
+                Rep.Tv_RepBar.SelectedNode = Rep.Tv_RepBar.Nodes.Find("PurcStatDistSum", True)(0)
+                Dim Row As DataRow = Rep.Report.Report_View.Table.Select("Dist_code = " & Dist).Single
+                Assert.Equal({7.0, -2.0, 0.0}, {Val(Row("Purchase_Stock") & ""), Val(Row("Stock_Update") & ""), Val(Row("Others_Outward_Stock") & "")})
+                ' The invoice entry of the report bar shows the bill with the same.
+                Rep.Tv_RepBar.SelectedNode = Rep.Tv_RepBar.Nodes.Find("PurcStatDistInvSum", True)(0)
+                Row = Rep.Report.Report_View.Table.Select("Dist_code = " & Dist).Single
+                Assert.Equal({"INV/987706", "-2"}, {Row("Purc_Inv_No") & "", CStr(Val(Row("Stock_Update") & ""))})
+            Finally
+                Rep.Dispose()
+            End Try
+        Finally
+            Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0)", Item1)
+            For Each Table_Key As String In {"Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code"}
+                Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
+            Next
+            Remove_Masters()
+        End Try
+    End Sub
 End Class
