@@ -81,7 +81,7 @@ Public Class Purchase_Tests
     ''' <summary>Removes the test masters and every document and stock row written for them; prints go to the usual spool again.</summary>
     Friend Shared Sub Remove_Masters()
         Environment.SetEnvironmentVariable("RAWPRINT_SPOOL", Nothing)
-        For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code", "Tran_PurcRn_Dtl:PurRn_Item_Code", "Mast_Item:Item_Code"}
+        For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code", "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
         Next
         For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Dist_Item_Dtl:DistItem_Dist_Code", "Mast_Distributor:Dist_Code"}
@@ -473,9 +473,7 @@ Public Class Purchase_Tests
             End Try
         Finally
             Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0)", Item1)
-            For Each Table_Key As String In {"Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code"}
-                Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
-            Next
+            Con.Execute_Params("Delete from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0", Item1)
             Remove_Masters()
         End Try
     End Sub
