@@ -158,18 +158,20 @@ Partial Public Class Cls_Print
 
     ''' <summary>
     ''' The plain layout as text (DOS mode): written to File_Name in the program's folder and, unless
-    ''' previewing, sent to the profile's printer.
+    ''' previewing, sent to the profile's printer. A reprint (Prop_Duplicate) says DUPLICATE under the
+    ''' title; Head_Lines (the document's number, date, party ...) print above its lines.
     ''' </summary>
-    Private Sub Plain_DosPrint(ByVal Print_Ini As Print_Configuration, ByVal Title As String, ByVal File_Name As String)
+    Private Sub Plain_DosPrint(ByVal Print_Ini As Print_Configuration, ByVal Title As String, ByVal File_Name As String, Optional ByVal Head_Lines As String() = Nothing)
         Try
             Plain_Title = Title
             Set_Plain_Rows()
             Dim Print_Width As Integer = 40
             Dim Text As New System.Text.StringBuilder
-            For Each Line As String In {Prop_CompName & "", Prop_CompAddr1 & "", Title}
+            For Each Line As String In {Prop_CompName & "", Prop_CompAddr1 & "", Title}.Concat(If(Prop_Duplicate, {"DUPLICATE"}, {}))
                 Text.AppendLine(Space(Math.Max(0, (Print_Width - Line.Length) \ 2)) & Line)
             Next
             Text.AppendLine(New String("-"c, Print_Width))
+            If Head_Lines IsNot Nothing Then Text.Append(String.Concat(Head_Lines.Select(Function(Line) Line & vbCrLf)))
             For Each Cells As String() In Plain_Rows
                 Text.AppendLine(LSet(Cells(0), 20) & String.Concat(Cells.Skip(1).Select(Function(C) RSet(C, 10))))
             Next
@@ -246,8 +248,17 @@ Partial Public Class Cls_Print
     Private Sub PriceList_DosPrint_Job_01()
         Plain_DosPrint(Sales_Print_Ini, "PRICE LIST", "PriceList.txt")
     End Sub
+    ''' <summary>
+    ''' The customer receipt (Dv_Head: its Out_Customer row, the amount received as a minus; Dv_Cust: the customer):
+    ''' number, date, customer and amount on top, then the bills it settles (Dv_Dtl: Out_Ref_No, Out_Ref_Amt as a
+    ''' minus), each as "Bill n" (or "On Account", a line against the receipt itself) with the amount taken off it.
+    ''' </summary>
     Private Sub Receipt_DosPrint_Job_01()
-        Plain_DosPrint(Receipt_Print_Ini, "RECEIPT", "Receipt.txt")
+        Dv_Dtl.Table.Columns.Add("Adjust_Description", GetType(String), "IIF(Out_Ref_Type = Out_Tran_Type, 'On Account', 'Bill ' + Convert(Out_Ref_No, 'System.String'))")
+        Dv_Dtl.Table.Columns.Add("Adjust_Net_Amt", GetType(Decimal), "-Out_Ref_Amt")
+        Plain_DosPrint(Receipt_Print_Ini, "RECEIPT", "Receipt.txt",
+                       {"No.    : " & Dv_Head(0)("Out_No") & "/" & Trim(Dv_Head(0)("Ctr_Code") & ""), "Date   : " & Format(Dv_Head(0)("Out_Date"), "dd/MM/yyyy"),
+                        "Name   : " & If(Dv_Cust.Count > 0, Dv_Cust(0)("Cust_Name") & "", ""), "Amount : " & Format(-Val(Dv_Head(0)("Out_Amt") & ""), Format_AmtWithPaise)})
     End Sub
     Private Sub Income_DosPrint_Job_01()
         Dv_Dtl = Nothing

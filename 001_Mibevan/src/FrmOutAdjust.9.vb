@@ -243,8 +243,8 @@ Partial Public Class FrmOutAdjust
                 If sender.Parent.Name.ToString.ToUpper = Lov_Reprint.Name.ToUpper Then
                     Dim No As Long = Val(.Item(0, Row).Value & "")
                     Show_Panel_ForLov()
-                    ' In the print mode of the mode's profile, as the save prints it.
-                    If No > 0 Then PrintReceipt(No, , , If(Prop_Tran_Type = Transaction.Nt_DistributorPayment, Payment_Print_Ini, If(Prop_Tran_Type = Transaction.Nt_Expenses, Expense_Print_Ini, Receipt_Print_Ini)).Dos_Mode)
+                    ' In the print mode of the mode's profile, as the save prints it, marked as a duplicate.
+                    If No > 0 Then PrintReceipt(No, True, , If(Prop_Tran_Type = Transaction.Nt_DistributorPayment, Payment_Print_Ini, If(Prop_Tran_Type = Transaction.Nt_Expenses, Expense_Print_Ini, Receipt_Print_Ini)).Dos_Mode)
                 Else
                     Show_Panel_ForLov()
                     Fill_Cust_Data(Row, Lov_Cust.Get_DataView, Val(.Item(0, Row).Value & ""))
