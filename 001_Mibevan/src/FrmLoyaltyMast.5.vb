@@ -70,29 +70,34 @@ Partial Public Class FrmLoyaltyMast
                     If dgv.CurrentRow.Index > 0 And dgv.CurrentRow.Index < dgv.RowCount - 1 Then
                         If Val(dgv.Item(FlexLoy_Sno, dgv.CurrentRow.Index).Value) > 0 _
                             And Val(dgv.Item(FlexLoy_Sno, dgv.CurrentRow.Index + 1).Value) = 0 Then
-                            dgv.Rows.RemoveAt(dgv.CurrentRow.Index)
+                            ' The line before becomes current first (under Mono a grid keeps a removed current line's
+                            ' cell current, and leaving it then fails: "Index was out of range" boxes).
+                            Dim Row As Integer = dgv.CurrentRow.Index
+                            dgv.CurrentCell = dgv.Item(FlexLoy_StartAmt, Row - 1)
+                            dgv.Rows.RemoveAt(Row)
                             ' A blank row replaces the removed one, so the row count stays the
                             ' same as before the delete.
                             dgv.Rows.Add()
-                            dgv.CurrentCell = dgv.Item(FlexLoy_StartAmt, dgv.CurrentRow.Index - 1)
                         End If
                     End If
                 ElseIf dgv.Name = Dgv_Redeem.Name Then
                     If dgv.CurrentRow.Index > 0 And dgv.CurrentRow.Index < dgv.RowCount - 1 Then
                         If Val(dgv.Item(FlexRedeem_Sno, dgv.CurrentRow.Index).Value) > 0 _
                             And Val(dgv.Item(FlexRedeem_Sno, dgv.CurrentRow.Index + 1).Value) = 0 Then
-                            dgv.Rows.RemoveAt(dgv.CurrentRow.Index)
+                            Dim Row As Integer = dgv.CurrentRow.Index
+                            dgv.CurrentCell = dgv.Item(FlexRedeem_StartPoint, Row - 1)
+                            dgv.Rows.RemoveAt(Row)
                             dgv.Rows.Add()
-                            dgv.CurrentCell = dgv.Item(FlexRedeem_StartPoint, dgv.CurrentRow.Index - 1)
                         End If
                     End If
                 ElseIf dgv.Name = Dgv_Gift.Name Then
                     If dgv.CurrentRow.Index > 0 And dgv.CurrentRow.Index < dgv.RowCount - 1 Then
                         If Val(dgv.Item(FlexGift_Sno, dgv.CurrentRow.Index).Value) > 0 _
                             And Val(dgv.Item(FlexGift_Sno, dgv.CurrentRow.Index + 1).Value) = 0 Then
-                            dgv.Rows.RemoveAt(dgv.CurrentRow.Index)
+                            Dim Row As Integer = dgv.CurrentRow.Index
+                            dgv.CurrentCell = dgv.Item(FlexGift_FromRedeemPoint, Row - 1)
+                            dgv.Rows.RemoveAt(Row)
                             dgv.Rows.Add()
-                            dgv.CurrentCell = dgv.Item(FlexGift_FromRedeemPoint, dgv.CurrentRow.Index - 1)
                         End If
                     End If
                 End If
