@@ -133,4 +133,29 @@ Public Class Grid_Lines_Tests
             Con.Execute_Params("Delete from Mast_LoyaltyPrg where LoyPrg_ID = 'LY987711'")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Loyalty_Slab_Line_Begun_By_Enter_Is_Deleted_With_No_Error_Box()
+        Dim Frm As FrmLoyaltyMast = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Back_Office.Main_Form().Call_Menu(7001)
+                Frm = Back_Office.Main_Form().MdiChildren.OfType(Of FrmLoyaltyMast).First
+                Application.DoEvents()
+                Dim Grid = CType(Frm.GetType.GetField("Dgv_Loyalty", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), DataGridView)
+                ' Two slabs; the Enter after the second's reward begins a third line (its start, 5001, the screen's).
+                Grid.Focus() : Grid.CurrentCell = Grid.Item(1, 0)
+                For Each Cell As String In {"1", "1000", "100", "1", "", "5000", "100", "2"}
+                    Back_Office.Press_Keys(Frm, Cell)
+                Next
+                Assert.Equal("5001", Grid.Item(1, 2).FormattedValue & "")
+                ' Delete takes that line off; the cursor goes to the slab before.
+                Back_Office.Press_Keys(Frm, "", Keys.Delete)
+                Assert.Empty(Closer.Texts)
+                Assert.Equal({"", 1}, {Grid.Item(1, 2).FormattedValue & "", Grid.CurrentCell.RowIndex})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+        End Try
+    End Sub
 End Class

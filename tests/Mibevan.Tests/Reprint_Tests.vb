@@ -33,6 +33,9 @@ Public Class Reprint_Tests
             Back_Office.Type_Key(Frm.TxtAmtRecd, "75")
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Dim Receipt As String = IO.Path.Combine(MyappPath, "Receipt.txt")
+            ' Printed on the save: its number, date, customer and amount, then the bill it settles.
+            Dim No As String = Con.GetValue_Params("Select max(Out_No) from Out_Customer where Out_Cust_Code = @P0 and Out_Tran_Type = 9", Cust) & ""
+            Assert.Matches("RECEIPT\s+-+\s+No\. +: " & No & "/.*\s+Date +: " & Format(Now, "dd/MM/yyyy") & "\s+Name +: Test reprint customer\s+Amount : 75\.00\s+Bill 987631 +75\.00", IO.File.ReadAllText(Receipt))
             IO.File.Delete(Receipt)
             ' F5 lists the receipts, the newest (this one) highlighted and told beside the list.
             Back_Office.Type_Key(Frm, Nothing, Keys.F5)
@@ -41,7 +44,8 @@ Public Class Reprint_Tests
             ' Enter prints it again.
             Back_Office.Type_Key(Frm.Lov_Reprint.TxtSearch, Nothing)
             Assert.False(Frm.Lov_Reprint.Visible)
-            Assert.Matches("RECEIPT[\s\S]*987631", IO.File.ReadAllText(Receipt))
+            ' Again, as a duplicate.
+            Assert.Matches("RECEIPT\s+DUPLICATE\s+-+\s+No\. +: " & No & "/", IO.File.ReadAllText(Receipt))
         Finally
             Tender.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
