@@ -794,11 +794,18 @@ BEGIN
   DECLARE @Ts datetime
   IF NOT EXISTS (SELECT * FROM Sync_Tran WHERE Sync_Type = 1) INSERT INTO Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) VALUES (1, '1900-01-01', 0)
   SELECT @Ts = Sync_Ts FROM Sync_Tran WHERE Sync_Type = 1
-  SELECT * FROM Mast_Item_Batch WHERE isnull(TS, getdate()) > @Ts
-  SELECT d.* FROM Mast_Item_Batch_Dtl d INNER JOIN Mast_Item_Batch b ON b.Batch_Code = d.BatchDtl_Batch_Code WHERE isnull(b.TS, getdate()) > @Ts
+  -- The batches and their details under this outlet's code where they carry none, which the HQ merges them by.
+  SELECT * INTO #Batch FROM Mast_Item_Batch WHERE isnull(TS, getdate()) > @Ts
+  SELECT d.* INTO #BatchDtl FROM Mast_Item_Batch_Dtl d INNER JOIN Mast_Item_Batch b ON b.Batch_Code = d.BatchDtl_Batch_Code WHERE isnull(b.TS, getdate()) > @Ts
+  UPDATE #Batch SET Batch_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE Batch_Outlet_Code IS NULL
+  UPDATE #BatchDtl SET BatchDtl_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE BatchDtl_Outlet_Code IS NULL
+  SELECT * FROM #Batch
+  SELECT * FROM #BatchDtl
   -- The ledger lines under this outlet's code, which the HQ merges them by.
   SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS DorrevikLed_Outlet_Code, l.* FROM Tran_Stock_Ledger l WHERE l.DorrevikLed_Tran_Dt >= cast(@Ts AS date)
   SELECT getdate() AS Cur_Ts, 1 AS Sync_Type
+  DROP TABLE #Batch
+  DROP TABLE #BatchDtl
 END
 GO
 CREATE PROCEDURE [dbo].[Sp_Hq_BatchDelete]

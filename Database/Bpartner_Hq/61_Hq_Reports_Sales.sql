@@ -1,10 +1,17 @@
--- Bpartner_Hq: the bills the HQ collects from its outlets (015 merges them into Tran_Sales_Head here) are the
--- sales the HQ reports program (012, on MibeVan_HQ) reads: each change brings MibeVan_HQ's bills of those outlets
--- up to this table's (the two tables have the same columns).
+-- Bpartner_Hq: the bills the HQ collects from its outlets (015 merges them into Tran_Sales_Head and their lines into
+-- Tran_Sales_Dtl here) are the sales the HQ reports program (012, on MibeVan_HQ) reads: each change brings MibeVan_HQ's
+-- bills (lines) of those outlets up to this table's (each pair of tables has the same columns).
 CREATE TRIGGER [dbo].[Trg_Hq_Reports_Sales] ON [dbo].[Tran_Sales_Head] AFTER INSERT, UPDATE, DELETE
 AS
 BEGIN
   DELETE FROM MibeVan_HQ..Tran_Sales_Head WHERE Bill_Outlet_Code IN (SELECT Bill_Outlet_Code FROM Tran_Sales_Head)
   INSERT INTO MibeVan_HQ..Tran_Sales_Head SELECT * FROM Tran_Sales_Head
+END
+GO
+CREATE TRIGGER [dbo].[Trg_Hq_Reports_Sales_Dtl] ON [dbo].[Tran_Sales_Dtl] AFTER INSERT, UPDATE, DELETE
+AS
+BEGIN
+  DELETE FROM MibeVan_HQ..Tran_Sales_Dtl WHERE Bill_Outlet_Code IN (SELECT Bill_Outlet_Code FROM Tran_Sales_Dtl)
+  INSERT INTO MibeVan_HQ..Tran_Sales_Dtl SELECT * FROM Tran_Sales_Dtl
 END
 GO

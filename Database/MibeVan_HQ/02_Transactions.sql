@@ -48,7 +48,20 @@ CREATE TABLE [dbo].[Tran_Sales_Dtl] (
   [Bill_Freight_Amt] decimal(18,3) NULL,
   [Bill_TCS_Amt] decimal(18,3) NULL,
   [Bill_Cess_Perc] decimal(18,3) NULL,
-  [Bill_To_Branch_Code] bigint NULL
+  [Bill_To_Branch_Code] bigint NULL,
+  [Bill_OthCess_Amt] decimal(18,3) NULL,
+  [Bill_Price_DiffAmt] decimal(18,3) NULL,
+  [Bill_is_Compliment] int NULL,
+  [Bill_Pl_Code] bigint NULL,
+  [Bill_Is_Void] int NULL,
+  [Bill_Mast_Selling] decimal(18,3) NULL,
+  [Bill_Ord_No] bigint NULL,
+  [Bill_Taxable_Selling] decimal(18,3) NULL,
+  [Bill_Cust_Offer] varchar(250) NULL,
+  [Bill_Offer_Code] bigint NULL,
+  [Bill_OthCess_Perc] decimal(18,3) NULL,
+  [Bill_Conv_Code] bigint NULL,
+  [Bill_Conv_Qty] decimal(18,3) NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Sales_Head] (

@@ -1,7 +1,8 @@
 -- MibeVan_HQ: the stored procedures 012 calls (the outlets' stock ledger and the sales dashboard).
 
--- The stock of every outlet (the ledgers the HQ collects in Bpartner_Hq) for @From_Date..@To_Date
--- by outlet and item in Tmp_Stock_ledger, in the columns of the Bpartner procedure of that name.
+-- The stock of every outlet (the ledgers the HQ collects in Bpartner_Hq, each line on its outlet's batch detail) for
+-- @From_Date..@To_Date by outlet and item in Tmp_Stock_ledger, in the columns of the Bpartner procedure of that name;
+-- the items are the HQ's own (Bpartner..Mast_Item, as 012's reports join them).
 CREATE PROCEDURE [dbo].[Sp_Stock_Ledger] @From_Date datetime, @To_Date datetime, @Comp int = 0, @Loca int = 0
 AS
 BEGIN
@@ -25,8 +26,8 @@ BEGIN
     , max(isnull(b.Batch_Mrp, 0)) AS Batch_Latest_MRP, max(isnull(b.Batch_Selling, 0)) AS Batch_Latest_Selling
   INTO Tmp_Stock_ledger
   FROM Bpartner_Hq..Tran_Stock_Ledger l
-  LEFT OUTER JOIN Bpartner_Hq..Mast_Item_Batch_Dtl bd ON bd.BatchDtl_Code = l.Stkled_Batchdtl_Code
-  LEFT OUTER JOIN Mast_Item i ON i.Item_Code = l.Stkled_Item_code
+  LEFT OUTER JOIN Bpartner_Hq..Mast_Item_Batch_Dtl bd ON bd.BatchDtl_Code = l.Stkled_Batchdtl_Code AND bd.BatchDtl_Outlet_Code = l.DorrevikLed_Outlet_Code
+  LEFT OUTER JOIN Bpartner..Mast_Item i ON i.Item_Code = l.Stkled_Item_code
   LEFT OUTER JOIN Mast_Item_Batch b ON b.Batch_Code = bd.BatchDtl_Batch_Code AND b.Batch_Outlet_Code = bd.BatchDtl_Outlet_Code
   WHERE l.Stkled_Tran_Dt < dateadd(day, 1, @To_Date) AND (@Comp = 0 OR l.Stkled_Comp = @Comp) AND (@Loca = 0 OR l.Stkled_Loca = @Loca)
   GROUP BY bd.BatchDtl_Outlet_Code, l.Stkled_Item_code
