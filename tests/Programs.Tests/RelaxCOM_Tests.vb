@@ -25,7 +25,8 @@ Public Class RelaxCOM_Tests
             Get_App_Details()
             Check(Branch, "T" & Branch)
         Finally
-            For Each Rows In {"Bpartner_Hq..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
+            For Each Rows In {"Bpartner_Hq..Tran_Sales_Head where Bill_Outlet_Code", "Bpartner_Hq..Tran_Sales_Dtl where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
+                              "Bpartner_Hq..Mast_Item_Batch where Batch_Outlet_Code", "Bpartner_Hq..Tran_Stock_Ledger where DorrevikLed_Outlet_Code", "Bpartner..Tran_Stock_Ledger where Stkled_Item_code", "Bpartner..Mast_Item_Batch_Dtl where BatchDtl_Code", "Bpartner..Mast_Item_Batch where Batch_Code",
                               "Bpartner_Hq..Tran_Stock_Ledger where Stkled_Batchdtl_Code", "Bpartner..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Branch where Branch_Code", "Bpartner..Mast_Branch where Branch_Code"}
                 Run_Sql("delete from " & Rows & " in (@p0, @p1)", Branch, Branch + 1)
             Next
@@ -118,10 +119,10 @@ Public Class RelaxCOM_Tests
 
     ''' <summary>
     ''' 015 at this server as the DC outlet Branch (Info_Outlet under that code, its HQ this server) collects
-    ''' the outlet's new bills and merges them into the HQ, until MibeVan_HQ holds Count of them; its worker
-    ''' is stopped afterwards as LanvaZo_Tests stop theirs.
+    ''' the outlet's stock and new bills and merges them into the HQ, until the files named (Archived) are merged;
+    ''' its worker is stopped afterwards as LanvaZo_Tests stop theirs.
     ''' </summary>
-    Private Sub Sync_To_Hq(ByVal Branch As Long, ByVal Count As Integer)
+    Private Sub Sync_To_Hq(ByVal Branch As Long, ByVal ParamArray Archived() As String)
         Dim Branches As New DataTable
         Branches.Columns.Add("Branch_Code", GetType(Long))
         Branches.Rows.Add(Branch)
@@ -133,7 +134,7 @@ Public Class RelaxCOM_Tests
         Try
             W.Start()
             For I As Integer = 1 To 120
-                If CInt(Run_Sql("select count(*) from MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code = @p0", Branch)) >= Count Then Exit For
+                If Archived.All(Function(F) IO.File.Exists(Folder & "/Out_" & Branch & "/Archive/" & F)) Then Exit For
                 Threading.Thread.Sleep(500)
             Next
         Finally
@@ -145,36 +146,81 @@ Public Class RelaxCOM_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Runs Check with this server's outlet (Info_Outlet) as the outlet Branch whose HQ is this server, its stock
+    ''' collected afresh and its bills from No on; the outlet and its collections as they were afterwards.
+    ''' </summary>
+    Private Sub As_Outlet(ByVal Branch As Long, ByVal No As Long, ByVal Check As Action)
+        Dim Outlet = Run_Sql("select Outlet_Code from Info_Outlet where Outlet_Status = 1"), Hq_Ip = Run_Sql("select Outlet_Hq_Sql_IP from Info_Outlet where Outlet_Status = 1")
+        Dim Collected = Run_Sql("select Sync_Max_No from Sync_Tran where Sync_Type = 5"), Stock_Ts = Run_Sql("select Sync_Ts from Sync_Tran where Sync_Type = 1")
+        Run_Sql("update Info_Outlet set Outlet_Code = @p0, Outlet_Hq_Sql_IP = @p1 where Outlet_Status = 1", Branch, Data_Source)
+        Run_Sql("delete from Sync_Tran where Sync_Type in (1, 5); insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (5, '1900-01-01', @p0), (1, '1900-01-01', 0)", No - 1)
+        Try
+            Check()
+        Finally
+            Run_Sql("update Info_Outlet set Outlet_Code = @p0, Outlet_Hq_Sql_IP = @p1 where Outlet_Status = 1", Outlet, Hq_Ip)
+            Run_Sql("delete from Sync_Tran where Sync_Type in (1, 5)")
+            If Collected IsNot Nothing Then Run_Sql("insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (5, '1900-01-01', @p0)", Collected)
+            If Stock_Ts IsNot Nothing Then Run_Sql("insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (1, @p0, 0)", Stock_Ts)
+        End Try
+    End Sub
+
     <Fact>
-    Public Sub Daily_Summary_Lists_The_Bills_015_Brings_From_An_Outlet_And_Opens_Them_On_Enter()
+    Public Sub Daily_And_Product_Summaries_List_The_Bills_015_Brings_From_An_Outlet_And_The_Daily_Opens_Them_On_Enter()
         With_Branch(
             Sub(Branch, Branch_Id)
-                Dim Outlet = Run_Sql("select Outlet_Code from Info_Outlet where Outlet_Status = 1"), Hq_Ip = Run_Sql("select Outlet_Hq_Sql_IP from Info_Outlet where Outlet_Status = 1")
-                Dim Collected = Run_Sql("select Sync_Max_No from Sync_Tran where Sync_Type = 5")
                 Dim First_No As Long = CLng(Run_Sql("select isnull(max(Bill_No), 0) + 1 from Tran_Sales_Head"))
-                ' The outlet's earlier bills are collected; two new bills of a day as its till leaves them (no outlet code).
-                Run_Sql("update Info_Outlet set Outlet_Code = @p0, Outlet_Hq_Sql_IP = @p1 where Outlet_Status = 1", Branch, Data_Source)
-                Run_Sql("delete from Sync_Tran where Sync_Type = 5; insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (5, '1900-01-01', @p0)", First_No - 1)
+                ' The outlet's earlier bills are collected; two new bills of a day (Tea and Coffee) as its till leaves them (no outlet code).
                 Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Net_Amt, Bill_Cash_Amt, Bill_Card_Amt, Bill_Book_Type, Bill_Status) values (@p0, 1, @p2, 100.5, 100.5, 0, 1, 1), (@p1, 2, @p2, 20.25, 0, 20.25, 1, 1)", First_No, First_No + 1, #1/8/2001#)
+                Run_Sql("insert into Tran_Sales_Dtl (Bill_No, Bill_Sno, Bill_Batch_Code, Bill_Item_Code, Bill_Qty, Bill_Net_Amt, Bill_Vat_Amt, Bill_Profit_Amt) values (@p0, 1, 1, 1, 3, 60, 0, 6), (@p0, 2, 2, 2, 2, 40.5, 0, 4), (@p1, 1, 1, 1, 1, 20.25, 0, 2)", First_No, First_No + 1)
                 Try
-                    Sync_To_Hq(Branch, 2)
-                    Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
-                        Dim Day = Open_Report(Frm, #1/8/2001#, #1/8/2001#, "DailySum")
-                        Dim Row = Report_Row(Day, "Branch_Id", Branch_Id)
-                        Assert.Equal({120.75, 100.5, 20.25, 2}, {CDbl(Row.Cells("Bill_Net_Amt").Value), CDbl(Row.Cells("Cash").Value), CDbl(Row.Cells("CreditCard").Value), CDbl(Row.Cells("Total_Bills").Value)})
-                        ' Enter on the day opens its bills.
-                        Day.Dgv_Body.CurrentCell = Row.Cells("Bill_Net_Amt")
-                        Press_Enter(Day.Dgv_Body)
-                        Dim Bills = Frm.Pan_Rep.Controls.OfType(Of ZendeNo.Bp_Report).First.Dgv_Body.Rows.Cast(Of DataGridViewRow).Where(Function(R) CStr(R.Cells("Branch_Id").Value) = Branch_Id)
-                        Assert.Equal({100.5, 20.25}, Bills.Select(Function(R) CDbl(R.Cells("Bill_Net_Amt").Value)))
-                        Assert.Empty(Closer.Texts)
-                    End Using
+                    As_Outlet(Branch, First_No,
+                        Sub()
+                            Sync_To_Hq(Branch, "Tran_Sales_Head_20010108.xml", "Tran_Sales_Dtl_20010108.xml")
+                            Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
+                                Dim Day = Open_Report(Frm, #1/8/2001#, #1/8/2001#, "DailySum")
+                                Dim Row = Report_Row(Day, "Branch_Id", Branch_Id)
+                                Assert.Equal({120.75, 100.5, 20.25, 2}, {CDbl(Row.Cells("Bill_Net_Amt").Value), CDbl(Row.Cells("Cash").Value), CDbl(Row.Cells("CreditCard").Value), CDbl(Row.Cells("Total_Bills").Value)})
+                                ' Enter on the day opens its bills.
+                                Day.Dgv_Body.CurrentCell = Row.Cells("Bill_Net_Amt")
+                                Press_Enter(Day.Dgv_Body)
+                                Dim Bills = Frm.Pan_Rep.Controls.OfType(Of ZendeNo.Bp_Report).First.Dgv_Body.Rows.Cast(Of DataGridViewRow).Where(Function(R) CStr(R.Cells("Branch_Id").Value) = Branch_Id)
+                                Assert.Equal({100.5, 20.25}, Bills.Select(Function(R) CDbl(R.Cells("Bill_Net_Amt").Value)))
+                                Assert.Empty(Closer.Texts)
+                            End Using
+                            ' The bills' lines: each item's sales in the branch's column.
+                            Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Item_Wise}
+                                Dim Items = Open_Report(Frm, #1/8/2001#, #1/8/2001#, "ProdSum")
+                                Assert.Equal({80.25, 40.5}, {CDbl(Report_Row(Items, "Item_Id", "TEA").Cells(Branch_Id).Value), CDbl(Report_Row(Items, "Item_Id", "COFFEE").Cells(Branch_Id).Value)})
+                                Assert.Empty(Closer.Texts)
+                            End Using
+                        End Sub)
                 Finally
-                    Run_Sql("update Info_Outlet set Outlet_Code = @p0, Outlet_Hq_Sql_IP = @p1 where Outlet_Status = 1", Outlet, Hq_Ip)
-                    Run_Sql("delete from Sync_Tran where Sync_Type = 5")
-                    If Collected IsNot Nothing Then Run_Sql("insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (5, '1900-01-01', @p0)", Collected)
-                    Run_Sql("delete from Tran_Sales_Head where Bill_No in (@p0, @p1)", First_No, First_No + 1)
+                    Run_Sql("delete from Tran_Sales_Head where Bill_No in (@p0, @p1); delete from Tran_Sales_Dtl where Bill_No in (@p0, @p1)", First_No, First_No + 1)
                 End Try
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Summary_Lists_Each_Item_015_Collects_With_Its_Branchs_Stock_Also_After_A_Second_Collection()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                ' The outlet's item Branch: a batch with 7 in on a day, in its ledger.
+                Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Branch, "I" & Branch)
+                Run_Sql("insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, TS) values (@p0, @p0, 12, 15, getdate()); insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt) values (@p0, @p0, @p0, 10, 1)", Branch)
+                Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p0, @p0, 1, 7, 7)", Branch, #1/9/2001#)
+                As_Outlet(Branch, CLng(Run_Sql("select isnull(max(Bill_No), 0) + 1 from Tran_Sales_Head")),
+                    Sub()
+                        For Each Collection In {1, 2}
+                            Run_Sql("update Sync_Tran set Sync_Ts = '1900-01-01' where Sync_Type = 1")
+                            Sync_To_Hq(Branch, "Mast_Item_Batch_Dtl.xml", "Tran_Stock_Ledger_20010109.xml")
+                            Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Stock_Wise}
+                                Dim Row = Report_Row(Open_Report(Frm, #1/9/2001#, #1/9/2001#, "DorrevikProdSum"), "Item_Id", "I" & Branch)
+                                Assert.Equal({"I" & Branch, "7"}, {CStr(Row.Cells("Item_Name").Value), CDbl(Row.Cells(Branch_Id).Value).ToString})
+                                Assert.Empty(Closer.Texts)
+                            End Using
+                        Next
+                    End Sub)
             End Sub)
     End Sub
 
@@ -257,7 +303,7 @@ Public Class RelaxCOM_Tests
                     Next
                     Run_Sql("insert into Bpartner_Hq..Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Outlet_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt) values (@p0, @p0, @p0, @p1, 10, 1)", Item, Branch)
                 Next
-                Run_Sql("insert into Bpartner_Hq..Tran_Stock_Ledger (Stkled_Item_code, Stkled_Batchdtl_Code, Stkled_Qty, Stkled_Tran_Dt) values (@p0, @p0, 10, @p2), (@p0, @p0, -3, @p3), (@p1, @p1, 5, @p2)", Branch, Branch + 1, #1/5/2001#, #2/10/2001#)
+                Run_Sql("insert into Bpartner_Hq..Tran_Stock_Ledger (DorrevikLed_Outlet_Code, Stkled_Item_code, Stkled_Batchdtl_Code, Stkled_Qty, Stkled_Tran_Dt) values (@p0, @p0, @p0, 10, @p2), (@p0, @p0, @p0, -3, @p3), (@p0, @p1, @p1, 5, @p2)", Branch, Branch + 1, #1/5/2001#, #2/10/2001#)
                 Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Stock_Wise}
                     Dim Stock = Open_Report(Frm, #2/1/2001#, #2/28/2001#, "DorrevikProdSum")
                     Assert.Equal(7, CDbl(Report_Row(Stock, "Item_Id", "I" & Branch).Cells(Branch_Id).Value))
