@@ -801,8 +801,13 @@ BEGIN
   UPDATE #BatchDtl SET BatchDtl_Outlet_Code = (SELECT max(Outlet_Code) FROM Info_Outlet) WHERE BatchDtl_Outlet_Code IS NULL
   SELECT * FROM #Batch
   SELECT * FROM #BatchDtl
-  -- The ledger lines under this outlet's code, which the HQ merges them by.
-  SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS DorrevikLed_Outlet_Code, l.* FROM Tran_Stock_Ledger l WHERE l.DorrevikLed_Tran_Dt >= cast(@Ts AS date)
+  -- The ledger under this outlet's code, one line a day for each kind of entry and batch detail (its lines summed),
+  -- which the HQ merges it by: each day's whole movement since the last collection's day.
+  SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS DorrevikLed_Outlet_Code, l.DorrevikLed_Tran_Dt, l.DorrevikLed_Tran_Type, l.DorrevikLed_BatchDtl_Code
+    , max(l.Stkled_Item_code) AS Stkled_Item_code, max(l.Stkled_Batchdtl_Code) AS Stkled_Batchdtl_Code, max(l.stkled_tran_type) AS stkled_tran_type, max(l.Stkled_Tran_Dt) AS Stkled_Tran_Dt
+    , sum(l.Stkled_Qty) AS Stkled_Qty, sum(l.DorrevikLed_Qty) AS DorrevikLed_Qty, max(l.Stkled_Comp) AS Stkled_Comp, max(l.Stkled_Loca) AS Stkled_Loca
+  FROM Tran_Stock_Ledger l WHERE l.DorrevikLed_Tran_Dt >= cast(@Ts AS date)
+  GROUP BY l.DorrevikLed_Tran_Dt, l.DorrevikLed_Tran_Type, l.DorrevikLed_BatchDtl_Code
   SELECT getdate() AS Cur_Ts, 1 AS Sync_Type
   DROP TABLE #Batch
   DROP TABLE #BatchDtl

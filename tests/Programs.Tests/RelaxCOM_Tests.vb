@@ -205,10 +205,10 @@ Public Class RelaxCOM_Tests
     Public Sub Stock_Summary_Lists_Each_Item_015_Collects_With_Its_Branchs_Stock_Also_After_A_Second_Collection()
         With_Branch(
             Sub(Branch, Branch_Id)
-                ' The outlet's item Branch: a batch with 7 in on a day, in its ledger.
+                ' The outlet's item Branch: a batch with 7 and 3 in on a day (two lines of one kind), in its ledger.
                 Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Branch, "I" & Branch)
                 Run_Sql("insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, TS) values (@p0, @p0, 12, 15, getdate()); insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt) values (@p0, @p0, @p0, 10, 1)", Branch)
-                Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p0, @p0, 1, 7, 7)", Branch, #1/9/2001#)
+                Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p0, @p0, 1, 7, 7), (@p1, @p1, @p0, @p0, @p0, 1, 3, 3)", Branch, #1/9/2001#)
                 As_Outlet(Branch, CLng(Run_Sql("select isnull(max(Bill_No), 0) + 1 from Tran_Sales_Head")),
                     Sub()
                         For Each Collection In {1, 2}
@@ -216,7 +216,7 @@ Public Class RelaxCOM_Tests
                             Sync_To_Hq(Branch, "Mast_Item_Batch_Dtl.xml", "Tran_Stock_Ledger_20010109.xml")
                             Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Stock_Wise}
                                 Dim Row = Report_Row(Open_Report(Frm, #1/9/2001#, #1/9/2001#, "DorrevikProdSum"), "Item_Id", "I" & Branch)
-                                Assert.Equal({"I" & Branch, "7"}, {CStr(Row.Cells("Item_Name").Value), CDbl(Row.Cells(Branch_Id).Value).ToString})
+                                Assert.Equal({"I" & Branch, "10"}, {CStr(Row.Cells("Item_Name").Value), CDbl(Row.Cells(Branch_Id).Value).ToString})
                                 Assert.Empty(Closer.Texts)
                             End Using
                         Next
