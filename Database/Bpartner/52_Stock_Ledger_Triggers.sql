@@ -3,7 +3,36 @@
 -- cancel, the purchase and sales reports): each line table's insert adds its lines to the ledger, a quantity in as
 -- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master. Lines that name the
 -- batch (Mast_Item_Batch) post to its latest batch detail (a batch with none, to its own code, as its opening
--- row). A head saved after its lines gives them its date (and book).
+-- row); an issue from a batch posts to the detail rows it draws from, as the screens draw it (Fn_Stkled_Issue_Qty).
+-- A head saved after its lines gives them its date (and book).
+
+-- Each batch detail row's stock on the ledger (none below 0), the stock of the rows before it in its batch (and,
+-- for the BOM issue, whose lines keep no batch, in its item), and whether it is the batch's (item's) newest row.
+CREATE VIEW [dbo].[View_Stkled_BatchDtl_Stock] AS
+SELECT b.BatchDtl_Code, b.BatchDtl_Batch_Code, b.BatchDtl_Item_Code, b.Bal
+  , sum(b.Bal) OVER (PARTITION BY b.BatchDtl_Batch_Code ORDER BY b.BatchDtl_Code) - b.Bal AS Bal_Before
+  , CASE WHEN b.BatchDtl_Code = max(b.BatchDtl_Code) OVER (PARTITION BY b.BatchDtl_Batch_Code) THEN 1 ELSE 0 END AS Batch_Last
+  , sum(b.Bal) OVER (PARTITION BY b.BatchDtl_Item_Code ORDER BY b.BatchDtl_Code) - b.Bal AS Item_Bal_Before
+  , CASE WHEN b.BatchDtl_Code = max(b.BatchDtl_Code) OVER (PARTITION BY b.BatchDtl_Item_Code) THEN 1 ELSE 0 END AS Item_Last
+FROM (SELECT t.BatchDtl_Code, t.BatchDtl_Batch_Code, t.BatchDtl_Item_Code, CASE WHEN isnull(sum(l.Stkled_Qty), 0) > 0 THEN sum(l.Stkled_Qty) ELSE 0 END AS Bal
+      FROM Mast_Item_Batch_Dtl t LEFT OUTER JOIN Tran_Stock_Ledger l ON l.Stkled_Batchdtl_Code = t.BatchDtl_Code
+      GROUP BY t.BatchDtl_Code, t.BatchDtl_Batch_Code, t.BatchDtl_Item_Code) b
+GO
+-- What an issue of @Qty takes from a detail row of View_Stkled_BatchDtl_Stock (@Bal, @Bal_Before, @Last), as
+-- Issue_Batch_Stock draws it: the rows with stock oldest first, what they lack from the newest row, which also
+-- takes a quantity in (@Qty below 0). NULL for a row it does not touch; @Qty itself with no row (@Bal NULL).
+CREATE FUNCTION [dbo].[Fn_Stkled_Issue_Qty] (@Qty decimal(18,3), @Bal decimal(18,3), @Bal_Before decimal(18,3), @Last int)
+RETURNS decimal(18,3)
+AS
+BEGIN
+  IF @Bal IS NULL RETURN @Qty
+  IF @Last = 1 AND @Qty <= 0 RETURN @Qty
+  IF @Qty <= @Bal_Before RETURN NULL
+  IF @Last = 1 OR @Qty - @Bal_Before < @Bal RETURN @Qty - @Bal_Before
+  IF @Bal > 0 RETURN @Bal
+  RETURN NULL
+END
+GO
 
 -- Purchase: types 1 / 2 by book, received and free quantity in.
 CREATE TRIGGER [dbo].[Trg_Stkled_Purchase] ON [dbo].[Tran_Purc_Dtl] AFTER INSERT
@@ -20,8 +49,10 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Return] ON [dbo].[Tran_PurcRet_Dtl] AF
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), d.PurRet_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.PurRet_Batch_Code), d.PurRet_Batch_Code), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -isnull(d.PurRet_Qty, 0), -isnull(d.PurRet_Qty, 0), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
+  SELECT isnull(h.PurRet_Date, getdate()), isnull(h.PurRet_Date, getdate()), cast(d.PurRet_Item_Code AS bigint), isnull(x.BatchDtl_Code, d.PurRet_Batch_Code), isnull(x.BatchDtl_Code, d.PurRet_Batch_Code), 13, 13, cast(d.PurRet_No AS bigint), cast(d.PurRet_No AS bigint), cast(d.Purret_Sno AS varchar(250)), -dbo.Fn_Stkled_Issue_Qty(isnull(d.PurRet_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), -dbo.Fn_Stkled_Issue_Qty(isnull(d.PurRet_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), cast(d.PurRet_Comp AS int), cast(d.PurRet_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_PurcRet_Head h ON h.PurRet_No = d.PurRet_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON x.BatchDtl_Batch_Code = d.PurRet_Batch_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.PurRet_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
 
@@ -45,13 +76,15 @@ BEGIN
 END
 GO
 
--- Stock update: type 34, the adjustment (physical less current), on its batch (the line's batch detail is saved as 0).
+-- Stock update: type 34, the adjustment (physical less current), on its batch's detail rows (the line's batch detail is saved as 0).
 CREATE TRIGGER [dbo].[Trg_Stkled_Stock_Update] ON [dbo].[Tran_DorrevikUpdt_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.DorrevikUpdt_Date, getdate()), isnull(h.DorrevikUpdt_Date, getdate()), cast(d.DorrevikUpdt_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.DorrevikUpdt_Batch_Code), d.DorrevikUpdt_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.DorrevikUpdt_Batch_Code), d.DorrevikUpdt_Batch_Code), 34, 34, cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_Sno AS varchar(250)), isnull(d.DorrevikUpdt_Adj_Stock, 0), isnull(d.DorrevikUpdt_Adj_Stock, 0), cast(d.DorrevikUpdt_Comp AS int), cast(d.DorrevikUpdt_Loca AS int)
+  SELECT isnull(h.DorrevikUpdt_Date, getdate()), isnull(h.DorrevikUpdt_Date, getdate()), cast(d.DorrevikUpdt_Item_Code AS bigint), isnull(x.BatchDtl_Code, d.DorrevikUpdt_Batch_Code), isnull(x.BatchDtl_Code, d.DorrevikUpdt_Batch_Code), 34, 34, cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_No AS bigint), cast(d.DorrevikUpdt_Sno AS varchar(250)), -dbo.Fn_Stkled_Issue_Qty(-isnull(d.DorrevikUpdt_Adj_Stock, 0), x.Bal, x.Bal_Before, x.Batch_Last), -dbo.Fn_Stkled_Issue_Qty(-isnull(d.DorrevikUpdt_Adj_Stock, 0), x.Bal, x.Bal_Before, x.Batch_Last), cast(d.DorrevikUpdt_Comp AS int), cast(d.DorrevikUpdt_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_DorrevikUpdt_Head h ON h.DorrevikUpdt_No = d.DorrevikUpdt_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON x.BatchDtl_Batch_Code = d.DorrevikUpdt_Batch_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(-isnull(d.DorrevikUpdt_Adj_Stock, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
 
@@ -60,8 +93,10 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Wastage] ON [dbo].[Tran_Wastage_Dtl] AFTER INSE
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), d.Wast_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Wast_Batch_Code), d.Wast_Batch_Code), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -isnull(d.Wast_Qty, 0), -isnull(d.Wast_Qty, 0), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
+  SELECT isnull(h.Wast_Date, getdate()), isnull(h.Wast_Date, getdate()), cast(d.Wast_Item_Code AS bigint), isnull(x.BatchDtl_Code, d.Wast_Batch_Code), isnull(x.BatchDtl_Code, d.Wast_Batch_Code), 37, 37, cast(d.Wast_No AS bigint), cast(d.Wast_No AS bigint), cast(d.Wast_Sno AS varchar(250)), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Wast_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Wast_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), cast(d.Wast_Comp AS int), cast(d.Wast_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Wastage_Head h ON h.Wast_No = d.Wast_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON x.BatchDtl_Batch_Code = d.Wast_Batch_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.Wast_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
 
@@ -99,8 +134,10 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Split] ON [dbo].[Tran_Split_dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Split_Date, getdate()), isnull(h.Split_Date, getdate()), cast(d.Split_Item_code AS bigint), CASE WHEN d.Split_Sno = 100001 THEN isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Split_BatchDtl_Code), d.Split_BatchDtl_Code) ELSE d.Split_BatchDtl_Code END, CASE WHEN d.Split_Sno = 100001 THEN isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Split_BatchDtl_Code), d.Split_BatchDtl_Code) ELSE d.Split_BatchDtl_Code END, 54, 54, cast(d.Split_No AS bigint), cast(d.Split_No AS bigint), cast(d.Split_Sno AS varchar(250)), CASE WHEN d.Split_Sno = 100001 THEN -isnull(d.Split_Qty, 0) ELSE isnull(d.Split_Qty, 0) END, CASE WHEN d.Split_Sno = 100001 THEN -isnull(d.Split_Qty, 0) ELSE isnull(d.Split_Qty, 0) END, cast(d.Split_Comp AS int), cast(d.Split_Loca AS int)
+  SELECT isnull(h.Split_Date, getdate()), isnull(h.Split_Date, getdate()), cast(d.Split_Item_code AS bigint), isnull(x.BatchDtl_Code, d.Split_BatchDtl_Code), isnull(x.BatchDtl_Code, d.Split_BatchDtl_Code), 54, 54, cast(d.Split_No AS bigint), cast(d.Split_No AS bigint), cast(d.Split_Sno AS varchar(250)), CASE WHEN d.Split_Sno = 100001 THEN -dbo.Fn_Stkled_Issue_Qty(isnull(d.Split_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) ELSE isnull(d.Split_Qty, 0) END, CASE WHEN d.Split_Sno = 100001 THEN -dbo.Fn_Stkled_Issue_Qty(isnull(d.Split_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) ELSE isnull(d.Split_Qty, 0) END, cast(d.Split_Comp AS int), cast(d.Split_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Split_Head h ON h.Split_No = d.Split_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON d.Split_Sno = 100001 AND x.BatchDtl_Batch_Code = d.Split_BatchDtl_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.Split_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
 -- Stock combo: type 74, the pack made (line 0) in, the items it takes (on their batches) out.
@@ -108,8 +145,10 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Combo] ON [dbo].[Tran_Combo_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Combo_Date, getdate()), isnull(h.Combo_Date, getdate()), cast(d.Combo_Item_Code AS bigint), CASE WHEN d.Combo_Sno = 0 THEN d.Combo_BatchDtl_Code ELSE isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Combo_BatchDtl_Code), d.Combo_BatchDtl_Code) END, CASE WHEN d.Combo_Sno = 0 THEN d.Combo_BatchDtl_Code ELSE isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Combo_BatchDtl_Code), d.Combo_BatchDtl_Code) END, 74, 74, cast(d.Combo_No AS bigint), cast(d.Combo_No AS bigint), cast(d.Combo_Sno AS varchar(250)), CASE WHEN d.Combo_Sno = 0 THEN isnull(d.Combo_Qty, 0) ELSE -isnull(d.Combo_Qty, 0) END, CASE WHEN d.Combo_Sno = 0 THEN isnull(d.Combo_Qty, 0) ELSE -isnull(d.Combo_Qty, 0) END, cast(d.Combo_Comp AS int), cast(d.Combo_Loca AS int)
+  SELECT isnull(h.Combo_Date, getdate()), isnull(h.Combo_Date, getdate()), cast(d.Combo_Item_Code AS bigint), isnull(x.BatchDtl_Code, d.Combo_BatchDtl_Code), isnull(x.BatchDtl_Code, d.Combo_BatchDtl_Code), 74, 74, cast(d.Combo_No AS bigint), cast(d.Combo_No AS bigint), cast(d.Combo_Sno AS varchar(250)), CASE WHEN d.Combo_Sno = 0 THEN isnull(d.Combo_Qty, 0) ELSE -dbo.Fn_Stkled_Issue_Qty(isnull(d.Combo_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) END, CASE WHEN d.Combo_Sno = 0 THEN isnull(d.Combo_Qty, 0) ELSE -dbo.Fn_Stkled_Issue_Qty(isnull(d.Combo_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) END, cast(d.Combo_Comp AS int), cast(d.Combo_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Combo_Head h ON h.Combo_No = d.Combo_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON d.Combo_Sno <> 0 AND x.BatchDtl_Batch_Code = d.Combo_BatchDtl_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.Combo_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
 -- Repack: type 32, the packs made in.
@@ -126,17 +165,21 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Repack_Bulk] ON [dbo].[Tran_Bulk_Dtl] AFTER INS
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Rpk_Date, getdate()), isnull(h.Rpk_Date, getdate()), cast(d.Bulk_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bulk_Batch_Code), d.Bulk_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Bulk_Batch_Code), d.Bulk_Batch_Code), 32, 32, cast(d.Bulk_No AS bigint), cast(d.Bulk_No AS bigint), cast(d.Bulk_Sno AS varchar(250)), -isnull(d.Bulk_Qty, 0), -isnull(d.Bulk_Qty, 0), cast(d.Bulk_Comp AS int), cast(d.Bulk_Loca AS int)
+  SELECT isnull(h.Rpk_Date, getdate()), isnull(h.Rpk_Date, getdate()), cast(d.Bulk_Item_Code AS bigint), isnull(x.BatchDtl_Code, d.Bulk_Batch_Code), isnull(x.BatchDtl_Code, d.Bulk_Batch_Code), 32, 32, cast(d.Bulk_No AS bigint), cast(d.Bulk_No AS bigint), cast(d.Bulk_Sno AS varchar(250)), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Bulk_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Bulk_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), cast(d.Bulk_Comp AS int), cast(d.Bulk_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Repack_Head h ON h.Rpk_No = d.Bulk_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON x.BatchDtl_Batch_Code = d.Bulk_Batch_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.Bulk_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
--- BOM issue: type 121, the ingredients issued out (its lines keep no batch: on the item's latest batch detail).
+-- BOM issue: type 121, the ingredients issued out (its lines keep no batch: from the item's detail rows, oldest first).
 CREATE TRIGGER [dbo].[Trg_Stkled_Bom_Issue] ON [dbo].[Tran_Bom_Dtl] AFTER INSERT
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Bom_Date, getdate()), isnull(h.Bom_Date, getdate()), cast(d.Bom_Item_code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Item_Code = d.Bom_Item_code), (SELECT max(Batch_Code) FROM Mast_Item_Batch WHERE Batch_Item_Code = d.Bom_Item_code)), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Item_Code = d.Bom_Item_code), (SELECT max(Batch_Code) FROM Mast_Item_Batch WHERE Batch_Item_Code = d.Bom_Item_code)), 121, 121, cast(d.Bom_No AS bigint), cast(d.Bom_No AS bigint), cast(d.Bom_Sno AS varchar(250)), -isnull(d.Bom_Item_Issued_Qty, 0), -isnull(d.Bom_Item_Issued_Qty, 0), cast(d.Bom_Comp AS int), cast(d.Bom_Loca AS int)
+  SELECT isnull(h.Bom_Date, getdate()), isnull(h.Bom_Date, getdate()), cast(d.Bom_Item_code AS bigint), isnull(x.BatchDtl_Code, (SELECT max(Batch_Code) FROM Mast_Item_Batch WHERE Batch_Item_Code = d.Bom_Item_code)), isnull(x.BatchDtl_Code, (SELECT max(Batch_Code) FROM Mast_Item_Batch WHERE Batch_Item_Code = d.Bom_Item_code)), 121, 121, cast(d.Bom_No AS bigint), cast(d.Bom_No AS bigint), cast(d.Bom_Sno AS varchar(250)), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Bom_Item_Issued_Qty, 0), x.Bal, x.Item_Bal_Before, x.Item_Last), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Bom_Item_Issued_Qty, 0), x.Bal, x.Item_Bal_Before, x.Item_Last), cast(d.Bom_Comp AS int), cast(d.Bom_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Bom_Head h ON h.Bom_No = d.Bom_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON x.BatchDtl_Item_Code = d.Bom_Item_code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.Bom_Item_Issued_Qty, 0), x.Bal, x.Item_Bal_Before, x.Item_Last) IS NOT NULL
 END
 GO
 -- BOM finished goods: type 128, the quantity made in (the location of its batch detail).
@@ -153,8 +196,10 @@ CREATE TRIGGER [dbo].[Trg_Stkled_Transfer_Out] ON [dbo].[Tran_Sto_dtl] AFTER INS
 AS
 BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
-  SELECT isnull(h.Sto_Date, getdate()), isnull(h.Sto_Date, getdate()), cast(d.Sto_Item_Code AS bigint), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Sto_Batch_Code), d.Sto_Batch_Code), isnull((SELECT max(BatchDtl_Code) FROM Mast_Item_Batch_Dtl WHERE BatchDtl_Batch_Code = d.Sto_Batch_Code), d.Sto_Batch_Code), CASE WHEN h.Sto_Book_Type = 2 THEN 47 ELSE 15 END, CASE WHEN h.Sto_Book_Type = 2 THEN 47 ELSE 15 END, cast(d.Sto_No AS bigint), cast(d.Sto_No AS bigint), cast(d.Sto_Sno AS varchar(250)), -isnull(d.Sto_Qty, 0), -isnull(d.Sto_Qty, 0), cast(d.Sto_Comp AS int), cast(d.Sto_Loca AS int)
+  SELECT isnull(h.Sto_Date, getdate()), isnull(h.Sto_Date, getdate()), cast(d.Sto_Item_Code AS bigint), isnull(x.BatchDtl_Code, d.Sto_Batch_Code), isnull(x.BatchDtl_Code, d.Sto_Batch_Code), CASE WHEN h.Sto_Book_Type = 2 THEN 47 ELSE 15 END, CASE WHEN h.Sto_Book_Type = 2 THEN 47 ELSE 15 END, cast(d.Sto_No AS bigint), cast(d.Sto_No AS bigint), cast(d.Sto_Sno AS varchar(250)), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Sto_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), -dbo.Fn_Stkled_Issue_Qty(isnull(d.Sto_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last), cast(d.Sto_Comp AS int), cast(d.Sto_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_STO_Head h ON h.Sto_No = d.Sto_No
+  LEFT OUTER JOIN View_Stkled_BatchDtl_Stock x ON x.BatchDtl_Batch_Code = d.Sto_Batch_Code
+  WHERE dbo.Fn_Stkled_Issue_Qty(isnull(d.Sto_Qty, 0), x.Bal, x.Bal_Before, x.Batch_Last) IS NOT NULL
 END
 GO
 -- Stock transfer in: types 14 / 46 by book (the stock reports' STI), in.
@@ -164,6 +209,15 @@ BEGIN
   INSERT INTO Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, stkled_tran_type, DorrevikLed_Tran_Type, stkled_tran_no, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Stkled_Qty, DorrevikLed_Qty, Stkled_Comp, Stkled_Loca)
   SELECT isnull(h.Sti_Date, getdate()), isnull(h.Sti_Date, getdate()), cast(d.Sti_Item_Code AS bigint), d.Sti_BatchDtl_Code, d.Sti_BatchDtl_Code, CASE WHEN h.Sti_Book_Type = 2 THEN 46 ELSE 14 END, CASE WHEN h.Sti_Book_Type = 2 THEN 46 ELSE 14 END, cast(d.Sti_No AS bigint), cast(d.Sti_No AS bigint), cast(d.Sti_Sno AS varchar(250)), isnull(d.Sti_Qty, 0), isnull(d.Sti_Qty, 0), cast(d.Sti_Comp AS int), cast(d.Sti_Loca AS int)
   FROM inserted d LEFT OUTER JOIN Tran_Sti_Head h ON h.Sti_No = d.Sti_No
+END
+GO
+-- The finished goods are saved before their batch detail (FrmOpening's UpdateData_Recipe_finished_Goods): the detail
+-- gives their ledger rows its location.
+CREATE TRIGGER [dbo].[Trg_Stkled_Bom_Finished_Goods_Loca] ON [dbo].[Mast_Item_Batch_Dtl] AFTER INSERT
+AS
+BEGIN
+  UPDATE Tran_Stock_Ledger SET Stkled_Loca = i.Batchdtl_loca
+  FROM inserted i WHERE Tran_Stock_Ledger.Stkled_Batchdtl_Code = i.BatchDtl_Code AND Tran_Stock_Ledger.stkled_tran_type = 128 AND Tran_Stock_Ledger.Stkled_Loca IS NULL
 END
 GO
 CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Head] ON [dbo].[Tran_Purc_Head] AFTER INSERT
