@@ -110,6 +110,8 @@ Public Class Production_Tests
                 Assert.Equal(4.0, Value("Select Prd_Plan_Finished_Qty from Tran_Production_Finished_Goods where Prd_Plan_No = @P0", Plan_No))
                 ' ... and the cakes in as finished goods (type 128), on their batch detail row.
                 Assert.Equal({4.0, Value("Select BatchDtl_Code from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Cake)}, {Value("Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 128", Cake), Value("Select max(Stkled_Batchdtl_Code) from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 128", Cake)})
+                ' Current stock (4005), the stock ledger and the item stock ledger (4022, the login's location) show them.
+                Assert.Equal({4.0, 4.0, 4.0}, Reports_Tests.Stock_Reported(Cake, "Test cake 987801", "Bom Finished Goods"))
                 ' The plan is closed: no longer offered for issue or production.
                 Assert.Equal(2.0, Value("Select Prd_Plan_Status from Tran_Production_Plan_Dtl where Prd_Plan_No = @P0", Plan_No))
             End Using

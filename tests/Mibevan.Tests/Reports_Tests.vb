@@ -104,7 +104,7 @@ Public Class Reports_Tests
     End Function
 
     ''' <summary>Opens report menu Menu_Id, shows today's rows (F5), picks entry Node of its report bar and returns the rows of the report that fit Filter.</summary>
-    Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String) As DataRow()
+    Friend Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String) As DataRow()
         Dim Frm As Form = Back_Office.Open_Menu(Menu_Id)
         Try
             Using Closer As New Modal_Closer

@@ -4,7 +4,7 @@ Imports Mibevan
 ''' <summary>
 ''' Stock jobs of the back office against the SQL Server stand-in, typed into their screens as FrmMain
 ''' opens them: a stock update (4002), a wastage entry (4006), a repack (9001) of a bulk item into
-''' its packs, opening stock (4001), a stock split (4012), a combo pack (4016, one from a seeded batch), a price change (4004) and
+''' its packs, opening stock (4001), a stock split (4012, one from a seeded batch), a combo pack (4016, one from a seeded batch), a price change (4004) and
 ''' a location transfer (4011), with their reports;
 ''' a counter refill (2029) and a repack schedule (9006). The items and rows a test adds are removed.
 ''' </summary>
@@ -273,8 +273,44 @@ Public Class Stock_Tests
     End Sub
 
     <Fact>
+    Public Sub Stock_Split_Takes_Offline_Teas_Seeded_Batch()
+        Add_Bulk_And_Packs()
+        ' Offline Tea's seeded batch 1701 and its detail row, put back as they were after the test.
+        Dim Stock As Double = Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1701"), Dtl_Stock As Double = Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = 1701")
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4012), FrmOpening)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.TxtItemId, "OFFTEA")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "OFFTEA")
+                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+                ' The seeded batch is taken, with its dates and its cost.
+                Assert.Empty(Closer.Texts)
+                Assert.Equal({"1701", "01/01/1900", "8"}, {Frm.TxtBatchCode.Text, Frm.TxtExpDt.Text, Frm.TxtNetCost.Text})
+                Frm.TxtQty.Text = "1"
+                Enter_Line(Frm, "K987712", "2")
+                Ctrl_Key(Frm, Keys.F5)
+                Assert.Equal({Stock - 1, Dtl_Stock - 1, 2.0}, {Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = 1701"),
+                                                              Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = 1701"),
+                                                              Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack1)})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = @P0 where Batch_Code = 1701", Stock)
+            Con.Execute_Params("Update Mast_Item_Batch_Dtl set BatchDtl_Cur_Stock = @P0 where BatchDtl_Code = 1701", Dtl_Stock)
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Stock_Combo_Packs_Its_Items_Out_Of_Their_Batches()
         Add_Bulk_And_Packs()
+        ' A later receipt of 2 at 50 into the bulk batch (a newer detail row): the combo draws from the older row first.
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
+        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
         Dim Frm As FrmOpening = Nothing
         Try
             Using Closer As New Modal_Closer
@@ -291,11 +327,15 @@ Public Class Stock_Tests
                 Frm.TxtQty.Text = "1"
                 Back_Office.Type_Key(Frm, Nothing, Keys.F9)
                 ' 3 of the bulk item go out of its batch into one pack, which comes in at their cost (3 x 40).
-                Assert.Equal({7.0, 1.0, 120.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
+                Assert.Equal({9.0, 1.0, 120.0}, {Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Bulk),
                                                 Value("Select sum(Batch_Cur_Stock) from Mast_Item_Batch where Batch_Item_Code = @P0", Pack2),
                                                 Value("Select sum(Combo_Taxable_Cost) from Tran_Combo_Dtl where Combo_Item_Code = @P0", Pack2)})
                 ' Current stock (4005), the stock ledger and the item stock ledger (4022) show the combo.
-                Assert.Equal({7.0, 7.0, -3.0}, Reports_Tests.Stock_Reported(Bulk, "Test bulk 987711", "StockCombo"))
+                Assert.Equal({9.0, 9.0, -3.0}, Reports_Tests.Stock_Reported(Bulk, "Test bulk 987711", "StockCombo"))
+                ' 4005's stock ledger lines are the detail rows as the combo left them: 7 at 40 and 2 at 50.
+                Dim Lines As DataRow() = Reports_Tests.Report_Rows(4005, "ProdLedSum", "Item_Code = " & Bulk)
+                Assert.Equal({2.0, 7.0}, Lines.Select(Function(R) Val(R("clo_qty") & "")).OrderBy(Function(Q) Q))
+                Assert.Equal(380.0, Lines.Sum(Function(R) Val(R("clo_amt") & "")))
                 Assert.Equal({1.0, 1.0, 1.0}, Reports_Tests.Stock_Reported(Pack2, "Test pack 987713", "StockCombo"))
             End Using
         Finally
