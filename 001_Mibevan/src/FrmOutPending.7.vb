@@ -352,16 +352,22 @@ Partial Public Class FrmOutPending
 
             With (Dist_Type_List)
                 ' None and Over Due Days are always offered; Due Date only for payment and
-                ' approval, Period only for the two receipt types.
+                ' approval, Period only for the two receipt types. Each DueType_ takes the position
+                ' its item gets here (-1 when not offered), as the queries compare SelectedIndex.
+                DueType_DueDate = -1 : DueType_Period = -1
+                DueType_None = .Count
                 .Add(New ItemData("None", DueType_None))
 
                 If ((Prop_Tran_Type = ClsTransaction.Transaction.Nt_DistributorPayment) Or (Prop_Tran_Type = ClsTransaction.Transaction.Nt_Outstanding_Approval)) Then
+                    DueType_DueDate = .Count
                     .Add(New ItemData("Due Date", DueType_DueDate))
                 End If
 
+                DueType_DueDays = .Count
                 .Add(New ItemData("Over Due Days", DueType_DueDays))
 
                 If ((Prop_Tran_Type = ClsTransaction.Transaction.Nt_CustomerReceipt) Or (Prop_Tran_Type = ClsTransaction.Transaction.Nt_DueReceipt)) Then
+                    DueType_Period = .Count
                     .Add(New ItemData("Period ", DueType_Period))
                 End If
             End With
