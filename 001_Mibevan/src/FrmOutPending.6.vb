@@ -293,7 +293,7 @@ Partial Public Class FrmOutPending
             With Bp_OutDtl
                 For I As Integer = 0 To .RowCount - 1
                     ' A code of 0 keeps only rows whose code is 0 and hides all the others.
-                    If Val(.Item("code", I).Value) = Val(Code) Then
+                    If Val(.Item("Code", I).Value) = Val(Code) Then
                         .Rows(I).Visible = True
                     Else
                         .Rows(I).Visible = False

@@ -42,7 +42,10 @@ Partial Public Class FrmOutPending
                 ' The grid stays hidden while columns are rebuilt and is shown again at the end;
                 ' an error before that leaves it hidden.
                 .Visible = False
-                ' Clearing columns stops a second tick column being added on reload.
+                ' Clearing columns stops a second tick column being added on reload. The current
+                ' cell (a tick just clicked) is let go first: Mono's grid cannot leave a cell whose
+                ' row the clear has already removed.
+                .CurrentCell = Nothing
                 .Columns.Clear()
                 .DataSource = Dv_OutDtl
 
