@@ -285,6 +285,12 @@ Partial Public Class FrmOutPending
         Try
             Dim BmBk1 As CurrencyManager = CType(BindingContext(Bp_OutDtl.DataSource), CurrencyManager)
 
+            ' Mono's grid refuses to hide the row at the currency manager's position even while
+            ' binding is suspended, so the position first goes to the party's first row, which stays.
+            For I As Integer = 0 To Bp_OutDtl.RowCount - 1
+                If Val(Bp_OutDtl.Item("Code", I).Value) = Val(Code) Then BmBk1.Position = I : Exit For
+            Next
+
             ' Binding is suspended first because a DataGridView cannot hide the row at the
             ' currency manager's current position; hiding that row while bound raises an
             ' InvalidOperationException.
