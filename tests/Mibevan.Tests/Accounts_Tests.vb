@@ -309,4 +309,88 @@ Public Class Accounts_Tests
             Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Two distributors' bills of 300 (due in 14 days) and 450 (due today) pending, as the purchase save leaves them
+    ''' in Out_Distributor; Body runs on 5008 as FrmMain opens it, then the rows are removed again.
+    ''' </summary>
+    Private Shared Sub On_Approval_Screen(ByVal Body As Action(Of FrmOutPending, Modal_Closer))
+        Const Dist As Long = 987612
+        For Each Bill In {New With {.Code = Dist, .Amt = 300, .Due = Today.AddDays(14)}, New With {.Code = Dist + 1, .Amt = 450, .Due = Today}}
+            Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (@P0, 'DA' + cast(@P0 as varchar(10)), 'Test approval ' + cast(@P0 as varchar(10)), 1)", Bill.Code)
+            Con.Execute_Params("Insert into Out_Distributor (Out_Dist_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt, Out_AccVouc_No) values (@P0, @P1, @P0, 1, @P2, @P2, 'INV' + cast(@P0 as varchar(10)), 'Serve', @P1, @P3, 1, 1, 0, 0)", Bill.Code, Bill.Amt, Today, Bill.Due)
+            Con.Execute_Params("Insert into Out_Distributor_Dtl (Out_Dist_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, 1, @P0, @P1, @P0, 1, 1)", Bill.Code, Bill.Amt)
+            Con.Execute_Params("Insert into Tran_Purc_Head (Purc_No, Purc_Date, Purc_Dist_Code, Purc_Inv_No, Purc_Inv_Dt, Purc_Net_Amt, Purc_Book_Type) values (@P0, @P2, @P0, 'INV' + cast(@P0 as varchar(10)), @P2, @P1, 1)", Bill.Code, Bill.Amt, Today)
+        Next
+        Try
+            Using Closer As New Modal_Closer
+                Dim Frm As FrmOutPending = CType(Back_Office.Open_Menu(5008), FrmOutPending)
+                Try
+                    Body(Frm, Closer)
+                Finally
+                    Frm.Dispose()
+                End Try
+            End Using
+        Finally
+            Con.Execute_Params("Delete from Tran_Out_Distributor_Approval where Out_App_Distcode in (@P0, @P1)", Dist, Dist + 1)
+            For Each Table As String In {"Out_Distributor_Dtl", "Out_Distributor"}
+                Con.Execute_Params("Delete from " & Table & " where Out_Dist_Code in (@P0, @P1)", Dist, Dist + 1)
+            Next
+            Con.Execute_Params("Delete from Tran_Purc_Head where Purc_No in (@P0, @P1)", Dist, Dist + 1)
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code in (@P0, @P1)", Dist, Dist + 1)
+        End Try
+    End Sub
+
+    ''' <summary>The codes of the bills the approval screen shows.</summary>
+    Private Shared Function Bills_Shown(ByVal Frm As FrmOutPending) As List(Of Long)
+        Return Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Where(Function(R) R.Visible).Select(Function(R) CLng(Val(R.Cells("Code").Value & ""))).Where(Function(C) C >= 987612 And C <= 987613).ToList
+    End Function
+
+    <Fact>
+    Public Sub Payment_Approval_Lists_Every_Pending_Bill_Under_Due_Type_None_And_Those_Due_Today_Under_Due_Date()
+        On_Approval_Screen(Sub(Frm, Closer)
+                               Assert.Equal({987612L, 987613L}, Bills_Shown(Frm).OrderBy(Function(C) C))
+                               ' Due Type "Due Date" (today in its date box), then Clear (F2) loads the lists again.
+                               Dim Due_Type As ComboBox = Frm.Controls.Find("Cmb_DueType", True).OfType(Of ComboBox).Single
+                               Due_Type.SelectedIndex = Due_Type.Items.Cast(Of ItemData).ToList.FindIndex(Function(I) I.ItemData_Name = "Due Date")
+                               Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                               Assert.Equal({987613L}, Bills_Shown(Frm))
+                           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Payment_Approval_Of_One_Distributors_Bill_Shows_No_Error_And_Prints_Distributor_Invoice_And_Amount()
+        On_Approval_Screen(Sub(Frm, Closer)
+                               ' The second distributor picked in the list shows its bill alone; its tick clicked, F1 approves it.
+                               Frm.Bp_OutSum.CurrentCell = Frm.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Code").Value & "") = 987613).Cells("Name")
+                               Assert.Equal({987613L}, Bills_Shown(Frm))
+                               Dim Bill As DataGridViewRow = Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Visible)
+                               Frm.Bp_OutDtl.CurrentCell = Bill.Cells(0)
+                               Bill.Cells(0).Value = 1
+                               ' The approval's print profile, as the start reads it from the program's folder.
+                               Dim App_Path As String = MyappPath
+                               MyappPath = AppDomain.CurrentDomain.BaseDirectory
+                               Get_PaymConfirmation_Print_Config()
+                               MyappPath = App_Path
+                               Dim Since As Date = Now
+                               Back_Office.Type_Key(Frm, Nothing, Keys.F1)
+                               Assert.Equal(450D, CDec(Con.GetValue_Params("Select Out_App_RefAmt from Tran_Out_Distributor_Approval where Out_App_Distcode = @P0", 987613)))
+                               Assert.Equal({987612L}, Bills_Shown(Frm))
+                               Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("FrmOutPending - ") Or T.Contains("Printing"))
+                               ' The printout (CUPS PDF) names the distributor, the invoice and the amount.
+                               Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
+                               Dim Until As Date = Now.AddSeconds(20)
+                               Do While Not Text.Contains("Test approval 987613") And Now < Until
+                                   Application.DoEvents()
+                                   Threading.Thread.Sleep(200)
+                                   Text = ""
+                                   For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
+                                       Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                                           Text &= Proc.StandardOutput.ReadToEnd()
+                                       End Using
+                                   Next
+                               Loop
+                               Assert.True(Text.Contains("PAYMENT APPROVAL") And Text Like "*Test approval 987613*INV987613*450.00*", Text & " / " & String.Join(" / ", Closer.Texts))
+                           End Sub)
+    End Sub
 End Class
