@@ -100,11 +100,15 @@ Partial Public Class Cls_Print
 
     ''' <summary>
     ''' Draws the plain layout from line Plain_Row on; a full page asks for the next one. The height
-    ''' used is left in PC_Height for roll paper.
+    ''' used is left in PC_Height for roll paper. A document with lines of its own fills Plain_Captions
+    ''' and Plain_Rows in Fill_Rows, in place of Set_Plain_Rows.
     ''' </summary>
-    Private Sub Print_Plain_Page(ByVal Title As String, ByVal e As PrintPageEventArgs)
+    Private Sub Print_Plain_Page(ByVal Title As String, ByVal e As PrintPageEventArgs, Optional ByVal Fill_Rows As Action = Nothing)
         Try
-            If Plain_Row = 0 Then Plain_Title = Title : Set_Plain_Rows()
+            If Plain_Row = 0 Then
+                Plain_Title = Title
+                If Fill_Rows Is Nothing Then Set_Plain_Rows() Else Fill_Rows()
+            End If
             Dim Ft As New Font("Arial", 8), Ft_Bold As New Font("Arial", 9, FontStyle.Bold)
             Dim W As Integer = e.MarginBounds.Width, H As Integer = CInt(Ft.GetHeight(e.Graphics)) + 2, Y As Integer = 0
             Dim Centre As New StringFormat With {.Alignment = StringAlignment.Center}
@@ -235,45 +239,20 @@ Partial Public Class Cls_Print
     ''' kept, its date and amount) and their total. A full page asks for the next one (Plain_Row).
     ''' </summary>
     Private Sub Print_PrintPage_Payment_Approval_WinPrint_Job_01(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-        Try
-            Dim Ft As New Font("Arial", 8), Ft_Bold As New Font("Arial", 9, FontStyle.Bold)
-            Dim W As Integer = e.MarginBounds.Width, H As Integer = CInt(Ft.GetHeight(e.Graphics)) + 2, Y As Integer = 0
-            Dim Col_W As Integer = W \ 5
-            Dim Draw_Line = Sub(Cells As String(), F As Font)
-                                For C As Integer = 0 To Cells.Length - 1
-                                    Dim Fmt As New StringFormat With {.Alignment = If(C = 3, StringAlignment.Far, StringAlignment.Near)}
-                                    e.Graphics.DrawString(Cells(C), F, Brushes.Black, New Rectangle(If(C = 0, 0, Col_W * (C + 1)), Y, If(C = 0, Col_W * 2, Col_W), H), Fmt)
-                                Next
-                                Y += H
-                            End Sub
-            For Each Line As String In {Prop_CompName, Prop_CompAddr1, "PAYMENT APPROVAL"}
-                e.Graphics.DrawString(Line & "", Ft_Bold, Brushes.Black, New Rectangle(0, Y, W, H), New StringFormat With {.Alignment = StringAlignment.Center})
-                Y += H
-            Next
-            If Dv_Dtl.Count > 0 Then Draw_Line({"Approval No : " & Dv_Dtl(0)("Out_App_Ref_No"), "", "Date : " & Format(Dv_Dtl(0)("Out_App_Date"), "dd/MM/yyyy")}, Ft)
-            Draw_Line({"Distributor", "Invoice", "Date", "Amount"}, Ft_Bold)
-            e.Graphics.DrawLine(Pens.Gray, 0, Y, W, Y)
-            While Plain_Row < Dv_Dtl.Count
-                If Y + H > e.MarginBounds.Height AndAlso e.MarginBounds.Height > 0 Then
-                    e.HasMorePages = True
-                    Exit Sub
-                End If
-                Dim Drv As DataRowView = Dv_Dtl(Plain_Row), Idx As Integer = Dv_Dist.Find(Val(Drv("Out_App_Distcode") & ""))
-                Draw_Line({If(Idx >= 0, Dv_Dist(Idx)("Dist_Name") & "", Drv("Out_App_Distcode") & ""),
-                           If(Drv("Purc_Inv_no") & "" <> "", Drv("Purc_Inv_no") & "", Drv("Out_App_Refno") & ""),
-                           If(IsDBNull(Drv("Out_App_Refdate")), "", Format(Drv("Out_App_Refdate"), "dd/MM/yyyy")),
-                           Format(Val(Drv("Out_App_RefAmt") & ""), Format_AmtWithPaise)}, Ft)
-                Plain_Row += 1
-            End While
-            e.Graphics.DrawLine(Pens.Gray, 0, Y, W, Y)
-            Draw_Line({"Total", "", "", Format(Dv_Dtl.Cast(Of DataRowView).Sum(Function(R) Val(R("Out_App_RefAmt") & "")), Format_AmtWithPaise)}, Ft_Bold)
-            PC_Height = Y + H * 4
-            Plain_Row = 0
-            e.HasMorePages = False
-        Catch ex As Exception
-            Plain_Row = 0
-            ShowErrorMsg("Printing", "Print_PrintPage_Payment_Approval_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
-        End Try
+        Print_Plain_Page("PAYMENT APPROVAL", e,
+                         Sub()
+                             Plain_Captions = {"Distributor", "Invoice", "Date", "Amount"}
+                             Plain_Rows = New List(Of String())
+                             If Dv_Dtl.Count > 0 Then Plain_Rows.Add({"Approval No : " & Dv_Dtl(0)("Out_App_Ref_No"), "", "", Format(Dv_Dtl(0)("Out_App_Date"), "dd/MM/yyyy")})
+                             For Each Drv As DataRowView In Dv_Dtl
+                                 Dim Idx As Integer = Dv_Dist.Find(Val(Drv("Out_App_Distcode") & ""))
+                                 Plain_Rows.Add({If(Idx >= 0, Dv_Dist(Idx)("Dist_Name") & "", Drv("Out_App_Distcode") & ""),
+                                                 If(Drv("Purc_Inv_no") & "" <> "", Drv("Purc_Inv_no") & "", Drv("Out_App_Refno") & ""),
+                                                 If(IsDBNull(Drv("Out_App_Refdate")), "", Format(Drv("Out_App_Refdate"), "dd/MM/yyyy")),
+                                                 Format(Val(Drv("Out_App_RefAmt") & ""), Format_AmtWithPaise)})
+                             Next
+                             Plain_Rows.Add({"Total", "", "", Format(Dv_Dtl.Cast(Of DataRowView).Sum(Function(R) Val(R("Out_App_RefAmt") & "")), Format_AmtWithPaise)})
+                         End Sub)
     End Sub
     Private Sub Print_PrintPage_Kitchen_Token_WinPrint_Job_01(ByVal sender As Object, ByVal e As PrintPageEventArgs)
         Print_Plain_Page("KITCHEN TOKEN", e)
