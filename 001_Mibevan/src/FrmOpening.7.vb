@@ -309,7 +309,7 @@ Partial Public Class FrmOpening
                     TxtStock.Text = Dr("Batch_Cur_Stock") & ""
                     TxtExpDt.Text = Format(Dr("Batch_Exp_Dt"), "dd/MM/yyyy")
                     TxtPkdDt.Text = Format(Dr("Batch_Pkd_Dt"), "dd/MM/yyyy")
-                    ' The split spreads the cost of what it takes: the batch's latest purchase cost.
+                    ' The batch's latest purchase cost, until the save costs the split at the rows it draws.
                     TxtNetCost.Text = Val(Con.GetValue_Params("Select max(BatchDtl_Pur_Cost) from Mast_Item_Batch_Dtl where BatchDtl_Code =" &
                         " (Select max(BatchDtl_Code) from Mast_Item_Batch_Dtl where BatchDtl_Batch_Code = @P0)", Val(TxtBatchCode.Text)) & "")
                 Else

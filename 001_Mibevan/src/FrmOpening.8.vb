@@ -296,11 +296,15 @@ Partial Public Class FrmOpening
     End Function
 
     ''' <summary>
-    ''' ... and out of the source batch's detail rows, oldest first.
+    ''' ... and out of the source batch's detail rows, oldest first; the split is worth what they gave
+    ''' (TxtNetAmt, TxtNetCost a unit), as a combo's pack is.
     ''' </summary>
     Private Function Insert_Batch_Dtl_Split(ByVal Batch_Tran As Cls_Tran_Batch, ByVal Tran_No As Long, ByVal Ref_No As Long, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
+        Dim Taxable_Cost As Double
         Batch_Tran.Batch_Dtl_Item_Code = CLng(Val(TxtItemCode.Text))
-        Return Issue_Batch_Stock(Batch_Tran, CLng(Val(TxtBatchCode.Text)), Val(TxtQty.Text), 0)
+        Insert_Batch_Dtl_Split = Issue_Batch_Stock(Batch_Tran, CLng(Val(TxtBatchCode.Text)), Val(TxtQty.Text), Taxable_Cost)
+        TxtNetAmt.Text = Math.Round(Taxable_Cost, 2)
+        TxtNetCost.Text = Val(TxtNetAmt.Text) / Val(TxtQty.Text)
     End Function
 
     Private Function Insert_Combo_Head(ByVal Obj As Cls_Tran_Combo, ByVal Combo_No As Long, ByVal Ref_No As Long, ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String

@@ -4,7 +4,7 @@ Imports Mibevan
 ''' <summary>
 ''' Stock jobs of the back office against the SQL Server stand-in, typed into their screens as FrmMain
 ''' opens them: a stock update (4002), a wastage entry (4006), a repack (9001) of a bulk item into
-''' its packs, opening stock (4001), a stock split (4012, one from a seeded batch), a combo pack (4016, one from a seeded batch), a price change (4004) and
+''' its packs, opening stock (4001), a stock split (4012, one from a seeded batch, one costed at the rows it draws), a combo pack (4016, one from a seeded batch), a price change (4004) and
 ''' a location transfer (4011), with their reports;
 ''' a counter refill (2029) and a repack schedule (9006). The items and rows a test adds are removed.
 ''' </summary>
@@ -299,6 +299,35 @@ Public Class Stock_Tests
             If Frm IsNot Nothing Then Frm.Dispose()
             Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = @P0 where Batch_Code = 1701", Stock)
             Con.Execute_Params("Update Mast_Item_Batch_Dtl set BatchDtl_Cur_Stock = @P0 where BatchDtl_Code = 1701", Dtl_Stock)
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Split_Brings_Its_Packs_In_At_The_Cost_Of_The_Rows_It_Draws()
+        Add_Bulk_And_Packs()
+        ' A later receipt of 2 at 50 into the bulk batch (a newer detail row): the split draws from the older row at 40.
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
+        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4012), FrmOpening)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.TxtItemId, "B987711")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+                Frm.TxtQty.Text = "3"
+                Enter_Line(Frm, "K987712", "6")
+                Ctrl_Key(Frm, Keys.F5)
+                ' 4005's stock value is what it was (10 x 40 + 2 x 50): 7 x 40 + 2 x 50 left, the 6 packs at 3 x 40 / 6.
+                Dim Lines As DataRow() = Reports_Tests.Report_Rows(4005, "ProdLedSum", "Item_Code in (" & Bulk & ", " & Pack1 & ")")
+                Assert.Equal({15.0, 500.0}, {Lines.Sum(Function(R) Val(R("clo_qty") & "")), Lines.Sum(Function(R) Val(R("clo_amt") & ""))})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Items()
         End Try
     End Sub
