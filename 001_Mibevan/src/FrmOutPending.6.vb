@@ -287,9 +287,14 @@ Partial Public Class FrmOutPending
 
             ' Mono's grid refuses to hide the row at the currency manager's position even while
             ' binding is suspended, so the position first goes to the party's first row, which stays.
+            ' With no row of the party there (its bills all approved) some row still holds the
+            ' position, so the grid itself is hidden in place of the rows.
+            Dim Row_Found As Boolean = False
             For I As Integer = 0 To Bp_OutDtl.RowCount - 1
-                If Val(Bp_OutDtl.Item("Code", I).Value) = Val(Code) Then BmBk1.Position = I : Exit For
+                If Val(Bp_OutDtl.Item("Code", I).Value) = Val(Code) Then BmBk1.Position = I : Row_Found = True : Exit For
             Next
+            Bp_OutDtl.Visible = Row_Found
+            If Row_Found = False Then Exit Sub
 
             ' Binding is suspended first because a DataGridView cannot hide the row at the
             ' currency manager's current position; hiding that row while bound raises an

@@ -393,4 +393,28 @@ Public Class Accounts_Tests
                                Assert.True(Text.Contains("PAYMENT APPROVAL") And Text Like "*Test approval 987613*INV987613*450.00*", Text & " / " & String.Join(" / ", Closer.Texts))
                            End Sub)
     End Sub
+    <Fact>
+    Public Sub Payment_Approval_Shows_No_Box_For_A_Distributor_With_No_Bill_Left()
+        On_Approval_Screen(Sub(Frm, Closer)
+                               Dim Pick = Sub(Code As Long) Frm.Bp_OutSum.CurrentCell = Frm.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Code").Value & "") = Code).Cells("Name")
+                               Dim Approve = Sub(Code As Long)
+                                                 Pick(Code)
+                                                 Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Visible).Cells(0).Value = 1
+                                                 Back_Office.Type_Key(Frm, Nothing, Keys.F1)
+                                             End Sub
+                               ' 987613's only bill approved (F1), then a click on it: no bill is shown.
+                               Approve(987613)
+                               Pick(987613)
+                               Assert.True(Not Frm.Bp_OutDtl.Visible Or Bills_Shown(Frm).Count = 0, String.Join(",", Bills_Shown(Frm)))
+                               ' Due Type "Due Date" (today), then None, each loaded with Ctrl+Shift+1; then the last bill approved.
+                               Dim Due_Type As ComboBox = Frm.Controls.Find("Cmb_DueType", True).OfType(Of ComboBox).Single
+                               For Each Due As String In {"Due Date", "None"}
+                                   Due_Type.SelectedIndex = Due_Type.Items.Cast(Of ItemData).ToList.FindIndex(Function(I) I.ItemData_Name = Due)
+                                   Back_Office.Type_Key(Frm, Nothing, Keys.Control Or Keys.Shift Or Keys.D1)
+                               Next
+                               Approve(987612)
+                               Assert.Equal(2, CInt(Con.GetValue_Params("Select count(*) from Tran_Out_Distributor_Approval where Out_App_Distcode in (@P0, @P1)", 987612, 987613)))
+                               Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("FrmOutPending - "))
+                           End Sub)
+    End Sub
 End Class
