@@ -15,3 +15,12 @@ BEGIN
   INSERT INTO MibeVan_HQ..Tran_Sales_Dtl SELECT * FROM Tran_Sales_Dtl
 END
 GO
+-- The outlets' batches (015 merges them into Mast_Item_Batch here), whose prices, batch numbers and expiry 012's stock
+-- reports read from MibeVan_HQ, likewise.
+CREATE TRIGGER [dbo].[Trg_Hq_Reports_Batch] ON [dbo].[Mast_Item_Batch] AFTER INSERT, UPDATE, DELETE
+AS
+BEGIN
+  DELETE FROM MibeVan_HQ..Mast_Item_Batch WHERE Batch_Outlet_Code IN (SELECT Batch_Outlet_Code FROM Mast_Item_Batch)
+  INSERT INTO MibeVan_HQ..Mast_Item_Batch SELECT * FROM Mast_Item_Batch
+END
+GO

@@ -231,7 +231,10 @@ CREATE TABLE [dbo].[Mast_Item_Batch] (
   [Batch_Pkd_Dt] datetime NULL,
   [Batch_Addl_Price1] decimal(18,3) NULL,
   [Batch_Addl_Price2] decimal(18,3) NULL,
-  [TS] datetime NULL
+  [TS] datetime NULL,
+  [Batch_Cust_Off_SQ] varchar(250) NULL,
+  [Batch_Cust_Off_FQ] varchar(250) NULL,
+  [Batch_Stock_Class] int NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Item_Type] (
