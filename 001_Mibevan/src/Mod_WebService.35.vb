@@ -81,9 +81,9 @@ Partial Module Mod_WebService
     ''' </summary>
     Public Sub CreateTableTable()
         Sql = "select Case when MT.Table_OrderBy > 0 then MT.Table_OrderBy else 999 end Table_OrderBy"
-        Sql &= ", 0 as Bill_Count"
+        Sql &= ", isnull(T.Bill_Count, 0) as Bill_Count"
         Sql &= ", '1900/01/01' as Bill_Time"
-        Sql &= ", 0 as Bill_No"
+        Sql &= ", isnull(T.MinBill_No, 0) as Bill_No"
         Sql &= ", 0 as Bill_Ref_No "
         Sql &= ", 1 as Bill_Status"
         Sql &= ", 0 as Bill_Steward_Code"

@@ -976,11 +976,10 @@ Public Class FrmTable
                         ' time dine-in is chosen.
                         Lov_Table.Sql_DataView = New DataView(Con.Con_DataSet.Tables("Select_TableLOV"), "", "Table_Id", DataViewRowState.CurrentRows)
                         Lov_Table.Display()
-                    Else
-                        ' The table buttons are built again, as the delivery and takeaway lists
-                        ' are below: each new button reads its table's open ticket (sp_table_status).
-                        Pan_Table.Load_Controls()
                     End If
+                    ' The table buttons are built again, as the delivery and takeaway lists
+                    ' are below: each new button reads its table's open ticket (sp_table_status).
+                    Pan_Table.Load_Controls()
                 ElseIf Val(.Tag & "") = 2 Then
                     Order_Type = Enum_Order_Type.OT_Delivery
                     Service_Type = .name
