@@ -97,6 +97,44 @@ Public Class Table_Customer_Tests
     End Sub
 
     ''' <summary>
+    ''' The tables in list mode (Touch_Pos=2) shown again after T27's ticket is sent (F6): T27's button shows it occupied
+    ''' and its first tap opens it, as does T27 picked from the table list; paid in cash, the first tap on T27 opens a new
+    ''' ticket, whose order F6 saves on T27.
+    ''' </summary>
+    <Fact>
+    Public Sub Table_In_List_Mode_Opens_Its_Sent_Ticket_Then_A_New_One_Once_Billed()
+        Messages.Clear()
+        Free_Table(27)
+        Config_Var_IsTouchPOS_Value = 2
+        Try
+            Using Host As FrmTouch_Host = Login()
+                Start_Session() : Messages.Clear()
+                Sell(Open_Table(Host, "T27"), "Tea")
+                Tender_Key(Host.Sales, "", Keys.F6)
+                Dim Bill As Long = CLng(Value("Select Bill_No from Tran_Ticket_Head where Bill_Table_No = 27"))
+                Assert.Equal("Occupied", Buttons(Host.Tables.Controls.Find("Btn_Table", True)(0)).First(Function(B) B.Name = "27").Selling_Text)
+                Dim Sales As FrmSalesTouch = Open_Table(Host, "T27")
+                Assert.Equal(Bill, DirectCast(Field(Sales, "Panel_Ticket"), Cls_Ticket).Bill_No)
+                Tender_Key(Sales, "", Keys.F12)
+                Dim Lov As ZendeNo.Bp_Lov = Field(Host.Tables, "Lov_Table")
+                Lov.TxtSearch.Text = "T27"
+                Lov.TxtSearch_KeyDown(Lov.TxtSearch, New KeyEventArgs(Keys.Enter))
+                Assert.Equal(Bill, DirectCast(Field(Host.Sales, "Panel_Ticket"), Cls_Ticket).Bill_No)
+                Tender_Key(Host.Sales, "", Keys.F8)
+                Sales = Open_Table(Host, "T27")
+                Assert.Equal(0L, DirectCast(Field(Sales, "Panel_Ticket"), Cls_Ticket).Bill_No)
+                Sell(Sales, "Coffee")
+                Tender_Key(Sales, "", Keys.F6)
+                Assert.Equal(15D, CDec(Value("Select Bill_Net_Amt from Tran_Ticket_Head where Bill_Table_No = 27")))
+                Assert.Empty(Messages)
+            End Using
+        Finally
+            Config_Var_IsTouchPOS_Value = 1
+            Free_Table(27)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' T27's sent ticket moved by Change Table to T1 and paid there: the first tap on T27, which it left, opens a new
     ''' ticket, whose order F6 saves on T27.
     ''' </summary>
