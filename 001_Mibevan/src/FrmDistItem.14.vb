@@ -1046,8 +1046,8 @@ Partial Public Class FrmDistItem
             Con.Execute_Params("Exec Sp_Tmp_Item_Stock_Ledger @P0, @P1, @P2", DtpFrmdt.Value.Date, DtpTodt.Value.Date, Val(Txt_ItemCode.Text))
             Dim Opening As Double = Val(Con.GetValue_Params("Select isnull(sum(Stkled_Qty), 0) From Tran_Stock_Ledger with (nolock) Where Stkled_Tran_Dt < @P0 and Stkled_Item_Code = @P1 and Stkled_Comp = @P2 and Stkled_Loca = @P3", DtpFrmdt.Value.Date, Val(Txt_ItemCode.Text), Multiple_Company_Code, Multiple_Location_Code) & "")
             Con.Remove_DataTable("Item_Stock_Ledger", False)
-            Con.Fill_DataSet_Params("Select Stkled_Tran_Dt, Bill_time, Tran_Ref_Desc, Stkled_Qty, Ctr_code, User_Id From Tmp_Report_Stock_Ledger Where Stkled_Comp = @P0 and Stkled_Loca = @P1", "Item_Stock_Ledger", Multiple_Company_Code, Multiple_Location_Code)
-            Dim Dv As New DataView(Con.Con_DataSet.Tables("Item_Stock_Ledger"), "", "Stkled_Tran_Dt", DataViewRowState.CurrentRows)
+            Con.Fill_DataSet_Params("Select Sno, Stkled_Tran_Dt, Bill_time, Tran_Ref_Desc, Stkled_Qty, Ctr_code, User_Id From Tmp_Report_Stock_Ledger Where Stkled_Comp = @P0 and Stkled_Loca = @P1", "Item_Stock_Ledger", Multiple_Company_Code, Multiple_Location_Code)
+            Dim Dv As New DataView(Con.Con_DataSet.Tables("Item_Stock_Ledger"), "", "Sno", DataViewRowState.CurrentRows)
             With Dgv_Item
                 .Rows.Clear()
                 .RowCount = Dv.Count + 2

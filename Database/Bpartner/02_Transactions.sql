@@ -2133,7 +2133,8 @@ CREATE TABLE [dbo].[Tran_Stock_Ledger] (
   [DorrevikLed_Tran_No] bigint NULL,
   [DorrevikLed_Tran_Type] int NULL,
   [DorrevikLed_Tran_Slno] varchar(250) NULL,
-  [stkled_tran_no] bigint NULL
+  [stkled_tran_no] bigint NULL,
+  [Stkled_AutoId] bigint IDENTITY(1,1) NOT NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Ticket_Dtl] (

@@ -277,7 +277,7 @@ BEGIN
 END
 GO
 -- An item's (or, with the _all form, every item's) ledger rows of the period in
--- Tmp_Report_Stock_Ledger, numbered in date order, each with the item's opening quantity.
+-- Tmp_Report_Stock_Ledger, numbered by day, a day's rows in the order they were made, each with the item's opening quantity.
 CREATE PROCEDURE [dbo].[Sp_Tmp_Item_Stock_Ledger] @From_Date datetime, @To_Date datetime, @Item_Code int
 AS
 BEGIN
@@ -286,8 +286,8 @@ BEGIN
   SELECT l.Stkled_Tran_Dt, l.Stkled_Tran_Dt AS Bill_Time
     , isnull((SELECT max(r.Tran_Ref_Desc) FROM Tran_Ref_Master r WHERE r.Tran_Ref_Tran_Id = l.stkled_tran_type), 'Transaction ' + cast(l.stkled_tran_type AS varchar(10))) AS Tran_Ref_Desc
     , l.Stkled_Qty, cast('' AS varchar(250)) AS Ctr_Code, cast('' AS varchar(100)) AS User_Id, l.Stkled_Comp, l.Stkled_Loca
-    , row_number() OVER (ORDER BY l.Stkled_Item_code, l.Stkled_Tran_Dt, l.stkled_tran_no) AS Sno, l.Stkled_Item_code, l.stkled_tran_no AS Ref_No
-    , cast(l.stkled_tran_type AS varchar(10)) + '/' + cast(l.stkled_tran_no AS varchar(20)) AS stkled_autoid
+    , row_number() OVER (ORDER BY l.Stkled_Item_code, cast(l.Stkled_Tran_Dt AS date), l.Stkled_AutoId) AS Sno, l.Stkled_Item_code, l.stkled_tran_no AS Ref_No
+    , l.Stkled_AutoId AS stkled_autoid
     , isnull((SELECT sum(o.Stkled_Qty) FROM Tran_Stock_Ledger o WHERE o.Stkled_Item_code = l.Stkled_Item_code AND o.Stkled_Tran_Dt < @From_Date), 0) AS Open_Qty
   INTO Tmp_Report_Stock_Ledger
   FROM Tran_Stock_Ledger l

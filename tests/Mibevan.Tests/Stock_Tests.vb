@@ -376,6 +376,37 @@ Public Class Stock_Tests
     End Sub
 
     <Fact>
+    Public Sub Item_Stock_Ledger_Runs_In_The_Order_The_Entries_Were_Made()
+        Add_Bulk_And_Packs()
+        ' The bulk's 10 came in under a higher entry number than the combo made after it today.
+        Con.Execute_Params("Update Tran_Stock_Ledger set stkled_tran_no = @P0 where Stkled_Item_code = @P0", Bulk)
+        Dim Frm As FrmOpening = Nothing, Ledger As Form = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4016), FrmOpening)
+                Application.DoEvents()
+                Enter_Line(Frm, "B987711", "3")
+                Back_Office.Type_Key(Frm.TxtItemId, "K987713")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "K987713")
+                Frm.TxtQty.Text = "1"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F9)
+                ' 4022: the bulk's running stock is opening 0, 10 in, 3 out to the combo, closing 7.
+                Ledger = Back_Office.Open_Menu(4022)
+                Application.DoEvents()
+                Dim Ctl = Function(Name As String) Ledger.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Ledger)
+                Back_Office.Type_Key(CType(Ctl("Txt_ItemName"), Control), "Test bulk 987711")
+                Back_Office.Type_Key(CType(Ctl("Lov_Item"), ZendeNo.Bp_Lov).TxtSearch, "Test bulk 987711")
+                CType(Ctl("But_Load"), Button).PerformClick()
+                Assert.Equal({0.0, 10.0, 7.0, 7.0}, CType(Ctl("Dgv_Item"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(R) Val(R.Cells("Clo_Qty").Value & "")))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            If Ledger IsNot Nothing Then Ledger.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Price_Change_Of_A_Batch_Is_Listed_By_The_Price_Change_Report()
         Add_Bulk_And_Packs()
         Dim Frm As FrmRateEdit = Nothing
