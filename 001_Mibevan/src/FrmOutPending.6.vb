@@ -286,12 +286,13 @@ Partial Public Class FrmOutPending
             Dim BmBk1 As CurrencyManager = CType(BindingContext(Bp_OutDtl.DataSource), CurrencyManager)
 
             ' Mono's grid refuses to hide the row at the currency manager's position even while
-            ' binding is suspended, so the position first goes to the party's first row, which stays.
+            ' binding is suspended, so the position first goes to the party's first row, which stays;
+            ' that row is made visible first, as the position does not move to a row another party's view hid.
             ' With no row of the party there (its bills all approved) some row still holds the
             ' position, so the grid itself is hidden in place of the rows.
             Dim Row_Found As Boolean = False
             For I As Integer = 0 To Bp_OutDtl.RowCount - 1
-                If Val(Bp_OutDtl.Item("Code", I).Value) = Val(Code) Then BmBk1.Position = I : Row_Found = True : Exit For
+                If Val(Bp_OutDtl.Item("Code", I).Value) = Val(Code) Then Bp_OutDtl.Rows(I).Visible = True : BmBk1.Position = I : Row_Found = True : Exit For
             Next
             Bp_OutDtl.Visible = Row_Found
             If Row_Found = False Then Exit Sub

@@ -417,4 +417,20 @@ Public Class Accounts_Tests
                                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("FrmOutPending - "))
                            End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Payment_Approval_Shows_Each_Distributors_Bill_With_No_Box_Clicking_From_One_To_The_Other_And_Back()
+        On_Approval_Screen(Sub(Frm, Closer)
+                               ' Each distributor clicked in turn, both ways twice: each shows its own bill alone, with no box.
+                               For Each Code As Long In {987613L, 987612L, 987613L, 987612L, 987613L}
+                                   Frm.Bp_OutSum.CurrentCell = Frm.Bp_OutSum.Rows.Cast(Of DataGridViewRow).Single(Function(R) Val(R.Cells("Code").Value & "") = Code).Cells("Name")
+                                   Assert.Equal({Code}, Bills_Shown(Frm))
+                               Next
+                               Assert.False(Closer.Texts.Any(Function(T) T.Contains("FrmOutPending - ")), String.Join(" / ", Closer.Texts))
+                               ' The bill shown is still approved with its tick and F1.
+                               Frm.Bp_OutDtl.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Visible).Cells(0).Value = 1
+                               Back_Office.Type_Key(Frm, Nothing, Keys.F1)
+                               Assert.Equal(450D, CDec(Con.GetValue_Params("Select Out_App_RefAmt from Tran_Out_Distributor_Approval where Out_App_Distcode = @P0", 987613)))
+                           End Sub)
+    End Sub
 End Class
