@@ -66,7 +66,8 @@ Partial Module Mod_WebService
                                     ' Without formulas the totals are fixed. For example, Qty
                                     ' 3 at Rate 12.5 with Tax_Amt 4 gives Amount 37.5 and
                                     ' Net_Amt 41.5, and NetCost takes the same value as
-                                    ' Net_Amt.
+                                    ' Net_Amt (a unit's cost once the step below divides it,
+                                    ' as it does for a purchase or an opening stock line).
                                     Qty = Val(Get_Item_Grid_Value(Sender, RowIndex, m_ColName, EditingText, Row, "Qty"))
                                     Qty_Meter = 0
                                     If .Get_Column_Index("Meter") >= 0 Then
@@ -242,7 +243,7 @@ Partial Module Mod_WebService
                                 ' Conv_Qty + FreeQty. A zero unit count is taken as 1, and the
                                 ' result is kept to 4 places. For example, 1100 / (10 * 12 +
                                 ' 10) gives 8.4615.
-                                If m_TransType = ClsTransaction.Transaction.Nt_PurchaseOrder Or m_TransType = ClsTransaction.Transaction.Nt_Purchase Or m_TransType = ClsTransaction.Transaction.Nt_Receipt_Note Or m_TransType = ClsTransaction.Transaction.Nt_StockTransferIn Then
+                                If m_TransType = ClsTransaction.Transaction.Nt_PurchaseOrder Or m_TransType = ClsTransaction.Transaction.Nt_Purchase Or m_TransType = ClsTransaction.Transaction.Nt_Receipt_Note Or m_TransType = ClsTransaction.Transaction.Nt_StockTransferIn Or m_TransType = ClsTransaction.Transaction.Nt_OpeningStock Then
                                     ' This is skipped while NetCost itself is being edited, so
                                     ' the typed value is kept.
                                     If ColIndex <> .Get_Column_Index("NetCost") Then
