@@ -609,4 +609,40 @@ Public Class Stock_Tests
             Remove()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Opening_Stock_Saves_A_Units_Cost_In_Each_Cost_Column()
+        Remove_Items()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Pur_TaxCode, Item_Sal_TaxCode)" &
+                           " values (@P0, 'B987711', 'Test bulk 987711', 1, 1, 40, 40, 50, 55, 1, 1)", Bulk)
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4001), FrmOpening)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                If Frm.Bp_Item.CurrentCell.RowIndex = 0 Then Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 1)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                For Each Col_Text In {({"Qty", "10"}), ({"Rate", "8"})}
+                    Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item(Col_Text(0), 0)
+                    Frm.Bp_Item.BeginEdit(True)
+                    Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Col_Text(1))
+                Next
+                ' 10 at 8: the line's Net Cost is a unit's 8, its amount 80.
+                Assert.Equal({8.0, 80.0}, {Val(Frm.Bp_Item.Item("NetCost", 0).Value & ""), Val(Frm.Bp_Item.Item("Net_Amt", 0).Value & "")})
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+                ' Each cost column holds 8 (was Pur_Taxable 80), profit and ROI at selling 50 are from 8.
+                Assert.Equal({10.0, 8.0, 8.0, 84.0, 525.0, 8.0}, {
+                    Value("Select sum(BatchDtl_Cur_Stock) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Bulk),
+                    Value("Select max(BatchDtl_Pur_Cost) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Bulk),
+                    Value("Select max(BatchDtl_Pur_Taxable) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Bulk),
+                    Value("Select max(BatchDtl_Profit) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Bulk),
+                    Value("Select max(BatchDtl_ROI) from Mast_Item_Batch_Dtl where BatchDtl_Item_Code = @P0", Bulk),
+                    Value("Select max(Open_Taxable_Cost) from Tran_Open_Dtl where Open_Item_Code = @P0", Bulk)})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
 End Class
