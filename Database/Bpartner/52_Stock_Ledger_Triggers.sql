@@ -220,6 +220,17 @@ BEGIN
   FROM inserted i WHERE Tran_Stock_Ledger.Stkled_Batchdtl_Code = i.BatchDtl_Code AND Tran_Stock_Ledger.stkled_tran_type = 128 AND Tran_Stock_Ledger.Stkled_Loca IS NULL
 END
 GO
+-- The entries whose screens move only their batch's total (purchase return 13, the repack's bulk out 32, stock update
+-- 34, wastage 37, damage 131): the detail rows the ledger posts them to move with it, so each row's stock stays its
+-- ledger balance, which a later split or combo draws and costs by (FrmOpening's Issue_Batch_Stock).
+CREATE TRIGGER [dbo].[Trg_Stkled_BatchDtl_Stock] ON [dbo].[Tran_Stock_Ledger] AFTER INSERT
+AS
+BEGIN
+  UPDATE Mast_Item_Batch_Dtl SET BatchDtl_Cur_Stock = isnull(BatchDtl_Cur_Stock, 0) + i.Stkled_Qty, TS = getdate()
+  FROM inserted i WHERE Mast_Item_Batch_Dtl.BatchDtl_Code = i.Stkled_Batchdtl_Code AND Mast_Item_Batch_Dtl.BatchDtl_Item_Code = i.Stkled_Item_code
+    AND (i.stkled_tran_type IN (13, 34, 37, 131) OR (i.stkled_tran_type = 32 AND i.Stkled_Qty < 0))
+END
+GO
 CREATE TRIGGER [dbo].[Trg_Stkled_Purchase_Head] ON [dbo].[Tran_Purc_Head] AFTER INSERT
 AS
 BEGIN

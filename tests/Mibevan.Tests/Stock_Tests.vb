@@ -332,6 +332,60 @@ Public Class Stock_Tests
         End Try
     End Sub
 
+    ''' <summary>The bulk item picked into a new stock update (4002) or wastage (4006), Qty typed and saved with F2.</summary>
+    Private Shared Sub Enter_Count(ByVal Menu_Id As Integer, ByVal Qty As String)
+        Dim Frm As FrmStockUpdate = CType(Back_Office.Open_Menu(Menu_Id), FrmStockUpdate)
+        Try
+            Application.DoEvents()
+            Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+            Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+            Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+            Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 0)
+            Frm.Bp_Item.BeginEdit(True)
+            Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Qty)
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Stock_Update_And_Wastage_Move_The_Detail_Rows_A_Later_Split_Draws()
+        Add_Bulk_And_Packs()
+        ' A later receipt of 2 at 50 into the bulk batch (a newer detail row), as above.
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
+        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+        ' The detail rows of the bulk and its pack whose stock is not their stock ledger balance.
+        Dim Rows_Off_Ledger = Function() Value("Select count(*) from Mast_Item_Batch_Dtl d where BatchDtl_Item_Code in (@P0, @P1) and isnull(BatchDtl_Cur_Stock, 0) <>" &
+                                               " isnull((Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Batchdtl_Code = d.BatchDtl_Code), 0)", Bulk, Pack1)
+        Dim Frm As FrmOpening = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                ' 9 counted of 12 (3 off the older row at 40), 10 counted of 9 (1 onto the newer at 50), 2 wasted (off the older).
+                Enter_Count(4002, "9") : Enter_Count(4002, "10") : Enter_Count(4006, "2")
+                Assert.Equal({0.0, 5.0}, {Rows_Off_Ledger(), Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = @P0", Bulk)})
+                ' A split of 6 into 10 packs draws the 5 at 40 and 1 at 50, the rows the stock ledger takes them from.
+                Frm = CType(Back_Office.Open_Menu(4012), FrmOpening)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.TxtItemId, "B987711")
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+                Frm.TxtQty.Text = "6"
+                Enter_Line(Frm, "K987712", "10")
+                Ctrl_Key(Frm, Keys.F5)
+                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Stock not available"))
+                ' 4005's stock value is what it was (5 x 40 + 3 x 50): 2 x 50 left, the 10 packs at 250 / 10.
+                Dim Lines As DataRow() = Reports_Tests.Report_Rows(4005, "ProdLedSum", "Item_Code in (" & Bulk & ", " & Pack1 & ")")
+                Assert.Equal({0.0, 12.0, 350.0}, {Rows_Off_Ledger(), Lines.Sum(Function(R) Val(R("clo_qty") & "")), Lines.Sum(Function(R) Val(R("clo_amt") & ""))})
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Stock_Combo_Packs_Its_Items_Out_Of_Their_Batches()
         Add_Bulk_And_Packs()
