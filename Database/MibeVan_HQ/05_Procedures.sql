@@ -23,7 +23,8 @@ BEGIN
     , sum(case when l.Stkled_Tran_Dt >= @From_Date and l.Stkled_Qty < 0 then -l.Stkled_Qty else 0 end * (isnull(bd.BatchDtl_Pur_Taxable, 0) + isnull(bd.BatchDtl_Pur_Tax_Amt, 0))) AS trn_Netamt_out
     , sum(l.Stkled_Qty * (isnull(bd.BatchDtl_Pur_Taxable, 0) + isnull(bd.BatchDtl_Pur_Tax_Amt, 0))) AS clo_Netamt
     , max(isnull(bd.BatchDtl_Pur_Taxable, 0)) AS BatchDtl_Pur_Net_WTHOUT_Tax, max(isnull(bd.BatchDtl_Pur_Taxable, 0) + isnull(bd.BatchDtl_Pur_Tax_Amt, 0)) AS BatchDtl_Pur_Net_WTH_Tax
-    , max(isnull(b.Batch_Mrp, 0)) AS Batch_Latest_MRP, max(isnull(b.Batch_Selling, 0)) AS Batch_Latest_Selling
+    , (SELECT isnull(max(lb.Batch_Mrp), 0) FROM Mast_Item_Batch lb WHERE lb.Batch_Code = max(bd.BatchDtl_Batch_Code) AND lb.Batch_Outlet_Code = bd.BatchDtl_Outlet_Code) AS Batch_Latest_MRP
+    , (SELECT isnull(max(lb.Batch_Selling), 0) FROM Mast_Item_Batch lb WHERE lb.Batch_Code = max(bd.BatchDtl_Batch_Code) AND lb.Batch_Outlet_Code = bd.BatchDtl_Outlet_Code) AS Batch_Latest_Selling
   INTO Tmp_Stock_ledger
   FROM Bpartner_Hq..Tran_Stock_Ledger l
   LEFT OUTER JOIN Bpartner_Hq..Mast_Item_Batch_Dtl bd ON bd.BatchDtl_Code = l.Stkled_Batchdtl_Code AND bd.BatchDtl_Outlet_Code = l.DorrevikLed_Outlet_Code

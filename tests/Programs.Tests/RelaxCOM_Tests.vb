@@ -28,7 +28,7 @@ Public Class RelaxCOM_Tests
             For Each Rows In {"Bpartner_Hq..Tran_Sales_Head where Bill_Outlet_Code", "Bpartner_Hq..Tran_Sales_Dtl where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
                               "Bpartner_Hq..Mast_Item_Batch where Batch_Outlet_Code", "MibeVan_HQ..Mast_Item_Batch where Batch_Outlet_Code", "Bpartner_Hq..Tran_Stock_Ledger where DorrevikLed_Outlet_Code", "Bpartner..Tran_Stock_Ledger where Stkled_Item_code", "Bpartner..Mast_Item_Batch_Dtl where BatchDtl_Code", "Bpartner..Mast_Item_Batch where Batch_Code",
                               "Bpartner_Hq..Tran_Stock_Ledger where Stkled_Batchdtl_Code", "Bpartner..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Branch where Branch_Code", "Bpartner..Mast_Branch where Branch_Code"}
-                Run_Sql("delete from " & Rows & " in (@p0, @p1)", Branch, Branch + 1)
+                Run_Sql("delete from " & Rows & " in (@p0, @p1, @p2)", Branch, Branch + 1, Branch + 2)
             Next
         End Try
     End Sub
@@ -232,14 +232,15 @@ Public Class RelaxCOM_Tests
                 For Each Db In {"MibeVan_HQ", "Bpartner"}
                     Run_Sql("insert into " & Db & "..Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@p0, @p1, @p1, 1)", Branch + 1, "T" & Branch + 1)
                 Next
-                For Each Item In {New With {.Code = Branch, .Qty = 4}, New With {.Code = Branch + 1, .Qty = 2}}
-                    Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Item.Code, "I" & Item.Code)
-                    Run_Sql("insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code) values (@p0, @p0); insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code) values (@p0, @p0, @p0)", Item.Code)
-                    Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p0, @p0, 1, @p2, @p2)", Item.Code, #1/10/2001#, Item.Qty)
+                ' Item Branch also has a later batch Branch + 2 (1 in), priced 5 below its first: valued at the latest batch's price.
+                For Each Item In {New With {.Code = Branch, .Batch = Branch, .Qty = 4}, New With {.Code = Branch + 1, .Batch = Branch + 1, .Qty = 2}, New With {.Code = Branch, .Batch = Branch + 2, .Qty = 1}}
+                    If Item.Batch = Item.Code Then Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Item.Code, "I" & Item.Code)
+                    Run_Sql("insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code) values (@p1, @p0); insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code) values (@p1, @p1, @p0)", Item.Code, Item.Batch)
+                    Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p3, @p3, 1, @p2, @p2)", Item.Code, #1/10/2001#, Item.Qty, Item.Batch)
                 Next
                 ' Each outlet's MRP and selling (the second item's one more), collected by 015 there; then its stock report on each.
                 For Each Outlet In {New With {.Code = Branch, .Mrp = 15, .Selling = 12}, New With {.Code = Branch + 1, .Mrp = 20, .Selling = 18}}
-                    Run_Sql("update Mast_Item_Batch set Batch_Mrp = @p1 + Batch_Code - @p0, Batch_Selling = @p2 + Batch_Code - @p0, TS = getdate() where Batch_Code in (@p0, @p0 + 1)", Branch, Outlet.Mrp, Outlet.Selling)
+                    Run_Sql("update Mast_Item_Batch set Batch_Mrp = @p1 + Batch_Code - @p0, Batch_Selling = @p2 + Batch_Code - @p0, TS = getdate() where Batch_Code in (@p0, @p0 + 1); update Mast_Item_Batch set Batch_Mrp = @p1 - 5, Batch_Selling = @p2 - 5, TS = getdate() where Batch_Code = @p0 + 2", Branch, Outlet.Mrp, Outlet.Selling)
                     As_Outlet(Outlet.Code, CLng(Run_Sql("select isnull(max(Bill_No), 0) + 1 from Tran_Sales_Head")), Sub() Sync_To_Hq(Outlet.Code, "Mast_Item_Batch.xml", "Tran_Stock_Ledger_20010110.xml"))
                 Next
                 For Each Outlet In {New With {.Code = Branch, .Mrp = 15, .Selling = 12}, New With {.Code = Branch + 1, .Mrp = 20, .Selling = 18}}
@@ -249,7 +250,7 @@ Public Class RelaxCOM_Tests
                         For Each Stock_On In {New With {.Index = 5, .Price = Outlet.Mrp}, New With {.Index = 4, .Price = Outlet.Selling}}
                             Frm.CmbDorrevikOn.SelectedIndex = Stock_On.Index
                             Dim Stock = Open_Report(Frm, #1/10/2001#, #1/10/2001#, "DorrevikProdSum")
-                            Assert.Equal({4.0 * Stock_On.Price, 2.0 * (Stock_On.Price + 1)}, {CDbl(Report_Row(Stock, "Item_Id", "I" & Branch).Cells("clo_amt").Value), CDbl(Report_Row(Stock, "Item_Id", "I" & Branch + 1).Cells("clo_amt").Value)})
+                            Assert.Equal({5.0 * (Stock_On.Price - 5), 2.0 * (Stock_On.Price + 1)}, {CDbl(Report_Row(Stock, "Item_Id", "I" & Branch).Cells("clo_amt").Value), CDbl(Report_Row(Stock, "Item_Id", "I" & Branch + 1).Cells("clo_amt").Value)})
                         Next
                         Assert.Empty(Closer.Texts)
                     End Using
