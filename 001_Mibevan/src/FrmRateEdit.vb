@@ -140,7 +140,7 @@ Partial Public Class FrmRateEdit
                                                             Val(Old("Batch_WS_Price1") & ""), Val(TxtWsPrice1.Text), Val(Old("Batch_Ws_Price2") & ""), Val(TxtWsPrice2.Text),
                                                             Val(Old("Batch_WS_Price3") & ""), Val(TxtWsPrice3.Text))
             If Msg <> "" Then Throw New Exception(Msg)
-            Con.Execute_Params("Update Mast_Item_Batch set Batch_Selling = @P0, Batch_Mrp = @P1, Batch_WS_Price1 = @P2, Batch_Ws_Price2 = @P3, Batch_WS_Price3 = @P4 where " & If(Single_Price, "Batch_Item_Code = @P6", "Batch_Code = @P5"),
+            Con.Execute_Params("Update Mast_Item_Batch set Batch_Selling = @P0, Batch_Mrp = @P1, Batch_WS_Price1 = @P2, Batch_Ws_Price2 = @P3, Batch_WS_Price3 = @P4, Ts = getdate() where " & If(Single_Price, "Batch_Item_Code = @P6", "Batch_Code = @P5"),
                                Val(TxtNewSelling.Text), Val(TxtNewMrp.Text), Val(TxtWsPrice1.Text), Val(TxtWsPrice2.Text), Val(TxtWsPrice3.Text), Val(TxtBatchCode.Text), Val(TxtItemCode.Text))
             Con.Execute_Params("Update Mast_Item set Item_Selling = @P0, Item_Mrp = @P1 where Item_Code = @P2", Val(TxtNewSelling.Text), Val(TxtNewMrp.Text), Val(TxtItemCode.Text))
             Bp_Confirm("Price of " & TxtItemName.Text & " updated", "Price Change", MessageBoxIcon.Information)

@@ -438,6 +438,9 @@ Public Class Stock_Tests
     <Fact>
     Public Sub Price_Change_Of_A_Batch_Is_Listed_By_The_Price_Change_Report()
         Add_Bulk_And_Packs()
+        ' The outlet's stock as 015 collected it just now (Sync_Ts), the batch stamped by then.
+        Dim Collected As Object = Con.GetValue("Select Sync_Ts from Sync_Tran where Sync_Type = 1")
+        Con.Execute_Params("Delete from Sync_Tran where Sync_Type = 1; Insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (1, getdate(), 0); Update Mast_Item_Batch set TS = (Select Sync_Ts from Sync_Tran where Sync_Type = 1) where Batch_Code = @P0", Bulk)
         Dim Frm As FrmRateEdit = Nothing
         Try
             Using Closer As New Modal_Closer
@@ -451,6 +454,10 @@ Public Class Stock_Tests
                 Frm.FuncKey_2.PerformClick()
             End Using
             Assert.Equal(52.0, Value("Select Batch_Selling from Mast_Item_Batch where Batch_Code = @P0", Bulk))
+            ' The next collection (Sp_Hq_Stock, as 015 calls it at the outlet) sends the batch at its new prices.
+            Con.Remove_DataTable("Hq_Stock_Test", False)
+            Con.Fill_DataSet_Sp("Sp_Hq_Stock", "Hq_Stock_Test")
+            Assert.Equal({52.0, 56.0}, Con_DataSet.Tables("Hq_Stock_Test").Select("Batch_Code = " & Bulk).Select(Function(R) {Val(R("Batch_Selling") & ""), Val(R("Batch_Mrp") & "")}).Single)
             ' The price change report (4017) lists the batch's old and new prices.
             Dim Report As FrmRep_Stock = CType(Back_Office.Open_Menu(4017), FrmRep_Stock)
             Back_Office.Type_Key(Report, Nothing, Keys.F5)
@@ -461,6 +468,8 @@ Public Class Stock_Tests
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Con.Execute_Params("Delete from Audit_Rate_Edit where RE_Item_Code = @P0", Bulk)
+            Con.Execute_Params("Delete from Sync_Tran where Sync_Type = 1")
+            If Collected IsNot Nothing Then Con.Execute_Params("Insert into Sync_Tran (Sync_Type, Sync_Ts, Sync_Max_No) values (1, @P0, 0)", Collected)
             Remove_Items()
         End Try
     End Sub
