@@ -208,6 +208,14 @@ Public Class Stock_Tests
         Add_Opening_Ledger()
     End Sub
 
+    ''' <summary>A later receipt of 2 at 50 into the bulk batch: a newer detail row, in the stock ledger.</summary>
+    Private Shared Sub Add_Later_Receipt()
+        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
+        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+    End Sub
+
     ''' <summary>The bulk item's 10 in the stock ledger, as the seed enters its batches' stock (opening, type 33).</summary>
     Private Shared Sub Add_Opening_Ledger()
         Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
@@ -307,10 +315,7 @@ Public Class Stock_Tests
     Public Sub Stock_Split_Brings_Its_Packs_In_At_The_Cost_Of_The_Rows_It_Draws()
         Add_Bulk_And_Packs()
         ' A later receipt of 2 at 50 into the bulk batch (a newer detail row): the split draws from the older row at 40.
-        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
-        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
-        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
-                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+        Add_Later_Receipt()
         Dim Frm As FrmOpening = Nothing
         Try
             Using Closer As New Modal_Closer
@@ -352,11 +357,7 @@ Public Class Stock_Tests
     <Fact>
     Public Sub Stock_Update_And_Wastage_Move_The_Detail_Rows_A_Later_Split_Draws()
         Add_Bulk_And_Packs()
-        ' A later receipt of 2 at 50 into the bulk batch (a newer detail row), as above.
-        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
-        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
-        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
-                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+        Add_Later_Receipt()
         ' The detail rows of the bulk and its pack whose stock is not their stock ledger balance.
         Dim Rows_Off_Ledger = Function() Value("Select count(*) from Mast_Item_Batch_Dtl d where BatchDtl_Item_Code in (@P0, @P1) and isnull(BatchDtl_Cur_Stock, 0) <>" &
                                                " isnull((Select sum(Stkled_Qty) from Tran_Stock_Ledger where Stkled_Batchdtl_Code = d.BatchDtl_Code), 0)", Bulk, Pack1)
@@ -390,10 +391,7 @@ Public Class Stock_Tests
     Public Sub Stock_Combo_Packs_Its_Items_Out_Of_Their_Batches()
         Add_Bulk_And_Packs()
         ' A later receipt of 2 at 50 into the bulk batch (a newer detail row): the combo draws from the older row first.
-        Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
-        Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
-        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
-                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+        Add_Later_Receipt()
         Dim Frm As FrmOpening = Nothing
         Try
             Using Closer As New Modal_Closer
