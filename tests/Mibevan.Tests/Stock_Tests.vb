@@ -311,6 +311,19 @@ Public Class Stock_Tests
         End Try
     End Sub
 
+    ''' <summary>A new stock split (4012) of Qty of the bulk's batch into Packs of the first pack, saved with Ctrl+F5.</summary>
+    Private Shared Function Enter_Split(ByVal Qty As String, ByVal Packs As String) As FrmOpening
+        Dim Frm As FrmOpening = CType(Back_Office.Open_Menu(4012), FrmOpening)
+        Application.DoEvents()
+        Back_Office.Type_Key(Frm.TxtItemId, "B987711")
+        Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+        Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
+        Frm.TxtQty.Text = Qty
+        Enter_Line(Frm, "K987712", Packs)
+        Ctrl_Key(Frm, Keys.F5)
+        Return Frm
+    End Function
+
     <Fact>
     Public Sub Stock_Split_Brings_Its_Packs_In_At_The_Cost_Of_The_Rows_It_Draws()
         Add_Bulk_And_Packs()
@@ -319,14 +332,7 @@ Public Class Stock_Tests
         Dim Frm As FrmOpening = Nothing
         Try
             Using Closer As New Modal_Closer
-                Frm = CType(Back_Office.Open_Menu(4012), FrmOpening)
-                Application.DoEvents()
-                Back_Office.Type_Key(Frm.TxtItemId, "B987711")
-                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
-                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
-                Frm.TxtQty.Text = "3"
-                Enter_Line(Frm, "K987712", "6")
-                Ctrl_Key(Frm, Keys.F5)
+                Frm = Enter_Split("3", "6")
                 ' 4005's stock value is what it was (10 x 40 + 2 x 50): 7 x 40 + 2 x 50 left, the 6 packs at 3 x 40 / 6.
                 Dim Lines As DataRow() = Reports_Tests.Report_Rows(4005, "ProdLedSum", "Item_Code in (" & Bulk & ", " & Pack1 & ")")
                 Assert.Equal({15.0, 500.0}, {Lines.Sum(Function(R) Val(R("clo_qty") & "")), Lines.Sum(Function(R) Val(R("clo_amt") & ""))})
@@ -368,14 +374,7 @@ Public Class Stock_Tests
                 Enter_Count(4002, "9") : Enter_Count(4002, "10") : Enter_Count(4006, "2")
                 Assert.Equal({0.0, 5.0}, {Rows_Off_Ledger(), Value("Select BatchDtl_Cur_Stock from Mast_Item_Batch_Dtl where BatchDtl_Code = @P0", Bulk)})
                 ' A split of 6 into 10 packs draws the 5 at 40 and 1 at 50, the rows the stock ledger takes them from.
-                Frm = CType(Back_Office.Open_Menu(4012), FrmOpening)
-                Application.DoEvents()
-                Back_Office.Type_Key(Frm.TxtItemId, "B987711")
-                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
-                Back_Office.Type_Key(Frm.Lov_Batch.TxtSearch, "")
-                Frm.TxtQty.Text = "6"
-                Enter_Line(Frm, "K987712", "10")
-                Ctrl_Key(Frm, Keys.F5)
+                Frm = Enter_Split("6", "10")
                 Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("Stock not available"))
                 ' 4005's stock value is what it was (5 x 40 + 3 x 50): 2 x 50 left, the 10 packs at 250 / 10.
                 Dim Lines As DataRow() = Reports_Tests.Report_Rows(4005, "ProdLedSum", "Item_Code in (" & Bulk & ", " & Pack1 & ")")
