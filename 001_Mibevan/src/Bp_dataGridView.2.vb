@@ -392,8 +392,8 @@ Reinput_Serial_ItemHistory:
             ElseIf e.Control And e.KeyCode = Keys.V Then
                 If CurrentCell Is Nothing Then Exit Sub
                 If Trim(Item("Name", CurrentRow.Index).Value) = String.Empty Then Exit Sub
-                ' Variant inward starts only from a filled row whose next row is blank.
-                If Trim(Item("Name", CurrentRow.Index + 1).Value) <> String.Empty Then Exit Sub
+                ' Variant inward starts only from a filled row whose next row, if any, is blank.
+                If CurrentRow.Index < Me.Rows.Count - 1 Then If Trim(Item("Name", CurrentRow.Index + 1).Value) <> String.Empty Then Exit Sub
                 If Get_Column_Index("Old_Details") >= 0 Then
                     If Item("Old_Details", CurrentRow.Index).Value <> "" Then
                         If InStr(Item("Old_Details", CurrentRow.Index).Value, "<<TAXDED>>") = 0 Then
