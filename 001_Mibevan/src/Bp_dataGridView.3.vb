@@ -285,7 +285,7 @@ Partial Public Class Bp_dataGridView
             If Allow_RowCol_Change = False Then
                 Exit Sub
             End If
-            CurrentCell.Selected = False
+            If CurrentCell IsNot Nothing Then CurrentCell.Selected = False
             MyBase.OnLostFocus(e)
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "DataGridView_LostFocus", ex, "", MsgBoxStyle.Critical)
@@ -306,7 +306,7 @@ Partial Public Class Bp_dataGridView
             ' Entering the last row appends a row, so one always exists below the current row.
             ' With 3 rows, entering index 2 gives 4 rows. Rows.Add also raises NewRow through
             ' OnRowsAdded.
-            If Me.CurrentRow.Index = Me.RowCount - 1 Then
+            If e.RowIndex = Me.RowCount - 1 Then
                 Rows.Add()
             End If
             Me.Rows(e.RowIndex).DefaultCellStyle.BackColor = UserColourBackColor
