@@ -60,6 +60,8 @@ Partial Public Class Bp_dataGridView : Inherits DataGridView
                 ' When the minimum is derived, the "(" opened here is closed by the ")" appended
                 ' after the unit text.
                 MinVal = "[" & Val(MinPercent) & "%] (" & Val(Me.Item("Shelf_Life_Min", RowCount).Value)
+            Else
+                MinVal = "(" & MinVal
             End If
 
             If Me.Item("Exp_Conf", RowCount).Value = "D" Then
