@@ -71,8 +71,10 @@ Public Class Bp_dataGridViewTotal
 
                 ' The cleared value is pushed to Bill_Calculation before the base key handling
                 ' runs. Edit mode is then opened on the emptied cell.
-                Me(Me.CurrentCell.ColumnIndex, Me.CurrentRow.Index).Value = ""
-                RaiseEvent Bill_Calculation(Me, Me.CurrentCell.ColumnIndex, Me.CurrentRow.Index, "", False)
+                If Not Me.CurrentCell.ReadOnly Then
+                    Me(Me.CurrentCell.ColumnIndex, Me.CurrentRow.Index).Value = ""
+                    RaiseEvent Bill_Calculation(Me, Me.CurrentCell.ColumnIndex, Me.CurrentRow.Index, "", False)
+                End If
 
                 If Me.IsCurrentCellInEditMode = False Then
                     Me.BeginEdit(False)
@@ -296,6 +298,7 @@ Public Class Bp_dataGridViewTotal
 
             MyBase.OnSelectionChanged(e)
         Catch ex As Exception
+            Allow_GridCol_Change = True
             ShowErrorMsg(Me.Name, "DataGridView_SelectionChanged", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
