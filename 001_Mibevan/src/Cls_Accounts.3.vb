@@ -41,7 +41,7 @@ Partial Public Class Cls_Accounts
                 Lcoacode = Val(VouDt(0).Item("SalOrd_Loca") & "")
                 Userid = VouDt(0).Item("User_Id") & ""
                 Counterno = VouDt(0).Item("Ctr_Code") & ""
-                chqdate = CStr(VouDt(0).Item("Bill_Paym_Ref_Date"))
+                chqdate = VouDt(0).Item("Bill_Paym_Ref_Date") & ""
                 If chqdate = "" Then
                     chqdate = "1900-01-01"
                 End If
@@ -112,7 +112,7 @@ Partial Public Class Cls_Accounts
 
                     End If
                     If chqnumber = "" Then
-                        chqdate = CStr(VouDt(count).Item("Bill_Paym_Ref_Date"))
+                        chqdate = VouDt(count).Item("Bill_Paym_Ref_Date") & ""
                         If chqdate = "" Then
                             chqdate = "1900-01-01"
                         End If
@@ -206,7 +206,7 @@ Partial Public Class Cls_Accounts
             Return ex.Message
         Finally
             VouDt.Dispose()
-            Con.Remove_DataTable("Acc_Cust_Receipt")
+            Con.Remove_DataTable("[Sp_Acc_SalesOrder]")
         End Try
     End Function
 
