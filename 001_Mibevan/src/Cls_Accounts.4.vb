@@ -148,6 +148,7 @@ Public Class Cls_Amount_2_Words
         ' Hundred Sixty Seven Only".
         Rupees = "Rupees "
         If Remove_Rupees_Word = True Then Rupees = ""
+        Words = ""
         place(0) = " Thousand "
         place(2) = " Lakh "
         place(4) = " Crore "
@@ -159,6 +160,7 @@ Public Class Cls_Amount_2_Words
         ' The minus sign is dropped, so a negative amount is spelled as positive.
         MyNumber = Replace(MyNumber, "-", "")
 
+        Paisa = ""
         DecimalPlace = InStr(MyNumber, ".")
         ' Convert paisa and set MyNumber to Rupees, if there is a
         ' fractional part.
@@ -187,7 +189,7 @@ Public Class Cls_Amount_2_Words
         End If
         Hundreds = ConvertHundreds(Right(MyNumber, 3))
         ' Insert thousands and more in reverse order.
-        MyNumber = Left(MyNumber, Len(MyNumber) - 3)
+        MyNumber = Left(MyNumber, Math.Max(Len(MyNumber) - 3, 0))
         iCount = 0
         Do While MyNumber <> ""
             ' Convert last 2 digits of MyNumber to words and insert
