@@ -301,11 +301,11 @@ Public Class Cls_Out_Agent
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Prop_Out_Date & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_No)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Seq_No)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Amt)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Dis_Amt)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Dis_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Prop_Out_RefDt & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Replace(Prop_Out_RefNo, "'", "''") & "'"
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefAmt)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefAmt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Paym_Type)
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Prop_Out_Paym_RefDt & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Replace(Prop_Out_Paym_RefNo, "'", "''") & "'"
