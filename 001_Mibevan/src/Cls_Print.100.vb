@@ -38,6 +38,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_WinPrint_Job_27(Sales_Print, New PrintPageEventArgs(ModelG, rect_modelG, rect_PrintArea, pagesetup))
             Sales_Print.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", SalesEst_Print_Ini.Document_Width, PC_Height)
         End If
+        ModelG.Dispose()
+        PrintImage.Dispose()
         AddHandler Sales_Print.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_27
         AddHandler Sales_Print.EndPrint, AddressOf Save_PrintPage_Sales
 
