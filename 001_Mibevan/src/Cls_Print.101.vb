@@ -27,14 +27,14 @@ Partial Public Class Cls_Print
     ''' </summary>
     Private Sub Print_PrintPage_Sales_WinPrint_Job_27(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
         Dim Tmp_String As String, Item_Tax_String As String, Item_Mtr_String As String
-        Dim Item_Is_Remind As Integer, Item_Reminder_Qty As Integer, Count_Pass As Integer
+        Dim Item_Is_Remind As Integer, Item_Reminder_Qty As Integer, Count_Pass As Double
         Dim Offer_Print_String As String, Pass_String_1 As String, Pass_String_4 As String
         Dim SalesMan_Name As String = String.Empty
         Dim RetIdx As Integer
         Dim Item_Print_Count As Integer, Item_Decimal As Integer, Item_Max_Decimal As Integer
         Dim Item_ML As String
         Dim LItemcode As Long
-        Dim Item_Name As String, Item_Lang_Name As String
+        Dim Item_Name As String, Item_Lang_Name As String, Item_List_Name As String
         Dim Item_Rate As Double, Item_Mrp_Rate As Double, Item_DisPerc1 As Double, Item_Disc2Perc As Double
         Dim Cur_Salesman_ID As String
         Dim Item_Qty As Double, Ds_Qty As Double, DeliveredQty As Double, Item_Basic As Double, Item_Disc1 As Double, Item_Disc2 As Double, Item_Exchange_Amt As Double
@@ -88,9 +88,10 @@ Partial Public Class Cls_Print
             ' right edge and a height of 0 uses 50. For example, Image_Left 20 on a 280 px width
             ' gives 260.
             If Sales_Print_Ini.Image <> String.Empty Then
-                Dim Logo As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.Image)
-                Rect_Object_1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Print_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
-                e.Graphics.DrawImage(Logo, Rect_Object_1)
+                Using Logo As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.Image)
+                    Rect_Object_1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Print_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
+                    e.Graphics.DrawImage(Logo, Rect_Object_1)
+                End Using
             End If
 
             Tmp_String = ""
@@ -469,7 +470,7 @@ Partial Public Class Cls_Print
             ' compares equal to "", so no group row comes before the first line.
             For I = 0 To Dv_Dtl.Count - 1
 
-                If Cur_Salesman_ID <> "" And Cur_Salesman_ID <> Trim(Dv_Dtl.Item(I)("SalesMan_id").ToString & "") Then
+                If Cur_Salesman_ID <> "" And Cur_Salesman_ID <> Trim(Dv_Dtl.Item(I)("SalesMan_id").ToString & "") And Val(Dv_Dtl.Item(I)("Bill_Void_Qty").ToString & "") = 0 Then
                     Padding_Y1 = rowRect1_1.Top + rowRect1_1.Height
 
                     rowRect1_1 = New Rectangle(Padding_X1, Padding_Y1, e.MarginBounds.Width * 0.3, Padding_Height1)
@@ -500,7 +501,8 @@ Partial Public Class Cls_Print
                     ' the code passed in. Find returns -1 when nothing matches.
                     RetIdx = Dv_Item.Find(LItemcode)
 
-                    Item_Name = Trim(Dv_Item.Item(RetIdx)("Item_Name").ToString & "")
+                    Item_Name = String.Empty
+                    If RetIdx >= 0 Then Item_Name = Trim(Dv_Item.Item(RetIdx)("Item_Name").ToString & "")
 
                     Item_Qty = Val(Dv_Dtl.Item(I)("Bill_Qty").ToString & "")
                     Ds_Qty = Val(Dv_Dtl.Item(I)("Bill_Free_Qty").ToString & "")
@@ -525,7 +527,7 @@ Partial Public Class Cls_Print
                     ' Reads the batch's variant so its Var_ID can replace the item ID on the
                     ' second row.
                     RetIdx = Dv_Batch.Find(Val(Dv_Dtl.Item(I)("Bill_Batch_Code").ToString & ""))
-                    RetIdx = Dv_Variant.Find(Val(Dv_Batch.Item(RetIdx)("Batch_Variant_Code").ToString & ""))
+                    If RetIdx >= 0 Then RetIdx = Dv_Variant.Find(Val(Dv_Batch.Item(RetIdx)("Batch_Variant_Code").ToString & ""))
 
                     Item_Loc_Name = ""
                     If RetIdx >= 0 Then
@@ -628,10 +630,13 @@ Partial Public Class Cls_Print
                         ' prefixed with the salesman ID when there is one. The numbers go on the
                         ' row below.
                         R2 = New Rectangle(Padding_X1, Padding_Y1, e.MarginBounds.Width, Padding_Height1)
+                        Item_List_Name = Item_Name
 
                         If Item_Lang_Name <> "" Then
                             If Cur_Salesman_ID <> "" Then Item_Lang_Name = Cur_Salesman_ID & "- " & Item_Lang_Name
-                            e.Graphics.DrawString(Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Ft_company_Font.Style), Brushes.Black, R2, Format_Left)
+                            Using Lang_Font As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Ft_company_Font.Style)
+                                e.Graphics.DrawString(Item_Lang_Name, Lang_Font, Brushes.Black, R2, Format_Left)
+                            End Using
                         Else
                             If Cur_Salesman_ID <> "" Then Item_Name = Cur_Salesman_ID & "- " & Item_Name
                             e.Graphics.DrawString(Item_Name, Ft_NameDetail_Font, Brushes.Black, R2, Format_Left)
@@ -880,14 +885,14 @@ Partial Public Class Cls_Print
                         If Val(DeliveredQty) > 0 Then
                             Item_Tax_String = Format(Val(DeliveredQty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If cust_unpaid_Name <> String.Empty Then cust_unpaid_Name = cust_unpaid_Name & vbNewLine
-                            cust_unpaid_Name = cust_unpaid_Name & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Tax_String, 7)
+                            cust_unpaid_Name = cust_unpaid_Name & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Tax_String, 7)
                         End If
                         ' Builds one offer record per line: the line's running count padded to 5,
                         ' the first 20 characters of the offer name and the quantity text, joined
                         ' by "-+-".
                         If Item_Offer_Name <> "" Then
                             If Offer_Print_String <> "" Then Offer_Print_String = Offer_Print_String & vbCrLf
-                            Offer_Print_String = Offer_Print_String & LSet(CStr(Item_Print_Count), 5) & "-+-" & Mid(Item_Offer_Name, 1, 20) & "-+-" & RSet(Item_Tax_String, 7)
+                            Offer_Print_String = Offer_Print_String & LSet(CStr(Item_Print_Count), 5) & "-+-" & Mid(Item_Offer_Name, 1, 20) & "-+-" & RSet(Format(Item_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                         End If
 
                         ' Lines of items marked for reminder whose quantity exceeds the reminder
@@ -898,7 +903,7 @@ Partial Public Class Cls_Print
 
                             Item_Tax_String = Format(Val(Item_Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If Pass_String_4 <> "" Then Pass_String_4 = Pass_String_4 & vbCrLf
-                            Pass_String_4 = Pass_String_4 & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            Pass_String_4 = Pass_String_4 & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
                             Count_Pass = Val(Count_Pass) + Val(Item_Net_Amt)
                         End If
                     Else
@@ -1187,7 +1192,7 @@ Partial Public Class Cls_Print
                     Print_FontSize = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Print_FontSize <= 0 Then Print_FontSize = 12
                     Print_FontBold = (Val(.Print_Bill_Net_Amt(.FontBold)) <> 0)
-                    Print_FontStyle = FontStyle.Bold
+                    Print_FontStyle = FontStyle.Regular
                     If Print_FontBold = True Then Print_FontStyle = FontStyle.Bold
                     Ft_company_Font = New Font(Print_FontName, Print_FontSize, Print_FontStyle)
                 End If
@@ -1392,6 +1397,7 @@ Partial Public Class Cls_Print
 
                 Padding_Y1 = Padding_Y1 + Padding_Height1
 
+                Tmp_String = String.Empty
                 If Dv_Cust.Item(0)("Cust_Id").ToString <> String.Empty Then Tmp_String = "Cust ID : " & Mid(Dv_Cust.Item(0)("Cust_Id").ToString, 1, e.MarginBounds.Width)
                 Rect_Object_1 = New Rectangle(Padding_X1, Padding_Y1, e.MarginBounds.Width, Padding_Height1)
 
@@ -1966,6 +1972,7 @@ Partial Public Class Cls_Print
                 Rect_Object_1 = New Rectangle(Rect_Object_1.Left, Rect_Object_1.Top + Rect_Object_1.Height + 5, Rect_Object_1.Width, Padding_Height1)
                 ' Prints the encoded text under the barcode between asterisks, such as "* 1234 *".
                 Tmp_String = "* " & Barcode.Text & " *"
+                Barcode.Dispose()
 
                 Ft_company_Font = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, Rect_Object_1, Format_Center)
@@ -1975,9 +1982,10 @@ Partial Public Class Cls_Print
             ' falls back to the space up to the right edge and to 50 px.
             If Sales_Print_Ini.FooterImage <> String.Empty Then
                 Padding_Y1 = Padding_Y1 + Sales_Print_Ini.FooterImage_Top
-                Dim Logo As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage)
-                Rect_Object_1 = New Rectangle(Sales_Print_Ini.FooterImage_Left, Padding_Y1, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Print_Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
-                e.Graphics.DrawImage(Logo, Rect_Object_1)
+                Using Logo As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage)
+                    Rect_Object_1 = New Rectangle(Sales_Print_Ini.FooterImage_Left, Padding_Y1, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Print_Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
+                    e.Graphics.DrawImage(Logo, Rect_Object_1)
+                End Using
             End If
             ' The loop runs Bottom_Skip + 1 times, so 0 still adds one 15 px row and 2 adds 45 px
             ' of blank space.
