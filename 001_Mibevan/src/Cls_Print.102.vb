@@ -38,6 +38,9 @@ Partial Public Class Cls_Print
             Print_Doc.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", SalesEst_Print_Ini.Document_Width, CInt(PC_Height))
         End If
 
+        cGraph.Dispose()
+        Print_Bound.Dispose()
+
         'Specify the print routine that will be used to print
         AddHandler Print_Doc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_28
         AddHandler Print_Doc.EndPrint, AddressOf Save_PrintPage_Sales
