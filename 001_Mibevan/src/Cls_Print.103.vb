@@ -90,6 +90,7 @@ Partial Public Class Cls_Print
                 ' 50.
                 rectBox = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, (q - Sales_Print_Ini.Image_Left)), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ItmIm, rectBox)
+                ItmIm.Dispose()
             End If
             '--------------------------------
 
@@ -560,7 +561,7 @@ Partial Public Class Cls_Print
                     ' These values are reset for every row so that one item's settings do not
                     ' carry into the next. HSN defaults to a single space, which the length test
                     ' below treats as no HSN.
-                    DecPoint = 0 : BominNum = 0 : ReminQty = 0 : DescLangStr = String.Empty
+                    DecPoint = 0 : BominNum = 0 : ReminQty = 0 : DescLangStr = String.Empty : ItemCodeStr = "" : SmanName = String.Empty
 
                     HSN = " "
 
@@ -695,9 +696,6 @@ Partial Public Class Cls_Print
                         Else
                             e.Graphics.DrawString(ItemDescStr, ItemNameFont, Brushes.Black, rectFullName, sf)
                         End If
-
-
-                        DescLangStr = "" : ItName = ""
 
 
                         yPos = rectFullName.Top + rectFullName.Height
@@ -946,6 +944,8 @@ Partial Public Class Cls_Print
                             PassStr = PassStr & LSet(Mid(ItName, 1, 18), 18) & "-+-" & RSet(DescStr, 7) & "-+-" & RSet(Format(CDbl(ItemNetAmt), Format_AmtWithPaise), 7)
                             PassBillAmt = Val(PassBillAmt) + Val(ItemNetAmt)
                         End If
+
+                        DescLangStr = "" : ItName = ""
 
 
 
@@ -1218,7 +1218,7 @@ Partial Public Class Cls_Print
                     If Int_Item_Font_Size <= 0 Then Int_Item_Font_Size = 12
                     Int_Item_Font_Bold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) <> 0, True, False)
 
-                    FS = FontStyle.Bold
+                    FS = FontStyle.Regular
                     If Int_Item_Font_Bold = True Then FS = FontStyle.Bold
                     drawFont = New Font(Int_Item_Font_Name, Int_Item_Font_Size, FS)
                 End If
@@ -1767,8 +1767,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectNetAmt, sf)
                     drawFont = New Font(FontName, 8, FontStyle.Regular)
 
+                    yPos = rectBox.Top + rectBox.Height
                 End If
-                yPos = rectBox.Top + rectBox.Height
             End If
 
             'Pass Items Amount & Bill Pass List Print
@@ -1986,13 +1986,16 @@ Partial Public Class Cls_Print
                     c1BarCode.Text = "99" & c1BarCode.Text
                 End If
 
-                e.Graphics.DrawImage(c1BarCode.Image, rectBox)
+                Dim BarImg As Image = c1BarCode.Image
+                e.Graphics.DrawImage(BarImg, rectBox)
+                BarImg.Dispose()
 
                 rectBox = New Rectangle(rectBox.Left, rectBox.Top + rectBox.Height + 5, rectBox.Width, RowRestLine)
 
                 ' The readable text is framed with asterisks, the Code 39 start and stop
                 ' characters.
                 TmpStr = "* " & c1BarCode.Text & " *"
+                c1BarCode.Dispose()
                 drawFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectBox, sfCenter)
             End If
@@ -2006,6 +2009,7 @@ Partial Public Class Cls_Print
                 Dim ItmIm As System.Drawing.Image = CType(Image.FromFile(Sales_Print_Ini.FooterImage), Image)
                 rectBox = New Rectangle(Sales_Print_Ini.FooterImage_Left, yPos, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, (q - Sales_Print_Ini.FooterImage_Left)), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(ItmIm, rectBox)
+                ItmIm.Dispose()
             End If
             '--------------------------------
 
