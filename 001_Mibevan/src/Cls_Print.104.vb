@@ -18,6 +18,8 @@ Partial Public Class Cls_Print
 
         Dim raw_printer As New Bitmap(Convert.ToInt32(Math.Floor(pr.Width)), Convert.ToInt32(Math.Floor(pr.Height)))
         Dim g As Graphics = Graphics.FromImage(raw_printer)
+        g.Dispose()
+        raw_printer.Dispose()
         Dim source As New Rectangle(CInt(pr.X), CInt(pr.Y), CInt(pr.Width), CInt(pr.Height))
         Dim destinationRect As New Rectangle(CInt(pr.X), CInt(pr.Y), CInt(pr.Width), CInt(pr.Height))
 
