@@ -152,11 +152,12 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Image <> String.Empty Then
                 ' The image is loaded from file on every page. A zero width stretches it to the
                 ' right edge of the print area, and a zero height falls back to 50.
-                Dim img As Image = Image.FromFile(Sales_Print_Ini.Image)
+                Using img As Image = Image.FromFile(Sales_Print_Ini.Image)
                 rect_Comp = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, _
                                           IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PrintArea_width - Sales_Print_Ini.Image_Left), _
                                           IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(img, rect_Comp)
+                End Using
             End If
 
             ''******* Compname
@@ -628,6 +629,9 @@ Partial Public Class Cls_Print
             printFont = New System.Drawing.Font(FontName, 8.0, FontStyle.Regular)
             Total_Height = 15
             Dim Vat_Incl As Boolean = True
+            For k = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl.Item(k)("Bill_Formula_Id").ToString & "") <> 13 And Val(Dv_Dtl.Item(k)("Bill_Void_Qty").ToString & "") = 0 Then Vat_Incl = False
+            Next
 
             For i = More_Page_CurRow To Dv_Dtl.Count - 1
                 ' Voided rows are skipped and do not take a serial number.
@@ -656,7 +660,7 @@ Partial Public Class Cls_Print
                     ' infinite or NaN Double rather than throwing; a line with only free quantity
                     ' prints FREE in place of that rate.
                     If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl.Item(i)("Bill_Formula_Id").ToString & "") <> 13 Then
-                        ' Once any row on this page takes this branch, the grand total at the foot
+                        ' Once any non-void row of the bill takes this branch, the grand total at the foot
                         ' also has the bill's tax taken off.
                         Vat_Incl = False
                         Rate = ((Gross_amt) - Vat_Amt) / Qty
@@ -738,10 +742,10 @@ Partial Public Class Cls_Print
                     y1 = rect_Desc.Top + rect_Desc.Height + 2
 
                     ' Page break. The item area ends 23 rows above the pack height, and a row is
-                    ' refused once its top reaches 24 rows above it, so one row of slack stays
+                    ' refused once its top plus its sub-lines reaches 24 rows above it, so one row of slack stays
                     ' above the totals line. With a pack height of 1169 and rows of 15, rows stop
                     ' at 809 and the totals line sits at 824.
-                    If y1 >= PaperSize_Pack_Height - (Total_Height * 24) Then
+                    If y1 + Total_Height * (IIf(Trim(Brand_Name) <> "" Or Trim(Maj_gpname) <> "" Or Trim(Min_gpname) <> "", 1, 0) + IIf(Ser_imei <> "", 1, 0) + IIf(Ser_Battery <> "", 1, 0) + IIf(Ser_Charger <> "", 1, 0) + IIf(Ser_Serial <> "", 1, 0)) >= PaperSize_Pack_Height - (Total_Height * 24) Then
 
                         e.Graphics.DrawLine(Pens.Gray, x1, PaperSize_Pack_Height - (Total_Height * 23), PrintArea_width, PaperSize_Pack_Height - (Total_Height * 23))
 
@@ -779,7 +783,9 @@ Partial Public Class Cls_Print
                     If Regional_Language_Name <> "" Then
                         ' Prop_Regional_Langauge is used as the font family name for the regional
                         ' text.
-                        e.Graphics.DrawString(Regional_Language_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, rect_Desc, sf1)
+                        Using regFont As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style)
+                            e.Graphics.DrawString(Regional_Language_Name, regFont, Brushes.Black, rect_Desc, sf1)
+                        End Using
                     Else
                         e.Graphics.DrawString(item_name, printFont, Brushes.Black, rect_Desc, sf1)
                     End If
@@ -811,6 +817,7 @@ Partial Public Class Cls_Print
 
                     ' Builds a group line with a colon after each non-empty prefix; major A, brand
                     ' B and minor C give A:B:C.
+                    Using boldFont As New Font(printFont.Name, printFont.Size, FontStyle.Bold)
                     If Trim(Brand_Name) <> "" Or Trim(Maj_gpname) <> "" Or Trim(Min_gpname) <> "" Then
                         Temp_str3 = ""
                         Temp_str3 = ""
@@ -837,29 +844,30 @@ Partial Public Class Cls_Print
                         ' Each sub-line moves rect_Desc one row down, and its width runs across
                         ' the numeric columns to the right.
                         rect_Desc = New Rectangle(rect_Desc.Left, rect_Desc.Top + (Total_Height), PrintArea_width - rect_Gross_Amt.Width, Total_Height)
-                        e.Graphics.DrawString(Temp_str3, New Font(printFont.Name, printFont.Size, FontStyle.Bold), Brushes.Black, rect_Desc, sf1)
+                        e.Graphics.DrawString(Temp_str3, boldFont, Brushes.Black, rect_Desc, sf1)
 
                     End If
 
                     If Ser_imei <> "" Then
                         rect_Desc = New Rectangle(rect_Desc.Left, rect_Desc.Top + (Total_Height), PrintArea_width - rect_Gross_Amt.Width, Total_Height)
-                        e.Graphics.DrawString("Imei # " & Ser_imei, New Font(printFont.Name, printFont.Size, FontStyle.Bold), Brushes.Black, rect_Desc, sf1)
+                        e.Graphics.DrawString("Imei # " & Ser_imei, boldFont, Brushes.Black, rect_Desc, sf1)
                     End If
 
                     If Ser_Battery <> "" Then
                         rect_Desc = New Rectangle(rect_Desc.Left, rect_Desc.Top + (Total_Height), PrintArea_width - rect_Gross_Amt.Width, Total_Height)
-                        e.Graphics.DrawString("Battery # " & Ser_Battery, New Font(printFont.Name, printFont.Size, FontStyle.Bold), Brushes.Black, rect_Desc, sf1)
+                        e.Graphics.DrawString("Battery # " & Ser_Battery, boldFont, Brushes.Black, rect_Desc, sf1)
                     End If
 
                     If Ser_Charger <> "" Then
                         rect_Desc = New Rectangle(rect_Desc.Left, rect_Desc.Top + (Total_Height), PrintArea_width - rect_Gross_Amt.Width, Total_Height)
-                        e.Graphics.DrawString("Charger # " & Ser_Charger, New Font(printFont.Name, printFont.Size, FontStyle.Bold), Brushes.Black, rect_Desc, sf1)
+                        e.Graphics.DrawString("Charger # " & Ser_Charger, boldFont, Brushes.Black, rect_Desc, sf1)
                     End If
 
                     If Ser_Serial <> "" Then
                         rect_Desc = New Rectangle(rect_Desc.Left, rect_Desc.Top + (Total_Height), PrintArea_width - rect_Gross_Amt.Width, Total_Height)
-                        e.Graphics.DrawString("Serial # " & Ser_Serial, New Font(printFont.Name, printFont.Size, FontStyle.Bold), Brushes.Black, rect_Desc, sf1)
+                        e.Graphics.DrawString("Serial # " & Ser_Serial, boldFont, Brushes.Black, rect_Desc, sf1)
                     End If
+                    End Using
                 End If
             Next
 
