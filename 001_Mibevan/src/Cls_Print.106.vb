@@ -33,6 +33,8 @@ Partial Public Class Cls_Print
         CPrint.OriginAtMargins = True
         AddHandler CPrint.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_30
         AddHandler CPrint.EndPrint, AddressOf Save_PrintPage_Sales
+        grfx.Dispose()
+        MyBM.Dispose()
         Return CPrint
     End Function
 #End Region
