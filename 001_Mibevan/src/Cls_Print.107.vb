@@ -104,6 +104,7 @@ Partial Public Class Cls_Print
                 ' IIf evaluates both branches before choosing one.
                 Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> Nothing, Sales_Print_Ini.Image_Width, Wid - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> Nothing, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(newImage, Rect)
+                newImage.Dispose()
             End If
             ''Company Name and Address
             Str = ""
@@ -450,6 +451,11 @@ Partial Public Class Cls_Print
             fHead1 = New Font(LanguageFontName, 8, FontStyle.Regular)
             CurWid = 15
 
+            ' Rows printed on earlier pages still count toward the Total line.
+            For j = 0 To More_Page_CurRow - 1
+                If Val(Dv_Dtl.Item(j)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
+                Tot_Amt = Tot_Amt + (Val(Dv_Dtl.Item(j)("Bill_Net_Amt").ToString & "") - Val(Dv_Dtl.Item(j)("Bill_Vat_Amt").ToString & ""))
+            Next
             ' Each page resumes from the row saved by the previous page.
             For CurDet_Index = More_Page_CurRow To Dv_Dtl.Count - 1
 
@@ -475,8 +481,8 @@ Partial Public Class Cls_Print
                 ' The amount without tax is the row net minus its GST. For example, net 1180 with
                 ' GST 180 prints 1000 in both the Taxable Value and Amount columns.
                 Cur_NetAmt = Cur_FinalAmt - Cur_Vat_Amt
-                ' Tot_Amt starts at zero on every call, so the Total line sums only the rows
-                ' reached in this call, not every row of the bill.
+                ' Tot_Amt already holds the rows of earlier pages, so the Total line sums every
+                ' row of the bill.
                 Tot_Amt = Tot_Amt + Cur_NetAmt
                 ' The batch MRP, when the batch is found, replaces the MRP stored on the detail
                 ' row.
@@ -484,7 +490,7 @@ Partial Public Class Cls_Print
                     B_Mrp = Val(Dv_Batch.Item(k)("Batch_Mrp") & "")
                 End If
                 k = Dv_Batch.Find(Val(Dv_Dtl.Item(CurDet_Index)("Bill_Batch_Code").ToString & ""))
-                k = Dv_Variant.Find(Val(Dv_Batch.Item(k)("Batch_Variant_Code").ToString & ""))
+                If k >= 0 Then k = Dv_Variant.Find(Val(Dv_Batch.Item(k)("Batch_Variant_Code").ToString & ""))
                 Dim Cur_ID As String = ""
                 Dim Cur_BrandName As String = ""
                 Dim Cur_StyleName As String = ""
@@ -731,16 +737,15 @@ Partial Public Class Cls_Print
             fHead1 = New Font(LanguageFontName, 8, FontStyle.Regular)
 
             If Prop_Print_Tax_Summary = 0 Then
-                ' This uses the paper size times ScaleHt rather than PaperHt, so in landscape it
-                ' can differ from the other bottom-anchored positions. Each extra tax line in J1
+                ' This uses PaperHt, like the other bottom-anchored positions. Each extra tax line in J1
                 ' moves the box bottom down one row. J1 = 0 gives height - 285, and J1 = 2 gives
                 ' height - 255.
-                Row = CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * ScaleHt - (CurWid * (19 - J1))
+                Row = PaperHt - (CurWid * (19 - J1))
             Else
                 Row = Row + CurWid * 2
                 ' With the tax summary setting on, the box bottom follows the printed content, but
                 ' it is never placed above the default bottom.
-                If Row < (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * ScaleHt - (CurWid * (19 - J1))) Then Row = CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * ScaleHt - (CurWid * (19 - J1))
+                If Row < (PaperHt - (CurWid * (19 - J1))) Then Row = PaperHt - (CurWid * (19 - J1))
             End If
             ' The left and right borders and the bottom line close the summary box from the band
             ' top down to Row.
