@@ -69,6 +69,9 @@ Partial Public Class Cls_Print
             AddHandler .PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_31
             AddHandler .EndPrint, AddressOf Save_PrintPage_Sales
         End With
+        Grap.Dispose()
+        img.Dispose()
+        Printing_Get_height.Dispose()
         Return A4Printing
     End Function
 
