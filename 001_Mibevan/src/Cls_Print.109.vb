@@ -7,9 +7,12 @@ Imports Newtonsoft.Json
 
 Partial Public Class Cls_Print
 
+    Private Sales_Job31_Value_Rect As Rectangle
+
     ''' <summary>
-    ''' Draws one page of the sales bill for a PrintPage event. Only More_Page_CurRow and PC_Height
-    ''' carry over between pages. Every total, counter and font below is a local and starts fresh on
+    ''' Draws one page of the sales bill for a PrintPage event. Only More_Page_CurRow, PC_Height and
+    ''' the amount column kept in Sales_Job31_Value_Rect carry over between pages. Every total,
+    ''' counter and font below is a local and starts fresh on
     ''' each page, so figures such as the item count and the widest quantity decimals cover only the
     ''' rows drawn on the current page.
     ''' </summary>
@@ -142,6 +145,7 @@ Partial Public Class Cls_Print
                     retImage = Image.FromFile(Sales_Print_Ini.Image)
                     recHead = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Pheight - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                     e.Graphics.DrawImage(retImage, recHead)
+                    retImage.Dispose()
                 End If
 
                 '---- Header Info
@@ -322,7 +326,7 @@ Partial Public Class Cls_Print
                 recHead = New Rectangle(Pwidth, CurTop, Pheight * 0.35, CurHeight)
                 pen.DashStyle = Drawing2D.DashStyle.Solid
                 pen.Color = Color.Black
-                e.Graphics.DrawString(titl, ff_Head, Brushes.White, recHead, formatCenter)
+                e.Graphics.DrawString(titl, ff_Head, Brushes.Black, recHead, formatCenter)
 
                 CurStr = Trim(Dv_Head(0).Item("Bill_Ref_No").ToString)
 
@@ -554,6 +558,7 @@ Partial Public Class Cls_Print
                 Pwidth = 0
                 CurTop = 0
                 rec_Desc = New Rectangle(Pwidth, CurTop, Pheight * 0.43, CurHeight)
+                rec_Value = New Rectangle(Sales_Job31_Value_Rect.Left, CurTop, Sales_Job31_Value_Rect.Width, 0)
                 CurHeight = 20
             End If
 
@@ -1026,6 +1031,7 @@ Partial Public Class Cls_Print
             CurTop = rec_tender_type.Top + rec_tender_type.Height + 3
 
             If (CurTop + CurHeight + 5) >= PageHeight And PC_Height <> 0 Then
+                Sales_Job31_Value_Rect = rec_Value
                 e.HasMorePages = True : More_Page_CurRow = I
                 Exit Sub
             End If
@@ -1063,14 +1069,14 @@ Partial Public Class Cls_Print
                     rec_Qty = New Rectangle(rec_Rate.Left + rec_Rate.Width, rec_Rate.Top, Pheight * 0.13, CurHeight)
                     rec_Value = New Rectangle(rec_Qty.Left + rec_Qty.Width, rec_Qty.Top, Pheight * 0.2, CurHeight)
 
-                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Name).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Item_Name, ff_DetDesc, Brushes.Black, rec_Desc, formatLeft)
                         e.Graphics.DrawString(Format(Val(Item_Selling), Format_AmtWithPaise), ff_DetRate, Brushes.Black, rec_Rate, formatRight)
                         e.Graphics.DrawString(Temp_Qty, ff_DetQty, Brushes.Black, rec_Qty, formatRight)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), ff_DetDispAmt, Brushes.Black, rec_Value, formatRight)
 
                     Else
-                        titl = "Discount"
+                        titl = Item_Name
                         e.Graphics.DrawString(titl, ff_DetDesc, Brushes.Black, rec_Desc, formatLeft)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), ff_DetDispAmt, Brushes.Black, rec_Value, formatRight)
 
@@ -1766,11 +1772,14 @@ Partial Public Class Cls_Print
                     C1BarCode1.Text = "99" & C1BarCode1.Text
                 End If
 
-                e.Graphics.DrawImage(C1BarCode1.Image, recHead)
+                Using barImage As Image = C1BarCode1.Image
+                    e.Graphics.DrawImage(barImage, recHead)
+                End Using
                 recHead = New Rectangle(recHead.Left, recHead.Top + recHead.Height + 5, recHead.Width, CurHeight)
                 titl = "* " & C1BarCode1.Text & " *"
                 ff_Head = New Font(Print_Font, 10, FontStyle.Bold)
                 e.Graphics.DrawString(titl, ff_Head, Brushes.Black, recHead, formatCenter)
+                C1BarCode1.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times, so at least one blank 15-high line is always
