@@ -134,6 +134,7 @@ Partial Public Class Cls_Print
                                                   IIf(Purchase_Print_Ini.Image_Width <> 0, Purchase_Print_Ini.Image_Width, (PrintLine - Purchase_Print_Ini.Image_Left)),
                                                   IIf(Purchase_Print_Ini.Image_Height <> 0, Purchase_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Imge, Rec_Print)
+                Imge.Dispose()
             End If
             Str_Cat_Name = ""
 
@@ -385,6 +386,8 @@ Partial Public Class Cls_Print
                 Prev_Taxable_Net_Amt = 0
                 Tot_Roi_Amt = 0
                 Prev_Batch_Roi = 0
+                Prev_Tot_Pur_Taxable = 0
+                Prev_Sal_Taxable = 0
                 If Batch_Index >= 0 Then
                     Batch_Mrp = Val(Dv_Batch.Item(Batch_Index).Item("Batch_Mrp").ToString & "")
                     Batch_Selling = Val(Dv_Batch.Item(Batch_Index).Item("Batch_Selling").ToString & "")
@@ -545,7 +548,8 @@ Partial Public Class Cls_Print
             ' (240 × 100) / 960 = 25.00 and profit is 24000 / 1200 = 20.00. A zero sale total
             ' gives 0.
             If Tot_Taxable_Sal_Amt <> 0 Then
-                ItemWiseTotal_Roi_Amt = Val((Val(Tot_Taxable_Sal_Amt) - Val(Tot_Taxable_Net_Amt)) * 100) / Val(Tot_Taxable_Net_Amt)
+                ItemWiseTotal_Roi_Amt = 0
+                If Tot_Taxable_Net_Amt <> 0 Then ItemWiseTotal_Roi_Amt = Val((Val(Tot_Taxable_Sal_Amt) - Val(Tot_Taxable_Net_Amt)) * 100) / Val(Tot_Taxable_Net_Amt)
                 If Val(Purchase_Print_Ini.Print_Profit) = 1 Then ItemWiseTotal_Roi_Amt = Val((Val(Tot_Taxable_Sal_Amt) - Val(Tot_Taxable_Net_Amt)) * 100) / Val(Tot_Taxable_Sal_Amt)
             Else
                 ItemWiseTotal_Roi_Amt = 0
@@ -567,6 +571,7 @@ Partial Public Class Cls_Print
             Rectangle12 = New Rectangle(Rectangle10.Left + Rectangle10.Width, Rectangle10.Top, PrintLine * 0.07, RowHeight)
             Rectangle13 = New Rectangle(Rectangle12.Left + Rectangle12.Width, Rectangle12.Top, PrintLine * 0.09, RowHeight)
             Rectangle14 = New Rectangle(Rectangle13.Left + Rectangle13.Width, Rectangle13.Top, PrintLine * 0.07, RowHeight)
+            Rectangle11 = New Rectangle(Rectangle12.Left, Rectangle12.Top, Rectangle12.Width, RowHeight)
 
             ' Rectangle9 is widened to 14% here, taking width from Rectangle8, so the discount and
             ' GST totals fit as one "discount/gst" string.
