@@ -21,6 +21,8 @@ Partial Public Class Cls_Print
         Dim bounds As RectangleF = Printable_Area(PrintDoc_void)
         bitmap = New Bitmap(Convert.ToInt32(Math.Floor(bounds.Width)), Convert.ToInt32(Math.Floor(bounds.Height)))
         gg = Graphics.FromImage(bitmap)
+        gg.Dispose()
+        bitmap.Dispose()
         rectScreen = New Rectangle(CInt(bounds.X), CInt(bounds.Y), CInt(bounds.Width), CInt(bounds.Height))
         rectPrint = New Rectangle(CInt(bounds.X), CInt(bounds.Y), CInt(bounds.Width), CInt(bounds.Height))
         PageSetup_Void = New PageSettings
