@@ -83,6 +83,7 @@ Partial Public Class Cls_Print
                 ' Zero width runs the logo to the right edge, and zero height defaults to 50.
                 R1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Page_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(tmpImage, R1)
+                tmpImage.Dispose()
             End If
 
 
@@ -522,7 +523,8 @@ Partial Public Class Cls_Print
                     J = Dv_Tender.Find(Dv_Paym.Item(I).Item("Bill_Paym_TenderCode").ToString)
                     R1ln = New Rectangle(R1comp.Left, Top_Margin, R1comp.Width * 0.25, Line_Height)
                     ' Tender names are cut to 13 characters to fit the label column.
-                    Str = Mid(Dv_Tender.Item(J).Item("Description").ToString, 1, 13) + " :"
+                    Str = ""
+                    If J >= 0 Then Str = Mid(Dv_Tender.Item(J).Item("Description").ToString, 1, 13) + " :"
                     e.Graphics.DrawString(Str, M_Font, System.Drawing.Brushes.Black, R1ln, sf1)
 
                     R1reg = New Rectangle(R1ln.Left + R1ln.Width, R1ln.Top, R1comp.Width * 0.45, Line_Height)
