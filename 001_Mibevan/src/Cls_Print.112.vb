@@ -28,6 +28,8 @@ Partial Public Class Cls_Print
         Dim margin = Printable_Area(pDoc)
         Dim bm As New Bitmap(Convert.ToInt32(Math.Floor(margin.Width)), Convert.ToInt32(Math.Floor(margin.Height)))
         Dim gh As Graphics = Graphics.FromImage(bm)
+        gh.Dispose()
+        bm.Dispose()
         Dim destRect As New Rectangle(margin.X, margin.Y, margin.Width, margin.Height)
         Dim srcrect As New Rectangle(margin.X, margin.Y, margin.Width, margin.Height)
         Dim Mypagesetting = New PageSettings()
