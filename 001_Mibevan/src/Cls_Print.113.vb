@@ -120,6 +120,7 @@ Partial Public Class Cls_Print
                 bitMap = Image.FromFile(Sales_Print_Ini.Image)
                 R = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, A4_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(bitMap, R)
+                bitMap.Dispose()
             End If
 
             '-----------------------COMP.NAME--------------------------
@@ -637,7 +638,7 @@ Partial Public Class Cls_Print
                     If Val(Prop_Skip_Pcs_Calculation) = 0 And Mtr <> 0 Then Qty = Qty / Mtr 'if print only pcs then no need to convert pcs to mtr
                     ' A batch match replaces the detail MRP with the batch MRP.
                     If ind >= 0 Then Rate = Val(Dv_Batch(ind).Item("Batch_Mrp") & "")
-                    ind = Dv_Variant.Find(Val(Dv_Batch(ind).Item("Batch_Variant_Code").ToString))
+                    If ind >= 0 Then ind = Dv_Variant.Find(Val(Dv_Batch(ind).Item("Batch_Variant_Code").ToString))
                     Var = ""
                     If ind >= 0 Then Var = Dv_Variant(ind).Item("Var_ID") & ""
 
