@@ -40,6 +40,8 @@ Partial Public Class Cls_Print
 
         ' Get the image as its Graphics object, so we can draw into it
         g = System.Drawing.Graphics.FromImage(printImg)
+        g.Dispose()
+        printImg.Dispose()
 
 
         ' Set the MarginBounds, dependent on printableArea.
