@@ -69,6 +69,9 @@ Partial Public Class Cls_Print
         ' Runs once after the last page, so saving happens after the whole invoice is sent.
         AddHandler Printer.EndPrint, AddressOf Save_PrintPage_Sales
 
+        g.Dispose()
+        bmpPic.Dispose()
+
         Return Printer
 
     End Function
