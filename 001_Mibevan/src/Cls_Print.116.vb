@@ -138,6 +138,7 @@ Partial Public Class Cls_Print
                 ' to 50.
                 RectCompName = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, A4_Print_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ImageFile__, RectCompName)
+                ImageFile__.Dispose()
             End If
 
 
@@ -567,7 +568,8 @@ Partial Public Class Cls_Print
                 If Val(Config_Var_Print_Loyalty_Opening_Value) = 1 Then
                     Rect_Inv_Det_Value = New Rectangle(Rect_Inv_Det.Left + Rect_Inv_Det.Width, Rect_Inv_Det.Top, Rect_Inv_Det.Width, Rect_Inv_Det_Value.Height)
                 End If
-                Prn_StrVal = Val(Dv_Loyprg_Head.Item(0).Item("loyprg_points"))
+                Prn_StrVal = String.Empty
+                If Dv_Loyprg_Head.Count > 0 Then Prn_StrVal = Val(Dv_Loyprg_Head.Item(0).Item("loyprg_points"))
                 ' Zero points print as blank.
                 If Val(Prn_StrVal) = 0 Then Prn_StrVal = String.Empty
 
@@ -789,7 +791,7 @@ Partial Public Class Cls_Print
                 End If
 
                 StrUnit = ""
-                Item_Index = Dv_Variant.Find(Val(Dv_Batch.Item(Item_Index).Item("Batch_Variant_Code").ToString & ""))
+                If Item_Index >= 0 Then Item_Index = Dv_Variant.Find(Val(Dv_Batch.Item(Item_Index).Item("Batch_Variant_Code").ToString & ""))
                 StrUnit = ""
 
                 Item_Index = Dv_Item.Find(ItemNo)
@@ -855,22 +857,26 @@ Partial Public Class Cls_Print
                 End If
 
                 ' Consecutive rows with the same item code and the same selling rate merge into
-                ' one printed line. Each row is compared with the next one, and the last row is
+                ' one printed line. Each row is compared with the next non-voided one, and the last row is
                 ' compared with 0, so it always closes its run. Example: A at 10 qty 1, A at 10
                 ' qty 2, then B prints as "A 3" and "B". Rows of one item that are not adjacent,
                 ' or that differ in rate, print separately.
-                If S = Dv_Dtl.Count - 1 Then
+                Dim NxtRow As Integer = S + 1
+                Do While NxtRow < Dv_Dtl.Count AndAlso Val(Dv_Dtl.Item(NxtRow).Item("Bill_Void_Qty").ToString & "") <> 0
+                    NxtRow = NxtRow + 1
+                Loop
+                If NxtRow >= Dv_Dtl.Count Then
                     NxtItemNo = 0
                     NxtSelling = 0
                 Else
-                    NxtItemNo = Val(Dv_Dtl.Item(S + 1).Item("Bill_Item_Code").ToString & "")
-                    NxtSelling = Val(Dv_Dtl.Item(S + 1).Item("Bill_Selling").ToString & "")
+                    NxtItemNo = Val(Dv_Dtl.Item(NxtRow).Item("Bill_Item_Code").ToString & "")
+                    NxtSelling = Val(Dv_Dtl.Item(NxtRow).Item("Bill_Selling").ToString & "")
                 End If
                 ' While a run continues, this row's quantities, amounts and discounts are added
                 ' into the More_Page_Tot_* fields and nothing is drawn. Name, rate, percentages
                 ' and MRP are overwritten, so the printed line shows the last row's values for
                 ' those.
-                If NxtItemNo <> ItemNo Or NxtSelling <> ItemSelling Then
+                If NxtItemNo <> ItemNo Or NxtSelling <> Val(Dv_Dtl.Item(S).Item("Bill_Selling").ToString & "") Then
                     ChkCurItem = True
                 Else
                     More_Page_Tot_Qty = More_Page_Tot_Qty + ItemQty
@@ -904,9 +910,9 @@ Partial Public Class Cls_Print
                     ' The page breaks when this line's top plus the extra note height reaches the
                     ' reserved footer band of 12 + lHead rows. Example: Print_Height 1169 and
                     ' three footer messages give 1169 − 15 × 15 = 944, so a line starting at 944
-                    ' or lower moves to the next page. Only note lines count toward the extra
-                    ' height.
-                    If FoterHead + Itemnote_Count >= Print_Height - (Det_No * (12 + lHead)) Then
+                    ' or lower moves to the next page. Note lines and serial rows count toward the
+                    ' extra height.
+                    If FoterHead + Itemnote_Count + If(Serial_Imei <> "", Det_No, 0) + If(Serial_Battery <> "", Det_No, 0) + If(Serial_Charger <> "", Det_No, 0) + If(Serial_SerialNo <> "", Det_No, 0) >= Print_Height - (Det_No * (12 + lHead)) Then
                         e.Graphics.DrawLine(Pens.Gray, 0, Print_Height - (Det_No * (11 + lHead)), A4_Print_Width, Print_Height - (Det_No * (11 + lHead)))
                         FoterHead = Print_Height - (Det_No * 2)
                         RectCompAddr2 = New Rectangle(CntrNo, FoterHead, A4_Print_Width, Det_No)
@@ -1256,8 +1262,9 @@ Partial Public Class Cls_Print
             Font1 = New Font(DefaultFontName, DefaultFontSize, FontStyle.Bold)
 
             ' In ex-tax mode the total drops the bill VAT so it matches the line amounts. Only
-            ' lines printed on this page can clear MrpDis_Flag.
-            If MrpDis_Flag = False Then Amount = Amount - Vat_Amt
+            ' lines printed on this page can clear MrpDis_Flag, and a page with no item rows
+            ' follows the first detail row's formula.
+            If MrpDis_Flag = False Or (More_Row >= Dv_Dtl.Count And Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl.Item(0).Item("Bill_Formula_Id").ToString & "") <> 13) Then Amount = Amount - Vat_Amt
             e.Graphics.DrawString(Format(Amount, Format_AmtWithPaise), Font1, Brushes.Black, Rect_Inv_Det_Value, RightFormat)
             Font1 = New Font(DefaultFontName, DefaultFontSize, FontStyle.Regular)
 
@@ -1430,17 +1437,17 @@ Partial Public Class Cls_Print
             Font1 = New Font(DefaultFontName, 8, FontStyle.Regular)
 
             ' Footer messages start under the Net Amount row. The totals take 4 + No_ot_Rows rows
-            ' from Print_Height − Det_No × (11 + lHead), so they end at paper height − Det_No × (7
+            ' from Print_Height − Det_No × (11 + lHead), so they end at Print_Height − Det_No × (7
             ' − No_ot_Rows + lHead). Example for portrait A4: height 1169, three messages and two
             ' optional rows put the totals at 959, ending at 959 + 90 = 1049 = 1169 − 15 × 8.
             If Prop_Print_Tax_Summary = 0 Then
-                FoterHead = CInt(DirectCast(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * bCut_Half - (Det_No * (7 - No_ot_Rows + lHead)))
+                FoterHead = Print_Height - (Det_No * (7 - No_ot_Rows + lHead))
             Else
                 ' With the tax summary, messages start two rows below it or at the Net Amount
                 ' bottom, whichever is lower.
                 FoterHead = FoterHead + (Det_No * 2)
 
-                If FoterHead < (DirectCast(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * bCut_Half - (Det_No * (7 - No_ot_Rows + lHead))) Then FoterHead = CInt(DirectCast(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * bCut_Half - (Det_No * (7 - No_ot_Rows + lHead)))
+                If FoterHead < Print_Height - (Det_No * (7 - No_ot_Rows + lHead)) Then FoterHead = Print_Height - (Det_No * (7 - No_ot_Rows + lHead))
             End If
 
             e.Graphics.DrawLine(Pens.Gray, CntrNo, FoterHead, A4_Print_Width, FoterHead)
@@ -1513,7 +1520,12 @@ Partial Public Class Cls_Print
                 Prn_StrVal = Sales_Print_Ini.Message_10
                 e.Graphics.DrawString(Prn_StrVal, Font1, Brushes.Black, RectCompAddr1, StFormat)
             End If
-            ' "Authorised Signatory" is right-aligned in the rectangle of the last message drawn.
+            ' "Authorised Signatory" is right-aligned in the rectangle of the last message drawn,
+            ' or in the row below the separator when there are no messages.
+            If lHead = 0 Then
+                FoterHead = FoterHead + Det_No
+                RectCompAddr1 = New Rectangle(CntrNo, FoterHead, A4_Print_Width, Det_No)
+            End If
             Prn_StrVal = "Authorised Signatory"
             e.Graphics.DrawString(Prn_StrVal, Font1, Brushes.Black, RectCompAddr1, RightFormat)
             ' The loop runs Bottom_Skip + 1 times, so a value of 2 adds 45 units.
