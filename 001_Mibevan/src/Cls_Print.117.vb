@@ -55,6 +55,8 @@ Partial Public Class Cls_Print
         '--- Calculate the rectangle areas for clearing and for copying the buffer
         Dim rectSrcFram_Logo As New Rectangle(CInt(PrintableArea.X), CInt(PrintableArea.Y), CInt(PrintableArea.Width), CInt(PrintableArea.Height))
         Dim rectDestFram_Logo As New Rectangle(CInt(PrintableArea.X), CInt(PrintableArea.Y), CInt(PrintableArea.Width), CInt(PrintableArea.Height))
+        g.Dispose()
+        MemoryBitmap.Dispose()
 
 
         Dim ps2 As New PageSettings
