@@ -19,6 +19,8 @@ Partial Public Class Cls_Print
         Dim g As Graphics = Graphics.FromImage(bmap)
         Dim sourceRec As New Rectangle(CInt(pt.X), CInt(pt.Y), CInt(pt.Width), CInt(pt.Height))
         Dim destiRec As New Rectangle(CInt(pt.X), CInt(pt.Y), CInt(pt.Width), CInt(pt.Height))
+        g.Dispose()
+        bmap.Dispose()
 
         Dim ps As New PageSettings
 
