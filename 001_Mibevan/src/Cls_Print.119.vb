@@ -212,6 +212,7 @@ Partial Public Class Cls_Print
                                            IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Disp_Width - Sales_Print_Ini.Image_Left),
                                            IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Logo_Image, RectPt_Loc)
+                Logo_Image.Dispose()
             End If
 
             Printtext = "" : Printtext = Prop_CompName
@@ -1034,13 +1035,13 @@ Partial Public Class Cls_Print
                 Temp_Dtl_Cess_Amt = Val(Dv_Dtl(Main_Dtl_Row)("Bill_Cess_Amt").ToString & "")
 
                 ' In basic-amount mode, any row whose formula id is not 13 shows a tax-exclusive
-                ' value: net minus GST, cess amount and cess rate. Example: net 118.00 with GST
+                ' value: net minus GST and cess rate; the row cess is taken out below. Example: net 118.00 with GST
                 ' 18.00 and no cess shows 100.00.
                 If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(Main_Dtl_Row)("Bill_Formula_Id").ToString & "") <> 13 Then
                     ' This flag records that at least one row on this page was printed
                     ' tax-exclusive.
                     First_Page_Amt_Words = False
-                    Temp_Basic_Amt = (Temp_Net_Amt - (Temp_Vat_Amt + Temp_Item_CESS_Amt + Temp_CESS_Rate))
+                    Temp_Basic_Amt = (Temp_Net_Amt - (Temp_Vat_Amt + Temp_CESS_Rate))
                 End If
 
                 ' Row freight and row cess are taken out of both the taxable value and the row
@@ -1119,12 +1120,11 @@ Partial Public Class Cls_Print
                 ' push that rectangle down, so the next item starts below them. The first row
                 ' starts 2 px under the 38-px header cell.
                 Disp_Top = Rect_Dtl_Col_Name_Loc.Top + Rect_Dtl_Col_Name_Loc.Height + 2
-                ' Page-break test. A row goes to the next page when its top plus the note's extra
-                ' height reaches one row above the reserved footer band. Example: Page_Height 1000
-                ' and tbline_cnt 20 give a limit of 1000 - 15 * 21 = 685. Only the note's extra
-                ' lines count here; the IMEI, battery, charger and serial lines below the name do
-                ' not.
-                If Disp_Top + Temp_Note_Length >= Page_Height - (Line_Gap_Basic * (tbline_cnt + 1)) Then
+                ' Page-break test. A row goes to the next page when its top plus the height of its
+                ' note and serial lines reaches one row above the reserved footer band. Example:
+                ' Page_Height 1000 and tbline_cnt 20 give a limit of 1000 - 15 * 21 = 685. The
+                ' note's rows and each IMEI, battery, charger and serial line below the name count.
+                If Disp_Top + Temp_Note_Length + IIf(Temp_Note <> "", Line_Gap_Basic, 0) + IIf(IMEI_No <> "", Line_Gap_Basic, 0) + IIf(BatteryNo <> "", Line_Gap_Basic, 0) + IIf(Charger_No <> "", Line_Gap_Basic, 0) + IIf(SerialNo <> "", Line_Gap_Basic, 0) >= Page_Height - (Line_Gap_Basic * (tbline_cnt + 1)) Then
                     e.Graphics.DrawLine(Pens.Gray, Disp_Left, Page_Height - (Line_Gap_Basic * tbline_cnt), Disp_Width, Page_Height - (Line_Gap_Basic * tbline_cnt))
                     Disp_Top = Page_Height - (Line_Gap_Basic * 2)
                     RectPt_Loc = New Rectangle(Disp_Left, Disp_Top, Disp_Width, Line_Gap_Basic)
@@ -1631,7 +1631,7 @@ Partial Public Class Cls_Print
             If Not Temp_Round_Off_Amt = 0 Then e.Graphics.DrawString(Format(Temp_Round_Off_Amt, Format_AmtWithPaise), Print_Font, Brushes.Black, Rect_Inv_Value_Loc, StrFormat_Right)
             ' The certification line goes below whichever ends lower, the tax summary or the
             ' right-hand totals column.
-            If Disp_Top < Rect_Inv_Adr_Loc.Top Then Disp_Top = Rect_Inv_Adr_Loc.Top
+            If Disp_Top < Rect_Inv_Adr_Loc.Top + Rect_Inv_Adr_Loc.Height Then Disp_Top = Rect_Inv_Adr_Loc.Top + Rect_Inv_Adr_Loc.Height
             Rect_Inv_Adr_Loc = New Rectangle(Disp_Left + 10, Disp_Top, Rect_Inv_Adr_Loc.Width, Line_Gap_Basic)
 
             Printtext = "Certified that the particulars given above are true and correct"
