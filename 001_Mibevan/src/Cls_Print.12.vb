@@ -272,6 +272,7 @@ Partial Public Class Cls_Print
                 Else
                     mBatch_Dvindex = (-1)
                 End If
+                PrvInv_Total_Pur_Amt = 0
                 If BatchDtl_Dvindex >= 0 Then
                     PrvInv_Total_Pur_Amt = Val(Dv_Batch_Dtl(BatchDtl_Dvindex)("BatchDtl_Pur_Taxable").ToString & "") + Val(Dv_Batch_Dtl(BatchDtl_Dvindex)("BatchDtl_Pur_Tax_Amt").ToString & "")
 
@@ -413,6 +414,8 @@ Partial Public Class Cls_Print
                 Sales_Taxable_Amt = 0
                 Print_Pur_Profit_Amt = 0
                 Print_Sal_Profit_Amt = 0
+                Temp_PurROI = 0
+                Temp_SalROI = 0
 
                 If mBatch_Dvindex >= 0 Then
                     Pur_MRP = Val(Dv_Batch(mBatch_Dvindex)("Batch_Mrp").ToString & "")
@@ -515,7 +518,7 @@ Partial Public Class Cls_Print
                 ' ROI divides the margin by the purchase total, and profit divides it by the sales
                 ' total. Example: purchase 800.00 and sales 1000.00 give ROI 25.00 or profit
                 ' 20.00. A zero sales total prints 0.
-                Pur_ROI = Val((Val(P_Total_Sale_NetAmt) - Val(P_Total_Pur_NetAmt)) * 100) / Val(P_Total_Pur_NetAmt)
+                If Val(P_Total_Pur_NetAmt) <> 0 Then Pur_ROI = Val((Val(P_Total_Sale_NetAmt) - Val(P_Total_Pur_NetAmt)) * 100) / Val(P_Total_Pur_NetAmt) Else Pur_ROI = 0
                 If Val(Purchase_Print_Ini.Print_Profit) = 1 Then
                     Pur_ROI = Val((Val(P_Total_Sale_NetAmt) - Val(P_Total_Pur_NetAmt)) * 100) / Val(P_Total_Sale_NetAmt)
                 End If
