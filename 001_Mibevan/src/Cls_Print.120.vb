@@ -45,12 +45,15 @@ Partial Public Class Cls_Print
 
             ' Measuring pass on the offscreen bitmap, not the printer. PC_Height is read right
             ' after this call to size the roll page.
-            Print_PrintPage_Sales_WinPrint_Job_01(Prnt_Dcument, New Printing.PrintPageEventArgs(g, rec, rec1, PS))
+            Print_PrintPage_Sales_WinPrint_Job_38(Prnt_Dcument, New Printing.PrintPageEventArgs(g, rec, rec1, PS))
             Prnt_Dcument.DefaultPageSettings.PaperSize = New Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
         AddHandler Prnt_Dcument.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_38
         AddHandler Prnt_Dcument.EndPrint, AddressOf Save_PrintPage_Sales
+
+        g.Dispose()
+        BMP.Dispose()
 
         Return Prnt_Dcument
     End Function
