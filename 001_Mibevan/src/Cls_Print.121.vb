@@ -139,11 +139,12 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Image <> String.Empty Then
                 ' Image path, left, top, width and height come from the print settings, in page
                 ' units.
-                Dim StoreLogo As Image = Image.FromFile(Sales_Print_Ini.Image)
+                Using StoreLogo As Image = Image.FromFile(Sales_Print_Ini.Image)
                 ' IIf evaluates both branches. A zero width stretches the logo to the right margin
                 ' and a zero height uses 50. Example: Left 20 with x_Pos 300 gives width 280.
                 rect1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, x_Pos - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(StoreLogo, rect1)
+                End Using
             End If
 
 
@@ -707,6 +708,7 @@ Partial Public Class Cls_Print
                     i = Dv_Item.Find(Item_Code)
                     deciLen = 0 : Item_is_remind = 0 : Item_remind_qty = 0
                     Str_Item_Lang = String.Empty
+                    Hsn = String.Empty
                     If i >= 0 Then
                         deciLen = Val(Dv_Item(i)("item_decimal").ToString & "")
                         Item_is_remind = Val(Dv_Item(i)("item_is_remind").ToString & "")
@@ -730,6 +732,8 @@ Partial Public Class Cls_Print
                         If i >= 0 Then
                             Del_Qty_Bill = Dv_DelivDtl(i)("Deliv_Qty").ToString
                             Del_Qty_Bill = Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen)))
+                            If Str_Deliv <> String.Empty Then Str_Deliv = Str_Deliv & vbCrLf
+                            Str_Deliv = Str_Deliv & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Bil_Selling_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
                         End If
                     End If
 
@@ -957,7 +961,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect8, StrfmtLT)
 
                 rect1 = New Rectangle(rect8.Left - 100, y1, 100, Inc)
-                Title = "(+) SrvCharge:"
+                Title = "(+) Price Dif:"
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect1, StrfmtLT)
             End If
 
@@ -1097,7 +1101,7 @@ Partial Public Class Cls_Print
                     ' The net total falls back to 12 points when the configured size is 0 or less.
                     If Ini_Font_Size <= 0 Then Ini_Font_Size = 12
                     Ini_Font_Bold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    Fontstyle_P = FontStyle.Bold
+                    Fontstyle_P = FontStyle.Regular
                     If Ini_Font_Bold = True Then Fontstyle_P = FontStyle.Bold
 
                     strFont_P = New Font(Ini_Font_Name, Ini_Font_Size, Fontstyle_P)
