@@ -26,6 +26,8 @@ Partial Public Class Cls_Print
         psArea = Printable_Area(Pd)
         Dim MyBitmap As New Bitmap(Convert.ToInt32(Math.Floor(psArea.Width)), Convert.ToInt32(Math.Floor(psArea.Height)))
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
+        g.Dispose()
+        MyBitmap.Dispose()
         Dim MyRectangle = New System.Drawing.Rectangle(CInt(psArea.X), CInt(psArea.Y), CInt(psArea.Width), CInt(psArea.Height))
         Dim MyRectangle1 = New System.Drawing.Rectangle(CInt(psArea.X), CInt(psArea.Y), CInt(psArea.Width), CInt(psArea.Height))
 
