@@ -116,11 +116,12 @@ Partial Public Class Cls_Print
             Fill_Printpage_White(sender, e)
             '-------------------Print Heading-----------------------------------
             If Sales_Print_Ini.Image <> String.Empty Then
-                Dim Img As Image = Image.FromFile(Sales_Print_Ini.Image)
+                Using Img As Image = Image.FromFile(Sales_Print_Ini.Image)
                 ' A zero image width stretches the logo to the right edge from its left offset. A
                 ' zero height uses 50.
                 Head_Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, CInt(Head_X - Sales_Print_Ini.Image_Left))), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Img, Head_Rect)
+                End Using
 
             End If
             vVal = "" : vVal = Prop_CompName
@@ -875,7 +876,7 @@ Partial Public Class Cls_Print
                 ' the totals block and footer messages, and a note's extra lines count against it.
                 ' Example: Print_Height 1169, linespace 15 and three messages give a limit of 1169
                 ' - 225 = 944, so a row starting at 944 or lower moves to the next page.
-                If Dtl_Y + Line_Item_Remark_Line_Cnt >= (Print_Height - (linespace * (12 + Addr_Line_Cnt))) Then
+                If Dtl_Y + Line_Item_Remark_Line_Cnt + (linespace * (If(Mvar_Var_StyChr_Name <> "", 1, 0) + If(Line_Item_Remark <> "", 1, 0) + If(Mvar_Ser_Imei_No <> "", 1, 0) + If(Mvar_Ser_Batt_No <> "", 1, 0) + If(Mvar_Ser_Charger_No <> "", 1, 0) + If(Mvar_Ser_SerNo <> "", 1, 0) + If(Mvar_Batch_No <> "", 1, 0))) >= (Print_Height - (linespace * (12 + Addr_Line_Cnt))) Then
                     e.Graphics.DrawLine(Pens.Gray, Head_Y, (Print_Height - (linespace * (11 + Addr_Line_Cnt))), Head_X, (Print_Height - (linespace * (11 + Addr_Line_Cnt))))
                     Dtl_Y = Print_Height - (linespace * 2)
                     Dtl_Rect = New Rectangle(Head_Y, Dtl_Y, Head_X, linespace)
@@ -1136,8 +1137,11 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(vVal, Font, Brushes.Black, Page_Val_Rect, Align_Right)
             Font = New Drawing.Font(Font_Family, 8, FontStyle.Bold)
             ' Mirrors the per-line exclusive view: header basic minus header vat, cess and
-            ' additional cess. Example: 1180 - 180 - 0 - 0 = 1000. AddlFormat is set only by lines
-            ' drawn in this call.
+            ' additional cess. Example: 1180 - 180 - 0 - 0 = 1000. AddlFormat covers every
+            ' non-void line of the bill.
+            For I = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl.Item(I).Item("Bill_Void_Qty").ToString & "") = 0 And Not Val(Dv_Dtl.Item(I).Item("Bill_Formula_Id").ToString & "") = 13 Then AddlFormat = False
+            Next
             If AddlFormat = False Then Pur_Amt_Tot = Pur_Amt_Tot - Pur_Tot_Vat_AMt - Cess_Amt - NewCess_Amt
             e.Graphics.DrawString(Format(Pur_Amt_Tot, Format_AmtWithPaise), Font, Brushes.Black, CN_Val_Rect, Align_Right)
             Font = New Drawing.Font(Font_Family, 8, FontStyle.Regular)
@@ -1311,13 +1315,13 @@ Partial Public Class Cls_Print
                 ' Addr_Line_Cnt lines from the bottom, and each optional row counted in tCnt adds
                 ' one. Example: height 1169, three messages, tCnt 2 gives 1169 - 15 * 8 = 1049. In
                 ' portrait the paper height times the multiplier equals Print_Height.
-                Dtl_Y = CInt((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * CtrBillFontA4Multiplication) - (linespace * ((7 - tCnt) + Addr_Line_Cnt)))
+                Dtl_Y = CInt(Print_Height - (linespace * ((7 - tCnt) + Addr_Line_Cnt)))
             Else
                 Dtl_Y = Dtl_Y + (linespace * 2)
                 ' With a tax summary, the divider sits two lines below the summary or the amount
                 ' in words. It never goes higher than the bottom of the totals block.
-                If Dtl_Y < ((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * CtrBillFontA4Multiplication) - (linespace * ((7 - tCnt) + Addr_Line_Cnt))) Then
-                    Dtl_Y = CInt((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * CtrBillFontA4Multiplication) - (linespace * ((7 - tCnt) + Addr_Line_Cnt)))
+                If Dtl_Y < (Print_Height - (linespace * ((7 - tCnt) + Addr_Line_Cnt))) Then
+                    Dtl_Y = CInt(Print_Height - (linespace * ((7 - tCnt) + Addr_Line_Cnt)))
                 End If
             End If
             e.Graphics.DrawLine(Pens.Gray, Head_Y, Dtl_Y, Head_X, Dtl_Y)
@@ -1393,7 +1397,12 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(vVal, Font, Brushes.Black, Dtl_Rect, Align_Left)
             End If
 
-            ' The signatory shares the row of the last footer message, right-aligned.
+            ' The signatory shares the row of the last footer message, or takes its own row below
+            ' the divider when there is none, right-aligned.
+            If Addr_Line_Cnt = 0 Then
+                Dtl_Y = Dtl_Y + linespace
+                Dtl_Rect = New Rectangle(Head_Y, Dtl_Y, Head_X, linespace)
+            End If
             vVal = "Authorised Signatory"
             e.Graphics.DrawString(vVal, Font, Brushes.Black, Dtl_Rect, Align_Right)
             ' The loop runs from 0 to Bottom_Skip inclusive, so Bottom_Skip 2 adds 3 lines, which
