@@ -22,6 +22,8 @@ Partial Public Class Cls_Print
         Dim bit As New Bitmap(CInt(Math.Floor(pagearea.Width)), CInt(Math.Floor(pagearea.Height))) 'create printing area
         Dim g_Graphic As Graphics = Nothing
         g_Graphic = Graphics.FromImage(bit)
+        g_Graphic.Dispose()
+        bit.Dispose()
 
         'with graphic form to create other form size
         Dim mpnotecutRect As New Rectangle(pagearea.X, pagearea.Y, pagearea.Width, pagearea.Height)
