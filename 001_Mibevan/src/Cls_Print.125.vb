@@ -181,6 +181,7 @@ Partial Public Class Cls_Print
                 ' defaults to 50.
                 Rec_Point = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Bg_Point_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ImageX, Rec_Point)
+                ImageX.Dispose()
             End If
 
             S = ""
@@ -1142,7 +1143,7 @@ Partial Public Class Cls_Print
                         If Val(Appl_Qty) = 0 And Val(Appl_Free) <> 0 Then
                             e.Graphics.DrawString("FREE", Verdana_F, Brushes.Black, Rec_Over_Cap, P1)
                         Else
-                            e.Graphics.DrawString(Appl_Rate, Verdana_F, Brushes.Black, Rec_Over_Cap, P1)
+                            e.Graphics.DrawString(Format(Appl_Rate, format_AmtWithPaise), Verdana_F, Brushes.Black, Rec_Over_Cap, P1)
                             If Not Appl_Item_Disc_Amt = 0 Then e.Graphics.DrawString(Format(Appl_Item_Disc_Amt, format_AmtWithPaise), Verdana_F, Brushes.Black, Rec_Addr_Cap, P1)
 
                             If Val(Dv_Head(0)("Bill_Type") & "") = 2 Or Val(Dv_Head(0)("Bill_Type") & "") = 5 Or Val(Dv_Head(0)("Bill_Type") & "") = 6 Or Val(Dv_Head(0)("Bill_Type") & "") = 7 Or Sales_Print_Ini.Print_Gst_Split = 0 Then
@@ -1161,30 +1162,32 @@ Partial Public Class Cls_Print
                             e.Graphics.DrawString(Format(Appl_Net_Amt, format_AmtWithPaise), Verdana_F, Brushes.Black, Rec_Header_Col, P1)
                         End If
 
+                        Using Sub_F As New Font(Verdana_F.Name, Verdana_F.Size, FontStyle.Bold)
                         If Appl_Note <> "" Then
                             ' The note rectangle is stretched by the extra note lines so the whole
                             ' note fits and the next row starts below it.
                             Rec_ItmCap = New Rectangle(Rec_ItmCap.Left, Rec_ItmCap.Top + Rec_ItmCap.Height, Rec_ItmCap.Width, Ln_Total_Line + Ln_Note_Enter_Adj)
-                            e.Graphics.DrawString("Note : " & Appl_Note, New Font(Verdana_F.Name, Verdana_F.Size, FontStyle.Bold), Brushes.Black, Rec_ItmCap, P)
+                            e.Graphics.DrawString("Note : " & Appl_Note, Sub_F, Brushes.Black, Rec_ItmCap, P)
                         End If
 
 
                         If Appl_Imei_No <> "" Then
                             Rec_ItmCap = New Rectangle(Rec_ItmCap.Left, Rec_ItmCap.Top + Rec_ItmCap.Height, Rec_ItmCap.Width, Ln_Total_Line)
-                            e.Graphics.DrawString("Imei # " & Appl_Imei_No, New Font(Verdana_F.Name, Verdana_F.Size, FontStyle.Bold), Brushes.Black, Rec_ItmCap, P)
+                            e.Graphics.DrawString("Imei # " & Appl_Imei_No, Sub_F, Brushes.Black, Rec_ItmCap, P)
                         End If
                         If Appl_Battery_No <> "" Then
                             Rec_ItmCap = New Rectangle(Rec_ItmCap.Left, Rec_ItmCap.Top + Rec_ItmCap.Height, Rec_ItmCap.Width, Ln_Total_Line)
-                            e.Graphics.DrawString("Battery # " & Appl_Battery_No, New Font(Verdana_F.Name, Verdana_F.Size, FontStyle.Bold), Brushes.Black, Rec_ItmCap, P)
+                            e.Graphics.DrawString("Battery # " & Appl_Battery_No, Sub_F, Brushes.Black, Rec_ItmCap, P)
                         End If
                         If Appl_Charger_No <> "" Then
                             Rec_ItmCap = New Rectangle(Rec_ItmCap.Left, Rec_ItmCap.Top + Rec_ItmCap.Height, Rec_ItmCap.Width, Ln_Total_Line)
-                            e.Graphics.DrawString("Charger # " & Appl_Charger_No, New Font(Verdana_F.Name, Verdana_F.Size, FontStyle.Bold), Brushes.Black, Rec_ItmCap, P)
+                            e.Graphics.DrawString("Charger # " & Appl_Charger_No, Sub_F, Brushes.Black, Rec_ItmCap, P)
                         End If
                         If Appl_Serial_No <> "" Then
                             Rec_ItmCap = New Rectangle(Rec_ItmCap.Left, Rec_ItmCap.Top + Rec_ItmCap.Height, Rec_ItmCap.Width, Ln_Total_Line)
-                            e.Graphics.DrawString("Serial # " & Appl_Serial_No, New Font(Verdana_F.Name, Verdana_F.Size, FontStyle.Bold), Brushes.Black, Rec_ItmCap, P)
+                            e.Graphics.DrawString("Serial # " & Appl_Serial_No, Sub_F, Brushes.Black, Rec_ItmCap, P)
                         End If
+                        End Using
                     End If
                 End If
             Next
@@ -1649,7 +1652,7 @@ Partial Public Class Cls_Print
                 S = "E-invoice"
                 e.Graphics.DrawString(S, Verdana_F, Brushes.Black, Rec_Point, P1)
 
-                Ln_Y = Rec_Point.Height + Ln_Total_Line
+                If Ln_Y < Rec_Point.Top + W Then Ln_Y = Rec_Point.Top + W
                 Rec_Point = New Rectangle((Bg_Point_Width - W) / 2, I + 3, W, W)
                 Dim MyBitMap As Bitmap = MyQrCode.Get_QR_Code(Dv_EInvoice(0)("SignedQrCode").ToString)
                 e.Graphics.DrawImage(MyBitMap, Rec_Point)
