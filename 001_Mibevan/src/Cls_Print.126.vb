@@ -16,6 +16,8 @@ Partial Public Class Cls_Print
         Dim userPageArea As RectangleF = Printable_Area(printDoc)
         Dim bmp As New Bitmap(CInt(Math.Floor(userPageArea.Width)), CInt(Math.Floor(userPageArea.Height)))
         Dim gh = Graphics.FromImage(bmp)
+        gh.Dispose()
+        bmp.Dispose()
         Dim picr = New Rectangle(CInt(userPageArea.X), CInt(userPageArea.Y), CInt(userPageArea.Width), CInt(userPageArea.Height))
         Dim BBBB = New Rectangle(CInt(userPageArea.X), CInt(userPageArea.Y), CInt(userPageArea.Width), CInt(userPageArea.Height))
         Dim uu = New PageSettings()
