@@ -25,7 +25,7 @@ Partial Public Class Cls_Print
         Dim MyPen As New Pen(Color.Gray, 1)
         Dim DR2, DR3, DR4, DR5, DR6, DR7, DR8, DR9, DR10, DR11, DR12, DR13, DR14 As Rectangle
         Dim Font_Name As String = "Verdana"
-        Dim F1, F1_Upd As Font
+        Dim F1, F1_Upd, F1_Sub_Bold, F1_Sub_Italic As Font
         Dim ScaleFactor As Double = 1
         ' A cut sheet prints on half of the sheet. For example, a portrait paper height of 1169
         ' becomes MBottom 584, since 584.5 rounds to even on conversion to Integer.
@@ -85,6 +85,7 @@ Partial Public Class Cls_Print
                                     IIf(Sales_Print_Ini.Image_Width <> Nothing, Sales_Print_Ini.Image_Width, (MRight - Sales_Print_Ini.Image_Left)),
                                     IIf(Sales_Print_Ini.Image_Height <> Nothing, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Image, DR1)
+                Image.Dispose()
             End If
 
 
@@ -768,6 +769,8 @@ Partial Public Class Cls_Print
             G_TotQty = Val(Dv_Head(0)("Bill_Total_Qty").ToString & "")
 
             F1 = New Font(Font_Name, 8, FontStyle.Regular)
+            F1_Sub_Bold = New Font(F1.Name, F1.Size, FontStyle.Bold)
+            F1_Sub_Italic = New Font(F1.Name, F1.Size, FontStyle.Italic)
 
             LINE = 15
             Dim tempprice As Boolean
@@ -871,6 +874,7 @@ Partial Public Class Cls_Print
                     Item_HsnCode = ""
                     Qty_Dec = 0
                     LngName = String.Empty
+                    S_Warranty_month = 0
 
                     If I >= 0 Then
                         Item_Name = Trim(Dv_Item(I)("item_name").ToString & "").ToUpper
@@ -942,10 +946,21 @@ Partial Public Class Cls_Print
                     ' column. Variant, note, serial, batch and warranty lines all extend DR3.
                     T_Pos = DR3.Top + DR3.Height + 2
 
+                    Dim Sub_Lines As Integer = 0
+                    If VarConcat <> "" Then Sub_Lines = Sub_Lines + 1
+                    If Note <> "" Then Sub_Lines = Sub_Lines + 1
+                    If Ser_Imei_No <> "" Then Sub_Lines = Sub_Lines + 1
+                    If Ser_Battery_No <> "" Then Sub_Lines = Sub_Lines + 1
+                    If Ser_Charger_No <> "" Then Sub_Lines = Sub_Lines + 1
+                    If Ser_Serial_No <> "" Then Sub_Lines = Sub_Lines + 1
+                    If Batch <> "" Or ExpDt <> "" Then Sub_Lines = Sub_Lines + 1
+                    If (Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Mobile) And Val(S_Warranty_month) > 0 Then Sub_Lines = Sub_Lines + 1
+
                     ' A row must end above the reserved footer band of 14 lines plus one line per
                     ' message. For example, MBottom 1169 with 2 messages gives 1169 - 15 * 16 =
-                    ' 929; a row whose top plus note height reaches 929 moves to the next page.
-                    If T_Pos + RowHeight >= MBottom - (LINE * (14 + Addl_Msgs)) Then
+                    ' 929; a row whose top plus note and sub-line height reaches 929 moves to the
+                    ' next page.
+                    If T_Pos + RowHeight + (Sub_Lines * LINE) >= MBottom - (LINE * (14 + Addl_Msgs)) Then
                         e.Graphics.DrawLine(Pens.Gray, Left_Pos, MBottom - (LINE * (13 + Addl_Msgs)), MRight, MBottom - (LINE * (13 + Addl_Msgs)))
                         T_Pos = MBottom - (LINE * 2)
                         DR1 = New Rectangle(Left_Pos, T_Pos, MRight, LINE)
@@ -982,7 +997,9 @@ Partial Public Class Cls_Print
 
                     If LngName <> "" Then
                         ' Prop_Regional_Langauge is used as the font family name for this text.
-                        e.Graphics.DrawString(LngName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, F1.Style), Brushes.Black, DR3, SF_LC)
+                        Using LngFont As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, F1.Style)
+                            e.Graphics.DrawString(LngName, LngFont, Brushes.Black, DR3, SF_LC)
+                        End Using
                     Else
                         e.Graphics.DrawString(Item_Name, F1, Brushes.Black, DR3, SF_LC)
                     End If
@@ -1009,27 +1026,27 @@ Partial Public Class Cls_Print
 
                     If VarConcat <> "" Then
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                        e.Graphics.DrawString(VarConcat, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString(VarConcat, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     If Note <> "" Then
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE + RowHeight)
-                        e.Graphics.DrawString("Note : " & Note, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString("Note : " & Note, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     If Ser_Imei_No <> "" Then
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                        e.Graphics.DrawString("Imei # " & Ser_Imei_No, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString("Imei # " & Ser_Imei_No, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     If Ser_Battery_No <> "" Then
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                        e.Graphics.DrawString("Battery # " & Ser_Battery_No, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString("Battery # " & Ser_Battery_No, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     If Ser_Charger_No <> "" Then
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                        e.Graphics.DrawString("Charger # " & Ser_Charger_No, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString("Charger # " & Ser_Charger_No, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     If Ser_Serial_No <> "" Then
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                        e.Graphics.DrawString("Serial # " & Ser_Serial_No, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString("Serial # " & Ser_Serial_No, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     If Batch <> "" Or ExpDt <> "" Then
                         Print_Content = ""
@@ -1037,13 +1054,13 @@ Partial Public Class Cls_Print
                         If Print_Content <> "" Then Print_Content = Print_Content & ", "
                         If ExpDt <> "" Then Print_Content = Print_Content & "Exp # " & ExpDt
                         DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                        e.Graphics.DrawString(Print_Content, New Font(F1.Name, F1.Size, FontStyle.Bold), Brushes.Black, DR3, SF_LC)
+                        e.Graphics.DrawString(Print_Content, F1_Sub_Bold, Brushes.Black, DR3, SF_LC)
                     End If
                     ' Warranty lines print only for the Electronics and Mobile business types.
                     If Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Mobile Then
                         If Val(S_Warranty_month) > 0 Then
                             DR3 = New Rectangle(DR3.Left, DR3.Top + DR3.Height, DR3.Width, LINE)
-                            e.Graphics.DrawString("Warranty In " & S_Warranty_month & " Months", New Font(F1.Name, F1.Size, FontStyle.Italic), Brushes.Black, DR3, SF_LC)
+                            e.Graphics.DrawString("Warranty In " & S_Warranty_month & " Months", F1_Sub_Italic, Brushes.Black, DR3, SF_LC)
                         End If
                     End If
                 End If
@@ -1220,8 +1237,9 @@ Partial Public Class Cls_Print
 
             F1 = New Font(Font_Name, 8, FontStyle.Bold)
             ' Matches the per-row exclusive amounts. For example, basic 1180 with GST 180 and no
-            ' cess prints a Total of 1000.
-            If Not tempprice Then Gen_Cash_Disc1_Perc = Gen_Cash_Disc1_Perc - Gen_Vat_Amt - Gen_Cess_Amt - Gen_AddlCess_Amt
+            ' cess prints a Total of 1000. A page with no item rows follows the first row's
+            ' formula.
+            If Not tempprice Or (I_Sno = More_Page_Sno AndAlso Prop_Print_A4_BasicAmt = 1 AndAlso Val(Dv_Dtl(0)("Bill_Formula_Id").ToString & "") <> 13) Then Gen_Cash_Disc1_Perc = Gen_Cash_Disc1_Perc - Gen_Vat_Amt - Gen_Cess_Amt - Gen_AddlCess_Amt
             e.Graphics.DrawString(Format(Gen_Cash_Disc1_Perc, Format_AmtWithPaise), F1, Brushes.Black, DR13, SF_RC)
 
             F1 = New Font(Font_Name, 8, FontStyle.Regular)
@@ -1491,7 +1509,8 @@ Partial Public Class Cls_Print
         Catch ex As Exception
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_WinPrint_Job_07", ex, "", MsgBoxStyle.Critical)
         Finally
-
+            If F1_Sub_Bold IsNot Nothing Then F1_Sub_Bold.Dispose()
+            If F1_Sub_Italic IsNot Nothing Then F1_Sub_Italic.Dispose()
         End Try
     End Sub
 
