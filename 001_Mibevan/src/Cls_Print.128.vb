@@ -15,6 +15,8 @@ Partial Public Class Cls_Print
         Dim bnds = Printable_Area(POD)
         Dim myimage As New Bitmap(Convert.ToInt32(Math.Floor(bnds.Width)), Convert.ToInt32(Math.Floor(bnds.Height)))
         Dim DrawArea As Graphics = Graphics.FromImage(myimage)
+        DrawArea.Dispose()
+        myimage.Dispose()
         Dim Rec As Rectangle = New Rectangle(bnds.X, bnds.Y, bnds.Width, bnds.Height)
         Dim Rec1 As Rectangle = New Rectangle(bnds.X, bnds.Y, bnds.Width, bnds.Height)
         Dim PSet As New PageSettings
