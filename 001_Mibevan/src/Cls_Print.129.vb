@@ -97,6 +97,7 @@ Partial Public Class Cls_Print
                 ' height of 0 means 50.
                 Rect_Temp = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, RightMargin - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(DrawImage, Rect_Temp)
+                DrawImage.Dispose()
             End If
 
             cmp_name = ""
@@ -515,7 +516,8 @@ Partial Public Class Cls_Print
                     Rect_Val = New Rectangle(Rect_Cap.Left + Rect_Cap.Width, Rect_Cap.Top, Rect_Cap.Width, Rect_Val.Height)
                 End If
                 ' Closing points come from the loyalty header row; zero prints blank.
-                cmp_name = Val(Dv_Loyprg_Head(0)("loyprg_points"))
+                cmp_name = ""
+                If Dv_Loyprg_Head.Count > 0 Then cmp_name = Val(Dv_Loyprg_Head(0)("loyprg_points"))
                 If Val(cmp_name) = 0 Then cmp_name = ""
                 font = New Font(PrintFont_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(cmp_name, font, Brushes.Black, Rect_Val, RightAlign)
@@ -707,7 +709,8 @@ Partial Public Class Cls_Print
                     Cess_Amt = Val(Dv_Dtl(detailidx)("Bill_Cess_Amt").ToString)
                     Cess_Rate = Val(Dv_Dtl(detailidx)("Bill_Cess_Rate").ToString)
                     ItemIdx = Dv_Item.Find(item_code)
-                    uom_num = Val(Dv_Item(ItemIdx)("item_uom").ToString)
+                    uom_num = 0
+                    If Not ItemIdx < 0 Then uom_num = Val(Dv_Item(ItemIdx)("item_uom").ToString)
                     item_uom_name = ""
                     UomIdx = Dv_Uom.Find(uom_num)
                     ' A unit label is taken only when the match lies past the first two rows of
@@ -832,18 +835,26 @@ Partial Public Class Cls_Print
                         QtyStr = Format(FreeQty, IIf(Item_decimal = 0, "#0", "#0." & New String("0", Item_decimal)))
                     End If
                     If Item_decimal > Max_Decimal Then Max_Decimal = Item_decimal
+                    Dim Extra_Rows As Integer = 0
+                    If Not var_temp = "" Then Extra_Rows = Extra_Rows + 1
+                    If Not NoteStr = "" Then Extra_Rows = Extra_Rows + 1
+                    If Not SerialImei = "" Then Extra_Rows = Extra_Rows + 1
+                    If Not SerialBattery = "" Then Extra_Rows = Extra_Rows + 1
+                    If Not SerialCharger = "" Then Extra_Rows = Extra_Rows + 1
+                    If Not SerialSerial = "" Then Extra_Rows = Extra_Rows + 1
+                    If Not batch_no = "" Then Extra_Rows = Extra_Rows + 1
                     ' Rect_Cap still marks the lowest row drawn for the previous item (its
                     ' variant, note, serial or batch line). For the first item it marks the
                     ' heading row. Each item therefore starts 2 units below whatever came before
                     ' it.
                     StartY = Rect_Cap.Top + Rect_Cap.Height + 2
 
-                    ' Page-break test for each printed line. The row plus any extra note height
-                    ' must end above the reserved bottom block of (12 + Max_Col) lines. With
-                    ' pageHeight 1169 and two footer messages the limit is 1169 - 15 * 14 = 959.
-                    ' Only the note height is added here; the variant, serial and batch rows drawn
-                    ' under an item are not counted.
-                    If Not StartY + NoteLines < pageHeight - (Single_Line_Height * (12 + Max_Col)) Then
+                    ' Page-break test for each printed line. The row plus its detail rows and any
+                    ' extra note height must end above the reserved bottom block of (12 + Max_Col)
+                    ' lines. With pageHeight 1169 and two footer messages the limit is
+                    ' 1169 - 15 * 14 = 959. The variant, note, serial and batch rows drawn under an
+                    ' item are counted through Extra_Rows.
+                    If Not StartY + NoteLines + (Extra_Rows * Single_Line_Height) < pageHeight - (Single_Line_Height * (12 + Max_Col)) Then
                         e.Graphics.DrawLine(Pens.Gray, StartX, pageHeight - (Single_Line_Height * (11 + Max_Col)), RightMargin, pageHeight - (Single_Line_Height * (11 + Max_Col)))
                         StartY = pageHeight - (Single_Line_Height * 2)
                         Rect_Temp = New Rectangle(StartX, StartY, RightMargin, Single_Line_Height)
@@ -1114,8 +1125,11 @@ Partial Public Class Cls_Print
 
             font = New Font(PrintFont_Name, 8, FontStyle.Bold)
             ' Applies the per-line reduction from 629 to the header totals when at least one
-            ' printed line used basic-amount mode. A basic total of 1180 less 180 VAT gives a
+            ' line of the bill uses basic-amount mode. A basic total of 1180 less 180 VAT gives a
             ' Total of 1000.
+            For i = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(i)("Bill_Void_Qty").ToString) = 0 And Not Val(Dv_Dtl(i)("Bill_Formula_Id").ToString) = 13 Then BasicAmtFormula = False
+            Next
             If Not BasicAmtFormula Then
                 Bill_Amount = Bill_Amount - Bill_Item_Disc_Amt - Bill_Item_Disc2_Amt - Bill_VatAmt - Bill_Cess_Amt - Addl_Cess_Amt
             End If
@@ -1245,16 +1259,16 @@ Partial Public Class Cls_Print
             font = New Font(PrintFont_Name, 8, FontStyle.Regular)
 
             If Prop_Print_Tax_Summary = 0 Then
-                ' Footer line position, taken from the paper height times the cut-sheet factor,
-                ' also in landscape. It leaves (7 - SnoHead + Max_Col) lines below it. Paper 1169
+                ' Footer line position, taken from pageHeight, the same base as the separator
+                ' and totals. It leaves (7 - SnoHead + Max_Col) lines below it. Paper 1169
                 ' with no optional totals and two messages gives 1169 - 15 * 9 = 1034.
-                StartY = CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * A4_Cut_Sheet - (Single_Line_Height * (7 - SnoHead + Max_Col))
+                StartY = pageHeight - (Single_Line_Height * (7 - SnoHead + Max_Col))
             Else
                 ' With a tax summary, the footer line goes two lines below the summary's end, but
                 ' never above the fixed position used by the other branch.
                 StartY = StartY + (Single_Line_Height * 2)
-                If StartY < CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * A4_Cut_Sheet - (Single_Line_Height * (7 - SnoHead + Max_Col)) Then
-                    StartY = CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * A4_Cut_Sheet - (Single_Line_Height * (7 - SnoHead + Max_Col))
+                If StartY < pageHeight - (Single_Line_Height * (7 - SnoHead + Max_Col)) Then
+                    StartY = pageHeight - (Single_Line_Height * (7 - SnoHead + Max_Col))
                 End If
             End If
             e.Graphics.DrawLine(Pens.Gray, StartX, StartY, RightMargin, StartY)
