@@ -59,6 +59,9 @@ Partial Public Class Cls_Print
             pdoc.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
+        objGraphics.Dispose()
+        pic.Dispose()
+
         '/**/ยิงไป Print
         '/**/เพื่อจะ Cal หน้ากระดาษ
         AddHandler pdoc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_43
