@@ -126,7 +126,7 @@ Partial Public Class Cls_Print
         Dim StrYouHaveSaved As Double
 
         Dim varRemindList As String = String.Empty
-        Dim Prn_Count_total As Integer
+        Dim Prn_Count_total As Double
 
         Dim StrText_Loc() As String
         Dim StrText_Loc_Split() As String
@@ -144,6 +144,7 @@ Partial Public Class Cls_Print
                 ImagFile = Image.FromFile(ModPrintVariables.Sales_Print_Ini.Image)
                 rect = New Rectangle(ModPrintVariables.Sales_Print_Ini.Image_Left, ModPrintVariables.Sales_Print_Ini.Image_Top, IIf(ModPrintVariables.Sales_Print_Ini.Image_Width <> 0, ModPrintVariables.Sales_Print_Ini.Image_Width, South - ModPrintVariables.Sales_Print_Ini.Image_Left), IIf(ModPrintVariables.Sales_Print_Ini.Image_Height <> 0, ModPrintVariables.Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ImagFile, rect)
+                ImagFile.Dispose()
             End If
 
             Msg = ""
@@ -409,13 +410,13 @@ Partial Public Class Cls_Print
             End With
 
 
-            ' Description, Qty, Disc and Amt headings are always drawn; Rate and Mrp only when
-            ' their print flag is 1.
+            ' Description, Qty and Amt headings are always drawn, Disc unless the Rate flag is
+            ' 0; Rate and Mrp only when their print flag is 1.
             e.Graphics.DrawString("Description", NewFont, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString("Rate", NewFont, Brushes.Black, Column_Head_Rect_Rate, StrFormatRight)
             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString("Mrp", NewFont, Brushes.Black, Column_Head_Rect_MRP, StrFormatRight)
             e.Graphics.DrawString("Qty", NewFont, Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
-            e.Graphics.DrawString("Disc", NewFont, Brushes.Black, Column_Head_Rect_Disc, StrFormatRight)
+            If Val(Config_Var_Print_Rate_Bill_Value) <> 0 Then e.Graphics.DrawString("Disc", NewFont, Brushes.Black, Column_Head_Rect_Disc, StrFormatRight)
             e.Graphics.DrawString("Amt", NewFont, Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
 
             p.Color = Color.Black
@@ -511,14 +512,14 @@ Partial Public Class Cls_Print
                     Item_isRemind = 0
                     Item_RemindAllow = 0
                     ItemShrtCode = String.Empty
+                    Itm_Cod = ""
                     If Item_Loop >= 0 Then
                         Item_Decimal = Val(Dv_Item(Item_Loop)("item_decimal").ToString & "")
                         Item_isRemind = Val(Dv_Item(Item_Loop)("item_is_remind").ToString & "")
                         Item_RemindAllow = Val(Dv_Item(Item_Loop)("item_remind_qty").ToString & "")
-                        ' Itm_Cod is declared outside the loop and is not reset for each line.
-                        ' It changes only when the item's Item_ID is not "0" or when a variant
-                        ' ID was found. Otherwise the code row repeats the previous line's
-                        ' code, or stays empty on the first line.
+                        ' Itm_Cod is declared outside the loop and is cleared for each line.
+                        ' It is set only when the item's Item_ID is not "0" or when a variant
+                        ' ID was found. Otherwise the code row stays empty.
                         If Trim(Dv_Item(Item_Loop)("Item_ID").ToString & "") <> "0" Then Itm_Cod = Trim(Dv_Item(Item_Loop)("Item_ID").ToString & "")
                         If Varnt_ID <> "" Then Itm_Cod = Varnt_ID
                         If Trim(Dv_Item(Item_Loop)("Item_ID").ToString & "") <> "0" Then Desc = Trim(Dv_Item(Item_Loop)("item_name").ToString & "").ToUpper
@@ -705,7 +706,7 @@ Partial Public Class Cls_Print
                             ' the Disc column shows their sum. For example, basic 100 with
                             ' discounts 10 and 5 prints Amt 85 and Disc 15.
                             e.Graphics.DrawString(Format(Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise), Prn_Newfont_Amt, Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
-                            e.Graphics.DrawString(Format(Var_S_DiscAmt + Var_S_Disc2Amt, ModCommon_Variables.Format_AmtWithPaise), Prn_Newfont_Amt, Brushes.Black, Column_Head_Rect_Disc, StrFormatRight)
+                            If Val(Config_Var_Print_Rate_Bill_Value) <> 0 Then e.Graphics.DrawString(Format(Var_S_DiscAmt + Var_S_Disc2Amt, ModCommon_Variables.Format_AmtWithPaise), Prn_Newfont_Amt, Brushes.Black, Column_Head_Rect_Disc, StrFormatRight)
 
                             StrYouHaveSaved = StrYouHaveSaved + ((MRP - Rate) * Qty)
                         ElseIf Qty_Free > 0 And Qty = 0 Then
@@ -730,9 +731,9 @@ Partial Public Class Cls_Print
                             ' LineItemHeight. Each one chains from Column_Head_Rect_Desc like
                             ' the item rows do.
                             Column_Head_Rect_Desc = New Rectangle(West, North, Column_Head_Rect_Qty.Left, 15)
-                            Column_Head_Rect_Qty = New Rectangle(Column_Head_Rect_Desc.Left, Column_Head_Rect_Desc.Top, Column_Head_Rect_Qty.Width, 15)
-                            Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Rate.Width, 15)
-                            Column_Head_Rect_Disc = New Rectangle(Column_Head_Rect_Rate.Left, Column_Head_Rect_Rate.Top, Column_Head_Rect_Disc.Width, 15)
+                            Column_Head_Rect_Qty = New Rectangle(Column_Head_Rect_Qty.Left, Column_Head_Rect_Desc.Top, Column_Head_Rect_Qty.Width, 15)
+                            Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Rate.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Rate.Width, 15)
+                            Column_Head_Rect_Disc = New Rectangle(Column_Head_Rect_Disc.Left, Column_Head_Rect_Rate.Top, Column_Head_Rect_Disc.Width, 15)
                             Column_Head_Rect_Amt = New Rectangle(Column_Head_Rect_Amt.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Amt.Width, 15)
 
                             Msg = "Free Qty"
@@ -799,11 +800,7 @@ Partial Public Class Cls_Print
                             Snew = Format(Val(Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If varRemindList <> String.Empty Then varRemindList = varRemindList & vbCrLf
                             varRemindList = varRemindList & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & RSet(Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise), 7)
-                            ' Prn_Count_total is an Integer, so each running sum is rounded
-                            ' when it is stored. For example, 0 + 10.50 stores 10, because the
-                            ' Double-to-Integer conversion rounds halves to even. The
-                            ' pass-list total is therefore a whole number, unlike the per-line
-                            ' amounts.
+                            ' Prn_Count_total keeps the running sum of the listed net amounts.
                             Prn_Count_total = Val(Prn_Count_total) + Val(Var_S_Namt)
                         End If
 
@@ -900,9 +897,10 @@ Partial Public Class Cls_Print
 
             ' The total item discount sits in whatever Disc column the rectangle chain last
             ' set. After a Return section that is the fixed five-column layout; otherwise it
-            ' is the last sold line's layout.
+            ' is the last sold line's layout, or its Amt column when that layout has no Disc.
             If Not Val(dblTotal_itm_Disc_Amt) = 0 Then
                 North = North + Height
+                If Val(Config_Var_Print_Rate_Bill_Value) = 0 And BillReturnAmt = 0 Then Column_Head_Rect_Disc = Column_Head_Rect_Amt
                 Column_Head_Rect_Disc = New Rectangle(Column_Head_Rect_Disc.Left, North, Column_Head_Rect_Disc.Width, Column_Head_Rect_Disc.Height)
                 e.Graphics.DrawString(Format(dblTotal_itm_Disc_Amt, ModCommon_Variables.Format_AmtWithPaise), Prn_Newfont_Amt, Brushes.Black, Column_Head_Rect_Disc, StrFormatRight)
 
@@ -1677,8 +1675,7 @@ Partial Public Class Cls_Print
 
                 Column_Head_Rect_Desc = New Rectangle(West, North, South * 0.5, Height)
                 Column_Head_Rect_Amt = New Rectangle(Column_Head_Rect_Desc.Left + Column_Head_Rect_Desc.Width, Column_Head_Rect_Desc.Top, South * 0.33, Height)
-                ' The pass-list total is the whole-number Prn_Count_total, so it can differ
-                ' from the sum of the listed amounts.
+                ' The pass-list total is Prn_Count_total, the running sum of the net amounts.
                 Msg = RSet(Format(Prn_Count_total, ModCommon_Variables.Format_AmtWithPaise), 10)
                 NewFont = New Font(Prn_StrFont, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Msg, NewFont, Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
@@ -1855,6 +1852,7 @@ Partial Public Class Cls_Print
                 ImagFile = Image.FromFile(ModPrintVariables.Sales_Print_Ini.FooterImage)
                 rect = New Rectangle(ModPrintVariables.Sales_Print_Ini.FooterImage_Left, North, IIf(ModPrintVariables.Sales_Print_Ini.FooterImage_Width <> 0, ModPrintVariables.Sales_Print_Ini.FooterImage_Width, South - ModPrintVariables.Sales_Print_Ini.FooterImage_Left), IIf(ModPrintVariables.Sales_Print_Ini.FooterImage_Height <> 0, ModPrintVariables.Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(ImagFile, rect)
+                ImagFile.Dispose()
             End If
             ' The loop runs from 0 to Bottom_Skip inclusive, so it adds Bottom_Skip + 1 rows.
             ' A value of 0 still adds one blank row, and 3 adds four.
