@@ -19,6 +19,8 @@ Partial Public Class Cls_Print
 
         Dim bitMap As New Bitmap(Convert.ToInt32(Math.Floor(pageArea.Width)), Convert.ToInt32(Math.Floor(pageArea.Height)))
         Dim G_bitmap As Graphics = Graphics.FromImage(bitMap)
+        G_bitmap.Dispose()
+        bitMap.Dispose()
         paperSize = New Rectangle(CInt(pageArea.X), CInt(pageArea.Y), CInt(pageArea.Width), CInt(pageArea.Height))
         rootPaperSize = New Rectangle(CInt(pageArea.X), CInt(pageArea.Y), CInt(pageArea.Width), CInt(pageArea.Height))
         Dim P_Setting As New PageSettings
