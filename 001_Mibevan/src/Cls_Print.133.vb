@@ -138,6 +138,7 @@ Partial Public Class Cls_Print
                 ' below.
                 Pr_Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PageWidth - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(bm, Pr_Rect)
+                bm.Dispose()
 
             End If
 
@@ -332,11 +333,11 @@ Partial Public Class Cls_Print
 
             ' CType to Integer throws on an empty or non-numeric state code. The Catch below
             ' then reports it, and nothing after this point is drawn on the page.
-            Inti_sat_Code = CType(Dv_Cust(0)("Cust_State_Code").ToString, Integer)
+            If Dv_Cust.Count > 0 Then Inti_sat_Code = CType(Dv_Cust(0)("Cust_State_Code").ToString, Integer)
             ' The state code is used directly as a row position in Dv_State, not looked up
             ' with Find. Row n of that view must therefore hold state n. A negative code
             ' leaves Place of Supply blank.
-            If CInt(Inti_sat_Code) >= 0 Then Pd_name = Dv_State(Inti_sat_Code)("State_Name").ToString & "(" & Dv_Cust(0)("Cust_State_Code").ToString & ")"
+            If Dv_Cust.Count > 0 AndAlso CInt(Inti_sat_Code) >= 0 Then Pd_name = Dv_State(Inti_sat_Code)("State_Name").ToString & "(" & Dv_Cust(0)("Cust_State_Code").ToString & ")"
             PrFont = New System.Drawing.Font(Printing_Font_Name, 8, FontStyle.Bold)
             e.Graphics.DrawString(Pd_name, PrFont, Brushes.Black, Pr_Rect_Val, Str_LI)
             ' The customer block starts below Place of Supply, the last row of the left
@@ -722,6 +723,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString("Description", PrFont, Brushes.Black, Pr_Rect_Ent, Str_CI)
             e.Graphics.DrawString("Qty", PrFont, Brushes.Black, Pr_Rect_Val, Str_CI)
             e.Graphics.DrawString("Rate", PrFont, Brushes.Black, Pr_Rect_Rate, Str_CI)
+            Pr_Rect_UOM = New Rectangle(CInt(Pr_Rect_Val.Right - (Pr_Rect_Val.Width / 2)), Pr_Rect_Val.Top, CInt(Pr_Rect_Val.Width / 2), Row_Line_Height)
             e.Graphics.DrawString("UOM", PrFont, Brushes.Black, Pr_Rect_UOM, Str_CI)
             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString("MRP", PrFont, Brushes.Black, Pr_Rect_MRP, Str_CI)
             e.Graphics.DrawString("Dis", PrFont, Brushes.Black, Pr_Rect_Disc, Str_CI)
@@ -828,9 +830,9 @@ Partial Public Class Cls_Print
                     Str_Amount = Str_Rate - (Str_Tax_Amt + Str_Cess_Amt + Str_Cess_Rate)
                 End If
                 ' The item's unit code comes from the item master found by item code. The unit
-                ' lookup result is checked before use; this one is not.
+                ' lookup result is checked before use, and so is this one.
                 Inti_1 = Dv_Item.Find(Pr_Int)
-                Inti_UOM_Code = Val(Dv_Item(Inti_1)("item_uom").ToString & "")
+                Inti_UOM_Code = If(Inti_1 < 0, 0, Val(Dv_Item(Inti_1)("item_uom").ToString & ""))
                 Inti_1 = Dv_Uom.Find(Inti_UOM_Code)
                 Str_Uom_Name = ""
                 ' The base unit name is cut to 2 characters. A conversion unit below is cut to
@@ -992,7 +994,7 @@ Partial Public Class Cls_Print
                 If Val(Str_Qty) = 0 And Not Val(Str_qty_free) = 0 Then
                     e.Graphics.DrawString("FREE", PrFont, Brushes.Black, Pr_Rect_Rate, Str_RI)
                 Else
-                    e.Graphics.DrawString(Str_Value, PrFont, Brushes.Black, Pr_Rect_Rate, Str_RI)
+                    e.Graphics.DrawString(Format(Str_Value, Format_AmtWithPaise), PrFont, Brushes.Black, Pr_Rect_Rate, Str_RI)
                     ' The discount is printed only when non-zero, so lines without a discount
                     ' leave the Dis cell blank.
                     If Not Val(Str_Net_Amt) = 0.0 Then e.Graphics.DrawString(Format(Str_Net_Amt, Format_AmtWithPaise), PrFont, Brushes.Black, Pr_Rect_Disc, Str_RI)
@@ -1003,23 +1005,23 @@ Partial Public Class Cls_Print
                 ' charger and serial rows then stack below it, one row each.
                 If Str_Desc <> "" Then
                     Pr_Rect_Ent = New Rectangle(Pr_Rect_Ent.Left, Pr_Rect_Ent.Top + Pr_Rect_Ent.Height, Pr_Rect_Ent.Width, Row_Line_Height + FontSize)
-                    e.Graphics.DrawString("Note :" & " " & Str_Desc, New System.Drawing.Font(PrFont.Name, PrFont.Size, FontStyle.Bold), Brushes.Black, Pr_Rect_Ent, Str_LI)
+                    e.Graphics.DrawString("Note :" & " " & Str_Desc, PrFont, Brushes.Black, Pr_Rect_Ent, Str_LI)
                 End If
                 If Str_Imei <> "" Then
                     Pr_Rect_Ent = New Rectangle(Pr_Rect_Ent.Left, Pr_Rect_Ent.Top + Pr_Rect_Ent.Height, Pr_Rect_Ent.Width, Row_Line_Height)
-                    e.Graphics.DrawString("Imei #" & " " & Str_Imei, New System.Drawing.Font(PrFont.Name, PrFont.Size, FontStyle.Bold), Brushes.Black, Pr_Rect_Ent, Str_LI)
+                    e.Graphics.DrawString("Imei #" & " " & Str_Imei, PrFont, Brushes.Black, Pr_Rect_Ent, Str_LI)
                 End If
                 If Str_Bat <> "" Then
                     Pr_Rect_Ent = New Rectangle(Pr_Rect_Ent.Left, Pr_Rect_Ent.Top + Pr_Rect_Ent.Height, Pr_Rect_Ent.Width, Row_Line_Height)
-                    e.Graphics.DrawString("Battery #" & " " & Str_Bat, New System.Drawing.Font(PrFont.Name, PrFont.Size, FontStyle.Bold), Brushes.Black, Pr_Rect_Ent, Str_LI)
+                    e.Graphics.DrawString("Battery #" & " " & Str_Bat, PrFont, Brushes.Black, Pr_Rect_Ent, Str_LI)
                 End If
                 If Str_Chg <> "" Then
                     Pr_Rect_Ent = New Rectangle(Pr_Rect_Ent.Left, Pr_Rect_Ent.Top + Pr_Rect_Ent.Height, Pr_Rect_Ent.Width, Row_Line_Height)
-                    e.Graphics.DrawString("Charger #" & " " & Str_Chg, New System.Drawing.Font(PrFont.Name, PrFont.Size, FontStyle.Bold), Brushes.Black, Pr_Rect_Ent, Str_LI)
+                    e.Graphics.DrawString("Charger #" & " " & Str_Chg, PrFont, Brushes.Black, Pr_Rect_Ent, Str_LI)
                 End If
                 If Str_Ser <> "" Then
                     Pr_Rect_Ent = New Rectangle(Pr_Rect_Ent.Left, Pr_Rect_Ent.Top + Pr_Rect_Ent.Height, Pr_Rect_Ent.Width, Row_Line_Height)
-                    e.Graphics.DrawString("Serial #" & " " & Str_Ser, New System.Drawing.Font(PrFont.Name, PrFont.Size, FontStyle.Bold), Brushes.Black, Pr_Rect_Ent, Str_LI)
+                    e.Graphics.DrawString("Serial #" & " " & Str_Ser, PrFont, Brushes.Black, Pr_Rect_Ent, Str_LI)
                 End If
             Next Inti
 
