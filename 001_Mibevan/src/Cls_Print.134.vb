@@ -12,6 +12,8 @@ Partial Public Class Cls_Print
         Dim recPrint = Printable_Area(objPrintDocument_DO)
         Dim PrnBitmap As New Bitmap(Convert.ToInt32(Math.Floor(recPrint.Width)), Convert.ToInt32(Math.Floor(recPrint.Height)))
         Dim printgraphic = Graphics.FromImage(PrnBitmap)
+        printgraphic.Dispose()
+        PrnBitmap.Dispose()
         Dim rectDest = New Rectangle(CInt(recPrint.X), CInt(recPrint.Y), CInt(recPrint.Width), CInt(recPrint.Height))
         Dim rectSrc = New Rectangle(CInt(recPrint.X), CInt(recPrint.Y), CInt(recPrint.Width), CInt(recPrint.Height))
         Dim pagesettings = New PageSettings()
