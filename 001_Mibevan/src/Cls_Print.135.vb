@@ -280,6 +280,7 @@ Partial Public Class Cls_Print
                 Logo_Img = System.Drawing.Image.FromFile(Sales_Print_Ini.Image)
                 Rect_Print = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Page_Wd - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Logo_Img, Rect_Print)
+                Logo_Img.Dispose()
             End If
             'End ImageLogo
 
@@ -828,9 +829,10 @@ Partial Public Class Cls_Print
                 If Val(Config_Var_Print_Loyalty_Opening_Value) = 1 Then
                     Rect_Head_Date_Value = New Rectangle(Rect_Head_Date.Left + Rect_Head_Date.Width, Rect_Head_Date.Top, Rect_Head_Date.Width, Rect_Head_Date_Value.Height)
                 End If
-                ' The head row is read unconditionally here, so this block needs Dv_Loyprg_Head to
-                ' hold a row.
-                Fs = Val(Dv_Loyprg_Head(0)!loyprg_points)
+                ' The head row is read only when Dv_Loyprg_Head holds a row; otherwise the value
+                ' prints blank.
+                Fs = String.Empty
+                If Dv_Loyprg_Head.Count > 0 Then Fs = Val(Dv_Loyprg_Head(0)!loyprg_points)
                 If Val(Fs) = 0 Then Fs = String.Empty
                 Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Head_Date_Value, sHead_Right_Fmt)
@@ -1016,6 +1018,7 @@ Partial Public Class Cls_Print
             Row_Ht = 15
 
             Flag_basic_Amt = True
+            Dim Det_Font As New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold)
             ' Bsno starts from More_Page_Sno, so numbering runs on across pages. The loop starts
             ' at More_Page_CurRow. Both are class-level and carry state between calls of this
             ' handler.
@@ -1217,6 +1220,7 @@ Partial Public Class Cls_Print
                         ' 1..30 printed, row 31 overflows, 30 is stored, and the next page prints
                         ' that row as 31.
                         More_Page_Sno = Bsno - 1
+                        Det_Font.Dispose()
                         Return
                     End If
 
@@ -1299,48 +1303,49 @@ Partial Public Class Cls_Print
                         ' variant, note, IMEI, battery, charger, serial, batch sets the printed
                         ' order.
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString(Indv_Det, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString(Indv_Det, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     If Note_Str <> "" Then
                         ' The note rectangle grows by the extra lines, so a three-line note gets
                         ' 15 + 30 = 45 units of height.
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht + Note_Count)
-                        e.Graphics.DrawString("Note : " & Note_Str, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Note : " & Note_Str, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Imei No details
                     If Ser_ImeiNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Imei # " & Ser_ImeiNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Imei # " & Ser_ImeiNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Battery No details
                     If Ser_BatteryNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Battery # " & Ser_BatteryNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Battery # " & Ser_BatteryNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Charger No details
                     If Ser_ChargerNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Charger # " & Ser_ChargerNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Charger # " & Ser_ChargerNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Serial No details
                     If Ser_SerialNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Serial # " & Ser_SerialNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Serial # " & Ser_SerialNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     If It_Batch_No <> "" Then
                         Fs = ""
                         If It_Batch_No <> "" Then Fs = Fs & "Batch # " & It_Batch_No
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString(Fs, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString(Fs, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
                 End If
             Next
+            Det_Font.Dispose()
 
             ' The bill note needs two rows. If they do not fit above the footer, the note moves to
             ' a new page with no further items.
@@ -1515,7 +1520,7 @@ Partial Public Class Cls_Print
             Footer_Y = Page_Ht - (Row_Ht * (11 + Rint_Latter))
 
             Rect_Lbape = New Rectangle(X1, Footer_Y, Page_Wd * 0.05, Row_Ht)
-            Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.1, Row_Ht)
+            Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.08, Row_Ht)
             Rec_Print_Name = New Rectangle(Rect_Head_Sno.Left + Rect_Head_Sno.Width, Rect_Head_Sno.Top, Page_Wd * ColN_Sno, Row_Ht)
 
             Rect_Head_Qty = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top, CInt(Rec_Print_Name.Width + (Page_Wd * 0.08)), Row_Ht)
