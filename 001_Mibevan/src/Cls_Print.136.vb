@@ -49,6 +49,9 @@ Partial Public Class Cls_Print
 
 
 
+            Borderbitmap_Buffer.Dispose()
+            Borderbitmap.Dispose()
+
             AddHandler .PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_46
             AddHandler .EndPrint, AddressOf Save_PrintPage_Sales
 
