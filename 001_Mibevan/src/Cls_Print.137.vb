@@ -87,6 +87,7 @@ Partial Public Class Cls_Print
                 ' 50. Example: w 280, Image_Left 20 and width 0 give a 260 × 50 area.
                 rArea = New System.Drawing.Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, w - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(objImage, rArea)
+                objImage.Dispose()
             End If
 
             '---------------Comp Title
@@ -739,25 +740,35 @@ Partial Public Class Cls_Print
                             ' The regional name uses Language_Font_Size from the ini with the
                             ' current printFont style.
                             If Item_lngShort_Name <> "" Then
-                                e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                Using lngFont As New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style)
+                                    e.Graphics.DrawString(Item_lngShort_Name, lngFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                End Using
                             Else
                                 e.Graphics.DrawString(ItemDesc1, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                             End If
                             If Imei_No <> "" Then
                                 rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                e.Graphics.DrawString("Imei # " & Imei_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                Using serFont As New Font(printFont.Name, printFont.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString("Imei # " & Imei_No, serFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                End Using
                             End If
                             If Battery_No <> "" Then
                                 rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                e.Graphics.DrawString("Battery # " & Battery_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                Using serFont As New Font(printFont.Name, printFont.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString("Battery # " & Battery_No, serFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                End Using
                             End If
                             If Charger_No <> "" Then
                                 rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                e.Graphics.DrawString("Charger # " & Charger_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                Using serFont As New Font(printFont.Name, printFont.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString("Charger # " & Charger_No, serFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                End Using
                             End If
                             If Serial_No <> "" Then
                                 rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                e.Graphics.DrawString("Serial # " & Serial_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                Using serFont As New Font(printFont.Name, printFont.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString("Serial # " & Serial_No, serFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                End Using
                             End If
                             PCX_Top = rBox_item_desc.Top + rBox_item_desc.Height
                         End If
@@ -1349,7 +1360,7 @@ Partial Public Class Cls_Print
                 If Val(.Print_Bill_Net_Amt(.Print)) = 1 Then
                     sFontName = .Print_Bill_Net_Amt(.FontName) : If sFontName = String.Empty Then sFontName = FontName
                     sFontSize = Val(.Print_Bill_Net_Amt(.FontSize)) : If sFontSize <= 0 Then sFontSize = 12
-                    sFontBold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0 : myFontStyle = FontStyle.Bold : If sFontBold Then myFontStyle = FontStyle.Bold
+                    sFontBold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0 : myFontStyle = FontStyle.Regular : If sFontBold Then myFontStyle = FontStyle.Bold
                     printFont = New Font(sFontName, sFontSize, myFontStyle)
                 End If
             End With
@@ -2238,10 +2249,11 @@ Partial Public Class Cls_Print
                 C = "* " & b.Text & " *"
                 printFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rArea, lFormat)
+                PCX_Top = rArea.Top + rArea.Height
             End If
 
             ' The loop runs Bottom_Skip + 1 times, so 0 still adds one 15 px line and 3 adds 60
-            ' px. The barcode does not move PCX_Top, so these lines are counted from its top edge.
+            ' px. These lines are counted from below the barcode text.
             For i = 0 To Sales_Print_Ini.Bottom_Skip
                 PCX_Top = PCX_Top + Buf_Height
             Next
@@ -2260,6 +2272,7 @@ Partial Public Class Cls_Print
                     PCX_Top = PCX_Top + Buf_Height
                     rArea = New Rectangle(Sales_Print_Ini.Flyer_Left, PCX_Top, IIf(Sales_Print_Ini.Flyer_Width <> 0, Sales_Print_Ini.Flyer_Width, w - Sales_Print_Ini.Flyer_Left), IIf(Sales_Print_Ini.Flyer_Height <> 0, Sales_Print_Ini.Flyer_Height, 100))
                     e.Graphics.DrawImage(objImage, rArea)
+                    objImage.Dispose()
                     PCX_Top = rArea.Top + rArea.Height
                 Next
             End If
@@ -2268,7 +2281,7 @@ Partial Public Class Cls_Print
             If Val(Dv_Head.Item(0)("Bill_Cust_Code").ToString) <> 0 Then
                 ' The payment QR prints only for a bill with a customer code and a nonzero pending
                 ' due.
-                If Val(Dv_CustDue_Pend.Item(0).Item("due_Amt").ToString & "") <> 0 Then
+                If Dv_CustDue_Pend.Count > 0 AndAlso Val(Dv_CustDue_Pend.Item(0).Item("due_Amt").ToString & "") <> 0 Then
                     If Sales_Print_Ini.UPIImage <> String.Empty Or Cfg_UPI_ID <> "" Then
                         ' A configured width also sets the QR height. The defaults are written
                         ' back into Sales_Print_Ini: top 10, square size Prop_UPI_QR_height,
@@ -2291,6 +2304,7 @@ Partial Public Class Cls_Print
 
                         rArea = New Rectangle(Sales_Print_Ini.UPIImage_Left, PCX_Top, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, w - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(objImage, rArea)
+                        If Cfg_UPI_ID = "" Then objImage.Dispose()
                     End If
                 End If
             End If
@@ -2303,6 +2317,7 @@ Partial Public Class Cls_Print
 
                 rArea = New Rectangle(Sales_Print_Ini.FooterImage_Left, PCX_Top, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, w - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(objImage, rArea)
+                objImage.Dispose()
             End If
             ' Records where printing ended, one 15 px row below the cursor. The QR and footer
             ' image heights are not included.
