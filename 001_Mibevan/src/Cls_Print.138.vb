@@ -21,6 +21,8 @@ Partial Public Class Cls_Print
         Dim MyPageArea As RectangleF = Printable_Area(WPrint)
         Dim MyBitmap As Bitmap = New Bitmap(CInt(Math.Floor(MyPageArea.Width)), CInt(Math.Floor(MyPageArea.Height)))
         Dim g As Graphics = Graphics.FromImage(MyBitmap)
+        g.Dispose()
+        MyBitmap.Dispose()
         Dim paperRectangle As Rectangle = New Rectangle(CInt(Math.Round(MyPageArea.X)), CInt(Math.Round(MyPageArea.Y)), CInt(Math.Round(MyPageArea.Width)), CInt(Math.Round(MyPageArea.Height)))
         Dim newRectangle As New Rectangle(CInt(Math.Round(MyPageArea.X)), CInt(Math.Round(MyPageArea.Y)), CInt(Math.Round(MyPageArea.Width)), CInt(Math.Round(MyPageArea.Height)))
 
