@@ -118,12 +118,13 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Image <> "" Then
                 ' Image.FromFile throws when the file is missing or unreadable. The Catch below
                 ' then drops the rest of the page.
-                Dim I_img As Image = CType(Image.FromFile(Sales_Print_Ini.Image), Image)
+                Using I_img As Image = CType(Image.FromFile(Sales_Print_Ini.Image), Image)
 
                 ' A width of 0 stretches the logo from Image_Left to the page width, and a height
                 ' of 0 gives 50. IIf evaluates both branches.
                 mleft = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, (PgeWidth - Sales_Print_Ini.Image_Left)), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(I_img, mleft)
+                End Using
             End If
 
             Str = ""
@@ -545,7 +546,8 @@ Partial Public Class Cls_Print
                     recSPartNo = New Rectangle(recSDesc.Left + recSDesc.Width, recSDesc.Top, recSDesc.Width, recSPartNo.Height)
                 End If
                 ' Closing points come from the loyalty head row. A zero prints blank.
-                Str = Val(Dv_Loyprg_Head(0)("loyprg_points"))
+                Str = String.Empty
+                If Dv_Loyprg_Head.Count > 0 Then Str = Val(Dv_Loyprg_Head(0)("loyprg_points"))
                 If Val(Str) = 0 Then Str = String.Empty
                 Normal_Font = New System.Drawing.Font(Font_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(Str, Normal_Font, Brushes.Black, recSPartNo, sf2)
@@ -636,7 +638,7 @@ Partial Public Class Cls_Print
                 prodWidth = 0.15
                 FreeWidth = 0.1
                 rateWidth = 0.1
-                MrpWidth = 0.09
+                MrpWidth = 0.04
                 DisPerWidth = 0.14
                 GstPerWidth = 0.11
             End If
@@ -826,6 +828,7 @@ Partial Public Class Cls_Print
                 Ucc = ""
                 ItemSNo = 0
                 Language_Head = String.Empty
+                Id1 = "0"
                 If Irow >= 0 Then
                     Ucc = Trim(Dv_Item(Irow)("Item_Gst_HSN").ToString & "").ToUpper
                     ' ItemSNo holds item_decimal, the number of decimal places used for this
@@ -1313,15 +1316,14 @@ Partial Public Class Cls_Print
             If Prop_Print_Tax_Summary = 0 Then
                 ' The message divider sits (7 - Summ_Rowcnt + MsgCnt) lines up from the scaled
                 ' paper height, so each optional totals row pushes it one line lower. With 1169,
-                ' Summ_Rowcnt 2 and MsgCnt 2, 1169 - 15 * 7 = 1064. This uses PaperSize.Height *
-                ' Ratio, not PaperHeight, so the landscape height set at the top does not apply
-                ' here.
-                Rowpos = (CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * Ratio) - (LineGap * (7 - Summ_Rowcnt + MsgCnt))
+                ' Summ_Rowcnt 2 and MsgCnt 2, 1169 - 15 * 7 = 1064. This uses PaperHeight, so the
+                ' landscape height set at the top applies here too.
+                Rowpos = PaperHeight - (LineGap * (7 - Summ_Rowcnt + MsgCnt))
             Else
                 Rowpos = Rowpos + (LineGap * 2)
                 ' With a tax summary, the divider goes two lines below the summary or at the same
                 ' floor as without one, whichever is lower.
-                If Rowpos < (CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * Ratio) - (LineGap * (7 - Summ_Rowcnt + MsgCnt)) Then Rowpos = ((CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * Ratio) - (LineGap * (7 - Summ_Rowcnt + MsgCnt)))
+                If Rowpos < PaperHeight - (LineGap * (7 - Summ_Rowcnt + MsgCnt)) Then Rowpos = (PaperHeight - (LineGap * (7 - Summ_Rowcnt + MsgCnt)))
             End If
 
             e.Graphics.DrawLine(Pens.Gray, RcptTblLeft, Rowpos, PgeWidth, Rowpos)
@@ -1390,7 +1392,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Str, Normal_Font, Brushes.Black, mleft, sf)
             End If
 
-            ' The signature is right-aligned on the last message row.
+            ' The signature is right-aligned on the last message row, or on the divider row when
+            ' there are no messages.
+            mleft = New Rectangle(RcptTblLeft, Rowpos, PgeWidth, LineGap)
             Str = "Authorised Signatory"
             e.Graphics.DrawString(Str, Normal_Font, Brushes.Black, mleft, sf2)
 
