@@ -132,11 +132,11 @@ Partial Public Class Cls_Print
                 ' shows as "2.500".
                 Dim QtyFmt As String = Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                 ' Column widths are 5 + 28 + 7 = 40, matching PrintLen. LSet pads or cuts to its
-                ' width. RSet keeps only the first 7 characters of a longer amount, so "12345.67"
-                ' prints as "12345.6".
+                ' width. The amount is right-aligned in 7 columns, and a longer amount is printed
+                ' whole, so "12345.67" prints as "12345.67".
                 Prt_Content = Prt_Content + vbCrLf + LSet(Sno, 5)
                 Prt_Content = Prt_Content + LSet(Item_Name, PrintLen - 12)
-                Prt_Content = Prt_Content + RSet(Format(Selling, Format_AmtWithPaise), 7)
+                Prt_Content = Prt_Content + Format(Selling, Format_AmtWithPaise).PadLeft(7)
 
                 Tot_Qty = Val(Tot_Qty) + Qty
                 Tot_Free_Qty = Val(Tot_Free_Qty) + Free_Qty
@@ -210,6 +210,8 @@ Partial Public Class Cls_Print
         Dim PrintableArea As RectangleF = Printable_Area(Doc_PrintDocument)
         Dim myBitmap = New Bitmap(Convert.ToInt32(Math.Floor(PrintableArea.Width)), Convert.ToInt32(Math.Floor(PrintableArea.Height)))
         Dim myGraphics = Graphics.FromImage(myBitmap)
+        myGraphics.Dispose()
+        myBitmap.Dispose()
         Dim clipRect As Rectangle = New Rectangle(CInt(PrintableArea.X), CInt(PrintableArea.Y), CInt(PrintableArea.Width), CInt(PrintableArea.Height))
         Dim screenRect As Rectangle = New Rectangle(CInt(PrintableArea.X), CInt(PrintableArea.Y), CInt(PrintableArea.Width), CInt(PrintableArea.Height))
         Dim ps As PageSettings = New PageSettings()
@@ -229,8 +231,8 @@ Partial Public Class Cls_Print
     End Function
 
     ''' <summary>
-    ''' Draws every row from More_Page_CurRow to the end on this one page. HasMorePages is never
-    ''' set, so printing stops after one page whatever the row count.
+    ''' Draws the rows from More_Page_CurRow on. When the next row would pass the page bottom, it
+    ''' keeps that row in More_Page_CurRow and sets HasMorePages so printing continues.
     ''' </summary>
     Private Sub Print_PrintPage_Purchase_PriceLabel_WinPrint_Job_01(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
         Dim Str As String
@@ -314,19 +316,21 @@ Partial Public Class Cls_Print
                 ' of 0 uses 50.
                 CenterRect = New Rectangle(PriceLabel_Print_Ini.Image_Left, PriceLabel_Print_Ini.Image_Top, IIf(PriceLabel_Print_Ini.Image_Width <> 0, PriceLabel_Print_Ini.Image_Width, Wid - PriceLabel_Print_Ini.Image_Left), IIf(PriceLabel_Print_Ini.Image_Height <> 0, PriceLabel_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(img, CenterRect)
+                img.Dispose()
             End If
 
             '---- Company Name --------------
             Str = ""
             Str = Prop_CompName
-            ' A CompName_Top of -999 blanks the name, but that rectangle still sets CurY for the
-            ' heading below.
+            ' A CompName_Top of -999 blanks the name, and the heading below then starts from the
+            ' top of the page.
             If PriceLabel_Print_Ini.CompName_Top = -999 Then
                 Str = ""
             End If
             ' The name is bold unless CompName_Font_Bold is exactly 0.
             Font_Height = New System.Drawing.Font(PriceLabel_Print_Ini.CompName_Font_Name, PriceLabel_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If PriceLabel_Print_Ini.CompName_Font_Bold = 0 Then
+                Font_Height.Dispose()
                 Font_Height = New System.Drawing.Font(PriceLabel_Print_Ini.CompName_Font_Name, PriceLabel_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
             ' This writes back into the shared setting. A zero width is resolved once from this
@@ -344,13 +348,17 @@ Partial Public Class Cls_Print
             Else
                 e.Graphics.DrawString(Str, Font_Height, Brushes.Black, CenterRect, RightFormat)  'Company
             End If
-            ' The title is drawn two rows (30 units) below the top of the company rectangle.
-            CurY = CenterRect.Y
+            ' The title is drawn two rows (30 units) below the top of the company rectangle, or of
+            ' the page when the name is blanked.
+            If PriceLabel_Print_Ini.CompName_Top <> -999 Then
+                CurY = CenterRect.Y
+            End If
             CurY = CurY + (RowIncr * 2)
 
             Dim HeadStr As String = "Price Label".ToUpper
 
             CenterRect = New Rectangle(LftMargin, CurY, RgtMargin, RowIncr)
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
             e.Graphics.DrawString(HeadStr, Font_Height, Brushes.Black, CenterRect, RightFormat)
             CurY = CurY + RowIncr
@@ -360,9 +368,9 @@ Partial Public Class Cls_Print
             CurY = CurY + 4
             CenterRect = New Rectangle(LftMargin, CurY, CInt(RgtMargin * 0.34), RowIncr)
             HeadRect = New Rectangle(CenterRect.Left, CenterRect.Top, CenterRect.Width, CenterRect.Height)
-            ' Takes the first row of Dv_Cust as the distributor, not a lookup by Purc_Dist_Code as
-            ' the text job does.
-            Str = Dv_Cust(0)("Dist_Name").ToString
+            ' Looks up the distributor in Dv_Cust by Purc_Dist_Code, as the text job does.
+            Str = Dv_Cust(Dv_Cust.Find(Dv_Head(0)("Purc_Dist_Code")))("Dist_Name").ToString
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 10, FontStyle.Bold)
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, HeadRect, FormatDivision)  'Customer Name
 
@@ -370,19 +378,23 @@ Partial Public Class Cls_Print
             CenterRect = New Rectangle(LftMargin, CurY, RgtMargin, RowIncr)
             HeadRect = New Rectangle(CenterRect.Left, CenterRect.Top, CInt(CenterRect.Width * 0.4), CenterRect.Height)
             Str = "G.R.N Date"
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Regular)
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, HeadRect, FormatDivision)
             TaleRight = New Rectangle(HeadRect.Left + HeadRect.Width, HeadRect.Top, CInt(CenterRect.Width * 0.6), HeadRect.Height)
             Str = Format(Dv_Head(0)("Purc_Date"), "dd/MM/yyyy")
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, TaleRight, FormatDivision)
 
             HeadRect = New Rectangle(HeadRect.Left, HeadRect.Top + HeadRect.Height, HeadRect.Width, HeadRect.Height)
             Str = "G.R.N Number"
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Regular)
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, HeadRect, FormatDivision)
             TaleRight = New Rectangle(TaleRight.Left, TaleRight.Top + TaleRight.Height, TaleRight.Width, TaleRight.Height)
             Str = Dv_Head(0)("Purc_Ref_no").ToString
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, TaleRight, FormatDivision)
 
@@ -395,6 +407,7 @@ Partial Public Class Cls_Print
             HeadRect = New Rectangle(TaxNosRect.Left + TaxNosRect.Width, TaxNosRect.Top, CInt(RgtMargin * 0.6), RowIncr)
             DetCostRect = New Rectangle(HeadRect.Left + HeadRect.Width, HeadRect.Top, CInt(RgtMargin * 0.3), RowIncr)
 
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
 
             e.Graphics.DrawString("Sno", Font_Height, Brushes.Black, TaxNosRect, FormatDivision)
@@ -409,6 +422,7 @@ Partial Public Class Cls_Print
             Cnt = 0
 
             '------------Details----------------------
+            Font_Height.Dispose()
             Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Regular)
             RowIncr = 15
             For I = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -459,6 +473,11 @@ Partial Public Class Cls_Print
                 ' and height 15. That makes a row pitch of 21 units, e.g. rows at CurY 100, 121,
                 ' 142.
                 CurY = HeadRect.Top + HeadRect.Height + 4
+                If I > More_Page_CurRow AndAlso CurY + RowIncr + 6 > e.MarginBounds.Height Then
+                    More_Page_CurRow = I
+                    e.HasMorePages = True
+                    Return
+                End If
 
                 Cnt = Cnt + 1
                 If Val(Cnt Mod 2) = 0 Then
@@ -485,6 +504,7 @@ Partial Public Class Cls_Print
                 Tot_SellVal = Val(Tot_SellVal) + SellVal
             Next
 
+            More_Page_CurRow = 0
             CurY = CurY + RowIncr + 4
             e.Graphics.DrawLine(Pens.Gray, LftMargin, CurY, RgtMargin, CurY)
 
@@ -499,7 +519,8 @@ Partial Public Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Purchase_PriceLabel_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
             Return
         Finally
-
+            If Font_Height IsNot Nothing Then Font_Height.Dispose()
+            Pn_Line.Dispose()
         End Try
     End Sub
 
