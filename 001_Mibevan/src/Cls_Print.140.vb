@@ -15,6 +15,8 @@ Partial Public Class Cls_Print
         Dim ThisPrintDocument_PrintableArea As RectangleF = Printable_Area(ThisPrintDocument)
         Dim ThisPrintDocument_Bitmap = New Bitmap(CInt(Floor(ThisPrintDocument_PrintableArea.Width)), CInt(Floor(ThisPrintDocument_PrintableArea.Height)))
         Dim ThisPrintDocument_Graphics As Graphics = Graphics.FromImage(ThisPrintDocument_Bitmap)
+        ThisPrintDocument_Graphics.Dispose()
+        ThisPrintDocument_Bitmap.Dispose()
         Dim ThisPrintDocument_PageBounds As New Rectangle(ThisPrintDocument_PrintableArea.X, ThisPrintDocument_PrintableArea.Y, ThisPrintDocument_PrintableArea.Width, ThisPrintDocument_PrintableArea.Height)
         Dim ThisPrintDocument_ClipBounds As New Rectangle(ThisPrintDocument_PrintableArea.X, ThisPrintDocument_PrintableArea.Y, ThisPrintDocument_PrintableArea.Width, ThisPrintDocument_PrintableArea.Height)
         Dim ThisPrintDocument_PageSettings As New Drawing.Printing.PageSettings()
