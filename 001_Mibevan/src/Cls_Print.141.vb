@@ -99,6 +99,7 @@ Partial Public Class Cls_Print
                                         IIf(ModPrintVariables.TaxInvoice_Print_Ini.Image_Height <> 0, ModPrintVariables.TaxInvoice_Print_Ini.Image_Height, 50))
 
                 e.Graphics.DrawImage(OriginalImg, objRect)
+                OriginalImg.Dispose()
 
             End If
 
@@ -455,9 +456,21 @@ Partial Public Class Cls_Print
             objFont = New Font(PrintFont, 8, FontStyle.Regular)
             CellPadding = 15
             ' Cleared by the first row reached with a formula id other than 13, which makes
-            ' the Total subtract the bill tax. Because it is local, it only reflects the rows
-            ' reached in this call, so on a continuation page it covers only that page's rows.
+            ' the Total subtract the bill tax. Rows drawn on earlier pages are checked first,
+            ' so it covers every row of the bill, as does the Tot Qty decimal count.
             Dim formuladiscount As Boolean = True
+
+            For row = 0 To More_Page_CurRow - 1
+                If Val(Dv_Dtl.Item(row).Item("Bill_Void_Qty").ToString & String.Empty) = 0 Then
+                    If Val(Dv_Dtl.Item(row).Item("Bill_Formula_Id").ToString & String.Empty) <> 13 Then formuladiscount = False
+                    ItemCode = Val(Dv_Dtl.Item(row).Item("Bill_Item_Code").ToString & String.Empty)
+                    Batch_Sno = Dv_Item.Find(ItemCode)
+                    If Batch_Sno >= 0 Then
+                        Item_No_Of_Dec = Val(Dv_Item.Item(Batch_Sno).Item("item_decimal").ToString & "")
+                        If Item_No_Of_Dec > No_Of_Deci_Points_Qty Then No_Of_Deci_Points_Qty = Item_No_Of_Dec
+                    End If
+                End If
+            Next
 
             For row = More_Page_CurRow To Dv_Dtl.Count - 1
 
@@ -524,7 +537,7 @@ Partial Public Class Cls_Print
                     ' "#0.000", so 2.5 prints as 2.500.
                     Str_Qty = Format(Qty, IIf(Item_No_Of_Dec = 0, "#0", "#0" & "." & New String("0"c, Item_No_Of_Dec)))
 
-                    ' Keeps the most decimals seen on this page for the Tot Qty figure.
+                    ' Keeps the most decimals seen on the bill for the Tot Qty figure.
                     If Item_No_Of_Dec > No_Of_Deci_Points_Qty Then
                         No_Of_Deci_Points_Qty = Item_No_Of_Dec
                     End If
@@ -557,7 +570,9 @@ Partial Public Class Cls_Print
                         If Str_LngName <> "" Then
                             ' The regional font takes its size from Sales_Print_Ini and its
                             ' style from the row font.
-                            e.Graphics.DrawString(Str_LngName, New Font(Prop_Regional_Langauge, ModPrintVariables.Sales_Print_Ini.Language_Font_Size, objFont.Style), Brushes.Black, objRect_PC_Head, objSP_Cb)
+                            Using LngFont As New Font(Prop_Regional_Langauge, ModPrintVariables.Sales_Print_Ini.Language_Font_Size, objFont.Style)
+                                e.Graphics.DrawString(Str_LngName, LngFont, Brushes.Black, objRect_PC_Head, objSP_Cb)
+                            End Using
                         Else
                             e.Graphics.DrawString(Str_Product, objFont, Brushes.Black, objRect_PC_Head, objSP_Cb)
                         End If
@@ -609,7 +624,7 @@ Partial Public Class Cls_Print
             ' beyond the row limit. If there is no room, the page breaks here. At that point
             ' row is Dv_Dtl.Count, so the next call skips every item row and draws only the
             ' note and the footer.
-            If Dv_Note.Count > 0 Then
+            If Dv_Note.Count > 0 AndAlso Dv_Note.Item(0).Item("Bill_Note").ToString <> String.Empty Then
                 If (Col3 + CellPadding * 2) < (MaxHeight - (CellPadding * 17)) Then
                     If Dv_Note.Item(0).Item("Bill_Note").ToString <> String.Empty Then
 
@@ -742,7 +757,7 @@ Partial Public Class Cls_Print
                 objRect_BillNo_Head = (New Rectangle(objRect_PC_Head.Left + objRect_PC_Head.Width, objRect_PC_Head.Top, Col1 * 0.08, CellPadding))
                 e.Graphics.DrawString("Tot Qty :", objFont, Brushes.Black, objRect_PC_Head, objSP_Cr)
                 objFont = New Font(PrintFont, 8, FontStyle.Bold)
-                ' Uses the widest decimal count among rows drawn on this page, so the format
+                ' Uses the widest decimal count among rows of the whole bill, so the format
                 ' is "#0.00" if any row had 2 decimals.
                 e.Graphics.DrawString(Format(Bill_Total_Qty, IIf(No_Of_Deci_Points_Qty = 0, "#0", "#0" & "." & New String("0"c, No_Of_Deci_Points_Qty))), objFont, Brushes.Black, objRect_BillNo_Head, objSP_Cr)
                 objFont = New Font(PrintFont, 8, FontStyle.Regular)
