@@ -41,6 +41,7 @@ Partial Public Class Cls_Print
                     pdi.Document = Sales_Return_WinPrint_Job_01()
                     pdi.WindowState = FormWindowState.Maximized
                     pdi.ShowDialog()
+                    pdi.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = 2 Then
                 Dim pd As Printing.PrintDocument = Sales_Return_WinPrint_Job_02()
@@ -51,6 +52,7 @@ Partial Public Class Cls_Print
                     pdi.Document = Sales_Return_WinPrint_Job_02()
                     pdi.WindowState = FormWindowState.Maximized
                     pdi.ShowDialog()
+                    pdi.Dispose()
                 End If
             Else
                 Dim pd As Printing.PrintDocument = Sales_Return_WinPrint_Job_01()
@@ -61,6 +63,7 @@ Partial Public Class Cls_Print
                     pdi.Document = Sales_Return_WinPrint_Job_01()
                     pdi.WindowState = FormWindowState.Maximized
                     pdi.ShowDialog()
+                    pdi.Dispose()
                 End If
             End If
         End If
