@@ -87,11 +87,12 @@ Partial Public Class Cls_Print
             If SalesRet_Print_Ini.Image <> String.Empty Then
                 ' Image.FromFile throws when the configured file is missing. The exception is
                 ' caught below, and the rest of the receipt is not drawn.
-                Dim newImage As Image = Image.FromFile(SalesRet_Print_Ini.Image)
+                Using newImage As Image = Image.FromFile(SalesRet_Print_Ini.Image)
                 ' A zero image width falls back to the page width minus the left offset. A zero
                 ' image height falls back to 50.
                 pData = New Rectangle(SalesRet_Print_Ini.Image_Left, SalesRet_Print_Ini.Image_Top, CInt(IIf(SalesRet_Print_Ini.Image_Width <> 0, SalesRet_Print_Ini.Image_Width, intPageWidth - SalesRet_Print_Ini.Image_Left)), CInt(IIf(SalesRet_Print_Ini.Image_Height <> 0, SalesRet_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(newImage, pData)
+                End Using
             End If
 
 
@@ -649,6 +650,7 @@ D:
             ' when its text is non-empty, and each printed field moves the next one down.
             If Dv_Cust.Count > 0 Then
                 intCurrentTop = intCurrentTop + intPrintFontSize
+                strStr = String.Empty
                 If Dv_Cust.Item(0)("Cust_Id").ToString() <> String.Empty Then      '--Cus_Id--
                     strStr = "Cust ID : " & Mid$(Dv_Cust.Item(0)("Cust_Id").ToString(), 1, intPageWidth)
                 End If
