@@ -20,6 +20,8 @@ Partial Public Class Cls_Print
         Dim ThisPageImageArea1 As RectangleF = Printable_Area(PrintDoc)
         Dim MyBitmap1 As New Bitmap(CInt(Floor(ThisPageImageArea1.Width)), CInt(Floor(ThisPageImageArea1.Height)))
         Dim pnl1 As Graphics = Graphics.FromImage(MyBitmap1)
+        pnl1.Dispose()
+        MyBitmap1.Dispose()
         Dim MyBitmap2 As Rectangle = New Rectangle(CInt(ThisPageImageArea1.X), CInt(ThisPageImageArea1.Y), CInt(ThisPageImageArea1.Width), CInt(ThisPageImageArea1.Height))
 
         Dim pnl2 As Rectangle = New Rectangle(CInt(ThisPageImageArea1.X), CInt(ThisPageImageArea1.Y), CInt(ThisPageImageArea1.Width), CInt(ThisPageImageArea1.Height))
