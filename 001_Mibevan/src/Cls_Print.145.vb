@@ -162,6 +162,7 @@ Partial Public Class Cls_Print
                 bit_ReportName = Image.FromFile(ModPrintVariables.SalesRet_Print_Ini.Image)
                 r1 = New Rectangle(ModPrintVariables.SalesRet_Print_Ini.Image_Left, ModPrintVariables.SalesRet_Print_Ini.Image_Top, IIf(ModPrintVariables.SalesRet_Print_Ini.Image_Width <> 0, ModPrintVariables.SalesRet_Print_Ini.Image_Width, headerwidth - ModPrintVariables.SalesRet_Print_Ini.Image_Left), IIf(ModPrintVariables.SalesRet_Print_Ini.Image_Height <> 0, ModPrintVariables.SalesRet_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(bit_ReportName, r1)
+                bit_ReportName.Dispose()
             End If
 
             Funct_Result = ""
@@ -943,7 +944,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Desc, Font_Size, Brushes.Black, r7, sf)
 
                 If Item_Note <> "" Then
-                    e.Graphics.DrawString(Item_Note, New Font(Prop_Regional_Langauge, ModPrintVariables.SalesRet_Print_Ini.Language_Font_Size, Font_Size.Style), Brushes.Black, r6, sf)
+                    Using Note_Font As New Font(Prop_Regional_Langauge, ModPrintVariables.SalesRet_Print_Ini.Language_Font_Size, Font_Size.Style)
+                        e.Graphics.DrawString(Item_Note, Note_Font, Brushes.Black, r6, sf)
+                    End Using
                 Else
                     e.Graphics.DrawString(Cls_Desc, Font_Size, Brushes.Black, r6, sf)
                 End If
@@ -983,27 +986,37 @@ Partial Public Class Cls_Print
 
                 If Not Note_Str = "" Then
                     r6 = New Rectangle(r6.Left, r6.Top + Row_Default_Height, r6.Width, Row_Default_Height)
-                    e.Graphics.DrawString("Note : " & Note_Str, New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold), Brushes.Black, r6, sf)
+                    Using Line_Font As New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold)
+                        e.Graphics.DrawString("Note : " & Note_Str, Line_Font, Brushes.Black, r6, sf)
+                    End Using
                 End If
 
                 If Not Serial_Imei = "" Then
                     r6 = New Rectangle(r6.Left, r6.Top + Row_Default_Height, r6.Width, Row_Default_Height)
-                    e.Graphics.DrawString("Imei # " & Serial_Imei, New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold), Brushes.Black, r6, sf)
+                    Using Line_Font As New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold)
+                        e.Graphics.DrawString("Imei # " & Serial_Imei, Line_Font, Brushes.Black, r6, sf)
+                    End Using
                 End If
 
                 If Not Serial_Battery = "" Then
                     r6 = New Rectangle(r6.Left, r6.Top + Row_Default_Height, r6.Width, Row_Default_Height)
-                    e.Graphics.DrawString("Battery # " & Serial_Battery, New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold), Brushes.Black, r6, sf)
+                    Using Line_Font As New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold)
+                        e.Graphics.DrawString("Battery # " & Serial_Battery, Line_Font, Brushes.Black, r6, sf)
+                    End Using
                 End If
 
                 If Not Serial_Charger = "" Then
                     r6 = New Rectangle(r6.Left, r6.Top + Row_Default_Height, r6.Width, Row_Default_Height)
-                    e.Graphics.DrawString("Charger # " & Serial_Charger, New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold), Brushes.Black, r6, sf)
+                    Using Line_Font As New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold)
+                        e.Graphics.DrawString("Charger # " & Serial_Charger, Line_Font, Brushes.Black, r6, sf)
+                    End Using
                 End If
 
                 If Not Serial_Serial = "" Then
                     r6 = New Rectangle(r6.Left, r6.Top + Row_Default_Height, r6.Width, Row_Default_Height)
-                    e.Graphics.DrawString("Serial # " & Serial_Serial, New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold), Brushes.Black, r6, sf)
+                    Using Line_Font As New Font(Font_Size.Name, Font_Size.Size, FontStyle.Bold)
+                        e.Graphics.DrawString("Serial # " & Serial_Serial, Line_Font, Brushes.Black, r6, sf)
+                    End Using
                 End If
 
             Next
