@@ -58,7 +58,7 @@ Partial Public Class Cls_Print
         StrFormat_Center.Alignment = StringAlignment.Center
         StrFormat_Center.LineAlignment = StringAlignment.Center
 
-        Dim PrintFont As Font
+        Dim PrintFont As Font = Nothing
 
 
         Try
@@ -71,6 +71,7 @@ Partial Public Class Cls_Print
                 ' which ends the page in the Catch.
                 Rec_Rect = New Rectangle(ScrapRet_Print_Ini.Image_Left, ScrapRet_Print_Ini.Image_Top, IIf(ScrapRet_Print_Ini.Image_Width <> 0, ScrapRet_Print_Ini.Image_Width, Print_Width - ScrapRet_Print_Ini.Image_Left), IIf(ScrapRet_Print_Ini.Image_Height <> 0, ScrapRet_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(newImagef, Rec_Rect)
+                newImagef.Dispose()
             End If
 
             loc_Str = ""
@@ -81,6 +82,7 @@ Partial Public Class Cls_Print
 
             PrintFont = New Font(ScrapRet_Print_Ini.CompName_Font_Name, ScrapRet_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If (ScrapRet_Print_Ini.CompName_Font_Bold = 0) Then
+                PrintFont.Dispose()
                 PrintFont = New Font(ScrapRet_Print_Ini.CompName_Font_Name, ScrapRet_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
 
@@ -101,8 +103,10 @@ Partial Public Class Cls_Print
             End If
 
 
+            PrintFont.Dispose()
             PrintFont = New Font(ScrapRet_Print_Ini.CompAddr1_Font_Name, ScrapRet_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
             If (ScrapRet_Print_Ini.CompAddr1_Font_Bold = 0) Then
+                PrintFont.Dispose()
                 PrintFont = New Font(ScrapRet_Print_Ini.CompAddr1_Font_Name, ScrapRet_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             End If
             loc_Str = Prop_CompAddr
@@ -119,8 +123,10 @@ Partial Public Class Cls_Print
             End If
 
 
+            PrintFont.Dispose()
             PrintFont = New Font(ScrapRet_Print_Ini.CompAddr2_Font_Name, ScrapRet_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
             If (ScrapRet_Print_Ini.CompAddr2_Font_Bold = 0) Then
+                PrintFont.Dispose()
                 PrintFont = New Font(ScrapRet_Print_Ini.CompAddr2_Font_Name, ScrapRet_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
             End If
             loc_Str = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
@@ -142,6 +148,7 @@ Partial Public Class Cls_Print
             ' The next row starts from the top of the address-2 rectangle, not its bottom. The
             ' GSTin row lands 15 px below that top whatever CompAddr2_Height is.
             Print_Top = Rec_Rect.Y
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
 
             loc_Str = "GSTin : " + Prop_CompTin.Trim
@@ -168,6 +175,7 @@ Partial Public Class Cls_Print
 
             ' From here the title and the info rows are 20 px high.
             Print_Height = 20
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
             loc_Str = "SCRAP RETURN"
             Print_Top = Print_Top + Print_Height
@@ -184,6 +192,7 @@ Partial Public Class Cls_Print
             loc_ScrRet_No = Trim(Dv_Head.Item(0)("ScrRet_Ref_No").ToString)
 
             loc_Str = loc_ScrRet_No.Trim
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
             ' With a width of 280, this box spans 182 to 280 and the "Sc No" label spans 98 to
             ' 182. That label sits directly against the 0 to 98 title block.
@@ -266,6 +275,7 @@ Partial Public Class Cls_Print
             HorRuleThick_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(HorRuleThick_Pen, Rec_Rect)
 
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 9, FontStyle.Bold)
             loc_Str = "Description"
             ' The columns (0.50, 0.17, 0.13, 0.20) add up to the full width. Each detail row
@@ -301,6 +311,7 @@ Partial Public Class Cls_Print
             loc_TotQty = Val(Dv_Head(0)("ScrRet_Total_Qty").ToString)
 
             ' Detail rows go back to 15 px high.
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
             Print_Height = 15
             For i = 0 To Dv_Dtl.Count - 1
@@ -387,11 +398,13 @@ Partial Public Class Cls_Print
             RecAmount = New Rectangle(RecAmount.Left - 5, Print_Top, RecAmount.Width + 5, Print_Height)
             loc_Str = RSet(Format(loc_BillBasicAmt, Format_AmtWithPaise), 12)
 
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
             e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, RecAmount, StrFormat_Rght)
             ' The label cell is the 100 px just left of the amount cell.
             Rec_Rect = New Rectangle(RecAmount.Left - 100, Print_Top, 100, Print_Height)
 
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
             loc_Str = "Total : "
             e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Rght)
@@ -457,6 +470,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
                 loc_Str = loc_Qty_Str
                 Tbl_Left_Rect = New Rectangle(Tbl_Left_Rect.Left + Tbl_Left_Rect.Width, Print_Top, Print_Width * 0.4 * 0.4, Print_Height)
+                PrintFont.Dispose()
                 PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
 
@@ -465,19 +479,24 @@ Partial Public Class Cls_Print
                 ' The item count is loc_Count_Amount. It includes rows whose quantity was not
                 ' printed.
                 Tbl_Left_Rect = New Rectangle(Print_Left, Tbl_Left_Rect.Top + Tbl_Left_Rect.Height, Print_Width * 0.4 * 0.6, Print_Height)
+                PrintFont.Dispose()
                 PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
                 loc_Str = CStr(loc_Count_Amount)
                 Tbl_Left_Rect = New Rectangle(Tbl_Left_Rect.Left + Tbl_Left_Rect.Width, Tbl_Left_Rect.Top, Print_Width * 0.4 * 0.4, Print_Height)
+                PrintFont.Dispose()
                 PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
 
+            Else
+                Print_Top = Print_Top + Print_Height
             End If
             ' This box covers the right 60% less a 5 px gap and is two rows high. When the
             ' quantity box was drawn, both share the same Print_Top and sit side by side.
             Rec_Rect = New Rectangle(Print_Width - (Print_Width * 0.6) + 5, Print_Top, Print_Width * 0.6 - 5, Print_Height * 2)
             HorRuleThick_Pen.Color = Color.Gray
             HorRuleThick_Pen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 12, FontStyle.Bold)
             e.Graphics.DrawRectangle(HorRuleThick_Pen, Rec_Rect)
             loc_Str = "Total : " & RSet(Format(loc_BillNetAmt, Format_AmtWithPaise), 12)
@@ -492,6 +511,7 @@ Partial Public Class Cls_Print
             e.Graphics.FillRectangle(HorRuleThick_Pen.Brush, Rec_Rect)
             HorRuleThick_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(HorRuleThick_Pen, Rec_Rect)
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
             e.Graphics.DrawString("Refund Details", PrintFont, Brushes.Black, Rec_Rect, StrFormat_Left)
 
@@ -517,6 +537,7 @@ Partial Public Class Cls_Print
             RecTbl = New Rectangle(Rec_Rect.Left, Rec_Rect.Top + Rec_Rect.Height, Print_Width, Tbl_Left_Rect.Top - Rec_Rect.Top)
             e.Graphics.DrawRectangle(Pens.Gray, RecTbl)
 
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
             ' Only the first customer row is used. The Cust ID line always takes a row, even when
             ' blank, while the other fields are skipped entirely when empty.
@@ -528,6 +549,7 @@ Partial Public Class Cls_Print
                     loc_Str = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString(), 1, Print_Width)
                 End If
                 Rec_Rect = New Rectangle(Print_Left, Print_Top, Print_Width, Print_Height)
+                PrintFont.Dispose()
                 PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Left)
                 Print_Top = Print_Top + Print_Height
@@ -545,6 +567,7 @@ Partial Public Class Cls_Print
                     Rec_Rect = New Rectangle(Print_Left, Print_Top, Print_Width, Print_Height)
                     ' Regular font is set only inside this branch. When Cust_Address_1 is empty,
                     ' the later address lines keep the bold font set for the name.
+                    PrintFont.Dispose()
                     PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
                     e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Left)
                     Print_Top = Print_Top + Print_Height
@@ -584,6 +607,7 @@ Partial Public Class Cls_Print
 
             End If
 
+            PrintFont.Dispose()
             PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
             Print_Height = 15
             Print_Top = Print_Top + Print_Height
@@ -622,12 +646,16 @@ Partial Public Class Cls_Print
                 loc_Barcode.Text = Trim(Dv_Head(0)("ScrRet_No").ToString())
                 ' The barcode image is scaled into the middle half of the width, starting at 25%,
                 ' and is 20 px high.
-                e.Graphics.DrawImage(loc_Barcode.Image, Rec_Rect)
+                Dim loc_Barcode_Image As Image = loc_Barcode.Image
+                e.Graphics.DrawImage(loc_Barcode_Image, Rec_Rect)
+                loc_Barcode_Image.Dispose()
 
                 Rec_Rect = New Rectangle(Rec_Rect.Left, Rec_Rect.Top + Rec_Rect.Height + 5, Rec_Rect.Width, Print_Height)
                 ' The asterisks are the Code 39 start and stop characters, shown around the
                 ' human-readable text.
                 loc_Str = "* " & loc_Barcode.Text & " *"
+                loc_Barcode.Dispose()
+                PrintFont.Dispose()
                 PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Center)
             End If
@@ -646,7 +674,11 @@ Partial Public Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Scrap_Return_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
 
         Finally
-
+            If PrintFont IsNot Nothing Then PrintFont.Dispose()
+            HorRuleThick_Pen.Dispose()
+            StrFormat_Left.Dispose()
+            StrFormat_Rght.Dispose()
+            StrFormat_Center.Dispose()
         End Try
 
     End Sub
