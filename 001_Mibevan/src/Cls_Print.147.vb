@@ -78,6 +78,7 @@ Partial Public Class Cls_Print
         Dim rf As New Rectangle
         Dim fg As String = "Times New Roman"
         Dim f1 As Font
+        Dim pFonts As New System.Collections.Generic.List(Of Font)
 
 
         sf.Alignment = StringAlignment.Near
@@ -89,12 +90,13 @@ Partial Public Class Cls_Print
 
         Try
             If SalesOrd_Print_Ini.Image <> String.Empty Then
-                Dim i As Drawing.Image = Image.FromFile(SalesOrd_Print_Ini.Image)
+                Using i As Drawing.Image = Image.FromFile(SalesOrd_Print_Ini.Image)
                 ' IIf evaluates both branches. A zero width stretches the image from Image_Left to
                 ' the margin width, and a zero height becomes 50. Example: pWidth 280 and
                 ' Image_Left 20 give a width of 260.
                 sa = New Rectangle(SalesOrd_Print_Ini.Image_Left, SalesOrd_Print_Ini.Image_Top, IIf(SalesOrd_Print_Ini.Image_Width <> 0, SalesOrd_Print_Ini.Image_Width, pWidth - SalesOrd_Print_Ini.Image_Left), IIf(SalesOrd_Print_Ini.Image_Height <> 0, SalesOrd_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(i, sa)
+                End Using
             End If
 
 
@@ -103,8 +105,8 @@ Partial Public Class Cls_Print
             ' A CompName_Top of -999 hides the company name by blanking the text. The font and
             ' rectangle are still built from the settings.
             If SalesOrd_Print_Ini.CompName_Top = -999 Then f = ""
-            f1 = New Font(SalesOrd_Print_Ini.CompName_Font_Name, SalesOrd_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If SalesOrd_Print_Ini.CompName_Font_Bold = 0 Then f1 = New Font(SalesOrd_Print_Ini.CompName_Font_Name, SalesOrd_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            f1 = New Font(SalesOrd_Print_Ini.CompName_Font_Name, SalesOrd_Print_Ini.CompName_Font_Size, FontStyle.Bold) : pFonts.Add(f1)
+            If SalesOrd_Print_Ini.CompName_Font_Bold = 0 Then f1 = New Font(SalesOrd_Print_Ini.CompName_Font_Name, SalesOrd_Print_Ini.CompName_Font_Size, FontStyle.Regular) : pFonts.Add(f1)
             ' A zero width is written back into SalesOrd_Print_Ini, so the value computed on the
             ' first print is kept and reused on later calls instead of being recomputed.
             If SalesOrd_Print_Ini.CompName_Width = 0 Then SalesOrd_Print_Ini.CompName_Width = pWidth - SalesOrd_Print_Ini.CompName_Left
@@ -120,8 +122,8 @@ Partial Public Class Cls_Print
             End If
 
 
-            f1 = New Font(SalesOrd_Print_Ini.CompAddr1_Font_Name, SalesOrd_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If SalesOrd_Print_Ini.CompAddr1_Font_Bold = 0 Then f1 = New Font(SalesOrd_Print_Ini.CompAddr1_Font_Name, SalesOrd_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            f1 = New Font(SalesOrd_Print_Ini.CompAddr1_Font_Name, SalesOrd_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold) : pFonts.Add(f1)
+            If SalesOrd_Print_Ini.CompAddr1_Font_Bold = 0 Then f1 = New Font(SalesOrd_Print_Ini.CompAddr1_Font_Name, SalesOrd_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular) : pFonts.Add(f1)
             f = Prop_CompAddr
             If SalesOrd_Print_Ini.CompAddr1_Width = 0 Then SalesOrd_Print_Ini.CompAddr1_Width = pWidth - SalesOrd_Print_Ini.CompAddr1_Left
             sa = New Rectangle(SalesOrd_Print_Ini.CompAddr1_Left, SalesOrd_Print_Ini.CompAddr1_Top, SalesOrd_Print_Ini.CompAddr1_Width, SalesOrd_Print_Ini.CompAddr1_Height)
@@ -133,8 +135,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(f, f1, Brushes.Black, sa, sfc)
             End If
 
-            f1 = New Font(SalesOrd_Print_Ini.CompAddr2_Font_Name, SalesOrd_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If SalesOrd_Print_Ini.CompAddr2_Font_Bold = 0 Then f1 = New Font(SalesOrd_Print_Ini.CompAddr2_Font_Name, SalesOrd_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            f1 = New Font(SalesOrd_Print_Ini.CompAddr2_Font_Name, SalesOrd_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold) : pFonts.Add(f1)
+            If SalesOrd_Print_Ini.CompAddr2_Font_Bold = 0 Then f1 = New Font(SalesOrd_Print_Ini.CompAddr2_Font_Name, SalesOrd_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular) : pFonts.Add(f1)
             f = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
             If SalesOrd_Print_Ini.CompAddr2_Width = 0 Then SalesOrd_Print_Ini.CompAddr2_Width = pWidth - SalesOrd_Print_Ini.CompAddr2_Left
             sa = New Rectangle(SalesOrd_Print_Ini.CompAddr2_Left, SalesOrd_Print_Ini.CompAddr2_Top, SalesOrd_Print_Ini.CompAddr2_Width, SalesOrd_Print_Ini.CompAddr2_Height)
@@ -152,7 +154,7 @@ Partial Public Class Cls_Print
             ' This row sits one c1 below the top of the second address rectangle, not below its
             ' bottom, and x returns to 0.
             r = sa.Y
-            f1 = New Font(fg, 8, FontStyle.Regular)
+            f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
             f = "GSTin : " + Prop_CompTin.Trim
             ' With VAT details off, only the GSTin text is blanked. The phone number still prints
             ' right-aligned in the same rectangle.
@@ -175,7 +177,7 @@ Partial Public Class Cls_Print
 
             c1 = 20
 
-            f1 = New Font(fg, 8, FontStyle.Bold)
+            f1 = New Font(fg, 8, FontStyle.Bold) : pFonts.Add(f1)
             f = "SALES ORDER"
             r = r + c1
             ' A Double width is converted to Integer by rounding. Example: pWidth 280 gives a
@@ -190,7 +192,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(f, f1, Brushes.White, sa, sfc)
             s = Trim(Dv_Head(0)("SalOrd_Ref_No").ToString)
             f = s.Trim
-            f1 = New Font(fg, 8, FontStyle.Regular)
+            f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
             ' The reference box takes the right 35%. The "SR No" label fills the 30% just left of
             ' it, so with pWidth 280 the label spans 98 to 182.
             sa = New Rectangle((pWidth - (pWidth * 0.35)), r, pWidth * 0.35, c1)
@@ -271,7 +273,7 @@ Partial Public Class Cls_Print
             p.Color = Color.Gray
             e.Graphics.DrawRectangle(p, sR2)
 
-            f1 = New Font(fg, 9, FontStyle.Bold)
+            f1 = New Font(fg, 9, FontStyle.Bold) : pFonts.Add(f1)
 
             f = "Description"
 
@@ -307,7 +309,7 @@ Partial Public Class Cls_Print
             pRound_Off = Val(Dv_Head(0)("SalOrd_Round_Off_Amt").ToString() & "")
             pTot_Qty = Val(Dv_Head(0)("SalOrd_Total_Qty").ToString() & "")
             '*-------  line Item ------------*
-            f1 = New Font(fg, 8, FontStyle.Regular)
+            f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
             ' Item row height comes from the print settings.
             c1 = SalesOrd_Print_Ini.LineItemHeight
             For pRow = 0 To Dv_Dtl.Count - 1
@@ -410,11 +412,11 @@ Partial Public Class Cls_Print
             ' left of it, right-aligned.
             sR1 = New Rectangle(sR1.Left - 5, r, sR1.Width + 5, c1)
             f = RSet(Format(pTot_Basic, Format_AmtWithPaise), 12)
-            f1 = New Font(fg, 8, FontStyle.Bold)
+            f1 = New Font(fg, 8, FontStyle.Bold) : pFonts.Add(f1)
             e.Graphics.DrawString(f, f1, Brushes.Black, sR1, sfr)
 
             ra = New Rectangle(sR1.Left - 100, r, 100, c1)
-            f1 = New Font(fg, 8, FontStyle.Regular)
+            f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
             f = "Total : "
             e.Graphics.DrawString(f, f1, Brushes.Black, ra, sfr)
 
@@ -497,17 +499,17 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(f, f1, Brushes.Black, R1, sf)
                 f = pFrmt
                 R1 = New Rectangle(R1.Left + R1.Width, r, CInt(pWidth * 0.40 * 0.40), c1)
-                f1 = New Font(fg, 10, FontStyle.Bold)
+                f1 = New Font(fg, 10, FontStyle.Bold) : pFonts.Add(f1)
                 e.Graphics.DrawString(f, f1, Brushes.Black, R1, sf)
 
                 f = "Items : "
                 R1 = New Rectangle(ra.Left, R1.Top + R1.Height, CInt(pWidth * 0.40 * 0.60), c1)
-                f1 = New Font(fg, 8, FontStyle.Regular)
+                f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
                 e.Graphics.DrawString(f, f1, Brushes.Black, R1, sf)
 
                 f = pTot_Items
                 R1 = New Rectangle(R1.Left + R1.Width, R1.Top, CInt(pWidth * 0.40 * 0.4), c1)
-                f1 = New Font(fg, 10, FontStyle.Bold)
+                f1 = New Font(fg, 10, FontStyle.Bold) : pFonts.Add(f1)
                 e.Graphics.DrawString(f, f1, Brushes.Black, R1, sf)
 
             End If
@@ -518,7 +520,7 @@ Partial Public Class Cls_Print
             ra = New Rectangle((pWidth - ((pWidth * 0.6) - 5)), r, (pWidth * 0.6 - 5), c1 * 2)
             p.Color = Color.Gray
             p.DashStyle = Drawing2D.DashStyle.Solid
-            f1 = New Font(fg, 12, FontStyle.Bold)
+            f1 = New Font(fg, 12, FontStyle.Bold) : pFonts.Add(f1)
             e.Graphics.DrawRectangle(p, ra)
             f = "Total : " + RSet(Format(pTot_Net, Format_AmtWithPaise), 12)
             e.Graphics.DrawString(f, f1, Brushes.Black, ra, sfr)
@@ -539,7 +541,7 @@ Partial Public Class Cls_Print
                 e.Graphics.FillRectangle(p.Brush, ra)
                 p.Color = Color.Gray
                 e.Graphics.DrawRectangle(p, ra)
-                f1 = New Font(fg, 10, FontStyle.Bold)
+                f1 = New Font(fg, 10, FontStyle.Bold) : pFonts.Add(f1)
                 ' The header's advance amount appears in the bar, and each payment row is listed
                 ' below it.
                 f = "Advance : " + Format(pAmt, Format_AmtWithPaise) + " - " & "Payment Details"
@@ -569,13 +571,13 @@ Partial Public Class Cls_Print
             '*------------ Customer Detail  ---------------*
             '-----------------------------------------------
 
-            f1 = New Font(fg, 8, FontStyle.Regular)
+            f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
             If Dv_Cust.Count > 0 Then
 
                 r = r + c1
-                If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then f = "Cust ID : " + Mid(Dv_Cust(0)("Cust_Id").ToString, 1, pWidth)
+                If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then f = "Cust ID : " + Mid(Dv_Cust(0)("Cust_Id").ToString, 1, pWidth) Else f = ""
                 ra = New Rectangle(c, r, pWidth, c1)
-                f1 = New Font(fg, 8, FontStyle.Bold)
+                f1 = New Font(fg, 8, FontStyle.Bold) : pFonts.Add(f1)
                 e.Graphics.DrawString(f, f1, Brushes.Black, ra, sf)
 
                 r = r + c1
@@ -596,7 +598,7 @@ Partial Public Class Cls_Print
                     End If
                     ' Name and mobile stay bold from the Cust ID font. Address lines switch to
                     ' regular.
-                    f1 = New Font(fg, 8, FontStyle.Regular)
+                    f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
                     If Dv_Ship_Adress(0)("CustShip_Address_1").ToString <> String.Empty Then
                         f = Mid(Dv_Ship_Adress(0)("CustShip_Address_1").ToString, 1, pWidth)
                         ra = New Rectangle(c, r, pWidth, c1)
@@ -640,7 +642,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(f, f1, Brushes.Black, ra, sf)
                         r = r + c1
                     End If
-                    f1 = New Font(fg, 8, FontStyle.Regular)
+                    f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
                     If Dv_Cust(0)("Cust_Address_1").ToString <> String.Empty Then
                         f = Mid(Dv_Cust(0)("Cust_Address_1").ToString, 1, pWidth)
                         ra = New Rectangle(c, r, pWidth, c1)
@@ -675,7 +677,9 @@ Partial Public Class Cls_Print
                         f = Mid("GST : " + Dv_Cust(0)("Cust_Gst_Number").ToString, 1, pWidth)
                         ra = New Rectangle(c, r, pWidth, c1)
                         ' The GST number prints in 10 pt bold in the current font family.
-                        e.Graphics.DrawString(f, New Font(f1.Name, 10, FontStyle.Bold), Brushes.Black, ra, sf)
+                        Using pGstFont As New Font(f1.Name, 10, FontStyle.Bold)
+                            e.Graphics.DrawString(f, pGstFont, Brushes.Black, ra, sf)
+                        End Using
                         r = r + c1
                     End If
                 End If
@@ -694,22 +698,22 @@ Partial Public Class Cls_Print
                     sR3 = New Rectangle(sR1.Left + sR1.Width, sR1.Top, pWidth - sR1.Width, c1 * 2)
 
                     f = "Note"
-                    f1 = New Font(fg, 10, FontStyle.Bold)
+                    f1 = New Font(fg, 10, FontStyle.Bold) : pFonts.Add(f1)
                     p.Color = Color.Gray
                     e.Graphics.DrawRectangle(p, sR1)
                     e.Graphics.DrawString(f, f1, Brushes.Black, sR1, sf)
                     f = LSet(Dv_Note(0)("SalOrd_Note").ToString, 20)
 
-                    f1 = New Font(fg, 16, FontStyle.Bold)
+                    f1 = New Font(fg, 16, FontStyle.Bold) : pFonts.Add(f1)
                     e.Graphics.DrawString(f, f1, Brushes.Black, sR3, sf)
-                    f1 = New Font(fg, 8, FontStyle.Regular)
+                    f1 = New Font(fg, 8, FontStyle.Regular) : pFonts.Add(f1)
 
+                    r = ra.Top + ra.Height
                 End If
-                r = ra.Top + ra.Height
             End If
 
 
-            f1 = New Font(fg, 8, FontStyle.Bold)
+            f1 = New Font(fg, 8, FontStyle.Bold) : pFonts.Add(f1)
 
             c1 = 15
             r = r + c1
@@ -743,7 +747,10 @@ Partial Public Class Cls_Print
             ' image file or a missing column. Whatever was already drawn stays on the page.
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_Order_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
         Finally
-
+            For Each pFont As Font In pFonts
+                pFont.Dispose()
+            Next
+            p.Dispose()
         End Try
     End Sub
 
