@@ -35,6 +35,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_Estimate_WinPrint_Job_02(m_PrintDocument, New Printing.PrintPageEventArgs(m_Graphic, m_Rectangle, m_Rectangle1, mg))
             m_PrintDocument.DefaultPageSettings.PaperSize = New Printing.PaperSize("Custom Paper Size", SalesEst_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        m_Graphic.Dispose()
+        a2.Dispose()
         ' The real print uses the same handler.
         AddHandler m_PrintDocument.PrintPage, AddressOf Print_PrintPage_Sales_Estimate_WinPrint_Job_02
         Return m_PrintDocument
