@@ -64,6 +64,8 @@ Partial Public Class Cls_Print
             ' PaperSize uses hundredths of an inch, so a width of 300 gives 3-inch roll paper.
             S_Print_Document.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", SalesEst_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        full_gr.Dispose()
+        full_bmp.Dispose()
         AddHandler S_Print_Document.PrintPage, AddressOf Print_PrintPage_Sales_Estimate_WinPrint_Job_03
 
         Return S_Print_Document
