@@ -91,6 +91,7 @@ Partial Public Class Cls_Print
                 ' Content_Width 700 and Image_Left 20 give 680. A zero height uses 50.
                 Cntr_RectangleF = New Rectangle(SalesEst_Print_Ini.Image_Left, SalesEst_Print_Ini.Image_Top, IIf(SalesEst_Print_Ini.Image_Width <> 0, SalesEst_Print_Ini.Image_Width, Content_Width - SalesEst_Print_Ini.Image_Left), IIf(SalesEst_Print_Ini.Image_Height <> 0, SalesEst_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(logoImage, Cntr_RectangleF)
+                logoImage.Dispose()
             End If
 
             '=====================================================================================================================================================================================
@@ -105,7 +106,7 @@ Partial Public Class Cls_Print
             If SalesEst_Print_Ini.CompName_Top = -999 Then tmpstring = ""
             Dim Font As New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             ' Bold unless the setting is exactly 0.
-            If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then Font = New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then Font = Replace_Print_Font(Font, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A width of 0 is replaced by the space left to the right edge and stored back into
             ' the settings. Later calls therefore see a non-zero width and keep it.
             If SalesEst_Print_Ini.CompName_Width = 0 Then SalesEst_Print_Ini.CompName_Width = Content_Width - SalesEst_Print_Ini.CompName_Left
@@ -119,8 +120,8 @@ Partial Public Class Cls_Print
             'Print CoAddr1
             '-----------------------
 
-            Font = New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then Font = New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then Font = Replace_Print_Font(Font, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             tmpstring = Prop_CompAddr
 
             If SalesEst_Print_Ini.CompAddr1_Width = 0 Then SalesEst_Print_Ini.CompAddr1_Width = Content_Width - SalesEst_Print_Ini.CompAddr1_Left
@@ -132,8 +133,8 @@ Partial Public Class Cls_Print
             'Print CoAddr2
             '-----------------------
 
-            Font = New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then Font = New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then Font = Replace_Print_Font(Font, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
 
             tmpstring = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
             If SalesEst_Print_Ini.CompAddr2_Width = 0 Then SalesEst_Print_Ini.CompAddr2_Width = Content_Width - SalesEst_Print_Ini.CompAddr2_Left
@@ -146,7 +147,7 @@ Partial Public Class Cls_Print
             X = 0
             Y = Cntr_RectangleF.Y
 
-            Font = New Font(FontName, 10, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
 
             tmpstring = "GSTin : " & Prop_CompTin.Trim
             ' With VAT details off, the tax id is blanked but the phone is still printed on the
@@ -176,7 +177,7 @@ Partial Public Class Cls_Print
             'The Heading is the print title, else "ESTIMATE"
             '------------------------------------------
             RowGap = 20
-            Font = New Font(FontName, 10, FontStyle.Bold)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
             tmpstring = Prop_Print_Head_Title
             If Prop_Print_Head_Title = "" Then tmpstring = "ESTIMATE"
 
@@ -194,7 +195,7 @@ Partial Public Class Cls_Print
 
             '-------------------------------------------------------------------------------------------------------------
             tmpstring = Ref_No.Trim
-            Font = New Font(FontName, 10, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
 
             ' The reference box fills the right 35 percent. "Est No" is right-aligned in the 30
             ' percent just left of it. For example, with width 700 the box starts at 455 and the
@@ -278,7 +279,7 @@ Partial Public Class Cls_Print
             myPen.Color = Color.Gray
             e.Graphics.DrawRectangle(myPen, Cntr_RectangleF)
 
-            Font = New Font(FontName, 10, FontStyle.Bold)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
 
             tmpstring = "Description"
             ' Column widths are 8, 33, 15, 10, 14 and 20 percent, which adds up to 100. The same
@@ -321,7 +322,7 @@ Partial Public Class Cls_Print
             Hd_Qty = Val(Dv_Head(0)("SalEst_Total_Qty").ToString & "")
 
 
-            Font = New Font(FontName, 10, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
             ' Item rows are 17 units tall.
             RowGap = 17
             For M As Integer = 0 To Dv_Dtl.Count() - 1
@@ -341,12 +342,12 @@ Partial Public Class Cls_Print
                     RectFMtr = New Rectangle(RectFQ.Left + RectFQ.Width, RectFQ.Top, Content_Width * 0.14, RowGap)
                     RectFAmt = New Rectangle(RectFMtr.Left + RectFMtr.Width, RectFMtr.Top, Content_Width * 0.2, RowGap)
 
-                    Font = New Font(FontName, 10, FontStyle.Bold)
+                    Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
                     e.Graphics.DrawString(ln_Desc, Font, Brushes.Black, RectF2, format_left)
                     ' The subtotal shows the salesman id, then "/" and that group's quantity, in
                     ' bold.
                     e.Graphics.DrawString("/" & Tot_Qty, Font, Brushes.Black, RectFQ_S, format_left)
-                    Font = New Font(FontName, 10, FontStyle.Regular)
+                    Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
                     ' Resetting here starts the next group's quantity count from zero.
                     Tot_Qty = 0
                 End If
@@ -459,10 +460,10 @@ Partial Public Class Cls_Print
             RectFQ = New Rectangle(RectFM.Left + RectFM.Width, RectFM.Top, Content_Width * 0.1, RowGap)
             RectFMtr = New Rectangle(RectFQ.Left + RectFQ.Width, RectFQ.Top, Content_Width * 0.14, RowGap)
             RectFAmt = New Rectangle(RectFMtr.Left + RectFMtr.Width, RectFMtr.Top, Content_Width * 0.2, RowGap)
-            Font = New Font(FontName, 10, FontStyle.Bold)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
             e.Graphics.DrawString(ln_Desc, Font, Brushes.Black, RectF2, format_left)
             e.Graphics.DrawString("/" & Tot_Qty, Font, Brushes.Black, RectFQ_S, format_left)
-            Font = New Font(FontName, 10, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
             Tot_Qty = 0
 
             'Let us draw a Line after Item Display
@@ -477,14 +478,14 @@ Partial Public Class Cls_Print
             tmpstring = ""
             e.Graphics.DrawString(tmpstring, Font, Brushes.Black, Cntr_RectangleF, format_left)
             tmpstring = RSet(Format(Hd_Basic_Amt, Format_AmtWithPaise), 12)
-            Font = New Font(FontName, 10, FontStyle.Bold)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
 
             RectFAmt = New Rectangle(RectFAmt.Left, Y, RectFAmt.Width, RowGap)
             e.Graphics.DrawString(tmpstring, Font, Brushes.Black, RectFAmt, format_right)
 
 
             Cntr_RectangleF = New Rectangle(RectFAmt.Left - 100, Y, 100, RowGap)
-            Font = New Font(FontName, 10, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
             tmpstring = "Total : "
             e.Graphics.DrawString(tmpstring, Font, Brushes.Black, Cntr_RectangleF, format_right)
 
@@ -534,15 +535,15 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, RectFQ_S, format_left)
                 tmpstring = tmpstring_Qty
                 RectFQ_S = New Rectangle(RectFQ_S.Left + RectFQ_S.Width, Y, Content_Width * 0.4 * 0.4, RowGap)
-                Font = New Font(FontName, 10, FontStyle.Bold)
+                Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, RectFQ_S, format_left)
                 tmpstring = "Items : "
                 RectFQ_S = New Rectangle(X, RectFQ_S.Top + RectFQ_S.Height, Content_Width * 0.4 * 0.6, RowGap)
-                Font = New Font(FontName, 10, FontStyle.Regular)
+                Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, RectFQ_S, format_left)
                 tmpstring = inv_no
                 RectFQ_S = New Rectangle(RectFQ_S.Left + RectFQ_S.Width, RectFQ_S.Top, Content_Width * 0.4 * 0.4, RowGap)
-                Font = New Font(FontName, 10, FontStyle.Bold)
+                Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, RectFQ_S, format_left)
             End If
 
@@ -553,7 +554,7 @@ Partial Public Class Cls_Print
 
             myPen.Color = Color.Gray
             myPen.DashStyle = Drawing2D.DashStyle.Solid
-            Font = New Font(FontName, 10, FontStyle.Bold)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
 
             e.Graphics.DrawRectangle(myPen, Cntr_RectangleF)
 
@@ -565,7 +566,7 @@ Partial Public Class Cls_Print
 
             Y = Cntr_RectangleF.Top + Cntr_RectangleF.Height + 5
 
-            Font = New Font(FontName, 10, FontStyle.Regular)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
 
             ' Only the first customer row is used. The Cust ID line always takes a row, even when
             ' blank. Every other field takes a row only when it is non-empty.
@@ -575,7 +576,7 @@ Partial Public Class Cls_Print
                 tmpstring = ""
                 If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then tmpstring = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, Content_Width)
                 Cntr_RectangleF = New Rectangle(X, Y, Content_Width, RowGap)
-                Font = New Font(FontName, 10, FontStyle.Bold)
+                Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, Cntr_RectangleF, format_left)
 
                 Y = Y + RowGap
@@ -589,7 +590,7 @@ Partial Public Class Cls_Print
                 If Dv_Cust(0)("Cust_Address_1").ToString <> String.Empty Then
                     tmpstring = Mid(Dv_Cust(0)("Cust_Address_1").ToString, 1, Content_Width)
                     Cntr_RectangleF = New Rectangle(X, Y, Content_Width, RowGap)
-                    Font = New Font(FontName, 10, FontStyle.Regular)
+                    Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Regular))
                     e.Graphics.DrawString(tmpstring, Font, Brushes.Black, Cntr_RectangleF, format_left)
                     Y = Y + RowGap
                 End If
@@ -624,7 +625,7 @@ Partial Public Class Cls_Print
             'Bill Message
             '------------
 
-            Font = New Font(FontName, 10, FontStyle.Bold)
+            Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
             ' All three message rows are always reserved, even when a message is empty.
             RowGap = 15
             Y = Y + RowGap
@@ -658,12 +659,15 @@ Partial Public Class Cls_Print
                 Bar.SizeMode = PictureBoxSizeMode.AutoSize
                 ' The barcode encodes SalEst_No, not the reference number shown in the header.
                 Bar.Text = Trim(Dv_Head(0)("SalEst_No").ToString)
-                e.Graphics.DrawImage(Bar.Image, Cntr_RectangleF)
+                Using BarImage As System.Drawing.Image = Bar.Image
+                    e.Graphics.DrawImage(BarImage, Cntr_RectangleF)
+                End Using
                 Cntr_RectangleF = New Rectangle(Cntr_RectangleF.Left, Cntr_RectangleF.Top + Cntr_RectangleF.Height + 5, Cntr_RectangleF.Width, RowGap)
                 ' The caption is framed with asterisks under the bars.
                 tmpstring = "* " & Bar.Text & " *"
-                Font = New Font(FontName, 10, FontStyle.Bold)
+                Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, Cntr_RectangleF, format_center)
+                Bar.Dispose()
             End If
             '------------
             'For Last Bottom Skip 
@@ -671,6 +675,7 @@ Partial Public Class Cls_Print
                 Y = Y + RowGap
             Next
             e.Graphics.DrawString("", Font, Brushes.Black, X, Y)
+            Font.Dispose()
 
             ' Records the height used, plus one row, after the last skip row.
             PC_Height = Y + RowGap
@@ -680,9 +685,15 @@ Partial Public Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_Return_WinPrint_Job_03", ex, "", MsgBoxStyle.Critical)
             Exit Sub
         Finally
+            myPen.Dispose()
 
         End Try
 
 
     End Sub
+
+    Private Function Replace_Print_Font(ByVal OldFont As Font, ByVal NewFont As Font) As Font
+        If OldFont IsNot Nothing Then OldFont.Dispose()
+        Return NewFont
+    End Function
 End Class
