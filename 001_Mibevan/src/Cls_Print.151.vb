@@ -31,9 +31,12 @@ Partial Public Class Cls_Print
          If SalesEst_Print_Ini.Document_Width = 0 Then SalesEst_Print_Ini.Document_Width = RawPrint.DefaultPageSettings.PaperSize.Width
          ' Draws once onto an off-screen bitmap to measure the content. This must run before the
          ' paper size is set, which uses PC_Height as the page height.
-         Print_PrintPage_Sales_Estimate_WinPrint_Job_01(RawPrint, New Drawing.Printing.PrintPageEventArgs(mG, k1, k2, vPS))
+         Print_PrintPage_Sales_Estimate_WinPrint_Job_04(RawPrint, New Drawing.Printing.PrintPageEventArgs(mG, k1, k2, vPS))
          RawPrint.DefaultPageSettings.PaperSize = New Drawing.Printing.PaperSize("Custom Paper Size", SalesEst_Print_Ini.Document_Width, PC_Height)
       End If
+
+      mG.Dispose()
+      mIMG.Dispose()
 
       AddHandler RawPrint.PrintPage, AddressOf Print_PrintPage_Sales_Estimate_WinPrint_Job_04
 
