@@ -42,7 +42,7 @@ Partial Public Class Cls_Print
         SF_RIGHT.LineAlignment = StringAlignment.Center
         SF_CENTER.Alignment = StringAlignment.Center
         SF_CENTER.LineAlignment = StringAlignment.Center
-        Dim printFont As Font
+        Dim printFont As Font = Nothing
         Try
             Dim Image As System.Drawing.Image
             If SalesEst_Print_Ini.Image <> String.Empty Then
@@ -52,13 +52,14 @@ Partial Public Class Cls_Print
                 ' width of 260.
                 Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.Image_Left, SalesEst_Print_Ini.Image_Top, CInt(IIf(SalesEst_Print_Ini.Image_Width <> 0, SalesEst_Print_Ini.Image_Width, PaperWidth - SalesEst_Print_Ini.Image_Left)), CInt(IIf(SalesEst_Print_Ini.Image_Height <> 0, SalesEst_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Image, Pr_Rectangle)
+                Image.Dispose()
             End If
             S = ""
             S = Prop_CompName
             ' Setting CompName_Top to -999 blanks the company name.
             If SalesEst_Print_Ini.CompName_Top = -999 Then S = ""
-            printFont = New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then printFont = New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A width of 0 means "stretch to the right edge". The computed width is written back
             ' into SalesEst_Print_Ini, so later calls find it already set and no longer 0.
             If SalesEst_Print_Ini.CompName_Width = 0 Then SalesEst_Print_Ini.CompName_Width = PaperWidth - SalesEst_Print_Ini.CompName_Left
@@ -73,8 +74,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_CENTER)
             End If
 
-            printFont = New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then printFont = New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             S = Prop_CompAddr
             If SalesEst_Print_Ini.CompAddr1_Width = 0 Then SalesEst_Print_Ini.CompAddr1_Width = PaperWidth - SalesEst_Print_Ini.CompAddr1_Left
             Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr1_Left, SalesEst_Print_Ini.CompAddr1_Top, SalesEst_Print_Ini.CompAddr1_Width, SalesEst_Print_Ini.CompAddr1_Height)
@@ -86,8 +87,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_CENTER)
             End If
 
-            printFont = New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then printFont = New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             S = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
             If SalesEst_Print_Ini.CompAddr2_Width = 0 Then SalesEst_Print_Ini.CompAddr2_Width = PaperWidth - SalesEst_Print_Ini.CompAddr2_Left
             Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr2_Left, SalesEst_Print_Ini.CompAddr2_Top, SalesEst_Print_Ini.CompAddr2_Width, SalesEst_Print_Ini.CompAddr2_Height)
@@ -101,7 +102,7 @@ Partial Public Class Cls_Print
 
             ChlX = 0
             ChlY = Pr_Rectangle.Y
-            printFont = New Font(Font_Name, 8, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
 
             S = "GSTin : " + Prop_CompTin.Trim
             ' With VAT details off, only the GSTin text is blanked. The phone number still prints,
@@ -123,7 +124,7 @@ Partial Public Class Cls_Print
             End If
 
             RowTop = 20
-            printFont = New Font(Font_Name, 8, FontStyle.Bold)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
             S = "QUOTATION"
             ChlY = ChlY + RowTop
             ' Rectangle takes Integer values, so fractions of PaperWidth are rounded. For example,
@@ -137,7 +138,7 @@ Partial Public Class Cls_Print
             ' barcode.
             Ref_No = Trim(Dv_Head(0).Item("SalEst_Ref_No").ToString())
             S = Ref_No.Trim
-            printFont = New Font(Font_Name, 8, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             Pr_Rectangle = New Rectangle(PaperWidth - PaperWidth * 0.35, ChlY, PaperWidth * 0.35, RowTop)
             L_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(L_Pen, Pr_Rectangle)
@@ -204,7 +205,7 @@ Partial Public Class Cls_Print
             L_Pen.Color = Color.LightGray
             L_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(L_Pen, Pr_Rectangle)
-            printFont = New Font(Font_Name, 9, FontStyle.Bold)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 9, FontStyle.Bold))
             S = "Description"
             L1_Rectangle = New Rectangle(ChlX, ChlY, PaperWidth * 0.6, RowTop)
             L2_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, L1_Rectangle.Top, PaperWidth * 0.18, RowTop)
@@ -229,7 +230,7 @@ Partial Public Class Cls_Print
             SalEst_Round_Off_Amt = Val(Dv_Head(0).Item("SalEst_Round_Off_Amt").ToString() & "")
             SalEst_Total_Qty = Val(Dv_Head(0).Item("SalEst_Total_Qty").ToString() & "")
 
-            printFont = New Font(Font_Name, 8, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             RowTop = 15
 
             For I = 0 To Dv_Dtl.Count - 1
@@ -309,12 +310,13 @@ Partial Public Class Cls_Print
             ' The printed totals come from the header fields, not from the sums built in the loop,
             ' so editing detail rows alone does not change them.
             S = RSet(Format(SalEst_Basic_Amt, Format_AmtWithPaise), 12)
-            printFont = New Font(Font_Name, 8, FontStyle.Bold)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L3_Rectangle, SF_RIGHT)
             Pr_Rectangle = New Rectangle(L3_Rectangle.Left - 100, ChlY, 100, RowTop)
-            printFont = New Font(Font_Name, 8, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             S = "Total : "
             e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_RIGHT)
+            L4_Rectangle = New Rectangle(L3_Rectangle.Left, ChlY, L3_Rectangle.Width, RowTop)
 
             ' Each optional total line below moves down one row, and only when its amount is
             ' non-zero.
@@ -366,15 +368,15 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
                 S = Tmp_Qty
                 L1_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, ChlY, PaperWidth * 0.4 * 0.4, RowTop)
-                printFont = New Font(Font_Name, 10, FontStyle.Bold)
+                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
                 S = "Items : "
                 L1_Rectangle = New Rectangle(ChlX, L1_Rectangle.Top + L1_Rectangle.Height, PaperWidth * 0.4 * 0.6, RowTop)
-                printFont = New Font(Font_Name, 8, FontStyle.Regular)
+                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
                 S = I_Itm_Decimal
                 L1_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, L1_Rectangle.Top, PaperWidth * 0.4 * 0.4, RowTop)
-                printFont = New Font(Font_Name, 10, FontStyle.Bold)
+                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
             End If
 
@@ -383,7 +385,7 @@ Partial Public Class Cls_Print
             Pr_Rectangle = New Rectangle(PaperWidth - PaperWidth * 0.6 + 5, ChlY, PaperWidth * 0.6 - 5, RowTop * 2)
             L_Pen.Color = Color.Gray
             L_Pen.DashStyle = Drawing2D.DashStyle.Solid
-            printFont = New Font(Font_Name, 10, FontStyle.Bold)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
             e.Graphics.DrawRectangle(L_Pen, Pr_Rectangle)
             S = "Total : " + RSet(Format(Salest_Net_Amt, Format_AmtWithPaise), 12)
             e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_RIGHT)
@@ -391,15 +393,16 @@ Partial Public Class Cls_Print
             RowTop = 20
             'Begin Of Bottom (Customer, Address, Mobile, Message)
             ChlY = Pr_Rectangle.Top + Pr_Rectangle.Height + 5
-            printFont = New Font(Font_Name, 8, FontStyle.Regular)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             ' Customer details print only when Dv_Cust has a row. Each empty field takes no space.
             If Dv_Cust.Count > 0 Then
                 ChlY = ChlY + RowTop
+                S = ""
                 If Dv_Cust(0).Item("Cust_Id").ToString() <> String.Empty Then
                     S = "Cust ID : " + Mid(Dv_Cust(0).Item("Cust_Id").ToString(), 1, PaperWidth)
                 End If
                 Pr_Rectangle = New Rectangle(ChlX, ChlY, PaperWidth, RowTop)
-                printFont = New Font(Font_Name, 8, FontStyle.Bold)
+                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF)
                 ChlY = ChlY + RowTop
                 If Dv_Cust(0).Item("Cust_Name").ToString() <> String.Empty Then
@@ -411,7 +414,7 @@ Partial Public Class Cls_Print
                 If Dv_Cust(0).Item("Cust_Address_1").ToString() <> String.Empty Then
                     S = Mid(Dv_Cust(0).Item("Cust_Address_1").ToString(), 1, PaperWidth)
                     Pr_Rectangle = New Rectangle(ChlX, ChlY, PaperWidth, RowTop)
-                    printFont = New Font(Font_Name, 8, FontStyle.Regular)
+                    printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
                     e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF)
                     ChlY = ChlY + RowTop
                 End If
@@ -440,7 +443,7 @@ Partial Public Class Cls_Print
                     ChlY = ChlY + RowTop
                 End If
             End If
-            printFont = New Font(Font_Name, 8, FontStyle.Bold)
+            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
 
             RowTop = 15
             ChlY = ChlY + RowTop
@@ -473,11 +476,14 @@ Partial Public Class Cls_Print
                 BC.CodeType = C1.Win.C1BarCode.CodeTypeEnum.Code39
                 BC.SizeMode = PictureBoxSizeMode.AutoSize
                 BC.Text = Trim(Dv_Head(0).Item("SalEst_No").ToString())
-                e.Graphics.DrawImage(BC.Image, Pr_Rectangle)
+                Using BC_Img As System.Drawing.Image = BC.Image
+                    e.Graphics.DrawImage(BC_Img, Pr_Rectangle)
+                End Using
                 Pr_Rectangle = New Rectangle(Pr_Rectangle.Left, Pr_Rectangle.Top + Pr_Rectangle.Height + 5, Pr_Rectangle.Width, RowTop)
                 ' The asterisks match the start and stop characters of Code39.
                 S = "* " + BC.Text + " *"
-                printFont = New Font(Font_Name, 10, FontStyle.Bold)
+                BC.Dispose()
+                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_CENTER)
             End If
 
@@ -495,7 +501,17 @@ Partial Public Class Cls_Print
             ' failure.
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_Estimate_WinPrint_Job_04", ex, "", MsgBoxStyle.Critical)
         Finally
+            If printFont IsNot Nothing Then printFont.Dispose()
+            L_Pen.Dispose()
+            SF.Dispose()
+            SF_RIGHT.Dispose()
+            SF_CENTER.Dispose()
         End Try
     End Sub
+
+    Private Function Swap_Print_Font(ByVal Old_Font As Font, ByVal New_Font As Font) As Font
+        If Old_Font IsNot Nothing Then Old_Font.Dispose()
+        Return New_Font
+    End Function
 
 End Class
