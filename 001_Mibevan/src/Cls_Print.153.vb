@@ -59,6 +59,9 @@ Partial Public Class Cls_Print
 
         End If
 
+        g1.Dispose()
+        curImage.Dispose()
+
         AddHandler Print_Doc.PrintPage, AddressOf Print_PrintPage_Sales_Estimate_WinPrint_Job_05
 
         Return Print_Doc
