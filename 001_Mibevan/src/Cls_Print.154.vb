@@ -106,6 +106,7 @@ Partial Public Class Cls_Print
                     ' zero height defaults to 50.
                     Pt1 = New Rectangle(SalesEst_Print_Ini.Image_Left, SalesEst_Print_Ini.Image_Top, IIf(SalesEst_Print_Ini.Image_Width <> 0, SalesEst_Print_Ini.Image_Width, Print_Width - SalesEst_Print_Ini.Image_Left), IIf(SalesEst_Print_Ini.Image_Height <> 0, SalesEst_Print_Ini.Image_Height, 50))
                     e.Graphics.DrawImage(Img, Pt1)
+                    Img.Dispose()
                 End If
                 '' --- End 
 
@@ -308,6 +309,7 @@ Partial Public Class Cls_Print
                 Pt1 = New Rectangle(Left_Margine, Top_Margine, Print_Width * 0.35, Print_Height)
                 Pn.DashStyle = Drawing2D.DashStyle.Solid
                 Pn.Color = Color.Black 'Solid
+                e.Graphics.FillRectangle(Brushes.Black, Pt1)
                 e.Graphics.DrawString(Print_Text_Title, Print_Font_Title, Brushes.White, Pt1, Sea3)
 
                 PBillNo = Trim(Dv_Head(0)("SalEst_Ref_No").ToString)
@@ -630,6 +632,7 @@ Partial Public Class Cls_Print
                 Item_IS_Remind = 0
                 Item_Remind_Qty = 0
                 Item_LngName = String.Empty
+                Item_Name = String.Empty
                 If Rec_Pos >= 0 Then
                     Item_Name = Trim(Dv_Item(Rec_Pos)("Item_Name").ToString & "")
                     Item_Decimal = Val(Dv_Item(Rec_Pos)("item_decimal").ToString & "")
@@ -782,7 +785,7 @@ Partial Public Class Cls_Print
 
                     If Qty > 0 Then
                         If Item_LngName <> "" Then
-                            e.Graphics.DrawString(Item_LngName, New Font(Prop_Regional_Langauge, SalesEst_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
+                            Draw_With_Temp_Font(e.Graphics, Item_LngName, New Font(Prop_Regional_Langauge, SalesEst_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
                         Else
                             e.Graphics.DrawString(Item_Name, Print_PrintItem_Font, Brushes.Black, Pt6_Desc, Sea1)
                         End If
@@ -806,18 +809,18 @@ Partial Public Class Cls_Print
                         ' amount column instead of a value.
                         Amount = Format(FreeQty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If Item_LngName <> "" Then
-                            e.Graphics.DrawString(Item_LngName, New Font(Prop_Regional_Langauge, SalesEst_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
+                            Draw_With_Temp_Font(e.Graphics, Item_LngName, New Font(Prop_Regional_Langauge, SalesEst_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
                         Else
-                            e.Graphics.DrawString(Item_Name, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
+                            Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(RetailPrice, Format_AmtWithPaise), New Font(Print_RetailPrice_Font.Name, Print_RetailPrice_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_Rate, Sea2)
+                            Draw_With_Temp_Font(e.Graphics, Format(RetailPrice, Format_AmtWithPaise), New Font(Print_RetailPrice_Font.Name, Print_RetailPrice_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_Rate, Sea2)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Pp_MRP, Format_AmtWithPaise), New Font(Print_MRP_Font.Name, Print_MRP_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_MRP, Sea2)
+                            Draw_With_Temp_Font(e.Graphics, Format(Pp_MRP, Format_AmtWithPaise), New Font(Print_MRP_Font.Name, Print_MRP_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_MRP, Sea2)
                         End If
-                        e.Graphics.DrawString(Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
-                        e.Graphics.DrawString("Free", New Font(Print_Amount_Font.Name, Print_Amount_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Amt, Sea2)
+                        Draw_With_Temp_Font(e.Graphics, Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Print_Amount_Font.Name, Print_Amount_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Amt, Sea2)
                     End If
 
                     'Free Qty print
@@ -831,8 +834,8 @@ Partial Public Class Cls_Print
                         Pt6_Qty = New Rectangle(Pt6_Qty.Left, Pt6_Rate.Top, Pt6_Qty.Width, 15)
                         Pt6_Amt = New Rectangle(Pt6_Amt.Left, Pt6_Qty.Top, Pt6_Amt.Width, 15)
                         Print_Text_Title = "Free Qty"
-                        e.Graphics.DrawString(Print_Text_Title, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
-                        e.Graphics.DrawString(Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
+                        Draw_With_Temp_Font(e.Graphics, Print_Text_Title, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
+                        Draw_With_Temp_Font(e.Graphics, Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
 
                     End If
 
@@ -1119,7 +1122,7 @@ Partial Public Class Cls_Print
                 ' The net total falls back to size 12 here, not the 8 used elsewhere.
                 If FSize <= 0 Then FSize = 12
                 FBold = Val(Config14.Print_Bill_Net_Amt(Config14.FontBold)) <> 0
-                FontStyle_prpty = FontStyle.Bold
+                FontStyle_prpty = FontStyle.Regular
                 If FBold Then
                     FontStyle_prpty = FontStyle.Bold
                 End If
@@ -1494,6 +1497,12 @@ Partial Public Class Cls_Print
         Finally
 
         End Try
+    End Sub
+
+    Private Sub Draw_With_Temp_Font(G As Graphics, Text As String, Fnt As Font, Br As Brush, Rect As Rectangle, Sf As StringFormat)
+        Using Fnt
+            G.DrawString(Text, Fnt, Br, Rect, Sf)
+        End Using
     End Sub
 
 End Class
