@@ -14,6 +14,8 @@ Partial Public Class Cls_Print
         Convert.ToInt32(Math.Floor(rf.Height)))
 
         Dim g As Graphics = Graphics.FromImage(bm)
+        g.Dispose()
+        bm.Dispose()
 
         Dim rect As New Rectangle(CInt(rf.X), CInt(rf.Y), CInt(rf.Width), CInt(rf.Height))
         Dim Clip As New Rectangle(CInt(rf.X), CInt(rf.Y), CInt(rf.Width), CInt(rf.Height))
