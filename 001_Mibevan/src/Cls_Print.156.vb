@@ -60,13 +60,14 @@ Partial Public Class Cls_Print
             If SalesEst_Print_Ini.Image <> String.Empty Then
                 ' Image width 0 stretches the logo to the right edge, and height 0 falls back to
                 ' 50.
-                Dim imageObj As Image = Image.FromFile(SalesEst_Print_Ini.Image)
+                Using imageObj As Image = Image.FromFile(SalesEst_Print_Ini.Image)
                 '**** Rectangele top, left, width and height
                 Rect_Print = New Rectangle(SalesEst_Print_Ini.Image_Left, SalesEst_Print_Ini.Image_Top, _
                                            IIf(SalesEst_Print_Ini.Image_Width <> 0, SalesEst_Print_Ini.Image_Width, _
                                                Max_Width - SalesEst_Print_Ini.Image_Left), _
                                            IIf(SalesEst_Print_Ini.Image_Height <> 0, SalesEst_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(imageObj, Rect_Print)
+                End Using
             End If
             '*********** Company Name
             Temp = ""
@@ -501,8 +502,8 @@ Partial Public Class Cls_Print
                 ' The quantity is shown with the item's own number of decimals. For example,
                 ' item_decimal 3 gives "#0.000", so 2.5 prints as "2.500".
                 Temp = Format(Temp_Qty, IIf(Temp_Item_Decimal = 0, "#0", "#0." & New String("0"c, Temp_Item_Decimal)))
-                ' Loc_Key_Count keeps the largest decimal count among the rows on this page, and
-                ' Tot Qty is formatted with it.
+                ' Loc_Key_Count keeps the largest decimal count among the rows on this page; the
+                ' footer widens it to all rows before Tot Qty is formatted with it.
                 If Temp_Item_Decimal > Loc_Key_Count Then
                     Loc_Key_Count = Temp_Item_Decimal
                 End If
@@ -598,6 +599,13 @@ Partial Public Class Cls_Print
             Rect_Print_Sub_Disc_Amt = New Rectangle(Rect_Print_Sub_Alies.Left + Rect_Print_Sub_Alies.Width, Rect_Print_Sub_Alies.Top, CType(Max_Width * Total_Column_Width_Qty, Integer), CurY) '*** Description 
             '*** Qty Amt Total 
             Rect_Print_Sub_Qty = New Rectangle(Rect_Print_Sub_Disc_Amt.Left, Rect_Print_Sub_Disc_Amt.Top, CType(Rect_Print_Sub_Disc_Amt.Width + Max_Width * 0.08, Integer), CurY)
+            For p_Dtl_Row As Integer = 0 To Dv_Dtl.Count - 1
+                Temp_ItemCode = Val(Dv_Dtl(p_Dtl_Row)!SalEst_Item_Code.ToString & "")
+                Loc_Err = Dv_Item.Find(Temp_ItemCode)
+                If Loc_Err >= 0 Then
+                    If Val(Dv_Item(Loc_Err)!item_decimal.ToString & "") > Loc_Key_Count Then Loc_Key_Count = Val(Dv_Item(Loc_Err)!item_decimal.ToString & "")
+                End If
+            Next
             p_Font = New Drawing.Font(P_FontName, 8, FontStyle.Bold)
             e.Graphics.DrawString("Tot Qty : " & Format(Total_Qty, IIf(Loc_Key_Count = 0, "#0", "#0." & New String("0"c, Loc_Key_Count))), p_Font, Brushes.Black, Rect_Print_Sub_Qty, stFormat_Far)
             '*********** Total
@@ -685,7 +693,7 @@ Partial Public Class Cls_Print
             p_Font = New Drawing.Font(P_FontName, 8, FontStyle.Regular)
 
             '*** Line 
-            Begin_Y = CType(CType(sender, System.Drawing.Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * ItemWise_Width - CurY * (10 - Print_No_Row), Integer)
+            Begin_Y = Max_Height_Actual - CurY * (10 - Print_No_Row)
             e.Graphics.DrawLine(Pens.Gray, Begin_X, Begin_Y, Max_Width, Begin_Y)
             '*** Lefr Side Message... 
 
