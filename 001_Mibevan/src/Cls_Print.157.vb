@@ -49,6 +49,9 @@ Partial Public Class Cls_Print
 
 		AddHandler Print_Document.PrintPage, AddressOf Print_PrintPage_Sales_Estimate_WinPrint_Job_07
 
+		graphicsForImage.Dispose()
+		bitmap.Dispose()
+
 		Return Print_Document
 
 	End Function
