@@ -137,11 +137,12 @@ Partial Public Class Cls_Print
             ' Logo will be printed
             If SalesEst_Print_Ini.Image <> String.Empty Then
                 ' The logo file is loaded again on every page.
-                Dim LeftImg As Image = Bitmap.FromFile(SalesEst_Print_Ini.Image)
+                Using LeftImg As Image = Bitmap.FromFile(SalesEst_Print_Ini.Image)
                 ' A zero image width stretches the logo to the right edge, and a zero height uses
                 ' 50.
                 Rect_Print = New Rectangle(SalesEst_Print_Ini.Image_Left, SalesEst_Print_Ini.Image_Top, IIf(SalesEst_Print_Ini.Image_Width <> 0, SalesEst_Print_Ini.Image_Width, Print_Wd - SalesEst_Print_Ini.Image_Left), IIf(SalesEst_Print_Ini.Image_Height <> 0, SalesEst_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(LeftImg, Rect_Print)
+                End Using
             End If
 
             ' Company Name
@@ -550,7 +551,6 @@ Partial Public Class Cls_Print
             Print_Font = New System.Drawing.Font(Fon_Name, 8, System.Drawing.FontStyle.Regular)
             PC_Margin = 15
 
-            Dim IsAmountPrint As Boolean = True
             For D = More_Page_CurRow To Dv_Dtl.Count - 1
                 ' Val for Cur Row
                 ItemCode = Val(Dv_Dtl.Item(D).Item("SalEst_Item_Code").ToString & "")
@@ -570,9 +570,6 @@ Partial Public Class Cls_Print
                 ' the amount is 100. A zero quantity makes this Double division give Infinity or
                 ' NaN instead of raising an error.
                 If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl.Item(D).Item("SalEst_Formula_Id").ToString & "") <> 13 Then
-                    ' One such row on this page is enough for the Total below to drop the tax as
-                    ' well.
-                    IsAmountPrint = False
                     Item_Rate = (Item_Basic_Amt - Vat_Amt) / VQty
                     Item_Basic_Amt = Item_Basic_Amt - Vat_Amt
                 End If
@@ -745,8 +742,12 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString("Total :", Print_Font, System.Drawing.Brushes.Black, Rect_Txt_Val1, Halign_Right)
             Print_Font = New System.Drawing.Font(Fon_Name, 8, System.Drawing.FontStyle.Bold)
             ' This matches the per-row tax removal done in basic-amount mode. It subtracts the
-            ' header tax once from the header basic amount.
-            If Not IsAmountPrint Then VBasic_Amt = VBasic_Amt - VSalTax_Amt
+            ' tax of every such row from the header basic amount.
+            If Prop_Print_A4_BasicAmt = 1 Then
+                For Dr As Integer = 0 To Dv_Dtl.Count - 1
+                    If Val(Dv_Dtl.Item(Dr).Item("SalEst_Formula_Id").ToString & "") <> 13 Then VBasic_Amt = VBasic_Amt - Val(Dv_Dtl.Item(Dr).Item("SalEst_Vat_Amt").ToString() & "")
+                Next
+            End If
             e.Graphics.DrawString(Format(VBasic_Amt, Format_AmtWithPaise), Print_Font, System.Drawing.Brushes.Black, Rect_Txt_Val2, Halign_Right)
 
 
@@ -837,10 +838,10 @@ Partial Public Class Cls_Print
             ' Bottom Line
             Print_Font = New System.Drawing.Font(Fon_Name, 8, System.Drawing.FontStyle.Regular)
 
-            ' This line uses the paper height again. Each discount line printed pushes it one row
+            ' This line uses the printable height Print_Ht. Each discount line printed pushes it one row
             ' lower. In portrait with DisLine 0, the Net Amount row ends 10 rows above the bottom,
             ' which is exactly where this line falls.
-            Text_Top = CType(sender, System.Drawing.Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * ScaleChange - PC_Margin * (10 - DisLine)
+            Text_Top = Print_Ht - PC_Margin * (10 - DisLine)
 
             e.Graphics.DrawLine(System.Drawing.Pens.Gray, Text_Left, Text_Top, Print_Wd, Text_Top)
 
