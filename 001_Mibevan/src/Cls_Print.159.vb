@@ -39,6 +39,7 @@ Partial Public Class Cls_Print
                     prvSaleInvPri_newTax.Document = Sales_DeliveryNote_WinPrint_Job_01()
                     prvSaleInvPri_newTax.WindowState = FormWindowState.Maximized
                     prvSaleInvPri_newTax.ShowDialog()
+                    prvSaleInvPri_newTax.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = 2 Then
                 Dim WinPrintDoc1 As Drawing.Printing.PrintDocument = Sales_DeliveryNote_WinPrint_Job_02()
@@ -49,6 +50,7 @@ Partial Public Class Cls_Print
                     prvSaleInvPri_newTax.Document = Sales_DeliveryNote_WinPrint_Job_02()
                     prvSaleInvPri_newTax.WindowState = FormWindowState.Maximized
                     prvSaleInvPri_newTax.ShowDialog()
+                    prvSaleInvPri_newTax.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = 3 Then
                 Dim WinPrintDoc1 As Drawing.Printing.PrintDocument = Sales_DeliveryNote_WinPrint_Job_03()
@@ -59,6 +61,7 @@ Partial Public Class Cls_Print
                     prvSaleInvPri_newTax.Document = Sales_DeliveryNote_WinPrint_Job_03()
                     prvSaleInvPri_newTax.WindowState = FormWindowState.Maximized
                     prvSaleInvPri_newTax.ShowDialog()
+                    prvSaleInvPri_newTax.Dispose()
                 End If
             Else
                 Dim WinPrintDoc1 As Drawing.Printing.PrintDocument = Sales_DeliveryNote_WinPrint_Job_01()
@@ -69,6 +72,7 @@ Partial Public Class Cls_Print
                     prvSaleInvPri_newTax.Document = Sales_DeliveryNote_WinPrint_Job_01()
                     prvSaleInvPri_newTax.WindowState = FormWindowState.Maximized
                     prvSaleInvPri_newTax.ShowDialog()
+                    prvSaleInvPri_newTax.Dispose()
                 End If
             End If
         End If
@@ -201,6 +205,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_DeliveryNote_WinPrint_Job_01(SaleInvPri, New System.Drawing.Printing.PrintPageEventArgs(g, r1, r2, pgsetting))
             SaleInvPri.DefaultPageSettings.PaperSize = New Drawing.Printing.PaperSize("Custom Paper Size", SalesDn_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        g.Dispose()
+        b.Dispose()
 
         ' The handler is attached after the measuring run, so the real pages use the same routine
         ' that set the height.
