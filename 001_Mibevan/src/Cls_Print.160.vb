@@ -63,6 +63,9 @@ Partial Public Class Cls_Print
         ' The real print pass runs the same routine again when Print is called.
         AddHandler Document.PrintPage, AddressOf Print_PrintPage_Sales_DeliveryNote_WinPrint_Job_02
 
+        g.Dispose()
+        pageImage.Dispose()
+
         Return Document
     End Function
 
