@@ -45,6 +45,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_DeliveryNote_WinPrint_Job_03(pd, New System.Drawing.Printing.PrintPageEventArgs(gfx, marginBounds, pageBounds, pageSettings))
             pd.DefaultPageSettings.PaperSize = New Printing.PaperSize("Custom Paper Size", ModPrintVariables.SalesDn_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        gfx.Dispose()
+        bm.Dispose()
 
         ' The handler is attached only after the measuring run, so that run does not trigger it a
         ' second time.
