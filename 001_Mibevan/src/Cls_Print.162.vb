@@ -38,6 +38,7 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("SessHand_Print_Head", False)
         Con.Remove_DataTable("SessHand_Print_Dtl", False)
         Con.Remove_DataTable("SessHand_Print_DuePending", False)
+        Con.Remove_DataTable("SessHand_Print_OutPending", False)
         Con.Remove_DataTable("SessHandDenom_Print_Dtl", False)
         Con.Remove_DataTable("SessHand_Print_Expense", False)
         Con.Remove_DataTable("SessHand_Print_Income", False)
