@@ -31,7 +31,6 @@ Partial Public Class Cls_Print
             For i = 0 To Session_Print_Ini.Top_Skip
                 Print_String = Print_String & vbNewLine
             Next
-            Print_String = ""
             ' Centres each line by padding it with half the free width. A 15-character name gives
             ' 20 - 7.5 = 12.5, which rounds to 12 spaces. A name longer than 40 characters makes
             ' the count negative, Space throws, and the Catch ends the print.
@@ -159,6 +158,10 @@ Partial Public Class Cls_Print
                     Total_Amt = Val(Total_Amt) + Val(Dv_Denom_Handover(i).Item("SesDen_Amount"))
                     Den_Total_Amt = Val(Den_Total_Amt) + Val(Dv_Denom_Handover(i).Item("SesDen_Amount"))
                 Next
+                If Comp_Name_Pre <> "" Then
+                    Print_String = Print_String & vbNewLine & Space(4) & Space(19) & New String("-", 12)
+                    Print_String = Print_String & vbNewLine & Space(4) & Space(19) & RSet(Format(Val(Den_Total_Amt), Format_AmtWithPaise), 12)
+                End If
                 Print_String = Print_String & vbNewLine & Space(4) & Space(19) & New String("=", 12)
                 Print_String = Print_String & vbNewLine & Space(4) & Space(19) & RSet(Format(Val(Total_Amt), Format_AmtWithPaise), 12)
                 Print_String = Print_String & vbNewLine & New String("=", Print_Width)
