@@ -67,12 +67,11 @@ Partial Public Class Cls_Print
             For x As Integer = 0 To Session_Print_Ini.Top_Skip
                 AllStr = AllStr & vbCrLf
             Next
-            AllStr = ""
             ' Centres the company name, with the length capped at RowPos. A 10-character name gets
             ' 40/2 - 10/2 = 15 leading spaces. Odd lengths give a .5 that is rounded when passed
             ' to Space, e.g. 11 characters gives 14.5, which becomes 14.
             AllStr = AllStr & vbCrLf & Space((RowPos / 2) - ((IIf(Len(Prop_CompName) > RowPos, RowPos, Len(Prop_CompName))) / 2)) & Prop_CompName
-            AllStr = AllStr & vbCrLf & Space(RowPos / 2 - Len(Prop_CompAddr1) / 2) & Prop_CompAddr1
+            AllStr = AllStr & vbCrLf & Space(RowPos / 2 - (IIf(Len(Prop_CompAddr1) > RowPos, RowPos, Len(Prop_CompAddr1))) / 2) & Prop_CompAddr1
             AllStr = AllStr & vbCrLf
 
 
