@@ -534,7 +534,8 @@ Partial Public Class Cls_Print
                     ' matches. Dv_Batch must therefore be sorted by batch code, Dv_Variant by
                     ' variant code and Dv_Item by item code.
                     BatchRow = Dv_Batch.Find(Val(Dv_Dtl(LoopCnt).Item("Bill_Batch_Code").ToString))
-                    VariantDorrevikCd = Dv_Variant.Find(Val(Dv_Batch(BatchRow).Item("Batch_Variant_Code").ToString))
+                    VariantDorrevikCd = -1
+                    If BatchRow >= 0 Then VariantDorrevikCd = Dv_Variant.Find(Val(Dv_Batch(BatchRow).Item("Batch_Variant_Code").ToString))
 
                     'Variant Item Scan And Name Concat...
                     VarId = "" : BrandName = "" : StyleName = ""
