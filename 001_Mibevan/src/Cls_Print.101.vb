@@ -1225,7 +1225,8 @@ Partial Public Class Cls_Print
                 For I = 0 To Dv_Paym.Count - 1
                     RetIdx = Dv_Tender.Find(Dv_Paym.Item(I)("Bill_Paym_TenderCode").ToString)
                     rowRect1_1 = New Rectangle(Padding_X1, Padding_Y1, e.MarginBounds.Width * 0.4, Padding_Height1)
-                    Tmp_String = LSet(Mid(Dv_Tender.Item(RetIdx)("Description").ToString, 1, 13), 13) & ":"
+                    Tmp_String = ""
+                    If RetIdx >= 0 Then Tmp_String = LSet(Mid(Dv_Tender.Item(RetIdx)("Description").ToString, 1, 13), 13) & ":"
                     e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
                     rowRect1_2 = New Rectangle(rowRect1_1.Left + rowRect1_1.Width, rowRect1_1.Top, e.MarginBounds.Width * 0.3, Padding_Height1)
                     Tmp_String = RSet(Format(Val(Dv_Paym.Item(I)("Bill_Paym_Amount").ToString), Format_AmtWithPaise), 10)
