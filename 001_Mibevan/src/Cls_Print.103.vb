@@ -1248,7 +1248,8 @@ Partial Public Class Cls_Print
 
                     rectMRPQty = New Rectangle(xPos, yPos, q * 0.4, RowRestLine)
                     ' LSet pads or cuts the tender name to exactly 13 characters before the colon.
-                    TmpStr = LSet(Mid(Dv_Tender(ItemRow).Item("Description").ToString, 1, 13), 13) & ":"
+                    TmpStr = ""
+                    If ItemRow >= 0 Then TmpStr = LSet(Mid(Dv_Tender(ItemRow).Item("Description").ToString, 1, 13), 13) & ":"
                     e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectMRPQty, sf)
                     rectNetAmt = New Rectangle(rectMRPQty.Left + rectMRPQty.Width, rectMRPQty.Top, q * 0.3, RowRestLine)
                     TmpStr = RSet(Format(Val(Dv_Paym(PayCnt).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise), 10)
