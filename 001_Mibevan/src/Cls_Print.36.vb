@@ -1214,14 +1214,14 @@ Partial Public Class Cls_Print
                     For index = 0 To Dv_Paym.Count - 1
 
                         If Dv_Paym.Count > 1 Then
-                            ' Every Bill_Paym_TenderCode must exist in Dv_Tender, searched by that
-                            ' view's sort key. A missing code makes Find return -1, the indexer
-                            ' then throws, and the Catch ends the drawing.
+                            ' Bill_Paym_TenderCode is searched in Dv_Tender by that view's sort key. A
+                            ' missing code makes Find return -1 and leaves the tender name blank.
                             j = Dv_Tender.Find(Dv_Paym(index)("Bill_Paym_TenderCode").ToString)
 
                             rect_item = New Rectangle(intTotWidth, intTotHeight, intwidth * 0.4, intHeight)
                             ' The tender name is cut or padded to 13 characters before the colon.
-                            strTemp = LSet(Mid(Dv_Tender(j)("Description").ToString, 1, 13), 13) & ":"
+                            strTemp = ""
+                            If j >= 0 Then strTemp = LSet(Mid(Dv_Tender(j)("Description").ToString, 1, 13), 13) & ":"
                             e.Graphics.DrawString(strTemp, objFontBill, Brushes.Black, rect_item, sf_Left)
 
                             rect_TaxBox = New Rectangle(rect_item.Left + rect_item.Width, rect_item.Top, intwidth * 0.3, intHeight)
