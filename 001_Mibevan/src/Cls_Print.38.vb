@@ -918,7 +918,8 @@ Partial Public Class Cls_Print
                         If Dv_Paym.Count > 1 Then
                             Index_I = Dv_Tender.Find(Dv_Paym(I)("Bill_Paym_TenderCode").ToString)
                             Rect_Descr = New Rectangle(Col_Pos_2_Right, Row_Pos_2_Bottom, Header_W * 0.4, Header_H)
-                            Str = LSet(Mid(Dv_Tender(Index_I)("Description").ToString, 1, 13), 13) & ":"
+                            Str = ""
+                            If Index_I >= 0 Then Str = LSet(Mid(Dv_Tender(Index_I)("Description").ToString, 1, 13), 13) & ":"
                             e.Graphics.DrawString(Str, Font_Temp, Brushes.Black, Rect_Descr, Drawformat)
 
                             Rect_Rate = New Rectangle(Rect_Descr.Left + Rect_Descr.Width, Rect_Descr.Top, Header_W * 0.3, Header_H)
