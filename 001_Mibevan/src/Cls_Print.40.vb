@@ -859,14 +859,14 @@ Partial Public Class Cls_Print
 
                     For Row_Dv_Paym As Integer = 0 To Dv_Paym.Count - 1
                         If Dv_Paym.Count > 1 Then
-                            ' Every payment's tender code must exist in Dv_Tender. Find returns -1
-                            ' otherwise, and indexing with it throws, which hands the rest of the
-                            ' page to the Catch.
+                            ' A tender code missing from Dv_Tender makes Find return -1, and the
+                            ' tender name is then left blank.
                             RowIndex = Dv_Tender.Find(Dv_Paym(Row_Dv_Paym)("Bill_Paym_TenderCode").ToString)
                             Rect_Print_ItemName = New Rectangle(Line_Left, Line_Top, Print_Width * 0.4, Print_Height)
                             ' Tender names are cut or padded to 13 characters, then followed by
                             ' ":".
-                            Print_String = LSet(Mid(Dv_Tender(RowIndex)("Description").ToString, 1, 13), 13) & ":"
+                            Print_String = ""
+                            If RowIndex >= 0 Then Print_String = LSet(Mid(Dv_Tender(RowIndex)("Description").ToString, 1, 13), 13) & ":"
                             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print_ItemName, StrFormat)
                             Rect_Print_Rate = New Rectangle(Rect_Print_ItemName.Left + Rect_Print_ItemName.Width, Rect_Print_ItemName.Top, Print_Width * 0.3, Print_Height)
                             Print_String = RSet(Format(Val(Dv_Paym(Row_Dv_Paym)("Bill_Paym_Amount").ToString), Format_AmtWithPaise), 10)
