@@ -174,7 +174,7 @@ Partial Public Class Cls_Print
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "+Tender Type" & Chr(27) & Chr(33) & Chr(1)
             For j = 0 To Dv_Paym.Count - 1
                 V_Pos = Dv_Tender.Find(Dv_Paym.Item(j).Item("Bill_Paym_TenderCode").ToString)
-                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(Dv_Tender.Item(V_Pos).Item("Print_Name"), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
+                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(If(V_Pos >= 0, Dv_Tender.Item(V_Pos).Item("Print_Name"), ""), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
 
                 ' Only tender type 1 feeds the Tender and Balance totals. Other tenders print
                 ' their amount line only.
@@ -420,7 +420,7 @@ Partial Public Class Cls_Print
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "+Payment" & Chr(27) & Chr(33) & Chr(1)
             For j = 0 To Dv_Paym.Count - 1
                 V_Pos = Dv_Tender.Find(Dv_Paym.Item(j).Item("Bill_Paym_TenderCode").ToString)
-                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(Dv_Tender.Item(V_Pos).Item("Print_Name"), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
+                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(If(V_Pos >= 0, Dv_Tender.Item(V_Pos).Item("Print_Name"), ""), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
             Next
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf
