@@ -251,12 +251,12 @@ Partial Public Class Cls_Print
             lpPrintString = lpPrintString & vbCrLf & "" & Chr(27) & "!" & Chr(43) & "Payment" & Chr(27) & "!" & Chr(1)
             For N_Count = 0 To Dv_Paym.Count - 1
 
-                ' A tender code missing from Dv_Tender gives -1 here, and the next line then
-                ' throws into the Catch.
+                ' A tender code missing from Dv_Tender gives -1 here, which prints the amount
+                ' with a blank tender name.
                 index = Dv_Tender.Find(Dv_Paym(N_Count)("Bill_Paym_TenderCode").ToString)
-                lpPrintString = lpPrintString & vbCrLf & "" & Chr(27) & "!" & Chr(39) & LSet(Dv_Tender(index)("Print_Name"), 6) & " :" & Trim(Format(Val(Dv_Paym(N_Count)("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & "!" & Chr(1)
+                lpPrintString = lpPrintString & vbCrLf & "" & Chr(27) & "!" & Chr(39) & LSet(If(index >= 0, Dv_Tender(index)("Print_Name"), ""), 6) & " :" & Trim(Format(Val(Dv_Paym(N_Count)("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & "!" & Chr(1)
 
-                If Dv_Paym(N_Count)("Bill_Paym_Ref_Number").ToString <> "" Then
+                If Dv_Paym(N_Count)("Bill_Paym_Ref_Number").ToString <> "" And index >= 0 Then
                     ' & "" turns a null TenderType into "", which Val reads as 0. Only types 2,
                     ' 11, 12 and 14 print a reference and date. Other types print the amount
                     ' alone.
