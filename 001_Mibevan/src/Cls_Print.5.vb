@@ -269,13 +269,13 @@ Partial Public Class Cls_Print
 
             For iRowIndex = 0 To Dv_Paym.Count - 1
                 ' Dv_Tender must be sorted on tender code for Find. An unknown tender code returns
-                ' -1 and the next row access throws, ending the page in the Catch below.
+                ' -1 and prints a blank tender name.
                 rCount = Dv_Tender.Find(Dv_Paym(iRowIndex).Item("Bill_Paym_TenderCode").ToString)
-                Str_PrintArea = Str_PrintArea & vbCrLf & Chr(27) & "!" & "'" & LSet(Dv_Tender(rCount).Item("Print_Name"), 6) & " " & ":" & Trim(Format(Val(Dv_Paym(iRowIndex).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & "!" & Chr(1)
+                Str_PrintArea = Str_PrintArea & vbCrLf & Chr(27) & "!" & "'" & LSet(If(rCount >= 0, Dv_Tender(rCount).Item("Print_Name"), ""), 6) & " " & ":" & Trim(Format(Val(Dv_Paym(iRowIndex).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & "!" & Chr(1)
                 PrintLine = PrintLine + 1
                 ' The tender's print name replaces the text built on the line above; only this
                 ' value is drawn.
-                Str_PrintArea = Dv_Tender(rCount).Item("Print_Name")
+                Str_PrintArea = If(rCount >= 0, Dv_Tender(rCount).Item("Print_Name"), "")
                 prtRect = New Rectangle(CInt(Print_Width * 0.75), YFst + (YInc * PrintLine), CInt(Print_Width * 0.1), YInc)
                 prtPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(prtPen.Brush, prtRect)
