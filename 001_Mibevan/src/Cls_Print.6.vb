@@ -311,10 +311,10 @@ Partial Public Class Cls_Print
                 y = 1
                 For i = 0 To Dv_Paym.Count - 1
                     ' The tender code is looked up in the tender view's sort key. An unknown code
-                    ' gives -1, the next Item call throws, and the rest of the page is skipped.
+                    ' gives -1 and a blank tender name.
                     vRet = Dv_Tender.Find(Dv_Paym.Item(i)("Bill_Paym_TenderCode").ToString)
                     y = y + 1
-                    St = Dv_Tender.Item(vRet)("Print_Name")
+                    St = If(vRet >= 0, Dv_Tender.Item(vRet)("Print_Name"), "")
                     ImgRec = New Rectangle(LineLeft, PaymTop + (Rect_LineHeight * y), CInt(PageWidth * 0.25), Rect_LineHeight)
                     pen.Color = Color.LightGray
                     e.Graphics.FillRectangle(pen.Brush, ImgRec)
