@@ -528,10 +528,11 @@ Partial Public Class Cls_Print
                 Sc_Str = Format(Item_Sc_Amt, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                 ' Dv_Batch must be sorted on item code too, and only one matching batch row's
-                ' stock is shown. A null Batch_Cur_Stock fails the Double conversion and lands in
-                ' the Catch.
+                ' stock is shown; an item with no batch shows 0. A null Batch_Cur_Stock fails the
+                ' Double conversion and lands in the Catch.
                 Id = Dv_Batch.Find(Item_Code_S)
-                Bat_Cur_Stock = Dv_Batch(Id).Item("Batch_Cur_Stock")
+                Bat_Cur_Stock = 0
+                If Id >= 0 Then Bat_Cur_Stock = Dv_Batch(Id).Item("Batch_Cur_Stock")
                 Item_Stock = Format(Bat_Cur_Stock, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                 ' Each row starts 4 units below the previous row's rectangle, giving a pitch of
