@@ -872,15 +872,14 @@ Partial Public Class Cls_Print
             Drawpen.DashStyle = Drawing2D.DashStyle.Solid
             Font_Temp = New Font(Named_Font, Named_Font_Size + 4, FontStyle.Bold)
             With Sales_Print_Ini
-                ' The INI font's size defaults to 12. The style is bold whether FontBold is set or
-                ' not.
+                ' The INI font's size defaults to 12. The style is bold only when FontBold is set.
                 If Val(.Print_Bill_Net_Amt(.Print)) = 1 Then
                     P_Font_Name = .Print_Bill_Net_Amt(.FontName)
                     If P_Font_Name = String.Empty Then P_Font_Name = Named_Font
                     P_Font_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If P_Font_Size <= 0 Then P_Font_Size = 12
                     P_Font_Bold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    P_Font_Style = FontStyle.Bold
+                    P_Font_Style = FontStyle.Regular
                     If P_Font_Bold Then P_Font_Style = FontStyle.Bold
                     Font_Temp = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                 End If
