@@ -989,14 +989,14 @@ Partial Public Class Cls_Print
                     rowRect1_2 = New Rectangle(rowRect1_1.Left + rowRect1_1.Width, rowRect1_1.Top, e.MarginBounds.Width * 0.17, Padding_Height1)
                     rowRect1_4 = New Rectangle(rowRect1_2.Left + rowRect1_2.Width, rowRect1_2.Top, e.MarginBounds.Width * 0.13, Padding_Height1)
                     rowRect1_5 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width * 0.2, Padding_Height1)
-                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Name).ToUpper <> Trim("Off Disc").ToUpper Then
 
                         e.Graphics.DrawString(Item_Name, Ft_NameDetail_Font, Brushes.Black, rowRect1_1, Format_Left)
                         e.Graphics.DrawString(Format(Val(Item_Rate), Format_AmtWithPaise), Ft_Rate_Font, Brushes.Black, rowRect1_2, Format_Right)
                         e.Graphics.DrawString(Item_Tax_String, ft_Qty_Font, Brushes.Black, rowRect1_4, Format_Right)
                         e.Graphics.DrawString(Format(Val(Item_Basic), Format_AmtWithPaise), Ft_Amt_Font, Brushes.Black, rowRect1_5, Format_Right)
                     Else
-                        Tmp_String = "Discount"
+                        Tmp_String = Item_Name
                         e.Graphics.DrawString(Tmp_String, Ft_NameDetail_Font, Brushes.Black, rowRect1_1, Format_Left)
                         e.Graphics.DrawString(Format(Val(Item_Basic), Format_AmtWithPaise), Ft_Amt_Font, Brushes.Black, rowRect1_5, Format_Right)
 
