@@ -1008,13 +1008,13 @@ Partial Public Class Cls_Print
                     rectNetAmt = New Rectangle(rectNetQty.Left + rectNetQty.Width, rectNetQty.Top, q * 0.2, RowRestLine)
                     ' The comparison is on the whole trimmed name and ignores case. Only the
                     ' discount rows built above take the short two-cell form.
-                    If Trim(DescLangStr).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(DescLangStr).ToUpper <> Trim("Discount").ToUpper And Trim(DescLangStr).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(DescLangStr, ItemNameFont, Brushes.Black, rectSub, sf)
                         e.Graphics.DrawString(Format(Val(DelRate), Format_AmtWithPaise), New Font(ItmRateFont.Name, ItmRateFont.Size, FontStyle.Regular), Brushes.Black, rectMRPQty, sfRight)
                         e.Graphics.DrawString(DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size, FontStyle.Regular), Brushes.Black, rectNetQty, sfRight)
                         e.Graphics.DrawString(Format(Val(DelMRP), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                     Else
-                        TmpStr = "Discount"
+                        TmpStr = DescLangStr
                         e.Graphics.DrawString(TmpStr, ItemNameFont, Brushes.Black, rectSub, sf)
                         e.Graphics.DrawString(Format(Val(DelMRP), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                     End If
