@@ -932,8 +932,8 @@ Partial Public Class Cls_Print
                         If ItemOffer <> String.Empty Then
                             If PrintItemOffer <> String.Empty Then PrintItemOffer = PrintItemOffer & vbCrLf
                             ' Offer records hold the 1-based line number padded to 5, up to 20
-                            ' characters of offer text, and the current DescStr.
-                            PrintItemOffer = PrintItemOffer & LSet((trnCol), 5) & "-+-" & Mid(ItemOffer, 1, 20) & "-+-" & RSet(DescStr, 7)
+                            ' characters of offer text, and the line's bill quantity.
+                            PrintItemOffer = PrintItemOffer & LSet((trnCol), 5) & "-+-" & Mid(ItemOffer, 1, 20) & "-+-" & RSet(Format((ItQty), IIf(DecPoint = 0, "#0", "#0." & New String("0", DecPoint))), 7)
                         End If
 
                         ' A row goes to the pass list when the item's item_is_remind is positive
