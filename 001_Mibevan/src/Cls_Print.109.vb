@@ -990,7 +990,7 @@ Partial Public Class Cls_Print
 
                         If Offer_Str <> String.Empty Then
                             If offr_str <> String.Empty Then offr_str = offr_str & vbCrLf
-                            offr_str = offr_str & LSet(Row_No, 5) & "-+-" & Mid(Offer_Str, 1, 20) & "-+-" & RSet(Temp_Qty, 7)
+                            offr_str = offr_str & LSet(Row_No, 5) & "-+-" & Mid(Offer_Str, 1, 20) & "-+-" & RSet(Format(Item_Qty, IIf(FoC_Dv_Decimal = 0, "#0", "#0." & New String("0"c, FoC_Dv_Decimal))), 7)
                         End If
 
                         If Val(FoC_Dv_IsRemind) > 0 And Val(FoC_Dv_RemindQty) < Val(Item_Qty) Then
