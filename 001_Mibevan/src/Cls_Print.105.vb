@@ -1157,16 +1157,16 @@ Partial Public Class Cls_Print
 
             printFont = New System.Drawing.Font(FontName, 8.0, FontStyle.Regular)
             If Prop_Print_Tax_Summary = 0 Then
-                ' Measured from PaperSize.Height times Factor, not from PaperSize_Pack_Height, so
-                ' in landscape the footer does not follow the margin bounds. Example: height 1169,
-                ' Factor 1 and two summary rows give 1169 - 15 * 17 = 914.
-                y1 = CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * Factor - (Total_Height * (19 - Tot_Summary_row))
+                ' Measured from PaperSize_Pack_Height, so in landscape the footer follows the margin
+                ' bounds. Example: height 1169, Factor 1 and two summary rows give 1169 - 15 * 17 =
+                ' 914.
+                y1 = PaperSize_Pack_Height - (Total_Height * (19 - Tot_Summary_row))
             Else
                 y1 = y1 + Total_Height * 2
                 ' With the tax summary on, the footer follows the amount in words but never sits
                 ' above the fixed position used when the summary is off.
-                If y1 < CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * Factor - (Total_Height * (19 - Tot_Summary_row)) Then
-                    y1 = CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height * Factor - (Total_Height * (19 - Tot_Summary_row))
+                If y1 < PaperSize_Pack_Height - (Total_Height * (19 - Tot_Summary_row)) Then
+                    y1 = PaperSize_Pack_Height - (Total_Height * (19 - Tot_Summary_row))
                 End If
 
             End If
