@@ -1113,16 +1113,16 @@ Partial Public Class Cls_Print
             Font_A = New Font(Font_Family, 8, FontStyle.Regular)
 
             If Prop_Print_Tax_Summary = 0 Then
-                ' The divider above the messages is fixed from the scaled paper height, not
-                ' A4_Height, and each optional total line moves it one row lower. Example: full
-                ' sheet 1169 with TCS and packing (TO_Row 2) gives 1169 - 15 * 8 = 1049.
-                D_TopMargin = CInt((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * PS_Ra) - (Item_Row_Height * (10 - TO_Row)))
+                ' The divider above the messages is fixed from A4_Height, and each optional total
+                ' line moves it one row lower. Example: full sheet 1169 with TCS and packing
+                ' (TO_Row 2) gives 1169 - 15 * 8 = 1049.
+                D_TopMargin = A4_Height - (Item_Row_Height * (10 - TO_Row))
             Else
                 D_TopMargin = D_TopMargin + (Row_Height_Foot * 2)
                 ' With a tax summary, the divider goes to whichever is lower: two rows below the
                 ' summary and words, or the fixed position used without a summary.
-                If D_TopMargin < (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * PS_Ra) - (Item_Row_Height * (10 - TO_Row)) Then
-                    D_TopMargin = CInt((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * PS_Ra) - (Item_Row_Height * (10 - TO_Row)))
+                If D_TopMargin < A4_Height - (Item_Row_Height * (10 - TO_Row)) Then
+                    D_TopMargin = A4_Height - (Item_Row_Height * (10 - TO_Row))
                 End If
             End If
 
