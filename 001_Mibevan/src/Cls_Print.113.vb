@@ -591,6 +591,9 @@ Partial Public Class Cls_Print
             Font_A = New Font(Font_Family, 8, FontStyle.Regular)
             Row_Height_Item = 15
             Dim BillBasic_Print_Recheck As Boolean = True
+            For J = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(J).Item("Bill_Formula_Id").ToString) <> 13 And Val(Dv_Dtl(J).Item("Bill_Void_Qty").ToString) = 0 Then BillBasic_Print_Recheck = False
+            Next
             ' The loop starts at the saved resume row, so continuation pages pick up where the
             ' previous page stopped.
             For J = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -625,7 +628,7 @@ Partial Public Class Cls_Print
                     ' Qty here is still the raw Bill_Qty, because the per-meter division comes
                     ' below.
                     If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(J).Item("Bill_Formula_Id").ToString) <> 13 Then
-                        ' Once any row has tax taken out, the bill total in the footer must drop
+                        ' Once any non-void row of the bill has tax taken out, the bill total in the footer must drop
                         ' the bill tax too, so the rows and the Total line stay on the same basis.
                         BillBasic_Print_Recheck = False
                         Sell_Rate = (Gross - Vat_Amt) / Qty
