@@ -47,7 +47,7 @@ Partial Public Class Cls_Print
 
 			' Dry run on the off-screen bitmap. PC_Height is read right after, so this call must
 			' stay before the paper size is set.
-			Print_PrintPage_Sales_WinPrint_Job_01(Prt_Desc, New PrintPageEventArgs(e_Graphic, Port_Bounds, PaperSize_bounds, _PageSettings))
+			Print_PrintPage_Sales_WinPrint_Job_14(Prt_Desc, New PrintPageEventArgs(e_Graphic, Port_Bounds, PaperSize_bounds, _PageSettings))
 			Prt_Desc.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
 
 		End If
