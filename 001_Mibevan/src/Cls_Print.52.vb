@@ -1534,7 +1534,7 @@ Partial Public Class Cls_Print
                     sFontSize = CInt(Val(.Print_Bill_Net_Amt(.FontSize)))
                     If Not (sFontSize > 0) Then sFontSize = 12
                     sFontBold = Not (Val(.Print_Bill_Net_Amt(.FontBold)) = 0)
-                    gFontStyle = FontStyle.Bold
+                    gFontStyle = FontStyle.Regular
                     If sFontBold = True Then gFontStyle = FontStyle.Bold
                     Cur_Font = New Font(sFontName, sFontSize, gFontStyle)
                 End If
