@@ -1103,7 +1103,7 @@ Partial Public Class Cls_Print
                     ' An unset or non-positive size falls back to 12.
                     If Desc_Size <= 0 Then Desc_Size = 12
                     Desc_Bold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) <> 0, True, False)
-                    Dim Desc_style As FontStyle = FontStyle.Bold
+                    Dim Desc_style As FontStyle = FontStyle.Regular
                     If Desc_Bold = True Then Desc_style = FontStyle.Bold
                     FontHead1 = New Font(Desc_font, Desc_Size, Desc_style)
                 End If
