@@ -1080,7 +1080,7 @@ Partial Public Class Cls_Print
                 FirstFont_Size = Val(Sales_Print_Ini.Print_Bill_Net_Amt(Sales_Print_Ini.FontSize))
                 If FirstFont_Size <= 0 Then FirstFont_Size = 12
                 FirstFont_Bold = If(Val(Sales_Print_Ini.Print_Bill_Net_Amt(Sales_Print_Ini.FontBold)) <> 0, True, False)
-                FirstFont_Style = FontStyle.Bold
+                FirstFont_Style = FontStyle.Regular
                 If FirstFont_Bold Then FirstFont_Style = FontStyle.Bold
                 f4 = New Font(FirstFont_Name, FirstFont_Size, FirstFont_Style)
 
