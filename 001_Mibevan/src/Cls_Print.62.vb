@@ -1290,9 +1290,8 @@ Partial Public Class Cls_Print
                     iFSize = Val(.Print_Bill_Net_Amt(.FontSize))
                     If iFSize <= 0 Then iFSize = 12
                     bFBold = Not (Val(.Print_Bill_Net_Amt(.FontBold)) = 0)
-                    ' Both branches choose Bold, so the net total always prints bold whatever the
-                    ' FontBold setting says. Only the font name and size, default 12, take effect.
-                    fsStyle = FontStyle.Bold
+                    ' The net total prints bold only when FontBold is set. The size defaults to 12.
+                    fsStyle = FontStyle.Regular
                     If bFBold = True Then fsStyle = FontStyle.Bold
                     sFont = New Font(sFName, iFSize, fsStyle)
                 End If
