@@ -922,7 +922,7 @@ SkipCompTagLine:
                 dstyle = Sales_Print_Ini.Print_Bill_Net_Amt(Sales_Print_Ini.FontName)
                 dsize = Val(Sales_Print_Ini.Print_Bill_Net_Amt(Sales_Print_Ini.FontSize))
                 boolbold = False
-                dFontstyle = FontStyle.Bold
+                dFontstyle = FontStyle.Regular
 
                 If dstyle = String.Empty Then dstyle = Dis_Font
                 If dsize <= 0 Then dsize = 12
