@@ -1044,7 +1044,7 @@ Partial Public Class Cls_Print
                     If fontSize <= 0 Then fontSize = 12
 
                     fontBold = (Val(.Print_Bill_Net_Amt(.FontBold)) <> 0)
-                    drawFontStyle = FontStyle.Bold
+                    drawFontStyle = FontStyle.Regular
                     If fontBold = True Then drawFontStyle = FontStyle.Bold
 
                     drawFont = New Font(fontName, fontSize, drawFontStyle)
