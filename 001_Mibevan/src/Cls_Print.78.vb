@@ -1129,7 +1129,7 @@ Partial Public Class Cls_Print
                     F_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If F_Size <= 0 Then F_Size = 12
                     F_Bold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    F_Style = FontStyle.Bold
+                    F_Style = FontStyle.Regular
                     If F_Bold = True Then F_Style = FontStyle.Bold
 
                     Font_Final = New Font(F_Name, F_Size, F_Style)
