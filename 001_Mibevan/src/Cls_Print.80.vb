@@ -1127,10 +1127,9 @@ Partial Public Class Cls_Print
                     Print_Item_Desc_FontSize = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Print_Item_Desc_FontSize <= 0 Then Print_Item_Desc_FontSize = 12
                     Print_Item_Desc_FontBold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    ' The style starts as Bold and FontBold can only set Bold again, so the net
-                    ' total is bold whatever FontBold holds. An empty font name falls back to
-                    ' Arial, and a size of 0 or less falls back to 12.
-                    Dim strStyle As FontStyle = FontStyle.Bold
+                    ' The style starts as Regular and FontBold sets Bold. An empty font name falls
+                    ' back to Arial, and a size of 0 or less falls back to 12.
+                    Dim strStyle As FontStyle = FontStyle.Regular
                     If Print_Item_Desc_FontBold = True Then strStyle = FontStyle.Bold
                     printFont = New Font(Print_Item_Desc_FontName, Print_Item_Desc_FontSize, strStyle)
                 End If
