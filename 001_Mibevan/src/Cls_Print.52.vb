@@ -1412,7 +1412,7 @@ Partial Public Class Cls_Print
                 Str_Detail = RSet(Format(Bill_Price_DiffAmt, "#####.00"), 10)
                 e.Graphics.DrawString(Str_Detail, Cur_Font, Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                 gRect_Temp = New Rectangle(gRect_Amt.Left - 100, CurY, 100, Item_Line_Height)
-                Str_Detail = "(+) SrvCharge:"
+                Str_Detail = "(+) Price Dif:"
                 e.Graphics.DrawString(Str_Detail, Cur_Font, Brushes.Black, gRect_Temp, gStrFormat_Head_Far)
             End If
 
