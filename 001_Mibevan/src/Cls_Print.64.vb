@@ -1349,13 +1349,13 @@ Skip_Cess:
                 ' 11 + Message_Cnt rows up and holds Total, the Cnt_Rows optional rows, Gst, Round
                 ' Off and Net Amount, so Net Amount ends 7 - Cnt_Rows + Message_Cnt rows up. With
                 ' a paper height of 1169, two optional rows and one message, the line sits at 1169
-                ' - 15 * 6 = 1079. This uses the paper height times Page, not PaperSize.
-                Pos_top = (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * Page) - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
+                ' - 15 * 6 = 1079.
+                Pos_top = PaperSize - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
             Else
                 ' With a tax summary the line goes two rows below the amount in words, but never
                 ' above the position the totals band needs.
                 Pos_top = Pos_top + (CommonFontHeight * 2)
-                If Pos_top < (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * Page) - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt)) Then Pos_top = (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * Page) - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
+                If Pos_top < PaperSize - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt)) Then Pos_top = PaperSize - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
             End If
             e.Graphics.DrawLine(Pens.Gray, Pos_left, Pos_top, PrintPage_Width, Pos_top)
 
