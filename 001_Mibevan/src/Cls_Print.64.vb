@@ -1432,7 +1432,11 @@ Skip_Cess:
             End If
 
             ' Authorised Signatory uses the last drawn RectF, which is the last message row when
-            ' any message prints.
+            ' any message prints, or its own row below the footer line when none does.
+            If Message_Cnt = 0 Then
+                Pos_top += CommonFontHeight
+                RectF = New Rectangle(Pos_left, Pos_top, PrintPage_Width, CommonFontHeight)
+            End If
             Str = "Authorised Signatory"
             e.Graphics.DrawString(Str, Fnt_Details, Brushes.Black, RectF, sFormatRight)
 
