@@ -803,6 +803,7 @@ Partial Public Class Cls_Print
                 Dlen = Dv_Item.Find(vBillItemCode)
                 Dim BillItemName As String = Trim(Dv_Dtl(Cnt)("Bill_Item_Name").ToString).ToUpper
                 CmnItemHsn = ""
+                Warranty_Month = 0
                 Dim item_decimal As Integer = 0
                 Dim Regional_BillItemName As String = String.Empty
                 If Dlen >= 0 Then
