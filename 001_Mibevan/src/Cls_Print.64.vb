@@ -1189,8 +1189,8 @@ Skip_Cess:
             e.Graphics.DrawString("Total :", Fnt_Details, Brushes.Black, Rect_Small_Left_1, sFormatRight)
             Fnt_Details = New Font(Fnt_Name, 8, FontStyle.Bold)
             ' Keeps the Total in line with net-of-tax rows: a bill basic of 1180 with GST 180
-            ' prints Total 1000.00.
-            If Print_Tax_Caption = False Then Inv_Basic_Amt = Inv_Basic_Amt - Inv_VatAmt - Inv_Cess_Amt - Inv_Addl_Cess_Amt
+            ' prints Total 1000.00. A page with no item rows follows the first row's formula.
+            If Print_Tax_Caption = False Or (Sno = More_Page_Sno AndAlso Prop_Print_A4_BasicAmt = 1 AndAlso Val(Dv_Dtl(0)("Bill_Formula_Id").ToString) <> 13) Then Inv_Basic_Amt = Inv_Basic_Amt - Inv_VatAmt - Inv_Cess_Amt - Inv_Addl_Cess_Amt
             e.Graphics.DrawString(Format(Inv_Basic_Amt, Format_AmtWithPaise), Fnt_Details, Brushes.Black, Rect_Small_Right_1, sFormatRight)
             Fnt_Details = New Font(Fnt_Name, 8, FontStyle.Regular)
             ' Cnt_Rows counts the optional totals rows (TCS, packing, freight, the discounts and
