@@ -460,7 +460,7 @@ Partial Public Class Cls_Print
                         It_MRP = Val(Dv_Batch(Batch_Box_Idx)("Batch_Mrp") & "")
                     End If
 
-                    VariantIdx = Dv_Variant.Find(Val(Dv_Batch(Batch_Box_Idx)("Batch_Variant_Code").ToString & ""))
+                    If Batch_Box_Idx >= 0 Then VariantIdx = Dv_Variant.Find(Val(Dv_Batch(Batch_Box_Idx)("Batch_Variant_Code").ToString & "")) Else VariantIdx = -1
                     BtCLR_BrandName = ""
                     If VariantIdx >= 0 Then
                         BtCLR_BrandName = Dv_Variant(VariantIdx)("Var_ID") & ""
