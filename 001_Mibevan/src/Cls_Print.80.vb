@@ -439,12 +439,11 @@ Partial Public Class Cls_Print
                     Offer_Str = Trim(Dv_Dtl(Sno).Item("Bill_Cust_Offer").ToString & "")
 
                     ' DataView.Find searches the view's sort key and returns -1 when nothing
-                    ' matches. A batch code missing from Dv_Batch makes the next line read row -1,
-                    ' which throws and ends the print in the Catch block. Every detail row's batch
-                    ' must therefore be in Dv_Batch. The same rule holds for the tender lookup in
-                    ' the payment loop and for the delivery boy lookup.
+                    ' matches. A batch code missing from Dv_Batch leaves the variant id blank.
+                    ' The tender lookup in the payment loop and the delivery boy lookup still
+                    ' need their codes present.
                     ItemPk = Dv_Batch.Find(Val(Dv_Dtl(Sno).Item("Bill_Batch_Code").ToString & ""))
-                    ItemPk = Dv_Variant.Find(Val(Dv_Batch(ItemPk).Item("Batch_Variant_Code").ToString & ""))
+                    If ItemPk >= 0 Then ItemPk = Dv_Variant.Find(Val(Dv_Batch(ItemPk).Item("Batch_Variant_Code").ToString & ""))
                     Dim Str_ItemId As String = ""
                     ' When the batch's variant is found, its Var_ID replaces the item's own
                     ' Item_ID on the printed line.
