@@ -1049,9 +1049,9 @@ Partial Public Class Cls_Print
                     ' Dv_Dtl_Note and Dv_SalesMan_Mast with their keys.
                     Indx = Dv_Item.Find(Bcde)
 
-                    ' The item must exist in Dv_Item. When Find returns -1 the indexer throws, the
-                    ' Catch runs, and the page ends there.
-                    Item_Uom = CInt(Val(Dv_Item(Indx)("item_uom").ToString))
+                    ' An item missing from Dv_Item (Find returns -1) takes unit code 0; the lookup at
+                    ' the item name below allows for it too.
+                    Item_Uom = If(Indx < 0, 0, CInt(Val(Dv_Item(Indx)("item_uom").ToString)))
                     Uom_Indx = Dv_Uom.Find(Item_Uom)
                     It_MRP_Amt = ""
                     ' A UOM id is cut to its first 3 characters. An unknown UOM prints nothing.
