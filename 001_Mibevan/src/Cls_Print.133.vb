@@ -1205,8 +1205,12 @@ Partial Public Class Cls_Print
             Pr_Rect_Ent = New Rectangle(Pr_Rect_Box.Left, Pr_Rect_Box.Top, CInt(Pr_Rect_Box.Width * 0.5), Row_Line_Height)
             Pr_Rect_Val = New Rectangle(Pr_Rect_Ent.Left + Pr_Rect_Ent.Width, Pr_Rect_Ent.Top, CInt(Pr_Rect_Box.Width * 0.5), Row_Line_Height)
 
-            ' Applies the same tax removal to the bill basic amount whenever any line was
-            ' recomputed. Example: 1180 - (180 + 0 + 0) = 1000.
+            ' Applies the same tax removal to the bill basic amount whenever any line of the
+            ' bill, on this page or an earlier one, is recomputed. Example: 1180 - (180 + 0 + 0)
+            ' = 1000.
+            For Bs_Row As Integer = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(Bs_Row)("Bill_Void_Qty").ToString & "") = 0 And Not Val(Dv_Dtl(Bs_Row)("Bill_Formula_Id").ToString & "") = 13 Then Basic_Amt_Flag = False
+            Next
             If Basic_Amt_Flag = False Then
                 Bill_Basic_Amt = Bill_Basic_Amt - (Bill_Vat_Amt + Bill_Cess_Amt + Bill_AddlCess_Amt)
             End If
