@@ -1064,8 +1064,8 @@ Partial Public Class Cls_Print
 
                     ' Only rows whose Bill_Formula_Id is not 13 switch to showing the basic
                     ' amount. Clearing Flag_basic_Amt makes the footer Total apply the same
-                    ' subtraction to the bill totals. The flag is reset on every call, so only
-                    ' rows looped over on the final page can clear it.
+                    ' subtraction to the bill totals. The flag is reset on every call; the footer
+                    ' clears it again from all rows of the bill.
                     If Prop_Print_A4_BasicAmt = 1 And Not Val(Dv_Dtl(Cnt)!Bill_Formula_Id.ToString) = 13 Then
                         Flag_basic_Amt = False
                         ' Example: basic 1000, discount 50, disc2 0, vat 171, cess 0, cess rate 0
@@ -1547,6 +1547,9 @@ Partial Public Class Cls_Print
 
             e.Graphics.DrawString("Total :", Display_Font, Brushes.Black, Rect_Foot_Desc, sHead_Right_Fmt)
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
+            For Bs_Row As Integer = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(Bs_Row)!Bill_Void_Qty.ToString) = 0 And Not Val(Dv_Dtl(Bs_Row)!Bill_Formula_Id.ToString) = 13 Then Flag_basic_Amt = False
+            Next
             If Not Flag_basic_Amt Then
                 ' This mirrors the per-row subtraction made when Flag_basic_Amt was cleared.
                 ' Example: basic 5000, item disc 200, disc2 0, vat 864, cess 0, addl cess 0 gives
