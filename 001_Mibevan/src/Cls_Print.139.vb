@@ -1143,8 +1143,11 @@ Partial Public Class Cls_Print
 
             e.Graphics.DrawString("Total :", Normal_Font, Brushes.Black, recSrate, sf2)
             Normal_Font = New System.Drawing.Font(Font_Name, 8, FontStyle.Bold)
-            ' This matches the per-line stripping above. Total 1180 with tax 180 and no cess
-            ' prints 1000.
+            ' This matches the per-line stripping above, for a line on this page or an earlier
+            ' one. Total 1180 with tax 180 and no cess prints 1000.
+            For Bs_Row As Integer = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(Bs_Row)("Bill_Void_Qty").ToString & "") = 0 And Val(Dv_Dtl(Bs_Row)("Bill_Formula_Id").ToString & "") <> 13 Then PrnAmt = False
+            Next
             If PrnAmt = False Then BasicAmt = BasicAmt - BillVatAmt - Cess_Amt - AddlCess_Amt
             e.Graphics.DrawString(Format(BasicAmt, Format_AmtWithPaise), Normal_Font, Brushes.Black, recSAmt, sf2)
 
