@@ -1712,17 +1712,16 @@ Partial Public Class Cls_Print
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Regular)
 
             If Prop_Print_Tax_Summary = 0 Then
-                ' This is measured from the paper height times Perc_Pht, not Page_Ht. In landscape
-                ' it therefore differs from the item-area limit, which uses margin height.
-                ' Example: 1169 - 15 * (7 - 2 + 3) = 1049.
-                Y1 = PrintObject.DefaultPageSettings.PaperSize.Height * Perc_Pht - (Row_Ht * (7 - Counter + Rint_Latter))
+                ' This is measured from Page_Ht, the same base as the item-area limit, also in
+                ' landscape. Example: 1169 - 15 * (7 - 2 + 3) = 1049.
+                Y1 = Page_Ht - (Row_Ht * (7 - Counter + Rint_Latter))
             Else
                 Y1 = Y1 + (Row_Ht * 2)
 
                 ' With a tax summary, the separator goes two rows below the summary. It is never
                 ' placed higher than the fixed position used without a summary.
-                If Y1 < PrintObject.DefaultPageSettings.PaperSize.Height * Perc_Pht - (Row_Ht * (7 - Counter + Rint_Latter)) Then
-                    Y1 = PrintObject.DefaultPageSettings.PaperSize.Height * Perc_Pht - (Row_Ht * (7 - Counter + Rint_Latter))
+                If Y1 < Page_Ht - (Row_Ht * (7 - Counter + Rint_Latter)) Then
+                    Y1 = Page_Ht - (Row_Ht * (7 - Counter + Rint_Latter))
                 End If
             End If
             e.Graphics.DrawLine(Pens.Gray, X1, Y1, Page_Wd, Y1)
