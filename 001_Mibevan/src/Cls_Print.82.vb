@@ -489,6 +489,7 @@ Partial Public Class Cls_Print
                     itm_Remind = 0
                     itm_RemindQty = 0
                     Lang_Name = String.Empty
+                    Line2 = ""
 
                     If bqpos >= 0 Then
                         ' item_decimal is the number of decimal places used for every quantity of
