@@ -19,7 +19,7 @@ Partial Public Class Cls_Print
         Dim itm_RemindQty As Integer
         ' This is an Integer, so each Val(itm_NetAmt) added to it is rounded to a whole number on
         ' assignment. Example: 99.50 gives 100, then adding 49.75 gives 150.
-        Dim Total_New_point_sales As Integer
+        Dim Total_New_point_sales As Double
         Dim bqpos As Integer
         Dim RefNo As String
         Dim itm_Cnt As Integer
@@ -830,8 +830,8 @@ Partial Public Class Cls_Print
                             Str2 = Format(Val(itm_Qty), IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
                             If Total_Pass_Bills <> String.Empty Then Total_Pass_Bills = Total_Pass_Bills & vbCrLf
                             Total_Pass_Bills = Total_Pass_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Str2, 7) & "-+-" & RSet(Format(itm_NetAmt, ModCommon_Variables.Format_AmtWithPaise), 7)
-                            ' Sums the net amounts of the listed pass items, rounded to whole
-                            ' units; the result is printed under the pass list.
+                            ' Sums the net amounts of the listed pass items; the result is
+                            ' printed under the pass list.
                             Total_New_point_sales = Val(Total_New_point_sales) + Val(itm_NetAmt)
                         End If
 
@@ -1733,8 +1733,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawLine(registrationPen1, Column_Line_1, PrintArea.Top + PrintArea.Height, Page_Width, PrintArea.Top + PrintArea.Height)
                 LeftBoxArea = New Rectangle(Column_Line_1, Column_Line_2, Page_Width * 0.5, Column_Line_Height)
                 RightBoxArea1 = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, Page_Width * 0.33, Column_Line_Height)
-                ' This total holds whole units because of its Integer type, then is shown in the
-                ' amount format.
+                ' The pass-list total, the running sum of the listed net amounts.
                 Str = RSet(Format(Total_New_point_sales, ModCommon_Variables.Format_AmtWithPaise), 10)
                 printFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
