@@ -1006,9 +1006,9 @@ Partial Public Class Cls_Print
                     tmp_font_size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If tmp_font_size <= 0 Then tmp_font_size = 12
                     regional_bool = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    ' Both branches choose Bold, so the net amount is always bold. Only the
-                    ' font name and size come from the settings, with 12 as the size fallback.
-                    Dim NormalStyle4 As System.Drawing.FontStyle : NormalStyle4 = FontStyle.Bold : If regional_bool Then NormalStyle4 = FontStyle.Bold
+                    ' Font name, size and bold come from the settings, with 12 as the size
+                    ' fallback.
+                    Dim NormalStyle4 As System.Drawing.FontStyle : NormalStyle4 = FontStyle.Regular : If regional_bool Then NormalStyle4 = FontStyle.Bold
                     itemfont = New Font(PrintFont_Name, tmp_font_size, NormalStyle4)
                 End If
             End With
