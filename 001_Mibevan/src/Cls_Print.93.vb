@@ -1074,7 +1074,7 @@ Partial Public Class Cls_Print
                     Font_Name_Language_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Font_Name_Language_Size <= 0 Then Font_Name_Language_Size = 12
                     Font_Name_Language_Bold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    FontStr = FontStyle.Bold : If Font_Name_Language_Bold Then FontStr = FontStyle.Bold
+                    FontStr = FontStyle.Regular : If Font_Name_Language_Bold Then FontStr = FontStyle.Bold
 
                     Font = New System.Drawing.Font(Font_Name_Language, Font_Name_Language_Size, FontStr)
                 End If
