@@ -1888,6 +1888,7 @@ Partial Public Class Cls_Print
                 Str = "* " & _BarCode.Text & " *"
                 printFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, PrintArea, strFormat2)
+                Column_Line_2 = PrintArea.Top + PrintArea.Height
 
             End If
 
