@@ -1772,6 +1772,7 @@ Partial Public Class Cls_Print
                 DataStr = "* " & C1barcode.Text & " *"
                 F1 = New Font(Dtl_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect, Align_Format_Center)
+                PrintY_Start = Rect.Top + Rect.Height
             End If
             ' The loop runs Bottom_Skip + 1 times. For example, Bottom_Skip = 2 adds 3 × 15 = 45
             ' pixels of blank space. A negative value adds none.
