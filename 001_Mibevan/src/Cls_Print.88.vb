@@ -1764,6 +1764,7 @@ Partial Public Class Cls_Print
                 PrintText = "* " & Barcode.Text & " *"
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect, StrFormatCenter)
+                Top = Rect.Top + Rect.Height
             End If
 
             If Not Sales_Print_Ini.FooterImage = "" Then
