@@ -1827,10 +1827,10 @@ Partial Public Class Cls_Print
 
                 Font = New System.Drawing.Font(Font_Name, 10, System.Drawing.FontStyle.Bold)
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Print_Rect, MyFormatStrCenter)
+                Print_Height = Print_Rect.Top + Print_Rect.Height
             End If
             If Sales_Print_Ini.FooterImage <> String.Empty Then
-                ' Print_Height was not moved past the barcode, so FooterImage_Top is measured from
-                ' the barcode's top edge when a barcode prints.
+                ' FooterImage_Top is measured from below the barcode text when a barcode prints.
                 Print_Height = Print_Height + Sales_Print_Ini.FooterImage_Top
                 Dim curImage As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage)
                 Print_Rect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Print_Height, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Print_width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
