@@ -1838,6 +1838,7 @@ Partial Public Class Cls_Print
                 Msg = "* " & BarCode.Text & " *"
                 NewFont = New Font(Prn_StrFont, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Msg, NewFont, Brushes.Black, rect, StrFormatCenter)
+                North = rect.Top + rect.Height
 
             End If
 
