@@ -1345,8 +1345,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(cmp_name, font, Brushes.Black, Rect_Temp, LeftAlign)
             End If
 
-            ' The signature text is right-aligned in whichever Rect_Temp was set last. With
-            ' messages that is the last message row, so the two share a line.
+            ' The signature text is right-aligned on the last message row, so the two share a
+            ' line, or on the footer line row when there are no messages.
+            Rect_Temp = New Rectangle(StartX, StartY, RightMargin, Single_Line_Height)
             cmp_name = "Authorised Signatory"
             e.Graphics.DrawString(cmp_name, font, Brushes.Black, Rect_Temp, RightAlign)
 
