@@ -1800,8 +1800,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Print_Cname, sHead_Left_Fmt)
             End If
 
-            ' The signatory text is right-aligned in the last message's rectangle, so it shares
-            ' that row.
+            ' The signatory text is right-aligned on the last message's row, so it shares that
+            ' row, or on the separator row when there are no messages.
+            Rect_Print_Cname = New Rectangle(X1, Y1, Page_Wd, Row_Ht)
             Fs = "Authorised Signatory"
             e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Print_Cname, sHead_Right_Fmt)
 
