@@ -1196,14 +1196,22 @@ Partial Public Class Cls_Print
                     ' details push the next item lower. On the first item this is the column-head
                     ' row.
                     Y1 = Rec_Print_Name.Top + Rec_Print_Name.Height + 2
+                    Dim Extra_Rows As Integer = 0
+                    If Indv_Det <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Note_Str <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_ImeiNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_BatteryNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_ChargerNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_SerialNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If It_Batch_No <> "" Then Extra_Rows = Extra_Rows + 1
 
                     ' Page-break test. The item area ends 12 + Rint_Latter rows above Page_Ht,
                     ' leaving room for the footer line, the totals block and one row per non-empty
                     ' message. Example: Page_Ht 1169, Row_Ht 15, three messages: 1169 - 15*15 =
-                    ' 944, so a row starting at 944 or lower moves to the next page. Only the
-                    ' item's first row plus the note's extra height is added to Y1. Variant, IMEI,
-                    ' battery, charger, serial and batch sub-lines are not counted.
-                    If Not (Y1 + Note_Count) < (Page_Ht - (Row_Ht * (12 + Rint_Latter))) Then
+                    ' 944, so a row starting at 944 or lower moves to the next page. The item's
+                    ' first row, its variant, note, IMEI, battery, charger, serial and batch
+                    ' sub-lines (Extra_Rows) and the note's extra height are added to Y1.
+                    If Not (Y1 + Note_Count + (Extra_Rows * Row_Ht)) < (Page_Ht - (Row_Ht * (12 + Rint_Latter))) Then
 
                         e.Graphics.DrawLine(Pens.Gray, X1, Page_Ht - (Row_Ht * (11 + Rint_Latter)), Page_Wd, Page_Ht - (Row_Ht * (11 + Rint_Latter)))
                         Y1 = Page_Ht - (Row_Ht * 2)
