@@ -925,11 +925,18 @@ Partial Public Class Cls_Print
                 ' Pr_Rect_Ent down, so the next item follows the last of them. For the first
                 ' item it is the 38-high heading cell.
                 Row_1 = Pr_Rect_Ent.Top + Pr_Rect_Ent.Height + 2
-                ' Breaks when this line plus its note rows would reach one row above the band
+                Dim Extra_Rows As Integer = 0
+                If Str_Desc <> "" Then Extra_Rows = Extra_Rows + 1
+                If Str_Imei <> "" Then Extra_Rows = Extra_Rows + 1
+                If Str_Bat <> "" Then Extra_Rows = Extra_Rows + 1
+                If Str_Chg <> "" Then Extra_Rows = Extra_Rows + 1
+                If Str_Ser <> "" Then Extra_Rows = Extra_Rows + 1
+                ' Breaks when this line plus its note, IMEI, battery, charger and serial rows
+                ' (Extra_Rows) and the note's extra height would reach one row above the band
                 ' reserved for totals. With PageHeight 1000 and Page_Break 13 the limit is
                 ' 1000 - 15 * 14 = 790. A page that breaks here gets no totals, tax summary or
                 ' footer; only the last page draws them.
-                If Row_1 + FontSize >= PageHeight - (Row_Line_Height * (Page_Break + 1)) Then
+                If Row_1 + FontSize + (Extra_Rows * Row_Line_Height) >= PageHeight - (Row_Line_Height * (Page_Break + 1)) Then
                     e.Graphics.DrawLine(Pens.Gray, MarginX, PageHeight - (Row_Line_Height * (Page_Break)), PageWidth, PageHeight - (Row_Line_Height * (Page_Break)))
                     Row_1 = PageHeight - (Row_Line_Height * 2)
                     Pr_Rect = New Rectangle(MarginX, Row_1, PageWidth, Row_Line_Height)
