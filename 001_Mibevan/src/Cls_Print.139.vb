@@ -898,12 +898,16 @@ Partial Public Class Cls_Print
                 ' next row starts below the lowest of them. On the first row it is still the
                 ' header cell.
                 Rowpos = recSDesc.Top + recSDesc.Height + 2
+                Dim Extra_Rows As Integer = 0
+                If Variant_Desc <> "" Then Extra_Rows = Extra_Rows + 1
+                If Str7 <> "" Then Extra_Rows = Extra_Rows + 1
 
                 ' A row may start only above a reserved bottom band of (12 + MsgCnt) lines, which
-                ' holds the footer totals and messages. Extra note lines are counted too. With
-                ' PaperHeight 1169 and MsgCnt 2, 1169 - 15 * 14 = 959, so a row at 959 or lower,
-                ' plus its note height, moves to the next page.
-                If Rowpos + RowsInANotes >= PaperHeight - (LineGap * (12 + MsgCnt)) Then
+                ' holds the footer totals and messages. Its variant and note lines (Extra_Rows)
+                ' and extra note lines are counted too. With PaperHeight 1169 and MsgCnt 2,
+                ' 1169 - 15 * 14 = 959, so a row at 959 or lower, plus its detail height, moves to
+                ' the next page.
+                If Rowpos + RowsInANotes + (Extra_Rows * LineGap) >= PaperHeight - (LineGap * (12 + MsgCnt)) Then
 
                     e.Graphics.DrawLine(Pens.Gray, RcptTblLeft, PaperHeight - (LineGap * (11 + MsgCnt)), PgeWidth, PaperHeight - (LineGap * (11 + MsgCnt)))
 
