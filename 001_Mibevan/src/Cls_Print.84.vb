@@ -29,7 +29,7 @@ Partial Public Class Cls_Print
             Dim customeroffdtl As String
             Dim Item_List_Total As String
             Dim PendOffdtl As String
-            Dim PendingTotalAmt As Integer
+            Dim PendingTotalAmt As Double
             Dim MaxDecimals As Integer
             Dim Total_Net_Bill_Amt As Double
             Dim Total_Cash_Disc_Amt As Double
@@ -735,9 +735,8 @@ Partial Public Class Cls_Print
                             Value = Format(Val(Item_Qty), IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                             If PendOffdtl <> String.Empty Then PendOffdtl = PendOffdtl & vbCrLf
                             PendOffdtl = PendOffdtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Value, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
-                            ' PendingTotalAmt is an Integer, so each addition rounds the running
-                            ' total to whole units. For example, 10.40 stores 10, then adding 5.30
-                            ' stores 15, and the pass-item total prints as 15.00.
+                            ' PendingTotalAmt keeps the running sum of the listed net amounts.
+                            ' For example, 10.40 then 5.30 prints as 15.70.
                             PendingTotalAmt = Val(PendingTotalAmt) + Val(Item_Net_Amt)
                         End If
                     Else
