@@ -17,7 +17,7 @@ Partial Public Class Cls_Print
         Dim Int_Itm_Decimalpts As Integer
         Dim Int_Is_Remind As Integer
         Dim Int_Remind_Qty As Integer
-        Dim Int_Cur_Amt_Loyalty As Integer
+        Dim Int_Cur_Amt_Loyalty As Double
         Dim Int_Cnt As Integer
         Dim Str_Itm_Code As Long
         Dim Str_Item_ID As String
@@ -774,9 +774,8 @@ Partial Public Class Cls_Print
                         Str_RemindString1 = Str_RemindString1 _
                              & LSet(Mid(Str_Itm_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Num_NetAmt, Format_AmtWithPaise), 7)
 
-                        ' Int_Cur_Amt_Loyalty is an Integer, so each sum is rounded when it is
-                        ' assigned. For example 0 + 12.50 gives 12, and 12 + 10.75 then gives 23,
-                        ' so the total printed with paise always ends in .00.
+                        ' Int_Cur_Amt_Loyalty keeps the running sum of the listed net amounts.
+                        ' For example 0 + 12.50 gives 12.50, and 12.50 + 10.75 then gives 23.25.
                         Int_Cur_Amt_Loyalty = Val(Int_Cur_Amt_Loyalty) + Val(Num_NetAmt)
 
                     End If
@@ -1673,8 +1672,7 @@ Partial Public Class Cls_Print
                 Rect_Line_Left = New Rectangle(X, Y, pageWidth * 0.5, lineheight)
                 Rect_CompName = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, pageWidth * 0.33, lineheight)
 
-                ' Shows the pass items' net amounts, which were rounded to whole units as they
-                ' were added.
+                ' Shows the total of the pass items' net amounts.
                 Str_PrnString = RSet(Format(Int_Cur_Amt_Loyalty, Format_AmtWithPaise), 10)
                 Str_Font = New Font(Str_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_CompName, strformatRight)
