@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
 
         Dim PrintText$ = "", Text1$ = "", Offer_Text_Bills$ = "", Pass_Text_Bills$ = ""
         Dim Qty$ = "", ItemName$ = "", SalesManId$ = String.Empty, Home_Delivery_Bill_Print$ = String.Empty
-        Dim LineItemCount As Integer, Item_Qty_Decimal As Integer = 0, Item_Pass_Qty As Integer = 0, itemRow As Integer
+        Dim LineItemCount As Integer, Item_Qty_Decimal As Integer = 0, Item_Pass_Qty As Double = 0, itemRow As Integer
         Dim SellingRate As Double = 0, BasicAmount As Double = 0
         Dim Charges_Amt As Double = 0, ItemAmt As Double = 0, ChargesAmt As Double = 0, SalesAmt As Double = 0, TCSAmt As Double = 0
         ' Only the width of the margin bounds is used. All positions below are measured from x
@@ -707,10 +707,9 @@ Partial Public Class Cls_Print
                         LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
                          RSet(Qty, 7) & "-+-" &
                                                 RSet(Format(ItemAmount, Format_AmtWithPaise), 7)
-                        ' Item_Pass_Qty is an Integer, so each running sum with ItemAmount is
-                        ' rounded to a whole number on assignment, using banker's rounding.
-                        ' Example: 0 + 10.50 stores 10, then 10 + 20.50 stores 30. The result
-                        ' is printed as the pass list total.
+                        ' Item_Pass_Qty keeps the running sum of the listed amounts. Example:
+                        ' 0 + 10.50 then + 20.50 gives 31.00. The result is printed as the pass
+                        ' list total.
                         Item_Pass_Qty = Val(Item_Pass_Qty) + Val(ItemAmount)
 
                     End If
@@ -1595,7 +1594,7 @@ Partial Public Class Cls_Print
                 pen.Color = Color.Gray : e.Graphics.DrawRectangle(pen, Rect)
                 Rect_Amt10 = New Rectangle(Left, Top, Paper_Width * 0.5, LineSpace)
                 Rect_Amt = New Rectangle(Rect_Amt10.Left + Rect_Amt10.Width, Rect_Amt10.Top, Paper_Width * 0.33, LineSpace)
-                ' This prints the pass amounts as accumulated above, in whole numbers.
+                ' This prints the pass amounts as accumulated above.
                 PrintText = RSet(Format(Item_Pass_Qty, Format_AmtWithPaise), 10)
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Amt, StrFormatRight)
