@@ -37,7 +37,7 @@ Partial Public Class Cls_Print
         Dim Str_Offer_Print As String
         Dim int_remind, int_remph As Integer
         Dim Deliv_Item_Info As String = String.Empty
-        Dim Total_Bill_Print As Integer
+        Dim Total_Bill_Print As Double
         Dim Bill_Meter As Double
         Dim Item_Meter_Conf As Integer
         ' Width comes from the margin bounds, but drawing starts at x 0 rather than
@@ -795,9 +795,8 @@ Partial Public Class Cls_Print
                         Qty = Format(Val(Ro_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Str_ItemFree <> String.Empty Then Str_ItemFree = Str_ItemFree & vbCrLf
                         Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(ItemNet_Amount, Format_AmtWithPaise), 7)
-                        ' Total_Bill_Print is an Integer, so every addition is rounded to a whole
-                        ' number before it is stored. For example, 12.40 then 7.80 gives 12 and
-                        ' then 20, and the total at 1535 always ends in .00.
+                        ' Total_Bill_Print keeps the running sum of the listed net amounts. For
+                        ' example, 12.40 then 7.80 gives 20.20.
                         Total_Bill_Print = Val(Total_Bill_Print) + Val(ItemNet_Amount)
                     End If
                 Else
@@ -1767,7 +1766,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(MyPen, Print_Rect)
                 Rect_Prod = New Rectangle(Print_Left_Margin, Print_Height, 0.5 * Print_width, Print_Gap)
                 Rect_Rate = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, 0.33 * Print_width, Print_Gap)
-                ' The amount is formatted with paise, but the integer total always shows .00.
+                ' The pass-list total is formatted with paise.
                 C = RSet(Format(Total_Bill_Print, Format_AmtWithPaise), 10)
                 Font = New System.Drawing.Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
