@@ -32,7 +32,7 @@ Partial Public Class Cls_Print
         Dim Str_FM_Top As String
         Dim Str_FM_Bottom As String
         Dim Str_Pass_Item As String
-        Dim Pass_Amt As Integer
+        Dim Pass_Amt As Double
         Dim Col As Integer
         Dim Col_Str As String
         Dim SalesMan_Codes As String = String.Empty
@@ -777,9 +777,8 @@ Partial Public Class Cls_Print
                         Pr_Bill_Qty_Format = Format(Val(Pr_Bill_Qty), IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                         If Str_Pass_Item <> String.Empty Then Str_Pass_Item = Str_Pass_Item + vbCrLf
                         Str_Pass_Item = Str_Pass_Item + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Pr_Bill_Qty_Format, 7) + "-+-" + RSet(Format(Pr_Dtl_Net_Amt, Format_AmtWithPaise), 7)
-                        ' Pass_Amt is an Integer, so every addition rounds the running total to a
-                        ' whole number using banker's rounding. For example, 10 + 12.50 is stored
-                        ' as 22, and 10 + 13.50 is stored as 24.
+                        ' Pass_Amt keeps the running sum of the listed net amounts. For example,
+                        ' 10 + 12.50 is stored as 22.50.
                         Pass_Amt = Val(Pass_Amt) + Val(Pr_Dtl_Net_Amt)
                     End If
                 Else
@@ -1679,7 +1678,7 @@ Loop_End:
                 e.Graphics.DrawRectangle(Pen1, R1)
                 R_Item_Decription = New Rectangle(x, y, Ln_RightMargin * 0.5, H)
                 R_Item_Amt = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, Ln_RightMargin * 0.33, H)
-                ' This prints the pass items' total, which was accumulated as whole units.
+                ' This prints the pass items' total.
                 Pr_Report_Str = RSet(Format(Pass_Amt, Format_AmtWithPaise), 10)
                 Pr_Font = New Font(Pr_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Amt, A2)
