@@ -607,8 +607,8 @@ Partial Public Class Cls_Print
                 ' 2.5 into "2.500", and 0 decimals give "3".
                 Cols_Qty = Format(VQty, IIf(intDecimalPoint = 0, "#0", "#0." & New String("0"c, intDecimalPoint)))
 
-                ' This is the widest precision among rows printed on this page. It formats Tot Qty
-                ' below.
+                ' This is the widest precision among rows printed on this page. The footer widens
+                ' it to all rows before it formats Tot Qty.
                 If intDecimalPoint > intDecimalPoint_Max Then
                     intDecimalPoint_Max = intDecimalPoint
                 End If
@@ -728,6 +728,12 @@ Partial Public Class Cls_Print
             ' ends under the Qty column.
             Rect_ItemVal = New Rectangle(Rect_ItemVal2.Left, Rect_ItemVal2.Top, Rect_ItemVal2.Width + (Print_Wd * 0.08), PC_Margin)
 
+            For Dr As Integer = 0 To Dv_Dtl.Count - 1
+                Item_Row = Dv_Item.Find(Val(Dv_Dtl.Item(Dr).Item("SalEst_Item_Code").ToString & ""))
+                If Item_Row >= 0 Then
+                    If Val(Dv_Item.Item(Item_Row).Item("item_decimal").ToString & "") > intDecimalPoint_Max Then intDecimalPoint_Max = Val(Dv_Item.Item(Item_Row).Item("item_decimal").ToString & "")
+                End If
+            Next
             Print_Font = New System.Drawing.Font(Fon_Name, 8, System.Drawing.FontStyle.Bold)
             ' The quantity comes from the header total, not from a sum of the printed rows.
             e.Graphics.DrawString("Tot Qty : " & Format(Prn_Tot_Qty, IIf(intDecimalPoint_Max = 0, "#0", "#0." & New String("0"c, intDecimalPoint_Max))), Print_Font, System.Drawing.Brushes.Black, Rect_ItemVal, Halign_Right)
