@@ -600,6 +600,7 @@ Partial Public Class Cls_Print
             '*** Qty Amt Total 
             Rect_Print_Sub_Qty = New Rectangle(Rect_Print_Sub_Disc_Amt.Left, Rect_Print_Sub_Disc_Amt.Top, CType(Rect_Print_Sub_Disc_Amt.Width + Max_Width * 0.08, Integer), CurY)
             For p_Dtl_Row As Integer = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(p_Dtl_Row)!SalEst_Formula_Id.ToString & "") <> 13 Then BillVat = False
                 Temp_ItemCode = Val(Dv_Dtl(p_Dtl_Row)!SalEst_Item_Code.ToString & "")
                 Loc_Err = Dv_Item.Find(Temp_ItemCode)
                 If Loc_Err >= 0 Then
@@ -619,7 +620,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString("Total :", p_Font, Brushes.Black, Rect_Print_Sub_Disc_Amt, stFormat_Far)
             p_Font = New Drawing.Font(P_FontName, 8, FontStyle.Bold)
             ' This runs once, after all rows. It matches the tax-exclusive amounts printed on the
-            ' lines.
+            ' lines of every page, as BillVat was cleared above for rows of earlier pages too.
             If BillVat = False And SalesEst_Print_Ini.Print_Vat_Details = True Then Total_Basic_Amt = Total_Basic_Amt - Total_Tax_Amt
             e.Graphics.DrawString(Format(Total_Basic_Amt, Format_AmtWithPaise), p_Font, Brushes.Black, Rect_Print_Sub_Qty, stFormat_Far)
 
