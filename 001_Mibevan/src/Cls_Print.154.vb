@@ -608,9 +608,16 @@ Partial Public Class Cls_Print
             Dim Print_Qty_Font As Font = Print_Font_Title
             Dim Print_Amount_Font As Font = Print_Font_Title
 
-            ' The loop resumes at the row stored by the last page break. Tot_Item, Pp_Decimal, the
-            ' return, offer and reminder texts, and the running sums are locals, so they only
-            ' cover the rows handled in this call.
+            ' The loop resumes at the row stored by the last page break. Tot_Item, the return,
+            ' offer and reminder texts, and the running sums are locals, so they only cover the
+            ' rows handled in this call. Pp_Decimal first takes the sale rows of earlier pages.
+            For Pp_Row As Integer = 0 To More_Page_CurRow - 1
+                Qty = Val(Dv_Dtl(Pp_Row)("SalEst_Qty").ToString & "")
+                Rec_Pos = Dv_Item.Find(Val(Dv_Dtl(Pp_Row)("SalEst_Item_Code").ToString & ""))
+                If Qty > 0 And Rec_Pos >= 0 And CInt((Qty * 1000) Mod 1000) <> 0 Then
+                    If Val(Dv_Item(Rec_Pos)("item_decimal").ToString & "") > Pp_Decimal Then Pp_Decimal = Val(Dv_Item(Rec_Pos)("item_decimal").ToString & "")
+                End If
+            Next
             For I = More_Page_CurRow To Dv_Dtl.Count - 1
                 Pt = Val(Dv_Dtl(I)("SalEst_Item_Code").ToString & "")
                 Qty = Val(Dv_Dtl(I)("SalEst_Qty").ToString & "")
@@ -663,8 +670,8 @@ Partial Public Class Cls_Print
                     ' The item's decimal count sets the pattern. With Item_Decimal 3, a quantity
                     ' of 2.5 prints as "2.500", and with 0 the pattern is "#0".
                     Amount = Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
-                    ' Keeps the largest decimal count seen on this call, so the total quantity in
-                    ' the footer is shown with at least that many places.
+                    ' Keeps the largest decimal count seen on the estimate, so the total quantity
+                    ' in the footer is shown with at least that many places.
                     If Item_Decimal > Pp_Decimal Then Pp_Decimal = Item_Decimal
                     Print_Text_Title = LSet(Mid(Item_Name, 1, Print_Width - 22), Print_Width - 22) & RSet(Format(RetailPrice, Format_AmtWithPaise), 7) & RSet(Amount, 7) & RSet(Format(Pp_BasicAmt, Format_AmtWithPaise), 8)
 
