@@ -509,6 +509,8 @@ D:
                 rectDtlsHead = New Rectangle(CInt(rectDtlsHead.Left + rectDtlsHead.Width), rectDtlsHead.Top, CInt((intPageWidth * 0.4) * 0.4), intPrintFontSize)
                 Font = New Drawing.Font(Fontname, 10, FontStyle.Bold)
                 e.Graphics.DrawString(strStr, Font, Brushes.Black, rectDtlsHead, sf)
+            Else
+                intCurrentTop = intCurrentTop + intPrintFontSize
             End If
 
             'total
