@@ -512,6 +512,8 @@ Partial Public Class Cls_Print
                 f1 = New Font(fg, 10, FontStyle.Bold) : pFonts.Add(f1)
                 e.Graphics.DrawString(f, f1, Brushes.Black, R1, sf)
 
+            Else
+                r = r + c1
             End If
 
             '----------------------------------------------
