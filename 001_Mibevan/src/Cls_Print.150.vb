@@ -545,6 +545,8 @@ Partial Public Class Cls_Print
                 RectFQ_S = New Rectangle(RectFQ_S.Left + RectFQ_S.Width, RectFQ_S.Top, Content_Width * 0.4 * 0.4, RowGap)
                 Font = Replace_Print_Font(Font, New Font(FontName, 10, FontStyle.Bold))
                 e.Graphics.DrawString(tmpstring, Font, Brushes.Black, RectFQ_S, format_left)
+            Else
+                Y = Y + RowGap
             End If
 
             'Net Total Display
