@@ -378,10 +378,12 @@ Partial Public Class Cls_Print
                 L1_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, L1_Rectangle.Top, PaperWidth * 0.4 * 0.4, RowTop)
                 printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
+            Else
+                ChlY = ChlY + RowTop
             End If
 
             ' The net total box takes the right 60%, less 5, and starts at the same Y as the Qty
-            ' box. It is drawn whether or not that box is shown.
+            ' box, or one row below the last total line when that box is left out.
             Pr_Rectangle = New Rectangle(PaperWidth - PaperWidth * 0.6 + 5, ChlY, PaperWidth * 0.6 - 5, RowTop * 2)
             L_Pen.Color = Color.Gray
             L_Pen.DashStyle = Drawing2D.DashStyle.Solid
