@@ -1111,6 +1111,8 @@ Partial Public Class Cls_Print
                 Print_Font_Title = New Font(Font_Name, 12, FontStyle.Bold)
                 e.Graphics.DrawString(Print_Text_Title, Print_Font_Title, Brushes.Black, Pt6_Desc, Sea1)
                 'END Qty Items
+            Else
+                Top_Margine = Top_Margine + Print_Height
             End If
 
             ' The net total box fills the right 60% less a 5-unit gap and shares its top with the
