@@ -34,7 +34,7 @@ Partial Public Class Cls_Print
 4:      If Sales_Print_Ini.RollSheet = True Then
             ' Roll paper: trial render onto the offscreen bitmap. PC_Height must hold the measured
             ' length before the next line reads it.
-            Call Print_PrintPage_Sales_WinPrint_Job_01(Sales_Job, New PrintPageEventArgs(G, rectSource, rectDest, CurrentPageSettings))
+            Call Print_PrintPage_Sales_WinPrint_Job_25(Sales_Job, New PrintPageEventArgs(G, rectSource, rectDest, CurrentPageSettings))
             Sales_Job.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Job.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
         AddHandler Sales_Job.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_25
