@@ -382,4 +382,58 @@ Public Class Order_Tests
             Next
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Sales_Order_Of_A_Customer_With_No_Id_Prints_Its_Net_Total_Once()
+        Const Ord As Long = Bill + 51, Cust As Long = Code + 10
+        Dim Day As New Date(2020, 1, 19)
+        ' A customer with a name and a mobile but no id, and his order of 2 Tea for 236.
+        Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Cust)
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Name, Cust_Mobile, Cust_Status) values (@P0, 'Test order customer 987691', '9999999999', 1)", Cust)
+        Dim Order As New Cls_Tran_SalesOrder With {.SalesOrd_Head_No = Ord, .SalesOrd_Head_RefNo = Ord, .SalesOrd_Head_Date = Day, .SalesOrd_Head_Net_Amt = 236, .SalesOrd_Head_Basic_Amt = 200,
+            .SalesOrd_Head_Vat_Amt = 36, .SalesOrd_Head_Total_Qty = 2, .SalesOrd_Head_Paym_Type = "", .SalesOrd_Head_Time = "2020-01-19 10:00:00", .SalesOrd_Head_Note = "", .SalesOrd_Head_Cust_Code = Cust,
+            .SalesOrd_Head_Status = 1, .SalesOrd_Head_User_ID = "admin", .SalesOrd_Head_Ctr_Code = "Serve", .SalesOrd_Dtl_No = Ord, .SalesOrd_Dtl_Sno = 1, .SalesOrd_Dtl_Item_Code = 1,
+            .SalesOrd_Dtl_Qty = 2, .SalesOrd_Dtl_Selling = 100, .SalesOrd_Dtl_BasicAmt = 200, .SalesOrd_Dtl_Vat_Perc = 18, .SalesOrd_Dtl_Vat_Amt = 36, .SalesOrd_Dtl_Net_Amt = 236, .SalesOrd_Dtl_Cust_Offer = ""}
+        Dim Closer As New Modal_Closer, Frm As Form = Nothing
+        Try
+            Assert.Equal("", Order.Insert_SalesOrd_Header(Con) & Order.Insert_SalesOrd_Detail(Con))
+            ' Enter on it in 3022's pending orders prints its slip (CUPS PDF).
+            Frm = Back_Office.Open_Menu(3022)
+            For Each Dtp As String In {"DtpFromDt", "DtpToDt"}
+                CType(Field(Frm, Dtp), DateTimePicker).Value = Day
+            Next
+            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+            Dim Tree As TreeView = Field(Frm, "Tv_RepBar")
+            Tree.SelectedNode = Tree.Nodes.Find("SoPendingDtl", True)(0)
+            Dim Rep As ZendeNo.Bp_Report = CType(Frm, FrmRep_Sales).Report
+            Dim Row As DataRow = Rep.Report_View.Table.Select("SalOrd_No = '" & Ord & "'").Single
+            Dim Since As Date = Now
+            Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView).Row Is Row).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+            Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+            Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
+            Dim Until As Date = Now.AddSeconds(20)
+            Do While Not Text.Contains("Test order customer 987691") And Now < Until
+                Application.DoEvents()
+                Threading.Thread.Sleep(200)
+                Text = ""
+                For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
+                    Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                        Dim Page As String = Proc.StandardOutput.ReadToEnd()
+                        If Page.Contains("Test order customer 987691") Then Text = Page
+                    End Using
+                Next
+            Loop
+            ' The net total is printed in its box only; the empty id line above the name stays blank.
+            Assert.True(Text.Contains("Test order customer 987691"), "No sales order printout / " & String.Join(" / ", Closer.Texts))
+            Assert.Equal(1, Text.Split({"236.00"}, StringSplitOptions.None).Length - 1)
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+                Con.Execute_Params("Delete from " & Table & " where SalOrd_No = @P0", CStr(Ord))
+            Next
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Cust)
+        End Try
+    End Sub
 End Class
