@@ -27,6 +27,8 @@ Partial Public Class Cls_Print
         ' the left margin.
         MyPrintDoc.OriginAtMargins = True
         MyPrintDoc.DefaultPageSettings.Landscape = False
+        MyG.Dispose()
+        BM.Dispose()
         AddHandler MyPrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_WinPrint_Job_04
         Return MyPrintDoc
     End Function
@@ -480,6 +482,8 @@ Partial Public Class Cls_Print
         MyPrintDoc.PrintController = New StandardPrintController
         MyPrintDoc.OriginAtMargins = True
         MyPrintDoc.DefaultPageSettings.Landscape = Purchase_Print_Ini.IsLandscape
+        MyG.Dispose()
+        BM.Dispose()
         AddHandler MyPrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_WinPrint_Job_05
         Return MyPrintDoc
     End Function
