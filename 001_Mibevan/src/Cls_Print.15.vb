@@ -277,6 +277,8 @@ Partial Public Class Cls_Print
         ' Drawing coordinates in the page handler are measured from the top-left margin, not from
         ' the paper edge.
         Doc.OriginAtMargins = True
+        g.Dispose()
+        PrintImage.Dispose()
         AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Purchase_PriceLabel_WinPrint_Job_05
         Return Doc
     End Function
@@ -465,6 +467,8 @@ Partial Public Class Cls_Print
         ' sales print setting.
         Doc.DefaultPageSettings.Landscape = Sales_Print_Ini.IsLandscape
         Doc.OriginAtMargins = True
+        g.Dispose()
+        PrintImage.Dispose()
         AddHandler Doc.PrintPage, AddressOf Print_PrintPage_Purchase_PriceLabel_WinPrint_Job_06
         Return Doc
     End Function
