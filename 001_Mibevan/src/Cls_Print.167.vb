@@ -374,6 +374,8 @@ Partial Public Class Cls_Print
         If NofCopies < 0 Then NofCopies = 0
         printDoc.PrinterSettings.Copies = CShort(NofCopies)
 
+        g.Dispose()
+        memoryImage.Dispose()
         ' Pages are drawn by this handler when Print or the preview runs.
         AddHandler printDoc.PrintPage, AddressOf Print_PrintPage_BarCode_WinPrint_Job_01
 
