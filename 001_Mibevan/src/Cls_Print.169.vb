@@ -27,6 +27,8 @@ Partial Public Class Cls_Print
             ' throws if PC_Height exceeds the Integer range.
             Pr.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Pr.DefaultPageSettings.PaperSize.Width, CInt(PC_Height))
         End If
+        Item_Graphics.Dispose()
+        Item_Bitmap.Dispose()
         AddHandler Pr.PrintPage, New Drawing.Printing.PrintPageEventHandler(AddressOf Print_PrintPage_Sto_WinPrint_Job_01)
         Return Pr
     End Function
