@@ -201,6 +201,8 @@ Partial Public Class Cls_Print
         MyPrintDocument.OriginAtMargins = True
 
 
+        C.Dispose()
+        B.Dispose()
         AddHandler MyPrintDocument.PrintPage, AddressOf Print_PrintPage_Purchase_Acknowledgement_WinPrint_Job_01
         AddHandler MyPrintDocument.EndPrint, AddressOf Save_PrintPage_Sales
 
