@@ -58,6 +58,8 @@ Partial Public Class Cls_Print
             Ps.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Ps.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
 
+        G.Dispose()
+        pageImage.Dispose()
         'Handles
         AddHandler Ps.PrintPage, AddressOf Print_PrintPage_Sto_WinPrint_Job_02
 
