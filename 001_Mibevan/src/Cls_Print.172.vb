@@ -38,6 +38,8 @@ Partial Public Class Cls_Print
             pd.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", pd.DefaultPageSettings.PaperSize.Width, CInt(PC_Height))
         End If
 
+        g.Dispose()
+        PrintImg.Dispose()
         AddHandler pd.PrintPage, AddressOf Print_PrintPage_Sto_WinPrint_Job_03
 
         Return pd
