@@ -58,6 +58,8 @@ Partial Public Class Cls_Print
         ' Coordinates in the PrintPage handler start at the top-left margin, not the paper edge.
         Pdoc.OriginAtMargins = True
 
+        pg.Dispose()
+        pimage.Dispose()
         AddHandler Pdoc.PrintPage, AddressOf Print_PrintPage_JobCard_Winprint_job_01
         Return Pdoc
     End Function
@@ -115,6 +117,8 @@ Partial Public Class Cls_Print
         Pdoc.PrintController = New StandardPrintController()
         Pdoc.OriginAtMargins = True
 
+        pg.Dispose()
+        pimage.Dispose()
         AddHandler Pdoc.PrintPage, AddressOf Print_PrintPage_JobCard_Acknowledgement_Winprint_job_01
         Return Pdoc
     End Function
