@@ -456,6 +456,8 @@ Partial Public Class Cls_Print
         pPrintDoc.OriginAtMargins = True
         pPrintDoc.DefaultPageSettings.Landscape = True
 
+        pPrintGraphic.Dispose()
+        pWinPrintBmp.Dispose()
         AddHandler pPrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_Acknowledgement_WinPrint_Job_02
         Return pPrintDoc
     End Function
