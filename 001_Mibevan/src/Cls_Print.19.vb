@@ -549,6 +549,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Purchase_Acknowledgement_WinPrint_Job_02(document, New PrintPageEventArgs(gr, rec, rec_margin, pagesettings))
             document.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", document.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
+        gr.Dispose()
+        bmap.Dispose()
         ' Pages actually sent to the printer are drawn by this handler. The call above only draws
         ' into the bitmap.
         AddHandler document.PrintPage, AddressOf Print_PrintPage_Purchase_Acknowledgement_WinPrint_vendor_slip1
