@@ -256,6 +256,8 @@ Partial Public Class Cls_Print
         ' With this set, drawing coordinates start at the margin corner instead of the page edge.
         PD.OriginAtMargins = True
 
+        g.Dispose()
+        bitmapImage.Dispose()
         AddHandler PD.PrintPage, AddressOf Print_PrintPage_Purchase_Return_WinPrint_Job_01
         AddHandler PD.EndPrint, AddressOf Save_PrintPage_Sales
         Purchase_Return_WinPrint_Job_01 = PD
