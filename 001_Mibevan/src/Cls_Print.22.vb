@@ -48,6 +48,8 @@ Partial Public Class Cls_Print
         ' Drawing coordinates start at the top-left margin, so the configured margins shift all
         ' page content.
         PpDoc.OriginAtMargins = True
+        dg.Dispose()
+        bm.Dispose()
         AddHandler PpDoc.PrintPage, AddressOf Print_PrintPage_Purchase_Return_WinPrint_Job_02
         Return PpDoc
     End Function
