@@ -51,6 +51,8 @@ Partial Public Class Cls_Print
         ' value in the settings and every yLoc below is measured from there, not from the paper
         ' edge.
         PrintDoc.OriginAtMargins = True
+        g.Dispose()
+        bmap.Dispose()
         AddHandler PrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_Return_WinPrint_Job_03
         Return PrintDoc
     End Function
