@@ -49,6 +49,8 @@ Partial Public Class Cls_Print
         WinPrintDoc.DefaultPageSettings.Landscape = True
 
 
+        g.Dispose()
+        BitMap.Dispose()
         AddHandler WinPrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_Return_WinPrint_Job_04
         Return WinPrintDoc
     End Function
