@@ -361,6 +361,8 @@ Partial Public Class Cls_Print
         ' OriginAtMargins makes the page origin the top-left margin corner, so drawing at
         ' LeftMargin 0 and out to PrintWidth stays within the margin box.
         PDoc.OriginAtMargins = True
+        g.Dispose()
+        pagebmp.Dispose()
         AddHandler PDoc.PrintPage, AddressOf Print_PrintPage_Purchase_Order_WinPrint_Job_03
         AddHandler PDoc.EndPrint, AddressOf Save_PrintPage_Purchase_Order
         Return PDoc
