@@ -47,6 +47,8 @@ Partial Public Class Cls_Print
         ' edge.
         pr.OriginAtMargins = True
 
+        tgr.Dispose()
+        bmp.Dispose()
         AddHandler pr.PrintPage, AddressOf Print_PrintPage_Purchase_Order_WinPrint_Job_04
         ' EndPrint fires once after the last page, so the save step runs once per job.
         AddHandler pr.EndPrint, AddressOf Save_PrintPage_Purchase_Order
