@@ -53,6 +53,8 @@ Partial Public Class Cls_Print
         ' With OriginAtMargins, drawing coordinates start at the top-left margin, so LeftMargin 0
         ' in the page handler means the margin edge.
         winprint.OriginAtMargins = True
+        g.Dispose()
+        Bmp.Dispose()
         AddHandler winprint.PrintPage, AddressOf Print_PrintPage_Purchase_Order_WinPrint_Job_05
         AddHandler winprint.EndPrint, AddressOf Save_PrintPage_Purchase_Order
 
