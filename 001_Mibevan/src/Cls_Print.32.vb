@@ -73,6 +73,8 @@ Partial Public Class Cls_Print
         ' Drawing coordinates then start at the margins set above, not at the paper edge.
         PrintDocument_DamageStockWinPrintJOb_01.OriginAtMargins = True
 
+        Graphics_Obj.Dispose()
+        BitMap_Object.Dispose()
         AddHandler PrintDocument_DamageStockWinPrintJOb_01.PrintPage, AddressOf Print_PrintPage_Damage_Stock_WinPrint_Job_01
 
         Return PrintDocument_DamageStockWinPrintJOb_01
