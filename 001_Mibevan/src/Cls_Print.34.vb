@@ -151,6 +151,8 @@ Partial Public Class Cls_Print
         ' With the origin at the margins, every coordinate in the page handler is relative to the
         ' top-left margin.
         m_PrintDoc.OriginAtMargins = True
+        ozg.Dispose()
+        Bmp.Dispose()
         '--------------------------------------------
         AddHandler m_PrintDoc.PrintPage, AddressOf Print_PrintPage_Repack_Scheduler_WinPrint_Job_01
         Return m_PrintDoc
@@ -407,6 +409,8 @@ Partial Public Class Cls_Print
         m_PrintDoc.DefaultPageSettings.Margins.Right = RepackSch_Print_Ini.Margin_Right
         m_PrintDoc.PrintController = New Drawing.Printing.StandardPrintController
         m_PrintDoc.OriginAtMargins = True
+        ozg.Dispose()
+        Bmp.Dispose()
         '--------------------------------------------
         AddHandler m_PrintDoc.PrintPage, AddressOf Print_PrintPage_Repack_Scheduler_WinPrint_Job_02
         Return m_PrintDoc
