@@ -384,6 +384,8 @@ Partial Public Class Cls_Print
         ' With OriginAtMargins, drawing coordinates in the PrintPage handler are relative to the
         ' configured margins, not to the paper edge. The bottom margin keeps its default value.
         Payment_Approval_WinPrint_Job_01.OriginAtMargins = True
+        g.Dispose()
+        bm.Dispose()
         AddHandler Payment_Approval_WinPrint_Job_01.PrintPage, AddressOf Print_PrintPage_Payment_Approval_WinPrint_Job_01
     End Function
 
