@@ -35,6 +35,8 @@ Partial Public Class Cls_Print
             _PrintDocument_1.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
 
+        _Gr.Dispose()
+        _Bmp.Dispose()
         If Prop_Print_Multiple_Kitchen = True Then
             AddHandler _PrintDocument_1.PrintPage, AddressOf Print_PrintPage_Kitchen_Token_WinPrint_Job_01
         Else
