@@ -39,6 +39,8 @@ Partial Public Class Cls_Print
             PrintDoc.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
+        _grp.Dispose()
+        _Bitmap.Dispose()
         If Prop_Print_Multiple_Kitchen Then
             AddHandler PrintDoc.PrintPage, AddressOf Print_PrintPage_Kitchen_Token_WinPrint_Job_01
         Else
