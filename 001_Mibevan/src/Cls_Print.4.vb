@@ -355,6 +355,8 @@ Partial Public Class Cls_Print
             _Print_Document.DefaultPageSettings.PaperSize = New Drawing.Printing.PaperSize("Custom Paper Size", _Print_Document.DefaultPageSettings.PaperSize.Width, CInt(PC_Height))
         End If
 
+        _Graphics.Dispose()
+        _Bitmap.Dispose()
         AddHandler _Print_Document.PrintPage, AddressOf Print_PrintPage_Payment_WinPrint_Job_01
         Return _Print_Document
     End Function
