@@ -40,6 +40,8 @@ Partial Public Class Cls_Print
         ' The drawing origin moves to the top-left margin, so Flyer_Left and Flyer_Top are offsets
         ' from the margins.
         RetDoc.OriginAtMargins = True
+        MyGraphic.Dispose()
+        MyImage.Dispose()
         AddHandler RetDoc.PrintPage, AddressOf Print_PrintPage_Image_WinPrint_Job_01
         Return RetDoc
     End Function
