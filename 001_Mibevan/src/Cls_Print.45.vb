@@ -373,6 +373,8 @@ Partial Public Class Cls_Print
             ' stays.
             document.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", document.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
+        GFx.Dispose()
+        newBitmap.Dispose()
         AddHandler document.PrintPage, New PrintPageEventHandler(AddressOf Print_PrintPage_Sales_DeliveryAck_WinPrint_Job_01)
         Return document
     End Function
