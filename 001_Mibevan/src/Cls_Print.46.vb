@@ -360,6 +360,8 @@ Partial Public Class Cls_Print
 			Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_01(PrintDoc, New PrintPageEventArgs(PrnGraphics, MarginRect, PageRect, PageSet))
 			PrintDoc.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", PrintDoc.DefaultPageSettings.PaperSize.Width, PC_Height)
 		End If
+		PrnGraphics.Dispose()
+		PrnBitmap.Dispose()
 		' The handler is attached only after the measuring pass, so that pass never reaches the
 		' printer.
 		AddHandler PrintDoc.PrintPage, AddressOf Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_01
