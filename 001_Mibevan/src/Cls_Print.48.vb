@@ -58,6 +58,8 @@ Partial Public Class Cls_Print
             Pd.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Pd.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
 
+        g.Dispose()
+        b.Dispose()
         AddHandler Pd.PrintPage, AddressOf Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_02
 
         Return Pd
@@ -653,6 +655,8 @@ Partial Public Class Cls_Print
             Pd.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
+        g.Dispose()
+        b.Dispose()
         AddHandler Pd.PrintPage, AddressOf Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_03
 
         Return Pd
