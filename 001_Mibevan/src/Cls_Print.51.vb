@@ -40,6 +40,8 @@ Partial Public Class Cls_Print
 
         End If
 
+        Graph.Dispose()
+        bmp.Dispose()
         AddHandler doc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_01
         AddHandler doc.EndPrint, AddressOf Save_PrintPage_Sales
 
