@@ -41,6 +41,8 @@ Partial Public Class Cls_Print
             ' CInt throws OverflowException if PC_Height exceeds the Int32 range.
             pd.DefaultPageSettings.PaperSize = New Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        gType.Dispose()
+        bm.Dispose()
         AddHandler pd.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_02
         AddHandler pd.EndPrint, AddressOf Save_PrintPage_Sales
 
