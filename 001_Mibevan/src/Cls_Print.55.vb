@@ -40,6 +40,8 @@ Partial Public Class Cls_Print
             Printer.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
+        g.Dispose()
+        img.Dispose()
         AddHandler Printer.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_03
         AddHandler Printer.EndPrint, AddressOf Save_PrintPage_Sales
 
