@@ -38,6 +38,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_WinPrint_Job_04(Print_Document, New PrintPageEventArgs(g, rect, ClipRect, PS))
             Print_Document.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        g.Dispose()
+        bm.Dispose()
         AddHandler Print_Document.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_04
         AddHandler Print_Document.EndPrint, AddressOf Save_PrintPage_Sales
 
