@@ -35,6 +35,8 @@ Partial Public Class Cls_Print
             pd.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
+        graphc_01.Dispose()
+        bmap.Dispose()
         AddHandler pd.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_05
         ' EndPrint fires once after the last page has been printed.
         AddHandler pd.EndPrint, AddressOf Save_PrintPage_Sales
