@@ -35,6 +35,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_WinPrint_Job_06(prnDoc, New System.Drawing.Printing.PrintPageEventArgs(grfx, marginBounds, pageBounds, stPage_Set))
             prnDoc.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
+        grfx.Dispose()
+        PrintSurface.Dispose()
         ' Handlers are attached only after the trial render, so the real print job renders pages
         ' again from scratch.
         AddHandler prnDoc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_06
