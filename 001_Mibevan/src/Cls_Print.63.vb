@@ -51,6 +51,8 @@ Partial Public Class Cls_Print
         'Fire page print event
         Printdoc.OriginAtMargins = True
         ' With OriginAtMargins on, the page handler draws relative to these margins.
+        g.Dispose()
+        bmp.Dispose()
         AddHandler Printdoc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_07
         AddHandler Printdoc.EndPrint, AddressOf Save_PrintPage_Sales
 
