@@ -59,6 +59,8 @@ Partial Public Class Cls_Print
             pd.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
 
+        backBuffer1.Dispose()
+        backBuffer.Dispose()
         ' Handlers are attached after the dry run, so measuring never triggers the save on
         ' EndPrint.
         AddHandler pd.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_08
