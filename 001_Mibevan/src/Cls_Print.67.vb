@@ -61,6 +61,8 @@ Partial Public Class Cls_Print
         End If
 
 
+        mGrObj.Dispose()
+        infile.Dispose()
         AddHandler Mydoc.PrintPage, New PrintPageEventHandler(AddressOf Print_PrintPage_Sales_WinPrint_Job_09)
         AddHandler Mydoc.EndPrint, New PrintEventHandler(AddressOf Save_PrintPage_Sales)
 
