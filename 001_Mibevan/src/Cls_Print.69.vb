@@ -65,6 +65,8 @@ Partial Public Class Cls_Print
         ' drawing coordinates are measured from the configured margins.
         Ord_Prt_Doc.OriginAtMargins = True
 
+        g.Dispose()
+        bmp.Dispose()
         '-- Add Print and EndPrint Handlers--
         '-----------------------------------
 
