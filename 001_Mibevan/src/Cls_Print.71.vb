@@ -47,6 +47,8 @@ Partial Public Class Cls_Print
             ' CInt throws if PC_Height exceeds the Integer range.
             Win_PrintDocument.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", ModPrintVariables.Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        gA4.Dispose()
+        bmpA4.Dispose()
         AddHandler Win_PrintDocument.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_11
         AddHandler Win_PrintDocument.EndPrint, AddressOf Save_PrintPage_Sales
 
