@@ -39,6 +39,8 @@ Partial Public Class Cls_Print
         ' page corner.
         objPrintDocument1.OriginAtMargins = True
 
+        g.Dispose()
+        bmp.Dispose()
         AddHandler objPrintDocument1.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_12
 
         AddHandler objPrintDocument1.EndPrint, AddressOf Save_PrintPage_Sales
