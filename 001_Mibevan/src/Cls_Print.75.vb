@@ -45,6 +45,8 @@ Partial Public Class Cls_Print
             pd.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height)) '返回指定的打印文档的页面设置，根据打印内容长度
         End If
 
+        marginGraph.Dispose()
+        marginBitmap.Dispose()
         '在开始打印文档中的每一页时引发。
         AddHandler pd.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_13
         ' The sale is recorded only when printing ends.
