@@ -51,6 +51,8 @@ Partial Public Class Cls_Print
 			Prt_Desc.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
 
 		End If
+		e_Graphic.Dispose()
+		Prt_Document.Dispose()
 		AddHandler Prt_Desc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_14
 		AddHandler Prt_Desc.EndPrint, AddressOf Save_PrintPage_Sales
 
