@@ -31,6 +31,8 @@ Partial Public Class Cls_Print
             Call Me.Print_PrintPage_Sales_WinPrint_Job_15(PD, New Printing.PrintPageEventArgs(Printgraph, pbounds, bbounds, DefaulPagesettings))
             PD.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
+        Printgraph.Dispose()
+        img.Dispose()
         AddHandler PD.PrintPage, AddressOf Me.Print_PrintPage_Sales_WinPrint_Job_15
         AddHandler PD.EndPrint, AddressOf Me.Save_PrintPage_Sales
         Return PD
