@@ -76,6 +76,8 @@ Partial Public Class Cls_Print
             PS = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
             Pd.DefaultPageSettings.PaperSize = PS
         End If
+        g.Dispose()
+        bmp.Dispose()
         AddHandler Pd.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_16
         AddHandler Pd.EndPrint, AddressOf Save_PrintPage_Sales
         Return Pd
