@@ -51,6 +51,8 @@ Partial Public Class Cls_Print
             Print_PrintPage_Sales_WinPrint_Job_17(PrintDoc, E)
             PrintDoc.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
+        WinPrintGraphic.Dispose()
+        WinPrintBitmap.Dispose()
         AddHandler PrintDoc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_17
         AddHandler PrintDoc.EndPrint, AddressOf Save_PrintPage_Sales
         Return PrintDoc
