@@ -41,6 +41,8 @@ Partial Public Class Cls_Print
             MyPrintDocument.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
 
+        MyGraphics.Dispose()
+        MyGraphicsImageObject.Dispose()
         AddHandler MyPrintDocument.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_18
         AddHandler MyPrintDocument.EndPrint, AddressOf Save_PrintPage_Sales
         Return MyPrintDocument
