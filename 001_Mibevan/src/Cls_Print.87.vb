@@ -59,6 +59,8 @@ Partial Public Class Cls_Print
             pd.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
+        g.Dispose()
+        img.Dispose()
         AddHandler pd.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_19
         AddHandler pd.EndPrint, New PrintEventHandler(AddressOf Save_PrintPage_Sales)
 
