@@ -30,6 +30,8 @@ Partial Public Class Cls_Print
         ' With origin at margins, page-drawing coordinates start at the top-left margin set above,
         ' not the paper edge.
         docToPrint.OriginAtMargins = True
+        bmpGraphics.Dispose()
+        printbitmap.Dispose()
         AddHandler docToPrint.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_20
         AddHandler docToPrint.EndPrint, AddressOf Save_PrintPage_Sales
 
