@@ -49,6 +49,8 @@ Partial Public Class Cls_Print
 
         ' Drawing coordinates then start at the left and top margins.
         docToPrint.OriginAtMargins = True
+        g.Dispose()
+        MyImage.Dispose()
         AddHandler docToPrint.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_21
         ' EndPrint fires once, after the last page.
         AddHandler docToPrint.EndPrint, AddressOf Save_PrintPage_Sales
