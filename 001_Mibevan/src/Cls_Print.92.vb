@@ -43,6 +43,8 @@ Partial Public Class Cls_Print
 
         End If
 
+        ev_W.Graphics.Dispose()
+        bmp.Dispose()
         AddHandler Sales_Print_Doc.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_22
 
         AddHandler Sales_Print_Doc.EndPrint, AddressOf Save_PrintPage_Sales
