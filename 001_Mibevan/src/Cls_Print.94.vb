@@ -42,6 +42,8 @@ Partial Public Class Cls_Print
         ' margin corner, not the paper edge.
         Gm.OriginAtMargins = True
 
+        Grap.Dispose()
+        bitmap.Dispose()
         AddHandler Gm.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_23
         ' EndPrint fires once, after the last page.
         AddHandler Gm.EndPrint, AddressOf Save_PrintPage_Sales
