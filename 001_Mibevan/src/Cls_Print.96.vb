@@ -33,5 +33,7 @@ Partial Public Class Cls_Print
             AddHandler .PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_24
             AddHandler Sales_WinPrint_Job_24.EndPrint, AddressOf Save_PrintPage_Sales
         End With
+        G.Dispose()
+        bmp.Dispose()
     End Function
 End Class
