@@ -49,6 +49,8 @@ Partial Public Class Cls_Print
         ' corner instead of the printable area.
         Print_Document.OriginAtMargins = True
 
+        g.Dispose()
+        bit.Dispose()
         AddHandler Print_Document.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_26
         AddHandler Print_Document.EndPrint, AddressOf Save_PrintPage_Sales
 
