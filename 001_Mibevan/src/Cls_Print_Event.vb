@@ -37,6 +37,8 @@ Partial Public Class Cls_Print
             Call Print_PrintPage_Sales_WinPrint_Job_25(Sales_Job, New PrintPageEventArgs(G, rectSource, rectDest, CurrentPageSettings))
             Sales_Job.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Job.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
+        G.Dispose()
+        pageImage.Dispose()
         AddHandler Sales_Job.PrintPage, AddressOf Print_PrintPage_Sales_WinPrint_Job_25
         ' Runs once after the last page.
         AddHandler Sales_Job.EndPrint, AddressOf Save_PrintPage_Sales
