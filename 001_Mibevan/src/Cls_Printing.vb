@@ -39,6 +39,8 @@ Partial Public Class Cls_Print
         ' With OriginAtMargins, (0,0) is the top-left margin corner, so all drawing offsets are
         ' measured from the margins.
         Pd.OriginAtMargins = True
+        mygraph.Dispose()
+        bmp.Dispose()
         AddHandler Pd.PrintPage, AddressOf Print_PrintPage_Purchase_PriceLabel_WinPrint_Job_03
         Return Pd
     End Function
@@ -240,6 +242,8 @@ Partial Public Class Cls_Print
         ' Orientation comes from Sales_Print_Ini, not PriceLabel_Print_Ini.
         Pd.DefaultPageSettings.Landscape = Sales_Print_Ini.IsLandscape
         Pd.OriginAtMargins = True
+        mygraph.Dispose()
+        bmp.Dispose()
         ' The builder and the page handler share a name. AddressOf picks the Sub overload, whose
         ' parameters match PrintPageEventHandler.
         AddHandler Pd.PrintPage, AddressOf Print_Purchase_Pricelable_2_Print
@@ -596,6 +600,8 @@ Partial Public Class Cls_Print
         Pd.PrintController = New StandardPrintController()
         Pd.DefaultPageSettings.Landscape = Sales_Print_Ini.IsLandscape
         Pd.OriginAtMargins = True
+        mygraph.Dispose()
+        bmp.Dispose()
         AddHandler Pd.PrintPage, AddressOf Print_Purchase_Pricelable_4_Print
         Return Pd
     End Function
