@@ -145,6 +145,7 @@ Partial Public Class Cls_Print
                                         IIf(Purchase_Print_Ini.Image_Width <> 0, Purchase_Print_Ini.Image_Width, PaperWidth - Purchase_Print_Ini.Image_Left), _
                                         IIf(Purchase_Print_Ini.Image_Height <> 0, Purchase_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Pic, HgtRch)
+                Pic.Dispose()
             End If
             '*** Show the Header Picture - End ***
 
