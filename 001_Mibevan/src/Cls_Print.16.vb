@@ -363,6 +363,7 @@ Partial Public Class Cls_Print
                     Pv.Document = Purchase_Acknowledgement_WinPrint_Job_01()
                     Pv.WindowState = FormWindowState.Maximized
                     Pv.ShowDialog()
+                    Pv.Dispose()
                 End If
 
             ElseIf Prop_Print_Job_Id = 2 Then
@@ -379,6 +380,7 @@ Partial Public Class Cls_Print
                     Pv.Document = Purchase_Acknowledgement_WinPrint_Job_02()
                     Pv.WindowState = FormWindowState.Maximized
                     Pv.ShowDialog()
+                    Pv.Dispose()
                 End If
 
                 Dim pb As Printing.PrintDocument
@@ -390,6 +392,7 @@ Partial Public Class Cls_Print
                     Pv.Document = Purchase_Acknowledgement_WinPrint_Vendorslip()
                     Pv.WindowState = FormWindowState.Maximized
                     Pv.ShowDialog()
+                    Pv.Dispose()
                 End If
 
             Else
@@ -402,6 +405,7 @@ Partial Public Class Cls_Print
                     Pv.Document = Purchase_Acknowledgement_WinPrint_Job_01()
                     Pv.WindowState = FormWindowState.Maximized
                     Pv.ShowDialog()
+                    Pv.Dispose()
                 End If
 
             End If
