@@ -334,6 +334,7 @@ Partial Public Class Cls_Print
                 PrePrintDialog.Document = BarCode_WinPrint_Job_01(NofCopies)
                 PrePrintDialog.WindowState = FormWindowState.Maximized
                 PrePrintDialog.ShowDialog()
+                PrePrintDialog.Dispose()
             Else
                 PrintDocument.Print()
             End If
