@@ -111,6 +111,7 @@ Partial Public Class Cls_Print
                     ' here.
                     BarCode_PrintRect = New Rectangle(Val(CurrentX) + Bar_Print_Ini.Image_Left, Val(CurrentY) + Bar_Print_Ini.Image_Top, IIf(Bar_Print_Ini.Image_Width <> 0, Bar_Print_Ini.Image_Width, Width - Bar_Print_Ini.Image_Left), IIf(Bar_Print_Ini.Image_Height <> 0, Bar_Print_Ini.Image_Height, 50))
                     e.Graphics.DrawImage(Img, BarCode_PrintRect)
+                    Img.Dispose()
                 End If
                 '-------------------------------------------------------
                 If Val(Bar_Design_Ini.BarDesign_Sticker(Bar_Design_Ini.Print)) = 1 Then
@@ -149,6 +150,7 @@ Partial Public Class Cls_Print
                     ' The image goes in with empty text. Its rotation comes from the sticker's own
                     ' RotateText and its box from the BarDesign_Sticker entries.
                     printText_By_Angles(e, Angle, BarCode_PrintRect, Str, Font, StrFormat, StrFormat_Far, StrFormat_Center, StrFormat_Angle, Img)
+                    Img.Dispose()
                 End If
                 '-------------------------------------------------------
                 If Val(Bar_Design_Ini.BarDesign_CompanyName(Bar_Design_Ini.Print)) = 1 Then
@@ -1950,6 +1952,8 @@ Partial Public Class Cls_Print
                     printText_By_Angles(e, Angle, BarCode_PrintRect, Str, Font, StrFormat, StrFormat_Far, StrFormat_Center, StrFormat_Angle, Nothing)
                 End If
             Next Job
+            c1bc.Dispose()
+            qr1.Dispose()
         Catch ex As Exception
             ' One Try covers the whole row. The first exception, from any field of any sticker,
             ' ends drawing for everything after it. What was already drawn still goes out as this
