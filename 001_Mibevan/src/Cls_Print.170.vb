@@ -52,6 +52,7 @@ Partial Public Class Cls_Print
                                           IIf(Sto_Print_Ini.Image_Width <> 0, Sto_Print_Ini.Image_Width, Mrgn - Sto_Print_Ini.Image_Left), _
                                        IIf(Sto_Print_Ini.Image_Height <> 0, Sto_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(pnt_img, R1)
+                pnt_img.Dispose()
             End If
 
             f = "" : f = Prop_CompName
