@@ -46,6 +46,7 @@ Partial Public Class Cls_Print
                 Dim newImage As Image = Image.FromFile(Loyalty_Print_Ini.Image)
                 printRectangle = New Rectangle(Loyalty_Print_Ini.Image_Left, Loyalty_Print_Ini.Image_Top, IIf(Loyalty_Print_Ini.Image_Width <> 0, Loyalty_Print_Ini.Image_Width, (ReportWidth - Loyalty_Print_Ini.Image_Left)), IIf(Loyalty_Print_Ini.Image_Height <> 0, Loyalty_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(newImage, printRectangle)
+                newImage.Dispose()
             End If
 
             sixth = ""
@@ -446,6 +447,7 @@ Partial Public Class Cls_Print
                     printPreviewDialog1.Document = PriceList_WinPrint_Job_01()
                     printPreviewDialog1.WindowState = FormWindowState.Maximized
                     printPreviewDialog1.ShowDialog()
+                    printPreviewDialog1.Dispose()
                 End If
             Else
                 Dim prn As System.Drawing.Printing.PrintDocument
@@ -457,6 +459,7 @@ Partial Public Class Cls_Print
                     printPreviewDialog1.Document = PriceList_WinPrint_Job_01()
                     printPreviewDialog1.WindowState = FormWindowState.Maximized
                     printPreviewDialog1.ShowDialog()
+                    printPreviewDialog1.Dispose()
                 End If
             End If
 
