@@ -61,6 +61,7 @@ Partial Public Class Cls_Print
                                    IIf(JobCard_Print_Ini.Image_Width <> 0, JobCard_Print_Ini.Image_Width, Pg_W - JobCard_Print_Ini.Image_Left),
                                    IIf(JobCard_Print_Ini.Image_Height <> 0, JobCard_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, RF)
+                Img.Dispose()
             End If
 
             'Company Details-----------USE
