@@ -126,6 +126,7 @@ Partial Public Class Cls_Print
                             ' right of the page. A zero height defaults to 50.
                             Rec = New Rectangle(JobCard_Print_Ini.Image_Left, JobCard_Print_Ini.Image_Top, IIf(JobCard_Print_Ini.Image_Width <> 0, JobCard_Print_Ini.Image_Width, Page_Width - JobCard_Print_Ini.Image_Left), IIf(JobCard_Print_Ini.Image_Height <> 0, JobCard_Print_Ini.Image_Height, 50))
                             .Graphics.DrawImage(objImage, Rec)
+                            objImage.Dispose()
                         End If
 
                         str = ""
