@@ -65,6 +65,7 @@ Partial Public Class Cls_Print
                 ' 780. Image.FromFile throws on a missing file, which skips the whole page.
                 PrintRect = New Rectangle(PurcLr_Print_Ini.Image_Left, PurcLr_Print_Ini.Image_Top, CInt(IIf(PurcLr_Print_Ini.Image_Width <> 0, PurcLr_Print_Ini.Image_Width, PrintWidth - PurcLr_Print_Ini.Image_Left)), CInt(IIf(PurcLr_Print_Ini.Image_Height <> 0, PurcLr_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Img_aa, PrintRect)
+                Img_aa.Dispose()
             End If
 
             Dim PrintText1 As String = ""
