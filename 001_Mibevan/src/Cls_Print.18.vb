@@ -49,6 +49,7 @@ Partial Public Class Cls_Print
                 ' A zero width stretches the logo to the right edge, and a zero height gives 50.
                 recf = New Rectangle(PurchaseAck_Print_Ini.Image_Left, PurchaseAck_Print_Ini.Image_Top, IIf(PurchaseAck_Print_Ini.Image_Width <> Nothing, PurchaseAck_Print_Ini.Image_Width, Pagewidth - PurchaseAck_Print_Ini.Image_Left), IIf(PurchaseAck_Print_Ini.Image_Height <> Nothing, PurchaseAck_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(i, recf)
+                i.Dispose()
             End If
 
             'Company Name
