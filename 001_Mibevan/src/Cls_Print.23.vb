@@ -109,6 +109,7 @@ Partial Public Class Cls_Print
                 ' 50.
                 r1 = New Rectangle(PurchaseRet_Print_Ini.Image_Left, PurchaseRet_Print_Ini.Image_Top, IIf(PurchaseRet_Print_Ini.Image_Width <> 0, PurchaseRet_Print_Ini.Image_Width, PageWidth - PurchaseRet_Print_Ini.Image_Left), IIf(PurchaseRet_Print_Ini.Image_Height <> 0, PurchaseRet_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(img, r1)
+                img.Dispose()
             End If
 
             '----------For Comp_Name
