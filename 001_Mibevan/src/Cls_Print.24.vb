@@ -185,6 +185,7 @@ Partial Public Class Cls_Print
                 Image = Drawing.Image.FromFile(PurchaseRet_Print_Ini.Image)
                 rect_Image = New Rectangle(PurchaseRet_Print_Ini.Image_Left, PurchaseRet_Print_Ini.Image_Top, CType(IIf(PurchaseRet_Print_Ini.Image_Width <> 0, PurchaseRet_Print_Ini.Image_Width, X - PurchaseRet_Print_Ini.Image_Left), Integer), CType(IIf(PurchaseRet_Print_Ini.Image_Height <> 0, PurchaseRet_Print_Ini.Image_Height, 50), Integer))
                 e.Graphics.DrawImage(Image, rect_Image)
+                Image.Dispose()
             End If
 
             Dim strPrtStr As String
