@@ -130,6 +130,7 @@ Partial Public Class Cls_Print
 
                 RectButton = New Rectangle(PurchaseRet_Print_Ini.Image_Left, PurchaseRet_Print_Ini.Image_Top, IIf(PurchaseRet_Print_Ini.Image_Width <> 0, PurchaseRet_Print_Ini.Image_Width, PageWidth - PurchaseRet_Print_Ini.Image_Left), IIf(PurchaseRet_Print_Ini.Image_Height <> 0, PurchaseRet_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(B, RectButton)
+                B.Dispose()
             End If
 
             Print_head_Title = Prop_Print_Head_Title
