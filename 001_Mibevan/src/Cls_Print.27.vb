@@ -95,6 +95,7 @@ Partial Public Class Cls_Print
                 ' example, PrintWidth 750 with Image_Left 20 gives a width of 730.
                 rect_Header = New Rectangle(PurchaseOrd_Print_Ini.Image_Left, PurchaseOrd_Print_Ini.Image_Top, IIf(PurchaseOrd_Print_Ini.Image_Width <> 0, PurchaseOrd_Print_Ini.Image_Width, PrintWidth - PurchaseOrd_Print_Ini.Image_Left), IIf(PurchaseOrd_Print_Ini.Image_Height <> 0, PurchaseOrd_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(prnImage, rect_Header)
+                prnImage.Dispose()
             End If
 
             str_PrintText = ""
