@@ -108,6 +108,7 @@ Partial Public Class Cls_Print
                 Dim Img = Image.FromFile(PurchaseOrd_Print_Ini.Image)
                 Rect_1 = New Rectangle(PurchaseOrd_Print_Ini.Image_Left, PurchaseOrd_Print_Ini.Image_Top, IIf(PurchaseOrd_Print_Ini.Image_Width <> 0, PurchaseOrd_Print_Ini.Image_Width, Db_Width - PurchaseOrd_Print_Ini.Image_Left), IIf(PurchaseOrd_Print_Ini.Image_Height <> 0, PurchaseOrd_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, Rect_1)
+                Img.Dispose()
             End If
 
 
