@@ -269,6 +269,7 @@ Partial Public Class Cls_Print
                                    , CInt(IIf(PurchaseOrd_Print_Ini.Image_Height <> 0, PurchaseOrd_Print_Ini.Image_Height, 50)))
 
                 e.Graphics.DrawImage(DrawingImage, Rect)
+                DrawingImage.Dispose()
             End If
 
             Dim Temp_Str As String
@@ -688,6 +689,7 @@ Partial Public Class Cls_Print
                     preview.Document = Damage_Stock_WinPrint_Job_01()
                     preview.WindowState = FormWindowState.Maximized
                     preview.ShowDialog()
+                    preview.Dispose()
                 End If
             End If
         End If
