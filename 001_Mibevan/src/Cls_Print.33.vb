@@ -79,6 +79,7 @@ Partial Public Class Cls_Print
                 ' 680); a zero height falls back to 50.
                 MyRect = New Rectangle(DamageStock_Print_Ini.Image_Left, DamageStock_Print_Ini.Image_Top, IIf(DamageStock_Print_Ini.Image_Width <> 0, DamageStock_Print_Ini.Image_Width, RightMargin - DamageStock_Print_Ini.Image_Left), IIf(DamageStock_Print_Ini.Image_Height <> 0, DamageStock_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(PrintImage, MyRect)
+                PrintImage.Dispose()
             End If
 
             PrintString = ""
@@ -521,6 +522,7 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_01()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Dispose()
                 End If
 
             ElseIf Prop_Print_Job_Id = 2 Then
@@ -532,6 +534,7 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_02()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = 3 Then
 
@@ -543,6 +546,7 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_03()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Dispose()
                 End If
 
             Else
@@ -554,6 +558,7 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_01()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Dispose()
                 End If
 
             End If
