@@ -205,6 +205,7 @@ Partial Public Class Cls_Print
                 ' height falls back to 50.
                 GLineRect = New Rectangle(RepackSch_Print_Ini.Image_Left, RepackSch_Print_Ini.Image_Top, IIf(RepackSch_Print_Ini.Image_Width <> 0, RepackSch_Print_Ini.Image_Width, PrintWidth - RepackSch_Print_Ini.Image_Left), IIf(RepackSch_Print_Ini.Image_Height <> 0, RepackSch_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(iVShem_Img, GLineRect)
+                iVShem_Img.Dispose()
             End If
             '==================================================
             '============= Print CompName =====================
