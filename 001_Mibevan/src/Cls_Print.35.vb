@@ -64,6 +64,7 @@ Partial Public Class Cls_Print
                 ' zero height uses 50.
                 ImgRect = New Rectangle(PickList_Print_Ini.Image_Left, PickList_Print_Ini.Image_Top, IIf(PickList_Print_Ini.Image_Width <> 0, PickList_Print_Ini.Image_Width, Wid - PickList_Print_Ini.Image_Left), IIf(PickList_Print_Ini.Image_Height <> 0, PickList_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, ImgRect)
+                Img.Dispose()
 
             End If
 
