@@ -119,6 +119,7 @@ Partial Public Class Cls_Print
                 rectWork = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, intwidth - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
 
                 e.Graphics.DrawImage(oImage, rectWork)
+                oImage.Dispose()
 
             End If
 
@@ -1776,6 +1777,7 @@ Partial Public Class Cls_Print
                 rectWork = New Rectangle(Sales_Print_Ini.FooterImage_Left, intTotHeight, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, intwidth - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
 
                 e.Graphics.DrawImage(oImage, rectWork)
+                oImage.Dispose()
 
             End If
 
