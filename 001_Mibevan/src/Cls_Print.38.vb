@@ -78,6 +78,7 @@ Partial Public Class Cls_Print
                 ' of the bill.
                 Drawrect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Header_W - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Print_Image, Drawrect)
+                Print_Image.Dispose()
             End If
             Str = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
@@ -1344,6 +1345,7 @@ Partial Public Class Cls_Print
                 Dim Print_Image As Image = Image.FromFile(Sales_Print_Ini.FooterImage)
                 Drawrect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Row_Pos_2_Bottom, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Header_W - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(Print_Image, Drawrect)
+                Print_Image.Dispose()
             End If
 
             '~ Skip Bottom Lines
