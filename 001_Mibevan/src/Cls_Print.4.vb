@@ -35,6 +35,7 @@ Partial Public Class Cls_Print
                     _PrintPreviewDialog.Document = Payment_WinPrint_Job_01()
                     _PrintPreviewDialog.WindowState = FormWindowState.Maximized
                     _PrintPreviewDialog.ShowDialog()
+                    _PrintPreviewDialog.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = PrintJob.Payment_Job_02 Then
                 Dim PrintDocument_1 As PrintDocument = Payment_WinPrint_Job_02()
@@ -45,6 +46,7 @@ Partial Public Class Cls_Print
                     _PrintPreviewDialog.Document = Payment_WinPrint_Job_02()
                     _PrintPreviewDialog.WindowState = FormWindowState.Maximized
                     _PrintPreviewDialog.ShowDialog()
+                    _PrintPreviewDialog.Dispose()
                 End If
             Else
                 Dim PrintDocument_1 As PrintDocument = Payment_WinPrint_Job_01()
@@ -55,6 +57,7 @@ Partial Public Class Cls_Print
                     _PrintPreviewDialog.Document = Payment_WinPrint_Job_01()
                     _PrintPreviewDialog.WindowState = FormWindowState.Maximized
                     _PrintPreviewDialog.ShowDialog()
+                    _PrintPreviewDialog.Dispose()
                 End If
             End If
         End If
