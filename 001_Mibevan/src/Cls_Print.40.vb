@@ -54,6 +54,7 @@ Partial Public Class Cls_Print
                 ' 280 - 20 = 260. A zero height falls back to 50.
                 Rect_Print = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Print_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(newImage, Rect_Print)
+                newImage.Dispose()
             End If
 
             Print_String = ""
@@ -1290,6 +1291,7 @@ Partial Public Class Cls_Print
                 ' Line_Top is not advanced by the image height. The bottom skip rows must reach
                 ' past the image for PC_Height to include it.
                 e.Graphics.DrawImage(newImage, Rect_Print)
+                newImage.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times, so 0 still adds one 18 px row and 2 adds 54 px.
