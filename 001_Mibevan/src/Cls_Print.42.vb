@@ -56,6 +56,7 @@ Partial Public Class Cls_Print
                 ' height becomes 100.
                 r1 = New Rectangle(Sales_Print_Ini.Flyer_Left, Sales_Print_Ini.Flyer_Top, IIf(Sales_Print_Ini.Flyer_Width <> 0, Sales_Print_Ini.Flyer_Width, PageWidth - Sales_Print_Ini.Flyer_Left), IIf(Sales_Print_Ini.Flyer_Height <> 0, Sales_Print_Ini.Flyer_Height, 100))
                 e.Graphics.DrawImage(objImage, r1)
+                objImage.Dispose()
             End If
         Catch ex As Exception
             ' A missing or unreadable image file is reported here, and the page ends without the
