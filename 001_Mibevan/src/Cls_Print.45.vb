@@ -316,6 +316,7 @@ Partial Public Class Cls_Print
                 ' The asterisks under the bars follow the Code 39 start/stop convention. The
                 ' encoded text is only the trimmed bill number.
                 DrawStr = "* " & BarCode.Text & " *"
+                BarCode.Dispose()
                 FontName = New Font(Gfont, 10, FontStyle.Bold)
                 Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatC)
             End If
