@@ -42,6 +42,7 @@ Partial Public Class Cls_Print
                                         IIf(Payment_Print_Ini.Image_Width <> 0, Payment_Print_Ini.Image_Width, (Print_Width - Payment_Print_Ini.Image_Left)),
                                         IIf(Payment_Print_Ini.Image_Height <> 0, Payment_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(printImage, prtRect)
+                printImage.Dispose()
             End If
 
             'name
