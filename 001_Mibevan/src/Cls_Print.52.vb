@@ -172,6 +172,7 @@ Partial Public Class Cls_Print
                 ' height becomes 50. Example: Line_Width 280 and Image_Left 20 give 260 by 50.
                 gRect_Temp = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Line_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(CompImg, gRect_Temp)
+                CompImg.Dispose()
             End If
 
             Company_Name = ""
@@ -2495,6 +2496,7 @@ Partial Public Class Cls_Print
                 ' The encoded text is printed below the bars between asterisks, 5 units under the
                 ' image.
                 Str_Detail = "* " & GsesBarcode.Text & " *"
+                GsesBarcode.Dispose()
                 Cur_Font = New System.Drawing.Font(sFont, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str_Detail, Cur_Font, Brushes.Black, gRect_Temp, gStrFormat_Head_Center)
             End If
@@ -2521,6 +2523,7 @@ Partial Public Class Cls_Print
                     CurY = CurY + Item_Line_Height
                     gRect_Temp = New Rectangle(Sales_Print_Ini.Flyer_Left, CurY, IIf(Sales_Print_Ini.Flyer_Width <> 0, Sales_Print_Ini.Flyer_Width, Line_Width - Sales_Print_Ini.Flyer_Left), IIf(Sales_Print_Ini.Flyer_Height <> 0, Sales_Print_Ini.Flyer_Height, 100))
                     e.Graphics.DrawImage(Img, gRect_Temp)
+                    Img.Dispose()
                     CurY = gRect_Temp.Top + gRect_Temp.Height
 
                 Next
@@ -2551,6 +2554,7 @@ Partial Public Class Cls_Print
                         End If
                         gRect_Temp = New Rectangle(Sales_Print_Ini.UPIImage_Left, CurY, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, Line_Width - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPIImg, gRect_Temp)
+                        If Cfg_UPI_ID = "" Then UPIImg.Dispose()
                     End If
                 End If
             End If
@@ -2563,6 +2567,7 @@ Partial Public Class Cls_Print
                 FooterImage = Image.FromFile(Sales_Print_Ini.FooterImage)
                 gRect_Temp = New Rectangle(Sales_Print_Ini.FooterImage_Left, CurY, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Line_Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(FooterImage, gRect_Temp)
+                FooterImage.Dispose()
             End If
 
             ' PC_Height is the last CurY plus one line.
