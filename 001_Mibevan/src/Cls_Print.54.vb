@@ -135,6 +135,7 @@ Partial Public Class Cls_Print
                 ' A zero width uses the space left of the margin width, and a zero height uses 50.
                 rectf = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PrintWidth - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(img, rectf)
+                img.Dispose()
             End If
 
             msg = ""
@@ -1051,6 +1052,7 @@ Partial Public Class Cls_Print
                 ' bottom of the caption.
                 rectf = New Rectangle(rectf.Left, rectf.Top + rectf.Height + 5, rectf.Width, row_Gap)
                 msg = "* " & Bar_BILL33.Text & " *"
+                Bar_BILL33.Dispose()
                 PrintFont = New Font(printFont_Courier, 10, FontStyle.Bold)
                 e.Graphics.DrawString(msg, PrintFont, Brushes.Black, rectf, stringformat_Center)
 
@@ -1091,6 +1093,7 @@ Partial Public Class Cls_Print
                         rectf = New Rectangle(Sales_Print_Ini.UPIImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, PrintWidth - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
 
                         e.Graphics.DrawImage(img_UPI, rectf)
+                        If Cfg_UPI_ID = "" Then img_UPI.Dispose()
 
                     End If
                 End If
@@ -1110,6 +1113,7 @@ Partial Public Class Cls_Print
                 rectf = New Rectangle(Sales_Print_Ini.FooterImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, PrintWidth - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
 
                 e.Graphics.DrawImage(img_single, rectf)
+                img_single.Dispose()
 
             End If
 
