@@ -82,6 +82,7 @@ Partial Public Class Cls_Print
                 ' 0 means 50.
                 cRect_Image = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, LineItemHeight - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, cRect_Image)
+                Img.Dispose()
             End If
 
             '===========I.Company Head
@@ -1851,6 +1852,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(oC1Barcode.Image, cRect_desc)
                 cRect_desc = New Rectangle(cRect_desc.Left, cRect_desc.Top + cRect_desc.Height + 5, cRect_desc.Width, CurH)
                 c = "* " & oC1Barcode.Text.ToString & " *"
+                oC1Barcode.Dispose()
                 FontHead1 = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(c, FontHead1, Brushes.Black, cRect_desc, format_Center)
 
@@ -1881,6 +1883,7 @@ Partial Public Class Cls_Print
                         If Cfg_UPI_ID = "" Then UPIImg = System.Drawing.Image.FromFile(Sales_Print_Ini.UPIImage)
                         cRect_desc = New Rectangle(Sales_Print_Ini.UPIImage_Left, CurY, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, LineItemHeight - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPIImg, cRect_desc)
+                        If Cfg_UPI_ID = "" Then UPIImg.Dispose()
                     End If
                 End If
             End If
@@ -1893,6 +1896,7 @@ Partial Public Class Cls_Print
                 Dim Img As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage)
                 cRect_desc = New Rectangle(Sales_Print_Ini.FooterImage_Left, CurY, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, LineItemHeight - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(Img, cRect_desc)
+                Img.Dispose()
             End If
             '===========Bottom Skip
             For i As Integer = 0 To Sales_Print_Ini.Bottom_Skip
