@@ -107,6 +107,7 @@ Partial Public Class Cls_Print
                 ' A logo width of 0 stretches to the right edge, and a height of 0 becomes 50.
                 RectMain = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, prn_pageWidth - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(oImage, RectMain)
+                oImage.Dispose()
             End If
 
             PrnTxt = ""
@@ -1873,6 +1874,7 @@ Partial Public Class Cls_Print
                 ' Code 39 uses "*" as its start and stop character, so the readable line shows the
                 ' number between asterisks.
                 PrnTxt = "* " + C1b.Text + " *"
+                C1b.Dispose()
                 f4 = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, RectMain, sfAlignC)
 
@@ -1903,6 +1905,7 @@ Partial Public Class Cls_Print
                         End If
                         RectMain = New Rectangle(Sales_Print_Ini.UPIImage_Left, Prn_Y_Axis, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, prn_pageWidth - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPI_QR_Image, RectMain)
+                        If Cfg_UPI_ID = "" Then UPI_QR_Image.Dispose()
                     End If
 
                 End If
@@ -1916,6 +1919,7 @@ Partial Public Class Cls_Print
                 oImage3 = Bitmap.FromFile(Sales_Print_Ini.FooterImage)
                 RectMain = New Rectangle(Sales_Print_Ini.FooterImage_Left, Prn_Y_Axis, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, prn_pageWidth - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(oImage3, RectMain)
+                oImage3.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. At the 15 px row height set earlier, a skip of
