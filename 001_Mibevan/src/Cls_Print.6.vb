@@ -72,6 +72,7 @@ Partial Public Class Cls_Print
                     ' height of 0 means 50.
                     ImgRec = New Rectangle(.Image_Left, .Image_Top, IIf(.Image_Width <> 0, .Image_Width, PageWidth - .Image_Left), IIf(.Image_Height <> 0, .Image_Height, 50))
                     e.Graphics.DrawImage(ImgData, ImgRec)
+                    ImgData.Dispose()
                 End If
 
                 St = ""
@@ -504,6 +505,7 @@ Partial Public Class Cls_Print
         If Prop_Preview Then
             Dim Preview As New PrintPreviewDialog With {.Document = Doc, .WindowState = FormWindowState.Maximized}
             Preview.ShowDialog()
+            Preview.Dispose()
         Else
             Doc.Print()
         End If
