@@ -55,6 +55,7 @@ Partial Public Class Cls_Print
                 RectBox = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, NoOfColumn - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
 
                 e.Graphics.DrawImage(Image, RectBox)
+                Image.Dispose()
 
             End If
 
@@ -840,6 +841,7 @@ Partial Public Class Cls_Print
 
                 RectBox = New Rectangle(RectBox.Left, RectBox.Top + RectBox.Height + 5, RectBox.Width, RowHeight)
                 N = "* " + Barcode.Text + " *"
+                Barcode.Dispose()
                 CommonFont = New System.Drawing.Font(Printing_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(N, CommonFont, Brushes.Black, RectBox, StrFormatC)
             End If
@@ -856,6 +858,7 @@ Partial Public Class Cls_Print
                 RectBox = New Rectangle(Sales_Print_Ini.FooterImage_Left, TopMargin, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, NoOfColumn - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
 
                 e.Graphics.DrawImage(Image, RectBox)
+                Image.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times, so 0 still adds one row. A value of 3 adds four
