@@ -145,6 +145,7 @@ Partial Public Class Cls_Print
                                            IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, iPointLeft - Sales_Print_Ini.Image_Left),
                                            IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(imgLogo, rectCanvas)
+                imgLogo.Dispose()
 
             End If
             sLine = ""
@@ -2230,6 +2231,7 @@ Partial Public Class Cls_Print
                 ' Bottom_Skip.
                 rectCanvas = New Rectangle(rectColPro.Left, rectColPro.Top + rectColPro.Height + 5, rectColPro.Width, iDefaultLine1Height)
                 sLine = "* " + barcode.Text + " *"
+                barcode.Dispose()
                 sFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(sLine, sFont, Brushes.Black, rectCanvas, centerFormat)
 
@@ -2248,6 +2250,7 @@ Partial Public Class Cls_Print
                                            IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, e.MarginBounds.Width - Sales_Print_Ini.FooterImage_Left),
                                            IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(imgLogo, rectCanvas)
+                imgLogo.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. Bottom_Skip 2 adds three lines, 45 px at the 15
