@@ -99,6 +99,7 @@ Partial Public Class Cls_Print
                 ' of 0 means 50.
                 RectF = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PrintPage_Width - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(objImage, RectF)
+                objImage.Dispose()
             End If
 
             Str = ""
