@@ -63,6 +63,7 @@ Partial Public Class Cls_Print
                 ' A width of 0 stretches from Image_Left to the right edge. A height of 0 uses 50.
                 objRectangle = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, intPageWidth - (Sales_Print_Ini.Image_Left)), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(objimage, objRectangle)
+                objimage.Dispose()
             End If
             '---
             strOutput = ""
@@ -1422,6 +1423,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(BarCode.Image, objRectangle)
                 objRectangle = New Rectangle(objRectangle.Left, objRectangle.Top + objRectangle.Height + 5, objRectangle.Width, intFontHeight)
                 strOutput = "* " & BarCode.Text & " *"
+                BarCode.Dispose()
                 objfont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangle, objFormat2)
             End If
@@ -1435,6 +1437,7 @@ Partial Public Class Cls_Print
                 Dim objimage As Image = Image.FromFile(Sales_Print_Ini.FooterImage)
                 objRectangle = New Rectangle(Sales_Print_Ini.FooterImage_Left, intTop, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, intPageWidth - (Sales_Print_Ini.FooterImage_Left)), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(objimage, objRectangle)
+                objimage.Dispose()
             End If
             '-----Bottom Skip
             For j = 0 To Sales_Print_Ini.Bottom_Skip
