@@ -79,6 +79,7 @@ Partial Public Class Cls_Print
                 ' = 260); the default height is 50.
                 Col_Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> Nothing, Sales_Print_Ini.Image_Width, Left_Margin - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> Nothing, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Header_Image, Col_Rect)
+                Header_Image.Dispose()
             End If
 
             Dim CompTitle As String = ""
@@ -1482,6 +1483,7 @@ Partial Public Class Cls_Print
                 Col_Rect = New Rectangle(Col_Rect.Left, Col_Rect.Top + Col_Rect.Height + 5, Col_Rect.Width, Alignment_Width)
                 ' The readable text is framed with asterisks, the Code 39 start/stop character.
                 CompTitle = "* " & C1BarCode1.Text & " *"
+                C1BarCode1.Dispose()
                 Print_e = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Col_Rect, Deci_Point2)
             End If
@@ -1494,6 +1496,7 @@ Partial Public Class Cls_Print
                 image2 = Image.FromFile(Sales_Print_Ini.FooterImage)
                 Col_Rect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Line_Top, IIf(Sales_Print_Ini.FooterImage_Width <> Nothing, Sales_Print_Ini.FooterImage_Width, e.MarginBounds.Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> Nothing, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(image2, Col_Rect)
+                image2.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times; for example, Bottom_Skip 3 with 15-unit rows
