@@ -127,6 +127,7 @@ Partial Public Class Cls_Print
                 ' left offset. A zero height falls back to 50.
                 R1 = New Rectangle(Purchase_Print_Ini.Image_Left, Purchase_Print_Ini.Image_Top, IIf(Purchase_Print_Ini.Image_Width <> 0, Purchase_Print_Ini.Image_Width, PH - Purchase_Print_Ini.Image_Left), IIf(Purchase_Print_Ini.Image_Height <> 0, Purchase_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(IMG, R1)
+                IMG.Dispose()
             End If
 
             Str = ""
