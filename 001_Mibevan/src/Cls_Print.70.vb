@@ -145,6 +145,7 @@ Partial Public Class Cls_Print
                 ' falls back to 50.
                 Disp_Rect_Item_1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PrnLeft - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, Disp_Rect_Item_1)
+                Img.Dispose()
 
             End If
 
