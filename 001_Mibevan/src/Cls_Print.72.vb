@@ -85,6 +85,7 @@ Partial Public Class Cls_Print
                 ' Catch ends the page before any of the receipt is drawn.
                 Rect_Head = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Billprint_Wid - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ObjImage, Rect_Head)
+                ObjImage.Dispose()
             End If
             ' The title sits at Q = 0 and does not move Q. The company name and address use
             ' absolute positions from the settings.
@@ -1456,6 +1457,7 @@ SkipDue:
                 ' The same text prints under the bars between asterisks, the start and stop
                 ' character Code39 uses.
                 Tmp_Str = "* " & BarCode.Text & " *" : e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 10, FontStyle.Bold), Brushes.Black, Rect_Message, FCt)
+                BarCode.Dispose()
             End If
 
             If sales_print_ini.FooterImage <> String.Empty Then
@@ -1465,6 +1467,7 @@ SkipDue:
                 Dim ObjImage As Image = Image.FromFile(Sales_Print_Ini.FooterImage)
                 Rect_Message = New Rectangle(Sales_Print_Ini.FooterImage_Left, Q, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Billprint_Wid - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(ObjImage, Rect_Message)
+                ObjImage.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. A setting of 0 still adds one row, and 3 adds
