@@ -103,6 +103,7 @@ Partial Public Class Cls_Print
                 ' 50.
                 Rect0 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Pagewidth - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, Rect0)
+                Img.Dispose()
             End If
 
             Dim Msg1 As String
