@@ -84,6 +84,7 @@ Partial Public Class Cls_Print
                 ' With WX = 280 and Image_Left = 20, a zero width gives 260.
                 rect_Header_1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, WX - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(img1, rect_Header_1)
+                img1.Dispose()
             End If
 
             StrHd = ""
@@ -1756,6 +1757,7 @@ Partial Public Class Cls_Print
                 ' barcode's top.
                 rect_Header_1 = New Rectangle(rect_Header_1.Left, rect_Header_1.Top + rect_Header_1.Height + 5, rect_Header_1.Width, Ht)
                 StrHd = "* " & bar.Text & " *"
+                bar.Dispose()
                 drawFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_1, drawFormat2)
             End If
@@ -1767,6 +1769,7 @@ Partial Public Class Cls_Print
                 Dim img1 As Image = Image.FromFile(Sales_Print_Ini.FooterImage)
                 rect_Header_1 = New Rectangle(Sales_Print_Ini.FooterImage_Left, TX, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, WX - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(img1, rect_Header_1)
+                img1.Dispose()
             End If
 
             ' Runs Bottom_Skip + 1 times, so 3 adds 4 rows of 15, which is 60 pixels. A negative
