@@ -105,6 +105,7 @@ Partial Public Class Cls_Print
                 ' coordinates, not Top.
                 Rectangle1 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, LeftMargin - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ImageV, Rectangle1)
+                ImageV.Dispose()
 
             End If
 
@@ -1943,6 +1944,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(Code39Bar.Image, Rectangle1)
                 Rectangle1 = New Rectangle(Rectangle1.Left, Rectangle1.Top + Rectangle1.Height + 5, Rectangle1.Width, Font_CompName)
                 Prnt_Str = "* " & Code39Bar.Text & " *"
+                Code39Bar.Dispose()
                 Tmp_Font = New Font(TName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Prnt_Str, Tmp_Font, Brushes.Black, Rectangle1, Stringformat_Final)
 
@@ -1956,6 +1958,7 @@ Partial Public Class Cls_Print
                 Dim ImageV As Image = Image.FromFile(Sales_Print_Ini.FooterImage)
                 Rectangle1 = New Rectangle(Sales_Print_Ini.FooterImage_Left, Top, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, LeftMargin - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(ImageV, Rectangle1)
+                ImageV.Dispose()
             End If
 
             ' Skiping New Lines in the end
