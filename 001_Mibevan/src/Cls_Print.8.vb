@@ -103,6 +103,7 @@ Partial Public Class Cls_Print
                 Dim ImageReg As Image = Image.FromFile(Purchase_Print_Ini.Image)
                 P_Rect = New Rectangle(Purchase_Print_Ini.Image_Left, Purchase_Print_Ini.Image_Top, IIf(Purchase_Print_Ini.Image_Width <> 0, Purchase_Print_Ini.Image_Width, Print_Width - Purchase_Print_Ini.Image_Left), IIf(Purchase_Print_Ini.Image_Height <> 0, Purchase_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ImageReg, P_Rect)
+                ImageReg.Dispose()
             End If
 
             '*** Company Name ***
