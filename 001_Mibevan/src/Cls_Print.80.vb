@@ -92,6 +92,7 @@ Partial Public Class Cls_Print
                 CompImage = System.Drawing.Image.FromFile(Sales_Print_Ini.Image) ' top logo image
                 RectHeader = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Left_Start - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(CompImage, RectHeader)
+                CompImage.Dispose()
             End If
 
             Str1 = ""
@@ -2002,6 +2003,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(BarCode1.Image, RectCode)
                 RectCode = New Rectangle(RectCode.Left, RectCode.Top + RectCode.Height + 5, RectCode.Width, LineItem_Height)
                 Str1 = "* " & BarCode1.Text & " *"
+                BarCode1.Dispose()
                 printFont = New Font(Default_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectCode, SFC)
             End If
@@ -2016,6 +2018,7 @@ Partial Public Class Cls_Print
                 CompImage = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage) ' Footer logo image
                 RectCode = New Rectangle(Sales_Print_Ini.FooterImage_Left, Top_Start, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, e.MarginBounds.Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(CompImage, RectCode)
+                CompImage.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times, so a value of 0 still adds one line, and 3 adds
