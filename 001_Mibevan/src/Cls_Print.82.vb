@@ -100,6 +100,7 @@ Partial Public Class Cls_Print
                 ' uses absolute coordinates and does not move the cursor.
                 PrintArea = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Page_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(img, PrintArea)
+                img.Dispose()
             End If
 
 
@@ -1886,6 +1887,7 @@ Partial Public Class Cls_Print
 
                 PrintArea = New Rectangle(PrintArea.Left, PrintArea.Top + PrintArea.Height + 5, PrintArea.Width, Column_Line_Height)
                 Str = "* " & _BarCode.Text & " *"
+                _BarCode.Dispose()
                 printFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, PrintArea, strFormat2)
                 Column_Line_2 = PrintArea.Top + PrintArea.Height
@@ -1902,6 +1904,7 @@ Partial Public Class Cls_Print
                 ' gives 50.
                 PrintArea = New Rectangle(Sales_Print_Ini.FooterImage_Left, Column_Line_2, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Page_Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(img, PrintArea)
+                img.Dispose()
             End If
             ' 0 To Bottom_Skip runs Bottom_Skip + 1 times; a value of 3 adds 4 rows of 15, which
             ' is 60.
