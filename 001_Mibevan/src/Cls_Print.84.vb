@@ -67,6 +67,7 @@ Partial Public Class Cls_Print
                 Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Available_Width - Sales_Print_Ini.Image_Left), _
                                    IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, Rect)
+                Img.Dispose()
             End If
 
             Dim DataStr As String
@@ -1769,6 +1770,7 @@ Partial Public Class Cls_Print
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, Print_Line_Default_Height)
                 DataStr = "* " & C1barcode.Text & " *"
+                C1barcode.Dispose()
                 F1 = New Font(Dtl_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect, Align_Format_Center)
                 PrintY_Start = Rect.Top + Rect.Height
