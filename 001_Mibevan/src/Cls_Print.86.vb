@@ -107,6 +107,7 @@ Partial Public Class Cls_Print
                 ' width, and a height of 0 means 50 px.
                 Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, pageWidth - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(PrntImg, Rect)
+                PrntImg.Dispose()
             End If
 
             Str_PrnString = ""
@@ -1886,6 +1887,7 @@ Partial Public Class Cls_Print
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, lineheight)
                 Str_PrnString = "* " & BarCodePrint.Text & " *"
+                BarCodePrint.Dispose()
 
                 Str_Font = New Font(Str_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect, strformat)
