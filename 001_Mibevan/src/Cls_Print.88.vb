@@ -59,6 +59,7 @@ Partial Public Class Cls_Print
                 ' which lands in the Catch and stops the rest of the bill.
                 Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Paper_Width - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Image, Rect)
+                Image.Dispose()
             End If
 
             PrintText = ""
@@ -1761,6 +1762,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(Barcode.Image, Rect)
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, LineSpace)
                 PrintText = "* " & Barcode.Text & " *"
+                Barcode.Dispose()
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect, StrFormatCenter)
                 Top = Rect.Top + Rect.Height
@@ -1773,6 +1775,7 @@ Partial Public Class Cls_Print
                 Dim Image As System.Drawing.Image = System.Drawing.Bitmap.FromFile(Sales_Print_Ini.FooterImage)
                 Rect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Top, CInt(IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Paper_Width - Sales_Print_Ini.FooterImage_Left)), CInt(IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50)))
                 e.Graphics.DrawImage(Image, Rect)
+                Image.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. Example: Bottom_Skip 3 adds 4 lines of 15,
