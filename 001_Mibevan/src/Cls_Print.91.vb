@@ -168,6 +168,7 @@ Partial Public Class Cls_Print
                 Img = Image.FromFile(Sales_Print_Ini.Image)
                 rec = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CType(IIf(Not Sales_Print_Ini.Image_Width = 0, Sales_Print_Ini.Image_Width, Page_Width - Sales_Print_Ini.Image_Left), Integer), CType(IIf(Not Sales_Print_Ini.Image_Height = 0, Sales_Print_Ini.Image_Height, 50), Integer))
                 e.Graphics.DrawImage(Img, rec)
+                Img.Dispose()
             End If
             Str_Msg = ""
             C_Lef = 0
