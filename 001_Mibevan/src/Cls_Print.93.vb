@@ -79,6 +79,7 @@ Partial Public Class Cls_Print
                 ' defaults to 50.
                 Print_Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Print_width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(curImage, Print_Rect)
+                curImage.Dispose()
             End If
             C = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
@@ -1823,6 +1824,7 @@ Partial Public Class Cls_Print
                 Print_Rect = New Rectangle(Print_Rect.Left, Print_Rect.Top + Print_Rect.Height + 5, Print_Rect.Width, Print_Gap)
                 ' The caption repeats the encoded text, any prefix included, between asterisks.
                 C = "* " & barcode.Text & " *"
+                barcode.Dispose()
 
                 Font = New System.Drawing.Font(Font_Name, 10, System.Drawing.FontStyle.Bold)
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Print_Rect, MyFormatStrCenter)
@@ -1834,6 +1836,7 @@ Partial Public Class Cls_Print
                 Dim curImage As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage)
                 Print_Rect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Print_Height, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Print_width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(curImage, Print_Rect)
+                curImage.Dispose()
             End If
             ' The loop runs Bottom_Skip + 1 times. For example, 2 adds 3 rows of 15, or 45 in all.
             For Cnt1 As Integer = 0 To Sales_Print_Ini.Bottom_Skip
