@@ -105,6 +105,7 @@ Partial Public Class Cls_Print
                 Dim newImage As Image = Image.FromFile(Sales_Print_Ini.Image)
                 rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, MaxWid - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(newImage, rect)
+                newImage.Dispose()
             End If
 
             'Fill Company Name
