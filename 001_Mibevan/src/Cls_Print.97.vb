@@ -127,6 +127,7 @@ Partial Public Class Cls_Print
                 ' of 0 means 50.
                 Dim CR As New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Ln_RightMargin - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(I_logo, CR)
+                I_logo.Dispose()
             End If
             Pr_Report_Str = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
@@ -1831,6 +1832,7 @@ Loop_End:
                 ' The human-readable text sits 5 pixels under the barcode, framed by asterisks.
                 R1 = New Rectangle(R1.Left, R1.Top + R1.Height + 5, R1.Width, H)
                 Pr_Report_Str = "* " + C1BarCode_Dess21.Text + " *"
+                C1BarCode_Dess21.Dispose()
                 Pr_Font = New Font(Pr_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R1, A3)
 
@@ -1845,6 +1847,7 @@ Loop_End:
                 ' 50.
                 Dim CR As New Rectangle(Sales_Print_Ini.FooterImage_Left, y, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Ln_RightMargin - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(F_logo, CR)
+                F_logo.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. For example, Bottom_Skip 3 adds 4 × 15 = 60
