@@ -176,6 +176,7 @@ Partial Public Class Cls_Print
                 TitleRect = New Rectangle((Sales_Print_Ini.Image_Left), Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PageLeft - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
 
                 e.Graphics.DrawImage(myImage, TitleRect)
+                myImage.Dispose()
 
             End If
             '---------------------------------------------------------------Company Name--------------------------------------
