@@ -302,6 +302,7 @@ Partial Public Class Cls_Print
         If Prop_Preview Then
             Dim Preview As New PrintPreviewDialog With {.Document = Pd, .WindowState = FormWindowState.Maximized}
             Preview.ShowDialog()
+            Preview.Dispose()
         Else
             Pd.Print()
         End If
