@@ -20,6 +20,7 @@ Partial Public Class Cls_Print
         If Prop_Preview Then
             Dim Preview As New PrintPreviewDialog With {.Document = Doc, .WindowState = FormWindowState.Maximized}
             Preview.ShowDialog()
+            Preview.Dispose()
         Else
             Doc.Print()
         End If
