@@ -54,6 +54,7 @@ Partial Public Class Cls_Print
             pdi.Document = pd
             pdi.WindowState = FormWindowState.Maximized
             pdi.ShowDialog()
+            pdi.Dispose()
         End If
     End Sub
 
