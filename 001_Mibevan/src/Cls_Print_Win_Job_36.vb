@@ -76,6 +76,7 @@ Partial Public Class Cls_Print
                 ' exist, or FromFile throws and the catch below ends the page.
                 DrawArea = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> Nothing, Sales_Print_Ini.Image_Width, PrintWid - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> Nothing, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(imgheader, DrawArea)
+                imgheader.Dispose()
             End If
 
             Str = ""
