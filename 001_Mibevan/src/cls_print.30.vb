@@ -99,6 +99,7 @@ Partial Public Class Cls_Print
                 ' 20 = 730. A zero height uses 50.
                 Rec1 = New Rectangle(PurchaseOrd_Print_Ini.Image_Left, PurchaseOrd_Print_Ini.Image_Top, CInt(IIf(PurchaseOrd_Print_Ini.Image_Width <> 0, PurchaseOrd_Print_Ini.Image_Width, Paper_Width - PurchaseOrd_Print_Ini.Image_Left)), CInt(IIf(PurchaseOrd_Print_Ini.Image_Height <> 0, PurchaseOrd_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Logo_Image, Rec1)
+                Logo_Image.Dispose()
             End If
 
             '=== Company Name 
