@@ -393,6 +393,7 @@ Public Class Bp_Dgv
             ' next one.
             PreviousCellPosition = Nothing
             MovedToNextRow = False
+            Allow_RowCol_Change = True
             ShowErrorMsg(Me.Name, "Move_ColumnPosition", ex)
         End Try
     End Sub
