@@ -5,6 +5,7 @@ Imports Mibevan
 ''' Item vs variant (menu 1049) opened from FrmMain against the SQL Server stand-in, on the seeded item
 ''' Tea: a colour added to it, the item found again with its value and setting, the value renamed, and
 ''' the missing item and empty name the screen refuses. The rows the test adds are removed again (no item is added).
+''' The item grid's Ctrl+V (variant inward) on its last row.
 ''' </summary>
 Public Class Variant_Tests
 
@@ -55,6 +56,33 @@ Public Class Variant_Tests
             Con.Execute_Params("Delete from Mast_Item_Variant_Type_Dtl where VarTypeDtl_Code in (Select VarTypeDtl_Code from Mast_Variant_Type_Dtl where VarTypeDtl_Name like @P0)", Name & "%")
             Con.Execute_Params("Delete from Mast_Variant_Type_Dtl where VarTypeDtl_Name like @P0", Name & "%")
             Con.Execute_Params("Delete from Mast_Item_Variant_Head where Var_Item_Code = @P0", Tea)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Ctrl_V_On_A_Filled_Last_Row_Starts_Variant_Inward()
+        ' The item grid of the transaction screens: Ctrl+V on a named line starts variant inward of that
+        ' line, also on the grid's last row, which has no row below it.
+        Dim Frm As New Form
+        Dim Grid As New Bp_dataGridView With {.Width = 1000, .Define_RowCount = 3}
+        Dim Inward_Row As Integer = -1
+        Try
+            Frm.Controls.Add(Grid)
+            Frm.Show()
+            Grid.Transaction_type = ClsTransaction.Transaction.Nt_Purchase
+            AddHandler Grid.Variant_Inward, Sub(Row) Inward_Row = Row
+            Using Closer As New Modal_Closer
+                For Row As Integer = 0 To 2
+                    Grid.Item("Sno", Row).Value = Row + 1
+                    Grid.Item("Name", Row).Value = "Tea"
+                Next
+                Grid.CurrentCell = Grid.Item("Name", 2)
+                GetType(Bp_dataGridView).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Grid, {New KeyEventArgs(Keys.Control Or Keys.V)})
+                Assert.Empty(Closer.Texts)
+            End Using
+            Assert.Equal(2, Inward_Row)
+        Finally
+            Frm.Dispose()
         End Try
     End Sub
 End Class
