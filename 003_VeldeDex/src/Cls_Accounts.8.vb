@@ -55,7 +55,7 @@ Partial Public Class Cls_Accounts
                 User_Id = So_Dt(0)("User_Id") & ""
                 Ctr_Code = So_Dt(0)("Ctr_Code") & ""
 
-                Tender_Ref_Date = So_Dt(0)("Bill_Paym_Ref_Date")
+                Tender_Ref_Date = So_Dt(0)("Bill_Paym_Ref_Date") & ""
                 ' An empty reference date is stored as 1900-01-01, the same placeholder used when
                 ' no tender reference exists.
                 If Tender_Ref_Date = "" Then Tender_Ref_Date = "1900-01-01"
@@ -133,7 +133,7 @@ Partial Public Class Cls_Accounts
                     ' Keeps the first row that has a reference number, with that row's date; later
                     ' rows are not read once one is found.
                     If Tender_Ref_No = "" Then
-                        Tender_Ref_Date = So_Dt(i)("Bill_Paym_Ref_Date")
+                        Tender_Ref_Date = So_Dt(i)("Bill_Paym_Ref_Date") & ""
                         If Tender_Ref_Date = "" Then Tender_Ref_Date = "1900-01-01"
                         Tender_Ref_No = So_Dt(i)("Bill_Paym_Ref_Number") & ""
 
@@ -253,7 +253,7 @@ Partial Public Class Cls_Accounts
             Return ex.Message
         Finally
             So_Dt.Dispose()
-            Con.Remove_DataTable("Acc_Cust_Receipt", False)
+            Con.Remove_DataTable("[Sp_Acc_SalesOrder]", False)
         End Try
 
     End Function
