@@ -212,6 +212,24 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
+    Public Sub Posts_A_Sales_Order_Advance_Paid_In_Cash()
+        ' A sales order's 500 advance paid in cash, whose tender has no reference date: the customer's
+        ' voucher and the move of the advance to the "Advance from Customers" ledger are posted.
+        Dim Ord As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Tran_SalesOrd_Head (SalOrd_No, SalOrd_Ref_No, SalOrd_Date, SalOrd_Cust_Code, SalOrd_Advance_Amt, SalOrd_Net_Amt, SalOrd_AccVouc_No, SalOrd_Status, SalOrd_Comp, SalOrd_Loca, User_Id, Ctr_Code) values (@p0, 1, @p1, 601, 500, 500, 0, 1, 1, 1, 'admin', '1')", CStr(Ord), Date.Today)
+        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_No, Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_TenderType, Bill_Paym_Amount, Bill_Paym_Ref_Number) values (@p0, @p0, 130, 2001, 1, 500, '')", Ord)
+        Try
+            Assert.Equal("", Post(Ord, ClsTransaction.Transaction.Nt_Sales_Order))
+            Assert.NotEqual(0L, CLng(Run_Sql("select SalOrd_AccVouc_No from Tran_SalesOrd_Head where SalOrd_No = @p0", CStr(Ord))))
+            Assert.Equal(500D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = 10000019", Ord)))
+        Finally
+            Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0", Ord)
+            Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_No = @p0 and Bill_Paym_Tran_Type = 130", Ord)
+            Run_Sql("delete from Tran_SalesOrd_Head where SalOrd_No = @p0", CStr(Ord))
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Sets_The_Daily_Bill_Sequence_After_The_Runtime_Password()
         Run_Sql("insert into Tran_Ref_Master (Tran_Ref_Tran_Id, Tran_Ref_Screen_Code, Tran_Ref_Book_Type, Tran_Ref_Gen_Seq, Tran_Ref_Desc) values (3, 3, 1, 'Y', 'Test daily sequence')")
         Try
