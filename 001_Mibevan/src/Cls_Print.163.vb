@@ -35,7 +35,7 @@ Partial Public Class Cls_Print
             ' 20 - 7.5 = 12.5, which rounds to 12 spaces. A name longer than 40 characters makes
             ' the count negative, Space throws, and the Catch ends the print.
             Print_String = Print_String & vbNewLine & Space(Print_Width / 2 - Len(Prop_CompName) / 2) & Prop_CompName
-            Print_String = Print_String & vbNewLine & Space(Print_Width / 2 - Len(Prop_CompAddr1) / 2) & Prop_CompAddr1
+            Print_String = Print_String & vbNewLine & Space(Print_Width / 2 - (IIf(Len(Prop_CompAddr1) > Print_Width, Print_Width, Len(Prop_CompAddr1))) / 2) & Prop_CompAddr1
             Print_String = Print_String & vbNewLine
             Print_String = Print_String & vbNewLine & "Session Handover"
             Print_String = Print_String & vbNewLine & New String("-", Print_Width)
