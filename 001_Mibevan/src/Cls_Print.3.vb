@@ -81,7 +81,7 @@ Partial Public Class Cls_Print
             End If
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompName) / 2)) & Prop_CompName
-            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompAddr1) / 2)) & Prop_CompAddr1
+            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - ((IIf(Len(Prop_CompAddr1) > Printer_Page_Width, Printer_Page_Width, Len(Prop_CompAddr1))) / 2)) & Prop_CompAddr1
             ' The phone part is right-aligned in whatever the TIN part leaves. With a 15-character
             ' TIN, "GSTin : " plus TIN takes 23 columns and " Ph " plus phone gets 17. RSet keeps
             ' only the leftmost characters when the phone part is longer.
@@ -365,7 +365,7 @@ Partial Public Class Cls_Print
             End If
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompName) / 2)) & Prop_CompName
-            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompAddr1) / 2)) & Prop_CompAddr1
+            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - ((IIf(Len(Prop_CompAddr1) > Printer_Page_Width, Printer_Page_Width, Len(Prop_CompAddr1))) / 2)) & Prop_CompAddr1
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf & "GSTin : " & Prop_CompTin & RSet(" Ph " & Prop_CompPhone, Printer_Page_Width - Len("GSTin : " & Prop_CompTin))
 
