@@ -180,7 +180,7 @@ Partial Public Class Cls_Print
                 lpPrintString += vbCrLf & Space((cl / 2) - (Len(Prop_CompTitle) / 2)) & Prop_CompTitle
             End If
             lpPrintString = lpPrintString + vbCrLf & Space((cl / 2) - (Len(Prop_CompName) / 2)) & Prop_CompName
-            lpPrintString = lpPrintString + vbCrLf & Space((cl / 2) - (Len(Prop_CompAddr1) / 2)) & Prop_CompAddr1
+            lpPrintString = lpPrintString + vbCrLf & Space((cl / 2) - ((IIf(Len(Prop_CompAddr1) > cl, cl, Len(Prop_CompAddr1))) / 2)) & Prop_CompAddr1
             ' RSet fills the rest of the 40 columns with the phone text right-aligned, and cuts it
             ' if it is too long.
             lpPrintString = lpPrintString + vbCrLf & "GSTin : " & Prop_CompTin & RSet(" Ph " & Prop_CompPhone, cl - Len("GSTin : " & Prop_CompTin))
