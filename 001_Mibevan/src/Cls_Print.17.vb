@@ -42,7 +42,7 @@ Partial Public Class Cls_Print
             PrintString = PrintString & vbCrLf & Space(DocumentWidth / 2 - Len(Prop_CompName) / 2) & Prop_CompName
 
             ''================ Company Address line 1 with centre
-            PrintString = PrintString & vbCrLf & Space(DocumentWidth / 2 - Len(Prop_CompAddr1) / 2) & Prop_CompAddr1
+            PrintString = PrintString & vbCrLf & Space(DocumentWidth / 2 - (IIf(Len(Prop_CompAddr1) > DocumentWidth, DocumentWidth, Len(Prop_CompAddr1))) / 2) & Prop_CompAddr1
 
             ''================ Company GST No and Phone No
             PrintString = PrintString & vbCrLf & "GSTin : " & Prop_CompTin & RSet(" Ph " & Prop_CompPhone, DocumentWidth - Len("GSTin : " & Prop_CompTin))
