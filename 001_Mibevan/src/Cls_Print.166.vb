@@ -47,7 +47,6 @@ Partial Public Class Cls_Print
             For J = 0 To Session_Print_Ini.Top_Skip
                 Vsql = Vsql + ChrW(13) + ChrW(10)
             Next
-            Vsql = ""
             ' Space needs a whole number, so the halves are rounded. A title longer than 40
             ' characters gives a negative count, which Space rejects, and the Catch then stops the
             ' print.
