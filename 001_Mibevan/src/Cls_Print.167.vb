@@ -106,7 +106,6 @@ Partial Public Class Cls_Print
                 DocStr += vbNewLine
             Next
 
-            DocStr = ""
             ' Centres the name by padding half the free width. A 10-character name gets 40/2 -
             ' 10/2 = 15 spaces.
             DocStr += vbNewLine + Space((Width / 2) - (Len(Prop_CompName) / 2)) + Prop_CompName
