@@ -355,7 +355,7 @@ Public Class Cls_Out_Agent
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefTranType)
             ' Val reads only the leading digits of the text, so "123" gives 123 and "A12" gives 0.
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefNo)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefAmt)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefAmt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Comp_Code)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Loca_Code)
 
@@ -409,9 +409,9 @@ Public Class Cls_Out_Agent
 
                 Sql_FullQuery = Sql_FullQuery + "( " & Val(Prop_Out_No)
                 Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Agent_Code)
-                Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Agent_Cash_Comm)
-                Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Agent_Other_Comm)
-                Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Amt)
+                Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Agent_Cash_Comm).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Agent_Other_Comm).ToString(System.Globalization.CultureInfo.InvariantCulture)
+                Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
                 ' This is Bill_AccVouc_No, kept at 0 to match the offline row.
                 Sql_FullQuery = Sql_FullQuery + ", " & 0
 
