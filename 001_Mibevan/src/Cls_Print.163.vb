@@ -393,6 +393,7 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("SessSettle_Print_Paym", False)
         Con.Remove_DataTable("SessSettle_Print_Paym_Card", False)
         Con.Remove_DataTable("SessSettle_Print_DuePending", False)
+        Con.Remove_DataTable("SessSettle_Print_OutPending", False)
         Con.Remove_DataTable("SessSettle_CashDenom_Print_Dtl", False)
         Con.Remove_DataTable("SessSettle_Print_Expense", False)
         Con.Remove_DataTable("SessSettle_Print_Income", False)
