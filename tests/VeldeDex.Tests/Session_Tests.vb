@@ -84,4 +84,24 @@ Public Class Session_Tests
         End Using
         Free_Table(4)
     End Sub
+
+    ''' <summary>A company address line wider than the slip's 40 columns: the settlement's slip still shows, the address on it.</summary>
+    <Fact>
+    Public Sub Settlement_Slip_Shows_A_Company_Address_Wider_Than_The_Slip()
+        Messages.Clear()
+        Dim Address As String = InstComp_Address_Print
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Try
+                InstComp_Address_Print = "No. 12, First Main Road, Gandhi Nagar, Adyar, Chennai"
+                ' Enter shows the newest session with its slip beside it.
+                Dim Settle As FrmSettlement = Menu(Host, "Btn_Settlement")
+                Run(Settle.DgvNavigator, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                Assert.Empty(Messages)
+                Assert.Contains(InstComp_Address_Print, Settle.Rtb_Print.Text)
+            Finally
+                InstComp_Address_Print = Address
+            End Try
+        End Using
+    End Sub
 End Class
