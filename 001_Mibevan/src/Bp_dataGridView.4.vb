@@ -140,6 +140,8 @@ Partial Public Class Bp_dataGridView : Inherits DataGridView
             If Val(MinVal) = 0 And Val(MinPercent) <> 0 Then
                 Me.Item("Shelf_Life_Min", RowCount).Value = Math.Round(Val(ShlfLife) * (Val(MinPercent) / 100), 0)
                 MinVal = "[" & Val(MinPercent) & "%] (" & Val(Me.Item("Shelf_Life_Min", RowCount).Value)
+            Else
+                MinVal = "(" & MinVal
             End If
             If Me.Item("Pkd_Conf", RowCount).Value = "D" Then
                 ShlfLifeTypeIndex = 1
