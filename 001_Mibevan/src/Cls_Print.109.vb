@@ -584,7 +584,7 @@ Partial Public Class Cls_Print
             Bill_TCS_Amt = Val(Dv_Head(0).Item("Bill_TCS_Amt").ToString & "")
             Packing_Amt = Val(Dv_Head(0).Item("Bill_Packing_Amt").ToString & "")
             Freight_Amt = Val(Dv_Head(0).Item("Bill_Freight_Amt").ToString & "")
-            ' ItemDiscount_Amt is read from Bill_Price_DiffAmt and printed on the "(+) SrvCharge:"
+            ' ItemDiscount_Amt is read from Bill_Price_DiffAmt and printed on the "(+) Price Dif:"
             ' line, separately from SrvChrg_Amt.
             ItemDiscount_Amt = Val(Dv_Head(0).Item("Bill_Price_DiffAmt").ToString & "")
             Round_Off = Val(Dv_Head(0).Item("Bill_Round_Off_Amt").ToString & "")
@@ -1180,7 +1180,7 @@ Partial Public Class Cls_Print
                 titl = RSet(Format(ItemDiscount_Amt, "#####.00"), 10)
                 e.Graphics.DrawString(titl, ff_Head, Brushes.Black, rec_Value, formatRight)
                 recHead = New Rectangle(rec_Value.Left - 100, CurTop, 100, CurHeight)
-                titl = "(+) SrvCharge:"
+                titl = "(+) Price Dif:"
                 e.Graphics.DrawString(titl, ff_Head, Brushes.Black, recHead, formatRight)
             End If
 
