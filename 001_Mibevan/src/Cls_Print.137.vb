@@ -1217,7 +1217,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
 
                 rArea = New Rectangle(rBox_item_amt.Left - 100, PCX_Top, 100, Buf_Height)
-                C = "(+) SrvCharge:"
+                C = "(+) Price Dif:"
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rArea, rFormat)
             End If
 
