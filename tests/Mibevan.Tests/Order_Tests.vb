@@ -35,6 +35,31 @@ Public Class Order_Tests
         Return If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder, "*.pdf").Length, 0)
     End Function
 
+    ''' <summary>An order of 2 Tea for 236 (200 and 36 of tax) on Day, as the mobile service's save writes it, listed in 3022's
+    ''' pending orders for its day (F5): the order's row of the report, Frm the report's form.</summary>
+    Private Shared Function List_Tea_Order(ByVal Ord As Long, ByVal Day As Date, ByVal Note As String, ByVal Cust As Integer, ByRef Frm As Form) As DataRow
+        Dim Order As New Cls_Tran_SalesOrder With {.SalesOrd_Head_No = Ord, .SalesOrd_Head_RefNo = Ord, .SalesOrd_Head_Date = Day, .SalesOrd_Head_Net_Amt = 236, .SalesOrd_Head_Basic_Amt = 200,
+            .SalesOrd_Head_Vat_Amt = 36, .SalesOrd_Head_Total_Qty = 2, .SalesOrd_Head_Paym_Type = "", .SalesOrd_Head_Time = Day.ToString("yyyy-MM-dd") & " 10:00:00", .SalesOrd_Head_Note = Note, .SalesOrd_Head_Cust_Code = Cust,
+            .SalesOrd_Head_Status = 1, .SalesOrd_Head_User_ID = "admin", .SalesOrd_Head_Ctr_Code = "Serve", .SalesOrd_Dtl_No = Ord, .SalesOrd_Dtl_Sno = 1, .SalesOrd_Dtl_Item_Code = 1,
+            .SalesOrd_Dtl_Qty = 2, .SalesOrd_Dtl_Selling = 100, .SalesOrd_Dtl_BasicAmt = 200, .SalesOrd_Dtl_Vat_Perc = 18, .SalesOrd_Dtl_Vat_Amt = 36, .SalesOrd_Dtl_Net_Amt = 236, .SalesOrd_Dtl_Cust_Offer = ""}
+        Assert.Equal("", Order.Insert_SalesOrd_Header(Con) & Order.Insert_SalesOrd_Detail(Con))
+        Frm = Back_Office.Open_Menu(3022)
+        For Each Dtp As String In {"DtpFromDt", "DtpToDt"}
+            CType(Field(Frm, Dtp), DateTimePicker).Value = Day
+        Next
+        Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+        Dim Tree As TreeView = Field(Frm, "Tv_RepBar")
+        Tree.SelectedNode = Tree.Nodes.Find("SoPendingDtl", True)(0)
+        Return CType(Frm, FrmRep_Sales).Report.Report_View.Table.Select("SalOrd_No = '" & Ord & "'").Single
+    End Function
+
+    ''' <summary>Enter on the row of 3022's report: the order is printed.</summary>
+    Private Shared Sub Enter_On_Row(ByVal Frm As Form, ByVal Row As DataRow)
+        Dim Rep As ZendeNo.Bp_Report = CType(Frm, FrmRep_Sales).Report
+        Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView).Row Is Row).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
+        Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+    End Sub
+
     Private Shared Sub Remove_Rows()
         Con.Execute_Params("Delete from Tran_Delivery where Deliv_Bill_No = @P0", Bill)
         Con.Execute_Params("Delete from Tran_Sales_Dtl where Bill_No = @P0", Bill)
@@ -344,31 +369,15 @@ Public Class Order_Tests
     <Fact>
     Public Sub Sales_Order_Is_Listed_Pending_In_Its_Report_And_Printed_From_It()
         Const Ord As Long = Bill + 50
-        Dim Day As New Date(2020, 1, 18)
-        ' The order of 2 Tea for 236 (200 and 36 of tax) with a note, as the mobile service's save writes it.
-        Dim Order As New Cls_Tran_SalesOrder With {.SalesOrd_Head_No = Ord, .SalesOrd_Head_RefNo = Ord, .SalesOrd_Head_Date = Day, .SalesOrd_Head_Net_Amt = 236, .SalesOrd_Head_Basic_Amt = 200,
-            .SalesOrd_Head_Vat_Amt = 36, .SalesOrd_Head_Total_Qty = 2, .SalesOrd_Head_Paym_Type = "", .SalesOrd_Head_Time = "2020-01-18 10:00:00", .SalesOrd_Head_Note = "Deliver by 6",
-            .SalesOrd_Head_Status = 1, .SalesOrd_Head_User_ID = "admin", .SalesOrd_Head_Ctr_Code = "Serve", .SalesOrd_Dtl_No = Ord, .SalesOrd_Dtl_Sno = 1, .SalesOrd_Dtl_Item_Code = 1,
-            .SalesOrd_Dtl_Qty = 2, .SalesOrd_Dtl_Selling = 100, .SalesOrd_Dtl_BasicAmt = 200, .SalesOrd_Dtl_Vat_Perc = 18, .SalesOrd_Dtl_Vat_Amt = 36, .SalesOrd_Dtl_Net_Amt = 236, .SalesOrd_Dtl_Cust_Offer = ""}
         Dim Closer As New Modal_Closer, Frm As Form = Nothing
         Try
-            Assert.Equal("", Order.Insert_SalesOrd_Header(Con) & Order.Insert_SalesOrd_Detail(Con))
-            ' 3022 for its day (F5): the pending orders list it with its amount and tax.
-            Frm = Back_Office.Open_Menu(3022)
-            For Each Dtp As String In {"DtpFromDt", "DtpToDt"}
-                CType(Field(Frm, Dtp), DateTimePicker).Value = Day
-            Next
-            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
-            Dim Tree As TreeView = Field(Frm, "Tv_RepBar")
-            Tree.SelectedNode = Tree.Nodes.Find("SoPendingDtl", True)(0)
-            Dim Rep As ZendeNo.Bp_Report = CType(Frm, FrmRep_Sales).Report
-            Dim Row As DataRow = Rep.Report_View.Table.Select("SalOrd_No = '" & Ord & "'").Single
+            ' The order with a note: 3022 for its day lists it pending with its amount and tax.
+            Dim Row As DataRow = List_Tea_Order(Ord, New Date(2020, 1, 18), "Deliver by 6", 0, Frm)
             Assert.Equal({236.0, 36.0}, {Val(Row("SalOrd_Net_Amt") & ""), Val(Row("GST") & "")})
             Assert.Equal("Pending", Row("Status") & "")
             ' Enter on it prints the order on its slip.
             Dim Prints As Integer = Printouts(), Until As Date = Now.AddSeconds(20)
-            Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView).Row Is Row).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
-            Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+            Enter_On_Row(Frm, Row)
             Do While Printouts() = Prints And Now < Until
                 Application.DoEvents() : Threading.Thread.Sleep(50)
             Loop
@@ -386,30 +395,15 @@ Public Class Order_Tests
     <Fact>
     Public Sub Sales_Order_Of_A_Customer_With_No_Id_Prints_Its_Net_Total_Once()
         Const Ord As Long = Bill + 51, Cust As Long = Code + 10
-        Dim Day As New Date(2020, 1, 19)
-        ' A customer with a name and a mobile but no id, and his order of 2 Tea for 236.
+        ' A customer with a name and a mobile but no id, and his order.
         Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Cust)
         Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Name, Cust_Mobile, Cust_Status) values (@P0, 'Test order customer 987691', '9999999999', 1)", Cust)
-        Dim Order As New Cls_Tran_SalesOrder With {.SalesOrd_Head_No = Ord, .SalesOrd_Head_RefNo = Ord, .SalesOrd_Head_Date = Day, .SalesOrd_Head_Net_Amt = 236, .SalesOrd_Head_Basic_Amt = 200,
-            .SalesOrd_Head_Vat_Amt = 36, .SalesOrd_Head_Total_Qty = 2, .SalesOrd_Head_Paym_Type = "", .SalesOrd_Head_Time = "2020-01-19 10:00:00", .SalesOrd_Head_Note = "", .SalesOrd_Head_Cust_Code = Cust,
-            .SalesOrd_Head_Status = 1, .SalesOrd_Head_User_ID = "admin", .SalesOrd_Head_Ctr_Code = "Serve", .SalesOrd_Dtl_No = Ord, .SalesOrd_Dtl_Sno = 1, .SalesOrd_Dtl_Item_Code = 1,
-            .SalesOrd_Dtl_Qty = 2, .SalesOrd_Dtl_Selling = 100, .SalesOrd_Dtl_BasicAmt = 200, .SalesOrd_Dtl_Vat_Perc = 18, .SalesOrd_Dtl_Vat_Amt = 36, .SalesOrd_Dtl_Net_Amt = 236, .SalesOrd_Dtl_Cust_Offer = ""}
         Dim Closer As New Modal_Closer, Frm As Form = Nothing
         Try
-            Assert.Equal("", Order.Insert_SalesOrd_Header(Con) & Order.Insert_SalesOrd_Detail(Con))
             ' Enter on it in 3022's pending orders prints its slip (CUPS PDF).
-            Frm = Back_Office.Open_Menu(3022)
-            For Each Dtp As String In {"DtpFromDt", "DtpToDt"}
-                CType(Field(Frm, Dtp), DateTimePicker).Value = Day
-            Next
-            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
-            Dim Tree As TreeView = Field(Frm, "Tv_RepBar")
-            Tree.SelectedNode = Tree.Nodes.Find("SoPendingDtl", True)(0)
-            Dim Rep As ZendeNo.Bp_Report = CType(Frm, FrmRep_Sales).Report
-            Dim Row As DataRow = Rep.Report_View.Table.Select("SalOrd_No = '" & Ord & "'").Single
+            Dim Row As DataRow = List_Tea_Order(Ord, New Date(2020, 1, 19), "", Cust, Frm)
             Dim Since As Date = Now
-            Rep.Dgv_Body.CurrentCell = Rep.Dgv_Body.Rows.Cast(Of DataGridViewRow).First(Function(R) CType(R.Tag, DataRowView).Row Is Row).Cells.Cast(Of DataGridViewCell).First(Function(C) C.Visible)
-            Back_Office.Type_Key(Rep.Dgv_Body, Nothing, Keys.Enter)
+            Enter_On_Row(Frm, Row)
             Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
             Dim Until As Date = Now.AddSeconds(20)
             Do While Not Text.Contains("Test order customer 987691") And Now < Until
