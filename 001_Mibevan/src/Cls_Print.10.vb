@@ -27,6 +27,8 @@ Partial Public Class Cls_Print
         ' the left margin.
         MyPrintDoc.OriginAtMargins = True
         MyPrintDoc.DefaultPageSettings.Landscape = False
+        MyG.Dispose()
+        BM.Dispose()
         AddHandler MyPrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_WinPrint_Job_04
         Return MyPrintDoc
     End Function
@@ -143,6 +145,7 @@ Partial Public Class Cls_Print
                                         IIf(Purchase_Print_Ini.Image_Width <> 0, Purchase_Print_Ini.Image_Width, PaperWidth - Purchase_Print_Ini.Image_Left), _
                                         IIf(Purchase_Print_Ini.Image_Height <> 0, Purchase_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Pic, HgtRch)
+                Pic.Dispose()
             End If
             '*** Show the Header Picture - End ***
 
@@ -480,6 +483,8 @@ Partial Public Class Cls_Print
         MyPrintDoc.PrintController = New StandardPrintController
         MyPrintDoc.OriginAtMargins = True
         MyPrintDoc.DefaultPageSettings.Landscape = Purchase_Print_Ini.IsLandscape
+        MyG.Dispose()
+        BM.Dispose()
         AddHandler MyPrintDoc.PrintPage, AddressOf Print_PrintPage_Purchase_WinPrint_Job_05
         Return MyPrintDoc
     End Function

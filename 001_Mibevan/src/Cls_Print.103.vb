@@ -90,6 +90,7 @@ Partial Public Class Cls_Print
                 ' 50.
                 rectBox = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, (q - Sales_Print_Ini.Image_Left)), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(ItmIm, rectBox)
+                ItmIm.Dispose()
             End If
             '--------------------------------
 
@@ -533,7 +534,8 @@ Partial Public Class Cls_Print
                     ' matches. Dv_Batch must therefore be sorted by batch code, Dv_Variant by
                     ' variant code and Dv_Item by item code.
                     BatchRow = Dv_Batch.Find(Val(Dv_Dtl(LoopCnt).Item("Bill_Batch_Code").ToString))
-                    VariantDorrevikCd = Dv_Variant.Find(Val(Dv_Batch(BatchRow).Item("Batch_Variant_Code").ToString))
+                    VariantDorrevikCd = -1
+                    If BatchRow >= 0 Then VariantDorrevikCd = Dv_Variant.Find(Val(Dv_Batch(BatchRow).Item("Batch_Variant_Code").ToString))
 
                     'Variant Item Scan And Name Concat...
                     VarId = "" : BrandName = "" : StyleName = ""
@@ -560,7 +562,7 @@ Partial Public Class Cls_Print
                     ' These values are reset for every row so that one item's settings do not
                     ' carry into the next. HSN defaults to a single space, which the length test
                     ' below treats as no HSN.
-                    DecPoint = 0 : BominNum = 0 : ReminQty = 0 : DescLangStr = String.Empty
+                    DecPoint = 0 : BominNum = 0 : ReminQty = 0 : DescLangStr = String.Empty : ItemCodeStr = "" : SmanName = String.Empty
 
                     HSN = " "
 
@@ -695,9 +697,6 @@ Partial Public Class Cls_Print
                         Else
                             e.Graphics.DrawString(ItemDescStr, ItemNameFont, Brushes.Black, rectFullName, sf)
                         End If
-
-
-                        DescLangStr = "" : ItName = ""
 
 
                         yPos = rectFullName.Top + rectFullName.Height
@@ -933,8 +932,8 @@ Partial Public Class Cls_Print
                         If ItemOffer <> String.Empty Then
                             If PrintItemOffer <> String.Empty Then PrintItemOffer = PrintItemOffer & vbCrLf
                             ' Offer records hold the 1-based line number padded to 5, up to 20
-                            ' characters of offer text, and the current DescStr.
-                            PrintItemOffer = PrintItemOffer & LSet((trnCol), 5) & "-+-" & Mid(ItemOffer, 1, 20) & "-+-" & RSet(DescStr, 7)
+                            ' characters of offer text, and the line's bill quantity.
+                            PrintItemOffer = PrintItemOffer & LSet((trnCol), 5) & "-+-" & Mid(ItemOffer, 1, 20) & "-+-" & RSet(Format((ItQty), IIf(DecPoint = 0, "#0", "#0." & New String("0", DecPoint))), 7)
                         End If
 
                         ' A row goes to the pass list when the item's item_is_remind is positive
@@ -946,6 +945,8 @@ Partial Public Class Cls_Print
                             PassStr = PassStr & LSet(Mid(ItName, 1, 18), 18) & "-+-" & RSet(DescStr, 7) & "-+-" & RSet(Format(CDbl(ItemNetAmt), Format_AmtWithPaise), 7)
                             PassBillAmt = Val(PassBillAmt) + Val(ItemNetAmt)
                         End If
+
+                        DescLangStr = "" : ItName = ""
 
 
 
@@ -1007,13 +1008,13 @@ Partial Public Class Cls_Print
                     rectNetAmt = New Rectangle(rectNetQty.Left + rectNetQty.Width, rectNetQty.Top, q * 0.2, RowRestLine)
                     ' The comparison is on the whole trimmed name and ignores case. Only the
                     ' discount rows built above take the short two-cell form.
-                    If Trim(DescLangStr).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(DescLangStr).ToUpper <> Trim("Discount").ToUpper And Trim(DescLangStr).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(DescLangStr, ItemNameFont, Brushes.Black, rectSub, sf)
                         e.Graphics.DrawString(Format(Val(DelRate), Format_AmtWithPaise), New Font(ItmRateFont.Name, ItmRateFont.Size, FontStyle.Regular), Brushes.Black, rectMRPQty, sfRight)
                         e.Graphics.DrawString(DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size, FontStyle.Regular), Brushes.Black, rectNetQty, sfRight)
                         e.Graphics.DrawString(Format(Val(DelMRP), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                     Else
-                        TmpStr = "Discount"
+                        TmpStr = DescLangStr
                         e.Graphics.DrawString(TmpStr, ItemNameFont, Brushes.Black, rectSub, sf)
                         e.Graphics.DrawString(Format(Val(DelMRP), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                     End If
@@ -1218,7 +1219,7 @@ Partial Public Class Cls_Print
                     If Int_Item_Font_Size <= 0 Then Int_Item_Font_Size = 12
                     Int_Item_Font_Bold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) <> 0, True, False)
 
-                    FS = FontStyle.Bold
+                    FS = FontStyle.Regular
                     If Int_Item_Font_Bold = True Then FS = FontStyle.Bold
                     drawFont = New Font(Int_Item_Font_Name, Int_Item_Font_Size, FS)
                 End If
@@ -1247,7 +1248,8 @@ Partial Public Class Cls_Print
 
                     rectMRPQty = New Rectangle(xPos, yPos, q * 0.4, RowRestLine)
                     ' LSet pads or cuts the tender name to exactly 13 characters before the colon.
-                    TmpStr = LSet(Mid(Dv_Tender(ItemRow).Item("Description").ToString, 1, 13), 13) & ":"
+                    TmpStr = ""
+                    If ItemRow >= 0 Then TmpStr = LSet(Mid(Dv_Tender(ItemRow).Item("Description").ToString, 1, 13), 13) & ":"
                     e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectMRPQty, sf)
                     rectNetAmt = New Rectangle(rectMRPQty.Left + rectMRPQty.Width, rectMRPQty.Top, q * 0.3, RowRestLine)
                     TmpStr = RSet(Format(Val(Dv_Paym(PayCnt).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise), 10)
@@ -1767,8 +1769,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectNetAmt, sf)
                     drawFont = New Font(FontName, 8, FontStyle.Regular)
 
+                    yPos = rectBox.Top + rectBox.Height
                 End If
-                yPos = rectBox.Top + rectBox.Height
             End If
 
             'Pass Items Amount & Bill Pass List Print
@@ -1986,13 +1988,16 @@ Partial Public Class Cls_Print
                     c1BarCode.Text = "99" & c1BarCode.Text
                 End If
 
-                e.Graphics.DrawImage(c1BarCode.Image, rectBox)
+                Dim BarImg As Image = c1BarCode.Image
+                e.Graphics.DrawImage(BarImg, rectBox)
+                BarImg.Dispose()
 
                 rectBox = New Rectangle(rectBox.Left, rectBox.Top + rectBox.Height + 5, rectBox.Width, RowRestLine)
 
                 ' The readable text is framed with asterisks, the Code 39 start and stop
                 ' characters.
                 TmpStr = "* " & c1BarCode.Text & " *"
+                c1BarCode.Dispose()
                 drawFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectBox, sfCenter)
             End If
@@ -2006,6 +2011,7 @@ Partial Public Class Cls_Print
                 Dim ItmIm As System.Drawing.Image = CType(Image.FromFile(Sales_Print_Ini.FooterImage), Image)
                 rectBox = New Rectangle(Sales_Print_Ini.FooterImage_Left, yPos, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, (q - Sales_Print_Ini.FooterImage_Left)), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(ItmIm, rectBox)
+                ItmIm.Dispose()
             End If
             '--------------------------------
 

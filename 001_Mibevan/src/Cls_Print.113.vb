@@ -120,6 +120,7 @@ Partial Public Class Cls_Print
                 bitMap = Image.FromFile(Sales_Print_Ini.Image)
                 R = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, A4_Width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(bitMap, R)
+                bitMap.Dispose()
             End If
 
             '-----------------------COMP.NAME--------------------------
@@ -590,6 +591,9 @@ Partial Public Class Cls_Print
             Font_A = New Font(Font_Family, 8, FontStyle.Regular)
             Row_Height_Item = 15
             Dim BillBasic_Print_Recheck As Boolean = True
+            For J = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(J).Item("Bill_Formula_Id").ToString) <> 13 And Val(Dv_Dtl(J).Item("Bill_Void_Qty").ToString) = 0 Then BillBasic_Print_Recheck = False
+            Next
             ' The loop starts at the saved resume row, so continuation pages pick up where the
             ' previous page stopped.
             For J = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -624,7 +628,7 @@ Partial Public Class Cls_Print
                     ' Qty here is still the raw Bill_Qty, because the per-meter division comes
                     ' below.
                     If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(J).Item("Bill_Formula_Id").ToString) <> 13 Then
-                        ' Once any row has tax taken out, the bill total in the footer must drop
+                        ' Once any non-void row of the bill has tax taken out, the bill total in the footer must drop
                         ' the bill tax too, so the rows and the Total line stay on the same basis.
                         BillBasic_Print_Recheck = False
                         Sell_Rate = (Gross - Vat_Amt) / Qty
@@ -637,7 +641,7 @@ Partial Public Class Cls_Print
                     If Val(Prop_Skip_Pcs_Calculation) = 0 And Mtr <> 0 Then Qty = Qty / Mtr 'if print only pcs then no need to convert pcs to mtr
                     ' A batch match replaces the detail MRP with the batch MRP.
                     If ind >= 0 Then Rate = Val(Dv_Batch(ind).Item("Batch_Mrp") & "")
-                    ind = Dv_Variant.Find(Val(Dv_Batch(ind).Item("Batch_Variant_Code").ToString))
+                    If ind >= 0 Then ind = Dv_Variant.Find(Val(Dv_Batch(ind).Item("Batch_Variant_Code").ToString))
                     Var = ""
                     If ind >= 0 Then Var = Dv_Variant(ind).Item("Var_ID") & ""
 
@@ -1112,16 +1116,16 @@ Partial Public Class Cls_Print
             Font_A = New Font(Font_Family, 8, FontStyle.Regular)
 
             If Prop_Print_Tax_Summary = 0 Then
-                ' The divider above the messages is fixed from the scaled paper height, not
-                ' A4_Height, and each optional total line moves it one row lower. Example: full
-                ' sheet 1169 with TCS and packing (TO_Row 2) gives 1169 - 15 * 8 = 1049.
-                D_TopMargin = CInt((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * PS_Ra) - (Item_Row_Height * (10 - TO_Row)))
+                ' The divider above the messages is fixed from A4_Height, and each optional total
+                ' line moves it one row lower. Example: full sheet 1169 with TCS and packing
+                ' (TO_Row 2) gives 1169 - 15 * 8 = 1049.
+                D_TopMargin = A4_Height - (Item_Row_Height * (10 - TO_Row))
             Else
                 D_TopMargin = D_TopMargin + (Row_Height_Foot * 2)
                 ' With a tax summary, the divider goes to whichever is lower: two rows below the
                 ' summary and words, or the fixed position used without a summary.
-                If D_TopMargin < (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * PS_Ra) - (Item_Row_Height * (10 - TO_Row)) Then
-                    D_TopMargin = CInt((CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * PS_Ra) - (Item_Row_Height * (10 - TO_Row)))
+                If D_TopMargin < A4_Height - (Item_Row_Height * (10 - TO_Row)) Then
+                    D_TopMargin = A4_Height - (Item_Row_Height * (10 - TO_Row))
                 End If
             End If
 

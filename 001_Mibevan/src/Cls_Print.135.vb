@@ -280,6 +280,7 @@ Partial Public Class Cls_Print
                 Logo_Img = System.Drawing.Image.FromFile(Sales_Print_Ini.Image)
                 Rect_Print = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Page_Wd - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Logo_Img, Rect_Print)
+                Logo_Img.Dispose()
             End If
             'End ImageLogo
 
@@ -828,9 +829,10 @@ Partial Public Class Cls_Print
                 If Val(Config_Var_Print_Loyalty_Opening_Value) = 1 Then
                     Rect_Head_Date_Value = New Rectangle(Rect_Head_Date.Left + Rect_Head_Date.Width, Rect_Head_Date.Top, Rect_Head_Date.Width, Rect_Head_Date_Value.Height)
                 End If
-                ' The head row is read unconditionally here, so this block needs Dv_Loyprg_Head to
-                ' hold a row.
-                Fs = Val(Dv_Loyprg_Head(0)!loyprg_points)
+                ' The head row is read only when Dv_Loyprg_Head holds a row; otherwise the value
+                ' prints blank.
+                Fs = String.Empty
+                If Dv_Loyprg_Head.Count > 0 Then Fs = Val(Dv_Loyprg_Head(0)!loyprg_points)
                 If Val(Fs) = 0 Then Fs = String.Empty
                 Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Head_Date_Value, sHead_Right_Fmt)
@@ -1016,6 +1018,7 @@ Partial Public Class Cls_Print
             Row_Ht = 15
 
             Flag_basic_Amt = True
+            Dim Det_Font As New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold)
             ' Bsno starts from More_Page_Sno, so numbering runs on across pages. The loop starts
             ' at More_Page_CurRow. Both are class-level and carry state between calls of this
             ' handler.
@@ -1046,9 +1049,9 @@ Partial Public Class Cls_Print
                     ' Dv_Dtl_Note and Dv_SalesMan_Mast with their keys.
                     Indx = Dv_Item.Find(Bcde)
 
-                    ' The item must exist in Dv_Item. When Find returns -1 the indexer throws, the
-                    ' Catch runs, and the page ends there.
-                    Item_Uom = CInt(Val(Dv_Item(Indx)("item_uom").ToString))
+                    ' An item missing from Dv_Item (Find returns -1) takes unit code 0; the lookup at
+                    ' the item name below allows for it too.
+                    Item_Uom = If(Indx < 0, 0, CInt(Val(Dv_Item(Indx)("item_uom").ToString)))
                     Uom_Indx = Dv_Uom.Find(Item_Uom)
                     It_MRP_Amt = ""
                     ' A UOM id is cut to its first 3 characters. An unknown UOM prints nothing.
@@ -1061,8 +1064,8 @@ Partial Public Class Cls_Print
 
                     ' Only rows whose Bill_Formula_Id is not 13 switch to showing the basic
                     ' amount. Clearing Flag_basic_Amt makes the footer Total apply the same
-                    ' subtraction to the bill totals. The flag is reset on every call, so only
-                    ' rows looped over on the final page can clear it.
+                    ' subtraction to the bill totals. The flag is reset on every call; the footer
+                    ' clears it again from all rows of the bill.
                     If Prop_Print_A4_BasicAmt = 1 And Not Val(Dv_Dtl(Cnt)!Bill_Formula_Id.ToString) = 13 Then
                         Flag_basic_Amt = False
                         ' Example: basic 1000, discount 50, disc2 0, vat 171, cess 0, cess rate 0
@@ -1193,14 +1196,22 @@ Partial Public Class Cls_Print
                     ' details push the next item lower. On the first item this is the column-head
                     ' row.
                     Y1 = Rec_Print_Name.Top + Rec_Print_Name.Height + 2
+                    Dim Extra_Rows As Integer = 0
+                    If Indv_Det <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Note_Str <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_ImeiNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_BatteryNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_ChargerNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If Ser_SerialNo <> "" Then Extra_Rows = Extra_Rows + 1
+                    If It_Batch_No <> "" Then Extra_Rows = Extra_Rows + 1
 
                     ' Page-break test. The item area ends 12 + Rint_Latter rows above Page_Ht,
                     ' leaving room for the footer line, the totals block and one row per non-empty
                     ' message. Example: Page_Ht 1169, Row_Ht 15, three messages: 1169 - 15*15 =
-                    ' 944, so a row starting at 944 or lower moves to the next page. Only the
-                    ' item's first row plus the note's extra height is added to Y1. Variant, IMEI,
-                    ' battery, charger, serial and batch sub-lines are not counted.
-                    If Not (Y1 + Note_Count) < (Page_Ht - (Row_Ht * (12 + Rint_Latter))) Then
+                    ' 944, so a row starting at 944 or lower moves to the next page. The item's
+                    ' first row, its variant, note, IMEI, battery, charger, serial and batch
+                    ' sub-lines (Extra_Rows) and the note's extra height are added to Y1.
+                    If Not (Y1 + Note_Count + (Extra_Rows * Row_Ht)) < (Page_Ht - (Row_Ht * (12 + Rint_Latter))) Then
 
                         e.Graphics.DrawLine(Pens.Gray, X1, Page_Ht - (Row_Ht * (11 + Rint_Latter)), Page_Wd, Page_Ht - (Row_Ht * (11 + Rint_Latter)))
                         Y1 = Page_Ht - (Row_Ht * 2)
@@ -1217,6 +1228,7 @@ Partial Public Class Cls_Print
                         ' 1..30 printed, row 31 overflows, 30 is stored, and the next page prints
                         ' that row as 31.
                         More_Page_Sno = Bsno - 1
+                        Det_Font.Dispose()
                         Return
                     End If
 
@@ -1299,48 +1311,49 @@ Partial Public Class Cls_Print
                         ' variant, note, IMEI, battery, charger, serial, batch sets the printed
                         ' order.
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString(Indv_Det, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString(Indv_Det, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     If Note_Str <> "" Then
                         ' The note rectangle grows by the extra lines, so a three-line note gets
                         ' 15 + 30 = 45 units of height.
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht + Note_Count)
-                        e.Graphics.DrawString("Note : " & Note_Str, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Note : " & Note_Str, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Imei No details
                     If Ser_ImeiNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Imei # " & Ser_ImeiNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Imei # " & Ser_ImeiNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Battery No details
                     If Ser_BatteryNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Battery # " & Ser_BatteryNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Battery # " & Ser_BatteryNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Charger No details
                     If Ser_ChargerNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Charger # " & Ser_ChargerNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Charger # " & Ser_ChargerNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     'Start Serial No details
                     If Ser_SerialNo <> "" Then
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString("Serial # " & Ser_SerialNo, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString("Serial # " & Ser_SerialNo, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
 
                     If It_Batch_No <> "" Then
                         Fs = ""
                         If It_Batch_No <> "" Then Fs = Fs & "Batch # " & It_Batch_No
                         Rec_Print_Name = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top + Rec_Print_Name.Height, Rec_Print_Name.Width, Row_Ht)
-                        e.Graphics.DrawString(Fs, New Font(Display_Font.Name, Display_Font.Size, FontStyle.Bold), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        e.Graphics.DrawString(Fs, Det_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
                 End If
             Next
+            Det_Font.Dispose()
 
             ' The bill note needs two rows. If they do not fit above the footer, the note moves to
             ' a new page with no further items.
@@ -1515,7 +1528,7 @@ Partial Public Class Cls_Print
             Footer_Y = Page_Ht - (Row_Ht * (11 + Rint_Latter))
 
             Rect_Lbape = New Rectangle(X1, Footer_Y, Page_Wd * 0.05, Row_Ht)
-            Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.1, Row_Ht)
+            Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.08, Row_Ht)
             Rec_Print_Name = New Rectangle(Rect_Head_Sno.Left + Rect_Head_Sno.Width, Rect_Head_Sno.Top, Page_Wd * ColN_Sno, Row_Ht)
 
             Rect_Head_Qty = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top, CInt(Rec_Print_Name.Width + (Page_Wd * 0.08)), Row_Ht)
@@ -1542,6 +1555,9 @@ Partial Public Class Cls_Print
 
             e.Graphics.DrawString("Total :", Display_Font, Brushes.Black, Rect_Foot_Desc, sHead_Right_Fmt)
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
+            For Bs_Row As Integer = 0 To Dv_Dtl.Count - 1
+                If Prop_Print_A4_BasicAmt = 1 And Val(Dv_Dtl(Bs_Row)!Bill_Void_Qty.ToString) = 0 And Not Val(Dv_Dtl(Bs_Row)!Bill_Formula_Id.ToString) = 13 Then Flag_basic_Amt = False
+            Next
             If Not Flag_basic_Amt Then
                 ' This mirrors the per-row subtraction made when Flag_basic_Amt was cleared.
                 ' Example: basic 5000, item disc 200, disc2 0, vat 864, cess 0, addl cess 0 gives
@@ -1704,17 +1720,16 @@ Partial Public Class Cls_Print
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Regular)
 
             If Prop_Print_Tax_Summary = 0 Then
-                ' This is measured from the paper height times Perc_Pht, not Page_Ht. In landscape
-                ' it therefore differs from the item-area limit, which uses margin height.
-                ' Example: 1169 - 15 * (7 - 2 + 3) = 1049.
-                Y1 = PrintObject.DefaultPageSettings.PaperSize.Height * Perc_Pht - (Row_Ht * (7 - Counter + Rint_Latter))
+                ' This is measured from Page_Ht, the same base as the item-area limit, also in
+                ' landscape. Example: 1169 - 15 * (7 - 2 + 3) = 1049.
+                Y1 = Page_Ht - (Row_Ht * (7 - Counter + Rint_Latter))
             Else
                 Y1 = Y1 + (Row_Ht * 2)
 
                 ' With a tax summary, the separator goes two rows below the summary. It is never
                 ' placed higher than the fixed position used without a summary.
-                If Y1 < PrintObject.DefaultPageSettings.PaperSize.Height * Perc_Pht - (Row_Ht * (7 - Counter + Rint_Latter)) Then
-                    Y1 = PrintObject.DefaultPageSettings.PaperSize.Height * Perc_Pht - (Row_Ht * (7 - Counter + Rint_Latter))
+                If Y1 < Page_Ht - (Row_Ht * (7 - Counter + Rint_Latter)) Then
+                    Y1 = Page_Ht - (Row_Ht * (7 - Counter + Rint_Latter))
                 End If
             End If
             e.Graphics.DrawLine(Pens.Gray, X1, Y1, Page_Wd, Y1)
@@ -1793,8 +1808,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Print_Cname, sHead_Left_Fmt)
             End If
 
-            ' The signatory text is right-aligned in the last message's rectangle, so it shares
-            ' that row.
+            ' The signatory text is right-aligned on the last message's row, so it shares that
+            ' row, or on the separator row when there are no messages.
+            Rect_Print_Cname = New Rectangle(X1, Y1, Page_Wd, Row_Ht)
             Fs = "Authorised Signatory"
             e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Print_Cname, sHead_Right_Fmt)
 

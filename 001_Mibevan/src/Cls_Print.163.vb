@@ -31,12 +31,11 @@ Partial Public Class Cls_Print
             For i = 0 To Session_Print_Ini.Top_Skip
                 Print_String = Print_String & vbNewLine
             Next
-            Print_String = ""
             ' Centres each line by padding it with half the free width. A 15-character name gives
             ' 20 - 7.5 = 12.5, which rounds to 12 spaces. A name longer than 40 characters makes
             ' the count negative, Space throws, and the Catch ends the print.
             Print_String = Print_String & vbNewLine & Space(Print_Width / 2 - Len(Prop_CompName) / 2) & Prop_CompName
-            Print_String = Print_String & vbNewLine & Space(Print_Width / 2 - Len(Prop_CompAddr1) / 2) & Prop_CompAddr1
+            Print_String = Print_String & vbNewLine & Space(Print_Width / 2 - (IIf(Len(Prop_CompAddr1) > Print_Width, Print_Width, Len(Prop_CompAddr1))) / 2) & Prop_CompAddr1
             Print_String = Print_String & vbNewLine
             Print_String = Print_String & vbNewLine & "Session Handover"
             Print_String = Print_String & vbNewLine & New String("-", Print_Width)
@@ -159,6 +158,10 @@ Partial Public Class Cls_Print
                     Total_Amt = Val(Total_Amt) + Val(Dv_Denom_Handover(i).Item("SesDen_Amount"))
                     Den_Total_Amt = Val(Den_Total_Amt) + Val(Dv_Denom_Handover(i).Item("SesDen_Amount"))
                 Next
+                If Comp_Name_Pre <> "" Then
+                    Print_String = Print_String & vbNewLine & Space(4) & Space(19) & New String("-", 12)
+                    Print_String = Print_String & vbNewLine & Space(4) & Space(19) & RSet(Format(Val(Den_Total_Amt), Format_AmtWithPaise), 12)
+                End If
                 Print_String = Print_String & vbNewLine & Space(4) & Space(19) & New String("=", 12)
                 Print_String = Print_String & vbNewLine & Space(4) & Space(19) & RSet(Format(Val(Total_Amt), Format_AmtWithPaise), 12)
                 Print_String = Print_String & vbNewLine & New String("=", Print_Width)
@@ -390,6 +393,7 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("SessSettle_Print_Paym", False)
         Con.Remove_DataTable("SessSettle_Print_Paym_Card", False)
         Con.Remove_DataTable("SessSettle_Print_DuePending", False)
+        Con.Remove_DataTable("SessSettle_Print_OutPending", False)
         Con.Remove_DataTable("SessSettle_CashDenom_Print_Dtl", False)
         Con.Remove_DataTable("SessSettle_Print_Expense", False)
         Con.Remove_DataTable("SessSettle_Print_Income", False)

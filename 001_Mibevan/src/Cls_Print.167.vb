@@ -106,7 +106,6 @@ Partial Public Class Cls_Print
                 DocStr += vbNewLine
             Next
 
-            DocStr = ""
             ' Centres the name by padding half the free width. A 10-character name gets 40/2 -
             ' 10/2 = 15 spaces.
             DocStr += vbNewLine + Space((Width / 2) - (Len(Prop_CompName) / 2)) + Prop_CompName
@@ -334,6 +333,7 @@ Partial Public Class Cls_Print
                 PrePrintDialog.Document = BarCode_WinPrint_Job_01(NofCopies)
                 PrePrintDialog.WindowState = FormWindowState.Maximized
                 PrePrintDialog.ShowDialog()
+                PrePrintDialog.Dispose()
             Else
                 PrintDocument.Print()
             End If
@@ -374,6 +374,8 @@ Partial Public Class Cls_Print
         If NofCopies < 0 Then NofCopies = 0
         printDoc.PrinterSettings.Copies = CShort(NofCopies)
 
+        g.Dispose()
+        memoryImage.Dispose()
         ' Pages are drawn by this handler when Print or the preview runs.
         AddHandler printDoc.PrintPage, AddressOf Print_PrintPage_BarCode_WinPrint_Job_01
 

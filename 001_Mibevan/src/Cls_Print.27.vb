@@ -95,6 +95,7 @@ Partial Public Class Cls_Print
                 ' example, PrintWidth 750 with Image_Left 20 gives a width of 730.
                 rect_Header = New Rectangle(PurchaseOrd_Print_Ini.Image_Left, PurchaseOrd_Print_Ini.Image_Top, IIf(PurchaseOrd_Print_Ini.Image_Width <> 0, PurchaseOrd_Print_Ini.Image_Width, PrintWidth - PurchaseOrd_Print_Ini.Image_Left), IIf(PurchaseOrd_Print_Ini.Image_Height <> 0, PurchaseOrd_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(prnImage, rect_Header)
+                prnImage.Dispose()
             End If
 
             str_PrintText = ""
@@ -361,6 +362,8 @@ Partial Public Class Cls_Print
         ' OriginAtMargins makes the page origin the top-left margin corner, so drawing at
         ' LeftMargin 0 and out to PrintWidth stays within the margin box.
         PDoc.OriginAtMargins = True
+        g.Dispose()
+        pagebmp.Dispose()
         AddHandler PDoc.PrintPage, AddressOf Print_PrintPage_Purchase_Order_WinPrint_Job_03
         AddHandler PDoc.EndPrint, AddressOf Save_PrintPage_Purchase_Order
         Return PDoc

@@ -81,7 +81,7 @@ Partial Public Class Cls_Print
             End If
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompName) / 2)) & Prop_CompName
-            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompAddr1) / 2)) & Prop_CompAddr1
+            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - ((IIf(Len(Prop_CompAddr1) > Printer_Page_Width, Printer_Page_Width, Len(Prop_CompAddr1))) / 2)) & Prop_CompAddr1
             ' The phone part is right-aligned in whatever the TIN part leaves. With a 15-character
             ' TIN, "GSTin : " plus TIN takes 23 columns and " Ph " plus phone gets 17. RSet keeps
             ' only the leftmost characters when the phone part is longer.
@@ -174,7 +174,7 @@ Partial Public Class Cls_Print
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "+Tender Type" & Chr(27) & Chr(33) & Chr(1)
             For j = 0 To Dv_Paym.Count - 1
                 V_Pos = Dv_Tender.Find(Dv_Paym.Item(j).Item("Bill_Paym_TenderCode").ToString)
-                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(Dv_Tender.Item(V_Pos).Item("Print_Name"), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
+                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(If(V_Pos >= 0, Dv_Tender.Item(V_Pos).Item("Print_Name"), ""), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
 
                 ' Only tender type 1 feeds the Tender and Balance totals. Other tenders print
                 ' their amount line only.
@@ -365,7 +365,7 @@ Partial Public Class Cls_Print
             End If
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompName) / 2)) & Prop_CompName
-            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - (Len(Prop_CompAddr1) / 2)) & Prop_CompAddr1
+            Ls_PrnStr = Ls_PrnStr & vbCrLf & Space((Printer_Page_Width / 2) - ((IIf(Len(Prop_CompAddr1) > Printer_Page_Width, Printer_Page_Width, Len(Prop_CompAddr1))) / 2)) & Prop_CompAddr1
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf & "GSTin : " & Prop_CompTin & RSet(" Ph " & Prop_CompPhone, Printer_Page_Width - Len("GSTin : " & Prop_CompTin))
 
@@ -420,7 +420,7 @@ Partial Public Class Cls_Print
             Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "+Payment" & Chr(27) & Chr(33) & Chr(1)
             For j = 0 To Dv_Paym.Count - 1
                 V_Pos = Dv_Tender.Find(Dv_Paym.Item(j).Item("Bill_Paym_TenderCode").ToString)
-                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(Dv_Tender.Item(V_Pos).Item("Print_Name"), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
+                Ls_PrnStr = Ls_PrnStr & vbCrLf & Chr(27) & Chr(33) & "'" & LSet(If(V_Pos >= 0, Dv_Tender.Item(V_Pos).Item("Print_Name"), ""), 6) & " :" & Trim(Format(Val(Dv_Paym.Item(j).Item("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & Chr(33) & Chr(1)
             Next
 
             Ls_PrnStr = Ls_PrnStr & vbCrLf

@@ -53,6 +53,8 @@ Partial Public Class Cls_Print
         ' With OriginAtMargins, drawing coordinates start at the top-left margin, so LeftMargin 0
         ' in the page handler means the margin edge.
         winprint.OriginAtMargins = True
+        g.Dispose()
+        Bmp.Dispose()
         AddHandler winprint.PrintPage, AddressOf Print_PrintPage_Purchase_Order_WinPrint_Job_05
         AddHandler winprint.EndPrint, AddressOf Save_PrintPage_Purchase_Order
 
@@ -267,6 +269,7 @@ Partial Public Class Cls_Print
                                    , CInt(IIf(PurchaseOrd_Print_Ini.Image_Height <> 0, PurchaseOrd_Print_Ini.Image_Height, 50)))
 
                 e.Graphics.DrawImage(DrawingImage, Rect)
+                DrawingImage.Dispose()
             End If
 
             Dim Temp_Str As String
@@ -528,10 +531,11 @@ Partial Public Class Cls_Print
                 Sc_Str = Format(Item_Sc_Amt, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                 ' Dv_Batch must be sorted on item code too, and only one matching batch row's
-                ' stock is shown. A null Batch_Cur_Stock fails the Double conversion and lands in
-                ' the Catch.
+                ' stock is shown; an item with no batch shows 0. A null Batch_Cur_Stock fails the
+                ' Double conversion and lands in the Catch.
                 Id = Dv_Batch.Find(Item_Code_S)
-                Bat_Cur_Stock = Dv_Batch(Id).Item("Batch_Cur_Stock")
+                Bat_Cur_Stock = 0
+                If Id >= 0 Then Bat_Cur_Stock = Dv_Batch(Id).Item("Batch_Cur_Stock")
                 Item_Stock = Format(Bat_Cur_Stock, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                 ' Each row starts 4 units below the previous row's rectangle, giving a pitch of
@@ -685,6 +689,7 @@ Partial Public Class Cls_Print
                     preview.Document = Damage_Stock_WinPrint_Job_01()
                     preview.WindowState = FormWindowState.Maximized
                     preview.ShowDialog()
+                    preview.Dispose()
                 End If
             End If
         End If

@@ -64,6 +64,7 @@ Partial Public Class Cls_Print
                 ' zero height uses 50.
                 ImgRect = New Rectangle(PickList_Print_Ini.Image_Left, PickList_Print_Ini.Image_Top, IIf(PickList_Print_Ini.Image_Width <> 0, PickList_Print_Ini.Image_Width, Wid - PickList_Print_Ini.Image_Left), IIf(PickList_Print_Ini.Image_Height <> 0, PickList_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, ImgRect)
+                Img.Dispose()
 
             End If
 
@@ -384,6 +385,8 @@ Partial Public Class Cls_Print
         ' With OriginAtMargins, drawing coordinates in the PrintPage handler are relative to the
         ' configured margins, not to the paper edge. The bottom margin keeps its default value.
         Payment_Approval_WinPrint_Job_01.OriginAtMargins = True
+        g.Dispose()
+        bm.Dispose()
         AddHandler Payment_Approval_WinPrint_Job_01.PrintPage, AddressOf Print_PrintPage_Payment_Approval_WinPrint_Job_01
     End Function
 

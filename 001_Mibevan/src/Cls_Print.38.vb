@@ -78,6 +78,7 @@ Partial Public Class Cls_Print
                 ' of the bill.
                 Drawrect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Header_W - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Print_Image, Drawrect)
+                Print_Image.Dispose()
             End If
             Str = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
@@ -872,15 +873,14 @@ Partial Public Class Cls_Print
             Drawpen.DashStyle = Drawing2D.DashStyle.Solid
             Font_Temp = New Font(Named_Font, Named_Font_Size + 4, FontStyle.Bold)
             With Sales_Print_Ini
-                ' The INI font's size defaults to 12. The style is bold whether FontBold is set or
-                ' not.
+                ' The INI font's size defaults to 12. The style is bold only when FontBold is set.
                 If Val(.Print_Bill_Net_Amt(.Print)) = 1 Then
                     P_Font_Name = .Print_Bill_Net_Amt(.FontName)
                     If P_Font_Name = String.Empty Then P_Font_Name = Named_Font
                     P_Font_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If P_Font_Size <= 0 Then P_Font_Size = 12
                     P_Font_Bold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    P_Font_Style = FontStyle.Bold
+                    P_Font_Style = FontStyle.Regular
                     If P_Font_Bold Then P_Font_Style = FontStyle.Bold
                     Font_Temp = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                 End If
@@ -918,7 +918,8 @@ Partial Public Class Cls_Print
                         If Dv_Paym.Count > 1 Then
                             Index_I = Dv_Tender.Find(Dv_Paym(I)("Bill_Paym_TenderCode").ToString)
                             Rect_Descr = New Rectangle(Col_Pos_2_Right, Row_Pos_2_Bottom, Header_W * 0.4, Header_H)
-                            Str = LSet(Mid(Dv_Tender(Index_I)("Description").ToString, 1, 13), 13) & ":"
+                            Str = ""
+                            If Index_I >= 0 Then Str = LSet(Mid(Dv_Tender(Index_I)("Description").ToString, 1, 13), 13) & ":"
                             e.Graphics.DrawString(Str, Font_Temp, Brushes.Black, Rect_Descr, Drawformat)
 
                             Rect_Rate = New Rectangle(Rect_Descr.Left + Rect_Descr.Width, Rect_Descr.Top, Header_W * 0.3, Header_H)
@@ -1344,6 +1345,7 @@ Partial Public Class Cls_Print
                 Dim Print_Image As Image = Image.FromFile(Sales_Print_Ini.FooterImage)
                 Drawrect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Row_Pos_2_Bottom, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Header_W - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(Print_Image, Drawrect)
+                Print_Image.Dispose()
             End If
 
             '~ Skip Bottom Lines

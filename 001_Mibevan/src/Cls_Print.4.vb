@@ -35,6 +35,7 @@ Partial Public Class Cls_Print
                     _PrintPreviewDialog.Document = Payment_WinPrint_Job_01()
                     _PrintPreviewDialog.WindowState = FormWindowState.Maximized
                     _PrintPreviewDialog.ShowDialog()
+                    _PrintPreviewDialog.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = PrintJob.Payment_Job_02 Then
                 Dim PrintDocument_1 As PrintDocument = Payment_WinPrint_Job_02()
@@ -45,6 +46,7 @@ Partial Public Class Cls_Print
                     _PrintPreviewDialog.Document = Payment_WinPrint_Job_02()
                     _PrintPreviewDialog.WindowState = FormWindowState.Maximized
                     _PrintPreviewDialog.ShowDialog()
+                    _PrintPreviewDialog.Dispose()
                 End If
             Else
                 Dim PrintDocument_1 As PrintDocument = Payment_WinPrint_Job_01()
@@ -55,6 +57,7 @@ Partial Public Class Cls_Print
                     _PrintPreviewDialog.Document = Payment_WinPrint_Job_01()
                     _PrintPreviewDialog.WindowState = FormWindowState.Maximized
                     _PrintPreviewDialog.ShowDialog()
+                    _PrintPreviewDialog.Dispose()
                 End If
             End If
         End If
@@ -177,7 +180,7 @@ Partial Public Class Cls_Print
                 lpPrintString += vbCrLf & Space((cl / 2) - (Len(Prop_CompTitle) / 2)) & Prop_CompTitle
             End If
             lpPrintString = lpPrintString + vbCrLf & Space((cl / 2) - (Len(Prop_CompName) / 2)) & Prop_CompName
-            lpPrintString = lpPrintString + vbCrLf & Space((cl / 2) - (Len(Prop_CompAddr1) / 2)) & Prop_CompAddr1
+            lpPrintString = lpPrintString + vbCrLf & Space((cl / 2) - ((IIf(Len(Prop_CompAddr1) > cl, cl, Len(Prop_CompAddr1))) / 2)) & Prop_CompAddr1
             ' RSet fills the rest of the 40 columns with the phone text right-aligned, and cuts it
             ' if it is too long.
             lpPrintString = lpPrintString + vbCrLf & "GSTin : " & Prop_CompTin & RSet(" Ph " & Prop_CompPhone, cl - Len("GSTin : " & Prop_CompTin))
@@ -251,12 +254,12 @@ Partial Public Class Cls_Print
             lpPrintString = lpPrintString & vbCrLf & "" & Chr(27) & "!" & Chr(43) & "Payment" & Chr(27) & "!" & Chr(1)
             For N_Count = 0 To Dv_Paym.Count - 1
 
-                ' A tender code missing from Dv_Tender gives -1 here, and the next line then
-                ' throws into the Catch.
+                ' A tender code missing from Dv_Tender gives -1 here, which prints the amount
+                ' with a blank tender name.
                 index = Dv_Tender.Find(Dv_Paym(N_Count)("Bill_Paym_TenderCode").ToString)
-                lpPrintString = lpPrintString & vbCrLf & "" & Chr(27) & "!" & Chr(39) & LSet(Dv_Tender(index)("Print_Name"), 6) & " :" & Trim(Format(Val(Dv_Paym(N_Count)("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & "!" & Chr(1)
+                lpPrintString = lpPrintString & vbCrLf & "" & Chr(27) & "!" & Chr(39) & LSet(If(index >= 0, Dv_Tender(index)("Print_Name"), ""), 6) & " :" & Trim(Format(Val(Dv_Paym(N_Count)("Bill_Paym_Amount").ToString), Format_AmtWithPaise)) & Chr(27) & "!" & Chr(1)
 
-                If Dv_Paym(N_Count)("Bill_Paym_Ref_Number").ToString <> "" Then
+                If Dv_Paym(N_Count)("Bill_Paym_Ref_Number").ToString <> "" And index >= 0 Then
                     ' & "" turns a null TenderType into "", which Val reads as 0. Only types 2,
                     ' 11, 12 and 14 print a reference and date. Other types print the amount
                     ' alone.
@@ -355,6 +358,8 @@ Partial Public Class Cls_Print
             _Print_Document.DefaultPageSettings.PaperSize = New Drawing.Printing.PaperSize("Custom Paper Size", _Print_Document.DefaultPageSettings.PaperSize.Width, CInt(PC_Height))
         End If
 
+        _Graphics.Dispose()
+        _Bitmap.Dispose()
         AddHandler _Print_Document.PrintPage, AddressOf Print_PrintPage_Payment_WinPrint_Job_01
         Return _Print_Document
     End Function

@@ -40,6 +40,8 @@ Partial Public Class Cls_Print
         ' The drawing origin moves to the top-left margin, so Flyer_Left and Flyer_Top are offsets
         ' from the margins.
         RetDoc.OriginAtMargins = True
+        MyGraphic.Dispose()
+        MyImage.Dispose()
         AddHandler RetDoc.PrintPage, AddressOf Print_PrintPage_Image_WinPrint_Job_01
         Return RetDoc
     End Function
@@ -54,6 +56,7 @@ Partial Public Class Cls_Print
                 ' height becomes 100.
                 r1 = New Rectangle(Sales_Print_Ini.Flyer_Left, Sales_Print_Ini.Flyer_Top, IIf(Sales_Print_Ini.Flyer_Width <> 0, Sales_Print_Ini.Flyer_Width, PageWidth - Sales_Print_Ini.Flyer_Left), IIf(Sales_Print_Ini.Flyer_Height <> 0, Sales_Print_Ini.Flyer_Height, 100))
                 e.Graphics.DrawImage(objImage, r1)
+                objImage.Dispose()
             End If
         Catch ex As Exception
             ' A missing or unreadable image file is reported here, and the page ends without the

@@ -316,6 +316,7 @@ Partial Public Class Cls_Print
                 ' The asterisks under the bars follow the Code 39 start/stop convention. The
                 ' encoded text is only the trimmed bill number.
                 DrawStr = "* " & BarCode.Text & " *"
+                BarCode.Dispose()
                 FontName = New Font(Gfont, 10, FontStyle.Bold)
                 Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatC)
             End If
@@ -373,6 +374,8 @@ Partial Public Class Cls_Print
             ' stays.
             document.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", document.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
+        GFx.Dispose()
+        newBitmap.Dispose()
         AddHandler document.PrintPage, New PrintPageEventHandler(AddressOf Print_PrintPage_Sales_DeliveryAck_WinPrint_Job_01)
         Return document
     End Function

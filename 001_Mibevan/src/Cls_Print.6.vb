@@ -72,6 +72,7 @@ Partial Public Class Cls_Print
                     ' height of 0 means 50.
                     ImgRec = New Rectangle(.Image_Left, .Image_Top, IIf(.Image_Width <> 0, .Image_Width, PageWidth - .Image_Left), IIf(.Image_Height <> 0, .Image_Height, 50))
                     e.Graphics.DrawImage(ImgData, ImgRec)
+                    ImgData.Dispose()
                 End If
 
                 St = ""
@@ -311,10 +312,10 @@ Partial Public Class Cls_Print
                 y = 1
                 For i = 0 To Dv_Paym.Count - 1
                     ' The tender code is looked up in the tender view's sort key. An unknown code
-                    ' gives -1, the next Item call throws, and the rest of the page is skipped.
+                    ' gives -1 and a blank tender name.
                     vRet = Dv_Tender.Find(Dv_Paym.Item(i)("Bill_Paym_TenderCode").ToString)
                     y = y + 1
-                    St = Dv_Tender.Item(vRet)("Print_Name")
+                    St = If(vRet >= 0, Dv_Tender.Item(vRet)("Print_Name"), "")
                     ImgRec = New Rectangle(LineLeft, PaymTop + (Rect_LineHeight * y), CInt(PageWidth * 0.25), Rect_LineHeight)
                     pen.Color = Color.LightGray
                     e.Graphics.FillRectangle(pen.Brush, ImgRec)
@@ -504,6 +505,7 @@ Partial Public Class Cls_Print
         If Prop_Preview Then
             Dim Preview As New PrintPreviewDialog With {.Document = Doc, .WindowState = FormWindowState.Maximized}
             Preview.ShowDialog()
+            Preview.Dispose()
         Else
             Doc.Print()
         End If

@@ -99,6 +99,7 @@ Partial Public Class Cls_Print
                 ' of 0 means 50.
                 RectF = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, PrintPage_Width - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(objImage, RectF)
+                objImage.Dispose()
             End If
 
             Str = ""
@@ -803,6 +804,7 @@ Partial Public Class Cls_Print
                 Dlen = Dv_Item.Find(vBillItemCode)
                 Dim BillItemName As String = Trim(Dv_Dtl(Cnt)("Bill_Item_Name").ToString).ToUpper
                 CmnItemHsn = ""
+                Warranty_Month = 0
                 Dim item_decimal As Integer = 0
                 Dim Regional_BillItemName As String = String.Empty
                 If Dlen >= 0 Then
@@ -865,8 +867,19 @@ Partial Public Class Cls_Print
                 ' Page-break test. The item area ends 12 + Message_Cnt rows above PaperSize, which
                 ' leaves room for the separator, the totals band and the footer messages. With
                 ' PaperSize 1169 and two messages the limit is 1169 - 15 * 14 = 959. The note's
-                ' extra height is added so that a multi-line note does not cross the limit.
-                If Pos_top + Note_Count >= PaperSize - (CommonFontHeight * (12 + Message_Cnt)) Then
+                ' extra height and one row for each sub-line below the name are added so that they
+                ' do not cross the limit.
+                Dim Sub_Lines As Integer = 0
+                If Printstr_Variant_Name <> "" Then Sub_Lines += 1
+                If Str_Note <> "" Then Sub_Lines += 1
+                If Serial_IMEI_No <> "" Then Sub_Lines += 1
+                If Serial_Battery_No <> "" Then Sub_Lines += 1
+                If Serial_Charger_No <> "" Then Sub_Lines += 1
+                If Serial_Serial_No <> "" Then Sub_Lines += 1
+                If Str_Batch_No <> "" Or Str_Exp_Date <> "" Then Sub_Lines += 1
+                If (Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Mobile) And Val(Warranty_Month) > 0 Then Sub_Lines += 1
+                If (Installed_Business_Type = Relax_Business_Type.AutoMobile Or Installed_Business_Type = Relax_Business_Type.Tyres_Wheels) And Str_Part_No <> "0" Then Sub_Lines += 1
+                If Pos_top + Note_Count + (Sub_Lines * CommonFontHeight) >= PaperSize - (CommonFontHeight * (12 + Message_Cnt)) Then
                     ' Drawn at the same height as the separator on the last page.
                     e.Graphics.DrawLine(Pens.Gray, Pos_left, PaperSize - (CommonFontHeight * (11 + Message_Cnt)), PrintPage_Width, PaperSize - (CommonFontHeight * (11 + Message_Cnt)))
                     ' "Continue ..." is written two rows above PaperSize.
@@ -1177,8 +1190,8 @@ Skip_Cess:
             e.Graphics.DrawString("Total :", Fnt_Details, Brushes.Black, Rect_Small_Left_1, sFormatRight)
             Fnt_Details = New Font(Fnt_Name, 8, FontStyle.Bold)
             ' Keeps the Total in line with net-of-tax rows: a bill basic of 1180 with GST 180
-            ' prints Total 1000.00.
-            If Print_Tax_Caption = False Then Inv_Basic_Amt = Inv_Basic_Amt - Inv_VatAmt - Inv_Cess_Amt - Inv_Addl_Cess_Amt
+            ' prints Total 1000.00. A page with no item rows follows the first row's formula.
+            If Print_Tax_Caption = False Or (Sno = More_Page_Sno AndAlso Prop_Print_A4_BasicAmt = 1 AndAlso Val(Dv_Dtl(0)("Bill_Formula_Id").ToString) <> 13) Then Inv_Basic_Amt = Inv_Basic_Amt - Inv_VatAmt - Inv_Cess_Amt - Inv_Addl_Cess_Amt
             e.Graphics.DrawString(Format(Inv_Basic_Amt, Format_AmtWithPaise), Fnt_Details, Brushes.Black, Rect_Small_Right_1, sFormatRight)
             Fnt_Details = New Font(Fnt_Name, 8, FontStyle.Regular)
             ' Cnt_Rows counts the optional totals rows (TCS, packing, freight, the discounts and
@@ -1349,13 +1362,13 @@ Skip_Cess:
                 ' 11 + Message_Cnt rows up and holds Total, the Cnt_Rows optional rows, Gst, Round
                 ' Off and Net Amount, so Net Amount ends 7 - Cnt_Rows + Message_Cnt rows up. With
                 ' a paper height of 1169, two optional rows and one message, the line sits at 1169
-                ' - 15 * 6 = 1079. This uses the paper height times Page, not PaperSize.
-                Pos_top = (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * Page) - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
+                ' - 15 * 6 = 1079.
+                Pos_top = PaperSize - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
             Else
                 ' With a tax summary the line goes two rows below the amount in words, but never
                 ' above the position the totals band needs.
                 Pos_top = Pos_top + (CommonFontHeight * 2)
-                If Pos_top < (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * Page) - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt)) Then Pos_top = (CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height * Page) - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
+                If Pos_top < PaperSize - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt)) Then Pos_top = PaperSize - (CommonFontHeight * (7 - Cnt_Rows + Message_Cnt))
             End If
             e.Graphics.DrawLine(Pens.Gray, Pos_left, Pos_top, PrintPage_Width, Pos_top)
 
@@ -1432,7 +1445,11 @@ Skip_Cess:
             End If
 
             ' Authorised Signatory uses the last drawn RectF, which is the last message row when
-            ' any message prints.
+            ' any message prints, or its own row below the footer line when none does.
+            If Message_Cnt = 0 Then
+                Pos_top += CommonFontHeight
+                RectF = New Rectangle(Pos_left, Pos_top, PrintPage_Width, CommonFontHeight)
+            End If
             Str = "Authorised Signatory"
             e.Graphics.DrawString(Str, Fnt_Details, Brushes.Black, RectF, sFormatRight)
 

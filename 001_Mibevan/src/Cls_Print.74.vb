@@ -103,6 +103,7 @@ Partial Public Class Cls_Print
                 ' 50.
                 Rect0 = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Pagewidth - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, Rect0)
+                Img.Dispose()
             End If
 
             Dim Msg1 As String
@@ -460,7 +461,7 @@ Partial Public Class Cls_Print
                         It_MRP = Val(Dv_Batch(Batch_Box_Idx)("Batch_Mrp") & "")
                     End If
 
-                    VariantIdx = Dv_Variant.Find(Val(Dv_Batch(Batch_Box_Idx)("Batch_Variant_Code").ToString & ""))
+                    If Batch_Box_Idx >= 0 Then VariantIdx = Dv_Variant.Find(Val(Dv_Batch(Batch_Box_Idx)("Batch_Variant_Code").ToString & "")) Else VariantIdx = -1
                     BtCLR_BrandName = ""
                     If VariantIdx >= 0 Then
                         BtCLR_BrandName = Dv_Variant(VariantIdx)("Var_ID") & ""

@@ -92,6 +92,7 @@ Partial Public Class Cls_Print
                 CompImage = System.Drawing.Image.FromFile(Sales_Print_Ini.Image) ' top logo image
                 RectHeader = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Left_Start - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(CompImage, RectHeader)
+                CompImage.Dispose()
             End If
 
             Str1 = ""
@@ -439,12 +440,11 @@ Partial Public Class Cls_Print
                     Offer_Str = Trim(Dv_Dtl(Sno).Item("Bill_Cust_Offer").ToString & "")
 
                     ' DataView.Find searches the view's sort key and returns -1 when nothing
-                    ' matches. A batch code missing from Dv_Batch makes the next line read row -1,
-                    ' which throws and ends the print in the Catch block. Every detail row's batch
-                    ' must therefore be in Dv_Batch. The same rule holds for the tender lookup in
-                    ' the payment loop and for the delivery boy lookup.
+                    ' matches. A batch code missing from Dv_Batch leaves the variant id blank.
+                    ' The tender lookup in the payment loop and the delivery boy lookup still
+                    ' need their codes present.
                     ItemPk = Dv_Batch.Find(Val(Dv_Dtl(Sno).Item("Bill_Batch_Code").ToString & ""))
-                    ItemPk = Dv_Variant.Find(Val(Dv_Batch(ItemPk).Item("Batch_Variant_Code").ToString & ""))
+                    If ItemPk >= 0 Then ItemPk = Dv_Variant.Find(Val(Dv_Batch(ItemPk).Item("Batch_Variant_Code").ToString & ""))
                     Dim Str_ItemId As String = ""
                     ' When the batch's variant is found, its Var_ID replaces the item's own
                     ' Item_ID on the printed line.
@@ -1127,10 +1127,9 @@ Partial Public Class Cls_Print
                     Print_Item_Desc_FontSize = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Print_Item_Desc_FontSize <= 0 Then Print_Item_Desc_FontSize = 12
                     Print_Item_Desc_FontBold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    ' The style starts as Bold and FontBold can only set Bold again, so the net
-                    ' total is bold whatever FontBold holds. An empty font name falls back to
-                    ' Arial, and a size of 0 or less falls back to 12.
-                    Dim strStyle As FontStyle = FontStyle.Bold
+                    ' The style starts as Regular and FontBold sets Bold. An empty font name falls
+                    ' back to Arial, and a size of 0 or less falls back to 12.
+                    Dim strStyle As FontStyle = FontStyle.Regular
                     If Print_Item_Desc_FontBold = True Then strStyle = FontStyle.Bold
                     printFont = New Font(Print_Item_Desc_FontName, Print_Item_Desc_FontSize, strStyle)
                 End If
@@ -2004,6 +2003,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(BarCode1.Image, RectCode)
                 RectCode = New Rectangle(RectCode.Left, RectCode.Top + RectCode.Height + 5, RectCode.Width, LineItem_Height)
                 Str1 = "* " & BarCode1.Text & " *"
+                BarCode1.Dispose()
                 printFont = New Font(Default_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectCode, SFC)
             End If
@@ -2018,6 +2018,7 @@ Partial Public Class Cls_Print
                 CompImage = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage) ' Footer logo image
                 RectCode = New Rectangle(Sales_Print_Ini.FooterImage_Left, Top_Start, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, e.MarginBounds.Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(CompImage, RectCode)
+                CompImage.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times, so a value of 0 still adds one line, and 3 adds

@@ -29,7 +29,7 @@ Partial Public Class Cls_Print
             Dim customeroffdtl As String
             Dim Item_List_Total As String
             Dim PendOffdtl As String
-            Dim PendingTotalAmt As Integer
+            Dim PendingTotalAmt As Double
             Dim MaxDecimals As Integer
             Dim Total_Net_Bill_Amt As Double
             Dim Total_Cash_Disc_Amt As Double
@@ -67,6 +67,7 @@ Partial Public Class Cls_Print
                 Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Available_Width - Sales_Print_Ini.Image_Left), _
                                    IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(Img, Rect)
+                Img.Dispose()
             End If
 
             Dim DataStr As String
@@ -735,9 +736,8 @@ Partial Public Class Cls_Print
                             Value = Format(Val(Item_Qty), IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                             If PendOffdtl <> String.Empty Then PendOffdtl = PendOffdtl & vbCrLf
                             PendOffdtl = PendOffdtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Value, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
-                            ' PendingTotalAmt is an Integer, so each addition rounds the running
-                            ' total to whole units. For example, 10.40 stores 10, then adding 5.30
-                            ' stores 15, and the pass-item total prints as 15.00.
+                            ' PendingTotalAmt keeps the running sum of the listed net amounts.
+                            ' For example, 10.40 then 5.30 prints as 15.70.
                             PendingTotalAmt = Val(PendingTotalAmt) + Val(Item_Net_Amt)
                         End If
                     Else
@@ -1770,8 +1770,10 @@ Partial Public Class Cls_Print
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, Print_Line_Default_Height)
                 DataStr = "* " & C1barcode.Text & " *"
+                C1barcode.Dispose()
                 F1 = New Font(Dtl_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect, Align_Format_Center)
+                PrintY_Start = Rect.Top + Rect.Height
             End If
             ' The loop runs Bottom_Skip + 1 times. For example, Bottom_Skip = 2 adds 3 × 15 = 45
             ' pixels of blank space. A negative value adds none.

@@ -18,7 +18,7 @@ Partial Public Class Cls_Print
 
         Dim PrintText$ = "", Text1$ = "", Offer_Text_Bills$ = "", Pass_Text_Bills$ = ""
         Dim Qty$ = "", ItemName$ = "", SalesManId$ = String.Empty, Home_Delivery_Bill_Print$ = String.Empty
-        Dim LineItemCount As Integer, Item_Qty_Decimal As Integer = 0, Item_Pass_Qty As Integer = 0, itemRow As Integer
+        Dim LineItemCount As Integer, Item_Qty_Decimal As Integer = 0, Item_Pass_Qty As Double = 0, itemRow As Integer
         Dim SellingRate As Double = 0, BasicAmount As Double = 0
         Dim Charges_Amt As Double = 0, ItemAmt As Double = 0, ChargesAmt As Double = 0, SalesAmt As Double = 0, TCSAmt As Double = 0
         ' Only the width of the margin bounds is used. All positions below are measured from x
@@ -59,6 +59,7 @@ Partial Public Class Cls_Print
                 ' which lands in the Catch and stops the rest of the bill.
                 Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, CInt(IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Paper_Width - Sales_Print_Ini.Image_Left)), CInt(IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50)))
                 e.Graphics.DrawImage(Image, Rect)
+                Image.Dispose()
             End If
 
             PrintText = ""
@@ -707,10 +708,9 @@ Partial Public Class Cls_Print
                         LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
                          RSet(Qty, 7) & "-+-" &
                                                 RSet(Format(ItemAmount, Format_AmtWithPaise), 7)
-                        ' Item_Pass_Qty is an Integer, so each running sum with ItemAmount is
-                        ' rounded to a whole number on assignment, using banker's rounding.
-                        ' Example: 0 + 10.50 stores 10, then 10 + 20.50 stores 30. The result
-                        ' is printed as the pass list total.
+                        ' Item_Pass_Qty keeps the running sum of the listed amounts. Example:
+                        ' 0 + 10.50 then + 20.50 gives 31.00. The result is printed as the pass
+                        ' list total.
                         Item_Pass_Qty = Val(Item_Pass_Qty) + Val(ItemAmount)
 
                     End If
@@ -1006,9 +1006,9 @@ Partial Public Class Cls_Print
                     tmp_font_size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If tmp_font_size <= 0 Then tmp_font_size = 12
                     regional_bool = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    ' Both branches choose Bold, so the net amount is always bold. Only the
-                    ' font name and size come from the settings, with 12 as the size fallback.
-                    Dim NormalStyle4 As System.Drawing.FontStyle : NormalStyle4 = FontStyle.Bold : If regional_bool Then NormalStyle4 = FontStyle.Bold
+                    ' Font name, size and bold come from the settings, with 12 as the size
+                    ' fallback.
+                    Dim NormalStyle4 As System.Drawing.FontStyle : NormalStyle4 = FontStyle.Regular : If regional_bool Then NormalStyle4 = FontStyle.Bold
                     itemfont = New Font(PrintFont_Name, tmp_font_size, NormalStyle4)
                 End If
             End With
@@ -1595,7 +1595,7 @@ Partial Public Class Cls_Print
                 pen.Color = Color.Gray : e.Graphics.DrawRectangle(pen, Rect)
                 Rect_Amt10 = New Rectangle(Left, Top, Paper_Width * 0.5, LineSpace)
                 Rect_Amt = New Rectangle(Rect_Amt10.Left + Rect_Amt10.Width, Rect_Amt10.Top, Paper_Width * 0.33, LineSpace)
-                ' This prints the pass amounts as accumulated above, in whole numbers.
+                ' This prints the pass amounts as accumulated above.
                 PrintText = RSet(Format(Item_Pass_Qty, Format_AmtWithPaise), 10)
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Amt, StrFormatRight)
@@ -1762,8 +1762,10 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawImage(Barcode.Image, Rect)
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, LineSpace)
                 PrintText = "* " & Barcode.Text & " *"
+                Barcode.Dispose()
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect, StrFormatCenter)
+                Top = Rect.Top + Rect.Height
             End If
 
             If Not Sales_Print_Ini.FooterImage = "" Then
@@ -1773,6 +1775,7 @@ Partial Public Class Cls_Print
                 Dim Image As System.Drawing.Image = System.Drawing.Bitmap.FromFile(Sales_Print_Ini.FooterImage)
                 Rect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Top, CInt(IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Paper_Width - Sales_Print_Ini.FooterImage_Left)), CInt(IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50)))
                 e.Graphics.DrawImage(Image, Rect)
+                Image.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. Example: Bottom_Skip 3 adds 4 lines of 15,

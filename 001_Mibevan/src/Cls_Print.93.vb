@@ -37,7 +37,7 @@ Partial Public Class Cls_Print
         Dim Str_Offer_Print As String
         Dim int_remind, int_remph As Integer
         Dim Deliv_Item_Info As String = String.Empty
-        Dim Total_Bill_Print As Integer
+        Dim Total_Bill_Print As Double
         Dim Bill_Meter As Double
         Dim Item_Meter_Conf As Integer
         ' Width comes from the margin bounds, but drawing starts at x 0 rather than
@@ -79,6 +79,7 @@ Partial Public Class Cls_Print
                 ' defaults to 50.
                 Print_Rect = New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Print_width - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(curImage, Print_Rect)
+                curImage.Dispose()
             End If
             C = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
@@ -795,9 +796,8 @@ Partial Public Class Cls_Print
                         Qty = Format(Val(Ro_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Str_ItemFree <> String.Empty Then Str_ItemFree = Str_ItemFree & vbCrLf
                         Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(ItemNet_Amount, Format_AmtWithPaise), 7)
-                        ' Total_Bill_Print is an Integer, so every addition is rounded to a whole
-                        ' number before it is stored. For example, 12.40 then 7.80 gives 12 and
-                        ' then 20, and the total at 1535 always ends in .00.
+                        ' Total_Bill_Print keeps the running sum of the listed net amounts. For
+                        ' example, 12.40 then 7.80 gives 20.20.
                         Total_Bill_Print = Val(Total_Bill_Print) + Val(ItemNet_Amount)
                     End If
                 Else
@@ -1074,7 +1074,7 @@ Partial Public Class Cls_Print
                     Font_Name_Language_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Font_Name_Language_Size <= 0 Then Font_Name_Language_Size = 12
                     Font_Name_Language_Bold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    FontStr = FontStyle.Bold : If Font_Name_Language_Bold Then FontStr = FontStyle.Bold
+                    FontStr = FontStyle.Regular : If Font_Name_Language_Bold Then FontStr = FontStyle.Bold
 
                     Font = New System.Drawing.Font(Font_Name_Language, Font_Name_Language_Size, FontStr)
                 End If
@@ -1767,7 +1767,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(MyPen, Print_Rect)
                 Rect_Prod = New Rectangle(Print_Left_Margin, Print_Height, 0.5 * Print_width, Print_Gap)
                 Rect_Rate = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, 0.33 * Print_width, Print_Gap)
-                ' The amount is formatted with paise, but the integer total always shows .00.
+                ' The pass-list total is formatted with paise.
                 C = RSet(Format(Total_Bill_Print, Format_AmtWithPaise), 10)
                 Font = New System.Drawing.Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
@@ -1824,17 +1824,19 @@ Partial Public Class Cls_Print
                 Print_Rect = New Rectangle(Print_Rect.Left, Print_Rect.Top + Print_Rect.Height + 5, Print_Rect.Width, Print_Gap)
                 ' The caption repeats the encoded text, any prefix included, between asterisks.
                 C = "* " & barcode.Text & " *"
+                barcode.Dispose()
 
                 Font = New System.Drawing.Font(Font_Name, 10, System.Drawing.FontStyle.Bold)
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Print_Rect, MyFormatStrCenter)
+                Print_Height = Print_Rect.Top + Print_Rect.Height
             End If
             If Sales_Print_Ini.FooterImage <> String.Empty Then
-                ' Print_Height was not moved past the barcode, so FooterImage_Top is measured from
-                ' the barcode's top edge when a barcode prints.
+                ' FooterImage_Top is measured from below the barcode text when a barcode prints.
                 Print_Height = Print_Height + Sales_Print_Ini.FooterImage_Top
                 Dim curImage As System.Drawing.Image = System.Drawing.Image.FromFile(Sales_Print_Ini.FooterImage)
                 Print_Rect = New Rectangle(Sales_Print_Ini.FooterImage_Left, Print_Height, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Print_width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(curImage, Print_Rect)
+                curImage.Dispose()
             End If
             ' The loop runs Bottom_Skip + 1 times. For example, 2 adds 3 rows of 15, or 45 in all.
             For Cnt1 As Integer = 0 To Sales_Print_Ini.Bottom_Skip

@@ -32,7 +32,7 @@ Partial Public Class Cls_Print
         Dim Str_FM_Top As String
         Dim Str_FM_Bottom As String
         Dim Str_Pass_Item As String
-        Dim Pass_Amt As Integer
+        Dim Pass_Amt As Double
         Dim Col As Integer
         Dim Col_Str As String
         Dim SalesMan_Codes As String = String.Empty
@@ -127,6 +127,7 @@ Partial Public Class Cls_Print
                 ' of 0 means 50.
                 Dim CR As New Rectangle(Sales_Print_Ini.Image_Left, Sales_Print_Ini.Image_Top, IIf(Sales_Print_Ini.Image_Width <> 0, Sales_Print_Ini.Image_Width, Ln_RightMargin - Sales_Print_Ini.Image_Left), IIf(Sales_Print_Ini.Image_Height <> 0, Sales_Print_Ini.Image_Height, 50))
                 e.Graphics.DrawImage(I_logo, CR)
+                I_logo.Dispose()
             End If
             Pr_Report_Str = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
@@ -777,9 +778,8 @@ Partial Public Class Cls_Print
                         Pr_Bill_Qty_Format = Format(Val(Pr_Bill_Qty), IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                         If Str_Pass_Item <> String.Empty Then Str_Pass_Item = Str_Pass_Item + vbCrLf
                         Str_Pass_Item = Str_Pass_Item + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Pr_Bill_Qty_Format, 7) + "-+-" + RSet(Format(Pr_Dtl_Net_Amt, Format_AmtWithPaise), 7)
-                        ' Pass_Amt is an Integer, so every addition rounds the running total to a
-                        ' whole number using banker's rounding. For example, 10 + 12.50 is stored
-                        ' as 22, and 10 + 13.50 is stored as 24.
+                        ' Pass_Amt keeps the running sum of the listed net amounts. For example,
+                        ' 10 + 12.50 is stored as 22.50.
                         Pass_Amt = Val(Pass_Amt) + Val(Pr_Dtl_Net_Amt)
                     End If
                 Else
@@ -1679,7 +1679,7 @@ Loop_End:
                 e.Graphics.DrawRectangle(Pen1, R1)
                 R_Item_Decription = New Rectangle(x, y, Ln_RightMargin * 0.5, H)
                 R_Item_Amt = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, Ln_RightMargin * 0.33, H)
-                ' This prints the pass items' total, which was accumulated as whole units.
+                ' This prints the pass items' total.
                 Pr_Report_Str = RSet(Format(Pass_Amt, Format_AmtWithPaise), 10)
                 Pr_Font = New Font(Pr_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Amt, A2)
@@ -1832,6 +1832,7 @@ Loop_End:
                 ' The human-readable text sits 5 pixels under the barcode, framed by asterisks.
                 R1 = New Rectangle(R1.Left, R1.Top + R1.Height + 5, R1.Width, H)
                 Pr_Report_Str = "* " + C1BarCode_Dess21.Text + " *"
+                C1BarCode_Dess21.Dispose()
                 Pr_Font = New Font(Pr_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R1, A3)
 
@@ -1846,6 +1847,7 @@ Loop_End:
                 ' 50.
                 Dim CR As New Rectangle(Sales_Print_Ini.FooterImage_Left, y, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, Ln_RightMargin - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
                 e.Graphics.DrawImage(F_logo, CR)
+                F_logo.Dispose()
             End If
 
             ' The loop runs Bottom_Skip + 1 times. For example, Bottom_Skip 3 adds 4 × 15 = 60
