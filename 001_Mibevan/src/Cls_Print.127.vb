@@ -946,14 +946,7 @@ Partial Public Class Cls_Print
                     ' column. Variant, note, serial, batch and warranty lines all extend DR3.
                     T_Pos = DR3.Top + DR3.Height + 2
 
-                    Dim Sub_Lines As Integer = 0
-                    If VarConcat <> "" Then Sub_Lines = Sub_Lines + 1
-                    If Note <> "" Then Sub_Lines = Sub_Lines + 1
-                    If Ser_Imei_No <> "" Then Sub_Lines = Sub_Lines + 1
-                    If Ser_Battery_No <> "" Then Sub_Lines = Sub_Lines + 1
-                    If Ser_Charger_No <> "" Then Sub_Lines = Sub_Lines + 1
-                    If Ser_Serial_No <> "" Then Sub_Lines = Sub_Lines + 1
-                    If Batch <> "" Or ExpDt <> "" Then Sub_Lines = Sub_Lines + 1
+                    Dim Sub_Lines As Integer = Count_Filled(VarConcat, Note, Ser_Imei_No, Ser_Battery_No, Ser_Charger_No, Ser_Serial_No, Batch & ExpDt)
                     If (Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Mobile) And Val(S_Warranty_month) > 0 Then Sub_Lines = Sub_Lines + 1
 
                     ' A row must end above the reserved footer band of 14 lines plus one line per

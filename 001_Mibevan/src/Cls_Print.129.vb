@@ -835,14 +835,7 @@ Partial Public Class Cls_Print
                         QtyStr = Format(FreeQty, IIf(Item_decimal = 0, "#0", "#0." & New String("0", Item_decimal)))
                     End If
                     If Item_decimal > Max_Decimal Then Max_Decimal = Item_decimal
-                    Dim Extra_Rows As Integer = 0
-                    If Not var_temp = "" Then Extra_Rows = Extra_Rows + 1
-                    If Not NoteStr = "" Then Extra_Rows = Extra_Rows + 1
-                    If Not SerialImei = "" Then Extra_Rows = Extra_Rows + 1
-                    If Not SerialBattery = "" Then Extra_Rows = Extra_Rows + 1
-                    If Not SerialCharger = "" Then Extra_Rows = Extra_Rows + 1
-                    If Not SerialSerial = "" Then Extra_Rows = Extra_Rows + 1
-                    If Not batch_no = "" Then Extra_Rows = Extra_Rows + 1
+                    Dim Extra_Rows As Integer = Count_Filled(var_temp, NoteStr, SerialImei, SerialBattery, SerialCharger, SerialSerial, batch_no)
                     ' Rect_Cap still marks the lowest row drawn for the previous item (its
                     ' variant, note, serial or batch line). For the first item it marks the
                     ' heading row. Each item therefore starts 2 units below whatever came before

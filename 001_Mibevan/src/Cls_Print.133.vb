@@ -925,12 +925,7 @@ Partial Public Class Cls_Print
                 ' Pr_Rect_Ent down, so the next item follows the last of them. For the first
                 ' item it is the 38-high heading cell.
                 Row_1 = Pr_Rect_Ent.Top + Pr_Rect_Ent.Height + 2
-                Dim Extra_Rows As Integer = 0
-                If Str_Desc <> "" Then Extra_Rows = Extra_Rows + 1
-                If Str_Imei <> "" Then Extra_Rows = Extra_Rows + 1
-                If Str_Bat <> "" Then Extra_Rows = Extra_Rows + 1
-                If Str_Chg <> "" Then Extra_Rows = Extra_Rows + 1
-                If Str_Ser <> "" Then Extra_Rows = Extra_Rows + 1
+                Dim Extra_Rows As Integer = Count_Filled(Str_Desc, Str_Imei, Str_Bat, Str_Chg, Str_Ser)
                 ' Breaks when this line plus its note, IMEI, battery, charger and serial rows
                 ' (Extra_Rows) and the note's extra height would reach one row above the band
                 ' reserved for totals. With PageHeight 1000 and Page_Break 13 the limit is

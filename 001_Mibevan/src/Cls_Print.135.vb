@@ -1196,14 +1196,7 @@ Partial Public Class Cls_Print
                     ' details push the next item lower. On the first item this is the column-head
                     ' row.
                     Y1 = Rec_Print_Name.Top + Rec_Print_Name.Height + 2
-                    Dim Extra_Rows As Integer = 0
-                    If Indv_Det <> "" Then Extra_Rows = Extra_Rows + 1
-                    If Note_Str <> "" Then Extra_Rows = Extra_Rows + 1
-                    If Ser_ImeiNo <> "" Then Extra_Rows = Extra_Rows + 1
-                    If Ser_BatteryNo <> "" Then Extra_Rows = Extra_Rows + 1
-                    If Ser_ChargerNo <> "" Then Extra_Rows = Extra_Rows + 1
-                    If Ser_SerialNo <> "" Then Extra_Rows = Extra_Rows + 1
-                    If It_Batch_No <> "" Then Extra_Rows = Extra_Rows + 1
+                    Dim Extra_Rows As Integer = Count_Filled(Indv_Det, Note_Str, Ser_ImeiNo, Ser_BatteryNo, Ser_ChargerNo, Ser_SerialNo, It_Batch_No)
 
                     ' Page-break test. The item area ends 12 + Rint_Latter rows above Page_Ht,
                     ' leaving room for the footer line, the totals block and one row per non-empty

@@ -898,9 +898,7 @@ Partial Public Class Cls_Print
                 ' next row starts below the lowest of them. On the first row it is still the
                 ' header cell.
                 Rowpos = recSDesc.Top + recSDesc.Height + 2
-                Dim Extra_Rows As Integer = 0
-                If Variant_Desc <> "" Then Extra_Rows = Extra_Rows + 1
-                If Str7 <> "" Then Extra_Rows = Extra_Rows + 1
+                Dim Extra_Rows As Integer = Count_Filled(Variant_Desc, Str7)
 
                 ' A row may start only above a reserved bottom band of (12 + MsgCnt) lines, which
                 ' holds the footer totals and messages. Its variant and note lines (Extra_Rows)

@@ -694,6 +694,7 @@ Partial Public Class Cls_Print
 
     End Sub
 
+    ''' <summary>Disposes the font in use and returns the one that replaces it.</summary>
     Private Function Replace_Print_Font(ByVal OldFont As Font, ByVal NewFont As Font) As Font
         If OldFont IsNot Nothing Then OldFont.Dispose()
         Return NewFont

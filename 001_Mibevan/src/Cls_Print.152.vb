@@ -58,8 +58,8 @@ Partial Public Class Cls_Print
             S = Prop_CompName
             ' Setting CompName_Top to -999 blanks the company name.
             If SalesEst_Print_Ini.CompName_Top = -999 Then S = ""
-            printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold))
-            If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A width of 0 means "stretch to the right edge". The computed width is written back
             ' into SalesEst_Print_Ini, so later calls find it already set and no longer 0.
             If SalesEst_Print_Ini.CompName_Width = 0 Then SalesEst_Print_Ini.CompName_Width = PaperWidth - SalesEst_Print_Ini.CompName_Left
@@ -74,8 +74,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_CENTER)
             End If
 
-            printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
-            If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             S = Prop_CompAddr
             If SalesEst_Print_Ini.CompAddr1_Width = 0 Then SalesEst_Print_Ini.CompAddr1_Width = PaperWidth - SalesEst_Print_Ini.CompAddr1_Left
             Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr1_Left, SalesEst_Print_Ini.CompAddr1_Top, SalesEst_Print_Ini.CompAddr1_Width, SalesEst_Print_Ini.CompAddr1_Height)
@@ -87,8 +87,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_CENTER)
             End If
 
-            printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
-            If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then printFont = Swap_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             S = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
             If SalesEst_Print_Ini.CompAddr2_Width = 0 Then SalesEst_Print_Ini.CompAddr2_Width = PaperWidth - SalesEst_Print_Ini.CompAddr2_Left
             Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr2_Left, SalesEst_Print_Ini.CompAddr2_Top, SalesEst_Print_Ini.CompAddr2_Width, SalesEst_Print_Ini.CompAddr2_Height)
@@ -102,7 +102,7 @@ Partial Public Class Cls_Print
 
             ChlX = 0
             ChlY = Pr_Rectangle.Y
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
 
             S = "GSTin : " + Prop_CompTin.Trim
             ' With VAT details off, only the GSTin text is blanked. The phone number still prints,
@@ -124,7 +124,7 @@ Partial Public Class Cls_Print
             End If
 
             RowTop = 20
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
             S = "QUOTATION"
             ChlY = ChlY + RowTop
             ' Rectangle takes Integer values, so fractions of PaperWidth are rounded. For example,
@@ -138,7 +138,7 @@ Partial Public Class Cls_Print
             ' barcode.
             Ref_No = Trim(Dv_Head(0).Item("SalEst_Ref_No").ToString())
             S = Ref_No.Trim
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             Pr_Rectangle = New Rectangle(PaperWidth - PaperWidth * 0.35, ChlY, PaperWidth * 0.35, RowTop)
             L_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(L_Pen, Pr_Rectangle)
@@ -205,7 +205,7 @@ Partial Public Class Cls_Print
             L_Pen.Color = Color.LightGray
             L_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(L_Pen, Pr_Rectangle)
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 9, FontStyle.Bold))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 9, FontStyle.Bold))
             S = "Description"
             L1_Rectangle = New Rectangle(ChlX, ChlY, PaperWidth * 0.6, RowTop)
             L2_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, L1_Rectangle.Top, PaperWidth * 0.18, RowTop)
@@ -230,7 +230,7 @@ Partial Public Class Cls_Print
             SalEst_Round_Off_Amt = Val(Dv_Head(0).Item("SalEst_Round_Off_Amt").ToString() & "")
             SalEst_Total_Qty = Val(Dv_Head(0).Item("SalEst_Total_Qty").ToString() & "")
 
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             RowTop = 15
 
             For I = 0 To Dv_Dtl.Count - 1
@@ -310,10 +310,10 @@ Partial Public Class Cls_Print
             ' The printed totals come from the header fields, not from the sums built in the loop,
             ' so editing detail rows alone does not change them.
             S = RSet(Format(SalEst_Basic_Amt, Format_AmtWithPaise), 12)
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L3_Rectangle, SF_RIGHT)
             Pr_Rectangle = New Rectangle(L3_Rectangle.Left - 100, ChlY, 100, RowTop)
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             S = "Total : "
             e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_RIGHT)
             L4_Rectangle = New Rectangle(L3_Rectangle.Left, ChlY, L3_Rectangle.Width, RowTop)
@@ -368,15 +368,15 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
                 S = Tmp_Qty
                 L1_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, ChlY, PaperWidth * 0.4 * 0.4, RowTop)
-                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
+                printFont = Replace_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
                 S = "Items : "
                 L1_Rectangle = New Rectangle(ChlX, L1_Rectangle.Top + L1_Rectangle.Height, PaperWidth * 0.4 * 0.6, RowTop)
-                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+                printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
                 S = I_Itm_Decimal
                 L1_Rectangle = New Rectangle(L1_Rectangle.Left + L1_Rectangle.Width, L1_Rectangle.Top, PaperWidth * 0.4 * 0.4, RowTop)
-                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
+                printFont = Replace_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, L1_Rectangle, SF)
             Else
                 ChlY = ChlY + RowTop
@@ -387,7 +387,7 @@ Partial Public Class Cls_Print
             Pr_Rectangle = New Rectangle(PaperWidth - PaperWidth * 0.6 + 5, ChlY, PaperWidth * 0.6 - 5, RowTop * 2)
             L_Pen.Color = Color.Gray
             L_Pen.DashStyle = Drawing2D.DashStyle.Solid
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
             e.Graphics.DrawRectangle(L_Pen, Pr_Rectangle)
             S = "Total : " + RSet(Format(Salest_Net_Amt, Format_AmtWithPaise), 12)
             e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_RIGHT)
@@ -395,7 +395,7 @@ Partial Public Class Cls_Print
             RowTop = 20
             'Begin Of Bottom (Customer, Address, Mobile, Message)
             ChlY = Pr_Rectangle.Top + Pr_Rectangle.Height + 5
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
             ' Customer details print only when Dv_Cust has a row. Each empty field takes no space.
             If Dv_Cust.Count > 0 Then
                 ChlY = ChlY + RowTop
@@ -404,7 +404,7 @@ Partial Public Class Cls_Print
                     S = "Cust ID : " + Mid(Dv_Cust(0).Item("Cust_Id").ToString(), 1, PaperWidth)
                 End If
                 Pr_Rectangle = New Rectangle(ChlX, ChlY, PaperWidth, RowTop)
-                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
+                printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF)
                 ChlY = ChlY + RowTop
                 If Dv_Cust(0).Item("Cust_Name").ToString() <> String.Empty Then
@@ -416,7 +416,7 @@ Partial Public Class Cls_Print
                 If Dv_Cust(0).Item("Cust_Address_1").ToString() <> String.Empty Then
                     S = Mid(Dv_Cust(0).Item("Cust_Address_1").ToString(), 1, PaperWidth)
                     Pr_Rectangle = New Rectangle(ChlX, ChlY, PaperWidth, RowTop)
-                    printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
+                    printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Regular))
                     e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF)
                     ChlY = ChlY + RowTop
                 End If
@@ -445,7 +445,7 @@ Partial Public Class Cls_Print
                     ChlY = ChlY + RowTop
                 End If
             End If
-            printFont = Swap_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
+            printFont = Replace_Print_Font(printFont, New Font(Font_Name, 8, FontStyle.Bold))
 
             RowTop = 15
             ChlY = ChlY + RowTop
@@ -485,7 +485,7 @@ Partial Public Class Cls_Print
                 ' The asterisks match the start and stop characters of Code39.
                 S = "* " + BC.Text + " *"
                 BC.Dispose()
-                printFont = Swap_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
+                printFont = Replace_Print_Font(printFont, New Font(Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF_CENTER)
             End If
 
@@ -510,10 +510,5 @@ Partial Public Class Cls_Print
             SF_CENTER.Dispose()
         End Try
     End Sub
-
-    Private Function Swap_Print_Font(ByVal Old_Font As Font, ByVal New_Font As Font) As Font
-        If Old_Font IsNot Nothing Then Old_Font.Dispose()
-        Return New_Font
-    End Function
 
 End Class

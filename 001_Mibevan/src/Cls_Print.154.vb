@@ -1508,6 +1508,7 @@ Partial Public Class Cls_Print
         End Try
     End Sub
 
+    ''' <summary>Draws the text with a font made for this one string, then disposes the font.</summary>
     Private Sub Draw_With_Temp_Font(G As Graphics, Text As String, Fnt As Font, Br As Brush, Rect As Rectangle, Sf As StringFormat)
         Using Fnt
             G.DrawString(Text, Fnt, Br, Rect, Sf)

@@ -869,14 +869,7 @@ Partial Public Class Cls_Print
                 ' PaperSize 1169 and two messages the limit is 1169 - 15 * 14 = 959. The note's
                 ' extra height and one row for each sub-line below the name are added so that they
                 ' do not cross the limit.
-                Dim Sub_Lines As Integer = 0
-                If Printstr_Variant_Name <> "" Then Sub_Lines += 1
-                If Str_Note <> "" Then Sub_Lines += 1
-                If Serial_IMEI_No <> "" Then Sub_Lines += 1
-                If Serial_Battery_No <> "" Then Sub_Lines += 1
-                If Serial_Charger_No <> "" Then Sub_Lines += 1
-                If Serial_Serial_No <> "" Then Sub_Lines += 1
-                If Str_Batch_No <> "" Or Str_Exp_Date <> "" Then Sub_Lines += 1
+                Dim Sub_Lines As Integer = Count_Filled(Printstr_Variant_Name, Str_Note, Serial_IMEI_No, Serial_Battery_No, Serial_Charger_No, Serial_Serial_No, Str_Batch_No & Str_Exp_Date)
                 If (Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Mobile) And Val(Warranty_Month) > 0 Then Sub_Lines += 1
                 If (Installed_Business_Type = Relax_Business_Type.AutoMobile Or Installed_Business_Type = Relax_Business_Type.Tyres_Wheels) And Str_Part_No <> "0" Then Sub_Lines += 1
                 If Pos_top + Note_Count + (Sub_Lines * CommonFontHeight) >= PaperSize - (CommonFontHeight * (12 + Message_Cnt)) Then

@@ -1004,4 +1004,12 @@ Partial Public Class Cls_Print
         Get_Item_Eancode = New DataView(Con_DataSet.Tables("MasterEancode_List"), "", "Item_code", DataViewRowState.CurrentRows)
     End Function
 
+    ''' <summary>
+    ''' The number of texts that are not blank: the sub-lines (variant, note, serial, batch) an
+    ''' item prints below its name, which the page-break tests count.
+    ''' </summary>
+    Private Function Count_Filled(ByVal ParamArray Texts() As String) As Integer
+        Return Texts.Count(Function(Text) Text <> "")
+    End Function
+
 End Class
