@@ -26,6 +26,8 @@ Public Class Offer_Tests
     ''' </summary>
     Private Shared Sub Define_Offer(ByVal To_Date As Date)
         Start()
+        ' The user's rights that the screen's F keys ask about, as the login loads them (FrmMain.Start).
+        Set_Role_Rights()
         Remove_Offer()
         Using Frm As New FrmOffers With {.Transaction_Type = ClsTransaction.Transaction.Nt_Offer_Master, .Offer_Offer_Type = FrmOffers.Enum_Offer_Type.OT_Product}
             Frm.Show()
@@ -63,6 +65,8 @@ Public Class Offer_Tests
     ''' </summary>
     Private Shared Sub Define_Bill_Offer(Optional ByVal Reward As String = "Percentage Off", Optional ByVal Value As String = "10")
         Start()
+        ' The user's rights that the screen's F keys ask about, as the login loads them (FrmMain.Start).
+        Set_Role_Rights()
         Remove_Offer(Bill_Offer_Name)
         Using Frm As New FrmOffers With {.Transaction_Type = ClsTransaction.Transaction.Nt_Offer_Master, .Offer_Offer_Type = FrmOffers.Enum_Offer_Type.OT_Bill}
             Frm.Show()
