@@ -31,12 +31,15 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("SessSettle_Print_Dtl", False)
         Con.Remove_DataTable("SessSettle_Print_Sales", False)
         Con.Remove_DataTable("SessSettle_Print_Paym", False)
+        Con.Remove_DataTable("SessSettle_Print_Tender", False)
+        Con.Remove_DataTable("SessSettle_Print_IntCat", False)
 
         Dv_Head.Dispose()
         Dv_Tender.Dispose()
         Dv_Dtl.Dispose()
         Dv_Sales.Dispose()
         Dv_Paym.Dispose()
+        Dv_Category.Dispose()
 
     End Sub
 
