@@ -58,8 +58,8 @@ Partial Public Class Cls_Print
             f = "" : f = Prop_CompName
             ' A top of -999 blanks the company name, but its rectangle is still laid out.
             If Sto_Print_Ini.CompName_Top = -999 Then f = ""
-            Fnt = New System.Drawing.Font(Sto_Print_Ini.CompName_Font_Name, Sto_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If Sto_Print_Ini.CompName_Font_Bold = 0 Then Fnt = New System.Drawing.Font(Sto_Print_Ini.CompName_Font_Name, Sto_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompName_Font_Name, Sto_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If Sto_Print_Ini.CompName_Font_Bold = 0 Then Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompName_Font_Name, Sto_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' The default width is written back into Sto_Print_Ini, so it is worked out on the
             ' first page only and kept for later pages and later jobs using the same settings.
             If Sto_Print_Ini.CompName_Width = 0 Then Sto_Print_Ini.CompName_Width = Mrgn - Sto_Print_Ini.CompName_Left
@@ -74,8 +74,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, r1, sFormatC)
             End If
 
-            Fnt = New System.Drawing.Font(Sto_Print_Ini.CompAddr1_Font_Name, Sto_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If Sto_Print_Ini.CompAddr1_Font_Bold = 0 Then Fnt = New System.Drawing.Font(Sto_Print_Ini.CompAddr1_Font_Name, Sto_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr1_Font_Name, Sto_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If Sto_Print_Ini.CompAddr1_Font_Bold = 0 Then Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr1_Font_Name, Sto_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             f = Prop_CompAddr
             If Sto_Print_Ini.CompAddr1_Width = 0 Then Sto_Print_Ini.CompAddr1_Width = Mrgn - Sto_Print_Ini.CompAddr1_Left
             r1 = New Rectangle(Sto_Print_Ini.CompAddr1_Left, Sto_Print_Ini.CompAddr1_Top, Sto_Print_Ini.CompAddr1_Width, Sto_Print_Ini.CompAddr1_Height)
@@ -87,8 +87,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, r1, sFormatC)
             End If
 
-            Fnt = New System.Drawing.Font(Sto_Print_Ini.CompAddr2_Font_Name, Sto_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If Sto_Print_Ini.CompAddr2_Font_Bold = 0 Then Fnt = New System.Drawing.Font(Sto_Print_Ini.CompAddr2_Font_Name, Sto_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr2_Font_Name, Sto_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If Sto_Print_Ini.CompAddr2_Font_Bold = 0 Then Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr2_Font_Name, Sto_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             f = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
             If Sto_Print_Ini.CompAddr2_Width = 0 Then Sto_Print_Ini.CompAddr2_Width = Mrgn - Sto_Print_Ini.CompAddr2_Left
             r1 = New Rectangle(Sto_Print_Ini.CompAddr2_Left, Sto_Print_Ini.CompAddr2_Top, Sto_Print_Ini.CompAddr2_Width, Sto_Print_Ini.CompAddr2_Height)
@@ -102,7 +102,7 @@ Partial Public Class Cls_Print
             ' The GSTin line is placed one LineHeight below the top of the second address
             ' rectangle, whatever that rectangle's height.
             CurX = 0 : CurY = r1.Y
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             f = "GSTin : " & Prop_CompTin.Trim
             CurY = CurY + LineHeight
             r1 = New Rectangle(CurX, CurY, Mrgn, LineHeight)
@@ -114,7 +114,7 @@ Partial Public Class Cls_Print
             CurY = CurY + (LineHeight * 2)
             f = "STOCK TRANSFER OUT"
             r1 = New Rectangle(CurX, CurY, Mrgn, LineHeight)
-            Fnt = New System.Drawing.Font(PrintFontName, 9, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 9, FontStyle.Bold))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, r1, sFormatC)
 
             CurY = CurY + (LineHeight * 2)
@@ -135,71 +135,71 @@ Partial Public Class Cls_Print
 
                 R6 = New Rectangle(P1.Left, P1.Top, P1.Width * 0.2, P1.Height)
                 f = "Name"
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R6, sFormat)
                 P2 = New Rectangle(R6.Left + R6.Width, R6.Top, P1.Width * 0.8, R6.Height)
                 f = Dv_Branch(0)("Branch_Name").ToString
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
 
                 R7 = New Rectangle(R6.Left, R6.Top + R6.Height, R6.Width, R6.Height)
                 f = "Address"
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormat)
                 P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
                 f = Dv_Branch(0)("Branch_Address_1").ToString
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
 
                 If Dv_Branch(0)("Branch_Address_2").ToString <> String.Empty Then
                     R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
                     f = ""
-                    Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                    Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                     ' An empty label keeps the label and value columns stepping down together.
                     e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormat)
                     P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
                     f = Dv_Branch(0)("Branch_Address_2").ToString
-                    Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                    Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                     e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
                 End If
 
                 If Dv_Branch(0)("Branch_Address_3").ToString <> String.Empty Then
                     R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
                     f = ""
-                    Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                    Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                     e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormat)
                     P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
                     f = Dv_Branch(0)("Branch_Address_3").ToString
-                    Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                    Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                     e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
                 End If
 
                 R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
                 f = "Place"
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormat)
                 P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
                 f = Dv_Branch(0)("Branch_Place").ToString
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
 
                 R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
                 f = "City"
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormat)
                 P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
                 f = Dv_Branch(0)("Branch_City").ToString
                 If Dv_Branch(0)("Branch_PinCode").ToString <> String.Empty Then f = f & ", " & Dv_Branch(0)("Branch_PinCode").ToString
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
 
                 R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
                 f = "Phone"
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormat)
                 P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
                 f = Dv_Branch(0)("Branch_Phone_1").ToString
-                Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+                Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormat)
                 ' The branch block has at least five rows against four in the STO block on the
                 ' right, so moving CurY below it clears both. With no branch row, CurY stays at
@@ -212,46 +212,46 @@ Partial Public Class Cls_Print
             Pn.DashStyle = DashStyle.Solid : Pn.Color = Color.Black
             e.Graphics.FillRectangle(Pn.Brush, R1)
             f = "STO Details"
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.White, R1, sFormatR)
 
             P1 = New Rectangle(P1.Left + P1.Width, P1.Top, P1.Width, P1.Height)
 
             R7 = New Rectangle(P1.Left, P1.Top, P1.Width * 0.75, P1.Height)
             f = "Sto Date"
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormatR)
             P2 = New Rectangle(R7.Left + R7.Width, R7.Top, P1.Width * 0.25, R7.Height)
             ' Dv_Head must hold at least one row, since every STO field is read from row 0.
             f = Format(Dv_Head(0)("Sto_Date"), "dd/MM/yyyy")
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormatR)
 
             R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
             f = "Sto Number"
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormatR)
             P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
             f = Dv_Head(0)("Sto_Ref_No").ToString
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormatR)
 
             R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
             f = "Sto Amount"
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormatR)
             P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
             f = Format(Val(Dv_Head(0)("Sto_Net_Amt").ToString), Format_AmtWithPaise)
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormatR)
 
             R7 = New Rectangle(R7.Left, R7.Top + R7.Height, R7.Width, R7.Height)
             f = "User "
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, R7, sFormatR)
             P2 = New Rectangle(P2.Left, P2.Top + P2.Height, P2.Width, P2.Height)
             f = Dv_Head(0)("User_Id").ToString
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, P2, sFormatR)
 
             e.Graphics.DrawLine(Pens.Gray, CurX, CurY, Mrgn, CurY)
@@ -269,7 +269,7 @@ Partial Public Class Cls_Print
             R10 = New Rectangle(R9.Left + R9.Width, R9.Top, Mrgn * 0.09, LineHeight)
             P3 = New Rectangle(R10.Left + R10.Width, R10.Top, Mrgn * 0.14, LineHeight)
 
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
 
             e.Graphics.DrawString("Sno", Fnt, Brushes.Black, R1, sFormat)
             e.Graphics.DrawString("Code", Fnt, Brushes.Black, R2, sFormat)
@@ -292,7 +292,7 @@ Partial Public Class Cls_Print
             Hd_Net_Amt = Val(Dv_Head(0)("Sto_Net_Amt").ToString & "")
             Hd_Vat_Amt = Val(Dv_Head(0)("Sto_Vat_Amt").ToString & "")
 
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             LineHeight = 15
             For CurRow = More_Page_CurRow To Dv_Dtl.Count - 1
                 ' Val returns 0 for an empty or non-numeric value, so a null field counts as zero.
@@ -336,11 +336,12 @@ Partial Public Class Cls_Print
 
                 'row skip and current position
                 CurY = R3.Top + R3.Height + 2
-                ' Break once the next row's top comes within three line heights of the paper
-                ' height, which is in hundredths of an inch. The row is not drawn and its quantity
+                ' Break once the next row would reach the footer line, four line heights above the
+                ' paper height, which is in hundredths of an inch. The row is not drawn and its quantity
                 ' is not yet added. Setting HasMorePages makes the framework call this handler
-                ' again for a fresh page.
-                If CurY >= CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - (LineHeight * 3) Then
+                ' again for a fresh page. A page's first row is always drawn, so a roll sized to its
+                ' rows cannot break on the same row forever.
+                If CurRow > More_Page_CurRow AndAlso CurY + 2 + Math.Max(LineHeight, Sto_Print_Ini.LineItemHeight) > CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - (LineHeight * 4) Then
                     e.HasMorePages = True
                     ' The next page restarts at this same row. More_Page_Sno is one less because
                     ' RowSno was already advanced for the row left undrawn.
@@ -352,7 +353,7 @@ Partial Public Class Cls_Print
                 End If
 
                 R1 = New Rectangle(CurX, CurY + 2, Mrgn * 0.04, LineHeight)
-                R2 = New Rectangle(R1.Left + R1.Width, R1.Top, Mrgn * 0.07, LineHeight)
+                R2 = New Rectangle(R1.Left + R1.Width, R1.Top, Mrgn * 0.06, LineHeight)
                 ' The description cell takes its height from LineItemHeight, and the next row's
                 ' top is worked out from this cell, so it sets the row pitch. Example: with
                 ' LineItemHeight 15, each row starts 15 + 2 + 2 = 19 units below the last.
@@ -362,7 +363,7 @@ Partial Public Class Cls_Print
                 R5 = New Rectangle(R4.Left + R4.Width, R4.Top, Mrgn * 0.09, LineHeight)
                 R9 = New Rectangle(R5.Left + R5.Width, R5.Top, Mrgn * 0.09, LineHeight)
                 R10 = New Rectangle(R9.Left + R9.Width, R9.Top, Mrgn * 0.09, LineHeight)
-                P3 = New Rectangle(R10.Left + R10.Width, R10.Top, Mrgn * 0.13, LineHeight)
+                P3 = New Rectangle(R10.Left + R10.Width, R10.Top, Mrgn * 0.14, LineHeight)
 
                 e.Graphics.DrawString(RowSno, Fnt, Brushes.Black, R1, sFormat)
                 e.Graphics.DrawString(Cur_Item_Id, Fnt, Brushes.Black, R2, sFormat)
@@ -402,14 +403,14 @@ Partial Public Class Cls_Print
 
             e.Graphics.DrawString("Total", Fnt, Brushes.Black, P2, sFormatR)
 
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Bold))
             ' Tot_Qty prints with default number formatting, not the per-item decimals.
             e.Graphics.DrawString(Tot_Qty, Fnt, Brushes.Black, P3, sFormatR)
             ' The amount total is the header's net amount, not a sum of the printed lines. Its 20%
             ' box ends at the right edge, like the Amount column.
             e.Graphics.DrawString(Format(Hd_Net_Amt, Format_AmtWithPaise), Fnt, Brushes.Black, P10, sFormatR)
 
-            Fnt = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             ' This runs Bottom_Skip + 1 times because the range includes 0.
             For K = 0 To Sto_Print_Ini.Bottom_Skip
                 CurY = CurY + LineHeight
@@ -425,6 +426,8 @@ Partial Public Class Cls_Print
             ' HasMorePages stays False after an error, so the job ends with this page.
             ShowErrorMsg("Printing", "Print_PrintPage_Sto_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
         Finally
+            If Fnt IsNot Nothing Then Fnt.Dispose()
+            Pn.Dispose() : sFormat.Dispose() : sFormatR.Dispose() : sFormatC.Dispose()
         End Try
     End Sub
 
