@@ -145,6 +145,8 @@ Partial Public Class Cls_Print
                 Ls_Print_Ref_Total_Amount = Format(Val(Dv_Dtl.Item(j).Item("Due_Ref_Amt").ToString & "") * V_Sign, Format_AmtWithPaise)
 
                 ' The filter is replaced on every row and is still set after the loop ends.
+                Ls_Ref_No = ""
+                Ls_Ref_Date = ""
                 Dv_AdjustTranDtl.RowFilter = "Tran_Type = " & L_Ref_Type & " and No = " & L_Ref_No
                 If Dv_AdjustTranDtl.Count > 0 Then
                     Ls_Ref_No = Trim(Dv_AdjustTranDtl.Item(0).Item("Ref_No").ToString & "") & "/" & Trim(Dv_AdjustTranDtl.Item(0).Item("Ctr_Code").ToString)
