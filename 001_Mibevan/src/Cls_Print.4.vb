@@ -229,6 +229,8 @@ Partial Public Class Cls_Print
                 PayRefNo = Val(Dv_Dtl(N_Count)("Out_Ref_No").ToString)
                 WkAmount = Format(Val(Dv_Dtl(N_Count)("Out_Ref_Amt").ToString) * Sign, Format_AmtWithPaise)
 
+                Ref_No = ""
+                PayTransDate = ""
                 Dv_AdjustTranDtl.RowFilter = "Tran_Type = " & Tran_Type & " and No = " & PayRefNo
                 If Dv_AdjustTranDtl.Count > 0 Then
                     Ref_No = Trim(Dv_AdjustTranDtl(0)("Ref_No").ToString)
