@@ -112,7 +112,7 @@ Partial Public Class Cls_Print
             Top_Start = Rect_Area.Y
             Top_Start = Top_Start + Line_Height
             Line_Height = 30
-            Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size + 9, System.Drawing.FontStyle.Bold)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size + 9, System.Drawing.FontStyle.Bold))
             prn_HdrStr = Trim(Dv_Head(0).Item("Bill_Ref_No").ToString)
             Top_Start = Top_Start + Line_Height
             Rect_Area = New Rectangle(Left_Start, Top_Start, Pbm_Width * 0.35, Line_Height)
@@ -120,12 +120,12 @@ Partial Public Class Cls_Print
             Pen_Rect.Color = Color.Black
             ' Pen.Brush takes the pen's current color, so the color must be set before each fill.
             ' Here the fill is black and the reference is drawn in white on top.
-            e.Graphics.FillRectangle(Pen_Rect.Brush, Rect_Area)
+            Fill_Rect_With_Pen(e.Graphics, Pen_Rect, Rect_Area)
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.White, Rect_Area, sf3)
 
             Str_Temp_Cur = Trim(Dv_Dtl(0).Item("MaxBno").ToString)
             prn_HdrStr = Str_Temp_Cur.Trim()
-            Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size + 4, System.Drawing.FontStyle.Regular)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size + 4, System.Drawing.FontStyle.Regular))
             Rect_Area = New Rectangle(Pbm_Width - Pbm_Width * 0.35, Top_Start, Pbm_Width * 0.35, Line_Height)
             Pen_Rect.Color = Color.Gray
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
@@ -145,7 +145,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf2)
 
 
-            Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
 
             Line_Height = 22
             Top_Start = Rect_Area.Top + Rect_Area.Height + 5
@@ -157,7 +157,7 @@ Partial Public Class Cls_Print
             Pen_Rect.Color = Color.LightGray
             ' The label cells are filled light gray first and then outlined in black. The value
             ' cells get only a gray outline.
-            e.Graphics.FillRectangle(Pen_Rect.Brush, Rect_Area)
+            Fill_Rect_With_Pen(e.Graphics, Pen_Rect, Rect_Area)
             Pen_Rect.Color = Color.Black
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf1)
@@ -171,7 +171,7 @@ Partial Public Class Cls_Print
             prn_HdrStr = "Time"
             Rect_Area = New Rectangle(Rect_Area.Left + Rect_Area.Width, Top_Start, Pbm_Width * 0.21, Line_Height)
             Pen_Rect.Color = Color.LightGray
-            e.Graphics.FillRectangle(Pen_Rect.Brush, Rect_Area)
+            Fill_Rect_With_Pen(e.Graphics, Pen_Rect, Rect_Area)
             Pen_Rect.Color = Color.Black
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf1)
@@ -189,7 +189,7 @@ Partial Public Class Cls_Print
             ' The Table row uses 21%, 30%, 23% and 26%, which also adds to 100%.
             Rect_Area = New Rectangle(Left_Start, Top_Start, Pbm_Width * 0.21, Line_Height)
             Pen_Rect.Color = Color.LightGray
-            e.Graphics.FillRectangle(Pen_Rect.Brush, Rect_Area)
+            Fill_Rect_With_Pen(e.Graphics, Pen_Rect, Rect_Area)
             Pen_Rect.Color = Color.Black
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf1)
@@ -205,12 +205,12 @@ Partial Public Class Cls_Print
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
             ' The table number is drawn in a larger bold font, 16 point, so it stands out from the
             ' 12-point labels.
-            e.Graphics.DrawString(prn_HdrStr, New Font(Font_StyleNm, 16, System.Drawing.FontStyle.Bold), Brushes.Black, Rect_Area, sf1)
+            Draw_With_Temp_Font(e.Graphics, prn_HdrStr, New Font(Font_StyleNm, 16, System.Drawing.FontStyle.Bold), Brushes.Black, Rect_Area, sf1)
 
             prn_HdrStr = "Steward"
             Rect_Area = New Rectangle(Rect_Area.Left + Rect_Area.Width, Top_Start, Pbm_Width * 0.23, Line_Height)
             Pen_Rect.Color = Color.LightGray
-            e.Graphics.FillRectangle(Pen_Rect.Brush, Rect_Area)
+            Fill_Rect_With_Pen(e.Graphics, Pen_Rect, Rect_Area)
             Pen_Rect.Color = Color.Black
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf1)
@@ -224,15 +224,16 @@ Partial Public Class Cls_Print
             Rect_Area = New Rectangle(Rect_Area.Left + Rect_Area.Width, Top_Start, Pbm_Width * 0.26, Line_Height)
             Pen_Rect.Color = Color.Gray
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
-            e.Graphics.DrawString(prn_HdrStr, New Font(Font_StyleNm, 14, System.Drawing.FontStyle.Bold), Brushes.Black, Rect_Area, sf1)
+            Draw_With_Temp_Font(e.Graphics, prn_HdrStr, New Font(Font_StyleNm, 14, System.Drawing.FontStyle.Bold), Brushes.Black, Rect_Area, sf1)
 
             Top_Start = Rect_Area.Top + Rect_Area.Height + 10
             Rect_Area = New Rectangle(Left_Start, Top_Start, Pbm_Width, Line_Height)
+            Dtl_Rect = New Rectangle(Left_Start, Top_Start, Pbm_Width, Line_Height)
             Pen_Rect.Color = Color.LightGray
-            e.Graphics.FillRectangle(Pen_Rect.Brush, Rect_Area)
+            Fill_Rect_With_Pen(e.Graphics, Pen_Rect, Rect_Area)
             Pen_Rect.Color = Color.Gray
             e.Graphics.DrawRectangle(Pen_Rect, Rect_Area)
-            Fnt_Head_Bold = New Font(Font_StyleNm, 14, System.Drawing.FontStyle.Bold)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, 14, System.Drawing.FontStyle.Bold))
             ' The three columns are 17%, 73% and 10% of the width and must add up to 100%.
             ' DescRect holds the quantity, BnoRect the item name, and QtyRect the batch number or
             ' the "Free" tag.
@@ -248,7 +249,7 @@ Partial Public Class Cls_Print
 
             total_Qty = Val(Dv_Head(0).Item("Bill_Total_Qty").ToString & "")
             total_Qty = 0
-            Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
             ' The item row height comes from the KOT settings. The header rows above use fixed
             ' heights.
             Line_Height = KOT_Print_Ini.LineItemHeight
@@ -341,9 +342,9 @@ Partial Public Class Cls_Print
                         BnoRect = New Rectangle(DescRect.Left + DescRect.Width, DescRect.Top, Pbm_Width * 0.73, Line_Height)
                         QtyRect = New Rectangle(BnoRect.Left + BnoRect.Width, BnoRect.Top, Pbm_Width * 0.1, Line_Height)
 
-                        Fnt_Normal = New Font(Fnt_Head_Bold.Name, Fnt_Head_Bold.Size, Fnt_Head_Bold.Style)
-                        Fnt_Inv_Line_Item_Bold = New Font(Fnt_Head_Bold.Name, Fnt_Head_Bold.Size, Fnt_Head_Bold.Style)
-                        Fnt_Rate = New Font(Fnt_Head_Bold.Name, Fnt_Head_Bold.Size, Fnt_Head_Bold.Style)
+                        Fnt_Normal = Fnt_Head_Bold
+                        Fnt_Inv_Line_Item_Bold = Fnt_Head_Bold
+                        Fnt_Rate = Fnt_Head_Bold
 
                         If Dcpt_Qty > 0 Then
 
@@ -356,7 +357,7 @@ Partial Public Class Cls_Print
                                 tempStr = "C " & tempStr
                             End If
                             If Lang_short_Name <> "" Then
-                                e.Graphics.DrawString(Lang_short_Name, New Font(Prop_Regional_Langauge, KOT_Print_Ini.Language_Font_Size, Fnt_Head_Bold.Style), Brushes.Black, BnoRect, sf1)
+                                Draw_With_Temp_Font(e.Graphics, Lang_short_Name, New Font(Prop_Regional_Langauge, KOT_Print_Ini.Language_Font_Size, Fnt_Head_Bold.Style), Brushes.Black, BnoRect, sf1)
                             Else
                                 e.Graphics.DrawString(tempStr1, Fnt_Normal, Brushes.Black, BnoRect, sf1)
                             End If
@@ -364,7 +365,7 @@ Partial Public Class Cls_Print
                             If Trim(Dv_Dtl(0).Item("MaxBno").ToString) <> Val(Dv_Dtl(tmpcntr1).Item("Bill_Ord_No").ToString & "") Then
 
                                 prn_HdrStr = Val(Dv_Dtl(tmpcntr1).Item("Bill_Ord_No").ToString & "")
-                                e.Graphics.DrawString(prn_HdrStr, New Font(Font_StyleNm, 10, System.Drawing.FontStyle.Regular), Brushes.Black, QtyRect, sf2)
+                                Draw_With_Temp_Font(e.Graphics, prn_HdrStr, New Font(Font_StyleNm, 10, System.Drawing.FontStyle.Regular), Brushes.Black, QtyRect, sf2)
 
                             End If
 
@@ -373,19 +374,19 @@ Partial Public Class Cls_Print
                             If Msg_Frmt <> "" Then
                                 Top_Start = DescRect.Top + DescRect.Height
                                 DescRect = New Rectangle(Left_Start, Top_Start, Pbm_Width, Line_Height)
-                                e.Graphics.DrawString(Msg_Frmt, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular), Brushes.Black, DescRect, sf3)
+                                Draw_With_Temp_Font(e.Graphics, Msg_Frmt, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular), Brushes.Black, DescRect, sf3)
 
                             End If
 
                         ElseIf Dcpt_Aux_Qty > 0 And Dcpt_Qty = 0 Then
                             tempStr = Format(Dcpt_Aux_Qty, IIf(Dcpt_Decimal = 0, "#0", "#0." & New String("0", Dcpt_Decimal)))
                             If Lang_short_Name <> "" Then
-                                e.Graphics.DrawString(Lang_short_Name, New Font(Prop_Regional_Langauge, KOT_Print_Ini.Language_Font_Size, System.Drawing.FontStyle.Bold), Brushes.Black, BnoRect, sf1)
+                                Draw_With_Temp_Font(e.Graphics, Lang_short_Name, New Font(Prop_Regional_Langauge, KOT_Print_Ini.Language_Font_Size, System.Drawing.FontStyle.Bold), Brushes.Black, BnoRect, sf1)
                             Else
-                                e.Graphics.DrawString(tempStr1, New Font(Fnt_Normal.Name, Fnt_Normal.Size, System.Drawing.FontStyle.Bold), Brushes.Black, BnoRect, sf1)
+                                Draw_With_Temp_Font(e.Graphics, tempStr1, New Font(Fnt_Normal.Name, Fnt_Normal.Size, System.Drawing.FontStyle.Bold), Brushes.Black, BnoRect, sf1)
                             End If
-                            e.Graphics.DrawString(tempStr, New Font(Fnt_Inv_Line_Item_Bold.Name, Fnt_Inv_Line_Item_Bold.Size, System.Drawing.FontStyle.Bold), Brushes.Black, DescRect, sf3)
-                            e.Graphics.DrawString("Free", New Font(Fnt_Rate.Name, Fnt_Rate.Size + 1, System.Drawing.FontStyle.Bold), Brushes.Black, QtyRect, sf2)
+                            Draw_With_Temp_Font(e.Graphics, tempStr, New Font(Fnt_Inv_Line_Item_Bold.Name, Fnt_Inv_Line_Item_Bold.Size, System.Drawing.FontStyle.Bold), Brushes.Black, DescRect, sf3)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Fnt_Rate.Name, Fnt_Rate.Size + 1, System.Drawing.FontStyle.Bold), Brushes.Black, QtyRect, sf2)
                         End If
 
                         ' An item with both ordered and free quantity gets an extra 15-pixel "Free
@@ -399,8 +400,8 @@ Partial Public Class Cls_Print
                             BnoRect = New Rectangle(BnoRect.Left, DescRect.Top, BnoRect.Width, 15)
                             QtyRect = New Rectangle(QtyRect.Left, BnoRect.Top, QtyRect.Width, 15)
                             prn_HdrStr = "Free Qty"
-                            e.Graphics.DrawString(prn_HdrStr, New Font(Fnt_Normal.Name, Fnt_Normal.Size + 1, System.Drawing.FontStyle.Bold), Brushes.Black, BnoRect, sf1)
-                            e.Graphics.DrawString(tempStr, New Font(Fnt_Inv_Line_Item_Bold.Name, Fnt_Inv_Line_Item_Bold.Size + 1, System.Drawing.FontStyle.Bold), Brushes.Black, DescRect, sf3)
+                            Draw_With_Temp_Font(e.Graphics, prn_HdrStr, New Font(Fnt_Normal.Name, Fnt_Normal.Size + 1, System.Drawing.FontStyle.Bold), Brushes.Black, BnoRect, sf1)
+                            Draw_With_Temp_Font(e.Graphics, tempStr, New Font(Fnt_Inv_Line_Item_Bold.Name, Fnt_Inv_Line_Item_Bold.Size + 1, System.Drawing.FontStyle.Bold), Brushes.Black, DescRect, sf3)
 
                         End If
 
@@ -457,24 +458,24 @@ Partial Public Class Cls_Print
                         BnoRect = New Rectangle(DescRect.Left + DescRect.Width, DescRect.Top, Pbm_Width * 0.73, Line_Height)
                         QtyRect = New Rectangle(BnoRect.Left + BnoRect.Width, BnoRect.Top, Pbm_Width * 0.1, Line_Height)
 
-                        Fnt_Normal = New Font(Fnt_Head_Bold.Name, Fnt_Head_Bold.Size, Fnt_Head_Bold.Style)
-                        Fnt_Inv_Line_Item_Bold = New Font(Fnt_Head_Bold.Name, Fnt_Head_Bold.Size, Fnt_Head_Bold.Style)
-                        Fnt_Rate = New Font(Fnt_Head_Bold.Name, Fnt_Head_Bold.Size, Fnt_Head_Bold.Style)
+                        Fnt_Normal = Fnt_Head_Bold
+                        Fnt_Inv_Line_Item_Bold = Fnt_Head_Bold
+                        Fnt_Rate = Fnt_Head_Bold
 
                         If Dcpt_Qty > 0 Then
 
                             If Lang_short_Name <> "" Then
-                                e.Graphics.DrawString(Lang_short_Name, New Font(Prop_Regional_Langauge, KOT_Print_Ini.Language_Font_Size, Fnt_Head_Bold.Style), Brushes.Black, BnoRect, sf1)
+                                Draw_With_Temp_Font(e.Graphics, Lang_short_Name, New Font(Prop_Regional_Langauge, KOT_Print_Ini.Language_Font_Size, Fnt_Head_Bold.Style), Brushes.Black, BnoRect, sf1)
                             Else
                                 e.Graphics.DrawString(tempStr1, Fnt_Normal, Brushes.Black, BnoRect, sf1)
                             End If
 
-                            e.Graphics.DrawString("Void", New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold), Brushes.Black, DescRect, sf3)
-                            e.Graphics.DrawString(Val(row_Cntr), New Font(Font_StyleNm, 10, System.Drawing.FontStyle.Regular), Brushes.Black, QtyRect, sf2)
+                            Draw_With_Temp_Font(e.Graphics, "Void", New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold), Brushes.Black, DescRect, sf3)
+                            Draw_With_Temp_Font(e.Graphics, Val(row_Cntr), New Font(Font_StyleNm, 10, System.Drawing.FontStyle.Regular), Brushes.Black, QtyRect, sf2)
                             If Msg_Frmt <> "" Then
                                 Top_Start = DescRect.Top + DescRect.Height
                                 DescRect = New Rectangle(Left_Start, Top_Start, Pbm_Width, Line_Height)
-                                e.Graphics.DrawString(Msg_Frmt, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular), Brushes.Black, DescRect, sf3)
+                                Draw_With_Temp_Font(e.Graphics, Msg_Frmt, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular), Brushes.Black, DescRect, sf3)
 
                             End If
 
@@ -514,18 +515,18 @@ Partial Public Class Cls_Print
                 End If
                 prn_HdrStr = tempStr
                 DescRect = New Rectangle(DescRect.Left + DescRect.Width, Top_Start, Pbm_Width * 0.5 * 0.6, Line_Height)
-                Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold)
+                Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold))
                 If KOT_Print_Ini.Print_Tot_Qty Then
                     e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, DescRect, sf1)
 
                 End If
                 prn_HdrStr = "Items : "
                 DescRect = New Rectangle(DescRect.Left + DescRect.Width, Top_Start, Pbm_Width * 0.5 * 0.4, Line_Height)
-                Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+                Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
                 e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, DescRect, sf1)
                 prn_HdrStr = CStr(disp_SerialNo)
                 DescRect = New Rectangle(DescRect.Left + DescRect.Width, Top_Start, Pbm_Width * 0.5 * 0.6, Line_Height)
-                Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold)
+                Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold))
                 e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, DescRect, sf1)
             End If
 
@@ -545,16 +546,16 @@ Partial Public Class Cls_Print
                     Summary_Rect = New Rectangle(DescRect.Left + DescRect.Width, DescRect.Top, Pbm_Width - DescRect.Width, Line_Height * 2)
 
                     prn_HdrStr = "Note"
-                    Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold)
+                    Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold))
                     Pen_Rect.Color = Color.Gray
                     e.Graphics.DrawRectangle(Pen_Rect, DescRect)
                     e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, DescRect, sf1)
 
                     prn_HdrStr = Dv_Note(0).Item("Bill_Note").ToString
-                    Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size + 1, System.Drawing.FontStyle.Bold)
+                    Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size + 1, System.Drawing.FontStyle.Bold))
                     e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Summary_Rect, sf1)
 
-                    Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+                    Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
                     Top_Start = Rect_Area.Top + Rect_Area.Height
 
                 End If
@@ -572,7 +573,7 @@ Partial Public Class Cls_Print
                 ordertype = Val(Dv_Order_Type(ordertype_ind).Item("Order_Parent_Type").ToString & "")
 
             End If
-            Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Bold))
             ' The order type sits in the left half and the table is right-aligned in the right
             ' half. Top_Start is not advanced here, so the customer block skips down two lines
             ' itself.
@@ -587,7 +588,7 @@ Partial Public Class Cls_Print
                 prn_HdrStr = "Table: " & Dv_Table_Mast(ordertype_ind).Item("Table_ID").ToString & ""
             End If
             e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Summary_Rect, sf2)
-            Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+            Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
 
             If Val(ordertype) = 2 Then 'TABLE BASE
 
@@ -600,7 +601,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf1)
                         Top_Start = Top_Start + Line_Height
                     End If
-                    Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+                    Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
 
                     ' The phone number depends on the sales print setting, not the KOT setting.
                     If Sales_Print_Ini.Print_Cust_Phone Then
@@ -624,7 +625,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(prn_HdrStr, Fnt_Head_Bold, Brushes.Black, Rect_Area, sf1)
                         Top_Start = Top_Start + Line_Height
                     End If
-                    Fnt_Head_Bold = New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular)
+                    Fnt_Head_Bold = Replace_Print_Font(Fnt_Head_Bold, New Font(Font_StyleNm, Font_Size, System.Drawing.FontStyle.Regular))
 
                     If Sales_Print_Ini.Print_Cust_Phone Then
                         If Dv_Cust(0).Item("Cust_Mobile").ToString <> String.Empty Then
@@ -658,8 +659,18 @@ Partial Public Class Cls_Print
             ' includes an empty Dv_Head or Dv_Dtl, a missing column, or a bad batch number.
             ShowErrorMsg("Printing", "Print_PrintPage_Kot_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
         Finally
-
+            If Fnt_Head_Bold IsNot Nothing Then Fnt_Head_Bold.Dispose()
+            Pen_Rect.Dispose()
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills the area with the pen's colour and disposes the brush that Pen.Brush creates.
+    ''' </summary>
+    Private Sub Fill_Rect_With_Pen(ByVal Gr As Graphics, ByVal Pn As Pen, ByVal Area As Rectangle)
+        Using Fill_Brush As Brush = Pn.Brush
+            Gr.FillRectangle(Fill_Brush, Area)
+        End Using
     End Sub
 
 End Class
