@@ -38,7 +38,7 @@ Partial Public Class Cls_Print
         If Is_Ask_DuplicateCopy = True Then
             ' The count entered by the user replaces the computed duplicate count; the original
             ' copy is added afterwards.
-            Tot_DuplicateCopy = InputBox("Enter no of duplicate copies to print", "Duplicate Print", Tot_DuplicateCopy)
+            Tot_DuplicateCopy = Val(InputBox("Enter no of duplicate copies to print", "Duplicate Print", Tot_DuplicateCopy))
         End If
 
         ' Adds the original copy to the duplicates.
