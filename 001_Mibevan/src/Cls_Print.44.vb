@@ -179,7 +179,11 @@ Partial Public Class Cls_Print
 
 
         If ChkOffline() Then
-            Get_Sales_Print_LoyPrgHead_Dv = New DataView(Con_DataSet.Tables("Off_Tran_loyaltyprg_head"), "loyprg_cust_code = " & Val(Dv_Loyprg_Dtl(0)("loyprg_cust_code")) & " and loyprg_code = " & Val(Dv_Loyprg_Dtl(0)("loyprg_code")) & "", "", DataViewRowState.CurrentRows)
+            Dim Tbl_LoyHead As DataTable = New DataView(Con_DataSet.Tables("Off_Tran_loyaltyprg_head"), "loyprg_cust_code = " & Val(Dv_Loyprg_Dtl(0)("loyprg_cust_code")) & " and loyprg_code = " & Val(Dv_Loyprg_Dtl(0)("loyprg_code")) & "", "", DataViewRowState.CurrentRows).ToTable()
+            For Each Row_LoyHead As DataRow In Tbl_LoyHead.Rows
+                Row_LoyHead("LoyPrg_Points") = Val(Row_LoyHead("LoyPrg_Points") & "") + Val(Row_LoyHead("LoyPrg_Outlet_Points") & "")
+            Next
+            Get_Sales_Print_LoyPrgHead_Dv = New DataView(Tbl_LoyHead, "", "", DataViewRowState.CurrentRows)
         Else
             Get_Sales_Print_LoyPrgHead_Dv = New DataView(Con_DataSet.Tables("Sales_Print_LoyPrg_Head"), "", "", DataViewRowState.CurrentRows)
         End If
@@ -353,7 +357,10 @@ Partial Public Class Cls_Print
         PagePen.DashStyle = DashStyle.Solid
         ' Only the final colour matters, because the pen's brush does the fill.
         PagePen.Color = Color.White
-        e.Graphics.FillRectangle(PagePen.Brush, PageRect)
+        Using PageBrush As Brush = PagePen.Brush
+            e.Graphics.FillRectangle(PageBrush, PageRect)
+        End Using
+        PagePen.Dispose()
     End Sub
 
 End Class
