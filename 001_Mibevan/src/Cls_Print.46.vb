@@ -57,8 +57,8 @@ Partial Public Class Cls_Print
 			' drawn into a rectangle at that top, and the address block is then placed below the
 			' image.
 			If Sales_Print_Ini.CompName_Top = -999 Then PrntStr = ""
-			PrintFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-			If Sales_Print_Ini.CompName_Font_Bold = 0 Then PrintFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+			If Sales_Print_Ini.CompName_Font_Bold = 0 Then PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular))
 			' A width of 0 means the name fills the rest of the line. This value is written back
 			' into Sales_Print_Ini, so later prints keep it. For example, a width of 280 and a
 			' left of 10 give 270.
@@ -84,7 +84,7 @@ Partial Public Class Cls_Print
 				PrntTop = BlankRect.Top + BlankRect.Height
 			End If
 			PrntTop = PrntTop + PrntGap
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			PrntStr = "Token".ToUpper
 			' The heading is centred in the middle 80% of the width. With a width of 280 that is x
 			' 28 and width 224.
@@ -102,11 +102,11 @@ Partial Public Class Cls_Print
 					PrntStr = "ID"
 					' Label cell is 20% of the width, and the value takes the rest of the line.
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Id").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
@@ -114,66 +114,66 @@ Partial Public Class Cls_Print
 				If Dv_Cust.Item(0)("Cust_Name").ToString <> String.Empty Then
 					PrntStr = "Name"
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Name").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
 				If Dv_Cust.Item(0)("Cust_Address_1").ToString <> String.Empty Then
 					PrntStr = "Addr1"
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Address_1").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
 				If Dv_Cust.Item(0)("Cust_Address_2").ToString <> String.Empty Then
 					PrntStr = "Addr2"
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Address_2").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
 				If Dv_Cust.Item(0)("Cust_Address_3").ToString <> String.Empty Then
 					PrntStr = "Addr3"
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Address_3").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
 				If Dv_Cust.Item(0)("Cust_Place").ToString <> String.Empty Then
 					PrntStr = "Place"
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Place").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
 				If Dv_Cust.Item(0)("Cust_Mobile").ToString <> String.Empty Then
 					PrntStr = "Mobile"
 					BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-					PrintFont = New Font(FontName, 10, FontStyle.Bold)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea - (BlankRect.Left + BlankRect.Width), PrntGap)
 					PrntStr = Dv_Cust.Item(0)("Cust_Mobile").ToString
-					PrintFont = New Font(FontName, 10, FontStyle.Regular)
+					PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 					e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 					PrntTop = PrntTop + PrntGap
 				End If
@@ -186,7 +186,7 @@ Partial Public Class Cls_Print
 			PrntGap = 24
 			PrntStr = "No"
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			' Fill first, then border, then text, so the label is not painted over by the grey
 			' fill.
@@ -198,14 +198,14 @@ Partial Public Class Cls_Print
 			' Dv_Head must hold at least one row. Item(0) on an empty view throws and ends the
 			' page through the Catch.
 			PrntStr = Trim(Dv_Head.Item(0)("Bill_Ref_No").ToString)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 			PrntStr = "Ctr"
 			' The second pair on each row starts at half the width, giving two 20%/30% label-value
 			' pairs per row.
 			BlankRect = New Rectangle(PrnArea * 0.5, PrntTop, PrnArea * 0.2, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
 			BorderPen.Color = Color.Gray
@@ -213,14 +213,14 @@ Partial Public Class Cls_Print
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 			BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea * 0.3, PrntGap)
 			PrntStr = Trim(Dv_Head.Item(0)("Ctr_Code").ToString)
-			PrintFont = New Font(FontName, 10, FontStyle.Regular)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Regular))
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 
 			PrntTop = PrntTop + PrntGap
 			PrntStr = "Date"
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
 			BorderPen.Color = Color.Gray
@@ -228,12 +228,12 @@ Partial Public Class Cls_Print
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 			BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea * 0.3, PrntGap)
 			PrntStr = Format(Dv_Head.Item(0)("Bill_Date"), "dd/MM/yyyy")
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 			PrntStr = "Time"
 			BlankRect = New Rectangle(PrnArea * 0.5, PrntTop, PrnArea * 0.2, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
 			BorderPen.Color = Color.Gray
@@ -243,7 +243,7 @@ Partial Public Class Cls_Print
 			' hh with tt gives 12-hour time with AM/PM. A smaller font keeps it inside the 30%
 			' cell.
 			PrntStr = Format(Dv_Head.Item(0)("Bill_Time"), "hh:mm:ss tt")
-			PrintFont = New Font(FontName, 9, FontStyle.Regular)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 9, FontStyle.Regular))
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 
@@ -254,7 +254,7 @@ Partial Public Class Cls_Print
 			'Bill Amount Start
 			PrntStr = "Bill Amt"
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.4, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
 			BorderPen.Color = Color.Gray
@@ -262,13 +262,13 @@ Partial Public Class Cls_Print
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 			BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea * 0.6, PrntGap)
 			PrntStr = Format(Dv_Head.Item(0)("Bill_Net_Amt"), Format_AmtWithPaise)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatRgt)
 			PrntTop = PrntTop + PrntGap
 			PrntStr = "Received"
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.4, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
 			BorderPen.Color = Color.Gray
@@ -280,13 +280,13 @@ Partial Public Class Cls_Print
 			' 400 on credit tenders prints 600. It is left blank when the result is zero, such as
 			' a bill fully on credit.
 			If (Val(Dv_Head.Item(0)("Bill_Net_Amt")) - Val(BalAmt)) <> 0 Then PrntStr = Format((Val(Dv_Head.Item(0)("Bill_Net_Amt")) - Val(BalAmt)), Format_AmtWithPaise)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatRgt)
 			PrntTop = PrntTop + PrntGap
 			PrntStr = "Balance"
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.4, PrntGap)
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
 			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
 			BorderPen.Color = Color.Gray
@@ -294,19 +294,19 @@ Partial Public Class Cls_Print
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
 			BlankRect = New Rectangle(BlankRect.Left + BlankRect.Width, PrntTop, PrnArea * 0.6, PrntGap)
 			PrntStr = ""
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			' A non-zero balance is printed at 14 pt so it stands out. A zero balance prints
 			' nothing.
 			If BalAmt <> 0 Then
 				PrntStr = Format(BalAmt, Format_AmtWithPaise)
-				PrintFont = New Font(FontName, 14, FontStyle.Bold)
+				PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 14, FontStyle.Bold))
 			End If
 			e.Graphics.DrawLine(Pens.Gray, BlankRect.Left, BlankRect.Top + BlankRect.Height, BlankRect.Left + BlankRect.Width, BlankRect.Top + BlankRect.Height)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatRgt)
 			PrntTop = PrntTop + PrntGap
 			'Bill Amount End
 			'Footer Gap Print Start
-			PrintFont = New Font(FontName, 10, FontStyle.Bold)
+			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			' The loop runs AckBottom_Skip + 1 times, so a setting of 0 still adds one blank row
 			' of space at the bottom.
 			For BlankLine = 0 To Sales_Print_Ini.AckBottom_Skip
@@ -316,9 +316,12 @@ Partial Public Class Cls_Print
 			' Content height including one trailing gap. The roll paper length is taken from this
 			' value after a measuring pass.
 			PC_Height = PrntTop + PrntGap
+			PrintFont.Dispose()
 			'Footer Gap Print End
 		Catch Ex As Exception
 			ShowErrorMsg("Printing", "Print_PrintPage_Sales_DeliveryAck_WinPrint_Job_01", Ex)
+		Finally
+			BorderPen.Dispose()
 		End Try
 	End Sub
 
@@ -365,6 +368,8 @@ Partial Public Class Cls_Print
 		' The handler is attached only after the measuring pass, so that pass never reaches the
 		' printer.
 		AddHandler PrintDoc.PrintPage, AddressOf Print_PrintPage_Sales_DeliverySlip_WinPrint_Job_01
+		PrnGraphics.Dispose()
+		PrnBitmap.Dispose()
 		Return PrintDoc
 	End Function
 
