@@ -678,7 +678,9 @@ Partial Public Class Cls_Print
                                 If Tmp_ShortName <> "" Then
                                     ' Prop_Regional_Langauge is used here as the font family name,
                                     ' at the size from Language_Font_Size.
-                                    e.Graphics.DrawString(Tmp_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Regional.Style), Brushes.Black, DescPrtBox, StrLeft)
+                                    Using Font_Lang As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Regional.Style)
+                                        e.Graphics.DrawString(Tmp_ShortName, Font_Lang, Brushes.Black, DescPrtBox, StrLeft)
+                                    End Using
 
                                 Else
                                     e.Graphics.DrawString(Tmp_ItemName, Font_Options, Brushes.Black, DescPrtBox, StrLeft)
@@ -693,14 +695,20 @@ Partial Public Class Cls_Print
                                 '--------------------------------- GIFT --------------------------
 
                                 If Tmp_ShortName <> "" Then
-                                    e.Graphics.DrawString(Tmp_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, DescPrtBox, StrLeft)
+                                    Using Font_LangBold As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
+                                        e.Graphics.DrawString(Tmp_ShortName, Font_LangBold, Brushes.Black, DescPrtBox, StrLeft)
+                                    End Using
 
                                 Else
-                                    e.Graphics.DrawString(Tmp_ItemName, New Font(Font_Options.Name, Font_Options.Size, FontStyle.Bold), Brushes.Black, DescPrtBox, StrLeft)
+                                    Using Font_NameBold As New Font(Font_Options.Name, Font_Options.Size, FontStyle.Bold)
+                                        e.Graphics.DrawString(Tmp_ItemName, Font_NameBold, Brushes.Black, DescPrtBox, StrLeft)
+                                    End Using
 
                                 End If
 
-                                e.Graphics.DrawString("Free " & MsgVal, New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Qty_Box, StrRight)
+                                Using Font_FreeBold As New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString("Free " & MsgVal, Font_FreeBold, Brushes.Black, Qty_Box, StrRight)
+                                End Using
 
                             End If
 
