@@ -710,7 +710,9 @@ Partial Public Class Cls_Print
                                 If Item_LngShort_Name <> "" Then
                                     ' Prop_Regional_Langauge is used as the font family name, with
                                     ' the size taken from Language_Font_Size.
-                                    e.Graphics.DrawString(Item_LngShort_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_Font.Style), System.Drawing.Brushes.Black, RectDescri, strFormat)
+                                    Using Fnt_Lng As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_Font.Style)
+                                        e.Graphics.DrawString(Item_LngShort_Name, Fnt_Lng, System.Drawing.Brushes.Black, RectDescri, strFormat)
+                                    End Using
                                 Else
                                     e.Graphics.DrawString(Desc, Fnt_Descri, System.Drawing.Brushes.Black, RectDescri, strFormat)
                                 End If
@@ -721,14 +723,20 @@ Partial Public Class Cls_Print
                                 Rate_FG = Format(Disc_FG, IIf(Item_No = 0, "#0", "#0." & New String("0"c, Item_No)))
 
                                 If Item_LngShort_Name <> "" Then
-                                    e.Graphics.DrawString(Item_LngShort_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, RectDescri, strFormat)
+                                    Using Fnt_Lng_Bold As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
+                                        e.Graphics.DrawString(Item_LngShort_Name, Fnt_Lng_Bold, System.Drawing.Brushes.Black, RectDescri, strFormat)
+                                    End Using
                                 Else
-                                    e.Graphics.DrawString(Desc, New Font(Fnt_Descri.Name, Fnt_Descri.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RectDescri, strFormat)
+                                    Using Fnt_Descri_Bold As New Font(Fnt_Descri.Name, Fnt_Descri.Size, FontStyle.Bold)
+                                        e.Graphics.DrawString(Desc, Fnt_Descri_Bold, System.Drawing.Brushes.Black, RectDescri, strFormat)
+                                    End Using
                                 End If
 
                                 ' Free rows are bold and carry a "Free " prefix, for example "Free
                                 ' 2".
-                                e.Graphics.DrawString("Free " & Rate_FG, New Font(Fnt_item_code.Name, Fnt_item_code.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RectQty_Free, strFormat_Right)
+                                Using Fnt_Free_Bold As New Font(Fnt_item_code.Name, Fnt_item_code.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString("Free " & Rate_FG, Fnt_Free_Bold, System.Drawing.Brushes.Black, RectQty_Free, strFormat_Right)
+                                End Using
                             End If
 
                         End If
