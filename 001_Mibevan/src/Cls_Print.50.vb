@@ -154,11 +154,11 @@ Partial Public Class Cls_Print
                 Next
 
 
-                ' Centres the payment modes in BlankSp. Space receives a Double and rounds it to
-                ' even, so with BlankSp 46 and "Cash/Card" (9 chars) each side is 18.5, which
-                ' rounds to 18. The row is then one column short. The modes must fit in BlankSp,
+                ' Centres the payment modes in BlankSp. Any odd column goes to the right side, so
+                ' with BlankSp 46 and "Cash/Card" (9 chars) the sides are 18 and 19, filling the
+                ' row exactly. The modes must fit in BlankSp,
                 ' or Space gets a negative count and raises into the Catch.
-                TopLn += Space((BlankSp / 2) - (Len(sPayMode) / 2)) + sPayMode + Space((BlankSp / 2) - (Len(sPayMode) / 2))
+                TopLn += Space((BlankSp - Len(sPayMode)) \ 2) + sPayMode + Space(BlankSp - Len(sPayMode) - (BlankSp - Len(sPayMode)) \ 2)
                 Str_Page = Str_Page & vbCrLf & Space(16) & Trim(Str_Bill_No) & TopLn & Format(Dv_Head.Item(0).Item("Bill_Date"), "dd/MM/yyyy")
 
                 ' Fixed row count placing the customer block. Changing it moves every later row.
@@ -290,9 +290,8 @@ Partial Public Class Cls_Print
                     HSNCode = ""
 
                     ' Printed rate is the amount before VAT per unit, e.g. (118 - 18) / 2 = 50.
-                    ' With Qty 0 on free-only lines, this Double division gives NaN or Infinity
-                    ' instead of raising.
-                    Sell_Rate = (NetAmt - VatAmt) / Qty 'added WHEN PROMOTION VALUE OCCURED , INSTEAD OF PRINTING BASIC AMT
+                    ' Lines with Qty 0, such as free-only lines, keep the Bill_Selling rate.
+                    If Qty <> 0 Then Sell_Rate = (NetAmt - VatAmt) / Qty 'added WHEN PROMOTION VALUE OCCURED , INSTEAD OF PRINTING BASIC AMT
 
 
                     If Ind >= 0 Then
@@ -386,7 +385,7 @@ Partial Public Class Cls_Print
                     Bill_OtherDisc = Bill_OtherDisc + ItemDiscAmt + ItemDisc2Amt
                 Next
 
-                Dim Total_Items As Integer = Dv_Dtl.Count
+                Dim Total_Items As Integer = Cnt_Print
 
                 If Bill_ReturnAmt <> 0 Then
                     ' Net bill amount less the summed amounts of the collected lines.
@@ -415,7 +414,7 @@ Partial Public Class Cls_Print
 
 
                 ' Pads the item area to 8 rows so the totals below land at a fixed position.
-                ' Total_Items starts from Dv_Dtl.Count, voided lines included. For example, 3
+                ' Total_Items starts from Cnt_Print, voided lines excluded. For example, 3
                 ' items add 5 blank rows.
                 If Total_Items < 8 Then 'Add for Min Print items of 7 Line to avoid lesser page rendering[single printer] (19/Jan/2021)
                     For J = Total_Items + 1 To 8
