@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
         Dim dateVal As String
         Dim sixth As String
         Dim ReportWidth As Integer
-        Dim drawFont As Font
+        Dim drawFont As Font = Nothing
 
         ReportWidth = e.MarginBounds.Width
 
@@ -59,9 +59,9 @@ Partial Public Class Cls_Print
                 Loyalty_Print_Ini.CompName_Font_Size = 12
             End If
 
-            drawFont = New Font(Loyalty_Print_Ini.CompName_Font_Name, Loyalty_Print_Ini.CompName_Font_Size, FontStyle.Bold)
+            drawFont = Replace_Print_Font(drawFont, New Font(Loyalty_Print_Ini.CompName_Font_Name, Loyalty_Print_Ini.CompName_Font_Size, FontStyle.Bold))
             If Loyalty_Print_Ini.CompName_Font_Bold = 0 Then
-                drawFont = New Font(Loyalty_Print_Ini.CompName_Font_Name, Loyalty_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Loyalty_Print_Ini.CompName_Font_Name, Loyalty_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             End If
 
             If Loyalty_Print_Ini.CompName_Width = 0 Then
@@ -82,9 +82,9 @@ Partial Public Class Cls_Print
                 Loyalty_Print_Ini.CompAddr1_Font_Size = 12
             End If
 
-            drawFont = New Font(Loyalty_Print_Ini.CompAddr1_Font_Name, Loyalty_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
+            drawFont = Replace_Print_Font(drawFont, New Font(Loyalty_Print_Ini.CompAddr1_Font_Name, Loyalty_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If Loyalty_Print_Ini.CompAddr1_Font_Bold = 0 Then
-                drawFont = New Font(Loyalty_Print_Ini.CompAddr1_Font_Name, Loyalty_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Loyalty_Print_Ini.CompAddr1_Font_Name, Loyalty_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             End If
 
 
@@ -106,7 +106,7 @@ Partial Public Class Cls_Print
             ihdrleft = 0
 
             ihdrtop = printRectangle.Y
-            drawFont = New Font(Font_Name, 8.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 8.0, FontStyle.Regular))
 
             sixth = "GSTin : " & Prop_CompTin.Trim
             ihdrtop = ihdrtop + ihdrHeight
@@ -125,7 +125,7 @@ Partial Public Class Cls_Print
             ihdrtop = ihdrtop + ihdrHeight
 
             'group
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Bold)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Bold))
             sixth = "Loyalty Redeem"
             printRectangle = New Rectangle(ReportWidth * 0.25, ihdrtop, ReportWidth * 0.5, ihdrHeight)
             myPen.DashStyle = Drawing2D.DashStyle.Solid
@@ -136,7 +136,7 @@ Partial Public Class Cls_Print
 
             If Prop_Duplicate = True Then
                 sixth = "(DUPLICATE)"
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth, ihdrHeight)
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat3)
                 ihdrtop = ihdrtop + ihdrHeight
@@ -145,7 +145,7 @@ Partial Public Class Cls_Print
             'Info
 
             sixth = "No."
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.2, ihdrHeight)
             myPen.Color = Color.LightGray
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -157,14 +157,14 @@ Partial Public Class Cls_Print
             dateVal = Trim(Dv_Head(0).Item("LoyRed_RefNo").ToString)
 
             sixth = dateVal.Trim
-            drawFont = New Font(Font_Name, 12.0, FontStyle.Bold)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 12.0, FontStyle.Bold))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.25, ihdrHeight)
             myPen.Color = Color.Gray
             e.Graphics.DrawRectangle(myPen, printRectangle)
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat3)
 
             sixth = "Date"
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width + ReportWidth * 0.1, ihdrtop, ReportWidth * 0.17, ihdrHeight)
             myPen.Color = Color.LightGray
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -173,7 +173,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = Format(Dv_Head(0).Item("LoyRed_Dt"), "dd/MM/yyyy")
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.28, ihdrHeight)
             myPen.Color = Color.Gray
             e.Graphics.DrawRectangle(myPen, printRectangle)
@@ -182,7 +182,7 @@ Partial Public Class Cls_Print
             ihdrtop = printRectangle.Top + printRectangle.Height
 
             sixth = "Cashier"
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.2, ihdrHeight)
             myPen.Color = Color.LightGray
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -191,14 +191,14 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = Trim(Dv_Head(0).Item("User_Id").ToString)
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.25, ihdrHeight)
             myPen.Color = Color.Gray
             e.Graphics.DrawRectangle(myPen, printRectangle)
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = "Ctr"
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width + ReportWidth * 0.1, ihdrtop, ReportWidth * 0.17, ihdrHeight)
             myPen.Color = Color.LightGray
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -207,7 +207,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = Trim(Dv_Head(0).Item("Ctr_Code").ToString)
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.28, ihdrHeight)
             myPen.Color = Color.Gray
             e.Graphics.DrawRectangle(myPen, printRectangle)
@@ -218,14 +218,14 @@ Partial Public Class Cls_Print
 
 
             sixth = Format(Val(Dv_Head(0).Item("LoyRed_Amt").ToString), Format_AmtWithPaise)
-            drawFont = New Font(Font_Name, 12.0, FontStyle.Bold)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 12.0, FontStyle.Bold))
             printRectangle = New Rectangle(ReportWidth * 0.75, ihdrtop, ReportWidth * 0.25, ihdrHeight)
             myPen.DashStyle = Drawing2D.DashStyle.Solid
             myPen.Color = Color.Black
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
             e.Graphics.DrawString(sixth, drawFont, Brushes.White, printRectangle, drawStringFormat3)
 
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Bold)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Bold))
 
             ihdrtop = ihdrtop + ihdrHeight
             ihdrtop = printRectangle.Top + printRectangle.Height
@@ -236,7 +236,7 @@ Partial Public Class Cls_Print
 
             sixth = "Name"
 
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
             myPen.Color = Color.LightGray
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -245,7 +245,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = Trim(Dv_Head(0).Item("Cust_Name").ToString)
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
             myPen.Color = Color.Gray
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -258,7 +258,7 @@ Partial Public Class Cls_Print
                 ihdrtop = printRectangle.Top + printRectangle.Height
                 sixth = "ID"
 
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
                 myPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -267,7 +267,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
                 sixth = Trim(Dv_Head(0).Item("Cust_Id").ToString)
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
                 myPen.Color = Color.Gray
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -280,7 +280,7 @@ Partial Public Class Cls_Print
                 ihdrtop = printRectangle.Top + printRectangle.Height
                 sixth = "Address"
 
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
                 myPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -289,7 +289,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
                 sixth = Trim(Dv_Head(0).Item("Cust_Address_1").ToString)
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
                 myPen.Color = Color.Gray
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -301,7 +301,7 @@ Partial Public Class Cls_Print
                 ihdrtop = printRectangle.Top + printRectangle.Height
                 sixth = ""
 
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
                 myPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -310,7 +310,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
                 sixth = Trim(Dv_Head(0).Item("Cust_Address_2").ToString)
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
                 myPen.Color = Color.Gray
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -321,7 +321,7 @@ Partial Public Class Cls_Print
                 ihdrtop = printRectangle.Top + printRectangle.Height
                 sixth = ""
 
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
                 myPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -330,7 +330,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
                 sixth = Trim(Dv_Head(0).Item("Cust_Address_3").ToString)
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
                 myPen.Color = Color.Gray
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -341,7 +341,7 @@ Partial Public Class Cls_Print
                 ihdrtop = printRectangle.Top + printRectangle.Height
                 sixth = "Place"
 
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
                 myPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -350,7 +350,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
                 sixth = Trim(Dv_Head(0).Item("Cust_Place").ToString)
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
                 myPen.Color = Color.Gray
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -361,7 +361,7 @@ Partial Public Class Cls_Print
                 ihdrtop = printRectangle.Top + printRectangle.Height
                 sixth = "Mobile"
 
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.17, ihdrHeight)
                 myPen.Color = Color.LightGray
                 e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -370,7 +370,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
                 sixth = Trim(Dv_Head(0).Item("Cust_Mobile").ToString)
-                drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+                drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
                 printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.75, ihdrHeight)
                 myPen.Color = Color.Gray
                 e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
@@ -381,7 +381,7 @@ Partial Public Class Cls_Print
 
             sixth = "Gift"
 
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth * 0.15, ihdrHeight)
             myPen.Color = Color.LightGray
             e.Graphics.FillRectangle(myPen.Brush, printRectangle)
@@ -390,7 +390,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = Trim(Dv_Head(0).Item("LoyRed_Gift").ToString)
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(printRectangle.Left + printRectangle.Width, ihdrtop, ReportWidth * 0.6, ihdrHeight)
             myPen.Color = Color.Gray
             e.Graphics.DrawRectangle(myPen, printRectangle)
@@ -399,28 +399,34 @@ Partial Public Class Cls_Print
             ihdrtop = PaperSize_Height - ihdrHeight * 4
 
             sixth = "  Received By"
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth, ihdrHeight)
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat1)
 
             sixth = "Authorised signatory  "
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Regular))
             printRectangle = New Rectangle(ihdrleft, ihdrtop, ReportWidth, ihdrHeight)
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat2)
 
 
             ihdrtop = PaperSize_Height - ihdrHeight * 2
             sixth = Loyalty_Print_Ini.Message_1
-            drawFont = New Font(Font_Name, 10.0, FontStyle.Italic)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 10.0, FontStyle.Italic))
             printRectangle = New Rectangle(0, ihdrtop, ReportWidth, ihdrHeight)
             e.Graphics.DrawString(sixth, drawFont, Brushes.Black, printRectangle, drawStringFormat3)
 
             ihdrtop = PaperSize_Height
             ihdrleft = 0
-            drawFont = New Font(Font_Name, 8.0, FontStyle.Regular)
+            drawFont = Replace_Print_Font(drawFont, New Font(Font_Name, 8.0, FontStyle.Regular))
             e.Graphics.DrawLine(Pens.Gray, ihdrleft, ihdrtop, ReportWidth, ihdrtop)
         Catch ex As Exception
             Mod_Message.ShowErrorMsg("Printing", "Print_PrintPage_Loyalty_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
+        Finally
+            If drawFont IsNot Nothing Then drawFont.Dispose()
+            myPen.Dispose()
+            drawStringFormat1.Dispose()
+            drawStringFormat2.Dispose()
+            drawStringFormat3.Dispose()
         End Try
 
     End Sub
