@@ -315,7 +315,7 @@ Partial Public Class Cls_Print
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
 
                         Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Rec1.Width * 0.4, Rec2.Height)
-                        str = Format(Dv_Job_Detail(0).Item("JobCard_Date"), "dd/MM/yyyy")
+                        If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Date"), "dd/MM/yyyy") Else str = ""
                         PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -325,7 +325,7 @@ Partial Public Class Cls_Print
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                         Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
-                        str = Dv_Job_Detail(0).Item("JobCard_Ref_No").ToString
+                        If Dv_Job_Detail.Count > 0 Then str = Dv_Job_Detail(0).Item("JobCard_Ref_No").ToString Else str = ""
                         PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -338,7 +338,7 @@ Partial Public Class Cls_Print
 
                         ' Val returns 0 for a non-numeric amount, so the estimate prints as zero
                         ' rather than failing.
-                        str = Format(Val(Dv_Job_Detail(0).Item("JobCard_Amount").ToString), Format_AmtWithPaise)
+                        If Dv_Job_Detail.Count > 0 Then str = Format(Val(Dv_Job_Detail(0).Item("JobCard_Amount").ToString), Format_AmtWithPaise) Else str = ""
                         PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -348,7 +348,7 @@ Partial Public Class Cls_Print
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                         Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
-                        str = Format(Dv_Job_Detail(0).Item("JobCard_Delivery_Date"), "dd/MM/yyyy")
+                        If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Delivery_Date"), "dd/MM/yyyy") Else str = ""
                         PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -380,7 +380,7 @@ Partial Public Class Cls_Print
                             ' because it is placed unquoted into the RowFilter below.
                             strvalue = Val(Dv_Job_Detail(Loop_Check).Item("JobCard_Item_Code").ToString & "")
                             Grid_Sno_Only = 1
-                            mItem_Name = Dv_Job_Detail(Loop_Check).Item("Item_Name").ToString + "".ToUpper
+                            mItem_Name = (Dv_Job_Detail(Loop_Check).Item("Item_Name").ToString + "").ToUpper
                             mQty = Val(Dv_Job_Detail(Loop_Check).Item("Jobcard_Qty").ToString & "")
 
                             PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
@@ -439,8 +439,11 @@ Partial Public Class Cls_Print
                                 Rec = New Rectangle(Rec4.Left, LineTop, 125, Top_Margin + 10)
                                 .Graphics.DrawString(str, New Font("verdana", 9, FontStyle.Underline), Brushes.Black, Rec)
                                 str = Trim(Dv_Job_Detail(Loop_Check).Item("JobCard_Complaint") & "")
-                                Rec3 = New Rectangle(Rec.Left + Rec.Width, LineTop, Page_Width - Rec.Width, LineTop)
+                                Rec3 = New Rectangle(Rec.Left + Rec.Width, LineTop, Page_Width - (Rec.Left + Rec.Width), Rec.Height)
+                                ' A complaint longer than a line takes the rows it needs, and the rows below move down.
+                                Rec3.Height = Max(Rec.Height, CInt(Ceiling(.Graphics.MeasureString(str, PrtFont, Rec3.Width).Height)))
                                 .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3)
+                                LineTop = LineTop + Rec3.Height - Rec.Height
                             End If
 
 
@@ -461,7 +464,7 @@ Partial Public Class Cls_Print
                                 ' More_Page_Ack stays false here, so the next page draws the full
                                 ' company and customer header again and restarts this loop from
                                 ' More_Page_CurRow.
-                                More_Page_CurRow = Loop_Check
+                                More_Page_CurRow = Loop_Check + 1
                                 More_Page_Sno = Grid_Sno_Only - 1
                                 Exit Sub
                             End If
@@ -486,11 +489,11 @@ Partial Public Class Cls_Print
 
                     ' Checks whether the engineer copy still fits below the customer copy. With
                     ' Top_Margin at 10 it needs 450 units free; for a Page_Height of 1169, it
-                    ' moves to a new page once LineTop reaches 719. This check also runs on pages
-                    ' where the customer copy was skipped, and there LineTop starts at 0.
-                    If LineTop >= (Page_Height) - (Top_Margin * 45) Then
+                    ' moves to a new page once LineTop reaches 719. This check is skipped on pages
+                    ' where the customer copy was skipped.
+                    If Not More_Page_Ack AndAlso LineTop >= (Page_Height) - (Top_Margin * 45) Then
                         LineTop = (Page_Height) - (Top_Margin * 2)
-                        Rec = New Rectangle(Left_Margin, LineTop * 2, Page_Width, Top_Margin)
+                        Rec = New Rectangle(Left_Margin, LineTop, Page_Width, Top_Margin)
                         str = "Continue ..."
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec, drFont_Far)
                         e.HasMorePages = True
@@ -566,7 +569,7 @@ Partial Public Class Cls_Print
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
 
                     Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Rec1.Width * 0.4, Rec2.Height)
-                    str = Format(Dv_Job_Detail(0).Item("JobCard_Date"), "dd/MM/yyyy")
+                    If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Date"), "dd/MM/yyyy") Else str = ""
                     PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -576,7 +579,7 @@ Partial Public Class Cls_Print
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                     Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
-                    str = Dv_Job_Detail(0).Item("JobCard_Ref_No").ToString
+                    If Dv_Job_Detail.Count > 0 Then str = Dv_Job_Detail(0).Item("JobCard_Ref_No").ToString Else str = ""
                     PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -586,7 +589,7 @@ Partial Public Class Cls_Print
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                     Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
-                    str = Format(Dv_Job_Detail(0).Item("JobCard_Delivery_Date"), "dd/MM/yyyy")
+                    If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Delivery_Date"), "dd/MM/yyyy") Else str = ""
                     PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
@@ -615,7 +618,7 @@ Partial Public Class Cls_Print
 
                         strvalue = Val(Dv_Job_Detail(Loop_Check).Item("JobCard_Item_Code").ToString & "")
                         Grid_Sno_Only = 1
-                        mItem_Name = Dv_Job_Detail(Loop_Check).Item("Item_Name").ToString + "".ToUpper
+                        mItem_Name = (Dv_Job_Detail(Loop_Check).Item("Item_Name").ToString + "").ToUpper
                         mQty = Val(Dv_Job_Detail(Loop_Check).Item("Jobcard_Qty").ToString & "")
 
                         PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
@@ -658,8 +661,10 @@ Partial Public Class Cls_Print
                             Rec = New Rectangle(Rec4.Left, LineTop, 125, Top_Margin + 10)
                             .Graphics.DrawString(str, New Font("verdana", 9, FontStyle.Underline), Brushes.Black, Rec)
                             str = Trim(Dv_Job_Detail(Loop_Check).Item("JobCard_Complaint") & "")
-                            Rec3 = New Rectangle(Rec.Left + Rec.Width, LineTop, Page_Width - Rec.Width, LineTop)
+                            Rec3 = New Rectangle(Rec.Left + Rec.Width, LineTop, Page_Width - (Rec.Left + Rec.Width), Rec.Height)
+                            Rec3.Height = Max(Rec.Height, CInt(Ceiling(.Graphics.MeasureString(str, PrtFont, Rec3.Width).Height)))
                             .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3)
+                            LineTop = LineTop + Rec3.Height - Rec.Height
                         End If
 
                         LineTop = LineTop + (Top_Margin + 15)
