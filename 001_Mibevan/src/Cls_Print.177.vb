@@ -450,7 +450,7 @@ Partial Public Class Cls_Print
                 Next
             End If
             '*** Detail End ***
-            Dim MsgPos_Top As Integer = DtlPos_Top + (ContentRow_Ht * 2)
+            Dim MsgPos_Top As Integer = DtlPos_Top + LineDepth + (ContentRow_Ht * 2)
 
             ContentPos_Top = MsgPos_Top
 
