@@ -453,7 +453,7 @@ Partial Public Class Cls_Print
             Curfontz = New Font(curFont, 8, FontStyle.Bold)
             Rect_Item_Head = New Rectangle(xLoc, yLoc + 2, CInt(X * 0.55), LineY_Diff)
             Rect_Item_Head_Desc = New Rectangle(Rect_Item_Head.Left + Rect_Item_Head.Width, Rect_Item_Head.Top, CInt(X * 0.08), LineY_Diff)
-            Rect_Item_Head_Cost = New Rectangle(Rect_Item_Head_Desc.Left + Rect_Item_Head_Desc.Width, Rect_Item_Head_Desc.Top, CInt(X * 0.16), LineY_Diff)
+            Rect_Item_Head_Cost = New Rectangle(Rect_Item_Head_Desc.Left + Rect_Item_Head_Desc.Width, Rect_Item_Head_Desc.Top, CInt(X * 0.17), LineY_Diff)
             Rect_Item_Head_Amount = New Rectangle(Rect_Item_Head_Cost.Left + Rect_Item_Head_Cost.Width, Rect_Item_Head_Cost.Top, CInt(X * 0.18), LineY_Diff)
 
             ' The Double is converted with default formatting, not the item's decimals, so 2.5+1
