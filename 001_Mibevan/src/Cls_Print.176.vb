@@ -136,9 +136,9 @@ Partial Public Class Cls_Print
                         ' font are still built and drawn with an empty string.
                         If JobCard_Print_Ini.CompName_Top = -999 Then str = ""
 
-                        PrtFont = New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Bold))
                         If JobCard_Print_Ini.CompName_Font_Bold = 0 Then
-                            PrtFont = New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                            PrtFont = Replace_Print_Font(PrtFont, New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Regular))
                         End If
 
                         ' A zero width means "to the right edge" and is written back into
@@ -160,9 +160,9 @@ Partial Public Class Cls_Print
 
                         'Addr1
 
-                        PrtFont = New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
                         If JobCard_Print_Ini.CompAddr1_Font_Bold = 0 Then
-                            PrtFont = New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+                            PrtFont = Replace_Print_Font(PrtFont, New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
                         End If
 
 
@@ -182,9 +182,9 @@ Partial Public Class Cls_Print
 
                         'Addr2
 
-                        PrtFont = New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
                         If JobCard_Print_Ini.CompAddr2_Font_Bold = 0 Then
-                            PrtFont = New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+                            PrtFont = Replace_Print_Font(PrtFont, New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
                         End If
 
 
@@ -211,7 +211,7 @@ Partial Public Class Cls_Print
                         LineTop = Rec.Y
 
 
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
 
                         str = "GSTin : " & Prop_CompTin.Trim
                         ' The GST line is blank when there is no TIN or when VAT details are
@@ -238,7 +238,7 @@ Partial Public Class Cls_Print
                         ' Prop_Duplicate marks reprints in the title.
                         If Prop_Duplicate = True Then str = str & " (Duplicate)"
                         Rec = New Rectangle(Left_Margin, LineTop, Page_Width, Top_Margin)
-                        .Graphics.DrawString(str, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, Rec, drFont_Center)
+                        Draw_With_Temp_Font(.Graphics, str, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, Rec, drFont_Center)
                         LineTop = LineTop + Top_Margin
 
                         LineTop = LineTop + Top_Margin
@@ -264,7 +264,7 @@ Partial Public Class Cls_Print
                         ' remaining 80%.
                         Rec2 = New Rectangle(Rec1.Left, Rec1.Top, Rec1.Width * 0.2, Rec1.Height)
                         str = "Name"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont)
 
                         ' Name and phone values are drawn only when the job has at least one
@@ -272,19 +272,19 @@ Partial Public Class Cls_Print
                         If Dv_Job_Detail.Count > 0 Then
                             Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Rec1.Width * 0.8, Rec2.Height)
                             str = Dv_Job_Detail(0).Item("Cust_Name").ToString
-                            PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                            PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                             .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont)
                         End If
 
                         Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                         str = "Phone"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont)
 
                         If Dv_Job_Detail.Count > 0 Then
                             Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
                             str = Dv_Job_Detail(0).Item("Cust_Mobile").ToString
-                            PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                            PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                             .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont)
                         End If
 
@@ -302,7 +302,7 @@ Partial Public Class Cls_Print
                         .Graphics.FillRectangle(H_Line.Brush, Rec)
 
                         str = "Service Details"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.White, Rec, drFont_Far)
 
                         ' The Service Details column occupies the right half, split 60% for labels
@@ -311,45 +311,45 @@ Partial Public Class Cls_Print
 
                         Rec2 = New Rectangle(Rec1.Left, Rec1.Top, Rec1.Width * 0.6, Rec1.Height)
                         str = "JobCard Date"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
 
                         Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Rec1.Width * 0.4, Rec2.Height)
                         If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Date"), "dd/MM/yyyy") Else str = ""
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
                         Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                         str = "JobCard No"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                         Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
                         If Dv_Job_Detail.Count > 0 Then str = Dv_Job_Detail(0).Item("JobCard_Ref_No").ToString Else str = ""
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
 
                         Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                         str = "Est Amount"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                         Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
                         ' Val returns 0 for a non-numeric amount, so the estimate prints as zero
                         ' rather than failing.
                         If Dv_Job_Detail.Count > 0 Then str = Format(Val(Dv_Job_Detail(0).Item("JobCard_Amount").ToString), Format_AmtWithPaise) Else str = ""
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
                         Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                         str = "Delivery Date"
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                         Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
                         If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Delivery_Date"), "dd/MM/yyyy") Else str = ""
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
                         'Next Header begin
@@ -362,7 +362,7 @@ Partial Public Class Cls_Print
                         Rec2 = New Rectangle(Rec1.Left + Rec1.Width, Rec1.Top, Page_Width * 0.75, Top_Margin)
                         Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Page_Width * 0.1, Top_Margin)
 
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString("Sno", PrtFont, Brushes.Black, Rec1, drFont)
                         .Graphics.DrawString("Description", PrtFont, Brushes.Black, Rec2, drFont)
                         .Graphics.DrawString("Qty", PrtFont, Brushes.Black, Rec3, drFont_Far)
@@ -383,7 +383,7 @@ Partial Public Class Cls_Print
                             mItem_Name = (Dv_Job_Detail(Loop_Check).Item("Item_Name").ToString + "").ToUpper
                             mQty = Val(Dv_Job_Detail(Loop_Check).Item("Jobcard_Qty").ToString & "")
 
-                            PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                            PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                             ' Item rows use a tighter 10-unit step. Every offset and page-break
                             ' threshold below uses this value until Top_Margin is set back to 15
                             ' for the engineer copy.
@@ -437,7 +437,7 @@ Partial Public Class Cls_Print
                                 ' The underlined label gets a fixed 125-unit width, and the
                                 ' complaint text starts just to its right.
                                 Rec = New Rectangle(Rec4.Left, LineTop, 125, Top_Margin + 10)
-                                .Graphics.DrawString(str, New Font("verdana", 9, FontStyle.Underline), Brushes.Black, Rec)
+                                Draw_With_Temp_Font(.Graphics, str, New Font("verdana", 9, FontStyle.Underline), Brushes.Black, Rec, Nothing)
                                 str = Trim(Dv_Job_Detail(Loop_Check).Item("JobCard_Complaint") & "")
                                 Rec3 = New Rectangle(Rec.Left + Rec.Width, LineTop, Page_Width - (Rec.Left + Rec.Width), Rec.Height)
                                 ' A complaint longer than a line takes the rows it needs, and the rows below move down.
@@ -513,7 +513,7 @@ Partial Public Class Cls_Print
                     str = "Engineer Acknowledgement"
 
                     Rec = New Rectangle(Left_Margin, LineTop, Page_Width, Top_Margin + 5)
-                    .Graphics.DrawString(str, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, Rec, drFont_Center)
+                    Draw_With_Temp_Font(.Graphics, str, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, Rec, drFont_Center)
 
                     LineTop = LineTop + (Top_Margin + 20)
                     Rec = New Rectangle(Left_Margin, LineTop, Page_Width * 0.5, Top_Margin)
@@ -522,7 +522,7 @@ Partial Public Class Cls_Print
                     H_Line.Color = Color.Black
                     .Graphics.FillRectangle(H_Line.Brush, Rec)
 
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                     str = "Customer Details"
                     .Graphics.DrawString(str, PrtFont, Brushes.White, Rec, drFont)
 
@@ -535,19 +535,19 @@ Partial Public Class Cls_Print
                     If Dv_Job_Detail.Count > 0 Then
                         Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Rec1.Width * 0.8, Rec2.Height)
                         str = Dv_Job_Detail(0).Item("Cust_Name").ToString
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont)
                     End If
 
 
                     Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                     str = "Phone"
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont)
                     If Dv_Job_Detail.Count > 0 Then
                         Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
                         str = Dv_Job_Detail(0).Item("Cust_Mobile").ToString
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                         .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont)
                     End If
 
@@ -558,39 +558,39 @@ Partial Public Class Cls_Print
                     .Graphics.FillRectangle(H_Line.Brush, Rec)
 
                     str = "Service Details"
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                     .Graphics.DrawString(str, PrtFont, Brushes.White, Rec, drFont_Far)
 
                     Rec1 = New Rectangle(Rec1.Left + Rec1.Width, Rec1.Top, Rec1.Width, Rec1.Height)
 
                     Rec2 = New Rectangle(Rec1.Left, Rec1.Top, Rec1.Width * 0.6, Rec1.Height)
                     str = "JobCard Date"
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
 
                     Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Rec1.Width * 0.4, Rec2.Height)
                     If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Date"), "dd/MM/yyyy") Else str = ""
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
                     Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                     str = "JobCard No"
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                     Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
                     If Dv_Job_Detail.Count > 0 Then str = Dv_Job_Detail(0).Item("JobCard_Ref_No").ToString Else str = ""
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
                     Rec2 = New Rectangle(Rec2.Left, Rec2.Top + Rec2.Height, Rec2.Width, Rec2.Height)
                     str = "Delivery Date"
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec2, drFont_Far)
                     Rec3 = New Rectangle(Rec3.Left, Rec3.Top + Rec3.Height, Rec3.Width, Rec3.Height)
 
                     If Dv_Job_Detail.Count > 0 Then str = Format(Dv_Job_Detail(0).Item("JobCard_Delivery_Date"), "dd/MM/yyyy") Else str = ""
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
                     .Graphics.DrawString(str, PrtFont, Brushes.Black, Rec3, drFont_Far)
 
                     LineTop = Rec2.Top + Rec2.Height + (Top_Margin + 10)
@@ -599,7 +599,7 @@ Partial Public Class Cls_Print
                     Rec2 = New Rectangle(Rec1.Left + Rec1.Width, Rec1.Top, Page_Width * 0.75, Top_Margin)
                     Rec3 = New Rectangle(Rec2.Left + Rec2.Width, Rec2.Top, Page_Width * 0.1, Top_Margin)
 
-                    PrtFont = New Font(Defa_FName, 9, FontStyle.Bold)
+                    PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Bold))
 
                     .Graphics.DrawString("Sno", PrtFont, Brushes.Black, Rec1, drFont)
                     .Graphics.DrawString("Description", PrtFont, Brushes.Black, Rec2, drFont)
@@ -621,7 +621,7 @@ Partial Public Class Cls_Print
                         mItem_Name = (Dv_Job_Detail(Loop_Check).Item("Item_Name").ToString + "").ToUpper
                         mQty = Val(Dv_Job_Detail(Loop_Check).Item("Jobcard_Qty").ToString & "")
 
-                        PrtFont = New Font(Defa_FName, 9, FontStyle.Regular)
+                        PrtFont = Replace_Print_Font(PrtFont, New Font(Defa_FName, 9, FontStyle.Regular))
                         Top_Margin = 10
 
                         Rec1 = New Rectangle(Left_Margin, LineTop + 2, Page_Width * 0.05, Top_Margin)
@@ -659,7 +659,7 @@ Partial Public Class Cls_Print
                             LineTop = LineTop + (Top_Margin + 15)
                             str = "Complaint:"
                             Rec = New Rectangle(Rec4.Left, LineTop, 125, Top_Margin + 10)
-                            .Graphics.DrawString(str, New Font("verdana", 9, FontStyle.Underline), Brushes.Black, Rec)
+                            Draw_With_Temp_Font(.Graphics, str, New Font("verdana", 9, FontStyle.Underline), Brushes.Black, Rec, Nothing)
                             str = Trim(Dv_Job_Detail(Loop_Check).Item("JobCard_Complaint") & "")
                             Rec3 = New Rectangle(Rec.Left + Rec.Width, LineTop, Page_Width - (Rec.Left + Rec.Width), Rec.Height)
                             Rec3.Height = Max(Rec.Height, CInt(Ceiling(.Graphics.MeasureString(str, PrtFont, Rec3.Width).Height)))
@@ -712,6 +712,12 @@ Partial Public Class Cls_Print
                 ' The error is reported and not rethrown. HasMorePages is set only just before
                 ' Exit Sub, so an exception ends the print job after this page.
                 ShowErrorMsg("Printing", "Print_PrintPage_JobCard_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
+            Finally
+                If PrtFont IsNot Nothing Then PrtFont.Dispose()
+                H_Line.Dispose()
+                drFont.Dispose()
+                drFont_Far.Dispose()
+                drFont_Center.Dispose()
             End Try
         Finally
         End Try
