@@ -8,7 +8,7 @@ Partial Public Class Cls_Print
         ' Stored amounts are printed with their sign flipped, so a stored -1500 shows as a
         ' positive 1500 on the voucher and in the words line.
         Dim Amt_Sign As Integer = -1
-        Dim prtFont As Font
+        Dim prtFont As Font = Nothing
         Dim I_ItemTran_Type As Long
         Dim Str_Bill, Str_Amt As String
         Dim Str_RefNo, Str_RefDate, Str_RefAmt As String
@@ -57,8 +57,8 @@ Partial Public Class Cls_Print
             ' Defaults are written back into Payment_Print_Ini, so they persist for every later
             ' page and print job.
             If Payment_Print_Ini.CompName_Font_Size = 0 Then Payment_Print_Ini.CompName_Font_Size = 12
-            prtFont = New Font(Payment_Print_Ini.CompName_Font_Name, Payment_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If Payment_Print_Ini.CompName_Font_Bold = 0 Then prtFont = New Font(Payment_Print_Ini.CompName_Font_Name, Payment_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(Payment_Print_Ini.CompName_Font_Name, Payment_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If Payment_Print_Ini.CompName_Font_Bold = 0 Then prtFont = Replace_Print_Font(prtFont, New Font(Payment_Print_Ini.CompName_Font_Name, Payment_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A zero width stretches the box to the right edge. For example, a Print_Width of 700
             ' with Left 50 gives a width of 650.
             If Payment_Print_Ini.CompName_Width = 0 Then Payment_Print_Ini.CompName_Width = (Print_Width - Payment_Print_Ini.CompName_Left)
@@ -73,8 +73,8 @@ Partial Public Class Cls_Print
 
             'addr
             If Payment_Print_Ini.CompAddr1_Font_Size = 0 Then Payment_Print_Ini.CompAddr1_Font_Size = 12
-            prtFont = New Font(Payment_Print_Ini.CompAddr1_Font_Name, Payment_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If Payment_Print_Ini.CompAddr1_Font_Bold = 0 Then prtFont = New Font(Payment_Print_Ini.CompAddr1_Font_Name, Payment_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(Payment_Print_Ini.CompAddr1_Font_Name, Payment_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If Payment_Print_Ini.CompAddr1_Font_Bold = 0 Then prtFont = Replace_Print_Font(prtFont, New Font(Payment_Print_Ini.CompAddr1_Font_Name, Payment_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
 
             Str_PrintArea = Prop_CompAddr & " " & Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
 
@@ -95,7 +95,7 @@ Partial Public Class Cls_Print
             YFst = prtRect.Y
 
 
-            prtFont = New Font(F_Name, 8, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 8, FontStyle.Regular))
             Str_PrintArea = "GSTin : " & Prop_CompTin.Trim
             YFst = YFst + YInc
 
@@ -114,10 +114,10 @@ Partial Public Class Cls_Print
             YInc = 20
             YFst = YFst + YInc
 
-            prtFont = New Font(F_Name, 10, FontStyle.Bold)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Bold))
             Str_PrintArea = "No."
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(XFst, YFst, CInt(Print_Width * 0.07), YInc)
 
             prtPen.Color = Color.LightGray
@@ -130,7 +130,7 @@ Partial Public Class Cls_Print
             Str_Bill = Trim(Dv_Head(0).Item("Out_Ref_No").ToString) 'Voucher No
             Str_PrintArea = Str_Bill.Trim
 
-            prtFont = New Font(F_Name, 12, FontStyle.Bold)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 12, FontStyle.Bold))
             prtRect = New Rectangle(prtRect.Left + prtRect.Width, YFst, CInt(Print_Width * 0.13), YInc)
             prtPen.Color = Color.Gray
             e.Graphics.DrawRectangle(prtPen, prtRect)
@@ -155,7 +155,7 @@ Partial Public Class Cls_Print
 
 
             Str_PrintArea = "Date"
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             ' With another 15% gap, the Date label spans 80% to 87% and its value 87% to 100%.
             prtRect = New Rectangle(CInt(prtRect.Left + prtRect.Width + (Print_Width * 0.15)), YFst, CInt(Print_Width * 0.07), YInc)
             prtPen.Color = Color.LightGray
@@ -167,7 +167,7 @@ Partial Public Class Cls_Print
             Str_Bill = Format(Dv_Head(0).Item("Out_Date"), "dd/MM/yyyy") 'Voucher date
             Str_PrintArea = Str_Bill
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(prtRect.Left + prtRect.Width, YFst, CInt(Print_Width * 0.13), YInc)
             prtPen.Color = Color.Gray
             e.Graphics.DrawRectangle(prtPen, prtRect)
@@ -177,7 +177,7 @@ Partial Public Class Cls_Print
 
             Str_PrintArea = "Cashier"
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(XFst, YFst, CInt(Print_Width * 0.07), YInc)
             prtPen.Color = Color.LightGray
             e.Graphics.FillRectangle(prtPen.Brush, prtRect)
@@ -188,14 +188,14 @@ Partial Public Class Cls_Print
             Str_Bill = Trim(Dv_Head(0).Item("User_Id").ToString)
             Str_PrintArea = Str_Bill
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(prtRect.Left + prtRect.Width, YFst, CInt(Print_Width * 0.13), YInc)
             prtPen.Color = Color.Gray
             e.Graphics.DrawRectangle(prtPen, prtRect)
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF)
 
             Str_PrintArea = "Counter"
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             ' The cashier boxes end at 20%, and the 60% gap puts Counter at 80%, directly under
             ' the Date column.
             prtRect = New Rectangle(CInt(prtRect.Left + prtRect.Width + (Print_Width * 0.6)), YFst, CInt(Print_Width * 0.07), YInc)
@@ -208,7 +208,7 @@ Partial Public Class Cls_Print
             Str_Bill = Trim(Dv_Head(0).Item("Ctr_Code").ToString)
             Str_PrintArea = Str_Bill
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(prtRect.Left + prtRect.Width, YFst, CInt(Print_Width * 0.13), YInc)
             prtPen.Color = Color.Gray
             e.Graphics.DrawRectangle(prtPen, prtRect)
@@ -224,7 +224,7 @@ Partial Public Class Cls_Print
 
             Str_PrintArea = "Dist Name"
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(XFst, YFst, CInt(Print_Width * 0.15), YInc)
             prtPen.Color = Color.LightGray
             e.Graphics.FillRectangle(prtPen.Brush, prtRect)
@@ -234,7 +234,7 @@ Partial Public Class Cls_Print
 
             ' Dv_Cust must hold at least one row for the distributor name.
             Str_PrintArea = Trim(Dv_Cust(0).Item("Dist_Name").ToString)
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(prtRect.Left + prtRect.Width, YFst, CInt(Print_Width * 0.5), YInc)
             prtPen.Color = Color.Gray
             e.Graphics.DrawRectangle(prtPen, prtRect)
@@ -253,7 +253,7 @@ Partial Public Class Cls_Print
             ' width.
             Str_PrintArea = Format(Val(Dv_Head(0).Item("Out_Amt").ToString) * Amt_Sign, Format_AmtWithPaise)
 
-            prtFont = New Font(F_Name, 12, FontStyle.Bold)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 12, FontStyle.Bold))
 
             prtRect = New Rectangle(CInt(Print_Width * 0.75), YFst, CInt(Print_Width * 0.25), YInc)
             prtPen.DashStyle = Drawing2D.DashStyle.Solid
@@ -262,7 +262,7 @@ Partial Public Class Cls_Print
 
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.White, prtRect, PrtSF_Center)
 
-            prtFont = New Font(F_Name, 10, FontStyle.Bold)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Bold))
 
             ' PrintLine is raised before each tender is drawn, so the first tender lands two rows
             ' below the total box. With YInc at 20 it sits 40 units down, leaving one empty row.
@@ -354,7 +354,7 @@ Partial Public Class Cls_Print
 
             ' The invoice table restarts at Last_Line_Top, level with the total box. It does not
             ' continue below the tender rows.
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
 
             Str_PrintArea = "Invoice No"
 
@@ -399,6 +399,8 @@ Partial Public Class Cls_Print
                     ' This filter stays on the shared Dv_AdjustTranDtl view after printing.
                     ' Str_Bill went through Val, so the filter always receives a number, and a
                     ' non-numeric reference becomes 0.
+                    Str_RefNo = ""
+                    Str_RefDate = ""
                     Dv_AdjustTranDtl.RowFilter = "Tran_Type = " & I_ItemTran_Type & " and No = " & Str_Bill
 
                     If Dv_AdjustTranDtl.Count > 0 Then
@@ -444,7 +446,7 @@ Partial Public Class Cls_Print
             ' at H-60, the message at H-40 and the rule at H.
             Str_PrintArea = "Amount in words :"
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(0, YFst, CInt(Print_Width * 0.15), YInc)
 
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF)
@@ -455,7 +457,7 @@ Partial Public Class Cls_Print
             ' the printed figure.
             Str_PrintArea = obj.ConvertNumberToWords(Val(Dv_Head(0).Item("Out_Amt").ToString) * Amt_Sign, False)
 
-            prtFont = New Font(F_Name, 10, FontStyle.Bold)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Bold))
             prtRect = New Rectangle(0, prtRect.Top + prtRect.Height, CInt(Print_Width - (Print_Width * 0.15)), YInc)
 
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF)
@@ -463,14 +465,14 @@ Partial Public Class Cls_Print
             YFst = PaperSize_Height - YInc * 4
             Str_PrintArea = "Received"
 
-            prtFont = New Font(F_Name, 10, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Regular))
             prtRect = New Rectangle(CInt(Print_Width - (Print_Width * 0.15)), YFst, CInt(Print_Width * 0.15), YInc)
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF_Center)
 
             YFst = PaperSize_Height - YInc * 3
             Str_PrintArea = "Note:"
 
-            prtFont = New Font(F_Name, 10, FontStyle.Bold Or FontStyle.Underline)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Bold Or FontStyle.Underline))
             prtRect = New Rectangle(0, YFst, CInt(Print_Width * 0.1), YInc)
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF)
 
@@ -478,7 +480,7 @@ Partial Public Class Cls_Print
             ' concatenation.
             Str_PrintArea = Dv_Head(0).Item("out_Paym_ref_Name") & ""
 
-            prtFont = New Font(F_Name, 10, FontStyle.Bold)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Bold))
             prtRect = New Rectangle(CInt(Print_Width * 0.1), YFst, CInt(Print_Width - (Print_Width * 0.2)), YInc)
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF)
 
@@ -486,7 +488,7 @@ Partial Public Class Cls_Print
             YFst = PaperSize_Height - YInc * 2
             Str_PrintArea = Sales_Print_Ini.Message_1
 
-            prtFont = New Font(F_Name, 10, FontStyle.Italic)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 10, FontStyle.Italic))
             prtRect = New Rectangle(0, YFst, CInt(Print_Width), YInc)
 
             e.Graphics.DrawString(Str_PrintArea, prtFont, Brushes.Black, prtRect, PrtSF_Center)
@@ -494,13 +496,19 @@ Partial Public Class Cls_Print
             YFst = PaperSize_Height
             XFst = 0
 
-            prtFont = New Font(F_Name, 8, FontStyle.Regular)
+            prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 8, FontStyle.Regular))
             e.Graphics.DrawLine(Pens.Gray, XFst, YFst, Print_Width, YFst)
 
         Catch ex As Exception
             ' Any exception stops drawing the rest of this page. HasMorePages is never set, so the
             ' voucher is always a single page.
             ShowErrorMsg("Printing", "Print_PrintPage_Payment_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
+        Finally
+            If prtFont IsNot Nothing Then prtFont.Dispose()
+            prtPen.Dispose()
+            PrtSF.Dispose()
+            PrtSF_Right.Dispose()
+            PrtSF_Center.Dispose()
         End Try
 
     End Sub
