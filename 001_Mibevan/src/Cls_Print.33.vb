@@ -32,7 +32,7 @@ Partial Public Class Cls_Print
         Dim Sales_Value As Double, Disc_Value As Double, Dim_Value As Double, Item_Free As Double
 
         'Custom Printing
-        Dim PrintFont As Font
+        Dim PrintFont As Font = Nothing
         Dim PrintString As String
         Dim MSf As New System.Drawing.StringFormat
         Dim MSf1 As New System.Drawing.StringFormat
@@ -91,9 +91,9 @@ Partial Public Class Cls_Print
                 PrintString = ""
             End If
             ''------------------------------ Print_CompName
-            PrintFont = New Font(DamageStock_Print_Ini.CompName_Font_Name, DamageStock_Print_Ini.CompName_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(DamageStock_Print_Ini.CompName_Font_Name, DamageStock_Print_Ini.CompName_Font_Size, FontStyle.Bold))
             If DamageStock_Print_Ini.CompName_Font_Bold = 0 Then
-                PrintFont = New Font(DamageStock_Print_Ini.CompName_Font_Name, DamageStock_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(DamageStock_Print_Ini.CompName_Font_Name, DamageStock_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             End If
             ' A zero width is written back into DamageStock_Print_Ini, so later pages and later
             ' prints reuse the computed width even if the margin changes.
@@ -112,9 +112,9 @@ Partial Public Class Cls_Print
             End If
             ''------------------------------ Print_CompName_End
             ''------------------------------ Print_Print_CompAddr1
-            PrintFont = New Font(DamageStock_Print_Ini.CompAddr1_Font_Name, DamageStock_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(DamageStock_Print_Ini.CompAddr1_Font_Name, DamageStock_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If DamageStock_Print_Ini.CompAddr1_Font_Bold = 0 Then
-                PrintFont = New Font(DamageStock_Print_Ini.CompAddr1_Font_Name, DamageStock_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(DamageStock_Print_Ini.CompAddr1_Font_Name, DamageStock_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             End If
             PrintString = Prop_CompAddr
 
@@ -131,9 +131,9 @@ Partial Public Class Cls_Print
             End If
             ''------------------------------ Print_Print_CompAddr1_End
             ''------------------------------ Print_Print_CompAddr2 
-            PrintFont = New Font(DamageStock_Print_Ini.CompAddr2_Font_Name, DamageStock_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(DamageStock_Print_Ini.CompAddr2_Font_Name, DamageStock_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
             If DamageStock_Print_Ini.CompAddr2_Font_Bold = 0 Then
-                PrintFont = New Font(DamageStock_Print_Ini.CompAddr2_Font_Name, DamageStock_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(DamageStock_Print_Ini.CompAddr2_Font_Name, DamageStock_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             End If
             ' Both place and city must be set, since Trim on Nothing throws and the Catch ends the
             ' page.
@@ -160,7 +160,7 @@ Partial Public Class Cls_Print
             TopMargin = MyRect.Y + 8
 
 
-            PrintFont = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
 
             PrintString = "GSTin : " + Prop_CompTin.Trim
             ' A blank TIN prints nothing rather than a bare "GSTin :" label.
@@ -188,7 +188,7 @@ Partial Public Class Cls_Print
             PrintString = ModCommon_Variables.Con.GetValue("select Tran_Ref_Desc from tran_ref_master where tran_ref_screen_code = 131 and Tran_ref_Book_Type = " & Val(Dv_Head(0)("Dmgent_book_type").ToString))
 
             MyRect = New Rectangle(LeftMargin, TopMargin, RightMargin, LineHt)
-            PrintFont = New Font(PrintFontName, 9, FontStyle.Bold Or FontStyle.Italic)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 9, FontStyle.Bold Or FontStyle.Italic))
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, MyRect, MSf2)
 
             TopMargin = TopMargin + (LineHt + 5)
@@ -205,7 +205,7 @@ Partial Public Class Cls_Print
 
             PrintString = Dv_Cust(0)("Dist_Name").ToString
 
-            PrintFont = New System.Drawing.Font(PrintFontName, 10, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New System.Drawing.Font(PrintFontName, 10, FontStyle.Bold))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Code_Rect, MSf)
 
@@ -220,7 +220,7 @@ Partial Public Class Cls_Print
 
             TopMargin = TopMargin + LineHt + 5
             MyRect = New Rectangle(LeftMargin, TopMargin, RightMargin, LineHt)
-            PrintFont = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, MyRect, MSf)
 
 
@@ -238,7 +238,7 @@ Partial Public Class Cls_Print
 
             PrintString = "DmgEnt Date : "
 
-            PrintFont = New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New System.Drawing.Font(PrintFontName, 8, FontStyle.Regular))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Code_Rect, MSf)
 
@@ -246,7 +246,7 @@ Partial Public Class Cls_Print
 
             PrintString = Format(Dv_Head(0)("DmgEnt_Date"), "dd/MM/yyyy")
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Bold))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Value_Rect, MSf)
 
@@ -255,7 +255,7 @@ Partial Public Class Cls_Print
 
             PrintString = "DmgEnt Number : "
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Regular))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Code_Rect, MSf)
 
@@ -264,7 +264,7 @@ Partial Public Class Cls_Print
 
             PrintString = Dv_Head(0)("DmgEnt_Ref_no").ToString
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Bold))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Value_Rect, MSf)
 
@@ -273,7 +273,7 @@ Partial Public Class Cls_Print
 
             PrintString = "DmgEnt Amount : "
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Regular))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Code_Rect, MSf)
 
@@ -284,7 +284,7 @@ Partial Public Class Cls_Print
             ' failing.
             PrintString = Format(Val(Dv_Head(0)("DmgEnt_Net_Amt").ToString), Format_AmtWithPaise)
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Bold))
 
             e.Graphics.DrawString(PrintString, PrintFont, System.Drawing.Brushes.Black, Item_Value_Rect, MSf)
 
@@ -303,7 +303,7 @@ Partial Public Class Cls_Print
 
             Total_Value_Rect = New Drawing.Rectangle(Item_Cost_Rect.Left + Item_Cost_Rect.Width, Item_Cost_Rect.Top, RightMargin * 0.18, LineHt)
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Bold))
 
             e.Graphics.DrawString("Description", PrintFont, System.Drawing.Brushes.Black, Item_Code_Rect, MSf)
 
@@ -323,7 +323,7 @@ Partial Public Class Cls_Print
             J = 0
 
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Regular))
 
             LineHt = 15
 
@@ -443,7 +443,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawLine(Pens.Gray, LeftMargin, TopMargin, RightMargin, TopMargin)
 
 
-            PrintFont = New Font(PrintFontName, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(PrintFontName, 8, FontStyle.Bold))
 
             Item_Code_Rect = New Drawing.Rectangle(LeftMargin, TopMargin + 2, RightMargin * 0.55, LineHt)
 
@@ -487,7 +487,7 @@ Partial Public Class Cls_Print
             ' drawn before the failure.
             Mod_Message.ShowErrorMsg("Printing", "Print_PrintPage_Damage_Stock_WinPrint_Job_02", ex, "", MsgBoxStyle.Critical)
         Finally
-
+            If PrintFont IsNot Nothing Then PrintFont.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -522,6 +522,8 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_01()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Document.Dispose()
+                    pd.Dispose()
                     BjPV.Dispose()
                 End If
 
@@ -534,6 +536,8 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_02()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Document.Dispose()
+                    pd.Dispose()
                     BjPV.Dispose()
                 End If
             ElseIf Prop_Print_Job_Id = 3 Then
@@ -546,6 +550,8 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_03()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Document.Dispose()
+                    pd.Dispose()
                     BjPV.Dispose()
                 End If
 
@@ -558,6 +564,8 @@ Partial Public Class Cls_Print
                     BjPV.Document = Repack_Scheduler_WinPrint_Job_01()
                     BjPV.WindowState = FormWindowState.Maximized
                     BjPV.ShowDialog()
+                    BjPV.Document.Dispose()
+                    pd.Dispose()
                     BjPV.Dispose()
                 End If
 
