@@ -51,7 +51,7 @@ Partial Public Class Cls_Print
             '=====================================================================================================================================
             Message = PC_NormalSize
             '=====================================================================================================================================
-            Message = Message & vbCrLf & PC_Condensed & Space((Col_Len / 2) - Len(Prop_CompName)) & PC_DoubleSize & Prop_CompName
+            Message = Message & vbCrLf & PC_Condensed & Space(Math.Max(0, (Col_Len / 2) - Len(Prop_CompName))) & PC_DoubleSize & Prop_CompName
             '=====================================================================================================================================
             Temp = "Repack Scheduler"
             ' A 16-character title gets 20 - 8 = 12 leading spaces.
@@ -187,7 +187,7 @@ Partial Public Class Cls_Print
         Dim RepackNo_R1_C4_Rect As New Rectangle
         Dim RepackNo_R1_C5_Rect As New Rectangle
         '****************************************************************************************************************
-        Dim fnt As Font
+        Dim fnt As Font = Nothing
         '----------------------------------------------------------------------------------------------------------------
         Align_Near.Alignment = StringAlignment.Near
         Align_Near.LineAlignment = StringAlignment.Center
@@ -214,8 +214,8 @@ Partial Public Class Cls_Print
             Message = Prop_CompName
             ' A top of -999 prints the company name as empty text.
             If RepackSch_Print_Ini.CompName_Top = -999 Then Message = ""
-            fnt = New Font(RepackSch_Print_Ini.CompName_Font_Name, RepackSch_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If RepackSch_Print_Ini.CompName_Font_Bold = 0 Then fnt = New Font(RepackSch_Print_Ini.CompName_Font_Name, RepackSch_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            fnt = Replace_Print_Font(fnt, New Font(RepackSch_Print_Ini.CompName_Font_Name, RepackSch_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If RepackSch_Print_Ini.CompName_Font_Bold = 0 Then fnt = Replace_Print_Font(fnt, New Font(RepackSch_Print_Ini.CompName_Font_Name, RepackSch_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' The fallback width is stored back into the settings, so later pages and later prints
             ' reuse it instead of recomputing it.
             If RepackSch_Print_Ini.CompName_Width = 0 Then RepackSch_Print_Ini.CompName_Width = PrintWidth - RepackSch_Print_Ini.CompName_Left
@@ -229,16 +229,16 @@ Partial Public Class Cls_Print
             Else
                 e.Graphics.DrawString(Message, fnt, Brushes.Black, CurrentRect, Align_Center)
             End If
-            PrintCurY = CurrentRect.Y
+            If RepackSch_Print_Ini.CompName_Top = -999 Then PrintCurY = 0 Else PrintCurY = CurrentRect.Y
             ' The title starts two rows (30) below the top of the company name box, not below its
-            ' bottom.
+            ' bottom, or of the page when -999 hides the name.
             PrintCurY = PrintCurY + (Print_RowHeight * 2)
             '==================================================
             '============= Print Form Name ====================
             '==================================================
             Message = "Repack Scheduler"
             CurrentRect = New Rectangle(PrintCurX, PrintCurY, PrintWidth, Print_RowHeight)
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Bold)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString(Message, fnt, Brushes.Black, CurrentRect, Align_Center)
             PrintCurY = PrintCurY + Print_RowHeight
             e.Graphics.DrawLine(Pens.Gray, PrintCurX, PrintCurY, PrintWidth, PrintCurY)
@@ -250,7 +250,7 @@ Partial Public Class Cls_Print
             ' This takes the first row of Dv_Cust, where the text layout looks the name up by
             ' RpkSch_Dist_Code.
             Message = Dv_Cust(0).Item("Dist_Name").ToString
-            fnt = New Font(GeneralFont_Name, 10, FontStyle.Bold)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 10, FontStyle.Bold))
             e.Graphics.DrawString(Message, fnt, Brushes.Black, FieldValue_R1_C2_Rect, Align_Near)
 
             ' Nothing is drawn in the middle third. Its boxes are only stepped down two rows to
@@ -267,22 +267,22 @@ Partial Public Class Cls_Print
             FieldName_R1_C1_Rect = New Rectangle(FieldName_R1_C1_Rect.Left + FieldName_R1_C1_Rect.Width, FieldName_R1_C1_Rect.Top, PrintWidth * 0.33, FieldName_R1_C1_Rect.Height)
             FieldValue_R1_C2_Rect = New Rectangle(FieldName_R1_C1_Rect.Left, FieldName_R1_C1_Rect.Top, FieldName_R1_C1_Rect.Width * 0.6, FieldName_R1_C1_Rect.Height)
             Message = "Date"
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Regular)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Regular))
             e.Graphics.DrawString(Message, fnt, Brushes.Black, FieldValue_R1_C2_Rect, Align_Far)
 
             RepackNo_R1_C1_Rect = New Rectangle(FieldValue_R1_C2_Rect.Left + FieldValue_R1_C2_Rect.Width, FieldValue_R1_C2_Rect.Top, FieldName_R1_C1_Rect.Width * 0.4, FieldValue_R1_C2_Rect.Height)
             Message = Format(Dv_Head(0).Item("RpkSch_Date"), "dd/MM/yyyy")
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Bold)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString(Message, fnt, Brushes.Black, RepackNo_R1_C1_Rect, Align_Far)
 
             FieldValue_R1_C2_Rect = New Rectangle(FieldValue_R1_C2_Rect.Left, FieldValue_R1_C2_Rect.Top + FieldValue_R1_C2_Rect.Height, FieldValue_R1_C2_Rect.Width, FieldValue_R1_C2_Rect.Height)
             Message = "Number"
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Regular)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Regular))
             e.Graphics.DrawString(Message, fnt, Brushes.Black, FieldValue_R1_C2_Rect, Align_Far)
 
             RepackNo_R1_C1_Rect = New Rectangle(RepackNo_R1_C1_Rect.Left, RepackNo_R1_C1_Rect.Top + RepackNo_R1_C1_Rect.Height, RepackNo_R1_C1_Rect.Width, RepackNo_R1_C1_Rect.Height)
             Message = Dv_Head(0).Item("RpkSch_Ref_no").ToString
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Bold)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString(Message, fnt, Brushes.Black, RepackNo_R1_C1_Rect, Align_Far)
 
 
@@ -294,7 +294,7 @@ Partial Public Class Cls_Print
             RepackNo_R1_C3_Rect = New Rectangle(FieldValue_R2_C2_Rect.Left + FieldValue_R2_C2_Rect.Width, FieldValue_R2_C2_Rect.Top, PrintWidth * 0.55, Print_RowHeight)
             RepackNo_R1_C4_Rect = New Rectangle(RepackNo_R1_C3_Rect.Left + RepackNo_R1_C3_Rect.Width, RepackNo_R1_C3_Rect.Top, PrintWidth * 0.15, Print_RowHeight)
             RepackNo_R1_C5_Rect = New Rectangle(RepackNo_R1_C4_Rect.Left + RepackNo_R1_C4_Rect.Width, RepackNo_R1_C4_Rect.Top, PrintWidth * 0.15, Print_RowHeight)
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Bold)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString("Sno", fnt, Brushes.Black, FieldName_R2_C1_Rect, Align_Near)
             e.Graphics.DrawString("Code", fnt, Brushes.Black, FieldValue_R2_C2_Rect, Align_Near)
             e.Graphics.DrawString("Description", fnt, Brushes.Black, RepackNo_R1_C3_Rect, Align_Near)
@@ -307,7 +307,7 @@ Partial Public Class Cls_Print
             '==================================================
             '============= Print Column Id =========================
             '==================================================
-            Sno = 0 : Info_CurrentRow = 0 : fnt = New Font(GeneralFont_Name, 8, FontStyle.Regular) : Print_RowHeight = 15
+            Sno = 0 : Info_CurrentRow = 0 : fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Regular)) : Print_RowHeight = 15
             ' Starting at More_Page_CurRow lets a continuation page resume at the row that did not
             ' fit.
             For i = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -328,10 +328,10 @@ Partial Public Class Cls_Print
                 ' Each row is placed from the previous row's box: 2 + 15 + 4 gives a pitch of 21.
                 PrintCurY = RepackNo_R1_C3_Rect.Top + RepackNo_R1_C3_Rect.Height + 4
                 ' PaperSize.Height is in hundredths of an inch. On an 1100-high sheet the break
-                ' comes once a row would start at 1040 or lower.
-                If PrintCurY >= CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - Print_RowHeight * 4 Then
-                    e.Graphics.DrawLine(Pens.Gray, PrintCurX, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - (Print_RowHeight + 4) * 3, PrintWidth, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - (Print_RowHeight + 4) * 3)
-                    fnt = New Font(GeneralFont_Name, 8, FontStyle.Bold)
+                ' comes once a row would start at 1040 less the top margin or lower.
+                If PrintCurY >= CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - Print_RowHeight * 4 Then
+                    e.Graphics.DrawLine(Pens.Gray, PrintCurX, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - (Print_RowHeight + 4) * 3, PrintWidth, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - (Print_RowHeight + 4) * 3)
+                    fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Bold))
                     RepackNo_R1_C1_Rect = New Rectangle(PrintWidth - (PrintWidth * 0.1), PrintCurY + 2, PrintWidth * 0.1, Print_RowHeight + 4)
                     e.Graphics.DrawString("Continue ...", fnt, Brushes.Black, RepackNo_R1_C1_Rect, Align_Far)
                     e.HasMorePages = True
@@ -368,12 +368,12 @@ Partial Public Class Cls_Print
                 More_Page_CurRow = 0
                 e.HasMorePages = False
             End If
-            ' The bottom rule sits 3 × 19 = 57 above the paper height, which is 1043 on an
-            ' 1100-high sheet.
-            e.Graphics.DrawLine(Pens.Gray, PrintCurX, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - (Print_RowHeight + 4) * 3, PrintWidth, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - (Print_RowHeight + 4) * 3)
-            PrintCurY = CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - (Print_RowHeight + 4) * 3
+            ' The bottom rule sits 3 × 19 = 57 above the paper height less the top margin, which
+            ' is 1043 less that margin on an 1100-high sheet.
+            e.Graphics.DrawLine(Pens.Gray, PrintCurX, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - (Print_RowHeight + 4) * 3, PrintWidth, CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - (Print_RowHeight + 4) * 3)
+            PrintCurY = CType(sender, Printing.PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - (Print_RowHeight + 4) * 3
 
-            fnt = New Font(GeneralFont_Name, 8, FontStyle.Bold)
+            fnt = Replace_Print_Font(fnt, New Font(GeneralFont_Name, 8, FontStyle.Bold))
             FieldName_R2_C1_Rect = New Rectangle(PrintCurX, PrintCurY + 2, PrintWidth * 0.05, Print_RowHeight)
             FieldValue_R2_C2_Rect = New Rectangle(FieldName_R2_C1_Rect.Left + FieldName_R2_C1_Rect.Width, FieldName_R2_C1_Rect.Top, PrintWidth * 0.1, Print_RowHeight)
             RepackNo_R1_C3_Rect = New Rectangle(FieldValue_R2_C2_Rect.Left + FieldValue_R2_C2_Rect.Width, FieldValue_R2_C2_Rect.Top, PrintWidth * 0.55, Print_RowHeight)
@@ -381,13 +381,15 @@ Partial Public Class Cls_Print
             RepackNo_R1_C5_Rect = New Rectangle(RepackNo_R1_C4_Rect.Left + RepackNo_R1_C4_Rect.Width, RepackNo_R1_C4_Rect.Top, PrintWidth * 0.15, Print_RowHeight)
             '================================================================================================
             PrintCurY = PrintCurY + (Print_RowHeight + 4)
-            ' PC_Height is paper height - 57 + 19 + 15, which is paper height - 23.
+            ' PC_Height is paper height - top margin - 57 + 19 + 15, which is paper height - top
+            ' margin - 23.
             PC_Height = PrintCurY + Print_RowHeight
         Catch ex As Exception
             ' HasMorePages stays false here, so an error ends the job after this page.
             ShowErrorMsg("Printing", "Print_PrintPage_RepackSch_Print_Ini_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
             Exit Sub
         Finally
+            If fnt IsNot Nothing Then fnt.Dispose()
         End Try
 
         '============================================================================================
