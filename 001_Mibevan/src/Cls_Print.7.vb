@@ -150,9 +150,9 @@ Partial Public Class Cls_Print
             Else
                 e.Graphics.DrawString(Str, F2, System.Drawing.Brushes.Black, R1, sf_Cen)
             End If
-            ' The caption row starts two rows below the company name's top, whatever height the
-            ' name rectangle has.
-            Row_Start = R1.Y
+            ' The caption row starts two rows below the company name's top (the page's top when
+            ' -999 hides the name), whatever height the name rectangle has.
+            If Purchase_Print_Ini.CompName_Top = -999 Then Row_Start = 0 Else Row_Start = R1.Y
             Row_Start = Row_Start + Height * 2
 
             '// Print Bill Caption ...
