@@ -132,8 +132,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Print_String, PrinterFont, Brushes.Black, P_Rect, sf_Center)
             End If
 
-            ' The report title goes two rows below the company name's top edge.
-            Print_Height = P_Rect.Y
+            ' The report title goes two rows below the company name's top edge, or the page's top
+            ' when -999 hides the name.
+            If Purchase_Print_Ini.CompName_Top = -999 Then Print_Height = 0 Else Print_Height = P_Rect.Y
 
             Print_Height += Row_Height * 2
 
