@@ -176,9 +176,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(CellText, Head_Font, Brushes.Black, HgtRch, strAlignCentre)
             End If
             '*** You can Changes this part - End ***
-            Y_Pos = HgtRch.Y
-            ' The title goes two row heights below the company name's top, whatever the company
-            ' name's height.
+            If Purchase_Print_Ini.CompName_Top = -999 Then Y_Pos = 0 Else Y_Pos = HgtRch.Y
+            ' The title goes two row heights below the company name's top (the page's top when
+            ' -999 hides the name), whatever the company name's height.
             Y_Pos = Y_Pos + (Height * 2)
             '*** Show the Company Name Related field - End ***
 
