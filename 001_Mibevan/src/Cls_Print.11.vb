@@ -158,9 +158,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Str_Cat_Name, Fnt, Brushes.Black, Rec_Print, StrFormat3)
             End If
 
-            ' The lines below are placed from the company name's top, not its bottom, two rows
-            ' down.
-            PrintTop = Rec_Print.Y
+            ' The lines below are placed from the company name's top (the page's top when -999
+            ' hides the name), not its bottom, two rows down.
+            If Purchase_Print_Ini.CompName_Top = -999 Then PrintTop = 0 Else PrintTop = Rec_Print.Y
             PrintTop += (RowHeight) * 2
             ' Val makes the book type a number before it is joined into the query, and a blank
             ' book type becomes 0.
