@@ -127,9 +127,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(str_PrintText, F8, Brushes.Black, rect_Header, sf_col3)
             End If
 
-            ' The title goes two line heights below the top of the company name rectangle, not
-            ' below its bottom.
-            CurYPos = rect_Header.Y
+            ' The title goes two line heights below the top of the company name rectangle (of the
+            ' page when -999 hides the name), not below its bottom.
+            If PurchaseOrd_Print_Ini.CompName_Top = -999 Then CurYPos = 0 Else CurYPos = rect_Header.Y
             CurYPos = CurYPos + LineHeight * 2
 
             str_PrintText = "Purchase Order".ToUpper
