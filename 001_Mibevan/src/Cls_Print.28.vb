@@ -136,7 +136,7 @@ Partial Public Class Cls_Print
             Else
                 e.Graphics.DrawString(CompName, Drawfont, System.Drawing.Brushes.Black, Rect_1, SFCenter)
             End If
-            Db_Top = Rect_1.Y
+            If PurchaseOrd_Print_Ini.CompName_Top = -999 Then Db_Top = 0 Else Db_Top = Rect_1.Y
             Db_Top = Db_Top + Db_HeightVar
 
             Drawfont = New Font(PurchaseOrd_Print_Ini.CompAddr1_Font_Name, PurchaseOrd_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
