@@ -126,7 +126,7 @@ Partial Public Class Cls_Print
             End If
 
             '=== Company Address1 
-            Paper_Top = Rec1.Y
+            If PurchaseOrd_Print_Ini.CompName_Top = -999 Then Paper_Top = 0 Else Paper_Top = Rec1.Y
             Paper_Top = Paper_Top + LineHeight
 
             printFont = New System.Drawing.Font(PurchaseOrd_Print_Ini.CompAddr1_Font_Name, PurchaseOrd_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
