@@ -304,9 +304,9 @@ Partial Public Class Cls_Print
             Else
                 e.Graphics.DrawString(Temp_Str, FontType, System.Drawing.Brushes.Black, Rect, sfcen)
             End If
-            ' The title row is placed two rows below the company name's top. For example,
-            ' CompName_Top 10 puts the title at 40.
-            TopMargin = Rect.Y
+            ' The title row is placed two rows below the company name's top, or the page's top
+            ' when -999 hides the name. For example, CompName_Top 10 puts the title at 40.
+            If PurchaseOrd_Print_Ini.CompName_Top = -999 Then TopMargin = 0 Else TopMargin = Rect.Y
             TopMargin = TopMargin + (row_Space * 2)
 
             Temp_Str = "Purchase Order"
