@@ -74,8 +74,8 @@ Partial Public Class Cls_Print
 
             Str = ""
             Str = Prop_CompName
-            ' A top of -999 blanks the company name text, but the same rectangle still fixes where
-            ' the rest of the header starts.
+            ' A top of -999 blanks the company name text, and the rest of the header then starts
+            ' from the top of the page.
             If PickList_Print_Ini.CompName_Top = -999 Then Str = ""
             MyFont = New Drawing.Font(PickList_Print_Ini.CompName_Font_Name, PickList_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If PickList_Print_Ini.CompName_Font_Bold = 0 Then MyFont.Dispose() : MyFont = New Drawing.Font(PickList_Print_Ini.CompName_Font_Name, PickList_Print_Ini.CompName_Font_Size, FontStyle.Regular)
@@ -92,7 +92,7 @@ Partial Public Class Cls_Print
             Else
                 e.Graphics.DrawString(Str, MyFont, Brushes.Black, ImgRect, SfCenter)
             End If
-            RecTm = ImgRect.Y
+            If PickList_Print_Ini.CompName_Top = -999 Then RecTm = 0 Else RecTm = ImgRect.Y
             RecTm = RecTm + (Ft * 2)
 
             Str = "Pick List"
