@@ -74,6 +74,45 @@ Public Class Grid_Lines_Tests
     End Sub
 
     <Fact>
+    Public Sub Repack_Schedule_Prints_A_Company_Name_Longer_Than_Half_The_Slip()
+        Purchase_Tests.Add_Masters()
+        Con.Execute_Params("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Cost, DistItem_Mrp) values (@P0, @P1, 10, 16)", Purchase_Tests.Dist, Purchase_Tests.Item1)
+        Dim Comp_Name As String = InstComp_Name, Slip As String = IO.Path.Combine(MyappPath, "RepackSchPrint.txt")
+        Dim Schedule As Form = Nothing
+        ' Yes to "Do you want to print Repack Scheduler ?"; every other dialog is closed.
+        Dim Answer As New Timer With {.Interval = 200}
+        AddHandler Answer.Tick, Sub()
+                                    For Each Dlg In Application.OpenForms.Cast(Of Form).Where(Function(F) F.Modal).ToList
+                                        Dim Box As Type = Dlg.GetType()
+                                        Do Until Box Is Nothing OrElse Box.GetField("Button_1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) IsNot Nothing
+                                            Box = Box.BaseType
+                                        Loop
+                                        Dim Yes As Button = If(Box Is Nothing, Nothing, CType(Box.GetField("Button_1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Dlg), Button))
+                                        If Yes IsNot Nothing AndAlso Yes.Text = "&Yes" Then Yes.PerformClick() Else Dlg.Close()
+                                    Next
+                                End Sub
+        Try
+            ' A company name of 31 characters, longer than half the 40-column slip it is printed double size on.
+            InstComp_Name = "Sri Lakshmi Super Market Stores"
+            IO.File.Delete(Slip)
+            Answer.Start()
+            Schedule = Open_Reorder(9006)
+            Press_Alt(Schedule, "1"c)
+            Back_Office.Press_Keys(Schedule, "2")
+            Back_Office.Press_Keys(Schedule, "", Keys.F2)
+            Assert.True(IO.File.Exists(Slip), "No repack schedule slip")
+            Assert.Contains("Sri Lakshmi Super Market Stores", IO.File.ReadAllText(Slip))
+        Finally
+            Answer.Dispose()
+            InstComp_Name = Comp_Name
+            If Schedule IsNot Nothing Then Schedule.Dispose()
+            Con.Execute_Params("Delete from Tran_RepackSch_Head where RpkSch_No in (Select RpkSch_No from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0)", Purchase_Tests.Item1)
+            Con.Execute_Params("Delete from Tran_RepackSch_Dtl where RpkSch_Item_Code = @P0", Purchase_Tests.Item1)
+            Purchase_Tests.Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Acknowledgement_Takes_Two_Invoices_Typed_Line_After_Line()
         Purchase_Tests.Add_Masters()
         Dim Frm As Form = Nothing
