@@ -271,6 +271,53 @@ Public Class Accounts_Tests
     End Sub
 
     <Fact>
+    Public Sub Distributor_Payment_Prints_No_Invoice_Of_Another_Bill_Against_A_Bill_With_No_Purchase()
+        Const Dist As Long = 987664
+        ' Two bills outstanding: the purchase INV88 of 800 (ten days old) and one of 300 with no purchase behind it.
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (@P0, 'DP987664', 'Test pay distributor', 1)", Dist)
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent) values (@P0, 'Test cash 987665', 1, 1, '.-15.')", Dist + 1)
+        Con.Execute_Params("Insert into Tran_Purc_Head (Purc_No, Purc_Date, Purc_Dist_Code, Purc_Inv_No, Purc_Inv_Dt, Purc_Net_Amt, Purc_Book_Type) values (@P0, @P1, @P0, 'INV88', @P1, 800, 1)", Dist, Today.AddDays(-10))
+        For Each Bill In {New With {.No = Dist, .Type = 1, .Ref = "INV88", .Amt = 800, .Day = Today.AddDays(-10)}, New With {.No = Dist + 1, .Type = 16, .Ref = "ADJ99", .Amt = 300, .Day = Today}}
+            Con.Execute_Params("Insert into Out_Distributor (Out_Dist_Code, Out_Amt, Out_No, Out_Tran_Type, Out_Date, Out_Ref_Date, Out_Ref_No, Ctr_Code, Out_Ref_Amt, Out_Paym_Ref_Dt, Out_Book_Type, Out_Comp, Out_Dis_Amt, Out_AccVouc_No) values (@P0, @P3, @P1, @P2, @P5, @P5, @P4, 'Serve', @P3, @P5, 1, 1, 0, 0)", Dist, Bill.No, Bill.Type, Bill.Amt, Bill.Ref, Bill.Day)
+            Con.Execute_Params("Insert into Out_Distributor_Dtl (Out_Dist_Code, Out_Ref_Type, Out_Ref_No, Out_Ref_Amt, Out_Tran_No, Out_Tran_Type, Out_Comp) values (@P0, @P2, @P1, @P3, @P1, @P2, 1)", Dist, Bill.No, Bill.Type, Bill.Amt)
+        Next
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As New Modal_Closer
+        Try
+            Frm = CType(Back_Office.Open_Menu(5001), FrmOutAdjust)
+            Back_Office.Type_Key(Frm.TxtCustName, "DP987664")
+            Back_Office.Type_Key(Frm.TxtAmtRecd, "1100")
+            Dim Since As Date = Now
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            ' The payment's printout (CUPS PDF) names INV88 on its own row only.
+            Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
+            Dim Until As Date = Now.AddSeconds(20)
+            Do While Not Text.Contains("Test pay distributor") And Now < Until
+                Application.DoEvents()
+                Threading.Thread.Sleep(200)
+                Text = ""
+                For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
+                    Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                        Text &= Proc.StandardOutput.ReadToEnd()
+                    End Using
+                Next
+            Loop
+            Assert.True(Text Like "*INV88*800.00*300.00*", Text & " / " & String.Join(" / ", Closer.Texts))
+            Assert.Equal(1, Text.Split({"INV88"}, StringSplitOptions.None).Length - 1)
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No in (Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+            Con.Execute_Params("Delete from Out_Distributor_Dtl where Out_Dist_Code = @P0", Dist)
+            Con.Execute_Params("Delete from Out_Distributor where Out_Dist_Code = @P0", Dist)
+            Con.Execute_Params("Delete from Tran_Purc_Head where Purc_No = @P0", Dist)
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Dist + 1)
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Payment_Approval_Approves_A_Distributor_Bill_Which_Is_Then_Listed_No_More()
         Const Dist As Long = 987611
         ' A purchase bill of 800 (voucher type 1) due today to the distributor, as the purchase save leaves it.
