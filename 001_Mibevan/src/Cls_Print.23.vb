@@ -439,10 +439,10 @@ Partial Public Class Cls_Print
                 Y = RCell4.Top + RCell4.Height + 4
 
                 ' The page break happens when the next row's top reaches within 11 rows of the
-                ' paper height. With Row_Ht 15 that is 165 units, so a paper height of 1169 breaks
-                ' at Y >= 1004.
-                If Y >= CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - (Row_Ht * 11) Then
-                    e.Graphics.DrawLine(Pens.Gray, X, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Row_Ht + 4) * 10), PageWidth, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Row_Ht + 4) * 10))
+                ' paper height less the top margin. With Row_Ht 15 that is 165 units, so a paper
+                ' height of 1169 breaks at Y >= 1004 less that margin.
+                If Y >= CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - (Row_Ht * 11) Then
+                    e.Graphics.DrawLine(Pens.Gray, X, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - ((Row_Ht + 4) * 10), PageWidth, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - ((Row_Ht + 4) * 10))
                     '---For Continue...
                     p2Font = New Font(PrevDrawText, 8, FontStyle.Bold)
                     Rec_re1 = New Rectangle(PageWidth - PageWidth * 0.1, Y + 2, PageWidth * 0.1, Row_Ht + 4)
@@ -519,10 +519,11 @@ Partial Public Class Cls_Print
                 e.HasMorePages = False
             End If
 
-            ' The footer is fixed at the paper height minus (Row_Ht + 4) * 10 = 190. For a height
-            ' of 1169 that puts it at 979, no matter how many rows printed.
-            e.Graphics.DrawLine(Pens.Gray, X, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Row_Ht + 4) * 10), PageWidth, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Row_Ht + 4) * 10))
-            Y = CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Row_Ht + 4) * 10)
+            ' The footer is fixed at the paper height less the top margin minus (Row_Ht + 4) * 10
+            ' = 190. For a height of 1169 that puts it at 979 less that margin, no matter how many
+            ' rows printed.
+            e.Graphics.DrawLine(Pens.Gray, X, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - ((Row_Ht + 4) * 10), PageWidth, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - ((Row_Ht + 4) * 10))
+            Y = CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - e.MarginBounds.Top - ((Row_Ht + 4) * 10)
 
             p2Font = New Font(PrevDrawText, 8, FontStyle.Bold)
 
