@@ -274,6 +274,38 @@ Public Class Sales_Reports_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Due_Receipt_Prints_No_Bill_Of_Another_Row_Against_A_Due_With_No_Sale()
+        Const Cust As Long = Code + 11
+        ' Two dues received on 6002: the sale 5557 of 400 (ten days old) and a due of 150 with no sale behind it.
+        Con.Execute_Params("Insert into Mast_Customer (Cust_Code, Cust_Id, Cust_Name, Cust_Status) values (@P0, 'DU987862', 'Test due print customer', 1)", Cust)
+        Con.Execute_Params("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Book_Type, Bill_Net_Amt, Bill_Cust_Code, Ctr_Code) values (@P0, '5557', @P1, 1, 400, @P0, 'Serve')", Cust, Today.AddDays(-10))
+        For Each Due In {New With {.No = Cust, .Ref = "5557", .Amt = 400, .Day = Today.AddDays(-10)}, New With {.No = Cust + 1, .Ref = "5558", .Amt = 150, .Day = Today}}
+            Con.Execute_Params("Insert into Due_Customer (Due_Cust_Code, Due_Amt, Due_No, Due_Tran_Type, Due_Date, Due_Ref_Date, Due_Ref_No, Ctr_Code, Due_Ref_Amt, Due_Paym_Ref_Dt, Due_Book_Type, Due_Comp) values (@P0, @P2, @P1, 3, @P4, @P4, @P3, 'Serve', @P2, @P4, 1, 1)", Cust, Due.No, Due.Amt, Due.Ref, Due.Day)
+            Con.Execute_Params("Insert into Due_Customer_Dtl (Due_Cust_Code, Due_Ref_Type, Due_Ref_No, Due_Ref_Amt, Due_Tran_No, Due_Tran_Type, Due_Comp) values (@P0, 3, @P1, @P2, @P1, 3, 1)", Cust, Due.No, Due.Amt)
+        Next
+        Dim Texts As New List(Of String), Slip As String = IO.Path.Combine(MyappPath, "DueRecptPrint.txt")
+        Try
+            IO.File.Delete(Slip)
+            Using Tender As Timer = Sales_Tests.Cash_Tender("550", Texts)
+                Dim Frm As FrmOutAdjust = CType(Back_Office.Open_Menu(6002), FrmOutAdjust)
+                Back_Office.Type_Key(Frm.TxtCustName, "DU987862")
+                Back_Office.Type_Key(Frm.TxtAmtRecd, "550")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Frm.Dispose()
+            End Using
+            ' The sale's number and date stand on its own row only.
+            Dim Printed As String = IO.File.ReadAllText(Slip)
+            Assert.Matches(Format(Today.AddDays(-10), "dd/MM/yyyy") & " 5557/Serve +400\.00\s+150\.00", Printed)
+            Assert.Equal(1, Printed.Split({"5557/Serve"}, StringSplitOptions.None).Length - 1)
+        Finally
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Due_Paym_Ref_No from Due_Customer where Due_Cust_Code = @P0 and Due_No not in (@P0, @P1))", Cust, Cust + 1)
+            For Each Table As String In {"Due_Customer_Dtl", "Due_Customer", "Tran_Sales_Head:Bill_Cust_Code", "Mast_Customer:Cust_Code"}
+                Con.Execute_Params("Delete from " & Split(Table, ":")(0) & " where " & If(Table.Contains(":"), Split(Table, ":")(1), "Due_Cust_Code") & " = @P0", Cust)
+            Next
+        End Try
+    End Sub
+
     ''' <summary>Runs Test with two sales bills of 15 Jan 2020 as the sale writes them: 118 (2 Tea, 100 and 18 of tax, 20 profit) dine-in in cash, 236 (1 Coffee, 200 and 36, 40) take-away by card; removes them after.</summary>
     Private Shared Sub With_Sales(ByVal Test As Action)
         Dim Day As New Date(2020, 1, 15)
