@@ -35,7 +35,13 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Document_Width = 0 Then Sales_Print_Ini.Document_Width = PrintDoc.DefaultPageSettings.PaperSize.Width
             ' The page routine runs once on an offscreen bitmap before printing, so the custom
             ' paper size below can take its height from PC_Height.
-            Call Print_PrintPage_Restaurant_WinPrint_Job_03(PrintDoc, New PrintPageEventArgs(_grp, source, Dest, grPPs))
+            If Prop_Print_Multiple_Kitchen Then
+                Call Print_PrintPage_Kitchen_Token_WinPrint_Job_01(PrintDoc, New PrintPageEventArgs(_grp, source, Dest, grPPs))
+                ' A token longer than the bitmap leaves its next line; the print starts again at the first.
+                Plain_Row = 0
+            Else
+                Call Print_PrintPage_Restaurant_WinPrint_Job_03(PrintDoc, New PrintPageEventArgs(_grp, source, Dest, grPPs))
+            End If
             PrintDoc.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
