@@ -31,7 +31,13 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Document_Width = 0 Then Sales_Print_Ini.Document_Width = _PrintDocument_1.DefaultPageSettings.PaperSize.Width
             ' Renders once onto an in-memory bitmap to measure the content. PC_Height is read on
             ' the next line, so this call must come first.
-            Print_PrintPage_Restaurant_WinPrint_Job_02(_PrintDocument_1, New PrintPageEventArgs(_Gr, _Rec1, _Rec2, _PageSetup))
+            If Prop_Print_Multiple_Kitchen = True Then
+                Print_PrintPage_Kitchen_Token_WinPrint_Job_01(_PrintDocument_1, New PrintPageEventArgs(_Gr, _Rec1, _Rec2, _PageSetup))
+                ' A token longer than the bitmap leaves its next line; the print starts again at the first.
+                Plain_Row = 0
+            Else
+                Print_PrintPage_Restaurant_WinPrint_Job_02(_PrintDocument_1, New PrintPageEventArgs(_Gr, _Rec1, _Rec2, _PageSetup))
+            End If
             _PrintDocument_1.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, CInt(PC_Height))
         End If
 
