@@ -51,7 +51,9 @@ Partial Public Class Cls_Print
             Dim e As New PrintPageEventArgs(G, cliprect, printableRect, V_PgStg)
             ' Runs the drawing routine once on an off-screen bitmap so the content can be measured
             ' without sending anything to the printer.
-            Print_PrintPage_Sto_WinPrint_Job_01(Ps, e)
+            Print_PrintPage_Sto_WinPrint_Job_02(Ps, e)
+            ' A transfer longer than the bitmap leaves its next line; the print starts again at the first.
+            Plain_Row = 0
 
             ' Keeps the current paper width and uses PC_Height as the length, so PC_Height must
             ' already hold the measured height at this point.
