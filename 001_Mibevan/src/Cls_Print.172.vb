@@ -34,7 +34,9 @@ Partial Public Class Cls_Print
         If Sto_Print_Ini.RollSheet Then
             ' Draws once onto the offscreen bitmap, not the printer, so the content can be
             ' measured first. It must run before the next line, which reads PC_Height.
-            Print_PrintPage_Sto_WinPrint_Job_01(pd, New PrintPageEventArgs(g, spage, vpage, D))
+            Print_PrintPage_Sto_WinPrint_Job_03(pd, New PrintPageEventArgs(g, spage, vpage, D))
+            ' A transfer longer than the bitmap leaves its next line; the print starts again at the first.
+            Plain_Row = 0
             pd.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", pd.DefaultPageSettings.PaperSize.Width, CInt(PC_Height))
         End If
 
