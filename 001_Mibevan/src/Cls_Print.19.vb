@@ -546,7 +546,7 @@ Partial Public Class Cls_Print
         document.DefaultPageSettings.Landscape = True
         If PurchaseAck_Print_Ini.RollSheet Then
             ' Must run before the paper size is set, because it is what fills PC_Height.
-            Print_PrintPage_Purchase_Acknowledgement_WinPrint_Job_02(document, New PrintPageEventArgs(gr, rec, rec_margin, pagesettings))
+            Print_PrintPage_Purchase_Acknowledgement_WinPrint_vendor_slip1(document, New PrintPageEventArgs(gr, rec, rec_margin, pagesettings))
             document.DefaultPageSettings.PaperSize = New PaperSize("Custom Paper Size", document.DefaultPageSettings.PaperSize.Width, PC_Height)
         End If
         gr.Dispose()
