@@ -56,7 +56,7 @@ Partial Public Class Cls_Print
                 Sales_Print_Ini.Document_Width = Mydoc.DefaultPageSettings.PaperSize.Width
             End If
             ' Must run before the paper size below, which uses PC_Height.
-            Print_PrintPage_Sales_WinPrint_Job_08(Mydoc, EvtArgs)
+            Print_PrintPage_Sales_WinPrint_Job_09(Mydoc, EvtArgs)
             Mydoc.DefaultPageSettings.PaperSize = New System.Drawing.Printing.PaperSize("Custom Paper Size", Sales_Print_Ini.Document_Width, PC_Height)
         End If
 
