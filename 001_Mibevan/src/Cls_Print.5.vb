@@ -498,6 +498,8 @@ Partial Public Class Cls_Print
 
             prtFont = Replace_Print_Font(prtFont, New Font(F_Name, 8, FontStyle.Regular))
             e.Graphics.DrawLine(Pens.Gray, XFst, YFst, Print_Width, YFst)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = YFst + YInc
 
         Catch ex As Exception
             ' Any exception stops drawing the rest of this page. HasMorePages is never set, so the
