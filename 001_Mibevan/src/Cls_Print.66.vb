@@ -1445,6 +1445,8 @@ Partial Public Class Cls_Print
             Next
             '----END : Bottom Skip
             e.Graphics.DrawString("", objfont, Brushes.Black, intLeft, intTop)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = intTop + intFontHeight
         Catch ex As Exception
             ' Errors are shown in a message box and are not rethrown. The page is still output
             ' with whatever was drawn before the failure.
