@@ -1505,6 +1505,8 @@ Partial Public Class Cls_Print
                 Line_Top = Line_Top + Alignment_Width
             Next
             e.Graphics.DrawString("", Print_e, Brushes.Black, Left_Margin, Line_Top)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = Line_Top + Alignment_Width
 
         Catch Ex As Exception
             ' Any exception, including a missing image file, ends the page at that point. The
