@@ -1779,6 +1779,8 @@ Partial Public Class Cls_Print
             Next
 
             e.Graphics.DrawString("", drawFont, Brushes.Black, STX, TX)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = TX + Ht
         Catch ex As Exception
             ' Any exception shows an error and ends the page with whatever was already drawn.
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_WinPrint_Job_03", ex, "", MsgBoxStyle.Critical)
