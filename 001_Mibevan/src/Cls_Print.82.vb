@@ -1914,6 +1914,8 @@ Partial Public Class Cls_Print
 
             ' Draws an empty string at the final cursor, after the bottom skip rows.
             e.Graphics.DrawString("", printFont, System.Drawing.Brushes.Black, Column_Line_1, Column_Line_2)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = Column_Line_2 + Column_Line_Height
         Catch ex As Exception
             ' Any exception, such as a missing image file or an empty Dv_Head, ends the page at
             ' that point. Whatever was already drawn stays on the page.
