@@ -1900,6 +1900,8 @@ Partial Public Class Cls_Print
             Next
             ' The empty string leaves no mark and is the last thing drawn, at the final Y.
             e.Graphics.DrawString("", Str_Font, Brushes.Black, X, Y)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = Y + lineheight
 
         Catch ex As Exception
             ' Any exception stops the drawing and is reported through ShowErrorMsg without being
