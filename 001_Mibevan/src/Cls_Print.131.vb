@@ -1863,6 +1863,8 @@ Partial Public Class Cls_Print
 
             ' The last draw is made at the final North, after the bottom skip rows.
             e.Graphics.DrawString(vbCrLf, NewFont, Brushes.Black, West, North)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = North + Height
 
         Catch ex As Exception
             ' Any error during drawing shows a message and ends this page. Whatever was
