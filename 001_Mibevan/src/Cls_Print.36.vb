@@ -598,9 +598,9 @@ Partial Public Class Cls_Print
                                 rect_Amt = New Rectangle(rect_Qty.Left, rect_Qty.Top, rect_Qty.Width + rect_Amt.Width, 15)
 
                                 strtmp = itemdesc
-                                e.Graphics.DrawString(strtmp, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, strtmp, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Right)
 
-                                e.Graphics.DrawString(strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
 
                                 dbGroup_Tot = 0
 
@@ -686,6 +686,7 @@ Partial Public Class Cls_Print
                                 If PrintItem Then
                                     intFontStyle = FontStyle.Bold
                                 End If
+                                If font_item_Data IsNot font_Data Then font_item_Data.Dispose()
                                 font_item_Data = New Font(strPrint, intItemFontSize, intFontStyle)
 
                             End If
@@ -712,6 +713,7 @@ Partial Public Class Cls_Print
                                     intFontStyle = FontStyle.Bold
                                 End If
 
+                                If font_itemrate_Data IsNot font_Data Then font_itemrate_Data.Dispose()
                                 font_itemrate_Data = New Font(strPrint, intItemFontSize, intFontStyle)
                             End If
 
@@ -736,6 +738,7 @@ Partial Public Class Cls_Print
                                     intFontStyle = FontStyle.Bold
                                 End If
 
+                                If font_itemmrp_Data IsNot font_Data Then font_itemmrp_Data.Dispose()
                                 font_itemmrp_Data = New Font(strPrint, intItemFontSize, intFontStyle)
 
                             End If
@@ -760,6 +763,7 @@ Partial Public Class Cls_Print
                                 If PrintItem Then
                                     intFontStyle = FontStyle.Bold
                                 End If
+                                If font_itemqty_Data IsNot font_Data Then font_itemqty_Data.Dispose()
                                 font_itemqty_Data = New Font(strPrint, intItemFontSize, intFontStyle)
                             End If
 
@@ -784,6 +788,7 @@ Partial Public Class Cls_Print
                                     intFontStyle = FontStyle.Bold
                                 End If
 
+                                If font_itemamt_Data IsNot font_Data Then font_itemamt_Data.Dispose()
                                 font_itemamt_Data = New Font(strPrint, intItemFontSize, intFontStyle)
                             End If
 
@@ -794,7 +799,7 @@ Partial Public Class Cls_Print
                             If strBasicAmt <> "" Then
                                 ' Prop_Regional_Langauge is used as the font family name, with
                                 ' Language_Font_Size as the size.
-                                e.Graphics.DrawString(strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, font_Data.Style), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                                Draw_With_Temp_Font(e.Graphics, strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, font_Data.Style), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             Else
                                 e.Graphics.DrawString(strItemName, font_item_Data, Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             End If
@@ -815,21 +820,21 @@ Partial Public Class Cls_Print
                             strmtrx_qty = Format(dblFQty, IIf(intDecPlace = 0, "#0", "#0." & New String("0", intDecPlace)))
 
                             If strBasicAmt <> "" Then
-                                e.Graphics.DrawString(strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                                Draw_With_Temp_Font(e.Graphics, strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             Else
-                                e.Graphics.DrawString(strItemName, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                                Draw_With_Temp_Font(e.Graphics, strItemName, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(dblRate, Format_AmtWithPaise), New Font(font_itemrate_Data.Name, font_itemrate_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescRate, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(dblRate, Format_AmtWithPaise), New Font(font_itemrate_Data.Name, font_itemrate_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescRate, sf_Right)
                             End If
 
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(dblMRP, Format_AmtWithPaise), New Font(font_itemmrp_Data.Name, font_itemmrp_Data.Size, FontStyle.Bold), Brushes.Black, rect_MRP_Value, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(dblMRP, Format_AmtWithPaise), New Font(font_itemmrp_Data.Name, font_itemmrp_Data.Size, FontStyle.Bold), Brushes.Black, rect_MRP_Value, sf_Right)
                             End If
 
-                            e.Graphics.DrawString(strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
-                            e.Graphics.DrawString("Free", New Font(font_itemamt_Data.Name, font_itemamt_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
+                            Draw_With_Temp_Font(e.Graphics, strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(font_itemamt_Data.Name, font_itemamt_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
                         End If
 
                         If (dblFQty > 0 And dblQty > 0) Then
@@ -845,8 +850,8 @@ Partial Public Class Cls_Print
                             rect_Amt = New Rectangle(rect_Amt.Left, rect_Qty.Top, rect_Amt.Width, 15)
 
                             strItemName = "Free Qty"
-                            e.Graphics.DrawString(strItemName, New Font(font_item_Data.Name, font_item_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
-                            e.Graphics.DrawString(strtmp, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
+                            Draw_With_Temp_Font(e.Graphics, strItemName, New Font(font_item_Data.Name, font_item_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                            Draw_With_Temp_Font(e.Graphics, strtmp, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
 
                         End If
 
