@@ -1153,8 +1153,8 @@ Partial Public Class Cls_Print
             clr.DashStyle = Drawing2D.DashStyle.Solid
 
             ' The default total font is Arial Narrow 14 bold. An INI override sets the name and
-            ' size, with zero or less giving 12. The style stays bold whether or not FontBold is
-            ' set.
+            ' size, with zero or less giving 12. The style is bold only when FontBold is
+            ' non-zero.
             objFontBill = New Font(strFontName, intFontSize + 4, FontStyle.Bold)
             With Sales_Print_Ini
                 If Val(.Print_Bill_Net_Amt(.Print)) = 1 Then
@@ -1170,7 +1170,7 @@ Partial Public Class Cls_Print
 
                     PrintItem = (Val(.Print_Bill_Net_Amt(.FontBold)) <> 0)
 
-                    intFontStyle = FontStyle.Bold
+                    intFontStyle = FontStyle.Regular
                     If PrintItem Then
                         intFontStyle = FontStyle.Bold
                     End If
