@@ -1769,6 +1769,7 @@ Partial Public Class Cls_Print
 
                 Dim TestImages As Image = MyQrCode.Get_UPI_QR_Code(Cfg_UPI_ID, dblBill_Net_Amt, "")
                 e.Graphics.DrawImage(TestImages, rectWork)
+                TestImages.Dispose()
 
             End If
 
