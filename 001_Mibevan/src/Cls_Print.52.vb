@@ -2554,7 +2554,7 @@ Partial Public Class Cls_Print
                         End If
                         gRect_Temp = New Rectangle(Sales_Print_Ini.UPIImage_Left, CurY, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, Line_Width - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPIImg, gRect_Temp)
-                        If Cfg_UPI_ID = "" Then UPIImg.Dispose()
+                        UPIImg.Dispose()
                     End If
                 End If
             End If
