@@ -1093,7 +1093,7 @@ Partial Public Class Cls_Print
                         rectf = New Rectangle(Sales_Print_Ini.UPIImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, PrintWidth - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
 
                         e.Graphics.DrawImage(img_UPI, rectf)
-                        If Cfg_UPI_ID = "" Then img_UPI.Dispose()
+                        img_UPI.Dispose()
 
                     End If
                 End If
