@@ -1883,7 +1883,7 @@ Partial Public Class Cls_Print
                         If Cfg_UPI_ID = "" Then UPIImg = System.Drawing.Image.FromFile(Sales_Print_Ini.UPIImage)
                         cRect_desc = New Rectangle(Sales_Print_Ini.UPIImage_Left, CurY, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, LineItemHeight - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPIImg, cRect_desc)
-                        If Cfg_UPI_ID = "" Then UPIImg.Dispose()
+                        UPIImg.Dispose()
                     End If
                 End If
             End If
