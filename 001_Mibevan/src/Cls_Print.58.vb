@@ -1905,7 +1905,7 @@ Partial Public Class Cls_Print
                         End If
                         RectMain = New Rectangle(Sales_Print_Ini.UPIImage_Left, Prn_Y_Axis, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, prn_pageWidth - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPI_QR_Image, RectMain)
-                        If Cfg_UPI_ID = "" Then UPI_QR_Image.Dispose()
+                        UPI_QR_Image.Dispose()
                     End If
 
                 End If
