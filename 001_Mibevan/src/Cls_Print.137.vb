@@ -2304,7 +2304,7 @@ Partial Public Class Cls_Print
 
                         rArea = New Rectangle(Sales_Print_Ini.UPIImage_Left, PCX_Top, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, w - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(objImage, rArea)
-                        If Cfg_UPI_ID = "" Then objImage.Dispose()
+                        objImage.Dispose()
                     End If
                 End If
             End If
