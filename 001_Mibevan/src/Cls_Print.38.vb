@@ -31,7 +31,7 @@ Partial Public Class Cls_Print
         Dim Tender_Amount#, Balance_Amount#
 
         Dim Int_Name1$
-        Dim Int_Name As String = ""
+        Dim Int_Name As String = Nothing
         Dim Disc_Amt# = 0
         Dim Int_Total# = 0
 
@@ -418,14 +418,14 @@ Partial Public Class Cls_Print
                         If Not Mod_WebService.ChkOffline() Then
 
                             ' Group break rule. If the row's Int_Name equals the current group,
-                            ' nothing happens. Otherwise, for any row after index 0, the finished
-                            ' group's name and Int_Total are printed and Int_Total is reset. The
-                            ' new name is then recorded. The reset happens before this row's
-                            ' amount is added at the end of the loop, so the row counts toward its
-                            ' new group.
-                            If ICount <> 0 And Prop_Print_Inter_GroupSummary And Int_Name = Dv_Dtl(ICount)("Int_Name").ToString & "" Then
+                            ' nothing happens. Otherwise, once an earlier printed row has recorded
+                            ' a group, the finished group's name and Int_Total are printed and
+                            ' Int_Total is reset. The new name is then recorded. The reset happens
+                            ' before this row's amount is added at the end of the loop, so the row
+                            ' counts toward its new group.
+                            If Int_Name IsNot Nothing And Prop_Print_Inter_GroupSummary And Int_Name = Dv_Dtl(ICount)("Int_Name").ToString & "" Then
                             Else
-                                If ICount <> 0 And Prop_Print_Inter_GroupSummary Then
+                                If Int_Name IsNot Nothing And Prop_Print_Inter_GroupSummary Then
 
                                     Qty_Str = Format(Int_Total, Format_AmtWithPaise)
                                     Rect_Descr = New Rectangle(Col_Pos_2_Right, Row_Pos_2_Bottom, Rect_Descr.Width, 15)
