@@ -42,7 +42,7 @@ Partial Public Class Cls_Print
         Dim dblGross As Double
         Dim lngItemCode As Long
 
-        Dim itemdesc As String = ""
+        Dim itemdesc As String = Nothing
 
         Dim strDescription As String
         Dim strBasicAmt As String
@@ -580,10 +580,10 @@ Partial Public Class Cls_Print
                             ' line's group differs from the last printed line's group. dbGroup_Tot
                             ' is added to only at the end of the iteration, so the printed amount
                             ' covers the earlier lines and excludes the current one. The check is
-                            ' skipped for i = 0. Each group comes out once only when Dv_Dtl is
-                            ' ordered by Int_Name; otherwise the same name is subtotalled again at
-                            ' every change.
-                            If i <> 0 And Prop_Print_Inter_GroupSummary = True And itemdesc <> Dv_Dtl(i)("Int_Name").ToString & "" Then
+                            ' skipped until a printed line has set itemdesc. Each group comes out
+                            ' once only when Dv_Dtl is ordered by Int_Name; otherwise the same name
+                            ' is subtotalled again at every change.
+                            If itemdesc IsNot Nothing And Prop_Print_Inter_GroupSummary = True And itemdesc <> Dv_Dtl(i)("Int_Name").ToString & "" Then
                                 strmtrx_qty = Format(dbGroup_Tot, Format_AmtWithPaise)
 
                                 ' Subtotal rows are a fixed 15 pixels high, not LineItemHeight.
