@@ -341,7 +341,7 @@ Partial Public Class Cls_Print
             Dim Bill_Total_Disc_Amt As Double = 0
             Dim Bill_Vat_Perc As Double = 0
             Dim Item_Grp_Amt As Double = 0
-            Dim Item_Group_Name As String = ""
+            Dim Item_Group_Name As String = Nothing
             Dim RowIndex As Integer
             Dim Qty_String As String
 
@@ -442,7 +442,7 @@ Partial Public Class Cls_Print
                             ' A group subtotal is flushed only when Int_Name changes from the last
                             ' printed row. Rows of one group must be contiguous in Dv_Dtl, or the
                             ' group gets more than one subtotal.
-                            If RowIndex_Dv_Dtl <> 0 And Prop_Print_Inter_GroupSummary = True And Item_Group_Name <> Dv_Dtl(RowIndex_Dv_Dtl)("Int_Name").ToString & "" Then
+                            If Item_Group_Name IsNot Nothing And Prop_Print_Inter_GroupSummary = True And Item_Group_Name <> Dv_Dtl(RowIndex_Dv_Dtl)("Int_Name").ToString & "" Then
                                 Dim text_Item_Grp_Amt As String = Format(Item_Grp_Amt, Format_AmtWithPaise)
                                 Rect_Print_ItemName = New Rectangle(Line_Left, Line_Top, Rect_Print_ItemName.Width, 15)
                                 Rect_Print_Rate = New Rectangle(Rect_Print_Rate.Left, Rect_Print_ItemName.Top, Rect_Print_Rate.Width, 15)
