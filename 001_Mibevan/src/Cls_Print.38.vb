@@ -438,8 +438,8 @@ Partial Public Class Cls_Print
                                     Rect_Amt = New Rectangle(Rect_Qty.Left, Rect_Qty.Top, Rect_Qty.Width + Rect_Amt.Width, 15)
 
                                     Str = Int_Name
-                                    e.Graphics.DrawString(Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, DrawformatR)
-                                    e.Graphics.DrawString(Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
+                                    Draw_With_Temp_Font(e.Graphics, Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, DrawformatR)
+                                    Draw_With_Temp_Font(e.Graphics, Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
                                     Int_Total = 0
                                     Row_Pos_2_Bottom = Rect_Descr.Top + Rect_Descr.Height
                                 End If
@@ -508,6 +508,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Desc(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Desc IsNot Font_Temp Then Font_Desc.Dispose()
                                 Font_Desc = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -520,6 +521,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Rate(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Rate IsNot Font_Temp Then Font_Rate.Dispose()
                                 Font_Rate = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -532,6 +534,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_MRP(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_MRP IsNot Font_Temp Then Font_MRP.Dispose()
                                 Font_MRP = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -544,6 +547,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Qty(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Qty IsNot Font_Temp Then Font_Qty.Dispose()
                                 Font_Qty = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -556,6 +560,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Amt(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Amt IsNot Font_Temp Then Font_Amt.Dispose()
                                 Font_Amt = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
                         End With
@@ -564,7 +569,7 @@ Partial Public Class Cls_Print
                                 ' Prop_Regional_Langauge is used as the font family here, at
                                 ' Sales_Print_Ini.Language_Font_Size. The style is taken from
                                 ' Font_Temp, which is regular at this point.
-                                e.Graphics.DrawString(Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Temp.Style), Brushes.Black, Rect_Descr, Drawformat)
+                                Draw_With_Temp_Font(e.Graphics, Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Temp.Style), Brushes.Black, Rect_Descr, Drawformat)
                             Else
                                 e.Graphics.DrawString(Tmp_Str, Font_Desc, Brushes.Black, Rect_Descr, Drawformat)
                             End If
@@ -582,15 +587,15 @@ Partial Public Class Cls_Print
                             If Free_Qty > 0 And Qty = 0 Then
                                 Qty_Str = Format(Free_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                                 If Int_Name1 <> "" Then
-                                    e.Graphics.DrawString(Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
+                                    Draw_With_Temp_Font(e.Graphics, Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
                                 Else
-                                    e.Graphics.DrawString(Tmp_Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
+                                    Draw_With_Temp_Font(e.Graphics, Tmp_Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
                                 End If
 
-                                If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Selling, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, DrawformatR)
-                                If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_MRP, DrawformatR)
-                                e.Graphics.DrawString(Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
-                                e.Graphics.DrawString("Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
+                                If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Selling, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, DrawformatR)
+                                If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_MRP, DrawformatR)
+                                Draw_With_Temp_Font(e.Graphics, Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
+                                Draw_With_Temp_Font(e.Graphics, "Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
 
                             End If
                         End If
@@ -605,8 +610,8 @@ Partial Public Class Cls_Print
                             Rect_Qty = New Rectangle(Rect_Qty.Left, Rect_Rate.Top, Rect_Qty.Width, 15)
                             Rect_Amt = New Rectangle(Rect_Amt.Left, Rect_Qty.Top, Rect_Amt.Width, 15)
                             Str = "Free Qty"
-                            e.Graphics.DrawString(Str, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
-                            e.Graphics.DrawString(Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
+                            Draw_With_Temp_Font(e.Graphics, Str, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
+                            Draw_With_Temp_Font(e.Graphics, Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
 
                         End If
                         If Not Discount_Amount = 0 Then
