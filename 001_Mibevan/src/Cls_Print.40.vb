@@ -60,7 +60,7 @@ Partial Public Class Cls_Print
             Print_String = ""
             If Trim(Prop_CompTitle) <> String.Empty Then
                 Print_String = Prop_CompTitle
-                p = New Font(Font_Name, Font_Size, FontStyle.Underline)
+                p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Underline))
                 ' The title is always drawn at the very top with y = 0, whatever the logo or
                 ' company name positions are.
                 Rect_Print = New Rectangle(0, 0, Print_Width, Print_Height)
@@ -78,9 +78,9 @@ Partial Public Class Cls_Print
 
             ' Bold is the default. Only a CompName_Font_Bold of exactly 0 switches to regular, and
             ' the same rule applies to both address lines.
-            p = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold))
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
-                p = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                p = Replace_Print_Font(p, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             End If
 
             ' The computed width is stored back into Sales_Print_Ini.CompName_Width, so on a later
@@ -98,9 +98,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormatC)
             End If
 
-            p = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then
-                p = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+                p = Replace_Print_Font(p, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             End If
 
             Print_String = Prop_CompAddr
@@ -114,9 +114,9 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormatC)
             End If
 
-            p = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
             If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then
-                p = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+                p = Replace_Print_Font(p, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             End If
 
             Print_String = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
@@ -132,7 +132,7 @@ Partial Public Class Cls_Print
 
             Line_Left = 0
             Line_Top = Rect_Print.Y
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
             Print_String = "GSTIN : " & Prop_CompTin.Trim
             ' GSTIN is blanked when the number is empty or tax details are turned off.
             If Prop_CompTin.Trim = "" Then Print_String = ""
@@ -163,7 +163,7 @@ Partial Public Class Cls_Print
             End If
 
             Print_Height = 24
-            p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
             Print_String = "TAX INVOICE"
             Line_Top = Line_Top + Print_Height
             ' The Double widths are converted to Integer when the Rectangle is built. For example,
@@ -178,7 +178,7 @@ Partial Public Class Cls_Print
 
             Dim Bill_No As String = Trim(Dv_Head(0)("Bill_Ref_No").ToString)
             Print_String = Bill_No.Trim
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
             ' The bill number box takes the right 35% of the width. The "No" label fills the 30%
             ' just left of it, so at 280 px the box is x 182 to 280 and the label x 98 to 182.
             Rect_Print = New Rectangle(Print_Width - Print_Width * 0.35, Line_Top, Print_Width * 0.35, Print_Height)
@@ -270,7 +270,7 @@ Partial Public Class Cls_Print
             Pen_Line.Color = Color.Gray
             e.Graphics.DrawRectangle(Pen_Line, Rect_Print)
 
-            p = New Font(Font_Name, Font_Size + 1, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size + 1, FontStyle.Bold))
             Print_String = "Description"
             ' Column splits by configuration: MRP and Rate gives 43/14/14/12/17, neither gives
             ' 60/20/20, and MRP only gives 50/17/13/20. Every other combination, including values
@@ -378,7 +378,7 @@ Partial Public Class Cls_Print
             Bill_GrandTotal_Roundoff = Val(Dv_Head(0)("Bill_Round_Off_Amt").ToString & "")
             Bill_TotalQty = Val(Dv_Head(0)("Bill_Total_Qty").ToString & "")
 
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
             Print_Height = Sales_Print_Ini.LineItemHeight
             Dim Total_CashDisc_Amt As Double = Bill_CashDiscAmt
             Dim New_Font As String = Font_Name
@@ -453,9 +453,9 @@ Partial Public Class Cls_Print
                                 ' the Amt column.
                                 Rect_Print_Amt = New Rectangle(Rect_Print_Qty.Left, Rect_Print_Qty.Top, Rect_Print_Qty.Width + Rect_Print_Amt.Width, 15)
                                 Print_String = Item_Group_Name
-                                e.Graphics.DrawString(Print_String, New Font(Desc_Font.Name, Desc_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormatR)
+                                Draw_With_Temp_Font(e.Graphics, Print_String, New Font(Desc_Font.Name, Desc_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormatR)
 
-                                e.Graphics.DrawString(text_Item_Grp_Amt, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Amt, StrFormatR)
+                                Draw_With_Temp_Font(e.Graphics, text_Item_Grp_Amt, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Amt, StrFormatR)
                                 Item_Grp_Amt = 0
                                 Line_Top = Rect_Print_ItemName.Top + Rect_Print_ItemName.Height
                             End If
@@ -512,6 +512,7 @@ Partial Public Class Cls_Print
                                 New_Font_Bold = Not Val(.Print_Item_Desc(.FontBold)) = 0
                                 FontStyle_Item = FontStyle.Regular
                                 If New_Font_Bold = True Then FontStyle_Item = FontStyle.Bold
+                                If Desc_Font IsNot p Then Desc_Font.Dispose()
                                 Desc_Font = New Font(New_Font, New_Font_Size, FontStyle_Item)
                             End If
                             If Val(.Print_Item_Rate(.Print)) = 1 Then
@@ -523,6 +524,7 @@ Partial Public Class Cls_Print
                                 New_Font_Bold = Not Val(.Print_Item_Rate(.FontBold)) = 0
                                 FontStyle_Item = FontStyle.Regular
                                 If New_Font_Bold = True Then FontStyle_Item = FontStyle.Bold
+                                If Rate_Font IsNot p Then Rate_Font.Dispose()
                                 Rate_Font = New Font(New_Font, New_Font_Size, FontStyle_Item)
                             End If
                             If Val(.Print_Item_MRP(.Print)) = 1 Then
@@ -534,6 +536,7 @@ Partial Public Class Cls_Print
                                 New_Font_Bold = Not Val(.Print_Item_MRP(.FontBold)) = 0
                                 FontStyle_Item = FontStyle.Regular
                                 If New_Font_Bold = True Then FontStyle_Item = FontStyle.Bold
+                                If Mrp_Font IsNot p Then Mrp_Font.Dispose()
                                 Mrp_Font = New Font(New_Font, New_Font_Size, FontStyle_Item)
                             End If
                             If Val(.Print_Item_Qty(.Print)) = 1 Then
@@ -545,6 +548,7 @@ Partial Public Class Cls_Print
                                 New_Font_Bold = Not Val(.Print_Item_Qty(.FontBold)) = 0
                                 FontStyle_Item = FontStyle.Regular
                                 If New_Font_Bold = True Then FontStyle_Item = FontStyle.Bold
+                                If Qty_Font IsNot p Then Qty_Font.Dispose()
                                 Qty_Font = New Font(New_Font, New_Font_Size, FontStyle_Item)
                             End If
                             If Val(.Print_Item_Amt(.Print)) = 1 Then
@@ -556,13 +560,14 @@ Partial Public Class Cls_Print
                                 New_Font_Bold = Not Val(.Print_Item_Amt(.FontBold)) = 0
                                 FontStyle_Item = FontStyle.Regular
                                 If New_Font_Bold = True Then FontStyle_Item = FontStyle.Bold
+                                If Amt_Font IsNot p Then Amt_Font.Dispose()
                                 Amt_Font = New Font(New_Font, New_Font_Size, FontStyle_Item)
                             End If
                         End With
 
                         If Item_Qty > 0 Then
                             If Language_ItemName <> "" Then
-                                e.Graphics.DrawString(Language_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, p.Style), Brushes.Black, Rect_Print_ItemName, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Language_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, p.Style), Brushes.Black, Rect_Print_ItemName, StrFormat)
                             Else
                                 e.Graphics.DrawString(Item_Short_Name, Desc_Font, Brushes.Black, Rect_Print_ItemName, StrFormat)
                             End If
@@ -576,15 +581,15 @@ Partial Public Class Cls_Print
                         ElseIf Item_Free_Qty > 0 And Item_Qty = 0 Then
                             Qty_String = Format(Item_Free_Qty, IIf(Decimal_Place = 0, "#0", "#0." & New String("0", Decimal_Place)))
                             If Language_ItemName <> "" Then
-                                e.Graphics.DrawString(Language_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Language_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormat)
                             Else
-                                e.Graphics.DrawString(Item_Short_Name, New Font(Desc_Font.Name, Desc_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Item_Short_Name, New Font(Desc_Font.Name, Desc_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormat)
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New Font(Rate_Font.Name, Rate_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Rate, StrFormatR)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Item_MRP, Format_AmtWithPaise), New Font(Mrp_Font.Name, Mrp_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Mrp, StrFormatR)
-                            e.Graphics.DrawString(Qty_String, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Qty, StrFormatR)
-                            e.Graphics.DrawString("Free", New Font(Amt_Font.Name, Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Print_Amt, StrFormatR)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New Font(Rate_Font.Name, Rate_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Rate, StrFormatR)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Item_MRP, Format_AmtWithPaise), New Font(Mrp_Font.Name, Mrp_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Mrp, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, Qty_String, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Qty, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Amt_Font.Name, Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Print_Amt, StrFormatR)
 
                         End If
 
@@ -599,8 +604,8 @@ Partial Public Class Cls_Print
                             Rect_Print_Amt = New Rectangle(Rect_Print_Amt.Left, Rect_Print_Qty.Top, Rect_Print_Amt.Width, 15)
 
                             Print_String = "Free Qty"
-                            e.Graphics.DrawString(Print_String, New Font(Desc_Font.Name, Desc_Font.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormat)
-                            e.Graphics.DrawString(Qty_String, New Font(Qty_Font.Name, Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Print_Qty, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, Print_String, New Font(Desc_Font.Name, Desc_Font.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Qty_String, New Font(Qty_Font.Name, Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Print_Qty, StrFormatR)
                         End If
 
                         ' A discount line is drawn only when Print_ItemDiscount is set. Its label
@@ -655,12 +660,17 @@ Partial Public Class Cls_Print
 
 
                     Print_String = Item_Group_Name
-                    e.Graphics.DrawString(Print_String, New Font(Desc_Font.Name, Desc_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormatR)
+                    Draw_With_Temp_Font(e.Graphics, Print_String, New Font(Desc_Font.Name, Desc_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_ItemName, StrFormatR)
 
-                    e.Graphics.DrawString(text_Item_Grp_Amt, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Amt, StrFormatR)
+                    Draw_With_Temp_Font(e.Graphics, text_Item_Grp_Amt, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, Rect_Print_Amt, StrFormatR)
                     Item_Grp_Amt = 0
                 End If
             End If
+            If Desc_Font IsNot p Then Desc_Font.Dispose()
+            If Rate_Font IsNot p Then Rate_Font.Dispose()
+            If Mrp_Font IsNot p Then Mrp_Font.Dispose()
+            If Qty_Font IsNot p Then Qty_Font.Dispose()
+            If Amt_Font IsNot p Then Amt_Font.Dispose()
             ' The frame is stretched down to the bottom of the last Amt cell, enclosing the
             ' heading and all item, discount and subtotal lines.
             Rect_Line = New Rectangle(Rect_Line.Left, Rect_Line.Top, Rect_Line.Width, Rect_Print_Amt.Top + Rect_Print_Amt.Height - Rect_Line.Top)
@@ -685,12 +695,12 @@ Partial Public Class Cls_Print
             ' The printed Total comes from the header's Bill_Basic_Amt. The sum built in
             ' Bill_Basic_Amt inside the loop is not what appears here.
             Print_String = RSet(Format(Bill_BasicAmt, Format_AmtWithPaise), 12)
-            p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print_Amt, StrFormatR)
 
             Rect_Print = New Rectangle(Rect_Print_Amt.Left - 120, Line_Top, 120, Print_Height)
 
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
             Print_String = "Total : "
             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormatR)
 
@@ -810,10 +820,10 @@ Partial Public Class Cls_Print
             ' currency symbol, a space and the formatted total must fit in 14, or the right end is
             ' lost.
             Print_String = RSet(Currency_Symbol_Rs & " " & Format(Bill_Grand_Total, Format_AmtWithPaise), 14)
-            p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print_Amt, StrFormatR)
 
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
             Rect_Print = New Rectangle(Rect_Print_Amt.Left - 120, Line_Top, 120, Print_Height)
             Print_String = "Grand Total :"
             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormatR)
@@ -825,10 +835,10 @@ Partial Public Class Cls_Print
             ' The second-currency line is Bill_Grand_Total divided by U_R. For example, 1542.00 /
             ' 15.42 prints "USD 100.00". The label cell beside it is left blank.
             Print_String = RSet("USD " & Format(Bill_Grand_Total / U_R, Format_AmtWithPaise), 14)
-            p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print_Amt, StrFormatR)
 
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
             Rect_Print = New Rectangle(Rect_Print_Amt.Left - 120, Line_Top, 120, Print_Height)
             Print_String = ""
             e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormatR)
@@ -842,7 +852,7 @@ Partial Public Class Cls_Print
 
                 Dim Bill_TotalTender As Double = 0, Bill_TotalReturn As Double = 0
 
-                p = New Font(Font_Name, 10, FontStyle.Bold)
+                p = Replace_Print_Font(p, New Font(Font_Name, 10, FontStyle.Bold))
                 ' Payment details are skipped when Kot_Head_Name contains "_ticket_" in any letter
                 ' case, since both sides are lowered before InStr.
                 If Dv_Paym.Count > 0 And InStr(Kot_Head_Name.ToLower, "_Ticket_".ToLower) = 0 Then
@@ -938,7 +948,7 @@ Partial Public Class Cls_Print
                     Rect_Print_Mrp = New Rectangle(Rect_Print_Rate.Left + Rect_Print_Rate.Width, Line_Top, Print_Width * 0.17, Print_Height)
                     Rect_Print_Amt = New Rectangle(Rect_Print_Mrp.Left + Rect_Print_Mrp.Width, Line_Top, Print_Width * 0.17, Print_Height)
 
-                    p = New Font(Font_Name, 8, FontStyle.Bold)
+                    p = Replace_Print_Font(p, New Font(Font_Name, 8, FontStyle.Bold))
                     e.Graphics.DrawString("Tax%", p, Brushes.Black, Rect_Print_ItemName, StrFormatR)
                     e.Graphics.DrawString("Amt", p, Brushes.Black, Rect_Print_Qty, StrFormatR)
                     e.Graphics.DrawString("Gst", p, Brushes.Black, Rect_Print_Rate, StrFormatR)
@@ -946,7 +956,7 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString("CGst", p, Brushes.Black, Rect_Print_Amt, StrFormatR)
 
                     e.Graphics.DrawRectangle(Pens.Gray, Rect_Print)
-                    p = New Font(Font_Name, 8, FontStyle.Regular)
+                    p = Replace_Print_Font(p, New Font(Font_Name, 8, FontStyle.Regular))
                     Line_Top = Line_Top + Print_Height
 
                     ' Rows 810 and 811 size from Rect_Print.Width, which equals Print_Width here.
@@ -979,7 +989,7 @@ Partial Public Class Cls_Print
                 End If
             End If
 
-            p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
 
             'Address Print Order Type
             If Dv_Head(0)("Bill_Order_Type") = Enum_Order_Type.OT_Delivery Then
@@ -992,7 +1002,7 @@ Partial Public Class Cls_Print
                         Print_String = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, Print_Width)
                     End If
                     Rect_Print = New Rectangle(Line_Left, Line_Top, Print_Width, Print_Height)
-                    p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+                    p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
                     e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormat)
                     Line_Top = Line_Top + Print_Height
 
@@ -1002,7 +1012,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormat)
                         Line_Top = Line_Top + Print_Height
                     End If
-                    p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+                    p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
                     If Sales_Print_Ini.Print_Cust_Address1 Then
                         If Dv_Cust(0)("Cust_Address_1").ToString <> String.Empty Then
                             Print_String = Mid(Dv_Cust(0)("Cust_Address_1").ToString, 1, Print_Width)
@@ -1052,7 +1062,7 @@ Partial Public Class Cls_Print
                         Print_String = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, Print_Width)
                     End If
                     Rect_Print = New Rectangle(Line_Left, Line_Top, Print_Width, Print_Height)
-                    p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+                    p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
                     e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormat)
                     Line_Top = Line_Top + Print_Height
 
@@ -1062,7 +1072,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormat)
                         Line_Top = Line_Top + Print_Height
                     End If
-                    p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+                    p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
                     If Sales_Print_Ini.Print_Cust_Address1 Then
                         If Dv_Cust(0)("Cust_Address_1").ToString <> String.Empty Then
                             Print_String = Mid(Dv_Cust(0)("Cust_Address_1").ToString, 1, Print_Width)
@@ -1108,7 +1118,7 @@ Partial Public Class Cls_Print
 
                     Print_String = "Ref No :" & Trim(Dv_Head(0)("Bill_Ref_No").ToString)
                     Rect_Print = New Rectangle(Line_Left, Line_Top, Print_Width, Print_Height)
-                    e.Graphics.DrawString(Print_String, New Font(Font_Name, 10, FontStyle.Bold), Brushes.Black, Rect_Print, StrFormat)
+                    Draw_With_Temp_Font(e.Graphics, Print_String, New Font(Font_Name, 10, FontStyle.Bold), Brushes.Black, Rect_Print, StrFormat)
                 End If
             ElseIf Dv_Head(0)("Bill_Order_Type") = Enum_Order_Type.OT_Dinein Then
                 Line_Top = Line_Top + Print_Height
@@ -1119,7 +1129,7 @@ Partial Public Class Cls_Print
                 RowIndex = Dv_Table_Mast.Find(Print_String)
                 Print_String = ""
                 If RowIndex >= 0 Then Print_String = "Table: " & Dv_Table_Mast(RowIndex)("Table_ID").ToString & ""
-                e.Graphics.DrawString(Print_String, New Font(p.Name, 12, FontStyle.Bold), Brushes.Black, Rect_Print, StrFormat)
+                Draw_With_Temp_Font(e.Graphics, Print_String, New Font(p.Name, 12, FontStyle.Bold), Brushes.Black, Rect_Print, StrFormat)
             End If
 
             ' Loyalty needs the configuration flag and at least one row in either loyalty view.
@@ -1134,7 +1144,7 @@ Partial Public Class Cls_Print
                         Print_String = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, Print_Width)
                     End If
                     Rect_Print = New Rectangle(Line_Left, Line_Top, Print_Width, Print_Height)
-                    p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+                    p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
                     e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormat)
                     Line_Top = Line_Top + Print_Height
 
@@ -1144,7 +1154,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print, StrFormat)
                         Line_Top = Line_Top + Print_Height
                     End If
-                    p = New Font(Font_Name, Font_Size, FontStyle.Regular)
+                    p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Regular))
                     If Sales_Print_Ini.Print_Cust_Address1 Then
                         If Dv_Cust(0)("Cust_Address_1").ToString <> String.Empty Then
                             Print_String = Mid(Dv_Cust(0)("Cust_Address_1").ToString, 1, Print_Width)
@@ -1224,7 +1234,7 @@ Partial Public Class Cls_Print
                 Line_Top = Rect_Print_ItemName.Top + Rect_Print_ItemName.Height
 
                 Rect_Print_ItemName = New Rectangle(Line_Left, Line_Top, Print_Width * 0.4, Print_Height)
-                p = New Font(Font_Name, 10, FontStyle.Bold)
+                p = Replace_Print_Font(p, New Font(Font_Name, 10, FontStyle.Bold))
 
                 If Val(Config_Var_Print_Loyalty_Opening_Value) = 1 Then
                     Print_String = String.Empty
@@ -1258,12 +1268,12 @@ Partial Public Class Cls_Print
                 Pen_Line.Color = Color.Gray
                 e.Graphics.DrawRectangle(Pen_Line, Rect_Print_Qty)
                 e.Graphics.DrawString(Print_String, p, Brushes.Black, Rect_Print_Qty, StrFormatC)
-                p = New Font(Font_Name, 8, FontStyle.Regular)
+                p = Replace_Print_Font(p, New Font(Font_Name, 8, FontStyle.Regular))
                 Line_Top = Rect_Print_ItemName.Top + Rect_Print_ItemName.Height
             End If
 
 
-            p = New Font(Font_Name, Font_Size, FontStyle.Bold)
+            p = Replace_Print_Font(p, New Font(Font_Name, Font_Size, FontStyle.Bold))
             Print_Height = 18
             Line_Top = Line_Top + Print_Height
             Rect_Print = New Rectangle(Line_Left, Line_Top, Print_Width, Print_Height)
@@ -1308,6 +1318,11 @@ Partial Public Class Cls_Print
             ' job.
             ShowErrorMsg("Printing", "Print_PrintPage_Restaurant_WinPrint_Job_03", ex, "", MsgBoxStyle.Critical)
         Finally
+            If p IsNot Nothing Then p.Dispose()
+            Pen_Line.Dispose()
+            StrFormat.Dispose()
+            StrFormatR.Dispose()
+            StrFormatC.Dispose()
         End Try
     End Sub
 
