@@ -32,6 +32,48 @@ Public Class Print_Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Group totals on (Mast_Config 108/10), Tea and Coffee of one group, the Tea (the bill's first line) voided on
+    ''' the held ticket's recall: the bill, in each of the till's three layouts (print profile 1 to 3), shows the Coffee
+    ''' and its group's 15.00, and no nameless 0.00 group line above.
+    ''' </summary>
+    <Theory>
+    <InlineData(1)>
+    <InlineData(2)>
+    <InlineData(3)>
+    Public Sub Voided_First_Line_Prints_No_Empty_Group_Total(ByVal Layout As Integer)
+        Messages.Clear()
+        Free_Table(1)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Try
+                Con.Execute("Insert into Mast_Config (Cfg_Screen_Code, Cfg_KeyValue, Cfg_value, Cfg_Caption) values (108, 10, '1', 'Print group total')")
+                Get_Config_data()
+                Sales_Print_Ini.Profile_Id = Layout
+                Sell(Open_Table(Host, "T1"), "Tea", "Coffee")
+                Tender_Key(Host.Sales, "", Keys.F6)
+                Dim Sales As FrmSalesTouch = Open_Table(Host, "T1")
+                Tap(Field(Sales, "Panel_Ticket").Controls.Find("Pan_Item_0", True)(0))
+                Click(Buttons(Field(Sales, "Panel_Function")).First(Function(B) B.Name = "10814"))
+                Dim Since As Date = Now
+                Tender_Key(Sales, "", Keys.F8)
+                Dim Text As String = ""
+                Wait(Function()
+                         Text = Printed_Since(Since)
+                         Return Text.Contains("Total :")
+                     End Function, 30)
+                Assert.Matches("COFFEE\s+15\.00\s+1\s+15\.00", Text)
+                Assert.DoesNotContain("TEA", Text)
+                Assert.Matches("General\s+15\.00", Text)
+                Assert.DoesNotMatch("(?m)^\s*0\.00\s*$", Text)
+            Finally
+                Sales_Print_Ini.Profile_Id = 1
+                Con.Execute("Delete from Mast_Config where Cfg_Screen_Code = 108 and Cfg_KeyValue = 10")
+                Get_Config_data()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>The text (pdftotext -layout) of the PDF printouts written since Since.</summary>
     Private Function Printed_Since(ByVal Since As Date) As String
         Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
