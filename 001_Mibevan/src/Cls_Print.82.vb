@@ -1144,7 +1144,7 @@ Partial Public Class Cls_Print
                     Font_Size_Line1 = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Font_Size_Line1 <= 0 Then Font_Size_Line1 = 12
                     Font_Bold_Line1 = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    Font_Style_Line1 = FontStyle.Bold
+                    Font_Style_Line1 = FontStyle.Regular
                     If Font_Bold_Line1 Then Font_Style_Line1 = FontStyle.Bold
                     printFont = New Font(Font_Name_Line1, Font_Size_Line1, Font_Style_Line1)
 
