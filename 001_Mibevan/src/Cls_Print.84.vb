@@ -1013,7 +1013,7 @@ Partial Public Class Cls_Print
                     Item_FontSize = CInt(Val(.Print_Bill_Net_Amt(.FontSize)))
                     If Item_FontSize <= 0 Then Item_FontSize = 12
                     Item_FontBold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    Item_FontStyle = FontStyle.Bold
+                    Item_FontStyle = FontStyle.Regular
                     If Item_FontBold Then Item_FontStyle = FontStyle.Bold
                     F1 = New Font(Item_FontName, Item_FontSize, Item_FontStyle)
                 End If
