@@ -1089,7 +1089,7 @@ Partial Public Class Cls_Print
                     Font_Desc_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Font_Desc_Size <= 0 Then Font_Desc_Size = 12
                     Font_Desc_Bold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    Font_Desc_Style = FontStyle.Bold
+                    Font_Desc_Style = FontStyle.Regular
                     If Font_Desc_Bold = True Then Font_Desc_Style = FontStyle.Bold
                     Str_Font = New Font(Font_Desc_Name, Font_Desc_Size, Font_Desc_Style)
                 End If
