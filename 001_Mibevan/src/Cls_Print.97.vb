@@ -1029,7 +1029,7 @@ Loop_End:
                     Pr_Item_Font_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Not Pr_Item_Font_Size > 0 Then Pr_Item_Font_Size = 12
                     Pr_Item_Font_Bold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    Pr_Font_Style = FontStyle.Bold
+                    Pr_Font_Style = FontStyle.Regular
                     If Pr_Item_Font_Bold = True Then Pr_Font_Style = FontStyle.Bold
                     Pr_Font = New Font(Pr_Item_Font_str, Pr_Item_Font_Size, Pr_Font_Style)
                 End If
