@@ -1302,13 +1302,13 @@ Partial Public Class Cls_Print
 
             ff_Head = New Font(Print_Font, 12, FontStyle.Bold)
             With Sales_Print_Ini
-                ' The net total override falls back to size 12 rather than 8, and it is always
-                ' drawn bold.
+                ' The net total override falls back to size 12 rather than 8, and it is bold only
+                ' when its FontBold is set.
                 If Val(.Print_Bill_Net_Amt(.Print)) = 1 Then
                     fstr_Name = .Print_Bill_Net_Amt(.FontName) : If fstr_Name = String.Empty Then fstr_Name = Print_Font
                     fint_size = Val(.Print_Bill_Net_Amt(.FontSize)) : If fint_size <= 0 Then fint_size = 12
                     fint_IsBold = If(Val(.Print_Bill_Net_Amt(.FontBold)) = 0, False, True)
-                    Print_FontStyle = FontStyle.Bold : If fint_IsBold = True Then Print_FontStyle = FontStyle.Bold
+                    Print_FontStyle = FontStyle.Regular : If fint_IsBold = True Then Print_FontStyle = FontStyle.Bold
                     ff_Head = New Font(fstr_Name, fint_size, Print_FontStyle)
                 End If
             End With
