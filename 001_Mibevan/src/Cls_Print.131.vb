@@ -1090,7 +1090,7 @@ Partial Public Class Cls_Print
                     Prn_intFontSize = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Prn_intFontSize <= 0 Then Prn_intFontSize = 12
                     Prn_blnFontBold = IIf(Val(.Print_Bill_Net_Amt(.FontBold)) <> 0, True, False)
-                    Prn_StrFontStyles = FontStyle.Bold
+                    Prn_StrFontStyles = FontStyle.Regular
                     If Prn_blnFontBold = True Then Prn_StrFontStyles = FontStyle.Bold
                     NewFont = New Font(Prn_strFormat, Prn_intFontSize, Prn_StrFontStyles)
                 End If
