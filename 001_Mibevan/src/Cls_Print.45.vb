@@ -45,26 +45,26 @@ Partial Public Class Cls_Print
                     Gtop += GHeight
                     DrawStr = "Name   :"
                     R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, 50, GHeight)
-                    FontName = New Font(Gfont, 8, FontStyle.Bold)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Bold))
                     Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
                     R_Head1 = New System.Drawing.Rectangle(R_Head1.Left + R_Head1.Width, Gtop, PaperWidth - (R_Head1.Left + R_Head1.Width), GHeight)
                     DrawStr = Dv_Cust(0)("Cust_Name").ToString
-                    FontName = New Font(Gfont, 8, FontStyle.Regular)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Regular))
                     Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
                 End If
                 If Dv_Cust(0)("Cust_Mobile").ToString <> String.Empty Then
                     Gtop += GHeight
                     DrawStr = "Mobile :"
                     R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, 50, GHeight)
-                    FontName = New Font(Gfont, 8, FontStyle.Bold)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Bold))
                     Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
                     R_Head1 = New System.Drawing.Rectangle(R_Head1.Left + R_Head1.Width, Gtop, PaperWidth - (R_Head1.Left + R_Head1.Width), GHeight)
                     DrawStr = Dv_Cust(0)("Cust_Mobile").ToString
-                    FontName = New Font(Gfont, 8, FontStyle.Regular)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Regular))
                     Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
                 End If
             End If
-            FontName = New Font(Gfont, 8, FontStyle.Bold)
+            FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Bold))
             DrawStr = "Token".ToUpper
             ' Value 2 selects the paid layout: "PAID" here and the payment section further down.
             ' Any other value prints "TOKEN" and skips that section.
@@ -80,14 +80,14 @@ Partial Public Class Cls_Print
             ' Dv_Cust and Dv_Note are guarded.
             Bill_Ref_No = Trim(Dv_Head(0)("Bill_Ref_No").ToString)
             DrawStr = Bill_Ref_No.Trim
-            FontName = New Font(Gfont, 12, FontStyle.Regular Or FontStyle.Bold)
+            FontName = Replace_Print_Font(FontName, New Font(Gfont, 12, FontStyle.Regular Or FontStyle.Bold))
             ' With PaperWidth 280, the token box spans 0–98 and the bill number box 182–280. The
             ' "Bill No" label below sits at 98–182, right-aligned against the number box.
             R_Head1 = New System.Drawing.Rectangle(PaperWidth - (PaperWidth * 0.35), Gtop, PaperWidth * 0.35, GHeight)
             Gpen.Color = Color.Gray
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatC)
-            FontName = New Font(Gfont, 8, FontStyle.Regular)
+            FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Regular))
             DrawStr = "Bill No"
             R_Head1 = New System.Drawing.Rectangle(R_Head1.Left - (PaperWidth * 0.3), Gtop, PaperWidth * 0.3, GHeight)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatR)
@@ -152,7 +152,7 @@ Partial Public Class Cls_Print
             Gtop += GHeight
             DrawStr = "Bill Amt"
             R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, PaperWidth * 0.4, GHeight)
-            FontName = New Font(Gfont, 10, FontStyle.Bold)
+            FontName = Replace_Print_Font(FontName, New Font(Gfont, 10, FontStyle.Bold))
             Gpen.Color = Color.LightGray
             Gcomp.FillRectangle(Gpen.Brush, R_Head1)
             Gpen.Color = Color.Gray
@@ -161,7 +161,7 @@ Partial Public Class Cls_Print
 
             R_Head1 = New System.Drawing.Rectangle(R_Head1.Left + R_Head1.Width, Gtop, PaperWidth * 0.6, GHeight)
             DrawStr = Format(Dv_Head(0)("Bill_Net_Amt"), Format_AmtWithPaise)
-            FontName = New Font(Gfont, 12, FontStyle.Regular Or FontStyle.Bold)
+            FontName = Replace_Print_Font(FontName, New Font(Gfont, 12, FontStyle.Regular Or FontStyle.Bold))
             Gpen.Color = Drawing.Color.Gray
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatR)
@@ -181,15 +181,15 @@ Partial Public Class Cls_Print
 
                     R_Det1 = New System.Drawing.Rectangle(R_Head2.Left + R_Head2.Width, R_Head2.Top, PaperWidth - R_Head2.Width, GHeight * 2)
                     DrawStr = "Note"
-                    FontName = New Font(Gfont, 10, FontStyle.Bold)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 10, FontStyle.Bold))
                     Gpen.Color = Drawing.Color.Gray
                     Gcomp.DrawRectangle(Gpen, R_Head2)
                     Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head2, FormatL)
                     ' LSet pads the note with spaces or cuts it to 20 characters.
                     DrawStr = LSet(Dv_Note(0)("Bill_Note").ToString, 20)
-                    FontName = New Font(Gfont, 16, FontStyle.Regular Or FontStyle.Bold)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 16, FontStyle.Regular Or FontStyle.Bold))
                     Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Det1, FormatL)
-                    FontName = New Font(Gfont, 8, FontStyle.Regular)
+                    FontName = Replace_Print_Font(FontName, New Font(Gfont, 8, FontStyle.Regular))
                 End If
                 ' When the note text is empty, R_Head1 is still the Bill Amt value cell, whose
                 ' bottom already equals Gtop, so Gtop does not change.
@@ -211,7 +211,7 @@ Partial Public Class Cls_Print
                 Gcomp.FillRectangle(Gpen.Brush, R_Head1)
                 Gpen.Color = Color.Gray
                 Gcomp.DrawRectangle(Gpen, R_Head1)
-                FontName = New Font(Gfont, 10, FontStyle.Bold)
+                FontName = Replace_Print_Font(FontName, New Font(Gfont, 10, FontStyle.Bold))
                 Gcomp.DrawString("Payment Details", FontName, Brushes.Black, R_Head1, FormatL)
                 Gtop = R_Head1.Top + R_Head1.Height
                 For cRow = 0 To Dv_Paym.Count - 1
@@ -317,7 +317,7 @@ Partial Public Class Cls_Print
                 ' encoded text is only the trimmed bill number.
                 DrawStr = "* " & BarCode.Text & " *"
                 BarCode.Dispose()
-                FontName = New Font(Gfont, 10, FontStyle.Bold)
+                FontName = Replace_Print_Font(FontName, New Font(Gfont, 10, FontStyle.Bold))
                 Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatC)
             End If
 
@@ -332,6 +332,12 @@ Partial Public Class Cls_Print
             PC_Height = Gtop + GHeight
         Catch ex As Exception
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_Acknowledgement_WinPrint_Job_01", ex, "", MsgBoxStyle.Critical)
+        Finally
+            If FontName IsNot Nothing Then FontName.Dispose()
+            Gpen.Dispose()
+            FormatL.Dispose()
+            FormatR.Dispose()
+            FormatC.Dispose()
         End Try
     End Sub
 
