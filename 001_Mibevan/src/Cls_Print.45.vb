@@ -74,7 +74,7 @@ Partial Public Class Cls_Print
             R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, PaperWidth * 0.35, GHeight)
             Gpen.DashStyle = Drawing2D.DashStyle.Solid
             Gpen.Color = Color.Black
-            Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+            Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.White, R_Head1, FormatC)
             ' Dv_Head is read at row 0 without a count check, so it must hold at least one row.
             ' Dv_Cust and Dv_Note are guarded.
@@ -100,7 +100,7 @@ Partial Public Class Cls_Print
             ' PaperWidth, so each row spans the full width.
             R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, PaperWidth * 0.21, GHeight)
             Gpen.Color = Color.LightGray
-            Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+            Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
             Gpen.Color = Drawing.Color.Black
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
@@ -112,7 +112,7 @@ Partial Public Class Cls_Print
             DrawStr = "Time"
             R_Head1 = New System.Drawing.Rectangle(R_Head1.Left + R_Head1.Width, Gtop, PaperWidth * 0.23, GHeight)
             Gpen.Color = Color.LightGray
-            Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+            Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
             Gpen.Color = Drawing.Color.Black
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
@@ -126,7 +126,7 @@ Partial Public Class Cls_Print
             DrawStr = "Cashier"
             R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, PaperWidth * 0.21, GHeight)
             Gpen.Color = Color.LightGray
-            Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+            Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
             Gpen.Color = Drawing.Color.Black
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
@@ -138,7 +138,7 @@ Partial Public Class Cls_Print
             DrawStr = "Counter"
             R_Head1 = New System.Drawing.Rectangle(R_Head1.Left + R_Head1.Width, Gtop, PaperWidth * 0.23, GHeight)
             Gpen.Color = Color.LightGray
-            Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+            Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
             Gpen.Color = Drawing.Color.Black
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
@@ -154,7 +154,7 @@ Partial Public Class Cls_Print
             R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, PaperWidth * 0.4, GHeight)
             FontName = Replace_Print_Font(FontName, New Font(Gfont, 10, FontStyle.Bold))
             Gpen.Color = Color.LightGray
-            Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+            Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
             Gpen.Color = Color.Gray
             Gcomp.DrawRectangle(Gpen, R_Head1)
             Gcomp.DrawString(DrawStr, FontName, Brushes.Black, R_Head1, FormatL)
@@ -208,7 +208,7 @@ Partial Public Class Cls_Print
                 Gtop += GHeight
                 R_Head1 = New System.Drawing.Rectangle(Gleft, Gtop, PaperWidth, GHeight)
                 Gpen.Color = Color.LightGray
-                Gcomp.FillRectangle(Gpen.Brush, R_Head1)
+                Fill_Rect_With_Pen(Gcomp, Gpen, R_Head1)
                 Gpen.Color = Color.Gray
                 Gcomp.DrawRectangle(Gpen, R_Head1)
                 FontName = Replace_Print_Font(FontName, New Font(Gfont, 10, FontStyle.Bold))
