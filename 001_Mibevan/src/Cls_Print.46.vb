@@ -190,7 +190,7 @@ Partial Public Class Cls_Print
 			BorderPen.Color = Color.LightGray
 			' Fill first, then border, then text, so the label is not painted over by the grey
 			' fill.
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
@@ -207,7 +207,7 @@ Partial Public Class Cls_Print
 			BlankRect = New Rectangle(PrnArea * 0.5, PrntTop, PrnArea * 0.2, PrntGap)
 			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
@@ -222,7 +222,7 @@ Partial Public Class Cls_Print
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.2, PrntGap)
 			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
@@ -235,7 +235,7 @@ Partial Public Class Cls_Print
 			BlankRect = New Rectangle(PrnArea * 0.5, PrntTop, PrnArea * 0.2, PrntGap)
 			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
@@ -256,7 +256,7 @@ Partial Public Class Cls_Print
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.4, PrntGap)
 			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
@@ -270,7 +270,7 @@ Partial Public Class Cls_Print
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.4, PrntGap)
 			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
@@ -288,7 +288,7 @@ Partial Public Class Cls_Print
 			BlankRect = New Rectangle(PrntLft, PrntTop, PrnArea * 0.4, PrntGap)
 			PrintFont = Replace_Print_Font(PrintFont, New Font(FontName, 10, FontStyle.Bold))
 			BorderPen.Color = Color.LightGray
-			e.Graphics.FillRectangle(BorderPen.Brush, BlankRect)
+			Fill_Rect_With_Pen(e.Graphics, BorderPen, BlankRect)
 			BorderPen.Color = Color.Gray
 			e.Graphics.DrawRectangle(BorderPen, BlankRect)
 			e.Graphics.DrawString(PrntStr, PrintFont, Brushes.Black, BlankRect, StrFormatLft)
