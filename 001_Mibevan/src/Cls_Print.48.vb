@@ -189,13 +189,12 @@ Partial Public Class Cls_Print
             ' Any CompName_Font_Bold value other than 0 keeps the font bold.
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then FontHead = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
 
-            ' The derived width is written back into Sales_Print_Ini, so it is computed only on
-            ' the first call and reused afterwards. On roll paper that first call is the measuring
-            ' pass, whose width is the printable area. Example: a page width of 280 and
-            ' CompName_Left of 10 give 270.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = PrintPageWidth - Sales_Print_Ini.CompName_Left
+            ' A width of 0 is derived from the current page width on each call, without changing
+            ' Sales_Print_Ini. Example: a page width of 280 and CompName_Left of 10 give 270.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = PrintPageWidth - Sales_Print_Ini.CompName_Left
 
-            Rct_Report_Name_Print = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            Rct_Report_Name_Print = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 
 
             ' Only the first letter of CompName_Align counts, without regard to case. Anything
@@ -472,7 +471,9 @@ Partial Public Class Cls_Print
                         If Buy_Qty > 0 Then
 
                             If Prt_Lng_Item_Name <> "" Then
-                                e.Graphics.DrawString(Prt_Lng_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead.Style), System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
+                                Using LngFont As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead.Style)
+                                    e.Graphics.DrawString(Prt_Lng_Item_Name, LngFont, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
+                                End Using
                             Else
                                 e.Graphics.DrawString(Prt_Item_Name, FontCol2, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
 
@@ -487,12 +488,18 @@ Partial Public Class Cls_Print
                             '-------  Free Products 
 
                             If Prt_Lng_Item_Name <> "" Then
-                                e.Graphics.DrawString(Prt_Lng_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
+                                Using LngFont As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
+                                    e.Graphics.DrawString(Prt_Lng_Item_Name, LngFont, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
+                                End Using
                             Else
-                                e.Graphics.DrawString(Prt_Item_Name, New Font(FontHead.Name, FontHead.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
+                                Using NameFont As New Font(FontHead.Name, FontHead.Size, FontStyle.Bold)
+                                    e.Graphics.DrawString(Prt_Item_Name, NameFont, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
+                                End Using
                             End If
 
-                            e.Graphics.DrawString("Free " & Prt_Qty_1Col, New Font(Free.Name, Free.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Name_rect_right, fmt_String_RightAlign)
+                            Using FreeFont As New Font(Free.Name, Free.Size, FontStyle.Bold)
+                                e.Graphics.DrawString("Free " & Prt_Qty_1Col, FreeFont, System.Drawing.Brushes.Black, Name_rect_right, fmt_String_RightAlign)
+                            End Using
 
 
                         End If
