@@ -98,11 +98,11 @@ Partial Public Class Cls_Print
             Font_Temp = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then Font_Temp = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
 
-            ' A zero width is replaced by the space to the right margin and written back into
-            ' Sales_Print_Ini. Later prints therefore keep the width computed on this page. For
-            ' example, Header_W 280 with CompName_Left 10 stores 270.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = Header_W - Sales_Print_Ini.CompName_Left
-            Drawrect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A zero width is replaced by the space to the right margin on each call, without
+            ' changing Sales_Print_Ini. For example, Header_W 280 with CompName_Left 10 gives 270.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Header_W - Sales_Print_Ini.CompName_Left
+            Drawrect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the Align setting counts, and case is ignored. L aligns
             ' left, R aligns right, and anything else, including empty, centres.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
