@@ -59,11 +59,11 @@ Partial Public Class Cls_Print
 			If Sales_Print_Ini.CompName_Top = -999 Then PrntStr = ""
 			PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold))
 			If Sales_Print_Ini.CompName_Font_Bold = 0 Then PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular))
-			' A width of 0 means the name fills the rest of the line. This value is written back
-			' into Sales_Print_Ini, so later prints keep it. For example, a width of 280 and a
-			' left of 10 give 270.
-			If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = PrnArea - Sales_Print_Ini.CompName_Left
-			BlankRect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+			' A width of 0 means the name fills the rest of the line. It is derived on each call,
+			' without changing Sales_Print_Ini. For example, a width of 280 and a left of 10 give 270.
+			Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+			If CompName_Width = 0 Then CompName_Width = PrnArea - Sales_Print_Ini.CompName_Left
+			BlankRect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 			' Only the first letter of the alignment setting is checked. Anything other than L or
 			' R, including an empty value, is centred.
 			If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
