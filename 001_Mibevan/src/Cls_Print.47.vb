@@ -107,13 +107,14 @@ Partial Public Class Cls_Print
                 Font_Regional = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
 
-            ' A zero width stretches the company name to the right edge. The computed width is
-            ' written back into Sales_Print_Ini, so later calls see a nonzero width and reuse it.
-            If Sales_Print_Ini.CompName_Width = 0 Then
-                Sales_Print_Ini.CompName_Width = Printer_Paper_Width - Sales_Print_Ini.CompName_Left
+            ' A zero width stretches the company name to the right edge. It is derived on each
+            ' call, without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then
+                CompName_Width = Printer_Paper_Width - Sales_Print_Ini.CompName_Left
             End If
 
-            Lang_Box = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            Lang_Box = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 
             ' Only the first letter of CompName_Align counts, in either case. Anything other than
             ' L or R, including an empty value, centres the name.
