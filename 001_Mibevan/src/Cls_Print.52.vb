@@ -198,11 +198,11 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
                 Cur_Font = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
-            ' A zero width is replaced by the rest of the line and stored back into
-            ' Sales_Print_Ini. Later prints then find a non-zero width and reuse it. Example:
-            ' Line_Width 280 and CompName_Left 10 give 270.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = Line_Width - Sales_Print_Ini.CompName_Left
-            gRect_Temp = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A zero width is replaced by the rest of the line on each call, without changing
+            ' Sales_Print_Ini. Example: Line_Width 280 and CompName_Left 10 give 270.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Line_Width - Sales_Print_Ini.CompName_Left
+            gRect_Temp = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment setting counts, in any case. L is near, R is
             ' far, and anything else, including blank, is centred. The same rule applies to every
             ' alignment setting below.
