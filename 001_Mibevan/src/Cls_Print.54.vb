@@ -163,13 +163,13 @@ Partial Public Class Cls_Print
                 PrintFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
 
-            If Sales_Print_Ini.CompName_Width = 0 Then
-                ' The fallback width is written back into Sales_Print_Ini. After this the setting
-                ' is no longer 0, and later pages reuse this width.
-                Sales_Print_Ini.CompName_Width = PrintWidth - Sales_Print_Ini.CompName_Left
+            ' The fallback width is derived on each call, without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then
+                CompName_Width = PrintWidth - Sales_Print_Ini.CompName_Left
             End If
 
-            rectf = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            rectf = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 
 
             ' Only the first letter of the Align setting counts, in any case. "L" aligns left, "R"
