@@ -107,10 +107,10 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
                 FontHead = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
-            ' The default width is written back into Sales_Print_Ini, so later prints keep this
-            ' width even if the page width changes.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = LineItemHeight - Sales_Print_Ini.CompName_Left
-            cRect_desc = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' The default width is derived on each call, without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = LineItemHeight - Sales_Print_Ini.CompName_Left
+            cRect_desc = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 
             ' Only the first letter of the alignment is tested, ignoring case. "L..." aligns left,
             ' "R..." aligns right, and anything else, including empty, centres.
