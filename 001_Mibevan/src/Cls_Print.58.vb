@@ -128,10 +128,11 @@ Partial Public Class Cls_Print
             ' Bold is the default, and only a bold flag of 0 switches to regular.
             f1 = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then f1 = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' A width of 0 means "to the right edge". The result is written back into
-            ' Sales_Print_Ini, so it also holds for later prints.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = prn_pageWidth - Sales_Print_Ini.CompName_Left
-            RectMain = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A width of 0 means "to the right edge". It is derived on each call, without changing
+            ' Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = prn_pageWidth - Sales_Print_Ini.CompName_Left
+            RectMain = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment is checked, ignoring case. Anything other
             ' than L or R, including empty, is centred.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
