@@ -72,10 +72,10 @@ Partial Public Class Cls_Print
             CommonFont = New System.Drawing.Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then CommonFont = New System.Drawing.Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             ' A width of 0 means up to the right edge; for example, NoOfColumn 280 and left 30
-            ' give 250. The computed width is written back into Sales_Print_Ini, so later pages
-            ' see it as already set.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = NoOfColumn - Sales_Print_Ini.CompName_Left
-            RectBox = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' give 250. It is derived on each call, without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = NoOfColumn - Sales_Print_Ini.CompName_Left
+            RectBox = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment setting counts. L aligns left, R aligns
             ' right, and anything else, including empty, centres.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
