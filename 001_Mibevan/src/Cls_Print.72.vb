@@ -96,11 +96,12 @@ Partial Public Class Cls_Print
             ' A top of -999 hides the company name and goes straight to the tag line.
             If Sales_Print_Ini.CompName_Top = -999 Then Tmp_Str = "" : GoTo SkipComapay_Name
             Fnt_Ht = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold).Height
-            ' A zero width is replaced by the room left to the right margin and written back into
-            ' Sales_Print_Ini, so it stays set for later pages. With Billprint_Wid 270 and
-            ' CompName_Left 20, the width becomes 250.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = Billprint_Wid - Sales_Print_Ini.CompName_Left
-            Rect_Tmp = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A zero width is replaced by the room left to the right margin on each call, without
+            ' changing Sales_Print_Ini. With Billprint_Wid 270 and CompName_Left 20, the width
+            ' becomes 250.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Billprint_Wid - Sales_Print_Ini.CompName_Left
+            Rect_Tmp = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' A bold flag of 0 draws regular text and any other value draws bold. Alignment reads
             ' only the first letter, L or R in either case. Anything else centres, including an
             ' empty setting.
