@@ -101,10 +101,10 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Top = -999 Then StrHd = ""
             drawFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then drawFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' The computed default is written back into Sales_Print_Ini. Later pages and later
-            ' bills then see this width instead of 0, even if WX differs by then.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = WX - Sales_Print_Ini.CompName_Left
-            rect_Header_1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' The default is derived on each call, without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = WX - Sales_Print_Ini.CompName_Left
+            rect_Header_1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the align setting counts, in any case. L draws near, R
             ' draws far, and anything else, including empty, centres.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
