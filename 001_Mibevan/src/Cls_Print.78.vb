@@ -129,10 +129,11 @@ Partial Public Class Cls_Print
 
             Tmp_Font = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = False Then Tmp_Font = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' A width of 0 means "up to the right edge". The computed width is written back into
-            ' Sales_Print_Ini, so any later print keeps this width even if the page width changes.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = LeftMargin - Sales_Print_Ini.CompName_Left
-            Rectangle1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A width of 0 means "up to the right edge". It is derived on each call, without
+            ' changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = LeftMargin - Sales_Print_Ini.CompName_Left
+            Rectangle1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment counts, ignoring case. "L" is left, "R" is
             ' right, and anything else, including empty, is centred.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
