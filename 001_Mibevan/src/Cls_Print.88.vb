@@ -81,10 +81,11 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
                 YourFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
-            ' A zero width becomes the space from Left to the right edge. It is written into
-            ' Sales_Print_Ini rather than into a local.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = Paper_Width - Sales_Print_Ini.CompName_Left
-            Rect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A zero width becomes the space from Left to the right edge, derived on each call
+            ' into a local without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Paper_Width - Sales_Print_Ini.CompName_Left
+            Rect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment setting counts, in either case. L is
             ' left, R is right, and anything else, including empty, is centred.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
