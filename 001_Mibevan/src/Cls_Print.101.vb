@@ -114,11 +114,12 @@ Partial Public Class Cls_Print
 
             Ft_company_Font = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then Ft_company_Font = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' A width of 0 means "up to the right edge". The result is stored back in
-            ' Sales_Print_Ini, so later prints reuse it instead of working it out again.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = Print_Width - Sales_Print_Ini.CompName_Left
+            ' A width of 0 means "up to the right edge". It is derived on each call, without
+            ' changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Print_Width - Sales_Print_Ini.CompName_Left
 
-            Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 
             ' The first letter of the alignment setting picks the side, in either case: L for
             ' left, R for right. Anything else, including empty, centres the text.
