@@ -114,10 +114,10 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Top = -999 Then ItHead = ""
             ItHeadFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then ItHeadFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' A zero width is replaced in Sales_Print_Ini itself, so the computed width stays
-            ' there for later pages.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = (q - Sales_Print_Ini.CompName_Left)
-            rectBox = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A zero width is derived on each call, without changing Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = (q - Sales_Print_Ini.CompName_Left)
+            rectBox = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment counts, and case is ignored. Anything other
             ' than L or R, including an empty value, centres the text.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
