@@ -60,10 +60,11 @@ Partial Public Class Cls_Print
             If SalesEst_Print_Ini.CompName_Top = -999 Then S = ""
             printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold))
             If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular))
-            ' A width of 0 means "stretch to the right edge". The computed width is written back
-            ' into SalesEst_Print_Ini, so later calls find it already set and no longer 0.
-            If SalesEst_Print_Ini.CompName_Width = 0 Then SalesEst_Print_Ini.CompName_Width = PaperWidth - SalesEst_Print_Ini.CompName_Left
-            Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompName_Left, SalesEst_Print_Ini.CompName_Top, SalesEst_Print_Ini.CompName_Width, SalesEst_Print_Ini.CompName_Height)
+            ' A width of 0 means "stretch to the right edge". It is derived on each call, without
+            ' changing SalesEst_Print_Ini.
+            Dim CompName_Width As Integer = SalesEst_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = PaperWidth - SalesEst_Print_Ini.CompName_Left
+            Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompName_Left, SalesEst_Print_Ini.CompName_Top, CompName_Width, SalesEst_Print_Ini.CompName_Height)
             ' Only the first letter of the Align value counts, in either case. L aligns left, R
             ' aligns right, and anything else, including an empty value, centres the text.
             If Mid(SalesEst_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
