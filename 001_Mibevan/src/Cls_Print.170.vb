@@ -60,10 +60,10 @@ Partial Public Class Cls_Print
             If Sto_Print_Ini.CompName_Top = -999 Then f = ""
             Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompName_Font_Name, Sto_Print_Ini.CompName_Font_Size, FontStyle.Bold))
             If Sto_Print_Ini.CompName_Font_Bold = 0 Then Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompName_Font_Name, Sto_Print_Ini.CompName_Font_Size, FontStyle.Regular))
-            ' The default width is written back into Sto_Print_Ini, so it is worked out on the
-            ' first page only and kept for later pages and later jobs using the same settings.
-            If Sto_Print_Ini.CompName_Width = 0 Then Sto_Print_Ini.CompName_Width = Mrgn - Sto_Print_Ini.CompName_Left
-            r1 = New Rectangle(Sto_Print_Ini.CompName_Left, Sto_Print_Ini.CompName_Top, Sto_Print_Ini.CompName_Width, Sto_Print_Ini.CompName_Height)
+            ' The default width is derived on each call, without changing Sto_Print_Ini.
+            Dim CompName_Width As Integer = Sto_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Mrgn - Sto_Print_Ini.CompName_Left
+            r1 = New Rectangle(Sto_Print_Ini.CompName_Left, Sto_Print_Ini.CompName_Top, CompName_Width, Sto_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment counts. L is left, R is right, and anything
             ' else, including empty, is centred.
             If Mid(Sto_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
