@@ -497,11 +497,11 @@ Partial Public Class Cls_Print
 
                     ' For any formula id other than 13, the stored basic amount includes tax,
                     ' so the tax is taken back out of both the amount and the rate. Example:
-                    ' amount 118, tax 18, qty 2 gives rate 50.00 and amount 100.00. A zero Qty
-                    ' divides to Infinity or NaN as a Double rather than raising.
+                    ' amount 118, tax 18, qty 2 gives rate 50.00 and amount 100.00. A line with
+                    ' Qty 0, such as a free-only line, keeps the Bill_Selling rate.
                     If Val(Dv_Dtl.Item(row).Item("Bill_Formula_Id").ToString & String.Empty) <> 13 Then
                         formuladiscount = False
-                        Rate = (Amount - Tax_Amount) / Qty
+                        If Qty <> 0 Then Rate = (Amount - Tax_Amount) / Qty
                         Amount = Amount - Tax_Amount
                     End If
 
