@@ -228,10 +228,10 @@ Partial Public Class Cls_Print
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then
                     Cur_Font = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
                 End If
-                ' A zero width is filled in and stored back in Sales_Print_Ini, as for the company
-                ' name.
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = Line_Width - Sales_Print_Ini.CompTagLine_Left
-                gRect_Temp = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                ' A zero width is filled in on each call, as for the company name.
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = Line_Width - Sales_Print_Ini.CompTagLine_Left
+                gRect_Temp = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Company_Name, Cur_Font, Brushes.Black, gRect_Temp, gStrFormat_Head_Near)
                 ElseIf Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -247,8 +247,9 @@ Partial Public Class Cls_Print
                 Cur_Font = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             End If
             Company_Name = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = Line_Width - Sales_Print_Ini.CompAddr1_Left
-            gRect_Temp = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = Line_Width - Sales_Print_Ini.CompAddr1_Left
+            gRect_Temp = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Company_Name, Cur_Font, Brushes.Black, gRect_Temp, gStrFormat_Head_Near)
             ElseIf Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -265,8 +266,9 @@ Partial Public Class Cls_Print
             ' Place, city and PIN are joined with single spaces, so an empty part leaves a doubled
             ' or trailing space.
             Company_Name = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = Line_Width - Sales_Print_Ini.CompAddr2_Left
-            gRect_Temp = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = Line_Width - Sales_Print_Ini.CompAddr2_Left
+            gRect_Temp = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Company_Name, Cur_Font, Brushes.Black, gRect_Temp, gStrFormat_Head_Near)
             ElseIf Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
