@@ -197,11 +197,12 @@ Partial Public Class Cls_Print
                     PrintFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
                 End If
 
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then
-                    Sales_Print_Ini.CompTagLine_Width = PrintWidth - Sales_Print_Ini.CompTagLine_Left
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then
+                    CompTagLine_Width = PrintWidth - Sales_Print_Ini.CompTagLine_Left
                 End If
 
-                rectf = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                rectf = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
 
 
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
@@ -220,11 +221,12 @@ Partial Public Class Cls_Print
                 PrintFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             End If
             msg = Me.Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then
-                Sales_Print_Ini.CompAddr1_Width = PrintWidth - Sales_Print_Ini.CompAddr1_Left
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then
+                CompAddr1_Width = PrintWidth - Sales_Print_Ini.CompAddr1_Left
             End If
 
-            rectf = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            rectf = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(msg, PrintFont, Brushes.Black, rectf, stringformat)
             ElseIf Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -240,11 +242,12 @@ Partial Public Class Cls_Print
                 PrintFont = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
             End If
             msg = Me.Prop_CompPlace.Trim & " " & Me.Prop_CompCity.Trim & " " & Me.Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then
-                Sales_Print_Ini.CompAddr2_Width = PrintWidth - Sales_Print_Ini.CompAddr2_Left
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then
+                CompAddr2_Width = PrintWidth - Sales_Print_Ini.CompAddr2_Left
             End If
 
-            rectf = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            rectf = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(msg, PrintFont, Brushes.Black, rectf, stringformat)
             ElseIf Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
