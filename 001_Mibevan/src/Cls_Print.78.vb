@@ -152,8 +152,9 @@ Partial Public Class Cls_Print
 
                 Tmp_Font = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
                 If Sales_Print_Ini.CompTagLine_Font_Bold = False Then Tmp_Font = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = LeftMargin - Sales_Print_Ini.CompTagLine_Left
-                Rectangle1 = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = LeftMargin - Sales_Print_Ini.CompTagLine_Left
+                Rectangle1 = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Prnt_Str, Tmp_Font, Brushes.Black, Rectangle1, Stringformat_header)
                 ElseIf Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -171,8 +172,9 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompAddr1_Top = -999 Then
                 Prnt_Str = "" ' Top = -999 Means Don't Print The Addr
             Else
-                If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = LeftMargin - Sales_Print_Ini.CompAddr1_Left
-                Rectangle1 = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+                Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+                If CompAddr1_Width = 0 Then CompAddr1_Width = LeftMargin - Sales_Print_Ini.CompAddr1_Left
+                Rectangle1 = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
                 If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Prnt_Str, Tmp_Font, Brushes.Black, Rectangle1, Stringformat_header)
                 ElseIf Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -188,8 +190,9 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompAddr2_Top = -999 Then
                 Prnt_Str = "" ' Top = -999 Means Don't Print The Addr
             Else
-                If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = LeftMargin - Sales_Print_Ini.CompAddr2_Left
-                Rectangle1 = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+                Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+                If CompAddr2_Width = 0 Then CompAddr2_Width = LeftMargin - Sales_Print_Ini.CompAddr2_Left
+                Rectangle1 = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
                 If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Prnt_Str, Tmp_Font, Brushes.Black, Rectangle1, Stringformat_header)
                 ElseIf Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
