@@ -140,9 +140,10 @@ Partial Public Class Cls_Print
 
                 Ft_company_Font = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then Ft_company_Font = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = Print_Width - Sales_Print_Ini.CompTagLine_Left
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = Print_Width - Sales_Print_Ini.CompTagLine_Left
 
-                Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
 
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, Rect_Object_1, Format_Left)
@@ -158,8 +159,9 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then Ft_company_Font = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
 
             Tmp_String = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = Print_Width - Sales_Print_Ini.CompAddr1_Left
-            Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = Print_Width - Sales_Print_Ini.CompAddr1_Left
+            Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
 
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, Rect_Object_1, Format_Left)
@@ -175,8 +177,9 @@ Partial Public Class Cls_Print
             ' Place, city and PIN are joined with single spaces, so an empty part leaves two
             ' spaces together.
             Tmp_String = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = Print_Width - Sales_Print_Ini.CompAddr2_Left
-            Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = Print_Width - Sales_Print_Ini.CompAddr2_Left
+            Rect_Object_1 = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
 
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, Rect_Object_1, Format_Left)
