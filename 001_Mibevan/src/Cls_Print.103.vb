@@ -134,8 +134,9 @@ Partial Public Class Cls_Print
                 If Sales_Print_Ini.CompTagLine_Top = -999 Then ItHead = ""
                 ItHeadFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then ItHeadFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = (q - Sales_Print_Ini.CompTagLine_Left)
-                rectBox = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = (q - Sales_Print_Ini.CompTagLine_Left)
+                rectBox = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(ItHead, ItHeadFont, Brushes.Black, rectBox, sf)
                 ElseIf Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -150,8 +151,9 @@ Partial Public Class Cls_Print
             ItHeadFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then ItHeadFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             ItHead = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = (q - Sales_Print_Ini.CompAddr1_Left)
-            rectBox = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = (q - Sales_Print_Ini.CompAddr1_Left)
+            rectBox = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(ItHead, ItHeadFont, Brushes.Black, rectBox, sf)
             ElseIf Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -167,8 +169,9 @@ Partial Public Class Cls_Print
             ' Place, city and pin are joined with single spaces, so empty parts leave extra spaces
             ' in the line.
             ItHead = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = (q - Sales_Print_Ini.CompAddr2_Left)
-            rectBox = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = (q - Sales_Print_Ini.CompAddr2_Left)
+            rectBox = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(ItHead, ItHeadFont, Brushes.Black, rectBox, sf)
             ElseIf Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
