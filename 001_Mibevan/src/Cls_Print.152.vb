@@ -78,8 +78,9 @@ Partial Public Class Cls_Print
             printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             S = Prop_CompAddr
-            If SalesEst_Print_Ini.CompAddr1_Width = 0 Then SalesEst_Print_Ini.CompAddr1_Width = PaperWidth - SalesEst_Print_Ini.CompAddr1_Left
-            Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr1_Left, SalesEst_Print_Ini.CompAddr1_Top, SalesEst_Print_Ini.CompAddr1_Width, SalesEst_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = SalesEst_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = PaperWidth - SalesEst_Print_Ini.CompAddr1_Left
+            Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr1_Left, SalesEst_Print_Ini.CompAddr1_Top, CompAddr1_Width, SalesEst_Print_Ini.CompAddr1_Height)
             If Mid(SalesEst_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF)
             ElseIf Mid(SalesEst_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -91,8 +92,9 @@ Partial Public Class Cls_Print
             printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
             If SalesEst_Print_Ini.CompAddr2_Font_Bold = 0 Then printFont = Replace_Print_Font(printFont, New Font(SalesEst_Print_Ini.CompAddr2_Font_Name, SalesEst_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             S = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
-            If SalesEst_Print_Ini.CompAddr2_Width = 0 Then SalesEst_Print_Ini.CompAddr2_Width = PaperWidth - SalesEst_Print_Ini.CompAddr2_Left
-            Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr2_Left, SalesEst_Print_Ini.CompAddr2_Top, SalesEst_Print_Ini.CompAddr2_Width, SalesEst_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = SalesEst_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = PaperWidth - SalesEst_Print_Ini.CompAddr2_Left
+            Pr_Rectangle = New Rectangle(SalesEst_Print_Ini.CompAddr2_Left, SalesEst_Print_Ini.CompAddr2_Top, CompAddr2_Width, SalesEst_Print_Ini.CompAddr2_Height)
             If Mid(SalesEst_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(S, printFont, System.Drawing.Brushes.Black, Pr_Rectangle, SF)
             ElseIf Mid(SalesEst_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
