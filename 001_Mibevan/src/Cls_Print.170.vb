@@ -77,8 +77,9 @@ Partial Public Class Cls_Print
             Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr1_Font_Name, Sto_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If Sto_Print_Ini.CompAddr1_Font_Bold = 0 Then Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr1_Font_Name, Sto_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             f = Prop_CompAddr
-            If Sto_Print_Ini.CompAddr1_Width = 0 Then Sto_Print_Ini.CompAddr1_Width = Mrgn - Sto_Print_Ini.CompAddr1_Left
-            r1 = New Rectangle(Sto_Print_Ini.CompAddr1_Left, Sto_Print_Ini.CompAddr1_Top, Sto_Print_Ini.CompAddr1_Width, Sto_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sto_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = Mrgn - Sto_Print_Ini.CompAddr1_Left
+            r1 = New Rectangle(Sto_Print_Ini.CompAddr1_Left, Sto_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sto_Print_Ini.CompAddr1_Height)
             If Mid(Sto_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, r1, sFormat)
             Else If Mid(Sto_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -90,8 +91,9 @@ Partial Public Class Cls_Print
             Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr2_Font_Name, Sto_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
             If Sto_Print_Ini.CompAddr2_Font_Bold = 0 Then Fnt = Replace_Print_Font(Fnt, New System.Drawing.Font(Sto_Print_Ini.CompAddr2_Font_Name, Sto_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             f = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sto_Print_Ini.CompAddr2_Width = 0 Then Sto_Print_Ini.CompAddr2_Width = Mrgn - Sto_Print_Ini.CompAddr2_Left
-            r1 = New Rectangle(Sto_Print_Ini.CompAddr2_Left, Sto_Print_Ini.CompAddr2_Top, Sto_Print_Ini.CompAddr2_Width, Sto_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sto_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = Mrgn - Sto_Print_Ini.CompAddr2_Left
+            r1 = New Rectangle(Sto_Print_Ini.CompAddr2_Left, Sto_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sto_Print_Ini.CompAddr2_Height)
             If Mid(Sto_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(f, Fnt, System.Drawing.Brushes.Black, r1, sFormat)
             Else If Mid(Sto_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
