@@ -166,12 +166,12 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Top = -999 Then Title = "" 'To Avoid Comp Name 
             strFont_P = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = False Then strFont_P = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' A zero width means "stretch to the right margin". The computed width is stored back
-            ' into Sales_Print_Ini, so a later print finds it non-zero and keeps it even if the
-            ' margin width changes. The tag line and both address lines below do the same.
+            ' A zero width means "stretch to the right margin". It is derived on each call, without
+            ' changing Sales_Print_Ini. The tag line and both address lines below do the same.
             ' Example: x_Pos 300, Left 20 gives 280.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = x_Pos - Sales_Print_Ini.CompName_Left
-            rect1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = x_Pos - Sales_Print_Ini.CompName_Left
+            rect1 = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
 
 
             ' Only the first letter of the alignment setting counts, and case does not matter.
@@ -192,8 +192,9 @@ Partial Public Class Cls_Print
                 If Sales_Print_Ini.CompTagLine_Top = -999 Then Title = "" 'To Avoid Comp Name 
                 strFont_P = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
                 If Sales_Print_Ini.CompTagLine_Font_Bold = False Then strFont_P = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = x_Pos - Sales_Print_Ini.CompTagLine_Left
-                rect1 = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = x_Pos - Sales_Print_Ini.CompTagLine_Left
+                rect1 = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
 
 
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
@@ -209,8 +210,9 @@ Partial Public Class Cls_Print
             strFont_P = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompAddr1_Font_Bold = False Then strFont_P = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             Title = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = x_Pos - Sales_Print_Ini.CompAddr1_Left
-            rect1 = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = x_Pos - Sales_Print_Ini.CompAddr1_Left
+            rect1 = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
 
 
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
@@ -224,8 +226,9 @@ Partial Public Class Cls_Print
             strFont_P = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompAddr2_Font_Bold = False Then strFont_P = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
             Title = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = x_Pos - Sales_Print_Ini.CompAddr2_Left
-            rect1 = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = x_Pos - Sales_Print_Ini.CompAddr2_Left
+            rect1 = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
 
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect1, StrfmtCT)
