@@ -111,11 +111,11 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
                 printFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
             End If
-            ' The computed default width is written back into Sales_Print_Ini. Later pages and
-            ' prints keep it even if the margin width changes. The tagline and address widths
-            ' below behave the same way.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = w - Sales_Print_Ini.CompName_Left
-            rArea = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' The default width is derived on each call, without changing Sales_Print_Ini. The
+            ' tagline and address widths below behave the same way.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = w - Sales_Print_Ini.CompName_Left
+            rArea = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Alignment is read from the first letter only, case-insensitive. L is left, R is
             ' right, and anything else, including an empty setting, is centred. Every other
             ' alignment setting in this method follows the same rule.
@@ -140,8 +140,9 @@ Partial Public Class Cls_Print
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then
                     printFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
                 End If
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = w - Sales_Print_Ini.CompTagLine_Left
-                rArea = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = w - Sales_Print_Ini.CompTagLine_Left
+                rArea = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rArea, sFormat)
                 ElseIf Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -158,8 +159,9 @@ Partial Public Class Cls_Print
                 printFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             End If
             C = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = w - Sales_Print_Ini.CompAddr1_Left
-            rArea = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = w - Sales_Print_Ini.CompAddr1_Left
+            rArea = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rArea, sFormat)
             ElseIf Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -176,8 +178,9 @@ Partial Public Class Cls_Print
             ' Place, city and PIN are joined with single spaces. An empty part still leaves its
             ' space, so the text can hold a double space.
             C = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = w - Sales_Print_Ini.CompAddr2_Left
-            rArea = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = w - Sales_Print_Ini.CompAddr2_Left
+            rArea = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rArea, sFormat)
             ElseIf Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
