@@ -128,11 +128,12 @@ Partial Public Class Cls_Print
                 If SalesEst_Print_Ini.CompName_Top = -999 Then Print_Text_Title = ""
                 Print_Font_Title = New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Bold)
                 If SalesEst_Print_Ini.CompName_Font_Bold = 0 Then Print_Font_Title = New Font(SalesEst_Print_Ini.CompName_Font_Name, SalesEst_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-                ' A zero width is replaced by the rest of the line from the left offset. The
-                ' result is written back into SalesEst_Print_Ini, so later calls read the computed
-                ' width instead of 0. The same applies to the tag line and address widths.
-                If SalesEst_Print_Ini.CompName_Width = 0 Then SalesEst_Print_Ini.CompName_Width = Print_Width - SalesEst_Print_Ini.CompName_Left
-                Pt1 = New Rectangle(SalesEst_Print_Ini.CompName_Left, SalesEst_Print_Ini.CompName_Top, SalesEst_Print_Ini.CompName_Width, SalesEst_Print_Ini.CompName_Height)
+                ' A zero width is replaced by the rest of the line from the left offset, on each
+                ' call, without changing SalesEst_Print_Ini. The same applies to the tag line and
+                ' address widths.
+                Dim CompName_Width As Integer = SalesEst_Print_Ini.CompName_Width
+                If CompName_Width = 0 Then CompName_Width = Print_Width - SalesEst_Print_Ini.CompName_Left
+                Pt1 = New Rectangle(SalesEst_Print_Ini.CompName_Left, SalesEst_Print_Ini.CompName_Top, CompName_Width, SalesEst_Print_Ini.CompName_Height)
                 ' Alignment uses only the first letter of the setting. L is near, R is far, and
                 ' anything else, including empty, is centred. The same rule is used for every
                 ' configurable field below.
@@ -153,8 +154,9 @@ Partial Public Class Cls_Print
                     If SalesEst_Print_Ini.CompTagLine_Top = -999 Then Print_Text_Title = ""
                     Print_Font_Title = New Font(SalesEst_Print_Ini.CompTagLine_Font_Name, SalesEst_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
                     If SalesEst_Print_Ini.CompTagLine_Font_Bold = 0 Then Print_Font_Title = New Font(SalesEst_Print_Ini.CompTagLine_Font_Name, SalesEst_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
-                    If SalesEst_Print_Ini.CompTagLine_Width = 0 Then SalesEst_Print_Ini.CompTagLine_Width = Print_Width - SalesEst_Print_Ini.CompTagLine_Left
-                    Pt1 = New Rectangle(SalesEst_Print_Ini.CompTagLine_Left, SalesEst_Print_Ini.CompTagLine_Top, SalesEst_Print_Ini.CompTagLine_Width, SalesEst_Print_Ini.CompTagLine_Height)
+                    Dim CompTagLine_Width As Integer = SalesEst_Print_Ini.CompTagLine_Width
+                    If CompTagLine_Width = 0 Then CompTagLine_Width = Print_Width - SalesEst_Print_Ini.CompTagLine_Left
+                    Pt1 = New Rectangle(SalesEst_Print_Ini.CompTagLine_Left, SalesEst_Print_Ini.CompTagLine_Top, CompTagLine_Width, SalesEst_Print_Ini.CompTagLine_Height)
                     If Mid(SalesEst_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                         e.Graphics.DrawString(Print_Text_Title, Print_Font_Title, Brushes.Black, Pt1, Sea1)
                     ElseIf Mid(SalesEst_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -170,8 +172,9 @@ Partial Public Class Cls_Print
                 Print_Font_Title = New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
                 If SalesEst_Print_Ini.CompAddr1_Font_Bold = 0 Then Print_Font_Title = New Font(SalesEst_Print_Ini.CompAddr1_Font_Name, SalesEst_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
                 Print_Text_Title = Prop_CompAddr
-                If SalesEst_Print_Ini.CompAddr1_Width = 0 Then SalesEst_Print_Ini.CompAddr1_Width = Print_Width - SalesEst_Print_Ini.CompAddr1_Left
-                Pt1 = New Rectangle(SalesEst_Print_Ini.CompAddr1_Left, SalesEst_Print_Ini.CompAddr1_Top, SalesEst_Print_Ini.CompAddr1_Width, SalesEst_Print_Ini.CompAddr1_Height)
+                Dim CompAddr1_Width As Integer = SalesEst_Print_Ini.CompAddr1_Width
+                If CompAddr1_Width = 0 Then CompAddr1_Width = Print_Width - SalesEst_Print_Ini.CompAddr1_Left
+                Pt1 = New Rectangle(SalesEst_Print_Ini.CompAddr1_Left, SalesEst_Print_Ini.CompAddr1_Top, CompAddr1_Width, SalesEst_Print_Ini.CompAddr1_Height)
                 If Mid(SalesEst_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Print_Text_Title, Print_Font_Title, Brushes.Black, Pt1, Sea1)
                 ElseIf Mid(SalesEst_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -186,8 +189,9 @@ Partial Public Class Cls_Print
                 ' Place, city and pin are joined with single spaces. An empty part leaves a
                 ' doubled space.
                 Print_Text_Title = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-                If SalesEst_Print_Ini.CompAddr2_Width = 0 Then SalesEst_Print_Ini.CompAddr2_Width = Print_Width - SalesEst_Print_Ini.CompAddr2_Left
-                Pt1 = New Rectangle(SalesEst_Print_Ini.CompAddr2_Left, SalesEst_Print_Ini.CompAddr2_Top, SalesEst_Print_Ini.CompAddr2_Width, SalesEst_Print_Ini.CompAddr2_Height)
+                Dim CompAddr2_Width As Integer = SalesEst_Print_Ini.CompAddr2_Width
+                If CompAddr2_Width = 0 Then CompAddr2_Width = Print_Width - SalesEst_Print_Ini.CompAddr2_Left
+                Pt1 = New Rectangle(SalesEst_Print_Ini.CompAddr2_Left, SalesEst_Print_Ini.CompAddr2_Top, CompAddr2_Width, SalesEst_Print_Ini.CompAddr2_Height)
                 If Mid(SalesEst_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(Print_Text_Title, Print_Font_Title, Brushes.Black, Pt1, Sea1)
                 ElseIf Mid(SalesEst_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
