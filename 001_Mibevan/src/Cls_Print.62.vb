@@ -168,15 +168,15 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
                 sFont = New Font(Sales_Print_Ini.CompName_Font_Name, CInt(Sales_Print_Ini.CompName_Font_Size), FontStyle.Regular)
             End If
-            ' Width 0 means from Left to the right margin. The computed width is stored back into
-            ' Sales_Print_Ini, so later calls keep it instead of recomputing it. The tagline and
-            ' both address blocks follow the same rule.
-            If Sales_Print_Ini.CompName_Width = 0 Then
-                Sales_Print_Ini.CompName_Width = iPointLeft - Sales_Print_Ini.CompName_Left
+            ' Width 0 means from Left to the right margin. It is derived on each call, without
+            ' changing Sales_Print_Ini. The tagline and both address blocks follow the same rule.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then
+                CompName_Width = iPointLeft - Sales_Print_Ini.CompName_Left
             End If
             rectCanvas = New Rectangle(Sales_Print_Ini.CompName_Left,
                                        Sales_Print_Ini.CompName_Top,
-                                       Sales_Print_Ini.CompName_Width,
+                                       CompName_Width,
                                        Sales_Print_Ini.CompName_Height)
             ' Alignment uses the first letter of the setting, ignoring case: L is left, R is
             ' right, and anything else, including empty, is centred.
@@ -198,12 +198,13 @@ Partial Public Class Cls_Print
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then
                     sFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, CInt(Sales_Print_Ini.CompTagLine_Font_Size), FontStyle.Regular)
                 End If
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then
-                    Sales_Print_Ini.CompTagLine_Width = iPointLeft - Sales_Print_Ini.CompTagLine_Left
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then
+                    CompTagLine_Width = iPointLeft - Sales_Print_Ini.CompTagLine_Left
                 End If
                 rectCanvas = New Rectangle(Sales_Print_Ini.CompTagLine_Left,
                                            Sales_Print_Ini.CompTagLine_Top,
-                                           Sales_Print_Ini.CompTagLine_Width,
+                                           CompTagLine_Width,
                                            Sales_Print_Ini.CompTagLine_Height)
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(sLine, sFont, Brushes.Black, rectCanvas, sFormat)
@@ -222,12 +223,13 @@ Partial Public Class Cls_Print
                 sFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, CInt(Sales_Print_Ini.CompAddr1_Font_Size), FontStyle.Regular)
             End If
             sLine = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then
-                Sales_Print_Ini.CompAddr1_Width = iPointLeft - Sales_Print_Ini.CompAddr1_Left
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then
+                CompAddr1_Width = iPointLeft - Sales_Print_Ini.CompAddr1_Left
             End If
             rectCanvas = New Rectangle(Sales_Print_Ini.CompAddr1_Left,
                                        Sales_Print_Ini.CompAddr1_Top,
-                                       Sales_Print_Ini.CompAddr1_Width,
+                                       CompAddr1_Width,
                                        Sales_Print_Ini.CompAddr1_Height)
 
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
@@ -245,12 +247,13 @@ Partial Public Class Cls_Print
             ' Place, city and pin are joined with single spaces, so empty parts leave extra
             ' spaces.
             sLine = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then
-                Sales_Print_Ini.CompAddr2_Width = iPointLeft - Sales_Print_Ini.CompAddr2_Left
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then
+                CompAddr2_Width = iPointLeft - Sales_Print_Ini.CompAddr2_Left
             End If
             rectCanvas = New Rectangle(Sales_Print_Ini.CompAddr2_Left,
                                        Sales_Print_Ini.CompAddr2_Top,
-                                       Sales_Print_Ini.CompAddr2_Width,
+                                       CompAddr2_Width,
                                        Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(sLine, sFont, Brushes.Black, rectCanvas, sFormat)
