@@ -42,7 +42,7 @@ Partial Public Class Cls_Print
         Dim dblGross As Double
         Dim lngItemCode As Long
 
-        Dim itemdesc As String = ""
+        Dim itemdesc As String = Nothing
 
         Dim strDescription As String
         Dim strBasicAmt As String
@@ -580,10 +580,10 @@ Partial Public Class Cls_Print
                             ' line's group differs from the last printed line's group. dbGroup_Tot
                             ' is added to only at the end of the iteration, so the printed amount
                             ' covers the earlier lines and excludes the current one. The check is
-                            ' skipped for i = 0. Each group comes out once only when Dv_Dtl is
-                            ' ordered by Int_Name; otherwise the same name is subtotalled again at
-                            ' every change.
-                            If i <> 0 And Prop_Print_Inter_GroupSummary = True And itemdesc <> Dv_Dtl(i)("Int_Name").ToString & "" Then
+                            ' skipped until a printed line has set itemdesc. Each group comes out
+                            ' once only when Dv_Dtl is ordered by Int_Name; otherwise the same name
+                            ' is subtotalled again at every change.
+                            If itemdesc IsNot Nothing And Prop_Print_Inter_GroupSummary = True And itemdesc <> Dv_Dtl(i)("Int_Name").ToString & "" Then
                                 strmtrx_qty = Format(dbGroup_Tot, Format_AmtWithPaise)
 
                                 ' Subtotal rows are a fixed 15 pixels high, not LineItemHeight.
@@ -598,9 +598,9 @@ Partial Public Class Cls_Print
                                 rect_Amt = New Rectangle(rect_Qty.Left, rect_Qty.Top, rect_Qty.Width + rect_Amt.Width, 15)
 
                                 strtmp = itemdesc
-                                e.Graphics.DrawString(strtmp, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, strtmp, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Right)
 
-                                e.Graphics.DrawString(strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
 
                                 dbGroup_Tot = 0
 
@@ -686,6 +686,7 @@ Partial Public Class Cls_Print
                                 If PrintItem Then
                                     intFontStyle = FontStyle.Bold
                                 End If
+                                If font_item_Data IsNot font_Data Then font_item_Data.Dispose()
                                 font_item_Data = New Font(strPrint, intItemFontSize, intFontStyle)
 
                             End If
@@ -712,6 +713,7 @@ Partial Public Class Cls_Print
                                     intFontStyle = FontStyle.Bold
                                 End If
 
+                                If font_itemrate_Data IsNot font_Data Then font_itemrate_Data.Dispose()
                                 font_itemrate_Data = New Font(strPrint, intItemFontSize, intFontStyle)
                             End If
 
@@ -736,6 +738,7 @@ Partial Public Class Cls_Print
                                     intFontStyle = FontStyle.Bold
                                 End If
 
+                                If font_itemmrp_Data IsNot font_Data Then font_itemmrp_Data.Dispose()
                                 font_itemmrp_Data = New Font(strPrint, intItemFontSize, intFontStyle)
 
                             End If
@@ -760,6 +763,7 @@ Partial Public Class Cls_Print
                                 If PrintItem Then
                                     intFontStyle = FontStyle.Bold
                                 End If
+                                If font_itemqty_Data IsNot font_Data Then font_itemqty_Data.Dispose()
                                 font_itemqty_Data = New Font(strPrint, intItemFontSize, intFontStyle)
                             End If
 
@@ -784,6 +788,7 @@ Partial Public Class Cls_Print
                                     intFontStyle = FontStyle.Bold
                                 End If
 
+                                If font_itemamt_Data IsNot font_Data Then font_itemamt_Data.Dispose()
                                 font_itemamt_Data = New Font(strPrint, intItemFontSize, intFontStyle)
                             End If
 
@@ -794,7 +799,7 @@ Partial Public Class Cls_Print
                             If strBasicAmt <> "" Then
                                 ' Prop_Regional_Langauge is used as the font family name, with
                                 ' Language_Font_Size as the size.
-                                e.Graphics.DrawString(strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, font_Data.Style), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                                Draw_With_Temp_Font(e.Graphics, strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, font_Data.Style), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             Else
                                 e.Graphics.DrawString(strItemName, font_item_Data, Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             End If
@@ -815,21 +820,21 @@ Partial Public Class Cls_Print
                             strmtrx_qty = Format(dblFQty, IIf(intDecPlace = 0, "#0", "#0." & New String("0", intDecPlace)))
 
                             If strBasicAmt <> "" Then
-                                e.Graphics.DrawString(strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                                Draw_With_Temp_Font(e.Graphics, strBasicAmt, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             Else
-                                e.Graphics.DrawString(strItemName, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                                Draw_With_Temp_Font(e.Graphics, strItemName, New Font(font_item_Data.Name, font_item_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(dblRate, Format_AmtWithPaise), New Font(font_itemrate_Data.Name, font_itemrate_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescRate, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(dblRate, Format_AmtWithPaise), New Font(font_itemrate_Data.Name, font_itemrate_Data.Size, FontStyle.Bold), Brushes.Black, rect_DescRate, sf_Right)
                             End If
 
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(dblMRP, Format_AmtWithPaise), New Font(font_itemmrp_Data.Name, font_itemmrp_Data.Size, FontStyle.Bold), Brushes.Black, rect_MRP_Value, sf_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(dblMRP, Format_AmtWithPaise), New Font(font_itemmrp_Data.Name, font_itemmrp_Data.Size, FontStyle.Bold), Brushes.Black, rect_MRP_Value, sf_Right)
                             End If
 
-                            e.Graphics.DrawString(strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
-                            e.Graphics.DrawString("Free", New Font(font_itemamt_Data.Name, font_itemamt_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
+                            Draw_With_Temp_Font(e.Graphics, strmtrx_qty, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(font_itemamt_Data.Name, font_itemamt_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Amt, sf_Right)
                         End If
 
                         If (dblFQty > 0 And dblQty > 0) Then
@@ -845,8 +850,8 @@ Partial Public Class Cls_Print
                             rect_Amt = New Rectangle(rect_Amt.Left, rect_Qty.Top, rect_Amt.Width, 15)
 
                             strItemName = "Free Qty"
-                            e.Graphics.DrawString(strItemName, New Font(font_item_Data.Name, font_item_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
-                            e.Graphics.DrawString(strtmp, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
+                            Draw_With_Temp_Font(e.Graphics, strItemName, New Font(font_item_Data.Name, font_item_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_DescMRPRateQtyAmt, sf_Left)
+                            Draw_With_Temp_Font(e.Graphics, strtmp, New Font(font_itemqty_Data.Name, font_itemqty_Data.Size + 1, FontStyle.Bold), Brushes.Black, rect_Qty, sf_Right)
 
                         End If
 
@@ -1148,8 +1153,8 @@ Partial Public Class Cls_Print
             clr.DashStyle = Drawing2D.DashStyle.Solid
 
             ' The default total font is Arial Narrow 14 bold. An INI override sets the name and
-            ' size, with zero or less giving 12. The style stays bold whether or not FontBold is
-            ' set.
+            ' size, with zero or less giving 12. The style is bold only when FontBold is
+            ' non-zero.
             objFontBill = New Font(strFontName, intFontSize + 4, FontStyle.Bold)
             With Sales_Print_Ini
                 If Val(.Print_Bill_Net_Amt(.Print)) = 1 Then
@@ -1165,7 +1170,7 @@ Partial Public Class Cls_Print
 
                     PrintItem = (Val(.Print_Bill_Net_Amt(.FontBold)) <> 0)
 
-                    intFontStyle = FontStyle.Bold
+                    intFontStyle = FontStyle.Regular
                     If PrintItem Then
                         intFontStyle = FontStyle.Bold
                     End If
@@ -1764,6 +1769,7 @@ Partial Public Class Cls_Print
 
                 Dim TestImages As Image = MyQrCode.Get_UPI_QR_Code(Cfg_UPI_ID, dblBill_Net_Amt, "")
                 e.Graphics.DrawImage(TestImages, rectWork)
+                TestImages.Dispose()
 
             End If
 

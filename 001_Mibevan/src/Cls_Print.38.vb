@@ -31,7 +31,7 @@ Partial Public Class Cls_Print
         Dim Tender_Amount#, Balance_Amount#
 
         Dim Int_Name1$
-        Dim Int_Name As String = ""
+        Dim Int_Name As String = Nothing
         Dim Disc_Amt# = 0
         Dim Int_Total# = 0
 
@@ -98,11 +98,11 @@ Partial Public Class Cls_Print
             Font_Temp = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then Font_Temp = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
 
-            ' A zero width is replaced by the space to the right margin and written back into
-            ' Sales_Print_Ini. Later prints therefore keep the width computed on this page. For
-            ' example, Header_W 280 with CompName_Left 10 stores 270.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = Header_W - Sales_Print_Ini.CompName_Left
-            Drawrect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A zero width is replaced by the space to the right margin on each call, without
+            ' changing Sales_Print_Ini. For example, Header_W 280 with CompName_Left 10 gives 270.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = Header_W - Sales_Print_Ini.CompName_Left
+            Drawrect = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the Align setting counts, and case is ignored. L aligns
             ' left, R aligns right, and anything else, including empty, centres.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
@@ -116,8 +116,9 @@ Partial Public Class Cls_Print
             Font_Temp = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then Font_Temp = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             Str = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = Header_W - Sales_Print_Ini.CompAddr1_Left
-            Drawrect = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = Header_W - Sales_Print_Ini.CompAddr1_Left
+            Drawrect = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Str, Font_Temp, Brushes.Black, Drawrect, Drawformat)
             ElseIf Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -129,8 +130,9 @@ Partial Public Class Cls_Print
             Font_Temp = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then Font_Temp = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
             Str = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = Header_W - Sales_Print_Ini.CompAddr2_Left
-            Drawrect = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = Header_W - Sales_Print_Ini.CompAddr2_Left
+            Drawrect = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(Str, Font_Temp, Brushes.Black, Drawrect, Drawformat)
             ElseIf Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "R".ToUpper Then
@@ -418,14 +420,14 @@ Partial Public Class Cls_Print
                         If Not Mod_WebService.ChkOffline() Then
 
                             ' Group break rule. If the row's Int_Name equals the current group,
-                            ' nothing happens. Otherwise, for any row after index 0, the finished
-                            ' group's name and Int_Total are printed and Int_Total is reset. The
-                            ' new name is then recorded. The reset happens before this row's
-                            ' amount is added at the end of the loop, so the row counts toward its
-                            ' new group.
-                            If ICount <> 0 And Prop_Print_Inter_GroupSummary And Int_Name = Dv_Dtl(ICount)("Int_Name").ToString & "" Then
+                            ' nothing happens. Otherwise, once an earlier printed row has recorded
+                            ' a group, the finished group's name and Int_Total are printed and
+                            ' Int_Total is reset. The new name is then recorded. The reset happens
+                            ' before this row's amount is added at the end of the loop, so the row
+                            ' counts toward its new group.
+                            If Int_Name IsNot Nothing And Prop_Print_Inter_GroupSummary And Int_Name = Dv_Dtl(ICount)("Int_Name").ToString & "" Then
                             Else
-                                If ICount <> 0 And Prop_Print_Inter_GroupSummary Then
+                                If Int_Name IsNot Nothing And Prop_Print_Inter_GroupSummary Then
 
                                     Qty_Str = Format(Int_Total, Format_AmtWithPaise)
                                     Rect_Descr = New Rectangle(Col_Pos_2_Right, Row_Pos_2_Bottom, Rect_Descr.Width, 15)
@@ -438,8 +440,8 @@ Partial Public Class Cls_Print
                                     Rect_Amt = New Rectangle(Rect_Qty.Left, Rect_Qty.Top, Rect_Qty.Width + Rect_Amt.Width, 15)
 
                                     Str = Int_Name
-                                    e.Graphics.DrawString(Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, DrawformatR)
-                                    e.Graphics.DrawString(Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
+                                    Draw_With_Temp_Font(e.Graphics, Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, DrawformatR)
+                                    Draw_With_Temp_Font(e.Graphics, Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
                                     Int_Total = 0
                                     Row_Pos_2_Bottom = Rect_Descr.Top + Rect_Descr.Height
                                 End If
@@ -508,6 +510,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Desc(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Desc IsNot Font_Temp Then Font_Desc.Dispose()
                                 Font_Desc = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -520,6 +523,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Rate(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Rate IsNot Font_Temp Then Font_Rate.Dispose()
                                 Font_Rate = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -532,6 +536,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_MRP(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_MRP IsNot Font_Temp Then Font_MRP.Dispose()
                                 Font_MRP = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -544,6 +549,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Qty(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Qty IsNot Font_Temp Then Font_Qty.Dispose()
                                 Font_Qty = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
 
@@ -556,6 +562,7 @@ Partial Public Class Cls_Print
                                 P_Font_Bold = IIf(Val(.Print_Item_Amt(.FontBold)) = 0, False, True)
                                 P_Font_Style = FontStyle.Regular
                                 If P_Font_Bold Then P_Font_Style = FontStyle.Bold
+                                If Font_Amt IsNot Font_Temp Then Font_Amt.Dispose()
                                 Font_Amt = New Font(P_Font_Name, P_Font_Size, P_Font_Style)
                             End If
                         End With
@@ -564,7 +571,7 @@ Partial Public Class Cls_Print
                                 ' Prop_Regional_Langauge is used as the font family here, at
                                 ' Sales_Print_Ini.Language_Font_Size. The style is taken from
                                 ' Font_Temp, which is regular at this point.
-                                e.Graphics.DrawString(Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Temp.Style), Brushes.Black, Rect_Descr, Drawformat)
+                                Draw_With_Temp_Font(e.Graphics, Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Temp.Style), Brushes.Black, Rect_Descr, Drawformat)
                             Else
                                 e.Graphics.DrawString(Tmp_Str, Font_Desc, Brushes.Black, Rect_Descr, Drawformat)
                             End If
@@ -582,15 +589,15 @@ Partial Public Class Cls_Print
                             If Free_Qty > 0 And Qty = 0 Then
                                 Qty_Str = Format(Free_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                                 If Int_Name1 <> "" Then
-                                    e.Graphics.DrawString(Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
+                                    Draw_With_Temp_Font(e.Graphics, Int_Name1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
                                 Else
-                                    e.Graphics.DrawString(Tmp_Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
+                                    Draw_With_Temp_Font(e.Graphics, Tmp_Str, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
                                 End If
 
-                                If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Selling, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, DrawformatR)
-                                If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_MRP, DrawformatR)
-                                e.Graphics.DrawString(Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
-                                e.Graphics.DrawString("Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
+                                If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Selling, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, DrawformatR)
+                                If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_MRP, DrawformatR)
+                                Draw_With_Temp_Font(e.Graphics, Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
+                                Draw_With_Temp_Font(e.Graphics, "Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, DrawformatR)
 
                             End If
                         End If
@@ -605,8 +612,8 @@ Partial Public Class Cls_Print
                             Rect_Qty = New Rectangle(Rect_Qty.Left, Rect_Rate.Top, Rect_Qty.Width, 15)
                             Rect_Amt = New Rectangle(Rect_Amt.Left, Rect_Qty.Top, Rect_Amt.Width, 15)
                             Str = "Free Qty"
-                            e.Graphics.DrawString(Str, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
-                            e.Graphics.DrawString(Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
+                            Draw_With_Temp_Font(e.Graphics, Str, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Descr, Drawformat)
+                            Draw_With_Temp_Font(e.Graphics, Qty_Str, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, DrawformatR)
 
                         End If
                         If Not Discount_Amount = 0 Then

@@ -128,10 +128,11 @@ Partial Public Class Cls_Print
             ' Bold is the default, and only a bold flag of 0 switches to regular.
             f1 = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then f1 = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
-            ' A width of 0 means "to the right edge". The result is written back into
-            ' Sales_Print_Ini, so it also holds for later prints.
-            If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = prn_pageWidth - Sales_Print_Ini.CompName_Left
-            RectMain = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, Sales_Print_Ini.CompName_Width, Sales_Print_Ini.CompName_Height)
+            ' A width of 0 means "to the right edge". It is derived on each call, without changing
+            ' Sales_Print_Ini.
+            Dim CompName_Width As Integer = Sales_Print_Ini.CompName_Width
+            If CompName_Width = 0 Then CompName_Width = prn_pageWidth - Sales_Print_Ini.CompName_Left
+            RectMain = New Rectangle(Sales_Print_Ini.CompName_Left, Sales_Print_Ini.CompName_Top, CompName_Width, Sales_Print_Ini.CompName_Height)
             ' Only the first letter of the alignment is checked, ignoring case. Anything other
             ' than L or R, including empty, is centred.
             If Mid(Sales_Print_Ini.CompName_Align, 1, 1).ToUpper = "L".ToUpper Then
@@ -149,8 +150,9 @@ Partial Public Class Cls_Print
                 If Sales_Print_Ini.CompTagLine_Top = -999 Then PrnTxt = ""
                 f1 = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then f1 = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
-                If Sales_Print_Ini.CompTagLine_Width = 0 Then Sales_Print_Ini.CompTagLine_Width = prn_pageWidth - Sales_Print_Ini.CompTagLine_Left
-                RectMain = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, Sales_Print_Ini.CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
+                Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
+                If CompTagLine_Width = 0 Then CompTagLine_Width = prn_pageWidth - Sales_Print_Ini.CompTagLine_Left
+                RectMain = New Rectangle(Sales_Print_Ini.CompTagLine_Left, Sales_Print_Ini.CompTagLine_Top, CompTagLine_Width, Sales_Print_Ini.CompTagLine_Height)
                 If Mid(Sales_Print_Ini.CompTagLine_Align, 1, 1).ToUpper = "L".ToUpper Then
                     e.Graphics.DrawString(PrnTxt, f1, Brushes.Black, RectMain, sfAlign)
                 Else
@@ -165,8 +167,9 @@ Partial Public Class Cls_Print
             f1 = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
             If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then f1 = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
             PrnTxt = Prop_CompAddr
-            If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = prn_pageWidth - Sales_Print_Ini.CompAddr1_Left
-            RectMain = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
+            Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
+            If CompAddr1_Width = 0 Then CompAddr1_Width = prn_pageWidth - Sales_Print_Ini.CompAddr1_Left
+            RectMain = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
             If Mid(Sales_Print_Ini.CompAddr1_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(PrnTxt, f1, Brushes.Black, RectMain, sfAlign)
             Else
@@ -182,8 +185,9 @@ Partial Public Class Cls_Print
             ' Place, city and PIN are joined with single spaces, so a blank part leaves a double
             ' space.
             PrnTxt = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
-            If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = prn_pageWidth - Sales_Print_Ini.CompAddr2_Left
-            RectMain = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
+            Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
+            If CompAddr2_Width = 0 Then CompAddr2_Width = prn_pageWidth - Sales_Print_Ini.CompAddr2_Left
+            RectMain = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
             If Mid(Sales_Print_Ini.CompAddr2_Align, 1, 1).ToUpper = "L".ToUpper Then
                 e.Graphics.DrawString(PrnTxt, f1, Brushes.Black, RectMain, sfAlign)
             Else
@@ -1905,7 +1909,7 @@ Partial Public Class Cls_Print
                         End If
                         RectMain = New Rectangle(Sales_Print_Ini.UPIImage_Left, Prn_Y_Axis, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, prn_pageWidth - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
                         e.Graphics.DrawImage(UPI_QR_Image, RectMain)
-                        If Cfg_UPI_ID = "" Then UPI_QR_Image.Dispose()
+                        UPI_QR_Image.Dispose()
                     End If
 
                 End If

@@ -1144,7 +1144,7 @@ Partial Public Class Cls_Print
                     Font_Size_Line1 = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Font_Size_Line1 <= 0 Then Font_Size_Line1 = 12
                     Font_Bold_Line1 = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    Font_Style_Line1 = FontStyle.Bold
+                    Font_Style_Line1 = FontStyle.Regular
                     If Font_Bold_Line1 Then Font_Style_Line1 = FontStyle.Bold
                     printFont = New Font(Font_Name_Line1, Font_Size_Line1, Font_Style_Line1)
 
@@ -1914,6 +1914,8 @@ Partial Public Class Cls_Print
 
             ' Draws an empty string at the final cursor, after the bottom skip rows.
             e.Graphics.DrawString("", printFont, System.Drawing.Brushes.Black, Column_Line_1, Column_Line_2)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = Column_Line_2 + Column_Line_Height
         Catch ex As Exception
             ' Any exception, such as a missing image file or an empty Dv_Head, ends the page at
             ' that point. Whatever was already drawn stays on the page.

@@ -1089,7 +1089,7 @@ Partial Public Class Cls_Print
                     Font_Desc_Size = Val(.Print_Bill_Net_Amt(.FontSize))
                     If Font_Desc_Size <= 0 Then Font_Desc_Size = 12
                     Font_Desc_Bold = Val(.Print_Bill_Net_Amt(.FontBold)) <> 0
-                    Font_Desc_Style = FontStyle.Bold
+                    Font_Desc_Style = FontStyle.Regular
                     If Font_Desc_Bold = True Then Font_Desc_Style = FontStyle.Bold
                     Str_Font = New Font(Font_Desc_Name, Font_Desc_Size, Font_Desc_Style)
                 End If
@@ -1900,6 +1900,8 @@ Partial Public Class Cls_Print
             Next
             ' The empty string leaves no mark and is the last thing drawn, at the final Y.
             e.Graphics.DrawString("", Str_Font, Brushes.Black, X, Y)
+            ' PC_Height, the roll paper's length, is the final y plus one more row.
+            PC_Height = Y + lineheight
 
         Catch ex As Exception
             ' Any exception stops the drawing and is reported through ShowErrorMsg without being
