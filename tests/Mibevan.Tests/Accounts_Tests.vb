@@ -290,18 +290,7 @@ Public Class Accounts_Tests
             Dim Since As Date = Now
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             ' The payment's printout (CUPS PDF) names INV88 on its own row only.
-            Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
-            Dim Until As Date = Now.AddSeconds(20)
-            Do While Not Text.Contains("Test pay distributor") And Now < Until
-                Application.DoEvents()
-                Threading.Thread.Sleep(200)
-                Text = ""
-                For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
-                    Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                        Text &= Proc.StandardOutput.ReadToEnd()
-                    End Using
-                Next
-            Loop
+            Dim Text As String = Back_Office.Printed_Text(Since, "Test pay distributor")
             Assert.True(Text Like "*INV88*800.00*300.00*", Text & " / " & String.Join(" / ", Closer.Texts))
             Assert.Equal(1, Text.Split({"INV88"}, StringSplitOptions.None).Length - 1)
         Finally
@@ -425,18 +414,7 @@ Public Class Accounts_Tests
                                Assert.Equal({987612L}, Bills_Shown(Frm))
                                Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("FrmOutPending - ") Or T.Contains("Printing"))
                                ' The printout (CUPS PDF) names the distributor, the invoice and the amount.
-                               Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
-                               Dim Until As Date = Now.AddSeconds(20)
-                               Do While Not Text.Contains("Test approval 987613") And Now < Until
-                                   Application.DoEvents()
-                                   Threading.Thread.Sleep(200)
-                                   Text = ""
-                                   For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
-                                       Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                                           Text &= Proc.StandardOutput.ReadToEnd()
-                                       End Using
-                                   Next
-                               Loop
+                               Dim Text As String = Back_Office.Printed_Text(Since, "Test approval 987613")
                                Assert.True(Text.Contains("PAYMENT APPROVAL") And Text Like "*Test approval 987613*INV987613*450.00*", Text & " / " & String.Join(" / ", Closer.Texts))
                            End Sub)
     End Sub

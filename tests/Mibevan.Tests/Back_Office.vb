@@ -104,4 +104,25 @@ Friend Module Back_Office
         Next
         Press(Key, Nothing)
     End Sub
+
+    ''' <summary>
+    ''' The text (pdftotext -layout) of the PDF printouts (CUPS PDF, ~/PDF) written since Since that name
+    ''' Marker, read again until one does or 20 seconds pass.
+    ''' </summary>
+    Friend Function Printed_Text(ByVal Since As Date, ByVal Marker As String) As String
+        Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
+        Dim Until As Date = Now.AddSeconds(20)
+        Do While Not Text.Contains(Marker) And Now < Until
+            Application.DoEvents()
+            Threading.Thread.Sleep(200)
+            Text = ""
+            For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
+                Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                    Dim Page As String = Proc.StandardOutput.ReadToEnd()
+                    If Page.Contains(Marker) Then Text &= Page
+                End Using
+            Next
+        Loop
+        Return Text
+    End Function
 End Module

@@ -404,19 +404,7 @@ Public Class Order_Tests
             Dim Row As DataRow = List_Tea_Order(Ord, New Date(2020, 1, 19), "", Cust, Frm)
             Dim Since As Date = Now
             Enter_On_Row(Frm, Row)
-            Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF"), Text As String = ""
-            Dim Until As Date = Now.AddSeconds(20)
-            Do While Not Text.Contains("Test order customer 987691") And Now < Until
-                Application.DoEvents()
-                Threading.Thread.Sleep(200)
-                Text = ""
-                For Each Pdf As String In IO.Directory.GetFiles(Folder, "*.pdf").Where(Function(F) IO.File.GetLastWriteTime(F) >= Since.AddSeconds(-1))
-                    Using Proc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                        Dim Page As String = Proc.StandardOutput.ReadToEnd()
-                        If Page.Contains("Test order customer 987691") Then Text = Page
-                    End Using
-                Next
-            Loop
+            Dim Text As String = Back_Office.Printed_Text(Since, "Test order customer 987691")
             ' The net total is printed in its box only; the empty id line above the name stays blank.
             Assert.True(Text.Contains("Test order customer 987691"), "No sales order printout / " & String.Join(" / ", Closer.Texts))
             Assert.Equal(1, Text.Split({"236.00"}, StringSplitOptions.None).Length - 1)
