@@ -330,8 +330,7 @@ Partial Public Class Cls_Print
             ' The name is bold unless CompName_Font_Bold is exactly 0.
             Font_Height = New System.Drawing.Font(PriceLabel_Print_Ini.CompName_Font_Name, PriceLabel_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If PriceLabel_Print_Ini.CompName_Font_Bold = 0 Then
-                Font_Height.Dispose()
-                Font_Height = New System.Drawing.Font(PriceLabel_Print_Ini.CompName_Font_Name, PriceLabel_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(PriceLabel_Print_Ini.CompName_Font_Name, PriceLabel_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             End If
             ' This writes back into the shared setting. A zero width is resolved once from this
             ' page's width and kept for later prints.
@@ -358,8 +357,7 @@ Partial Public Class Cls_Print
             Dim HeadStr As String = "Price Label".ToUpper
 
             CenterRect = New Rectangle(LftMargin, CurY, RgtMargin, RowIncr)
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(HeadStr, Font_Height, Brushes.Black, CenterRect, RightFormat)
             CurY = CurY + RowIncr
             e.Graphics.DrawLine(Pens.Gray, LftMargin, CurY, RgtMargin, CurY)
@@ -370,32 +368,27 @@ Partial Public Class Cls_Print
             HeadRect = New Rectangle(CenterRect.Left, CenterRect.Top, CenterRect.Width, CenterRect.Height)
             ' Looks up the distributor in Dv_Cust by Purc_Dist_Code, as the text job does.
             Str = Dv_Cust(Dv_Cust.Find(Dv_Head(0)("Purc_Dist_Code")))("Dist_Name").ToString
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 10, FontStyle.Bold)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 10, FontStyle.Bold))
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, HeadRect, FormatDivision)  'Customer Name
 
             CurY = CurY + RowIncr + 5
             CenterRect = New Rectangle(LftMargin, CurY, RgtMargin, RowIncr)
             HeadRect = New Rectangle(CenterRect.Left, CenterRect.Top, CInt(CenterRect.Width * 0.4), CenterRect.Height)
             Str = "G.R.N Date"
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Regular)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, HeadRect, FormatDivision)
             TaleRight = New Rectangle(HeadRect.Left + HeadRect.Width, HeadRect.Top, CInt(CenterRect.Width * 0.6), HeadRect.Height)
             Str = Format(Dv_Head(0)("Purc_Date"), "dd/MM/yyyy")
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, TaleRight, FormatDivision)
 
             HeadRect = New Rectangle(HeadRect.Left, HeadRect.Top + HeadRect.Height, HeadRect.Width, HeadRect.Height)
             Str = "G.R.N Number"
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Regular)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, HeadRect, FormatDivision)
             TaleRight = New Rectangle(TaleRight.Left, TaleRight.Top + TaleRight.Height, TaleRight.Width, TaleRight.Height)
             Str = Dv_Head(0)("Purc_Ref_no").ToString
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, Font_Height, Brushes.Black, TaleRight, FormatDivision)
 
             CurY = HeadRect.Top + HeadRect.Height + 3
@@ -407,8 +400,7 @@ Partial Public Class Cls_Print
             HeadRect = New Rectangle(TaxNosRect.Left + TaxNosRect.Width, TaxNosRect.Top, CInt(RgtMargin * 0.6), RowIncr)
             DetCostRect = New Rectangle(HeadRect.Left + HeadRect.Width, HeadRect.Top, CInt(RgtMargin * 0.3), RowIncr)
 
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Bold)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Bold))
 
             e.Graphics.DrawString("Sno", Font_Height, Brushes.Black, TaxNosRect, FormatDivision)
             e.Graphics.DrawString("Description", Font_Height, Brushes.Black, HeadRect, FormatDivision)
@@ -422,8 +414,7 @@ Partial Public Class Cls_Print
             Cnt = 0
 
             '------------Details----------------------
-            Font_Height.Dispose()
-            Font_Height = New System.Drawing.Font(FontName, 8, FontStyle.Regular)
+            Font_Height = Replace_Print_Font(Font_Height, New System.Drawing.Font(FontName, 8, FontStyle.Regular))
             RowIncr = 15
             For I = More_Page_CurRow To Dv_Dtl.Count - 1
 

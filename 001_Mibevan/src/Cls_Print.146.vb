@@ -82,8 +82,7 @@ Partial Public Class Cls_Print
 
             PrintFont = New Font(ScrapRet_Print_Ini.CompName_Font_Name, ScrapRet_Print_Ini.CompName_Font_Size, FontStyle.Bold)
             If (ScrapRet_Print_Ini.CompName_Font_Bold = 0) Then
-                PrintFont.Dispose()
-                PrintFont = New Font(ScrapRet_Print_Ini.CompName_Font_Name, ScrapRet_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(ScrapRet_Print_Ini.CompName_Font_Name, ScrapRet_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             End If
 
             ' The default is written back into ScrapRet_Print_Ini, so it stays set for later
@@ -103,11 +102,9 @@ Partial Public Class Cls_Print
             End If
 
 
-            PrintFont.Dispose()
-            PrintFont = New Font(ScrapRet_Print_Ini.CompAddr1_Font_Name, ScrapRet_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(ScrapRet_Print_Ini.CompAddr1_Font_Name, ScrapRet_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If (ScrapRet_Print_Ini.CompAddr1_Font_Bold = 0) Then
-                PrintFont.Dispose()
-                PrintFont = New Font(ScrapRet_Print_Ini.CompAddr1_Font_Name, ScrapRet_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(ScrapRet_Print_Ini.CompAddr1_Font_Name, ScrapRet_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             End If
             loc_Str = Prop_CompAddr
 
@@ -123,11 +120,9 @@ Partial Public Class Cls_Print
             End If
 
 
-            PrintFont.Dispose()
-            PrintFont = New Font(ScrapRet_Print_Ini.CompAddr2_Font_Name, ScrapRet_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(ScrapRet_Print_Ini.CompAddr2_Font_Name, ScrapRet_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
             If (ScrapRet_Print_Ini.CompAddr2_Font_Bold = 0) Then
-                PrintFont.Dispose()
-                PrintFont = New Font(ScrapRet_Print_Ini.CompAddr2_Font_Name, ScrapRet_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(ScrapRet_Print_Ini.CompAddr2_Font_Name, ScrapRet_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             End If
             loc_Str = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
 
@@ -148,8 +143,7 @@ Partial Public Class Cls_Print
             ' The next row starts from the top of the address-2 rectangle, not its bottom. The
             ' GSTin row lands 15 px below that top whatever CompAddr2_Height is.
             Print_Top = Rec_Rect.Y
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
 
             loc_Str = "GSTin : " + Prop_CompTin.Trim
             ' Only the GSTin text is blanked. The phone number is still drawn right-aligned on the
@@ -175,8 +169,7 @@ Partial Public Class Cls_Print
 
             ' From here the title and the info rows are 20 px high.
             Print_Height = 20
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Bold))
             loc_Str = "SCRAP RETURN"
             Print_Top = Print_Top + Print_Height
             ' Double widths are converted to Integer for Rectangle. For example, 280 * 0.35 gives
@@ -192,8 +185,7 @@ Partial Public Class Cls_Print
             loc_ScrRet_No = Trim(Dv_Head.Item(0)("ScrRet_Ref_No").ToString)
 
             loc_Str = loc_ScrRet_No.Trim
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
             ' With a width of 280, this box spans 182 to 280 and the "Sc No" label spans 98 to
             ' 182. That label sits directly against the 0 to 98 title block.
             Rec_Rect = New Rectangle(Print_Width - (Print_Width * 0.35), Print_Top, Print_Width * 0.35, Print_Height)
@@ -275,8 +267,7 @@ Partial Public Class Cls_Print
             HorRuleThick_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(HorRuleThick_Pen, Rec_Rect)
 
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 9, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 9, FontStyle.Bold))
             loc_Str = "Description"
             ' The columns (0.50, 0.17, 0.13, 0.20) add up to the full width. Each detail row
             ' repeats the same split so amounts line up under the headers.
@@ -311,8 +302,7 @@ Partial Public Class Cls_Print
             loc_TotQty = Val(Dv_Head(0)("ScrRet_Total_Qty").ToString)
 
             ' Detail rows go back to 15 px high.
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
             Print_Height = 15
             For i = 0 To Dv_Dtl.Count - 1
                 loc_ScrRet_Item_Code = Val(Dv_Dtl(i)("ScrRet_Item_Code").ToString())
@@ -398,14 +388,12 @@ Partial Public Class Cls_Print
             RecAmount = New Rectangle(RecAmount.Left - 5, Print_Top, RecAmount.Width + 5, Print_Height)
             loc_Str = RSet(Format(loc_BillBasicAmt, Format_AmtWithPaise), 12)
 
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Bold))
             e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, RecAmount, StrFormat_Rght)
             ' The label cell is the 100 px just left of the amount cell.
             Rec_Rect = New Rectangle(RecAmount.Left - 100, Print_Top, 100, Print_Height)
 
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
             loc_Str = "Total : "
             e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Rght)
 
@@ -470,8 +458,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
                 loc_Str = loc_Qty_Str
                 Tbl_Left_Rect = New Rectangle(Tbl_Left_Rect.Left + Tbl_Left_Rect.Width, Print_Top, Print_Width * 0.4 * 0.4, Print_Height)
-                PrintFont.Dispose()
-                PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
 
                 'Total Items
@@ -479,13 +466,11 @@ Partial Public Class Cls_Print
                 ' The item count is loc_Count_Amount. It includes rows whose quantity was not
                 ' printed.
                 Tbl_Left_Rect = New Rectangle(Print_Left, Tbl_Left_Rect.Top + Tbl_Left_Rect.Height, Print_Width * 0.4 * 0.6, Print_Height)
-                PrintFont.Dispose()
-                PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
                 loc_Str = CStr(loc_Count_Amount)
                 Tbl_Left_Rect = New Rectangle(Tbl_Left_Rect.Left + Tbl_Left_Rect.Width, Tbl_Left_Rect.Top, Print_Width * 0.4 * 0.4, Print_Height)
-                PrintFont.Dispose()
-                PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Tbl_Left_Rect, StrFormat_Left)
 
             Else
@@ -496,8 +481,7 @@ Partial Public Class Cls_Print
             Rec_Rect = New Rectangle(Print_Width - (Print_Width * 0.6) + 5, Print_Top, Print_Width * 0.6 - 5, Print_Height * 2)
             HorRuleThick_Pen.Color = Color.Gray
             HorRuleThick_Pen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 12, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 12, FontStyle.Bold))
             e.Graphics.DrawRectangle(HorRuleThick_Pen, Rec_Rect)
             loc_Str = "Total : " & RSet(Format(loc_BillNetAmt, Format_AmtWithPaise), 12)
             e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Rght)
@@ -511,8 +495,7 @@ Partial Public Class Cls_Print
             e.Graphics.FillRectangle(HorRuleThick_Pen.Brush, Rec_Rect)
             HorRuleThick_Pen.Color = Color.Gray
             e.Graphics.DrawRectangle(HorRuleThick_Pen, Rec_Rect)
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 10, FontStyle.Bold))
             e.Graphics.DrawString("Refund Details", PrintFont, Brushes.Black, Rec_Rect, StrFormat_Left)
 
             Print_Top = Rec_Rect.Top + Rec_Rect.Height
@@ -537,8 +520,7 @@ Partial Public Class Cls_Print
             RecTbl = New Rectangle(Rec_Rect.Left, Rec_Rect.Top + Rec_Rect.Height, Print_Width, Tbl_Left_Rect.Top - Rec_Rect.Top)
             e.Graphics.DrawRectangle(Pens.Gray, RecTbl)
 
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
             ' Only the first customer row is used. The Cust ID line always takes a row, even when
             ' blank, while the other fields are skipped entirely when empty.
             If Dv_Cust.Count > 0 Then
@@ -549,8 +531,7 @@ Partial Public Class Cls_Print
                     loc_Str = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString(), 1, Print_Width)
                 End If
                 Rec_Rect = New Rectangle(Print_Left, Print_Top, Print_Width, Print_Height)
-                PrintFont.Dispose()
-                PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Bold))
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Left)
                 Print_Top = Print_Top + Print_Height
 
@@ -567,8 +548,7 @@ Partial Public Class Cls_Print
                     Rec_Rect = New Rectangle(Print_Left, Print_Top, Print_Width, Print_Height)
                     ' Regular font is set only inside this branch. When Cust_Address_1 is empty,
                     ' the later address lines keep the bold font set for the name.
-                    PrintFont.Dispose()
-                    PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Regular)
+                    PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Regular))
                     e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Left)
                     Print_Top = Print_Top + Print_Height
                 End If
@@ -607,8 +587,7 @@ Partial Public Class Cls_Print
 
             End If
 
-            PrintFont.Dispose()
-            PrintFont = New Font(Prn_Font_Name, 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 8, FontStyle.Bold))
             Print_Height = 15
             Print_Top = Print_Top + Print_Height
 
@@ -655,8 +634,7 @@ Partial Public Class Cls_Print
                 ' human-readable text.
                 loc_Str = "* " & loc_Barcode.Text & " *"
                 loc_Barcode.Dispose()
-                PrintFont.Dispose()
-                PrintFont = New Font(Prn_Font_Name, 10, FontStyle.Bold)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Prn_Font_Name, 10, FontStyle.Bold))
                 e.Graphics.DrawString(loc_Str, PrintFont, Brushes.Black, Rec_Rect, StrFormat_Center)
             End If
 

@@ -70,7 +70,7 @@ Partial Public Class Cls_Print
             ' -999 as the top position blanks the company name. The empty string is still drawn.
             If JobCard_Print_Ini.CompName_Top = -999 Then Addr = ""
             F = New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If JobCard_Print_Ini.CompName_Font_Bold = 0 Then F.Dispose() : F = New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            If JobCard_Print_Ini.CompName_Font_Bold = 0 Then F = Replace_Print_Font(F, New Font(JobCard_Print_Ini.CompName_Font_Name, JobCard_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A width of 0 means "up to the right edge". The computed value is written back into
             ' JobCard_Print_Ini, so later pages and later prints use it as a fixed width.
             If JobCard_Print_Ini.CompName_Width = 0 Then JobCard_Print_Ini.CompName_Width = Pg_W - JobCard_Print_Ini.CompName_Left
@@ -86,8 +86,8 @@ Partial Public Class Cls_Print
             End If
 
             'Addr1---------------
-            F.Dispose() : F = New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If JobCard_Print_Ini.CompAddr1_Font_Bold = 0 Then F.Dispose() : F = New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If JobCard_Print_Ini.CompAddr1_Font_Bold = 0 Then F = Replace_Print_Font(F, New Font(JobCard_Print_Ini.CompAddr1_Font_Name, JobCard_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             Addr = Prop_CompAddr
             If JobCard_Print_Ini.CompAddr1_Width = 0 Then JobCard_Print_Ini.CompAddr1_Width = Pg_W - JobCard_Print_Ini.CompAddr1_Left
             RF = New Rectangle(JobCard_Print_Ini.CompAddr1_Left, JobCard_Print_Ini.CompAddr1_Top, JobCard_Print_Ini.CompAddr1_Width, JobCard_Print_Ini.CompAddr1_Height)
@@ -100,8 +100,8 @@ Partial Public Class Cls_Print
             End If
 
             'Addr2-------------
-            F.Dispose() : F = New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If JobCard_Print_Ini.CompAddr2_Font_Bold = 0 Then F.Dispose() : F = New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If JobCard_Print_Ini.CompAddr2_Font_Bold = 0 Then F = Replace_Print_Font(F, New Font(JobCard_Print_Ini.CompAddr2_Font_Name, JobCard_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             Addr = Prop_CompPlace.Trim + " " + Prop_CompCity.Trim + " " + Prop_CompPin.Trim
             If JobCard_Print_Ini.CompAddr2_Width = 0 Then JobCard_Print_Ini.CompAddr2_Width = Pg_W - JobCard_Print_Ini.CompAddr2_Left
             RF = New Rectangle(JobCard_Print_Ini.CompAddr2_Left, JobCard_Print_Ini.CompAddr2_Top, JobCard_Print_Ini.CompAddr2_Width, JobCard_Print_Ini.CompAddr2_Height)
@@ -118,7 +118,7 @@ Partial Public Class Cls_Print
             ' Starts from the top of the Addr2 rectangle, not its bottom, so the GSTin row sits
             ' one RowH below where Addr2 begins.
             Pg_H = RF.Y
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             gstr = "GSTin : " + Prop_CompTin.Trim
             If Prop_CompTin.Trim = "" Then gstr = ""
             If Prop_Print_Vat_Details = False Then gstr = ""
@@ -157,7 +157,7 @@ Partial Public Class Cls_Print
             R1 = New Rectangle(Cs, Pg_H, Pg_W * 0.5, RowH)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.2, R1.Height)
             gstr = "Name"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont)
 
             ' The customer rows are skipped when there is no head row. From the invoice details
@@ -166,19 +166,19 @@ Partial Public Class Cls_Print
             If Dv_Job_Head.Count > 0 Then
                 R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.8, R3.Height)
                 gstr = Dv_Job_Head(0)("Cust_Name").ToString
-                F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+                F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
                 e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont)
             End If
 
             R3 = New Rectangle(R3.Left, R3.Top + R3.Height, R3.Width, R3.Height)
             gstr = "Phone"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont)
 
             If Dv_Job_Head.Count > 0 Then
                 R4 = New Rectangle(R4.Left, R4.Top + R4.Height, R4.Width, R4.Height)
                 gstr = Dv_Job_Head(0)("Cust_Mobile").ToString
-                F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+                F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
                 e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont)
             End If
 
@@ -190,40 +190,40 @@ Partial Public Class Cls_Print
             P.Color = Color.Black
             e.Graphics.FillRectangle(P.Brush, RF)
             gstr = "Invoice Details"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.White, RF, SFont_R)
 
             R1 = New Rectangle(R1.Left + R1.Width, R1.Top, R1.Width, R1.Height)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.6, R1.Height)
             gstr = "Date"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont_R)
 
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.4, R3.Height)
             ' The "/" in the format string is the current culture's date separator, so other
             ' cultures may print a different character.
             gstr = Format(Dv_Job_Head(0)("Bill_Date"), "dd/MM/yyyy")
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont_R)
 
             R3 = New Rectangle(R3.Left, R3.Top + R3.Height, R3.Width, R3.Height)
             gstr = "Number"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont_R)
 
             R4 = New Rectangle(R4.Left, R4.Top + R4.Height, R4.Width, R4.Height)
             gstr = Dv_Job_Head(0)("Bill_RefNo").ToString
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont_R)
 
             R3 = New Rectangle(R3.Left, R3.Top + R3.Height, R3.Width, R3.Height)
             gstr = "Amount"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont_R)
 
             R4 = New Rectangle(R4.Left, R4.Top + R4.Height, R4.Width, R4.Height)
             gstr = Format(Val(Dv_Job_Head(0)("Bill_Net_Amount").ToString), Format_AmtWithPaise)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont_R)
 
             R3 = New Rectangle(R3.Left, R3.Top + R3.Height, R3.Width, R3.Height)
@@ -231,22 +231,22 @@ Partial Public Class Cls_Print
             ' then realigned to R3.Top to skip the same row.
             R3 = New Rectangle(R3.Left, R3.Top + R3.Height, R3.Width, R3.Height)
             gstr = "JobCard Date"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont_R)
 
             R4 = New Rectangle(R4.Left, R3.Top, R4.Width, R4.Height)
             gstr = Format(Dv_Job_Head(0)("JobCard_Date"), "dd/MM/yyyy")
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont_R)
 
             R3 = New Rectangle(R3.Left, R3.Top + R3.Height, R3.Width, R3.Height)
             gstr = "JobCard #"
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R3, SFont_R)
 
             R4 = New Rectangle(R4.Left, R4.Top + R4.Height, R4.Width, R4.Height)
             gstr = Dv_Job_Head(0)("JobCard_Ref_No").ToString()
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(gstr, F, Brushes.Black, R4, SFont_R)
 
             Pg_H = R3.Top + R3.Height + 3
@@ -259,7 +259,7 @@ Partial Public Class Cls_Print
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, Pg_W * 0.1, RowH)
             R5 = New Rectangle(R4.Left + R4.Width, R4.Top, Pg_W * 0.1, RowH)
             R10 = New Rectangle(R5.Left + R5.Width, R5.Top, Pg_W * 0.15, RowH)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString("Sno", F, Brushes.Black, R2, SFont)
             e.Graphics.DrawString("Spares Detail", F, Brushes.Black, R3, SFont)
             e.Graphics.DrawString("Qty", F, Brushes.Black, R4, SFont_R)
@@ -295,7 +295,7 @@ Partial Public Class Cls_Print
             Bill_Net_Amount = Val(Dv_Job_Head(0)("Bill_Net_Amount").ToString() & "")
             Bill_Adv_Amount = Val(Dv_Job_Head(0)("JobCard_Adv_amt").ToString() & "")
 
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             ' The page-break, totals and footer positions are all multiples of RowH, so they
             ' depend on this value.
@@ -357,49 +357,49 @@ Partial Public Class Cls_Print
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("Service Amt :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Srv_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             R1 = New Rectangle(Pg_W * 0.7, R1.Top + R1.Height, Pg_W * 0.3, RowH)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("Labour Amt :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Labour_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             R1 = New Rectangle(Pg_W * 0.7, R1.Top + R1.Height, Pg_W * 0.3, RowH)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("Spares Amt :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Spare_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             R1 = New Rectangle(Pg_W * 0.7, R1.Top + R1.Height, Pg_W * 0.3, RowH)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("Srv.Tax (" & Format(Bill_SrvCharge_Perc, "#0.00") & "%) :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_SrvCharge_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             R1 = New Rectangle(Pg_W * 0.7, R1.Top + R1.Height, Pg_W * 0.3, RowH)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("(-) Dis Amt :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Dis_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             R1 = New Rectangle(Pg_W * 0.7, R1.Top + R1.Height, Pg_W * 0.3, RowH)
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("(-) Advance Amt :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Adv_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
             Dim Rs As String
             Dim cls = New Cls_Amount_2_Words
@@ -413,9 +413,9 @@ Partial Public Class Cls_Print
             R3 = New Rectangle(R1.Left, R1.Top, R1.Width * 0.5, RowH)
             R4 = New Rectangle(R3.Left + R3.Width, R3.Top, R1.Width * 0.5, RowH)
             e.Graphics.DrawString("Net Amount :", F, Brushes.Black, R3, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 10, FontStyle.Bold)
+            F = Replace_Print_Font(F, New Font(Fcus, 10, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Net_Amount, Format_AmtWithPaise), F, Brushes.Black, R4, SFont_R)
-            F.Dispose() : F = New Font(Fcus, 8, FontStyle.Regular)
+            F = Replace_Print_Font(F, New Font(Fcus, 8, FontStyle.Regular))
 
 
             ' The eight message rows run from 9 rows above H down to 2 rows above H. The last one

@@ -78,7 +78,7 @@ Partial Public Class Cls_Print
             ' from the top of the page.
             If PickList_Print_Ini.CompName_Top = -999 Then Str = ""
             MyFont = New Drawing.Font(PickList_Print_Ini.CompName_Font_Name, PickList_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If PickList_Print_Ini.CompName_Font_Bold = 0 Then MyFont.Dispose() : MyFont = New Drawing.Font(PickList_Print_Ini.CompName_Font_Name, PickList_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            If PickList_Print_Ini.CompName_Font_Bold = 0 Then MyFont = Replace_Print_Font(MyFont, New Drawing.Font(PickList_Print_Ini.CompName_Font_Name, PickList_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A zero width is written back into PickList_Print_Ini, so later pages and later jobs
             ' see the computed width, not 0.
             If PickList_Print_Ini.CompName_Width = 0 Then PickList_Print_Ini.CompName_Width = Wid - PickList_Print_Ini.CompName_Left
@@ -97,8 +97,7 @@ Partial Public Class Cls_Print
 
             Str = "Pick List"
             ImgRect = New Rectangle(0, RecTm, Wid, 15)
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Bold)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, MyFont, Brushes.Black, ImgRect, SfCenter)
             RecTm = RecTm + Ft
 
@@ -110,8 +109,7 @@ Partial Public Class Cls_Print
 
             ImgRect = New Rectangle(Rectangle_Img_CrLimit.Left, Rectangle_Img_CrLimit.Top, Rectangle_Img_CrLimit.Width, Rectangle_Img_CrLimit.Height)
             Str = Dv_Cust(0)("Branch_Name").ToString
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 10, FontStyle.Bold)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 10, FontStyle.Bold))
             e.Graphics.DrawString(Str, MyFont, Brushes.Black, ImgRect, Sf)
 
             Rectangle_Img_CrLimit = New Rectangle(Rectangle_Img_CrLimit.Left + Rectangle_Img_CrLimit.Width, Rectangle_Img_CrLimit.Top, CInt(Wid * 0.33), Rectangle_Img_CrLimit.Height)
@@ -127,8 +125,7 @@ Partial Public Class Cls_Print
             ImgRect = New Rectangle(Rectangle_Img_CrLimit.Left, Rectangle_Img_CrLimit.Top, CInt(Rectangle_Img_CrLimit.Width * 0.4), Rectangle_Img_CrLimit.Height)
 
             Str = "Date"
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Regular)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, MyFont, Brushes.Black, ImgRect, SfRight)
 
             Dim Rectangl_Img_CrLimit_AMT = New Rectangle()
@@ -137,20 +134,17 @@ Partial Public Class Cls_Print
             ' remaining 60%, and both are right-aligned.
             Rectangl_Img_CrLimit_AMT = New Rectangle(ImgRect.Left + ImgRect.Width, ImgRect.Top, CInt(Rectangle_Img_CrLimit.Width * 0.6), ImgRect.Height)
             Str = Format(Dv_Head(0)("Pl_Date"), "dd/MM/yyyy")
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Bold)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, MyFont, Brushes.Black, Rectangl_Img_CrLimit_AMT, SfRight)
 
             ImgRect = New Rectangle(ImgRect.Left, ImgRect.Top + ImgRect.Height, ImgRect.Width, ImgRect.Height)
             Str = "Number"
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Regular)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, MyFont, Brushes.Black, ImgRect, SfRight)
 
             Rectangl_Img_CrLimit_AMT = New Rectangle(Rectangl_Img_CrLimit_AMT.Left, Rectangl_Img_CrLimit_AMT.Top + Rectangl_Img_CrLimit_AMT.Height, Rectangl_Img_CrLimit_AMT.Width, Rectangl_Img_CrLimit_AMT.Height)
             Str = Dv_Head(0)("Pl_Ref_no").ToString
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Bold)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, MyFont, Brushes.Black, Rectangl_Img_CrLimit_AMT, SfRight)
 
             e.Graphics.DrawLine(Pens.Gray, Lm, RecTm, Wid, RecTm)
@@ -171,8 +165,7 @@ Partial Public Class Cls_Print
             Rectangle_Img_CrLimit_Rate = New Rectangle(Rectangle_Img_CrLimit_Pract_Qty.Left + Rectangle_Img_CrLimit_Pract_Qty.Width, Rectangle_Img_CrLimit_Pract_Qty.Top, CInt(Wid * 0.15), Ft)
             Rectangle_Img_CrLimit_Amount = New Rectangle(Rectangle_Img_CrLimit_Rate.Left + Rectangle_Img_CrLimit_Rate.Width, Rectangle_Img_CrLimit_Rate.Top, CInt(Wid * 0.15), Ft)
 
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Bold)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Bold))
             e.Graphics.DrawString("Sno", MyFont, Brushes.Black, Rectangle_Img_CrLimit, Sf)
             e.Graphics.DrawString("Code", MyFont, Brushes.Black, Rectangle_Img_CrLimit_Item_Code, Sf)
             e.Graphics.DrawString("Description", MyFont, Brushes.Black, Rectangle_Img_CrLimit_Item_Name, Sf)
@@ -189,8 +182,7 @@ Partial Public Class Cls_Print
             Dim DetZeroCount As Integer
             DetZeroCount = 0
 
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Regular)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Regular))
             Ft = 15
 
             For iesr = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -243,8 +235,7 @@ Partial Public Class Cls_Print
                     ' The footer rule sits at paper height minus 57 ((Ft + 4) * 3). That is above
                     ' the 60-unit break limit, so rows never run under it.
                     e.Graphics.DrawLine(Pens.Gray, Lm, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Ft + 4) * 3), Wid, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Ft + 4) * 3))
-                    MyFont.Dispose()
-                    MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Bold)
+                    MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Bold))
                     Rectangle_Img_CrLimit_Item_Code = New Rectangle(CInt(Wid - (Wid * 0.1)), RecTm + 2, CInt(Wid * 0.1), Ft + 4)
                     e.Graphics.DrawString("Continue ...", MyFont, Brushes.Black, Rectangle_Img_CrLimit_Item_Code, SfRight)
 
@@ -264,9 +255,7 @@ Partial Public Class Cls_Print
                     ImgRect = New Rectangle(Lm, RecTm - 2, Wid, Ft + 6)
                     DrawPen.DashStyle = Drawing2D.DashStyle.Solid
                     DrawPen.Color = Color.LightGray
-                    Using PenBrush As Brush = DrawPen.Brush
-                        e.Graphics.FillRectangle(PenBrush, ImgRect)
-                    End Using
+                    Fill_Rect_With_Pen(e.Graphics, DrawPen, ImgRect)
                 End If
 
                 Rectangle_Img_CrLimit = New Rectangle(Lm, RecTm + 2, CInt(Wid * 0.05), Ft)
@@ -294,8 +283,7 @@ Partial Public Class Cls_Print
             End If
 
             e.Graphics.DrawLine(Pens.Gray, Lm, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Ft + 4) * 3), Wid, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Ft + 4) * 3))
-            MyFont.Dispose()
-            MyFont = New Drawing.Font(MyFontName, 8, FontStyle.Bold)
+            MyFont = Replace_Print_Font(MyFont, New Drawing.Font(MyFontName, 8, FontStyle.Bold))
             Rectangle_Img_CrLimit = New Rectangle(Lm, CType(sender, PrintDocument).DefaultPageSettings.PaperSize.Height - ((Ft + 4) * 3) + 2, CInt(Wid * 0.05), Ft)
             Rectangle_Img_CrLimit_Item_Code = New Rectangle(Rectangle_Img_CrLimit.Left + Rectangle_Img_CrLimit.Width, Rectangle_Img_CrLimit.Top, CInt(Wid * 0.1), Ft)
             Rectangle_Img_CrLimit_Item_Name = New Rectangle(Rectangle_Img_CrLimit_Item_Code.Left + Rectangle_Img_CrLimit_Item_Code.Width, Rectangle_Img_CrLimit_Item_Code.Top, CInt(Wid * 0.4), Ft)

@@ -357,9 +357,7 @@ Partial Public Class Cls_Print
         PagePen.DashStyle = DashStyle.Solid
         ' Only the final colour matters, because the pen's brush does the fill.
         PagePen.Color = Color.White
-        Using PageBrush As Brush = PagePen.Brush
-            e.Graphics.FillRectangle(PageBrush, PageRect)
-        End Using
+        Fill_Rect_With_Pen(e.Graphics, PagePen, PageRect)
         PagePen.Dispose()
     End Sub
 

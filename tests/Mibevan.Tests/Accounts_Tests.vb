@@ -261,12 +261,7 @@ Public Class Accounts_Tests
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
-            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No in (Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
-            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
-            Con.Execute_Params("Delete from Out_Distributor_Dtl where Out_Dist_Code = @P0", Dist)
-            Con.Execute_Params("Delete from Out_Distributor where Out_Dist_Code = @P0", Dist)
-            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Dist + 1)
-            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+            Delete_Distributor_Payment(Dist)
         End Try
     End Sub
 
@@ -296,14 +291,19 @@ Public Class Accounts_Tests
         Finally
             Closer.Dispose()
             If Frm IsNot Nothing Then Frm.Dispose()
-            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No in (Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
-            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
-            Con.Execute_Params("Delete from Out_Distributor_Dtl where Out_Dist_Code = @P0", Dist)
-            Con.Execute_Params("Delete from Out_Distributor where Out_Dist_Code = @P0", Dist)
             Con.Execute_Params("Delete from Tran_Purc_Head where Purc_No = @P0", Dist)
-            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Dist + 1)
-            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+            Delete_Distributor_Payment(Dist)
         End Try
+    End Sub
+
+    ''' <summary>Takes away a payment test's distributor Dist, its cash ledger (Dist + 1), its bills and the payment with its vouchers.</summary>
+    Private Sub Delete_Distributor_Payment(ByVal Dist As Long)
+        Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_Type = 10 and Vouch_Tran_No in (Select Out_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+        Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Out_Paym_Ref_No from Out_Distributor where Out_Dist_Code = @P0 and Out_Tran_Type = 10)", Dist)
+        Con.Execute_Params("Delete from Out_Distributor_Dtl where Out_Dist_Code = @P0", Dist)
+        Con.Execute_Params("Delete from Out_Distributor where Out_Dist_Code = @P0", Dist)
+        Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Dist + 1)
+        Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
     End Sub
 
     <Fact>
