@@ -6,7 +6,7 @@ Partial Public Class Cls_Print
     ''' </summary>
     Private Sub Print_PrintPage_Sales_WinPrint_Job_08(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         Dim strOutput, strQty, strcomplementary, strcuttingP, strcuttingprint As String
-        Dim cutting1, complementary, intTot_PassAmt, line As Integer
+        Dim cutting1, complementary, line As Integer
         Dim Bill_Ref_No As String
         Dim L, cutting, cut_ting As Integer
         Dim strcurComplementary As String
@@ -15,7 +15,7 @@ Partial Public Class Cls_Print
         Dim stritemname As String
         Dim i, j As Integer
         Dim dblRate, dblMrp, dblDisc, dblBilledQty, dblFreeQty, dblSno, dblAmt, dblItemDis, dblItemVat, dblItemNet, dblItemDis2, dblItemExchange As Double
-        Dim dblTot_Amt, dblTot_Dis, TotBasic_amount, dblTot_SavingAmt, dblTotalQty As Double
+        Dim dblTot_Amt, dblTot_Dis, TotBasic_amount, dblTot_SavingAmt, dblTotalQty, intTot_PassAmt As Double
         Dim dblBasic_Amt, dblNet_Amt, dblBillItem_Dis, dblBillCash_Disc1_Perc, dblBillCash_Disc1_Amt, dblTotVatAmt, dblBillItem_Dis2, dblBillcash_Disc2_Perc, dblBillcash_Disc2_Amt As Double
         Dim dblBill_Exchange_amount, dblBill_Service_Charge, dblBill_Tcs_Amt, dblBill_Packing_Amt, dblBill_Freight_Amt As Double
         Dim dblBill_Round_Off_Amt, dblLoyadis, dblTotCashTendered, dblTotCash_Bal As Double
@@ -177,6 +177,7 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Print_Tender_Dtl = False Then strOutput = "BILL"
             intTop = intTop + intFontHeight
             objRectangle = New Rectangle(intLeft, intTop, intPageWidth * 0.35, intFontHeight)
+            e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangle, objFormat)
             objPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
             objPen.Color = Color.Black
             Bill_Ref_No = Trim(Dv_Head(0)("Bill_Ref_No").ToString)
@@ -375,7 +376,7 @@ Partial Public Class Cls_Print
                         '-----BOTH Qty and Free Qty the print goes here
                         If dblBilledQty > 0 Then
                             If strShortName <> "" Then
-                                e.Graphics.DrawString(strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, objfont.Style), Brushes.Black, objRectangleTrans, objFormat)
+                                Draw_With_Temp_Font(e.Graphics, strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, objfont.Style), Brushes.Black, objRectangleTrans, objFormat)
                             Else
                                 e.Graphics.DrawString(stritemname, objfont, Brushes.Black, objRectangleTrans, objFormat)
                             End If
@@ -387,12 +388,12 @@ Partial Public Class Cls_Print
                         ElseIf dblFreeQty > 0 And dblBilledQty = 0 Then
                             strQty = Format(dblFreeQty, IIf(cutting = 0, "#0", "#0." & New String("0"c, cutting)))
                             If strShortName <> "" Then
-                                e.Graphics.DrawString(strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                                Draw_With_Temp_Font(e.Graphics, strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
                             Else
-                                e.Graphics.DrawString(stritemname, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                                Draw_With_Temp_Font(e.Graphics, stritemname, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
                             End If
 
-                            e.Graphics.DrawString("Free", New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransAmt, objFormat1)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransAmt, objFormat1)
                         End If
                         '---
                         If dblFreeQty > 0 And dblBilledQty > 0 Then
@@ -455,9 +456,9 @@ Partial Public Class Cls_Print
                             strQty = Format(dblSno, IIf(cutting = 0, "#0", "#0." & New String("0"c, cutting)))
                             strQty = Sales_Print_Ini.Print_Delivery_Prefix + " " + strQty
                             intTop = objRectangleTrans.Top + objRectangleTrans.Height
-                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransQty.Left, 15)
+                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransAmt.Left, 15)
                             objRectangleTransRate = New Rectangle(objRectangleTransRate.Left, objRectangleTrans.Top, objRectangleTransRate.Width, 15)
-                            objRectangleTransQty = New Rectangle(objRectangleTransQty.Left, objRectangleTransRate.Top, objRectangleTransQty.Width, 15)
+                            objRectangleTransQty = New Rectangle(objRectangleTransAmt.Left, objRectangleTransRate.Top, objRectangleTransAmt.Width, 15)
                             objRectangleTransAmt = New Rectangle(objRectangleTransAmt.Left, objRectangleTransQty.Top, objRectangleTransAmt.Width, 15)
                             strOutput = "Delivered"
                             e.Graphics.DrawString(strOutput, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
@@ -880,6 +881,7 @@ Partial Public Class Cls_Print
             objfont = New Font(FontName, 8, FontStyle.Regular)
             If Dv_Cust.Count > 0 Then
                 intTop = intTop + intFontHeight
+                strOutput = String.Empty
                 If Dv_Cust.Item(0)("Cust_Id").ToString <> String.Empty Then
                     strOutput = "Cust ID : " & Mid(Dv_Cust.Item(0)("Cust_Id").ToString, 1, intPageWidth)
                 End If
@@ -1253,8 +1255,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawLine(objPen, intLeft, objRectangle.Top + objRectangle.Height, intPageWidth, objRectangle.Top + objRectangle.Height)
                 objRectangleTrans = New Rectangle(intLeft, intTop, intPageWidth * 0.5, intFontHeight)
                 objRectangleTransAmt = New Rectangle(objRectangleTrans.Left + objRectangleTrans.Width, objRectangleTrans.Top, intPageWidth * 0.33, intFontHeight)
-                ' The pass total is the Integer running sum, so any paise are already rounded
-                ' away.
+                ' The pass total is the running sum of the pass lines' net amounts, paise
+                ' included.
                 strOutput = RSet(Format(intTot_PassAmt, Format_AmtWithPaise), 10)
                 objfont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTransAmt, objFormat1)
@@ -1420,7 +1422,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" in front of the bill number, both in the bar code and in
                 ' the text printed under it.
                 If Prop_Print_Barcode_DeliveryBills = True Then BarCode.Text = "99" & BarCode.Text
-                e.Graphics.DrawImage(BarCode.Image, objRectangle)
+                Using objBarImage As Image = BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, objRectangle)
+                End Using
                 objRectangle = New Rectangle(objRectangle.Left, objRectangle.Top + objRectangle.Height + 5, objRectangle.Width, intFontHeight)
                 strOutput = "* " & BarCode.Text & " *"
                 BarCode.Dispose()
