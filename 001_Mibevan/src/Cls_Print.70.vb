@@ -161,8 +161,8 @@ Partial Public Class Cls_Print
             ' rectangle are still built.
             If Sales_Print_Ini.CompName_Top = -999 Then DisplayInfo = ""
 
-            Display_Font_Drawing = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If Sales_Print_Ini.CompName_Font_Bold = 0 Then Display_Font_Drawing = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If Sales_Print_Ini.CompName_Font_Bold = 0 Then Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A zero width is replaced by the space up to the right margin and stored back in
             ' Sales_Print_Ini, so later pages see the computed width. Example: a margin width of
             ' 700 and a left of 100 give 600.
@@ -182,8 +182,8 @@ Partial Public Class Cls_Print
 
             '1.1 Comp Addr
 
-            Display_Font_Drawing = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then Display_Font_Drawing = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
 
             DisplayInfo = Prop_CompAddr
             If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = PrnLeft - Sales_Print_Ini.CompAddr1_Left
@@ -199,8 +199,8 @@ Partial Public Class Cls_Print
 
             '1.2 Comp Addr2
 
-            Display_Font_Drawing = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then Display_Font_Drawing = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
 
             DisplayInfo = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
             If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = PrnLeft - Sales_Print_Ini.CompAddr2_Left
@@ -224,7 +224,7 @@ Partial Public Class Cls_Print
             'Post Comp addr 2
             '=================
 
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
 
             DisplayInfo = "GSTin : " & Prop_CompTin.Trim
             If Prop_CompTin.Trim = "" Then DisplayInfo = ""
@@ -249,7 +249,9 @@ Partial Public Class Cls_Print
             DisplayInfo = "Tax Invoice"
             If Prop_Duplicate = True Then DisplayInfo = DisplayInfo & " (Duplicate)"
             Disp_Rect_Item_1 = New Rectangle(Actual_Left, PointY, PrnLeft, Disp_Line_Gap)
-            e.Graphics.DrawString(DisplayInfo, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, Disp_Rect_Item_1, HeaderFormat_Left)
+            Using Title_Font As New Font("Verdana", 10, FontStyle.Bold)
+                e.Graphics.DrawString(DisplayInfo, Title_Font, Brushes.Black, Disp_Rect_Item_1, HeaderFormat_Left)
+            End Using
 
             PointY = PointY + Disp_Line_Gap
 
@@ -276,27 +278,27 @@ Partial Public Class Cls_Print
             ' Labels take 20 percent and values 80 percent of the half width.
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_4.Left, Disp_Rect_Item_4.Top, Disp_Rect_Item_4.Width * 0.2, Disp_Rect_Item_4.Height)
             DisplayInfo = "Name"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
             ' With no customer row only the labels print, and the value rectangle is not created.
             If Dv_Cust.Count > 0 Then
                 Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_4.Width * 0.8, Disp_Rect_Item_2.Height)
                 DisplayInfo = Dv_Cust.Item(0)("Cust_Name").ToString
-                Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                 e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
             End If
 
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
             DisplayInfo = "Address"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
             If Dv_Cust.Count > 0 Then
                 Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                 DisplayInfo = Dv_Cust.Item(0)("Cust_Address_1").ToString
-                Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                 e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
             End If
 
@@ -306,62 +308,62 @@ Partial Public Class Cls_Print
                     ' and value rectangles advance together so they stay aligned.
                     Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
                     DisplayInfo = ""
-                    Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+                    Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
                     e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
                     Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                     DisplayInfo = Dv_Cust.Item(0)("Cust_Address_2").ToString
-                    Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                    Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                     e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
                 End If
 
                 If Dv_Cust.Item(0)("Cust_Address_3").ToString <> String.Empty Then
                     Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
                     DisplayInfo = ""
-                    Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+                    Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
                     e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
                     Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                     DisplayInfo = Dv_Cust.Item(0)("Cust_Address_3").ToString
-                    Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                    Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                     e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
                 End If
             End If
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
             DisplayInfo = "Place"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
             If Dv_Cust.Count > 0 Then
                 Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                 DisplayInfo = Dv_Cust.Item(0)("Cust_Place").ToString
-                Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                 e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
             End If
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
             DisplayInfo = "City"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
             If Dv_Cust.Count > 0 Then
                 Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                 DisplayInfo = Dv_Cust.Item(0)("Cust_City").ToString
                 If Dv_Cust.Item(0)("Cust_PinCode").ToString <> String.Empty Then DisplayInfo = DisplayInfo & ", " & Dv_Cust.Item(0)("Cust_PinCode").ToString
-                Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                 e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
             End If
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
             DisplayInfo = "Phone"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
             If Dv_Cust.Count > 0 Then
                 Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                 DisplayInfo = Dv_Cust.Item(0)("Cust_Mobile").ToString
-                Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                 e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
             End If
 
@@ -370,12 +372,12 @@ Partial Public Class Cls_Print
                 If Dv_Cust.Item(0)("Cust_Gst_Number").ToString <> String.Empty Then
                     Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
                     DisplayInfo = "Gst"
-                    Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+                    Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
                     e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat)
 
                     Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
                     DisplayInfo = Dv_Cust.Item(0)("Cust_Gst_Number").ToString
-                    Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+                    Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
                     e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat)
                 End If
             End If
@@ -390,7 +392,7 @@ Partial Public Class Cls_Print
             MyPen.Color = Color.Black
             e.Graphics.FillRectangle(MyPen.Brush, Disp_Rect_Item_1)
             DisplayInfo = "Invoice Details"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.White, Disp_Rect_Item_1, HeaderFormat_Right)
 
             Disp_Rect_Item_4 = New Rectangle(Disp_Rect_Item_4.Left + Disp_Rect_Item_4.Width, Disp_Rect_Item_4.Top, Disp_Rect_Item_4.Width, Disp_Rect_Item_4.Height)
@@ -398,34 +400,34 @@ Partial Public Class Cls_Print
             ' aligned.
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_4.Left, Disp_Rect_Item_4.Top, Disp_Rect_Item_4.Width * 0.7, Disp_Rect_Item_4.Height)
             DisplayInfo = "Date"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
 
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_4.Width * 0.3, Disp_Rect_Item_2.Height)
             ' Dv_Head must hold at least one row. Otherwise the exception is caught below and the
             ' page is abandoned with an error message.
             DisplayInfo = Format(Dv_Head.Item(0)("Bill_Date"), "dd/MM/yyyy")
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
             DisplayInfo = "Number"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
 
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
             DisplayInfo = Dv_Head.Item(0)("Bill_Ref_No").ToString
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_2.Left, Disp_Rect_Item_2.Top + Disp_Rect_Item_2.Height, Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Height)
             DisplayInfo = "Amount"
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
 
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_3.Left, Disp_Rect_Item_3.Top + Disp_Rect_Item_3.Height, Disp_Rect_Item_3.Width, Disp_Rect_Item_3.Height)
             DisplayInfo = Format(Val(Dv_Head.Item(0)("Bill_Net_Amt").ToString), Format_AmtWithPaise)
-            Display_Font_Drawing = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Drawing = Replace_Print_Font(Display_Font_Drawing, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(DisplayInfo, Display_Font_Drawing, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
 
             '4. Header
@@ -449,7 +451,7 @@ Partial Public Class Cls_Print
             Disp_Rect_Item_6 = New Rectangle(Disp_Rect_Nat1.Left + Disp_Rect_Nat1.Width, Disp_Rect_Nat1.Top, PrnLeft * 0, Disp_Line_Gap)
             Disp_Rect_Item_7 = New Rectangle(Disp_Rect_Item_6.Left + Disp_Rect_Item_6.Width, Disp_Rect_Item_6.Top, PrnLeft * 0.0, Disp_Line_Gap)
             Disp_Rect_Item_8 = New Rectangle(Disp_Rect_Item_7.Left + Disp_Rect_Item_7.Width, Disp_Rect_Item_7.Top, PrnLeft * 0.2, Disp_Line_Gap)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
 
             e.Graphics.DrawString("Sno", Display_Font_Italic, Brushes.Black, Disp_Rect_key, HeaderFormat)
             e.Graphics.DrawString("Description", Display_Font_Italic, Brushes.Black, Disp_Rect_Value, HeaderFormat)
@@ -491,7 +493,7 @@ Partial Public Class Cls_Print
 
             Disp_Total_Qty = Val(Dv_Head.Item(0)("Bill_Total_Qty").ToString & "")
 
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             ' The cell height matches the line gap, and every bottom-anchored position is a
             ' multiple of it.
             Cell_Height = 15
@@ -651,26 +653,26 @@ Partial Public Class Cls_Print
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Crate Old Bal :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Temp_Crate_Net_Bal), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             Disp_Rect_Item_1 = New Rectangle(Actual_Left, Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Crate Total :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Temp_Crate_Net_Bal) + Val(Temp_Crate_Billed), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
 
             Disp_Rect_Item_1 = New Rectangle(Actual_Left, Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("(-) Crate Recd :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Temp_Crate_Rec), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
 
             Disp_Rect_Item_1 = New Rectangle(Actual_Left, Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
@@ -686,9 +688,9 @@ Partial Public Class Cls_Print
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Crate Net Bal :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 10, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 10, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Temp_Crate_Bal) + Val(Temp_Crate_Billed), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
 
             Balance_Amt = 0
             Disp_Old_Qty = 0
@@ -718,11 +720,11 @@ Partial Public Class Cls_Print
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Amount :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             ' This row shows the invoice's net amount from Dv_Head. Total Amount below adds the
             ' Billed figure from Dv_CustOut_Pend, so the two figures come from different sources.
             e.Graphics.DrawString(Format(Val(Head_NetAmt), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
 
             ' This row is advanced but nothing is drawn in it. Removing the advance would move Old
             ' Balance and every later row up by one cell.
@@ -730,33 +732,33 @@ Partial Public Class Cls_Print
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
 
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             Disp_Rect_Item_1 = New Rectangle((PrnLeft * 0.7), Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Old Balance :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Prev_Crate_Bal), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             Disp_Rect_Item_1 = New Rectangle((PrnLeft * 0.7), Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Total Amount :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Prev_Crate_Bal) + Val(Temp_Crate_Billed), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             Disp_Rect_Item_1 = New Rectangle((PrnLeft * 0.7), Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("(-) Paym Recd :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Disp_Old_Qty), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
             Disp_Rect_Item_1 = New Rectangle((PrnLeft * 0.7), Disp_Rect_Item_1.Top + Disp_Rect_Item_1.Height, PrnLeft * 0.3, Cell_Height)
 
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
@@ -778,9 +780,9 @@ Partial Public Class Cls_Print
             Disp_Rect_Item_2 = New Rectangle(Disp_Rect_Item_1.Left, Disp_Rect_Item_1.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             Disp_Rect_Item_3 = New Rectangle(Disp_Rect_Item_2.Left + Disp_Rect_Item_2.Width, Disp_Rect_Item_2.Top, Disp_Rect_Item_1.Width * 0.5, Cell_Height)
             e.Graphics.DrawString("Net Balance :", Display_Font_Italic, Brushes.Black, Disp_Rect_Item_2, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 10, FontStyle.Bold)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 10, FontStyle.Bold))
             e.Graphics.DrawString(Format(Val(Balance_Amt) + Val(Temp_Crate_Billed), Format_AmtWithPaise), Display_Font_Italic, Brushes.Black, Disp_Rect_Item_3, HeaderFormat_Right)
-            Display_Font_Italic = New Font(Disp_Font_Type, 8, FontStyle.Regular)
+            Display_Font_Italic = Replace_Print_Font(Display_Font_Italic, New Font(Disp_Font_Type, 8, FontStyle.Regular))
 
             '7.5 Message
             '===========
@@ -823,7 +825,9 @@ Partial Public Class Cls_Print
             ' the early return, so a page that fails requests no further page.
             Mod_Message.ShowErrorMsg("Printing", "Print_PrintPage_Sales_WinPrint_Job_10", ex, "", MsgBoxStyle.OkOnly + MsgBoxStyle.Critical)
         Finally
-
+            If Display_Font_Drawing IsNot Nothing Then Display_Font_Drawing.Dispose()
+            If Display_Font_Italic IsNot Nothing Then Display_Font_Italic.Dispose()
+            MyPen.Dispose()
         End Try
 
     End Sub
