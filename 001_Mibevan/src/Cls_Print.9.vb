@@ -79,6 +79,7 @@ Partial Public Class Cls_Print
 
         Dim rect As New Rectangle
         Dim pen As New Pen(Color.Gray, 1)
+        Dim penThick As New Pen(Color.Gray, 1.6)
 
         Dim rect_sal_Tax As New Rectangle
 
@@ -180,7 +181,7 @@ Partial Public Class Cls_Print
                 ' selects the title of this document.
                 Ar_Str_Tran_Ref_Desc = ModCommon_Variables.Con.GetValue("select Tran_Ref_Desc from tran_ref_master where tran_ref_screen_code = 16 and Tran_ref_Book_Type = " & Val(Dv_Head.Item(0)("purc_book_type").ToString & ""))
 
-                Printfont = New Font(lsFontname, 10, FontStyle.Bold)
+                Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 10, FontStyle.Bold))
                 e.Graphics.DrawString(Ar_Str_Tran_Ref_Desc, Printfont, Brushes.Black, rect, sFormatRight)
 
                 lnCurTopMargin = lnCurTopMargin + lnRowHeight + 5
@@ -189,30 +190,30 @@ Partial Public Class Cls_Print
                 ' lnFontName a top and lFontSize an x position. The outer frame is 20 rows (300)
                 ' high.
                 lFontStyle = lnRowHeight * 20
-                e.Graphics.DrawRectangle(New Pen(Color.Gray, 1.6), lnLeftMargin, lnCurTopMargin, lnPrintableWidth - lnLeftMargin, lFontStyle)
+                e.Graphics.DrawRectangle(penThick, lnLeftMargin, lnCurTopMargin, lnPrintableWidth - lnLeftMargin, lFontStyle)
 
                 ' The right-hand column starts at width / 1.3. Example: width 1000 starts it at
                 ' 769.
                 lFontSize = lnPrintableWidth / 1.3
-                e.Graphics.DrawRectangle(New Pen(Color.Gray, 1.6), lFontSize, lnCurTopMargin, lnPrintableWidth - lFontSize, lFontStyle)
+                e.Graphics.DrawRectangle(penThick, lFontSize, lnCurTopMargin, lnPrintableWidth - lFontSize, lFontStyle)
 
                 ' A second box starts two rows lower, under the document title strip.
                 lnFontName = lnCurTopMargin + lnRowHeight * 2
 
-                e.Graphics.DrawRectangle(New Pen(Color.Gray, 1.6), lFontSize, lnFontName, lnPrintableWidth - lFontSize, lFontStyle - (lnFontName - lnCurTopMargin))
+                e.Graphics.DrawRectangle(penThick, lFontSize, lnFontName, lnPrintableWidth - lFontSize, lFontStyle - (lnFontName - lnCurTopMargin))
 
                 ' The lower-left boxes start 8 rows (120) down, and the vendor boxes take 40% of
                 ' the width.
                 lnFontName = lnRowHeight * 8
                 lnBoxWidth = lnPrintableWidth / 1.3
                 lFontStyle = lFontStyle - lnFontName
-                e.Graphics.DrawRectangle(New Pen(Color.Gray, 1.6), lnLeftMargin, lnFontName, lnBoxWidth, lFontStyle + lnCurTopMargin)
+                e.Graphics.DrawRectangle(penThick, lnLeftMargin, lnFontName, lnBoxWidth, lFontStyle + lnCurTopMargin)
 
                 lnBoxWidth = lnPrintableWidth * 0.4
                 lFontSize = lnLeftMargin
-                e.Graphics.DrawRectangle(New Pen(Color.Gray, 1.6), lFontSize, lnFontName, lnBoxWidth, lFontStyle + lnCurTopMargin)
+                e.Graphics.DrawRectangle(penThick, lFontSize, lnFontName, lnBoxWidth, lFontStyle + lnCurTopMargin)
                 lnFontName = lnFontName + lnCurTopMargin + lnRowHeight
-                e.Graphics.DrawRectangle(New Pen(Color.Gray, 1.6), lFontSize, lnFontName, lnBoxWidth, lFontStyle - lnRowHeight)
+                e.Graphics.DrawRectangle(penThick, lFontSize, lnFontName, lnBoxWidth, lFontStyle - lnRowHeight)
                 '_____________________________________________________________________________________________________________
                 lnCurTopMargin = lnCurTopMargin + 10
 
@@ -231,7 +232,7 @@ Partial Public Class Cls_Print
                 ' (120).
                 e.Graphics.DrawLine(pen, rect_Cust.Left + rect_Cust.Width, lnCurTopMargin - lnRowHeight, rect_Cust.Left + rect_Cust.Width, lFontStyle)
 
-                Printfont = New Font("verdana", 8, FontStyle.Bold)
+                Printfont = Replace_Print_Font(Printfont, New Font("verdana", 8, FontStyle.Bold))
 
                 Ar_Str_Cust = " Vendor Code : "
                 rect_Cust = New Rectangle(rect_Cust.Left + rect_Cust.Width, lnCurTopMargin - 10, lnPrintableWidth * 0.15, lnRowHeight)
@@ -242,7 +243,7 @@ Partial Public Class Cls_Print
                 Ar_Str_Cust = " :  " & Dv_Cust.Item(0)("Dist_Id").ToString
                 e.Graphics.DrawString(Ar_Str_Cust, PrintfontBold, Brushes.Black, rect_Ven_Id, sFormat)
 
-                Printfont = New Font("verdana", 10, FontStyle.Bold)
+                Printfont = Replace_Print_Font(Printfont, New Font("verdana", 10, FontStyle.Bold))
 
                 Ar_Str_Cust = " Vendor Name   "
                 rect_Cust = New Rectangle(rect_Cust.Left, lnCurTopMargin + 10, lnPrintableWidth * 0.15, lnRowHeight)
@@ -324,7 +325,7 @@ Partial Public Class Cls_Print
 
                 If Dv_Add_Ded.Count > 0 Then
                     For i = 0 To Dv_Add_Ded.Count - 1
-                        Printfont = New Font("verdana", 8, FontStyle.Bold)
+                        Printfont = Replace_Print_Font(Printfont, New Font("verdana", 8, FontStyle.Bold))
                         Ar_Str_Cust = Dv_Add_Ded.Item(i)("Ledger_Name") & ""
                         Dim rect_Ledger_name As New Rectangle
                         ' Each ledger row goes one row below the current line in the right-hand
@@ -348,7 +349,7 @@ Partial Public Class Cls_Print
                     Next i
                 End If
 
-                Printfont = New Font("verdana", 10, FontStyle.Bold)
+                Printfont = Replace_Print_Font(Printfont, New Font("verdana", 10, FontStyle.Bold))
                 ' The tax summary is positioned from the phone row, not from the last ledger row,
                 ' so its place does not move with the number of additions and deductions.
                 lnCurTopMargin = rect_Cust_R4.Top + rect_Cust_R4.Height
@@ -448,7 +449,7 @@ Partial Public Class Cls_Print
                 ' lFontSize is reused as the x where the separators begin, width / 2.5, matching
                 ' the tax heading width.
                 lFontSize = lnPrintableWidth / 2.5
-                e.Graphics.DrawLine(New Pen(Color.Gray, 1.6), lFontSize, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
+                e.Graphics.DrawLine(penThick, lFontSize, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
 
                 lnCurTopMargin = lnCurTopMargin + 10
 
@@ -473,7 +474,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Ar_Str_Cust, Printfont, Brushes.Black, rect_Cust, sFormat)
 
                 lnCurTopMargin = lnCurTopMargin + lnRowHeight + 10
-                e.Graphics.DrawLine(New Pen(Color.Gray, 1.6), lFontSize, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
+                e.Graphics.DrawLine(penThick, lFontSize, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
 
                 lnCurTopMargin = lnCurTopMargin + 10
 
@@ -504,7 +505,7 @@ Partial Public Class Cls_Print
 
                 '__________________________________________
 
-                Printfont = New Font(lsFontname, 8, FontStyle.Bold)
+                Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Bold))
                 ' The tax table starts 10 below its heading and sits left of the reference fields
                 ' drawn to its right.
                 lnCurTopMargin = rect_Dtl_Tax_Hed.Top + rect_Dtl_Tax_Hed.Height + 10
@@ -549,11 +550,11 @@ Partial Public Class Cls_Print
                 lnCurTopMargin = rect_Tax_Total.Top + rect_Tax_Total.Height
 
                 lnCurTopMargin = lnCurTopMargin + 5
-                e.Graphics.DrawLine(New Pen(Color.Gray, 1.6), lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
+                e.Graphics.DrawLine(penThick, lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
 
                 lnCurTopMargin = lnCurTopMargin + 5
 
-                Printfont = New Font(lsFontname, 9, FontStyle.Regular)
+                Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 9, FontStyle.Regular))
 
                 ' The tax table borrows Tot_Net_Amt, Tot_Vat_Amt and Tot_Taxable_Net_Amt for its
                 ' own sums. They are cleared before the table and cleared again once it is drawn,
@@ -614,12 +615,12 @@ Partial Public Class Cls_Print
                     Tot_Net_Amt = Tot_Net_Amt + CDbl(Ar_Str_Cust)
 
                     lnCurTopMargin = lnCurTopMargin + lnRowHeight + 5
-                    e.Graphics.DrawLine(New Pen(Color.Gray, 1.6), lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
+                    e.Graphics.DrawLine(penThick, lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
                 Next i
-                e.Graphics.DrawLine(New Pen(Color.Gray, 1.6), lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
+                e.Graphics.DrawLine(penThick, lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
 
                 lnCurTopMargin = lnCurTopMargin + 5
-                Printfont = New Font(lsFontname, 9, FontStyle.Bold)
+                Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 9, FontStyle.Bold))
 
                 rect_Tax_Perc = New Rectangle(lnLeftMargin, lnCurTopMargin, lnPrintableWidth * 0.15, lnRowHeight)
 
@@ -652,7 +653,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(VB.Format(Tot_Net_Amt, Format_AmtWithPaise), Printfont, Brushes.Black, rect_Tax_Total, sFormatCenter)
 
                 lnCurTopMargin = lnCurTopMargin + (lnRowHeight + 5)
-                e.Graphics.DrawLine(New Pen(Color.Gray, 1.6), lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
+                e.Graphics.DrawLine(penThick, lnLeftMargin, lnCurTopMargin, lnPrintableWidth + lnLeftMargin, lnCurTopMargin)
 
                 ' Column dividers run from under the heading to the bottom of the total row. They
                 ' use the right edge of each column's rectangle.
@@ -712,7 +713,7 @@ Partial Public Class Cls_Print
             lnCurTopMargin = lnCurTopMargin + lnRowHeight + 5
             e.Graphics.DrawLine(Pens.Gray, lnLeftMargin, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
 
-            Printfont = New Font(lsFontname, 8, FontStyle.Bold)
+            Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Bold))
 
             e.Graphics.DrawString("Sno", Printfont, Brushes.Black, rect_Dtl_Sno, sFormat)
             e.Graphics.DrawString("Description", Printfont, Brushes.Black, rect_Dtl_Item, sFormat)
@@ -751,7 +752,7 @@ Partial Public Class Cls_Print
             ' sNo is a string, so " *" can be appended to it later.
             sNo = 0
             lnTotalTaxTranPrintLetters = 0
-            Printfont = New Font(lsFontname, 8, FontStyle.Regular)
+            Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Regular))
             lnRowHeight = 15
 
             For i = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -800,6 +801,10 @@ Partial Public Class Cls_Print
                 Batch_roi = 0
                 Prev_Item_ROI = 0
                 Item_Dorrevik_Days = 0
+                Prev_Stock = 0
+                Prev_Sale_Billed_Date = ""
+                Prev_Batch_Taxable_Amt = 0
+                Prev_Batch_Sal_Taxable_Amt = 0
 
                 Batch_Mrp = Val(Dv_Dtl.Item(i)("Purc_Mrp").ToString & "")
                 Batch_Rate = Val(Dv_Dtl.Item(i)("Purc_Selling").ToString & "")
@@ -839,9 +844,10 @@ Partial Public Class Cls_Print
                 If StockDaysI >= 0 Then
                     Item_Per_Day = Val(Dv_Stock_Days.Item(StockDaysI)("Per_Day").ToString & "")
                     ' Stock days are the previous stock divided by the daily rate, rounded to a
-                    ' whole number by the "#0" format. This is done only when stock is above zero.
+                    ' whole number by the "#0" format. This is done only when stock is above zero
+                    ' and the daily rate is not zero.
                     ' Example: 120 / 7.5 gives 16.
-                    If Prev_Stock > 0 Then Item_Dorrevik_Days = VB.Format(Prev_Stock / Item_Per_Day, "#0")
+                    If Prev_Stock > 0 AndAlso Item_Per_Day <> 0 Then Item_Dorrevik_Days = VB.Format(Prev_Stock / Item_Per_Day, "#0")
                 End If
 
                 ' BatchI and BatchR are reused here for the previous batch. The current batch's
@@ -892,7 +898,7 @@ Partial Public Class Cls_Print
                 If lnCurTopMargin >= lnPageWidth - (lnRowHeight * 9) Then
 
                     e.Graphics.DrawLine(Pens.Gray, lnLeftMargin, lnPageWidth - ((lnRowHeight + 4) * 3), lnPrintableWidth, lnPageWidth - ((lnRowHeight + 4) * 3))
-                    Printfont = New Font(lsFontname, 8, FontStyle.Bold)
+                    Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Bold))
                     ' "Continue ..." fills the right 10% at the row that did not fit.
                     rect_Dtl_Sno = New Rectangle(CInt(lnPrintableWidth - (lnPrintableWidth * 0.1)), lnCurTopMargin + 2, lnPrintableWidth * 0.1, lnRowHeight + 4)
                     e.Graphics.DrawString("Continue ...", Printfont, Brushes.Black, rect_Dtl_Sno, sFormatRight)
@@ -926,7 +932,7 @@ Partial Public Class Cls_Print
                         Ar_Str_Mrgn_Perc = VB.Format(Val(Mrgn_Perc), "#0.00") & " -> " & VB.Format(Val(Dv_Sales.Item(0)("ROI_Perc").ToString), "#0.00")
                     End If
 
-                    Printfont = New Font(lsFontname, 10, FontStyle.Bold)
+                    Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 10, FontStyle.Bold))
                     ' The margin text goes just right of the " Margin : " label placed in the
                     ' header. rect_Dtl_MrgnAmt is set only in the header block.
                     rect = New Rectangle(rect_Dtl_MrgnAmt.Left + rect_Dtl_MrgnAmt.Width, rect_Dtl_MrgnAmt.Top, lnPrintableWidth * 0.115, lnRowHeight)
@@ -958,7 +964,7 @@ Partial Public Class Cls_Print
                     sNo = sNo & " *"
                 End If
 
-                Printfont = New Font(lsFontname, 8, FontStyle.Regular)
+                Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Regular))
                 rect_Dtl_Sno = New Rectangle(lnLeftMargin, lnCurTopMargin + 2, lnPrintableWidth * 0.025, lnRowHeight)
                 ' The item cell is 25 high, more than one 15-unit row, so long names can wrap into
                 ' the second sub-row.
@@ -1069,7 +1075,7 @@ Partial Public Class Cls_Print
                 Ar_Str_Mrgn_Perc = VB.Format(Val(Mrgn_Perc), "#0.00") & " -> " & VB.Format(Val(Dv_Sales.Item(0)("ROI_Perc").ToString), "#0.00")
             End If
 
-            Printfont = New Font(lsFontname, 10, FontStyle.Bold)
+            Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 10, FontStyle.Bold))
             rect = New Rectangle(rect_Dtl_MrgnAmt.Left + rect_Dtl_MrgnAmt.Width, rect_Dtl_MrgnAmt.Top, lnPrintableWidth * 0.115, lnRowHeight)
             e.Graphics.DrawString(Ar_Str_Mrgn_Perc, Printfont, Brushes.Black, rect, sFormat)
 
@@ -1080,7 +1086,7 @@ Partial Public Class Cls_Print
 
             e.Graphics.DrawLine(Pens.Gray, lnLeftMargin, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
 
-            Printfont = New Font(lsFontname, 8, FontStyle.Bold)
+            Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Bold))
             rect_Dtl_Basic_Hd = New Rectangle(lnLeftMargin, lnCurTopMargin + 2, lnPrintableWidth * 0.09, lnRowHeight)
             rect_Dtl_Item = New Rectangle(rect_Dtl_Basic_Hd.Left + rect_Dtl_Basic_Hd.Width, rect_Dtl_Basic_Hd.Top, lnPrintableWidth * 0.08, lnRowHeight)
             rect_Dtl_P_Qty = New Rectangle(rect_Dtl_Item.Left + rect_Dtl_Item.Width, rect_Dtl_Item.Top, lnPrintableWidth * 0.06, lnRowHeight)
@@ -1129,11 +1135,11 @@ Partial Public Class Cls_Print
 
             rect_Rem_Hd = New Rectangle(rect_Rem_Hd.Left + rect_Rem_Hd.Width + 10, lnCurTopMargin, lnPrintableWidth - rect_Rem_Hd.Width, lnRowHeight)
             Ar_Str_Mrgn_Perc = Dv_Head.Item(0)("Purc_Remarks") & ""
-            Printfont = New Font(lsFontname, 8, FontStyle.Regular)
+            Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Regular))
             e.Graphics.DrawString(Ar_Str_Mrgn_Perc, Printfont, Brushes.Black, rect_Rem_Hd, sFormat)
 
             lnCurTopMargin = lnCurTopMargin + (lnRowHeight * 3)
-            Printfont = New Font(lsFontname, 8, FontStyle.Bold)
+            Printfont = Replace_Print_Font(Printfont, New Font(lsFontname, 8, FontStyle.Bold))
 
             rect_Dtl_MrgnAmt = New Rectangle(lnPrintableWidth - (lnPrintableWidth * 0.2), lnCurTopMargin, lnPrintableWidth * 0.2, lnRowHeight)
             Ar_Str_Mrgn_Perc = "Approved By"
@@ -1150,7 +1156,11 @@ Partial Public Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Purchase_WinPrint_Job_03", Ex, "", MsgBoxStyle.Critical)
             Exit Sub
         Finally
-
+            If Printfont IsNot Nothing Then Printfont.Dispose()
+            PrintfontBold.Dispose()
+            PrintfontReg.Dispose()
+            penThick.Dispose()
+            pen.Dispose()
         End Try
     End Sub
 
