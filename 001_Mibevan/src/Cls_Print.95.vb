@@ -115,8 +115,8 @@ Partial Public Class Cls_Print
             ' string.
             If Sales_Print_Ini.CompName_Top = -999 Then Str = ""
 
-            fn = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
-            If Sales_Print_Ini.CompName_Font_Bold = 0 Then fn = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold))
+            If Sales_Print_Ini.CompName_Font_Bold = 0 Then fn = Replace_Print_Font(fn, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             ' A width of 0 means "up to the right edge". The computed width is written back into
             ' Sales_Print_Ini, so later pages and later prints reuse it.
             If Sales_Print_Ini.CompName_Width = 0 Then Sales_Print_Ini.CompName_Width = MaxWid - Sales_Print_Ini.CompName_Left
@@ -129,8 +129,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Str, fn, Brushes.Black, rect, sFormatC)
             End If
 
-            fn = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
-            If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then fn = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
+            If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then fn = Replace_Print_Font(fn, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             Str = Prop_CompAddr
             If Sales_Print_Ini.CompAddr1_Width = 0 Then Sales_Print_Ini.CompAddr1_Width = MaxWid - Sales_Print_Ini.CompAddr1_Left
             rect = New Rectangle(Sales_Print_Ini.CompAddr1_Left, Sales_Print_Ini.CompAddr1_Top, Sales_Print_Ini.CompAddr1_Width, Sales_Print_Ini.CompAddr1_Height)
@@ -144,8 +144,8 @@ Partial Public Class Cls_Print
 
 
             'Fill Company Place, city,pincode
-            fn = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
-            If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then fn = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
+            If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then fn = Replace_Print_Font(fn, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             Str = Prop_CompPlace.Trim & " " & Prop_CompCity.Trim & " " & Prop_CompPin.Trim
             If Sales_Print_Ini.CompAddr2_Width = 0 Then Sales_Print_Ini.CompAddr2_Width = MaxWid - Sales_Print_Ini.CompAddr2_Left
             rect = New Rectangle(Sales_Print_Ini.CompAddr2_Left, Sales_Print_Ini.CompAddr2_Top, Sales_Print_Ini.CompAddr2_Width, Sales_Print_Ini.CompAddr2_Height)
@@ -161,7 +161,7 @@ Partial Public Class Cls_Print
             Y = rect.Y
 
             'TIN
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             Str = "GSTin : " & Prop_CompTin.Trim
 
             If (Prop_CompTin.Trim = "") Then Str = ""
@@ -206,47 +206,47 @@ Partial Public Class Cls_Print
             ' The caption takes 20% of the half width and the value takes the remaining 80%.
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.2, rectBox1.Height)
             Str = "Name"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
             ' Captions always print. Values print only when Dv_Cust has a row, so a bill with no
             ' customer shows empty labels.
             If Dv_Cust.Count > 0 Then
                 rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.8, rectCap1.Height)
                 Str = Dv_Cust(0).Item("Cust_Name").ToString
-                fn = New Font(FontName, 8, FontStyle.Bold)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
             End If
 
             'Cust Address
             rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
             Str = "Address"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
             If Dv_Cust.Count > 0 Then
                 rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
                 Str = Dv_Cust(0).Item("Cust_Address_1").ToString
-                fn = New Font(FontName, 8, FontStyle.Bold)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
             End If
             If Dv_Cust.Count > 0 Then
                 If Dv_Cust(0).Item("Cust_Address_2").ToString <> String.Empty Then
                     rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
                     Str = ""
-                    fn = New Font(FontName, 8, FontStyle.Regular)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
                     e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
                     rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
                     Str = Dv_Cust(0).Item("Cust_Address_2").ToString
-                    fn = New Font(FontName, 8, FontStyle.Bold)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                     e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
                 End If
                 If Dv_Cust(0).Item("Cust_Address_3").ToString <> String.Empty Then
                     rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
                     Str = ""
-                    fn = New Font(FontName, 8, FontStyle.Regular)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
                     e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
                     rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
                     Str = Dv_Cust(0).Item("Cust_Address_3").ToString
-                    fn = New Font(FontName, 8, FontStyle.Bold)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                     e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
                 End If
             End If
@@ -254,19 +254,19 @@ Partial Public Class Cls_Print
             'Cust place
             rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
             Str = "Place"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
             If Dv_Cust.Count > 0 Then
                 rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
                 Str = Dv_Cust(0).Item("Cust_Place").ToString
-                fn = New Font(FontName, 8, FontStyle.Bold)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
             End If
 
             'Cust City
             rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
             Str = "City"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
             If Dv_Cust.Count > 0 Then
                 rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
@@ -274,19 +274,19 @@ Partial Public Class Cls_Print
                 ' The pin code is appended only when present, for example "City, 123456".
                 ' Otherwise the city prints alone.
                 If Dv_Cust(0).Item("Cust_PinCode").ToString <> String.Empty Then Str = Str & ", " & Dv_Cust(0).Item("Cust_PinCode").ToString
-                fn = New Font(FontName, 8, FontStyle.Bold)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
             End If
 
             'Phone
             rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
             Str = "Phone"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
             If Dv_Cust.Count > 0 Then
                 rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
                 Str = Dv_Cust(0).Item("Cust_Mobile").ToString
-                fn = New Font(FontName, 8, FontStyle.Bold)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
             End If
 
@@ -297,11 +297,11 @@ Partial Public Class Cls_Print
                 If Dv_Cust(0).Item("Cust_Gst_Number").ToString <> String.Empty Then
                     rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
                     Str = "Gst"
-                    fn = New Font(FontName, 8, FontStyle.Regular)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
                     e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
                     rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
                     Str = Dv_Cust(0).Item("Cust_Gst_Number").ToString
-                    fn = New Font(FontName, 8, FontStyle.Bold)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                     e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormat)
                 End If
             End If
@@ -317,7 +317,7 @@ Partial Public Class Cls_Print
             pn.Color = Color.Black
             e.Graphics.FillRectangle(pn.Brush, rect)
             Str = "Invoice Details"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.White, rect, sFormatR)
 
             'Date
@@ -326,34 +326,34 @@ Partial Public Class Cls_Print
             ' value takes 30%.
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.7, rectBox1.Height)
             Str = "Date"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormatR)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.3, rectCap1.Height)
             ' Dv_Head must have at least one row. If it is empty, the exception is caught below
             ' and the page is abandoned.
             Str = Format(Dv_Head(0).Item("Bill_Date"), "dd/MM/yyyy")
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormatR)
 
             'Bill No
             rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
             Str = "Number"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormatR)
             rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
             Str = Dv_Head(0).Item("Bill_Ref_No").ToString
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormatR)
 
             'Amount
             rectCap1 = New Rectangle(rectCap1.Left, rectCap1.Top + rectCap1.Height, rectCap1.Width, rectCap1.Height)
             Str = "Amount"
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormatR)
             rectCap2 = New Rectangle(rectCap2.Left, rectCap2.Top + rectCap2.Height, rectCap2.Width, rectCap2.Height)
 
             Str = Format(Val(Dv_Head(0).Item("Bill_Net_Amt").ToString), Format_AmtWithPaise)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap2, sFormatR)
 
             'Bill Item List
@@ -369,7 +369,7 @@ Partial Public Class Cls_Print
             rectCap6 = New Rectangle(rectCap5.Left + rectCap5.Width, rectCap5.Top, MaxWid * 0.08, RowHeight)
             rectCap7 = New Rectangle(rectCap6.Left + rectCap6.Width, rectCap6.Top, MaxWid * 0.12, RowHeight)
 
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString("Sno", fn, Brushes.Black, rectBox2, sFormat)
             e.Graphics.DrawString("Description", fn, Brushes.Black, rectCap1, sFormat)
             e.Graphics.DrawString("Qty", fn, Brushes.Black, rectCap2, sFormatR)
@@ -407,7 +407,7 @@ Partial Public Class Cls_Print
             Bill_Paym_Cash_Return = Val(Dv_Head(0).Item("Bill_Paym_Cash_Return").ToString & "")
             TotalQty = Val(Dv_Head(0).Item("Bill_Total_Qty").ToString & "")
 
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             RowHeight = 15
 
             ' The loop starts at the row where the previous page stopped.
@@ -495,7 +495,7 @@ Partial Public Class Cls_Print
                 If MedLng <> "" Then
                     ' Prop_Regional_Langauge is used as the font family name, at the size
                     ' configured for language text.
-                    e.Graphics.DrawString(MedLng, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, fn.Style), Brushes.Black, rectCap1, sFormat)
+                    Draw_With_Temp_Font(e.Graphics, MedLng, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, fn.Style), Brushes.Black, rectCap1, sFormat)
                 Else
                     e.Graphics.DrawString(ItemDesc, fn, Brushes.Black, rectCap1, sFormat)
                 End If
@@ -537,13 +537,13 @@ Partial Public Class Cls_Print
                         rectCap1 = New Rectangle(Margin_Left, Y, 20, RowHeight * 2)
                         rectCap3 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, MaxWid - rectCap1.Width, RowHeight * 2)
                         Str = ""
-                        fn = New Font(FontName, 10, FontStyle.Bold)
+                        fn = Replace_Print_Font(fn, New Font(FontName, 10, FontStyle.Bold))
                         pn.Color = Color.Gray
                         e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap1, sFormat)
                         Str = Dv_Note(0).Item("Bill_Note").ToString
-                        fn = New Font(FontName, 12, FontStyle.Bold)
+                        fn = Replace_Print_Font(fn, New Font(FontName, 12, FontStyle.Bold))
                         e.Graphics.DrawString(Str, fn, Brushes.Black, rectCap3, sFormat)
-                        fn = New Font(FontName, 8, FontStyle.Regular)
+                        fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
                     End If
                     Y = rect.Top + rect.Height
                 End If
@@ -571,13 +571,13 @@ Partial Public Class Cls_Print
                     rectBox4 = New Rectangle(rectBox3.Left + rectBox3.Width, Y, rect.Width * 0.17, RowHeight)
                     rectBox5 = New Rectangle(rectBox4.Left + rectBox4.Width, Y, MaxWid * 0.17, RowHeight)
                     rectBox6 = New Rectangle(rectBox5.Left + rectBox5.Width, Y, MaxWid * 0.17, RowHeight)
-                    fn = New Font(FontName, 8, FontStyle.Bold)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                     e.Graphics.DrawString("Tax%", fn, Brushes.Black, rectBox2, sFormatR)
                     e.Graphics.DrawString("Amt", fn, Brushes.Black, rectBox3, sFormatR)
                     e.Graphics.DrawString("Gst", fn, Brushes.Black, rectBox4, sFormatR)
                     e.Graphics.DrawString("SGst", fn, Brushes.Black, rectBox5, sFormatR)
                     e.Graphics.DrawString("CGst", fn, Brushes.Black, rectBox6, sFormatR)
-                    fn = New Font(FontName, 8, FontStyle.Regular)
+                    fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
                     Y = Y + RowHeight
                     For I = 0 To Dv_TaxSum.Count - 1
                         rectBox2 = New Rectangle(rect.Left, Y, rect.Width * 0.15, RowHeight)
@@ -603,7 +603,7 @@ Partial Public Class Cls_Print
                         ' A cess row is added under its rate only when cess is non-zero.
                         ' Additional cess shares that row.
                         If Val(Dv_TaxSum(I).Item("Bill_Cess_Amt") & "") <> 0 Then
-                            rectBox2 = New Rectangle(0, Y, MaxWid * 0.15, RowHeight)
+                            rectBox2 = New Rectangle(rect.Left, Y, rect.Width * 0.15, RowHeight)
                             rectBox3 = New Rectangle(rectBox2.Left + rectBox2.Width, Y, rect.Width * 0.27, RowHeight)
                             rectBox4 = New Rectangle(rectBox3.Left + rectBox3.Width, Y, rect.Width * 0.17, RowHeight)
                             rectBox5 = New Rectangle(rectBox4.Left + rectBox4.Width, Y, MaxWid * 0.17, RowHeight)
@@ -633,75 +633,75 @@ Partial Public Class Cls_Print
                 rectCap2 = New Rectangle(rectBox2.Left + rectBox2.Width, rectBox2.Top, MaxWid * 0.35, RowHeight)
                 rectBox3 = New Rectangle(rectCap2.Left + rectCap2.Width, rectCap2.Top, MaxWid * 0.08, RowHeight)
                 e.Graphics.DrawString("Tot Qty :", fn, Brushes.Black, rectCap2, sFormatR)
-                fn = New Font(FontName, 8, FontStyle.Bold)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
                 e.Graphics.DrawString(Format(TotalQty, IIf(Font_Dec = 0, "#0", "#0." & StrDup(Font_Dec, "0"))), fn, Brushes.Black, rectBox3, sFormatR)
-                fn = New Font(FontName, 8, FontStyle.Regular)
+                fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             End If
             '-----------------------------------------------------------------------------------------------------------------
             rectBox1 = New Rectangle(MaxWid * 0.7, MaxHgt - (RowHeight * 14), MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("Total :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Blbillamt, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("(-) Item Dis :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(BillDiscAmount, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("(-) I.Off Dis:", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(BillItemDisc2Amount, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("(-) Cash Dis :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Cash_Disc1_Amt, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("(-) Offr Dis :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Cash_Disc2_Amt, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("(-) Loya Dis :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Redeem_Dis_amt, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("Gst :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(BillVatAmount, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             rectBox1 = New Rectangle(MaxWid * 0.7, rectBox1.Top + rectBox1.Height, MaxWid * 0.3, RowHeight)
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("Round Off :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Bold))
             e.Graphics.DrawString(Format(Bill_Round_Off_Amt, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
 
             Dim AmtToWord As New Cls_Amount_2_Words
             ' The amount in words sits at the left, level with the Round Off row and two rows
@@ -713,9 +713,9 @@ Partial Public Class Cls_Print
             rectCap1 = New Rectangle(rectBox1.Left, rectBox1.Top, rectBox1.Width * 0.5, RowHeight)
             rectCap2 = New Rectangle(rectCap1.Left + rectCap1.Width, rectCap1.Top, rectBox1.Width * 0.5, RowHeight)
             e.Graphics.DrawString("Net Amount :", fn, Brushes.Black, rectCap1, sFormatR)
-            fn = New Font(FontName, 10, FontStyle.Bold)
+            fn = Replace_Print_Font(fn, New Font(FontName, 10, FontStyle.Bold))
             e.Graphics.DrawString(Format(BlBillAmtDisc, Format_AmtWithPaise), fn, Brushes.Black, rectCap2, sFormatR)
-            fn = New Font(FontName, 8, FontStyle.Regular)
+            fn = Replace_Print_Font(fn, New Font(FontName, 8, FontStyle.Regular))
             ' The footer messages start 5 rows from the bottom, below the totals band.
             Y = MaxHgt - (RowHeight * 5)
             e.Graphics.DrawLine(Pens.Gray, Margin_Left, Y, MaxWid, Y)
@@ -752,6 +752,8 @@ Partial Public Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_WinPrint_Job_23", ex, "", MsgBoxStyle.Critical)
             Exit Sub
         Finally
+            If fn IsNot Nothing Then fn.Dispose()
+            pn.Dispose()
         End Try
     End Sub
 
