@@ -537,7 +537,7 @@ Partial Public Class Cls_Print
             'Items and Total Item Loop
             printFont = New Font(newPrintFontname, 8, FontStyle.Regular)
             LineSpace = 15
-            ' This is reset on every page, so it reflects only the rows drawn in this call.
+            ' This is reset on every page; the totals check it again against every row of the bill.
             item_break = True
             ' Starts from the row saved by the previous page, or 0 on the first page.
             For i = More_Page_CurRow To Dv_Dtl.Count - 1
@@ -697,10 +697,10 @@ Partial Public Class Cls_Print
 
             '-------Break------------
             If Dv_Note.Count > 0 Then
-                ' The note needs two lines. If they would reach into the reserved block, the page
-                ' is continued and the note prints on the next page, which then shows headers with
-                ' no item rows.
-                If pageY + (LineSpace * 2) >= PageBottom - (LineSpace * 15) Then
+                ' The note needs two lines, 10 units below the last row. If they would reach the
+                ' totals line, the page is continued and the note prints on the next page, which
+                ' then shows headers with no item rows.
+                If Description_Rect.Top + Description_Rect.Height + 10 + (LineSpace * 2) >= PageBottom - (LineSpace * 14) Then
 
                     e.Graphics.DrawLine(Pens.Gray, pageX, PageBottom - (LineSpace * 14), PageLeft, PageBottom - (LineSpace * 14))
 
@@ -724,7 +724,7 @@ Partial Public Class Cls_Print
                 If Dv_Note(0).Item("Bill_Note").ToString <> String.Empty Then
                     ' The note starts 10 units below the last row, in 12 point bold, across the
                     ' full width less a 20 unit indent.
-                    pageY = pageY + 10
+                    pageY = Description_Rect.Top + Description_Rect.Height + 10
                     TitleRect = New Rectangle(pageX, pageY, PageLeft, LineSpace * 2)
                     myPen.Color = Color.Gray
                     Dim Nametle As New Rectangle(pageX, pageY, 20, LineSpace * 2)
@@ -832,7 +832,7 @@ Partial Public Class Cls_Print
                         ' cess is shown only inside that line, so additional cess without basic
                         ' cess is not printed here.
                         If Val(Dv_TaxSum(i).Item("Bill_Cess_Amt") & "") <> 0 Then
-                            Perc_Rect = New Rectangle(0, pageY, CInt(PageLeft * 0.15), LineSpace)
+                            Perc_Rect = New Rectangle(TitleRect.Left, pageY, TitleRect.Width * 0.15, LineSpace)
                             Amt_Rect = New Rectangle(Perc_Rect.Left + Perc_Rect.Width, pageY, TitleRect.Width * 0.27, LineSpace)
                             Gst_Rect = New Rectangle(Amt_Rect.Left + Amt_Rect.Width, pageY, TitleRect.Width * 0.15, LineSpace)
                             SGst_Rect = New Rectangle(Gst_Rect.Left + Gst_Rect.Width, pageY, PageLeft * 0.15, LineSpace)
@@ -857,6 +857,18 @@ Partial Public Class Cls_Print
                     Next
                 End If
             End If
+            ' The totals follow every non-void row of the bill, not only the rows on this page.
+            For Qty_Row As Integer = 0 To Dv_Dtl.Count - 1
+                If Val(Dv_Dtl(Qty_Row).Item("Bill_Void_Qty").ToString & "") = 0 Then
+                    If Val(Dv_Dtl(Qty_Row).Item("Bill_Formula_Id").ToString & "") <> 13 Then item_break = False
+                    Item_Code = Val(Dv_Dtl(Qty_Row).Item("Bill_Item_Code").ToString & "")
+                    ItemIndex = Dv_Item.Find(Item_Code)
+                    If ItemIndex >= 0 Then
+                        Qty_Decimal = Val(Dv_Item(ItemIndex).Item("item_decimal").ToString & "")
+                        If Qty_Decimal > Prnt_Qty_Decimal Then Prnt_Qty_Decimal = Qty_Decimal
+                    End If
+                End If
+            Next
             ' A tax summary flag of 1 prints the rate table and 0 prints the total quantity
             ' instead. Any other value prints neither.
             If Prop_Print_Tax_Summary = 0 Then
@@ -871,7 +883,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString("Tot Qty :", printFont, Brushes.Black, Value_Rect_Name_TotalQty, strFormatLF)
 
                 printFont = New Font(newPrintFontname, 8, FontStyle.Bold)
-                ' Uses the largest item decimal count seen on this page, so the total quantity is
+                ' Uses the largest item decimal count across the bill's rows, so the total quantity is
                 ' as precise as the most precise row. A count of 0 prints a whole number.
                 e.Graphics.DrawString(Format(T_Qty, IIf(Prnt_Qty_Decimal = 0, "#0", "#0." & New String("0"c, Prnt_Qty_Decimal))), printFont, Brushes.Black, ValTotalQty_Rect_Name, strFormatLF)
                 printFont = New Font(newPrintFontname, 8, FontStyle.Regular)
