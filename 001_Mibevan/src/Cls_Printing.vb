@@ -12,11 +12,14 @@ Imports C1.C1Report
 
 
 Partial Public Class Cls_Print
+    ''' <summary>Row of Prop_Price_Lable_Dv that the next page of the one-label-per-row job starts at.</summary>
+    Private PriceLabel_Job_03_Row As Integer
     ''' <summary>
     ''' Builds the job for one label per row down the page.
     ''' </summary>
     Private Function Purchase_PriceLabel_WinPrint_Job_03() As PrintDocument
         Dim Pd As New PrintDocument()
+        PriceLabel_Job_03_Row = 0
         ' A blank name leaves the system default printer.
         If PriceLabel_Print_Ini.Printer_Name <> String.Empty Then
             Pd.PrinterSettings.PrinterName = PriceLabel_Print_Ini.Printer_Name
@@ -45,8 +48,8 @@ Partial Public Class Cls_Print
         Return Pd
     End Function
     ''' <summary>
-    ''' Draws every row of Prop_Price_Lable_Dv as one full-width label on this single page;
-    ''' HasMorePages is never set. Each label takes 170 units: 38 for the code, 43 for the name, 28
+    ''' Draws the rows of Prop_Price_Lable_Dv as full-width labels, one below another, and asks
+    ''' for another page when the next label would pass the margin bottom. Each label takes 170 units: 38 for the code, 43 for the name, 28
     ''' for caption and price, 28 below that, two rules 5 apart, then 28 of space.
     ''' </summary>
     Private Sub Print_PrintPage_Purchase_PriceLabel_WinPrint_Job_03(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
@@ -140,7 +143,13 @@ Partial Public Class Cls_Print
 
             TopMargin = TopMargin + 10
 
-            For i = 0 To Prop_Price_Lable_Dv.Count - 1
+            For i = PriceLabel_Job_03_Row To Prop_Price_Lable_Dv.Count - 1
+                If i > PriceLabel_Job_03_Row And TopMargin + (ItemHeight * 5) + 30 > e.MarginBounds.Height Then
+                    PriceLabel_Job_03_Row = i
+                    e.HasMorePages = True
+                    MyFont.Dispose()
+                    Exit Sub
+                End If
                 R2 = New Rectangle(LeftMargin, TopMargin, x, ItemHeight)
                 TopMargin = TopMargin + ItemHeight + 10
 
@@ -158,6 +167,7 @@ Partial Public Class Cls_Print
 
                 TopMargin = TopMargin + ItemHeight
 
+                MyFont.Dispose()
                 MyFont = New Font(sFont, 11.5, FontStyle.Bold)
 
                 ' The caption is right-aligned and the price left-aligned, so they meet at the
@@ -191,13 +201,15 @@ Partial Public Class Cls_Print
 
                 e.Graphics.DrawString(Item_Id, MyFont, Brushes.Black, R2, Center_Mid)
 
-                e.Graphics.DrawString(Item_Name, _
-                                   New Font(sFont, 10.5, _
-                                    FontStyle.Bold), Brushes.Black, R1, Center_Mid)
+                Using NameFont As New Font(sFont, 10.5, FontStyle.Bold)
+                    e.Graphics.DrawString(Item_Name, _
+                                       NameFont, Brushes.Black, R1, Center_Mid)
+                End Using
 
-                e.Graphics.DrawString(Format(Item_MRP, Format_AmtWithPaise), _
-                                   New Font(sFont, 15, _
-                                    FontStyle.Bold), Brushes.Black, R6, F)
+                Using PriceFont As New Font(sFont, 15, FontStyle.Bold)
+                    e.Graphics.DrawString(Format(Item_MRP, Format_AmtWithPaise), _
+                                       PriceFont, Brushes.Black, R6, F)
+                End Using
 
                 e.Graphics.DrawLine(Pens.Gray, 0, TopMargin, PageLeft, TopMargin)
 
@@ -208,6 +220,8 @@ Partial Public Class Cls_Print
                 TopMargin = TopMargin + ItemHeight
 
             Next
+            MyFont.Dispose()
+            PriceLabel_Job_03_Row = 0
 
             ' Records the used height plus one row.
             PC_Height = TopMargin + ItemHeight
@@ -551,8 +565,8 @@ Partial Public Class Cls_Print
                     ' MyFont is still the price font here, 11 or 13 bold.
                     e.Graphics.DrawString(theValue, MyFont, Brushes.Black, Str_Rec, F1)
                     e.HasMorePages = True
-                    ' The next PrintPage call resumes the loop at this row index.
-                    More_Page_CurRow = j
+                    ' The next PrintPage call resumes the loop at the next row index.
+                    More_Page_CurRow = j + 1
                     More_Page_Sno = j + 1
                     Exit Sub
                 End If
