@@ -553,7 +553,7 @@ Public Class Cls_Report_Filter
                                 ' is toggled rather than added a second time. SetItemChecked also
                                 ' raises ItemCheck, which refreshes the summary.
                                 For I = 0 To Clb_Filter.Items.Count - 1
-                                    If Clb_Filter.Items(I).ToString = .SelectedText Then
+                                    If Clb_Filter.Items(I).ToString = .GetItemText(.SelectedItem) Then
                                         Clb_Filter.SetItemChecked(I, Not (Clb_Filter.GetItemChecked(I)))
                                         flg_Data = True
                                         Exit For
@@ -562,7 +562,7 @@ Public Class Cls_Report_Filter
                                 If Not (flg_Data) Then
                                     ' New entries are added already checked, with the combo's
                                     ' value as their code.
-                                    Clb_Filter.Items.Add(New ItemData(.SelectedText, .SelectedValue), True)
+                                    Clb_Filter.Items.Add(New ItemData(.GetItemText(.SelectedItem), .SelectedValue), True)
                                 End If
                             End If
                         End With
