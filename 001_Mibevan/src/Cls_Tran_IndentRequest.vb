@@ -163,7 +163,7 @@ Public Class Cls_Tran_IndentRequest
             Sql_FullQuery += "( " & Val(Prop_Dtl_No)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Item_Code)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty)
+            Sql_FullQuery += ", " & Prop_Dtl_Qty.ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery += ", " + "getdate()"
             Sql_FullQuery += ")"
             Con_Tran.Execute(Sql_FullQuery)
