@@ -327,13 +327,13 @@ Public Class Cls_Tran_MaterialRec
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Item_Code)
             ' Quantity, prices, taxable cost and GST are stored exactly as set. No amount is
             ' worked out here.
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Qty)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Cost)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Selling)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Mrp)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Taxable_Cost)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Gst_Perc)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Gst_Amt)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Qty).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Cost).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Selling).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Mrp).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Taxable_Cost).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Gst_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Gst_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Comp_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Loca_Code)
             Sql_FullQuery = Sql_FullQuery & ", getdate()"
