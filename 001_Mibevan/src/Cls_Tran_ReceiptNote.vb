@@ -892,9 +892,9 @@ Public Class Cls_Tran_ReceiptNote
 
             Sql_InsertQuery = "Update Mast_Dist_Item_Head set "
             Sql_InsertQuery = Sql_InsertQuery & " DistItem_Last_Tran_No = " & Prop_Head_No
-            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc1 = " & Prop_Head_Cash_Disc1_Perc
+            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc1 = " & Prop_Head_Cash_Disc1_Perc.ToString(Globalization.CultureInfo.InvariantCulture)
 
-            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc2 = " & Prop_Head_Cash_Disc2_Perc
+            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc2 = " & Prop_Head_Cash_Disc2_Perc.ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_InsertQuery = Sql_InsertQuery & ", ts = getdate()"
             Sql_InsertQuery = Sql_InsertQuery & " where DistItem_Dist_Code = " & Prop_Head_Dist_Code
             ' Updates only move forward: the row changes only while its stored last receipt number
