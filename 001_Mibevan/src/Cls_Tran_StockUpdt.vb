@@ -342,9 +342,9 @@ Public Class Cls_Tran_StockUpdt
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_No)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Item_Code)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Phy_Stock)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Cur_Stock)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Adj_Stock)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Phy_Stock).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Cur_Stock).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Adj_Stock).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Comp_Code)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Loca_Code)
             Sql_FullQuery += ", getdate()"
@@ -425,9 +425,9 @@ Public Class Cls_Tran_StockUpdt
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Tran_Sum_Id)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Item_Code)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Phy_Stock)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Cur_Stock)
-            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Adj_Stock)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Phy_Stock).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Cur_Stock).ToString(System.Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Adj_Stock).ToString(System.Globalization.CultureInfo.InvariantCulture)
             ' Val reads only the leading number of the text, so "12A" is stored as 12 and text
             ' that does not start with a digit is stored as 0.
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_Ctr_Code)
