@@ -728,10 +728,10 @@ Partial Public Class Cls_Print
 
                 ' A heading prints whenever a row's rate differs from the last printed row's rate.
                 ' Rows of one rate share a single heading only when they are adjacent in Dv_Dtl
-                ' order; a rate that returns after another gets a second heading. Void rows do not
-                ' update Prv_Vat_Perc. Cur_Font is left at 8pt bold after the first heading, and
-                ' item names and HSN codes use it from then on.
-                If Val(Config_Var_Print_GroupTax_Value) = 1 And Not (Val(Prv_Vat_Perc) = Val(Dv_Dtl.Item(idx).Item("Bill_Vat_Perc").ToString & "")) Then
+                ' order; a rate that returns after another gets a second heading. Void rows print no
+                ' heading and do not update Prv_Vat_Perc. Cur_Font is left at 8pt bold after the first
+                ' heading, and item names and HSN codes use it from then on.
+                If Val(Config_Var_Print_GroupTax_Value) = 1 And Val(Dv_Dtl.Item(idx).Item("Bill_Void_Qty").ToString & "") = 0 And Not (Val(Prv_Vat_Perc) = Val(Dv_Dtl.Item(idx).Item("Bill_Vat_Perc").ToString & "")) Then
                     CurY = gRect_Item.Top + gRect_Item.Height
                     gRect_Item = New Rectangle(Page_Margin, CurY, Line_Width, Item_Line_Height * 2)
                     Cur_Font = New System.Drawing.Font(sFont, 9, FontStyle.Bold)
@@ -906,7 +906,7 @@ Partial Public Class Cls_Print
 
                             gRect_Item = New Rectangle(Page_Margin, CurY, Line_Width, Item_Line_Height)
                             If Not Item_ShortName = "" Then
-                                e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             Else
                                 e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
@@ -915,22 +915,22 @@ Partial Public Class Cls_Print
                                 ' Each serial sub-line moves one Item_Line_Height below the
                                 ' previous one; the last one sets where the numeric row starts.
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             If Not ItemBat = "" Then
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             If Not ItemMfgID = "" Then
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             If Not ItemMfgDate = "" Then
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             CurY = gRect_Item.Top + gRect_Item.Height
@@ -1043,7 +1043,7 @@ Partial Public Class Cls_Print
                                 End If
                             Else
                                 If Not Item_ShortName = "" Then
-                                    e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 Else
                                     e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
@@ -1052,22 +1052,22 @@ Partial Public Class Cls_Print
                                 CurY = gRect_Item.Top + gRect_Item.Height
                                 If Not Serial = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
 
                                 If Not ItemBat = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
 
                                 If Not ItemMfgID = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
 
                                 If Not ItemMfgDate = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
                             End If
 
@@ -1088,17 +1088,17 @@ Partial Public Class Cls_Print
                                 End If
                             Else
                                 If Not Item_ShortName = "" Then
-                                    e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 Else
                                     e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Selling, Format_AmtWithPaise), New Font(gFont_Print_Language_Rate.Name, gFont_Print_Language_Rate.Size, FontStyle.Bold), Brushes.Black, gRect_Rate, gStrFormat_Head_Far)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Mrp, Format_AmtWithPaise), New Font(gFont_Print_Language_Mrp.Name, gFont_Print_Language_Mrp.Size, FontStyle.Bold), Brushes.Black, gRect_Mrp, gStrFormat_Head_Far)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Selling, Format_AmtWithPaise), New Font(gFont_Print_Language_Rate.Name, gFont_Print_Language_Rate.Size, FontStyle.Bold), Brushes.Black, gRect_Rate, gStrFormat_Head_Far)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Mrp, Format_AmtWithPaise), New Font(gFont_Print_Language_Mrp.Name, gFont_Print_Language_Mrp.Size, FontStyle.Bold), Brushes.Black, gRect_Mrp, gStrFormat_Head_Far)
 
-                            e.Graphics.DrawString(Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
-                            e.Graphics.DrawString("Free", New Font(gFont_Print_Language_Amt.Name, gFont_Print_Language_Amt.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(gFont_Print_Language_Amt.Name, gFont_Print_Language_Amt.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                         End If
 
                         'Free Qty Print
@@ -1111,8 +1111,8 @@ Partial Public Class Cls_Print
                             gRect_Amt = New Rectangle(gRect_Amt.Left, gRect_Qty.Top, gRect_Amt.Width, 15)
 
                             Str_Detail = "Free Qty"
-                            e.Graphics.DrawString(Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
-                            e.Graphics.DrawString(Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                            Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
 
                         End If
 
@@ -1185,8 +1185,8 @@ Partial Public Class Cls_Print
 
                             Str_Detail = "Delivered"
 
-                            e.Graphics.DrawString(Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
-                            e.Graphics.DrawString(Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                            Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
 
                             DelivQty = 0
                         End If
@@ -1300,7 +1300,7 @@ Partial Public Class Cls_Print
 
                     If Not Trim(Item_Name).ToUpper = Trim("Discount").ToUpper Then
                         If Not Item_ShortName = "" Then
-                            e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                            Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         Else
                             e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         End If
