@@ -39,7 +39,7 @@ Partial Public Class Cls_Print
         Dim Party_Offer_Str As String
         Dim DeliverStr As String = String.Empty
         Dim bill_remind_pass As String
-        Dim Bill_remind_pass_amt As Integer
+        Dim Bill_remind_pass_amt As Double
         Dim nos As Array
         Dim Bill_Basic_Amt As Double
         Dim Bill_Net_Amt_T As Double
@@ -143,7 +143,7 @@ Partial Public Class Cls_Print
             If Trim(Me.Prop_CompTitle) <> String.Empty Then
                 msg = Me.Prop_CompTitle
 
-                PrintFont = New Font(printFont_Courier, 8, FontStyle.Underline)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(printFont_Courier, 8, FontStyle.Underline))
                 rectf = New Rectangle(0, 0, PrintWidth, row_Gap)
                 e.Graphics.DrawString(msg, PrintFont, Brushes.Black, rectf, stringformat_Center)
 
@@ -158,9 +158,9 @@ Partial Public Class Cls_Print
                 msg = ""
             End If
 
-            PrintFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Bold))
             If Sales_Print_Ini.CompName_Font_Bold = 0 Then
-                PrintFont = New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompName_Font_Name, Sales_Print_Ini.CompName_Font_Size, FontStyle.Regular))
             End If
 
             ' The fallback width is derived on each call, without changing Sales_Print_Ini.
@@ -192,9 +192,9 @@ Partial Public Class Cls_Print
                     msg = ""
                 End If
 
-                PrintFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Bold))
                 If Sales_Print_Ini.CompTagLine_Font_Bold = 0 Then
-                    PrintFont = New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular)
+                    PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompTagLine_Font_Name, Sales_Print_Ini.CompTagLine_Font_Size, FontStyle.Regular))
                 End If
 
                 Dim CompTagLine_Width As Integer = Sales_Print_Ini.CompTagLine_Width
@@ -216,9 +216,9 @@ Partial Public Class Cls_Print
             End If
 
 
-            PrintFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Bold))
             If Sales_Print_Ini.CompAddr1_Font_Bold = 0 Then
-                PrintFont = New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompAddr1_Font_Name, Sales_Print_Ini.CompAddr1_Font_Size, FontStyle.Regular))
             End If
             msg = Me.Prop_CompAddr
             Dim CompAddr1_Width As Integer = Sales_Print_Ini.CompAddr1_Width
@@ -237,9 +237,9 @@ Partial Public Class Cls_Print
             End If
 
 
-            PrintFont = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Bold))
             If Sales_Print_Ini.CompAddr2_Font_Bold = 0 Then
-                PrintFont = New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(Sales_Print_Ini.CompAddr2_Font_Name, Sales_Print_Ini.CompAddr2_Font_Size, FontStyle.Regular))
             End If
             msg = Me.Prop_CompPlace.Trim & " " & Me.Prop_CompCity.Trim & " " & Me.Prop_CompPin.Trim
             Dim CompAddr2_Width As Integer = Sales_Print_Ini.CompAddr2_Width
@@ -268,7 +268,7 @@ Partial Public Class Cls_Print
             ' MarginBounds.Width of 300 gives CInt(300 / 7.5) = 40 columns.
             PrintWidth = CInt(e.MarginBounds.Width / 7.5)
 
-            PrintFont = New Font(printFont_Courier, 8, FontStyle.Regular)
+            PrintFont = Replace_Print_Font(PrintFont, New Font(printFont_Courier, 8, FontStyle.Regular))
 
             Dim msg_CompTin_1 As String
             Dim msg_CompPhone_1 As String
@@ -294,7 +294,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString(msg, PrintFont, Brushes.Black, CompAddr_X, CompAddr_Y)
             CompAddr_Y = CompAddr_Y + row_Gap
 
-            PrintFont = New Font("Courier New", 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font("Courier New", 8, FontStyle.Bold))
 
             If Trim(Dv_Head(0).Item("Bill_Paym_Type").ToString) = "SP" Then
                 ' Centres the title by padding half of the free width. The Double result is
@@ -330,7 +330,7 @@ Partial Public Class Cls_Print
                 CompAddr_Y = CompAddr_Y + row_Gap
             End If
 
-            PrintFont = New Font("Courier New", 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font("Courier New", 8, FontStyle.Bold))
             Bill_No_Str = Trim(Dv_Head(0).Item("Bill_Ref_No").ToString) & "/" & Trim(Dv_Head(0).Item("Ctr_Code").ToString)
 
             msg = "BILL DATE : " & Format(Dv_Head(0).Item("Bill_Date"), "dd/MM/yyyy")
@@ -387,7 +387,7 @@ Partial Public Class Cls_Print
             Bill_cash_return = Val(Dv_Head(0).Item("Bill_Paym_Cash_Return").ToString)
             Bill_Total_Qty = Val(Dv_Head(0).Item("Bill_Total_Qty").ToString)
 
-            PrintFont = New Font("Courier New", 8, FontStyle.Bold)
+            PrintFont = Replace_Print_Font(PrintFont, New Font("Courier New", 8, FontStyle.Bold))
 
             ' Rows with any non-zero Bill_Void_Qty are skipped completely. They are not printed,
             ' not counted in ItemCount and not added to any total.
@@ -461,7 +461,7 @@ Partial Public Class Cls_Print
                             ' value.
                             msg = LSet(Mid(Bill_Item_Name, 1, PrintWidth - 22), PrintWidth - 22) & RSet(Format(Bill_DolMRP_Rate, Format_AmtWithPaise), 7) & RSet(Bill_Qty_Str, 7) & RSet("Free", 8)
                             CompAddr_Y = CompAddr_Y + row_Gap
-                            e.Graphics.DrawString(msg, New Font(PrintFont.Name, PrintFont.Size, FontStyle.Bold), Brushes.Black, CompAddr_X, CompAddr_Y)
+                            e.Graphics.DrawString(msg, PrintFont, Brushes.Black, CompAddr_X, CompAddr_Y)
                         End If
 
                         If Bill_Free_Qty > 0 And Bill_Qty > 0 Then
@@ -471,7 +471,7 @@ Partial Public Class Cls_Print
                             ' blanks fill the row, so the free quantity sits under the Qty column.
                             msg = "Free Qty" & Space(PrintWidth - 23) & RSet(Bill_Qty_Str, 7) & Space(8)
                             CompAddr_Y = CompAddr_Y + row_Gap
-                            e.Graphics.DrawString(msg, New Font(PrintFont.Name, PrintFont.Size, FontStyle.Bold), Brushes.Black, CompAddr_X, CompAddr_Y)
+                            e.Graphics.DrawString(msg, PrintFont, Brushes.Black, CompAddr_X, CompAddr_Y)
 
                         End If
 
@@ -974,7 +974,7 @@ Partial Public Class Cls_Print
             End If
             If bill_remind_pass <> String.Empty Then
                 CompAddr_Y = CompAddr_Y + row_Gap
-                msg = Chr(27) & "!2Pass Item" & Chr(27) & "!" & Chr(1)
+                msg = "Pass Item"
                 CompAddr_Y = CompAddr_Y + row_Gap
                 e.Graphics.DrawString(msg, PrintFont, Brushes.Black, CompAddr_X, CompAddr_Y)
 
@@ -1036,9 +1036,9 @@ Partial Public Class Cls_Print
                 ' Prop_Print_Barcode_Height.
                 If Val(Prop_Print_Barcode_Height) < 10 Then Prop_Print_Barcode_Height = 10
 
-                ' Both the left offset and the width are fractions of PrintWidth in page units.
-                ' With 40 columns the barcode starts at 10 and is 20 wide.
-                rectf = New Rectangle(CompAddr_X + PrintWidth * 0.25, CompAddr_Y, PrintWidth * 0.5, Prop_Print_Barcode_Height)
+                ' Both the left offset and the width are fractions of the margin width in page units.
+                ' With a margin width of 300 the barcode starts at 75 and is 150 wide.
+                rectf = New Rectangle(CompAddr_X + e.MarginBounds.Width * 0.25, CompAddr_Y, e.MarginBounds.Width * 0.5, Prop_Print_Barcode_Height)
 
                 Dim Bar_BILL33 As New C1.Win.C1BarCode.C1BarCode()
                 Bar_BILL33.CodeType = CType(2, C1.Win.C1BarCode.CodeTypeEnum)
@@ -1056,7 +1056,7 @@ Partial Public Class Cls_Print
                 rectf = New Rectangle(rectf.Left, rectf.Top + rectf.Height + 5, rectf.Width, row_Gap)
                 msg = "* " & Bar_BILL33.Text & " *"
                 Bar_BILL33.Dispose()
-                PrintFont = New Font(printFont_Courier, 10, FontStyle.Bold)
+                PrintFont = Replace_Print_Font(PrintFont, New Font(printFont_Courier, 10, FontStyle.Bold))
                 e.Graphics.DrawString(msg, PrintFont, Brushes.Black, rectf, stringformat_Center)
 
                 CompAddr_Y = rectf.Top + rectf.Height
@@ -1066,7 +1066,7 @@ Partial Public Class Cls_Print
             ' The UPI QR code is printed only for a bill with a customer code and a non-zero
             ' pending due.
             If Val(Dv_Head(0).Item("Bill_Cust_Code").ToString) <> 0 Then
-                If Val(Dv_CustDue_Pend.Item(0).Item("due_Amt").ToString & "") <> 0 Then
+                If Dv_CustDue_Pend.Count > 0 AndAlso Val(Dv_CustDue_Pend.Item(0).Item("due_Amt").ToString & "") <> 0 Then
                     ' When Cfg_UPI_ID is set, a QR code is generated for the due amount. Otherwise
                     ' the configured image file is drawn.
                     If Sales_Print_Ini.UPIImage <> String.Empty Or Cfg_UPI_ID <> "" Then
@@ -1078,7 +1078,7 @@ Partial Public Class Cls_Print
 
 
                         If Sales_Print_Ini.UPIImage_Top = 0 Then Sales_Print_Ini.UPIImage_Top = 10
-                        If Sales_Print_Ini.UPIImage_Left = 0 Then Sales_Print_Ini.UPIImage_Left = (PrintWidth - Prop_UPI_QR_height) / 2
+                        If Sales_Print_Ini.UPIImage_Left = 0 Then Sales_Print_Ini.UPIImage_Left = (e.MarginBounds.Width - Prop_UPI_QR_height) / 2
                         If Sales_Print_Ini.UPIImage_Width = 0 Then Sales_Print_Ini.UPIImage_Width = Prop_UPI_QR_height
                         If Sales_Print_Ini.UPIImage_Height = 0 Then Sales_Print_Ini.UPIImage_Height = Prop_UPI_QR_height
 
@@ -1135,7 +1135,7 @@ Partial Public Class Cls_Print
             ShowErrorMsg("Printing", "Print_PrintPage_Sales_WinPrint_Job_02", ex, "", MsgBoxStyle.Critical)
             Exit Sub
         Finally
-
+            PrintFont.Dispose()
 
         End Try
     End Sub
