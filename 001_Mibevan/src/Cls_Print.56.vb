@@ -23,7 +23,7 @@ Partial Public Class Cls_Print
         Dim Vat_Perc As Double
         Dim ln As Double, MaxDigit As Integer
         Dim nc As Integer
-        Dim MBill_Qty As Double, MMrp_Amt As Integer
+        Dim MBill_Qty As Double, MMrp_Amt As Double
         Dim bposition As Integer
         Dim MBill_Basic_Amt As Double, Bill_Net_Amt As Double, Bill_Redeem_Point_Amt As Double
         Dim MSales_Return_Amt As Double, Item_Basic_Total As Double, Item_Disc_Total As Double
@@ -473,8 +473,11 @@ Partial Public Class Cls_Print
                 Desc = ""
                 '==================Check Conversion
                 k = Dv_Item.Find(itc)
-                uom = Val(Dv_Item(k)("item_uom").ToString & "")
-                j = Dv_Uom.Find(uom) 'Get Uom Id with Short Code
+                j = -1
+                If k >= 0 Then
+                    uom = Val(Dv_Item(k)("item_uom").ToString & "")
+                    j = Dv_Uom.Find(uom) 'Get Uom Id with Short Code
+                End If
                 msuom = ""
                 ' The unit code is cut to two characters.
                 If j >= 0 Then msuom = Strings.Mid(Trim(Dv_Uom(j)("uom_id").ToString & ""), 1, 2)
@@ -574,7 +577,7 @@ Partial Public Class Cls_Print
                     If Val(Config_Var_Print_Hsn_Tax_Value) = 1 Then
                         cRect_desc = New Rectangle(CurX, CurY, LineItemHeight, CurH)
                         If Item_Lang <> "" Then
-                            e.Graphics.DrawString(Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead1.Style), Brushes.Black, cRect_desc, format_Left)
+                            Draw_With_Temp_Font(e.Graphics, Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead1.Style), Brushes.Black, cRect_desc, format_Left)
                         Else
                             e.Graphics.DrawString(Item_Name, Itm_Desc_Font, Brushes.Black, cRect_desc, format_Left)
                         End If
@@ -678,7 +681,7 @@ Partial Public Class Cls_Print
                             End If
                         Else
                             If Item_Lang <> "" Then
-                                e.Graphics.DrawString(Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead1.Style), Brushes.Black, cRect_desc, format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead1.Style), Brushes.Black, cRect_desc, format_Left)
                             Else
                                 e.Graphics.DrawString(Item_Name, Itm_Desc_Font, Brushes.Black, cRect_desc, format_Left)
                             End If
@@ -703,16 +706,16 @@ Partial Public Class Cls_Print
                             End If
                         Else
                             If Item_Lang <> "" Then
-                                e.Graphics.DrawString(Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead1.Style), Brushes.Black, cRect_desc, format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead1.Style), Brushes.Black, cRect_desc, format_Left)
                             Else
                                 e.Graphics.DrawString(Item_Name, Itm_Desc_Font, Brushes.Black, cRect_desc, format_Left)
                             End If
                         End If
-                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(rate, Format_AmtWithPaise), New Font(Rate_Font.Name, Rate_Font.Size, FontStyle.Bold), Brushes.Black, cRect_rate, format_Right)
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(mrp, Format_AmtWithPaise), New Font(Mrp_Font.Name, Mrp_Font.Size, FontStyle.Bold), Brushes.Black, cRect_mrp, format_Right)
-                        e.Graphics.DrawString(Temp_Qty, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, cRect_qty, format_Right)
+                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(rate, Format_AmtWithPaise), New Font(Rate_Font.Name, Rate_Font.Size, FontStyle.Bold), Brushes.Black, cRect_rate, format_Right)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(mrp, Format_AmtWithPaise), New Font(Mrp_Font.Name, Mrp_Font.Size, FontStyle.Bold), Brushes.Black, cRect_mrp, format_Right)
+                        Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, cRect_qty, format_Right)
                         ' Free rows draw in bold, with "Free" one point larger.
-                        e.Graphics.DrawString("Free", New Font(Amt_Font.Name, Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, cRect_amt, format_Right)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Amt_Font.Name, Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, cRect_amt, format_Right)
                     End If
 
                     ' When a row has both paid and free quantity, the free part goes on an extra
@@ -728,8 +731,8 @@ Partial Public Class Cls_Print
                         cRect_amt = New Rectangle(cRect_amt.Left, cRect_qty.Top, cRect_amt.Width, 15)
 
                         c = "Free Qty"
-                        e.Graphics.DrawString(c, New Font(Itm_Desc_Font.Name, Itm_Desc_Font.Size, FontStyle.Bold), Brushes.Black, cRect_desc, format_Left)
-                        e.Graphics.DrawString(Temp_Qty, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, cRect_qty, format_Right)
+                        Draw_With_Temp_Font(e.Graphics, c, New Font(Itm_Desc_Font.Name, Itm_Desc_Font.Size, FontStyle.Bold), Brushes.Black, cRect_desc, format_Left)
+                        Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(Qty_Font.Name, Qty_Font.Size, FontStyle.Bold), Brushes.Black, cRect_qty, format_Right)
 
                     End If
                     ' The item discount always counts towards the savings. Print_ItemDiscount only
@@ -793,8 +796,8 @@ Partial Public Class Cls_Print
                         cRect_amt = New Rectangle(cRect_amt.Left, cRect_qty.Top, cRect_amt.Width, 15)
 
                         c = "Delivered"
-                        e.Graphics.DrawString(c, New Font(Itm_Desc_Font.Name, Itm_Desc_Font.Size + 1, FontStyle.Bold), Brushes.Black, cRect_desc, format_Left)
-                        e.Graphics.DrawString(Temp_Qty, New Font(Qty_Font.Name, Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, cRect_qty, format_Right)
+                        Draw_With_Temp_Font(e.Graphics, c, New Font(Itm_Desc_Font.Name, Itm_Desc_Font.Size + 1, FontStyle.Bold), Brushes.Black, cRect_desc, format_Left)
+                        Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(Qty_Font.Name, Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, cRect_qty, format_Right)
                         MQty = 0
                     End If
                     If Val(MQty) > 0 Then
@@ -818,8 +821,8 @@ Partial Public Class Cls_Print
                         Temp_Qty = Format(Val(Qty), IIf(ibd = 0, "#0", "#0." & New String("0", ibd)))
                         If MSgRemind <> String.Empty Then MSgRemind = MSgRemind & vbNewLine
                         MSgRemind = MSgRemind & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & RSet(Format(Amt, Format_AmtWithPaise), 7)
-                        ' MMrp_Amt is an Integer, so each addition is rounded to a whole number.
-                        ' Adding 12.5 and then 7.75 leaves 12 and then 20.
+                        ' MMrp_Amt keeps the paise of each addition. Adding 12.5 and then 7.75
+                        ' leaves 12.5 and then 20.25.
                         MMrp_Amt = Val(MMrp_Amt) + Val(Amt)
                     End If
                 Else
@@ -868,9 +871,8 @@ Partial Public Class Cls_Print
                     LineItem2 = Split(LineItem(j), "-+-")
                     Item_Name = Trim(LineItem2(0))
                     ' Four or more fields mean an item line. Anything shorter is a discount line
-                    ' whose amount is its last field. Only a label of exactly "Discount" takes the
-                    ' short form, so "Off Disc" lines print through the item form with a rate of
-                    ' 0.00 and no quantity.
+                    ' whose amount is its last field, and it prints in the short form under its
+                    ' own label.
                     If UBound(LineItem2) >= 3 Then
                         rate = Trim(LineItem2(1))
                         Temp_Qty = Trim(LineItem2(2))
@@ -885,13 +887,13 @@ Partial Public Class Cls_Print
                     cRect_qty = New Rectangle(cRect_rate.Left + cRect_rate.Width, cRect_rate.Top, LineItemHeight * 0.13, CurH)
                     cRect_amt = New Rectangle(cRect_qty.Left + cRect_qty.Width, cRect_qty.Top, LineItemHeight * 0.2, CurH)
 
-                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    If UBound(LineItem2) >= 3 Then
                         e.Graphics.DrawString(Item_Name, Itm_Desc_Font, Brushes.Black, cRect_desc, format_Left)
                         e.Graphics.DrawString(Format(Val(rate), Format_AmtWithPaise), Rate_Font, Brushes.Black, cRect_rate, format_Right)
                         e.Graphics.DrawString(Temp_Qty, Mrp_Font, Brushes.Black, cRect_qty, format_Right)
                         e.Graphics.DrawString(Format(Val(item_Amt), Format_AmtWithPaise), Amt_Font, Brushes.Black, cRect_amt, format_Right)
                     Else
-                        c = "Discount"
+                        c = Item_Name
                         e.Graphics.DrawString(c, Itm_Desc_Font, Brushes.Black, cRect_desc, format_Left)
                         e.Graphics.DrawString(Format(Val(item_Amt), Format_AmtWithPaise), Amt_Font, Brushes.Black, cRect_amt, format_Right)
                     End If
@@ -1274,6 +1276,7 @@ Partial Public Class Cls_Print
             FontHead1 = New Font(FontName, 8, FontStyle.Regular)
             If Dv_Cust.Count > 0 Then
                 CurY = CurY + CurH
+                c = ""
                 If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then
                     c = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, LineItemHeight)
                 End If
@@ -1703,7 +1706,7 @@ Partial Public Class Cls_Print
                 cRect_desc = New Rectangle(CurX, CurY, LineItemHeight * 0.5, CurH)
                 cRect_amt = New Rectangle(cRect_desc.Left + cRect_desc.Width, cRect_desc.Top, LineItemHeight * 0.33, CurH)
 
-                ' The pass list total is MMrp_Amt, already rounded to whole units.
+                ' The pass list total is MMrp_Amt.
                 c = RSet(Format(MMrp_Amt, Format_AmtWithPaise), 10)
                 FontHead1 = New Font(FontName, 10, FontStyle.Bold)
 
