@@ -25,7 +25,7 @@ Partial Public Class Cls_Print
         Dim IntMaxDecimalPlace As Integer
         Dim Settle_Qty As Double
         Dim itemNameTamil As String
-        Dim Int_PassItemAmt As Integer
+        Dim Int_PassItemAmt As Double
 
         Dim Bill_Selling As Double
         Dim Bill_Mrp As Double
@@ -777,10 +777,10 @@ Partial Public Class Cls_Print
                         End If
                         ' Bill_Cust_Offer text is collected with the serial number for the
                         ' Customer Offers table. The record is serial, offer text (20 chars) and
-                        ' quantity text.
+                        ' billed quantity.
                         If itemNameTamil <> String.Empty Then
                             If Strprn_itemName <> String.Empty Then Strprn_itemName += vbCrLf
-                            Strprn_itemName = Strprn_itemName + LSet(ITSlNo, 5) + "-+-" + Mid(itemNameTamil, 1, 20) + "-+-" + RSet(PrintTxt1, 7)
+                            Strprn_itemName = Strprn_itemName + LSet(ITSlNo, 5) + "-+-" + Mid(itemNameTamil, 1, 20) + "-+-" + RSet(Format(IntputQty, IIf(PrintItemDecimal = 0, "#0", "#0." & New String("0", PrintItemDecimal))), 7)
                         End If
                         ' Items with the reminder flag whose billed quantity exceeds
                         ' item_remind_qty go into the Pass Item list. That list records name,
@@ -1649,9 +1649,8 @@ Partial Public Class Cls_Print
                     f4 = New Font(Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col2, sfAlign)
                     f4 = New Font(Font_Name, 8, FontStyle.Regular)
+                    Prn_Y_Axis = RectMain.Top + RectMain.Height
                 End If
-
-                Prn_Y_Axis = RectMain.Top + RectMain.Height
 
             End If
 
@@ -1686,7 +1685,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col2, sfAlignR)
 
                 PrnTxt = "Amt"
-                e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col6, sfAlignR)
+                e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col3, sfAlignR)
 
                 f4 = New Font(Font_Name, 8, FontStyle.Regular)
                 Arr_Print = Split(Pass_Item_Disp, vbCrLf)
@@ -1705,7 +1704,7 @@ Partial Public Class Cls_Print
                     Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth * 0.17, Prn_Row_Height)
 
                     e.Graphics.DrawString(itemName, f4, Brushes.Black, Col1, sfAlign)
-                    e.Graphics.DrawString(Format(Val(Bill_Selling), Format_AmtWithPaise), f4, Brushes.Black, Col6, sfAlignR)
+                    e.Graphics.DrawString(Format(Val(Bill_Selling), Format_AmtWithPaise), f4, Brushes.Black, Col3, sfAlignR)
                     e.Graphics.DrawString(PrintTxt1, f4, Brushes.Black, Col2, sfAlignR)
 
                 Next
@@ -1885,8 +1884,8 @@ Partial Public Class Cls_Print
                 Prn_Y_Axis = RectMain.Top + RectMain.Height
             End If
             ' The payment QR prints only for a bill with a customer code and a nonzero pending
-            ' due. Dv_CustDue_Pend must therefore have a row whenever Bill_Cust_Code is nonzero.
-            If Val(Dv_Head(0)("Bill_Cust_Code").ToString) <> 0 Then
+            ' due. Without a row in Dv_CustDue_Pend no QR is printed.
+            If Val(Dv_Head(0)("Bill_Cust_Code").ToString) <> 0 AndAlso Dv_CustDue_Pend.Count > 0 Then
                 If Not Val(Dv_CustDue_Pend(0)("due_Amt").ToString & "") = 0 Then
                     If Sales_Print_Ini.UPIImage <> String.Empty Or Cfg_UPI_ID <> "" Then
                         ' A nonzero configured width overrides the QR size. An unset top defaults
