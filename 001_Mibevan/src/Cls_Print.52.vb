@@ -1237,8 +1237,8 @@ Partial Public Class Cls_Print
 
                         If Not (vDiscAmt = 0) Then
                             ' Discount lines keep the five-field layout ("Discount", blank, 0, 0,
-                            ' amount). The Return section recognises the name "Discount" and
-                            ' prints only the label and amount for them.
+                            ' amount). The Return section recognises the names "Discount" and
+                            ' "Off Disc" and prints only the label and amount for them.
                             Str_Temp = Str_Temp & vbCrLf & "Discount-+- -+-0-+-0-+-" & RSet(Format(vDiscAmt, Format_AmtWithPaise), 8)
                         End If
 
@@ -1298,7 +1298,7 @@ Partial Public Class Cls_Print
                     gRect_Qty = New Rectangle(gRect_Rate.Left + gRect_Rate.Width, gRect_Rate.Top, CInt(Line_Width * 0.13), Item_Line_Height)
                     gRect_Amt = New Rectangle(gRect_Qty.Left + gRect_Qty.Width, gRect_Qty.Top, CInt(Line_Width * 0.2), Item_Line_Height)
 
-                    If Not Trim(Item_Name).ToUpper = Trim("Discount").ToUpper Then
+                    If Not Trim(Item_Name).ToUpper = Trim("Discount").ToUpper And Not Trim(Item_Name).ToUpper = Trim("Off Disc").ToUpper Then
                         If Not Item_ShortName = "" Then
                             Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         Else
@@ -1309,7 +1309,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Str_Qty, gFont_Print_Language_Qty, Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
                         e.Graphics.DrawString(Format(Val(Basic), Format_AmtWithPaise), gFont_Print_Language_Amt, Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                     Else
-                        Str_Detail = "Discount"
+                        Str_Detail = Item_Name
                         e.Graphics.DrawString(Str_Detail, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         e.Graphics.DrawString(Format(Val(Basic), Format_AmtWithPaise), gFont_Print_Language_Amt, Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                     End If
