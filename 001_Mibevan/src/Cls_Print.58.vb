@@ -808,8 +808,8 @@ Partial Public Class Cls_Print
 
                         If Item_Disc_Amt <> 0 Then
                             ' Discount records use "0" as placeholder rate and quantity. The
-                            ' return loop recognises them by the "Discount" name and prints only
-                            ' the amount.
+                            ' return loop recognises them by the "Discount" and "Off Disc" names and
+                            ' prints only the label and amount.
                             StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Discount-+-0-+-0-+-" + RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
                         End If
 
@@ -864,13 +864,13 @@ Partial Public Class Cls_Print
                     Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth * 0.13, Prn_Row_Height)
                     Col6 = New Rectangle(Col3.Left + Col3.Width, Col3.Top, prn_pageWidth * 0.2, Prn_Row_Height)
 
-                    If Trim(itemName).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(itemName).ToUpper <> Trim("Discount").ToUpper And Trim(itemName).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(itemName, Font_Item_Desc, Brushes.Black, Col1, sfAlign)
                         e.Graphics.DrawString(Format(Val(Bill_Selling), Format_AmtWithPaise), Font_Item_Rate, Brushes.Black, Col3, sfAlignR)
                         e.Graphics.DrawString(PrintTxt1, Font_Item_Qty, Brushes.Black, Col2, sfAlignR)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Font_Item_Amt, Brushes.Black, Col6, sfAlignR)
                     Else
-                        PrnTxt = "Discount"
+                        PrnTxt = itemName
                         e.Graphics.DrawString(PrnTxt, Font_Item_Desc, Brushes.Black, Col1, sfAlign)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Font_Item_Amt, Brushes.Black, Col6, sfAlignR)
                     End If
