@@ -1109,8 +1109,8 @@ Partial Public Class Cls_Print
                     rBox_item_rate = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, w * 0.17, Buf_Height)
                     rBox_item_qty = New Rectangle(rBox_item_rate.Left + rBox_item_rate.Width, rBox_item_rate.Top, w * 0.13, Buf_Height)
                     rBox_item_amt = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w * 0.2, Buf_Height)
-                    ' A line whose first field is "Discount" prints only its label and amount.
-                    If Trim(ItemDesc1).ToUpper <> Trim("Discount").ToUpper Then
+                    ' A line whose first field is "Discount" or "Off Disc" prints only its label and amount.
+                    If Trim(ItemDesc1).ToUpper <> Trim("Discount").ToUpper And Trim(ItemDesc1).ToUpper <> Trim("Off Disc").ToUpper Then
                         If Item_lngShort_Name <> "" Then
                             e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                         Else
@@ -1120,7 +1120,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(F, printFont_Qty, System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
                         e.Graphics.DrawString(Format(Val(ItemBasic_Amt1), Format_AmtWithPaise), printFont_Amt, System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
                     Else
-                        C = "Discount"
+                        C = ItemDesc1
                         e.Graphics.DrawString(C, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                         e.Graphics.DrawString(Format(Val(ItemBasic_Amt1), Format_AmtWithPaise), printFont_Amt, System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
                     End If
