@@ -589,9 +589,9 @@ Partial Public Class Cls_Print
 
                 ' With grouping by tax on, a centred "GST @ n %" heading two rows tall is drawn
                 ' whenever this row's rate differs from the rate of the previous non-void row. To
-                ' get one heading per rate, Dv_Dtl must be ordered by Bill_Vat_Perc. The check
-                ' runs before the void test, so a void row can also start a heading.
-                If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 1 And Val(d1) <> Val(Dv_Dtl.Item(iLen).Item("Bill_Vat_Perc").ToString & "") Then
+                ' get one heading per rate, Dv_Dtl must be ordered by Bill_Vat_Perc. A void row
+                ' starts no heading.
+                If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 1 And Val(Dv_Dtl.Item(iLen).Item("Bill_Void_Qty").ToString & "") = 0 And Val(d1) <> Val(Dv_Dtl.Item(iLen).Item("Bill_Vat_Perc").ToString & "") Then
                     PCX_Top = rBox_item_desc.Top + rBox_item_desc.Height
                     rBox_item_desc = New Rectangle(PCX_Left, PCX_Top, w, (Buf_Height * 2))
                     printFont = New Font(FontName, 9, FontStyle.Bold)
