@@ -812,8 +812,8 @@ Partial Public Class Cls_Print
                     If Temp_Offer <> String.Empty Then
                         If Msg2 <> String.Empty Then Msg2 = Msg2 & vbNewLine
                         ' Offer lines carry the row number t, the offer text cut to 20 characters,
-                        ' and the quantity text.
-                        Msg2 = Msg2 & LSet(t, 5) & "-+-" & Mid(Temp_Offer, 1, 20) & "-+-" & RSet(Temp_Qty, 7)
+                        ' and the billed quantity.
+                        Msg2 = Msg2 & LSet(t, 5) & "-+-" & Mid(Temp_Offer, 1, 20) & "-+-" & RSet(Format(Qty, IIf(ibd = 0, "#0", "#0." & New String("0", ibd))), 7)
                     End If
                     ' A row joins the pass list when its item has item_is_remind set and the
                     ' billed quantity is above item_remind_qty.
