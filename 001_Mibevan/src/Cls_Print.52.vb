@@ -1202,11 +1202,11 @@ Partial Public Class Cls_Print
                         End If
 
                         ' A non-empty Bill_Cust_Offer adds the item to the offers list as serial
-                        ' (Tot_Items), the first 20 characters of the offer, and Str_Qty as it
-                        ' stands here.
+                        ' (Tot_Items), the first 20 characters of the offer, and the billed
+                        ' quantity.
                         If Item_Group_Header <> String.Empty Then
                             If Str_OfferAmt <> String.Empty Then Str_OfferAmt = Str_OfferAmt & vbCrLf
-                            Str_OfferAmt = Str_OfferAmt & LSet(CStr(Tot_Items), 5) & "-+-" & Mid(Item_Group_Header, 1, 20) & "-+-" & RSet(Str_Qty, 7)
+                            Str_OfferAmt = Str_OfferAmt & LSet(CStr(Tot_Items), 5) & "-+-" & Mid(Item_Group_Header, 1, 20) & "-+-" & RSet(Format(Qty, IIf(Stock_Decimal = 0, "#0", "#0." & New String("0", Stock_Decimal))), 7)
                         End If
 
                         ' A reminder item is listed when its quantity exceeds the reminder
