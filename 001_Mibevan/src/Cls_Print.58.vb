@@ -647,7 +647,7 @@ Partial Public Class Cls_Print
                             If itemNameRegional <> "" Then
                                 ' Regional names use the configured language font size with f1's
                                 ' regular style.
-                                e.Graphics.DrawString(itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, f1.Style), Brushes.Black, Col1, sfAlign)
+                                Draw_With_Temp_Font(e.Graphics, itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, f1.Style), Brushes.Black, Col1, sfAlign)
                             Else
                                 e.Graphics.DrawString(itemName, Font_Item_Desc, Brushes.Black, Col1, sfAlign)
                             End If
@@ -669,21 +669,21 @@ Partial Public Class Cls_Print
                         ElseIf OfferQty > 0 And IntputQty = 0 Then
                             PrintTxt1 = Format(OfferQty, IIf(PrintItemDecimal = 0, "#0", "#0." & New String("0", PrintItemDecimal)))
                             If itemNameRegional <> "" Then
-                                e.Graphics.DrawString(itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                                Draw_With_Temp_Font(e.Graphics, itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
                             Else
-                                e.Graphics.DrawString(itemName, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                                Draw_With_Temp_Font(e.Graphics, itemName, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Bill_Selling, Format_AmtWithPaise), New Font(Font_Item_Rate.Name, Font_Item_Rate.Size, FontStyle.Bold), Brushes.Black, Col3, sfAlignR)
+                                Draw_With_Temp_Font(e.Graphics, Format(Bill_Selling, Format_AmtWithPaise), New Font(Font_Item_Rate.Name, Font_Item_Rate.Size, FontStyle.Bold), Brushes.Black, Col3, sfAlignR)
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
 
-                                e.Graphics.DrawString(Format(Bill_Mrp, Format_AmtWithPaise), New Font(Font_Item_MRP.Name, Font_Item_MRP.Size, FontStyle.Bold), Brushes.Black, Col4, sfAlignR)
+                                Draw_With_Temp_Font(e.Graphics, Format(Bill_Mrp, Format_AmtWithPaise), New Font(Font_Item_MRP.Name, Font_Item_MRP.Size, FontStyle.Bold), Brushes.Black, Col4, sfAlignR)
                             End If
 
-                            e.Graphics.DrawString(PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
-                            e.Graphics.DrawString("Free", New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col6, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col6, sfAlignR)
                         End If
                         ' A line with both sold and free quantity gets an extra "Free Qty" sub-row
                         ' under it.
@@ -697,8 +697,8 @@ Partial Public Class Cls_Print
                             Col2 = New Rectangle(Col2.Left, Col3.Top, Col2.Width, 15)
                             Col6 = New Rectangle(Col6.Left, Col2.Top, Col6.Width, 15)
                             PrnTxt = "Free Qty"
-                            e.Graphics.DrawString(PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
-                            e.Graphics.DrawString(PrintTxt1, New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                            Draw_With_Temp_Font(e.Graphics, PrintTxt1, New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
 
                         End If
                         ' The discount row prints only when Print_ItemDiscount is on, but the
@@ -762,8 +762,8 @@ Partial Public Class Cls_Print
                             Col6 = New Rectangle(Col6.Left, Col2.Top, Col6.Width, 15)
                             PrnTxt = "Delivered"
 
-                            e.Graphics.DrawString(PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
-                            e.Graphics.DrawString(PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                            Draw_With_Temp_Font(e.Graphics, PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
                             Settle_Qty = 0
                         End If
                         If Val(Settle_Qty) > 0 Then
