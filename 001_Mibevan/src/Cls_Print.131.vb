@@ -785,13 +785,10 @@ Partial Public Class Cls_Print
                         End If
                         If OfferVar <> String.Empty Then
                             If StrBuff_Offer_Eng_Print <> String.Empty Then StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & vbCrLf
-                            ' Snew holds whatever was formatted last above. That is the paid
-                            ' quantity, the free quantity when a "Free Qty" row was printed,
-                            ' or the prefixed delivered text when a "Delivered" row was
-                            ' printed. The offer list's BillQty column shows that value. The
+                            ' The offer list's BillQty column shows the billed quantity. The
                             ' serial is Prn_Count, so it counts every non-void line, not only
                             ' lines with offers.
-                            StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & LSet(CStr(Prn_Count), 5) & "-+-" & Mid(OfferVar, 1, 20) & "-+-" & RSet(Snew, 7)
+                            StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & LSet(CStr(Prn_Count), 5) & "-+-" & Mid(OfferVar, 1, 20) & "-+-" & RSet(Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                         End If
                         ' A line goes to the pass list when the item is flagged as a reminder
                         ' and the billed quantity exceeds the allowed quantity. Record fields
