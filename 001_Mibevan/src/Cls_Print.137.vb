@@ -1015,10 +1015,10 @@ Partial Public Class Cls_Print
                         If ItemCO <> String.Empty Then
                             If Cust_Offer_List <> String.Empty Then Cust_Offer_List = Cust_Offer_List & vbCrLf
                             ' Each customer offer line holds three "-+-" fields: the row count
-                            ' padded to 5, the offer text cut to 20, and F.
+                            ' padded to 5, the offer text cut to 20, and the billed quantity.
                             Cust_Offer_List = Cust_Offer_List & LSet(CStr(dri_Item1), 5) & "-+-" _
                                 & Mid(ItemCO, 1, 20) & "-+-" _
-                                & RSet(F, 7)
+                                & RSet(Format(ItemQty1, IIf(Dec1 = 0, "#0", "#0." & New String("0"c, Dec1))), 7)
                         End If
 
                         'Reminder items
