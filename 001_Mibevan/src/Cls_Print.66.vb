@@ -399,9 +399,9 @@ Partial Public Class Cls_Print
                         If dblFreeQty > 0 And dblBilledQty > 0 Then
                             strQty = Format(dblFreeQty, IIf(cutting = 0, "#0", "#0." & New String("0"c, cutting)))
                             intTop = objRectangleTrans.Top + objRectangleTrans.Height
-                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransQty.Left, 15)
+                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransAmt.Left, 15)
                             objRectangleTransRate = New Rectangle(objRectangleTransRate.Left, objRectangleTrans.Top, objRectangleTransRate.Width, 15)
-                            objRectangleTransQty = New Rectangle(objRectangleTransQty.Left, objRectangleTransRate.Top, objRectangleTransQty.Width, 15)
+                            objRectangleTransQty = New Rectangle(objRectangleTransAmt.Left, objRectangleTransRate.Top, objRectangleTransAmt.Width, 15)
                             objRectangleTransAmt = New Rectangle(objRectangleTransAmt.Left, objRectangleTransQty.Top, objRectangleTransAmt.Width, 15)
                             strOutput = "Free Qty"
                             e.Graphics.DrawString(strOutput, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
