@@ -407,11 +407,12 @@ Partial Public Class Cls_Print
                         N = LSet(Mid(Item_Name, 1, NoOfColumn - 22), NoOfColumn - 22) +
                             RSet(Format(Item_Selling, Format_AmtWithPaise), 7) + RSet(S1, 7) +
                             RSet(Format(Item_BasicAmt, Format_AmtWithPaise), 8)
-                        ' Each item block starts below the previous block's second row. From the
-                        ' second item on, a gray rule is drawn RowHeight - 3 below that row and
-                        ' the block starts 3 units lower. This leaves one row between blocks for
-                        ' the free, discount, offer, exchange or delivered line.
-                        TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                        ' Each item block starts below the previous block's second row, or at its
+                        ' last extra line when it has several. From the second item on, a gray
+                        ' rule is drawn RowHeight - 3 below that row and the block starts 3 units
+                        ' lower. This leaves one row between blocks for the last free, discount,
+                        ' offer, exchange or delivered line.
+                        TopMargin = Math.Max(MRP_Rect.Top + MRP_Rect.Height, UnitQtyLeft_Rect.Top)
                         If p > 1 Then
                             TopMargin = TopMargin + RowHeight - 3
                             Pen1.Color = System.Drawing.Color.Gray
@@ -477,7 +478,7 @@ Partial Public Class Cls_Print
                         ''Print Item Sch Disc Amount
                         If Item_DiscAmt <> 0 Then
                             If Sales_Print_Ini.Print_ItemDiscount = True Then
-                                TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                                TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                                 Desc_Rect = New Rectangle(LeftMargin, TopMargin, UnitQtyLeft_Rect.Left, 15)
                                 DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                                 Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -496,7 +497,7 @@ Partial Public Class Cls_Print
                         'Print Item Offer Disc Amount
                         If Item_DiscAmt2 <> 0 Then
                             If Sales_Print_Ini.Print_ItemDiscount = True Then
-                                TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                                TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                                 Desc_Rect = New Rectangle(LeftMargin, TopMargin, UnitQtyLeft_Rect.Left, 15)
                                 DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                                 Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -511,7 +512,7 @@ Partial Public Class Cls_Print
 
                         'Print Item Exchange Amount
                         If Item_Exchange_amt <> 0 Then
-                            TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                            TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                             Desc_Rect = New Rectangle(LeftMargin, TopMargin, UnitQtyLeft_Rect.Left, 15)
                             DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -526,7 +527,7 @@ Partial Public Class Cls_Print
                         If Sales_Print_Ini.Print_Delivery_Prefix <> "" And Val(Item_DeliveredQty) > 0 Then
                             S1 = Format(Item_DeliveredQty, IIf(Item_Decimal_Wise = 0, "#0", "#0." + New String("0", Item_Decimal_Wise)))
                             S1 = Sales_Print_Ini.Print_Delivery_Prefix & " " & S1
-                            TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                            TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                             Desc_Rect = New Rectangle(LeftMargin, TopMargin, Rate_Rect.Left, 15)
                             DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -840,11 +841,13 @@ Partial Public Class Cls_Print
                 Barcode.Text = Trim(Dv_Head.Item(0)("Bill_No").ToString)
                 If Prop_Print_Barcode_DeliveryBills Then Barcode.Text = "99" & Barcode.Text
 
-                e.Graphics.DrawImage(Barcode.Image, RectBox)
+                Dim BarcodeImage As System.Drawing.Image = Barcode.Image
+                e.Graphics.DrawImage(BarcodeImage, RectBox)
 
                 RectBox = New Rectangle(RectBox.Left, RectBox.Top + RectBox.Height + 5, RectBox.Width, RowHeight)
                 N = "* " + Barcode.Text + " *"
                 Barcode.Dispose()
+                BarcodeImage.Dispose()
                 CommonFont = New System.Drawing.Font(Printing_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(N, CommonFont, Brushes.Black, RectBox, StrFormatC)
             End If
