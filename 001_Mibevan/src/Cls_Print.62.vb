@@ -30,7 +30,7 @@ Partial Public Class Cls_Print
         Dim sOpenLine As String = String.Empty
         Dim sPrintLine As String = String.Empty
         Dim sPassLine As String = String.Empty
-        Dim lPassAmount As Integer = 0
+        Dim lPassAmount As Double = 0
         Dim iAvl As Integer
         Dim lItemCode As Long
         Dim sItemName As String
@@ -970,11 +970,10 @@ Partial Public Class Cls_Print
                     If Val(iIsRemind) > 0 And Val(iRemindQty) < Val(dQty) Then
                         sQty = Format(Val(dQty), IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                         If sPassLine <> String.Empty Then sPassLine += Chr(13) + Chr(10)
-                        sPassLine = sPassLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(sQty, 7) + "-+-" + RSet(Format(dItemNetAmt, Format_AmtWithPaise), 7)
+                        sPassLine = sPassLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(sQty, 7) + "-+-" + Format(dItemNetAmt, Format_AmtWithPaise).PadLeft(7)
 
-                        ' lPassAmount is an Integer, so the sum is rounded to a whole number on
-                        ' every addition, half to even: 10 plus 20.50 stores 30, and 10 plus 20.60
-                        ' stores 31. The pass total is therefore always a whole amount.
+                        ' lPassAmount is a Double, so the pass total keeps the paise of every
+                        ' line: 10 plus 20.50 stores 30.50.
                         lPassAmount = Val(lPassAmount) + Val(dItemNetAmt)
                     End If
                 Else
@@ -1280,6 +1279,7 @@ Partial Public Class Cls_Print
             ' The net total box shares a row with the Qty/Items box. It starts 5 px past the 40%
             ' mark, runs to the right edge and is two lines high. iTop is not advanced between the
             ' two boxes.
+            If dTot_Qty = 0 Then iTop = iTop + iDefaultLine1Height
             rectCanvas = New Rectangle(e.MarginBounds.Width - e.MarginBounds.Width * 0.6 + 5,
                                           iTop,
                                           e.MarginBounds.Width * 0.6 - 5,
@@ -2228,7 +2228,9 @@ Partial Public Class Cls_Print
                     ' bill number.
                     barcode.Text = "99" + barcode.Text
                 End If
-                e.Graphics.DrawImage(barcode.Image, rectColPro)
+                Dim imgBarcode As System.Drawing.Image = barcode.Image
+                e.Graphics.DrawImage(imgBarcode, rectColPro)
+                imgBarcode.Dispose()
                 ' The caption sits 5 px under the image. iTop is not advanced past the barcode or
                 ' its caption, so the space below them comes only from FooterImage_Top and
                 ' Bottom_Skip.
