@@ -805,6 +805,7 @@ Partial Public Class Cls_Print
                 Dim BillItemName As String = Trim(Dv_Dtl(Cnt)("Bill_Item_Name").ToString).ToUpper
                 CmnItemHsn = ""
                 Warranty_Month = 0
+                Str_Part_No = "0"
                 Dim item_decimal As Integer = 0
                 Dim Regional_BillItemName As String = String.Empty
                 If Dlen >= 0 Then
@@ -911,7 +912,7 @@ Partial Public Class Cls_Print
                 If Regional_BillItemName <> "" Then
                     ' Prop_Regional_Langauge is used as the font family name, at
                     ' Sales_Print_Ini.Language_Font_Size.
-                    e.Graphics.DrawString(Regional_BillItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Fnt_Details.Style), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, Regional_BillItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Fnt_Details.Style), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 Else
                     e.Graphics.DrawString(BillItemName, Fnt_Details, Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
@@ -936,34 +937,34 @@ Partial Public Class Cls_Print
                 ' note, IMEI, battery, charger, serial, batch/expiry, warranty, part number.
                 If Printstr_Variant_Name <> "" Then
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                    e.Graphics.DrawString(Printstr_Variant_Name, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, Printstr_Variant_Name, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
 
                 If Str_Note <> "" Then
                     ' The note rectangle grows by Note_Count so that every line of a multi-line
                     ' note fits.
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight + Note_Count)
-                    e.Graphics.DrawString("Note : " & Str_Note, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, "Note : " & Str_Note, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
 
                 If Serial_IMEI_No <> "" Then
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                    e.Graphics.DrawString("Imei # " & Serial_IMEI_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial_IMEI_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
 
                 If Serial_Battery_No <> "" Then
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                    e.Graphics.DrawString("Battery # " & Serial_Battery_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, "Battery # " & Serial_Battery_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
 
                 If Serial_Charger_No <> "" Then
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                    e.Graphics.DrawString("Charger # " & Serial_Charger_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, "Charger # " & Serial_Charger_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
 
                 If Serial_Serial_No <> "" Then
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                    e.Graphics.DrawString("Serial # " & Serial_Serial_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, "Serial # " & Serial_Serial_No, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                 End If
 
                 If Str_Batch_No <> "" Or Str_Exp_Date <> "" Then
@@ -978,7 +979,7 @@ Partial Public Class Cls_Print
                         Str_Print = Str_Print & "Exp # " & Str_Exp_Date
                     End If
                     RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                    e.Graphics.DrawString(Str_Print, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                    Draw_With_Temp_Font(e.Graphics, Str_Print, New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Bold), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
 
                 End If
                 ' Warranty lines print only for Electronics and Mobile installations with a
@@ -986,14 +987,14 @@ Partial Public Class Cls_Print
                 If Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Mobile Then
                     If Val(Warranty_Month) > 0 Then
                         RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                        e.Graphics.DrawString("Warranty In " & Warranty_Month & " Months", New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Italic), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                        Draw_With_Temp_Font(e.Graphics, "Warranty In " & Warranty_Month & " Months", New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Italic), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                     End If
                 End If
                 ' Part numbers print only for AutoMobile and Tyres_Wheels installations.
                 If Installed_Business_Type = Relax_Business_Type.AutoMobile Or Installed_Business_Type = Relax_Business_Type.Tyres_Wheels Then
                     If Str_Part_No <> "0" Then
                         RectF_Dtl_ItemCode = New Rectangle(RectF_Dtl_ItemCode.Left, RectF_Dtl_ItemCode.Top + RectF_Dtl_ItemCode.Height, RectF_Dtl_ItemCode.Width, CommonFontHeight)
-                        e.Graphics.DrawString("Part Number : " & Str_Part_No & " ", New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Italic), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
+                        Draw_With_Temp_Font(e.Graphics, "Part Number : " & Str_Part_No & " ", New Font(Fnt_Details.Name, Fnt_Details.Size, FontStyle.Italic), Brushes.Black, RectF_Dtl_ItemCode, sFormatLeft)
                     End If
                 End If
 Skip_Row:
