@@ -555,21 +555,21 @@ Partial Public Class Cls_Print
                         If S <> String.Empty Then S = S + vbCrLf
 
                         If Language_Item_Name <> "" Then
-                            S = S + LSet(Mid(Language_Item_Name, 1, 18), 18) + "-+-" + RSet(Format(Item_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(S1, 7) +
-                           "-+-" + RSet(Format(Item_BasicAmt, Format_AmtWithPaise), 8)
+                            S = S + LSet(Mid(Language_Item_Name, 1, 18), 18) + "-+-" + Format(Item_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(S1, 7) +
+                           "-+-" + Format(Item_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                         Else
-                            S = S + LSet(Mid(Item_Name, 1, 18), 18) + "-+-" + RSet(Format(Item_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(S1, 7) +
-                           "-+-" + RSet(Format(Item_BasicAmt, Format_AmtWithPaise), 8)
+                            S = S + LSet(Mid(Item_Name, 1, 18), 18) + "-+-" + Format(Item_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(S1, 7) +
+                           "-+-" + Format(Item_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
 
                         ' Discount lines carry only a label and an amount. The reader tells them
                         ' apart from item lines by their field count.
                         If Item_DiscAmt <> 0 Then
-                            S = S + vbCrLf + "Discount" + "-+-" + RSet(Format(Item_DiscAmt, Format_AmtWithPaise), 8)
+                            S = S + vbCrLf + "Discount" + "-+-" + Format(Item_DiscAmt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If Item_DiscAmt2 <> 0 Then
-                            S = S + vbCrLf + "Off Disc" + "-+-" + RSet(Format(Item_DiscAmt2, Format_AmtWithPaise), 8)
+                            S = S + vbCrLf + "Off Disc" + "-+-" + Format(Item_DiscAmt2, Format_AmtWithPaise).PadLeft(8)
                         End If
                         Bill_Free_Amt = Bill_Free_Amt + Item_BasicAmt
 
