@@ -951,7 +951,7 @@ Partial Public Class Cls_Print
                     If Val(dDeliveredQty) > 0 Then
                         sQty = Format(Val(dDeliveredQty), IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                         If sDeliv_Line <> String.Empty Then sDeliv_Line += Chr(13) + Chr(10)
-                        sDeliv_Line = sDeliv_Line + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(Format(dRate, Format_AmtWithPaise), 7) + "-+-" + RSet(sQty, 7)
+                        sDeliv_Line = sDeliv_Line + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + Format(dRate, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(sQty, 7)
                     End If
 
 
@@ -984,11 +984,11 @@ Partial Public Class Cls_Print
                     sQty = Format(dQty, IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                     If sOpenLine <> String.Empty Then sOpenLine = sOpenLine + Chr(13) + Chr(10)
                     If sLngName <> "" Then
-                        sOpenLine = sOpenLine + LSet(Mid(sLngName, 1, 18), 18) + "-+-" + RSet(Format(dRate, Format_AmtWithPaise), 7) + "-+-" + RSet(sQty, 7) +
-                                  "-+-" + RSet(Format(dBasic_Amt, Format_AmtWithPaise), 8)
+                        sOpenLine = sOpenLine + LSet(Mid(sLngName, 1, 18), 18) + "-+-" + Format(dRate, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(sQty, 7) +
+                                  "-+-" + Format(dBasic_Amt, Format_AmtWithPaise).PadLeft(8)
                     Else
-                        sOpenLine = sOpenLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(Format(dRate, Format_AmtWithPaise), 7) + "-+-" + RSet(sQty, 7) +
-                              "-+-" + RSet(Format(dBasic_Amt, Format_AmtWithPaise), 8)
+                        sOpenLine = sOpenLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + Format(dRate, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(sQty, 7) +
+                              "-+-" + Format(dBasic_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
 
                     If dDiscAmt <> 0 Then
@@ -996,11 +996,11 @@ Partial Public Class Cls_Print
                         ' and qty fields, so every record keeps the four fields the return section
                         ' expects.
                         sOpenLine = sOpenLine + Chr(13) + Chr(10) + "Discount" + "-+-" + "0" + "-+-" + "0" + "-+-" +
-                                RSet(Format(dDiscAmt, Format_AmtWithPaise), 8)
+                                Format(dDiscAmt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     If dOffDiscAmt <> 0 Then
                         sOpenLine = sOpenLine + Chr(13) + Chr(10) + "Off Disc" + "-+-" + "0" + "-+-" + "0" + "-+-" +
-                                RSet(Format(dOffDiscAmt, Format_AmtWithPaise), 8)
+                                Format(dOffDiscAmt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     dTot_Return_Amt += dBasic_Amt
 
