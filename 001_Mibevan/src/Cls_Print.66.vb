@@ -473,8 +473,8 @@ Partial Public Class Cls_Print
                             ' Records use "-+-" between fields and vbNewLine between records. The
                             ' reader splits on "-+-", so the fields themselves must not contain
                             ' it. The name is padded or cut to 18 characters, and rate and
-                            ' quantity are right-set to 7.
-                            strNewPrintout = strNewPrintout & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & RSet(Format(dblRate, Format_AmtWithPaise), 7) & "-+-" & RSet(strQty, 7)
+                            ' quantity are right-set to 7 (a longer rate is kept whole).
+                            strNewPrintout = strNewPrintout & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & Format(dblRate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(strQty, 7)
                         End If
                         If strcurComplementary <> String.Empty Then
                             If strcomplementary <> String.Empty Then
@@ -494,7 +494,7 @@ Partial Public Class Cls_Print
                             ' A line goes on the pass list when item_is_remind is above 0 and the
                             ' billed quantity exceeds item_remind_qty. The amount recorded is the
                             ' line's net amount.
-                            strcuttingprint = strcuttingprint & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & RSet(strQty, 7) & "-+-" & RSet(Format(dblItemNet, Format_AmtWithPaise), 8)
+                            strcuttingprint = strcuttingprint & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & RSet(strQty, 7) & "-+-" & Format(dblItemNet, Format_AmtWithPaise).PadLeft(8)
                             intTot_PassAmt = Val(intTot_PassAmt) + Val(dblItemNet)
                         End If
                     Else
@@ -507,13 +507,13 @@ Partial Public Class Cls_Print
                             strcuttingP = strcuttingP & vbNewLine
                         End If
 
-                        strcuttingP = strcuttingP & stritemname & "-+-" & RSet(Format(dblAmt, Format_AmtWithPaise), 8)
+                        strcuttingP = strcuttingP & stritemname & "-+-" & Format(dblAmt, Format_AmtWithPaise).PadLeft(8)
                         If Not (dblItemDis = 0) Then
-                            strcuttingP = strcuttingP & vbNewLine & "Discount" & "-+-" & RSet(Format(dblItemDis, Format_AmtWithPaise), 8)
+                            strcuttingP = strcuttingP & vbNewLine & "Discount" & "-+-" & Format(dblItemDis, Format_AmtWithPaise).PadLeft(8)
                         End If
                         '----
                         If Not (dblItemDis2 = 0) Then
-                            strcuttingP = strcuttingP & vbNewLine & "Off Disc" & "-+-" & RSet(Format(dblItemDis2, Format_AmtWithPaise), 8)
+                            strcuttingP = strcuttingP & vbNewLine & "Off Disc" & "-+-" & Format(dblItemDis2, Format_AmtWithPaise).PadLeft(8)
                         End If
                         '----
                         TotBasic_amount = TotBasic_amount + dblAmt
