@@ -729,6 +729,7 @@ Partial Public Class Cls_Print
             ' The grand total box covers the right 60% of the line and is two rows tall, beside
             ' the Qty and Items block in the left 40%. It starts 5 units right of the 40% mark to
             ' leave a gap.
+            If Bill_Total_Qty = 0 Then TopMargin = TopMargin + RowHeight
             RectBox = New Rectangle(NoOfColumn - (NoOfColumn * 0.6) + 5, TopMargin, (NoOfColumn * 0.6) - 5, RowHeight * 2)
             Pen1.Color = System.Drawing.Color.Black
             Pen1.DashStyle = Drawing2D.DashStyle.Solid
