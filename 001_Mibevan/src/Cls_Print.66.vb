@@ -734,6 +734,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTrans, objFormat)
             End If
             '-----
+            If dblTotalQty = 0 Then intTop = intTop + intFontHeight
             objRectangle = New Rectangle(intPageWidth - (intPageWidth * 0.6) + 5, intTop, (intPageWidth * 0.6) - 5, intFontHeight * 2)
             objPen.Color = Color.Black
             objPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
