@@ -434,7 +434,7 @@ Partial Public Class Cls_Print
                             e.Graphics.DrawString(Item_ID, CommonFont, Brushes.Black, Qty_Rect, StrFormat)
                             If Language_Item_Name <> "" Then
 
-                                e.Graphics.DrawString(Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, CommonFont.Style), Brushes.Black, Desc_Rect, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, CommonFont.Style), Brushes.Black, Desc_Rect, StrFormat)
                             Else
                                 e.Graphics.DrawString(Item_Name, CommonFont, Brushes.Black, Desc_Rect, StrFormat)
                             End If
@@ -450,17 +450,17 @@ Partial Public Class Cls_Print
                             Item_Total_Disc_Amt = Item_Total_Disc_Amt + ((Item_MRP - Item_Selling) * Item_Qty)
                         ElseIf Item_FreeQty > 0 And Item_Qty = 0 Then
                             S1 = Format(Item_FreeQty, IIf(Item_Decimal_Wise = 0, "#0", "#0." + New String("0", Item_Decimal_Wise)))
-                            e.Graphics.DrawString(Item_ID, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Qty_Rect, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Item_ID, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Qty_Rect, StrFormat)
                             If Language_Item_Name <> "" Then
 
-                                e.Graphics.DrawString(Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
                             End If
-                            e.Graphics.DrawString(Format(Item_Selling, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, DP_Rect, StrFormatR)
-                            e.Graphics.DrawString(Format(Item_MRP, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, MRP_Rect, StrFormatR)
-                            e.Graphics.DrawString(S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
-                            e.Graphics.DrawString("Free", New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, Format(Item_Selling, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, DP_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, Format(Item_MRP, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, MRP_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
                         End If
                         ' A row with both sold and free quantity gets a separate Free Qty line
                         ' beneath it.
@@ -472,8 +472,8 @@ Partial Public Class Cls_Print
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
                             UnitQtyLeft_Rect = New Rectangle(UnitQtyLeft_Rect.Left, Rate_Rect.Top, UnitQtyLeft_Rect.Width, 15)
                             N = "Free Qty"
-                            e.Graphics.DrawString(N, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
-                            e.Graphics.DrawString(S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, N, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
                         End If
                         ''Print Item Sch Disc Amount
                         If Item_DiscAmt <> 0 Then
@@ -533,8 +533,8 @@ Partial Public Class Cls_Print
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
                             UnitQtyLeft_Rect = New Rectangle(UnitQtyLeft_Rect.Left, Rate_Rect.Top, UnitQtyLeft_Rect.Width, 15)
                             N = "Delivered"
-                            e.Graphics.DrawString(N, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
-                            e.Graphics.DrawString(S1, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, N, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, S1, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
                             Item_DeliveredQty = 0
                         End If
                         If Bill_Cust_Offer <> String.Empty Then
