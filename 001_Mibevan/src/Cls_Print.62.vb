@@ -813,11 +813,11 @@ Partial Public Class Cls_Print
 
                     If dQty > 0 Then
                         If sLngName <> "" Then
-                            e.Graphics.DrawString(sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), sFont.Style), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), sFont.Style), Brushes.Black, rectColPro, sFormat)
                         Else
                             ' The item name is always bold, in the description font's family and
                             ' size. The regional name uses Language_Font_Size in regular style.
-                            e.Graphics.DrawString(sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
                             e.Graphics.DrawString(Format(dRate, Format_AmtWithPaise), fntRate, Brushes.Black, rectColRate, rightFormat)
@@ -837,18 +837,18 @@ Partial Public Class Cls_Print
 
                         sQty = Format(dFreeQty, IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                         If sLngName <> "" Then
-                            e.Graphics.DrawString(sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
                         Else
-                            e.Graphics.DrawString(sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(dRate, Format_AmtWithPaise), New Font(fntRate.Name, fntRate.Size, FontStyle.Bold), Brushes.Black, rectColRate, rightFormat)
+                            Draw_With_Temp_Font(e.Graphics, Format(dRate, Format_AmtWithPaise), New Font(fntRate.Name, fntRate.Size, FontStyle.Bold), Brushes.Black, rectColRate, rightFormat)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(dMrp, Format_AmtWithPaise), New Font(fntMrp.Name, fntMrp.Size, FontStyle.Bold), Brushes.Black, rectColMrp, rightFormat)
+                            Draw_With_Temp_Font(e.Graphics, Format(dMrp, Format_AmtWithPaise), New Font(fntMrp.Name, fntMrp.Size, FontStyle.Bold), Brushes.Black, rectColMrp, rightFormat)
                         End If
-                        e.Graphics.DrawString(sQty, New Font(fntQty.Name, fntQty.Size, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
-                        e.Graphics.DrawString("Free", New Font(fntAmt.Name, fntAmt.Size + 1, FontStyle.Bold), Brushes.Black, rectColAmount, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, sQty, New Font(fntQty.Name, fntQty.Size, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(fntAmt.Name, fntAmt.Size + 1, FontStyle.Bold), Brushes.Black, rectColAmount, rightFormat)
                     End If
 
                     ' When a line has both paid and free qty, the free qty gets its own 15 px
@@ -864,8 +864,8 @@ Partial Public Class Cls_Print
                         rectColAmount = New Rectangle(rectColAmount.Left, rectColQty.Top, rectColAmount.Width, 15)
 
                         sLine = "Free Qty"
-                        e.Graphics.DrawString(sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
-                        e.Graphics.DrawString(sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                        Draw_With_Temp_Font(e.Graphics, sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
 
                     End If
 
@@ -938,8 +938,8 @@ Partial Public Class Cls_Print
                         rectColAmount = New Rectangle(rectColAmount.Left, rectColQty.Top, rectColAmount.Width, 15)
 
                         sLine = "Delivered"
-                        e.Graphics.DrawString(sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
-                        e.Graphics.DrawString(sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                        Draw_With_Temp_Font(e.Graphics, sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
                         dDeliveredQty = 0
                     End If
 
