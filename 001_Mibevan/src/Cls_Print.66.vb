@@ -404,8 +404,8 @@ Partial Public Class Cls_Print
                             objRectangleTransQty = New Rectangle(objRectangleTransAmt.Left, objRectangleTransRate.Top, objRectangleTransAmt.Width, 15)
                             objRectangleTransAmt = New Rectangle(objRectangleTransAmt.Left, objRectangleTransQty.Top, objRectangleTransAmt.Width, 15)
                             strOutput = "Free Qty"
-                            e.Graphics.DrawString(strOutput, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
-                            e.Graphics.DrawString(strQty, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
+                            Draw_With_Temp_Font(e.Graphics, strOutput, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                            Draw_With_Temp_Font(e.Graphics, strQty, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
                         End If
                         '--
                         '---LineItemDiscount
@@ -461,8 +461,8 @@ Partial Public Class Cls_Print
                             objRectangleTransQty = New Rectangle(objRectangleTransAmt.Left, objRectangleTransRate.Top, objRectangleTransAmt.Width, 15)
                             objRectangleTransAmt = New Rectangle(objRectangleTransAmt.Left, objRectangleTransQty.Top, objRectangleTransAmt.Width, 15)
                             strOutput = "Delivered"
-                            e.Graphics.DrawString(strOutput, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
-                            e.Graphics.DrawString(strQty, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
+                            Draw_With_Temp_Font(e.Graphics, strOutput, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                            Draw_With_Temp_Font(e.Graphics, strQty, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
                             dblSno = 0
                         End If
                         If Val(dblSno) > 0 Then
