@@ -1256,7 +1256,7 @@ Partial Public Class Cls_Print
 
             End If
             ' When the bill total quantity is 0, neither the Qty nor the Items count is printed,
-            ' and the net total box is drawn at the unchanged top.
+            ' and the net total box goes one row down, below the last total line.
             If Tot_Sales_Qty <> 0 Then
 
                 CurTop = CurTop + CurHeight
@@ -1296,6 +1296,7 @@ Partial Public Class Cls_Print
 
             ' The net total box covers the right 60% of the width less a 5 gap. It sits on the
             ' same two rows as the quantity box on the left.
+            If Tot_Sales_Qty = 0 Then CurTop = CurTop + CurHeight
             recHead = New Rectangle(Pheight - (Pheight * 0.6) + 5, CurTop, (Pheight * 0.6) - 5, CurHeight * 2)
             pen.Color = Color.Gray
             pen.DashStyle = Drawing2D.DashStyle.Solid
