@@ -1067,6 +1067,7 @@ Partial Public Class Cls_Print
             ' 60% minus 5. For example, South 280 gives x 117 and width 163. It is three rows
             ' tall when a weight is shown and two otherwise, so it spans the quantity block
             ' beside it.
+            If Prop_S_TotBillQty = 0 Then North = North + Height
             If Sales_Print_Ini.Print_Tot_Weight = True And Not Prop_S_TotBillWeight = 0 Then
                 rect = New Rectangle(South - (South * 0.6) + 5, North, (South * 0.6) - 5, Height * 3)
             Else
