@@ -64,7 +64,7 @@ Partial Public Class Cls_Print
         Dim ServChrg_Amt As Double, TCS_Amt As Double, Packing_Amt As Double, Freight_Amt As Double, Round_Off As Double, Redeem_Amt As Double
         Dim Bill_Cash_Tender As Double, Bill_Cash_Return As Double
         Dim Total_Qty As Double, ItemRowCount As Integer
-        Dim Sum_Qty As Integer
+        Dim Sum_Qty As Double
         Dim AmountSavedinBill As Double
         Try
             Fill_Printpage_White(sender, e)
@@ -405,7 +405,7 @@ Partial Public Class Cls_Print
                         If Item_Languange <> "" Then
                             ' Prop_Regional_Langauge is used as the font family name for the short
                             ' name.
-                            e.Graphics.DrawString(Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_e.Style), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                            Draw_With_Temp_Font(e.Graphics, Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_e.Style), Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         Else
                             e.Graphics.DrawString(ItemName, Print_e, Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         End If
@@ -422,13 +422,13 @@ Partial Public Class Cls_Print
                     ElseIf TotFreeQty > 0 And BillQty = 0 Then
                         Qty = Format(TotFreeQty, IIf(ItemDec = 0, "#0", "#0." & New String("0", ItemDec)))
                         If Item_Languange <> "" Then
-                            e.Graphics.DrawString(Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                            Draw_With_Temp_Font(e.Graphics, Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         Else
-                            e.Graphics.DrawString(ItemName, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                            Draw_With_Temp_Font(e.Graphics, ItemName, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         End If
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(MRP, Format_AmtWithPaise), New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Next_Row_Col_Rec, Deci_Point1)
-                        e.Graphics.DrawString(Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
-                        e.Graphics.DrawString("Free", New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col4_Rect_Amt, Deci_Point1)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(MRP, Format_AmtWithPaise), New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Next_Row_Col_Rec, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col4_Rect_Amt, Deci_Point1)
                     End If
                     ' An item with both paid and free quantity gets an extra "Free Qty" row under
                     ' it. Its label runs from the left margin to the Qty column.
@@ -440,8 +440,8 @@ Partial Public Class Cls_Print
                         Col3_Rect_Qty = New Rectangle(Col3_Rect_Qty.Left, Col1_Rect_MRP.Top, Col3_Rect_Qty.Width, 15)
                         Col4_Rect_Amt = New Rectangle(Col4_Rect_Amt.Left, Col3_Rect_Qty.Top, Col4_Rect_Amt.Width, 15)
                         CompTitle = "Free Qty"
-                        e.Graphics.DrawString(CompTitle, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
-                        e.Graphics.DrawString(Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, CompTitle, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
                     End If
 
                     ' The discount row is printed only when Print_ItemDiscount is on, but the
@@ -939,7 +939,7 @@ Partial Public Class Cls_Print
 
             If Dv_Cust.Count > 0 Then
                 Line_Top = Line_Top + Alignment_Width
-                If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then CompTitle = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, e.MarginBounds.Width)
+                If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then CompTitle = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, e.MarginBounds.Width) Else CompTitle = String.Empty
                 Col_Rect = New Rectangle(Left_Margin, Line_Top, e.MarginBounds.Width, Alignment_Width)
                 Print_e = New Drawing.Font(Font_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Col_Rect, Deci_Point)
