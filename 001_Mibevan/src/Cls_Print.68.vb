@@ -501,8 +501,8 @@ Partial Public Class Cls_Print
                         Col3_Rect_Qty = New Rectangle(Col3_Rect_Qty.Left, Col1_Rect_MRP.Top, Col3_Rect_Qty.Width, 15)
                         Col4_Rect_Amt = New Rectangle(Col4_Rect_Amt.Left, Col3_Rect_Qty.Top, Col4_Rect_Amt.Width, 15)
                         CompTitle = "Delivered"
-                        e.Graphics.DrawString(CompTitle, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
-                        e.Graphics.DrawString(Qty, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, CompTitle, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
                         DeliveredQty = 0
                     End If
                     If Val(DeliveredQty) > 0 Then
