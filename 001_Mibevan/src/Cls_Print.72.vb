@@ -29,7 +29,7 @@ Partial Public Class Cls_Print
         Dim Bill_Qty As Double, Bill_Free_Qty As Double, Bill_Selling As Double, Bill_Mrp As Double
         Dim Bill_Item_Disc_Perc As Double, Bill_Val As Double, Bill_Nt_Val As Double, Bill_Vat_Amt As Double, Bill_sgst_Amt As Double, Bill_cgst_Amt As Double
         Dim BillDisp_Total As Double = 0, Bill_Val_Tot As Double = 0, Bill_Nt_Val_Tot As Double = 0, Bill_Dis_Tot As Double = 0, Bill_Save_Tot As Double = 0, Bill_Qty_Tot As Double = 0
-        Dim BillDisp_Tot_Nt As Double = 0, PassItem As String = "", PassItem_Tot_Nt_Amt As Long = 0, PassItem_Bal_Qty As String
+        Dim BillDisp_Tot_Nt As Double = 0, PassItem As String = "", PassItem_Tot_Nt_Amt As Double = 0, PassItem_Bal_Qty As String
 
         Dim DelivItem As String = ""
         Dim Bill_Deliv_Qty As Double = 0
@@ -661,7 +661,7 @@ SkipCompTagLine:
                         ' Fields are joined with "-+-" and rows with vbCrLf, and the later
                         ' sections split on the same markers. Neither marker may occur inside an
                         ' item name or offer text, or the fields shift.
-                        DelivItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Prn_Qty, 7)
+                        DelivItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Prn_Qty, 7)
                     End If
                     'CustomeOffer---------------
                     If Bill_SaveDesc <> String.Empty Then
@@ -677,11 +677,9 @@ SkipCompTagLine:
                     If item_is_remind > 0 And item_Remind_qty < Bill_Qty Then
                         Prn_Qty = Format(Val(Bill_Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If PassItem <> String.Empty Then PassItem = PassItem & vbCrLf
-                        PassItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & RSet(Format(Bill_Nt_Val, Format_AmtWithPaise), 7)
+                        PassItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & Format(Bill_Nt_Val, Format_AmtWithPaise).PadLeft(7)
 
-                        ' PassItem_Tot_Nt_Amt is a Long, so each running sum is rounded to a whole
-                        ' number before the next row is added. Two rows of 10.40 give 10, then
-                        ' 20.40 rounded to 20, and the list total prints 20.00.
+                        ' PassItem_Tot_Nt_Amt keeps the running sum of the pass items' net values.
                         PassItem_Tot_Nt_Amt = Val(PassItem_Tot_Nt_Amt) + Val(Bill_Nt_Val)
 
                     End If
@@ -694,10 +692,10 @@ SkipCompTagLine:
                     Prn_Qty = Format(Bill_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                     If CashMemo <> String.Empty Then CashMemo = CashMemo & vbCrLf
-                    CashMemo = CashMemo & LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & RSet(Format(Bill_Val, Format_AmtWithPaise), 8)
+                    CashMemo = CashMemo & LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & Format(Bill_Val, Format_AmtWithPaise).PadLeft(8)
 
-                    If Bill_Item_Disc_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Discount" & "-+-" & RSet(Format(Bill_Item_Disc_Amt, Format_AmtWithPaise), 8)
-                    If Bill_Item_Disc2_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Off Disc" & "-+-" & RSet(Format(Bill_Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                    If Bill_Item_Disc_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Discount" & "-+-" & Format(Bill_Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
+                    If Bill_Item_Disc2_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Off Disc" & "-+-" & Format(Bill_Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
 
                     BillDisp_Tot_Nt += Bill_Val
                 End If
@@ -1349,10 +1347,9 @@ SkipDue:
                     e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 16, FontStyle.Bold), Brushes.Black, Rect_Desc_DeliNote, FSt)
                     Fnt_Ht = New Font(Dis_Font, 8, FontStyle.Regular).Height
 
+                    ' Q moves below the note row only when a note was printed.
+                    Q = Rect_Tmp.Top + Rect_Tmp.Height
                 End If
-                ' Q is taken from Rect_Tmp even when the note is empty, so it then follows the
-                ' last Rect_Tmp set above.
-                Q = Rect_Tmp.Top + Rect_Tmp.Height
 
             End If
 
@@ -1402,7 +1399,7 @@ SkipDue:
                 Rect_Desc = New Rectangle(P, Q, CInt(Billprint_Wid * 0.5), Lin)
                 Rect_Amt = New Rectangle(Rect_Desc.Left + Rect_Desc.Width, Rect_Desc.Top, CInt(Billprint_Wid * 0.33), Lin)
 
-                ' Shows the whole-number sum built in the item loop.
+                ' Shows the sum built in the item loop.
                 Tmp_Str = RSet(Format(PassItem_Tot_Nt_Amt, Format_AmtWithPaise), 10)
                 Fnt_Ht = New Font(Dis_Font, 10, FontStyle.Bold).Height
                 e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 10, FontStyle.Bold), Brushes.Black, Rect_Amt, FEn)
