@@ -513,7 +513,7 @@ Partial Public Class Cls_Print
                         ' separators when printed. A name or offer containing "-+-" or a line
                         ' break would shift the fields, so both separators must stay unchanged on
                         ' both sides.
-                        DeliveredLine = DeliveredLine & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Format(Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Qty, 7)
+                        DeliveredLine = DeliveredLine & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & Format(Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7)
                     End If
                     If Cust_Offer <> String.Empty Then
                         If ItemLine <> String.Empty Then ItemLine += (vbCrLf)
@@ -525,7 +525,7 @@ Partial Public Class Cls_Print
                     If Val(Item_Is_Reminder) > 0 And Val(Item_Reminder_Qty) < Val(BillQty) Then
                         Qty = Format(Val(BillQty), IIf(ItemDec = 0, "#0", "#0." & New String("0", ItemDec)))
                         If PostarrA <> String.Empty Then PostarrA += (vbCrLf)
-                        PostarrA = PostarrA & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 8)
+                        PostarrA = PostarrA & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(8)
                         Sum_Qty = Val(Sum_Qty) + Val(Item_Net_Amt)
                     End If
                 Else
@@ -534,12 +534,12 @@ Partial Public Class Cls_Print
                     ' "Discount" or "Off Disc" lines in the same name/amount shape.
                     Qty = Format(BillQty, IIf(ItemDec = 0, "#0", "#0." & New String("0", ItemDec)))
                     If DisLine <> String.Empty Then DisLine += (vbCrLf)
-                    DisLine = DisLine & ItemName & "-+-" & RSet(Format(TotAmt, Format_AmtWithPaise), 8)
+                    DisLine = DisLine & ItemName & "-+-" & Format(TotAmt, Format_AmtWithPaise).PadLeft(8)
                     If DiscAmt1 <> 0 Then
-                        DisLine = DisLine & vbCrLf & "Discount" & "-+-" & RSet(Format(DiscAmt1, Format_AmtWithPaise), 8)
+                        DisLine = DisLine & vbCrLf & "Discount" & "-+-" & Format(DiscAmt1, Format_AmtWithPaise).PadLeft(8)
                     End If
                     If DiscAmt2 <> 0 Then
-                        DisLine = DisLine & vbCrLf & "Off Disc" & "-+-" & RSet(Format(DiscAmt2, Format_AmtWithPaise), 8)
+                        DisLine = DisLine & vbCrLf & "Off Disc" & "-+-" & Format(DiscAmt2, Format_AmtWithPaise).PadLeft(8)
                     End If
                     TotReturnAmt += TotAmt
                 End If
