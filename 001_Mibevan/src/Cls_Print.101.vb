@@ -889,7 +889,7 @@ Partial Public Class Cls_Print
                         If Val(DeliveredQty) > 0 Then
                             Item_Tax_String = Format(Val(DeliveredQty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If cust_unpaid_Name <> String.Empty Then cust_unpaid_Name = cust_unpaid_Name & vbNewLine
-                            cust_unpaid_Name = cust_unpaid_Name & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Tax_String, 7)
+                            cust_unpaid_Name = cust_unpaid_Name & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Tax_String, 7)
                         End If
                         ' Builds one offer record per line: the line's running count padded to 5,
                         ' the first 20 characters of the offer name and the quantity text, joined
@@ -907,7 +907,7 @@ Partial Public Class Cls_Print
 
                             Item_Tax_String = Format(Val(Item_Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If Pass_String_4 <> "" Then Pass_String_4 = Pass_String_4 & vbCrLf
-                            Pass_String_4 = Pass_String_4 & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            Pass_String_4 = Pass_String_4 & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             Count_Pass = Val(Count_Pass) + Val(Item_Net_Amt)
                         End If
                     Else
@@ -918,9 +918,9 @@ Partial Public Class Cls_Print
                         ' amount only.
                         Item_Tax_String = Format(Item_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If Pass_String_1 <> String.Empty Then Pass_String_1 = Pass_String_1 & vbCrLf
-                        Pass_String_1 = Pass_String_1 & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & RSet(Format(Item_Basic, Format_AmtWithPaise), 8)
-                        If Item_Disc1 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(Item_Disc1, Format_AmtWithPaise), 8)
-                        If Item_Disc2 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Off Disc-+-0-+-0-+-" & RSet(Format(Item_Disc2, Format_AmtWithPaise), 8)
+                        Pass_String_1 = Pass_String_1 & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & Format(Item_Basic, Format_AmtWithPaise).PadLeft(8)
+                        If Item_Disc1 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Discount-+-0-+-0-+-" & Format(Item_Disc1, Format_AmtWithPaise).PadLeft(8)
+                        If Item_Disc2 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Off Disc-+-0-+-0-+-" & Format(Item_Disc2, Format_AmtWithPaise).PadLeft(8)
                         ' Sums the basic amounts of the summary lines. The block after the table
                         ' tests this sum against zero to decide whether to print it.
                         Pass_String_3 = Pass_String_3 + Item_Basic
