@@ -928,7 +928,7 @@ Partial Public Class Cls_Print
                             ' further down. A name or offer text that contains either sequence
                             ' would shift the fields when parsed. Mid plus LSet pads or cuts the
                             ' name to exactly 18 characters.
-                            DelivStr = DelivStr & LSet(Mid(ItName, 1, 18), 18) & "-+-" & RSet(Format(CDbl(NetRate), Format_AmtWithPaise), 7) & "-+-" & RSet(DescStr, 7)
+                            DelivStr = DelivStr & LSet(Mid(ItName, 1, 18), 18) & "-+-" & Format(CDbl(NetRate), Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(DescStr, 7)
                         End If
 
                         'Rem Part Printing....
@@ -945,7 +945,7 @@ Partial Public Class Cls_Print
                         If Val(BominNum) > 0 And Val(ReminQty) < Val(ItQty) Then
                             DescStr = Format(Val(ItQty), IIf(DecPoint = 0, "#0", "#0." & New String("0", DecPoint)))
                             If PassStr <> String.Empty Then PassStr = PassStr & vbCrLf
-                            PassStr = PassStr & LSet(Mid(ItName, 1, 18), 18) & "-+-" & RSet(DescStr, 7) & "-+-" & RSet(Format(CDbl(ItemNetAmt), Format_AmtWithPaise), 7)
+                            PassStr = PassStr & LSet(Mid(ItName, 1, 18), 18) & "-+-" & RSet(DescStr, 7) & "-+-" & Format(CDbl(ItemNetAmt), Format_AmtWithPaise).PadLeft(7)
                             PassBillAmt = Val(PassBillAmt) + Val(ItemNetAmt)
                         End If
 
@@ -960,12 +960,12 @@ Partial Public Class Cls_Print
                         ' the same four-field shape with "0" in the rate and qty fields.
                         DescStr = Format((ItQty), IIf(DecPoint = 0, "#0", "#0." & New String("0", DecPoint)))
                         If RefBillNo <> String.Empty Then RefBillNo = RefBillNo & vbCrLf
-                        RefBillNo = RefBillNo & LSet(Mid(ItName, 1, 18), 18) & "-+-" & RSet(Format(CDbl(NetRate), Format_AmtWithPaise), 7) & "-+-" & RSet(DescStr, 7) & "-+-" & RSet(Format(CDbl(QtyNetAmt), Format_AmtWithPaise), 8)
+                        RefBillNo = RefBillNo & LSet(Mid(ItName, 1, 18), 18) & "-+-" & Format(CDbl(NetRate), Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(DescStr, 7) & "-+-" & Format(CDbl(QtyNetAmt), Format_AmtWithPaise).PadLeft(8)
                         ' The return section below recognises this row only by its name being
                         ' "Discount". The "Off Disc" row does not match that name, so it prints in
                         ' the normal four-column form with a 0 rate and qty.
-                        If ItemDiscAmt <> 0 Then RefBillNo = RefBillNo & vbCrLf & "Discount" & "-+-" & "0" & "-+-" & "0" & "-+-" & RSet(Format(CDbl(ItemDiscAmt), Format_AmtWithPaise), 8)
-                        If OffDiscAmt <> 0 Then RefBillNo = RefBillNo & vbCrLf & "Off Disc" & "-+-" & "0" & "-+-" & "0" & "-+-" & RSet(Format(CDbl(OffDiscAmt), Format_AmtWithPaise), 8)
+                        If ItemDiscAmt <> 0 Then RefBillNo = RefBillNo & vbCrLf & "Discount" & "-+-" & "0" & "-+-" & "0" & "-+-" & Format(CDbl(ItemDiscAmt), Format_AmtWithPaise).PadLeft(8)
+                        If OffDiscAmt <> 0 Then RefBillNo = RefBillNo & vbCrLf & "Off Disc" & "-+-" & "0" & "-+-" & "0" & "-+-" & Format(CDbl(OffDiscAmt), Format_AmtWithPaise).PadLeft(8)
                         ' ReturnAmt adds up Bill_Basic_Amt of the return rows as stored, with no
                         ' change of sign. The Sales line below is BillBasAmt minus this sum.
                         ReturnAmt = ReturnAmt + QtyNetAmt
