@@ -1004,14 +1004,14 @@ Partial Public Class Cls_Print
 
                         Temp_Qty = Format(Item_Qty, IIf(FoC_Dv_Decimal = 0, "#0", "#0." & New String("0"c, FoC_Dv_Decimal)))
                         If Pend_Str <> String.Empty Then Pend_Str = Pend_Str & vbCrLf
-                        Pend_Str = Pend_Str & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                        Pend_Str = Pend_Str & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Item_Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         If Discount_Amt <> 0 Then
-                            Pend_Str = Pend_Str & vbCrLf & "Discount" & "-+-0-+-0-+-" & RSet(Format(Discount_Amt, Format_AmtWithPaise), 8)
+                            Pend_Str = Pend_Str & vbCrLf & "Discount" & "-+-0-+-0-+-" & Format(Discount_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Item_Disc2_Amt <> 0 Then
-                            Pend_Str = Pend_Str & vbCrLf & "Off Disc" & "-+-0-+-0-+-" & RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            Pend_Str = Pend_Str & vbCrLf & "Off Disc" & "-+-0-+-0-+-" & Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         Return_Amt = Return_Amt + Item_Basic_Amt
