@@ -736,7 +736,7 @@ Partial Public Class Cls_Print
                             Del_Qty_Bill = Dv_DelivDtl(i)("Deliv_Qty").ToString
                             Del_Qty_Bill = Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen)))
                             If Str_Deliv <> String.Empty Then Str_Deliv = Str_Deliv & vbCrLf
-                            Str_Deliv = Str_Deliv & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Bil_Selling_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
+                            Str_Deliv = Str_Deliv & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Bil_Selling_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
                         End If
                     End If
 
@@ -851,7 +851,7 @@ Partial Public Class Cls_Print
                             ' Pass lines are packed as "name-+-qty-+-amount", with the name cut to
                             ' 18 characters. The Pass Item List section splits them on "-+-", so
                             ' names must not contain that sequence.
-                            Str_Pass_Item_PBill = Str_Pass_Item_PBill & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(FQty, 7) & "-+-" & RSet(Format(Bil_Net_Amt, Format_AmtWithPaise), 7)
+                            Str_Pass_Item_PBill = Str_Pass_Item_PBill & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(FQty, 7) & "-+-" & Format(Bil_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             Pass_Amount = Val(Pass_Amount) + Val(Bil_Net_Amt)
                         End If
                     Else
