@@ -777,11 +777,9 @@ Partial Public Class Cls_Print
                             Snew = Format(Val(Qty_Delv), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If buffstring <> String.Empty Then buffstring = buffstring & vbCrLf
                             ' Delivered-list record with three "-+-" fields: description,
-                            ' rate, quantity. RSet keeps only the leftmost characters when a
-                            ' value is longer than the width, so a rate of "12345.00" is
-                            ' stored as "12345.0". Text containing "-+-" would shift the
-                            ' fields when the record is split.
-                            buffstring = buffstring & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Format(Rate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Snew, 7)
+                            ' rate, quantity. Text containing "-+-" would shift the fields
+                            ' when the record is split.
+                            buffstring = buffstring & LSet(Mid(Desc, 1, 18), 18) & "-+-" & Format(Rate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Snew, 7)
                         End If
                         If OfferVar <> String.Empty Then
                             If StrBuff_Offer_Eng_Print <> String.Empty Then StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & vbCrLf
@@ -796,7 +794,7 @@ Partial Public Class Cls_Print
                         If Val(Item_isRemind) > 0 And Val(Item_RemindAllow) < Val(Qty) Then
                             Snew = Format(Val(Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If varRemindList <> String.Empty Then varRemindList = varRemindList & vbCrLf
-                            varRemindList = varRemindList & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & RSet(Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise), 7)
+                            varRemindList = varRemindList & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7)
                             ' Prn_Count_total keeps the running sum of the listed net amounts.
                             Prn_Count_total = Val(Prn_Count_total) + Val(Var_S_Namt)
                         End If
@@ -810,9 +808,9 @@ Partial Public Class Cls_Print
                         Snew = Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If Kot <> String.Empty Then Kot = Kot & vbCrLf
 
-                        Kot = Kot & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Format(Rate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Snew, 7) & _
-                        "-+-" & RSet(Format((Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & _
-                        RSet(Format(Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise), 8)
+                        Kot = Kot & LSet(Mid(Desc, 1, 18), 18) & "-+-" & Format(Rate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Snew, 7) & _
+                        "-+-" & Format((Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & _
+                        Format(Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
                         ' Adds the net of each returned line, so with negative return
                         ' quantities the total is negative.
                         BillReturnAmt = BillReturnAmt + Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt)
