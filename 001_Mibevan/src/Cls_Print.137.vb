@@ -1044,23 +1044,23 @@ Partial Public Class Cls_Print
                         If Return_List <> String.Empty Then Return_List = Return_List & vbCrLf
                         If Item_lngShort_Name <> "" Then
                             Return_List = Return_List & "-+-" & LSet(Mid(Item_lngShort_Name, 1, 18), 18) & "-+-" _
-                                & RSet(Format(ItemRate1, Format_AmtWithPaise), 7) & "-+-" _
+                                & Format(ItemRate1, Format_AmtWithPaise).PadLeft(7) & "-+-" _
                                 & RSet(F, 7) & "-+-" _
-                                & RSet(Format(ItemBasic_Amt1, Format_AmtWithPaise), 8)
+                                & Format(ItemBasic_Amt1, Format_AmtWithPaise).PadLeft(8)
                         Else
                             Return_List = Return_List & LSet(Mid(ItemDesc1, 1, 18), 18) & "-+-" _
-                                & "-+-" & RSet(Format(ItemRate1, Format_AmtWithPaise), 7) & "-+-" _
+                                & "-+-" & Format(ItemRate1, Format_AmtWithPaise).PadLeft(7) & "-+-" _
                                 & RSet(F, 7) & "-+-" _
-                                & RSet(Format(ItemBasic_Amt1, Format_AmtWithPaise), 8)
+                                & Format(ItemBasic_Amt1, Format_AmtWithPaise).PadLeft(8)
                         End If
                         'item disc
                         If ItemDisc11 <> 0 Then
                             ' Discount lines fill the name, rate and quantity fields with " ", 0
                             ' and 0 to keep five fields.
-                            Return_List = Return_List & vbCrLf & "Discount-+- -+-0-+-0-+-" & RSet(Format(ItemDisc11, Format_AmtWithPaise), 8)
+                            Return_List = Return_List & vbCrLf & "Discount-+- -+-0-+-0-+-" & Format(ItemDisc11, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If ItemDisc2 <> 0 Then
-                            Return_List = Return_List & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & RSet(Format(ItemDisc2, Format_AmtWithPaise), 8)
+                            Return_List = Return_List & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & Format(ItemDisc2, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         ' Return_Amt sums the basic amounts of return rows. It is subtracted from
