@@ -919,10 +919,10 @@ Partial Public Class Cls_Print
                     ' Each return is stored as name(18)-+-rate(7)-+-qty(7)-+-amount(8), and rows
                     ' are joined with vbCrLf. The returns block splits on exactly these
                     ' separators, so the layout of the two must stay in step.
-                    Print_Return = Print_Return & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(RetailPrice, Format_AmtWithPaise), 7) & "-+-" & RSet(Amount, 7) & "-+-" & RSet(Format(Pp_BasicAmt, Format_AmtWithPaise), 8)
+                    Print_Return = Print_Return & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(RetailPrice, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Amount, 7) & "-+-" & Format(Pp_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                     ' The discount is stored as a four-field record so it splits like an item row.
                     ' Its name field "Discount" is how it is recognised when printed.
-                    If PP_ItemNet <> 0 Then Print_Return = Print_Return & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(PP_ItemNet, Format_AmtWithPaise), 8)
+                    If PP_ItemNet <> 0 Then Print_Return = Print_Return & vbCrLf & "Discount-+-0-+-0-+-" & Format(PP_ItemNet, Format_AmtWithPaise).PadLeft(8)
 
                     ' Sums the basic amounts of zero- and negative-quantity rows. A non-zero sum
                     ' is what turns on the returns block after the items.
