@@ -2023,8 +2023,8 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_rate, sFormat)
                         printFont = New Font(FontName, 8, FontStyle.Regular)
                     End If
+                    PCX_Top = rArea.Top + rArea.Height
                 End If
-                PCX_Top = rArea.Top + rArea.Height
             End If
 
             'PASS DETAILS
