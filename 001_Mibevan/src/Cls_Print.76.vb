@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
         Dim StrCustofferlist As String = String.Empty
         Dim OffStr As String = String.Empty
         Dim PassItemStr As String = String.Empty
-        Dim RefDec As Integer, RefRemind As Integer, TotsalePassitem As Integer = 0
+        Dim RefDec As Integer, RefRemind As Integer, TotsalePassitem As Double = 0
         Dim item_Indx As Integer
         Dim item_sno As Integer, ItemDecimal As Integer, Bill_Dec_Qty As Integer = 0
         Dim Loc_Cust_Offer As String
@@ -589,7 +589,7 @@ Partial Public Class Cls_Print
                                 ' The regional name uses the regional language setting as its font
                                 ' family, at Language_Font_Size, in the style of the base 8-point
                                 ' font.
-                                e.Graphics.DrawString(Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, drawFont.Style), Brushes.Black, rect_Header_2, drawFormat)
+                                Draw_With_Temp_Font(e.Graphics, Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, drawFont.Style), Brushes.Black, rect_Header_2, drawFormat)
                             Else
                                 e.Graphics.DrawString(item_Name, drawFontdesc, Brushes.Black, rect_Header_2, drawFormat)
                             End If
@@ -598,7 +598,7 @@ Partial Public Class Cls_Print
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
                                 ' MRP always prints bold, whatever the column's FontBold setting.
-                                e.Graphics.DrawString(Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
+                                Draw_With_Temp_Font(e.Graphics, Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
                             End If
                             e.Graphics.DrawString(L_Qty, drawFontQty, Brushes.Black, rect_Header_4, drawFormat1)
                             e.Graphics.DrawString(Format(D_Amt, Format_AmtWithPaise), drawFontAmt, Brushes.Black, rect_Header_6, drawFormat1)
@@ -611,20 +611,20 @@ Partial Public Class Cls_Print
 
                             L_Qty = Format(D_Free_Qty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0"c, ItemDecimal)))
                             If Loc_item_Lang <> "" Then
-                                e.Graphics.DrawString(Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                                Draw_With_Temp_Font(e.Graphics, Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
                             Else
-                                e.Graphics.DrawString(item_Name, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                                Draw_With_Temp_Font(e.Graphics, item_Name, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(D_rate, Format_AmtWithPaise), New Font(drawFontRate.Name, drawFontRate.Size, FontStyle.Bold), Brushes.Black, rect_Header_3, drawFormat1)
+                                Draw_With_Temp_Font(e.Graphics, Format(D_rate, Format_AmtWithPaise), New Font(drawFontRate.Name, drawFontRate.Size, FontStyle.Bold), Brushes.Black, rect_Header_3, drawFormat1)
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
+                                Draw_With_Temp_Font(e.Graphics, Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
                             End If
 
-                            e.Graphics.DrawString(L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
-                            e.Graphics.DrawString("Free", New Font(drawFontAmt.Name, drawFontAmt.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_6, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(drawFontAmt.Name, drawFontAmt.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_6, drawFormat1)
                         End If
 
                         ' Lines with both paid and free quantity get an extra Free Qty sub-row.
@@ -639,8 +639,8 @@ Partial Public Class Cls_Print
                             rect_Header_6 = New Rectangle(rect_Header_6.Left, rect_Header_4.Top, rect_Header_6.Width, 15)
                             StrHd = "Free Qty"
 
-                            e.Graphics.DrawString(StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
-                            e.Graphics.DrawString(L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                            Draw_With_Temp_Font(e.Graphics, L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
                         End If
 
                         ' The discount sub-row appears only when Print_ItemDiscount is set, but
@@ -715,8 +715,8 @@ Partial Public Class Cls_Print
                             rect_Header_6 = New Rectangle(rect_Header_6.Left, rect_Header_4.Top, rect_Header_6.Width, 15)
                             StrHd = "Delivered"
 
-                            e.Graphics.DrawString(StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
-                            e.Graphics.DrawString(L_Qty, New Font(drawFontQty.Name, drawFontQty.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                            Draw_With_Temp_Font(e.Graphics, L_Qty, New Font(drawFontQty.Name, drawFontQty.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
                             D_Deliv_Qty = 0
                         End If
 
@@ -740,7 +740,7 @@ Partial Public Class Cls_Print
                             If StrCustofferlist <> String.Empty Then
                                 StrCustofferlist = StrCustofferlist & vbCrLf
                             End If
-                            StrCustofferlist = StrCustofferlist & LSet(item_sno, 5) & "-+-" & Mid(Loc_Cust_Offer, 1, 20) & "-+-" & RSet(L_Qty, 7)
+                            StrCustofferlist = StrCustofferlist & LSet(item_sno, 5) & "-+-" & Mid(Loc_Cust_Offer, 1, 20) & "-+-" & RSet(Format(D_Qty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0"c, ItemDecimal))), 7)
                         End If
                         ' A line goes into the pass item list when the item's remind flag is
                         ' positive and the billed quantity is greater than its remind quantity.
@@ -750,9 +750,8 @@ Partial Public Class Cls_Print
                                 PassItemStr = PassItemStr & vbCrLf
                             End If
                             PassItemStr = PassItemStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(L_Qty, 7) & "-+-" & RSet(Format(D_Net_Amt, Format_AmtWithPaise), 7)
-                            ' TotsalePassitem is an Integer, so each addition rounds to whole
-                            ' units with halves going to even. A first net amount of 12.50 adds
-                            ' 12.
+                            ' TotsalePassitem keeps paise, so a first net amount of 12.50 adds
+                            ' 12.50.
                             TotsalePassitem = Val(TotsalePassitem) + Val(D_Net_Amt)
                         End If
 
@@ -1216,6 +1215,7 @@ Partial Public Class Cls_Print
                 TX = TX + Ht
                 ' Mid limits the text to WX characters, which are counted as characters, not
                 ' pixels.
+                StrHd = String.Empty
                 If Dv_Cust(0)("Cust_Id").ToString() <> String.Empty Then StrHd = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString(), 1, WX)
                 rect_Header_1 = New Rectangle(STX, TX, WX, Ht)
                 drawFont = New Font(Font_Name, 8, FontStyle.Bold)
@@ -1584,7 +1584,7 @@ Partial Public Class Cls_Print
                     TX = TX + Ht
                     Prt = Split(PageItemStr(I), "-+-")
                     ' The third field is the line's net amount; it prints in the Amt column. The
-                    ' total under the list is the whole-number TotsalePassitem.
+                    ' total under the list is TotsalePassitem.
                     item_Name = Trim(Prt(0)) : L_Qty = Trim(Prt(1)) : D_rate = Trim(Prt(2))
 
                     rect_Header_2 = New Rectangle(STX, TX, WX * 0.5, Ht)
