@@ -22,7 +22,7 @@ Partial Public Class Cls_Print
         Dim Item_RemindQty As Integer
         Dim Prnt_Item_Str As String
         Dim Pass_Item_Str As String
-        Dim Pass_Item_Amt As Integer
+        Dim Pass_Item_Amt As Double
         Dim CRow As Integer
         Dim Item_Offer As String
 
@@ -1695,8 +1695,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Prnt_Str, Font_Name, Brushes.Black, Rpt_Rectangle_Rate, Stringformat_header)
                     Font_Name = New Font(TName, 8, FontStyle.Regular)
 
+                    Top = Rectangle1.Top + Rectangle1.Height
                 End If
-                Top = Rectangle1.Top + Rectangle1.Height
             End If
 
             If Pass_Item_Str <> String.Empty Then
