@@ -20,8 +20,9 @@ Partial Public Class Cls_Print
         ' Nothing as equal to "", so the emptiness checks work and the first record gets no
         ' leading line break.
         Dim Str1, Str_Item, StrCustOffer, StrNoRemind, StrCmpItem As String
-        ' TotCompFree is an Integer, so amounts added to it are rounded to whole numbers.
-        Dim GstItemSrno, CmpSrno, TotCompFree As Integer
+        ' TotCompFree is a Double, so the paise in the amounts added to it are kept.
+        Dim GstItemSrno, CmpSrno As Integer
+        Dim TotCompFree As Double
         Dim Sale_SalesMan_ID As String = String.Empty
         Dim ItemPk As Integer
         Dim Str3 As String
@@ -794,17 +795,14 @@ Partial Public Class Cls_Print
 
                         If Offer_Str <> String.Empty Then
                             If StrCustOffer <> String.Empty Then StrCustOffer = StrCustOffer & vbNewLine
-                            ' The BillQty field takes Str_Item as last set for this row. That is
-                            ' the sold quantity, or the free or delivered quantity text when those
-                            ' sub-lines were built above.
-                            StrCustOffer = StrCustOffer & LSet(CStr(TotalSno), 5) & "-+-" & Mid(Offer_Str, 1, 20) & "-+-" & RSet(Str_Item, 7)
+                            ' The BillQty field takes the billed quantity, formatted with the
+                            ' item's decimals.
+                            StrCustOffer = StrCustOffer & LSet(CStr(TotalSno), 5) & "-+-" & Mid(Offer_Str, 1, 20) & "-+-" & RSet(Format(OriginalQty, IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int))), 7)
                         End If
 
                         ' Pass items are sale rows where GstItemSrno (item_is_remind) is positive
-                        ' and the quantity exceeds CmpSrno (item_remind_qty). TotCompFree is an
-                        ' Integer, so each sum is rounded to a whole number by banker's rounding.
-                        ' For example, 0 + 25.50 stores 26, then 26 + 10.50 = 36.5 stores 36. The
-                        ' total under the Pass Item List can therefore differ from the sum of the
+                        ' and the quantity exceeds CmpSrno (item_remind_qty). TotCompFree is a
+                        ' Double, so the total under the Pass Item List keeps the paise of the
                         ' amounts listed above it.
                         If Val(GstItemSrno) > 0 And Val(CmpSrno) < Val(OriginalQty) Then
                             Str_Item = Format(Val(OriginalQty), IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
@@ -1562,7 +1560,7 @@ Partial Public Class Cls_Print
                 ' remaining width, and BillQty follows.
                 RectName = New Rectangle(Left_Start, Top_Start, 40, LineItem_Height)
                 RectQty = New Rectangle(RectName.Left + RectName.Width, RectName.Top, (e.MarginBounds.Width - 40) * 0.7, LineItem_Height)
-                RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectQty.Width, LineItem_Height)
+                RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectName.Width - RectQty.Width, LineItem_Height)
 
                 Str1 = "Sno."
                 e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectName, SF)
@@ -1584,7 +1582,7 @@ Partial Public Class Cls_Print
 
                     RectName = New Rectangle(Left_Start, Top_Start, 40, LineItem_Height)
                     RectQty = New Rectangle(RectName.Left + RectName.Width, RectName.Top, (e.MarginBounds.Width - 40) * 0.7, LineItem_Height)
-                    RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectQty.Width, LineItem_Height)
+                    RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectName.Width - RectQty.Width, LineItem_Height)
 
                     e.Graphics.DrawString(ItemName, printFont, Brushes.Black, RectName, SF)
                     e.Graphics.DrawString(Str_Item, printFont, Brushes.Black, RectQty, SF)
@@ -1767,8 +1765,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectRate, SF)
 
                     printFont = New Font(Default_FontName, 8, FontStyle.Regular)
+                    Top_Start = RectCode.Top + RectCode.Height
                 End If
-                Top_Start = RectCode.Top + RectCode.Height
             End If
 
 
