@@ -884,9 +884,14 @@ Partial Public Class Cls_Print
                     da1 = Split(da(i), "-+-")
 
                     line_str = Trim(da1(0))
-                    itm_Srate = Trim(da1(1))
-                    Str2 = Trim(da1(2))
-                    itm_BasicAmt = Trim(da1(3))
+                    ' Discount and Off Disc records carry only a label and an amount.
+                    If UBound(da1) >= 3 Then
+                        itm_Srate = Trim(da1(1))
+                        Str2 = Trim(da1(2))
+                        itm_BasicAmt = Trim(da1(3))
+                    Else
+                        itm_BasicAmt = Trim(da1(UBound(da1)))
+                    End If
 
                     ' Return rows use a fixed 50/17/13/20 split and ignore the configured item
                     ' column positions.
@@ -894,13 +899,13 @@ Partial Public Class Cls_Print
                     LeftBoxArea2 = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, Page_Width * 0.17, Column_Line_Height)
                     RightBoxArea = New Rectangle(LeftBoxArea2.Left + LeftBoxArea2.Width, LeftBoxArea2.Top, Page_Width * 0.13, Column_Line_Height)
                     RightBoxArea1 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width * 0.2, Column_Line_Height)
-                    If Trim(line_str).ToUpper <> Trim("Discount").ToUpper Then
+                    If UBound(da1) >= 3 And Trim(line_str).ToUpper <> Trim("Discount").ToUpper Then
                         e.Graphics.DrawString(line_str, PrintFont_Line1, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                         e.Graphics.DrawString(Format(Val(itm_Srate), ModCommon_Variables.Format_AmtWithPaise), PrintFont_Line2, System.Drawing.Brushes.Black, LeftBoxArea2, strFormat1)
                         e.Graphics.DrawString(Str2, PrintFont_Line3, System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
                         e.Graphics.DrawString(Format(Val(itm_BasicAmt), ModCommon_Variables.Format_AmtWithPaise), PrintFont_Line_Amt, System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
                     Else
-                        Str = "Discount"
+                        Str = line_str
                         e.Graphics.DrawString(Str, PrintFont_Line1, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                         e.Graphics.DrawString(Format(Val(itm_BasicAmt), ModCommon_Variables.Format_AmtWithPaise), PrintFont_Line_Amt, System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
                     End If
@@ -1320,6 +1325,7 @@ Partial Public Class Cls_Print
             ' lines each also need their print option and a non-blank value.
             If Dv_Cust.Count > 0 Then
                 Column_Line_2 = Column_Line_2 + Column_Line_Height
+                Str = ""
                 If Dv_Cust.Item(0)("Cust_Id").ToString <> String.Empty Then Str = "Cust ID : " & Mid(Dv_Cust.Item(0)("Cust_Id").ToString, 1, Page_Width)
                 PrintArea = New Rectangle(Column_Line_1, Column_Line_2, Page_Width, Column_Line_Height)
                 printFont = New Font(Font_Name, 8, FontStyle.Bold)
@@ -1671,8 +1677,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, LeftBoxArea2, strFormat)
                     printFont = New Font(Font_Name, 8, FontStyle.Regular)
 
+                    Column_Line_2 = PrintArea.Top + PrintArea.Height
                 End If
-                Column_Line_2 = PrintArea.Top + PrintArea.Height
             End If
 
             If Total_Pass_Bills <> String.Empty Then
