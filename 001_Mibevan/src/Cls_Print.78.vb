@@ -808,9 +808,8 @@ Partial Public Class Cls_Print
 
                             If Cust_Offer_Strg <> String.Empty Then Cust_Offer_Strg = Cust_Offer_Strg & vbCrLf
 
-                            ' Item_Qty here holds whatever was last formatted for this line. That
-                            ' is the billed qty, the free qty, or the prefixed delivery text.
-                            Cust_Offer_Strg = Cust_Offer_Strg & LSet(CStr(CRow), 5) & "-+-" & Mid(Item_Offer, 1, 20) & "-+-" & RSet(Item_Qty, 7)
+                            ' The qty field is the billed qty, formatted with the item's decimals.
+                            Cust_Offer_Strg = Cust_Offer_Strg & LSet(CStr(CRow), 5) & "-+-" & Mid(Item_Offer, 1, 20) & "-+-" & RSet(Format(Billed_Item, IIf(Item_DecimalPlace = 0, "#0", "#0." & New String("0", Item_DecimalPlace))), 7)
                         End If
 
                         ' A line goes to the pass list when its item has the reminder flag and the
