@@ -817,11 +817,11 @@ Partial Public Class Cls_Print
                             Remind_msg = Remind_msg & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Str2, 7)
                         End If
 
-                        ' Offer record: itm_Cnt as Sno (5), the offer text cut to 20, and Str2 as
-                        ' last formatted above.
+                        ' Offer record: itm_Cnt as Sno (5), the offer text cut to 20, and the
+                        ' billed quantity.
                         If itm_Offer <> String.Empty Then
                             If Total_New_Bills <> String.Empty Then Total_New_Bills = Total_New_Bills & vbCrLf
-                            Total_New_Bills = Total_New_Bills & LSet(CStr(itm_Cnt), 5) & "-+-" & Mid(itm_Offer, 1, 20) & "-+-" & RSet(Str2, 7)
+                            Total_New_Bills = Total_New_Bills & LSet(CStr(itm_Cnt), 5) & "-+-" & Mid(itm_Offer, 1, 20) & "-+-" & RSet(Format(itm_Qty, IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno))), 7)
                         End If
 
                         ' An item goes on the pass list when item_is_remind is above 0 and the
