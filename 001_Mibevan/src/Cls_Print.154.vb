@@ -898,9 +898,9 @@ Partial Public Class Cls_Print
 
                     If CustOffer <> String.Empty Then
                         If Print_CusOff <> String.Empty Then Print_CusOff &= vbCrLf
-                        ' The offer line is keyed by the running row number, padded to 5. Amount
-                        ' is whatever quantity text was formatted last for this row.
-                        Print_CusOff = Print_CusOff & LSet(Tot_Item, 5) & "-+-" & Mid(CustOffer, 1, 20) & "-+-" & RSet(Amount, 7)
+                        ' The offer line is keyed by the running row number, padded to 5, and
+                        ' carries the billed quantity.
+                        Print_CusOff = Print_CusOff & LSet(Tot_Item, 5) & "-+-" & Mid(CustOffer, 1, 20) & "-+-" & RSet(Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                     End If
 
                     ' A reminder line is added when the item is flagged and the sold quantity
