@@ -1367,7 +1367,7 @@ Partial Public Class Cls_Print
 
                 rect_Header_2 = New Rectangle(STX, TX, 40, Ht)
                 rect_Header_4 = New Rectangle(rect_Header_2.Left + rect_Header_2.Width, rect_Header_2.Top, (WX - 40) * 0.7, Ht)
-                rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_4.Width, Ht)
+                rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_2.Width - rect_Header_4.Width, Ht)
                 StrHd = "Sno."
                 e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_2, drawFormat)
                 StrHd = "Customer Offer List"
@@ -1385,7 +1385,7 @@ Partial Public Class Cls_Print
 
                     rect_Header_2 = New Rectangle(STX, TX, 40, Ht)
                     rect_Header_4 = New Rectangle(rect_Header_2.Left + rect_Header_2.Width, rect_Header_2.Top, (WX - 40) * 0.7, Ht)
-                    rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_4.Width, Ht)
+                    rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_2.Width - rect_Header_4.Width, Ht)
 
                     e.Graphics.DrawString(item_Name, drawFont, Brushes.Black, rect_Header_2, drawFormat)
                     e.Graphics.DrawString(L_Qty, drawFont, Brushes.Black, rect_Header_4, drawFormat)
