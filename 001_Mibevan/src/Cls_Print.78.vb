@@ -1466,7 +1466,7 @@ Partial Public Class Cls_Print
                 ' starting at 208.
                 Rpt_Rectangle_Center = New Rectangle(Left, Top, 40, Font_CompName)
                 Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Center.Left + Rpt_Rectangle_Center.Width, Rpt_Rectangle_Center.Top, ((LeftMargin - 40) * 0.7), Font_CompName)
-                Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Qty.Width, Font_CompName)
+                Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Center.Width - Rpt_Rectangle_Qty.Width, Font_CompName)
 
                 Prnt_Str = "Sno."
                 e.Graphics.DrawString(Prnt_Str, Font_Name, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
@@ -1497,7 +1497,7 @@ Partial Public Class Cls_Print
 
                     Rpt_Rectangle_Center = New Rectangle(Left, Top, 40, Font_CompName)
                     Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Center.Left + Rpt_Rectangle_Center.Width, Rpt_Rectangle_Center.Top, ((LeftMargin - 40) * 0.7), Font_CompName)
-                    Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Qty.Width, Font_CompName)
+                    Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Center.Width - Rpt_Rectangle_Qty.Width, Font_CompName)
 
                     e.Graphics.DrawString(Item_Desc, Font_Name, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                     e.Graphics.DrawString(Item_Qty, Font_Name, Brushes.Black, Rpt_Rectangle_Qty, Stringformat_header)
