@@ -1487,7 +1487,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(registrationPen1, PrintArea)
                 LeftBoxArea = New Rectangle(Column_Line_1, Column_Line_2, 40, Column_Line_Height)
                 RightBoxArea = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, (Page_Width - 40) * 0.7, Column_Line_Height)
-                LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - RightBoxArea.Width, Column_Line_Height)
+                LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - LeftBoxArea.Width - RightBoxArea.Width, Column_Line_Height)
                 Str = "Sno."
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                 Str = "Customer Offer List"
@@ -1507,7 +1507,7 @@ Partial Public Class Cls_Print
 
                     LeftBoxArea = New Rectangle(Column_Line_1, Column_Line_2, 40, Column_Line_Height)
                     RightBoxArea = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, (Page_Width - 40) * 0.7, Column_Line_Height)
-                    LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - RightBoxArea.Width, Column_Line_Height)
+                    LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - LeftBoxArea.Width - RightBoxArea.Width, Column_Line_Height)
 
                     e.Graphics.DrawString(line_str, printFont, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                     e.Graphics.DrawString(Str2, printFont, System.Drawing.Brushes.Black, RightBoxArea, strFormat)
