@@ -1580,7 +1580,7 @@ Partial Public Class Cls_Print
                 ' to the offer name. The quantity takes the rest.
                 rowRect1_1 = New Rectangle(Padding_X1, Padding_Y1, 40, Padding_Height1)
                 rowRect1_4 = New Rectangle(rowRect1_1.Left + rowRect1_1.Width, rowRect1_1.Top, CInt((e.MarginBounds.Width - 40) * 0.7), Padding_Height1)
-                rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_4.Width, Padding_Height1)
+                rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_1.Width - rowRect1_4.Width, Padding_Height1)
                 Tmp_String = "Sno."
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
                 Tmp_String = "Customer Offer List"
@@ -1602,7 +1602,7 @@ Partial Public Class Cls_Print
                     Tmp_String = Trim(DArr(2))
                     rowRect1_1 = New Rectangle(Padding_X1, Padding_Y1, 40, Padding_Height1)
                     rowRect1_4 = New Rectangle(rowRect1_1.Left + rowRect1_1.Width, rowRect1_1.Top, CInt((e.MarginBounds.Width - 40) * 0.7), Padding_Height1)
-                    rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_4.Width, Padding_Height1)
+                    rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_1.Width - rowRect1_4.Width, Padding_Height1)
 
                     e.Graphics.DrawString(Item_Name, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
                     e.Graphics.DrawString(Item_Tax_String, Ft_company_Font, Brushes.Black, rowRect1_4, Format_Left)
