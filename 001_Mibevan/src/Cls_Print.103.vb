@@ -1564,7 +1564,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(drawPen, rectBox)
                 rectNetItem = New Rectangle(xPos, yPos, 40, RowRestLine)
                 rectNetRate = New Rectangle(rectNetItem.Left + rectNetItem.Width, rectNetItem.Top, (q - 40) * 0.7, RowRestLine)
-                rectNetQty = New Rectangle(rectNetRate.Left + rectNetRate.Width, rectNetRate.Top, q - rectNetRate.Width, RowRestLine)
+                rectNetQty = New Rectangle(rectNetRate.Left + rectNetRate.Width, rectNetRate.Top, q - rectNetItem.Width - rectNetRate.Width, RowRestLine)
                 TmpStr = "Sno."
                 e.Graphics.DrawString(TmpStr, drawFont, Brushes.Black, rectNetItem, sf)
                 TmpStr = "Customer Offer List"
@@ -1583,7 +1583,7 @@ Partial Public Class Cls_Print
                     DescLangStr = Trim(FormLine(0)) : DescStr = Trim(FormLine(1)) : TmpStr = Trim(FormLine(2))
                     rectNetItem = New Rectangle(xPos, yPos, 40, RowRestLine)
                     rectNetRate = New Rectangle(rectNetItem.Left + rectNetItem.Width, rectNetItem.Top, (q - 40) * 0.7, RowRestLine)
-                    rectNetQty = New Rectangle(rectNetRate.Left + rectNetRate.Width, rectNetRate.Top, q - rectNetRate.Width, RowRestLine)
+                    rectNetQty = New Rectangle(rectNetRate.Left + rectNetRate.Width, rectNetRate.Top, q - rectNetItem.Width - rectNetRate.Width, RowRestLine)
 
                     e.Graphics.DrawString(DescLangStr, drawFont, Brushes.Black, rectNetItem, sf)
                     e.Graphics.DrawString((DescStr), drawFont, Brushes.Black, rectNetRate, sf)
