@@ -1673,7 +1673,7 @@ Partial Public Class Cls_Print
                 ' The Sno column is a fixed 40 wide. The offer text takes 70% of what is left and
                 ' the quantity gets the rest.
                 rect5 = New Rectangle(rect4.Left + rect4.Width, rect4.Top, (x_Pos - 40) * 0.7, Inc)
-                rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect5.Width, Inc)
+                rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect4.Width - rect5.Width, Inc)
 
                 Title = "Sno."
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect4, StrfmtCT)
@@ -1698,7 +1698,7 @@ Partial Public Class Cls_Print
 
                     rect4 = New Rectangle(x1, y1, 40, Inc)
                     rect5 = New Rectangle(rect4.Left + rect4.Width, rect4.Top, (x_Pos - 40) * 0.7, Inc)
-                    rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect5.Width, Inc)
+                    rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect4.Width - rect5.Width, Inc)
 
                     e.Graphics.DrawString(Item_Name, strFont_P, Brushes.Black, rect4, StrfmtCT)
                     e.Graphics.DrawString(FQty, strFont_P, Brushes.Black, rect5, StrfmtCT)
