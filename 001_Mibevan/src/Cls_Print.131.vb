@@ -1422,7 +1422,7 @@ Partial Public Class Cls_Print
                 ' are drawn.
                 Column_Head_Rect_Desc = New Rectangle(West, North, 40, Height)
                 Column_Head_Rect_Qty = New Rectangle(Column_Head_Rect_Desc.Left + Column_Head_Rect_Desc.Width, Column_Head_Rect_Desc.Top, (South - 40) * 0.7, Height)
-                Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Qty.Width, Height)
+                Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Desc.Width - Column_Head_Rect_Qty.Width, Height)
 
                 Msg = "Sno."
                 e.Graphics.DrawString(Msg, NewFont, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
@@ -1443,7 +1443,7 @@ Partial Public Class Cls_Print
 
                     Column_Head_Rect_Desc = New Rectangle(West, North, 40, Height)
                     Column_Head_Rect_Qty = New Rectangle(Column_Head_Rect_Desc.Left + Column_Head_Rect_Desc.Width, Column_Head_Rect_Desc.Top, (South - 40) * 0.7, Height)
-                    Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Qty.Width, Height)
+                    Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Desc.Width - Column_Head_Rect_Qty.Width, Height)
 
                     e.Graphics.DrawString(Desc, NewFont, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                     e.Graphics.DrawString(Snew, NewFont, Brushes.Black, Column_Head_Rect_Qty, StrFormat)
