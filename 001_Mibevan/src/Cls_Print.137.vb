@@ -1837,7 +1837,7 @@ Partial Public Class Cls_Print
                 ' The serial column is a fixed 40 px, and the offer text takes 70 % of the rest.
                 rBox_item_desc = New Rectangle(PCX_Left, PCX_Top, 40, Buf_Height)
                 rBox_item_qty = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, (w - 40) * 0.7, Buf_Height)
-                rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_qty.Width, Buf_Height)
+                rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_desc.Width - rBox_item_qty.Width, Buf_Height)
 
                 C = "Sno."
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
@@ -1857,7 +1857,7 @@ Partial Public Class Cls_Print
                     C = Trim(dval3(2))
                     rBox_item_desc = New Rectangle(PCX_Left, PCX_Top, 40, Buf_Height)
                     rBox_item_qty = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, (w - 40) * 0.7, Buf_Height)
-                    rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_qty.Width, Buf_Height)
+                    rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_desc.Width - rBox_item_qty.Width, Buf_Height)
                     e.Graphics.DrawString(ItemDesc1, printFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                     e.Graphics.DrawString(F, printFont, System.Drawing.Brushes.Black, rBox_item_qty, sFormat)
                     e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_rate, sFormat)
