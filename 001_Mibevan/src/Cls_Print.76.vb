@@ -1544,8 +1544,8 @@ Partial Public Class Cls_Print
                     drawFont = New Font(Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_3, drawFormat)
                     drawFont = New Font(Font_Name, 8, FontStyle.Regular)
+                    TX = rect_Header_1.Top + rect_Header_1.Height
                 End If
-                TX = rect_Header_1.Top + rect_Header_1.Height
             End If
 
             If PassItemStr <> String.Empty Then
