@@ -1770,8 +1770,8 @@ Partial Public Class Cls_Print
                     Ft_company_Font = New Font(FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_2, Format_Left)
                     Ft_company_Font = New Font(FontName, 8, FontStyle.Regular)
+                    Padding_Y1 = Rect_Object_1.Top + Rect_Object_1.Height
                 End If
-                Padding_Y1 = Rect_Object_1.Top + Rect_Object_1.Height
             End If
 
             ' The pass list ends with a row holding Count_Pass, the summed net amounts of the
