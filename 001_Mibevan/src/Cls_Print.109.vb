@@ -1606,8 +1606,8 @@ Partial Public Class Cls_Print
                     ff_Head = New Font(Print_Font, 14, FontStyle.Bold)
                     e.Graphics.DrawString(titl, ff_Head, Brushes.Black, rec_Qty, formatLeft)
                     ff_Head = New Font(Print_Font, 9, FontStyle.Regular)
+                    CurTop = recHead.Top + recHead.Height
                 End If
-                CurTop = recHead.Top + recHead.Height
             End If
 
             ff_Head = New Font(Print_Font, 9, FontStyle.Bold)
