@@ -1884,8 +1884,8 @@ Partial Public Class Cls_Print
                     strFont_P = New Font(Def_Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect3, StrfmtCT)
                     strFont_P = New Font(Def_Font_Name, 8, FontStyle.Regular)
+                    y1 = rect1.Top + rect1.Height
                 End If
-                y1 = rect1.Top + rect1.Height
             End If
             'Pass Item List
             If Str_Pass_Item_PBill <> String.Empty Then
