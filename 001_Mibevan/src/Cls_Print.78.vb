@@ -674,7 +674,7 @@ Partial Public Class Cls_Print
                                 ' The regional name uses Prop_Regional_Langauge as the font family
                                 ' and Language_Font_Size. It takes the style of the shared 8pt
                                 ' font, not the ini item font.
-                                e.Graphics.DrawString(Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Tmp_Font.Style), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Tmp_Font.Style), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             Else
                                 e.Graphics.DrawString(Item_Desc, Tmp_Font_Item, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             End If
@@ -690,14 +690,14 @@ Partial Public Class Cls_Print
                         ElseIf FOC_Item > 0 And Billed_Item = 0 Then
                             Item_Qty = Format(FOC_Item, IIf(Item_DecimalPlace = 0, "#0", "#0." & New String("0", Item_DecimalPlace)))
                             If Item_Lang_Desc <> "" Then
-                                e.Graphics.DrawString(Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             Else
-                                e.Graphics.DrawString(Item_Desc, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                                Draw_With_Temp_Font(e.Graphics, Item_Desc, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             End If
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(TMpVal1, Format_AmtWithPaise), New Font(Tmp_Font_Rate.Name, Tmp_Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Rate, Stringformat_Rightside)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Tmpval2, Format_AmtWithPaise), New Font(Tmp_Font_MRP.Name, Tmp_Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_MRP, Stringformat_Rightside)
-                            e.Graphics.DrawString(Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
-                            e.Graphics.DrawString("Free", New Font(Tmp_Font_Amt.Name, Tmp_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(TMpVal1, Format_AmtWithPaise), New Font(Tmp_Font_Rate.Name, Tmp_Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Rate, Stringformat_Rightside)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Tmpval2, Format_AmtWithPaise), New Font(Tmp_Font_MRP.Name, Tmp_Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_MRP, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Tmp_Font_Amt.Name, Tmp_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
                             '-----
                         End If
 
@@ -711,9 +711,9 @@ Partial Public Class Cls_Print
                             Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Qty.Left, Rpt_Rectangle_Rate.Top, Rpt_Rectangle_Qty.Width, 15)
                             Rpt_Rectangle_Amt = New Rectangle(Rpt_Rectangle_Amt.Left, Rpt_Rectangle_Qty.Top, Rpt_Rectangle_Amt.Width, 15)
                             Prnt_Str = "Free Qty"
-                            e.Graphics.DrawString(Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                            Draw_With_Temp_Font(e.Graphics, Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
 
-                            e.Graphics.DrawString(Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
 
                         End If
                         '-----
@@ -785,9 +785,9 @@ Partial Public Class Cls_Print
                             Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Qty.Left, Rpt_Rectangle_Rate.Top, Rpt_Rectangle_Qty.Width, 15)
                             Rpt_Rectangle_Amt = New Rectangle(Rpt_Rectangle_Amt.Left, Rpt_Rectangle_Qty.Top, Rpt_Rectangle_Amt.Width, 15)
                             Prnt_Str = "Delivered"
-                            e.Graphics.DrawString(Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                            Draw_With_Temp_Font(e.Graphics, Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
 
-                            e.Graphics.DrawString(Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
 
                             Deliv_Qty = 0
                         End If
