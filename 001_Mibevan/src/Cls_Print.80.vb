@@ -550,7 +550,7 @@ Partial Public Class Cls_Print
                         ' figures go on the second line.
                         RectName = New Rectangle(Left_Start, Top_Start, e.MarginBounds.Width, LineItem_Height)
                         If RegLang <> "" Then
-                            e.Graphics.DrawString(RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
+                            Draw_With_Temp_Font(e.Graphics, RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
                         Else
                             e.Graphics.DrawString(ItemName, StrFont, Brushes.Black, RectName, SF)
                         End If
@@ -660,7 +660,7 @@ Partial Public Class Cls_Print
                         If OriginalQty > 0 Then
 
                             If RegLang <> "" Then
-                                e.Graphics.DrawString(RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
+                                Draw_With_Temp_Font(e.Graphics, RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
                             Else
                                 e.Graphics.DrawString(ItemName, StrFont, Brushes.Black, RectName, SF)
                             End If
@@ -677,15 +677,15 @@ Partial Public Class Cls_Print
                             Str_Item = Format(FreeQty, IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
 
                             If RegLang <> "" Then
-                                e.Graphics.DrawString(RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, RectName, SF)
+                                Draw_With_Temp_Font(e.Graphics, RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, RectName, SF)
                             Else
-                                e.Graphics.DrawString(ItemName, New Font(StrFont.Name, StrFont.Size, FontStyle.Bold), Brushes.Black, RectName, SF)
+                                Draw_With_Temp_Font(e.Graphics, ItemName, New Font(StrFont.Name, StrFont.Size, FontStyle.Bold), Brushes.Black, RectName, SF)
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Selling, Format_AmtWithPaise), New Font(RateFont.Name, RateFont.Size, FontStyle.Bold), Brushes.Black, RectRate, SFR)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Mrp, Format_AmtWithPaise), New Font(MRPFont.Name, MRPFont.Size, FontStyle.Bold), Brushes.Black, RectMRP, SFR)
-                            e.Graphics.DrawString(Str_Item, New Font(QtyFont.Name, QtyFont.Size, FontStyle.Bold), Brushes.Black, RectQty, SFR)
-                            e.Graphics.DrawString("Free", New Font(AmtFont.Name, AmtFont.Size + 1, FontStyle.Bold), Brushes.Black, RectAmt, SFR)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Selling, Format_AmtWithPaise), New Font(RateFont.Name, RateFont.Size, FontStyle.Bold), Brushes.Black, RectRate, SFR)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Mrp, Format_AmtWithPaise), New Font(MRPFont.Name, MRPFont.Size, FontStyle.Bold), Brushes.Black, RectMRP, SFR)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item, New Font(QtyFont.Name, QtyFont.Size, FontStyle.Bold), Brushes.Black, RectQty, SFR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(AmtFont.Name, AmtFont.Size + 1, FontStyle.Bold), Brushes.Black, RectAmt, SFR)
 
                         End If
 
@@ -704,8 +704,8 @@ Partial Public Class Cls_Print
                             RectAmt = New Rectangle(RectAmt.Left, RectQty.Top, RectAmt.Width, 15)
                             Str1 = "Free Qty"
 
-                            e.Graphics.DrawString(Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
-                            e.Graphics.DrawString(Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
+                            Draw_With_Temp_Font(e.Graphics, Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
 
                         End If
                         '''"""""""""""""""""""""""""""//discount
@@ -776,8 +776,8 @@ Partial Public Class Cls_Print
                             RectAmt = New Rectangle(RectAmt.Left, RectQty.Top, RectAmt.Width, 15)
                             Str1 = "Delivered"
 
-                            e.Graphics.DrawString(Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
-                            e.Graphics.DrawString(Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
+                            Draw_With_Temp_Font(e.Graphics, Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
                             Deliv_Qty = 0
                         End If
 
