@@ -561,7 +561,7 @@ Partial Public Class Cls_Print
                         ' The name row spans the full width and prints the regional name when one
                         ' was chosen.
                         If Lang_Name <> "" Then
-                            e.Graphics.DrawString(Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, prn_Area, strFormat)
+                            Draw_With_Temp_Font(e.Graphics, Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, prn_Area, strFormat)
                         Else
                             e.Graphics.DrawString(line_str, PrintFont_Line1, System.Drawing.Brushes.Black, prn_Area, strFormat)
                         End If
@@ -672,7 +672,7 @@ Partial Public Class Cls_Print
 
                         If itm_Qty > 0 Then
                             If Lang_Name <> "" Then
-                                e.Graphics.DrawString(Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             Else
                                 e.Graphics.DrawString(line_str, PrintFont_Line1, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             End If
@@ -694,14 +694,14 @@ Partial Public Class Cls_Print
                             Str2 = Format(itm_FreeQty, IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
 
                             If Lang_Name <> "" Then
-                                e.Graphics.DrawString(Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             Else
-                                e.Graphics.DrawString(line_str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                                Draw_With_Temp_Font(e.Graphics, line_str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             End If
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line2.Name, PrintFont_Line2.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea2, strFormat1)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(itm_Mrp, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line3.Name, PrintFont_Line3.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea3, strFormat1)
-                            e.Graphics.DrawString(Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
-                            e.Graphics.DrawString("Free", New Font(PrintFont_Line_Amt.Name, PrintFont_Line_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line2.Name, PrintFont_Line2.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea2, strFormat1)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(itm_Mrp, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line3.Name, PrintFont_Line3.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea3, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(PrintFont_Line_Amt.Name, PrintFont_Line_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
 
                         End If
 
@@ -720,8 +720,8 @@ Partial Public Class Cls_Print
                             RightBoxArea = New Rectangle(RightBoxArea.Left, LeftBoxArea2.Top, RightBoxArea.Width, 15)
                             RightBoxArea1 = New Rectangle(RightBoxArea1.Left, RightBoxArea.Top, RightBoxArea1.Width, 15)
                             Str = "Free Qty"
-                            e.Graphics.DrawString(Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
-                            e.Graphics.DrawString(Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                            Draw_With_Temp_Font(e.Graphics, Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
                         End If
 
                         ' The discount amount goes into TA_sales whether or not Print_ItemDiscount
@@ -802,8 +802,8 @@ Partial Public Class Cls_Print
                             RightBoxArea = New Rectangle(RightBoxArea.Left, LeftBoxArea2.Top, RightBoxArea.Width, 15)
                             RightBoxArea1 = New Rectangle(RightBoxArea1.Left, RightBoxArea.Top, RightBoxArea1.Width, 15)
                             Str = "Delivered"
-                            e.Graphics.DrawString(Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
-                            e.Graphics.DrawString(Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                            Draw_With_Temp_Font(e.Graphics, Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
                             Pro_FreeQty = 0
                         End If
 
