@@ -748,7 +748,7 @@ Partial Public Class Cls_Print
                         If Item_Qty > 0 Then
                             Get_Mtr_N_Qty_Data(Item_Tax_String, Item_Mtr_String, Item_Meter, Item_Qty, Item_ML_Conf)
                             If Item_Lang_Name <> "" Then
-                                e.Graphics.DrawString(Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Ft_company_Font.Style), Brushes.Black, rowRect1_1, Format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Ft_company_Font.Style), Brushes.Black, rowRect1_1, Format_Left)
                             Else
                                 e.Graphics.DrawString(Item_Name, Ft_NameDetail_Font, Brushes.Black, rowRect1_1, Format_Left)
                             End If
@@ -773,20 +773,20 @@ Partial Public Class Cls_Print
                             Item_Tax_String = Format(Ds_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             Get_Mtr_N_Qty_Data(Item_Tax_String, Item_Mtr_String, Item_Meter, Ds_Qty, Item_ML_Conf)
                             If Item_Lang_Name <> "" Then
-                                e.Graphics.DrawString(Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New Font(Ft_Rate_Font.Name, Ft_Rate_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_2, Format_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New Font(Ft_Rate_Font.Name, Ft_Rate_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_2, Format_Right)
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Mrp_Rate, Format_AmtWithPaise), New Font(ft_MRP_Font.Name, ft_MRP_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_3, Format_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Mrp_Rate, Format_AmtWithPaise), New Font(ft_MRP_Font.Name, ft_MRP_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_3, Format_Right)
                             End If
                             e.Graphics.DrawString(Item_Mtr_String, ft_Qty_Font, Brushes.Black, Rect_Object_5, Format_Right)
-                            e.Graphics.DrawString(Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
-                            e.Graphics.DrawString("Free", New Font(Ft_Amt_Font.Name, Ft_Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_5, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Ft_Amt_Font.Name, Ft_Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_5, Format_Right)
                             Total_Saved = Total_Saved + (Ds_Qty * Item_Rate)
 
                         End If
@@ -804,9 +804,9 @@ Partial Public Class Cls_Print
 
 
                             Tmp_String = "Free Qty"
-                            e.Graphics.DrawString(Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                            Draw_With_Temp_Font(e.Graphics, Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
 
-                            e.Graphics.DrawString(Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
 
 
                             Total_Saved = Total_Saved + (Ds_Qty * Item_Rate)
@@ -876,8 +876,8 @@ Partial Public Class Cls_Print
 
 
                             Tmp_String = "Delivered"
-                            e.Graphics.DrawString(Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
-                            e.Graphics.DrawString(Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                            Draw_With_Temp_Font(e.Graphics, Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
                             DeliveredQty = 0
                         End If
 
