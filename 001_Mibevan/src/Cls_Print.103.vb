@@ -696,7 +696,7 @@ Partial Public Class Cls_Print
 
                             ' Prop_Regional_Langauge is used as a font family name here, with the
                             ' configured language size and the item font's style.
-                            e.Graphics.DrawString(ItemDescStr, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, ItemNameFont.Style), Brushes.Black, rectFullName, sf)
+                            Draw_With_Temp_Font(e.Graphics, ItemDescStr, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, ItemNameFont.Style), Brushes.Black, rectFullName, sf)
                         Else
                             e.Graphics.DrawString(ItemDescStr, ItemNameFont, Brushes.Black, rectFullName, sf)
                         End If
@@ -798,7 +798,7 @@ Partial Public Class Cls_Print
                         End With
                         If ItQty > 0 Then
                             If DescLangStr <> "" Then
-                                e.Graphics.DrawString(DescLangStr, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, ItemNameFont.Style), Brushes.Black, rectFixed, sf)
+                                Draw_With_Temp_Font(e.Graphics, DescLangStr, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, ItemNameFont.Style), Brushes.Black, rectFixed, sf)
                             Else
                                 e.Graphics.DrawString(ItName, ItemNameFont, Brushes.Black, rectFixed, sf)
                             End If
@@ -816,15 +816,15 @@ Partial Public Class Cls_Print
 
                             DescStr = Format((FreeQty), IIf(DecPoint = 0, "#0", "#0." & New String("0", DecPoint)))
                             If DescLangStr <> "" Then
-                                e.Graphics.DrawString(DescLangStr, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rectFixed, sf)
+                                Draw_With_Temp_Font(e.Graphics, DescLangStr, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rectFixed, sf)
                             Else
-                                e.Graphics.DrawString(ItName, New Font(ItemNameFont.Name, ItemNameFont.Size, FontStyle.Bold), Brushes.Black, rectFixed, sf)
+                                Draw_With_Temp_Font(e.Graphics, ItName, New Font(ItemNameFont.Name, ItemNameFont.Size, FontStyle.Bold), Brushes.Black, rectFixed, sf)
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(CDbl(NetRate), Format_AmtWithPaise), New Font(ItmRateFont.Name, ItmRateFont.Size, FontStyle.Bold), Brushes.Black, rectNetRate, sfRight)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(CDbl(MRPRate), Format_AmtWithPaise), New Font(ItmMRPFont.Name, ItmMRPFont.Size, FontStyle.Bold), Brushes.Black, rectMRPitem, sfRight)
-                            e.Graphics.DrawString(DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size, FontStyle.Bold), Brushes.Black, rectMRPQty, sfRight)
-                            e.Graphics.DrawString("Free", New Font(ItmAmtFont.Name, ItmAmtFont.Size + 1, FontStyle.Bold), Brushes.Black, rectNetAmt, sfRight)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(CDbl(NetRate), Format_AmtWithPaise), New Font(ItmRateFont.Name, ItmRateFont.Size, FontStyle.Bold), Brushes.Black, rectNetRate, sfRight)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(CDbl(MRPRate), Format_AmtWithPaise), New Font(ItmMRPFont.Name, ItmMRPFont.Size, FontStyle.Bold), Brushes.Black, rectMRPitem, sfRight)
+                            Draw_With_Temp_Font(e.Graphics, DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size, FontStyle.Bold), Brushes.Black, rectMRPQty, sfRight)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(ItmAmtFont.Name, ItmAmtFont.Size + 1, FontStyle.Bold), Brushes.Black, rectNetAmt, sfRight)
                         End If
 
 
@@ -845,8 +845,8 @@ Partial Public Class Cls_Print
 
                             Str1 = "Free Qty"
 
-                            e.Graphics.DrawString(Str1, New Font(ItemNameFont.Name, ItemNameFont.Size + 1, FontStyle.Bold), Brushes.Black, rectFixed, sf)
-                            e.Graphics.DrawString(DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size + 1, FontStyle.Bold), Brushes.Black, rectMRPQty, sfRight)
+                            Draw_With_Temp_Font(e.Graphics, Str1, New Font(ItemNameFont.Name, ItemNameFont.Size + 1, FontStyle.Bold), Brushes.Black, rectFixed, sf)
+                            Draw_With_Temp_Font(e.Graphics, DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size + 1, FontStyle.Bold), Brushes.Black, rectMRPQty, sfRight)
 
                         End If
 
@@ -865,7 +865,7 @@ Partial Public Class Cls_Print
                                 Str1 = "Discount"
                                 If ItemDiscPerc <> 0 Then Str1 = Str1 & " " & Format(CDbl(ItemDiscPerc), "#0.00") & " %"
                                 e.Graphics.DrawString(Str1, ItemNameFont, Brushes.Black, rectFixed, sf)
-                                e.Graphics.DrawString(Format(CDbl(ItemDiscAmt), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
+                                Draw_With_Temp_Font(e.Graphics, Format(CDbl(ItemDiscAmt), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                             End If
                             ' The item discount is added to SavedAmt even when Print_ItemDiscount
                             ' hides its row.
@@ -882,7 +882,7 @@ Partial Public Class Cls_Print
                                 rectNetAmt = New Rectangle(rectNetAmt.Left, rectMRPQty.Top, rectNetAmt.Width, 15)
                                 Str1 = "Offer Dis"
                                 e.Graphics.DrawString(Str1, ItemNameFont, Brushes.Black, rectFixed, sf)
-                                e.Graphics.DrawString(Format(CDbl(OffDiscAmt), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
+                                Draw_With_Temp_Font(e.Graphics, Format(CDbl(OffDiscAmt), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                             End If
                             ' The offer discount is added to SavedAmt whether or not its row is
                             ' printed.
@@ -898,7 +898,7 @@ Partial Public Class Cls_Print
                             rectNetAmt = New Rectangle(rectNetAmt.Left, rectMRPQty.Top, rectNetAmt.Width, 15)
                             Str1 = "Exchange Dis"
                             e.Graphics.DrawString(Str1, ItemNameFont, Brushes.Black, rectFixed, sf)
-                            e.Graphics.DrawString(Format(CDbl(ItemExchAmt), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
+                            Draw_With_Temp_Font(e.Graphics, Format(CDbl(ItemExchAmt), Format_AmtWithPaise), New Font(ItmAmtFont.Name, ItmAmtFont.Size, FontStyle.Regular), Brushes.Black, rectNetAmt, sfRight)
                         End If
 
                         'Printing Delivery Qty............
@@ -914,8 +914,8 @@ Partial Public Class Cls_Print
                             rectNetAmt = New Rectangle(rectNetAmt.Left, rectMRPQty.Top, rectNetAmt.Width, 15)
 
                             Str1 = "Delivered"
-                            e.Graphics.DrawString(Str1, New Font(ItemNameFont.Name, ItemNameFont.Size + 1, FontStyle.Bold), Brushes.Black, rectFixed, sf)
-                            e.Graphics.DrawString(DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size + 1, FontStyle.Bold), Brushes.Black, rectMRPQty, sfRight)
+                            Draw_With_Temp_Font(e.Graphics, Str1, New Font(ItemNameFont.Name, ItemNameFont.Size + 1, FontStyle.Bold), Brushes.Black, rectFixed, sf)
+                            Draw_With_Temp_Font(e.Graphics, DescStr, New Font(ItmQtyFont.Name, ItmQtyFont.Size + 1, FontStyle.Bold), Brushes.Black, rectMRPQty, sfRight)
                             DelQty = 0
                         End If
 
