@@ -828,7 +828,7 @@ Partial Public Class Cls_Print
                         ' column, one point larger.
                         If Item_Qty > 0 Then
                             If Lang_Desc <> "" Then
-                                e.Graphics.DrawString(Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
                             Else
                                 e.Graphics.DrawString(Item_Name, ff_DetDesc, Brushes.Black, rec_Desc, formatLeft)
                             End If
@@ -851,21 +851,21 @@ Partial Public Class Cls_Print
                             Temp_Qty = Format(Item_FoC_Qty, IIf(FoC_Dv_Decimal = 0, "#0", "#0." & New String("0"c, FoC_Dv_Decimal)))
 
                             If Lang_Desc <> "" Then
-                                e.Graphics.DrawString(Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(ff_DetDesc.Name, ff_DetDesc.Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(ff_DetDesc.Name, ff_DetDesc.Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Selling, Format_AmtWithPaise), New Font(ff_DetRate.Name, ff_DetRate.Size, FontStyle.Bold), Brushes.Black, rec_Rate, formatRight)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Selling, Format_AmtWithPaise), New Font(ff_DetRate.Name, ff_DetRate.Size, FontStyle.Bold), Brushes.Black, rec_Rate, formatRight)
                             End If
 
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Mrp, Format_AmtWithPaise), New Font(ff_DetMrp.Name, ff_DetMrp.Size, FontStyle.Bold), Brushes.Black, rec_Mrp, formatRight)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Mrp, Format_AmtWithPaise), New Font(ff_DetMrp.Name, ff_DetMrp.Size, FontStyle.Bold), Brushes.Black, rec_Mrp, formatRight)
                             End If
 
-                            e.Graphics.DrawString(Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
-                            e.Graphics.DrawString("Free", New Font(ff_DetDispAmt.Name, ff_DetDispAmt.Size + 1, FontStyle.Bold), Brushes.Black, rec_Value, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(ff_DetDispAmt.Name, ff_DetDispAmt.Size + 1, FontStyle.Bold), Brushes.Black, rec_Value, formatRight)
 
                         End If
 
@@ -885,10 +885,10 @@ Partial Public Class Cls_Print
                             rec_Value = New Rectangle(rec_Value.Left, rec_Qty.Top, rec_Value.Width, 15)
 
                             titl = "Free Qty"
-                            e.Graphics.DrawString(titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                            Draw_With_Temp_Font(e.Graphics, titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
 
 
-                            e.Graphics.DrawString(Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
 
                         End If
 
@@ -968,9 +968,9 @@ Partial Public Class Cls_Print
 
                             titl = "Delivered"
 
-                            e.Graphics.DrawString(titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                            Draw_With_Temp_Font(e.Graphics, titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
 
-                            e.Graphics.DrawString(Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
 
                             ' Cleared once the delivered line is printed, so the check below does
                             ' not handle the same quantity again. Without a configured prefix, the
