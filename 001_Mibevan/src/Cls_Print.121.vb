@@ -797,7 +797,7 @@ Partial Public Class Cls_Print
                         If Bil_Qty > 0 Then
                             e.Graphics.DrawString(Hsn, strFont_P, Brushes.Black, rect2, StrfmtCT)
                             If Str_Item_Lang <> "" Then
-                                e.Graphics.DrawString(Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, strFont_P.Style), Brushes.Black, rect4, StrfmtCT)
+                                Draw_With_Temp_Font(e.Graphics, Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, strFont_P.Style), Brushes.Black, rect4, StrfmtCT)
                             Else
                                 e.Graphics.DrawString(Item_Name, strFont_Des, Brushes.Black, rect4, StrfmtCT)
                             End If
@@ -819,17 +819,17 @@ Partial Public Class Cls_Print
 
                             FQty = Format(Bil_Free_Qty, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen)))
                             If Str_Item_Lang <> "" Then
-                                e.Graphics.DrawString(Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
+                                Draw_With_Temp_Font(e.Graphics, Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(strFont_Des.Name, strFont_Des.Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(strFont_Des.Name, strFont_Des.Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
                             End If
-                            e.Graphics.DrawString(Format(Bil_Selling_Rate, Format_AmtWithPaise), New Font(strFont_Rate.Name, strFont_Rate.Size, FontStyle.Bold), Brushes.Black, rect5, StrfmtLT)
+                            Draw_With_Temp_Font(e.Graphics, Format(Bil_Selling_Rate, Format_AmtWithPaise), New Font(strFont_Rate.Name, strFont_Rate.Size, FontStyle.Bold), Brushes.Black, rect5, StrfmtLT)
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Bil_MRP, Format_AmtWithPaise), New Font(strFont_MRP.Name, strFont_MRP.Size, FontStyle.Bold), Brushes.Black, rect3, StrfmtLT)
+                                Draw_With_Temp_Font(e.Graphics, Format(Bil_MRP, Format_AmtWithPaise), New Font(strFont_MRP.Name, strFont_MRP.Size, FontStyle.Bold), Brushes.Black, rect3, StrfmtLT)
                             End If
                             e.Graphics.DrawString(bill_vat_perc, strFont_P, Brushes.Black, rect7, StrfmtLT)
-                            e.Graphics.DrawString(FQty, New Font(strFont_Qty.Name, strFont_Qty.Size, FontStyle.Bold), Brushes.Black, rect6, StrfmtLT)
-                            e.Graphics.DrawString("Free", New Font(strFont_Free.Name, strFont_Free.Size + 1, FontStyle.Bold), Brushes.Black, rect8, StrfmtLT)
+                            Draw_With_Temp_Font(e.Graphics, FQty, New Font(strFont_Qty.Name, strFont_Qty.Size, FontStyle.Bold), Brushes.Black, rect6, StrfmtLT)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(strFont_Free.Name, strFont_Free.Size + 1, FontStyle.Bold), Brushes.Black, rect8, StrfmtLT)
 
                         End If
 
