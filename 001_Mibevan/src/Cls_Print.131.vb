@@ -588,7 +588,7 @@ Partial Public Class Cls_Print
                         Column_Head_Rect_Desc = New Rectangle(West, North, South, Height)
 
                         If ItemShrtCode <> "" Then
-                            e.Graphics.DrawString(ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                         Else
                             e.Graphics.DrawString(Desc, Prn_Newfont_Desc, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                         End If
@@ -695,7 +695,7 @@ Partial Public Class Cls_Print
                         If Qty > 0 Then
 
                             If ItemShrtCode <> "" Then
-                                e.Graphics.DrawString(ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             Else
                                 e.Graphics.DrawString(Desc, Prn_Newfont_Desc, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             End If
@@ -712,14 +712,14 @@ Partial Public Class Cls_Print
                         ElseIf Qty_Free > 0 And Qty = 0 Then
                             Snew = Format(Qty_Free, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If ItemShrtCode <> "" Then
-                                e.Graphics.DrawString(ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             Else
-                                e.Graphics.DrawString(Desc, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Desc, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             End If
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Rate, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_Rate.Name, Prn_Newfont_Rate.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Rate, StrFormatRight)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(MRP, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_MRP.Name, Prn_Newfont_MRP.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_MRP, StrFormatRight)
-                            e.Graphics.DrawString(Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
-                            e.Graphics.DrawString("Free", New Font(Prn_Newfont_Amt.Name, Prn_Newfont_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Rate, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_Rate.Name, Prn_Newfont_Rate.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Rate, StrFormatRight)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(MRP, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_MRP.Name, Prn_Newfont_MRP.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_MRP, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Prn_Newfont_Amt.Name, Prn_Newfont_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
 
                         End If
 
@@ -737,8 +737,8 @@ Partial Public Class Cls_Print
                             Column_Head_Rect_Amt = New Rectangle(Column_Head_Rect_Amt.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Amt.Width, 15)
 
                             Msg = "Free Qty"
-                            e.Graphics.DrawString(Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
-                            e.Graphics.DrawString(Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
                         End If
 
                         If Not Var_S_Exchange_Amt = 0 Then
@@ -769,8 +769,8 @@ Partial Public Class Cls_Print
                             Column_Head_Rect_Amt = New Rectangle(Column_Head_Rect_Amt.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Amt.Width, 15)
 
                             Msg = "Delivered"
-                            e.Graphics.DrawString(Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
-                            e.Graphics.DrawString(Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
                             Qty_Delv = 0
                         End If
                         If Val(Qty_Delv) > 0 Then
