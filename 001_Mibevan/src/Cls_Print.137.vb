@@ -857,19 +857,19 @@ Partial Public Class Cls_Print
                                 PCX_Top = rBox_item_desc.Top + rBox_item_desc.Height
                                 If Imei_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Imei # " & Imei_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Imei # " & Imei_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                                 If Battery_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Battery # " & Battery_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Battery # " & Battery_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                                 If Charger_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Charger # " & Charger_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Charger # " & Charger_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                                 If Serial_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Serial # " & Serial_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Serial # " & Serial_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                             End If
 
