@@ -884,8 +884,8 @@ Partial Public Class Cls_Print
                         Pt6_Qty = New Rectangle(Pt6_Qty.Left, Pt6_Rate.Top, Pt6_Qty.Width, 15)
                         Pt6_Amt = New Rectangle(Pt6_Amt.Left, Pt6_Qty.Top, Pt6_Amt.Width, 15)
                         Print_Text_Title = "Delivered"
-                        e.Graphics.DrawString(Print_Text_Title, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
-                        e.Graphics.DrawString(Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
+                        Draw_With_Temp_Font(e.Graphics, Print_Text_Title, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
+                        Draw_With_Temp_Font(e.Graphics, Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
                         Pp_ItemsDelivered = 0
                     End If
 
