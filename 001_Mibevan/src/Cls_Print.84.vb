@@ -721,12 +721,9 @@ Partial Public Class Cls_Print
 
                         If bil_Customer_Offer <> String.Empty Then
                             If customeroffdtl <> String.Empty Then customeroffdtl = customeroffdtl & vbCrLf
-                            ' At this point Value holds the last quantity text formatted for this
-                            ' row. That is the paid quantity, the free quantity when a free line
-                            ' printed, or the prefixed delivery text when the Delivered line
-                            ' printed. P_Count becomes the Sno column of the Customer Offers
-                            ' section.
-                            customeroffdtl = customeroffdtl & LSet(P_Count, 5) & "-+-" & Mid(bil_Customer_Offer, 1, 20) & "-+-" & RSet(Value, 7)
+                            ' The quantity field is the billed quantity. P_Count becomes the Sno
+                            ' column of the Customer Offers section.
+                            customeroffdtl = customeroffdtl & LSet(P_Count, 5) & "-+-" & Mid(bil_Customer_Offer, 1, 20) & "-+-" & RSet(Format(Item_Qty, IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal))), 7)
                         End If
 
                         ' A row goes to the Pass Item list when the item is flagged for reminders
@@ -1550,8 +1547,8 @@ Partial Public Class Cls_Print
                     F1 = New Font(Dtl_Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect_Dtl_Rate, Align_Format)
                     F1 = New Font(Dtl_Font_Name, 8, FontStyle.Regular)
+                    PrintY_Start = Rect_Inner_Box.Top + Rect_Inner_Box.Height
                 End If
-                PrintY_Start = Rect_Inner_Box.Top + Rect_Inner_Box.Height
             End If
 
             '--pass Item 
