@@ -22,6 +22,7 @@ Partial Public Class Cls_Print
         Dim Str_Itm_Code As Long
         Dim Str_Item_ID As String
         Dim Str_Item_Nickname As String
+        Dim Str_Itm_Name_Rec As String
         Dim Int_Line_Count As Integer
         Dim Str_Itm_Name As String
         Dim Num_MRP As Double
@@ -528,8 +529,9 @@ Partial Public Class Cls_Print
                     End If
                     ' The name and nickname are cleared once the full-width name line is drawn.
                     ' Every later use of Str_Itm_Name in this pass of the loop therefore sees an
-                    ' empty string: the description cell in the figures row, the delivered list
-                    ' record and the pass item record.
+                    ' empty string: the description cell in the figures row. The delivered list
+                    ' record and the pass item record use the copy in Str_Itm_Name_Rec.
+                    Str_Itm_Name_Rec = Str_Itm_Name
                     Str_Item_Nickname = ""
                     Str_Itm_Name = ""
                     Y = Y + lineheight
@@ -752,7 +754,7 @@ Partial Public Class Cls_Print
                         ' separator, so no field may contain it.
                         Str_Qty = Format(Val(Num_Val_Deliv), IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize)))
                         If Str_DeliveredItems <> String.Empty Then Str_DeliveredItems = Str_DeliveredItems & vbCrLf
-                        Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name, 1, 18), 18) & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
+                        Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
                     End If
 
                     ' Str_Qty here holds whatever was formatted last in this pass of the loop: the
@@ -773,7 +775,7 @@ Partial Public Class Cls_Print
                         If Str_RemindString1 <> String.Empty Then Str_RemindString1 = Str_RemindString1 & vbCrLf
 
                         Str_RemindString1 = Str_RemindString1 _
-                             & LSet(Mid(Str_Itm_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Num_NetAmt, Format_AmtWithPaise), 7)
+                             & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Num_NetAmt, Format_AmtWithPaise), 7)
 
                         ' Int_Cur_Amt_Loyalty keeps the running sum of the listed net amounts.
                         ' For example 0 + 12.50 gives 12.50, and 12.50 + 10.75 then gives 23.25.
@@ -1259,6 +1261,7 @@ Partial Public Class Cls_Print
             '----------------- Print Cust Address
             If Dv_Cust.Count > 0 Then
                 Y = Y + lineheight
+                Str_PrnString = ""
                 If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then
                     ' pageWidth is a pixel width used here as a character count, so the text is
                     ' hardly ever shortened; the rectangle limits what shows.
