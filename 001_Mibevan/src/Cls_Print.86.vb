@@ -757,15 +757,12 @@ Partial Public Class Cls_Print
                         Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
                     End If
 
-                    ' Str_Qty here holds whatever was formatted last in this pass of the loop: the
-                    ' sold quantity, the free quantity, or the delivered text with its prefix.
-                    ' Moving this block up or down changes what the BillQty column of the offer
-                    ' list shows.
+                    ' The BillQty column of the offer list takes the sold quantity.
                     If Str_CustOfferRemindString <> String.Empty Then
                         If Str_LineString1 <> String.Empty Then Str_LineString1 = Str_LineString1 & vbCrLf
                         Str_LineString1 = Str_LineString1 _
                              & LSet(Int_Line_Count, 5) _
-                             & "-+-" & Mid(Str_CustOfferRemindString, 1, 20) & "-+-" & RSet(Str_Qty, 7)
+                             & "-+-" & Mid(Str_CustOfferRemindString, 1, 20) & "-+-" & RSet(Format(Num_Qty, IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize))), 7)
                     End If
 
                     ' Reminder items are listed only when the sold quantity is greater than
