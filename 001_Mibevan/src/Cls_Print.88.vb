@@ -688,10 +688,7 @@ Partial Public Class Cls_Print
                     RSet(Qty, 7)
                     End If
 
-                    ' Qty here holds whatever was formatted last for this row. That is the
-                    ' sold quantity, or the free quantity when FreeQty > 0, or the delivered
-                    ' quantity (with the prefix when one is set) when a delivery line was
-                    ' built above. The offer list prints this value as BillQty.
+                    ' The offer list prints the sold quantity as BillQty.
                     If offer_text <> String.Empty Then
                         If Offer_Text_Bills <> String.Empty Then Offer_Text_Bills = Offer_Text_Bills & vbCrLf
                         ' LSet pads the serial to 5 characters, and the offer text is cut to
@@ -699,7 +696,7 @@ Partial Public Class Cls_Print
                         Offer_Text_Bills = Offer_Text_Bills &
                     LSet(LineItemCount, 5) & "-+-" &
                             Mid(offer_text, 1, 20) & "-+-" &
-                                   RSet(Qty, 7)
+                                   RSet(Format(ItemQty, IIf(item_decimal = 0, "#0", "#0." & New String("0", item_decimal))), 7)
                     End If
 
                     ' An item goes on the pass list when it has the reminder flag and the sold
