@@ -551,7 +551,7 @@ Partial Public Class Cls_Print
                         If ShortName <> "" Then
                             ' The regional short name uses Prop_Regional_Langauge as the font
                             ' family at Language_Font_Size, not the description column font.
-                            e.Graphics.DrawString(ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, itemfont.Style), Brushes.Black, Rect_Amt10, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, itemfont.Style), Brushes.Black, Rect_Amt10, StrFormat)
                         Else
                             e.Graphics.DrawString(ItemName, Rect_Amt10_tmp, Brushes.Black, Rect_Amt10, StrFormat)
                         End If
@@ -572,20 +572,20 @@ Partial Public Class Cls_Print
                         Qty = Format(FreeQty, IIf(item_decimal = 0, "#0", "#0." & New String("0", item_decimal)))
 
                         If ShortName <> "" Then
-                            e.Graphics.DrawString(ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
                         Else
-                            e.Graphics.DrawString(ItemName, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ItemName, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(SellingRate, Format_AmtWithPaise), New Drawing.Font(rect_rate_tmp.Name, rect_rate_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Format(SellingRate, Format_AmtWithPaise), New Drawing.Font(rect_rate_tmp.Name, rect_rate_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StrFormatRight)
                         End If
 
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(MrpRate, Format_AmtWithPaise), New Drawing.Font(rect_mrp_tmp.Name, rect_mrp_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Format(MrpRate, Format_AmtWithPaise), New Drawing.Font(rect_mrp_tmp.Name, rect_mrp_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, StrFormatRight)
                         End If
 
-                        e.Graphics.DrawString(Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
-                        e.Graphics.DrawString("Free", New Drawing.Font(rect_amt_tmp.Name, rect_amt_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Drawing.Font(rect_amt_tmp.Name, rect_amt_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, StrFormatRight)
                     End If
 
                     ' When a row has both sold and free quantities, the free quantity goes on
@@ -601,8 +601,8 @@ Partial Public Class Cls_Print
                         REct_Qty = New Rectangle(REct_Qty.Left, Rect_Rate.Top, REct_Qty.Width, 15)
                         Rect_Amt = New Rectangle(Rect_Amt.Left, REct_Qty.Top, Rect_Amt.Width, 15)
                         PrintText = "Free Qty"
-                        e.Graphics.DrawString(PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
-                        e.Graphics.DrawString(Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
 
                     End If
 
@@ -669,8 +669,8 @@ Partial Public Class Cls_Print
                         REct_Qty = New Rectangle(REct_Qty.Left, Rect_Rate.Top, REct_Qty.Width, 15)
                         Rect_Amt = New Rectangle(Rect_Amt.Left, REct_Qty.Top, Rect_Amt.Width, 15)
                         PrintText = "Delivered"
-                        e.Graphics.DrawString(PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
-                        e.Graphics.DrawString(Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
                         DeliveredQty = 0
                     End If
 
@@ -1539,9 +1539,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Rate, StrFormat)
                     itemfont = New Font("Times New Roman", 8, FontStyle.Regular)
 
+                    Top = Rect.Top + Rect.Height
                 End If
-
-                Top = Rect.Top + Rect.Height
 
             End If
 
