@@ -908,8 +908,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(msg, printFont, Brushes.Black, rect_Lbl1, sf1)
 
                     printFont = New System.Drawing.Font(FontName, 8.5, FontStyle.Regular)
+                    y1 = rect_Head.Top + rect_Head.Height
                 End If
-                y1 = rect_Head.Top + rect_Head.Height
 
             End If
             ' After the For loop completes, i equals Dv_Dtl.Count, so this test is true on the
