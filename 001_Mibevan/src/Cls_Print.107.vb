@@ -633,8 +633,8 @@ Partial Public Class Cls_Print
                     fHead1 = New Font(LanguageFontName, 8.5, FontStyle.Bold)
                     e.Graphics.DrawString(Str, fHead1, Brushes.Black, Rect5, Format_Left)
                     fHead1 = New Font(LanguageFontName, 8.5, FontStyle.Regular)
+                    Row = Rect.Top + Rect.Height
                 End If
-                Row = Rect.Top + Rect.Height
             End If
             ' When the loop runs to the end, CurDet_Index leaves it at Dv_Dtl.Count, so this test
             ' passes. For example, with 10 detail rows it ends at 10. Resetting More_Page_CurRow
