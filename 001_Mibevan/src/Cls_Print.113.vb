@@ -800,8 +800,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(strTxt, Font_A, Brushes.Black, R20, F_S)
 
                     Font_A = New Font(Font_Family, 8.5, FontStyle.Regular)
+                    D_TopMargin = R.Top + R.Height
                 End If
-                D_TopMargin = R.Top + R.Height
             End If
             ' When the loop finishes normally, J ends one past the last index (Dv_Dtl.Count). That
             ' makes the test below true and resets the resume row to 0 for the next print job.
