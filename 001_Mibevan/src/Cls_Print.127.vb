@@ -1095,8 +1095,8 @@ Partial Public Class Cls_Print
                     F1 = New Font(Font_Name, 8.5, FontStyle.Bold)
                     e.Graphics.DrawString(Print_Content, F1, Brushes.Black, DR5, SF_LC)
                     F1 = New Font(Font_Name, 8.5, FontStyle.Regular)
+                    T_Pos = DR1.Top + DR1.Height
                 End If
-                T_Pos = DR1.Top + DR1.Height
             End If
 
 
