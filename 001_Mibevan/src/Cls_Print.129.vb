@@ -978,8 +978,8 @@ Partial Public Class Cls_Print
                     font = New Font(PrintFont_Name, 8.5, FontStyle.Bold)
                     e.Graphics.DrawString(cmp_name, font, Brushes.Black, Rect_Temp_2, LeftAlign)
                     font = New Font(PrintFont_Name, 8.5, FontStyle.Regular)
+                    StartY = Rect_Temp.Top + Rect_Temp.Height
                 End If
-                StartY = Rect_Temp.Top + Rect_Temp.Height
             End If
             More_Page_CurRow = detailidx
             ' After a For loop that runs to the end, detailidx is Dv_Dtl.Count, so this test
