@@ -1391,8 +1391,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Note, sHead_Left_Fmt)
                     Display_Font = New Font(Cur_Font_Name, 8.5, FontStyle.Regular)
 
+                    Y1 = Rect_Print_Cname.Top + Rect_Print_Cname.Height
                 End If
-                Y1 = Rect_Print_Cname.Top + Rect_Print_Cname.Height
             End If
 
 
