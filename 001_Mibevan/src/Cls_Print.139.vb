@@ -1022,9 +1022,9 @@ Partial Public Class Cls_Print
                     Normal_Font = New System.Drawing.Font(Font_Name, 8.5, FontStyle.Bold)
                     e.Graphics.DrawString(Str, Normal_Font, Brushes.Black, recSAmt, sf)
                     Normal_Font = New System.Drawing.Font(Font_Name, 8.5, FontStyle.Regular)
+                    Rowpos = mleft.Top + mleft.Height
                 End If
 
-                Rowpos = mleft.Top + mleft.Height
             End If
 
 
