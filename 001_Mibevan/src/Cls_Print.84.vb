@@ -600,7 +600,7 @@ Partial Public Class Cls_Print
                             If ItmLang <> "" Then
                                 ' F3 is still Verdana Regular here, so regional names print
                                 ' regular at Language_Font_Size.
-                                e.Graphics.DrawString(ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, F3.Style), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                                Draw_With_Temp_Font(e.Graphics, ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, F3.Style), Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             Else
                                 e.Graphics.DrawString(item_name, fntItem_Desc, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             End If
@@ -615,16 +615,16 @@ Partial Public Class Cls_Print
                         ElseIf Item_Free_Qty > 0 And Item_Qty = 0 Then
                             Value = Format(Item_Free_Qty, IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                             If ItmLang <> "" Then
-                                e.Graphics.DrawString(ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                                Draw_With_Temp_Font(e.Graphics, ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             Else
-                                e.Graphics.DrawString(item_name, New Font(fntItem_Desc.Name, fntItem_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                                Draw_With_Temp_Font(e.Graphics, item_name, New Font(fntItem_Desc.Name, fntItem_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New Font(fntItem_Rate.Name, fntItem_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Rate, Align_Format_Right)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Item_Mrp, Format_AmtWithPaise), New Font(fntItem_Mrp.Name, fntItem_Mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Mrp, Align_Format_Right)
-                            e.Graphics.DrawString(Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New Font(fntItem_Rate.Name, fntItem_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Rate, Align_Format_Right)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Item_Mrp, Format_AmtWithPaise), New Font(fntItem_Mrp.Name, fntItem_Mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Mrp, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
 
-                            e.Graphics.DrawString("Free", New Font(fntItem_Amt.Name, fntItem_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(fntItem_Amt.Name, fntItem_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
 
                         End If
 
@@ -641,8 +641,8 @@ Partial Public Class Cls_Print
                             Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Qty.Left, Rect_Dtl_Rate.Top, Rect_Dtl_Qty.Width, 15)
                             Rect_Dtl_Amt = New Rectangle(Rect_Dtl_Amt.Left, Rect_Dtl_Qty.Top, Rect_Dtl_Amt.Width, 15)
                             DataStr = "Free Qty"
-                            e.Graphics.DrawString(DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
-                            e.Graphics.DrawString(Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                            Draw_With_Temp_Font(e.Graphics, Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
                         End If
 
                         If Item_Disc_Amt <> 0 Then
@@ -698,8 +698,8 @@ Partial Public Class Cls_Print
                             Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Qty.Left, Rect_Dtl_Rate.Top, Rect_Dtl_Qty.Width, 15)
                             Rect_Dtl_Amt = New Rectangle(Rect_Dtl_Amt.Left, Rect_Dtl_Qty.Top, Rect_Dtl_Amt.Width, 15)
                             DataStr = "Delivered"
-                            e.Graphics.DrawString(DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
-                            e.Graphics.DrawString(Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                            Draw_With_Temp_Font(e.Graphics, Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
                             ' The delivered quantity is cleared once it prints inline, so the
                             ' check below only collects it for the Home Delivery section when no
                             ' delivery prefix is set. A delivered quantity therefore appears
