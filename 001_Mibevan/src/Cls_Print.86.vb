@@ -523,7 +523,7 @@ Partial Public Class Cls_Print
                     ' The regional name uses the language font size from the ini and the style of
                     ' the current Str_Font.
                     If Str_Item_Nickname <> "" Then
-                        e.Graphics.DrawString(Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_ItemName, strformatLeft)
+                        Draw_With_Temp_Font(e.Graphics, Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_ItemName, strformatLeft)
                     Else
                         e.Graphics.DrawString(Str_Itm_Name, Font_Desc, Brushes.Black, Rect_ItemName, strformatLeft)
                     End If
@@ -635,7 +635,7 @@ Partial Public Class Cls_Print
 
                     If Num_Qty > 0 Then
                         If Str_Item_Nickname <> "" Then
-                            e.Graphics.DrawString(Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_Line_Left, strformatLeft)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_Line_Left, strformatLeft)
                         Else
                             e.Graphics.DrawString(Str_Itm_Name, Font_Desc, Brushes.Black, Rect_Line_Left, strformatLeft)
                         End If
@@ -650,15 +650,15 @@ Partial Public Class Cls_Print
 
                         Str_Qty = Format(Num_FreeQty, IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize)))
                         If Str_Item_Nickname <> "" Then
-                            e.Graphics.DrawString(Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
                         Else
-                            e.Graphics.DrawString(Str_Itm_Name, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                            Draw_With_Temp_Font(e.Graphics, Str_Itm_Name, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
                         End If
-                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Num_Rate, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Mid, strformatRight)
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Num_MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Right, strformatRight)
-                        e.Graphics.DrawString(Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
+                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Num_Rate, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Mid, strformatRight)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Num_MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Right, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
 
-                        e.Graphics.DrawString("Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_CompName, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_CompName, strformatRight)
                     End If
 
                     ' A line with both a sold and a free quantity gets an extra Free Qty row. Its
@@ -672,8 +672,8 @@ Partial Public Class Cls_Print
                         Rect_Line = New Rectangle(Rect_Line.Left, Rect_Line_Mid.Top, Rect_Line.Width, 15)
                         Rect_CompName = New Rectangle(Rect_CompName.Left, Rect_Line.Top, Rect_CompName.Width, 15)
                         Str_PrnString = "Free Qty"
-                        e.Graphics.DrawString(Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
-                        e.Graphics.DrawString(Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                        Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
                     End If
 
                     ' The discount row prints only when Print_ItemDiscount is on, but the discount
@@ -743,8 +743,8 @@ Partial Public Class Cls_Print
                         Rect_Line = New Rectangle(Rect_Line.Left, Rect_Line_Mid.Top, Rect_Line.Width, 15)
                         Rect_CompName = New Rectangle(Rect_CompName.Left, Rect_Line.Top, Rect_CompName.Width, 15)
                         Str_PrnString = "Delivered"
-                        e.Graphics.DrawString(Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
-                        e.Graphics.DrawString(Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                        Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
                         Num_Val_Deliv = 0
                     End If
 
