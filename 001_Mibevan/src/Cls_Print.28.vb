@@ -424,13 +424,15 @@ Partial Public Class Cls_Print
                 Cur_Idx = Dv_Item.Find(Idx)
                 ' Stock days are current batch stock divided by daily usage, shown as a whole
                 ' number. For example, 90 in stock at 7.5 a day gives 12. They are worked out only
-                ' when a usage row exists and the stock is above 0.
+                ' when a usage row exists, the stock is above 0 and the usage is not 0.
+                Dbl_Cur_Stock = 0
+                Dbl_Dorrevik_Days = 0
                 Bat_Index = Dv_Batch.Find(Idx)
                 If Bat_Index >= 0 Then Dbl_Cur_Stock = Val(Dv_Batch(Bat_Index)("Batch_Cur_Stock").ToString() & "")
                 Dorrevik_Index = Dv_Stock_Days.Find(Idx)
                 If Dorrevik_Index >= 0 Then
                     Dbl_Per_Day = Val(Dv_Stock_Days(Dorrevik_Index)("Per_Day").ToString() & "")
-                    If Dbl_Cur_Stock > 0 Then Dbl_Dorrevik_Days = Format(Dbl_Cur_Stock / Dbl_Per_Day, "#0")
+                    If Dbl_Cur_Stock > 0 AndAlso Dbl_Per_Day <> 0 Then Dbl_Dorrevik_Days = Format(Dbl_Cur_Stock / Dbl_Per_Day, "#0")
                 End If
 
                 Item_Dec = Val(Dv_Item(Cur_Idx)("item_decimal").ToString() & "")
