@@ -271,8 +271,8 @@ Partial Public Class Cls_Print
                 Str_Msg = "Phone"
                 Font = New Font(Font_Path, 8, FontStyle.Regular)
                 e.Graphics.DrawString(Str_Msg, Font, Brushes.Black, Rect_Item_HSN, Str_Format_Centre)
+                Rect_Item_Name = New Rectangle(Rect_Item_Name.Left, Rect_Item_Name.Top + Rect_Item_Name.Height, Rect_Item_Name.Width, Rect_Item_Name.Height)
                 If Not Dv_Ship_Adress(0).Item("CustShip_Mobile").ToString = String.Empty Then
-                    Rect_Item_Name = New Rectangle(Rect_Item_Name.Left, Rect_Item_Name.Top + Rect_Item_Name.Height, Rect_Item_Name.Width, Rect_Item_Name.Height)
                     Str_Msg = Dv_Ship_Adress(0).Item("CustShip_Mobile").ToString
                     Font = New Font(Font_Path, 8, FontStyle.Bold)
                     e.Graphics.DrawString(Str_Msg, Font, Brushes.Black, Rect_Item_Name, Str_Format_Centre)
@@ -656,7 +656,7 @@ Partial Public Class Cls_Print
                     ' A non-zero cess adds an extra row under its rate. Additional cess shows on
                     ' that row only when the cess itself is non-zero.
                     If Not Val(Dv_TaxSum(ind)("Bill_Cess_Amt") & "") = 0 Then
-                        Rect_Item_HSN = New Rectangle(0, C_Top, CInt(Page_Width * 0.15), Col)
+                        Rect_Item_HSN = New Rectangle(Rect_Item_SNo.Left, C_Top, CInt(Rect_Item_SNo.Width * 0.15), Col)
                         Rect_Item_Name = New Rectangle(Rect_Item_HSN.Left + Rect_Item_HSN.Width, C_Top, CInt(Rect_Item_SNo.Width * 0.27), Col)
                         Rect_Item_Qty = New Rectangle(Rect_Item_Name.Left + Rect_Item_Name.Width, C_Top, CInt(Rect_Item_SNo.Width * 0.17), Col)
                         Rect_Item_Qty_Col = New Rectangle(Rect_Item_Qty.Left + Rect_Item_Qty.Width, C_Top, CInt(Page_Width * 0.17), Col)
