@@ -470,7 +470,7 @@ Partial Public Class Cls_Print
                 RW_Item = Dv_Item.Find(Int_Companycode)
                 ' Decimals and reminder values are reset so an item missing from Dv_Item shows
                 ' whole numbers and never enters the pass list.
-                Int_Decimal = 0 : int_remind = 0 : int_remph = 0 : Str_Lang_Name = String.Empty
+                Int_Decimal = 0 : int_remind = 0 : int_remph = 0 : Str_Lang_Name = String.Empty : Item_Id = String.Empty
                 If RW_Item >= 0 Then
                     Int_Decimal = Val(Dv_Item(RW_Item).Item("item_decimal").ToString & "")
                     int_remind = Val(Dv_Item(RW_Item).Item("item_is_remind").ToString & "")
@@ -545,7 +545,7 @@ Partial Public Class Cls_Print
                     Dim Rect_Item_Name As New Rectangle(Print_Left_Margin, Print_Height, Print_width, Print_Gap)
 
                     If Str_Lang_Name <> "" Then
-                        e.Graphics.DrawString(Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Item_Name, MyFormatStrName)
+                        Draw_With_Temp_Font(e.Graphics, Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Item_Name, MyFormatStrName)
                     Else
                         e.Graphics.DrawString(Str_Item_Name, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Item_Name, MyFormatStrName)
                     End If
@@ -653,7 +653,7 @@ Partial Public Class Cls_Print
                     If Ro_Qty > 0 Then
                         Get_Mtr_N_Qty_Data(Qty, Str_Mtr, Bill_Meter, Ro_Qty, Item_Meter_Conf)
                         If Str_Lang_Name <> "" Then
-                            e.Graphics.DrawString(Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                            Draw_With_Temp_Font(e.Graphics, Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         Else
                             e.Graphics.DrawString(Str_Item_Name, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         End If
@@ -676,19 +676,19 @@ Partial Public Class Cls_Print
                         'check for meter configaration in item master 
                         Get_Mtr_N_Qty_Data(Qty, Str_Mtr, Bill_Meter, RoFree_Qty, Item_Meter_Conf)
                         If Str_Lang_Name <> "" Then
-                            e.Graphics.DrawString(Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                            Draw_With_Temp_Font(e.Graphics, Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         Else
-                            e.Graphics.DrawString(Str_Item_Name, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item_Name, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_Rate_Temp.Name, Font_Item_Rate_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrFar)
+                            Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_Rate_Temp.Name, Font_Item_Rate_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrFar)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(MRP, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_MRP_Temp.Name, Font_Item_MRP_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_MRP, MyFormatStrFar)
+                            Draw_With_Temp_Font(e.Graphics, Format(MRP, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_MRP_Temp.Name, Font_Item_MRP_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_MRP, MyFormatStrFar)
                         End If
                         e.Graphics.DrawString(Str_Mtr, Font_Item_Qty_Temp, System.Drawing.Brushes.Black, Rect_Free, MyFormatStrFar)
-                        e.Graphics.DrawString(Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
-                        e.Graphics.DrawString("Free", New System.Drawing.Font(Font_Item_Amt_Temp.Name, Font_Item_Amt_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New System.Drawing.Font(Font_Item_Amt_Temp.Name, Font_Item_Amt_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
                     End If
                     ' A row with both billed and free quantity gets an extra Free Qty line. Its
                     ' label spans from the left edge to the quantity column.
@@ -704,8 +704,8 @@ Partial Public Class Cls_Print
                         Rect_Qty = New Rectangle(Rect_Qty.Left, Rect_Amt.Top, Rect_Qty.Width, 15)
                         Rect_Rate = New Rectangle(Rect_Rate.Left, Rect_Qty.Top, Rect_Rate.Width, 15)
                         C = "Free Qty"
-                        e.Graphics.DrawString(C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
-                        e.Graphics.DrawString(Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
                     End If
                     If Item_Disc_Amt <> 0 Then
                         If Sales_Print_Ini.Print_ItemDiscount Then
@@ -766,8 +766,8 @@ Partial Public Class Cls_Print
                         Rect_Rate = New Rectangle(Rect_Rate.Left, Rect_Qty.Top, Rect_Rate.Width, 15)
 
                         C = "Delivered"
-                        e.Graphics.DrawString(C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
-                        e.Graphics.DrawString(Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
                         Delivery_Qty = 0
                     End If
                     ' Without a delivery prefix, delivered items are listed under Home Delivery
@@ -1057,6 +1057,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
             End If
             'net total 
+            If Bill_Total_Qty = 0 Then Print_Height = Print_Height + Print_Gap
             Print_Rect = New Rectangle(Print_width - (0.6 * Print_width) + 5, Print_Height, 0.6 * Print_width - 5, Print_Gap * 2)
             ' The net total box overlaps nothing because the left box stops at 40% and this one
             ' starts 5 past 40%.
@@ -1713,7 +1714,7 @@ Partial Public Class Cls_Print
             End If
 
             ' The pass list shows the printed id, quantity and net amount of each reminder item.
-            ' The closing total is the whole-number sum from 666.
+            ' The closing total is the sum from 666.
             If Str_ItemFree <> String.Empty Then
                 Print_Height = Print_Height + 10
                 Print_Rect = New Rectangle(Print_Left_Margin, Print_Height, Print_width, Print_Gap)
