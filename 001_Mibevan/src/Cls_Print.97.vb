@@ -643,7 +643,7 @@ Partial Public Class Cls_Print
                             ' Prop_Regional_Langauge is used as the font family name, and
                             ' Sales_Print_Ini.Language_Font_Size as its size. The style comes from
                             ' Pr_Font, which is regular here.
-                            e.Graphics.DrawString(Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Pr_Font.Style), Brushes.Black, R_Item_Decription, A1)
+                            Draw_With_Temp_Font(e.Graphics, Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Pr_Font.Style), Brushes.Black, R_Item_Decription, A1)
                         Else
                             e.Graphics.DrawString(Item_Desc, Pr_Item_Font_Decription, Brushes.Black, R_Item_Decription, A1)
                         End If
@@ -662,18 +662,18 @@ Partial Public Class Cls_Print
                     ElseIf Pr_Bill_Free_Qty > 0 And Pr_Bill_Qty = 0 Then
                         Pr_Bill_Qty_Format = Format(Pr_Bill_Free_Qty, IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                         If Pr_Item_Lang_Name <> "" Then
-                            e.Graphics.DrawString(Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                            Draw_With_Temp_Font(e.Graphics, Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
                         Else
-                            e.Graphics.DrawString(Item_Desc, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                            Draw_With_Temp_Font(e.Graphics, Item_Desc, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Pr_Bill_Selling, Format_AmtWithPaise), New Font(Pr_Item_Font_Rate.Name, Pr_Item_Font_Rate.Size, FontStyle.Bold), Brushes.Black, R_Item_Rate, A2)
+                            Draw_With_Temp_Font(e.Graphics, Format(Pr_Bill_Selling, Format_AmtWithPaise), New Font(Pr_Item_Font_Rate.Name, Pr_Item_Font_Rate.Size, FontStyle.Bold), Brushes.Black, R_Item_Rate, A2)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Pr_Bill_Mrp, Format_AmtWithPaise), New Font(Pr_Item_Font_MRP.Name, Pr_Item_Font_MRP.Size, FontStyle.Bold), Brushes.Black, R_Item_MRP, A2)
+                            Draw_With_Temp_Font(e.Graphics, Format(Pr_Bill_Mrp, Format_AmtWithPaise), New Font(Pr_Item_Font_MRP.Name, Pr_Item_Font_MRP.Size, FontStyle.Bold), Brushes.Black, R_Item_MRP, A2)
                         End If
-                        e.Graphics.DrawString(Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
-                        e.Graphics.DrawString("Free", New Font(Pr_Item_Font_Amt.Name, Pr_Item_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Amt, A2)
+                        Draw_With_Temp_Font(e.Graphics, Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Pr_Item_Font_Amt.Name, Pr_Item_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Amt, A2)
                     End If
 
                     ' When a line has both paid and free qty, a 15-pixel "Free Qty" row is added
@@ -689,8 +689,8 @@ Partial Public Class Cls_Print
                         R_Item_Amt = New Rectangle(R_Item_Amt.Left, R_Item_Qty.Top, R_Item_Amt.Width, 15)
 
                         Col_Str = "Free Qty"
-                        e.Graphics.DrawString(Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
-                        e.Graphics.DrawString(Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
+                        Draw_With_Temp_Font(e.Graphics, Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                        Draw_With_Temp_Font(e.Graphics, Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
                     End If
 
                     If Pr_Dtl_Item_Disc_Amt <> 0 Then
@@ -749,8 +749,8 @@ Partial Public Class Cls_Print
                         R_Item_Qty = New Rectangle(R_Item_Qty.Left, R_Item_Rate.Top, R_Item_Qty.Width, 15)
                         R_Item_Amt = New Rectangle(R_Item_Amt.Left, R_Item_Qty.Top, R_Item_Amt.Width, 15)
                         Col_Str = "Delivered"
-                        e.Graphics.DrawString(Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
-                        e.Graphics.DrawString(Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
+                        Draw_With_Temp_Font(e.Graphics, Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                        Draw_With_Temp_Font(e.Graphics, Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
                         Pr_Bill_Gram = 0
                     End If
 
