@@ -1200,9 +1200,7 @@ Partial Public Class Cls_Print
                         ' plus additional cess when non-zero.
                         If Val(Dv_TaxSum.Item(TaxSum_Row).Item("Bill_Cess_Amt") & "") <> 0 Then
 
-                            ' This row's first cell starts at 0 and is 15% of the full width,
-                            ' wider than the slab row's first cell.
-                            Rect_Vat = New Rectangle(0, FoterHead, A4_Print_Width * 0.15, Det_No)
+                            Rect_Vat = New Rectangle(Rect_Inv_Head.Left, FoterHead, Rect_Inv_Head.Width * 0.15, Det_No)
                             Rect_Amt = New Rectangle(Rect_Vat.Left + Rect_Vat.Width, FoterHead, Rect_Inv_Head.Width * 0.27, Det_No)
                             Rect_Sno = New Rectangle(Rect_Amt.Left + Rect_Amt.Width, FoterHead, Rect_Inv_Head.Width * 0.15, Det_No)
                             Rect_Dis = New Rectangle(Rect_Sno.Left + Rect_Sno.Width, FoterHead, A4_Print_Width * 0.15, Det_No)
