@@ -1012,6 +1012,8 @@ Loop_End:
                 R_Item_Decription = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, Ln_RightMargin * 0.4 * 0.4, H)
                 Pr_Font = New Font(Pr_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Decription, A1)
+            Else
+                y = y + H
             End If
 
             ' The net total box takes the right 60 percent of the width, minus a 5-pixel gap, at
