@@ -1180,11 +1180,14 @@ Partial Public Class Cls_Print
                 Ft_company_Font = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
 
+            Else
+                Padding_Y1 = Padding_Y1 + Padding_Height1
             End If
 
 
             ' The net total box fills the right 60% less a 5 px gap and is two rows tall, on the
-            ' same rows as the quantity box. At a width of 300 it starts at x 125 and is 175 wide.
+            ' same rows as the quantity box, or one row below the last total line when that box is
+            ' left out. At a width of 300 it starts at x 125 and is 175 wide.
             Rect_Object_1 = New Rectangle(CInt(e.MarginBounds.Width - (e.MarginBounds.Width * 0.6)) + 5, Padding_Y1, CInt(e.MarginBounds.Width * 0.6) - 5, Padding_Height1 * 2)
             Pen_Object_1.Color = Color.Gray
             Pen_Object_1.DashStyle = Drawing2D.DashStyle.Solid
