@@ -1202,6 +1202,8 @@ Partial Public Class Cls_Print
                 rectFixed = New Rectangle(rectFixed.Left + rectFixed.Width, rectFixed.Top, q * 0.4 * 0.4, RowRestLine)
                 drawFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(DescStr, drawFont, Brushes.Black, rectFixed, sf)
+            Else
+                yPos = yPos + RowHeight
             End If
             '--------------------------------
 
