@@ -1084,12 +1084,14 @@ Partial Public Class Cls_Print
                 rect4 = New Rectangle(rect4.Left + rect4.Width, rect4.Top, x_Pos * 0.4 * 0.4, Inc)
                 strFont_P = New Font(Def_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect4, StrfmtCT)
+            Else
+                y1 = y1 + Inc
             End If
 
 
             ' The net total box takes the right 60% of the width, less a 5-unit gap. It starts on
-            ' the same row as the quantity box and is drawn whether or not that box is. Example:
-            ' x_Pos 300 gives left 125 and width 175.
+            ' the same row as the quantity box, or one row below the last total line when that
+            ' box is left out. Example: x_Pos 300 gives left 125 and width 175.
             rect4 = New Rectangle(x_Pos - (x_Pos * 0.6) + 5, y1, (x_Pos * 0.6) - 5, Inc * 2)
 
             pen.Color = Color.Gray
