@@ -1348,6 +1348,8 @@ Partial Public Class Cls_Print
                 rBox_item_desc = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, w * 0.4 * 0.4, Buf_Height)
                 printFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+            Else
+                PCX_Top = PCX_Top + Buf_Height
             End If
             '-------------------------------------
 
