@@ -512,9 +512,9 @@ Partial Public Class Cls_Print
             Next
 
             If Dv_Note.Count > 0 Then
-                ' The note needs two rows above the reserved band. If they do not fit, the note
-                ' moves to a new page.
-                If (Y + (RowHeight * 2)) >= (MaxHgt - (RowHeight * 15)) Then
+                ' The note needs two rows, 10 below the last row, above the totals band. If they
+                ' do not fit, the note moves to a new page.
+                If (rectCap1.Top + rectCap1.Height + 10 + (RowHeight * 2)) >= (MaxHgt - (RowHeight * 14)) Then
 
                     e.Graphics.DrawLine(Pens.Gray, Margin_Left, MaxHgt - (RowHeight * 14), MaxWid, MaxHgt - (RowHeight * 14))
 
@@ -530,7 +530,7 @@ Partial Public Class Cls_Print
                     ' An empty note adds no space, but Y is still set to the bottom of the note
                     ' rectangle.
                     If Dv_Note(0).Item("Bill_Note").ToString <> String.Empty Then
-                        Y = Y + 10
+                        Y = rectCap1.Top + rectCap1.Height + 10
 
                         rect = New Rectangle(Margin_Left, Y, MaxWid, RowHeight * 2)
                         pn.Color = Color.Gray
@@ -626,8 +626,14 @@ Partial Public Class Cls_Print
             End If
 
             ' Without the tax summary, the left side shows the total quantity instead. It uses the
-            ' largest item decimal count found on this page.
+            ' largest item decimal count of the bill's rows, on every page.
             If Prop_Print_Tax_Summary = 0 Then
+                For I = 0 To Dv_Dtl.Count - 1
+                    If Val(Dv_Dtl(I).Item("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
+                    ItemId = Val(Dv_Dtl(I).Item("Bill_Item_Code").ToString & "")
+                    S = Dv_Item.Find(ItemId)
+                    If S >= 0 AndAlso Val(Dv_Item(S).Item("item_decimal").ToString & "") > Font_Dec Then Font_Dec = Val(Dv_Item(S).Item("item_decimal").ToString & "")
+                Next
                 Y = MaxHgt - (RowHeight * 14)
                 rectBox2 = New Rectangle(Margin_Left, Y, MaxWid * 0.05, RowHeight)
                 rectCap2 = New Rectangle(rectBox2.Left + rectBox2.Width, rectBox2.Top, MaxWid * 0.35, RowHeight)
