@@ -738,6 +738,13 @@ Partial Public Class Cls_Print
             Dim PrtFormat As String = Format_AmtWithPaise
             '----------------------------------------------------------- Item
 
+            ' DecimalCount first takes the rows printed on earlier pages, so Tot Qty keeps their
+            ' decimals.
+            For Qty_Row As Integer = 0 To More_Page_CurRow - 1
+                If Val(Dv_Dtl(Qty_Row)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
+                Irow = Dv_Item.Find(Val(Dv_Dtl(Qty_Row)("Bill_Item_Code").ToString & ""))
+                If Irow >= 0 AndAlso Val(Dv_Item(Irow)("item_decimal").ToString & "") > DecimalCount Then DecimalCount = Val(Dv_Item(Irow)("item_decimal").ToString & "")
+            Next
             For I = More_Page_CurRow To Dv_Dtl.Count - 1
                 ' Void lines are skipped before Sno is incremented, so they take no serial number.
                 If Val(Dv_Dtl(I)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
@@ -888,8 +895,8 @@ Partial Public Class Cls_Print
                 If Val(Qty) = 0 And Val(Free_Qty_print) <> 0 Then
                     BillNo = Format(Free_Qty_print, IIf(ItemSNo = 0, "#0", "#0." + New String("0", ItemSNo)))
                 End If
-                ' DecimalCount starts at 0 on every page, so Tot Qty uses the largest decimal
-                ' count among lines printed on this page.
+                ' DecimalCount keeps the largest decimal count of the lines printed so far, for
+                ' Tot Qty on the last page.
                 If ItemSNo > DecimalCount Then
                     DecimalCount = ItemSNo
                 End If
