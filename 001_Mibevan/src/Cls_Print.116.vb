@@ -746,6 +746,13 @@ Partial Public Class Cls_Print
             ' page total drops the bill VAT.
             Dim MrpDis_Flag As Boolean = True
             Dim ChkCurItem As Boolean = False
+            ' FontGot first takes the rows printed on earlier pages, so Tot Qty keeps their
+            ' decimals.
+            For Qty_Row As Integer = 0 To More_Row - 1
+                If Val(Dv_Dtl.Item(Qty_Row).Item("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
+                Item_Index = Dv_Item.Find(Val(Dv_Dtl.Item(Qty_Row).Item("Bill_Item_Code").ToString & ""))
+                If Item_Index >= 0 AndAlso CInt(Val(Dv_Item.Item(Item_Index).Item("item_decimal").ToString & "")) > FontGot Then FontGot = CInt(Val(Dv_Item.Item(Item_Index).Item("item_decimal").ToString & ""))
+            Next
             For S = More_Row To Dv_Dtl.Count - 1
 
                 ' Voided rows get no serial number and add nothing to the merged totals.
@@ -978,8 +985,8 @@ Partial Public Class Cls_Print
                     If Val(ItemQty) = 0 And Val(ItemFreeQty) <> 0 Then Prn_StrVal = Format(ItemFreeQty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0", ItemDecimal)))
 
                     If ItemUomDes <> "" Then Prn_StrVal = Prn_StrVal & " " & ItemUomDes
-                    ' FontGot keeps the most decimal places seen on this page, for the total
-                    ' quantity. It starts at 0 on every page.
+                    ' FontGot keeps the most decimal places of the lines printed so far, for the
+                    ' total quantity on the last page.
                     If ItemDecimal > FontGot Then
                         FontGot = ItemDecimal
                     End If
