@@ -1009,6 +1009,13 @@ Partial Public Class Cls_Print
             Dim SI_Num As Integer = More_Page_CurRow
             Dim SI_Max As Int32 = Dv_Dtl.Count - 1
 
+            ' Line_Decimal first takes the rows printed on earlier pages, so Tot Qty keeps their
+            ' decimals.
+            For Qty_Row As Integer = 0 To SI_Num - 1
+                If Val(Dv_Dtl(Qty_Row)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
+                Pos_Item = Dv_Item.Find(Val(Dv_Dtl(Qty_Row)("Bill_Item_Code").ToString & ""))
+                If Pos_Item >= 0 AndAlso Val(Dv_Item(Pos_Item)("item_decimal").ToString & "") > Line_Decimal Then Line_Decimal = Val(Dv_Item(Pos_Item)("item_decimal").ToString & "")
+            Next
             For Main_Dtl_Row = SI_Num To SI_Max
                 ' Voided rows are skipped entirely: they get no serial number, line or space.
                 If Val(Dv_Dtl(Main_Dtl_Row)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
@@ -1112,7 +1119,7 @@ Partial Public Class Cls_Print
                 ' prints "FREE" in the rate column and no tax or amount figures.
                 If Val(Temp_Qty) = 0 And Val(Temp_Free_Qty) <> 0 Then Disp_Qty = Format(Temp_Free_Qty, IIf(Temp_Decimal = 0, "#0", "#0." & New String("0"c, Temp_Decimal)))
 
-                ' Line_Decimal keeps the largest decimal count seen on this page; it sets the
+                ' Line_Decimal keeps the largest decimal count of the rows so far; it sets the
                 ' format of the Tot Qty figure in the footer.
                 If Temp_Decimal > Line_Decimal Then Line_Decimal = Temp_Decimal
 
