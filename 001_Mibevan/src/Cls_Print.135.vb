@@ -1022,6 +1022,13 @@ Partial Public Class Cls_Print
             ' Bsno starts from More_Page_Sno, so numbering runs on across pages. The loop starts
             ' at More_Page_CurRow. Both are class-level and carry state between calls of this
             ' handler.
+            ' ColN_SP first takes the rows printed on earlier pages, so the footer total quantity
+            ' keeps their decimals.
+            For Qty_Row As Integer = 0 To More_Page_CurRow - 1
+                If Val(Dv_Dtl(Qty_Row)!Bill_Void_Qty.ToString) <> 0 Then Continue For
+                Indx = Dv_Item.Find(Val(Dv_Dtl(Qty_Row)!Bill_Item_Code.ToString))
+                If Indx >= 0 AndAlso Val(Dv_Item(Indx)!item_decimal.ToString & "") > ColN_SP Then ColN_SP = Val(Dv_Item(Indx)!item_decimal.ToString & "")
+            Next
             For Cnt = More_Page_CurRow To Dv_Dtl.Count - 1
 
                 ' Rows with any void quantity are skipped entirely. They take no serial number and
@@ -1185,7 +1192,7 @@ Partial Public Class Cls_Print
                     End If
 
                     ' ColN_SP keeps the largest item decimal seen, so the footer total quantity
-                    ' uses the widest precision. Only rows looped over on this page count.
+                    ' uses the widest precision.
                     If Item_Decimal > ColN_SP Then
                         ColN_SP = Item_Decimal
                     End If
@@ -1533,7 +1540,7 @@ Partial Public Class Cls_Print
 
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
             ' The footer quantity is the head's Bill_Total_Qty, not a sum of the printed rows. It
-            ' is formatted with the widest item precision found on this page.
+            ' is formatted with the widest item precision of the bill's rows.
             e.Graphics.DrawString(Format(Tot_Qty, IIf(ColN_SP = 0, "#0", "#0." & New String("0"c, ColN_SP))), Display_Font, Brushes.Black, Rect_Head_Qty, sHead_Right_Fmt)
             ' The footer discount is item discount plus disc2, read from the head. Ind_SrvChrg_Amt
             ' holds Bill_Item_Disc2_Amt.
