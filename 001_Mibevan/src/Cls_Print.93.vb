@@ -1821,7 +1821,9 @@ Partial Public Class Cls_Print
                 ' at 1581.
                 If Prop_Print_Barcode_DeliveryBills Then barcode.Text = "99" & barcode.Text
 
-                e.Graphics.DrawImage(barcode.Image, Print_Rect)
+                Dim barcodeImage As System.Drawing.Image = barcode.Image
+                e.Graphics.DrawImage(barcodeImage, Print_Rect)
+                barcodeImage.Dispose()
                 Print_Rect = New Rectangle(Print_Rect.Left, Print_Rect.Top + Print_Rect.Height + 5, Print_Rect.Width, Print_Gap)
                 ' The caption repeats the encoded text, any prefix included, between asterisks.
                 C = "* " & barcode.Text & " *"
