@@ -1830,7 +1830,9 @@ Loop_End:
                 ' Delivery bills get "99" in front of the bill number. For example, bill 1234
                 ' encodes as 991234.
                 If Prop_Print_Barcode_DeliveryBills = True Then C1BarCode_Dess21.Text = "99" + C1BarCode_Dess21.Text
-                e.Graphics.DrawImage(C1BarCode_Dess21.Image, R1)
+                Dim Barcode_Image As Image = C1BarCode_Dess21.Image
+                e.Graphics.DrawImage(Barcode_Image, R1)
+                Barcode_Image.Dispose()
                 ' The human-readable text sits 5 pixels under the barcode, framed by asterisks.
                 R1 = New Rectangle(R1.Left, R1.Top + R1.Height + 5, R1.Width, H)
                 Pr_Report_Str = "* " + C1BarCode_Dess21.Text + " *"
