@@ -629,9 +629,9 @@ Public Class Cls_Tran_ReceiptNote
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Item_Disc2_Amt)
 
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Vat_Amt)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Amt)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Amt)
 
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Freight_Amt)
@@ -845,8 +845,8 @@ Public Class Cls_Tran_ReceiptNote
 
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Head_Dist_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_No)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
             ' DistItem_Tot_Perc and DistItem_TOT_OnMrp start at 0, and Update_Dist_Item_Head never
             ' writes them.
             Sql_FullQuery = Sql_FullQuery & ",0"
