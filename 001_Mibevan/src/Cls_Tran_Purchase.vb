@@ -956,9 +956,9 @@ Public Class Cls_Tran_Purchase
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cess_Amt)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_AddlCess_Perc)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_AddlCess_Amt)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Amt)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Amt)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Freight_Amt)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Packing_Amt)
@@ -1234,8 +1234,8 @@ Public Class Cls_Tran_Purchase
             Sql_FullQuery = Sql_FullQuery & " values "
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Head_Dist_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_No)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc1_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cash_Disc2_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_TOT_Perc)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_TOT_onMRP)
             Sql_FullQuery = Sql_FullQuery & ", " & "getdate()" & ""
@@ -1269,8 +1269,8 @@ Public Class Cls_Tran_Purchase
         Try
             Sql_InsertQuery = "Update Mast_Dist_Item_Head set "
             Sql_InsertQuery = Sql_InsertQuery & " DistItem_Last_Tran_No = " & Prop_Head_No
-            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc1 = " & Prop_Head_Cash_Disc1_Perc
-            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc2 = " & Prop_Head_Cash_Disc2_Perc
+            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc1 = " & Prop_Head_Cash_Disc1_Perc.ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_InsertQuery = Sql_InsertQuery & ", DistItem_Cash_Disc_Perc2 = " & Prop_Head_Cash_Disc2_Perc.ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_InsertQuery = Sql_InsertQuery & ", ts = getdate()"
             Sql_InsertQuery = Sql_InsertQuery & " where DistItem_Dist_Code = " & Prop_Head_Dist_Code
             ' Only a purchase numbered at or above the stored last number overwrites the defaults.
