@@ -1198,7 +1198,7 @@ Partial Public Class Cls_Print
                             Str_Qty = Format(Val(DelivQty), IIf(Stock_Decimal = 0, "#0", "#0." & New String("0", Stock_Decimal)))
 
                             If Str_Delivered <> String.Empty Then Str_Delivered = Str_Delivered & vbCrLf
-                            Str_Delivered = Str_Delivered & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
+                            Str_Delivered = Str_Delivered & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7)
                         End If
 
                         ' A non-empty Bill_Cust_Offer adds the item to the offers list as serial
@@ -1215,7 +1215,7 @@ Partial Public Class Cls_Print
                         If Val(Is_Reminder) > 0 And Val(Reminder_Qty) < Val(Qty) Then
                             Str_Qty = Format(Val(Qty), IIf(Stock_Decimal = 0, "#0", "#0." & New String("0", Stock_Decimal)))
                             If Str_BuyAmt <> String.Empty Then Str_BuyAmt = Str_BuyAmt & vbCrLf
-                            Str_BuyAmt = Str_BuyAmt & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Item_End_Amt, Format_AmtWithPaise), 7)
+                            Str_BuyAmt = Str_BuyAmt & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Item_End_Amt, Format_AmtWithPaise).PadLeft(7)
                         End If
 
                     Else
@@ -1230,20 +1230,20 @@ Partial Public Class Cls_Print
                         If Not Str_Temp = String.Empty Then Str_Temp = Str_Temp & vbCrLf
 
                         If Not Item_ShortName = "" Then
-                            Str_Temp = Str_Temp & "-+-" & LSet(Mid(Item_ShortName, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Basic, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & "-+-" & LSet(Mid(Item_ShortName, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Basic, Format_AmtWithPaise).PadLeft(8)
                         Else
-                            Str_Temp = Str_Temp & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Basic, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Basic, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Not (vDiscAmt = 0) Then
                             ' Discount lines keep the five-field layout ("Discount", blank, 0, 0,
                             ' amount). The Return section recognises the names "Discount" and
                             ' "Off Disc" and prints only the label and amount for them.
-                            Str_Temp = Str_Temp & vbCrLf & "Discount-+- -+-0-+-0-+-" & RSet(Format(vDiscAmt, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & vbCrLf & "Discount-+- -+-0-+-0-+-" & Format(vDiscAmt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Not (vDiscAmt2 = 0) Then
-                            Str_Temp = Str_Temp & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & RSet(Format(vDiscAmt2, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & Format(vDiscAmt2, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         ' Item_Amt is the sum of Basic over return rows only. It starts at 0 and
