@@ -807,7 +807,7 @@ Partial Public Class Cls_Print
                         ' Each line in Msg holds name, rate and quantity joined by "-+-". The Home
                         ' Delivery section splits on the same marker and reads the fields in this
                         ' order, so both sides must change together.
-                        Msg = Msg & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Temp_Qty, 7)
+                        Msg = Msg & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Temp_Qty, 7)
                     End If
                     If Temp_Offer <> String.Empty Then
                         If Msg2 <> String.Empty Then Msg2 = Msg2 & vbNewLine
@@ -820,7 +820,7 @@ Partial Public Class Cls_Print
                     If Val(ibp) > 0 And Val(uom) < Val(Qty) Then
                         Temp_Qty = Format(Val(Qty), IIf(ibd = 0, "#0", "#0." & New String("0", ibd)))
                         If MSgRemind <> String.Empty Then MSgRemind = MSgRemind & vbNewLine
-                        MSgRemind = MSgRemind & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & RSet(Format(Amt, Format_AmtWithPaise), 7)
+                        MSgRemind = MSgRemind & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & Format(Amt, Format_AmtWithPaise).PadLeft(7)
                         ' MMrp_Amt keeps the paise of each addition. Adding 12.5 and then 7.75
                         ' leaves 12.5 and then 20.25.
                         MMrp_Amt = Val(MMrp_Amt) + Val(Amt)
@@ -832,12 +832,12 @@ Partial Public Class Cls_Print
                     Temp_Qty = Format(Qty, IIf(ibd = 0, "#0", "#0." & New String("0", ibd)))
                     If Special_Msg <> String.Empty Then Special_Msg = Special_Msg & vbNewLine
                     If Item_Lang <> "" Then
-                        Special_Msg = Special_Msg & LSet(Mid(Item_Lang, 1, 18), 18) & "-+-" & RSet(Format(rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & RSet(Format(item_Amt, Format_AmtWithPaise), 8)
+                        Special_Msg = Special_Msg & LSet(Mid(Item_Lang, 1, 18), 18) & "-+-" & Format(rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & Format(item_Amt, Format_AmtWithPaise).PadLeft(8)
                     Else
-                        Special_Msg = Special_Msg & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & RSet(Format(item_Amt, Format_AmtWithPaise), 8)
+                        Special_Msg = Special_Msg & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & Format(item_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
-                    If discAmt <> 0 Then Special_Msg = Special_Msg & vbNewLine & "Discount-+-" & RSet(Format(discAmt, Format_AmtWithPaise), 8)
-                    If discoffer <> 0 Then Special_Msg = Special_Msg & vbNewLine & "Off Disc-+-" & RSet(Format(discoffer, Format_AmtWithPaise), 8)
+                    If discAmt <> 0 Then Special_Msg = Special_Msg & vbNewLine & "Discount-+-" & Format(discAmt, Format_AmtWithPaise).PadLeft(8)
+                    If discoffer <> 0 Then Special_Msg = Special_Msg & vbNewLine & "Off Disc-+-" & Format(discoffer, Format_AmtWithPaise).PadLeft(8)
                     ' For example, if the return rows add up to -100 and the bill basic is 400,
                     ' the Sales line below prints 500.
                     MSales_Return_Amt = MSales_Return_Amt + item_Amt
