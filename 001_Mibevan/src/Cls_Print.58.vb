@@ -773,7 +773,7 @@ Partial Public Class Cls_Print
                             ' quantity (7), joined by "-+-" and separated by line breaks. No field
                             ' may contain "-+-" or a line break, because the list is split on
                             ' exactly those later.
-                            strprn_FreeQty = strprn_FreeQty + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(PrintTxt1, 7)
+                            strprn_FreeQty = strprn_FreeQty + LSet(Mid(itemName, 1, 18), 18) + "-+-" + Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(PrintTxt1, 7)
                         End If
                         ' Bill_Cust_Offer text is collected with the serial number for the
                         ' Customer Offers table. The record is serial, offer text (20 chars) and
@@ -788,7 +788,7 @@ Partial Public Class Cls_Print
                         If Val(Is_Remind) > 0 And Val(Remind_Qty) < Val(IntputQty) Then
                             PrintTxt1 = Format(Val(IntputQty), IIf(PrintItemDecimal = 0, "#0", "#0." & New String("0", PrintItemDecimal)))
                             If Pass_Item_Disp <> String.Empty Then Pass_Item_Disp += vbCrLf
-                            Pass_Item_Disp = Pass_Item_Disp + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            Pass_Item_Disp = Pass_Item_Disp + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             Int_PassItemAmt = Val(Int_PassItemAmt) + Val(Item_Net_Amt)
                         End If
                     Else
@@ -799,10 +799,10 @@ Partial Public Class Cls_Print
                         If StrPrn_Detail_0 <> String.Empty Then StrPrn_Detail_0 += vbCrLf
 
                         If itemNameRegional <> "" Then
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemNameRegional, 1, 18), 18) + "-+-" + RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemNameRegional, 1, 18), 18) + "-+-" + Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         Else
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemName, 1, 18), 18) + "-+-" + Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         End If
 
@@ -810,11 +810,11 @@ Partial Public Class Cls_Print
                             ' Discount records use "0" as placeholder rate and quantity. The
                             ' return loop recognises them by the "Discount" and "Off Disc" names and
                             ' prints only the label and amount.
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Discount-+-0-+-0-+-" + RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Discount-+-0-+-0-+-" + Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Item_Disc2_Amt <> 0 Then
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Off Disc-+-0-+-0-+-" + RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Off Disc-+-0-+-0-+-" + Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         ' Total_Offer_Qty sums the basic amount of return lines only. Any nonzero
