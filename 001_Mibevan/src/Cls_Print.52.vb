@@ -2269,8 +2269,8 @@ Partial Public Class Cls_Print
                         Cur_Font = New System.Drawing.Font(sFont, 8, FontStyle.Regular)
                     End If
 
+                    CurY = gRect_Temp.Top + gRect_Temp.Height
                 End If
-                CurY = gRect_Temp.Top + gRect_Temp.Height
             End If
 
             If Not Str_BuyAmt = String.Empty Then
