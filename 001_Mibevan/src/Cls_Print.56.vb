@@ -1645,8 +1645,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(c, FontHead1, Brushes.Black, cRect_qty, format_Left)
                     FontHead1 = New Font(FontName, 8, FontStyle.Regular)
 
+                    CurY = cRect_desc.Top + cRect_desc.Height
                 End If
-                CurY = cRect_desc.Top + cRect_desc.Height
             End If
             '=================PassItemList
             If MSgRemind <> String.Empty Then
