@@ -509,9 +509,9 @@ Partial Public Class Cls_Print
                         If Bill_item_offer <> String.Empty Then
                             If Party_Offer_Str <> String.Empty Then Party_Offer_Str = Party_Offer_Str & ControlChars.NewLine
                             ' The offer list numbers entries by ItemCount, so each number matches
-                            ' the item's position among the non-void rows. On a free-only row
-                            ' Bill_Qty_Str holds the free quantity.
-                            Party_Offer_Str = Party_Offer_Str & LSet(CStr(ItemCount), 5) & Mid(Bill_item_offer, 1, 20) & RSet(Bill_Qty_Str, 7)
+                            ' the item's position among the non-void rows, and shows the billed
+                            ' quantity.
+                            Party_Offer_Str = Party_Offer_Str & LSet(CStr(ItemCount), 5) & Mid(Bill_item_offer, 1, 20) & RSet(Format(Bill_Qty, IIf(bill_Decimal = 0, "#0", "#0." & New String("0", bill_Decimal))), 7)
 
                         End If
 
