@@ -1523,6 +1523,7 @@ Partial Public Class Cls_Print
             End If
 
             'Bill Amt Print
+            If Total_Qty = 0 Then CurY = CurY + Item_Line_Height
             gRect_Temp = New Rectangle(CInt(Line_Width - Line_Width * 0.6 + 5), CurY, CInt(Line_Width * 0.6 - 5), Item_Line_Height * 2)
 
             pen.Color = Color.Gray
