@@ -1091,6 +1091,7 @@ Partial Public Class Cls_Print
             End If
             ' The net total box takes the right 60% of the line, less 5 pixels. It is three rows
             ' high when the weight row prints with a non-zero weight, otherwise two.
+            If MBill_Total_Qty = 0 Then CurY = CurY + CurH
             If Sales_Print_Ini.Print_Tot_Weight = True And ItmQty <> 0 Then
                 cRect_amt = New Rectangle(LineItemHeight - LineItemHeight * 0.6 + 5, CurY, LineItemHeight * 0.6 - 5, CurH * 3)
             Else
