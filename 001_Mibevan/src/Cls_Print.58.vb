@@ -1074,6 +1074,7 @@ Partial Public Class Cls_Print
 
             ' The net total box covers the right 60% less 5 px, beside the 40% quantity box at the
             ' same Y.
+            If Bill_Total_Qty = 0 Then Prn_Y_Axis = Prn_Y_Axis + Prn_Row_Height
             RectMain = New Rectangle(prn_pageWidth - (prn_pageWidth * 0.6) + 5, Prn_Y_Axis, prn_pageWidth * 0.6 - 5, Prn_Row_Height * 2)
             pn.Color = Color.Gray
             pn.DashStyle = Drawing2D.DashStyle.Solid
