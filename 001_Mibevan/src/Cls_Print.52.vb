@@ -2066,7 +2066,7 @@ Partial Public Class Cls_Print
                 ' the offer text, with quantity after it. At 280 the quantity starts at 208.
                 gRect_Item = New Rectangle(Page_Margin, CurY, 40, Item_Line_Height)
                 gRect_Mrp = New Rectangle(gRect_Item.Left + gRect_Item.Width, gRect_Item.Top, CInt((Line_Width - 40) * 0.7), Item_Line_Height)
-                gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Mrp.Width, Item_Line_Height)
+                gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Item.Width - gRect_Mrp.Width, Item_Line_Height)
 
                 Str_Detail = "Sno."
                 e.Graphics.DrawString(Str_Detail, Cur_Font, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
@@ -2093,7 +2093,7 @@ Partial Public Class Cls_Print
 
                     gRect_Item = New Rectangle(Page_Margin, CurY, 40, Item_Line_Height)
                     gRect_Mrp = New Rectangle(gRect_Item.Left + gRect_Item.Width, gRect_Item.Top, CInt((Line_Width - 40) * 0.7), Item_Line_Height)
-                    gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Mrp.Width, Item_Line_Height)
+                    gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Item.Width - gRect_Mrp.Width, Item_Line_Height)
 
                     e.Graphics.DrawString(Item_Name, Cur_Font, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                     e.Graphics.DrawString(Str_Qty, Cur_Font, Brushes.Black, gRect_Mrp, gStrFormat_Head_Near)
