@@ -1453,7 +1453,7 @@ Partial Public Class Cls_Print
                 cRect_rate = New Rectangle(CurX, CurY, 40, CurH)
                 ' Sno takes a fixed 40 pixels, and the offer text takes 70% of what remains.
                 cRect_mrp = New Rectangle(cRect_rate.Left + cRect_rate.Width, cRect_rate.Top, (LineItemHeight - 40) * 0.7, CurH)
-                cRect_qty = New Rectangle(cRect_mrp.Left + cRect_mrp.Width, cRect_mrp.Top, LineItemHeight - cRect_mrp.Width, CurH)
+                cRect_qty = New Rectangle(cRect_mrp.Left + cRect_mrp.Width, cRect_mrp.Top, LineItemHeight - cRect_rate.Width - cRect_mrp.Width, CurH)
 
                 c = "Sno."
                 e.Graphics.DrawString(c, FontHead1, Brushes.Black, cRect_rate, format_Left)
@@ -1473,7 +1473,7 @@ Partial Public Class Cls_Print
 
                     cRect_rate = New Rectangle(CurX, CurY, 40, CurH)
                     cRect_mrp = New Rectangle(cRect_rate.Left + cRect_rate.Width, cRect_rate.Top, (LineItemHeight - 40) * 0.7, CurH)
-                    cRect_qty = New Rectangle(cRect_mrp.Left + cRect_mrp.Width, cRect_mrp.Top, LineItemHeight - cRect_mrp.Width, CurH)
+                    cRect_qty = New Rectangle(cRect_mrp.Left + cRect_mrp.Width, cRect_mrp.Top, LineItemHeight - cRect_rate.Width - cRect_mrp.Width, CurH)
 
                     e.Graphics.DrawString(Item_Name, FontHead1, Brushes.Black, cRect_rate, format_Left)
                     e.Graphics.DrawString(Temp_Qty, FontHead1, Brushes.Black, cRect_mrp, format_Left)
