@@ -1451,7 +1451,7 @@ Partial Public Class Cls_Print
 
                 Col1 = New Rectangle(Prn_X_Axis, Prn_Y_Axis, 40, Prn_Row_Height)
                 Col2 = New Rectangle(Col1.Left + Col1.Width, Col1.Top, (prn_pageWidth - 40) * 0.7, Prn_Row_Height)
-                Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col2.Width, Prn_Row_Height)
+                Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col1.Width - Col2.Width, Prn_Row_Height)
 
                 PrnTxt = "Sno."
                 e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col1, sfAlign)
@@ -1476,7 +1476,7 @@ Partial Public Class Cls_Print
 
                     Col1 = New Rectangle(Prn_X_Axis, Prn_Y_Axis, 40, Prn_Row_Height)
                     Col2 = New Rectangle(Col1.Left + Col1.Width, Col1.Top, (prn_pageWidth - 40) * 0.7, Prn_Row_Height)
-                    Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col2.Width, Prn_Row_Height)
+                    Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col1.Width - Col2.Width, Prn_Row_Height)
                     e.Graphics.DrawString(itemName, f4, Brushes.Black, Col1, sfAlign)
                     e.Graphics.DrawString(PrintTxt1, f4, Brushes.Black, Col2, sfAlign)
                     e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col3, sfAlign)
