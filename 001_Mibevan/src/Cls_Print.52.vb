@@ -2494,7 +2494,9 @@ Partial Public Class Cls_Print
                 ' bills get "99" prefixed.
                 GsesBarcode.Text = Trim(Dv_Head.Item(0).Item("Bill_No").ToString)
                 If Prop_Print_Barcode_DeliveryBills Then GsesBarcode.Text = "99" & GsesBarcode.Text
-                e.Graphics.DrawImage(GsesBarcode.Image, gRect_Temp)
+                Using Barcode_Image As Image = GsesBarcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, gRect_Temp)
+                End Using
                 gRect_Temp = New Rectangle(gRect_Temp.Left, gRect_Temp.Top + gRect_Temp.Height + 5, gRect_Temp.Width, Item_Line_Height)
                 ' The encoded text is printed below the bars between asterisks, 5 units under the
                 ' image.
