@@ -1049,7 +1049,9 @@ Partial Public Class Cls_Print
                     ' shows the prefixed text.
                     Bar_BILL33.Text = "99" & Bar_BILL33.Text
                 End If
-                e.Graphics.DrawImage(Bar_BILL33.Image, rectf)
+                Using Barcode_Image As Image = Bar_BILL33.Image
+                    e.Graphics.DrawImage(Barcode_Image, rectf)
+                End Using
 
                 ' The caption sits 5 units below the barcode, and the flow continues from the
                 ' bottom of the caption.
