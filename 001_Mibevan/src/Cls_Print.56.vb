@@ -1856,7 +1856,9 @@ Partial Public Class Cls_Print
                     ' shows the same prefixed value.
                     oC1Barcode.Text = "99" & oC1Barcode.Text
                 End If
-                e.Graphics.DrawImage(oC1Barcode.Image, cRect_desc)
+                Using Barcode_Image As Image = oC1Barcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, cRect_desc)
+                End Using
                 cRect_desc = New Rectangle(cRect_desc.Left, cRect_desc.Top + cRect_desc.Height + 5, cRect_desc.Width, CurH)
                 c = "* " & oC1Barcode.Text.ToString & " *"
                 oC1Barcode.Dispose()
