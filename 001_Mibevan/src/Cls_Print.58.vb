@@ -1873,7 +1873,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" in front of the bill number, both in the bars and in the
                 ' text below.
                 If Prop_Print_Barcode_DeliveryBills Then C1b.Text = "99" + C1b.Text
-                e.Graphics.DrawImage(C1b.Image, RectMain)
+                Using Barcode_Image As Image = C1b.Image
+                    e.Graphics.DrawImage(Barcode_Image, RectMain)
+                End Using
                 RectMain = New Rectangle(RectMain.Left, RectMain.Top + RectMain.Height + 5, RectMain.Width, Prn_Row_Height)
                 ' Code 39 uses "*" as its start and stop character, so the readable line shows the
                 ' number between asterisks.
