@@ -1095,7 +1095,7 @@ Partial Public Class Cls_Print
                             img_UPI = Image.FromFile(Sales_Print_Ini.UPIImage)
                         End If
 
-                        rectf = New Rectangle(Sales_Print_Ini.UPIImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, PrintWidth - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
+                        rectf = New Rectangle(Sales_Print_Ini.UPIImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.UPIImage_Width <> 0, Sales_Print_Ini.UPIImage_Width, e.MarginBounds.Width - Sales_Print_Ini.UPIImage_Left), IIf(Sales_Print_Ini.UPIImage_Height <> 0, Sales_Print_Ini.UPIImage_Height, 50))
 
                         e.Graphics.DrawImage(img_UPI, rectf)
                         img_UPI.Dispose()
@@ -1115,7 +1115,7 @@ Partial Public Class Cls_Print
 
                 img_single = Image.FromFile(Sales_Print_Ini.FooterImage)
 
-                rectf = New Rectangle(Sales_Print_Ini.FooterImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, PrintWidth - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
+                rectf = New Rectangle(Sales_Print_Ini.FooterImage_Left, CompAddr_Y, IIf(Sales_Print_Ini.FooterImage_Width <> 0, Sales_Print_Ini.FooterImage_Width, e.MarginBounds.Width - Sales_Print_Ini.FooterImage_Left), IIf(Sales_Print_Ini.FooterImage_Height <> 0, Sales_Print_Ini.FooterImage_Height, 50))
 
                 e.Graphics.DrawImage(img_single, rectf)
                 img_single.Dispose()
