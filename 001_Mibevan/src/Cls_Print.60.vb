@@ -629,10 +629,9 @@ Partial Public Class Cls_Print
                     Rate_Rect = New Rectangle(DP_Rect.Left + DP_Rect.Width, DP_Rect.Top, (NoOfColumn * 0.13), RowHeight)
                     UnitQtyLeft_Rect = New Rectangle(Rate_Rect.Left + Rate_Rect.Width, Rate_Rect.Top, (NoOfColumn * 0.2), RowHeight)
 
-                    ' Only a first field equal to "Discount", ignoring case, takes the amount-only
-                    ' layout. "Off Disc" lines reach the other branch and print a zero selling
-                    ' price and an empty quantity beside their amount.
-                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    ' A first field equal to "Discount" or "Off Disc", ignoring case, takes the
+                    ' amount-only layout.
+                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Name).ToUpper <> Trim("Off Disc").ToUpper Then
 
 
                         e.Graphics.DrawString(Item_Name, CommonFont, Brushes.Black, Desc_Rect, StrFormat)
@@ -642,7 +641,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Format(Val(Item_BasicAmt), Format_AmtWithPaise), CommonFont, Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
                     Else
 
-                        N = "Discount"
+                        N = Item_Name
                         e.Graphics.DrawString(N, CommonFont, Brushes.Black, Desc_Rect, StrFormat)
                         e.Graphics.DrawString(Format(Val(Item_BasicAmt), Format_AmtWithPaise), CommonFont, Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
 
