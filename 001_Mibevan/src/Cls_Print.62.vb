@@ -957,11 +957,9 @@ Partial Public Class Cls_Print
 
                     If sCustOffer <> String.Empty Then
                         If sPrintLine <> String.Empty Then sPrintLine = sPrintLine + Chr(13) + Chr(10)
-                        ' sQty is whatever the steps above last left in it: the sold qty, the free
-                        ' qty, or the delivered text with its prefix. Reordering those steps
-                        ' changes what prints under BillQty. The Sno is iAvl, the count of
-                        ' non-void lines so far including returns, padded to 5 characters.
-                        sPrintLine = sPrintLine + LSet(iAvl, 5) + "-+-" + Mid(sCustOffer, 1, 20) + "-+-" + RSet(sQty, 7)
+                        ' BillQty is the billed qty. The Sno is iAvl, the count of non-void lines so
+                        ' far including returns, padded to 5 characters.
+                        sPrintLine = sPrintLine + LSet(iAvl, 5) + "-+-" + Mid(sCustOffer, 1, 20) + "-+-" + RSet(Format(dQty, IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0"))), 7)
                     End If
 
                     ' A pass item has a positive item_is_remind and a sold qty above
