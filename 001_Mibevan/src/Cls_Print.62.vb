@@ -1050,16 +1050,15 @@ Partial Public Class Cls_Print
                     rectColQty = New Rectangle(rectColRate.Left + rectColRate.Width, rectColRate.Top, e.MarginBounds.Width * 0.13, iDefaultLine1Height)
                     rectColAmount = New Rectangle(rectColQty.Left + rectColQty.Width, rectColQty.Top, e.MarginBounds.Width * 0.2, iDefaultLine1Height)
 
-                    ' Only records named Discount print as a label plus amount. Every other
-                    ' record, including those named Off Disc, prints as a full row with rate, qty
-                    ' and amount.
-                    If Trim(sItemName).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Records named Discount or Off Disc print as a label plus amount. Every
+                    ' other record prints as a full row with rate, qty and amount.
+                    If Trim(sItemName).ToUpper <> Trim("Discount").ToUpper And Trim(sItemName).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(sItemName, fntTemp, Brushes.Black, rectColPro, sFormat)
                         e.Graphics.DrawString(Format(Val(dRate), Format_AmtWithPaise), fntRate, Brushes.Black, rectColRate, rightFormat)
                         e.Graphics.DrawString(sQty, fntQty, Brushes.Black, rectColQty, rightFormat)
                         e.Graphics.DrawString(Format(Val(dBasic_Amt), Format_AmtWithPaise), fntAmt, Brushes.Black, rectColAmount, rightFormat)
                     Else
-                        sLine = "Discount"
+                        sLine = sItemName
                         e.Graphics.DrawString(sLine, fntTemp, Brushes.Black, rectColPro, sFormat)
                         e.Graphics.DrawString(Format(Val(dBasic_Amt), Format_AmtWithPaise), fntAmt, Brushes.Black, rectColAmount, rightFormat)
                     End If
