@@ -1761,7 +1761,7 @@ Partial Public Class Cls_Print
                                            iDefaultLine1Height)
                 rectColRate = New Rectangle(rectColQty.Left + rectColQty.Width,
                                             rectColQty.Top,
-                                            e.MarginBounds.Width - rectColQty.Width,
+                                            e.MarginBounds.Width - rectColPro.Width - rectColQty.Width,
                                             iDefaultLine1Height)
 
                 sLine = "Sno."
@@ -1789,7 +1789,7 @@ Partial Public Class Cls_Print
                                                iDefaultLine1Height)
                     rectColRate = New Rectangle(rectColQty.Left + rectColQty.Width,
                                                 rectColQty.Top,
-                                                e.MarginBounds.Width - rectColQty.Width,
+                                                e.MarginBounds.Width - rectColPro.Width - rectColQty.Width,
                                                 iDefaultLine1Height)
                     e.Graphics.DrawString(sItemName, sFont, Brushes.Black, rectColPro, sFormat)
                     e.Graphics.DrawString(sQty, sFont, Brushes.Black, rectColQty, sFormat)
