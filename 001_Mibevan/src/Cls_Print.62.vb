@@ -1976,8 +1976,8 @@ Partial Public Class Cls_Print
                     sFont = New Font(FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(sLine, sFont, Brushes.Black, rectColRate, sFormat)
                     sFont = New Font(FontName, 8, FontStyle.Regular)
+                    iTop = rectCanvas.Top + rectCanvas.Height
                 End If
-                iTop = rectCanvas.Top + rectCanvas.Height
             End If
 
             ' Pass item list: name, qty and net amount for each flagged line, followed by a row
