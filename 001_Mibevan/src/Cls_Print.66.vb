@@ -1184,7 +1184,7 @@ Partial Public Class Cls_Print
                 End If
             End If
             ' The note uses a two-row box in 16 pt bold. The cursor moves to that box's bottom
-            ' only when a note row exists.
+            ' only when a note is printed.
             If Dv_Note.Count > 0 Then
                 If Dv_Note(0)("Bill_Note").ToString <> String.Empty Then
                     intTop = intTop + 10
@@ -1200,8 +1200,8 @@ Partial Public Class Cls_Print
                     objfont = New Font(FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTransRate, objFormat)
                     objfont = New Font(FontName, 8, FontStyle.Regular)
+                    intTop = objRectangle.Top + objRectangle.Height
                 End If
-                intTop = objRectangle.Top + objRectangle.Height
             End If
             If strcuttingprint <> String.Empty Then
                 intTop = intTop + intFontHeight
