@@ -1033,7 +1033,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(objPen, objRectangle)
                 objRectangleTrans = New Rectangle(intLeft, intTop, 40, intFontHeight)
                 objRectangleTransQty = New Rectangle(objRectangleTrans.Left + objRectangleTrans.Width, objRectangleTrans.Top, (intPageWidth - 40) * 0.7, intFontHeight)
-                objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTransQty.Width, intFontHeight)
+                objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTrans.Width - objRectangleTransQty.Width, intFontHeight)
                 strOutput = "Sno."
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTrans, objFormat)
                 strOutput = "Customer Offer List"
@@ -1051,7 +1051,7 @@ Partial Public Class Cls_Print
                     '----
                     objRectangleTrans = New Rectangle(intLeft, intTop, 40, intFontHeight)
                     objRectangleTransQty = New Rectangle(objRectangleTrans.Left + objRectangleTrans.Width, objRectangleTrans.Top, (intPageWidth - 40) * 0.7, intFontHeight)
-                    objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTransQty.Width, intFontHeight)
+                    objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTrans.Width - objRectangleTransQty.Width, intFontHeight)
                     '----
                     e.Graphics.DrawString(stritemname, objfont, Brushes.Black, objRectangleTrans, objFormat)
                     e.Graphics.DrawString(strQty, objfont, Brushes.Black, objRectangleTransQty, objFormat)
