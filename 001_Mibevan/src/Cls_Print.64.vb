@@ -1035,8 +1035,8 @@ Skip_Row:
                     Fnt_Details = New Font(Fnt_Name, 8.5, FontStyle.Bold)
                     e.Graphics.DrawString(Str, Fnt_Details, Brushes.Black, Rect_Small_Left_1, sFormatLeft)
                     Fnt_Details = New Font(Fnt_Name, 8.5, FontStyle.Regular)
+                    Pos_top = RectF.Top + RectF.Height
                 End If
-                Pos_top = RectF.Top + RectF.Height
             End If
 
             ' When this For loop runs to completion, Cnt equals Dv_Dtl.Count, so the test below is
