@@ -786,11 +786,14 @@ Partial Public Class Cls_Print
                 Print_e = New Drawing.Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Col2_Rect_Desc, Deci_Point)
 
+            Else
+                Line_Top = Line_Top + Alignment_Width
             End If
 
             ' The net amount box covers the right 60% of the page, less 5 units, at the same
-            ' Line_Top as the quantity block, so the two sit side by side. With a width of 280, it
-            ' starts at x = 117 and is 163 wide. The box is two rows high.
+            ' Line_Top as the quantity block, so the two sit side by side, or one row below the
+            ' last total line when that block is left out. With a width of 280, it starts at
+            ' x = 117 and is 163 wide. The box is two rows high.
             Col_Rect = New Rectangle(e.MarginBounds.Width - (e.MarginBounds.Width * 0.6) + 5, Line_Top, (e.MarginBounds.Width * 0.6) - 5, Alignment_Width * 2)
             Pen1.Color = Color.Black
             Pen1.DashStyle = Drawing2D.DashStyle.Solid
