@@ -1095,7 +1095,7 @@ Partial Public Class Cls_Print
                 ' remaining width.
                 Next_Row_Col_Rec = New Rectangle(Left_Margin, Line_Top, 40, Alignment_Width)
                 Col1_Rect_MRP = New Rectangle(Next_Row_Col_Rec.Left + Next_Row_Col_Rec.Width, Next_Row_Col_Rec.Top, (e.MarginBounds.Width - 40) * 0.7, Alignment_Width)
-                Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Col1_Rect_MRP.Width, Alignment_Width)
+                Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Next_Row_Col_Rec.Width - Col1_Rect_MRP.Width, Alignment_Width)
 
                 CompTitle = "Sno."
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Next_Row_Col_Rec, Deci_Point)
@@ -1120,7 +1120,7 @@ Partial Public Class Cls_Print
 
                     Next_Row_Col_Rec = New Rectangle(Left_Margin, Line_Top, 40, Alignment_Width)
                     Col1_Rect_MRP = New Rectangle(Next_Row_Col_Rec.Left + Next_Row_Col_Rec.Width, Next_Row_Col_Rec.Top, (e.MarginBounds.Width - 40) * 0.7, Alignment_Width)
-                    Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Col1_Rect_MRP.Width, Alignment_Width)
+                    Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Next_Row_Col_Rec.Width - Col1_Rect_MRP.Width, Alignment_Width)
 
                     e.Graphics.DrawString(ItemName, Print_e, Brushes.Black, Next_Row_Col_Rec, Deci_Point)
                     e.Graphics.DrawString(Qty, Print_e, Brushes.Black, Col1_Rect_MRP, Deci_Point)
