@@ -1482,7 +1482,9 @@ Partial Public Class Cls_Print
                     ' encoded and printed.
                     C1BarCode1.Text = "99" & C1BarCode1.Text
                 End If
-                e.Graphics.DrawImage(C1BarCode1.Image, Col_Rect)
+                Using objBarImage As Image = C1BarCode1.Image
+                    e.Graphics.DrawImage(objBarImage, Col_Rect)
+                End Using
                 Col_Rect = New Rectangle(Col_Rect.Left, Col_Rect.Top + Col_Rect.Height + 5, Col_Rect.Width, Alignment_Width)
                 ' The readable text is framed with asterisks, the Code 39 start/stop character.
                 CompTitle = "* " & C1BarCode1.Text & " *"
