@@ -1452,7 +1452,9 @@ SkipDue:
 
                 BarCode.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
                 BarCode.Text = Trim(Dv_Head(0)("Bill_No").ToString) : If Prop_Print_Barcode_DeliveryBills = True Then BarCode.Text = "99" & BarCode.Text
-                e.Graphics.DrawImage(BarCode.Image, Rect_Message)
+                Using objBarImage As Image = BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, Rect_Message)
+                End Using
 
                 Rect_Message = New Rectangle(Rect_Message.Left, Rect_Message.Top + Rect_Message.Height + 5, Rect_Message.Width, Lin)
                 ' The same text prints under the bars between asterisks, the start and stop
