@@ -666,11 +666,8 @@ SkipCompTagLine:
                     'CustomeOffer---------------
                     If Bill_SaveDesc <> String.Empty Then
                         If CustOffer <> String.Empty Then CustOffer = CustOffer & vbCrLf
-                        ' Prn_Qty here holds the last value set for this row. That is the billed
-                        ' quantity, or the free quantity when a Free Qty sub-line was drawn, or
-                        ' the prefixed delivered quantity when the delivery branch ran. Reordering
-                        ' the blocks above changes what prints in the offer list.
-                        CustOffer += LSet(CStr(Sno), 5) & "-+-" & Mid(Bill_SaveDesc, 1, 20) & "-+-" & RSet(Prn_Qty, 7)
+                        ' The offer list's BillQty column shows the billed quantity.
+                        CustOffer += LSet(CStr(Sno), 5) & "-+-" & Mid(Bill_SaveDesc, 1, 20) & "-+-" & RSet(Format(Bill_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                     End If
 
                     'PassItemQty------------
