@@ -907,9 +907,12 @@ SkipCompTagLine:
 
                 Tmp_Str = CStr(Sno) : Rect_Rate = New Rectangle(Rect_Rate.Left + Rect_Rate.Width, Rect_Rate.Top, CInt(Billprint_Wid * 0.4 * 0.4), Lin)
                 e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 10, FontStyle.Bold), Brushes.Black, Rect_Rate, FSt)
+            Else
+                Q = Q + Lin
             End If
             ' The net total box covers the right 60% less 5 and is two rows high. At width 270 it
-            ' starts at 113 and is 157 wide. It prints whether or not the block above did.
+            ' starts at 113 and is 157 wide. It prints whether or not the block above did, one
+            ' row below the last total line when that block is left out.
             Rect_Dtl = New Rectangle(CInt(Billprint_Wid - (Billprint_Wid * 0.6)) + 5, Q, CInt(Billprint_Wid * 0.6) - 5, Lin * 2) : Pen.Color = Color.Black : Pen.DashStyle = Drawing2D.DashStyle.Solid
 
             Fnt_Ht = New Font(Dis_Font, 12, FontStyle.Bold).Height
