@@ -1186,7 +1186,7 @@ SkipDue:
                 ' the rest, and the quantity follows it.
                 Rect_Desc = New Rectangle(P, Q, 40, Lin)
                 Rect_Desc_CustOffer = New Rectangle(Rect_Desc.Left + Rect_Desc.Width, Rect_Desc.Top, CInt((Billprint_Wid - 40) * 0.7), Lin)
-                Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc_CustOffer.Width, Lin)
+                Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc.Width - Rect_Desc_CustOffer.Width, Lin)
 
                 Tmp_Str = "Sno." : e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 8, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
                 Tmp_Str = "Customer Offer List" : e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 8, FontStyle.Bold), Brushes.Black, Rect_Desc_CustOffer, FSt)
@@ -1201,7 +1201,7 @@ SkipDue:
 
                     Rect_Desc = New Rectangle(P, Q, 40, Lin)
                     Rect_Desc_CustOffer = New Rectangle(Rect_Desc.Left + Rect_Desc.Width, Rect_Desc.Top, CInt((Billprint_Wid - 40) * 0.7), Lin)
-                    Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc_CustOffer.Width, Lin)
+                    Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc.Width - Rect_Desc_CustOffer.Width, Lin)
 
                     e.Graphics.DrawString(Bill_Desc, New Font(Dis_Font, 8, FontStyle.Regular), Brushes.Black, Rect_Desc, FSt)
                     e.Graphics.DrawString(Data_Str, New Font(Dis_Font, 8, FontStyle.Regular), Brushes.Black, Rect_Desc_CustOffer, FSt)
