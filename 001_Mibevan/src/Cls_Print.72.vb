@@ -544,7 +544,7 @@ SkipCompTagLine:
 
                     If Bill_Qty > 0 Then
                         If Item_lngShortName_ <> "" Then
-                            e.Graphics.DrawString(Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Fnt_desc.Style), Brushes.Black, Rect_Desc, FSt)
+                            Draw_With_Temp_Font(e.Graphics, Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Fnt_desc.Style), Brushes.Black, Rect_Desc, FSt)
                         Else
                             e.Graphics.DrawString(Bill_Desc, Fnt_desc, Brushes.Black, Rect_Desc, FSt)
                         End If
@@ -562,16 +562,16 @@ SkipCompTagLine:
                         Prn_Qty = Format(Bill_Free_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                         If Item_lngShortName_ <> "" Then
-                            e.Graphics.DrawString(Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                            Draw_With_Temp_Font(e.Graphics, Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
                         Else
-                            e.Graphics.DrawString(Bill_Desc, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                            Draw_With_Temp_Font(e.Graphics, Bill_Desc, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
                         End If
 
-                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Bill_Selling, Format_AmtWithPaise), New Font(Fnt_rate.Name, Fnt_rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, FEn)
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Bill_Mrp, Format_AmtWithPaise), New Font(Fnt_mrp.Name, Fnt_mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, FEn)
+                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Bill_Selling, Format_AmtWithPaise), New Font(Fnt_rate.Name, Fnt_rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, FEn)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Bill_Mrp, Format_AmtWithPaise), New Font(Fnt_mrp.Name, Fnt_mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, FEn)
 
-                        e.Graphics.DrawString(Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
-                        e.Graphics.DrawString("Free", New Font(Fnt_amt.Name, Fnt_amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, FEn)
+                        Draw_With_Temp_Font(e.Graphics, Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Fnt_amt.Name, Fnt_amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, FEn)
                     End If
 
                     ' When one row has both paid and free quantity, the free quantity goes on its
@@ -585,8 +585,8 @@ SkipCompTagLine:
                         Rect_Amt = New Rectangle(Rect_Amt.Left, Rect_Qty.Top, Rect_Amt.Width, 15)
 
                         Tmp_Str = "Free Qty"
-                        e.Graphics.DrawString(Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
-                        e.Graphics.DrawString(Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
+                        Draw_With_Temp_Font(e.Graphics, Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                        Draw_With_Temp_Font(e.Graphics, Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
 
                     End If
                     ' The discount line prints only with Print_ItemDiscount on, but the amount
@@ -649,8 +649,8 @@ SkipCompTagLine:
                         Rect_Amt = New Rectangle(Rect_Amt.Left, Rect_Qty.Top, Rect_Amt.Width, 15)
                         Tmp_Str = "Delivered"
 
-                        e.Graphics.DrawString(Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
-                        e.Graphics.DrawString(Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
+                        Draw_With_Temp_Font(e.Graphics, Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                        Draw_With_Temp_Font(e.Graphics, Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
 
                         Deliv_Qty = 0
                     End If
