@@ -730,7 +730,7 @@ Partial Public Class Cls_Print
                             If Delivstr <> String.Empty Then
                                 Delivstr = Delivstr & vbCrLf
                             End If
-                            Delivstr = Delivstr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(Format(D_rate, Format_AmtWithPaise), 7) & "-+-" & RSet(L_Qty, 7)
+                            Delivstr = Delivstr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & Format(D_rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(L_Qty, 7)
                         End If
 
                         ' Offer record: serial padded to 5, the first 20 characters of the offer
@@ -749,7 +749,7 @@ Partial Public Class Cls_Print
                             If PassItemStr <> String.Empty Then
                                 PassItemStr = PassItemStr & vbCrLf
                             End If
-                            PassItemStr = PassItemStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(L_Qty, 7) & "-+-" & RSet(Format(D_Net_Amt, Format_AmtWithPaise), 7)
+                            PassItemStr = PassItemStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(L_Qty, 7) & "-+-" & Format(D_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             ' TotsalePassitem keeps paise, so a first net amount of 12.50 adds
                             ' 12.50.
                             TotsalePassitem = Val(TotsalePassitem) + Val(D_Net_Amt)
@@ -764,13 +764,13 @@ Partial Public Class Cls_Print
                         If OffStr <> String.Empty Then
                             OffStr = OffStr & vbCrLf
                         End If
-                        OffStr = OffStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(Format(D_rate, Format_AmtWithPaise), 7) & "-+-" & RSet(L_Qty, 7) & "-+-" & RSet(Format(D_Amt, Format_AmtWithPaise), 8)
+                        OffStr = OffStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & Format(D_rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(L_Qty, 7) & "-+-" & Format(D_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         If D_Disc_Amt <> 0 Then
-                            OffStr = OffStr & vbCrLf & "Discount-+-" & RSet(Format(D_Disc_Amt, Format_AmtWithPaise), 8)
+                            OffStr = OffStr & vbCrLf & "Discount-+-" & Format(D_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If D_Disc2_Amt <> 0 Then
-                            OffStr = OffStr & vbCrLf & "Off Disc-+-" & RSet(Format(D_Disc2_Amt, Format_AmtWithPaise), 8)
+                            OffStr = OffStr & vbCrLf & "Off Disc-+-" & Format(D_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         ' NetOff sums the basic amount of these lines; the return block prints it
                         ' as Return.
