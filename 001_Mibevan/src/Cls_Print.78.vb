@@ -800,7 +800,7 @@ Partial Public Class Cls_Print
                             ' Records are joined with "-+-" and split again in the delivery
                             ' footer. The field order is description (first 18 chars), rate, qty.
                             ' The fields must not contain "-+-" themselves.
-                            Billed_Items = Billed_Items & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Format(TMpVal1, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Qty, 7)
+                            Billed_Items = Billed_Items & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & Format(TMpVal1, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Qty, 7)
                         End If
 
 
@@ -820,7 +820,7 @@ Partial Public Class Cls_Print
 
                             If Pass_Item_Str <> String.Empty Then Pass_Item_Str = Pass_Item_Str & vbCrLf
 
-                            Pass_Item_Str = Pass_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Item_Qty, 7) & "-+-" & RSet(Format(Item_Nett_Amt, Format_AmtWithPaise), 7)
+                            Pass_Item_Str = Pass_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Item_Qty, 7) & "-+-" & Format(Item_Nett_Amt, Format_AmtWithPaise).PadLeft(7)
                             Pass_Item_Amt = Val(Pass_Item_Amt) + Val(Item_Nett_Amt)
                         End If
 
@@ -831,14 +831,14 @@ Partial Public Class Cls_Print
                         If Prnt_Item_Str <> String.Empty Then Prnt_Item_Str = Prnt_Item_Str & vbCrLf
                         ' A return record holds description (18 chars), rate, qty and basic
                         ' amount. Discount records put 0 in the rate and qty fields.
-                        Prnt_Item_Str = Prnt_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Format(TMpVal1, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Qty, 7) & "-+-" & RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                        Prnt_Item_Str = Prnt_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & Format(TMpVal1, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Qty, 7) & "-+-" & Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         If Item_Disc_Amt <> 0 Then
-                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Discount-+-0-+-0-+-" & Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Item_Disc2_Amt <> 0 Then
-                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Off Disc-+-0-+-0-+-" & RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Off Disc-+-0-+-0-+-" & Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         GTot_Nett_Return = GTot_Nett_Return + Item_Basic_Amt
