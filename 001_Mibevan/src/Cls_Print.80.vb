@@ -790,7 +790,7 @@ Partial Public Class Cls_Print
                             ' "-+-" or a line break would shift the fields. Names are cut or
                             ' padded to 18 characters.
                             If Str_DelivBill <> String.Empty Then Str_DelivBill = Str_DelivBill & vbNewLine
-                            Str_DelivBill = Str_DelivBill & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Item, 7)
+                            Str_DelivBill = Str_DelivBill & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Item, 7)
                         End If
 
                         If Offer_Str <> String.Empty Then
@@ -808,7 +808,7 @@ Partial Public Class Cls_Print
                             Str_Item = Format(Val(OriginalQty), IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
 
                             If StrCmpItem <> String.Empty Then StrCmpItem = StrCmpItem & vbNewLine
-                            StrCmpItem = StrCmpItem & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Str_Item, 7) & "-+-" & RSet(Format(Net, Format_AmtWithPaise), 7)
+                            StrCmpItem = StrCmpItem & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Str_Item, 7) & "-+-" & Format(Net, Format_AmtWithPaise).PadLeft(7)
 
                             TotCompFree = Val(TotCompFree) + Val(Net)
 
@@ -820,10 +820,10 @@ Partial Public Class Cls_Print
                         ' the rate and quantity fields.
                         Str_Item = Format(OriginalQty, IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
                         If StrNoRemind <> String.Empty Then StrNoRemind = StrNoRemind & vbNewLine
-                        StrNoRemind = StrNoRemind & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Item, 7) & "-+-" & RSet(Format(Amt, Format_AmtWithPaise), 8)
+                        StrNoRemind = StrNoRemind & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Item, 7) & "-+-" & Format(Amt, Format_AmtWithPaise).PadLeft(8)
 
-                        If Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Discount-+-0-+-0-+-" & RSet(Format(Disc, Format_AmtWithPaise), 8)
-                        If Offer_Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Off Disc-+-0-+-0-+-" & RSet(Format(Offer_Disc, Format_AmtWithPaise), 8)
+                        If Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Discount-+-0-+-0-+-" & Format(Disc, Format_AmtWithPaise).PadLeft(8)
+                        If Offer_Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Off Disc-+-0-+-0-+-" & Format(Offer_Disc, Format_AmtWithPaise).PadLeft(8)
 
                         ' Grand_Total collects only return rows; sale rows never add to it.
                         Grand_Total = Grand_Total + Amt
