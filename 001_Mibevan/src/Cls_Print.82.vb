@@ -811,10 +811,10 @@ Partial Public Class Cls_Print
                             Str2 = Format(Val(Pro_FreeQty), IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
                             If Remind_msg <> String.Empty Then Remind_msg = Remind_msg & vbCrLf
                             ' Remind_msg record layout: name cut or padded to 18, rate right-set
-                            ' to 7, qty right-set to 7, joined by "-+-". RSet keeps only the
-                            ' leftmost 7 characters, so "12345.00" becomes "12345.0". No field may
-                            ' contain "-+-", because the record is split on it later.
-                            Remind_msg = Remind_msg & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Str2, 7)
+                            ' to 7 (a longer rate is kept whole), qty right-set to 7, joined by
+                            ' "-+-". No field may contain "-+-", because the record is split on it
+                            ' later.
+                            Remind_msg = Remind_msg & LSet(Mid(desc, 1, 18), 18) & "-+-" & Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str2, 7)
                         End If
 
                         ' Offer record: itm_Cnt as Sno (5), the offer text cut to 20, and the
@@ -830,7 +830,7 @@ Partial Public Class Cls_Print
                         If Val(itm_Remind) > 0 And Val(itm_RemindQty) < Val(itm_Qty) Then
                             Str2 = Format(Val(itm_Qty), IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
                             If Total_Pass_Bills <> String.Empty Then Total_Pass_Bills = Total_Pass_Bills & vbCrLf
-                            Total_Pass_Bills = Total_Pass_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Str2, 7) & "-+-" & RSet(Format(itm_NetAmt, ModCommon_Variables.Format_AmtWithPaise), 7)
+                            Total_Pass_Bills = Total_Pass_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Str2, 7) & "-+-" & Format(itm_NetAmt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7)
                             ' Sums the net amounts of the listed pass items; the result is
                             ' printed under the pass list.
                             Total_New_point_sales = Val(Total_New_point_sales) + Val(itm_NetAmt)
@@ -842,9 +842,9 @@ Partial Public Class Cls_Print
                         If Total_Return_Bills <> String.Empty Then Total_Return_Bills = Total_Return_Bills & vbCrLf
                         ' Return record: name (18), rate (7), qty (7), amount (8). Discount and
                         ' offer records that follow carry only a label and an amount.
-                        Total_Return_Bills = Total_Return_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Str2, 7) & "-+-" & RSet(Format(itm_BasicAmt, ModCommon_Variables.Format_AmtWithPaise), 8)
-                        If itm_Sdisc_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Discount" & "-+-" & RSet(Format(itm_Sdisc_amt, ModCommon_Variables.Format_AmtWithPaise), 8)
-                        If itm_Soffer_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Off Disc" & "-+-" & RSet(Format(itm_Soffer_amt, ModCommon_Variables.Format_AmtWithPaise), 8)
+                        Total_Return_Bills = Total_Return_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str2, 7) & "-+-" & Format(itm_BasicAmt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
+                        If itm_Sdisc_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Discount" & "-+-" & Format(itm_Sdisc_amt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
+                        If itm_Soffer_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Off Disc" & "-+-" & Format(itm_Soffer_amt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
 
                         ' bReturn sums only the basic amounts of return lines; their discounts are
                         ' listed but not added here.
