@@ -1028,10 +1028,13 @@ Partial Public Class Cls_Print
                 rect_Header_2 = New Rectangle(rect_Header_2.Left + rect_Header_2.Width, rect_Header_2.Top, WX * 0.4 * 0.4, Ht)
                 drawFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_2, drawFormat)
+            Else
+                TX = TX + Ht
             End If
 
             ' The net total takes the right 60% less 5 pixels and is two rows high. It sits beside
-            ' the quantity block in the left 40%.
+            ' the quantity block in the left 40%, or one row below the last total line when that
+            ' block is left out.
             rect_Header_1 = New Rectangle(WX - (WX * 0.6) + 5, TX, WX * 0.6 - 5, Ht * 2)
             CurrColorPen.Color = Color.Black
             CurrColorPen.DashStyle = Drawing2D.DashStyle.Solid
