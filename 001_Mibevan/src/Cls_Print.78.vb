@@ -1115,11 +1115,14 @@ Partial Public Class Cls_Print
                 Rpt_Rectangle_Center = New Rectangle(Rpt_Rectangle_Center.Left + Rpt_Rectangle_Center.Width, Rpt_Rectangle_Center.Top, LeftMargin * 0.4 * 0.4, Font_CompName)
                 Tmp_Font = New Font(TName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Prnt_Str, Tmp_Font, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+            Else
+                Top = Top + Font_CompName
             End If
 
 
             ' The net total box fills the right 60% of the width less 5. It shares its Top with
-            ' the Qty/Items box on the left. Example: width 280 gives left 117 and width 163.
+            ' the Qty/Items box on the left, or sits one row below the last total line when that
+            ' box is left out. Example: width 280 gives left 117 and width 163.
             Rectangle1 = New Rectangle(LeftMargin - (LeftMargin * 0.6) + 5, Top, LeftMargin * 0.6 - 5, Font_CompName * 2)
             Thick_Pen.Color = Color.Gray
             Thick_Pen.DashStyle = DashStyle.Solid
