@@ -1110,10 +1110,13 @@ Partial Public Class Cls_Print
                 printFont = New Font(Default_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectName, SF)
 
+            Else
+                Top_Start = Top_Start + LineItem_Height
             End If
 
             ' The net total box fills the right 60% of the width minus a 5-pixel gap, on the same
-            ' line as the Qty box. At a margin width of 280 it starts at 117 and is 163 wide.
+            ' line as the Qty box, or one line below the last total line when that box is left
+            ' out. At a margin width of 280 it starts at 117 and is 163 wide.
             RectCode = New Rectangle(e.MarginBounds.Width - (e.MarginBounds.Width * 0.6) + 5, Top_Start, e.MarginBounds.Width * 0.6 - 5, LineItem_Height * 2)
             Penn.Color = Color.Gray : Penn.DashStyle = Drawing2D.DashStyle.Solid
             printFont = New Font(Default_FontName, 12, FontStyle.Bold)
