@@ -1127,11 +1127,14 @@ Partial Public Class Cls_Print
                 printFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
 
+            Else
+                Column_Line_2 = Column_Line_2 + Column_Line_Height
             End If
 
             ' The net total box starts level with the qty block on the right 60% less a 5-unit
-            ' gap; at Page_Width 280 that is x 117, width 163. It is three rows high when a weight
-            ' is shown and two otherwise.
+            ' gap, or one row below the last total line when that block is left out; at
+            ' Page_Width 280 that is x 117, width 163. It is three rows high when a weight is
+            ' shown and two otherwise.
             If Sales_Print_Ini.Print_Tot_Weight And Tot_Weight <> 0 Then
                 PrintArea = New Rectangle(Page_Width - (Page_Width * 0.6) + 5, Column_Line_2, Page_Width * 0.6 - 5, Column_Line_Height * 3)
             Else
