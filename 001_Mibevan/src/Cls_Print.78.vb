@@ -892,17 +892,16 @@ Partial Public Class Cls_Print
                     Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Rate.Left + Rpt_Rectangle_Rate.Width, Rpt_Rectangle_Rate.Top, LeftMargin * 0.13, Font_CompName)
                     Rpt_Rectangle_Amt = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin * 0.2, Font_CompName)
 
-                    ' Only rows labelled exactly "Discount" print as a label plus amount. Every
-                    ' other row, including "Off Disc", prints in all four columns, so those show
-                    ' rate 0.00 and qty 0.
-                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Rows labelled "Discount" or "Off Disc" print as a label plus amount. Every
+                    ' other row prints in all four columns.
+                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Desc).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Item_Desc, Tmp_Font_Item, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                         e.Graphics.DrawString(Format(Val(TMpVal1), Format_AmtWithPaise), Tmp_Font_Rate, Brushes.Black, Rpt_Rectangle_Rate, Stringformat_Rightside)
                         e.Graphics.DrawString(Item_Qty, Tmp_Font_Qty, Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Tmp_Font_Amt, Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
                     Else
 
-                        Prnt_Str = "Discount"
+                        Prnt_Str = Item_Desc
                         e.Graphics.DrawString(Prnt_Str, Tmp_Font_Item, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Tmp_Font_Amt, Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
 
