@@ -877,17 +877,15 @@ Partial Public Class Cls_Print
                     RectQty = New Rectangle(RectRate.Left + RectRate.Width, RectRate.Top, e.MarginBounds.Width * 0.13, LineItem_Height)
                     RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width * 0.2, LineItem_Height)
 
-                    ' Only records named "Discount" take the short two-column form. "Off Disc"
-                    ' records go through the item branch and print a rate of 0.00 and a quantity
-                    ' of 0.
-                    If Trim(ItemName).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Records named "Discount" or "Off Disc" take the short two-column form.
+                    If Trim(ItemName).ToUpper <> Trim("Discount").ToUpper And Trim(ItemName).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(ItemName, StrFont, Brushes.Black, RectName, SF)
                         e.Graphics.DrawString(Format(Val(Selling), Format_AmtWithPaise), RateFont, Brushes.Black, RectRate, SFR)
                         e.Graphics.DrawString(Str_Item, QtyFont, Brushes.Black, RectQty, SFR)
                         e.Graphics.DrawString(Format(Val(Amt), Format_AmtWithPaise), AmtFont, Brushes.Black, RectAmt, SFR)
 
                     Else
-                        Str1 = "Discount"
+                        Str1 = ItemName
                         e.Graphics.DrawString(Str1, StrFont, Brushes.Black, RectName, SF)
                         e.Graphics.DrawString(Format(Val(Amt), Format_AmtWithPaise), AmtFont, Brushes.Black, RectAmt, SFR)
 
