@@ -32,6 +32,7 @@ Partial Public Class Cls_Print
         Dim Item_ID As String
         Dim Code As Long
         Dim ItemName, RegLang As String
+        Dim ItemName_Rec As String
         Dim Selling, Mrp, Disc_Perc As Double
         Dim ItemGstHsn As String
         Dim OriginalQty, FreeQty, Deliv_Qty, Amt, Disc, Vat, Net, Offer_Disc, Item_Exchange, Grand_Value, TotalDisc, Grand_Total, TotalSavedItems, TotalQty, TotalMRP, TotalValue, TotalOfDisc, Cash_Disc_Perc, cash_Disc, Vat_Amt, Bill_Offer_Disc, Cash_Disc2_Perc, Cash_Disc2, Exchange, SrvChrg, TCS, Packing, Freight, RoundOff, RedeemDisc, CashTendered, cashRetn As Double
@@ -559,9 +560,9 @@ Partial Public Class Cls_Print
                         ' therefore always prints ItemName, which from here on holds the indented
                         ' HSN code or item ID rather than the name.
                         RegLang = ""
-                        ' ItemName is replaced here, so the delivered product list and the pass
-                        ' item list built further down show this code, not the product name.
-                        ' Return rows keep the real name because they never reach this point.
+                        ' ItemName is replaced here; the delivered product list and the pass item
+                        ' list built further down take the product name from ItemName_Rec.
+                        ItemName_Rec = ItemName
                         If Val(Config_Var_Print_Hsn_Tax_Value) = 1 Then
                             ItemName = "  " & ItemGstHsn
                         Else
@@ -790,7 +791,7 @@ Partial Public Class Cls_Print
                             ' "-+-" or a line break would shift the fields. Names are cut or
                             ' padded to 18 characters.
                             If Str_DelivBill <> String.Empty Then Str_DelivBill = Str_DelivBill & vbNewLine
-                            Str_DelivBill = Str_DelivBill & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Item, 7)
+                            Str_DelivBill = Str_DelivBill & LSet(Mid(ItemName_Rec, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Item, 7)
                         End If
 
                         If Offer_Str <> String.Empty Then
@@ -808,7 +809,7 @@ Partial Public Class Cls_Print
                             Str_Item = Format(Val(OriginalQty), IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
 
                             If StrCmpItem <> String.Empty Then StrCmpItem = StrCmpItem & vbNewLine
-                            StrCmpItem = StrCmpItem & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Str_Item, 7) & "-+-" & Format(Net, Format_AmtWithPaise).PadLeft(7)
+                            StrCmpItem = StrCmpItem & LSet(Mid(ItemName_Rec, 1, 18), 18) & "-+-" & RSet(Str_Item, 7) & "-+-" & Format(Net, Format_AmtWithPaise).PadLeft(7)
 
                             TotCompFree = Val(TotCompFree) + Val(Net)
 
