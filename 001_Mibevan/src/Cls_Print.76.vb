@@ -1757,7 +1757,9 @@ Partial Public Class Cls_Print
                 If Prop_Print_Barcode_DeliveryBills = True Then
                     bar.Text = "99" & bar.Text
                 End If
-                e.Graphics.DrawImage(bar.Image, rect_Header_1)
+                Using objBarImage As Image = bar.Image
+                    e.Graphics.DrawImage(objBarImage, rect_Header_1)
+                End Using
 
                 ' TX is not moved past the barcode, so FooterImage_Top below counts from the
                 ' barcode's top.
