@@ -1946,7 +1946,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" in front of the bill number. The caption below repeats
                 ' the same text.
                 If Prop_Print_Barcode_DeliveryBills = True Then Code39Bar.Text = "99" & Code39Bar.Text
-                e.Graphics.DrawImage(Code39Bar.Image, Rectangle1)
+                Using objBarImage As Image = Code39Bar.Image
+                    e.Graphics.DrawImage(objBarImage, Rectangle1)
+                End Using
                 Rectangle1 = New Rectangle(Rectangle1.Left, Rectangle1.Top + Rectangle1.Height + 5, Rectangle1.Width, Font_CompName)
                 Prnt_Str = "* " & Code39Bar.Text & " *"
                 Code39Bar.Dispose()
