@@ -2000,7 +2000,9 @@ Partial Public Class Cls_Print
                 ' between asterisks.
                 BarCode1.Text = Trim(Dv_Head(0).Item("Bill_No").ToString)
                 If Prop_Print_Barcode_DeliveryBills Then BarCode1.Text = "99" & BarCode1.Text
-                e.Graphics.DrawImage(BarCode1.Image, RectCode)
+                Using objBarImage As Image = BarCode1.Image
+                    e.Graphics.DrawImage(objBarImage, RectCode)
+                End Using
                 RectCode = New Rectangle(RectCode.Left, RectCode.Top + RectCode.Height + 5, RectCode.Width, LineItem_Height)
                 Str1 = "* " & BarCode1.Text & " *"
                 BarCode1.Dispose()
