@@ -1892,7 +1892,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" before the bill number, so bill 1234 encodes as 991234.
                 ' The text printed under the bars shows the same prefixed value.
                 If Prop_Print_Barcode_DeliveryBills Then _BarCode.Text = "99" & _BarCode.Text
-                e.Graphics.DrawImage(_BarCode.Image, PrintArea)
+                Using objBarImage As Image = _BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, PrintArea)
+                End Using
 
                 PrintArea = New Rectangle(PrintArea.Left, PrintArea.Top + PrintArea.Height + 5, PrintArea.Width, Column_Line_Height)
                 Str = "* " & _BarCode.Text & " *"
