@@ -716,7 +716,7 @@ Partial Public Class Cls_Print
                             ' same token later. A name or offer text that contains "-+-" would
                             ' shift the fields. Names are cut to 18 characters and padded so the
                             ' columns stay fixed.
-                            Deliv_Bill_Dtl = Deliv_Bill_Dtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Value, 7)
+                            Deliv_Bill_Dtl = Deliv_Bill_Dtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Value, 7)
                         End If
 
                         If bil_Customer_Offer <> String.Empty Then
@@ -732,7 +732,7 @@ Partial Public Class Cls_Print
                         If IsRemind > 0 And RemindQty < Item_Qty Then
                             Value = Format(Val(Item_Qty), IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                             If PendOffdtl <> String.Empty Then PendOffdtl = PendOffdtl & vbCrLf
-                            PendOffdtl = PendOffdtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Value, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            PendOffdtl = PendOffdtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Value, 7) & "-+-" & Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             ' PendingTotalAmt keeps the running sum of the listed net amounts.
                             ' For example, 10.40 then 5.30 prints as 15.70.
                             PendingTotalAmt = Val(PendingTotalAmt) + Val(Item_Net_Amt)
@@ -740,14 +740,14 @@ Partial Public Class Cls_Print
                     Else
                         Value = Format(Item_Qty, IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                         If Item_List_Total <> String.Empty Then Item_List_Total = Item_List_Total & vbCrLf
-                        Item_List_Total = Item_List_Total & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Value, 7) & "-+-" & RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                        Item_List_Total = Item_List_Total & LSet(Mid(item_name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Value, 7) & "-+-" & Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
                         If Item_Disc_Amt <> 0 Then
                             ' The "0" placeholders keep four fields per line, so the split below
                             ' can always read indexes 0 to 3.
-                            Item_List_Total = Item_List_Total & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                            Item_List_Total = Item_List_Total & vbCrLf & "Discount-+-0-+-0-+-" & Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If Item_Disc2_Amt <> 0 Then
-                            Item_List_Total = Item_List_Total & vbCrLf & "Off Disc-+-0-+-0-+-" & RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            Item_List_Total = Item_List_Total & vbCrLf & "Off Disc-+-0-+-0-+-" & Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         ' Rows with neither a paid nor a free quantity greater than zero are
                         ' treated as returns. Their basic amounts add into Total_Return_Amt, and
