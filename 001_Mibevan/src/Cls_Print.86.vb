@@ -754,7 +754,7 @@ Partial Public Class Cls_Print
                         ' separator, so no field may contain it.
                         Str_Qty = Format(Val(Num_Val_Deliv), IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize)))
                         If Str_DeliveredItems <> String.Empty Then Str_DeliveredItems = Str_DeliveredItems & vbCrLf
-                        Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
+                        Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & Format(Num_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7)
                     End If
 
                     ' The BillQty column of the offer list takes the sold quantity.
@@ -772,7 +772,7 @@ Partial Public Class Cls_Print
                         If Str_RemindString1 <> String.Empty Then Str_RemindString1 = Str_RemindString1 & vbCrLf
 
                         Str_RemindString1 = Str_RemindString1 _
-                             & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Num_NetAmt, Format_AmtWithPaise), 7)
+                             & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Num_NetAmt, Format_AmtWithPaise).PadLeft(7)
 
                         ' Int_Cur_Amt_Loyalty keeps the running sum of the listed net amounts.
                         ' For example 0 + 12.50 gives 12.50, and 12.50 + 10.75 then gives 23.25.
@@ -789,17 +789,17 @@ Partial Public Class Cls_Print
                     If Str_LineString <> String.Empty Then Str_LineString = Str_LineString & vbCrLf
                     Str_LineString = Str_LineString _
                                       & LSet(Mid(Str_Itm_Name, 1, 18), 18) _
-                                      & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) _
+                                      & "-+-" & Format(Num_Rate, Format_AmtWithPaise).PadLeft(7) _
                                       & "-+-" & RSet(Str_Qty, 7) _
-                                      & "-+-" & RSet(Format(Num_BasicAmt, Format_AmtWithPaise), 8)
+                                      & "-+-" & Format(Num_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                     If Num_ItemDiscAmount <> 0 Then
                         Str_LineString = Str_LineString & vbCrLf _
-                                         & "Discount" & "-+-" & RSet(Format(Num_ItemDiscAmount, Format_AmtWithPaise), 8)
+                                         & "Discount" & "-+-" & Format(Num_ItemDiscAmount, Format_AmtWithPaise).PadLeft(8)
                     End If
 
                     If Num_ItemDisc2Amount <> 0 Then
                         Str_LineString = Str_LineString & vbCrLf _
-                                         & "Off Disc" & "-+-" & RSet(Format(Num_ItemDisc2Amount, Format_AmtWithPaise), 8)
+                                         & "Off Disc" & "-+-" & Format(Num_ItemDisc2Amount, Format_AmtWithPaise).PadLeft(8)
                     End If
                     ' Only the return line's amount goes into the return total; its discounts are
                     ' listed but not added.
