@@ -681,10 +681,10 @@ Partial Public Class Cls_Print
                         ' rows, then split apart again in the Home Delivery section. Neither
                         ' marker may appear in the name or in the formatted values. The name
                         ' is cut to 18 characters, and RSet keeps only the leftmost 7
-                        ' characters of a longer value.
+                        ' characters of a longer quantity.
                         Home_Delivery_Bill_Print = Home_Delivery_Bill_Print &
                     LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
-                           RSet(Format(SellingRate, Format_AmtWithPaise), 7) & "-+-" &
+                           Format(SellingRate, Format_AmtWithPaise).PadLeft(7) & "-+-" &
                     RSet(Qty, 7)
                     End If
 
@@ -708,7 +708,7 @@ Partial Public Class Cls_Print
                         Pass_Text_Bills = Pass_Text_Bills &
                         LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
                          RSet(Qty, 7) & "-+-" &
-                                                RSet(Format(ItemAmount, Format_AmtWithPaise), 7)
+                                                Format(ItemAmount, Format_AmtWithPaise).PadLeft(7)
                         ' Item_Pass_Qty keeps the running sum of the listed amounts. Example:
                         ' 0 + 10.50 then + 20.50 gives 31.00. The result is printed as the pass
                         ' list total.
@@ -723,14 +723,14 @@ Partial Public Class Cls_Print
                     ' qty and amount. Each discount on the row is appended as its own record
                     ' with a 0 rate and 0 qty.
                     Text1 = Text1 & LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
-                                RSet(Format(SellingRate, Format_AmtWithPaise), 7) & "-+-" &
+                                Format(SellingRate, Format_AmtWithPaise).PadLeft(7) & "-+-" &
                                 RSet(Qty, 7) & "-+-" &
-                    RSet(Format(BasicAmount, Format_AmtWithPaise), 8)
+                    Format(BasicAmount, Format_AmtWithPaise).PadLeft(8)
                     ' The return section gives the discount layout only to records named
                     ' "Discount". "Off Disc" records go through the item branch there and
                     ' print with rate 0.00 and qty 0.
-                    If Not DiscAmt1 = 0 Then Text1 = Text1 & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(DiscAmt1, Format_AmtWithPaise), 8)
-                    If Not Off_DiscAmt = 0 Then Text1 = Text1 & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(Off_DiscAmt, Format_AmtWithPaise), 8)
+                    If Not DiscAmt1 = 0 Then Text1 = Text1 & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(DiscAmt1, Format_AmtWithPaise).PadLeft(8)
+                    If Not Off_DiscAmt = 0 Then Text1 = Text1 & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Off_DiscAmt, Format_AmtWithPaise).PadLeft(8)
                     ' SalesAmt is the sum of the return-row amounts. It decides whether the
                     ' return section prints and how the sale figure there is derived.
                     SalesAmt += BasicAmount
