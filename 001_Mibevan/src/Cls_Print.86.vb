@@ -1610,10 +1610,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Mid, strformatLeft)
 
                     Str_Font = New Font(Str_Font_Name, 8, FontStyle.Regular)
+                    Y = Rect.Top + Rect.Height
                 End If
-                ' Also runs when the note text is empty, moving Y to the bottom of whichever
-                ' rectangle was set last.
-                Y = Rect.Top + Rect.Height
             End If
 
             ' Pass Item List: reminder items with their quantity and net amount, followed by the
