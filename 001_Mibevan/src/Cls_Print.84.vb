@@ -995,10 +995,13 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(DataStr, F3, Brushes.Black, Rect_Dtl_Desc, Align_Format)
 
 
+            Else
+                PrintY_Start = PrintY_Start + Print_Line_Default_Height
             End If
 
             ' The net Total box takes the right 60%, starting 5 pixels past the 40% mark so it
-            ' does not touch the Qty box. It shares that box's top and two-line height.
+            ' does not touch the Qty box. It shares that box's top and two-line height, or
+            ' starts one row below the last total line when that box is left out.
             Rect = New Rectangle(Available_Width - (Available_Width * 0.6) + 5, PrintY_Start, (Available_Width * 0.6) - 5, Print_Line_Default_Height * 2)
             P.Color = Color.Gray
             P.DashStyle = Drawing2D.DashStyle.Solid
