@@ -965,8 +965,9 @@ Partial Public Class Cls_Print
             End If
 
             ' The quantity box is skipped when the bill total quantity is zero, and the net
-            ' total box then starts at the same Top. The Qty label and value follow
-            ' Print_Tot_Qty, but the box and the item count print whenever this block runs.
+            ' total box then starts one line below the last total line. The Qty label and
+            ' value follow Print_Tot_Qty, but the box and the item count print whenever this
+            ' block runs.
             If Not QtyAmt = 0 Then
 
                 Top = Top + LineSpace
@@ -992,6 +993,8 @@ Partial Public Class Cls_Print
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Amt10, StrFormat)
 
+            Else
+                Top = Top + LineSpace
             End If
 
             ' The net total box takes the right 60% less a 5-unit gap, two lines tall, beside
