@@ -1064,12 +1064,13 @@ Partial Public Class Cls_Print
                 Rect_Line_Left = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, pageWidth * 0.4 * 0.4, lineheight)
                 Str_Font = New Font(Str_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Left, strformatLeft)
+                Y = Rect_Line_Left.Top + Rect_Line_Left.Height
+            Else
+                Y = Y + lineheight
             End If
 
-            ' Y resumes from Rect_Line_Left. That is the last row of the quantity block only when
-            ' that block ran; when the total quantity is 0 it is whatever rectangle was last
-            ' assigned to Rect_Line_Left earlier.
-            Y = Rect_Line_Left.Top + Rect_Line_Left.Height
+            ' Y is now below the quantity block, or one row below the last total line when the
+            ' total quantity is 0.
             ' The net total box is three rows tall when a weight is printed and two otherwise. It
             ' starts 5 px in from the left.
             If Sales_Print_Ini.Print_Tot_Weight And Not Num_TotalWeight = 0 Then
