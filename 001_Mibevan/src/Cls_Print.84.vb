@@ -794,15 +794,14 @@ Partial Public Class Cls_Print
                     Rect_Dtl_Rate = New Rectangle(Rect_Dtl_Desc.Left + Rect_Dtl_Desc.Width, Rect_Dtl_Desc.Top, Available_Width * 0.17, Print_Line_Default_Height)
                     Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width * 0.13, Print_Line_Default_Height)
                     Rect_Dtl_Amt = New Rectangle(Rect_Dtl_Qty.Left + Rect_Dtl_Qty.Width, Rect_Dtl_Qty.Top, Available_Width * 0.2, Print_Line_Default_Height)
-                    ' Only lines named "Discount" get the amount-only layout. "Off Disc" lines
-                    ' print through the item layout with a rate and quantity of 0.
-                    If Trim(item_name).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Lines named "Discount" or "Off Disc" get the amount-only layout.
+                    If Trim(item_name).ToUpper <> Trim("Discount").ToUpper And Trim(item_name).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(item_name, fntItem_Desc, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                         e.Graphics.DrawString(Format(Val(Item_Rate), Format_AmtWithPaise), fntItem_Rate, Brushes.Black, Rect_Dtl_Rate, Align_Format_Right)
                         e.Graphics.DrawString(Value, fntItem_Qty, Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), fntItem_Amt, Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
                     Else
-                        DataStr = "Discount"
+                        DataStr = item_name
                         e.Graphics.DrawString(DataStr, fntItem_Desc, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), fntItem_Amt, Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
                     End If
