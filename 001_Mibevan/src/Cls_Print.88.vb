@@ -726,9 +726,8 @@ Partial Public Class Cls_Print
                                 Format(SellingRate, Format_AmtWithPaise).PadLeft(7) & "-+-" &
                                 RSet(Qty, 7) & "-+-" &
                     Format(BasicAmount, Format_AmtWithPaise).PadLeft(8)
-                    ' The return section gives the discount layout only to records named
-                    ' "Discount". "Off Disc" records go through the item branch there and
-                    ' print with rate 0.00 and qty 0.
+                    ' The return section gives the discount layout to records named
+                    ' "Discount" and "Off Disc".
                     If Not DiscAmt1 = 0 Then Text1 = Text1 & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(DiscAmt1, Format_AmtWithPaise).PadLeft(8)
                     If Not Off_DiscAmt = 0 Then Text1 = Text1 & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Off_DiscAmt, Format_AmtWithPaise).PadLeft(8)
                     ' SalesAmt is the sum of the return-row amounts. It decides whether the
@@ -777,13 +776,13 @@ Partial Public Class Cls_Print
                     REct_Qty = New Rectangle(Rect_Rate.Left + Rect_Rate.Width, Rect_Rate.Top, Paper_Width * 0.13, LineSpace)
                     Rect_Amt = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width * 0.2, LineSpace)
 
-                    If Not Trim(ItemName).ToUpper = Trim("Discount").ToUpper Then
+                    If Not Trim(ItemName).ToUpper = Trim("Discount").ToUpper And Not Trim(ItemName).ToUpper = Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(ItemName, Rect_Amt10_tmp, Brushes.Black, Rect_Amt10, StrFormat)
                         e.Graphics.DrawString(Format(Val(SellingRate), Format_AmtWithPaise), rect_rate_tmp, Brushes.Black, Rect_Rate, StrFormatRight)
                         e.Graphics.DrawString(Qty, rect_qty_tmp, Brushes.Black, REct_Qty, StrFormatRight)
                         e.Graphics.DrawString(Format(Val(BasicAmount), Format_AmtWithPaise), rect_amt_tmp, Brushes.Black, Rect_Amt, StrFormatRight)
                     Else
-                        PrintText = "Discount"
+                        PrintText = ItemName
                         e.Graphics.DrawString(PrintText, Rect_Amt10_tmp, Brushes.Black, Rect_Amt10, StrFormat)
                         e.Graphics.DrawString(Format(Val(BasicAmount), Format_AmtWithPaise), rect_amt_tmp, Brushes.Black, Rect_Amt, StrFormatRight)
                     End If
