@@ -1378,7 +1378,7 @@ Partial Public Class Cls_Print
 
                 Rect_Dtl_Desc = New Rectangle(PrintY_Pos, PrintY_Start, 40, Print_Line_Default_Height)
                 Rect_Dtl_Rate = New Rectangle(Rect_Dtl_Desc.Left + Rect_Dtl_Desc.Width, Rect_Dtl_Desc.Top, (Available_Width - 40) * 0.7, Print_Line_Default_Height)
-                Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
+                Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Desc.Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
                 DataStr = "Sno."
                 e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                 DataStr = "Customer Offer List"
@@ -1398,7 +1398,7 @@ Partial Public Class Cls_Print
                     DataStr = Trim(BilItmList(2))
                     Rect_Dtl_Desc = New Rectangle(PrintY_Pos, PrintY_Start, 40, Print_Line_Default_Height)
                     Rect_Dtl_Rate = New Rectangle(Rect_Dtl_Desc.Left + Rect_Dtl_Desc.Width, Rect_Dtl_Desc.Top, (Available_Width - 40) * 0.7, Print_Line_Default_Height)
-                    Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
+                    Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Desc.Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
                     e.Graphics.DrawString(item_name, F1, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                     e.Graphics.DrawString(Value, F1, Brushes.Black, Rect_Dtl_Rate, Align_Format)
                     e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect_Dtl_Qty, Align_Format)
