@@ -1420,7 +1420,7 @@ Partial Public Class Cls_Print
                 ' The offer table gives the serial number 40 px, the offer text 70% of the
                 ' remaining width, and the quantity the space after that.
                 Rect_Line = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, (pageWidth - 40) * 0.7, lineheight)
-                Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line.Width, lineheight)
+                Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line_Left.Width - Rect_Line.Width, lineheight)
                 Str_PrnString = "Sno."
                 e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Left, strformatLeft)
 
@@ -1443,7 +1443,7 @@ Partial Public Class Cls_Print
                     Str_PrnString = Trim(arrLine2(2))
                     Rect_Line_Left = New Rectangle(X, Y, 40, lineheight)
                     Rect_Line = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, (pageWidth - 40) * 0.7, lineheight)
-                    Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line.Width, lineheight)
+                    Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line_Left.Width - Rect_Line.Width, lineheight)
                     e.Graphics.DrawString(Str_Itm_Name, Str_Font, Brushes.Black, Rect_Line_Left, strformatLeft)
                     e.Graphics.DrawString(Str_Qty, Str_Font, Brushes.Black, Rect_Line, strformatLeft)
                     e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Mid, strformatLeft)
