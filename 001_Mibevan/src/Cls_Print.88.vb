@@ -1365,7 +1365,7 @@ Partial Public Class Cls_Print
                 ' The columns are 40 units for the serial, 70% of the rest for the offer text,
                 ' then the quantity.
                 REct_Qty = New Rectangle(Rect_Amt10.Left + Rect_Amt10.Width, Rect_Amt10.Top, (Paper_Width - 40) * 0.7, LineSpace)
-                Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - REct_Qty.Width, LineSpace)
+                Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - Rect_Amt10.Width - REct_Qty.Width, LineSpace)
                 PrintText = "Sno."
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Amt10, StrFormat)
                 PrintText = "Customer Offer List"
@@ -1387,7 +1387,7 @@ Partial Public Class Cls_Print
                     PrintText = Trim(ShowText(2))
                     Rect_Amt10 = New Rectangle(Left, Top, 40, LineSpace)
                     REct_Qty = New Rectangle(Rect_Amt10.Left + Rect_Amt10.Width, Rect_Amt10.Top, (Paper_Width - 40) * 0.7, LineSpace)
-                    Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - REct_Qty.Width, LineSpace)
+                    Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - Rect_Amt10.Width - REct_Qty.Width, LineSpace)
                     e.Graphics.DrawString(ItemName, itemfont, Brushes.Black, Rect_Amt10, StrFormat)
                     e.Graphics.DrawString(Qty, itemfont, Brushes.Black, REct_Qty, StrFormat)
                     e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Rate, StrFormat)
