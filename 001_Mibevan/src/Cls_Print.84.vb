@@ -1765,7 +1765,9 @@ Partial Public Class Cls_Print
                     ' barcode shows it too.
                     C1barcode.Text = "99" + C1barcode.Text
                 End If
-                e.Graphics.DrawImage(C1barcode.Image, Rect)
+                Using Barcode_Image As Image = C1barcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, Rect)
+                End Using
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, Print_Line_Default_Height)
                 DataStr = "* " & C1barcode.Text & " *"
