@@ -1882,7 +1882,9 @@ Partial Public Class Cls_Print
                 ' With delivery-bill barcodes on, "99" is put in front of the bill number, and the
                 ' same prefixed text prints below the bars between asterisks.
                 If Prop_Print_Barcode_DeliveryBills Then BarCodePrint.Text = "99" & BarCodePrint.Text
-                e.Graphics.DrawImage(BarCodePrint.Image, Rect)
+                Using Barcode_Image As Image = BarCodePrint.Image
+                    e.Graphics.DrawImage(Barcode_Image, Rect)
+                End Using
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, lineheight)
                 Str_PrnString = "* " & BarCodePrint.Text & " *"
