@@ -1761,7 +1761,9 @@ Partial Public Class Cls_Print
                 ' Delivery-bill barcodes get "99" in front of the bill number, and the
                 ' readable line shows the prefixed text.
                 If Prop_Print_Barcode_DeliveryBills Then Barcode.Text = "99" & Barcode.Text
-                e.Graphics.DrawImage(Barcode.Image, Rect)
+                Using Barcode_Image As Image = Barcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, Rect)
+                End Using
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, LineSpace)
                 PrintText = "* " & Barcode.Text & " *"
                 Barcode.Dispose()
