@@ -779,7 +779,7 @@ Partial Public Class Cls_Print
                         ' Fields are joined with "-+-" and split again at 1370. The name is cut or
                         ' padded to 18 characters and the rate and quantity right-justified in 7.
                         ' A name containing "-+-" would shift every later field.
-                        Deliv_Item_Info = Deliv_Item_Info & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Qty, 7)
+                        Deliv_Item_Info = Deliv_Item_Info & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7)
                     End If
                     If Str_Offer_Print <> String.Empty Then
                         If Str_Customer_offers_List <> String.Empty Then Str_Customer_offers_List = Str_Customer_offers_List & vbCrLf
@@ -795,7 +795,7 @@ Partial Public Class Cls_Print
                     If Val(int_remind) > 0 And Val(int_remph) < Val(Ro_Qty) Then
                         Qty = Format(Val(Ro_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Str_ItemFree <> String.Empty Then Str_ItemFree = Str_ItemFree & vbCrLf
-                        Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(ItemNet_Amount, Format_AmtWithPaise), 7)
+                        Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & Format(ItemNet_Amount, Format_AmtWithPaise).PadLeft(7)
                         ' Total_Bill_Print keeps the running sum of the listed net amounts. For
                         ' example, 12.40 then 7.80 gives 20.20.
                         Total_Bill_Print = Val(Total_Bill_Print) + Val(ItemNet_Amount)
@@ -806,14 +806,14 @@ Partial Public Class Cls_Print
                     ' Its discounts follow as extra rows whose rate and quantity are 0.
                     Qty = Format(Ro_Qty, IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                     If Str_Item_Details_Void_Qty <> String.Empty Then Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf
-                    Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(ItemBasic_GrossAmt, Format_AmtWithPaise), 8)
+                    Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7) & "-+-" & Format(ItemBasic_GrossAmt, Format_AmtWithPaise).PadLeft(8)
                     If Item_Disc_Amt <> 0 Then
                         ' The fixed 0 values keep four fields per entry, so the split at 702 finds
                         ' an index 3.
-                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     If Item_Offer_Disc_Amt <> 0 Then
-                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(Item_Offer_Disc_Amt, Format_AmtWithPaise), 8)
+                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Item_Offer_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     TotalVoidQty = TotalVoidQty + ItemBasic_GrossAmt
                 End If
