@@ -1708,8 +1708,8 @@ Partial Public Class Cls_Print
                     Font = New System.Drawing.Font(Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrName)
                     Font = New System.Drawing.Font(Font_Name, 8, FontStyle.Regular)
+                    Print_Height = Print_Rect.Top + Print_Rect.Height
                 End If
-                Print_Height = Print_Rect.Top + Print_Rect.Height
 
             End If
 
