@@ -783,11 +783,9 @@ Partial Public Class Cls_Print
                     End If
                     If Str_Offer_Print <> String.Empty Then
                         If Str_Customer_offers_List <> String.Empty Then Str_Customer_offers_List = Str_Customer_offers_List & vbCrLf
-                        ' Qty holds the last value formatted for this row. That is the billed
-                        ' quantity, the free quantity when a free line was printed, or the
-                        ' prefixed delivery text from 641. The serial is the running int, so it
-                        ' counts returns too.
-                        Str_Customer_offers_List = Str_Customer_offers_List & LSet(CStr(int), 5) & "-+-" & Mid(Str_Offer_Print, 1, 20) & "-+-" & RSet(Qty, 7)
+                        ' The BillQty column shows the billed quantity. The serial is the running
+                        ' int, so it counts returns too.
+                        Str_Customer_offers_List = Str_Customer_offers_List & LSet(CStr(int), 5) & "-+-" & Mid(Str_Offer_Print, 1, 20) & "-+-" & RSet(Format(Ro_Qty, IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal))), 7)
                     End If
                     ' An item flagged for reminder goes to the Pass Item List when its billed
                     ' quantity exceeds item_remind_qty. For example, a threshold of 5 lists a
