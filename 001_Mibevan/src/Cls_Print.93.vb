@@ -852,15 +852,14 @@ Partial Public Class Cls_Print
                     Rect_Amt = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, 0.17 * Print_width, Print_Gap)
                     Rect_Qty = New Rectangle(Rect_Amt.Left + Rect_Amt.Width, Rect_Amt.Top, 0.13 * Print_width, Print_Gap)
                     Rect_Rate = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, 0.2 * Print_width, Print_Gap)
-                    ' Only rows named Discount take the amount-only layout. Rows labelled Off Disc
-                    ' go through the item branch, so they show a zero rate and a quantity of 0.
-                    If Trim(Str_Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Rows named Discount or Off Disc take the amount-only layout.
+                    If Trim(Str_Item_Name).ToUpper <> Trim("Discount").ToUpper And Trim(Str_Item_Name).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Str_Item_Name, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         e.Graphics.DrawString(Format(Val(Item_Rate), Format_AmtWithPaise), Font_Item_Rate_Temp, System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrFar)
                         e.Graphics.DrawString(Qty, Font_Item_Qty_Temp, System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
                         e.Graphics.DrawString(Format(Val(ItemBasic_GrossAmt), Format_AmtWithPaise), Font_Item_Amt_Temp, System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
                     Else
-                        C = "Discount"
+                        C = Str_Item_Name
                         e.Graphics.DrawString(C, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         e.Graphics.DrawString(Format(Val(ItemBasic_GrossAmt), Format_AmtWithPaise), Font_Item_Amt_Temp, System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
                     End If
