@@ -1518,7 +1518,7 @@ Partial Public Class Cls_Print
                 ' starts at 208.
                 Rect_Prod = New Rectangle(Print_Left_Margin, Print_Height, 40, Print_Gap)
                 Rect_Qty = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, (Print_width - 40) * 0.7, Print_Gap)
-                Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Qty.Width, Print_Gap)
+                Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Prod.Width - Rect_Qty.Width, Print_Gap)
                 C = "Sno."
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                 C = "Customer Offer List"
@@ -1537,7 +1537,7 @@ Partial Public Class Cls_Print
                     C = Trim(Arr_item(2))
                     Rect_Prod = New Rectangle(Print_Left_Margin, Print_Height, 40, Print_Gap)
                     Rect_Qty = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, (Print_width - 40) * 0.7, Print_Gap)
-                    Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Qty.Width, Print_Gap)
+                    Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Prod.Width - Rect_Qty.Width, Print_Gap)
                     e.Graphics.DrawString(Str_Item_Name, Font, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                     e.Graphics.DrawString(Qty, Font, System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrName)
                     e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrName)
