@@ -24,6 +24,7 @@ Partial Public Class Cls_Print
         Dim Str_Mtr As String
         Dim Item_Id As String
         Dim Str_Item_Name As String
+        Dim Str_Item_Name_Rec As String
         Dim Int_Companycode As Long
         Dim Str_Lang_Name As String
         Dim Item_Rate As Double
@@ -554,10 +555,9 @@ Partial Public Class Cls_Print
                     If Not Sales_Print_Ini.Print_ItemId Then Item_Id = ""
                     Str_Lang_Name = ""
                     ' After the name row the product column shows the item id instead of the name,
-                    ' or nothing when Print_ItemId is off. Every later use of Str_Item_Name for
-                    ' this row sees the id, including the delivered list at 656, the pass list at
-                    ' 665 and the offer list. Only the return branch at 669 still sees the
-                    ' uppercase name.
+                    ' or nothing when Print_ItemId is off. The delivered list and the pass list
+                    ' take the name from Str_Item_Name_Rec.
+                    Str_Item_Name_Rec = Str_Item_Name
                     Str_Item_Name = Item_Id & ""
 
                     Print_Height = Print_Height + Print_Gap
@@ -771,15 +771,14 @@ Partial Public Class Cls_Print
                         Delivery_Qty = 0
                     End If
                     ' Without a delivery prefix, delivered items are listed under Home Delivery
-                    ' Bill instead. The list shows the item id from 465, the rate and the
-                    ' quantity.
+                    ' Bill instead. The list shows the item name, the rate and the quantity.
                     If Val(Delivery_Qty) > 0 Then
                         Qty = Format(Val(Delivery_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Deliv_Item_Info <> String.Empty Then Deliv_Item_Info = Deliv_Item_Info & vbCrLf
                         ' Fields are joined with "-+-" and split again at 1370. The name is cut or
                         ' padded to 18 characters and the rate and quantity right-justified in 7.
                         ' A name containing "-+-" would shift every later field.
-                        Deliv_Item_Info = Deliv_Item_Info & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7)
+                        Deliv_Item_Info = Deliv_Item_Info & LSet(Mid(Str_Item_Name_Rec, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7)
                     End If
                     If Str_Offer_Print <> String.Empty Then
                         If Str_Customer_offers_List <> String.Empty Then Str_Customer_offers_List = Str_Customer_offers_List & vbCrLf
@@ -793,7 +792,7 @@ Partial Public Class Cls_Print
                     If Val(int_remind) > 0 And Val(int_remph) < Val(Ro_Qty) Then
                         Qty = Format(Val(Ro_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Str_ItemFree <> String.Empty Then Str_ItemFree = Str_ItemFree & vbCrLf
-                        Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & Format(ItemNet_Amount, Format_AmtWithPaise).PadLeft(7)
+                        Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name_Rec, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & Format(ItemNet_Amount, Format_AmtWithPaise).PadLeft(7)
                         ' Total_Bill_Print keeps the running sum of the listed net amounts. For
                         ' example, 12.40 then 7.80 gives 20.20.
                         Total_Bill_Print = Val(Total_Bill_Print) + Val(ItemNet_Amount)
@@ -1710,7 +1709,7 @@ Partial Public Class Cls_Print
 
             End If
 
-            ' The pass list shows the printed id, quantity and net amount of each reminder item.
+            ' The pass list shows the name, quantity and net amount of each reminder item.
             ' The closing total is the sum from 666.
             If Str_ItemFree <> String.Empty Then
                 Print_Height = Print_Height + 10
