@@ -459,10 +459,9 @@ Partial Public Class Cls_Print
                 Str_Offer_Print = Trim(Dv_Dtl(rowCnt).Item("Bill_Cust_Offer").ToString & "")            'added for customer_offers
 
                 ' The row's batch leads to its variant, whose Var_ID is used as the printed id.
-                ' The batch code must exist in Dv_Batch, because the second lookup indexes
-                ' Dv_Batch with the first result.
+                ' A batch missing from Dv_Batch leaves the variant unfound.
                 RW_Item = Dv_Batch.Find(Val(Dv_Dtl(rowCnt).Item("Bill_Batch_Code").ToString & ""))
-                RW_Item = Dv_Variant.Find(Val(Dv_Batch(RW_Item).Item("Batch_Variant_Code").ToString & ""))
+                If RW_Item >= 0 Then RW_Item = Dv_Variant.Find(Val(Dv_Batch(RW_Item).Item("Batch_Variant_Code").ToString & ""))
                 Dim SelectedBarcode As String = ""
 
                 ' A variant id, when found, replaces the item id shown under the name at 465.
