@@ -760,7 +760,7 @@ Partial Public Class Cls_Print
                         ' The stored row is "name(18)-+-rate(7)-+-qty(7)" and is split again on
                         ' "-+-" in the delivery section. A "-+-" inside the first 18 characters of
                         ' an item name would shift the fields there.
-                        P_Delivered_Str = P_Delivered_Str + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Format(Pr_Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(Pr_Bill_Qty_Format, 7)
+                        P_Delivered_Str = P_Delivered_Str + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + Format(Pr_Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(Pr_Bill_Qty_Format, 7)
                     End If
                     '--------------
                     If Pr_Bill_Cust_Offer <> String.Empty Then
@@ -777,7 +777,7 @@ Partial Public Class Cls_Print
                     If Val(Pr_Item_Is_Remind) > 0 And Val(Pr_Item_Remind_Qty) < Val(Pr_Bill_Qty) Then
                         Pr_Bill_Qty_Format = Format(Val(Pr_Bill_Qty), IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                         If Str_Pass_Item <> String.Empty Then Str_Pass_Item = Str_Pass_Item + vbCrLf
-                        Str_Pass_Item = Str_Pass_Item + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Pr_Bill_Qty_Format, 7) + "-+-" + RSet(Format(Pr_Dtl_Net_Amt, Format_AmtWithPaise), 7)
+                        Str_Pass_Item = Str_Pass_Item + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Pr_Bill_Qty_Format, 7) + "-+-" + Format(Pr_Dtl_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                         ' Pass_Amt keeps the running sum of the listed net amounts. For example,
                         ' 10 + 12.50 is stored as 22.50.
                         Pass_Amt = Val(Pass_Amt) + Val(Pr_Dtl_Net_Amt)
@@ -789,15 +789,15 @@ Partial Public Class Cls_Print
                     Pr_Bill_Qty_Format = Format(Pr_Bill_Qty, IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                     If Str_FM_Top <> String.Empty Then Str_FM_Top = Str_FM_Top + vbCrLf
                     Str_FM_Top = Str_FM_Top + LSet(Mid(Item_Desc, 1, 18), 18) _
-                    + "-+-" + RSet(Format(Pr_Bill_Selling, Format_AmtWithPaise), 7) _
+                    + "-+-" + Format(Pr_Bill_Selling, Format_AmtWithPaise).PadLeft(7) _
                     + "-+-" + RSet(Pr_Bill_Qty_Format, 7) _
-                    + "-+-" + RSet(Format(Pr_Dtl_Basic_Amt, Format_AmtWithPaise), 8)
+                    + "-+-" + Format(Pr_Dtl_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
                     ' Discount rows reuse the four-field shape, with 0 for rate and qty, so the
                     ' same split works for them. Only rows whose first field is "Discount" take
                     ' the discount layout later. "Off Disc" rows go through the item layout and
                     ' show rate 0.00 and qty 0.
-                    If Pr_Dtl_Item_Disc_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Discount-+-0-+-0-+-" + RSet(Format(Pr_Dtl_Item_Disc_Amt, Format_AmtWithPaise), 8)
-                    If Pr_Dtl_Item_Disc2_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Off Disc-+-0-+-0-+-" + RSet(Format(Pr_Dtl_Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                    If Pr_Dtl_Item_Disc_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Discount-+-0-+-0-+-" + Format(Pr_Dtl_Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
+                    If Pr_Dtl_Item_Disc2_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Off Disc-+-0-+-0-+-" + Format(Pr_Dtl_Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                     ' Pr_Rtn_Amt sums the basic amounts of the lines that were not printed in the
                     ' grid. It is nonzero only when such lines exist, and it decides whether the
                     ' return section appears.
