@@ -1626,8 +1626,8 @@ Loop_End:
                     Pr_Font = New Font(Pr_FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Rate, A1)
                     Pr_Font = New Font(Pr_FontName, 8, FontStyle.Regular)
+                    y = R1.Top + R1.Height
                 End If
-                y = R1.Top + R1.Height
             End If
 
             If Str_Pass_Item <> String.Empty Then
