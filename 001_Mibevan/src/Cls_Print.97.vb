@@ -768,8 +768,8 @@ Partial Public Class Cls_Print
                         ' The stored row is "serial-+-offer-+-qty". The serial is Col, the offer
                         ' is cut to 20 characters, and the row is split again on "-+-" when the
                         ' Customer Offers section is drawn. Field 0 is the serial, field 1 the
-                        ' offer and field 2 the qty.
-                        Str_FM_Bottom = Str_FM_Bottom + LSet(CStr(Col), 5) + "-+-" + Mid(Pr_Bill_Cust_Offer, 1, 20) + "-+-" + RSet(Pr_Bill_Qty_Format, 7)
+                        ' offer and field 2 the billed qty.
+                        Str_FM_Bottom = Str_FM_Bottom + LSet(CStr(Col), 5) + "-+-" + Mid(Pr_Bill_Cust_Offer, 1, 20) + "-+-" + RSet(Format(Pr_Bill_Qty, IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal))), 7)
                     End If
                     ' A line goes on the pass list when the item is flagged for reminder and its
                     ' billed qty is above the reminder qty. For example, a reminder qty of 2 with
