@@ -793,9 +793,8 @@ Partial Public Class Cls_Print
                     + "-+-" + RSet(Pr_Bill_Qty_Format, 7) _
                     + "-+-" + Format(Pr_Dtl_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
                     ' Discount rows reuse the four-field shape, with 0 for rate and qty, so the
-                    ' same split works for them. Only rows whose first field is "Discount" take
-                    ' the discount layout later. "Off Disc" rows go through the item layout and
-                    ' show rate 0.00 and qty 0.
+                    ' same split works for them. Rows whose first field is "Discount" or "Off
+                    ' Disc" take the discount layout later.
                     If Pr_Dtl_Item_Disc_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Discount-+-0-+-0-+-" + Format(Pr_Dtl_Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                     If Pr_Dtl_Item_Disc2_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Off Disc-+-0-+-0-+-" + Format(Pr_Dtl_Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                     ' Pr_Rtn_Amt sums the basic amounts of the lines that were not printed in the
@@ -834,13 +833,13 @@ Loop_End:
                     R_Item_Rate = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, Ln_RightMargin * 0.17, H)
                     R_Item_Qty = New Rectangle(R_Item_Rate.Left + R_Item_Rate.Width, R_Item_Rate.Top, Ln_RightMargin * 0.13, H)
                     R_Item_Amt = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin * 0.2, H)
-                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Desc).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Item_Desc, Pr_Item_Font_Decription, Brushes.Black, R_Item_Decription, A1)
                         e.Graphics.DrawString(Format((Val(Pr_Bill_Selling)), Format_AmtWithPaise), Pr_Item_Font_Rate, Brushes.Black, R_Item_Rate, A2)
                         e.Graphics.DrawString(Pr_Bill_Qty_Format, Pr_Item_Font_Qty, Brushes.Black, R_Item_Qty, A2)
                         e.Graphics.DrawString(Format((Val(Pr_Dtl_Basic_Amt)), Format_AmtWithPaise), Pr_Item_Font_Amt, Brushes.Black, R_Item_Amt, A2)
                     Else
-                        Col_Str = "Discount"
+                        Col_Str = Item_Desc
                         e.Graphics.DrawString(Col_Str, Pr_Item_Font_Decription, Brushes.Black, R_Item_Decription, A1)
                         e.Graphics.DrawString(Format((Val(Pr_Dtl_Basic_Amt)), Format_AmtWithPaise), Pr_Item_Font_Amt, Brushes.Black, R_Item_Amt, A2)
                     End If
