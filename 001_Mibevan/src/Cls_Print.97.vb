@@ -1450,7 +1450,7 @@ Loop_End:
                 ' The serial column is a fixed 40 pixels. The offer text takes 70 percent of the
                 ' remaining width.
                 R_Item_Qty = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, (Ln_RightMargin - 40) * 0.7, H)
-                R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Qty.Width, H)
+                R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Decription.Width - R_Item_Qty.Width, H)
                 Pr_Report_Str = "Sno."
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Decription, A1)
                 Pr_Report_Str = "Customer Offer List"
@@ -1468,7 +1468,7 @@ Loop_End:
                     Pr_Report_Str = Trim(Pr_Arr_Str(2))
                     R_Item_Decription = New Rectangle(x, y, 40, H)
                     R_Item_Qty = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, (Ln_RightMargin - 40) * 0.7, H)
-                    R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Qty.Width, H)
+                    R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Decription.Width - R_Item_Qty.Width, H)
                     e.Graphics.DrawString(Item_Desc, Pr_Font, Brushes.Black, R_Item_Decription, A1)
                     e.Graphics.DrawString(Pr_Bill_Qty_Format, Pr_Font, Brushes.Black, R_Item_Qty, A1)
                     e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Rate, A1)
