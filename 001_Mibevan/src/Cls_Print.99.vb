@@ -671,7 +671,7 @@ Partial Public Class Cls_Print
                     If ItemLangShortName <> "" Then
                         ' The font name comes from Prop_Regional_Langauge, the size from the print
                         ' settings and the style from the current font.
-                        e.Graphics.DrawString(ItemLangShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, Description_Rect, strFormat)
+                        Draw_With_Temp_Font(e.Graphics, ItemLangShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, Description_Rect, strFormat)
                     Else
                         e.Graphics.DrawString(Item_Name, printFont, Brushes.Black, Description_Rect, strFormat)
                     End If
