@@ -1007,7 +1007,7 @@ Partial Public Class Cls_Print
                             F = Format(Val(Delivery_Qty), IIf(Dec1 = 0, "#0", "#0." & New String("0"c, Dec1)))
                             If Deliv_List <> String.Empty Then Deliv_List = Deliv_List & vbCrLf
                             Deliv_List = Deliv_List & LSet(Mid(ItemDesc1, 1, 18), 18) & "-+-" _
-                                & RSet(Format(ItemRate1, Format_AmtWithPaise), 7) & "-+-" _
+                                & Format(ItemRate1, Format_AmtWithPaise).PadLeft(7) & "-+-" _
                                 & RSet(F, 7)
                         End If
 
@@ -1031,7 +1031,7 @@ Partial Public Class Cls_Print
                             If PassItem_List <> String.Empty Then PassItem_List = PassItem_List & vbCrLf
                             PassItem_List = PassItem_List & LSet(Mid(ItemDesc1, 1, 18), 18) & "-+-" _
                                 & RSet(F, 7) & "-+-" _
-                                & RSet(Format(ItemNet_Amt1, Format_AmtWithPaise), 7)
+                                & Format(ItemNet_Amt1, Format_AmtWithPaise).PadLeft(7)
                             PassItem_Amt = Val(PassItem_Amt) + Val(ItemNet_Amt1)
                         End If
 
