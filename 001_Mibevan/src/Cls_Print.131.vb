@@ -1614,10 +1614,8 @@ Partial Public Class Cls_Print
                     NewFont = New Font(Prn_StrFont, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Msg, NewFont, Brushes.Black, Column_Head_Rect_Rate, StrFormat)
                     NewFont = New Font(Prn_StrFont, 8, FontStyle.Regular)
+                    North = rect.Top + rect.Height
                 End If
-                ' This runs even when the note text is empty. In that case North follows
-                ' whichever rect was set last.
-                North = rect.Top + rect.Height
             End If
 
 
