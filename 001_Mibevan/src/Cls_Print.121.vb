@@ -839,7 +839,7 @@ Partial Public Class Cls_Print
                         ' fields shift. The offer text is cut to 20 characters.
                         If Bil_CustOff <> String.Empty Then
                             If Str_Pass_Item <> String.Empty Then Str_Pass_Item = Str_Pass_Item & vbCrLf
-                            Str_Pass_Item = Str_Pass_Item & LSet(Cn, 5) & "-+-" & Mid(Bil_CustOff, 1, 20) & "-+-" & RSet(FQty, 7)
+                            Str_Pass_Item = Str_Pass_Item & LSet(Cn, 5) & "-+-" & Mid(Bil_CustOff, 1, 20) & "-+-" & RSet(Format(Bil_Qty, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
                         End If
                         ' An item goes on the pass list only when it is flagged for reminding and
                         ' the billed quantity is above its remind quantity. Example: remind qty 2
