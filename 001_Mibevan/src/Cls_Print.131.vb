@@ -53,6 +53,7 @@ Partial Public Class Cls_Print
         Dim Snew As String
         Dim Kot As String
         Dim Desc As String = String.Empty
+        Dim Desc_Rec As String = String.Empty
 
         Dim Itm_Code As Long
         Dim Varnt_ID As String
@@ -597,10 +598,9 @@ Partial Public Class Cls_Print
                         ' always draws Desc.
                         ItemShrtCode = ""
                         ' From here on Desc holds two spaces plus the item code, not the name.
-                        ' The second row prints that code, and the delivered-product list and
-                        ' pass-item list built further down also record this code text rather
-                        ' than the item name. The return list (Kot) is built in the other
-                        ' branch, so it still gets the name.
+                        ' The second row prints that code. The delivered-product list and
+                        ' pass-item list built further down record the name kept in Desc_Rec.
+                        Desc_Rec = Desc
                         Desc = "  " & Itm_Cod
                         North = North + Height
 
@@ -779,7 +779,7 @@ Partial Public Class Cls_Print
                             ' Delivered-list record with three "-+-" fields: description,
                             ' rate, quantity. Text containing "-+-" would shift the fields
                             ' when the record is split.
-                            buffstring = buffstring & LSet(Mid(Desc, 1, 18), 18) & "-+-" & Format(Rate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Snew, 7)
+                            buffstring = buffstring & LSet(Mid(Desc_Rec, 1, 18), 18) & "-+-" & Format(Rate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Snew, 7)
                         End If
                         If OfferVar <> String.Empty Then
                             If StrBuff_Offer_Eng_Print <> String.Empty Then StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & vbCrLf
@@ -790,11 +790,11 @@ Partial Public Class Cls_Print
                         End If
                         ' A line goes to the pass list when the item is flagged as a reminder
                         ' and the billed quantity exceeds the allowed quantity. Record fields
-                        ' are description (the code text, see above), quantity and net amount.
+                        ' are item name, quantity and net amount.
                         If Val(Item_isRemind) > 0 And Val(Item_RemindAllow) < Val(Qty) Then
                             Snew = Format(Val(Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If varRemindList <> String.Empty Then varRemindList = varRemindList & vbCrLf
-                            varRemindList = varRemindList & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7)
+                            varRemindList = varRemindList & LSet(Mid(Desc_Rec, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7)
                             ' Prn_Count_total keeps the running sum of the listed net amounts.
                             Prn_Count_total = Val(Prn_Count_total) + Val(Var_S_Namt)
                         End If
