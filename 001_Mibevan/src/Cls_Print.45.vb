@@ -310,7 +310,9 @@ Partial Public Class Cls_Print
                 BarCode.CodeType = CodeTypeEnum.Ansi39x
                 BarCode.SizeMode = PictureBoxSizeMode.AutoSize
                 BarCode.Text = Trim(Dv_Head(0)("Bill_No").ToString)
-                Gcomp.DrawImage(BarCode.Image, R_Head1)
+                Using objBarImage As Image = BarCode.Image
+                    Gcomp.DrawImage(objBarImage, R_Head1)
+                End Using
 
                 R_Head1 = New System.Drawing.Rectangle(R_Head1.Left, R_Head1.Top + R_Head1.Height + 5, R_Head1.Width, GHeight)
                 ' The asterisks under the bars follow the Code 39 start/stop convention. The
