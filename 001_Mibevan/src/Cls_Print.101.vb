@@ -1975,7 +1975,9 @@ Partial Public Class Cls_Print
                     .CodeType = C1.Win.C1BarCode.CodeTypeEnum.Ansi39x
                     .SizeMode = PictureBoxSizeMode.AutoSize
                     .Text = Trim(Dv_Head.Item(0)("Bill_No").ToString)
-                    e.Graphics.DrawImage(.Image, Rect_Object_1)
+                    Using objBarImage As Image = .Image
+                        e.Graphics.DrawImage(objBarImage, Rect_Object_1)
+                    End Using
                 End With
                 Rect_Object_1 = New Rectangle(Rect_Object_1.Left, Rect_Object_1.Top + Rect_Object_1.Height + 5, Rect_Object_1.Width, Padding_Height1)
                 ' Prints the encoded text under the barcode between asterisks, such as "* 1234 *".
