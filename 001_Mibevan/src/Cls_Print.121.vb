@@ -2134,7 +2134,9 @@ Partial Public Class Cls_Print
                     C1Bar1.Text = "99" & C1Bar1.Text
                 End If
 
-                e.Graphics.DrawImage(C1Bar1.Image, rect1)
+                Using objBarImage As Image = C1Bar1.Image
+                    e.Graphics.DrawImage(objBarImage, rect1)
+                End Using
                 ' The readable bill number sits 5 below the barcode, framed by asterisks.
                 rect1 = New Rectangle(rect1.Left, rect1.Top + rect1.Height + 5, rect1.Width, Inc)
                 Title = "* " & C1Bar1.Text & " *"
