@@ -1825,7 +1825,9 @@ Partial Public Class Cls_Print
                 ' With the delivery-bill option set, both the barcode and its caption carry
                 ' "99" before the bill number.
                 If Prop_Print_Barcode_DeliveryBills Then BarCode.Text = "99" & BarCode.Text
-                e.Graphics.DrawImage(BarCode.Image, rect)
+                Using objBarImage As Image = BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, rect)
+                End Using
 
                 ' The caption goes 5 units below the barcode, framed with asterisks.
                 rect = New Rectangle(rect.Left, rect.Top + rect.Height + 5, rect.Width, Height)
