@@ -2248,7 +2248,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" before the bill number, in both the bars and the printed
                 ' text.
                 If Prop_Print_Barcode_DeliveryBills = True Then b.Text = "99" & b.Text
-                e.Graphics.DrawImage(b.Image, rArea)
+                Using objBarImage As Image = b.Image
+                    e.Graphics.DrawImage(objBarImage, rArea)
+                End Using
                 rArea = New Rectangle(rArea.Left, rArea.Top + rArea.Height + 5, rArea.Width, Buf_Height)
                 ' The human-readable text goes 5 px under the bars, framed by asterisks.
                 C = "* " & b.Text & " *"
