@@ -748,7 +748,9 @@ D:
                 ' the middle 50% of the width, starting at 25%.
                 C1Barcode1.SizeMode = PictureBoxSizeMode.AutoSize
                 C1Barcode1.Text = Trim(Dv_Head.Item(0)("SalRet_No").ToString())
-                e.Graphics.DrawImage(C1Barcode1.Image, rect)
+                Using objBarImage As Image = C1Barcode1.Image
+                    e.Graphics.DrawImage(objBarImage, rect)
+                End Using
                 rect = New Drawing.Rectangle(rect.Left, rect.Top + rect.Height + 5, rect.Width, intPrintFontSize)
 
                 ' The readable line below the bars repeats the encoded return number between
