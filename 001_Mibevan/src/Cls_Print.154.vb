@@ -1474,7 +1474,9 @@ Partial Public Class Cls_Print
                     ' The prefix becomes part of the encoded text, and the caption below repeats
                     ' the same text between asterisks.
                     If Prop_Print_Barcode_DeliveryBills Then .Text = "99" & .Text
-                    e.Graphics.DrawImage(.Image, Pt1)
+                    Using objBarImage As Image = .Image
+                        e.Graphics.DrawImage(objBarImage, Pt1)
+                    End Using
 
 
                     Pt1 = New Rectangle(Pt1.Left, Pt1.Top + Pt1.Height + 5, Pt1.Width, Print_Height)
