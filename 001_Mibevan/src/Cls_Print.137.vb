@@ -846,7 +846,7 @@ Partial Public Class Cls_Print
                                 If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 0 Then e.Graphics.DrawString(Format(ItemVat_Perc1, "#0.00"), printFont, System.Drawing.Brushes.Black, rBox_item_desc, rFormat)
                             Else
                                 If Item_lngShort_Name <> "" Then
-                                    e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 Else
                                     e.Graphics.DrawString(ItemDesc1, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
@@ -894,20 +894,20 @@ Partial Public Class Cls_Print
                                 If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 0 Then e.Graphics.DrawString(Format(ItemVat_Perc1, "#0.00"), printFont, System.Drawing.Brushes.Black, rBox_item_desc, rFormat)
                             Else
                                 If Item_lngShort_Name <> "" Then
-                                    e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 Else
                                     e.Graphics.DrawString(ItemDesc1, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                             End If
 
                             If Val(ModConfigVariable.Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(ItemRate1, Format_AmtWithPaise), New System.Drawing.Font(printFont_Rate.Name, printFont_Rate.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_rate, rFormat)
+                                Draw_With_Temp_Font(e.Graphics, Format(ItemRate1, Format_AmtWithPaise), New System.Drawing.Font(printFont_Rate.Name, printFont_Rate.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_rate, rFormat)
                             End If
                             If Val(ModConfigVariable.Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(ItemMRP1, Format_AmtWithPaise), New System.Drawing.Font(printFont_MRP.Name, printFont_MRP.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_mrp, rFormat)
+                                Draw_With_Temp_Font(e.Graphics, Format(ItemMRP1, Format_AmtWithPaise), New System.Drawing.Font(printFont_MRP.Name, printFont_MRP.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_mrp, rFormat)
                             End If
-                            e.Graphics.DrawString(F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
-                            e.Graphics.DrawString("Free", New System.Drawing.Font(printFont_Amt.Name, printFont_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New System.Drawing.Font(printFont_Amt.Name, printFont_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
                         End If
                         'code 21jan2017
                         If FreeQty1 > 0 And ItemQty1 > 0 Then
@@ -920,8 +920,8 @@ Partial Public Class Cls_Print
                             rBox_item_qty = New Rectangle(rBox_item_qty.Left, rBox_item_rate.Top, rBox_item_qty.Width, 15)
                             rBox_item_amt = New Rectangle(rBox_item_amt.Left, rBox_item_qty.Top, rBox_item_amt.Width, 15)
                             C = "Free Qty"
-                            e.Graphics.DrawString(C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
-                            e.Graphics.DrawString(F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
                         End If
 
                         'item disc
@@ -991,8 +991,8 @@ Partial Public Class Cls_Print
                             rBox_item_qty = New Rectangle(rBox_item_qty.Left, rBox_item_rate.Top, rBox_item_qty.Width, 15)
                             rBox_item_amt = New Rectangle(rBox_item_amt.Left, rBox_item_qty.Top, rBox_item_amt.Width, 15)
                             C = "Delivered"
-                            e.Graphics.DrawString(C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
-                            e.Graphics.DrawString(F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
                             ' Zeroing the quantity here keeps this row out of the home delivery
                             ' list. Deliv_List is therefore filled only when no delivery prefix is
                             ' set.
