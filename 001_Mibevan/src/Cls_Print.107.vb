@@ -583,7 +583,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(SNo, fHead1, Brushes.Black, Rect2, Format_Left)
                 e.Graphics.DrawString(CurBarcode_No, fHead1, Brushes.Black, Rect4, Format_Left)
                 If Str1 <> "" Then
-                    e.Graphics.DrawString(Str1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, fHead1.Style), Brushes.Black, Rect3, Format_Left)
+                    Draw_With_Temp_Font(e.Graphics, Str1, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, fHead1.Style), Brushes.Black, Rect3, Format_Left)
                 Else
                     e.Graphics.DrawString(Cur_ItemCode, fHead1, Brushes.Black, Rect3, Format_Left)
                 End If
