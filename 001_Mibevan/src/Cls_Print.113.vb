@@ -734,7 +734,7 @@ Partial Public Class Cls_Print
                     If Regional_ItemName <> "" Then
                         ' Prop_Regional_Langauge is used as the font family for the regional name,
                         ' at the configured language font size.
-                        e.Graphics.DrawString(Regional_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_A.Style), Brushes.Black, R2, F_S)
+                        Draw_With_Temp_Font(e.Graphics, Regional_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_A.Style), Brushes.Black, R2, F_S)
                     Else
                         e.Graphics.DrawString(Ser_ItemName, Font_A, Brushes.Black, R2, F_S)
                     End If
