@@ -1010,7 +1010,7 @@ Partial Public Class Cls_Print
                     If ItemRegionalLanguage <> "" Then
                         ' The regional name replaces the English one and is drawn in the font
                         ' named by Prop_Regional_Langauge at Language_Font_Size.
-                        e.Graphics.DrawString(ItemRegionalLanguage, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font1.Style), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, ItemRegionalLanguage, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font1.Style), Brushes.Black, Rect_Name, StFormat)
                     Else
                         e.Graphics.DrawString(ItemName, Font1, Brushes.Black, Rect_Name, StFormat)
                     End If
@@ -1030,7 +1030,7 @@ Partial Public Class Cls_Print
                         ' column.
                         If ItemSelling <> ItemMast_M_Selling Then
                             Rect_Rate = New Rectangle(Rect_Rate.Left + Rect_Rate.Width, Rect_Rate.Top, 10, Det_No)
-                            e.Graphics.DrawString("*", New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StFormat)
+                            Draw_With_Temp_Font(e.Graphics, "*", New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StFormat)
                         End If
 
                         If Val(ItemDis_Amt) <> 0 Then e.Graphics.DrawString(Format(ItemDis_Amt, Format_AmtWithPaise), Font1, Brushes.Black, Rect_Dis, RightFormat)
@@ -1043,25 +1043,25 @@ Partial Public Class Cls_Print
                     If Itemnote <> "" Then
                         ' The note box is one row plus one row per extra note line.
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No + Itemnote_Count)
-                        e.Graphics.DrawString("Note : " & Itemnote, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Note : " & Itemnote, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
 
                     If Serial_Imei <> "" Then
                         ' Each serial detail adds one row under the name column.
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Imei # " & Serial_Imei, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial_Imei, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     If Serial_Battery <> "" Then
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Battery # " & Serial_Battery, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Battery # " & Serial_Battery, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     If Serial_Charger <> "" Then
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Charger # " & Serial_Charger, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Charger # " & Serial_Charger, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     If Serial_SerialNo <> "" Then
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Serial # " & Serial_SerialNo, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Serial # " & Serial_SerialNo, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     Continue For
                 End If
