@@ -1120,7 +1120,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(N, Verdana_F, Brushes.Black, Rec_Serial_Cap, P)
                         e.Graphics.DrawString(Appl_Item_Gst_Hsn, Verdana_F, Brushes.Black, Rec_Header_Cap, P)
                         If Appl_Item_Lng <> "" Then
-                            e.Graphics.DrawString(Appl_Item_Lng, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Verdana_F.Style), Brushes.Black, Rec_ItmCap, P)
+                            Draw_With_Temp_Font(e.Graphics, Appl_Item_Lng, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Verdana_F.Style), Brushes.Black, Rec_ItmCap, P)
                         Else
                             e.Graphics.DrawString(Appl_Item_Name, Verdana_F, Brushes.Black, Rec_ItmCap, P)
                         End If
@@ -1130,7 +1130,7 @@ Partial Public Class Cls_Print
                         If Appl_Uom_Str <> "" Then
                             e.Graphics.DrawString(S, Verdana_F, Brushes.Black, Rec_Detail_Cap, P)
                             Rec_ItmCap = New Rectangle(Rec_ItmCap.Left + 20, Rec_ItmCap.Top + Rec_ItmCap.Height, CInt(newItmWidth), Ln_Total_Line)
-                            e.Graphics.DrawString("Uom Qty - " & Appl_Dbl_Uom_Qty, New Font("verdana", 7, FontStyle.Regular), Brushes.Black, Rec_ItmCap, P)
+                            Draw_With_Temp_Font(e.Graphics, "Uom Qty - " & Appl_Dbl_Uom_Qty, New Font("verdana", 7, FontStyle.Regular), Brushes.Black, Rec_ItmCap, P)
                         Else
                             e.Graphics.DrawString(S, Verdana_F, Brushes.Black, Rec_Detail_Cap, P1)
                         End If
