@@ -878,7 +878,7 @@ Partial Public Class Cls_Print
                     If Not exp_dt = "" Then e.Graphics.DrawString(exp_dt, font, Brushes.Black, Rect_Code, LeftAlign)
 
                     If Not item_id = "" Then
-                        e.Graphics.DrawString(item_id, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, font.Style), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, item_id, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, font.Style), Brushes.Black, Rect_Cap, LeftAlign)
                     Else
                         e.Graphics.DrawString(item_name, font, Brushes.Black, Rect_Cap, LeftAlign)
                     End If
@@ -912,35 +912,35 @@ Partial Public Class Cls_Print
                     ' that sets the next item's top at 717.
                     If Not var_temp = "" Then
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height)
-                        e.Graphics.DrawString(var_temp, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, var_temp, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                     If Not NoteStr = "" Then
                         ' The note box grows by NoteLines so a multi-line note is not clipped to
                         ' one row.
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height + NoteLines)
-                        e.Graphics.DrawString("Note : " & NoteStr, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, "Note : " & NoteStr, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                     If Not SerialImei = "" Then
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height)
-                        e.Graphics.DrawString("Imei # " & SerialImei, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, "Imei # " & SerialImei, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                     If Not SerialBattery = "" Then
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height)
-                        e.Graphics.DrawString("Battery # " & SerialBattery, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, "Battery # " & SerialBattery, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                     If Not SerialCharger = "" Then
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height)
-                        e.Graphics.DrawString("Charger # " & SerialCharger, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, "Charger # " & SerialCharger, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                     If Not SerialSerial = "" Then
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height)
-                        e.Graphics.DrawString("Serial # " & SerialSerial, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, "Serial # " & SerialSerial, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                     If Not batch_no = "" Then
                         cmp_name = ""
                         If Not batch_no = "" Then cmp_name = cmp_name & "Batch # " & batch_no
                         Rect_Cap = New Rectangle(Rect_Cap.Left, Rect_Cap.Top + Rect_Cap.Height, Rect_Cap.Width, Single_Line_Height)
-                        e.Graphics.DrawString(cmp_name, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
+                        Draw_With_Temp_Font(e.Graphics, cmp_name, New Font(font.Name, font.Size, FontStyle.Bold), Brushes.Black, Rect_Cap, LeftAlign)
                     End If
                 End If
             Next
