@@ -969,7 +969,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(curr_Line_NO, PrFont, Brushes.Black, Pr_Rect_Sno, Str_LI)
                 e.Graphics.DrawString(Str_Hsn, PrFont, Brushes.Black, HSN_Rect, Str_LI)
                 If Str_Lang <> "" Then
-                    e.Graphics.DrawString(Str_Lang, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, PrFont.Style), Brushes.Black, Pr_Rect_Ent, Str_LI)
+                    Draw_With_Temp_Font(e.Graphics, Str_Lang, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, PrFont.Style), Brushes.Black, Pr_Rect_Ent, Str_LI)
                 Else
                     e.Graphics.DrawString(Str_Decimal, PrFont, Brushes.Black, Pr_Rect_Ent, Str_LI)
                 End If
