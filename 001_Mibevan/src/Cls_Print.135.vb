@@ -1258,7 +1258,7 @@ Partial Public Class Cls_Print
                     ' Prop_Regional_Langauge is used as the font family for the short name, sized
                     ' by Language_Font_Size.
                     If Item_Short_Name <> "" Then
-                        e.Graphics.DrawString(Item_Short_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Display_Font.Style), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        Draw_With_Temp_Font(e.Graphics, Item_Short_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Display_Font.Style), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     Else
                         e.Graphics.DrawString(DispName, Display_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
