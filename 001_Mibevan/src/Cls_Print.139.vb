@@ -951,7 +951,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Ucc, Normal_Font, Brushes.Black, recSHsn, sf)
 
                 If Language_Head <> "" Then
-                    e.Graphics.DrawString(Language_Head, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Normal_Font.Style), Brushes.Black, recSDesc, sf)
+                    Draw_With_Temp_Font(e.Graphics, Language_Head, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Normal_Font.Style), Brushes.Black, recSDesc, sf)
                 Else
                     e.Graphics.DrawString(ItemName, Normal_Font, Brushes.Black, recSDesc, sf)
                 End If
@@ -979,12 +979,12 @@ Partial Public Class Cls_Print
                 If Variant_Desc <> "" Then
 
                     recSDesc = New Rectangle(recSDesc.Left, recSDesc.Top + recSDesc.Height, recSDesc.Width, LineGap)
-                    e.Graphics.DrawString(Variant_Desc, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
+                    Draw_With_Temp_Font(e.Graphics, Variant_Desc, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
                 End If
 
                 If Str7 <> "" Then
                     recSDesc = New Rectangle(recSDesc.Left, recSDesc.Top + recSDesc.Height, recSDesc.Width, LineGap + RowsInANotes)
-                    e.Graphics.DrawString("Note : " & Str7, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
+                    Draw_With_Temp_Font(e.Graphics, "Note : " & Str7, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
                 End If
 
                 If Id1 <> "0" Then
