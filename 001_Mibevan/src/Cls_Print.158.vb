@@ -666,7 +666,7 @@ Partial Public Class Cls_Print
                 If Unit_Desc <> "" Then
                     ' Prop_Regional_Langauge is used here as the font family name, sized by
                     ' Language_Font_Size.
-                    e.Graphics.DrawString(Unit_Desc, New System.Drawing.Font(Prop_Regional_Langauge, SalesEst_Print_Ini.Language_Font_Size, Print_Font.Style), System.Drawing.Brushes.Black, Rect_ItemVal2, Halign_Left)
+                    Draw_With_Temp_Font(e.Graphics, Unit_Desc, New System.Drawing.Font(Prop_Regional_Langauge, SalesEst_Print_Ini.Language_Font_Size, Print_Font.Style), System.Drawing.Brushes.Black, Rect_ItemVal2, Halign_Left)
                 Else
                     e.Graphics.DrawString(vDescription, Print_Font, System.Drawing.Brushes.Black, Rect_ItemVal2, Halign_Left)
                 End If
