@@ -248,7 +248,7 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Item_Id, Report_Width_font, Brushes.Black, Itemlabel_HeaderRectangle, stringformat)
                 End If
 
-                e.Graphics.DrawString(Item_Name, New System.Drawing.Font(My_Font_Name, 16, FontStyle.Bold), Brushes.Black, Itemlabel_MrpValue1joinRectangle, stringformat_center)
+                Draw_With_Temp_Font(e.Graphics, Item_Name, New System.Drawing.Font(My_Font_Name, 16, FontStyle.Bold), Brushes.Black, Itemlabel_MrpValue1joinRectangle, stringformat_center)
                 If Print_Pricelable_Selling = 1 Then
                     Report_Width_font = New System.Drawing.Font(My_Font_Name, 17, FontStyle.Bold)
                 Else
@@ -264,8 +264,8 @@ Partial Public Class Cls_Print
 
                 Y_1 = Itemlabel_Mrp2ndHeaderRectangle.Top + Height + 20
                 If Print_Pricelable_Selling = 1 Then
-                    e.Graphics.DrawString(Format(Item_Selling, Format_AmtWithPaise), New System.Drawing.Font(My_Font_Name, 18, FontStyle.Bold), Brushes.Black, Itemlabel_Mrp2Rectangle, stringformat)
-                    e.Graphics.DrawString(Format(Item_Cross_MRP, Format_AmtWithPaise), New System.Drawing.Font(My_Font_Name, 22, FontStyle.Bold), Brushes.Black, Itemlabel_Mrp3Rectangle, stringformat)
+                    Draw_With_Temp_Font(e.Graphics, Format(Item_Selling, Format_AmtWithPaise), New System.Drawing.Font(My_Font_Name, 18, FontStyle.Bold), Brushes.Black, Itemlabel_Mrp2Rectangle, stringformat)
+                    Draw_With_Temp_Font(e.Graphics, Format(Item_Cross_MRP, Format_AmtWithPaise), New System.Drawing.Font(My_Font_Name, 22, FontStyle.Bold), Brushes.Black, Itemlabel_Mrp3Rectangle, stringformat)
                     Y_1 = Itemlabel_Mrp3Rectangle.Top + Height + 20
                 End If
 
