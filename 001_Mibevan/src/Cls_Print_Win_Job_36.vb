@@ -247,7 +247,7 @@ Partial Public Class Cls_Print
             End If
 
             PrevAddHeight = ColNetamount.Top + ColNetamount.Height + 3
-            DrawArea = New Rectangle(DrawArea.Left + DrawArea.Width, DrawArea.Top, PrintWid * 0.35, DrawArea.Height)
+            DrawArea = New Rectangle(DrawArea.Left + (PrintWid * 0.65), DrawArea.Top, PrintWid * 0.35, DrawArea.Height)
             objPen.DashStyle = Drawing2D.DashStyle.Solid
             objPen.Color = Color.Black
             e.Graphics.FillRectangle(objPen.Brush, DrawArea)
@@ -528,7 +528,7 @@ Partial Public Class Cls_Print
                             ' cell.
                             If BSelling <> BMrp Then
                                 ColQty = New Rectangle(ColQty.Left + ColQty.Width, ColQty.Top, 10, ColWidth)
-                                e.Graphics.DrawString("*", New System.Drawing.Font(drawFont.Name, drawFont.Size, FontStyle.Bold), Brushes.Black, ColQty, Format)
+                                Draw_With_Temp_Font(e.Graphics, "*", New System.Drawing.Font(drawFont.Name, drawFont.Size, FontStyle.Bold), Brushes.Black, ColQty, Format)
                             End If
 
                             e.Graphics.DrawString(PkQty, drawFont, Brushes.Black, ColItem, FormatN)
