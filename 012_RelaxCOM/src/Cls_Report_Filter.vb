@@ -340,7 +340,7 @@ Public Class Cls_Report_Filter
                             If .SelectedIndex >= 0 Then
                                 myFound = False
                                 For i = 0 To Clb_Filter.Items.Count - 1
-                                    If Clb_Filter.Items(i).ToString = .SelectedText.ToString Then
+                                    If Clb_Filter.Items(i).ToString = .GetItemText(.SelectedItem) Then
                                         ' An entry already in the list is toggled rather than
                                         ' added twice. SetItemChecked raises ItemCheck, which
                                         ' refreshes Lbl_Data.
@@ -352,7 +352,7 @@ Public Class Cls_Report_Filter
                                 If Not myFound Then
                                     ' The new entry keeps the code from SelectedValue, which
                                     ' Get_Checked_Value reads back as ItemData_Id.
-                                    Clb_Filter.Items.Add(New ItemData(.SelectedText, CStr(.SelectedValue)), True)
+                                    Clb_Filter.Items.Add(New ItemData(.GetItemText(.SelectedItem), CStr(.SelectedValue)), True)
                                 End If
                             End If
                         End With
