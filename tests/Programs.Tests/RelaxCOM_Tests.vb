@@ -114,6 +114,7 @@ Public Class RelaxCOM_Tests
                 End Sub)
             ' No "Object reference" box from the empty refresh, no chart box from the filled one.
             Assert.Empty(Closer.Texts)
+            Frm.Close()
         End Using
     End Sub
 
