@@ -549,4 +549,28 @@ Public Class Sales_Reports_Tests
             Con.Execute_Params("Delete from Tran_Session_Head where Sess_Code = @P0", Sess)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A report filter: the group picked in its combo, the caret moved to the end (End) and Enter pressed, is added
+    ''' checked under its name; picked again, it is unchecked rather than added twice.
+    ''' </summary>
+    <Fact>
+    Public Sub Report_Filter_Adds_The_Picked_Entry_Under_Its_Name_And_Unchecks_It_When_Picked_Again()
+        Dim Frm As Form = Back_Office.Open_Menu(3005)
+        Try
+            Dim Filter As Control = Frm.Controls.Find("RepFilt_Major", True).Single
+            Dim Pick As ComboBox = CType(Filter.Controls.Find("Cmb_Filter", True).Single, ComboBox)
+            Dim List As CheckedListBox = CType(Filter.Controls.Find("Clb_Filter", True).Single, CheckedListBox)
+            Pick.SelectedIndex = 1
+            Back_Office.Focus_Window(Frm)
+            Pick.Focus()
+            For Each Checked As Boolean In {True, False}
+                Back_Office.Press_Keys(Frm, "", Keys.End)
+                Back_Office.Press_Keys(Frm, "")
+                Assert.Equal({Pick.Text & "|" & Checked}, List.Items.Cast(Of Object).Select(Function(Entry, N) Entry.ToString & "|" & List.GetItemChecked(N)))
+            Next
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
 End Class
