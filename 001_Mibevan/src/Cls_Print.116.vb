@@ -748,11 +748,7 @@ Partial Public Class Cls_Print
             Dim ChkCurItem As Boolean = False
             ' FontGot first takes the rows printed on earlier pages, so Tot Qty keeps their
             ' decimals.
-            For Qty_Row As Integer = 0 To More_Row - 1
-                If Val(Dv_Dtl.Item(Qty_Row).Item("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
-                Item_Index = Dv_Item.Find(Val(Dv_Dtl.Item(Qty_Row).Item("Bill_Item_Code").ToString & ""))
-                If Item_Index >= 0 AndAlso CInt(Val(Dv_Item.Item(Item_Index).Item("item_decimal").ToString & "")) > FontGot Then FontGot = CInt(Val(Dv_Item.Item(Item_Index).Item("item_decimal").ToString & ""))
-            Next
+            FontGot = Math.Max(FontGot, Bill_Item_Decimals(More_Row))
             For S = More_Row To Dv_Dtl.Count - 1
 
                 ' Voided rows get no serial number and add nothing to the merged totals.

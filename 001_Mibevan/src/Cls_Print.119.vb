@@ -1011,11 +1011,7 @@ Partial Public Class Cls_Print
 
             ' Line_Decimal first takes the rows printed on earlier pages, so Tot Qty keeps their
             ' decimals.
-            For Qty_Row As Integer = 0 To SI_Num - 1
-                If Val(Dv_Dtl(Qty_Row)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
-                Pos_Item = Dv_Item.Find(Val(Dv_Dtl(Qty_Row)("Bill_Item_Code").ToString & ""))
-                If Pos_Item >= 0 AndAlso Val(Dv_Item(Pos_Item)("item_decimal").ToString & "") > Line_Decimal Then Line_Decimal = Val(Dv_Item(Pos_Item)("item_decimal").ToString & "")
-            Next
+            Line_Decimal = Math.Max(Line_Decimal, Bill_Item_Decimals(SI_Num))
             For Main_Dtl_Row = SI_Num To SI_Max
                 ' Voided rows are skipped entirely: they get no serial number, line or space.
                 If Val(Dv_Dtl(Main_Dtl_Row)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For

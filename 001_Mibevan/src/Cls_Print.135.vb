@@ -1024,11 +1024,7 @@ Partial Public Class Cls_Print
             ' handler.
             ' ColN_SP first takes the rows printed on earlier pages, so the footer total quantity
             ' keeps their decimals.
-            For Qty_Row As Integer = 0 To More_Page_CurRow - 1
-                If Val(Dv_Dtl(Qty_Row)!Bill_Void_Qty.ToString) <> 0 Then Continue For
-                Indx = Dv_Item.Find(Val(Dv_Dtl(Qty_Row)!Bill_Item_Code.ToString))
-                If Indx >= 0 AndAlso Val(Dv_Item(Indx)!item_decimal.ToString & "") > ColN_SP Then ColN_SP = Val(Dv_Item(Indx)!item_decimal.ToString & "")
-            Next
+            ColN_SP = Math.Max(ColN_SP, Bill_Item_Decimals(More_Page_CurRow))
             For Cnt = More_Page_CurRow To Dv_Dtl.Count - 1
 
                 ' Rows with any void quantity are skipped entirely. They take no serial number and

@@ -740,11 +740,7 @@ Partial Public Class Cls_Print
 
             ' DecimalCount first takes the rows printed on earlier pages, so Tot Qty keeps their
             ' decimals.
-            For Qty_Row As Integer = 0 To More_Page_CurRow - 1
-                If Val(Dv_Dtl(Qty_Row)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
-                Irow = Dv_Item.Find(Val(Dv_Dtl(Qty_Row)("Bill_Item_Code").ToString & ""))
-                If Irow >= 0 AndAlso Val(Dv_Item(Irow)("item_decimal").ToString & "") > DecimalCount Then DecimalCount = Val(Dv_Item(Irow)("item_decimal").ToString & "")
-            Next
+            DecimalCount = Math.Max(DecimalCount, Bill_Item_Decimals(More_Page_CurRow))
             For I = More_Page_CurRow To Dv_Dtl.Count - 1
                 ' Void lines are skipped before Sno is incremented, so they take no serial number.
                 If Val(Dv_Dtl(I)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For

@@ -628,12 +628,7 @@ Partial Public Class Cls_Print
             ' Without the tax summary, the left side shows the total quantity instead. It uses the
             ' largest item decimal count of the bill's rows, on every page.
             If Prop_Print_Tax_Summary = 0 Then
-                For I = 0 To Dv_Dtl.Count - 1
-                    If Val(Dv_Dtl(I).Item("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
-                    ItemId = Val(Dv_Dtl(I).Item("Bill_Item_Code").ToString & "")
-                    S = Dv_Item.Find(ItemId)
-                    If S >= 0 AndAlso Val(Dv_Item(S).Item("item_decimal").ToString & "") > Font_Dec Then Font_Dec = Val(Dv_Item(S).Item("item_decimal").ToString & "")
-                Next
+                Font_Dec = Math.Max(Font_Dec, Bill_Item_Decimals(Dv_Dtl.Count))
                 Y = MaxHgt - (RowHeight * 14)
                 rectBox2 = New Rectangle(Margin_Left, Y, MaxWid * 0.05, RowHeight)
                 rectCap2 = New Rectangle(rectBox2.Left + rectBox2.Width, rectBox2.Top, MaxWid * 0.35, RowHeight)
@@ -767,4 +762,13 @@ Partial Public Class Cls_Print
 #End Region
 
 
+    ''' <summary>The largest item decimal count of the bill's rows before row Upto_Row, voided rows left out.</summary>
+    Private Function Bill_Item_Decimals(ByVal Upto_Row As Integer) As Integer
+        Dim Item_Pos As Integer
+        For Row As Integer = 0 To Upto_Row - 1
+            If Val(Dv_Dtl(Row).Item("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
+            Item_Pos = Dv_Item.Find(Val(Dv_Dtl(Row).Item("Bill_Item_Code").ToString & ""))
+            If Item_Pos >= 0 Then Bill_Item_Decimals = Math.Max(Bill_Item_Decimals, CInt(Val(Dv_Item(Item_Pos).Item("item_decimal").ToString & "")))
+        Next
+    End Function
 End Class
