@@ -748,7 +748,7 @@ Partial Public Class Cls_Print
                         If Item_Qty > 0 Then
                             Get_Mtr_N_Qty_Data(Item_Tax_String, Item_Mtr_String, Item_Meter, Item_Qty, Item_ML_Conf)
                             If Item_Lang_Name <> "" Then
-                                e.Graphics.DrawString(Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Ft_company_Font.Style), Brushes.Black, rowRect1_1, Format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Ft_company_Font.Style), Brushes.Black, rowRect1_1, Format_Left)
                             Else
                                 e.Graphics.DrawString(Item_Name, Ft_NameDetail_Font, Brushes.Black, rowRect1_1, Format_Left)
                             End If
@@ -773,20 +773,20 @@ Partial Public Class Cls_Print
                             Item_Tax_String = Format(Ds_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             Get_Mtr_N_Qty_Data(Item_Tax_String, Item_Mtr_String, Item_Meter, Ds_Qty, Item_ML_Conf)
                             If Item_Lang_Name <> "" Then
-                                e.Graphics.DrawString(Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New Font(Ft_Rate_Font.Name, Ft_Rate_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_2, Format_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New Font(Ft_Rate_Font.Name, Ft_Rate_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_2, Format_Right)
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Mrp_Rate, Format_AmtWithPaise), New Font(ft_MRP_Font.Name, ft_MRP_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_3, Format_Right)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Mrp_Rate, Format_AmtWithPaise), New Font(ft_MRP_Font.Name, ft_MRP_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_3, Format_Right)
                             End If
                             e.Graphics.DrawString(Item_Mtr_String, ft_Qty_Font, Brushes.Black, Rect_Object_5, Format_Right)
-                            e.Graphics.DrawString(Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
-                            e.Graphics.DrawString("Free", New Font(Ft_Amt_Font.Name, Ft_Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_5, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Ft_Amt_Font.Name, Ft_Amt_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_5, Format_Right)
                             Total_Saved = Total_Saved + (Ds_Qty * Item_Rate)
 
                         End If
@@ -804,9 +804,9 @@ Partial Public Class Cls_Print
 
 
                             Tmp_String = "Free Qty"
-                            e.Graphics.DrawString(Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                            Draw_With_Temp_Font(e.Graphics, Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
 
-                            e.Graphics.DrawString(Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
 
 
                             Total_Saved = Total_Saved + (Ds_Qty * Item_Rate)
@@ -876,8 +876,8 @@ Partial Public Class Cls_Print
 
 
                             Tmp_String = "Delivered"
-                            e.Graphics.DrawString(Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
-                            e.Graphics.DrawString(Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Tmp_String, New Font(Ft_NameDetail_Font.Name, Ft_NameDetail_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_1, Format_Left)
+                            Draw_With_Temp_Font(e.Graphics, Item_Tax_String, New Font(ft_Qty_Font.Name, ft_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, rowRect1_4, Format_Right)
                             DeliveredQty = 0
                         End If
 
@@ -889,7 +889,7 @@ Partial Public Class Cls_Print
                         If Val(DeliveredQty) > 0 Then
                             Item_Tax_String = Format(Val(DeliveredQty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If cust_unpaid_Name <> String.Empty Then cust_unpaid_Name = cust_unpaid_Name & vbNewLine
-                            cust_unpaid_Name = cust_unpaid_Name & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Tax_String, 7)
+                            cust_unpaid_Name = cust_unpaid_Name & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Tax_String, 7)
                         End If
                         ' Builds one offer record per line: the line's running count padded to 5,
                         ' the first 20 characters of the offer name and the quantity text, joined
@@ -907,7 +907,7 @@ Partial Public Class Cls_Print
 
                             Item_Tax_String = Format(Val(Item_Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If Pass_String_4 <> "" Then Pass_String_4 = Pass_String_4 & vbCrLf
-                            Pass_String_4 = Pass_String_4 & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            Pass_String_4 = Pass_String_4 & LSet(Mid(Item_List_Name, 1, 18), 18) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             Count_Pass = Val(Count_Pass) + Val(Item_Net_Amt)
                         End If
                     Else
@@ -918,9 +918,9 @@ Partial Public Class Cls_Print
                         ' amount only.
                         Item_Tax_String = Format(Item_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If Pass_String_1 <> String.Empty Then Pass_String_1 = Pass_String_1 & vbCrLf
-                        Pass_String_1 = Pass_String_1 & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & RSet(Format(Item_Basic, Format_AmtWithPaise), 8)
-                        If Item_Disc1 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(Item_Disc1, Format_AmtWithPaise), 8)
-                        If Item_Disc2 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Off Disc-+-0-+-0-+-" & RSet(Format(Item_Disc2, Format_AmtWithPaise), 8)
+                        Pass_String_1 = Pass_String_1 & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Tax_String, 7) & "-+-" & Format(Item_Basic, Format_AmtWithPaise).PadLeft(8)
+                        If Item_Disc1 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Discount-+-0-+-0-+-" & Format(Item_Disc1, Format_AmtWithPaise).PadLeft(8)
+                        If Item_Disc2 <> 0 Then Pass_String_1 = Pass_String_1 & vbCrLf & "Off Disc-+-0-+-0-+-" & Format(Item_Disc2, Format_AmtWithPaise).PadLeft(8)
                         ' Sums the basic amounts of the summary lines. The block after the table
                         ' tests this sum against zero to decide whether to print it.
                         Pass_String_3 = Pass_String_3 + Item_Basic
@@ -1180,11 +1180,14 @@ Partial Public Class Cls_Print
                 Ft_company_Font = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
 
+            Else
+                Padding_Y1 = Padding_Y1 + Padding_Height1
             End If
 
 
             ' The net total box fills the right 60% less a 5 px gap and is two rows tall, on the
-            ' same rows as the quantity box. At a width of 300 it starts at x 125 and is 175 wide.
+            ' same rows as the quantity box, or one row below the last total line when that box is
+            ' left out. At a width of 300 it starts at x 125 and is 175 wide.
             Rect_Object_1 = New Rectangle(CInt(e.MarginBounds.Width - (e.MarginBounds.Width * 0.6)) + 5, Padding_Y1, CInt(e.MarginBounds.Width * 0.6) - 5, Padding_Height1 * 2)
             Pen_Object_1.Color = Color.Gray
             Pen_Object_1.DashStyle = Drawing2D.DashStyle.Solid
@@ -1580,7 +1583,7 @@ Partial Public Class Cls_Print
                 ' to the offer name. The quantity takes the rest.
                 rowRect1_1 = New Rectangle(Padding_X1, Padding_Y1, 40, Padding_Height1)
                 rowRect1_4 = New Rectangle(rowRect1_1.Left + rowRect1_1.Width, rowRect1_1.Top, CInt((e.MarginBounds.Width - 40) * 0.7), Padding_Height1)
-                rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_4.Width, Padding_Height1)
+                rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_1.Width - rowRect1_4.Width, Padding_Height1)
                 Tmp_String = "Sno."
                 e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
                 Tmp_String = "Customer Offer List"
@@ -1602,7 +1605,7 @@ Partial Public Class Cls_Print
                     Tmp_String = Trim(DArr(2))
                     rowRect1_1 = New Rectangle(Padding_X1, Padding_Y1, 40, Padding_Height1)
                     rowRect1_4 = New Rectangle(rowRect1_1.Left + rowRect1_1.Width, rowRect1_1.Top, CInt((e.MarginBounds.Width - 40) * 0.7), Padding_Height1)
-                    rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_4.Width, Padding_Height1)
+                    rowRect1_2 = New Rectangle(rowRect1_4.Left + rowRect1_4.Width, rowRect1_4.Top, e.MarginBounds.Width - rowRect1_1.Width - rowRect1_4.Width, Padding_Height1)
 
                     e.Graphics.DrawString(Item_Name, Ft_company_Font, Brushes.Black, rowRect1_1, Format_Left)
                     e.Graphics.DrawString(Item_Tax_String, Ft_company_Font, Brushes.Black, rowRect1_4, Format_Left)
@@ -1770,8 +1773,8 @@ Partial Public Class Cls_Print
                     Ft_company_Font = New Font(FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Tmp_String, Ft_company_Font, Brushes.Black, rowRect1_2, Format_Left)
                     Ft_company_Font = New Font(FontName, 8, FontStyle.Regular)
+                    Padding_Y1 = Rect_Object_1.Top + Rect_Object_1.Height
                 End If
-                Padding_Y1 = Rect_Object_1.Top + Rect_Object_1.Height
             End If
 
             ' The pass list ends with a row holding Count_Pass, the summed net amounts of the
@@ -1972,7 +1975,9 @@ Partial Public Class Cls_Print
                     .CodeType = C1.Win.C1BarCode.CodeTypeEnum.Ansi39x
                     .SizeMode = PictureBoxSizeMode.AutoSize
                     .Text = Trim(Dv_Head.Item(0)("Bill_No").ToString)
-                    e.Graphics.DrawImage(.Image, Rect_Object_1)
+                    Using objBarImage As Image = .Image
+                        e.Graphics.DrawImage(objBarImage, Rect_Object_1)
+                    End Using
                 End With
                 Rect_Object_1 = New Rectangle(Rect_Object_1.Left, Rect_Object_1.Top + Rect_Object_1.Height + 5, Rect_Object_1.Width, Padding_Height1)
                 ' Prints the encoded text under the barcode between asterisks, such as "* 1234 *".

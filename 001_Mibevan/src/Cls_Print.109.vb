@@ -828,7 +828,7 @@ Partial Public Class Cls_Print
                         ' column, one point larger.
                         If Item_Qty > 0 Then
                             If Lang_Desc <> "" Then
-                                e.Graphics.DrawString(Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
                             Else
                                 e.Graphics.DrawString(Item_Name, ff_DetDesc, Brushes.Black, rec_Desc, formatLeft)
                             End If
@@ -851,21 +851,21 @@ Partial Public Class Cls_Print
                             Temp_Qty = Format(Item_FoC_Qty, IIf(FoC_Dv_Decimal = 0, "#0", "#0." & New String("0"c, FoC_Dv_Decimal)))
 
                             If Lang_Desc <> "" Then
-                                e.Graphics.DrawString(Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(ff_DetDesc.Name, ff_DetDesc.Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(ff_DetDesc.Name, ff_DetDesc.Size, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Selling, Format_AmtWithPaise), New Font(ff_DetRate.Name, ff_DetRate.Size, FontStyle.Bold), Brushes.Black, rec_Rate, formatRight)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Selling, Format_AmtWithPaise), New Font(ff_DetRate.Name, ff_DetRate.Size, FontStyle.Bold), Brushes.Black, rec_Rate, formatRight)
                             End If
 
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Item_Mrp, Format_AmtWithPaise), New Font(ff_DetMrp.Name, ff_DetMrp.Size, FontStyle.Bold), Brushes.Black, rec_Mrp, formatRight)
+                                Draw_With_Temp_Font(e.Graphics, Format(Item_Mrp, Format_AmtWithPaise), New Font(ff_DetMrp.Name, ff_DetMrp.Size, FontStyle.Bold), Brushes.Black, rec_Mrp, formatRight)
                             End If
 
-                            e.Graphics.DrawString(Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
-                            e.Graphics.DrawString("Free", New Font(ff_DetDispAmt.Name, ff_DetDispAmt.Size + 1, FontStyle.Bold), Brushes.Black, rec_Value, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(ff_DetDispAmt.Name, ff_DetDispAmt.Size + 1, FontStyle.Bold), Brushes.Black, rec_Value, formatRight)
 
                         End If
 
@@ -885,10 +885,10 @@ Partial Public Class Cls_Print
                             rec_Value = New Rectangle(rec_Value.Left, rec_Qty.Top, rec_Value.Width, 15)
 
                             titl = "Free Qty"
-                            e.Graphics.DrawString(titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                            Draw_With_Temp_Font(e.Graphics, titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
 
 
-                            e.Graphics.DrawString(Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
 
                         End If
 
@@ -968,9 +968,9 @@ Partial Public Class Cls_Print
 
                             titl = "Delivered"
 
-                            e.Graphics.DrawString(titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
+                            Draw_With_Temp_Font(e.Graphics, titl, New Font(ff_DetDesc.Name, ff_DetDesc.Size + 1, FontStyle.Bold), Brushes.Black, rec_Desc, formatLeft)
 
-                            e.Graphics.DrawString(Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
+                            Draw_With_Temp_Font(e.Graphics, Temp_Qty, New Font(ff_DetQty.Name, ff_DetQty.Size + 1, FontStyle.Bold), Brushes.Black, rec_Qty, formatRight)
 
                             ' Cleared once the delivered line is printed, so the check below does
                             ' not handle the same quantity again. Without a configured prefix, the
@@ -1004,14 +1004,14 @@ Partial Public Class Cls_Print
 
                         Temp_Qty = Format(Item_Qty, IIf(FoC_Dv_Decimal = 0, "#0", "#0." & New String("0"c, FoC_Dv_Decimal)))
                         If Pend_Str <> String.Empty Then Pend_Str = Pend_Str & vbCrLf
-                        Pend_Str = Pend_Str & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                        Pend_Str = Pend_Str & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Item_Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Temp_Qty, 7) & "-+-" & Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         If Discount_Amt <> 0 Then
-                            Pend_Str = Pend_Str & vbCrLf & "Discount" & "-+-0-+-0-+-" & RSet(Format(Discount_Amt, Format_AmtWithPaise), 8)
+                            Pend_Str = Pend_Str & vbCrLf & "Discount" & "-+-0-+-0-+-" & Format(Discount_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Item_Disc2_Amt <> 0 Then
-                            Pend_Str = Pend_Str & vbCrLf & "Off Disc" & "-+-0-+-0-+-" & RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            Pend_Str = Pend_Str & vbCrLf & "Off Disc" & "-+-0-+-0-+-" & Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         Return_Amt = Return_Amt + Item_Basic_Amt
@@ -1256,7 +1256,7 @@ Partial Public Class Cls_Print
 
             End If
             ' When the bill total quantity is 0, neither the Qty nor the Items count is printed,
-            ' and the net total box is drawn at the unchanged top.
+            ' and the net total box goes one row down, below the last total line.
             If Tot_Sales_Qty <> 0 Then
 
                 CurTop = CurTop + CurHeight
@@ -1296,6 +1296,7 @@ Partial Public Class Cls_Print
 
             ' The net total box covers the right 60% of the width less a 5 gap. It sits on the
             ' same two rows as the quantity box on the left.
+            If Tot_Sales_Qty = 0 Then CurTop = CurTop + CurHeight
             recHead = New Rectangle(Pheight - (Pheight * 0.6) + 5, CurTop, (Pheight * 0.6) - 5, CurHeight * 2)
             pen.Color = Color.Gray
             pen.DashStyle = Drawing2D.DashStyle.Solid
@@ -1605,8 +1606,8 @@ Partial Public Class Cls_Print
                     ff_Head = New Font(Print_Font, 14, FontStyle.Bold)
                     e.Graphics.DrawString(titl, ff_Head, Brushes.Black, rec_Qty, formatLeft)
                     ff_Head = New Font(Print_Font, 9, FontStyle.Regular)
+                    CurTop = recHead.Top + recHead.Height
                 End If
-                CurTop = recHead.Top + recHead.Height
             End If
 
             ff_Head = New Font(Print_Font, 9, FontStyle.Bold)

@@ -734,7 +734,7 @@ Partial Public Class Cls_Print
                     If Regional_ItemName <> "" Then
                         ' Prop_Regional_Langauge is used as the font family for the regional name,
                         ' at the configured language font size.
-                        e.Graphics.DrawString(Regional_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_A.Style), Brushes.Black, R2, F_S)
+                        Draw_With_Temp_Font(e.Graphics, Regional_ItemName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_A.Style), Brushes.Black, R2, F_S)
                     Else
                         e.Graphics.DrawString(Ser_ItemName, Font_A, Brushes.Black, R2, F_S)
                     End If
@@ -800,8 +800,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(strTxt, Font_A, Brushes.Black, R20, F_S)
 
                     Font_A = New Font(Font_Family, 8.5, FontStyle.Regular)
+                    D_TopMargin = R.Top + R.Height
                 End If
-                D_TopMargin = R.Top + R.Height
             End If
             ' When the loop finishes normally, J ends one past the last index (Dv_Dtl.Count). That
             ' makes the test below true and resets the resume row to 0 for the next print job.

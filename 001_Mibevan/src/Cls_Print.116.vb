@@ -746,6 +746,9 @@ Partial Public Class Cls_Print
             ' page total drops the bill VAT.
             Dim MrpDis_Flag As Boolean = True
             Dim ChkCurItem As Boolean = False
+            ' FontGot first takes the rows printed on earlier pages, so Tot Qty keeps their
+            ' decimals.
+            FontGot = Math.Max(FontGot, Bill_Item_Decimals(More_Row))
             For S = More_Row To Dv_Dtl.Count - 1
 
                 ' Voided rows get no serial number and add nothing to the merged totals.
@@ -978,8 +981,8 @@ Partial Public Class Cls_Print
                     If Val(ItemQty) = 0 And Val(ItemFreeQty) <> 0 Then Prn_StrVal = Format(ItemFreeQty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0", ItemDecimal)))
 
                     If ItemUomDes <> "" Then Prn_StrVal = Prn_StrVal & " " & ItemUomDes
-                    ' FontGot keeps the most decimal places seen on this page, for the total
-                    ' quantity. It starts at 0 on every page.
+                    ' FontGot keeps the most decimal places of the lines printed so far, for the
+                    ' total quantity on the last page.
                     If ItemDecimal > FontGot Then
                         FontGot = ItemDecimal
                     End If
@@ -1003,7 +1006,7 @@ Partial Public Class Cls_Print
                     If ItemRegionalLanguage <> "" Then
                         ' The regional name replaces the English one and is drawn in the font
                         ' named by Prop_Regional_Langauge at Language_Font_Size.
-                        e.Graphics.DrawString(ItemRegionalLanguage, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font1.Style), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, ItemRegionalLanguage, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font1.Style), Brushes.Black, Rect_Name, StFormat)
                     Else
                         e.Graphics.DrawString(ItemName, Font1, Brushes.Black, Rect_Name, StFormat)
                     End If
@@ -1023,7 +1026,7 @@ Partial Public Class Cls_Print
                         ' column.
                         If ItemSelling <> ItemMast_M_Selling Then
                             Rect_Rate = New Rectangle(Rect_Rate.Left + Rect_Rate.Width, Rect_Rate.Top, 10, Det_No)
-                            e.Graphics.DrawString("*", New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StFormat)
+                            Draw_With_Temp_Font(e.Graphics, "*", New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StFormat)
                         End If
 
                         If Val(ItemDis_Amt) <> 0 Then e.Graphics.DrawString(Format(ItemDis_Amt, Format_AmtWithPaise), Font1, Brushes.Black, Rect_Dis, RightFormat)
@@ -1036,25 +1039,25 @@ Partial Public Class Cls_Print
                     If Itemnote <> "" Then
                         ' The note box is one row plus one row per extra note line.
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No + Itemnote_Count)
-                        e.Graphics.DrawString("Note : " & Itemnote, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Note : " & Itemnote, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
 
                     If Serial_Imei <> "" Then
                         ' Each serial detail adds one row under the name column.
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Imei # " & Serial_Imei, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial_Imei, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     If Serial_Battery <> "" Then
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Battery # " & Serial_Battery, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Battery # " & Serial_Battery, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     If Serial_Charger <> "" Then
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Charger # " & Serial_Charger, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Charger # " & Serial_Charger, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     If Serial_SerialNo <> "" Then
                         Rect_Name = New Rectangle(Rect_Name.Left, Rect_Name.Top + Rect_Name.Height, Rect_Name.Width, Det_No)
-                        e.Graphics.DrawString("Serial # " & Serial_SerialNo, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Serial # " & Serial_SerialNo, New Font(Font1.Name, Font1.Size, FontStyle.Bold), Brushes.Black, Rect_Name, StFormat)
                     End If
                     Continue For
                 End If
@@ -1200,9 +1203,7 @@ Partial Public Class Cls_Print
                         ' plus additional cess when non-zero.
                         If Val(Dv_TaxSum.Item(TaxSum_Row).Item("Bill_Cess_Amt") & "") <> 0 Then
 
-                            ' This row's first cell starts at 0 and is 15% of the full width,
-                            ' wider than the slab row's first cell.
-                            Rect_Vat = New Rectangle(0, FoterHead, A4_Print_Width * 0.15, Det_No)
+                            Rect_Vat = New Rectangle(Rect_Inv_Head.Left, FoterHead, Rect_Inv_Head.Width * 0.15, Det_No)
                             Rect_Amt = New Rectangle(Rect_Vat.Left + Rect_Vat.Width, FoterHead, Rect_Inv_Head.Width * 0.27, Det_No)
                             Rect_Sno = New Rectangle(Rect_Amt.Left + Rect_Amt.Width, FoterHead, Rect_Inv_Head.Width * 0.15, Det_No)
                             Rect_Dis = New Rectangle(Rect_Sno.Left + Rect_Sno.Width, FoterHead, A4_Print_Width * 0.15, Det_No)

@@ -736,7 +736,7 @@ Partial Public Class Cls_Print
                             Del_Qty_Bill = Dv_DelivDtl(i)("Deliv_Qty").ToString
                             Del_Qty_Bill = Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen)))
                             If Str_Deliv <> String.Empty Then Str_Deliv = Str_Deliv & vbCrLf
-                            Str_Deliv = Str_Deliv & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Bil_Selling_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
+                            Str_Deliv = Str_Deliv & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Bil_Selling_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Format(Del_Qty_Bill, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
                         End If
                     End If
 
@@ -797,7 +797,7 @@ Partial Public Class Cls_Print
                         If Bil_Qty > 0 Then
                             e.Graphics.DrawString(Hsn, strFont_P, Brushes.Black, rect2, StrfmtCT)
                             If Str_Item_Lang <> "" Then
-                                e.Graphics.DrawString(Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, strFont_P.Style), Brushes.Black, rect4, StrfmtCT)
+                                Draw_With_Temp_Font(e.Graphics, Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, strFont_P.Style), Brushes.Black, rect4, StrfmtCT)
                             Else
                                 e.Graphics.DrawString(Item_Name, strFont_Des, Brushes.Black, rect4, StrfmtCT)
                             End If
@@ -819,17 +819,17 @@ Partial Public Class Cls_Print
 
                             FQty = Format(Bil_Free_Qty, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen)))
                             If Str_Item_Lang <> "" Then
-                                e.Graphics.DrawString(Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
+                                Draw_With_Temp_Font(e.Graphics, Str_Item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(strFont_Des.Name, strFont_Des.Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(strFont_Des.Name, strFont_Des.Size, FontStyle.Bold), Brushes.Black, rect4, StrfmtCT)
                             End If
-                            e.Graphics.DrawString(Format(Bil_Selling_Rate, Format_AmtWithPaise), New Font(strFont_Rate.Name, strFont_Rate.Size, FontStyle.Bold), Brushes.Black, rect5, StrfmtLT)
+                            Draw_With_Temp_Font(e.Graphics, Format(Bil_Selling_Rate, Format_AmtWithPaise), New Font(strFont_Rate.Name, strFont_Rate.Size, FontStyle.Bold), Brushes.Black, rect5, StrfmtLT)
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Bil_MRP, Format_AmtWithPaise), New Font(strFont_MRP.Name, strFont_MRP.Size, FontStyle.Bold), Brushes.Black, rect3, StrfmtLT)
+                                Draw_With_Temp_Font(e.Graphics, Format(Bil_MRP, Format_AmtWithPaise), New Font(strFont_MRP.Name, strFont_MRP.Size, FontStyle.Bold), Brushes.Black, rect3, StrfmtLT)
                             End If
                             e.Graphics.DrawString(bill_vat_perc, strFont_P, Brushes.Black, rect7, StrfmtLT)
-                            e.Graphics.DrawString(FQty, New Font(strFont_Qty.Name, strFont_Qty.Size, FontStyle.Bold), Brushes.Black, rect6, StrfmtLT)
-                            e.Graphics.DrawString("Free", New Font(strFont_Free.Name, strFont_Free.Size + 1, FontStyle.Bold), Brushes.Black, rect8, StrfmtLT)
+                            Draw_With_Temp_Font(e.Graphics, FQty, New Font(strFont_Qty.Name, strFont_Qty.Size, FontStyle.Bold), Brushes.Black, rect6, StrfmtLT)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(strFont_Free.Name, strFont_Free.Size + 1, FontStyle.Bold), Brushes.Black, rect8, StrfmtLT)
 
                         End If
 
@@ -839,7 +839,7 @@ Partial Public Class Cls_Print
                         ' fields shift. The offer text is cut to 20 characters.
                         If Bil_CustOff <> String.Empty Then
                             If Str_Pass_Item <> String.Empty Then Str_Pass_Item = Str_Pass_Item & vbCrLf
-                            Str_Pass_Item = Str_Pass_Item & LSet(Cn, 5) & "-+-" & Mid(Bil_CustOff, 1, 20) & "-+-" & RSet(FQty, 7)
+                            Str_Pass_Item = Str_Pass_Item & LSet(Cn, 5) & "-+-" & Mid(Bil_CustOff, 1, 20) & "-+-" & RSet(Format(Bil_Qty, IIf(deciLen = 0, "#0", "#0." & New String("0", deciLen))), 7)
                         End If
                         ' An item goes on the pass list only when it is flagged for reminding and
                         ' the billed quantity is above its remind quantity. Example: remind qty 2
@@ -851,7 +851,7 @@ Partial Public Class Cls_Print
                             ' Pass lines are packed as "name-+-qty-+-amount", with the name cut to
                             ' 18 characters. The Pass Item List section splits them on "-+-", so
                             ' names must not contain that sequence.
-                            Str_Pass_Item_PBill = Str_Pass_Item_PBill & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(FQty, 7) & "-+-" & RSet(Format(Bil_Net_Amt, Format_AmtWithPaise), 7)
+                            Str_Pass_Item_PBill = Str_Pass_Item_PBill & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(FQty, 7) & "-+-" & Format(Bil_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             Pass_Amount = Val(Pass_Amount) + Val(Bil_Net_Amt)
                         End If
                     Else
@@ -1084,12 +1084,14 @@ Partial Public Class Cls_Print
                 rect4 = New Rectangle(rect4.Left + rect4.Width, rect4.Top, x_Pos * 0.4 * 0.4, Inc)
                 strFont_P = New Font(Def_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect4, StrfmtCT)
+            Else
+                y1 = y1 + Inc
             End If
 
 
             ' The net total box takes the right 60% of the width, less a 5-unit gap. It starts on
-            ' the same row as the quantity box and is drawn whether or not that box is. Example:
-            ' x_Pos 300 gives left 125 and width 175.
+            ' the same row as the quantity box, or one row below the last total line when that
+            ' box is left out. Example: x_Pos 300 gives left 125 and width 175.
             rect4 = New Rectangle(x_Pos - (x_Pos * 0.6) + 5, y1, (x_Pos * 0.6) - 5, Inc * 2)
 
             pen.Color = Color.Gray
@@ -1673,7 +1675,7 @@ Partial Public Class Cls_Print
                 ' The Sno column is a fixed 40 wide. The offer text takes 70% of what is left and
                 ' the quantity gets the rest.
                 rect5 = New Rectangle(rect4.Left + rect4.Width, rect4.Top, (x_Pos - 40) * 0.7, Inc)
-                rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect5.Width, Inc)
+                rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect4.Width - rect5.Width, Inc)
 
                 Title = "Sno."
                 e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect4, StrfmtCT)
@@ -1698,7 +1700,7 @@ Partial Public Class Cls_Print
 
                     rect4 = New Rectangle(x1, y1, 40, Inc)
                     rect5 = New Rectangle(rect4.Left + rect4.Width, rect4.Top, (x_Pos - 40) * 0.7, Inc)
-                    rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect5.Width, Inc)
+                    rect6 = New Rectangle(rect5.Left + rect5.Width, rect5.Top, x_Pos - rect4.Width - rect5.Width, Inc)
 
                     e.Graphics.DrawString(Item_Name, strFont_P, Brushes.Black, rect4, StrfmtCT)
                     e.Graphics.DrawString(FQty, strFont_P, Brushes.Black, rect5, StrfmtCT)
@@ -1884,8 +1886,8 @@ Partial Public Class Cls_Print
                     strFont_P = New Font(Def_Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Title, strFont_P, Brushes.Black, rect3, StrfmtCT)
                     strFont_P = New Font(Def_Font_Name, 8, FontStyle.Regular)
+                    y1 = rect1.Top + rect1.Height
                 End If
-                y1 = rect1.Top + rect1.Height
             End If
             'Pass Item List
             If Str_Pass_Item_PBill <> String.Empty Then
@@ -2132,7 +2134,9 @@ Partial Public Class Cls_Print
                     C1Bar1.Text = "99" & C1Bar1.Text
                 End If
 
-                e.Graphics.DrawImage(C1Bar1.Image, rect1)
+                Using objBarImage As Image = C1Bar1.Image
+                    e.Graphics.DrawImage(objBarImage, rect1)
+                End Using
                 ' The readable bill number sits 5 below the barcode, framed by asterisks.
                 rect1 = New Rectangle(rect1.Left, rect1.Top + rect1.Height + 5, rect1.Width, Inc)
                 Title = "* " & C1Bar1.Text & " *"

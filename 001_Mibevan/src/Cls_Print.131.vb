@@ -53,6 +53,7 @@ Partial Public Class Cls_Print
         Dim Snew As String
         Dim Kot As String
         Dim Desc As String = String.Empty
+        Dim Desc_Rec As String = String.Empty
 
         Dim Itm_Code As Long
         Dim Varnt_ID As String
@@ -588,7 +589,7 @@ Partial Public Class Cls_Print
                         Column_Head_Rect_Desc = New Rectangle(West, North, South, Height)
 
                         If ItemShrtCode <> "" Then
-                            e.Graphics.DrawString(ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                         Else
                             e.Graphics.DrawString(Desc, Prn_Newfont_Desc, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                         End If
@@ -597,10 +598,9 @@ Partial Public Class Cls_Print
                         ' always draws Desc.
                         ItemShrtCode = ""
                         ' From here on Desc holds two spaces plus the item code, not the name.
-                        ' The second row prints that code, and the delivered-product list and
-                        ' pass-item list built further down also record this code text rather
-                        ' than the item name. The return list (Kot) is built in the other
-                        ' branch, so it still gets the name.
+                        ' The second row prints that code. The delivered-product list and
+                        ' pass-item list built further down record the name kept in Desc_Rec.
+                        Desc_Rec = Desc
                         Desc = "  " & Itm_Cod
                         North = North + Height
 
@@ -695,7 +695,7 @@ Partial Public Class Cls_Print
                         If Qty > 0 Then
 
                             If ItemShrtCode <> "" Then
-                                e.Graphics.DrawString(ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, NewFont.Style), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             Else
                                 e.Graphics.DrawString(Desc, Prn_Newfont_Desc, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             End If
@@ -712,14 +712,14 @@ Partial Public Class Cls_Print
                         ElseIf Qty_Free > 0 And Qty = 0 Then
                             Snew = Format(Qty_Free, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If ItemShrtCode <> "" Then
-                                e.Graphics.DrawString(ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, ItemShrtCode, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             Else
-                                e.Graphics.DrawString(Desc, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Desc, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                             End If
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Rate, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_Rate.Name, Prn_Newfont_Rate.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Rate, StrFormatRight)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(MRP, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_MRP.Name, Prn_Newfont_MRP.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_MRP, StrFormatRight)
-                            e.Graphics.DrawString(Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
-                            e.Graphics.DrawString("Free", New Font(Prn_Newfont_Amt.Name, Prn_Newfont_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Rate, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_Rate.Name, Prn_Newfont_Rate.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Rate, StrFormatRight)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(MRP, ModCommon_Variables.Format_AmtWithPaise), New Font(Prn_Newfont_MRP.Name, Prn_Newfont_MRP.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_MRP, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Prn_Newfont_Amt.Name, Prn_Newfont_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Amt, StrFormatRight)
 
                         End If
 
@@ -737,8 +737,8 @@ Partial Public Class Cls_Print
                             Column_Head_Rect_Amt = New Rectangle(Column_Head_Rect_Amt.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Amt.Width, 15)
 
                             Msg = "Free Qty"
-                            e.Graphics.DrawString(Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
-                            e.Graphics.DrawString(Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
                         End If
 
                         If Not Var_S_Exchange_Amt = 0 Then
@@ -769,37 +769,32 @@ Partial Public Class Cls_Print
                             Column_Head_Rect_Amt = New Rectangle(Column_Head_Rect_Amt.Left, Column_Head_Rect_Qty.Top, Column_Head_Rect_Amt.Width, 15)
 
                             Msg = "Delivered"
-                            e.Graphics.DrawString(Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
-                            e.Graphics.DrawString(Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Msg, New Font(Prn_Newfont_Desc.Name, Prn_Newfont_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Desc, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Snew, New Font(Prn_Newfont_Qty.Name, Prn_Newfont_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Column_Head_Rect_Qty, StrFormatRight)
                             Qty_Delv = 0
                         End If
                         If Val(Qty_Delv) > 0 Then
                             Snew = Format(Val(Qty_Delv), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If buffstring <> String.Empty Then buffstring = buffstring & vbCrLf
                             ' Delivered-list record with three "-+-" fields: description,
-                            ' rate, quantity. RSet keeps only the leftmost characters when a
-                            ' value is longer than the width, so a rate of "12345.00" is
-                            ' stored as "12345.0". Text containing "-+-" would shift the
-                            ' fields when the record is split.
-                            buffstring = buffstring & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Format(Rate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Snew, 7)
+                            ' rate, quantity. Text containing "-+-" would shift the fields
+                            ' when the record is split.
+                            buffstring = buffstring & LSet(Mid(Desc_Rec, 1, 18), 18) & "-+-" & Format(Rate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Snew, 7)
                         End If
                         If OfferVar <> String.Empty Then
                             If StrBuff_Offer_Eng_Print <> String.Empty Then StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & vbCrLf
-                            ' Snew holds whatever was formatted last above. That is the paid
-                            ' quantity, the free quantity when a "Free Qty" row was printed,
-                            ' or the prefixed delivered text when a "Delivered" row was
-                            ' printed. The offer list's BillQty column shows that value. The
+                            ' The offer list's BillQty column shows the billed quantity. The
                             ' serial is Prn_Count, so it counts every non-void line, not only
                             ' lines with offers.
-                            StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & LSet(CStr(Prn_Count), 5) & "-+-" & Mid(OfferVar, 1, 20) & "-+-" & RSet(Snew, 7)
+                            StrBuff_Offer_Eng_Print = StrBuff_Offer_Eng_Print & LSet(CStr(Prn_Count), 5) & "-+-" & Mid(OfferVar, 1, 20) & "-+-" & RSet(Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                         End If
                         ' A line goes to the pass list when the item is flagged as a reminder
                         ' and the billed quantity exceeds the allowed quantity. Record fields
-                        ' are description (the code text, see above), quantity and net amount.
+                        ' are item name, quantity and net amount.
                         If Val(Item_isRemind) > 0 And Val(Item_RemindAllow) < Val(Qty) Then
                             Snew = Format(Val(Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                             If varRemindList <> String.Empty Then varRemindList = varRemindList & vbCrLf
-                            varRemindList = varRemindList & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & RSet(Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise), 7)
+                            varRemindList = varRemindList & LSet(Mid(Desc_Rec, 1, 18), 18) & "-+-" & RSet(Snew, 7) & "-+-" & Format(Var_S_Namt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7)
                             ' Prn_Count_total keeps the running sum of the listed net amounts.
                             Prn_Count_total = Val(Prn_Count_total) + Val(Var_S_Namt)
                         End If
@@ -813,9 +808,9 @@ Partial Public Class Cls_Print
                         Snew = Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If Kot <> String.Empty Then Kot = Kot & vbCrLf
 
-                        Kot = Kot & LSet(Mid(Desc, 1, 18), 18) & "-+-" & RSet(Format(Rate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Snew, 7) & _
-                        "-+-" & RSet(Format((Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & _
-                        RSet(Format(Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise), 8)
+                        Kot = Kot & LSet(Mid(Desc, 1, 18), 18) & "-+-" & Format(Rate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Snew, 7) & _
+                        "-+-" & Format((Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & _
+                        Format(Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt), ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
                         ' Adds the net of each returned line, so with negative return
                         ' quantities the total is negative.
                         BillReturnAmt = BillReturnAmt + Var_S_Gamt - (Var_S_DiscAmt + Var_S_Disc2Amt)
@@ -1070,6 +1065,7 @@ Partial Public Class Cls_Print
             ' 60% minus 5. For example, South 280 gives x 117 and width 163. It is three rows
             ' tall when a weight is shown and two otherwise, so it spans the quantity block
             ' beside it.
+            If Prop_S_TotBillQty = 0 Then North = North + Height
             If Sales_Print_Ini.Print_Tot_Weight = True And Not Prop_S_TotBillWeight = 0 Then
                 rect = New Rectangle(South - (South * 0.6) + 5, North, (South * 0.6) - 5, Height * 3)
             Else
@@ -1426,7 +1422,7 @@ Partial Public Class Cls_Print
                 ' are drawn.
                 Column_Head_Rect_Desc = New Rectangle(West, North, 40, Height)
                 Column_Head_Rect_Qty = New Rectangle(Column_Head_Rect_Desc.Left + Column_Head_Rect_Desc.Width, Column_Head_Rect_Desc.Top, (South - 40) * 0.7, Height)
-                Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Qty.Width, Height)
+                Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Desc.Width - Column_Head_Rect_Qty.Width, Height)
 
                 Msg = "Sno."
                 e.Graphics.DrawString(Msg, NewFont, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
@@ -1447,7 +1443,7 @@ Partial Public Class Cls_Print
 
                     Column_Head_Rect_Desc = New Rectangle(West, North, 40, Height)
                     Column_Head_Rect_Qty = New Rectangle(Column_Head_Rect_Desc.Left + Column_Head_Rect_Desc.Width, Column_Head_Rect_Desc.Top, (South - 40) * 0.7, Height)
-                    Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Qty.Width, Height)
+                    Column_Head_Rect_Rate = New Rectangle(Column_Head_Rect_Qty.Left + Column_Head_Rect_Qty.Width, Column_Head_Rect_Qty.Top, South - Column_Head_Rect_Desc.Width - Column_Head_Rect_Qty.Width, Height)
 
                     e.Graphics.DrawString(Desc, NewFont, Brushes.Black, Column_Head_Rect_Desc, StrFormat)
                     e.Graphics.DrawString(Snew, NewFont, Brushes.Black, Column_Head_Rect_Qty, StrFormat)
@@ -1618,10 +1614,8 @@ Partial Public Class Cls_Print
                     NewFont = New Font(Prn_StrFont, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Msg, NewFont, Brushes.Black, Column_Head_Rect_Rate, StrFormat)
                     NewFont = New Font(Prn_StrFont, 8, FontStyle.Regular)
+                    North = rect.Top + rect.Height
                 End If
-                ' This runs even when the note text is empty. In that case North follows
-                ' whichever rect was set last.
-                North = rect.Top + rect.Height
             End If
 
 
@@ -1831,7 +1825,9 @@ Partial Public Class Cls_Print
                 ' With the delivery-bill option set, both the barcode and its caption carry
                 ' "99" before the bill number.
                 If Prop_Print_Barcode_DeliveryBills Then BarCode.Text = "99" & BarCode.Text
-                e.Graphics.DrawImage(BarCode.Image, rect)
+                Using objBarImage As Image = BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, rect)
+                End Using
 
                 ' The caption goes 5 units below the barcode, framed with asterisks.
                 rect = New Rectangle(rect.Left, rect.Top + rect.Height + 5, rect.Width, Height)

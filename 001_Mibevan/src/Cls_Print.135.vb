@@ -1022,6 +1022,9 @@ Partial Public Class Cls_Print
             ' Bsno starts from More_Page_Sno, so numbering runs on across pages. The loop starts
             ' at More_Page_CurRow. Both are class-level and carry state between calls of this
             ' handler.
+            ' ColN_SP first takes the rows printed on earlier pages, so the footer total quantity
+            ' keeps their decimals.
+            ColN_SP = Math.Max(ColN_SP, Bill_Item_Decimals(More_Page_CurRow))
             For Cnt = More_Page_CurRow To Dv_Dtl.Count - 1
 
                 ' Rows with any void quantity are skipped entirely. They take no serial number and
@@ -1185,7 +1188,7 @@ Partial Public Class Cls_Print
                     End If
 
                     ' ColN_SP keeps the largest item decimal seen, so the footer total quantity
-                    ' uses the widest precision. Only rows looped over on this page count.
+                    ' uses the widest precision.
                     If Item_Decimal > ColN_SP Then
                         ColN_SP = Item_Decimal
                     End If
@@ -1251,7 +1254,7 @@ Partial Public Class Cls_Print
                     ' Prop_Regional_Langauge is used as the font family for the short name, sized
                     ' by Language_Font_Size.
                     If Item_Short_Name <> "" Then
-                        e.Graphics.DrawString(Item_Short_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Display_Font.Style), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
+                        Draw_With_Temp_Font(e.Graphics, Item_Short_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Display_Font.Style), Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     Else
                         e.Graphics.DrawString(DispName, Display_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
                     End If
@@ -1391,8 +1394,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Fs, Display_Font, Brushes.Black, Rect_Note, sHead_Left_Fmt)
                     Display_Font = New Font(Cur_Font_Name, 8.5, FontStyle.Regular)
 
+                    Y1 = Rect_Print_Cname.Top + Rect_Print_Cname.Height
                 End If
-                Y1 = Rect_Print_Cname.Top + Rect_Print_Cname.Height
             End If
 
 
@@ -1533,7 +1536,7 @@ Partial Public Class Cls_Print
 
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
             ' The footer quantity is the head's Bill_Total_Qty, not a sum of the printed rows. It
-            ' is formatted with the widest item precision found on this page.
+            ' is formatted with the widest item precision of the bill's rows.
             e.Graphics.DrawString(Format(Tot_Qty, IIf(ColN_SP = 0, "#0", "#0." & New String("0"c, ColN_SP))), Display_Font, Brushes.Black, Rect_Head_Qty, sHead_Right_Fmt)
             ' The footer discount is item discount plus disc2, read from the head. Ind_SrvChrg_Amt
             ' holds Bill_Item_Disc2_Amt.

@@ -589,9 +589,9 @@ Partial Public Class Cls_Print
 
                 ' With grouping by tax on, a centred "GST @ n %" heading two rows tall is drawn
                 ' whenever this row's rate differs from the rate of the previous non-void row. To
-                ' get one heading per rate, Dv_Dtl must be ordered by Bill_Vat_Perc. The check
-                ' runs before the void test, so a void row can also start a heading.
-                If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 1 And Val(d1) <> Val(Dv_Dtl.Item(iLen).Item("Bill_Vat_Perc").ToString & "") Then
+                ' get one heading per rate, Dv_Dtl must be ordered by Bill_Vat_Perc. A void row
+                ' starts no heading.
+                If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 1 And Val(Dv_Dtl.Item(iLen).Item("Bill_Void_Qty").ToString & "") = 0 And Val(d1) <> Val(Dv_Dtl.Item(iLen).Item("Bill_Vat_Perc").ToString & "") Then
                     PCX_Top = rBox_item_desc.Top + rBox_item_desc.Height
                     rBox_item_desc = New Rectangle(PCX_Left, PCX_Top, w, (Buf_Height * 2))
                     printFont = New Font(FontName, 9, FontStyle.Bold)
@@ -846,7 +846,7 @@ Partial Public Class Cls_Print
                                 If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 0 Then e.Graphics.DrawString(Format(ItemVat_Perc1, "#0.00"), printFont, System.Drawing.Brushes.Black, rBox_item_desc, rFormat)
                             Else
                                 If Item_lngShort_Name <> "" Then
-                                    e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 Else
                                     e.Graphics.DrawString(ItemDesc1, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
@@ -857,19 +857,19 @@ Partial Public Class Cls_Print
                                 PCX_Top = rBox_item_desc.Top + rBox_item_desc.Height
                                 If Imei_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Imei # " & Imei_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Imei # " & Imei_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                                 If Battery_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Battery # " & Battery_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Battery # " & Battery_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                                 If Charger_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Charger # " & Charger_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Charger # " & Charger_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                                 If Serial_No <> "" Then
                                     rBox_item_desc = New Rectangle(rBox_item_desc.Left, rBox_item_desc.Top + Buf_Height, rBox_item_desc.Width, Buf_Height)
-                                    e.Graphics.DrawString("Serial # " & Serial_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, "Serial # " & Serial_No, New Font(printFont.Name, printFont.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                             End If
 
@@ -894,20 +894,20 @@ Partial Public Class Cls_Print
                                 If Val(ModConfigVariable.Config_Var_Print_GroupTax_Value) = 0 Then e.Graphics.DrawString(Format(ItemVat_Perc1, "#0.00"), printFont, System.Drawing.Brushes.Black, rBox_item_desc, rFormat)
                             Else
                                 If Item_lngShort_Name <> "" Then
-                                    e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                                    Draw_With_Temp_Font(e.Graphics, Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 Else
                                     e.Graphics.DrawString(ItemDesc1, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                                 End If
                             End If
 
                             If Val(ModConfigVariable.Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(ItemRate1, Format_AmtWithPaise), New System.Drawing.Font(printFont_Rate.Name, printFont_Rate.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_rate, rFormat)
+                                Draw_With_Temp_Font(e.Graphics, Format(ItemRate1, Format_AmtWithPaise), New System.Drawing.Font(printFont_Rate.Name, printFont_Rate.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_rate, rFormat)
                             End If
                             If Val(ModConfigVariable.Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(ItemMRP1, Format_AmtWithPaise), New System.Drawing.Font(printFont_MRP.Name, printFont_MRP.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_mrp, rFormat)
+                                Draw_With_Temp_Font(e.Graphics, Format(ItemMRP1, Format_AmtWithPaise), New System.Drawing.Font(printFont_MRP.Name, printFont_MRP.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_mrp, rFormat)
                             End If
-                            e.Graphics.DrawString(F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
-                            e.Graphics.DrawString("Free", New System.Drawing.Font(printFont_Amt.Name, printFont_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New System.Drawing.Font(printFont_Amt.Name, printFont_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
                         End If
                         'code 21jan2017
                         If FreeQty1 > 0 And ItemQty1 > 0 Then
@@ -920,8 +920,8 @@ Partial Public Class Cls_Print
                             rBox_item_qty = New Rectangle(rBox_item_qty.Left, rBox_item_rate.Top, rBox_item_qty.Width, 15)
                             rBox_item_amt = New Rectangle(rBox_item_amt.Left, rBox_item_qty.Top, rBox_item_amt.Width, 15)
                             C = "Free Qty"
-                            e.Graphics.DrawString(C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
-                            e.Graphics.DrawString(F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
                         End If
 
                         'item disc
@@ -991,8 +991,8 @@ Partial Public Class Cls_Print
                             rBox_item_qty = New Rectangle(rBox_item_qty.Left, rBox_item_rate.Top, rBox_item_qty.Width, 15)
                             rBox_item_amt = New Rectangle(rBox_item_amt.Left, rBox_item_qty.Top, rBox_item_amt.Width, 15)
                             C = "Delivered"
-                            e.Graphics.DrawString(C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
-                            e.Graphics.DrawString(F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
+                            Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(printFont_Desc.Name, printFont_Desc.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, F, New System.Drawing.Font(printFont_Qty.Name, printFont_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
                             ' Zeroing the quantity here keeps this row out of the home delivery
                             ' list. Deliv_List is therefore filled only when no delivery prefix is
                             ' set.
@@ -1007,7 +1007,7 @@ Partial Public Class Cls_Print
                             F = Format(Val(Delivery_Qty), IIf(Dec1 = 0, "#0", "#0." & New String("0"c, Dec1)))
                             If Deliv_List <> String.Empty Then Deliv_List = Deliv_List & vbCrLf
                             Deliv_List = Deliv_List & LSet(Mid(ItemDesc1, 1, 18), 18) & "-+-" _
-                                & RSet(Format(ItemRate1, Format_AmtWithPaise), 7) & "-+-" _
+                                & Format(ItemRate1, Format_AmtWithPaise).PadLeft(7) & "-+-" _
                                 & RSet(F, 7)
                         End If
 
@@ -1015,10 +1015,10 @@ Partial Public Class Cls_Print
                         If ItemCO <> String.Empty Then
                             If Cust_Offer_List <> String.Empty Then Cust_Offer_List = Cust_Offer_List & vbCrLf
                             ' Each customer offer line holds three "-+-" fields: the row count
-                            ' padded to 5, the offer text cut to 20, and F.
+                            ' padded to 5, the offer text cut to 20, and the billed quantity.
                             Cust_Offer_List = Cust_Offer_List & LSet(CStr(dri_Item1), 5) & "-+-" _
                                 & Mid(ItemCO, 1, 20) & "-+-" _
-                                & RSet(F, 7)
+                                & RSet(Format(ItemQty1, IIf(Dec1 = 0, "#0", "#0." & New String("0"c, Dec1))), 7)
                         End If
 
                         'Reminder items
@@ -1031,7 +1031,7 @@ Partial Public Class Cls_Print
                             If PassItem_List <> String.Empty Then PassItem_List = PassItem_List & vbCrLf
                             PassItem_List = PassItem_List & LSet(Mid(ItemDesc1, 1, 18), 18) & "-+-" _
                                 & RSet(F, 7) & "-+-" _
-                                & RSet(Format(ItemNet_Amt1, Format_AmtWithPaise), 7)
+                                & Format(ItemNet_Amt1, Format_AmtWithPaise).PadLeft(7)
                             PassItem_Amt = Val(PassItem_Amt) + Val(ItemNet_Amt1)
                         End If
 
@@ -1044,23 +1044,23 @@ Partial Public Class Cls_Print
                         If Return_List <> String.Empty Then Return_List = Return_List & vbCrLf
                         If Item_lngShort_Name <> "" Then
                             Return_List = Return_List & "-+-" & LSet(Mid(Item_lngShort_Name, 1, 18), 18) & "-+-" _
-                                & RSet(Format(ItemRate1, Format_AmtWithPaise), 7) & "-+-" _
+                                & Format(ItemRate1, Format_AmtWithPaise).PadLeft(7) & "-+-" _
                                 & RSet(F, 7) & "-+-" _
-                                & RSet(Format(ItemBasic_Amt1, Format_AmtWithPaise), 8)
+                                & Format(ItemBasic_Amt1, Format_AmtWithPaise).PadLeft(8)
                         Else
                             Return_List = Return_List & LSet(Mid(ItemDesc1, 1, 18), 18) & "-+-" _
-                                & "-+-" & RSet(Format(ItemRate1, Format_AmtWithPaise), 7) & "-+-" _
+                                & "-+-" & Format(ItemRate1, Format_AmtWithPaise).PadLeft(7) & "-+-" _
                                 & RSet(F, 7) & "-+-" _
-                                & RSet(Format(ItemBasic_Amt1, Format_AmtWithPaise), 8)
+                                & Format(ItemBasic_Amt1, Format_AmtWithPaise).PadLeft(8)
                         End If
                         'item disc
                         If ItemDisc11 <> 0 Then
                             ' Discount lines fill the name, rate and quantity fields with " ", 0
                             ' and 0 to keep five fields.
-                            Return_List = Return_List & vbCrLf & "Discount-+- -+-0-+-0-+-" & RSet(Format(ItemDisc11, Format_AmtWithPaise), 8)
+                            Return_List = Return_List & vbCrLf & "Discount-+- -+-0-+-0-+-" & Format(ItemDisc11, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If ItemDisc2 <> 0 Then
-                            Return_List = Return_List & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & RSet(Format(ItemDisc2, Format_AmtWithPaise), 8)
+                            Return_List = Return_List & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & Format(ItemDisc2, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         ' Return_Amt sums the basic amounts of return rows. It is subtracted from
@@ -1109,8 +1109,8 @@ Partial Public Class Cls_Print
                     rBox_item_rate = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, w * 0.17, Buf_Height)
                     rBox_item_qty = New Rectangle(rBox_item_rate.Left + rBox_item_rate.Width, rBox_item_rate.Top, w * 0.13, Buf_Height)
                     rBox_item_amt = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w * 0.2, Buf_Height)
-                    ' A line whose first field is "Discount" prints only its label and amount.
-                    If Trim(ItemDesc1).ToUpper <> Trim("Discount").ToUpper Then
+                    ' A line whose first field is "Discount" or "Off Disc" prints only its label and amount.
+                    If Trim(ItemDesc1).ToUpper <> Trim("Discount").ToUpper And Trim(ItemDesc1).ToUpper <> Trim("Off Disc").ToUpper Then
                         If Item_lngShort_Name <> "" Then
                             e.Graphics.DrawString(Item_lngShort_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                         Else
@@ -1120,7 +1120,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(F, printFont_Qty, System.Drawing.Brushes.Black, rBox_item_qty, rFormat)
                         e.Graphics.DrawString(Format(Val(ItemBasic_Amt1), Format_AmtWithPaise), printFont_Amt, System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
                     Else
-                        C = "Discount"
+                        C = ItemDesc1
                         e.Graphics.DrawString(C, printFont_Desc, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                         e.Graphics.DrawString(Format(Val(ItemBasic_Amt1), Format_AmtWithPaise), printFont_Amt, System.Drawing.Brushes.Black, rBox_item_amt, rFormat)
                     End If
@@ -1348,6 +1348,8 @@ Partial Public Class Cls_Print
                 rBox_item_desc = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, w * 0.4 * 0.4, Buf_Height)
                 printFont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
+            Else
+                PCX_Top = PCX_Top + Buf_Height
             End If
             '-------------------------------------
 
@@ -1837,7 +1839,7 @@ Partial Public Class Cls_Print
                 ' The serial column is a fixed 40 px, and the offer text takes 70 % of the rest.
                 rBox_item_desc = New Rectangle(PCX_Left, PCX_Top, 40, Buf_Height)
                 rBox_item_qty = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, (w - 40) * 0.7, Buf_Height)
-                rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_qty.Width, Buf_Height)
+                rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_desc.Width - rBox_item_qty.Width, Buf_Height)
 
                 C = "Sno."
                 e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
@@ -1857,7 +1859,7 @@ Partial Public Class Cls_Print
                     C = Trim(dval3(2))
                     rBox_item_desc = New Rectangle(PCX_Left, PCX_Top, 40, Buf_Height)
                     rBox_item_qty = New Rectangle(rBox_item_desc.Left + rBox_item_desc.Width, rBox_item_desc.Top, (w - 40) * 0.7, Buf_Height)
-                    rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_qty.Width, Buf_Height)
+                    rBox_item_rate = New Rectangle(rBox_item_qty.Left + rBox_item_qty.Width, rBox_item_qty.Top, w - rBox_item_desc.Width - rBox_item_qty.Width, Buf_Height)
                     e.Graphics.DrawString(ItemDesc1, printFont, System.Drawing.Brushes.Black, rBox_item_desc, sFormat)
                     e.Graphics.DrawString(F, printFont, System.Drawing.Brushes.Black, rBox_item_qty, sFormat)
                     e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_rate, sFormat)
@@ -2023,8 +2025,8 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(C, printFont, System.Drawing.Brushes.Black, rBox_item_rate, sFormat)
                         printFont = New Font(FontName, 8, FontStyle.Regular)
                     End If
+                    PCX_Top = rArea.Top + rArea.Height
                 End If
-                PCX_Top = rArea.Top + rArea.Height
             End If
 
             'PASS DETAILS
@@ -2246,7 +2248,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" before the bill number, in both the bars and the printed
                 ' text.
                 If Prop_Print_Barcode_DeliveryBills = True Then b.Text = "99" & b.Text
-                e.Graphics.DrawImage(b.Image, rArea)
+                Using objBarImage As Image = b.Image
+                    e.Graphics.DrawImage(objBarImage, rArea)
+                End Using
                 rArea = New Rectangle(rArea.Left, rArea.Top + rArea.Height + 5, rArea.Width, Buf_Height)
                 ' The human-readable text goes 5 px under the bars, framed by asterisks.
                 C = "* " & b.Text & " *"

@@ -738,6 +738,9 @@ Partial Public Class Cls_Print
             Dim PrtFormat As String = Format_AmtWithPaise
             '----------------------------------------------------------- Item
 
+            ' DecimalCount first takes the rows printed on earlier pages, so Tot Qty keeps their
+            ' decimals.
+            DecimalCount = Math.Max(DecimalCount, Bill_Item_Decimals(More_Page_CurRow))
             For I = More_Page_CurRow To Dv_Dtl.Count - 1
                 ' Void lines are skipped before Sno is incremented, so they take no serial number.
                 If Val(Dv_Dtl(I)("Bill_Void_Qty").ToString & "") <> 0 Then Continue For
@@ -888,8 +891,8 @@ Partial Public Class Cls_Print
                 If Val(Qty) = 0 And Val(Free_Qty_print) <> 0 Then
                     BillNo = Format(Free_Qty_print, IIf(ItemSNo = 0, "#0", "#0." + New String("0", ItemSNo)))
                 End If
-                ' DecimalCount starts at 0 on every page, so Tot Qty uses the largest decimal
-                ' count among lines printed on this page.
+                ' DecimalCount keeps the largest decimal count of the lines printed so far, for
+                ' Tot Qty on the last page.
                 If ItemSNo > DecimalCount Then
                     DecimalCount = ItemSNo
                 End If
@@ -944,7 +947,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Ucc, Normal_Font, Brushes.Black, recSHsn, sf)
 
                 If Language_Head <> "" Then
-                    e.Graphics.DrawString(Language_Head, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Normal_Font.Style), Brushes.Black, recSDesc, sf)
+                    Draw_With_Temp_Font(e.Graphics, Language_Head, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Normal_Font.Style), Brushes.Black, recSDesc, sf)
                 Else
                     e.Graphics.DrawString(ItemName, Normal_Font, Brushes.Black, recSDesc, sf)
                 End If
@@ -972,12 +975,12 @@ Partial Public Class Cls_Print
                 If Variant_Desc <> "" Then
 
                     recSDesc = New Rectangle(recSDesc.Left, recSDesc.Top + recSDesc.Height, recSDesc.Width, LineGap)
-                    e.Graphics.DrawString(Variant_Desc, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
+                    Draw_With_Temp_Font(e.Graphics, Variant_Desc, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
                 End If
 
                 If Str7 <> "" Then
                     recSDesc = New Rectangle(recSDesc.Left, recSDesc.Top + recSDesc.Height, recSDesc.Width, LineGap + RowsInANotes)
-                    e.Graphics.DrawString("Note : " & Str7, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
+                    Draw_With_Temp_Font(e.Graphics, "Note : " & Str7, New Font(Normal_Font.Name, Normal_Font.Size, FontStyle.Bold), Brushes.Black, recSDesc, sf)
                 End If
 
                 If Id1 <> "0" Then
@@ -1022,9 +1025,9 @@ Partial Public Class Cls_Print
                     Normal_Font = New System.Drawing.Font(Font_Name, 8.5, FontStyle.Bold)
                     e.Graphics.DrawString(Str, Normal_Font, Brushes.Black, recSAmt, sf)
                     Normal_Font = New System.Drawing.Font(Font_Name, 8.5, FontStyle.Regular)
+                    Rowpos = mleft.Top + mleft.Height
                 End If
 
-                Rowpos = mleft.Top + mleft.Height
             End If
 
 

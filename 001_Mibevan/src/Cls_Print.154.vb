@@ -884,8 +884,8 @@ Partial Public Class Cls_Print
                         Pt6_Qty = New Rectangle(Pt6_Qty.Left, Pt6_Rate.Top, Pt6_Qty.Width, 15)
                         Pt6_Amt = New Rectangle(Pt6_Amt.Left, Pt6_Qty.Top, Pt6_Amt.Width, 15)
                         Print_Text_Title = "Delivered"
-                        e.Graphics.DrawString(Print_Text_Title, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
-                        e.Graphics.DrawString(Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
+                        Draw_With_Temp_Font(e.Graphics, Print_Text_Title, New Font(Print_PrintItem_Font.Name, Print_PrintItem_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Desc, Sea1)
+                        Draw_With_Temp_Font(e.Graphics, Amount, New Font(Print_Qty_Font.Name, Print_Qty_Font.Size + 1, FontStyle.Bold), Brushes.Black, Pt6_Qty, Sea2)
                         Pp_ItemsDelivered = 0
                     End If
 
@@ -898,9 +898,9 @@ Partial Public Class Cls_Print
 
                     If CustOffer <> String.Empty Then
                         If Print_CusOff <> String.Empty Then Print_CusOff &= vbCrLf
-                        ' The offer line is keyed by the running row number, padded to 5. Amount
-                        ' is whatever quantity text was formatted last for this row.
-                        Print_CusOff = Print_CusOff & LSet(Tot_Item, 5) & "-+-" & Mid(CustOffer, 1, 20) & "-+-" & RSet(Amount, 7)
+                        ' The offer line is keyed by the running row number, padded to 5, and
+                        ' carries the billed quantity.
+                        Print_CusOff = Print_CusOff & LSet(Tot_Item, 5) & "-+-" & Mid(CustOffer, 1, 20) & "-+-" & RSet(Format(Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                     End If
 
                     ' A reminder line is added when the item is flagged and the sold quantity
@@ -919,10 +919,10 @@ Partial Public Class Cls_Print
                     ' Each return is stored as name(18)-+-rate(7)-+-qty(7)-+-amount(8), and rows
                     ' are joined with vbCrLf. The returns block splits on exactly these
                     ' separators, so the layout of the two must stay in step.
-                    Print_Return = Print_Return & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(RetailPrice, Format_AmtWithPaise), 7) & "-+-" & RSet(Amount, 7) & "-+-" & RSet(Format(Pp_BasicAmt, Format_AmtWithPaise), 8)
+                    Print_Return = Print_Return & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(RetailPrice, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Amount, 7) & "-+-" & Format(Pp_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                     ' The discount is stored as a four-field record so it splits like an item row.
                     ' Its name field "Discount" is how it is recognised when printed.
-                    If PP_ItemNet <> 0 Then Print_Return = Print_Return & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(PP_ItemNet, Format_AmtWithPaise), 8)
+                    If PP_ItemNet <> 0 Then Print_Return = Print_Return & vbCrLf & "Discount-+-0-+-0-+-" & Format(PP_ItemNet, Format_AmtWithPaise).PadLeft(8)
 
                     ' Sums the basic amounts of zero- and negative-quantity rows. A non-zero sum
                     ' is what turns on the returns block after the items.
@@ -1474,7 +1474,9 @@ Partial Public Class Cls_Print
                     ' The prefix becomes part of the encoded text, and the caption below repeats
                     ' the same text between asterisks.
                     If Prop_Print_Barcode_DeliveryBills Then .Text = "99" & .Text
-                    e.Graphics.DrawImage(.Image, Pt1)
+                    Using objBarImage As Image = .Image
+                        e.Graphics.DrawImage(objBarImage, Pt1)
+                    End Using
 
 
                     Pt1 = New Rectangle(Pt1.Left, Pt1.Top + Pt1.Height + 5, Pt1.Width, Print_Height)

@@ -728,10 +728,10 @@ Partial Public Class Cls_Print
 
                 ' A heading prints whenever a row's rate differs from the last printed row's rate.
                 ' Rows of one rate share a single heading only when they are adjacent in Dv_Dtl
-                ' order; a rate that returns after another gets a second heading. Void rows do not
-                ' update Prv_Vat_Perc. Cur_Font is left at 8pt bold after the first heading, and
-                ' item names and HSN codes use it from then on.
-                If Val(Config_Var_Print_GroupTax_Value) = 1 And Not (Val(Prv_Vat_Perc) = Val(Dv_Dtl.Item(idx).Item("Bill_Vat_Perc").ToString & "")) Then
+                ' order; a rate that returns after another gets a second heading. Void rows print no
+                ' heading and do not update Prv_Vat_Perc. Cur_Font is left at 8pt bold after the first
+                ' heading, and item names and HSN codes use it from then on.
+                If Val(Config_Var_Print_GroupTax_Value) = 1 And Val(Dv_Dtl.Item(idx).Item("Bill_Void_Qty").ToString & "") = 0 And Not (Val(Prv_Vat_Perc) = Val(Dv_Dtl.Item(idx).Item("Bill_Vat_Perc").ToString & "")) Then
                     CurY = gRect_Item.Top + gRect_Item.Height
                     gRect_Item = New Rectangle(Page_Margin, CurY, Line_Width, Item_Line_Height * 2)
                     Cur_Font = New System.Drawing.Font(sFont, 9, FontStyle.Bold)
@@ -906,7 +906,7 @@ Partial Public Class Cls_Print
 
                             gRect_Item = New Rectangle(Page_Margin, CurY, Line_Width, Item_Line_Height)
                             If Not Item_ShortName = "" Then
-                                e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             Else
                                 e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
@@ -915,22 +915,22 @@ Partial Public Class Cls_Print
                                 ' Each serial sub-line moves one Item_Line_Height below the
                                 ' previous one; the last one sets where the numeric row starts.
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             If Not ItemBat = "" Then
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             If Not ItemMfgID = "" Then
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             If Not ItemMfgDate = "" Then
                                 gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                e.Graphics.DrawString("Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                Draw_With_Temp_Font(e.Graphics, "Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                             End If
 
                             CurY = gRect_Item.Top + gRect_Item.Height
@@ -1043,7 +1043,7 @@ Partial Public Class Cls_Print
                                 End If
                             Else
                                 If Not Item_ShortName = "" Then
-                                    e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 Else
                                     e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
@@ -1052,22 +1052,22 @@ Partial Public Class Cls_Print
                                 CurY = gRect_Item.Top + gRect_Item.Height
                                 If Not Serial = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Imei # " & Serial, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
 
                                 If Not ItemBat = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Battery # " & ItemBat, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
 
                                 If Not ItemMfgID = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Charger # " & ItemMfgID, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
 
                                 If Not ItemMfgDate = "" Then
                                     gRect_Item = New Rectangle(gRect_Item.Left, gRect_Item.Top + Item_Line_Height, gRect_Item.Width, Item_Line_Height)
-                                    e.Graphics.DrawString("Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, "Serial # " & ItemMfgDate, New Font(Cur_Font.Name, Cur_Font.Size, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
                             End If
 
@@ -1088,17 +1088,17 @@ Partial Public Class Cls_Print
                                 End If
                             Else
                                 If Not Item_ShortName = "" Then
-                                    e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                                    Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 Else
                                     e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                                 End If
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Selling, Format_AmtWithPaise), New Font(gFont_Print_Language_Rate.Name, gFont_Print_Language_Rate.Size, FontStyle.Bold), Brushes.Black, gRect_Rate, gStrFormat_Head_Far)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Mrp, Format_AmtWithPaise), New Font(gFont_Print_Language_Mrp.Name, gFont_Print_Language_Mrp.Size, FontStyle.Bold), Brushes.Black, gRect_Mrp, gStrFormat_Head_Far)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Selling, Format_AmtWithPaise), New Font(gFont_Print_Language_Rate.Name, gFont_Print_Language_Rate.Size, FontStyle.Bold), Brushes.Black, gRect_Rate, gStrFormat_Head_Far)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Mrp, Format_AmtWithPaise), New Font(gFont_Print_Language_Mrp.Name, gFont_Print_Language_Mrp.Size, FontStyle.Bold), Brushes.Black, gRect_Mrp, gStrFormat_Head_Far)
 
-                            e.Graphics.DrawString(Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
-                            e.Graphics.DrawString("Free", New Font(gFont_Print_Language_Amt.Name, gFont_Print_Language_Amt.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(gFont_Print_Language_Amt.Name, gFont_Print_Language_Amt.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                         End If
 
                         'Free Qty Print
@@ -1111,8 +1111,8 @@ Partial Public Class Cls_Print
                             gRect_Amt = New Rectangle(gRect_Amt.Left, gRect_Qty.Top, gRect_Amt.Width, 15)
 
                             Str_Detail = "Free Qty"
-                            e.Graphics.DrawString(Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
-                            e.Graphics.DrawString(Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                            Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
 
                         End If
 
@@ -1185,8 +1185,8 @@ Partial Public Class Cls_Print
 
                             Str_Detail = "Delivered"
 
-                            e.Graphics.DrawString(Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
-                            e.Graphics.DrawString(Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
+                            Draw_With_Temp_Font(e.Graphics, Str_Detail, New Font(gFont_Print_Language_Desc.Name, gFont_Print_Language_Desc.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                            Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(gFont_Print_Language_Qty.Name, gFont_Print_Language_Qty.Size + 1, FontStyle.Bold), Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
 
                             DelivQty = 0
                         End If
@@ -1198,15 +1198,15 @@ Partial Public Class Cls_Print
                             Str_Qty = Format(Val(DelivQty), IIf(Stock_Decimal = 0, "#0", "#0." & New String("0", Stock_Decimal)))
 
                             If Str_Delivered <> String.Empty Then Str_Delivered = Str_Delivered & vbCrLf
-                            Str_Delivered = Str_Delivered & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
+                            Str_Delivered = Str_Delivered & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7)
                         End If
 
                         ' A non-empty Bill_Cust_Offer adds the item to the offers list as serial
-                        ' (Tot_Items), the first 20 characters of the offer, and Str_Qty as it
-                        ' stands here.
+                        ' (Tot_Items), the first 20 characters of the offer, and the billed
+                        ' quantity.
                         If Item_Group_Header <> String.Empty Then
                             If Str_OfferAmt <> String.Empty Then Str_OfferAmt = Str_OfferAmt & vbCrLf
-                            Str_OfferAmt = Str_OfferAmt & LSet(CStr(Tot_Items), 5) & "-+-" & Mid(Item_Group_Header, 1, 20) & "-+-" & RSet(Str_Qty, 7)
+                            Str_OfferAmt = Str_OfferAmt & LSet(CStr(Tot_Items), 5) & "-+-" & Mid(Item_Group_Header, 1, 20) & "-+-" & RSet(Format(Qty, IIf(Stock_Decimal = 0, "#0", "#0." & New String("0", Stock_Decimal))), 7)
                         End If
 
                         ' A reminder item is listed when its quantity exceeds the reminder
@@ -1215,7 +1215,7 @@ Partial Public Class Cls_Print
                         If Val(Is_Reminder) > 0 And Val(Reminder_Qty) < Val(Qty) Then
                             Str_Qty = Format(Val(Qty), IIf(Stock_Decimal = 0, "#0", "#0." & New String("0", Stock_Decimal)))
                             If Str_BuyAmt <> String.Empty Then Str_BuyAmt = Str_BuyAmt & vbCrLf
-                            Str_BuyAmt = Str_BuyAmt & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Item_End_Amt, Format_AmtWithPaise), 7)
+                            Str_BuyAmt = Str_BuyAmt & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Item_End_Amt, Format_AmtWithPaise).PadLeft(7)
                         End If
 
                     Else
@@ -1230,20 +1230,20 @@ Partial Public Class Cls_Print
                         If Not Str_Temp = String.Empty Then Str_Temp = Str_Temp & vbCrLf
 
                         If Not Item_ShortName = "" Then
-                            Str_Temp = Str_Temp & "-+-" & LSet(Mid(Item_ShortName, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Basic, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & "-+-" & LSet(Mid(Item_ShortName, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Basic, Format_AmtWithPaise).PadLeft(8)
                         Else
-                            Str_Temp = Str_Temp & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Basic, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & LSet(Mid(Item_Name, 1, 18), 18) & "-+-" & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Basic, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Not (vDiscAmt = 0) Then
                             ' Discount lines keep the five-field layout ("Discount", blank, 0, 0,
-                            ' amount). The Return section recognises the name "Discount" and
-                            ' prints only the label and amount for them.
-                            Str_Temp = Str_Temp & vbCrLf & "Discount-+- -+-0-+-0-+-" & RSet(Format(vDiscAmt, Format_AmtWithPaise), 8)
+                            ' amount). The Return section recognises the names "Discount" and
+                            ' "Off Disc" and prints only the label and amount for them.
+                            Str_Temp = Str_Temp & vbCrLf & "Discount-+- -+-0-+-0-+-" & Format(vDiscAmt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Not (vDiscAmt2 = 0) Then
-                            Str_Temp = Str_Temp & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & RSet(Format(vDiscAmt2, Format_AmtWithPaise), 8)
+                            Str_Temp = Str_Temp & vbCrLf & "Off Disc-+- -+-0-+-0-+-" & Format(vDiscAmt2, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         ' Item_Amt is the sum of Basic over return rows only. It starts at 0 and
@@ -1298,9 +1298,9 @@ Partial Public Class Cls_Print
                     gRect_Qty = New Rectangle(gRect_Rate.Left + gRect_Rate.Width, gRect_Rate.Top, CInt(Line_Width * 0.13), Item_Line_Height)
                     gRect_Amt = New Rectangle(gRect_Qty.Left + gRect_Qty.Width, gRect_Qty.Top, CInt(Line_Width * 0.2), Item_Line_Height)
 
-                    If Not Trim(Item_Name).ToUpper = Trim("Discount").ToUpper Then
+                    If Not Trim(Item_Name).ToUpper = Trim("Discount").ToUpper And Not Trim(Item_Name).ToUpper = Trim("Off Disc").ToUpper Then
                         If Not Item_ShortName = "" Then
-                            e.Graphics.DrawString(Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
+                            Draw_With_Temp_Font(e.Graphics, Item_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Cur_Font.Style), Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         Else
                             e.Graphics.DrawString(Item_Name, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         End If
@@ -1309,7 +1309,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Str_Qty, gFont_Print_Language_Qty, Brushes.Black, gRect_Qty, gStrFormat_Head_Far)
                         e.Graphics.DrawString(Format(Val(Basic), Format_AmtWithPaise), gFont_Print_Language_Amt, Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                     Else
-                        Str_Detail = "Discount"
+                        Str_Detail = Item_Name
                         e.Graphics.DrawString(Str_Detail, gFont_Print_Language_Desc, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                         e.Graphics.DrawString(Format(Val(Basic), Format_AmtWithPaise), gFont_Print_Language_Amt, Brushes.Black, gRect_Amt, gStrFormat_Head_Far)
                     End If
@@ -1523,6 +1523,7 @@ Partial Public Class Cls_Print
             End If
 
             'Bill Amt Print
+            If Total_Qty = 0 Then CurY = CurY + Item_Line_Height
             gRect_Temp = New Rectangle(CInt(Line_Width - Line_Width * 0.6 + 5), CurY, CInt(Line_Width * 0.6 - 5), Item_Line_Height * 2)
 
             pen.Color = Color.Gray
@@ -2065,7 +2066,7 @@ Partial Public Class Cls_Print
                 ' the offer text, with quantity after it. At 280 the quantity starts at 208.
                 gRect_Item = New Rectangle(Page_Margin, CurY, 40, Item_Line_Height)
                 gRect_Mrp = New Rectangle(gRect_Item.Left + gRect_Item.Width, gRect_Item.Top, CInt((Line_Width - 40) * 0.7), Item_Line_Height)
-                gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Mrp.Width, Item_Line_Height)
+                gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Item.Width - gRect_Mrp.Width, Item_Line_Height)
 
                 Str_Detail = "Sno."
                 e.Graphics.DrawString(Str_Detail, Cur_Font, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
@@ -2092,7 +2093,7 @@ Partial Public Class Cls_Print
 
                     gRect_Item = New Rectangle(Page_Margin, CurY, 40, Item_Line_Height)
                     gRect_Mrp = New Rectangle(gRect_Item.Left + gRect_Item.Width, gRect_Item.Top, CInt((Line_Width - 40) * 0.7), Item_Line_Height)
-                    gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Mrp.Width, Item_Line_Height)
+                    gRect_Amt = New Rectangle(gRect_Mrp.Left + gRect_Mrp.Width, gRect_Mrp.Top, Line_Width - gRect_Item.Width - gRect_Mrp.Width, Item_Line_Height)
 
                     e.Graphics.DrawString(Item_Name, Cur_Font, Brushes.Black, gRect_Item, gStrFormat_Head_Near)
                     e.Graphics.DrawString(Str_Qty, Cur_Font, Brushes.Black, gRect_Mrp, gStrFormat_Head_Near)
@@ -2269,8 +2270,8 @@ Partial Public Class Cls_Print
                         Cur_Font = New System.Drawing.Font(sFont, 8, FontStyle.Regular)
                     End If
 
+                    CurY = gRect_Temp.Top + gRect_Temp.Height
                 End If
-                CurY = gRect_Temp.Top + gRect_Temp.Height
             End If
 
             If Not Str_BuyAmt = String.Empty Then
@@ -2493,7 +2494,9 @@ Partial Public Class Cls_Print
                 ' bills get "99" prefixed.
                 GsesBarcode.Text = Trim(Dv_Head.Item(0).Item("Bill_No").ToString)
                 If Prop_Print_Barcode_DeliveryBills Then GsesBarcode.Text = "99" & GsesBarcode.Text
-                e.Graphics.DrawImage(GsesBarcode.Image, gRect_Temp)
+                Using Barcode_Image As Image = GsesBarcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, gRect_Temp)
+                End Using
                 gRect_Temp = New Rectangle(gRect_Temp.Left, gRect_Temp.Top + gRect_Temp.Height + 5, gRect_Temp.Width, Item_Line_Height)
                 ' The encoded text is printed below the bars between asterisks, 5 units under the
                 ' image.

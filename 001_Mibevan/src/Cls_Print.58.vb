@@ -25,7 +25,7 @@ Partial Public Class Cls_Print
         Dim IntMaxDecimalPlace As Integer
         Dim Settle_Qty As Double
         Dim itemNameTamil As String
-        Dim Int_PassItemAmt As Integer
+        Dim Int_PassItemAmt As Double
 
         Dim Bill_Selling As Double
         Dim Bill_Mrp As Double
@@ -647,7 +647,7 @@ Partial Public Class Cls_Print
                             If itemNameRegional <> "" Then
                                 ' Regional names use the configured language font size with f1's
                                 ' regular style.
-                                e.Graphics.DrawString(itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, f1.Style), Brushes.Black, Col1, sfAlign)
+                                Draw_With_Temp_Font(e.Graphics, itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, f1.Style), Brushes.Black, Col1, sfAlign)
                             Else
                                 e.Graphics.DrawString(itemName, Font_Item_Desc, Brushes.Black, Col1, sfAlign)
                             End If
@@ -669,21 +669,21 @@ Partial Public Class Cls_Print
                         ElseIf OfferQty > 0 And IntputQty = 0 Then
                             PrintTxt1 = Format(OfferQty, IIf(PrintItemDecimal = 0, "#0", "#0." & New String("0", PrintItemDecimal)))
                             If itemNameRegional <> "" Then
-                                e.Graphics.DrawString(itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                                Draw_With_Temp_Font(e.Graphics, itemNameRegional, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
                             Else
-                                e.Graphics.DrawString(itemName, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                                Draw_With_Temp_Font(e.Graphics, itemName, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(Bill_Selling, Format_AmtWithPaise), New Font(Font_Item_Rate.Name, Font_Item_Rate.Size, FontStyle.Bold), Brushes.Black, Col3, sfAlignR)
+                                Draw_With_Temp_Font(e.Graphics, Format(Bill_Selling, Format_AmtWithPaise), New Font(Font_Item_Rate.Name, Font_Item_Rate.Size, FontStyle.Bold), Brushes.Black, Col3, sfAlignR)
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
 
-                                e.Graphics.DrawString(Format(Bill_Mrp, Format_AmtWithPaise), New Font(Font_Item_MRP.Name, Font_Item_MRP.Size, FontStyle.Bold), Brushes.Black, Col4, sfAlignR)
+                                Draw_With_Temp_Font(e.Graphics, Format(Bill_Mrp, Format_AmtWithPaise), New Font(Font_Item_MRP.Name, Font_Item_MRP.Size, FontStyle.Bold), Brushes.Black, Col4, sfAlignR)
                             End If
 
-                            e.Graphics.DrawString(PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
-                            e.Graphics.DrawString("Free", New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col6, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col6, sfAlignR)
                         End If
                         ' A line with both sold and free quantity gets an extra "Free Qty" sub-row
                         ' under it.
@@ -697,8 +697,8 @@ Partial Public Class Cls_Print
                             Col2 = New Rectangle(Col2.Left, Col3.Top, Col2.Width, 15)
                             Col6 = New Rectangle(Col6.Left, Col2.Top, Col6.Width, 15)
                             PrnTxt = "Free Qty"
-                            e.Graphics.DrawString(PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
-                            e.Graphics.DrawString(PrintTxt1, New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                            Draw_With_Temp_Font(e.Graphics, PrintTxt1, New Font(Font_Item_Amt.Name, Font_Item_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
 
                         End If
                         ' The discount row prints only when Print_ItemDiscount is on, but the
@@ -762,8 +762,8 @@ Partial Public Class Cls_Print
                             Col6 = New Rectangle(Col6.Left, Col2.Top, Col6.Width, 15)
                             PrnTxt = "Delivered"
 
-                            e.Graphics.DrawString(PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
-                            e.Graphics.DrawString(PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
+                            Draw_With_Temp_Font(e.Graphics, PrnTxt, New Font(Font_Item_Desc.Name, Font_Item_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Col1, sfAlign)
+                            Draw_With_Temp_Font(e.Graphics, PrintTxt1, New Font(Font_Item_Qty.Name, Font_Item_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Col2, sfAlignR)
                             Settle_Qty = 0
                         End If
                         If Val(Settle_Qty) > 0 Then
@@ -773,14 +773,14 @@ Partial Public Class Cls_Print
                             ' quantity (7), joined by "-+-" and separated by line breaks. No field
                             ' may contain "-+-" or a line break, because the list is split on
                             ' exactly those later.
-                            strprn_FreeQty = strprn_FreeQty + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(PrintTxt1, 7)
+                            strprn_FreeQty = strprn_FreeQty + LSet(Mid(itemName, 1, 18), 18) + "-+-" + Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(PrintTxt1, 7)
                         End If
                         ' Bill_Cust_Offer text is collected with the serial number for the
                         ' Customer Offers table. The record is serial, offer text (20 chars) and
-                        ' quantity text.
+                        ' billed quantity.
                         If itemNameTamil <> String.Empty Then
                             If Strprn_itemName <> String.Empty Then Strprn_itemName += vbCrLf
-                            Strprn_itemName = Strprn_itemName + LSet(ITSlNo, 5) + "-+-" + Mid(itemNameTamil, 1, 20) + "-+-" + RSet(PrintTxt1, 7)
+                            Strprn_itemName = Strprn_itemName + LSet(ITSlNo, 5) + "-+-" + Mid(itemNameTamil, 1, 20) + "-+-" + RSet(Format(IntputQty, IIf(PrintItemDecimal = 0, "#0", "#0." & New String("0", PrintItemDecimal))), 7)
                         End If
                         ' Items with the reminder flag whose billed quantity exceeds
                         ' item_remind_qty go into the Pass Item list. That list records name,
@@ -788,7 +788,7 @@ Partial Public Class Cls_Print
                         If Val(Is_Remind) > 0 And Val(Remind_Qty) < Val(IntputQty) Then
                             PrintTxt1 = Format(Val(IntputQty), IIf(PrintItemDecimal = 0, "#0", "#0." & New String("0", PrintItemDecimal)))
                             If Pass_Item_Disp <> String.Empty Then Pass_Item_Disp += vbCrLf
-                            Pass_Item_Disp = Pass_Item_Disp + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            Pass_Item_Disp = Pass_Item_Disp + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             Int_PassItemAmt = Val(Int_PassItemAmt) + Val(Item_Net_Amt)
                         End If
                     Else
@@ -799,22 +799,22 @@ Partial Public Class Cls_Print
                         If StrPrn_Detail_0 <> String.Empty Then StrPrn_Detail_0 += vbCrLf
 
                         If itemNameRegional <> "" Then
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemNameRegional, 1, 18), 18) + "-+-" + RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemNameRegional, 1, 18), 18) + "-+-" + Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         Else
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemName, 1, 18), 18) + "-+-" + RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + LSet(Mid(itemName, 1, 18), 18) + "-+-" + Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(PrintTxt1, 7) + "-+-" + Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         End If
 
                         If Item_Disc_Amt <> 0 Then
                             ' Discount records use "0" as placeholder rate and quantity. The
-                            ' return loop recognises them by the "Discount" name and prints only
-                            ' the amount.
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Discount-+-0-+-0-+-" + RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                            ' return loop recognises them by the "Discount" and "Off Disc" names and
+                            ' prints only the label and amount.
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Discount-+-0-+-0-+-" + Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Item_Disc2_Amt <> 0 Then
-                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Off Disc-+-0-+-0-+-" + RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            StrPrn_Detail_0 = StrPrn_Detail_0 + vbCrLf + "Off Disc-+-0-+-0-+-" + Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         ' Total_Offer_Qty sums the basic amount of return lines only. Any nonzero
@@ -864,13 +864,13 @@ Partial Public Class Cls_Print
                     Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth * 0.13, Prn_Row_Height)
                     Col6 = New Rectangle(Col3.Left + Col3.Width, Col3.Top, prn_pageWidth * 0.2, Prn_Row_Height)
 
-                    If Trim(itemName).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(itemName).ToUpper <> Trim("Discount").ToUpper And Trim(itemName).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(itemName, Font_Item_Desc, Brushes.Black, Col1, sfAlign)
                         e.Graphics.DrawString(Format(Val(Bill_Selling), Format_AmtWithPaise), Font_Item_Rate, Brushes.Black, Col3, sfAlignR)
                         e.Graphics.DrawString(PrintTxt1, Font_Item_Qty, Brushes.Black, Col2, sfAlignR)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Font_Item_Amt, Brushes.Black, Col6, sfAlignR)
                     Else
-                        PrnTxt = "Discount"
+                        PrnTxt = itemName
                         e.Graphics.DrawString(PrnTxt, Font_Item_Desc, Brushes.Black, Col1, sfAlign)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Font_Item_Amt, Brushes.Black, Col6, sfAlignR)
                     End If
@@ -1074,6 +1074,7 @@ Partial Public Class Cls_Print
 
             ' The net total box covers the right 60% less 5 px, beside the 40% quantity box at the
             ' same Y.
+            If Bill_Total_Qty = 0 Then Prn_Y_Axis = Prn_Y_Axis + Prn_Row_Height
             RectMain = New Rectangle(prn_pageWidth - (prn_pageWidth * 0.6) + 5, Prn_Y_Axis, prn_pageWidth * 0.6 - 5, Prn_Row_Height * 2)
             pn.Color = Color.Gray
             pn.DashStyle = Drawing2D.DashStyle.Solid
@@ -1450,7 +1451,7 @@ Partial Public Class Cls_Print
 
                 Col1 = New Rectangle(Prn_X_Axis, Prn_Y_Axis, 40, Prn_Row_Height)
                 Col2 = New Rectangle(Col1.Left + Col1.Width, Col1.Top, (prn_pageWidth - 40) * 0.7, Prn_Row_Height)
-                Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col2.Width, Prn_Row_Height)
+                Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col1.Width - Col2.Width, Prn_Row_Height)
 
                 PrnTxt = "Sno."
                 e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col1, sfAlign)
@@ -1475,7 +1476,7 @@ Partial Public Class Cls_Print
 
                     Col1 = New Rectangle(Prn_X_Axis, Prn_Y_Axis, 40, Prn_Row_Height)
                     Col2 = New Rectangle(Col1.Left + Col1.Width, Col1.Top, (prn_pageWidth - 40) * 0.7, Prn_Row_Height)
-                    Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col2.Width, Prn_Row_Height)
+                    Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth - Col1.Width - Col2.Width, Prn_Row_Height)
                     e.Graphics.DrawString(itemName, f4, Brushes.Black, Col1, sfAlign)
                     e.Graphics.DrawString(PrintTxt1, f4, Brushes.Black, Col2, sfAlign)
                     e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col3, sfAlign)
@@ -1649,9 +1650,8 @@ Partial Public Class Cls_Print
                     f4 = New Font(Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col2, sfAlign)
                     f4 = New Font(Font_Name, 8, FontStyle.Regular)
+                    Prn_Y_Axis = RectMain.Top + RectMain.Height
                 End If
-
-                Prn_Y_Axis = RectMain.Top + RectMain.Height
 
             End If
 
@@ -1686,7 +1686,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col2, sfAlignR)
 
                 PrnTxt = "Amt"
-                e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col6, sfAlignR)
+                e.Graphics.DrawString(PrnTxt, f4, Brushes.Black, Col3, sfAlignR)
 
                 f4 = New Font(Font_Name, 8, FontStyle.Regular)
                 Arr_Print = Split(Pass_Item_Disp, vbCrLf)
@@ -1705,7 +1705,7 @@ Partial Public Class Cls_Print
                     Col3 = New Rectangle(Col2.Left + Col2.Width, Col2.Top, prn_pageWidth * 0.17, Prn_Row_Height)
 
                     e.Graphics.DrawString(itemName, f4, Brushes.Black, Col1, sfAlign)
-                    e.Graphics.DrawString(Format(Val(Bill_Selling), Format_AmtWithPaise), f4, Brushes.Black, Col6, sfAlignR)
+                    e.Graphics.DrawString(Format(Val(Bill_Selling), Format_AmtWithPaise), f4, Brushes.Black, Col3, sfAlignR)
                     e.Graphics.DrawString(PrintTxt1, f4, Brushes.Black, Col2, sfAlignR)
 
                 Next
@@ -1873,7 +1873,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" in front of the bill number, both in the bars and in the
                 ' text below.
                 If Prop_Print_Barcode_DeliveryBills Then C1b.Text = "99" + C1b.Text
-                e.Graphics.DrawImage(C1b.Image, RectMain)
+                Using Barcode_Image As Image = C1b.Image
+                    e.Graphics.DrawImage(Barcode_Image, RectMain)
+                End Using
                 RectMain = New Rectangle(RectMain.Left, RectMain.Top + RectMain.Height + 5, RectMain.Width, Prn_Row_Height)
                 ' Code 39 uses "*" as its start and stop character, so the readable line shows the
                 ' number between asterisks.
@@ -1885,8 +1887,8 @@ Partial Public Class Cls_Print
                 Prn_Y_Axis = RectMain.Top + RectMain.Height
             End If
             ' The payment QR prints only for a bill with a customer code and a nonzero pending
-            ' due. Dv_CustDue_Pend must therefore have a row whenever Bill_Cust_Code is nonzero.
-            If Val(Dv_Head(0)("Bill_Cust_Code").ToString) <> 0 Then
+            ' due. Without a row in Dv_CustDue_Pend no QR is printed.
+            If Val(Dv_Head(0)("Bill_Cust_Code").ToString) <> 0 AndAlso Dv_CustDue_Pend.Count > 0 Then
                 If Not Val(Dv_CustDue_Pend(0)("due_Amt").ToString & "") = 0 Then
                     If Sales_Print_Ini.UPIImage <> String.Empty Or Cfg_UPI_ID <> "" Then
                         ' A nonzero configured width overrides the QR size. An unset top defaults

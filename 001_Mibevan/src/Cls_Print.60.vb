@@ -407,11 +407,12 @@ Partial Public Class Cls_Print
                         N = LSet(Mid(Item_Name, 1, NoOfColumn - 22), NoOfColumn - 22) +
                             RSet(Format(Item_Selling, Format_AmtWithPaise), 7) + RSet(S1, 7) +
                             RSet(Format(Item_BasicAmt, Format_AmtWithPaise), 8)
-                        ' Each item block starts below the previous block's second row. From the
-                        ' second item on, a gray rule is drawn RowHeight - 3 below that row and
-                        ' the block starts 3 units lower. This leaves one row between blocks for
-                        ' the free, discount, offer, exchange or delivered line.
-                        TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                        ' Each item block starts below the previous block's second row, or at its
+                        ' last extra line when it has several. From the second item on, a gray
+                        ' rule is drawn RowHeight - 3 below that row and the block starts 3 units
+                        ' lower. This leaves one row between blocks for the last free, discount,
+                        ' offer, exchange or delivered line.
+                        TopMargin = Math.Max(MRP_Rect.Top + MRP_Rect.Height, UnitQtyLeft_Rect.Top)
                         If p > 1 Then
                             TopMargin = TopMargin + RowHeight - 3
                             Pen1.Color = System.Drawing.Color.Gray
@@ -433,7 +434,7 @@ Partial Public Class Cls_Print
                             e.Graphics.DrawString(Item_ID, CommonFont, Brushes.Black, Qty_Rect, StrFormat)
                             If Language_Item_Name <> "" Then
 
-                                e.Graphics.DrawString(Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, CommonFont.Style), Brushes.Black, Desc_Rect, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, CommonFont.Style), Brushes.Black, Desc_Rect, StrFormat)
                             Else
                                 e.Graphics.DrawString(Item_Name, CommonFont, Brushes.Black, Desc_Rect, StrFormat)
                             End If
@@ -449,17 +450,17 @@ Partial Public Class Cls_Print
                             Item_Total_Disc_Amt = Item_Total_Disc_Amt + ((Item_MRP - Item_Selling) * Item_Qty)
                         ElseIf Item_FreeQty > 0 And Item_Qty = 0 Then
                             S1 = Format(Item_FreeQty, IIf(Item_Decimal_Wise = 0, "#0", "#0." + New String("0", Item_Decimal_Wise)))
-                            e.Graphics.DrawString(Item_ID, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Qty_Rect, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, Item_ID, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Qty_Rect, StrFormat)
                             If Language_Item_Name <> "" Then
 
-                                e.Graphics.DrawString(Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Language_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
                             Else
-                                e.Graphics.DrawString(Item_Name, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
                             End If
-                            e.Graphics.DrawString(Format(Item_Selling, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, DP_Rect, StrFormatR)
-                            e.Graphics.DrawString(Format(Item_MRP, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, MRP_Rect, StrFormatR)
-                            e.Graphics.DrawString(S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
-                            e.Graphics.DrawString("Free", New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, Format(Item_Selling, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, DP_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, Format(Item_MRP, Format_AmtWithPaise), New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, MRP_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
                         End If
                         ' A row with both sold and free quantity gets a separate Free Qty line
                         ' beneath it.
@@ -471,13 +472,13 @@ Partial Public Class Cls_Print
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
                             UnitQtyLeft_Rect = New Rectangle(UnitQtyLeft_Rect.Left, Rate_Rect.Top, UnitQtyLeft_Rect.Width, 15)
                             N = "Free Qty"
-                            e.Graphics.DrawString(N, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
-                            e.Graphics.DrawString(S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, N, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, S1, New Font(CommonFont.Name, CommonFont.Size, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
                         End If
                         ''Print Item Sch Disc Amount
                         If Item_DiscAmt <> 0 Then
                             If Sales_Print_Ini.Print_ItemDiscount = True Then
-                                TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                                TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                                 Desc_Rect = New Rectangle(LeftMargin, TopMargin, UnitQtyLeft_Rect.Left, 15)
                                 DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                                 Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -496,7 +497,7 @@ Partial Public Class Cls_Print
                         'Print Item Offer Disc Amount
                         If Item_DiscAmt2 <> 0 Then
                             If Sales_Print_Ini.Print_ItemDiscount = True Then
-                                TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                                TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                                 Desc_Rect = New Rectangle(LeftMargin, TopMargin, UnitQtyLeft_Rect.Left, 15)
                                 DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                                 Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -511,7 +512,7 @@ Partial Public Class Cls_Print
 
                         'Print Item Exchange Amount
                         If Item_Exchange_amt <> 0 Then
-                            TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                            TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                             Desc_Rect = New Rectangle(LeftMargin, TopMargin, UnitQtyLeft_Rect.Left, 15)
                             DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
@@ -526,14 +527,14 @@ Partial Public Class Cls_Print
                         If Sales_Print_Ini.Print_Delivery_Prefix <> "" And Val(Item_DeliveredQty) > 0 Then
                             S1 = Format(Item_DeliveredQty, IIf(Item_Decimal_Wise = 0, "#0", "#0." + New String("0", Item_Decimal_Wise)))
                             S1 = Sales_Print_Ini.Print_Delivery_Prefix & " " & S1
-                            TopMargin = MRP_Rect.Top + MRP_Rect.Height
+                            TopMargin = UnitQtyLeft_Rect.Top + UnitQtyLeft_Rect.Height
                             Desc_Rect = New Rectangle(LeftMargin, TopMargin, Rate_Rect.Left, 15)
                             DP_Rect = New Rectangle(DP_Rect.Left, Desc_Rect.Top, DP_Rect.Width, 15)
                             Rate_Rect = New Rectangle(Rate_Rect.Left, DP_Rect.Top, Rate_Rect.Width, 15)
                             UnitQtyLeft_Rect = New Rectangle(UnitQtyLeft_Rect.Left, Rate_Rect.Top, UnitQtyLeft_Rect.Width, 15)
                             N = "Delivered"
-                            e.Graphics.DrawString(N, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
-                            e.Graphics.DrawString(S1, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
+                            Draw_With_Temp_Font(e.Graphics, N, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Desc_Rect, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, S1, New Font(CommonFont.Name, CommonFont.Size + 1, FontStyle.Bold), Brushes.Black, Rate_Rect, StrFormatR)
                             Item_DeliveredQty = 0
                         End If
                         If Bill_Cust_Offer <> String.Empty Then
@@ -554,21 +555,21 @@ Partial Public Class Cls_Print
                         If S <> String.Empty Then S = S + vbCrLf
 
                         If Language_Item_Name <> "" Then
-                            S = S + LSet(Mid(Language_Item_Name, 1, 18), 18) + "-+-" + RSet(Format(Item_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(S1, 7) +
-                           "-+-" + RSet(Format(Item_BasicAmt, Format_AmtWithPaise), 8)
+                            S = S + LSet(Mid(Language_Item_Name, 1, 18), 18) + "-+-" + Format(Item_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(S1, 7) +
+                           "-+-" + Format(Item_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                         Else
-                            S = S + LSet(Mid(Item_Name, 1, 18), 18) + "-+-" + RSet(Format(Item_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(S1, 7) +
-                           "-+-" + RSet(Format(Item_BasicAmt, Format_AmtWithPaise), 8)
+                            S = S + LSet(Mid(Item_Name, 1, 18), 18) + "-+-" + Format(Item_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(S1, 7) +
+                           "-+-" + Format(Item_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
 
                         ' Discount lines carry only a label and an amount. The reader tells them
                         ' apart from item lines by their field count.
                         If Item_DiscAmt <> 0 Then
-                            S = S + vbCrLf + "Discount" + "-+-" + RSet(Format(Item_DiscAmt, Format_AmtWithPaise), 8)
+                            S = S + vbCrLf + "Discount" + "-+-" + Format(Item_DiscAmt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If Item_DiscAmt2 <> 0 Then
-                            S = S + vbCrLf + "Off Disc" + "-+-" + RSet(Format(Item_DiscAmt2, Format_AmtWithPaise), 8)
+                            S = S + vbCrLf + "Off Disc" + "-+-" + Format(Item_DiscAmt2, Format_AmtWithPaise).PadLeft(8)
                         End If
                         Bill_Free_Amt = Bill_Free_Amt + Item_BasicAmt
 
@@ -628,10 +629,9 @@ Partial Public Class Cls_Print
                     Rate_Rect = New Rectangle(DP_Rect.Left + DP_Rect.Width, DP_Rect.Top, (NoOfColumn * 0.13), RowHeight)
                     UnitQtyLeft_Rect = New Rectangle(Rate_Rect.Left + Rate_Rect.Width, Rate_Rect.Top, (NoOfColumn * 0.2), RowHeight)
 
-                    ' Only a first field equal to "Discount", ignoring case, takes the amount-only
-                    ' layout. "Off Disc" lines reach the other branch and print a zero selling
-                    ' price and an empty quantity beside their amount.
-                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    ' A first field equal to "Discount" or "Off Disc", ignoring case, takes the
+                    ' amount-only layout.
+                    If Trim(Item_Name).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Name).ToUpper <> Trim("Off Disc").ToUpper Then
 
 
                         e.Graphics.DrawString(Item_Name, CommonFont, Brushes.Black, Desc_Rect, StrFormat)
@@ -641,7 +641,7 @@ Partial Public Class Cls_Print
                         e.Graphics.DrawString(Format(Val(Item_BasicAmt), Format_AmtWithPaise), CommonFont, Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
                     Else
 
-                        N = "Discount"
+                        N = Item_Name
                         e.Graphics.DrawString(N, CommonFont, Brushes.Black, Desc_Rect, StrFormat)
                         e.Graphics.DrawString(Format(Val(Item_BasicAmt), Format_AmtWithPaise), CommonFont, Brushes.Black, UnitQtyLeft_Rect, StrFormatR)
 
@@ -728,6 +728,7 @@ Partial Public Class Cls_Print
             ' The grand total box covers the right 60% of the line and is two rows tall, beside
             ' the Qty and Items block in the left 40%. It starts 5 units right of the 40% mark to
             ' leave a gap.
+            If Bill_Total_Qty = 0 Then TopMargin = TopMargin + RowHeight
             RectBox = New Rectangle(NoOfColumn - (NoOfColumn * 0.6) + 5, TopMargin, (NoOfColumn * 0.6) - 5, RowHeight * 2)
             Pen1.Color = System.Drawing.Color.Black
             Pen1.DashStyle = Drawing2D.DashStyle.Solid
@@ -840,11 +841,13 @@ Partial Public Class Cls_Print
                 Barcode.Text = Trim(Dv_Head.Item(0)("Bill_No").ToString)
                 If Prop_Print_Barcode_DeliveryBills Then Barcode.Text = "99" & Barcode.Text
 
-                e.Graphics.DrawImage(Barcode.Image, RectBox)
+                Dim BarcodeImage As System.Drawing.Image = Barcode.Image
+                e.Graphics.DrawImage(BarcodeImage, RectBox)
 
                 RectBox = New Rectangle(RectBox.Left, RectBox.Top + RectBox.Height + 5, RectBox.Width, RowHeight)
                 N = "* " + Barcode.Text + " *"
                 Barcode.Dispose()
+                BarcodeImage.Dispose()
                 CommonFont = New System.Drawing.Font(Printing_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(N, CommonFont, Brushes.Black, RectBox, StrFormatC)
             End If

@@ -30,7 +30,7 @@ Partial Public Class Cls_Print
         Dim sOpenLine As String = String.Empty
         Dim sPrintLine As String = String.Empty
         Dim sPassLine As String = String.Empty
-        Dim lPassAmount As Integer = 0
+        Dim lPassAmount As Double = 0
         Dim iAvl As Integer
         Dim lItemCode As Long
         Dim sItemName As String
@@ -813,11 +813,11 @@ Partial Public Class Cls_Print
 
                     If dQty > 0 Then
                         If sLngName <> "" Then
-                            e.Graphics.DrawString(sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), sFont.Style), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), sFont.Style), Brushes.Black, rectColPro, sFormat)
                         Else
                             ' The item name is always bold, in the description font's family and
                             ' size. The regional name uses Language_Font_Size in regular style.
-                            e.Graphics.DrawString(sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
                             e.Graphics.DrawString(Format(dRate, Format_AmtWithPaise), fntRate, Brushes.Black, rectColRate, rightFormat)
@@ -837,18 +837,18 @@ Partial Public Class Cls_Print
 
                         sQty = Format(dFreeQty, IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                         If sLngName <> "" Then
-                            e.Graphics.DrawString(sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sLngName, New Font(Prop_Regional_Langauge, CInt(Sales_Print_Ini.Language_Font_Size), FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
                         Else
-                            e.Graphics.DrawString(sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                            Draw_With_Temp_Font(e.Graphics, sItemName, New Font(fntTemp.Name, fntTemp.Size, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(dRate, Format_AmtWithPaise), New Font(fntRate.Name, fntRate.Size, FontStyle.Bold), Brushes.Black, rectColRate, rightFormat)
+                            Draw_With_Temp_Font(e.Graphics, Format(dRate, Format_AmtWithPaise), New Font(fntRate.Name, fntRate.Size, FontStyle.Bold), Brushes.Black, rectColRate, rightFormat)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(dMrp, Format_AmtWithPaise), New Font(fntMrp.Name, fntMrp.Size, FontStyle.Bold), Brushes.Black, rectColMrp, rightFormat)
+                            Draw_With_Temp_Font(e.Graphics, Format(dMrp, Format_AmtWithPaise), New Font(fntMrp.Name, fntMrp.Size, FontStyle.Bold), Brushes.Black, rectColMrp, rightFormat)
                         End If
-                        e.Graphics.DrawString(sQty, New Font(fntQty.Name, fntQty.Size, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
-                        e.Graphics.DrawString("Free", New Font(fntAmt.Name, fntAmt.Size + 1, FontStyle.Bold), Brushes.Black, rectColAmount, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, sQty, New Font(fntQty.Name, fntQty.Size, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(fntAmt.Name, fntAmt.Size + 1, FontStyle.Bold), Brushes.Black, rectColAmount, rightFormat)
                     End If
 
                     ' When a line has both paid and free qty, the free qty gets its own 15 px
@@ -864,8 +864,8 @@ Partial Public Class Cls_Print
                         rectColAmount = New Rectangle(rectColAmount.Left, rectColQty.Top, rectColAmount.Width, 15)
 
                         sLine = "Free Qty"
-                        e.Graphics.DrawString(sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
-                        e.Graphics.DrawString(sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                        Draw_With_Temp_Font(e.Graphics, sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
 
                     End If
 
@@ -938,8 +938,8 @@ Partial Public Class Cls_Print
                         rectColAmount = New Rectangle(rectColAmount.Left, rectColQty.Top, rectColAmount.Width, 15)
 
                         sLine = "Delivered"
-                        e.Graphics.DrawString(sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
-                        e.Graphics.DrawString(sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
+                        Draw_With_Temp_Font(e.Graphics, sLine, New Font(fntTemp.Name, fntTemp.Size + 1, FontStyle.Bold), Brushes.Black, rectColPro, sFormat)
+                        Draw_With_Temp_Font(e.Graphics, sQty, New Font(fntQty.Name, fntQty.Size + 1, FontStyle.Bold), Brushes.Black, rectColQty, rightFormat)
                         dDeliveredQty = 0
                     End If
 
@@ -951,17 +951,15 @@ Partial Public Class Cls_Print
                     If Val(dDeliveredQty) > 0 Then
                         sQty = Format(Val(dDeliveredQty), IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                         If sDeliv_Line <> String.Empty Then sDeliv_Line += Chr(13) + Chr(10)
-                        sDeliv_Line = sDeliv_Line + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(Format(dRate, Format_AmtWithPaise), 7) + "-+-" + RSet(sQty, 7)
+                        sDeliv_Line = sDeliv_Line + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + Format(dRate, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(sQty, 7)
                     End If
 
 
                     If sCustOffer <> String.Empty Then
                         If sPrintLine <> String.Empty Then sPrintLine = sPrintLine + Chr(13) + Chr(10)
-                        ' sQty is whatever the steps above last left in it: the sold qty, the free
-                        ' qty, or the delivered text with its prefix. Reordering those steps
-                        ' changes what prints under BillQty. The Sno is iAvl, the count of
-                        ' non-void lines so far including returns, padded to 5 characters.
-                        sPrintLine = sPrintLine + LSet(iAvl, 5) + "-+-" + Mid(sCustOffer, 1, 20) + "-+-" + RSet(sQty, 7)
+                        ' BillQty is the billed qty. The Sno is iAvl, the count of non-void lines so
+                        ' far including returns, padded to 5 characters.
+                        sPrintLine = sPrintLine + LSet(iAvl, 5) + "-+-" + Mid(sCustOffer, 1, 20) + "-+-" + RSet(Format(dQty, IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0"))), 7)
                     End If
 
                     ' A pass item has a positive item_is_remind and a sold qty above
@@ -970,11 +968,10 @@ Partial Public Class Cls_Print
                     If Val(iIsRemind) > 0 And Val(iRemindQty) < Val(dQty) Then
                         sQty = Format(Val(dQty), IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                         If sPassLine <> String.Empty Then sPassLine += Chr(13) + Chr(10)
-                        sPassLine = sPassLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(sQty, 7) + "-+-" + RSet(Format(dItemNetAmt, Format_AmtWithPaise), 7)
+                        sPassLine = sPassLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(sQty, 7) + "-+-" + Format(dItemNetAmt, Format_AmtWithPaise).PadLeft(7)
 
-                        ' lPassAmount is an Integer, so the sum is rounded to a whole number on
-                        ' every addition, half to even: 10 plus 20.50 stores 30, and 10 plus 20.60
-                        ' stores 31. The pass total is therefore always a whole amount.
+                        ' lPassAmount is a Double, so the pass total keeps the paise of every
+                        ' line: 10 plus 20.50 stores 30.50.
                         lPassAmount = Val(lPassAmount) + Val(dItemNetAmt)
                     End If
                 Else
@@ -985,11 +982,11 @@ Partial Public Class Cls_Print
                     sQty = Format(dQty, IIf(iDecimal = 0, "#0", "#0." & StrDup(iDecimal, "0")))
                     If sOpenLine <> String.Empty Then sOpenLine = sOpenLine + Chr(13) + Chr(10)
                     If sLngName <> "" Then
-                        sOpenLine = sOpenLine + LSet(Mid(sLngName, 1, 18), 18) + "-+-" + RSet(Format(dRate, Format_AmtWithPaise), 7) + "-+-" + RSet(sQty, 7) +
-                                  "-+-" + RSet(Format(dBasic_Amt, Format_AmtWithPaise), 8)
+                        sOpenLine = sOpenLine + LSet(Mid(sLngName, 1, 18), 18) + "-+-" + Format(dRate, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(sQty, 7) +
+                                  "-+-" + Format(dBasic_Amt, Format_AmtWithPaise).PadLeft(8)
                     Else
-                        sOpenLine = sOpenLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + RSet(Format(dRate, Format_AmtWithPaise), 7) + "-+-" + RSet(sQty, 7) +
-                              "-+-" + RSet(Format(dBasic_Amt, Format_AmtWithPaise), 8)
+                        sOpenLine = sOpenLine + LSet(Mid(sItemName, 1, 18), 18) + "-+-" + Format(dRate, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(sQty, 7) +
+                              "-+-" + Format(dBasic_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
 
                     If dDiscAmt <> 0 Then
@@ -997,11 +994,11 @@ Partial Public Class Cls_Print
                         ' and qty fields, so every record keeps the four fields the return section
                         ' expects.
                         sOpenLine = sOpenLine + Chr(13) + Chr(10) + "Discount" + "-+-" + "0" + "-+-" + "0" + "-+-" +
-                                RSet(Format(dDiscAmt, Format_AmtWithPaise), 8)
+                                Format(dDiscAmt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     If dOffDiscAmt <> 0 Then
                         sOpenLine = sOpenLine + Chr(13) + Chr(10) + "Off Disc" + "-+-" + "0" + "-+-" + "0" + "-+-" +
-                                RSet(Format(dOffDiscAmt, Format_AmtWithPaise), 8)
+                                Format(dOffDiscAmt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     dTot_Return_Amt += dBasic_Amt
 
@@ -1053,16 +1050,15 @@ Partial Public Class Cls_Print
                     rectColQty = New Rectangle(rectColRate.Left + rectColRate.Width, rectColRate.Top, e.MarginBounds.Width * 0.13, iDefaultLine1Height)
                     rectColAmount = New Rectangle(rectColQty.Left + rectColQty.Width, rectColQty.Top, e.MarginBounds.Width * 0.2, iDefaultLine1Height)
 
-                    ' Only records named Discount print as a label plus amount. Every other
-                    ' record, including those named Off Disc, prints as a full row with rate, qty
-                    ' and amount.
-                    If Trim(sItemName).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Records named Discount or Off Disc print as a label plus amount. Every
+                    ' other record prints as a full row with rate, qty and amount.
+                    If Trim(sItemName).ToUpper <> Trim("Discount").ToUpper And Trim(sItemName).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(sItemName, fntTemp, Brushes.Black, rectColPro, sFormat)
                         e.Graphics.DrawString(Format(Val(dRate), Format_AmtWithPaise), fntRate, Brushes.Black, rectColRate, rightFormat)
                         e.Graphics.DrawString(sQty, fntQty, Brushes.Black, rectColQty, rightFormat)
                         e.Graphics.DrawString(Format(Val(dBasic_Amt), Format_AmtWithPaise), fntAmt, Brushes.Black, rectColAmount, rightFormat)
                     Else
-                        sLine = "Discount"
+                        sLine = sItemName
                         e.Graphics.DrawString(sLine, fntTemp, Brushes.Black, rectColPro, sFormat)
                         e.Graphics.DrawString(Format(Val(dBasic_Amt), Format_AmtWithPaise), fntAmt, Brushes.Black, rectColAmount, rightFormat)
                     End If
@@ -1280,6 +1276,7 @@ Partial Public Class Cls_Print
             ' The net total box shares a row with the Qty/Items box. It starts 5 px past the 40%
             ' mark, runs to the right edge and is two lines high. iTop is not advanced between the
             ' two boxes.
+            If dTot_Qty = 0 Then iTop = iTop + iDefaultLine1Height
             rectCanvas = New Rectangle(e.MarginBounds.Width - e.MarginBounds.Width * 0.6 + 5,
                                           iTop,
                                           e.MarginBounds.Width * 0.6 - 5,
@@ -1764,7 +1761,7 @@ Partial Public Class Cls_Print
                                            iDefaultLine1Height)
                 rectColRate = New Rectangle(rectColQty.Left + rectColQty.Width,
                                             rectColQty.Top,
-                                            e.MarginBounds.Width - rectColQty.Width,
+                                            e.MarginBounds.Width - rectColPro.Width - rectColQty.Width,
                                             iDefaultLine1Height)
 
                 sLine = "Sno."
@@ -1792,7 +1789,7 @@ Partial Public Class Cls_Print
                                                iDefaultLine1Height)
                     rectColRate = New Rectangle(rectColQty.Left + rectColQty.Width,
                                                 rectColQty.Top,
-                                                e.MarginBounds.Width - rectColQty.Width,
+                                                e.MarginBounds.Width - rectColPro.Width - rectColQty.Width,
                                                 iDefaultLine1Height)
                     e.Graphics.DrawString(sItemName, sFont, Brushes.Black, rectColPro, sFormat)
                     e.Graphics.DrawString(sQty, sFont, Brushes.Black, rectColQty, sFormat)
@@ -1979,8 +1976,8 @@ Partial Public Class Cls_Print
                     sFont = New Font(FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(sLine, sFont, Brushes.Black, rectColRate, sFormat)
                     sFont = New Font(FontName, 8, FontStyle.Regular)
+                    iTop = rectCanvas.Top + rectCanvas.Height
                 End If
-                iTop = rectCanvas.Top + rectCanvas.Height
             End If
 
             ' Pass item list: name, qty and net amount for each flagged line, followed by a row
@@ -2228,7 +2225,9 @@ Partial Public Class Cls_Print
                     ' bill number.
                     barcode.Text = "99" + barcode.Text
                 End If
-                e.Graphics.DrawImage(barcode.Image, rectColPro)
+                Dim imgBarcode As System.Drawing.Image = barcode.Image
+                e.Graphics.DrawImage(imgBarcode, rectColPro)
+                imgBarcode.Dispose()
                 ' The caption sits 5 px under the image. iTop is not advanced past the barcode or
                 ' its caption, so the space below them comes only from FooterImage_Top and
                 ' Bottom_Skip.

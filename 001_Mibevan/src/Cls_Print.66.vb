@@ -6,7 +6,7 @@ Partial Public Class Cls_Print
     ''' </summary>
     Private Sub Print_PrintPage_Sales_WinPrint_Job_08(sender As Object, e As System.Drawing.Printing.PrintPageEventArgs)
         Dim strOutput, strQty, strcomplementary, strcuttingP, strcuttingprint As String
-        Dim cutting1, complementary, intTot_PassAmt, line As Integer
+        Dim cutting1, complementary, line As Integer
         Dim Bill_Ref_No As String
         Dim L, cutting, cut_ting As Integer
         Dim strcurComplementary As String
@@ -15,7 +15,7 @@ Partial Public Class Cls_Print
         Dim stritemname As String
         Dim i, j As Integer
         Dim dblRate, dblMrp, dblDisc, dblBilledQty, dblFreeQty, dblSno, dblAmt, dblItemDis, dblItemVat, dblItemNet, dblItemDis2, dblItemExchange As Double
-        Dim dblTot_Amt, dblTot_Dis, TotBasic_amount, dblTot_SavingAmt, dblTotalQty As Double
+        Dim dblTot_Amt, dblTot_Dis, TotBasic_amount, dblTot_SavingAmt, dblTotalQty, intTot_PassAmt As Double
         Dim dblBasic_Amt, dblNet_Amt, dblBillItem_Dis, dblBillCash_Disc1_Perc, dblBillCash_Disc1_Amt, dblTotVatAmt, dblBillItem_Dis2, dblBillcash_Disc2_Perc, dblBillcash_Disc2_Amt As Double
         Dim dblBill_Exchange_amount, dblBill_Service_Charge, dblBill_Tcs_Amt, dblBill_Packing_Amt, dblBill_Freight_Amt As Double
         Dim dblBill_Round_Off_Amt, dblLoyadis, dblTotCashTendered, dblTotCash_Bal As Double
@@ -177,6 +177,7 @@ Partial Public Class Cls_Print
             If Sales_Print_Ini.Print_Tender_Dtl = False Then strOutput = "BILL"
             intTop = intTop + intFontHeight
             objRectangle = New Rectangle(intLeft, intTop, intPageWidth * 0.35, intFontHeight)
+            e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangle, objFormat)
             objPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
             objPen.Color = Color.Black
             Bill_Ref_No = Trim(Dv_Head(0)("Bill_Ref_No").ToString)
@@ -375,7 +376,7 @@ Partial Public Class Cls_Print
                         '-----BOTH Qty and Free Qty the print goes here
                         If dblBilledQty > 0 Then
                             If strShortName <> "" Then
-                                e.Graphics.DrawString(strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, objfont.Style), Brushes.Black, objRectangleTrans, objFormat)
+                                Draw_With_Temp_Font(e.Graphics, strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, objfont.Style), Brushes.Black, objRectangleTrans, objFormat)
                             Else
                                 e.Graphics.DrawString(stritemname, objfont, Brushes.Black, objRectangleTrans, objFormat)
                             End If
@@ -387,24 +388,24 @@ Partial Public Class Cls_Print
                         ElseIf dblFreeQty > 0 And dblBilledQty = 0 Then
                             strQty = Format(dblFreeQty, IIf(cutting = 0, "#0", "#0." & New String("0"c, cutting)))
                             If strShortName <> "" Then
-                                e.Graphics.DrawString(strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                                Draw_With_Temp_Font(e.Graphics, strShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
                             Else
-                                e.Graphics.DrawString(stritemname, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                                Draw_With_Temp_Font(e.Graphics, stritemname, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
                             End If
 
-                            e.Graphics.DrawString("Free", New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransAmt, objFormat1)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransAmt, objFormat1)
                         End If
                         '---
                         If dblFreeQty > 0 And dblBilledQty > 0 Then
                             strQty = Format(dblFreeQty, IIf(cutting = 0, "#0", "#0." & New String("0"c, cutting)))
                             intTop = objRectangleTrans.Top + objRectangleTrans.Height
-                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransQty.Left, 15)
+                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransAmt.Left, 15)
                             objRectangleTransRate = New Rectangle(objRectangleTransRate.Left, objRectangleTrans.Top, objRectangleTransRate.Width, 15)
-                            objRectangleTransQty = New Rectangle(objRectangleTransQty.Left, objRectangleTransRate.Top, objRectangleTransQty.Width, 15)
+                            objRectangleTransQty = New Rectangle(objRectangleTransAmt.Left, objRectangleTransRate.Top, objRectangleTransAmt.Width, 15)
                             objRectangleTransAmt = New Rectangle(objRectangleTransAmt.Left, objRectangleTransQty.Top, objRectangleTransAmt.Width, 15)
                             strOutput = "Free Qty"
-                            e.Graphics.DrawString(strOutput, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
-                            e.Graphics.DrawString(strQty, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
+                            Draw_With_Temp_Font(e.Graphics, strOutput, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                            Draw_With_Temp_Font(e.Graphics, strQty, New Font(objfont.Name, objfont.Size, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
                         End If
                         '--
                         '---LineItemDiscount
@@ -455,13 +456,13 @@ Partial Public Class Cls_Print
                             strQty = Format(dblSno, IIf(cutting = 0, "#0", "#0." & New String("0"c, cutting)))
                             strQty = Sales_Print_Ini.Print_Delivery_Prefix + " " + strQty
                             intTop = objRectangleTrans.Top + objRectangleTrans.Height
-                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransQty.Left, 15)
+                            objRectangleTrans = New Rectangle(intLeft, intTop, objRectangleTransAmt.Left, 15)
                             objRectangleTransRate = New Rectangle(objRectangleTransRate.Left, objRectangleTrans.Top, objRectangleTransRate.Width, 15)
-                            objRectangleTransQty = New Rectangle(objRectangleTransQty.Left, objRectangleTransRate.Top, objRectangleTransQty.Width, 15)
+                            objRectangleTransQty = New Rectangle(objRectangleTransAmt.Left, objRectangleTransRate.Top, objRectangleTransAmt.Width, 15)
                             objRectangleTransAmt = New Rectangle(objRectangleTransAmt.Left, objRectangleTransQty.Top, objRectangleTransAmt.Width, 15)
                             strOutput = "Delivered"
-                            e.Graphics.DrawString(strOutput, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
-                            e.Graphics.DrawString(strQty, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
+                            Draw_With_Temp_Font(e.Graphics, strOutput, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTrans, objFormat)
+                            Draw_With_Temp_Font(e.Graphics, strQty, New Font(objfont.Name, objfont.Size + 1, FontStyle.Bold), Brushes.Black, objRectangleTransQty, objFormat1)
                             dblSno = 0
                         End If
                         If Val(dblSno) > 0 Then
@@ -472,8 +473,8 @@ Partial Public Class Cls_Print
                             ' Records use "-+-" between fields and vbNewLine between records. The
                             ' reader splits on "-+-", so the fields themselves must not contain
                             ' it. The name is padded or cut to 18 characters, and rate and
-                            ' quantity are right-set to 7.
-                            strNewPrintout = strNewPrintout & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & RSet(Format(dblRate, Format_AmtWithPaise), 7) & "-+-" & RSet(strQty, 7)
+                            ' quantity are right-set to 7 (a longer rate is kept whole).
+                            strNewPrintout = strNewPrintout & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & Format(dblRate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(strQty, 7)
                         End If
                         If strcurComplementary <> String.Empty Then
                             If strcomplementary <> String.Empty Then
@@ -493,7 +494,7 @@ Partial Public Class Cls_Print
                             ' A line goes on the pass list when item_is_remind is above 0 and the
                             ' billed quantity exceeds item_remind_qty. The amount recorded is the
                             ' line's net amount.
-                            strcuttingprint = strcuttingprint & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & RSet(strQty, 7) & "-+-" & RSet(Format(dblItemNet, Format_AmtWithPaise), 8)
+                            strcuttingprint = strcuttingprint & LSet(Mid(stritemname, 1, 18), 18) & "-+-" & RSet(strQty, 7) & "-+-" & Format(dblItemNet, Format_AmtWithPaise).PadLeft(8)
                             intTot_PassAmt = Val(intTot_PassAmt) + Val(dblItemNet)
                         End If
                     Else
@@ -506,13 +507,13 @@ Partial Public Class Cls_Print
                             strcuttingP = strcuttingP & vbNewLine
                         End If
 
-                        strcuttingP = strcuttingP & stritemname & "-+-" & RSet(Format(dblAmt, Format_AmtWithPaise), 8)
+                        strcuttingP = strcuttingP & stritemname & "-+-" & Format(dblAmt, Format_AmtWithPaise).PadLeft(8)
                         If Not (dblItemDis = 0) Then
-                            strcuttingP = strcuttingP & vbNewLine & "Discount" & "-+-" & RSet(Format(dblItemDis, Format_AmtWithPaise), 8)
+                            strcuttingP = strcuttingP & vbNewLine & "Discount" & "-+-" & Format(dblItemDis, Format_AmtWithPaise).PadLeft(8)
                         End If
                         '----
                         If Not (dblItemDis2 = 0) Then
-                            strcuttingP = strcuttingP & vbNewLine & "Off Disc" & "-+-" & RSet(Format(dblItemDis2, Format_AmtWithPaise), 8)
+                            strcuttingP = strcuttingP & vbNewLine & "Off Disc" & "-+-" & Format(dblItemDis2, Format_AmtWithPaise).PadLeft(8)
                         End If
                         '----
                         TotBasic_amount = TotBasic_amount + dblAmt
@@ -733,6 +734,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTrans, objFormat)
             End If
             '-----
+            If dblTotalQty = 0 Then intTop = intTop + intFontHeight
             objRectangle = New Rectangle(intPageWidth - (intPageWidth * 0.6) + 5, intTop, (intPageWidth * 0.6) - 5, intFontHeight * 2)
             objPen.Color = Color.Black
             objPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
@@ -880,6 +882,7 @@ Partial Public Class Cls_Print
             objfont = New Font(FontName, 8, FontStyle.Regular)
             If Dv_Cust.Count > 0 Then
                 intTop = intTop + intFontHeight
+                strOutput = String.Empty
                 If Dv_Cust.Item(0)("Cust_Id").ToString <> String.Empty Then
                     strOutput = "Cust ID : " & Mid(Dv_Cust.Item(0)("Cust_Id").ToString, 1, intPageWidth)
                 End If
@@ -1030,7 +1033,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(objPen, objRectangle)
                 objRectangleTrans = New Rectangle(intLeft, intTop, 40, intFontHeight)
                 objRectangleTransQty = New Rectangle(objRectangleTrans.Left + objRectangleTrans.Width, objRectangleTrans.Top, (intPageWidth - 40) * 0.7, intFontHeight)
-                objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTransQty.Width, intFontHeight)
+                objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTrans.Width - objRectangleTransQty.Width, intFontHeight)
                 strOutput = "Sno."
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTrans, objFormat)
                 strOutput = "Customer Offer List"
@@ -1048,7 +1051,7 @@ Partial Public Class Cls_Print
                     '----
                     objRectangleTrans = New Rectangle(intLeft, intTop, 40, intFontHeight)
                     objRectangleTransQty = New Rectangle(objRectangleTrans.Left + objRectangleTrans.Width, objRectangleTrans.Top, (intPageWidth - 40) * 0.7, intFontHeight)
-                    objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTransQty.Width, intFontHeight)
+                    objRectangleTransRate = New Rectangle(objRectangleTransQty.Left + objRectangleTransQty.Width, objRectangleTransQty.Top, intPageWidth - objRectangleTrans.Width - objRectangleTransQty.Width, intFontHeight)
                     '----
                     e.Graphics.DrawString(stritemname, objfont, Brushes.Black, objRectangleTrans, objFormat)
                     e.Graphics.DrawString(strQty, objfont, Brushes.Black, objRectangleTransQty, objFormat)
@@ -1181,7 +1184,7 @@ Partial Public Class Cls_Print
                 End If
             End If
             ' The note uses a two-row box in 16 pt bold. The cursor moves to that box's bottom
-            ' only when a note row exists.
+            ' only when a note is printed.
             If Dv_Note.Count > 0 Then
                 If Dv_Note(0)("Bill_Note").ToString <> String.Empty Then
                     intTop = intTop + 10
@@ -1197,8 +1200,8 @@ Partial Public Class Cls_Print
                     objfont = New Font(FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTransRate, objFormat)
                     objfont = New Font(FontName, 8, FontStyle.Regular)
+                    intTop = objRectangle.Top + objRectangle.Height
                 End If
-                intTop = objRectangle.Top + objRectangle.Height
             End If
             If strcuttingprint <> String.Empty Then
                 intTop = intTop + intFontHeight
@@ -1253,8 +1256,8 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawLine(objPen, intLeft, objRectangle.Top + objRectangle.Height, intPageWidth, objRectangle.Top + objRectangle.Height)
                 objRectangleTrans = New Rectangle(intLeft, intTop, intPageWidth * 0.5, intFontHeight)
                 objRectangleTransAmt = New Rectangle(objRectangleTrans.Left + objRectangleTrans.Width, objRectangleTrans.Top, intPageWidth * 0.33, intFontHeight)
-                ' The pass total is the Integer running sum, so any paise are already rounded
-                ' away.
+                ' The pass total is the running sum of the pass lines' net amounts, paise
+                ' included.
                 strOutput = RSet(Format(intTot_PassAmt, Format_AmtWithPaise), 10)
                 objfont = New Font(FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(strOutput, objfont, Brushes.Black, objRectangleTransAmt, objFormat1)
@@ -1420,7 +1423,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" in front of the bill number, both in the bar code and in
                 ' the text printed under it.
                 If Prop_Print_Barcode_DeliveryBills = True Then BarCode.Text = "99" & BarCode.Text
-                e.Graphics.DrawImage(BarCode.Image, objRectangle)
+                Using objBarImage As Image = BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, objRectangle)
+                End Using
                 objRectangle = New Rectangle(objRectangle.Left, objRectangle.Top + objRectangle.Height + 5, objRectangle.Width, intFontHeight)
                 strOutput = "* " & BarCode.Text & " *"
                 BarCode.Dispose()

@@ -64,7 +64,7 @@ Partial Public Class Cls_Print
         Dim ServChrg_Amt As Double, TCS_Amt As Double, Packing_Amt As Double, Freight_Amt As Double, Round_Off As Double, Redeem_Amt As Double
         Dim Bill_Cash_Tender As Double, Bill_Cash_Return As Double
         Dim Total_Qty As Double, ItemRowCount As Integer
-        Dim Sum_Qty As Integer
+        Dim Sum_Qty As Double
         Dim AmountSavedinBill As Double
         Try
             Fill_Printpage_White(sender, e)
@@ -405,7 +405,7 @@ Partial Public Class Cls_Print
                         If Item_Languange <> "" Then
                             ' Prop_Regional_Langauge is used as the font family name for the short
                             ' name.
-                            e.Graphics.DrawString(Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_e.Style), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                            Draw_With_Temp_Font(e.Graphics, Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_e.Style), Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         Else
                             e.Graphics.DrawString(ItemName, Print_e, Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         End If
@@ -422,13 +422,13 @@ Partial Public Class Cls_Print
                     ElseIf TotFreeQty > 0 And BillQty = 0 Then
                         Qty = Format(TotFreeQty, IIf(ItemDec = 0, "#0", "#0." & New String("0", ItemDec)))
                         If Item_Languange <> "" Then
-                            e.Graphics.DrawString(Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                            Draw_With_Temp_Font(e.Graphics, Item_Languange, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         Else
-                            e.Graphics.DrawString(ItemName, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                            Draw_With_Temp_Font(e.Graphics, ItemName, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
                         End If
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(MRP, Format_AmtWithPaise), New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Next_Row_Col_Rec, Deci_Point1)
-                        e.Graphics.DrawString(Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
-                        e.Graphics.DrawString("Free", New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col4_Rect_Amt, Deci_Point1)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(MRP, Format_AmtWithPaise), New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Next_Row_Col_Rec, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col4_Rect_Amt, Deci_Point1)
                     End If
                     ' An item with both paid and free quantity gets an extra "Free Qty" row under
                     ' it. Its label runs from the left margin to the Qty column.
@@ -440,8 +440,8 @@ Partial Public Class Cls_Print
                         Col3_Rect_Qty = New Rectangle(Col3_Rect_Qty.Left, Col1_Rect_MRP.Top, Col3_Rect_Qty.Width, 15)
                         Col4_Rect_Amt = New Rectangle(Col4_Rect_Amt.Left, Col3_Rect_Qty.Top, Col4_Rect_Amt.Width, 15)
                         CompTitle = "Free Qty"
-                        e.Graphics.DrawString(CompTitle, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
-                        e.Graphics.DrawString(Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, CompTitle, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Font(Print_e.Name, Print_e.Size, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
                     End If
 
                     ' The discount row is printed only when Print_ItemDiscount is on, but the
@@ -501,8 +501,8 @@ Partial Public Class Cls_Print
                         Col3_Rect_Qty = New Rectangle(Col3_Rect_Qty.Left, Col1_Rect_MRP.Top, Col3_Rect_Qty.Width, 15)
                         Col4_Rect_Amt = New Rectangle(Col4_Rect_Amt.Left, Col3_Rect_Qty.Top, Col4_Rect_Amt.Width, 15)
                         CompTitle = "Delivered"
-                        e.Graphics.DrawString(CompTitle, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
-                        e.Graphics.DrawString(Qty, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
+                        Draw_With_Temp_Font(e.Graphics, CompTitle, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col2_Rect_Desc, Deci_Point)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Font(Print_e.Name, Print_e.Size + 1, FontStyle.Bold), Brushes.Black, Col3_Rect_Qty, Deci_Point1)
                         DeliveredQty = 0
                     End If
                     If Val(DeliveredQty) > 0 Then
@@ -513,7 +513,7 @@ Partial Public Class Cls_Print
                         ' separators when printed. A name or offer containing "-+-" or a line
                         ' break would shift the fields, so both separators must stay unchanged on
                         ' both sides.
-                        DeliveredLine = DeliveredLine & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Format(Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Qty, 7)
+                        DeliveredLine = DeliveredLine & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & Format(Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7)
                     End If
                     If Cust_Offer <> String.Empty Then
                         If ItemLine <> String.Empty Then ItemLine += (vbCrLf)
@@ -525,7 +525,7 @@ Partial Public Class Cls_Print
                     If Val(Item_Is_Reminder) > 0 And Val(Item_Reminder_Qty) < Val(BillQty) Then
                         Qty = Format(Val(BillQty), IIf(ItemDec = 0, "#0", "#0." & New String("0", ItemDec)))
                         If PostarrA <> String.Empty Then PostarrA += (vbCrLf)
-                        PostarrA = PostarrA & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 8)
+                        PostarrA = PostarrA & LSet(Microsoft.VisualBasic.Strings.Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(8)
                         Sum_Qty = Val(Sum_Qty) + Val(Item_Net_Amt)
                     End If
                 Else
@@ -534,12 +534,12 @@ Partial Public Class Cls_Print
                     ' "Discount" or "Off Disc" lines in the same name/amount shape.
                     Qty = Format(BillQty, IIf(ItemDec = 0, "#0", "#0." & New String("0", ItemDec)))
                     If DisLine <> String.Empty Then DisLine += (vbCrLf)
-                    DisLine = DisLine & ItemName & "-+-" & RSet(Format(TotAmt, Format_AmtWithPaise), 8)
+                    DisLine = DisLine & ItemName & "-+-" & Format(TotAmt, Format_AmtWithPaise).PadLeft(8)
                     If DiscAmt1 <> 0 Then
-                        DisLine = DisLine & vbCrLf & "Discount" & "-+-" & RSet(Format(DiscAmt1, Format_AmtWithPaise), 8)
+                        DisLine = DisLine & vbCrLf & "Discount" & "-+-" & Format(DiscAmt1, Format_AmtWithPaise).PadLeft(8)
                     End If
                     If DiscAmt2 <> 0 Then
-                        DisLine = DisLine & vbCrLf & "Off Disc" & "-+-" & RSet(Format(DiscAmt2, Format_AmtWithPaise), 8)
+                        DisLine = DisLine & vbCrLf & "Off Disc" & "-+-" & Format(DiscAmt2, Format_AmtWithPaise).PadLeft(8)
                     End If
                     TotReturnAmt += TotAmt
                 End If
@@ -786,11 +786,14 @@ Partial Public Class Cls_Print
                 Print_e = New Drawing.Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Col2_Rect_Desc, Deci_Point)
 
+            Else
+                Line_Top = Line_Top + Alignment_Width
             End If
 
             ' The net amount box covers the right 60% of the page, less 5 units, at the same
-            ' Line_Top as the quantity block, so the two sit side by side. With a width of 280, it
-            ' starts at x = 117 and is 163 wide. The box is two rows high.
+            ' Line_Top as the quantity block, so the two sit side by side, or one row below the
+            ' last total line when that block is left out. With a width of 280, it starts at
+            ' x = 117 and is 163 wide. The box is two rows high.
             Col_Rect = New Rectangle(e.MarginBounds.Width - (e.MarginBounds.Width * 0.6) + 5, Line_Top, (e.MarginBounds.Width * 0.6) - 5, Alignment_Width * 2)
             Pen1.Color = Color.Black
             Pen1.DashStyle = Drawing2D.DashStyle.Solid
@@ -939,7 +942,7 @@ Partial Public Class Cls_Print
 
             If Dv_Cust.Count > 0 Then
                 Line_Top = Line_Top + Alignment_Width
-                If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then CompTitle = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, e.MarginBounds.Width)
+                If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then CompTitle = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString, 1, e.MarginBounds.Width) Else CompTitle = String.Empty
                 Col_Rect = New Rectangle(Left_Margin, Line_Top, e.MarginBounds.Width, Alignment_Width)
                 Print_e = New Drawing.Font(Font_Name, 8, FontStyle.Bold)
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Col_Rect, Deci_Point)
@@ -1092,7 +1095,7 @@ Partial Public Class Cls_Print
                 ' remaining width.
                 Next_Row_Col_Rec = New Rectangle(Left_Margin, Line_Top, 40, Alignment_Width)
                 Col1_Rect_MRP = New Rectangle(Next_Row_Col_Rec.Left + Next_Row_Col_Rec.Width, Next_Row_Col_Rec.Top, (e.MarginBounds.Width - 40) * 0.7, Alignment_Width)
-                Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Col1_Rect_MRP.Width, Alignment_Width)
+                Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Next_Row_Col_Rec.Width - Col1_Rect_MRP.Width, Alignment_Width)
 
                 CompTitle = "Sno."
                 e.Graphics.DrawString(CompTitle, Print_e, Brushes.Black, Next_Row_Col_Rec, Deci_Point)
@@ -1117,7 +1120,7 @@ Partial Public Class Cls_Print
 
                     Next_Row_Col_Rec = New Rectangle(Left_Margin, Line_Top, 40, Alignment_Width)
                     Col1_Rect_MRP = New Rectangle(Next_Row_Col_Rec.Left + Next_Row_Col_Rec.Width, Next_Row_Col_Rec.Top, (e.MarginBounds.Width - 40) * 0.7, Alignment_Width)
-                    Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Col1_Rect_MRP.Width, Alignment_Width)
+                    Col2_Rect_Desc = New Rectangle(Col1_Rect_MRP.Left + Col1_Rect_MRP.Width, Col1_Rect_MRP.Top, e.MarginBounds.Width - Next_Row_Col_Rec.Width - Col1_Rect_MRP.Width, Alignment_Width)
 
                     e.Graphics.DrawString(ItemName, Print_e, Brushes.Black, Next_Row_Col_Rec, Deci_Point)
                     e.Graphics.DrawString(Qty, Print_e, Brushes.Black, Col1_Rect_MRP, Deci_Point)
@@ -1479,7 +1482,9 @@ Partial Public Class Cls_Print
                     ' encoded and printed.
                     C1BarCode1.Text = "99" & C1BarCode1.Text
                 End If
-                e.Graphics.DrawImage(C1BarCode1.Image, Col_Rect)
+                Using objBarImage As Image = C1BarCode1.Image
+                    e.Graphics.DrawImage(objBarImage, Col_Rect)
+                End Using
                 Col_Rect = New Rectangle(Col_Rect.Left, Col_Rect.Top + Col_Rect.Height + 5, Col_Rect.Width, Alignment_Width)
                 ' The readable text is framed with asterisks, the Code 39 start/stop character.
                 CompTitle = "* " & C1BarCode1.Text & " *"

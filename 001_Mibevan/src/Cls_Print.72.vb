@@ -29,7 +29,7 @@ Partial Public Class Cls_Print
         Dim Bill_Qty As Double, Bill_Free_Qty As Double, Bill_Selling As Double, Bill_Mrp As Double
         Dim Bill_Item_Disc_Perc As Double, Bill_Val As Double, Bill_Nt_Val As Double, Bill_Vat_Amt As Double, Bill_sgst_Amt As Double, Bill_cgst_Amt As Double
         Dim BillDisp_Total As Double = 0, Bill_Val_Tot As Double = 0, Bill_Nt_Val_Tot As Double = 0, Bill_Dis_Tot As Double = 0, Bill_Save_Tot As Double = 0, Bill_Qty_Tot As Double = 0
-        Dim BillDisp_Tot_Nt As Double = 0, PassItem As String = "", PassItem_Tot_Nt_Amt As Long = 0, PassItem_Bal_Qty As String
+        Dim BillDisp_Tot_Nt As Double = 0, PassItem As String = "", PassItem_Tot_Nt_Amt As Double = 0, PassItem_Bal_Qty As String
 
         Dim DelivItem As String = ""
         Dim Bill_Deliv_Qty As Double = 0
@@ -544,7 +544,7 @@ SkipCompTagLine:
 
                     If Bill_Qty > 0 Then
                         If Item_lngShortName_ <> "" Then
-                            e.Graphics.DrawString(Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Fnt_desc.Style), Brushes.Black, Rect_Desc, FSt)
+                            Draw_With_Temp_Font(e.Graphics, Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Fnt_desc.Style), Brushes.Black, Rect_Desc, FSt)
                         Else
                             e.Graphics.DrawString(Bill_Desc, Fnt_desc, Brushes.Black, Rect_Desc, FSt)
                         End If
@@ -562,16 +562,16 @@ SkipCompTagLine:
                         Prn_Qty = Format(Bill_Free_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                         If Item_lngShortName_ <> "" Then
-                            e.Graphics.DrawString(Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                            Draw_With_Temp_Font(e.Graphics, Item_lngShortName_, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
                         Else
-                            e.Graphics.DrawString(Bill_Desc, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                            Draw_With_Temp_Font(e.Graphics, Bill_Desc, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
                         End If
 
-                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Bill_Selling, Format_AmtWithPaise), New Font(Fnt_rate.Name, Fnt_rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, FEn)
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Bill_Mrp, Format_AmtWithPaise), New Font(Fnt_mrp.Name, Fnt_mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, FEn)
+                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Bill_Selling, Format_AmtWithPaise), New Font(Fnt_rate.Name, Fnt_rate.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, FEn)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Bill_Mrp, Format_AmtWithPaise), New Font(Fnt_mrp.Name, Fnt_mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, FEn)
 
-                        e.Graphics.DrawString(Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
-                        e.Graphics.DrawString("Free", New Font(Fnt_amt.Name, Fnt_amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, FEn)
+                        Draw_With_Temp_Font(e.Graphics, Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Fnt_amt.Name, Fnt_amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, FEn)
                     End If
 
                     ' When one row has both paid and free quantity, the free quantity goes on its
@@ -585,8 +585,8 @@ SkipCompTagLine:
                         Rect_Amt = New Rectangle(Rect_Amt.Left, Rect_Qty.Top, Rect_Amt.Width, 15)
 
                         Tmp_Str = "Free Qty"
-                        e.Graphics.DrawString(Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
-                        e.Graphics.DrawString(Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
+                        Draw_With_Temp_Font(e.Graphics, Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                        Draw_With_Temp_Font(e.Graphics, Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
 
                     End If
                     ' The discount line prints only with Print_ItemDiscount on, but the amount
@@ -649,8 +649,8 @@ SkipCompTagLine:
                         Rect_Amt = New Rectangle(Rect_Amt.Left, Rect_Qty.Top, Rect_Amt.Width, 15)
                         Tmp_Str = "Delivered"
 
-                        e.Graphics.DrawString(Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
-                        e.Graphics.DrawString(Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
+                        Draw_With_Temp_Font(e.Graphics, Tmp_Str, New Font(Fnt_desc.Name, Fnt_desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
+                        Draw_With_Temp_Font(e.Graphics, Prn_Qty, New Font(Fnt_qty.Name, Fnt_qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Qty, FEn)
 
                         Deliv_Qty = 0
                     End If
@@ -661,27 +661,22 @@ SkipCompTagLine:
                         ' Fields are joined with "-+-" and rows with vbCrLf, and the later
                         ' sections split on the same markers. Neither marker may occur inside an
                         ' item name or offer text, or the fields shift.
-                        DelivItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Prn_Qty, 7)
+                        DelivItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Prn_Qty, 7)
                     End If
                     'CustomeOffer---------------
                     If Bill_SaveDesc <> String.Empty Then
                         If CustOffer <> String.Empty Then CustOffer = CustOffer & vbCrLf
-                        ' Prn_Qty here holds the last value set for this row. That is the billed
-                        ' quantity, or the free quantity when a Free Qty sub-line was drawn, or
-                        ' the prefixed delivered quantity when the delivery branch ran. Reordering
-                        ' the blocks above changes what prints in the offer list.
-                        CustOffer += LSet(CStr(Sno), 5) & "-+-" & Mid(Bill_SaveDesc, 1, 20) & "-+-" & RSet(Prn_Qty, 7)
+                        ' The offer list's BillQty column shows the billed quantity.
+                        CustOffer += LSet(CStr(Sno), 5) & "-+-" & Mid(Bill_SaveDesc, 1, 20) & "-+-" & RSet(Format(Bill_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal))), 7)
                     End If
 
                     'PassItemQty------------
                     If item_is_remind > 0 And item_Remind_qty < Bill_Qty Then
                         Prn_Qty = Format(Val(Bill_Qty), IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
                         If PassItem <> String.Empty Then PassItem = PassItem & vbCrLf
-                        PassItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & RSet(Format(Bill_Nt_Val, Format_AmtWithPaise), 7)
+                        PassItem += LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & Format(Bill_Nt_Val, Format_AmtWithPaise).PadLeft(7)
 
-                        ' PassItem_Tot_Nt_Amt is a Long, so each running sum is rounded to a whole
-                        ' number before the next row is added. Two rows of 10.40 give 10, then
-                        ' 20.40 rounded to 20, and the list total prints 20.00.
+                        ' PassItem_Tot_Nt_Amt keeps the running sum of the pass items' net values.
                         PassItem_Tot_Nt_Amt = Val(PassItem_Tot_Nt_Amt) + Val(Bill_Nt_Val)
 
                     End If
@@ -694,10 +689,10 @@ SkipCompTagLine:
                     Prn_Qty = Format(Bill_Qty, IIf(Item_Decimal = 0, "#0", "#0." & New String("0", Item_Decimal)))
 
                     If CashMemo <> String.Empty Then CashMemo = CashMemo & vbCrLf
-                    CashMemo = CashMemo & LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & RSet(Format(Bill_Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & RSet(Format(Bill_Val, Format_AmtWithPaise), 8)
+                    CashMemo = CashMemo & LSet(Mid(Bill_Desc, 1, 18), 18) & "-+-" & Format(Bill_Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Prn_Qty, 7) & "-+-" & Format(Bill_Val, Format_AmtWithPaise).PadLeft(8)
 
-                    If Bill_Item_Disc_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Discount" & "-+-" & RSet(Format(Bill_Item_Disc_Amt, Format_AmtWithPaise), 8)
-                    If Bill_Item_Disc2_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Off Disc" & "-+-" & RSet(Format(Bill_Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                    If Bill_Item_Disc_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Discount" & "-+-" & Format(Bill_Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
+                    If Bill_Item_Disc2_Amt <> 0 Then CashMemo = CashMemo & vbCrLf & "Off Disc" & "-+-" & Format(Bill_Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
 
                     BillDisp_Tot_Nt += Bill_Val
                 End If
@@ -912,9 +907,12 @@ SkipCompTagLine:
 
                 Tmp_Str = CStr(Sno) : Rect_Rate = New Rectangle(Rect_Rate.Left + Rect_Rate.Width, Rect_Rate.Top, CInt(Billprint_Wid * 0.4 * 0.4), Lin)
                 e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 10, FontStyle.Bold), Brushes.Black, Rect_Rate, FSt)
+            Else
+                Q = Q + Lin
             End If
             ' The net total box covers the right 60% less 5 and is two rows high. At width 270 it
-            ' starts at 113 and is 157 wide. It prints whether or not the block above did.
+            ' starts at 113 and is 157 wide. It prints whether or not the block above did, one
+            ' row below the last total line when that block is left out.
             Rect_Dtl = New Rectangle(CInt(Billprint_Wid - (Billprint_Wid * 0.6)) + 5, Q, CInt(Billprint_Wid * 0.6) - 5, Lin * 2) : Pen.Color = Color.Black : Pen.DashStyle = Drawing2D.DashStyle.Solid
 
             Fnt_Ht = New Font(Dis_Font, 12, FontStyle.Bold).Height
@@ -1188,7 +1186,7 @@ SkipDue:
                 ' the rest, and the quantity follows it.
                 Rect_Desc = New Rectangle(P, Q, 40, Lin)
                 Rect_Desc_CustOffer = New Rectangle(Rect_Desc.Left + Rect_Desc.Width, Rect_Desc.Top, CInt((Billprint_Wid - 40) * 0.7), Lin)
-                Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc_CustOffer.Width, Lin)
+                Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc.Width - Rect_Desc_CustOffer.Width, Lin)
 
                 Tmp_Str = "Sno." : e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 8, FontStyle.Bold), Brushes.Black, Rect_Desc, FSt)
                 Tmp_Str = "Customer Offer List" : e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 8, FontStyle.Bold), Brushes.Black, Rect_Desc_CustOffer, FSt)
@@ -1203,7 +1201,7 @@ SkipDue:
 
                     Rect_Desc = New Rectangle(P, Q, 40, Lin)
                     Rect_Desc_CustOffer = New Rectangle(Rect_Desc.Left + Rect_Desc.Width, Rect_Desc.Top, CInt((Billprint_Wid - 40) * 0.7), Lin)
-                    Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc_CustOffer.Width, Lin)
+                    Rect_Qty_CustOffer = New Rectangle(Rect_Desc_CustOffer.Left + Rect_Desc_CustOffer.Width, Rect_Desc_CustOffer.Top, Billprint_Wid - Rect_Desc.Width - Rect_Desc_CustOffer.Width, Lin)
 
                     e.Graphics.DrawString(Bill_Desc, New Font(Dis_Font, 8, FontStyle.Regular), Brushes.Black, Rect_Desc, FSt)
                     e.Graphics.DrawString(Data_Str, New Font(Dis_Font, 8, FontStyle.Regular), Brushes.Black, Rect_Desc_CustOffer, FSt)
@@ -1349,10 +1347,9 @@ SkipDue:
                     e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 16, FontStyle.Bold), Brushes.Black, Rect_Desc_DeliNote, FSt)
                     Fnt_Ht = New Font(Dis_Font, 8, FontStyle.Regular).Height
 
+                    ' Q moves below the note row only when a note was printed.
+                    Q = Rect_Tmp.Top + Rect_Tmp.Height
                 End If
-                ' Q is taken from Rect_Tmp even when the note is empty, so it then follows the
-                ' last Rect_Tmp set above.
-                Q = Rect_Tmp.Top + Rect_Tmp.Height
 
             End If
 
@@ -1402,7 +1399,7 @@ SkipDue:
                 Rect_Desc = New Rectangle(P, Q, CInt(Billprint_Wid * 0.5), Lin)
                 Rect_Amt = New Rectangle(Rect_Desc.Left + Rect_Desc.Width, Rect_Desc.Top, CInt(Billprint_Wid * 0.33), Lin)
 
-                ' Shows the whole-number sum built in the item loop.
+                ' Shows the sum built in the item loop.
                 Tmp_Str = RSet(Format(PassItem_Tot_Nt_Amt, Format_AmtWithPaise), 10)
                 Fnt_Ht = New Font(Dis_Font, 10, FontStyle.Bold).Height
                 e.Graphics.DrawString(Tmp_Str, New Font(Dis_Font, 10, FontStyle.Bold), Brushes.Black, Rect_Amt, FEn)
@@ -1455,7 +1452,9 @@ SkipDue:
 
                 BarCode.SizeMode = System.Windows.Forms.PictureBoxSizeMode.AutoSize
                 BarCode.Text = Trim(Dv_Head(0)("Bill_No").ToString) : If Prop_Print_Barcode_DeliveryBills = True Then BarCode.Text = "99" & BarCode.Text
-                e.Graphics.DrawImage(BarCode.Image, Rect_Message)
+                Using objBarImage As Image = BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, Rect_Message)
+                End Using
 
                 Rect_Message = New Rectangle(Rect_Message.Left, Rect_Message.Top + Rect_Message.Height + 5, Rect_Message.Width, Lin)
                 ' The same text prints under the bars between asterisks, the start and stop

@@ -13,7 +13,7 @@ Partial Public Class Cls_Print
         Dim StrCustofferlist As String = String.Empty
         Dim OffStr As String = String.Empty
         Dim PassItemStr As String = String.Empty
-        Dim RefDec As Integer, RefRemind As Integer, TotsalePassitem As Integer = 0
+        Dim RefDec As Integer, RefRemind As Integer, TotsalePassitem As Double = 0
         Dim item_Indx As Integer
         Dim item_sno As Integer, ItemDecimal As Integer, Bill_Dec_Qty As Integer = 0
         Dim Loc_Cust_Offer As String
@@ -589,7 +589,7 @@ Partial Public Class Cls_Print
                                 ' The regional name uses the regional language setting as its font
                                 ' family, at Language_Font_Size, in the style of the base 8-point
                                 ' font.
-                                e.Graphics.DrawString(Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, drawFont.Style), Brushes.Black, rect_Header_2, drawFormat)
+                                Draw_With_Temp_Font(e.Graphics, Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, drawFont.Style), Brushes.Black, rect_Header_2, drawFormat)
                             Else
                                 e.Graphics.DrawString(item_Name, drawFontdesc, Brushes.Black, rect_Header_2, drawFormat)
                             End If
@@ -598,7 +598,7 @@ Partial Public Class Cls_Print
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
                                 ' MRP always prints bold, whatever the column's FontBold setting.
-                                e.Graphics.DrawString(Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
+                                Draw_With_Temp_Font(e.Graphics, Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
                             End If
                             e.Graphics.DrawString(L_Qty, drawFontQty, Brushes.Black, rect_Header_4, drawFormat1)
                             e.Graphics.DrawString(Format(D_Amt, Format_AmtWithPaise), drawFontAmt, Brushes.Black, rect_Header_6, drawFormat1)
@@ -611,20 +611,20 @@ Partial Public Class Cls_Print
 
                             L_Qty = Format(D_Free_Qty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0"c, ItemDecimal)))
                             If Loc_item_Lang <> "" Then
-                                e.Graphics.DrawString(Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                                Draw_With_Temp_Font(e.Graphics, Loc_item_Lang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
                             Else
-                                e.Graphics.DrawString(item_Name, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                                Draw_With_Temp_Font(e.Graphics, item_Name, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
                             End If
 
                             If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(D_rate, Format_AmtWithPaise), New Font(drawFontRate.Name, drawFontRate.Size, FontStyle.Bold), Brushes.Black, rect_Header_3, drawFormat1)
+                                Draw_With_Temp_Font(e.Graphics, Format(D_rate, Format_AmtWithPaise), New Font(drawFontRate.Name, drawFontRate.Size, FontStyle.Bold), Brushes.Black, rect_Header_3, drawFormat1)
                             End If
                             If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                                e.Graphics.DrawString(Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
+                                Draw_With_Temp_Font(e.Graphics, Format(D_MRP, Format_AmtWithPaise), New Font(drawFontMRP.Name, drawFontMRP.Size, FontStyle.Bold), Brushes.Black, rect_Header_5, drawFormat1)
                             End If
 
-                            e.Graphics.DrawString(L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
-                            e.Graphics.DrawString("Free", New Font(drawFontAmt.Name, drawFontAmt.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_6, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(drawFontAmt.Name, drawFontAmt.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_6, drawFormat1)
                         End If
 
                         ' Lines with both paid and free quantity get an extra Free Qty sub-row.
@@ -639,8 +639,8 @@ Partial Public Class Cls_Print
                             rect_Header_6 = New Rectangle(rect_Header_6.Left, rect_Header_4.Top, rect_Header_6.Width, 15)
                             StrHd = "Free Qty"
 
-                            e.Graphics.DrawString(StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
-                            e.Graphics.DrawString(L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                            Draw_With_Temp_Font(e.Graphics, L_Qty, New Font(drawFontQty.Name, drawFontQty.Size, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
                         End If
 
                         ' The discount sub-row appears only when Print_ItemDiscount is set, but
@@ -715,8 +715,8 @@ Partial Public Class Cls_Print
                             rect_Header_6 = New Rectangle(rect_Header_6.Left, rect_Header_4.Top, rect_Header_6.Width, 15)
                             StrHd = "Delivered"
 
-                            e.Graphics.DrawString(StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
-                            e.Graphics.DrawString(L_Qty, New Font(drawFontQty.Name, drawFontQty.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
+                            Draw_With_Temp_Font(e.Graphics, StrHd, New Font(drawFontdesc.Name, drawFontdesc.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_2, drawFormat)
+                            Draw_With_Temp_Font(e.Graphics, L_Qty, New Font(drawFontQty.Name, drawFontQty.Size + 1, FontStyle.Bold), Brushes.Black, rect_Header_4, drawFormat1)
                             D_Deliv_Qty = 0
                         End If
 
@@ -730,7 +730,7 @@ Partial Public Class Cls_Print
                             If Delivstr <> String.Empty Then
                                 Delivstr = Delivstr & vbCrLf
                             End If
-                            Delivstr = Delivstr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(Format(D_rate, Format_AmtWithPaise), 7) & "-+-" & RSet(L_Qty, 7)
+                            Delivstr = Delivstr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & Format(D_rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(L_Qty, 7)
                         End If
 
                         ' Offer record: serial padded to 5, the first 20 characters of the offer
@@ -740,7 +740,7 @@ Partial Public Class Cls_Print
                             If StrCustofferlist <> String.Empty Then
                                 StrCustofferlist = StrCustofferlist & vbCrLf
                             End If
-                            StrCustofferlist = StrCustofferlist & LSet(item_sno, 5) & "-+-" & Mid(Loc_Cust_Offer, 1, 20) & "-+-" & RSet(L_Qty, 7)
+                            StrCustofferlist = StrCustofferlist & LSet(item_sno, 5) & "-+-" & Mid(Loc_Cust_Offer, 1, 20) & "-+-" & RSet(Format(D_Qty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0"c, ItemDecimal))), 7)
                         End If
                         ' A line goes into the pass item list when the item's remind flag is
                         ' positive and the billed quantity is greater than its remind quantity.
@@ -749,10 +749,9 @@ Partial Public Class Cls_Print
                             If PassItemStr <> String.Empty Then
                                 PassItemStr = PassItemStr & vbCrLf
                             End If
-                            PassItemStr = PassItemStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(L_Qty, 7) & "-+-" & RSet(Format(D_Net_Amt, Format_AmtWithPaise), 7)
-                            ' TotsalePassitem is an Integer, so each addition rounds to whole
-                            ' units with halves going to even. A first net amount of 12.50 adds
-                            ' 12.
+                            PassItemStr = PassItemStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(L_Qty, 7) & "-+-" & Format(D_Net_Amt, Format_AmtWithPaise).PadLeft(7)
+                            ' TotsalePassitem keeps paise, so a first net amount of 12.50 adds
+                            ' 12.50.
                             TotsalePassitem = Val(TotsalePassitem) + Val(D_Net_Amt)
                         End If
 
@@ -765,13 +764,13 @@ Partial Public Class Cls_Print
                         If OffStr <> String.Empty Then
                             OffStr = OffStr & vbCrLf
                         End If
-                        OffStr = OffStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & RSet(Format(D_rate, Format_AmtWithPaise), 7) & "-+-" & RSet(L_Qty, 7) & "-+-" & RSet(Format(D_Amt, Format_AmtWithPaise), 8)
+                        OffStr = OffStr & LSet(Mid(item_Name, 1, 18), 18) & "-+-" & Format(D_rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(L_Qty, 7) & "-+-" & Format(D_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         If D_Disc_Amt <> 0 Then
-                            OffStr = OffStr & vbCrLf & "Discount-+-" & RSet(Format(D_Disc_Amt, Format_AmtWithPaise), 8)
+                            OffStr = OffStr & vbCrLf & "Discount-+-" & Format(D_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If D_Disc2_Amt <> 0 Then
-                            OffStr = OffStr & vbCrLf & "Off Disc-+-" & RSet(Format(D_Disc2_Amt, Format_AmtWithPaise), 8)
+                            OffStr = OffStr & vbCrLf & "Off Disc-+-" & Format(D_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         ' NetOff sums the basic amount of these lines; the return block prints it
                         ' as Return.
@@ -1029,10 +1028,13 @@ Partial Public Class Cls_Print
                 rect_Header_2 = New Rectangle(rect_Header_2.Left + rect_Header_2.Width, rect_Header_2.Top, WX * 0.4 * 0.4, Ht)
                 drawFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_2, drawFormat)
+            Else
+                TX = TX + Ht
             End If
 
             ' The net total takes the right 60% less 5 pixels and is two rows high. It sits beside
-            ' the quantity block in the left 40%.
+            ' the quantity block in the left 40%, or one row below the last total line when that
+            ' block is left out.
             rect_Header_1 = New Rectangle(WX - (WX * 0.6) + 5, TX, WX * 0.6 - 5, Ht * 2)
             CurrColorPen.Color = Color.Black
             CurrColorPen.DashStyle = Drawing2D.DashStyle.Solid
@@ -1216,6 +1218,7 @@ Partial Public Class Cls_Print
                 TX = TX + Ht
                 ' Mid limits the text to WX characters, which are counted as characters, not
                 ' pixels.
+                StrHd = String.Empty
                 If Dv_Cust(0)("Cust_Id").ToString() <> String.Empty Then StrHd = "Cust ID : " & Mid(Dv_Cust(0)("Cust_Id").ToString(), 1, WX)
                 rect_Header_1 = New Rectangle(STX, TX, WX, Ht)
                 drawFont = New Font(Font_Name, 8, FontStyle.Bold)
@@ -1367,7 +1370,7 @@ Partial Public Class Cls_Print
 
                 rect_Header_2 = New Rectangle(STX, TX, 40, Ht)
                 rect_Header_4 = New Rectangle(rect_Header_2.Left + rect_Header_2.Width, rect_Header_2.Top, (WX - 40) * 0.7, Ht)
-                rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_4.Width, Ht)
+                rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_2.Width - rect_Header_4.Width, Ht)
                 StrHd = "Sno."
                 e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_2, drawFormat)
                 StrHd = "Customer Offer List"
@@ -1385,7 +1388,7 @@ Partial Public Class Cls_Print
 
                     rect_Header_2 = New Rectangle(STX, TX, 40, Ht)
                     rect_Header_4 = New Rectangle(rect_Header_2.Left + rect_Header_2.Width, rect_Header_2.Top, (WX - 40) * 0.7, Ht)
-                    rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_4.Width, Ht)
+                    rect_Header_3 = New Rectangle(rect_Header_4.Left + rect_Header_4.Width, rect_Header_4.Top, WX - rect_Header_2.Width - rect_Header_4.Width, Ht)
 
                     e.Graphics.DrawString(item_Name, drawFont, Brushes.Black, rect_Header_2, drawFormat)
                     e.Graphics.DrawString(L_Qty, drawFont, Brushes.Black, rect_Header_4, drawFormat)
@@ -1544,8 +1547,8 @@ Partial Public Class Cls_Print
                     drawFont = New Font(Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(StrHd, drawFont, Brushes.Black, rect_Header_3, drawFormat)
                     drawFont = New Font(Font_Name, 8, FontStyle.Regular)
+                    TX = rect_Header_1.Top + rect_Header_1.Height
                 End If
-                TX = rect_Header_1.Top + rect_Header_1.Height
             End If
 
             If PassItemStr <> String.Empty Then
@@ -1584,7 +1587,7 @@ Partial Public Class Cls_Print
                     TX = TX + Ht
                     Prt = Split(PageItemStr(I), "-+-")
                     ' The third field is the line's net amount; it prints in the Amt column. The
-                    ' total under the list is the whole-number TotsalePassitem.
+                    ' total under the list is TotsalePassitem.
                     item_Name = Trim(Prt(0)) : L_Qty = Trim(Prt(1)) : D_rate = Trim(Prt(2))
 
                     rect_Header_2 = New Rectangle(STX, TX, WX * 0.5, Ht)
@@ -1754,7 +1757,9 @@ Partial Public Class Cls_Print
                 If Prop_Print_Barcode_DeliveryBills = True Then
                     bar.Text = "99" & bar.Text
                 End If
-                e.Graphics.DrawImage(bar.Image, rect_Header_1)
+                Using objBarImage As Image = bar.Image
+                    e.Graphics.DrawImage(objBarImage, rect_Header_1)
+                End Using
 
                 ' TX is not moved past the barcode, so FooterImage_Top below counts from the
                 ' barcode's top.

@@ -22,7 +22,7 @@ Partial Public Class Cls_Print
         Dim Item_RemindQty As Integer
         Dim Prnt_Item_Str As String
         Dim Pass_Item_Str As String
-        Dim Pass_Item_Amt As Integer
+        Dim Pass_Item_Amt As Double
         Dim CRow As Integer
         Dim Item_Offer As String
 
@@ -674,7 +674,7 @@ Partial Public Class Cls_Print
                                 ' The regional name uses Prop_Regional_Langauge as the font family
                                 ' and Language_Font_Size. It takes the style of the shared 8pt
                                 ' font, not the ini item font.
-                                e.Graphics.DrawString(Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Tmp_Font.Style), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Tmp_Font.Style), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             Else
                                 e.Graphics.DrawString(Item_Desc, Tmp_Font_Item, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             End If
@@ -690,14 +690,14 @@ Partial Public Class Cls_Print
                         ElseIf FOC_Item > 0 And Billed_Item = 0 Then
                             Item_Qty = Format(FOC_Item, IIf(Item_DecimalPlace = 0, "#0", "#0." & New String("0", Item_DecimalPlace)))
                             If Item_Lang_Desc <> "" Then
-                                e.Graphics.DrawString(Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                                Draw_With_Temp_Font(e.Graphics, Item_Lang_Desc, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             Else
-                                e.Graphics.DrawString(Item_Desc, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                                Draw_With_Temp_Font(e.Graphics, Item_Desc, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                             End If
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(TMpVal1, Format_AmtWithPaise), New Font(Tmp_Font_Rate.Name, Tmp_Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Rate, Stringformat_Rightside)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Tmpval2, Format_AmtWithPaise), New Font(Tmp_Font_MRP.Name, Tmp_Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_MRP, Stringformat_Rightside)
-                            e.Graphics.DrawString(Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
-                            e.Graphics.DrawString("Free", New Font(Tmp_Font_Amt.Name, Tmp_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(TMpVal1, Format_AmtWithPaise), New Font(Tmp_Font_Rate.Name, Tmp_Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Rate, Stringformat_Rightside)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Tmpval2, Format_AmtWithPaise), New Font(Tmp_Font_MRP.Name, Tmp_Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_MRP, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(Tmp_Font_Amt.Name, Tmp_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
                             '-----
                         End If
 
@@ -711,9 +711,9 @@ Partial Public Class Cls_Print
                             Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Qty.Left, Rpt_Rectangle_Rate.Top, Rpt_Rectangle_Qty.Width, 15)
                             Rpt_Rectangle_Amt = New Rectangle(Rpt_Rectangle_Amt.Left, Rpt_Rectangle_Qty.Top, Rpt_Rectangle_Amt.Width, 15)
                             Prnt_Str = "Free Qty"
-                            e.Graphics.DrawString(Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                            Draw_With_Temp_Font(e.Graphics, Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
 
-                            e.Graphics.DrawString(Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
 
                         End If
                         '-----
@@ -785,9 +785,9 @@ Partial Public Class Cls_Print
                             Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Qty.Left, Rpt_Rectangle_Rate.Top, Rpt_Rectangle_Qty.Width, 15)
                             Rpt_Rectangle_Amt = New Rectangle(Rpt_Rectangle_Amt.Left, Rpt_Rectangle_Qty.Top, Rpt_Rectangle_Amt.Width, 15)
                             Prnt_Str = "Delivered"
-                            e.Graphics.DrawString(Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+                            Draw_With_Temp_Font(e.Graphics, Prnt_Str, New Font(Tmp_Font_Item.Name, Tmp_Font_Item.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
 
-                            e.Graphics.DrawString(Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
+                            Draw_With_Temp_Font(e.Graphics, Item_Qty, New Font(Tmp_Font_Qty.Name, Tmp_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
 
                             Deliv_Qty = 0
                         End If
@@ -800,7 +800,7 @@ Partial Public Class Cls_Print
                             ' Records are joined with "-+-" and split again in the delivery
                             ' footer. The field order is description (first 18 chars), rate, qty.
                             ' The fields must not contain "-+-" themselves.
-                            Billed_Items = Billed_Items & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Format(TMpVal1, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Qty, 7)
+                            Billed_Items = Billed_Items & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & Format(TMpVal1, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Qty, 7)
                         End If
 
 
@@ -808,9 +808,8 @@ Partial Public Class Cls_Print
 
                             If Cust_Offer_Strg <> String.Empty Then Cust_Offer_Strg = Cust_Offer_Strg & vbCrLf
 
-                            ' Item_Qty here holds whatever was last formatted for this line. That
-                            ' is the billed qty, the free qty, or the prefixed delivery text.
-                            Cust_Offer_Strg = Cust_Offer_Strg & LSet(CStr(CRow), 5) & "-+-" & Mid(Item_Offer, 1, 20) & "-+-" & RSet(Item_Qty, 7)
+                            ' The qty field is the billed qty, formatted with the item's decimals.
+                            Cust_Offer_Strg = Cust_Offer_Strg & LSet(CStr(CRow), 5) & "-+-" & Mid(Item_Offer, 1, 20) & "-+-" & RSet(Format(Billed_Item, IIf(Item_DecimalPlace = 0, "#0", "#0." & New String("0", Item_DecimalPlace))), 7)
                         End If
 
                         ' A line goes to the pass list when its item has the reminder flag and the
@@ -821,7 +820,7 @@ Partial Public Class Cls_Print
 
                             If Pass_Item_Str <> String.Empty Then Pass_Item_Str = Pass_Item_Str & vbCrLf
 
-                            Pass_Item_Str = Pass_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Item_Qty, 7) & "-+-" & RSet(Format(Item_Nett_Amt, Format_AmtWithPaise), 7)
+                            Pass_Item_Str = Pass_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Item_Qty, 7) & "-+-" & Format(Item_Nett_Amt, Format_AmtWithPaise).PadLeft(7)
                             Pass_Item_Amt = Val(Pass_Item_Amt) + Val(Item_Nett_Amt)
                         End If
 
@@ -832,14 +831,14 @@ Partial Public Class Cls_Print
                         If Prnt_Item_Str <> String.Empty Then Prnt_Item_Str = Prnt_Item_Str & vbCrLf
                         ' A return record holds description (18 chars), rate, qty and basic
                         ' amount. Discount records put 0 in the rate and qty fields.
-                        Prnt_Item_Str = Prnt_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & RSet(Format(TMpVal1, Format_AmtWithPaise), 7) & "-+-" & RSet(Item_Qty, 7) & "-+-" & RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                        Prnt_Item_Str = Prnt_Item_Str & LSet(Mid(Item_Desc, 1, 18), 18) & "-+-" & Format(TMpVal1, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Item_Qty, 7) & "-+-" & Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
 
                         If Item_Disc_Amt <> 0 Then
-                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Discount-+-0-+-0-+-" & Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         If Item_Disc2_Amt <> 0 Then
-                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Off Disc-+-0-+-0-+-" & RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            Prnt_Item_Str = Prnt_Item_Str & vbCrLf & "Off Disc-+-0-+-0-+-" & Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
 
                         GTot_Nett_Return = GTot_Nett_Return + Item_Basic_Amt
@@ -893,17 +892,16 @@ Partial Public Class Cls_Print
                     Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Rate.Left + Rpt_Rectangle_Rate.Width, Rpt_Rectangle_Rate.Top, LeftMargin * 0.13, Font_CompName)
                     Rpt_Rectangle_Amt = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin * 0.2, Font_CompName)
 
-                    ' Only rows labelled exactly "Discount" print as a label plus amount. Every
-                    ' other row, including "Off Disc", prints in all four columns, so those show
-                    ' rate 0.00 and qty 0.
-                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Rows labelled "Discount" or "Off Disc" print as a label plus amount. Every
+                    ' other row prints in all four columns.
+                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Desc).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Item_Desc, Tmp_Font_Item, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                         e.Graphics.DrawString(Format(Val(TMpVal1), Format_AmtWithPaise), Tmp_Font_Rate, Brushes.Black, Rpt_Rectangle_Rate, Stringformat_Rightside)
                         e.Graphics.DrawString(Item_Qty, Tmp_Font_Qty, Brushes.Black, Rpt_Rectangle_Qty, Stringformat_Rightside)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Tmp_Font_Amt, Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
                     Else
 
-                        Prnt_Str = "Discount"
+                        Prnt_Str = Item_Desc
                         e.Graphics.DrawString(Prnt_Str, Tmp_Font_Item, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), Tmp_Font_Amt, Brushes.Black, Rpt_Rectangle_Amt, Stringformat_Rightside)
 
@@ -1116,11 +1114,14 @@ Partial Public Class Cls_Print
                 Rpt_Rectangle_Center = New Rectangle(Rpt_Rectangle_Center.Left + Rpt_Rectangle_Center.Width, Rpt_Rectangle_Center.Top, LeftMargin * 0.4 * 0.4, Font_CompName)
                 Tmp_Font = New Font(TName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Prnt_Str, Tmp_Font, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
+            Else
+                Top = Top + Font_CompName
             End If
 
 
             ' The net total box fills the right 60% of the width less 5. It shares its Top with
-            ' the Qty/Items box on the left. Example: width 280 gives left 117 and width 163.
+            ' the Qty/Items box on the left, or sits one row below the last total line when that
+            ' box is left out. Example: width 280 gives left 117 and width 163.
             Rectangle1 = New Rectangle(LeftMargin - (LeftMargin * 0.6) + 5, Top, LeftMargin * 0.6 - 5, Font_CompName * 2)
             Thick_Pen.Color = Color.Gray
             Thick_Pen.DashStyle = DashStyle.Solid
@@ -1467,7 +1468,7 @@ Partial Public Class Cls_Print
                 ' starting at 208.
                 Rpt_Rectangle_Center = New Rectangle(Left, Top, 40, Font_CompName)
                 Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Center.Left + Rpt_Rectangle_Center.Width, Rpt_Rectangle_Center.Top, ((LeftMargin - 40) * 0.7), Font_CompName)
-                Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Qty.Width, Font_CompName)
+                Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Center.Width - Rpt_Rectangle_Qty.Width, Font_CompName)
 
                 Prnt_Str = "Sno."
                 e.Graphics.DrawString(Prnt_Str, Font_Name, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
@@ -1498,7 +1499,7 @@ Partial Public Class Cls_Print
 
                     Rpt_Rectangle_Center = New Rectangle(Left, Top, 40, Font_CompName)
                     Rpt_Rectangle_Qty = New Rectangle(Rpt_Rectangle_Center.Left + Rpt_Rectangle_Center.Width, Rpt_Rectangle_Center.Top, ((LeftMargin - 40) * 0.7), Font_CompName)
-                    Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Qty.Width, Font_CompName)
+                    Rpt_Rectangle_Rate = New Rectangle(Rpt_Rectangle_Qty.Left + Rpt_Rectangle_Qty.Width, Rpt_Rectangle_Qty.Top, LeftMargin - Rpt_Rectangle_Center.Width - Rpt_Rectangle_Qty.Width, Font_CompName)
 
                     e.Graphics.DrawString(Item_Desc, Font_Name, Brushes.Black, Rpt_Rectangle_Center, Stringformat_header)
                     e.Graphics.DrawString(Item_Qty, Font_Name, Brushes.Black, Rpt_Rectangle_Qty, Stringformat_header)
@@ -1695,8 +1696,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Prnt_Str, Font_Name, Brushes.Black, Rpt_Rectangle_Rate, Stringformat_header)
                     Font_Name = New Font(TName, 8, FontStyle.Regular)
 
+                    Top = Rectangle1.Top + Rectangle1.Height
                 End If
-                Top = Rectangle1.Top + Rectangle1.Height
             End If
 
             If Pass_Item_Str <> String.Empty Then
@@ -1945,7 +1946,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" in front of the bill number. The caption below repeats
                 ' the same text.
                 If Prop_Print_Barcode_DeliveryBills = True Then Code39Bar.Text = "99" & Code39Bar.Text
-                e.Graphics.DrawImage(Code39Bar.Image, Rectangle1)
+                Using objBarImage As Image = Code39Bar.Image
+                    e.Graphics.DrawImage(objBarImage, Rectangle1)
+                End Using
                 Rectangle1 = New Rectangle(Rectangle1.Left, Rectangle1.Top + Rectangle1.Height + 5, Rectangle1.Width, Font_CompName)
                 Prnt_Str = "* " & Code39Bar.Text & " *"
                 Code39Bar.Dispose()

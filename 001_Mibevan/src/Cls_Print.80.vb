@@ -20,8 +20,9 @@ Partial Public Class Cls_Print
         ' Nothing as equal to "", so the emptiness checks work and the first record gets no
         ' leading line break.
         Dim Str1, Str_Item, StrCustOffer, StrNoRemind, StrCmpItem As String
-        ' TotCompFree is an Integer, so amounts added to it are rounded to whole numbers.
-        Dim GstItemSrno, CmpSrno, TotCompFree As Integer
+        ' TotCompFree is a Double, so the paise in the amounts added to it are kept.
+        Dim GstItemSrno, CmpSrno As Integer
+        Dim TotCompFree As Double
         Dim Sale_SalesMan_ID As String = String.Empty
         Dim ItemPk As Integer
         Dim Str3 As String
@@ -31,6 +32,7 @@ Partial Public Class Cls_Print
         Dim Item_ID As String
         Dim Code As Long
         Dim ItemName, RegLang As String
+        Dim ItemName_Rec As String
         Dim Selling, Mrp, Disc_Perc As Double
         Dim ItemGstHsn As String
         Dim OriginalQty, FreeQty, Deliv_Qty, Amt, Disc, Vat, Net, Offer_Disc, Item_Exchange, Grand_Value, TotalDisc, Grand_Total, TotalSavedItems, TotalQty, TotalMRP, TotalValue, TotalOfDisc, Cash_Disc_Perc, cash_Disc, Vat_Amt, Bill_Offer_Disc, Cash_Disc2_Perc, Cash_Disc2, Exchange, SrvChrg, TCS, Packing, Freight, RoundOff, RedeemDisc, CashTendered, cashRetn As Double
@@ -549,7 +551,7 @@ Partial Public Class Cls_Print
                         ' figures go on the second line.
                         RectName = New Rectangle(Left_Start, Top_Start, e.MarginBounds.Width, LineItem_Height)
                         If RegLang <> "" Then
-                            e.Graphics.DrawString(RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
+                            Draw_With_Temp_Font(e.Graphics, RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
                         Else
                             e.Graphics.DrawString(ItemName, StrFont, Brushes.Black, RectName, SF)
                         End If
@@ -558,9 +560,9 @@ Partial Public Class Cls_Print
                         ' therefore always prints ItemName, which from here on holds the indented
                         ' HSN code or item ID rather than the name.
                         RegLang = ""
-                        ' ItemName is replaced here, so the delivered product list and the pass
-                        ' item list built further down show this code, not the product name.
-                        ' Return rows keep the real name because they never reach this point.
+                        ' ItemName is replaced here; the delivered product list and the pass item
+                        ' list built further down take the product name from ItemName_Rec.
+                        ItemName_Rec = ItemName
                         If Val(Config_Var_Print_Hsn_Tax_Value) = 1 Then
                             ItemName = "  " & ItemGstHsn
                         Else
@@ -659,7 +661,7 @@ Partial Public Class Cls_Print
                         If OriginalQty > 0 Then
 
                             If RegLang <> "" Then
-                                e.Graphics.DrawString(RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
+                                Draw_With_Temp_Font(e.Graphics, RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), Brushes.Black, RectName, SF)
                             Else
                                 e.Graphics.DrawString(ItemName, StrFont, Brushes.Black, RectName, SF)
                             End If
@@ -676,15 +678,15 @@ Partial Public Class Cls_Print
                             Str_Item = Format(FreeQty, IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
 
                             If RegLang <> "" Then
-                                e.Graphics.DrawString(RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, RectName, SF)
+                                Draw_With_Temp_Font(e.Graphics, RegLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, RectName, SF)
                             Else
-                                e.Graphics.DrawString(ItemName, New Font(StrFont.Name, StrFont.Size, FontStyle.Bold), Brushes.Black, RectName, SF)
+                                Draw_With_Temp_Font(e.Graphics, ItemName, New Font(StrFont.Name, StrFont.Size, FontStyle.Bold), Brushes.Black, RectName, SF)
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Selling, Format_AmtWithPaise), New Font(RateFont.Name, RateFont.Size, FontStyle.Bold), Brushes.Black, RectRate, SFR)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Mrp, Format_AmtWithPaise), New Font(MRPFont.Name, MRPFont.Size, FontStyle.Bold), Brushes.Black, RectMRP, SFR)
-                            e.Graphics.DrawString(Str_Item, New Font(QtyFont.Name, QtyFont.Size, FontStyle.Bold), Brushes.Black, RectQty, SFR)
-                            e.Graphics.DrawString("Free", New Font(AmtFont.Name, AmtFont.Size + 1, FontStyle.Bold), Brushes.Black, RectAmt, SFR)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Selling, Format_AmtWithPaise), New Font(RateFont.Name, RateFont.Size, FontStyle.Bold), Brushes.Black, RectRate, SFR)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Mrp, Format_AmtWithPaise), New Font(MRPFont.Name, MRPFont.Size, FontStyle.Bold), Brushes.Black, RectMRP, SFR)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item, New Font(QtyFont.Name, QtyFont.Size, FontStyle.Bold), Brushes.Black, RectQty, SFR)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(AmtFont.Name, AmtFont.Size + 1, FontStyle.Bold), Brushes.Black, RectAmt, SFR)
 
                         End If
 
@@ -703,8 +705,8 @@ Partial Public Class Cls_Print
                             RectAmt = New Rectangle(RectAmt.Left, RectQty.Top, RectAmt.Width, 15)
                             Str1 = "Free Qty"
 
-                            e.Graphics.DrawString(Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
-                            e.Graphics.DrawString(Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
+                            Draw_With_Temp_Font(e.Graphics, Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
 
                         End If
                         '''"""""""""""""""""""""""""""//discount
@@ -775,8 +777,8 @@ Partial Public Class Cls_Print
                             RectAmt = New Rectangle(RectAmt.Left, RectQty.Top, RectAmt.Width, 15)
                             Str1 = "Delivered"
 
-                            e.Graphics.DrawString(Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
-                            e.Graphics.DrawString(Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
+                            Draw_With_Temp_Font(e.Graphics, Str1, New Font(StrFont.Name, StrFont.Size + 1, FontStyle.Bold), Brushes.Black, RectName, SF)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item, New Font(QtyFont.Name, QtyFont.Size + 1, FontStyle.Bold), Brushes.Black, RectQty, SFR)
                             Deliv_Qty = 0
                         End If
 
@@ -789,28 +791,25 @@ Partial Public Class Cls_Print
                             ' "-+-" or a line break would shift the fields. Names are cut or
                             ' padded to 18 characters.
                             If Str_DelivBill <> String.Empty Then Str_DelivBill = Str_DelivBill & vbNewLine
-                            Str_DelivBill = Str_DelivBill & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Item, 7)
+                            Str_DelivBill = Str_DelivBill & LSet(Mid(ItemName_Rec, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Item, 7)
                         End If
 
                         If Offer_Str <> String.Empty Then
                             If StrCustOffer <> String.Empty Then StrCustOffer = StrCustOffer & vbNewLine
-                            ' The BillQty field takes Str_Item as last set for this row. That is
-                            ' the sold quantity, or the free or delivered quantity text when those
-                            ' sub-lines were built above.
-                            StrCustOffer = StrCustOffer & LSet(CStr(TotalSno), 5) & "-+-" & Mid(Offer_Str, 1, 20) & "-+-" & RSet(Str_Item, 7)
+                            ' The BillQty field takes the billed quantity, formatted with the
+                            ' item's decimals.
+                            StrCustOffer = StrCustOffer & LSet(CStr(TotalSno), 5) & "-+-" & Mid(Offer_Str, 1, 20) & "-+-" & RSet(Format(OriginalQty, IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int))), 7)
                         End If
 
                         ' Pass items are sale rows where GstItemSrno (item_is_remind) is positive
-                        ' and the quantity exceeds CmpSrno (item_remind_qty). TotCompFree is an
-                        ' Integer, so each sum is rounded to a whole number by banker's rounding.
-                        ' For example, 0 + 25.50 stores 26, then 26 + 10.50 = 36.5 stores 36. The
-                        ' total under the Pass Item List can therefore differ from the sum of the
+                        ' and the quantity exceeds CmpSrno (item_remind_qty). TotCompFree is a
+                        ' Double, so the total under the Pass Item List keeps the paise of the
                         ' amounts listed above it.
                         If Val(GstItemSrno) > 0 And Val(CmpSrno) < Val(OriginalQty) Then
                             Str_Item = Format(Val(OriginalQty), IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
 
                             If StrCmpItem <> String.Empty Then StrCmpItem = StrCmpItem & vbNewLine
-                            StrCmpItem = StrCmpItem & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Str_Item, 7) & "-+-" & RSet(Format(Net, Format_AmtWithPaise), 7)
+                            StrCmpItem = StrCmpItem & LSet(Mid(ItemName_Rec, 1, 18), 18) & "-+-" & RSet(Str_Item, 7) & "-+-" & Format(Net, Format_AmtWithPaise).PadLeft(7)
 
                             TotCompFree = Val(TotCompFree) + Val(Net)
 
@@ -822,10 +821,10 @@ Partial Public Class Cls_Print
                         ' the rate and quantity fields.
                         Str_Item = Format(OriginalQty, IIf(Item_Decimal_Int = 0, "#0", "#0." & New String("0", Item_Decimal_Int)))
                         If StrNoRemind <> String.Empty Then StrNoRemind = StrNoRemind & vbNewLine
-                        StrNoRemind = StrNoRemind & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & RSet(Format(Selling, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Item, 7) & "-+-" & RSet(Format(Amt, Format_AmtWithPaise), 8)
+                        StrNoRemind = StrNoRemind & LSet(Mid(ItemName, 1, 18), 18) & "-+-" & Format(Selling, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Item, 7) & "-+-" & Format(Amt, Format_AmtWithPaise).PadLeft(8)
 
-                        If Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Discount-+-0-+-0-+-" & RSet(Format(Disc, Format_AmtWithPaise), 8)
-                        If Offer_Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Off Disc-+-0-+-0-+-" & RSet(Format(Offer_Disc, Format_AmtWithPaise), 8)
+                        If Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Discount-+-0-+-0-+-" & Format(Disc, Format_AmtWithPaise).PadLeft(8)
+                        If Offer_Disc <> 0 Then StrNoRemind = StrNoRemind & vbNewLine & "Off Disc-+-0-+-0-+-" & Format(Offer_Disc, Format_AmtWithPaise).PadLeft(8)
 
                         ' Grand_Total collects only return rows; sale rows never add to it.
                         Grand_Total = Grand_Total + Amt
@@ -879,17 +878,15 @@ Partial Public Class Cls_Print
                     RectQty = New Rectangle(RectRate.Left + RectRate.Width, RectRate.Top, e.MarginBounds.Width * 0.13, LineItem_Height)
                     RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width * 0.2, LineItem_Height)
 
-                    ' Only records named "Discount" take the short two-column form. "Off Disc"
-                    ' records go through the item branch and print a rate of 0.00 and a quantity
-                    ' of 0.
-                    If Trim(ItemName).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Records named "Discount" or "Off Disc" take the short two-column form.
+                    If Trim(ItemName).ToUpper <> Trim("Discount").ToUpper And Trim(ItemName).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(ItemName, StrFont, Brushes.Black, RectName, SF)
                         e.Graphics.DrawString(Format(Val(Selling), Format_AmtWithPaise), RateFont, Brushes.Black, RectRate, SFR)
                         e.Graphics.DrawString(Str_Item, QtyFont, Brushes.Black, RectQty, SFR)
                         e.Graphics.DrawString(Format(Val(Amt), Format_AmtWithPaise), AmtFont, Brushes.Black, RectAmt, SFR)
 
                     Else
-                        Str1 = "Discount"
+                        Str1 = ItemName
                         e.Graphics.DrawString(Str1, StrFont, Brushes.Black, RectName, SF)
                         e.Graphics.DrawString(Format(Val(Amt), Format_AmtWithPaise), AmtFont, Brushes.Black, RectAmt, SFR)
 
@@ -1112,10 +1109,13 @@ Partial Public Class Cls_Print
                 printFont = New Font(Default_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectName, SF)
 
+            Else
+                Top_Start = Top_Start + LineItem_Height
             End If
 
             ' The net total box fills the right 60% of the width minus a 5-pixel gap, on the same
-            ' line as the Qty box. At a margin width of 280 it starts at 117 and is 163 wide.
+            ' line as the Qty box, or one line below the last total line when that box is left
+            ' out. At a margin width of 280 it starts at 117 and is 163 wide.
             RectCode = New Rectangle(e.MarginBounds.Width - (e.MarginBounds.Width * 0.6) + 5, Top_Start, e.MarginBounds.Width * 0.6 - 5, LineItem_Height * 2)
             Penn.Color = Color.Gray : Penn.DashStyle = Drawing2D.DashStyle.Solid
             printFont = New Font(Default_FontName, 12, FontStyle.Bold)
@@ -1562,7 +1562,7 @@ Partial Public Class Cls_Print
                 ' remaining width, and BillQty follows.
                 RectName = New Rectangle(Left_Start, Top_Start, 40, LineItem_Height)
                 RectQty = New Rectangle(RectName.Left + RectName.Width, RectName.Top, (e.MarginBounds.Width - 40) * 0.7, LineItem_Height)
-                RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectQty.Width, LineItem_Height)
+                RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectName.Width - RectQty.Width, LineItem_Height)
 
                 Str1 = "Sno."
                 e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectName, SF)
@@ -1584,7 +1584,7 @@ Partial Public Class Cls_Print
 
                     RectName = New Rectangle(Left_Start, Top_Start, 40, LineItem_Height)
                     RectQty = New Rectangle(RectName.Left + RectName.Width, RectName.Top, (e.MarginBounds.Width - 40) * 0.7, LineItem_Height)
-                    RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectQty.Width, LineItem_Height)
+                    RectAmt = New Rectangle(RectQty.Left + RectQty.Width, RectQty.Top, e.MarginBounds.Width - RectName.Width - RectQty.Width, LineItem_Height)
 
                     e.Graphics.DrawString(ItemName, printFont, Brushes.Black, RectName, SF)
                     e.Graphics.DrawString(Str_Item, printFont, Brushes.Black, RectQty, SF)
@@ -1767,8 +1767,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Str1, printFont, Brushes.Black, RectRate, SF)
 
                     printFont = New Font(Default_FontName, 8, FontStyle.Regular)
+                    Top_Start = RectCode.Top + RectCode.Height
                 End If
-                Top_Start = RectCode.Top + RectCode.Height
             End If
 
 
@@ -2000,7 +2000,9 @@ Partial Public Class Cls_Print
                 ' between asterisks.
                 BarCode1.Text = Trim(Dv_Head(0).Item("Bill_No").ToString)
                 If Prop_Print_Barcode_DeliveryBills Then BarCode1.Text = "99" & BarCode1.Text
-                e.Graphics.DrawImage(BarCode1.Image, RectCode)
+                Using objBarImage As Image = BarCode1.Image
+                    e.Graphics.DrawImage(objBarImage, RectCode)
+                End Using
                 RectCode = New Rectangle(RectCode.Left, RectCode.Top + RectCode.Height + 5, RectCode.Width, LineItem_Height)
                 Str1 = "* " & BarCode1.Text & " *"
                 BarCode1.Dispose()

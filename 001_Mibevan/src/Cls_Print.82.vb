@@ -561,7 +561,7 @@ Partial Public Class Cls_Print
                         ' The name row spans the full width and prints the regional name when one
                         ' was chosen.
                         If Lang_Name <> "" Then
-                            e.Graphics.DrawString(Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, prn_Area, strFormat)
+                            Draw_With_Temp_Font(e.Graphics, Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, prn_Area, strFormat)
                         Else
                             e.Graphics.DrawString(line_str, PrintFont_Line1, System.Drawing.Brushes.Black, prn_Area, strFormat)
                         End If
@@ -672,7 +672,7 @@ Partial Public Class Cls_Print
 
                         If itm_Qty > 0 Then
                             If Lang_Name <> "" Then
-                                e.Graphics.DrawString(Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, printFont.Style), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             Else
                                 e.Graphics.DrawString(line_str, PrintFont_Line1, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             End If
@@ -694,14 +694,14 @@ Partial Public Class Cls_Print
                             Str2 = Format(itm_FreeQty, IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
 
                             If Lang_Name <> "" Then
-                                e.Graphics.DrawString(Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                                Draw_With_Temp_Font(e.Graphics, Lang_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             Else
-                                e.Graphics.DrawString(line_str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                                Draw_With_Temp_Font(e.Graphics, line_str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                             End If
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line2.Name, PrintFont_Line2.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea2, strFormat1)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(itm_Mrp, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line3.Name, PrintFont_Line3.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea3, strFormat1)
-                            e.Graphics.DrawString(Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
-                            e.Graphics.DrawString("Free", New Font(PrintFont_Line_Amt.Name, PrintFont_Line_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line2.Name, PrintFont_Line2.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea2, strFormat1)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(itm_Mrp, ModCommon_Variables.Format_AmtWithPaise), New Font(PrintFont_Line3.Name, PrintFont_Line3.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea3, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(PrintFont_Line_Amt.Name, PrintFont_Line_Amt.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
 
                         End If
 
@@ -720,8 +720,8 @@ Partial Public Class Cls_Print
                             RightBoxArea = New Rectangle(RightBoxArea.Left, LeftBoxArea2.Top, RightBoxArea.Width, 15)
                             RightBoxArea1 = New Rectangle(RightBoxArea1.Left, RightBoxArea.Top, RightBoxArea1.Width, 15)
                             Str = "Free Qty"
-                            e.Graphics.DrawString(Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
-                            e.Graphics.DrawString(Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                            Draw_With_Temp_Font(e.Graphics, Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
                         End If
 
                         ' The discount amount goes into TA_sales whether or not Print_ItemDiscount
@@ -802,8 +802,8 @@ Partial Public Class Cls_Print
                             RightBoxArea = New Rectangle(RightBoxArea.Left, LeftBoxArea2.Top, RightBoxArea.Width, 15)
                             RightBoxArea1 = New Rectangle(RightBoxArea1.Left, RightBoxArea.Top, RightBoxArea1.Width, 15)
                             Str = "Delivered"
-                            e.Graphics.DrawString(Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
-                            e.Graphics.DrawString(Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
+                            Draw_With_Temp_Font(e.Graphics, Str, New Font(PrintFont_Line1.Name, PrintFont_Line1.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
+                            Draw_With_Temp_Font(e.Graphics, Str2, New Font(PrintFont_Line_Qty.Name, PrintFont_Line_Qty.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
                             Pro_FreeQty = 0
                         End If
 
@@ -811,17 +811,17 @@ Partial Public Class Cls_Print
                             Str2 = Format(Val(Pro_FreeQty), IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
                             If Remind_msg <> String.Empty Then Remind_msg = Remind_msg & vbCrLf
                             ' Remind_msg record layout: name cut or padded to 18, rate right-set
-                            ' to 7, qty right-set to 7, joined by "-+-". RSet keeps only the
-                            ' leftmost 7 characters, so "12345.00" becomes "12345.0". No field may
-                            ' contain "-+-", because the record is split on it later.
-                            Remind_msg = Remind_msg & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Str2, 7)
+                            ' to 7 (a longer rate is kept whole), qty right-set to 7, joined by
+                            ' "-+-". No field may contain "-+-", because the record is split on it
+                            ' later.
+                            Remind_msg = Remind_msg & LSet(Mid(desc, 1, 18), 18) & "-+-" & Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str2, 7)
                         End If
 
-                        ' Offer record: itm_Cnt as Sno (5), the offer text cut to 20, and Str2 as
-                        ' last formatted above.
+                        ' Offer record: itm_Cnt as Sno (5), the offer text cut to 20, and the
+                        ' billed quantity.
                         If itm_Offer <> String.Empty Then
                             If Total_New_Bills <> String.Empty Then Total_New_Bills = Total_New_Bills & vbCrLf
-                            Total_New_Bills = Total_New_Bills & LSet(CStr(itm_Cnt), 5) & "-+-" & Mid(itm_Offer, 1, 20) & "-+-" & RSet(Str2, 7)
+                            Total_New_Bills = Total_New_Bills & LSet(CStr(itm_Cnt), 5) & "-+-" & Mid(itm_Offer, 1, 20) & "-+-" & RSet(Format(itm_Qty, IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno))), 7)
                         End If
 
                         ' An item goes on the pass list when item_is_remind is above 0 and the
@@ -830,7 +830,7 @@ Partial Public Class Cls_Print
                         If Val(itm_Remind) > 0 And Val(itm_RemindQty) < Val(itm_Qty) Then
                             Str2 = Format(Val(itm_Qty), IIf(itm_Sno = 0, "#0", "#0." & New String("0"c, itm_Sno)))
                             If Total_Pass_Bills <> String.Empty Then Total_Pass_Bills = Total_Pass_Bills & vbCrLf
-                            Total_Pass_Bills = Total_Pass_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Str2, 7) & "-+-" & RSet(Format(itm_NetAmt, ModCommon_Variables.Format_AmtWithPaise), 7)
+                            Total_Pass_Bills = Total_Pass_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Str2, 7) & "-+-" & Format(itm_NetAmt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7)
                             ' Sums the net amounts of the listed pass items; the result is
                             ' printed under the pass list.
                             Total_New_point_sales = Val(Total_New_point_sales) + Val(itm_NetAmt)
@@ -842,9 +842,9 @@ Partial Public Class Cls_Print
                         If Total_Return_Bills <> String.Empty Then Total_Return_Bills = Total_Return_Bills & vbCrLf
                         ' Return record: name (18), rate (7), qty (7), amount (8). Discount and
                         ' offer records that follow carry only a label and an amount.
-                        Total_Return_Bills = Total_Return_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & RSet(Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise), 7) & "-+-" & RSet(Str2, 7) & "-+-" & RSet(Format(itm_BasicAmt, ModCommon_Variables.Format_AmtWithPaise), 8)
-                        If itm_Sdisc_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Discount" & "-+-" & RSet(Format(itm_Sdisc_amt, ModCommon_Variables.Format_AmtWithPaise), 8)
-                        If itm_Soffer_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Off Disc" & "-+-" & RSet(Format(itm_Soffer_amt, ModCommon_Variables.Format_AmtWithPaise), 8)
+                        Total_Return_Bills = Total_Return_Bills & LSet(Mid(desc, 1, 18), 18) & "-+-" & Format(itm_Srate, ModCommon_Variables.Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str2, 7) & "-+-" & Format(itm_BasicAmt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
+                        If itm_Sdisc_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Discount" & "-+-" & Format(itm_Sdisc_amt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
+                        If itm_Soffer_amt <> 0 Then Total_Return_Bills = Total_Return_Bills & vbCrLf & "Off Disc" & "-+-" & Format(itm_Soffer_amt, ModCommon_Variables.Format_AmtWithPaise).PadLeft(8)
 
                         ' bReturn sums only the basic amounts of return lines; their discounts are
                         ' listed but not added here.
@@ -884,9 +884,14 @@ Partial Public Class Cls_Print
                     da1 = Split(da(i), "-+-")
 
                     line_str = Trim(da1(0))
-                    itm_Srate = Trim(da1(1))
-                    Str2 = Trim(da1(2))
-                    itm_BasicAmt = Trim(da1(3))
+                    ' Discount and Off Disc records carry only a label and an amount.
+                    If UBound(da1) >= 3 Then
+                        itm_Srate = Trim(da1(1))
+                        Str2 = Trim(da1(2))
+                        itm_BasicAmt = Trim(da1(3))
+                    Else
+                        itm_BasicAmt = Trim(da1(UBound(da1)))
+                    End If
 
                     ' Return rows use a fixed 50/17/13/20 split and ignore the configured item
                     ' column positions.
@@ -894,13 +899,13 @@ Partial Public Class Cls_Print
                     LeftBoxArea2 = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, Page_Width * 0.17, Column_Line_Height)
                     RightBoxArea = New Rectangle(LeftBoxArea2.Left + LeftBoxArea2.Width, LeftBoxArea2.Top, Page_Width * 0.13, Column_Line_Height)
                     RightBoxArea1 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width * 0.2, Column_Line_Height)
-                    If Trim(line_str).ToUpper <> Trim("Discount").ToUpper Then
+                    If UBound(da1) >= 3 And Trim(line_str).ToUpper <> Trim("Discount").ToUpper Then
                         e.Graphics.DrawString(line_str, PrintFont_Line1, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                         e.Graphics.DrawString(Format(Val(itm_Srate), ModCommon_Variables.Format_AmtWithPaise), PrintFont_Line2, System.Drawing.Brushes.Black, LeftBoxArea2, strFormat1)
                         e.Graphics.DrawString(Str2, PrintFont_Line3, System.Drawing.Brushes.Black, RightBoxArea, strFormat1)
                         e.Graphics.DrawString(Format(Val(itm_BasicAmt), ModCommon_Variables.Format_AmtWithPaise), PrintFont_Line_Amt, System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
                     Else
-                        Str = "Discount"
+                        Str = line_str
                         e.Graphics.DrawString(Str, PrintFont_Line1, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                         e.Graphics.DrawString(Format(Val(itm_BasicAmt), ModCommon_Variables.Format_AmtWithPaise), PrintFont_Line_Amt, System.Drawing.Brushes.Black, RightBoxArea1, strFormat1)
                     End If
@@ -1122,11 +1127,14 @@ Partial Public Class Cls_Print
                 printFont = New Font(Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
 
+            Else
+                Column_Line_2 = Column_Line_2 + Column_Line_Height
             End If
 
             ' The net total box starts level with the qty block on the right 60% less a 5-unit
-            ' gap; at Page_Width 280 that is x 117, width 163. It is three rows high when a weight
-            ' is shown and two otherwise.
+            ' gap, or one row below the last total line when that block is left out; at
+            ' Page_Width 280 that is x 117, width 163. It is three rows high when a weight is
+            ' shown and two otherwise.
             If Sales_Print_Ini.Print_Tot_Weight And Tot_Weight <> 0 Then
                 PrintArea = New Rectangle(Page_Width - (Page_Width * 0.6) + 5, Column_Line_2, Page_Width * 0.6 - 5, Column_Line_Height * 3)
             Else
@@ -1320,6 +1328,7 @@ Partial Public Class Cls_Print
             ' lines each also need their print option and a non-blank value.
             If Dv_Cust.Count > 0 Then
                 Column_Line_2 = Column_Line_2 + Column_Line_Height
+                Str = ""
                 If Dv_Cust.Item(0)("Cust_Id").ToString <> String.Empty Then Str = "Cust ID : " & Mid(Dv_Cust.Item(0)("Cust_Id").ToString, 1, Page_Width)
                 PrintArea = New Rectangle(Column_Line_1, Column_Line_2, Page_Width, Column_Line_Height)
                 printFont = New Font(Font_Name, 8, FontStyle.Bold)
@@ -1481,7 +1490,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawRectangle(registrationPen1, PrintArea)
                 LeftBoxArea = New Rectangle(Column_Line_1, Column_Line_2, 40, Column_Line_Height)
                 RightBoxArea = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, (Page_Width - 40) * 0.7, Column_Line_Height)
-                LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - RightBoxArea.Width, Column_Line_Height)
+                LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - LeftBoxArea.Width - RightBoxArea.Width, Column_Line_Height)
                 Str = "Sno."
                 e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                 Str = "Customer Offer List"
@@ -1501,7 +1510,7 @@ Partial Public Class Cls_Print
 
                     LeftBoxArea = New Rectangle(Column_Line_1, Column_Line_2, 40, Column_Line_Height)
                     RightBoxArea = New Rectangle(LeftBoxArea.Left + LeftBoxArea.Width, LeftBoxArea.Top, (Page_Width - 40) * 0.7, Column_Line_Height)
-                    LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - RightBoxArea.Width, Column_Line_Height)
+                    LeftBoxArea2 = New Rectangle(RightBoxArea.Left + RightBoxArea.Width, RightBoxArea.Top, Page_Width - LeftBoxArea.Width - RightBoxArea.Width, Column_Line_Height)
 
                     e.Graphics.DrawString(line_str, printFont, System.Drawing.Brushes.Black, LeftBoxArea, strFormat)
                     e.Graphics.DrawString(Str2, printFont, System.Drawing.Brushes.Black, RightBoxArea, strFormat)
@@ -1671,8 +1680,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Str, printFont, System.Drawing.Brushes.Black, LeftBoxArea2, strFormat)
                     printFont = New Font(Font_Name, 8, FontStyle.Regular)
 
+                    Column_Line_2 = PrintArea.Top + PrintArea.Height
                 End If
-                Column_Line_2 = PrintArea.Top + PrintArea.Height
             End If
 
             If Total_Pass_Bills <> String.Empty Then
@@ -1883,7 +1892,9 @@ Partial Public Class Cls_Print
                 ' Delivery bills get "99" before the bill number, so bill 1234 encodes as 991234.
                 ' The text printed under the bars shows the same prefixed value.
                 If Prop_Print_Barcode_DeliveryBills Then _BarCode.Text = "99" & _BarCode.Text
-                e.Graphics.DrawImage(_BarCode.Image, PrintArea)
+                Using objBarImage As Image = _BarCode.Image
+                    e.Graphics.DrawImage(objBarImage, PrintArea)
+                End Using
 
                 PrintArea = New Rectangle(PrintArea.Left, PrintArea.Top + PrintArea.Height + 5, PrintArea.Width, Column_Line_Height)
                 Str = "* " & _BarCode.Text & " *"

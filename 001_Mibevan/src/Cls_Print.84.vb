@@ -600,7 +600,7 @@ Partial Public Class Cls_Print
                             If ItmLang <> "" Then
                                 ' F3 is still Verdana Regular here, so regional names print
                                 ' regular at Language_Font_Size.
-                                e.Graphics.DrawString(ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, F3.Style), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                                Draw_With_Temp_Font(e.Graphics, ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, F3.Style), Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             Else
                                 e.Graphics.DrawString(item_name, fntItem_Desc, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             End If
@@ -615,16 +615,16 @@ Partial Public Class Cls_Print
                         ElseIf Item_Free_Qty > 0 And Item_Qty = 0 Then
                             Value = Format(Item_Free_Qty, IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                             If ItmLang <> "" Then
-                                e.Graphics.DrawString(ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                                Draw_With_Temp_Font(e.Graphics, ItmLang, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             Else
-                                e.Graphics.DrawString(item_name, New Font(fntItem_Desc.Name, fntItem_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                                Draw_With_Temp_Font(e.Graphics, item_name, New Font(fntItem_Desc.Name, fntItem_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
                             End If
 
-                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New Font(fntItem_Rate.Name, fntItem_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Rate, Align_Format_Right)
-                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Item_Mrp, Format_AmtWithPaise), New Font(fntItem_Mrp.Name, fntItem_Mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Mrp, Align_Format_Right)
-                            e.Graphics.DrawString(Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
+                            If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New Font(fntItem_Rate.Name, fntItem_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Rate, Align_Format_Right)
+                            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Item_Mrp, Format_AmtWithPaise), New Font(fntItem_Mrp.Name, fntItem_Mrp.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Mrp, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
 
-                            e.Graphics.DrawString("Free", New Font(fntItem_Amt.Name, fntItem_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, "Free", New Font(fntItem_Amt.Name, fntItem_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
 
                         End If
 
@@ -641,8 +641,8 @@ Partial Public Class Cls_Print
                             Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Qty.Left, Rect_Dtl_Rate.Top, Rect_Dtl_Qty.Width, 15)
                             Rect_Dtl_Amt = New Rectangle(Rect_Dtl_Amt.Left, Rect_Dtl_Qty.Top, Rect_Dtl_Amt.Width, 15)
                             DataStr = "Free Qty"
-                            e.Graphics.DrawString(DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
-                            e.Graphics.DrawString(Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                            Draw_With_Temp_Font(e.Graphics, Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
                         End If
 
                         If Item_Disc_Amt <> 0 Then
@@ -698,8 +698,8 @@ Partial Public Class Cls_Print
                             Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Qty.Left, Rect_Dtl_Rate.Top, Rect_Dtl_Qty.Width, 15)
                             Rect_Dtl_Amt = New Rectangle(Rect_Dtl_Amt.Left, Rect_Dtl_Qty.Top, Rect_Dtl_Amt.Width, 15)
                             DataStr = "Delivered"
-                            e.Graphics.DrawString(DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
-                            e.Graphics.DrawString(Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
+                            Draw_With_Temp_Font(e.Graphics, DataStr, New Font(fntItem_Desc.Name, fntItem_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Desc, Align_Format)
+                            Draw_With_Temp_Font(e.Graphics, Value, New Font(fntItem_Qty.Name, fntItem_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
                             ' The delivered quantity is cleared once it prints inline, so the
                             ' check below only collects it for the Home Delivery section when no
                             ' delivery prefix is set. A delivered quantity therefore appears
@@ -716,17 +716,14 @@ Partial Public Class Cls_Print
                             ' same token later. A name or offer text that contains "-+-" would
                             ' shift the fields. Names are cut to 18 characters and padded so the
                             ' columns stay fixed.
-                            Deliv_Bill_Dtl = Deliv_Bill_Dtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Value, 7)
+                            Deliv_Bill_Dtl = Deliv_Bill_Dtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Value, 7)
                         End If
 
                         If bil_Customer_Offer <> String.Empty Then
                             If customeroffdtl <> String.Empty Then customeroffdtl = customeroffdtl & vbCrLf
-                            ' At this point Value holds the last quantity text formatted for this
-                            ' row. That is the paid quantity, the free quantity when a free line
-                            ' printed, or the prefixed delivery text when the Delivered line
-                            ' printed. P_Count becomes the Sno column of the Customer Offers
-                            ' section.
-                            customeroffdtl = customeroffdtl & LSet(P_Count, 5) & "-+-" & Mid(bil_Customer_Offer, 1, 20) & "-+-" & RSet(Value, 7)
+                            ' The quantity field is the billed quantity. P_Count becomes the Sno
+                            ' column of the Customer Offers section.
+                            customeroffdtl = customeroffdtl & LSet(P_Count, 5) & "-+-" & Mid(bil_Customer_Offer, 1, 20) & "-+-" & RSet(Format(Item_Qty, IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal))), 7)
                         End If
 
                         ' A row goes to the Pass Item list when the item is flagged for reminders
@@ -735,7 +732,7 @@ Partial Public Class Cls_Print
                         If IsRemind > 0 And RemindQty < Item_Qty Then
                             Value = Format(Val(Item_Qty), IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                             If PendOffdtl <> String.Empty Then PendOffdtl = PendOffdtl & vbCrLf
-                            PendOffdtl = PendOffdtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Value, 7) & "-+-" & RSet(Format(Item_Net_Amt, Format_AmtWithPaise), 7)
+                            PendOffdtl = PendOffdtl & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Value, 7) & "-+-" & Format(Item_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                             ' PendingTotalAmt keeps the running sum of the listed net amounts.
                             ' For example, 10.40 then 5.30 prints as 15.70.
                             PendingTotalAmt = Val(PendingTotalAmt) + Val(Item_Net_Amt)
@@ -743,14 +740,14 @@ Partial Public Class Cls_Print
                     Else
                         Value = Format(Item_Qty, IIf(ItmDecimal = 0, "#0", "#0." & New String("0", ItmDecimal)))
                         If Item_List_Total <> String.Empty Then Item_List_Total = Item_List_Total & vbCrLf
-                        Item_List_Total = Item_List_Total & LSet(Mid(item_name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Value, 7) & "-+-" & RSet(Format(Item_Basic_Amt, Format_AmtWithPaise), 8)
+                        Item_List_Total = Item_List_Total & LSet(Mid(item_name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Value, 7) & "-+-" & Format(Item_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
                         If Item_Disc_Amt <> 0 Then
                             ' The "0" placeholders keep four fields per line, so the split below
                             ' can always read indexes 0 to 3.
-                            Item_List_Total = Item_List_Total & vbCrLf & "Discount-+-0-+-0-+-" & RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                            Item_List_Total = Item_List_Total & vbCrLf & "Discount-+-0-+-0-+-" & Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         If Item_Disc2_Amt <> 0 Then
-                            Item_List_Total = Item_List_Total & vbCrLf & "Off Disc-+-0-+-0-+-" & RSet(Format(Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                            Item_List_Total = Item_List_Total & vbCrLf & "Off Disc-+-0-+-0-+-" & Format(Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                         End If
                         ' Rows with neither a paid nor a free quantity greater than zero are
                         ' treated as returns. Their basic amounts add into Total_Return_Amt, and
@@ -797,15 +794,14 @@ Partial Public Class Cls_Print
                     Rect_Dtl_Rate = New Rectangle(Rect_Dtl_Desc.Left + Rect_Dtl_Desc.Width, Rect_Dtl_Desc.Top, Available_Width * 0.17, Print_Line_Default_Height)
                     Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width * 0.13, Print_Line_Default_Height)
                     Rect_Dtl_Amt = New Rectangle(Rect_Dtl_Qty.Left + Rect_Dtl_Qty.Width, Rect_Dtl_Qty.Top, Available_Width * 0.2, Print_Line_Default_Height)
-                    ' Only lines named "Discount" get the amount-only layout. "Off Disc" lines
-                    ' print through the item layout with a rate and quantity of 0.
-                    If Trim(item_name).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Lines named "Discount" or "Off Disc" get the amount-only layout.
+                    If Trim(item_name).ToUpper <> Trim("Discount").ToUpper And Trim(item_name).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(item_name, fntItem_Desc, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                         e.Graphics.DrawString(Format(Val(Item_Rate), Format_AmtWithPaise), fntItem_Rate, Brushes.Black, Rect_Dtl_Rate, Align_Format_Right)
                         e.Graphics.DrawString(Value, fntItem_Qty, Brushes.Black, Rect_Dtl_Qty, Align_Format_Right)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), fntItem_Amt, Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
                     Else
-                        DataStr = "Discount"
+                        DataStr = item_name
                         e.Graphics.DrawString(DataStr, fntItem_Desc, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                         e.Graphics.DrawString(Format(Val(Item_Basic_Amt), Format_AmtWithPaise), fntItem_Amt, Brushes.Black, Rect_Dtl_Amt, Align_Format_Right)
                     End If
@@ -998,10 +994,13 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(DataStr, F3, Brushes.Black, Rect_Dtl_Desc, Align_Format)
 
 
+            Else
+                PrintY_Start = PrintY_Start + Print_Line_Default_Height
             End If
 
             ' The net Total box takes the right 60%, starting 5 pixels past the 40% mark so it
-            ' does not touch the Qty box. It shares that box's top and two-line height.
+            ' does not touch the Qty box. It shares that box's top and two-line height, or
+            ' starts one row below the last total line when that box is left out.
             Rect = New Rectangle(Available_Width - (Available_Width * 0.6) + 5, PrintY_Start, (Available_Width * 0.6) - 5, Print_Line_Default_Height * 2)
             P.Color = Color.Gray
             P.DashStyle = Drawing2D.DashStyle.Solid
@@ -1379,7 +1378,7 @@ Partial Public Class Cls_Print
 
                 Rect_Dtl_Desc = New Rectangle(PrintY_Pos, PrintY_Start, 40, Print_Line_Default_Height)
                 Rect_Dtl_Rate = New Rectangle(Rect_Dtl_Desc.Left + Rect_Dtl_Desc.Width, Rect_Dtl_Desc.Top, (Available_Width - 40) * 0.7, Print_Line_Default_Height)
-                Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
+                Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Desc.Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
                 DataStr = "Sno."
                 e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                 DataStr = "Customer Offer List"
@@ -1399,7 +1398,7 @@ Partial Public Class Cls_Print
                     DataStr = Trim(BilItmList(2))
                     Rect_Dtl_Desc = New Rectangle(PrintY_Pos, PrintY_Start, 40, Print_Line_Default_Height)
                     Rect_Dtl_Rate = New Rectangle(Rect_Dtl_Desc.Left + Rect_Dtl_Desc.Width, Rect_Dtl_Desc.Top, (Available_Width - 40) * 0.7, Print_Line_Default_Height)
-                    Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
+                    Rect_Dtl_Qty = New Rectangle(Rect_Dtl_Rate.Left + Rect_Dtl_Rate.Width, Rect_Dtl_Rate.Top, Available_Width - Rect_Dtl_Desc.Width - Rect_Dtl_Rate.Width, Print_Line_Default_Height)
                     e.Graphics.DrawString(item_name, F1, Brushes.Black, Rect_Dtl_Desc, Align_Format)
                     e.Graphics.DrawString(Value, F1, Brushes.Black, Rect_Dtl_Rate, Align_Format)
                     e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect_Dtl_Qty, Align_Format)
@@ -1550,8 +1549,8 @@ Partial Public Class Cls_Print
                     F1 = New Font(Dtl_Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(DataStr, F1, Brushes.Black, Rect_Dtl_Rate, Align_Format)
                     F1 = New Font(Dtl_Font_Name, 8, FontStyle.Regular)
+                    PrintY_Start = Rect_Inner_Box.Top + Rect_Inner_Box.Height
                 End If
-                PrintY_Start = Rect_Inner_Box.Top + Rect_Inner_Box.Height
             End If
 
             '--pass Item 
@@ -1766,7 +1765,9 @@ Partial Public Class Cls_Print
                     ' barcode shows it too.
                     C1barcode.Text = "99" + C1barcode.Text
                 End If
-                e.Graphics.DrawImage(C1barcode.Image, Rect)
+                Using Barcode_Image As Image = C1barcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, Rect)
+                End Using
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, Print_Line_Default_Height)
                 DataStr = "* " & C1barcode.Text & " *"

@@ -22,6 +22,7 @@ Partial Public Class Cls_Print
         Dim Str_Itm_Code As Long
         Dim Str_Item_ID As String
         Dim Str_Item_Nickname As String
+        Dim Str_Itm_Name_Rec As String
         Dim Int_Line_Count As Integer
         Dim Str_Itm_Name As String
         Dim Num_MRP As Double
@@ -522,14 +523,15 @@ Partial Public Class Cls_Print
                     ' The regional name uses the language font size from the ini and the style of
                     ' the current Str_Font.
                     If Str_Item_Nickname <> "" Then
-                        e.Graphics.DrawString(Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_ItemName, strformatLeft)
+                        Draw_With_Temp_Font(e.Graphics, Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_ItemName, strformatLeft)
                     Else
                         e.Graphics.DrawString(Str_Itm_Name, Font_Desc, Brushes.Black, Rect_ItemName, strformatLeft)
                     End If
                     ' The name and nickname are cleared once the full-width name line is drawn.
                     ' Every later use of Str_Itm_Name in this pass of the loop therefore sees an
-                    ' empty string: the description cell in the figures row, the delivered list
-                    ' record and the pass item record.
+                    ' empty string: the description cell in the figures row. The delivered list
+                    ' record and the pass item record use the copy in Str_Itm_Name_Rec.
+                    Str_Itm_Name_Rec = Str_Itm_Name
                     Str_Item_Nickname = ""
                     Str_Itm_Name = ""
                     Y = Y + lineheight
@@ -633,7 +635,7 @@ Partial Public Class Cls_Print
 
                     If Num_Qty > 0 Then
                         If Str_Item_Nickname <> "" Then
-                            e.Graphics.DrawString(Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_Line_Left, strformatLeft)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Str_Font.Style), Brushes.Black, Rect_Line_Left, strformatLeft)
                         Else
                             e.Graphics.DrawString(Str_Itm_Name, Font_Desc, Brushes.Black, Rect_Line_Left, strformatLeft)
                         End If
@@ -648,15 +650,15 @@ Partial Public Class Cls_Print
 
                         Str_Qty = Format(Num_FreeQty, IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize)))
                         If Str_Item_Nickname <> "" Then
-                            e.Graphics.DrawString(Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item_Nickname, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
                         Else
-                            e.Graphics.DrawString(Str_Itm_Name, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                            Draw_With_Temp_Font(e.Graphics, Str_Itm_Name, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
                         End If
-                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Num_Rate, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Mid, strformatRight)
-                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString(Format(Num_MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Right, strformatRight)
-                        e.Graphics.DrawString(Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
+                        If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Num_Rate, Format_AmtWithPaise), New Font(Font_Rate.Name, Font_Rate.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Mid, strformatRight)
+                        If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then Draw_With_Temp_Font(e.Graphics, Format(Num_MRP, Format_AmtWithPaise), New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Right, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
 
-                        e.Graphics.DrawString("Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_CompName, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Font_Amt.Name, Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, Rect_CompName, strformatRight)
                     End If
 
                     ' A line with both a sold and a free quantity gets an extra Free Qty row. Its
@@ -670,8 +672,8 @@ Partial Public Class Cls_Print
                         Rect_Line = New Rectangle(Rect_Line.Left, Rect_Line_Mid.Top, Rect_Line.Width, 15)
                         Rect_CompName = New Rectangle(Rect_CompName.Left, Rect_Line.Top, Rect_CompName.Width, 15)
                         Str_PrnString = "Free Qty"
-                        e.Graphics.DrawString(Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
-                        e.Graphics.DrawString(Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                        Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
                     End If
 
                     ' The discount row prints only when Print_ItemDiscount is on, but the discount
@@ -741,8 +743,8 @@ Partial Public Class Cls_Print
                         Rect_Line = New Rectangle(Rect_Line.Left, Rect_Line_Mid.Top, Rect_Line.Width, 15)
                         Rect_CompName = New Rectangle(Rect_CompName.Left, Rect_Line.Top, Rect_CompName.Width, 15)
                         Str_PrnString = "Delivered"
-                        e.Graphics.DrawString(Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
-                        e.Graphics.DrawString(Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
+                        Draw_With_Temp_Font(e.Graphics, Str_PrnString, New Font(Font_Desc.Name, Font_Desc.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line_Left, strformatLeft)
+                        Draw_With_Temp_Font(e.Graphics, Str_Qty, New Font(Font_Qty.Name, Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Line, strformatRight)
                         Num_Val_Deliv = 0
                     End If
 
@@ -752,18 +754,15 @@ Partial Public Class Cls_Print
                         ' separator, so no field may contain it.
                         Str_Qty = Format(Val(Num_Val_Deliv), IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize)))
                         If Str_DeliveredItems <> String.Empty Then Str_DeliveredItems = Str_DeliveredItems & vbCrLf
-                        Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name, 1, 18), 18) & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Str_Qty, 7)
+                        Str_DeliveredItems = Str_DeliveredItems & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & Format(Num_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Str_Qty, 7)
                     End If
 
-                    ' Str_Qty here holds whatever was formatted last in this pass of the loop: the
-                    ' sold quantity, the free quantity, or the delivered text with its prefix.
-                    ' Moving this block up or down changes what the BillQty column of the offer
-                    ' list shows.
+                    ' The BillQty column of the offer list takes the sold quantity.
                     If Str_CustOfferRemindString <> String.Empty Then
                         If Str_LineString1 <> String.Empty Then Str_LineString1 = Str_LineString1 & vbCrLf
                         Str_LineString1 = Str_LineString1 _
                              & LSet(Int_Line_Count, 5) _
-                             & "-+-" & Mid(Str_CustOfferRemindString, 1, 20) & "-+-" & RSet(Str_Qty, 7)
+                             & "-+-" & Mid(Str_CustOfferRemindString, 1, 20) & "-+-" & RSet(Format(Num_Qty, IIf(Int_PackSize = 0, "#0", "#0." & New String("0", Int_PackSize))), 7)
                     End If
 
                     ' Reminder items are listed only when the sold quantity is greater than
@@ -773,7 +772,7 @@ Partial Public Class Cls_Print
                         If Str_RemindString1 <> String.Empty Then Str_RemindString1 = Str_RemindString1 & vbCrLf
 
                         Str_RemindString1 = Str_RemindString1 _
-                             & LSet(Mid(Str_Itm_Name, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & RSet(Format(Num_NetAmt, Format_AmtWithPaise), 7)
+                             & LSet(Mid(Str_Itm_Name_Rec, 1, 18), 18) & "-+-" & RSet(Str_Qty, 7) & "-+-" & Format(Num_NetAmt, Format_AmtWithPaise).PadLeft(7)
 
                         ' Int_Cur_Amt_Loyalty keeps the running sum of the listed net amounts.
                         ' For example 0 + 12.50 gives 12.50, and 12.50 + 10.75 then gives 23.25.
@@ -790,17 +789,17 @@ Partial Public Class Cls_Print
                     If Str_LineString <> String.Empty Then Str_LineString = Str_LineString & vbCrLf
                     Str_LineString = Str_LineString _
                                       & LSet(Mid(Str_Itm_Name, 1, 18), 18) _
-                                      & "-+-" & RSet(Format(Num_Rate, Format_AmtWithPaise), 7) _
+                                      & "-+-" & Format(Num_Rate, Format_AmtWithPaise).PadLeft(7) _
                                       & "-+-" & RSet(Str_Qty, 7) _
-                                      & "-+-" & RSet(Format(Num_BasicAmt, Format_AmtWithPaise), 8)
+                                      & "-+-" & Format(Num_BasicAmt, Format_AmtWithPaise).PadLeft(8)
                     If Num_ItemDiscAmount <> 0 Then
                         Str_LineString = Str_LineString & vbCrLf _
-                                         & "Discount" & "-+-" & RSet(Format(Num_ItemDiscAmount, Format_AmtWithPaise), 8)
+                                         & "Discount" & "-+-" & Format(Num_ItemDiscAmount, Format_AmtWithPaise).PadLeft(8)
                     End If
 
                     If Num_ItemDisc2Amount <> 0 Then
                         Str_LineString = Str_LineString & vbCrLf _
-                                         & "Off Disc" & "-+-" & RSet(Format(Num_ItemDisc2Amount, Format_AmtWithPaise), 8)
+                                         & "Off Disc" & "-+-" & Format(Num_ItemDisc2Amount, Format_AmtWithPaise).PadLeft(8)
                     End If
                     ' Only the return line's amount goes into the return total; its discounts are
                     ' listed but not added.
@@ -1065,12 +1064,13 @@ Partial Public Class Cls_Print
                 Rect_Line_Left = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, pageWidth * 0.4 * 0.4, lineheight)
                 Str_Font = New Font(Str_Font_Name, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Left, strformatLeft)
+                Y = Rect_Line_Left.Top + Rect_Line_Left.Height
+            Else
+                Y = Y + lineheight
             End If
 
-            ' Y resumes from Rect_Line_Left. That is the last row of the quantity block only when
-            ' that block ran; when the total quantity is 0 it is whatever rectangle was last
-            ' assigned to Rect_Line_Left earlier.
-            Y = Rect_Line_Left.Top + Rect_Line_Left.Height
+            ' Y is now below the quantity block, or one row below the last total line when the
+            ' total quantity is 0.
             ' The net total box is three rows tall when a weight is printed and two otherwise. It
             ' starts 5 px in from the left.
             If Sales_Print_Ini.Print_Tot_Weight And Not Num_TotalWeight = 0 Then
@@ -1259,6 +1259,7 @@ Partial Public Class Cls_Print
             '----------------- Print Cust Address
             If Dv_Cust.Count > 0 Then
                 Y = Y + lineheight
+                Str_PrnString = ""
                 If Dv_Cust(0)("Cust_Id").ToString <> String.Empty Then
                     ' pageWidth is a pixel width used here as a character count, so the text is
                     ' hardly ever shortened; the rectangle limits what shows.
@@ -1419,7 +1420,7 @@ Partial Public Class Cls_Print
                 ' The offer table gives the serial number 40 px, the offer text 70% of the
                 ' remaining width, and the quantity the space after that.
                 Rect_Line = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, (pageWidth - 40) * 0.7, lineheight)
-                Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line.Width, lineheight)
+                Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line_Left.Width - Rect_Line.Width, lineheight)
                 Str_PrnString = "Sno."
                 e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Left, strformatLeft)
 
@@ -1442,7 +1443,7 @@ Partial Public Class Cls_Print
                     Str_PrnString = Trim(arrLine2(2))
                     Rect_Line_Left = New Rectangle(X, Y, 40, lineheight)
                     Rect_Line = New Rectangle(Rect_Line_Left.Left + Rect_Line_Left.Width, Rect_Line_Left.Top, (pageWidth - 40) * 0.7, lineheight)
-                    Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line.Width, lineheight)
+                    Rect_Line_Mid = New Rectangle(Rect_Line.Left + Rect_Line.Width, Rect_Line.Top, pageWidth - Rect_Line_Left.Width - Rect_Line.Width, lineheight)
                     e.Graphics.DrawString(Str_Itm_Name, Str_Font, Brushes.Black, Rect_Line_Left, strformatLeft)
                     e.Graphics.DrawString(Str_Qty, Str_Font, Brushes.Black, Rect_Line, strformatLeft)
                     e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Mid, strformatLeft)
@@ -1610,10 +1611,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(Str_PrnString, Str_Font, Brushes.Black, Rect_Line_Mid, strformatLeft)
 
                     Str_Font = New Font(Str_Font_Name, 8, FontStyle.Regular)
+                    Y = Rect.Top + Rect.Height
                 End If
-                ' Also runs when the note text is empty, moving Y to the bottom of whichever
-                ' rectangle was set last.
-                Y = Rect.Top + Rect.Height
             End If
 
             ' Pass Item List: reminder items with their quantity and net amount, followed by the
@@ -1883,7 +1882,9 @@ Partial Public Class Cls_Print
                 ' With delivery-bill barcodes on, "99" is put in front of the bill number, and the
                 ' same prefixed text prints below the bars between asterisks.
                 If Prop_Print_Barcode_DeliveryBills Then BarCodePrint.Text = "99" & BarCodePrint.Text
-                e.Graphics.DrawImage(BarCodePrint.Image, Rect)
+                Using Barcode_Image As Image = BarCodePrint.Image
+                    e.Graphics.DrawImage(Barcode_Image, Rect)
+                End Using
 
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, lineheight)
                 Str_PrnString = "* " & BarCodePrint.Text & " *"

@@ -551,7 +551,7 @@ Partial Public Class Cls_Print
                         If ShortName <> "" Then
                             ' The regional short name uses Prop_Regional_Langauge as the font
                             ' family at Language_Font_Size, not the description column font.
-                            e.Graphics.DrawString(ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, itemfont.Style), Brushes.Black, Rect_Amt10, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, itemfont.Style), Brushes.Black, Rect_Amt10, StrFormat)
                         Else
                             e.Graphics.DrawString(ItemName, Rect_Amt10_tmp, Brushes.Black, Rect_Amt10, StrFormat)
                         End If
@@ -572,20 +572,20 @@ Partial Public Class Cls_Print
                         Qty = Format(FreeQty, IIf(item_decimal = 0, "#0", "#0." & New String("0", item_decimal)))
 
                         If ShortName <> "" Then
-                            e.Graphics.DrawString(ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ShortName, New Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
                         Else
-                            e.Graphics.DrawString(ItemName, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                            Draw_With_Temp_Font(e.Graphics, ItemName, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(SellingRate, Format_AmtWithPaise), New Drawing.Font(rect_rate_tmp.Name, rect_rate_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Format(SellingRate, Format_AmtWithPaise), New Drawing.Font(rect_rate_tmp.Name, rect_rate_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Rate, StrFormatRight)
                         End If
 
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(MrpRate, Format_AmtWithPaise), New Drawing.Font(rect_mrp_tmp.Name, rect_mrp_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, StrFormatRight)
+                            Draw_With_Temp_Font(e.Graphics, Format(MrpRate, Format_AmtWithPaise), New Drawing.Font(rect_mrp_tmp.Name, rect_mrp_tmp.Size, FontStyle.Bold), Brushes.Black, Rect_Mrp, StrFormatRight)
                         End If
 
-                        e.Graphics.DrawString(Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
-                        e.Graphics.DrawString("Free", New Drawing.Font(rect_amt_tmp.Name, rect_amt_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Drawing.Font(rect_amt_tmp.Name, rect_amt_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt, StrFormatRight)
                     End If
 
                     ' When a row has both sold and free quantities, the free quantity goes on
@@ -601,8 +601,8 @@ Partial Public Class Cls_Print
                         REct_Qty = New Rectangle(REct_Qty.Left, Rect_Rate.Top, REct_Qty.Width, 15)
                         Rect_Amt = New Rectangle(Rect_Amt.Left, REct_Qty.Top, Rect_Amt.Width, 15)
                         PrintText = "Free Qty"
-                        e.Graphics.DrawString(PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
-                        e.Graphics.DrawString(Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
 
                     End If
 
@@ -669,8 +669,8 @@ Partial Public Class Cls_Print
                         REct_Qty = New Rectangle(REct_Qty.Left, Rect_Rate.Top, REct_Qty.Width, 15)
                         Rect_Amt = New Rectangle(Rect_Amt.Left, REct_Qty.Top, Rect_Amt.Width, 15)
                         PrintText = "Delivered"
-                        e.Graphics.DrawString(PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
-                        e.Graphics.DrawString(Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
+                        Draw_With_Temp_Font(e.Graphics, PrintText, New Drawing.Font(Rect_Amt10_tmp.Name, Rect_Amt10_tmp.Size + 1, FontStyle.Bold), Brushes.Black, Rect_Amt10, StrFormat)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New Drawing.Font(rect_qty_tmp.Name, rect_qty_tmp.Size + 1, FontStyle.Bold), Brushes.Black, REct_Qty, StrFormatRight)
                         DeliveredQty = 0
                     End If
 
@@ -681,17 +681,14 @@ Partial Public Class Cls_Print
                         ' rows, then split apart again in the Home Delivery section. Neither
                         ' marker may appear in the name or in the formatted values. The name
                         ' is cut to 18 characters, and RSet keeps only the leftmost 7
-                        ' characters of a longer value.
+                        ' characters of a longer quantity.
                         Home_Delivery_Bill_Print = Home_Delivery_Bill_Print &
                     LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
-                           RSet(Format(SellingRate, Format_AmtWithPaise), 7) & "-+-" &
+                           Format(SellingRate, Format_AmtWithPaise).PadLeft(7) & "-+-" &
                     RSet(Qty, 7)
                     End If
 
-                    ' Qty here holds whatever was formatted last for this row. That is the
-                    ' sold quantity, or the free quantity when FreeQty > 0, or the delivered
-                    ' quantity (with the prefix when one is set) when a delivery line was
-                    ' built above. The offer list prints this value as BillQty.
+                    ' The offer list prints the sold quantity as BillQty.
                     If offer_text <> String.Empty Then
                         If Offer_Text_Bills <> String.Empty Then Offer_Text_Bills = Offer_Text_Bills & vbCrLf
                         ' LSet pads the serial to 5 characters, and the offer text is cut to
@@ -699,7 +696,7 @@ Partial Public Class Cls_Print
                         Offer_Text_Bills = Offer_Text_Bills &
                     LSet(LineItemCount, 5) & "-+-" &
                             Mid(offer_text, 1, 20) & "-+-" &
-                                   RSet(Qty, 7)
+                                   RSet(Format(ItemQty, IIf(item_decimal = 0, "#0", "#0." & New String("0", item_decimal))), 7)
                     End If
 
                     ' An item goes on the pass list when it has the reminder flag and the sold
@@ -711,7 +708,7 @@ Partial Public Class Cls_Print
                         Pass_Text_Bills = Pass_Text_Bills &
                         LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
                          RSet(Qty, 7) & "-+-" &
-                                                RSet(Format(ItemAmount, Format_AmtWithPaise), 7)
+                                                Format(ItemAmount, Format_AmtWithPaise).PadLeft(7)
                         ' Item_Pass_Qty keeps the running sum of the listed amounts. Example:
                         ' 0 + 10.50 then + 20.50 gives 31.00. The result is printed as the pass
                         ' list total.
@@ -726,14 +723,13 @@ Partial Public Class Cls_Print
                     ' qty and amount. Each discount on the row is appended as its own record
                     ' with a 0 rate and 0 qty.
                     Text1 = Text1 & LSet(Mid(ItemName, 1, 18), 18) & "-+-" &
-                                RSet(Format(SellingRate, Format_AmtWithPaise), 7) & "-+-" &
+                                Format(SellingRate, Format_AmtWithPaise).PadLeft(7) & "-+-" &
                                 RSet(Qty, 7) & "-+-" &
-                    RSet(Format(BasicAmount, Format_AmtWithPaise), 8)
-                    ' The return section gives the discount layout only to records named
-                    ' "Discount". "Off Disc" records go through the item branch there and
-                    ' print with rate 0.00 and qty 0.
-                    If Not DiscAmt1 = 0 Then Text1 = Text1 & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(DiscAmt1, Format_AmtWithPaise), 8)
-                    If Not Off_DiscAmt = 0 Then Text1 = Text1 & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(Off_DiscAmt, Format_AmtWithPaise), 8)
+                    Format(BasicAmount, Format_AmtWithPaise).PadLeft(8)
+                    ' The return section gives the discount layout to records named
+                    ' "Discount" and "Off Disc".
+                    If Not DiscAmt1 = 0 Then Text1 = Text1 & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(DiscAmt1, Format_AmtWithPaise).PadLeft(8)
+                    If Not Off_DiscAmt = 0 Then Text1 = Text1 & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Off_DiscAmt, Format_AmtWithPaise).PadLeft(8)
                     ' SalesAmt is the sum of the return-row amounts. It decides whether the
                     ' return section prints and how the sale figure there is derived.
                     SalesAmt += BasicAmount
@@ -780,13 +776,13 @@ Partial Public Class Cls_Print
                     REct_Qty = New Rectangle(Rect_Rate.Left + Rect_Rate.Width, Rect_Rate.Top, Paper_Width * 0.13, LineSpace)
                     Rect_Amt = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width * 0.2, LineSpace)
 
-                    If Not Trim(ItemName).ToUpper = Trim("Discount").ToUpper Then
+                    If Not Trim(ItemName).ToUpper = Trim("Discount").ToUpper And Not Trim(ItemName).ToUpper = Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(ItemName, Rect_Amt10_tmp, Brushes.Black, Rect_Amt10, StrFormat)
                         e.Graphics.DrawString(Format(Val(SellingRate), Format_AmtWithPaise), rect_rate_tmp, Brushes.Black, Rect_Rate, StrFormatRight)
                         e.Graphics.DrawString(Qty, rect_qty_tmp, Brushes.Black, REct_Qty, StrFormatRight)
                         e.Graphics.DrawString(Format(Val(BasicAmount), Format_AmtWithPaise), rect_amt_tmp, Brushes.Black, Rect_Amt, StrFormatRight)
                     Else
-                        PrintText = "Discount"
+                        PrintText = ItemName
                         e.Graphics.DrawString(PrintText, Rect_Amt10_tmp, Brushes.Black, Rect_Amt10, StrFormat)
                         e.Graphics.DrawString(Format(Val(BasicAmount), Format_AmtWithPaise), rect_amt_tmp, Brushes.Black, Rect_Amt, StrFormatRight)
                     End If
@@ -968,8 +964,9 @@ Partial Public Class Cls_Print
             End If
 
             ' The quantity box is skipped when the bill total quantity is zero, and the net
-            ' total box then starts at the same Top. The Qty label and value follow
-            ' Print_Tot_Qty, but the box and the item count print whenever this block runs.
+            ' total box then starts one line below the last total line. The Qty label and
+            ' value follow Print_Tot_Qty, but the box and the item count print whenever this
+            ' block runs.
             If Not QtyAmt = 0 Then
 
                 Top = Top + LineSpace
@@ -995,6 +992,8 @@ Partial Public Class Cls_Print
                 itemfont = New Font("Times New Roman", 10, FontStyle.Bold)
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Amt10, StrFormat)
 
+            Else
+                Top = Top + LineSpace
             End If
 
             ' The net total box takes the right 60% less a 5-unit gap, two lines tall, beside
@@ -1366,7 +1365,7 @@ Partial Public Class Cls_Print
                 ' The columns are 40 units for the serial, 70% of the rest for the offer text,
                 ' then the quantity.
                 REct_Qty = New Rectangle(Rect_Amt10.Left + Rect_Amt10.Width, Rect_Amt10.Top, (Paper_Width - 40) * 0.7, LineSpace)
-                Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - REct_Qty.Width, LineSpace)
+                Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - Rect_Amt10.Width - REct_Qty.Width, LineSpace)
                 PrintText = "Sno."
                 e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Amt10, StrFormat)
                 PrintText = "Customer Offer List"
@@ -1388,7 +1387,7 @@ Partial Public Class Cls_Print
                     PrintText = Trim(ShowText(2))
                     Rect_Amt10 = New Rectangle(Left, Top, 40, LineSpace)
                     REct_Qty = New Rectangle(Rect_Amt10.Left + Rect_Amt10.Width, Rect_Amt10.Top, (Paper_Width - 40) * 0.7, LineSpace)
-                    Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - REct_Qty.Width, LineSpace)
+                    Rect_Rate = New Rectangle(REct_Qty.Left + REct_Qty.Width, REct_Qty.Top, Paper_Width - Rect_Amt10.Width - REct_Qty.Width, LineSpace)
                     e.Graphics.DrawString(ItemName, itemfont, Brushes.Black, Rect_Amt10, StrFormat)
                     e.Graphics.DrawString(Qty, itemfont, Brushes.Black, REct_Qty, StrFormat)
                     e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Rate, StrFormat)
@@ -1542,9 +1541,8 @@ Partial Public Class Cls_Print
                     e.Graphics.DrawString(PrintText, itemfont, Brushes.Black, Rect_Rate, StrFormat)
                     itemfont = New Font("Times New Roman", 8, FontStyle.Regular)
 
+                    Top = Rect.Top + Rect.Height
                 End If
-
-                Top = Rect.Top + Rect.Height
 
             End If
 
@@ -1763,7 +1761,9 @@ Partial Public Class Cls_Print
                 ' Delivery-bill barcodes get "99" in front of the bill number, and the
                 ' readable line shows the prefixed text.
                 If Prop_Print_Barcode_DeliveryBills Then Barcode.Text = "99" & Barcode.Text
-                e.Graphics.DrawImage(Barcode.Image, Rect)
+                Using Barcode_Image As Image = Barcode.Image
+                    e.Graphics.DrawImage(Barcode_Image, Rect)
+                End Using
                 Rect = New Rectangle(Rect.Left, Rect.Top + Rect.Height + 5, Rect.Width, LineSpace)
                 PrintText = "* " & Barcode.Text & " *"
                 Barcode.Dispose()

@@ -24,6 +24,7 @@ Partial Public Class Cls_Print
         Dim Str_Mtr As String
         Dim Item_Id As String
         Dim Str_Item_Name As String
+        Dim Str_Item_Name_Rec As String
         Dim Int_Companycode As Long
         Dim Str_Lang_Name As String
         Dim Item_Rate As Double
@@ -458,10 +459,9 @@ Partial Public Class Cls_Print
                 Str_Offer_Print = Trim(Dv_Dtl(rowCnt).Item("Bill_Cust_Offer").ToString & "")            'added for customer_offers
 
                 ' The row's batch leads to its variant, whose Var_ID is used as the printed id.
-                ' The batch code must exist in Dv_Batch, because the second lookup indexes
-                ' Dv_Batch with the first result.
+                ' A batch missing from Dv_Batch leaves the variant unfound.
                 RW_Item = Dv_Batch.Find(Val(Dv_Dtl(rowCnt).Item("Bill_Batch_Code").ToString & ""))
-                RW_Item = Dv_Variant.Find(Val(Dv_Batch(RW_Item).Item("Batch_Variant_Code").ToString & ""))
+                If RW_Item >= 0 Then RW_Item = Dv_Variant.Find(Val(Dv_Batch(RW_Item).Item("Batch_Variant_Code").ToString & ""))
                 Dim SelectedBarcode As String = ""
 
                 ' A variant id, when found, replaces the item id shown under the name at 465.
@@ -470,7 +470,7 @@ Partial Public Class Cls_Print
                 RW_Item = Dv_Item.Find(Int_Companycode)
                 ' Decimals and reminder values are reset so an item missing from Dv_Item shows
                 ' whole numbers and never enters the pass list.
-                Int_Decimal = 0 : int_remind = 0 : int_remph = 0 : Str_Lang_Name = String.Empty
+                Int_Decimal = 0 : int_remind = 0 : int_remph = 0 : Str_Lang_Name = String.Empty : Item_Id = String.Empty
                 If RW_Item >= 0 Then
                     Int_Decimal = Val(Dv_Item(RW_Item).Item("item_decimal").ToString & "")
                     int_remind = Val(Dv_Item(RW_Item).Item("item_is_remind").ToString & "")
@@ -545,7 +545,7 @@ Partial Public Class Cls_Print
                     Dim Rect_Item_Name As New Rectangle(Print_Left_Margin, Print_Height, Print_width, Print_Gap)
 
                     If Str_Lang_Name <> "" Then
-                        e.Graphics.DrawString(Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Item_Name, MyFormatStrName)
+                        Draw_With_Temp_Font(e.Graphics, Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Item_Name, MyFormatStrName)
                     Else
                         e.Graphics.DrawString(Str_Item_Name, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Item_Name, MyFormatStrName)
                     End If
@@ -554,10 +554,9 @@ Partial Public Class Cls_Print
                     If Not Sales_Print_Ini.Print_ItemId Then Item_Id = ""
                     Str_Lang_Name = ""
                     ' After the name row the product column shows the item id instead of the name,
-                    ' or nothing when Print_ItemId is off. Every later use of Str_Item_Name for
-                    ' this row sees the id, including the delivered list at 656, the pass list at
-                    ' 665 and the offer list. Only the return branch at 669 still sees the
-                    ' uppercase name.
+                    ' or nothing when Print_ItemId is off. The delivered list and the pass list
+                    ' take the name from Str_Item_Name_Rec.
+                    Str_Item_Name_Rec = Str_Item_Name
                     Str_Item_Name = Item_Id & ""
 
                     Print_Height = Print_Height + Print_Gap
@@ -653,7 +652,7 @@ Partial Public Class Cls_Print
                     If Ro_Qty > 0 Then
                         Get_Mtr_N_Qty_Data(Qty, Str_Mtr, Bill_Meter, Ro_Qty, Item_Meter_Conf)
                         If Str_Lang_Name <> "" Then
-                            e.Graphics.DrawString(Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                            Draw_With_Temp_Font(e.Graphics, Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font.Style), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         Else
                             e.Graphics.DrawString(Str_Item_Name, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         End If
@@ -676,19 +675,19 @@ Partial Public Class Cls_Print
                         'check for meter configaration in item master 
                         Get_Mtr_N_Qty_Data(Qty, Str_Mtr, Bill_Meter, RoFree_Qty, Item_Meter_Conf)
                         If Str_Lang_Name <> "" Then
-                            e.Graphics.DrawString(Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                            Draw_With_Temp_Font(e.Graphics, Str_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         Else
-                            e.Graphics.DrawString(Str_Item_Name, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                            Draw_With_Temp_Font(e.Graphics, Str_Item_Name, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Item_Rate, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_Rate_Temp.Name, Font_Item_Rate_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrFar)
+                            Draw_With_Temp_Font(e.Graphics, Format(Item_Rate, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_Rate_Temp.Name, Font_Item_Rate_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrFar)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(MRP, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_MRP_Temp.Name, Font_Item_MRP_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_MRP, MyFormatStrFar)
+                            Draw_With_Temp_Font(e.Graphics, Format(MRP, Format_AmtWithPaise), New System.Drawing.Font(Font_Item_MRP_Temp.Name, Font_Item_MRP_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_MRP, MyFormatStrFar)
                         End If
                         e.Graphics.DrawString(Str_Mtr, Font_Item_Qty_Temp, System.Drawing.Brushes.Black, Rect_Free, MyFormatStrFar)
-                        e.Graphics.DrawString(Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
-                        e.Graphics.DrawString("Free", New System.Drawing.Font(Font_Item_Amt_Temp.Name, Font_Item_Amt_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New System.Drawing.Font(Font_Item_Amt_Temp.Name, Font_Item_Amt_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
                     End If
                     ' A row with both billed and free quantity gets an extra Free Qty line. Its
                     ' label spans from the left edge to the quantity column.
@@ -704,8 +703,8 @@ Partial Public Class Cls_Print
                         Rect_Qty = New Rectangle(Rect_Qty.Left, Rect_Amt.Top, Rect_Qty.Width, 15)
                         Rect_Rate = New Rectangle(Rect_Rate.Left, Rect_Qty.Top, Rect_Rate.Width, 15)
                         C = "Free Qty"
-                        e.Graphics.DrawString(C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
-                        e.Graphics.DrawString(Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
                     End If
                     If Item_Disc_Amt <> 0 Then
                         If Sales_Print_Ini.Print_ItemDiscount Then
@@ -766,28 +765,25 @@ Partial Public Class Cls_Print
                         Rect_Rate = New Rectangle(Rect_Rate.Left, Rect_Qty.Top, Rect_Rate.Width, 15)
 
                         C = "Delivered"
-                        e.Graphics.DrawString(C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
-                        e.Graphics.DrawString(Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
+                        Draw_With_Temp_Font(e.Graphics, C, New System.Drawing.Font(Font_Item_Desc_Temp.Name, Font_Item_Desc_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
+                        Draw_With_Temp_Font(e.Graphics, Qty, New System.Drawing.Font(Font_Item_Qty_Temp.Name, Font_Item_Qty_Temp.Size + 1, FontStyle.Bold), System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
                         Delivery_Qty = 0
                     End If
                     ' Without a delivery prefix, delivered items are listed under Home Delivery
-                    ' Bill instead. The list shows the item id from 465, the rate and the
-                    ' quantity.
+                    ' Bill instead. The list shows the item name, the rate and the quantity.
                     If Val(Delivery_Qty) > 0 Then
                         Qty = Format(Val(Delivery_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Deliv_Item_Info <> String.Empty Then Deliv_Item_Info = Deliv_Item_Info & vbCrLf
                         ' Fields are joined with "-+-" and split again at 1370. The name is cut or
                         ' padded to 18 characters and the rate and quantity right-justified in 7.
                         ' A name containing "-+-" would shift every later field.
-                        Deliv_Item_Info = Deliv_Item_Info & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Qty, 7)
+                        Deliv_Item_Info = Deliv_Item_Info & LSet(Mid(Str_Item_Name_Rec, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7)
                     End If
                     If Str_Offer_Print <> String.Empty Then
                         If Str_Customer_offers_List <> String.Empty Then Str_Customer_offers_List = Str_Customer_offers_List & vbCrLf
-                        ' Qty holds the last value formatted for this row. That is the billed
-                        ' quantity, the free quantity when a free line was printed, or the
-                        ' prefixed delivery text from 641. The serial is the running int, so it
-                        ' counts returns too.
-                        Str_Customer_offers_List = Str_Customer_offers_List & LSet(CStr(int), 5) & "-+-" & Mid(Str_Offer_Print, 1, 20) & "-+-" & RSet(Qty, 7)
+                        ' The BillQty column shows the billed quantity. The serial is the running
+                        ' int, so it counts returns too.
+                        Str_Customer_offers_List = Str_Customer_offers_List & LSet(CStr(int), 5) & "-+-" & Mid(Str_Offer_Print, 1, 20) & "-+-" & RSet(Format(Ro_Qty, IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal))), 7)
                     End If
                     ' An item flagged for reminder goes to the Pass Item List when its billed
                     ' quantity exceeds item_remind_qty. For example, a threshold of 5 lists a
@@ -795,7 +791,7 @@ Partial Public Class Cls_Print
                     If Val(int_remind) > 0 And Val(int_remph) < Val(Ro_Qty) Then
                         Qty = Format(Val(Ro_Qty), IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                         If Str_ItemFree <> String.Empty Then Str_ItemFree = Str_ItemFree & vbCrLf
-                        Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(ItemNet_Amount, Format_AmtWithPaise), 7)
+                        Str_ItemFree = Str_ItemFree & LSet(Mid(Str_Item_Name_Rec, 1, 18), 18) & "-+-" & RSet(Qty, 7) & "-+-" & Format(ItemNet_Amount, Format_AmtWithPaise).PadLeft(7)
                         ' Total_Bill_Print keeps the running sum of the listed net amounts. For
                         ' example, 12.40 then 7.80 gives 20.20.
                         Total_Bill_Print = Val(Total_Bill_Print) + Val(ItemNet_Amount)
@@ -806,14 +802,14 @@ Partial Public Class Cls_Print
                     ' Its discounts follow as extra rows whose rate and quantity are 0.
                     Qty = Format(Ro_Qty, IIf(Int_Decimal = 0, "#0", "#0." & New String("0", Int_Decimal)))
                     If Str_Item_Details_Void_Qty <> String.Empty Then Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf
-                    Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & RSet(Format(Item_Rate, Format_AmtWithPaise), 7) & "-+-" & RSet(Qty, 7) & "-+-" & RSet(Format(ItemBasic_GrossAmt, Format_AmtWithPaise), 8)
+                    Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & LSet(Mid(Str_Item_Name, 1, 18), 18) & "-+-" & Format(Item_Rate, Format_AmtWithPaise).PadLeft(7) & "-+-" & RSet(Qty, 7) & "-+-" & Format(ItemBasic_GrossAmt, Format_AmtWithPaise).PadLeft(8)
                     If Item_Disc_Amt <> 0 Then
                         ' The fixed 0 values keep four fields per entry, so the split at 702 finds
                         ' an index 3.
-                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(Item_Disc_Amt, Format_AmtWithPaise), 8)
+                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Discount" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     If Item_Offer_Disc_Amt <> 0 Then
-                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & RSet(Format(Item_Offer_Disc_Amt, Format_AmtWithPaise), 8)
+                        Str_Item_Details_Void_Qty = Str_Item_Details_Void_Qty & vbCrLf & "Off Disc" & "-+-" & 0 & "-+-" & 0 & "-+-" & Format(Item_Offer_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
                     End If
                     TotalVoidQty = TotalVoidQty + ItemBasic_GrossAmt
                 End If
@@ -854,15 +850,14 @@ Partial Public Class Cls_Print
                     Rect_Amt = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, 0.17 * Print_width, Print_Gap)
                     Rect_Qty = New Rectangle(Rect_Amt.Left + Rect_Amt.Width, Rect_Amt.Top, 0.13 * Print_width, Print_Gap)
                     Rect_Rate = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, 0.2 * Print_width, Print_Gap)
-                    ' Only rows named Discount take the amount-only layout. Rows labelled Off Disc
-                    ' go through the item branch, so they show a zero rate and a quantity of 0.
-                    If Trim(Str_Item_Name).ToUpper <> Trim("Discount").ToUpper Then
+                    ' Rows named Discount or Off Disc take the amount-only layout.
+                    If Trim(Str_Item_Name).ToUpper <> Trim("Discount").ToUpper And Trim(Str_Item_Name).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Str_Item_Name, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         e.Graphics.DrawString(Format(Val(Item_Rate), Format_AmtWithPaise), Font_Item_Rate_Temp, System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrFar)
                         e.Graphics.DrawString(Qty, Font_Item_Qty_Temp, System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrFar)
                         e.Graphics.DrawString(Format(Val(ItemBasic_GrossAmt), Format_AmtWithPaise), Font_Item_Amt_Temp, System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
                     Else
-                        C = "Discount"
+                        C = Str_Item_Name
                         e.Graphics.DrawString(C, Font_Item_Desc_Temp, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                         e.Graphics.DrawString(Format(Val(ItemBasic_GrossAmt), Format_AmtWithPaise), Font_Item_Amt_Temp, System.Drawing.Brushes.Black, Rect_Rate, MyFormatStrFar)
                     End If
@@ -1057,6 +1052,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
             End If
             'net total 
+            If Bill_Total_Qty = 0 Then Print_Height = Print_Height + Print_Gap
             Print_Rect = New Rectangle(Print_width - (0.6 * Print_width) + 5, Print_Height, 0.6 * Print_width - 5, Print_Gap * 2)
             ' The net total box overlaps nothing because the left box stops at 40% and this one
             ' starts 5 past 40%.
@@ -1520,7 +1516,7 @@ Partial Public Class Cls_Print
                 ' starts at 208.
                 Rect_Prod = New Rectangle(Print_Left_Margin, Print_Height, 40, Print_Gap)
                 Rect_Qty = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, (Print_width - 40) * 0.7, Print_Gap)
-                Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Qty.Width, Print_Gap)
+                Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Prod.Width - Rect_Qty.Width, Print_Gap)
                 C = "Sno."
                 e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                 C = "Customer Offer List"
@@ -1539,7 +1535,7 @@ Partial Public Class Cls_Print
                     C = Trim(Arr_item(2))
                     Rect_Prod = New Rectangle(Print_Left_Margin, Print_Height, 40, Print_Gap)
                     Rect_Qty = New Rectangle(Rect_Prod.Left + Rect_Prod.Width, Rect_Prod.Top, (Print_width - 40) * 0.7, Print_Gap)
-                    Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Qty.Width, Print_Gap)
+                    Rect_Amt = New Rectangle(Rect_Qty.Left + Rect_Qty.Width, Rect_Qty.Top, Print_width - Rect_Prod.Width - Rect_Qty.Width, Print_Gap)
                     e.Graphics.DrawString(Str_Item_Name, Font, System.Drawing.Brushes.Black, Rect_Prod, MyFormatStrName)
                     e.Graphics.DrawString(Qty, Font, System.Drawing.Brushes.Black, Rect_Qty, MyFormatStrName)
                     e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrName)
@@ -1707,13 +1703,13 @@ Partial Public Class Cls_Print
                     Font = New System.Drawing.Font(Font_Name, 16, FontStyle.Bold)
                     e.Graphics.DrawString(C, Font, System.Drawing.Brushes.Black, Rect_Amt, MyFormatStrName)
                     Font = New System.Drawing.Font(Font_Name, 8, FontStyle.Regular)
+                    Print_Height = Print_Rect.Top + Print_Rect.Height
                 End If
-                Print_Height = Print_Rect.Top + Print_Rect.Height
 
             End If
 
-            ' The pass list shows the printed id, quantity and net amount of each reminder item.
-            ' The closing total is the whole-number sum from 666.
+            ' The pass list shows the name, quantity and net amount of each reminder item.
+            ' The closing total is the sum from 666.
             If Str_ItemFree <> String.Empty Then
                 Print_Height = Print_Height + 10
                 Print_Rect = New Rectangle(Print_Left_Margin, Print_Height, Print_width, Print_Gap)
@@ -1820,7 +1816,9 @@ Partial Public Class Cls_Print
                 ' at 1581.
                 If Prop_Print_Barcode_DeliveryBills Then barcode.Text = "99" & barcode.Text
 
-                e.Graphics.DrawImage(barcode.Image, Print_Rect)
+                Dim barcodeImage As System.Drawing.Image = barcode.Image
+                e.Graphics.DrawImage(barcodeImage, Print_Rect)
+                barcodeImage.Dispose()
                 Print_Rect = New Rectangle(Print_Rect.Left, Print_Rect.Top + Print_Rect.Height + 5, Print_Rect.Width, Print_Gap)
                 ' The caption repeats the encoded text, any prefix included, between asterisks.
                 C = "* " & barcode.Text & " *"

@@ -643,7 +643,7 @@ Partial Public Class Cls_Print
                             ' Prop_Regional_Langauge is used as the font family name, and
                             ' Sales_Print_Ini.Language_Font_Size as its size. The style comes from
                             ' Pr_Font, which is regular here.
-                            e.Graphics.DrawString(Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Pr_Font.Style), Brushes.Black, R_Item_Decription, A1)
+                            Draw_With_Temp_Font(e.Graphics, Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Pr_Font.Style), Brushes.Black, R_Item_Decription, A1)
                         Else
                             e.Graphics.DrawString(Item_Desc, Pr_Item_Font_Decription, Brushes.Black, R_Item_Decription, A1)
                         End If
@@ -662,18 +662,18 @@ Partial Public Class Cls_Print
                     ElseIf Pr_Bill_Free_Qty > 0 And Pr_Bill_Qty = 0 Then
                         Pr_Bill_Qty_Format = Format(Pr_Bill_Free_Qty, IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                         If Pr_Item_Lang_Name <> "" Then
-                            e.Graphics.DrawString(Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                            Draw_With_Temp_Font(e.Graphics, Pr_Item_Lang_Name, New System.Drawing.Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
                         Else
-                            e.Graphics.DrawString(Item_Desc, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                            Draw_With_Temp_Font(e.Graphics, Item_Desc, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
                         End If
                         If Val(Config_Var_Print_Rate_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Pr_Bill_Selling, Format_AmtWithPaise), New Font(Pr_Item_Font_Rate.Name, Pr_Item_Font_Rate.Size, FontStyle.Bold), Brushes.Black, R_Item_Rate, A2)
+                            Draw_With_Temp_Font(e.Graphics, Format(Pr_Bill_Selling, Format_AmtWithPaise), New Font(Pr_Item_Font_Rate.Name, Pr_Item_Font_Rate.Size, FontStyle.Bold), Brushes.Black, R_Item_Rate, A2)
                         End If
                         If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then
-                            e.Graphics.DrawString(Format(Pr_Bill_Mrp, Format_AmtWithPaise), New Font(Pr_Item_Font_MRP.Name, Pr_Item_Font_MRP.Size, FontStyle.Bold), Brushes.Black, R_Item_MRP, A2)
+                            Draw_With_Temp_Font(e.Graphics, Format(Pr_Bill_Mrp, Format_AmtWithPaise), New Font(Pr_Item_Font_MRP.Name, Pr_Item_Font_MRP.Size, FontStyle.Bold), Brushes.Black, R_Item_MRP, A2)
                         End If
-                        e.Graphics.DrawString(Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
-                        e.Graphics.DrawString("Free", New Font(Pr_Item_Font_Amt.Name, Pr_Item_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Amt, A2)
+                        Draw_With_Temp_Font(e.Graphics, Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
+                        Draw_With_Temp_Font(e.Graphics, "Free", New Font(Pr_Item_Font_Amt.Name, Pr_Item_Font_Amt.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Amt, A2)
                     End If
 
                     ' When a line has both paid and free qty, a 15-pixel "Free Qty" row is added
@@ -689,8 +689,8 @@ Partial Public Class Cls_Print
                         R_Item_Amt = New Rectangle(R_Item_Amt.Left, R_Item_Qty.Top, R_Item_Amt.Width, 15)
 
                         Col_Str = "Free Qty"
-                        e.Graphics.DrawString(Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
-                        e.Graphics.DrawString(Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
+                        Draw_With_Temp_Font(e.Graphics, Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                        Draw_With_Temp_Font(e.Graphics, Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
                     End If
 
                     If Pr_Dtl_Item_Disc_Amt <> 0 Then
@@ -749,8 +749,8 @@ Partial Public Class Cls_Print
                         R_Item_Qty = New Rectangle(R_Item_Qty.Left, R_Item_Rate.Top, R_Item_Qty.Width, 15)
                         R_Item_Amt = New Rectangle(R_Item_Amt.Left, R_Item_Qty.Top, R_Item_Amt.Width, 15)
                         Col_Str = "Delivered"
-                        e.Graphics.DrawString(Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
-                        e.Graphics.DrawString(Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
+                        Draw_With_Temp_Font(e.Graphics, Col_Str, New Font(Pr_Item_Font_Decription.Name, Pr_Item_Font_Decription.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Decription, A1)
+                        Draw_With_Temp_Font(e.Graphics, Pr_Bill_Qty_Format, New Font(Pr_Item_Font_Qty.Name, Pr_Item_Font_Qty.Size + 1, FontStyle.Bold), Brushes.Black, R_Item_Qty, A2)
                         Pr_Bill_Gram = 0
                     End If
 
@@ -760,7 +760,7 @@ Partial Public Class Cls_Print
                         ' The stored row is "name(18)-+-rate(7)-+-qty(7)" and is split again on
                         ' "-+-" in the delivery section. A "-+-" inside the first 18 characters of
                         ' an item name would shift the fields there.
-                        P_Delivered_Str = P_Delivered_Str + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Format(Pr_Bill_Selling, Format_AmtWithPaise), 7) + "-+-" + RSet(Pr_Bill_Qty_Format, 7)
+                        P_Delivered_Str = P_Delivered_Str + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + Format(Pr_Bill_Selling, Format_AmtWithPaise).PadLeft(7) + "-+-" + RSet(Pr_Bill_Qty_Format, 7)
                     End If
                     '--------------
                     If Pr_Bill_Cust_Offer <> String.Empty Then
@@ -768,8 +768,8 @@ Partial Public Class Cls_Print
                         ' The stored row is "serial-+-offer-+-qty". The serial is Col, the offer
                         ' is cut to 20 characters, and the row is split again on "-+-" when the
                         ' Customer Offers section is drawn. Field 0 is the serial, field 1 the
-                        ' offer and field 2 the qty.
-                        Str_FM_Bottom = Str_FM_Bottom + LSet(CStr(Col), 5) + "-+-" + Mid(Pr_Bill_Cust_Offer, 1, 20) + "-+-" + RSet(Pr_Bill_Qty_Format, 7)
+                        ' offer and field 2 the billed qty.
+                        Str_FM_Bottom = Str_FM_Bottom + LSet(CStr(Col), 5) + "-+-" + Mid(Pr_Bill_Cust_Offer, 1, 20) + "-+-" + RSet(Format(Pr_Bill_Qty, IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal))), 7)
                     End If
                     ' A line goes on the pass list when the item is flagged for reminder and its
                     ' billed qty is above the reminder qty. For example, a reminder qty of 2 with
@@ -777,7 +777,7 @@ Partial Public Class Cls_Print
                     If Val(Pr_Item_Is_Remind) > 0 And Val(Pr_Item_Remind_Qty) < Val(Pr_Bill_Qty) Then
                         Pr_Bill_Qty_Format = Format(Val(Pr_Bill_Qty), IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                         If Str_Pass_Item <> String.Empty Then Str_Pass_Item = Str_Pass_Item + vbCrLf
-                        Str_Pass_Item = Str_Pass_Item + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Pr_Bill_Qty_Format, 7) + "-+-" + RSet(Format(Pr_Dtl_Net_Amt, Format_AmtWithPaise), 7)
+                        Str_Pass_Item = Str_Pass_Item + LSet(Mid(Item_Desc, 1, 18), 18) + "-+-" + RSet(Pr_Bill_Qty_Format, 7) + "-+-" + Format(Pr_Dtl_Net_Amt, Format_AmtWithPaise).PadLeft(7)
                         ' Pass_Amt keeps the running sum of the listed net amounts. For example,
                         ' 10 + 12.50 is stored as 22.50.
                         Pass_Amt = Val(Pass_Amt) + Val(Pr_Dtl_Net_Amt)
@@ -789,15 +789,14 @@ Partial Public Class Cls_Print
                     Pr_Bill_Qty_Format = Format(Pr_Bill_Qty, IIf(Pr_Item_Decimal = 0, "#0", "#0." & New String("0", Pr_Item_Decimal)))
                     If Str_FM_Top <> String.Empty Then Str_FM_Top = Str_FM_Top + vbCrLf
                     Str_FM_Top = Str_FM_Top + LSet(Mid(Item_Desc, 1, 18), 18) _
-                    + "-+-" + RSet(Format(Pr_Bill_Selling, Format_AmtWithPaise), 7) _
+                    + "-+-" + Format(Pr_Bill_Selling, Format_AmtWithPaise).PadLeft(7) _
                     + "-+-" + RSet(Pr_Bill_Qty_Format, 7) _
-                    + "-+-" + RSet(Format(Pr_Dtl_Basic_Amt, Format_AmtWithPaise), 8)
+                    + "-+-" + Format(Pr_Dtl_Basic_Amt, Format_AmtWithPaise).PadLeft(8)
                     ' Discount rows reuse the four-field shape, with 0 for rate and qty, so the
-                    ' same split works for them. Only rows whose first field is "Discount" take
-                    ' the discount layout later. "Off Disc" rows go through the item layout and
-                    ' show rate 0.00 and qty 0.
-                    If Pr_Dtl_Item_Disc_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Discount-+-0-+-0-+-" + RSet(Format(Pr_Dtl_Item_Disc_Amt, Format_AmtWithPaise), 8)
-                    If Pr_Dtl_Item_Disc2_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Off Disc-+-0-+-0-+-" + RSet(Format(Pr_Dtl_Item_Disc2_Amt, Format_AmtWithPaise), 8)
+                    ' same split works for them. Rows whose first field is "Discount" or "Off
+                    ' Disc" take the discount layout later.
+                    If Pr_Dtl_Item_Disc_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Discount-+-0-+-0-+-" + Format(Pr_Dtl_Item_Disc_Amt, Format_AmtWithPaise).PadLeft(8)
+                    If Pr_Dtl_Item_Disc2_Amt <> 0 Then Str_FM_Top = Str_FM_Top + vbCrLf + "Off Disc-+-0-+-0-+-" + Format(Pr_Dtl_Item_Disc2_Amt, Format_AmtWithPaise).PadLeft(8)
                     ' Pr_Rtn_Amt sums the basic amounts of the lines that were not printed in the
                     ' grid. It is nonzero only when such lines exist, and it decides whether the
                     ' return section appears.
@@ -834,13 +833,13 @@ Loop_End:
                     R_Item_Rate = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, Ln_RightMargin * 0.17, H)
                     R_Item_Qty = New Rectangle(R_Item_Rate.Left + R_Item_Rate.Width, R_Item_Rate.Top, Ln_RightMargin * 0.13, H)
                     R_Item_Amt = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin * 0.2, H)
-                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper Then
+                    If Trim(Item_Desc).ToUpper <> Trim("Discount").ToUpper And Trim(Item_Desc).ToUpper <> Trim("Off Disc").ToUpper Then
                         e.Graphics.DrawString(Item_Desc, Pr_Item_Font_Decription, Brushes.Black, R_Item_Decription, A1)
                         e.Graphics.DrawString(Format((Val(Pr_Bill_Selling)), Format_AmtWithPaise), Pr_Item_Font_Rate, Brushes.Black, R_Item_Rate, A2)
                         e.Graphics.DrawString(Pr_Bill_Qty_Format, Pr_Item_Font_Qty, Brushes.Black, R_Item_Qty, A2)
                         e.Graphics.DrawString(Format((Val(Pr_Dtl_Basic_Amt)), Format_AmtWithPaise), Pr_Item_Font_Amt, Brushes.Black, R_Item_Amt, A2)
                     Else
-                        Col_Str = "Discount"
+                        Col_Str = Item_Desc
                         e.Graphics.DrawString(Col_Str, Pr_Item_Font_Decription, Brushes.Black, R_Item_Decription, A1)
                         e.Graphics.DrawString(Format((Val(Pr_Dtl_Basic_Amt)), Format_AmtWithPaise), Pr_Item_Font_Amt, Brushes.Black, R_Item_Amt, A2)
                     End If
@@ -1012,6 +1011,8 @@ Loop_End:
                 R_Item_Decription = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, Ln_RightMargin * 0.4 * 0.4, H)
                 Pr_Font = New Font(Pr_FontName, 10, FontStyle.Bold)
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Decription, A1)
+            Else
+                y = y + H
             End If
 
             ' The net total box takes the right 60 percent of the width, minus a 5-pixel gap, at
@@ -1449,7 +1450,7 @@ Loop_End:
                 ' The serial column is a fixed 40 pixels. The offer text takes 70 percent of the
                 ' remaining width.
                 R_Item_Qty = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, (Ln_RightMargin - 40) * 0.7, H)
-                R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Qty.Width, H)
+                R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Decription.Width - R_Item_Qty.Width, H)
                 Pr_Report_Str = "Sno."
                 e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Decription, A1)
                 Pr_Report_Str = "Customer Offer List"
@@ -1467,7 +1468,7 @@ Loop_End:
                     Pr_Report_Str = Trim(Pr_Arr_Str(2))
                     R_Item_Decription = New Rectangle(x, y, 40, H)
                     R_Item_Qty = New Rectangle(R_Item_Decription.Left + R_Item_Decription.Width, R_Item_Decription.Top, (Ln_RightMargin - 40) * 0.7, H)
-                    R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Qty.Width, H)
+                    R_Item_Rate = New Rectangle(R_Item_Qty.Left + R_Item_Qty.Width, R_Item_Qty.Top, Ln_RightMargin - R_Item_Decription.Width - R_Item_Qty.Width, H)
                     e.Graphics.DrawString(Item_Desc, Pr_Font, Brushes.Black, R_Item_Decription, A1)
                     e.Graphics.DrawString(Pr_Bill_Qty_Format, Pr_Font, Brushes.Black, R_Item_Qty, A1)
                     e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Rate, A1)
@@ -1624,8 +1625,8 @@ Loop_End:
                     Pr_Font = New Font(Pr_FontName, 16, FontStyle.Bold)
                     e.Graphics.DrawString(Pr_Report_Str, Pr_Font, Brushes.Black, R_Item_Rate, A1)
                     Pr_Font = New Font(Pr_FontName, 8, FontStyle.Regular)
+                    y = R1.Top + R1.Height
                 End If
-                y = R1.Top + R1.Height
             End If
 
             If Str_Pass_Item <> String.Empty Then
@@ -1828,7 +1829,9 @@ Loop_End:
                 ' Delivery bills get "99" in front of the bill number. For example, bill 1234
                 ' encodes as 991234.
                 If Prop_Print_Barcode_DeliveryBills = True Then C1BarCode_Dess21.Text = "99" + C1BarCode_Dess21.Text
-                e.Graphics.DrawImage(C1BarCode_Dess21.Image, R1)
+                Dim Barcode_Image As Image = C1BarCode_Dess21.Image
+                e.Graphics.DrawImage(Barcode_Image, R1)
+                Barcode_Image.Dispose()
                 ' The human-readable text sits 5 pixels under the barcode, framed by asterisks.
                 R1 = New Rectangle(R1.Left, R1.Top + R1.Height + 5, R1.Width, H)
                 Pr_Report_Str = "* " + C1BarCode_Dess21.Text + " *"
