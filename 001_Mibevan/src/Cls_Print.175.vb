@@ -137,9 +137,7 @@ Partial Public Class Cls_Print
             gstr = "Service Invoice"
             If Prop_Duplicate = True Then gstr = gstr & " (Duplicate)"
             RF = New Rectangle(Cs, Pg_H, Pg_W, RowH)
-            Using TF As New Font("Verdana", 10, FontStyle.Bold)
-                e.Graphics.DrawString(gstr, TF, Brushes.Black, RF, SFont_L)
-            End Using
+            Draw_With_Temp_Font(e.Graphics, gstr, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, RF, SFont_L)
 
             Pg_H = Pg_H + RowH + RowH
             e.Graphics.DrawLine(Pens.Gray, Cs, Pg_H, Pg_W, Pg_H)

@@ -679,9 +679,7 @@ Partial Public Class Cls_Print
                                 If Tmp_ShortName <> "" Then
                                     ' Prop_Regional_Langauge is used here as the font family name,
                                     ' at the size from Language_Font_Size.
-                                    Using Font_Lang As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Regional.Style)
-                                        e.Graphics.DrawString(Tmp_ShortName, Font_Lang, Brushes.Black, DescPrtBox, StrLeft)
-                                    End Using
+                                    Draw_With_Temp_Font(e.Graphics, Tmp_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Font_Regional.Style), Brushes.Black, DescPrtBox, StrLeft)
 
                                 Else
                                     e.Graphics.DrawString(Tmp_ItemName, Font_Options, Brushes.Black, DescPrtBox, StrLeft)
@@ -696,20 +694,14 @@ Partial Public Class Cls_Print
                                 '--------------------------------- GIFT --------------------------
 
                                 If Tmp_ShortName <> "" Then
-                                    Using Font_LangBold As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
-                                        e.Graphics.DrawString(Tmp_ShortName, Font_LangBold, Brushes.Black, DescPrtBox, StrLeft)
-                                    End Using
+                                    Draw_With_Temp_Font(e.Graphics, Tmp_ShortName, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), Brushes.Black, DescPrtBox, StrLeft)
 
                                 Else
-                                    Using Font_NameBold As New Font(Font_Options.Name, Font_Options.Size, FontStyle.Bold)
-                                        e.Graphics.DrawString(Tmp_ItemName, Font_NameBold, Brushes.Black, DescPrtBox, StrLeft)
-                                    End Using
+                                    Draw_With_Temp_Font(e.Graphics, Tmp_ItemName, New Font(Font_Options.Name, Font_Options.Size, FontStyle.Bold), Brushes.Black, DescPrtBox, StrLeft)
 
                                 End If
 
-                                Using Font_FreeBold As New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold)
-                                    e.Graphics.DrawString("Free " & MsgVal, Font_FreeBold, Brushes.Black, Qty_Box, StrRight)
-                                End Using
+                                Draw_With_Temp_Font(e.Graphics, "Free " & MsgVal, New Font(Font_MRP.Name, Font_MRP.Size, FontStyle.Bold), Brushes.Black, Qty_Box, StrRight)
 
                             End If
 

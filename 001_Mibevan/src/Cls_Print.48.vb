@@ -471,9 +471,7 @@ Partial Public Class Cls_Print
                         If Buy_Qty > 0 Then
 
                             If Prt_Lng_Item_Name <> "" Then
-                                Using LngFont As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead.Style)
-                                    e.Graphics.DrawString(Prt_Lng_Item_Name, LngFont, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
-                                End Using
+                                Draw_With_Temp_Font(e.Graphics, Prt_Lng_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontHead.Style), System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
                             Else
                                 e.Graphics.DrawString(Prt_Item_Name, FontCol2, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
 
@@ -488,18 +486,12 @@ Partial Public Class Cls_Print
                             '-------  Free Products 
 
                             If Prt_Lng_Item_Name <> "" Then
-                                Using LngFont As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
-                                    e.Graphics.DrawString(Prt_Lng_Item_Name, LngFont, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
-                                End Using
+                                Draw_With_Temp_Font(e.Graphics, Prt_Lng_Item_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
                             Else
-                                Using NameFont As New Font(FontHead.Name, FontHead.Size, FontStyle.Bold)
-                                    e.Graphics.DrawString(Prt_Item_Name, NameFont, System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
-                                End Using
+                                Draw_With_Temp_Font(e.Graphics, Prt_Item_Name, New Font(FontHead.Name, FontHead.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Name_rect, fmt_String_LeftAlign)
                             End If
 
-                            Using FreeFont As New Font(Free.Name, Free.Size, FontStyle.Bold)
-                                e.Graphics.DrawString("Free " & Prt_Qty_1Col, FreeFont, System.Drawing.Brushes.Black, Name_rect_right, fmt_String_RightAlign)
-                            End Using
+                            Draw_With_Temp_Font(e.Graphics, "Free " & Prt_Qty_1Col, New Font(Free.Name, Free.Size, FontStyle.Bold), System.Drawing.Brushes.Black, Name_rect_right, fmt_String_RightAlign)
 
 
                         End If

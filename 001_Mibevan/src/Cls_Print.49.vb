@@ -710,9 +710,7 @@ Partial Public Class Cls_Print
                                 If Item_LngShort_Name <> "" Then
                                     ' Prop_Regional_Langauge is used as the font family name, with
                                     ' the size taken from Language_Font_Size.
-                                    Using Fnt_Lng As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_Font.Style)
-                                        e.Graphics.DrawString(Item_LngShort_Name, Fnt_Lng, System.Drawing.Brushes.Black, RectDescri, strFormat)
-                                    End Using
+                                    Draw_With_Temp_Font(e.Graphics, Item_LngShort_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, Print_Font.Style), System.Drawing.Brushes.Black, RectDescri, strFormat)
                                 Else
                                     e.Graphics.DrawString(Desc, Fnt_Descri, System.Drawing.Brushes.Black, RectDescri, strFormat)
                                 End If
@@ -723,20 +721,14 @@ Partial Public Class Cls_Print
                                 Rate_FG = Format(Disc_FG, IIf(Item_No = 0, "#0", "#0." & New String("0"c, Item_No)))
 
                                 If Item_LngShort_Name <> "" Then
-                                    Using Fnt_Lng_Bold As New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold)
-                                        e.Graphics.DrawString(Item_LngShort_Name, Fnt_Lng_Bold, System.Drawing.Brushes.Black, RectDescri, strFormat)
-                                    End Using
+                                    Draw_With_Temp_Font(e.Graphics, Item_LngShort_Name, New Font(Prop_Regional_Langauge, Sales_Print_Ini.Language_Font_Size, FontStyle.Bold), System.Drawing.Brushes.Black, RectDescri, strFormat)
                                 Else
-                                    Using Fnt_Descri_Bold As New Font(Fnt_Descri.Name, Fnt_Descri.Size, FontStyle.Bold)
-                                        e.Graphics.DrawString(Desc, Fnt_Descri_Bold, System.Drawing.Brushes.Black, RectDescri, strFormat)
-                                    End Using
+                                    Draw_With_Temp_Font(e.Graphics, Desc, New Font(Fnt_Descri.Name, Fnt_Descri.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RectDescri, strFormat)
                                 End If
 
                                 ' Free rows are bold and carry a "Free " prefix, for example "Free
                                 ' 2".
-                                Using Fnt_Free_Bold As New Font(Fnt_item_code.Name, Fnt_item_code.Size, FontStyle.Bold)
-                                    e.Graphics.DrawString("Free " & Rate_FG, Fnt_Free_Bold, System.Drawing.Brushes.Black, RectQty_Free, strFormat_Right)
-                                End Using
+                                Draw_With_Temp_Font(e.Graphics, "Free " & Rate_FG, New Font(Fnt_item_code.Name, Fnt_item_code.Size, FontStyle.Bold), System.Drawing.Brushes.Black, RectQty_Free, strFormat_Right)
                             End If
 
                         End If

@@ -249,9 +249,7 @@ Partial Public Class Cls_Print
             DisplayInfo = "Tax Invoice"
             If Prop_Duplicate = True Then DisplayInfo = DisplayInfo & " (Duplicate)"
             Disp_Rect_Item_1 = New Rectangle(Actual_Left, PointY, PrnLeft, Disp_Line_Gap)
-            Using Title_Font As New Font("Verdana", 10, FontStyle.Bold)
-                e.Graphics.DrawString(DisplayInfo, Title_Font, Brushes.Black, Disp_Rect_Item_1, HeaderFormat_Left)
-            End Using
+            Draw_With_Temp_Font(e.Graphics, DisplayInfo, New Font("Verdana", 10, FontStyle.Bold), Brushes.Black, Disp_Rect_Item_1, HeaderFormat_Left)
 
             PointY = PointY + Disp_Line_Gap
 

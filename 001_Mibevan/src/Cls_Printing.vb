@@ -201,15 +201,9 @@ Partial Public Class Cls_Print
 
                 e.Graphics.DrawString(Item_Id, MyFont, Brushes.Black, R2, Center_Mid)
 
-                Using NameFont As New Font(sFont, 10.5, FontStyle.Bold)
-                    e.Graphics.DrawString(Item_Name, _
-                                       NameFont, Brushes.Black, R1, Center_Mid)
-                End Using
+                Draw_With_Temp_Font(e.Graphics, Item_Name, New Font(sFont, 10.5, FontStyle.Bold), Brushes.Black, R1, Center_Mid)
 
-                Using PriceFont As New Font(sFont, 15, FontStyle.Bold)
-                    e.Graphics.DrawString(Format(Item_MRP, Format_AmtWithPaise), _
-                                       PriceFont, Brushes.Black, R6, F)
-                End Using
+                Draw_With_Temp_Font(e.Graphics, Format(Item_MRP, Format_AmtWithPaise), New Font(sFont, 15, FontStyle.Bold), Brushes.Black, R6, F)
 
                 e.Graphics.DrawLine(Pens.Gray, 0, TopMargin, PageLeft, TopMargin)
 
