@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Globalization
 ''' <summary>
 ''' Holds one header and one current detail line of a stock allocation. Each is written as a single
 ''' insert through the connection the caller passes in. The detail fields are overwritten line by
@@ -325,11 +326,11 @@ Public Class Cls_Tran_Stock_Allocation
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Ind_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Ind_Sno)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Ind_Qty)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Ind_Qty).ToString(CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Item_Code)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Qty)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Selling)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Mrp)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Qty).ToString(CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Selling).ToString(CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Mrp).ToString(CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Batch_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_BatchDtl_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Comp_Code)
