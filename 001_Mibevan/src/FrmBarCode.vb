@@ -406,6 +406,7 @@ Partial Public Class FrmBarCode
                             ' slot beyond it moves on to another row or becomes blank.
                             Temp_Remove_LeadZero_Width = BarcodeSingleno
                             Temp_CmpCnt = I
+                            Dim Temp_PkdCaption As String = Bar_Design_Ini.BarDesign_PackedDateCaption_Value(0)
 
                             For J As Integer = 1 To BarcodestickernoperRow
                                 If J > Temp_Remove_LeadZero_Width Then
@@ -653,7 +654,7 @@ Partial Public Class FrmBarCode
 
                                     Bar_Design_Ini.BarDesign_SellingPriceTagCaption_Value(J - 1) = Bar_Design_Ini.BarDesign_SellingPriceTagCaption_Value(0)
                                     Bar_Design_Ini.BarDesign_SellingPriceTag_Value(J - 1) = ArrBarcdPrint_SellingPrice_Tag(J)
-                                    Bar_Design_Ini.BarDesign_PackedDateCaption_Value(J - 1) = Bar_Design_Ini.BarDesign_PackedDateCaption_Value(0)
+                                    Bar_Design_Ini.BarDesign_PackedDateCaption_Value(J - 1) = Temp_PkdCaption
                                     ' With no packed date, the caption is cleared too, so the
                                     ' label does not show a caption with nothing after it.
                                     If ArrBarcdPrint_PackedMMYY(J) = String.Empty Then Bar_Design_Ini.BarDesign_PackedDateCaption_Value(J - 1) = String.Empty
@@ -688,8 +689,8 @@ Partial Public Class FrmBarCode
                                     Bar_Design_Ini.BarDesign_Caption_8_Value(J - 1) = Bar_Design_Ini.BarDesign_Caption_8_Value(0)
                                     Bar_Design_Ini.BarDesign_Caption_9_Value(J - 1) = Bar_Design_Ini.BarDesign_Caption_9_Value(0)
                                     Bar_Design_Ini.BarDesign_Caption_10_Value(J - 1) = Bar_Design_Ini.BarDesign_Caption_10_Value(0)
-                                    Bar_Design_Ini.BarDesign_Per_Gram_Value(J - 1) = Bar_Design_Ini.BarDesign_Per_Gram_Value(0)
-                                    Bar_Design_Ini.BarDesign_Saved_Value(J - 1) = Bar_Design_Ini.BarDesign_Saved_Value(0)
+                                    Bar_Design_Ini.BarDesign_Per_Gram_Value(J - 1) = ArrBarcdPrint_PerGram(J)
+                                    Bar_Design_Ini.BarDesign_Saved_Value(J - 1) = ArrBarcdPrint_Saved(J)
 
 
                                 End If
@@ -728,6 +729,7 @@ Partial Public Class FrmBarCode
                                 BarCode_PrintCls.Print_BarCode(BarcdPrint_Qty)
 
                             End If
+                            Bar_Design_Ini.BarDesign_PackedDateCaption_Value(0) = Temp_PkdCaption
 
 
                         End If
