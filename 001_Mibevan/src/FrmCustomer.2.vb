@@ -111,14 +111,14 @@ Partial Public Class FrmCustomer
                 ' month and day, e.g. 15 Aug 1985 becomes 8/15/2000. Year 2000 is a leap year, so
                 ' 29 Feb stays valid.
                 If DtpDOB.Value <> "1900/01/01" Then
-                    DtpDOB.Value = DtpDOB.Value.Month & "/" & DtpDOB.Value.Day & "/2000"
+                    DtpDOB.Value = New Date(2000, DtpDOB.Value.Month, DtpDOB.Value.Day)
                 End If
-                Sql = Sql + ", '" & DtpDOB.Value & "'"                  ' Cust_Date_Of_Birth
+                Sql = Sql + ", '" & DtpDOB.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"                  ' Cust_Date_Of_Birth
                 ' Same month-and-day rule as the date of birth.
                 If DtpMD.Value <> "1900/01/01" Then
-                    DtpMD.Value = DtpMD.Value.Month & "/" & DtpMD.Value.Day & "/2000"
+                    DtpMD.Value = New Date(2000, DtpMD.Value.Month, DtpMD.Value.Day)
                 End If
-                Sql = Sql + ", '" & DtpMD.Value & "'"                   ' Cust_Marriage_Date
+                Sql = Sql + ", '" & DtpMD.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"                   ' Cust_Marriage_Date
                 Sql = Sql + ", " & CInt(ChkCustAllowDelivery.CheckState)    ' Cust_Home_Delivery_Allowed
                 Sql = Sql + ", " & CInt(ChkCustAllowLoyalty.CheckState)     ' Cust_Loyalty_Allowed
                 Sql = Sql + ", " & CInt(ChkCustAllowScheme.CheckState)      ' Cust_Offer_Allowed
@@ -170,8 +170,8 @@ Partial Public Class FrmCustomer
                 Sql = Sql + ", Cust_Credit_Allowed = " & CInt(ChkCustAllowCredit.CheckState)    ' Cust_Credit_Allowed
                 Sql = Sql + ", Cust_Credit_Limit = " & Val(TxtCustCreditLimit.Text)     ' Cust_Credit_Limit
                 Sql = Sql + ", Cust_Credit_Days = " & Val(TxtCustCreditDays.Text)           ' Cust_Credit_Days
-                Sql = Sql + ", Cust_DOB = '" & DtpDOB.Value & "'"   'Cust_DOB
-                Sql = Sql + ", Cust_MD = '" & DtpMD.Value & "'" ' Cust_MD
+                Sql = Sql + ", Cust_DOB = '" & DtpDOB.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"   'Cust_DOB
+                Sql = Sql + ", Cust_MD = '" & DtpMD.Value.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'" ' Cust_MD
                 Sql = Sql + ", Cust_HomeDeliv_Allowed = " & CInt(ChkCustAllowDelivery.CheckState)    ' Cust_HomeDeliv_Allowed
                 Sql = Sql + ", Cust_Loyalty_Allowed = " & CInt(ChkCustAllowLoyalty.CheckState)    ' Cust_Loyalty_Allowed
                 Sql = Sql + ", Cust_Offer_Allowed = " & CInt(ChkCustAllowScheme.CheckState)    ' Cust_Offer_Allowed
