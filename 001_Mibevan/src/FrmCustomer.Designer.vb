@@ -459,7 +459,7 @@ Partial Class FrmCustomer
         Me.TxtCustRemark.DownKey_Move_NextControl = True
         Me.TxtCustRemark.EnterKey_Move_NextControl = True
         Me.TxtCustRemark.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TxtCustRemark.Format = ZendeNo.Bp_TextBox.Bp_Text_Format.NumericOnly
+        Me.TxtCustRemark.Format = ZendeNo.Bp_TextBox.Bp_Text_Format.AlphaNumericOnly
         Me.TxtCustRemark.Format_Hour = ZendeNo.Bp_TextBox.Bp_Text_HourFormat.HH24
         Me.TxtCustRemark.Format_Year = ZendeNo.Bp_TextBox.Bp_Text_YearFormat.YYYY
         Me.TxtCustRemark.Help_Message_Text = ""
