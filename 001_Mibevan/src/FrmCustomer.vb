@@ -19,6 +19,10 @@ Partial Public Class FrmCustomer
             ' pick fills the edit form normally.
             If Me.Tag = "Audit" Then
                 Ts_Tab_General.PerformClick()
+                If sender.RowCount = 0 OrElse sender.CurrentRow Is Nothing Then
+                    Me.Tag = ""
+                    Exit Sub
+                End If
                 Call Load_Audit_Mast_Details(Val(sender.Item(sender.Columns("Cust_Code").Index, sender.CurrentRow.Index).Value & ""), Me, Trim(sender.Item(sender.Columns("Cust_Name").Index, sender.CurrentRow.Index).Value & ""), "Edit Customer")
                 Me.Tag = ""
                 Exit Sub
@@ -62,19 +66,18 @@ Partial Public Class FrmCustomer
                     Me.ChkCustAllowLoyalty.Checked = Not (Val(.Item(.Columns("Cust_Loyalty_Allowed").Index, .CurrentRow.Index).Value & "") = 0)
                     Me.ChkCustAllowScheme.Checked = Not (Val(.Item(.Columns("Cust_Offer_Allowed").Index, .CurrentRow.Index).Value & "") = 0)
                     Me.CmbCustGroups.Text = .Item(.Columns("Cust_Group_Name").Index, .CurrentRow.Index).Value & ""
-                    ' Date pickers take the cell as a string, so a blank or non-date value throws
-                    ' here; the later fields then keep their previous values and no audit entry is
-                    ' written.
-                    Me.DtpDOB.Value = .Item(.Columns("Cust_DOB").Index, .CurrentRow.Index).Value & ""
-                    Me.DtpMD.Value = .Item(.Columns("Cust_MD").Index, .CurrentRow.Index).Value & ""
+                    ' A blank or non-date cell shows the date ClearAll gives: 1900/01/01 (no date) for
+                    ' birth and marriage, today for the bond.
+                    Me.DtpDOB.Value = Cell_Date(.Item(.Columns("Cust_DOB").Index, .CurrentRow.Index).Value, #1/1/1900#)
+                    Me.DtpMD.Value = Cell_Date(.Item(.Columns("Cust_MD").Index, .CurrentRow.Index).Value, #1/1/1900#)
                     Me.TxtCustRemark.Text = .Item(.Columns("Cust_Emotion_Remark").Index, .CurrentRow.Index).Value & ""
                     Me.TxtCustPhoneRes.Text = .Item(.Columns("Cust_Phone_Res").Index, .CurrentRow.Index).Value & ""
                     Me.TxtCustTin.Text = .Item(.Columns("Cust_Tin_Number").Index, .CurrentRow.Index).Value & ""
                     Me.TxtCustEmail.Text = .Item(.Columns("Cust_Email").Index, .CurrentRow.Index).Value & ""
                     Me.TxtCustGstNo.Text = .item(.Columns("Cust_Gst_Number").Index, .CurrentRow.Index).Value & ""
                     Me.TxtBondno.Text = .item(.Columns("Cust_Bond_No").Index, .CurrentRow.Index).Value & ""
-                    Me.DtpBondFrom.Value = .Item(.Columns("Cust_Bond_From").Index, .CurrentRow.Index).Value & ""
-                    Me.DtpBondTo.Value = .Item(.Columns("Cust_Bond_To").Index, .CurrentRow.Index).Value & ""
+                    Me.DtpBondFrom.Value = Cell_Date(.Item(.Columns("Cust_Bond_From").Index, .CurrentRow.Index).Value, Today)
+                    Me.DtpBondTo.Value = Cell_Date(.Item(.Columns("Cust_Bond_To").Index, .CurrentRow.Index).Value, Today)
 
                     ' Stored sales type codes 1, 2, 5, 6 and 7 map to list positions 0 to 4 (code
                     ' 5 selects index 2). Any other code leaves the previous selection in place.
@@ -107,6 +110,15 @@ Partial Public Class FrmCustomer
             Call ShowErrorMsg(Me.Name, "Fill_Cust_Control", ex)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The grid cell as a Date, or Blank_Date when it is blank or not a date.
+    ''' </summary>
+    Private Function Cell_Date(ByVal CellValue As Object, ByVal Blank_Date As Date) As Date
+        Dim Txt As String = CellValue & ""
+        If IsDate(Txt) Then Return CDate(Txt)
+        Return Blank_Date
+    End Function
 
 #Region "Properties set by the caller"
     ''' <summary>
