@@ -104,7 +104,12 @@ Partial Public Class FrmDistItem
                 Return True
             End Try
             objStreamReader = New System.IO.StreamReader(objResponse.GetResponseStream())
-            jsonstringresult = objStreamReader.ReadToEnd()
+            Try
+                jsonstringresult = objStreamReader.ReadToEnd()
+            Finally
+                objStreamReader.Close()
+                objResponse.Close()
+            End Try
 
             ' The reply is cut as plain text, not parsed as JSON: after the first "BANK", after
             ' the next colon, up to the next comma, with double quotes removed. For example,
