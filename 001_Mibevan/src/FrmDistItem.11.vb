@@ -235,7 +235,7 @@ Partial Public Class FrmDistItem
                         ' New registers take GetSqlDate. Edits keep the date from the picker.
                         Sql += "'" & GetSqlDate() & "',"
                     ElseIf Action_Type.ToUpper = "edit".ToUpper Then
-                        Sql += "'" & DtpFrmdt.Value & "',"
+                        Sql += "'" & Format(DtpFrmdt.Value, "yyyyMMdd") & "',"
                     End If
                     Sql += Val(.Item(FlexSto_No, i).Value) & ","
                     Sql += "'" & Replace(Trim(Txt_Veichle.Text), "'", "''") & "',"
