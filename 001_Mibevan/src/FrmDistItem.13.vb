@@ -34,15 +34,15 @@ Partial Public Class FrmDistItem
                                 If Ceiling((Dv_Gst(i)("F6"))) = Ceiling(Val(Dgv_Item(FlexGst_InvAmt, j).Value)) Then
                                     ' The rate text is compared with a number, so "18" and 18 are
                                     ' equal. When the rate differs, no remark is set for the row.
-                                    If Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
+                                    If Dv_Gst(i)("F9") & "" <> "" AndAlso Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
 #Region "Taxamt Gstamt Igst Cgst Sgst Matched"
                                         ' The checks run in a fixed order: taxable, IGST, CGST,
                                         ' then SGST. Only the first mismatch is reported, so
                                         ' reordering them changes the remark shown.
                                         If Ceiling((Dv_Gst(i)("F10"))) = Ceiling(Val(Dgv_Item(FlexGst_Taxable, j).Value)) Then
-                                            If Ceiling((Dv_Gst(i)("F11"))) = Ceiling(Val(Dgv_Item(FlexGst_Igst, j).Value)) Then
-                                                If Ceiling((Dv_Gst(i)("F12"))) = Ceiling(Val(Dgv_Item(FlexGst_Cgst, j).Value)) Then
-                                                    If Ceiling((Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
+                                            If Ceiling(If(IsDBNull(Dv_Gst(i)("F11")), 0, Dv_Gst(i)("F11"))) = Ceiling(Val(Dgv_Item(FlexGst_Igst, j).Value)) Then
+                                                If Ceiling(If(IsDBNull(Dv_Gst(i)("F12")), 0, Dv_Gst(i)("F12"))) = Ceiling(Val(Dgv_Item(FlexGst_Cgst, j).Value)) Then
+                                                    If Ceiling(If(IsDBNull(Dv_Gst(i)("F13")), 0, Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
                                                         Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.DarkGreen
                                                         Dgv_Item(FlexGst_Remarks, j).Value = "Matched"
                                                     Else
@@ -51,9 +51,12 @@ Partial Public Class FrmDistItem
                                                     End If
                                                 Else
                                                     ' When CGST differs but SGST matches, the row still
-                                                    ' gets the Sgst/Cgst remark. When both differ, this
-                                                    ' branch leaves the row unchanged.
-                                                    If Ceiling((Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
+                                                    ' gets the Sgst/Cgst remark. When both differ, it
+                                                    ' gets the same remark.
+                                                    If Ceiling(If(IsDBNull(Dv_Gst(i)("F13")), 0, Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
+                                                        Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.Blue
+                                                        Dgv_Item(FlexGst_Remarks, j).Value = "Sgst/Cgst Amt Mismatched"
+                                                    Else
                                                         Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.Blue
                                                         Dgv_Item(FlexGst_Remarks, j).Value = "Sgst/Cgst Amt Mismatched"
                                                     End If
@@ -73,12 +76,12 @@ Partial Public Class FrmDistItem
                                     ' exactly one whole unit after rounding up. For example, a
                                     ' sheet value of 999.50 becomes 1000.5, which rounds up to
                                     ' 1001 and so matches a grid value of 1000.40.
-                                    If Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
+                                    If Dv_Gst(i)("F9") & "" <> "" AndAlso Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
 #Region "Taxamt Gstamt Igst Cgst Sgst Matched"
                                         If Ceiling((Dv_Gst(i)("F10"))) = Ceiling(Val(Dgv_Item(FlexGst_Taxable, j).Value)) Then
-                                            If Ceiling((Dv_Gst(i)("F11"))) = Ceiling(Val(Dgv_Item(FlexGst_Igst, j).Value)) Then
-                                                If Ceiling((Dv_Gst(i)("F12"))) = Ceiling(Val(Dgv_Item(FlexGst_Cgst, j).Value)) Then
-                                                    If Ceiling((Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
+                                            If Ceiling(If(IsDBNull(Dv_Gst(i)("F11")), 0, Dv_Gst(i)("F11"))) = Ceiling(Val(Dgv_Item(FlexGst_Igst, j).Value)) Then
+                                                If Ceiling(If(IsDBNull(Dv_Gst(i)("F12")), 0, Dv_Gst(i)("F12"))) = Ceiling(Val(Dgv_Item(FlexGst_Cgst, j).Value)) Then
+                                                    If Ceiling(If(IsDBNull(Dv_Gst(i)("F13")), 0, Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
                                                         Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.DarkGreen
                                                         Dgv_Item(FlexGst_Remarks, j).Value = "Matched"
                                                     Else
@@ -104,12 +107,12 @@ Partial Public Class FrmDistItem
                                 ElseIf Ceiling((Dv_Gst(i)("F6") - 1)) = Ceiling(Val(Dgv_Item(FlexGst_InvAmt, j).Value)) Then
                                     ' Same as above, but for the sheet amount being one unit
                                     ' higher than the grid.
-                                    If Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
+                                    If Dv_Gst(i)("F9") & "" <> "" AndAlso Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
 #Region "Taxable Gstamt Igst Cgst Sgst Matched"
                                         If Ceiling((Dv_Gst(i)("F10"))) = Ceiling(Val(Dgv_Item(FlexGst_Taxable, j).Value)) Then
-                                            If Ceiling((Dv_Gst(i)("F11"))) = Ceiling(Val(Dgv_Item(FlexGst_Igst, j).Value)) Then
-                                                If Ceiling((Dv_Gst(i)("F12"))) = Ceiling(Val(Dgv_Item(FlexGst_Cgst, j).Value)) Then
-                                                    If Ceiling((Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
+                                            If Ceiling(If(IsDBNull(Dv_Gst(i)("F11")), 0, Dv_Gst(i)("F11"))) = Ceiling(Val(Dgv_Item(FlexGst_Igst, j).Value)) Then
+                                                If Ceiling(If(IsDBNull(Dv_Gst(i)("F12")), 0, Dv_Gst(i)("F12"))) = Ceiling(Val(Dgv_Item(FlexGst_Cgst, j).Value)) Then
+                                                    If Ceiling(If(IsDBNull(Dv_Gst(i)("F13")), 0, Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
                                                         Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.DarkGreen
                                                         Dgv_Item(FlexGst_Remarks, j).Value = "Matched"
                                                     Else
@@ -142,7 +145,7 @@ Partial Public Class FrmDistItem
                                 ' the same invoice with a mistyped number only if the rate is
                                 ' equal and the taxable amount is within one unit. Otherwise no
                                 ' remark is set.
-                                If Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
+                                If Dv_Gst(i)("F9") & "" <> "" AndAlso Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
                                     If Ceiling((Dv_Gst(i)("F10") + 1)) = Ceiling(Val(Dgv_Item(FlexGst_Taxable, j).Value)) Then
                                         Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.FromArgb(126, 128, 93)
                                         Dgv_Item(FlexGst_Remarks, j).Value = "Invoice Number Mismatched"
@@ -157,7 +160,7 @@ Partial Public Class FrmDistItem
                                     End If
                                 End If
                             ElseIf Ceiling((Dv_Gst(i)("F6") - 1)) = Ceiling(Val(Dgv_Item(FlexGst_InvAmt, j).Value)) Then
-                                If Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
+                                If Dv_Gst(i)("F9") & "" <> "" AndAlso Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
                                     If Ceiling((Dv_Gst(i)("F10") + 1)) = Ceiling(Val(Dgv_Item(FlexGst_Taxable, j).Value)) Then
                                         Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.FromArgb(126, 128, 93)
                                         Dgv_Item(FlexGst_Remarks, j).Value = "Invoice Number Mismatched"
@@ -176,7 +179,7 @@ Partial Public Class FrmDistItem
                                 ' This is the same test as above, but here the invoice amounts are
                                 ' equal after rounding up rather than one unit apart.
                                 If Ceiling((Dv_Gst(i)("F6"))) = Ceiling(Val(Dgv_Item(FlexGst_InvAmt, j).Value)) Then
-                                    If Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
+                                    If Dv_Gst(i)("F9") & "" <> "" AndAlso Dv_Gst(i)("F9") & "" = Val(Dgv_Item(FlexGst_Gstperc, j).Value) Then
                                         If Ceiling((Dv_Gst(i)("F10") + 1)) = Ceiling(Val(Dgv_Item(FlexGst_Taxable, j).Value)) Then
                                             Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.FromArgb(126, 128, 93)
                                             Dgv_Item(FlexGst_Remarks, j).Value = "Invoice Number Mismatched"
