@@ -1703,8 +1703,8 @@ Partial Public Class FrmDistItem
                     .FlatStyle = FlatStyle.Standard
                     .Text = "Matched"
                     ' Eight status buttons share one row with 5 px gaps. On a 1030 px client each
-                    ' is (1030 − 30) / 8 = 125 px, and the row ends at 8×125 + 7×5 = 1035.
-                    .Width = (ClientSize.Width - 30) / 8
+                    ' is (1030 − 35) / 8, stored as 124 px, and the row ends at 8×124 + 7×5 = 1027.
+                    .Width = (ClientSize.Width - 35) / 8
                     .ForeColor = Color.Green
                     .Height = 35
                     AddHandler .Click, AddressOf But_Click
@@ -2291,7 +2291,7 @@ Partial Public Class FrmDistItem
                     Sql = Sql & " Inner Join Mast_Item On Item_code=Fr_code"
                     Sql = Sql & " Where Item_Status=1"
                     .Sql_Query = Sql
-                    .Column_Caption = ",Recipe Name,Id,Min Qty, "
+                    .Column_Caption = ",Id,Recipe Name,Min Qty"
                     .Column_Width = "0,0.2,0.6,0.2"
                     .DataTableName = "Production_Vs_Recipe"
                     .Column_Sort = "Fr_Name"
