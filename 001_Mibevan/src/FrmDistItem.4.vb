@@ -376,9 +376,11 @@ Partial Public Class FrmDistItem
                     If Val(Txt_Uomcode.Text) <> 0 Then
 
                         Bp_Confirm("Please clear the Screen then Proceed", "Edit Production", MessageBoxIcon.Asterisk)
+                        Exit Sub
                     End If
                     If Trim(Txt_Uomname.Text) <> "" Then
                         Bp_Confirm("Please clear the Screen then Proceed", "Edit Production", MessageBoxIcon.Asterisk)
+                        Exit Sub
                     End If
                     Show_Edit_Production_Lov()
                 Case 1202
@@ -423,6 +425,7 @@ Partial Public Class FrmDistItem
                 Case 1514
                     If Trim(Txt_Veichle.Text) <> "" Then
                         Bp_Confirm("Please clear the Screen then Proceed", "Edit Sto Veichle Register", MessageBoxIcon.Asterisk)
+                        Exit Sub
                     End If
                     Action_Type = "Edit"
                     Show_Edit_Production_Lov()
