@@ -120,7 +120,7 @@ Partial Public Class FrmDistItem
         con.Remove_DataTable("Salesman_Items_List", False)
         con.Fill_DataSet(Qry, "Salesman_Items_List", False)
         Tmp_dv = New DataView(con.Con_DataSet.Tables("Salesman_Items_List"), "", "", DataViewRowState.CurrentRows)
-        ' When nothing matches, the grid keeps whatever rows it already held.
+        ' When nothing matches, the grid is cleared.
         If Tmp_dv.Count > 0 Then
             With Dgv_Item
                 ' The grid keeps its new row below the items.
@@ -135,6 +135,8 @@ Partial Public Class FrmDistItem
                     .Item(FlexSman_Comm_Values, i).Value = TxtCmbValues.Text
                 Next
             End With
+        Else
+            Dgv_Item.Rows.Clear()
         End If
     End Sub
 #End Region
@@ -252,7 +254,7 @@ Partial Public Class FrmDistItem
     Private Sub Fill_Month_List()
         Dim Dv As New DataView
         Try
-            sql = "Select Distinct datename(month, bill_Date) As Month from tran_sales_head"
+            sql = "Select Distinct datename(month, bill_Date) As Month, month(bill_Date) As Month_No from tran_sales_head order by 2"
             Con.Remove_DataTable("Get_Month_List", False)
             con.Fill_DataSet(sql, "Get_Month_List", False)
             Dv = New DataView(Con.Con_DataSet.Tables("Get_Month_List"), "", "", DataViewRowState.CurrentRows)
@@ -260,11 +262,11 @@ Partial Public Class FrmDistItem
                 .Items.Clear()
                 For i As Integer = 0 To Dv.Count - 1
                     .Items.Add(Dv.Item(i)("Month"))
+                    If Val(Dv.Item(i)("Month_No") & "") = Now.Month Then .SelectedIndex = i
                 Next
-                ' This also picks the second entry. The month names come back in no set order, and
-                ' their language follows the database session. Fewer than two entries throws, and
-                ' the handler below reports it.
-                .SelectedIndex = 1
+                ' The month names come in calendar order, and their language follows the database
+                ' session. The current month is picked when present, otherwise the first entry.
+                If .SelectedIndex < 0 AndAlso .Items.Count > 0 Then .SelectedIndex = 0
             End With
         Catch ex As Exception
             Mod_Message.ShowErrorMsg(Me.Name, "Fill_Month_List", ex, "", MsgBoxStyle.Critical)
@@ -282,10 +284,9 @@ Partial Public Class FrmDistItem
                 For i As Integer = 0 To Dv.Count - 1
                     .Items.Add(Dv.Item(i)("Year"))
                 Next
-                ' This picks the second entry. With years listed newest first, such as three
-                ' years, it selects the second newest. Fewer than two entries throws, and the
-                ' handler below reports it.
-                .SelectedIndex = 1
+                ' This picks the first entry. With years listed newest first, it selects the
+                ' newest. With no entries, nothing is selected.
+                If .Items.Count > 0 Then .SelectedIndex = 0
             End With
         Catch ex As Exception
             Mod_Message.ShowErrorMsg(Me.Name, "Fill_Year_List", ex, "", MsgBoxStyle.Critical)
