@@ -16,8 +16,8 @@ Partial Public Class FrmDistItem
             Sql = "Select Item_min_stock,Item_Max_Stock,Isnull(Stock,0) As cur_Stock,Isnull(" & _
                     "Damage_Stock,0) As Damage_Stock from mast_item"
             ' The inner join on the batch totals means an item with no batch rows for this company
-            ' and location returns no row. The method then exits and the labels keep their earlier
-            ' text.
+            ' and location returns no row. The method then clears the labels and the grid and
+            ' exits.
             Sql += " inner join (Select sum(batch_cur_Stock) Stock,sum(batch_damage_Stock) As Damage_Stock,Batch_Item_code from mast_item_batch"
             Sql += " Where Batch_Comp= " & Prop_Multiple_Company_Code & " And Batch_loca = " & Prop_Multiple_Location_Code
             Sql += " Group by Batch_Item_code)Batch on Batch_item_code=Item_code"
@@ -27,7 +27,15 @@ Partial Public Class FrmDistItem
             Con.Fill_DataSet(Sql, "Fill_Stock_Details", False)
 
             Dv_Batch_Stock = New DataView(Con.Con_DataSet.Tables("Fill_Stock_Details"), "", "", DataViewRowState.CurrentRows)
-            If Dv_Batch_Stock.Count = 0 Then Exit Sub
+            If Dv_Batch_Stock.Count = 0 Then
+                Lbl_Tot_Value.Text = ""
+                Lbl_Tot_Qty_value.Text = ""
+                Lbl_Tot_Last_1year_Value.Text = ""
+                Lbl_tot_Last_30Days_Value.Text = ""
+                Lbl_Tot_Profit_value.Text = ""
+                Dgv_Report.DataSource = Nothing
+                Exit Sub
+            End If
 
             Lbl_Tot_Value.Text = Dv_Batch_Stock(0)("Item_Min_Stock") & ""
             Lbl_Tot_Qty_value.Text = Dv_Batch_Stock(0)("Item_Max_Stock") & ""
@@ -42,6 +50,7 @@ Partial Public Class FrmDistItem
                 Lbl_Tot_Profit_value.BackColor = Color.Red
             ElseIf Dv_Batch_Stock(0)("cur_stock") < Dv_Batch_Stock(0)("Item_Min_Stock") Then
                 Lbl_Tot_Profit_value.Text = "Shortage Stock"
+                Lbl_Tot_Profit_value.BackColor = Color.Red
             Else
                 Lbl_Tot_Profit_value.Text = "Normal"
                 Lbl_Tot_Profit_value.BackColor = Color.Green
@@ -112,7 +121,7 @@ Partial Public Class FrmDistItem
             Sql += " And dtl.Purc_comp=" & Prop_Multiple_Company_Code & " And dtl.Purc_Loca=" & Prop_Multiple_Location_Code
             Sql += " Group By purc_Item_code"
             Sql += " )Dtl_year on itcode=purc_item_code"
-            Sql += " where purc_item_code=" & Prop_Item_code & " Group by Purc_Item_code"
+            Sql += " where purc_item_code=" & Prop_Item_code & " And Dtl1.Purc_comp=" & Prop_Multiple_Company_Code & " And Dtl1.Purc_Loca=" & Prop_Multiple_Location_Code & " Group by Purc_Item_code"
 
             Con.Remove_DataTable("Purchase_Stat_Details", False)
             Con.Fill_DataSet(Sql, "Purchase_Stat_Details", False)
@@ -199,7 +208,11 @@ Partial Public Class FrmDistItem
                     .Columns(2).Width = .Width * 0.125
                     .Columns(3).Width = .Width * 0.125
                 End With
-                chart_Filed_Name = "Recd Qty"
+                If Radio_Weekly.Checked Then
+                    chart_Filed_Name = "Recd Qty"
+                Else
+                    chart_Filed_Name = "Total Qty"
+                End If
                 Chart_Graphe_Filed = "sno"
                 ' The chart keeps the view, not the table copy bound to the grid.
                 Chart_Dataview = Dv_Batch_Det
