@@ -327,9 +327,10 @@ Partial Public Class FrmDistItem
                     Con.Execute(Sql)
                     Fill_Trade_Item()
 
-                    ' Finds the row again by name prefix, with quotes doubled for the RowFilter
-                    ' literal, and takes the first match in name order.
-                    Check_Item = New DataView(Filter_dv.ToTable, "Item_Name Like '" & Me.Txt_ItemName.Text.Replace("'", "''") & "%'", "Item_Name", DataViewRowState.CurrentRows)
+                    ' Finds the row again by name prefix, with quotes doubled and brackets and
+                    ' wildcards escaped for the RowFilter literal, and takes the first match in
+                    ' name order.
+                    Check_Item = New DataView(Filter_dv.ToTable, "Item_Name Like '" & Escape_Like_Chars(Me.Txt_ItemName.Text).Replace("'", "''") & "%'", "Item_Name", DataViewRowState.CurrentRows)
 
                     ' Filter_dv has the same sort as Tmpdw, which filled the grid, so the index
                     ' from Find is also the grid row index.
@@ -359,6 +360,20 @@ Partial Public Class FrmDistItem
         End Try
 
     End Sub
+
+    ''' <summary>Value with each bracket and wildcard (*, %) put in brackets, so a RowFilter Like reads it as itself.</summary>
+    Private Function Escape_Like_Chars(ByVal Value As String) As String
+        Dim Sb As New System.Text.StringBuilder
+        For Each Ch As Char In Value
+            Select Case Ch
+                Case "["c, "]"c, "*"c, "%"c
+                    Sb.Append("[").Append(Ch).Append("]")
+                Case Else
+                    Sb.Append(Ch)
+            End Select
+        Next
+        Return Sb.ToString
+    End Function
 #End Region
 #Region "Function Fill_Uom_Data"
     ''' <summary>
