@@ -56,15 +56,11 @@ Partial Public Class FrmDistributor
                 TxtDistPayName.Text = .Item(.Columns("Dist_Payable_Name").Index, .CurrentRow.Index).Value & ""
 
 
-                ' Only a nonzero value is written, so a zero or blank leaves whatever the box
-                ' already holds.
-                If Val(.Item(.Columns("Dist_Credit_Days").Index, .CurrentRow.Index).Value & "") <> 0 Then
-                    TxtDistCreditDays.Text = .Item(.Columns("Dist_Credit_Days").Index, .CurrentRow.Index).Value & ""
-                End If
+                ' A zero or blank is written as well, so the box always shows this row's
+                ' value.
+                TxtDistCreditDays.Text = .Item(.Columns("Dist_Credit_Days").Index, .CurrentRow.Index).Value & ""
 
-                If Val(.Item(.Columns("Dist_Lead_Days").Index, .CurrentRow.Index).Value & "") <> 0 Then
-                    TxtDistLeadDays.Text = .Item(.Columns("Dist_Lead_Days").Index, .CurrentRow.Index).Value & ""
-                End If
+                TxtDistLeadDays.Text = .Item(.Columns("Dist_Lead_Days").Index, .CurrentRow.Index).Value & ""
 
                 CmbPurcType.Text = .Item(.Columns("Purc_Type_Name").Index, .CurrentRow.Index).Value & ""
                 CmbDistType.Text = .Item(.Columns("Dist_Type_Name").Index, .CurrentRow.Index).Value & ""
