@@ -156,7 +156,8 @@ Partial Public Class FrmItem
                     LblItemSingleSelling.Visible = True
                     ChkItemSingleSelling.Visible = True
 
-                ElseIf Installed_Business_Type = Relax_Business_Type.Elctricals_Hardware Or Installed_Business_Type = Relax_Business_Type.Paint Then
+                End If
+                If Installed_Business_Type = Relax_Business_Type.Elctricals_Hardware Or Installed_Business_Type = Relax_Business_Type.Paint Then
                     LblItemMeter.Visible = False
                     ChkItemMeter.Visible = False
                 End If
@@ -401,7 +402,7 @@ Partial Public Class FrmItem
                 CmbItemPkdConf.Visible = False
                 LblItemExpConf.Visible = False
                 CmbItemExpConf.Visible = False
-                LblItemRemindQty.Visible = False
+                LblItemRemind.Visible = False
                 ChkItemRemind.Visible = False
                 TxtItemRemindQty.Visible = False
                 LblItemRemindQty.Visible = False
