@@ -26,9 +26,8 @@ Partial Public Class FrmItem
             With Me.CmbItemMajor
                 Dim Temp_Text As String = .Text
                 Call Fill_Combo_with_binding(CmbItemMajor, "Mast_Category_Major", "Maj_Name", "Maj_code", " Where Maj_status=1")
-                ' If no active rows come back, setting SelectedIndex to 0 throws and the Catch
-                ' reports it.
-                .SelectedIndex = 0
+                ' If no active rows come back, no entry is preselected.
+                If .Items.Count > 0 Then .SelectedIndex = 0
                 If Trim(Temp_Text) <> "" Then
                     ' Reselects the earlier choice by its text after the reload; when that text no
                     ' longer matches and Text is left empty, the first entry is taken.
@@ -103,11 +102,11 @@ Partial Public Class FrmItem
                 For CurrIndex = 0 To Con_DataSet.Tables("Item_SerialType_Mast").Rows.Count - 1
                     .Items.Add(New ItemData(Temp_DataView(CurrIndex).Item("Sl_Mast_Name").ToString, Temp_DataView(CurrIndex).Item("Sl_Mast_Code").ToString))
                 Next
+                .SelectedIndex = 0
                 If Trim(Temp_Text) <> "" Then
                     .Text = Temp_Text
                     If .Text = String.Empty Then .SelectedIndex = 0
                 End If
-                .SelectedIndex = 0
             End With
             Call Con.Remove_DataTable("Item_SerialType_Mast", False)
             Temp_DataView.Dispose()
