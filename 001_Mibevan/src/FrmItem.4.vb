@@ -47,7 +47,7 @@ Partial Public Class FrmItem
                 ' These guards only stop the load when no Item_Code was passed.
                 If .RowCount = 0 And Item_Code = 0 Then Exit Sub
                 If .CurrentRow Is Nothing And Item_Code = 0 Then Exit Sub
-                If Val(.CurrentRow.Index) < 0 And Item_Code = 0 Then Exit Sub
+                If Item_Code = 0 AndAlso Val(.CurrentRow.Index) < 0 Then Exit Sub
 
                 ' Load_Existing False means an existing item is being edited, so prices and stock
                 ' are locked.
@@ -225,12 +225,13 @@ Partial Public Class FrmItem
                     Con.Fill_DataSet(Sql, "Batch_Details", False)
                     Dv_Stock_Dtl = New DataView(Con.Con_DataSet.Tables("Batch_Details"), "", "", DataViewRowState.CurrentRows)
 
-                    ' With no batch rows this exits before the audit and edit steps below and
-                    ' before the search tab is disabled; the Finally block still runs.
-                    If Dv_Stock_Dtl.Count = 0 Then Exit Sub
-                    TxtItemAcPrice.Text = Val(Dv_Stock_Dtl(0).Item("Batch_Ws_Price1") & "")
-                    TxtItemDelivPrice.Text = Val(Dv_Stock_Dtl(0).Item("Batch_Ws_Price2") & "")
-                    TxtItemStock.Text = Val(Dv_Stock_Dtl(0).Item("Batch_Cur_Stock") & "")
+                    ' With no batch rows these fields are left as they are, and the audit and
+                    ' edit steps below still run.
+                    If Dv_Stock_Dtl.Count > 0 Then
+                        TxtItemAcPrice.Text = Val(Dv_Stock_Dtl(0).Item("Batch_Ws_Price1") & "")
+                        TxtItemDelivPrice.Text = Val(Dv_Stock_Dtl(0).Item("Batch_Ws_Price2") & "")
+                        TxtItemStock.Text = Val(Dv_Stock_Dtl(0).Item("Batch_Cur_Stock") & "")
+                    End If
 
 
                 End If
