@@ -1068,7 +1068,7 @@ Partial Class FrmItemEancode
 
         With Txt_Battery
           .Parent = Txt_Imei.Parent
-          .Name = "Txt_Imei"
+          .Name = "Txt_Battery"
           .Left = Txt_Imei.Left
           .Top = Lbl_Battery.Top
           .Height = Txt_Imei.Height
@@ -1267,7 +1267,7 @@ Partial Class FrmItemEancode
           .Track_Current_Row = True
           .Top = 18
           .Left = 0
-          .Height = Pan_Bot.Top - .Top
+          .Height = Pan_Fill.ClientSize.Height - .Top
           .Width = Pan_Fill.ClientSize.Width - .Left
           .RowCount = 1
 
@@ -1276,9 +1276,8 @@ Partial Class FrmItemEancode
           With .Columns(0)
             .Name = FlexSer_Sno
             .HeaderText = "Sno"
-            ' All widths in this grid are fractions of Dgv_ProdEancode.Width as set near the top
-            ' of this method, not of Dgv_Comp's own width.
-            .Width = Dgv_ProdEancode.Width * 0.03
+            ' All widths in this grid are fractions of Dgv_Comp's own width.
+            .Width = Dgv_Comp.Width * 0.03
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1313,9 +1312,9 @@ Partial Class FrmItemEancode
               ' columns. With all four, the fractions are 0.03, 0.14, 0.1, 0.1, 0.11, 0.1, 0.05,
               ' 0.06 three times, 0.1 and 0.1, adding to 1.01.
               If R_Mfd < 3 Then
-                .Width = Dgv_ProdEancode.Width * 0.17
+                .Width = Dgv_Comp.Width * 0.17
               Else
-                .Width = Dgv_ProdEancode.Width * 0.14
+                .Width = Dgv_Comp.Width * 0.14
               End If
               .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
               .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -1327,7 +1326,7 @@ Partial Class FrmItemEancode
             With .Columns(colInd) 'Battery
               .Name = FlexSer_Batery_No
               .HeaderText = "Battery"
-              .Width = Dgv_ProdEancode.Width * 0.1
+              .Width = Dgv_Comp.Width * 0.1
               .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
               .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
               .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1338,7 +1337,7 @@ Partial Class FrmItemEancode
             With .Columns(colInd) 'Charger
               .Name = FlexSer_Charger_No
               .HeaderText = "Charger"
-              .Width = Dgv_ProdEancode.Width * 0.1
+              .Width = Dgv_Comp.Width * 0.1
               .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
               .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
               .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1349,7 +1348,7 @@ Partial Class FrmItemEancode
             With .Columns(colInd) 'Serial
               .Name = FlexSer_Serial_No
               .HeaderText = "Serial"
-              .Width = Dgv_ProdEancode.Width * 0.11
+              .Width = Dgv_Comp.Width * 0.11
               .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
               .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
               .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1359,7 +1358,7 @@ Partial Class FrmItemEancode
           With .Columns(colInd)
             .Name = FlexSer_TranType
             .HeaderText = "Transaction"
-            .Width = Dgv_ProdEancode.Width * 0.1
+            .Width = Dgv_Comp.Width * 0.1
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1368,7 +1367,7 @@ Partial Class FrmItemEancode
           With .Columns(colInd)
             .Name = FlexSer_Age
             .HeaderText = "Age"
-            .Width = Dgv_ProdEancode.Width * 0.05
+            .Width = Dgv_Comp.Width * 0.05
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1377,7 +1376,7 @@ Partial Class FrmItemEancode
           With .Columns(colInd)
             .Name = FlexSer_NetCost
             .HeaderText = "Netcost"
-            .Width = Dgv_ProdEancode.Width * 0.06
+            .Width = Dgv_Comp.Width * 0.06
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1386,7 +1385,7 @@ Partial Class FrmItemEancode
           With .Columns(colInd)
             .Name = FlexSer_Selling
             .HeaderText = "Selling"
-            .Width = Dgv_ProdEancode.Width * 0.06
+            .Width = Dgv_Comp.Width * 0.06
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1395,7 +1394,7 @@ Partial Class FrmItemEancode
           With .Columns(colInd)
             .Name = FlexSer_Mrp
             .HeaderText = "MRP"
-            .Width = Dgv_ProdEancode.Width * 0.06
+            .Width = Dgv_Comp.Width * 0.06
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -1405,9 +1404,9 @@ Partial Class FrmItemEancode
             .Name = FlexSer_Party
             .HeaderText = "Party"
             If R_Mfd < 3 Then
-              .Width = Dgv_ProdEancode.Width * 0.2
+              .Width = Dgv_Comp.Width * 0.2
             Else
-              .Width = Dgv_ProdEancode.Width * 0.1
+              .Width = Dgv_Comp.Width * 0.1
             End If
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
@@ -1418,9 +1417,9 @@ Partial Class FrmItemEancode
             .Name = FlexSer_TranDate
             .HeaderText = "Date"
             If R_Mfd < 3 Then
-              .Width = Dgv_ProdEancode.Width * 0.3
+              .Width = Dgv_Comp.Width * 0.3
             Else
-              .Width = Dgv_ProdEancode.Width * 0.1
+              .Width = Dgv_Comp.Width * 0.1
             End If
             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -2127,7 +2126,7 @@ Partial Class FrmItemEancode
           With .Columns(1)
             .HeaderText = "Agent"
             .Name = "Agent_Name"
-            .Width = (Me.Dgv_ProdEancode.Width - 70) * 0.75
+            .Width = (Me.Dgv_ProdEancode.Width - 70) * 0.5
           End With
           With .Columns(2)
             .HeaderText = "Cash_Perc%"
