@@ -30,7 +30,7 @@ Partial Public Class FrmItemEancode
             Str_Sql += ",Isnull(Uom_Ws_Price1,0)Uom_Ws_Price1,Isnull(Uom_Ws_Price2,0)Uom_Ws_Price2,Isnull(Uom_Ws_Price3,0)Uom_Ws_Price3, Isnull(Item_Uom_Qty, 0) Item_Uom_Qty"
             Str_Sql += " From Mast_Item_Uom IM with (nolock) "
             Str_Sql += " Inner join Mast_Uom Uom With (nolock) on Uom.Uom_code=item_Uom_code"
-            Str_Sql += " left join Mast_Item_Uom_Batch It_Uom  with (nolock) on It_Uom.Uom_code=Uom.Uom_code and Uom_item_code=Item_code"
+            Str_Sql += " left join Mast_Item_Uom_Batch It_Uom  with (nolock) on It_Uom.Uom_code=Uom.Uom_code and Uom_item_code=Item_code and Uom_Batch_code = " & Val(Batch_code)
             Str_Sql += " where Item_code = " & Val(Item_code) & " and Uom_Batch_code  is null"
             Con.Remove_DataTable("Fill_Exist_UOM_dtl", False)
             Con.Fill_DataSet(Str_Sql, "Fill_Exist_UOM_dtl", False)
@@ -219,7 +219,7 @@ Partial Public Class FrmItemEancode
                     .Item(FlexAud_User, i).Value = Dv.Item(i)("Aud_Login") & ""
                     .Item(FlexAud_Aud_No, i).Value = Dv.Item(i)("Aud_No") & ""
                 Next
-                Fill_Audit_control_Details(Dgv_ProdEancode.Item(FlexAud_Aud_No, 0).Value)
+                If Dv.Count > 0 Then Fill_Audit_control_Details(Dgv_ProdEancode.Item(FlexAud_Aud_No, 0).Value) Else Dgv_AudDtl.Rows.Clear()
             End With
         Catch ex As Exception
             With Dgv_ProdEancode
