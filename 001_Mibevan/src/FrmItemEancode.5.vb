@@ -324,6 +324,7 @@ Partial Public Class FrmItemEancode
 
             view_Company_Details = New DataView(Con.Con_DataSet.Tables("company_Details"), "", "", DataViewRowState.CurrentRows)
             ' The Finally block still removes the table on this early exit.
+            Dgv_Comp.Rows.Clear()
             If view_Company_Details.Count = 0 Then Exit Sub
             Dgv_Comp.RowCount = view_Company_Details.Count
 
