@@ -111,6 +111,8 @@ Partial Public Class FrmItemEancode
                 ' A single match is accepted at once and the list closes without being shown.
                 If Dv_Lov.Count = 1 Then
                     Cat_Name = Dv_Lov.Item(0)("Name").ToString
+                    Dim Cell_Pos() As String = Dgv_ProdEancode.Tag.ToString.Split(","c)
+                    Dgv_ProdEancode.Item(CInt(Cell_Pos(0)), CInt(Cell_Pos(1))).Value = Cat_Name
                     ' The filter is cleared on both paths so the list's view is not left filtered
                     ' for its next use.
                     Dv_Lov.RowFilter = ""
@@ -217,7 +219,7 @@ Partial Public Class FrmItemEancode
             Dim Dv As New DataView
             Dim Value As Integer = Con.GetValue("Select Item_Serial_Type From Mast_Item Where Item_code=" & Val(Prop_Product_Code) & "")
             Dim Flag_Imei, Flag_Battery, Flag_Charger, Flag_Serial As Integer
-            Dim Strs As String
+            Dim Strs As String = String.Empty
             Sql = "Select Sld_Mast_Code,isnull(Sld_Sl_code,0),isnull(Sld_Inv_Status,0) As Sld_Inv_Status,Sl_Name "
             Sql = Sql & "from  Mast_Serialized Left join Mast_Serialized_dtl on sld_sl_code=Sl_Id"
             Sql = Sql & " where sld_Mast_code=" & Value & " "
@@ -242,7 +244,7 @@ Partial Public Class FrmItemEancode
             Next D
             ' The result is a comma-separated list with the trailing comma removed, e.g. IMEI NO
             ' and SERIAL NO rows give "Imei,Serial".
-            Strs = Strs.Remove(Strs.Length - 1, 1)
+            If Strs.Length > 0 Then Strs = Strs.Remove(Strs.Length - 1, 1)
             Return Strs
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Align_Serial_Item_History_Column", ex)
@@ -382,7 +384,7 @@ Partial Public Class FrmItemEancode
                 ' Any existing row for the date is deleted before inserting, so each date has at
                 ' most one row. With IsInsert False this is a plain delete.
                 Sql = "Delete from Tran_ChqBook_Exclude "
-                Sql = Sql & " where Chq_Date = '" & Chq_Date & "'"
+                Sql = Sql & " where Chq_Date = '" & Chq_Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
                 Con.Execute(Sql)
 
                 If IsInsert Then
@@ -390,7 +392,7 @@ Partial Public Class FrmItemEancode
                     Sql = Sql & "(Chq_Date, Chq_Amt, User_Id"
                     Sql = Sql & ", Ctr_Code, Ts)"
                     Sql = Sql & " values "
-                    Sql = Sql & "('" & Chq_Date & "'"
+                    Sql = Sql & "('" & Chq_Date.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
                     Sql = Sql & ", " & Chq_amt & ""
                     Sql = Sql & ", '" & Replace(Login_Id & "", "'", "''") & "'"
                     Sql = Sql & ", '" & Replace(Till_Name & "", "'", "''") & "'"
@@ -404,7 +406,7 @@ Partial Public Class FrmItemEancode
                     For Row_Count As Integer = 0 To .RowCount - 1
                         Sql = "Delete from Tran_ChqBook_Exclude "
 
-                        Sql = Sql & " where Chq_Date = '" & CDate(.Item("Chq_Date", Row_Count).Value) & "'"
+                        Sql = Sql & " where Chq_Date = '" & CDate(.Item("Chq_Date", Row_Count).Value).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
                         Con.Execute(Sql)
 
                         If IsInsert Then
@@ -412,7 +414,7 @@ Partial Public Class FrmItemEancode
                             Sql = Sql & "(Chq_Date, Chq_Amt, User_Id"
                             Sql = Sql & ", Ctr_Code, Ts)"
                             Sql = Sql & " values "
-                            Sql = Sql & "('" & CDate(.Item("Chq_Date", Row_Count).Value) & "'"
+                            Sql = Sql & "('" & CDate(.Item("Chq_Date", Row_Count).Value).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
                             Sql = Sql & ", " & CDbl(.Item("Chq_amt", Row_Count).Value) & ""
                             Sql = Sql & ", '" & Replace(Login_Id & "", "'", "''") & "'"
                             Sql = Sql & ", '" & Replace(Till_Name & "", "'", "''") & "'"
