@@ -182,9 +182,9 @@ Partial Public Class FrmItemEancode
                     ' The cash percentage applies only when Paym_Type_Name is "CA". Any other
                     ' payment type uses the other percentage.
                     If Paym_Type_Name <> "CA" Then SingleAgentPerc = Val(.Item("Agent_Other_Perc", i).Value)
-                    ' MinPer and MaxPer treat 0 as "not set yet", so the next row replaces a zero
-                    ' that was taken from a row.
-                    If MinPer = 0 Or MinPer > Val(SingleAgentPerc) Then MinPer = Val(SingleAgentPerc)
+                    ' MinPer starts from the first row's value. MaxPer treats 0 as "not set yet",
+                    ' so the next row replaces a zero that was taken from a row.
+                    If i = 0 Or MinPer > Val(SingleAgentPerc) Then MinPer = Val(SingleAgentPerc)
                     If MaxPer = 0 Or MaxPer < Val(SingleAgentPerc) Then MaxPer = Val(SingleAgentPerc)
                     TotalPer = Val(TotalPer) + Val(SingleAgentPerc)
                 Next
