@@ -484,6 +484,7 @@ Partial Public Class FrmLoyaltyMast
                 .GridColor = UserColourGridLineColor
 
                 .ColumnCount = 6
+                .RowCount = 1
                 .Rows(0).Height = .RowTemplate.MinimumHeight
 
                 With .Columns(0)
@@ -690,7 +691,7 @@ Partial Public Class FrmLoyaltyMast
                 .Top = Dgv_Loyalty.Top + Dgv_Loyalty.Height
                 .Left = Dgv_Loyalty.Left
                 .Width = Pan_Body.ClientSize.Width - (.Left * 2)
-                .Height = GrpFuncKey.Top - .Top
+                .Height = Pan_Body.ClientSize.Height - .Top
                 .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
                 .AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.None
                 .EnableHeadersVisualStyles = False
