@@ -4,16 +4,17 @@ Partial Public Class FrmLoyaltyMast
 
     ''' <summary>
     ''' Runs whenever a cell is entered in any of the three tier grids. It sets ReadOnly on the
-    ''' whole grid, not on the cell, so every branch that returns without setting it keeps the value
-    ''' left by the previously entered cell.
+    ''' whole grid, not on the cell, so it is cleared first and every branch that returns without
+    ''' setting it leaves the grid editable.
     ''' </summary>
     Private Sub Dgv_CellEnter(Sender As Object, e As DataGridViewCellEventArgs)
         Try
             Dim Val_Row As Boolean
             Dim Dgv As Bp_Dgv = Sender
+            Dgv.ReadOnly = False
             If Dgv.Name = Dgv_Loyalty.Name Then
-                ' For the grid's final row there is no next row to read, so no ReadOnly decision
-                ' is made here.
+                ' For the grid's final row there is no next row to read, so the grid stays
+                ' editable.
                 If Dgv.CurrentRow.Index < Dgv.RowCount - 1 Then
                     ' A next row with a serial above zero means this tier is already followed by
                     ' another. Its start is locked, and its end is locked once set, so the next
@@ -49,7 +50,7 @@ Partial Public Class FrmLoyaltyMast
                         Else
                             Val_Row = Dgv.CurrentRow.Index > 0
                             Val_Row = Val_Row And Val(Dgv.Item(FlexLoy_Sno, Dgv.CurrentRow.Index).value) > 0
-                            ' A row without a serial gets no ReadOnly decision.
+                            ' A row without a serial stays editable.
                             If Val_Row Then
                                 ' A start still at zero means the previous tier has no end yet, so
                                 ' the whole row stays locked until that end is entered.
