@@ -17,6 +17,7 @@ Partial Public Class FrmLoyaltyMast
     ''' are dropped in every case.
     ''' </summary>
     Private Sub Fill_Loylaty_Data(ByVal RowCount As Integer, ByVal Lov_Dv As DataView, Optional ByVal Code As Integer = 0)
+        Dim Caller_Dv As DataView = Lov_Dv
         Try
             If Code = 0 Then Code = Val(Lov_Dv.Item(RowCount)("LoyPrg_Code").ToString)
 
@@ -142,7 +143,7 @@ Partial Public Class FrmLoyaltyMast
             Con.Remove_DataTable("Fill_Loyalty_Hdr", False)
             Con.Remove_DataTable("Fill_Loyalty_Dtl", False)
             Con.Remove_DataTable("Fill_Loyalty_Gift", False)
-            Lov_Dv.Dispose()
+            If Lov_Dv IsNot Nothing AndAlso Lov_Dv IsNot Caller_Dv Then Lov_Dv.Dispose()
         End Try
     End Sub
 
