@@ -122,6 +122,7 @@ Partial Public Class FrmLoyaltyMast
         Try
             If shiftvalue <> 0 Then
                 FuncKey_Type.Text = ""
+                functkeypost = 0
                 Set_Function_Key(GrpFuncKey, ScreenCode, 0)
             End If
             Select Case keyvalue
@@ -147,7 +148,7 @@ Partial Public Class FrmLoyaltyMast
             ShowErrorMsg(Me.Name, "FunctionKey_Action", ex)
         Finally
             ' This also runs after an error, so the panel never stays on a modifier layer.
-            If shiftvalue <> 0 Then
+            If shiftvalue <> 0 AndAlso Not Me.IsDisposed Then
                 Set_Function_Key(GrpFuncKey, ScreenCode, 0)
             End If
         End Try
