@@ -411,6 +411,7 @@ Partial Public Class FrmMain
                 Frm.Height = StatusBar.Top - ((PanelTool.Top + PanelTool.Height))
                 Frm.FromMaster = True
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 ' Using the form class name as a value gives the Visual Basic default instance, so
                 ' repeated calls reuse the same form while it is alive instead of creating
