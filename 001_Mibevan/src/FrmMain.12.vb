@@ -33,6 +33,7 @@ Partial Public Class FrmMain
             ' child.
             FrmAreatpm.FromMaster = True
             FrmAreatpm.ShowDialog(Me)
+            FrmAreatpm.Dispose()
         Else
             ' Using the type name returns the shared default instance. Repeated menu clicks bring
             ' back the same window until it is disposed.
@@ -66,6 +67,7 @@ Partial Public Class FrmMain
             FrmSalesMantpm.Width = Me.Width - (FrmSalesMantpm.Left * 2)
             FrmSalesMantpm.Height = StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             FrmSalesMantpm.ShowDialog(Me)
+            FrmSalesMantpm.Dispose()
         Else
             ' The default instance is shared, so repeated opens show the same salesman window.
             FrmSalesMantpm = FrmSalesMan
@@ -93,6 +95,7 @@ Partial Public Class FrmMain
             ' Modal. The menu code waits here until the messaging window is closed.
             FrmEasyReach1.ShowDialog(Me)
         End If
+        FrmEasyReach1.Dispose()
     End Sub
     Public Sub Mnu_EasyReach_WhatsApp(ByVal Menu_Id As Int32)
         Dim FrmEasyReach1 As New FrmEasyReach
@@ -105,6 +108,7 @@ Partial Public Class FrmMain
             FrmEasyReach1.WindowState = FormWindowState.Normal
             FrmEasyReach1.ShowDialog(Me)
         End If
+        FrmEasyReach1.Dispose()
     End Sub
     '' job card
     Public Sub Mnu_JobCard_Engineer_Mast(ByVal Menu_Id As Int32)
@@ -191,6 +195,7 @@ Partial Public Class FrmMain
                 ' Opens as a modal dialog with no owner argument, not as an MDI child.
                 FrmCheckin1.ShowDialog()
             End If
+            FrmCheckin1.Dispose()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_JobCard_Eng_Checkin", ex, "", MsgBoxStyle.Critical)
         End Try
@@ -205,6 +210,7 @@ Partial Public Class FrmMain
                 FrmCheckin1.Transaction_Type = FrmCheckin.Srv_Job_Eng_Type.Srv_Trantype_Checkout
                 FrmCheckin1.ShowDialog()
             End If
+            FrmCheckin1.Dispose()
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_JobCard_Eng_Checkout", ex, "", MsgBoxStyle.Critical)
         End Try
