@@ -369,6 +369,7 @@ Partial Public Class FrmMain
                 .GripStyle = ToolStripGripStyle.Hidden
                 .CanOverflow = True
                 .ShowItemToolTips = True
+                .Renderer = CRenderer
                 .ImageScalingSize = New Size(20, 20)
                 .ForeColor = UserColourTextBackColor
                 .Refresh()
