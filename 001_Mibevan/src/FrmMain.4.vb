@@ -645,6 +645,8 @@ Partial Public Class FrmMain
 
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_About", ex, "", MsgBoxStyle.Critical)
+        Finally
+            frmAbt.Dispose()
         End Try
     End Sub
 
@@ -675,6 +677,7 @@ Partial Public Class FrmMain
                 .FromMaster = True
                 ' Passing Me as owner keeps the dialog above this form until it closes.
                 .ShowDialog(Me)
+                .Dispose()
             End With
         Else
             ' FrmBrand here is the default form instance, so repeated calls reuse the same open
