@@ -32,6 +32,7 @@ Partial Public Class FrmMain
             ' Blocks until the user closes the dialog. Me is the owner, so the dialog stays above
             ' the main window.
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             ' Using the class name as a value gives the VB default instance, which is one shared
             ' object per form class. Repeated menu clicks reuse it instead of opening another
@@ -64,6 +65,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             ' Default instance, reused across calls.
             Frm = FrmMfr
@@ -88,6 +90,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmCatMajor
             Frm.MdiParent = Me
@@ -111,6 +114,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmCatMinor
             Frm.MdiParent = Me
@@ -134,6 +138,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmCatInter
             Frm.MdiParent = Me
@@ -157,6 +162,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmFloor
             Frm.MdiParent = Me
@@ -182,6 +188,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             ' This is the same FrmBrand default instance that Mnu_Uom_Master uses. If that window
             ' is already open for units, the next line reassigns its Transaction_Type.
@@ -208,6 +215,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmPriceLevel
             Frm.MdiParent = Me
@@ -298,6 +306,7 @@ Partial Public Class FrmMain
             Frm.Width = Me.Width - Frm.Left * 2
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmDistTarget
             Frm.MdiParent = Me
@@ -321,6 +330,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmDistributor
             Frm.MdiParent = Me
@@ -344,6 +354,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmCustomer
             Frm.MdiParent = Me
@@ -366,6 +377,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmArea
             Frm.MdiParent = Me
@@ -390,6 +402,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             ' This default instance is shared with Mnu_DistType_Master, so Cust_Type is reassigned
             ' on every call, and the menu that ran last decides it.
@@ -416,6 +429,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             ' This default instance is shared with Mnu_CustType_Master, so Cust_Type is reassigned
             ' on every call.
@@ -441,6 +455,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmTax
             Frm.MdiParent = Me
@@ -464,6 +479,7 @@ Partial Public Class FrmMain
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.FromMaster = True
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmItem
             Frm.MdiParent = Me
@@ -497,6 +513,7 @@ Partial Public Class FrmMain
             Frm.Width = Me.Width - Frm.Left * 2
             Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
             Frm.ShowDialog(Me)
+            Frm.Dispose()
         Else
             Frm = FrmCoupon
             Frm.MdiParent = Me
@@ -535,6 +552,7 @@ Partial Public Class FrmMain
 
                 ' Blocks until the dialog is closed.
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
@@ -569,6 +587,7 @@ Partial Public Class FrmMain
                 Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
 
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
@@ -601,6 +620,7 @@ Partial Public Class FrmMain
                 Frm.Width = Me.Width - Frm.Left * 2
                 Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
@@ -634,6 +654,7 @@ Partial Public Class FrmMain
                 Frm.Width = Me.Width - Frm.Left * 2
                 Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
@@ -666,6 +687,7 @@ Partial Public Class FrmMain
                 Frm.Width = Me.Width - Frm.Left * 2
                 Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
@@ -699,6 +721,7 @@ Partial Public Class FrmMain
                 Frm.Width = Me.Width - Frm.Left * 2
                 Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
@@ -733,6 +756,7 @@ Partial Public Class FrmMain
                 Frm.Width = Me.Width - Frm.Left * 2
                 Frm.Height = Me.StatusBar.Top - (Me.PanelTool.Top + Me.PanelTool.Height)
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 Frm.Tag = Frm_Id
                 Frm.MdiParent = Me
