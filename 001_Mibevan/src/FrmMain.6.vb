@@ -28,6 +28,8 @@ Partial Public Class FrmMain
 
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_External_Backup", ex, , MsgBoxStyle.Critical)
+        Finally
+            _FrmManualBackup.Dispose()
         End Try
     End Sub
 #End Region
@@ -63,6 +65,7 @@ Partial Public Class FrmMain
                     ' ShowDialog is modal, so this call returns only after the variant form
                     ' closes.
                     _FrmItemVariant.ShowDialog(Me)
+                    _FrmItemVariant.Dispose()
                 Else
                     _FrmItemVariant.Tag = _Key
                     ' MdiParent must be assigned before Show so the form opens as a child inside
@@ -96,6 +99,8 @@ Partial Public Class FrmMain
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_Alpha_Calculator", ex, , MsgBoxStyle.Critical)
+        Finally
+            _FrmUserSetting.Dispose()
         End Try
     End Sub
     Public Sub Mnu_Export_Import(ByVal Menu_Id As Integer)
@@ -111,6 +116,8 @@ Partial Public Class FrmMain
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_Export_Import", ex, , MsgBoxStyle.Critical)
+        Finally
+            _FrmUserSetting.Dispose()
         End Try
     End Sub
 
@@ -174,6 +181,8 @@ Partial Public Class FrmMain
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_DistTOT_Master", ex, , MsgBoxStyle.Critical)
+        Finally
+            _FrmHomeDelivery.Dispose()
         End Try
     End Sub
 
@@ -194,6 +203,8 @@ Partial Public Class FrmMain
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_DistGondola_Management", ex, , MsgBoxStyle.Critical)
+        Finally
+            _FrmHomeDelivery.Dispose()
         End Try
     End Sub
 
@@ -214,6 +225,7 @@ Partial Public Class FrmMain
                 _FrmCrate.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                 _FrmCrate.FromMaster = True
                 _FrmCrate.ShowDialog(Me)
+                _FrmCrate.Dispose()
             Else
                 ' My.Forms hands back the same default instance while it is open, so a repeated
                 ' call shows the existing window again. After that window is closed and disposed,
@@ -394,6 +406,7 @@ Partial Public Class FrmMain
             _FrmBank.Width = Me.Width - (_FrmBank.Left * 2)
             _FrmBank.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
             _FrmBank.ShowDialog(Me)
+            _FrmBank.Dispose()
         Else
             _FrmBank = My.Forms.FrmBank
             _FrmBank.MdiParent = Me
@@ -452,7 +465,6 @@ Partial Public Class FrmMain
         Try
             Dim _FrmSubMaster As New FrmSubMaster
             If From_Master Then
-                _FrmSubMaster = New FrmSubMaster
                 _FrmSubMaster.Master_Type = FrmSubMaster.Screen_Type.Kitchen
                 _FrmSubMaster.FormBorderStyle = Windows.Forms.FormBorderStyle.None
                 _FrmSubMaster.StartPosition = FormStartPosition.Manual
@@ -462,6 +474,7 @@ Partial Public Class FrmMain
                 _FrmSubMaster.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                 _FrmSubMaster.FromMaster = True
                 _FrmSubMaster.ShowDialog(Me)
+                _FrmSubMaster.Dispose()
             Else
                 _FrmSubMaster.MdiParent = Me
                 _FrmSubMaster.WindowState = FormWindowState.Maximized
@@ -535,6 +548,7 @@ Partial Public Class FrmMain
             _FrmDeliveryBoy.Width = Me.Width - (_FrmDeliveryBoy.Left * 2)
             _FrmDeliveryBoy.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
             _FrmDeliveryBoy.ShowDialog(Me)
+            _FrmDeliveryBoy.Dispose()
         Else
             _FrmDeliveryBoy = My.Forms.FrmDeliveryBoy
             _FrmDeliveryBoy.MdiParent = Me
