@@ -172,6 +172,7 @@ Partial Public Class FrmMain
             userForm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
             ' ShowDialog blocks, so this method returns only after the user closes the form.
             userForm.ShowDialog(Me)
+            userForm.Dispose()
         Else
             userForm = My.Forms.FrmUser
             userForm.MdiParent = Me
@@ -263,6 +264,7 @@ Partial Public Class FrmMain
                     frmRetVoucher.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                     frmRetVoucher.FromMaster = True
                     frmRetVoucher.ShowDialog(Me)
+                    frmRetVoucher.Dispose()
                 Else
                     frmRetVoucher.Tag = FromTag
                     frmRetVoucher.MdiParent = Me
