@@ -21,6 +21,7 @@ Partial Public Class FrmMain
                 Frm.WindowState = FormWindowState.Normal
                 Frm.StartPosition = FormStartPosition.CenterScreen
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_VoucherEntry_ManualPosting", ex, "", MsgBoxStyle.Critical)
@@ -501,6 +502,7 @@ Partial Public Class FrmMain
                 Frm.Tran_Number = Val(Tran_Number)
                 If screencode <> 0 Then Frm.Transaction_Type = screencode
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
             Else
                 With FrmBarCode
                     .MdiParent = Me
