@@ -272,6 +272,7 @@ Partial Public Class FrmMain
                 ' ShowDialog blocks until the editor closes, so the caller resumes only after the
                 ' edit is done.
                 Frm.ShowDialog(Me)
+                Frm.Dispose()
 
             Else
 
@@ -329,6 +330,7 @@ Partial Public Class FrmMain
                     Frm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
 
                     Frm.ShowDialog(Me)
+                    Frm.Dispose()
 
                 End If
 
@@ -775,6 +777,7 @@ Partial Public Class FrmMain
                 ' Sync screens open as modal dialogs with no MdiParent, so the main window is
                 ' blocked until the sync dialog closes.
                 Frm.ShowDialog()
+                Frm.Dispose()
 
             End If
 
@@ -802,6 +805,7 @@ Partial Public Class FrmMain
                 Frm.Tag = Frmname
                 Frm.Outlet_Sync_Action = FrmOutletSync.OutletSync_Action.OutletSync_Action_Notify_Transaction
                 Frm.ShowDialog()
+                Frm.Dispose()
 
             End If
 
@@ -834,6 +838,7 @@ Partial Public Class FrmMain
                 Frm.Tag = Frmname
                 Frm.Outlet_Sync_Action = FrmOutletSync.OutletSync_Action.OutletSync_Action_SinglePrice_Update
                 Frm.ShowDialog()
+                Frm.Dispose()
 
             End If
 
