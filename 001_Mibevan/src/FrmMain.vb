@@ -147,7 +147,7 @@ Partial Public Class FrmMain
         Dim statusPercentage As String = ""
         Dim statusSpeed As String = ""
         statusSize = Math.Round(position / 1024 / 1024, 1) & " MB" & " of " & Math.Round(length / 1024 / 1024, 1) & "MB"
-        statusPercentage = Mnu_DownPBar.Value & "%"
+        statusPercentage = percent & "%"
         If speed = -1 Then
             statusSpeed = "calculating..."
         Else
@@ -189,12 +189,14 @@ Partial Public Class FrmMain
         Dim changeTextsHandler As New ChangeTextsSafe(AddressOf ChangeTexts)
         Invoke(changeTextsHandler, fileSize, 0, 0, 0)
 
+        Try
         ' create outputStream
         outputStream = New IO.FileStream(MyappPath & "\" & filename, IO.FileMode.Create)
 
         Dim i As Integer = 0
         Dim sw As New Stopwatch()
         Dim speed As Double = -1
+        Dim periodBytes As Long = 0
 
         Do
             If Me.BackgroundWorker1.CancellationPending Then Exit Do
@@ -207,7 +209,7 @@ Partial Public Class FrmMain
             downloadedCount += curDownloaded
 
             ' calculate percentage
-            Dim percent As Int16 = (downloadedCount * 100 / fileSize)
+            Dim percent As Int16 = If(fileSize > 0, (downloadedCount * 100 / fileSize), 0)
 
             ' invoke ChangeTexts() in main thread, pass actual data
             Invoke(changeTextsHandler, fileSize, downloadedCount, percent, speed)
@@ -216,18 +218,22 @@ Partial Public Class FrmMain
             If curDownloaded = 0 Then Exit Do
 
             outputStream.Write(tmp, 0, curDownloaded)
+            periodBytes += curDownloaded
 
             sw.Stop()
             i += 1
             ' calculate download speed once every five reads
-            If i >= 5 Then
-                speed = 20480 / (sw.ElapsedMilliseconds / 1000)
+            If i >= 5 AndAlso sw.ElapsedMilliseconds > 0 Then
+                speed = periodBytes / (sw.ElapsedMilliseconds / 1000)
+                periodBytes = 0
                 sw.Reset()
                 i = 0
             End If
         Loop
+        Finally
         response.GetResponseStream().Close()
-        outputStream.Close()
+        If outputStream IsNot Nothing Then outputStream.Close()
+        End Try
 
         ' download finished, create a new DownloadCompleteSafe()...
         If Me.BackgroundWorker1.CancellationPending Then
@@ -250,7 +256,7 @@ Partial Public Class FrmMain
             If Temp_DataView.Count > 0 Then
                 Inst_Module_Outlet_Type = If(Temp_DataView(0)("Outlet_Type").ToString(), "")
                 Inst_Module_Outlet_Place = If(Temp_DataView(0)("Outlet_Place").ToString(), "")
-                Config_Var_Outlet_Code_Value = CInt(If(Temp_DataView(0)("Outlet_Code").ToString(), ""))
+                Config_Var_Outlet_Code_Value = CInt(Val(Temp_DataView(0)("Outlet_Code").ToString()))
                 If Val(Config_Var_Outlet_Code_Value) = 0 Then Config_Var_Outlet_Code_Value = 1
                 Config_Var_Variat_Tag_Prefix = GetExcel_Column_Name(Config_Var_Outlet_Code_Value)
                 If Val(If(Temp_DataView(0)("Outlet_Code").ToString(), "")) > 0 Then
