@@ -1385,7 +1385,7 @@ Partial Public Class FrmOffers
                 End With
                 With .Columns(FlexBuy_Get_Offer_Type_code)
                     .Tag = "DISABLED"
-                    .Name = "FlexBuy_Buy_Exception"
+                    .Name = "FlexBuy_Get_Offer_Type_code"
                     .HeaderText = ""
                     .Visible = False
                     .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -1618,7 +1618,7 @@ Partial Public Class FrmOffers
                 End With
                 With .Columns(FlexBuy_Get_Offer_Type_code)
                     .Tag = "DISABLED"
-                    .Name = "FlexBuy_Buy_Exception"
+                    .Name = "FlexBuy_Get_Offer_Type_code"
                     .HeaderText = ""
                     .Visible = False
                     .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
