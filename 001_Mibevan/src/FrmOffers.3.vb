@@ -89,7 +89,7 @@ Partial Public Class FrmOffers
                 For I = 0 To Clb_Cust_Type.Items.Count - 1
                     .Offer_CT_Offer_Code = Code
                     .Offer_CT_Type_Code = Val(Clb_Cust_Type.Items(I).itemdata_id)
-                    .Offer_CT_Status = Code
+                    .Offer_CT_Status = 0
                     ' A checked type gets status 1.
                     If Clb_Cust_Type.GetItemChecked(I) = True Then .Offer_CT_Status = 1
                     Str_Error = .Insert_Offer_Mast_CustType(Con)
@@ -213,17 +213,22 @@ Partial Public Class FrmOffers
     End Function
     Private Function Insert_Offer_Mast_Sub_Product(Offer_Mast As Cls_Mast_Offers, Code As Long) As String
         Dim Str_Error As String = String.Empty
+        Dim Variant_Saved As Boolean = False
         Try
             If Prop_Offer_Type = Enum_Offer_Type.OT_Bill Then Return Str_Error
             With Offer_Mast
                 For I As Integer = 0 To Dgv_Buy.RowCount - 1
-                    If Val(Dgv_Buy.Item(FlexBuy_Buy_Code, 0).Value) = 6 Then
+                    If Val(Dgv_Buy.Item(FlexBuy_Buy_Code, I).Value) = 6 Then
+                        ' The variant tags belong to the offer, not to a row (sub code -1), so
+                        ' only the first variant row writes them.
+                        If Variant_Saved Then Continue For
+                        Variant_Saved = True
                         For K As Integer = 0 To Dgv_Variant.RowCount - 1
                             ' Variant rows with batch code 0 are skipped; saved ones use sub code
                             ' -1 rather than a negated serial.
                             If Val(Dgv_Variant.Item(FlexVar_Batch_Code, K).Value) <> 0 Then
                                 .Offer_SubProd_Offer_Code = Code
-                                .Offer_SubProd_Category_Id = Val(Dgv_Buy.Item(FlexBuy_Buy_Code, 0).Value)
+                                .Offer_SubProd_Category_Id = Val(Dgv_Buy.Item(FlexBuy_Buy_Code, I).Value)
                                 .Offer_SubProd_Item_Code = Val(Dgv_Variant.Item(FlexVar_Batch_Code, K).Value)
                                 .Offer_SubProd_Sub_Code = -1
                                 Str_Error = .Insert_Offer_Mast_SubProduct(Con)
@@ -261,7 +266,7 @@ Partial Public Class FrmOffers
         Try
             If Val(Txt_Bill_Value.Text) = 0 Then Return Str_Error
             With Offer_Mast
-                For I As Integer = 0 To Dgv.RowCount - 1
+                For I As Integer = 0 To 0
                     Item_Code = 0 : Str_On = "All"
                     Offer_Type = Val(Cmb_Bill_Offer_Type.Items(Cmb_Bill_Offer_Type.SelectedIndex).itemdata_id)
                     Value = Val(Txt_Bill_Value.Text)
@@ -357,6 +362,7 @@ Partial Public Class FrmOffers
     Private Function Insert_Offer_Mast_Sub_Issue(Offer_Mast As Cls_Mast_Offers, Code As Long) As String
         Dim Str_Error As String = String.Empty
         Dim Dgv As New Bp_Dgv
+        Dim Variant_Saved As Boolean = False
         Try
             If Prop_Offer_Type = Enum_Offer_Type.OT_Bill Then Return Str_Error
             If Prop_Offer_Type = Enum_Offer_Type.OT_Product Or Prop_Offer_Type = Enum_Offer_Type.OT_Category Or Prop_Offer_Type = Enum_Offer_Type.OT_Variant Then
@@ -367,6 +373,9 @@ Partial Public Class FrmOffers
             With Offer_Mast
                 For I As Integer = 0 To Dgv.RowCount - 1
                     If Val(Dgv.Item(FlexBuy_Buy_Code, 0).Value) = 6 Then
+                        ' As for the sub products, the variant tags are written once.
+                        If Variant_Saved Then Continue For
+                        Variant_Saved = True
                         For K As Integer = 0 To Dgv_Variant.RowCount - 1
                             ' Only variant rows with a non-zero batch code are saved, each with
                             ' sub code -1.
