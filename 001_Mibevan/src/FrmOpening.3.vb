@@ -156,6 +156,8 @@ Partial Public Class FrmOpening
                     With Bp_Item
                         CalcTotal(Bp_Item, .CurrentCell.ColumnIndex, .CurrentRow.Index, "", True)
                     End With
+                ElseIf sender.parent.name.ToString.ToUpper = Lov_Batch.Name.ToUpper Then
+                    Batch_Lov_Canceled(False)
                 ElseIf Prop_Tran_Type = ClsTransaction.Transaction.Nt_Recipe_Item_Dtl Then
                     lov_dataview = Lov_Recipe.Get_DataView
                     Me.TxtItemCode.Text = lov_dataview(.currentrow.index)("Item_code").ToString
@@ -191,8 +193,6 @@ Partial Public Class FrmOpening
                     Recipe_Lov_Canceled()
                     Fill_BOM_Finished_Goods(Me.TxtItemCode.Text, Me.Txt_PlanNo.Text, Val(Me.TxtQty.Text))
                     Me.Bp_Item.Focus()
-                ElseIf sender.parent.name.ToString.ToUpper = Lov_Batch.Name.ToUpper Then
-                    Batch_Lov_Canceled(False)
                 End If
             End With
         Catch ex As Exception
