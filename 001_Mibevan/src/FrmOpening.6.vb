@@ -367,8 +367,12 @@ Partial Public Class FrmOpening
                         ' back after the loop.
                         Batch_dtl_Code = Batch_dtl_Code + 1
                         ' The production cost is the BOM issue cost for this item and plan. An
-                        ' error there yields Nothing, which becomes 0 here.
-                        Prd_Cost = Get_Cost_Calculation(Val(Bp_Item.Item("Code", I).Value), Val(Bp_Item.Item("RefNo", I).Value))
+                        ' error there yields Nothing, which aborts the posting here.
+                        Dim Cost_Value As Object = Get_Cost_Calculation(Val(Bp_Item.Item("Code", I).Value), Val(Bp_Item.Item("RefNo", I).Value))
+                        If Cost_Value Is Nothing Then
+                            Throw New Exception("Production cost could not be calculated")
+                        End If
+                        Prd_Cost = Cost_Value
                         ErrStr = Insert_Recipe_Finished_Goods_Dtl(Recipe_Tran, I, Recipe_Code, Prop_Multiple_Company_Code, Prd_Cost, Batch_dtl_Code, Recipe_Count)
                         If ErrStr <> String.Empty Then
                             Throw New Exception(ErrStr)
