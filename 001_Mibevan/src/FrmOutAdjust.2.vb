@@ -66,7 +66,7 @@ Partial Public Class FrmOutAdjust
                                     ' balance, so only the asked amount moves. For example,
                                     ' field 17 = 100, field 33 = 0 and asked 40 leave 60 in
                                     ' the remaining record and give the row 40.
-                                    If (UBound(Split_Rtn_Str_Compo_Paym) <> 0 Or Cnt_In_Split <> .ColumnCount - 1) And Val(Right_TotLn_Asked_Amt) > 0 And Val(Right_TotLn_Asked_Amt) < Val(Right_Balance) Then
+                                    If (UBound(Split_Rtn_Str_Compo_Paym) <> 0 Or Cnt_In_Split <> .RowCount - 1) And Val(Right_TotLn_Asked_Amt) > 0 And Val(Right_TotLn_Asked_Amt) < Val(Right_Balance) Then
                                         Right_In_Card_No_Check = True
                                         Split_Str_Paym(17) = CDbl(Split_Str_Paym(17)) - Right_TotLn_Asked_Amt
                                         Split_Str_Paym_Card(17) = Right_TotLn_Asked_Amt
@@ -100,7 +100,7 @@ Partial Public Class FrmOutAdjust
                                     ' And binds tighter than Or here. The condition reads as
                                     ' (only one tender and the index test) Or (positive
                                     ' balance and the ask covers it).
-                                    If UBound(Split_Rtn_Str_Compo_Paym) = 0 And Cnt_In_Split = .ColumnCount - 1 Or Val(Right_Balance) > 0 And Val(Right_TotLn_Asked_Amt) >= Val(Right_Balance) Then
+                                    If UBound(Split_Rtn_Str_Compo_Paym) = 0 And Cnt_In_Split = .RowCount - 1 Or Val(Right_Balance) > 0 And Val(Right_TotLn_Asked_Amt) >= Val(Right_Balance) Then
                                         Right_In_Card_No_Check = True
                                         Right_TotLn_Asked_Amt = Right_TotLn_Asked_Amt - Right_Balance
                                         ' Full take: the row gets all of field 17 and the
@@ -202,7 +202,7 @@ Partial Public Class FrmOutAdjust
                                         ' field 33 in the remaining record.
                                         Split_Str_Paym(33) = 0
                                     End If
-                                    If Val(Split_Str_Paym(15)) <> 0 Then
+                                    If Val(Split_Str_Paym(15)) <> 0 And Right_In_Card_No_Check Then
                                         Split_Str_Paym_Card(16) = Math.Round(Val(Split_Str_Paym_Card(17)) * (Val(Split_Str_Paym_Card(15)) / 100), 2)
                                         If Split_Str_Paym(16) = "" Then Split_Str_Paym(16) = 0
                                         Split_Str_Paym(16) = CDbl(Split_Str_Paym(16)) - CDbl(Split_Str_Paym_Card(16))
