@@ -316,7 +316,7 @@ Partial Public Class FrmOutAdjust
                             .Item("TranType", i + Temp_TotalRowCount).Value = Val(TmpDvPopulateBills.Item(i).Item("Out_Tran_Type"))
                             .Item("TranNo", i + Temp_TotalRowCount).Value = TmpDvPopulateBills.Item(i).Item("Out_No")
                             .Item("RefDate", i + Temp_TotalRowCount).Value = Format(TmpDvPopulateBills.Item(i).Item("Out_Ref_Date"), "dd/MM/yyyy")
-                            If Val(Cfg_Scan_BillNo) = 1 Then
+                            If Val(Cfg_Scan_BillNo) = 1 AndAlso TmpDvPopulateBills.Table.Columns.Contains("Out_Bill_Time") Then
                                 .Item("RefDate", i + Temp_TotalRowCount).Value = Format(TmpDvPopulateBills.Item(i).Item("Out_Ref_Date"), "dd/MM/yyyy") & " " & Format(TmpDvPopulateBills.Item(i).Item("Out_Bill_Time"), "hh:mm")
                             End If
 
@@ -376,7 +376,7 @@ Partial Public Class FrmOutAdjust
                             .Item("TranType", TmpRow + (sno + Temp_TotalRowCount)).Value = Val(TmpDvPopulateBills.Item(sno).Item("Out_Tran_Type"))
                             .Item("TranNo", TmpRow + (sno + Temp_TotalRowCount)).Value = TmpDvPopulateBills.Item(sno).Item("Out_No")
                             .Item("RefDate", TmpRow + (sno + Temp_TotalRowCount)).Value = Format(TmpDvPopulateBills.Item(sno).Item("Out_Ref_Date"), "dd/MM/yyyy")
-                            If Val(Cfg_Scan_BillNo) = 1 Then
+                            If Val(Cfg_Scan_BillNo) = 1 AndAlso TmpDvPopulateBills.Table.Columns.Contains("Out_Bill_Time") Then
                                 .Item("RefDate", TmpRow + (sno + Temp_TotalRowCount)).Value = Format(TmpDvPopulateBills.Item(sno).Item("Out_Ref_Date"), "dd/MM/yyyy") & " " & Format(TmpDvPopulateBills.Item(sno).Item("Out_Bill_Time"), "hh:mm")
                             End If
 
