@@ -111,6 +111,7 @@ Partial Public Class FrmOutAdjust
                         objTender.Tender_Hide_Tender_List += ",2,4,5"
                     End If
                     objTender.ShowDialog(Me)
+                    objTender.Dispose()
                     objTender = Nothing
                 End If
             End If
