@@ -542,8 +542,12 @@ Partial Public Class FrmOutAdjust
                 ElseIf Prop_Tran_Type = ClsTransaction.Transaction.Nt_Agent_Payment Then
                     'Do not print here
                 Else
-                    If Val(Cfg_Collection_Management) = 1 Then
-                        Call PrintReceipt(Coll_TranNo, , , Receipt_Print_Ini.Dos_Mode)
+                    If Val(Cfg_Collection_Management) = 1 And Prop_Tran_Type = ClsTransaction.Transaction.Nt_DueReceipt Then
+                        If Coll_TranNo <> 0 Then
+                            Call PrintReceipt(Coll_TranNo, , , Receipt_Print_Ini.Dos_Mode)
+                        Else
+                            Call PrintReceipt(Val(TxtAdjustNo.Text), , , Receipt_Print_Ini.Dos_Mode)
+                        End If
                     Else
                         Call PrintReceipt(Receipt_TranNo, , , Receipt_Print_Ini.Dos_Mode)
                     End If
