@@ -877,10 +877,10 @@ Partial Class FrmOutAdjust
                 If Prop_Tran_Type = Transaction.Nt_Expenses Or Prop_Tran_Type = Transaction.Nt_Income Or Prop_Tran_Type = Transaction.Nt_CashBook_Entry Or Prop_Tran_Type = Transaction.Nt_Journal_Entry Or Prop_Tran_Type = Transaction.Nt_ExpenseEntry_out Then
                     .Top = LblRemark.Top + LblRemark.Height : .Left = LblRemark.Left : .Height = 20
                     ' The remark box runs from the name's left edge to the right edge of the
-                    ' credit box. Expense and income have no credit box there, so they stop at the
-                    ' amount box instead.
+                    ' credit box. Expense, income and outstanding expense have no credit box there,
+                    ' so they stop at the amount box instead.
                     .Width = TxtAmtCredit.Left + TxtAmtCredit.Width - .Left
-                    If Prop_Tran_Type = Transaction.Nt_Expenses Or Prop_Tran_Type = Transaction.Nt_Income Then
+                    If Prop_Tran_Type = Transaction.Nt_Expenses Or Prop_Tran_Type = Transaction.Nt_Income Or Prop_Tran_Type = Transaction.Nt_ExpenseEntry_out Then
                         .Width = TxtAmtRecd.Left + TxtAmtRecd.Width - .Left
                     End If
                     .MaxLength = 100
@@ -1007,9 +1007,9 @@ Partial Class FrmOutAdjust
                         End If
                     End If
                     With LblRemark
-                        ' When discount is allowed the remark follows the discount box, 10 px to
-                        ' its right. Otherwise it takes the bottom-left spot in Pan_Bot.
-                        If Val(Cfg_Allow_Discount) = 1 Then
+                        ' When the discount inputs are shown the remark follows the discount box,
+                        ' 10 px to its right. Otherwise it takes the bottom-left spot in Pan_Bot.
+                        If Val(Cfg_Collection_Management) = 0 And Val(Cfg_Allow_Discount) = 1 Then
                             .Parent = LblAmtCredit.Parent : .Top = LblAmtCredit.Top : .Left = TxtAmtCredit.Right + 10
                         Else
                             .Parent = Pan_Bot : .Top = .Parent.ClientSize.Height - (.Height + 5) : .Left = LblCustname.Left
