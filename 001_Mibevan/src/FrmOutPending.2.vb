@@ -797,8 +797,10 @@ Partial Public Class FrmOutPending
                 Me.GrpFuncKey.BringToFront()
             End If
 
-            AddHandler TxtCustName.TextChanged, AddressOf TextBox_Changed
-            AddHandler TxtCustName.KeyDown, AddressOf TextBox_KeyDown
+            If Prop_Tran_Type <> Transaction.Nt_Outstanding_Approval Then
+                AddHandler TxtCustName.TextChanged, AddressOf TextBox_Changed
+                AddHandler TxtCustName.KeyDown, AddressOf TextBox_KeyDown
+            End If
             ' The dropdown list can open wider than the narrowed combo, reaching up to the detail
             ' grid's left edge. Bp_OutDtl must already be placed and the combo already shrunk at
             ' this point.
@@ -810,6 +812,7 @@ Partial Public Class FrmOutPending
                 LblSearch.Top = Cmb_Duetype.Top
                 TxtCustName.Top = LblSearch.Top
                 LblDistName.Top = LblSearch.Top
+                LblDistPendingAmt.Top = LblSearch.Top
                 Cmb_Duetype.Visible = False
                 Cmb_PaymDays.Visible = False
                 Cmb_Loyalty.Visible = False
