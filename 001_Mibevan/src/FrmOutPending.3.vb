@@ -320,12 +320,12 @@ Partial Public Class FrmOutPending
             With Bp_OutDtl
                 If .RowCount > 0 Then
                     ' This prints the transaction of the current detail row. Any failure is
-                    ' ignored without a message.
+                    ' shown as an error.
                     PrintPurchase(Val(.Item("Tran_No", .CurrentRow.Index).Value), False, False, False)
                 End If
             End With
         Catch ex As Exception
-
+            ShowErrorMsg(Me.Name, "Dgv_MouseDouble_Click", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
     Private Sub Show_Lov()
@@ -378,6 +378,7 @@ Partial Public Class FrmOutPending
                     ' Appending "" turns a null cell into an empty string.
                     TxtCustName.Text = curRow.Cells("Cust_Name").Value & ""
                 End If
+                .Dispose()
             End With
 
         Catch ex As Exception
