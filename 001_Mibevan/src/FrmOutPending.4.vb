@@ -157,7 +157,7 @@ Partial Public Class FrmOutPending
                 .Items.Add(New ItemData("Sunday", CStr(1)))
                 .Items.Add(New ItemData("Monday", CStr(2)))
                 .Items.Add(New ItemData("Tuesday", CStr(3)))
-                .Items.Add(New ItemData("Wedday", CStr(4)))
+                .Items.Add(New ItemData("Wednesday", CStr(4)))
                 .Items.Add(New ItemData("Thursday", CStr(5)))
                 .Items.Add(New ItemData("Friday", CStr(6)))
                 .Items.Add(New ItemData("Saturday", CStr(7)))
