@@ -141,8 +141,8 @@ Partial Public Class FrmOutPending
                     ' LoyPrg_Code stays in the select and the group so that the outer WHERE on
                     ' LoyPrg_Code still resolves against this derived Head.
                     Sql += " where LoyPrg_Code = " & Val(Cmb_Loyalty.Items(Cmb_Loyalty.SelectedIndex).itemdata_id)
-                    Sql += " and LoyPrg_Tran_Dt >= '" & Dtp_From.Value & "'"
-                    Sql += " and LoyPrg_Tran_Dt <= '" & Dtp_To.Value & "'"
+                    Sql += " and LoyPrg_Tran_Dt >= '" & Dtp_From.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                    Sql += " and LoyPrg_Tran_Dt <= '" & Dtp_To.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                     Sql += " Group by LoyPrg_Code, LoyPrg_Cust_Code"
                     Sql += " ) Head"
                 Else
@@ -308,11 +308,11 @@ Partial Public Class FrmOutPending
                     End With
                 End If
             End With
-            ' The grand total repeats the list's joins and filters in a single ungrouped row. The
+            ' The grand total repeats the list's joins and filters and returns a single row. The
             ' area filter here sits in the WHERE clause instead of inside the customer join.
             If Prop_Tran_Type = Transaction.Nt_CustomerReceipt Then
                 ' Isnull turns an empty result into 0 instead of NULL.
-                Sql = "select Isnull(Sum(dtl.out_ref_amt)- min(Out_Dis_Amt),0) Amount from Out_Customer head"
+                Sql = "select Isnull(Sum(Amount),0) Amount From (select Sum(dtl.out_ref_amt)- min(Out_Dis_Amt) Amount from Out_Customer head"
                 Sql += " inner join ("
                 Sql += " select cust_code, cust_Area_code from mast_customer"
                 Sql += " ) Customer on cust_code = out_cust_code"
@@ -327,8 +327,9 @@ Partial Public Class FrmOutPending
                 ElseIf Cmb_Duetype.SelectedIndex = 2 Then
                     Sql += " And Out_Date >='" & DtpDueDate.Value.ToString("yyyyMMdd") & "' and  out_date<='" & DtpDueToDate.Value.ToString("yyyyMMdd") & "' "
                 End If
+                Sql += " Group by Head.out_cust_code) K"
             ElseIf Prop_Tran_Type = Transaction.Nt_DueReceipt Then
-                Sql = "select Isnull(sum(dtl.Due_ref_amt)-min(Due_Dis_Amt),0) Amount from Due_Customer head"
+                Sql = "select Isnull(Sum(Amount),0) Amount From (select sum(dtl.Due_ref_amt)-min(Due_Dis_Amt) Amount from Due_Customer head"
                 Sql += " inner join ("
                 Sql += " select cust_code, cust_Area_code from mast_customer"
                 Sql += " ) Customer on cust_code = Due_cust_code"
@@ -343,10 +344,11 @@ Partial Public Class FrmOutPending
                 ElseIf Cmb_Duetype.SelectedIndex = 2 Then
                     Sql += " And Due_Date >='" & DtpDueDate.Value.ToString("yyyyMMdd") & "' and  due_date<='" & DtpDueToDate.Value.ToString("yyyyMMdd") & "' "
                 End If
+                Sql += " Group by Head.Due_cust_code) K"
             ElseIf Prop_Tran_Type = Transaction.Nt_DistributorPayment Or Prop_Tran_Type = Transaction.Nt_Outstanding_Approval Then
-                Sql = "select (Sum(dtl.out_ref_amt)- min(Out_Dis_Amt)) Amount from Out_Distributor head"
+                Sql = "select Sum(Amount) Amount From (select (Sum(dtl.out_ref_amt)- min(Out_Dis_Amt)) Amount from Out_Distributor head"
                 Sql += " inner join ("
-                Sql += " select Dist_code, Dist_Area , Dist_Type from Mast_Distributor"
+                Sql += " select Dist_code, Dist_Area , Dist_Type, Dist_PDays from Mast_Distributor"
                 Sql += " )Dist on Dist_code = Out_Dist_code"
                 Sql += " inner join ( select Out_Dist_code, Out_ref_type, Out_ref_no, "
                 ' In approval mode, only detail rows with no matching approval record survive the
@@ -383,29 +385,37 @@ Partial Public Class FrmOutPending
                 Sql += Get_MCL_Filt("where", "Out_comp", Prop_Multiple_Company_Code, "", 0, False)
                 Sql += " and head.Out_book_type = " & Val(Prop_BookTypeCode)
                 If Val(Cmb_Loyalty.Items(Cmb_Loyalty.SelectedIndex).itemdata_id) >= 0 Then Sql += " and Dist_area = " & Val(Cmb_Loyalty.Items(Cmb_Loyalty.SelectedIndex).itemdata_id) & ""
+                If Val(Cmb_PaymDays.Items(Cmb_PaymDays.SelectedIndex).itemdata_id) >= 0 Then Sql += " and Dist_PDays like '%" & Val(Cmb_PaymDays.Items(Cmb_PaymDays.SelectedIndex).itemdata_id) & "%'"
                 If Val(Cmb_DistType.Items(Cmb_DistType.SelectedIndex).itemdata_id) >= 0 Then Sql += " and Dist_Type= " & Val(Cmb_DistType.Items(Cmb_DistType.SelectedIndex).itemdata_id)
                 If Cmb_Duetype.SelectedIndex = DueType_DueDate Then
                     Sql += " and Out_Paym_Ref_Dt='" & DtpDueDate.Value.ToString("yyyyMMdd") & "' and out_Tran_type Not In (10,32)"
 
                 ElseIf Cmb_Duetype.SelectedIndex = DueType_DueDays Then
-                    Sql += " And Datediff(day,Out_Paym_Ref_Dt,getdate()) >=" & Val(TxtDueDays.Text) & " and out_Tran_type Not In (10,32) "
+                    Sql += " And Datediff(day,Out_Paym_Ref_Dt,getdate()) >=" & Val(TxtDueDays.Text) & " "
                 ElseIf Cmb_Duetype.SelectedIndex = 3 Then
                     Sql += " And Out_Date<'" & DtpDueDate.Value.ToString("yyyyMMdd") & "'"
                 End If
+                Sql += " Group by Head.Out_Dist_code) K"
             ElseIf Prop_Tran_Type = Transaction.Nt_LoylatyManagement Then
                 Sql = " Select Sum(Amount) Amount From ("
                 Sql += "select sum(LoyPrg_Points) Amount,Loyprg_cust_code "
-                Sql += " from tran_loyaltyprg_head head"
+                If Cfg_UD_Date_Filter = 1 Then
+                    Sql += " from tran_loyaltyprg_dtl head with (nolock)"
+                Else
+                    Sql += " from tran_loyaltyprg_head head"
+                End If
                 Sql += " where LoyPrg_Code = " & Val(Cmb_Loyalty.Items(Cmb_Loyalty.SelectedIndex).itemdata_id)
+                If Cfg_UD_Date_Filter = 1 Then Sql += " and LoyPrg_Tran_Dt >= '" & Dtp_From.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and LoyPrg_Tran_Dt <= '" & Dtp_To.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Sql += " Group By Loyprg_cust_code"
-                ' The HAVING clause is opened when either bound is set. With only To = 500, this
-                ' gives "sum >= 0 and sum <= 500".
-                If Val(Txt_From.Text) <> 0 Or Val(Txt_To.Text) <> 0 Then Sql += " Having sum(LoyPrg_Points) >= " & Val(Txt_From.Text)
+                ' The HAVING clause matches the list. With only To = 500, this gives
+                ' "sum <> 0 and sum <= 500".
+                Sql += " Having sum(LoyPrg_Points) <> 0"
+                If Val(Txt_From.Text) <> 0 Then Sql += " and sum(LoyPrg_Points) >= " & Val(Txt_From.Text)
                 If Val(Txt_To.Text) <> 0 Then Sql += " and sum(LoyPrg_Points) <= " & Val(Txt_To.Text)
                 ' SQL Server requires an alias on the derived table, hence K.
                 Sql += ")K"
             ElseIf Prop_Tran_Type = Transaction.Nt_Agent_Payment Then
-                Sql = "select (Sum(dtl.out_ref_amt)- min(Out_Dis_Amt)) Amount from Out_Agent head"
+                Sql = "select Sum(Amount) Amount From (select (Sum(dtl.out_ref_amt)- min(Out_Dis_Amt)) Amount from Out_Agent head"
                 Sql += " inner join ("
                 Sql += " select Agent_code from Mast_Agent"
                 Sql += " )Dist on Agent_code = Out_Agent_code"
@@ -414,6 +424,7 @@ Partial Public Class FrmOutPending
                 Sql += " on dtl.Out_ref_type = head.Out_tran_type and dtl.Out_ref_no = head.Out_no and Head.Out_agent_code = Dtl.Out_agent_code"
                 Sql += Get_MCL_Filt("where", "Out_comp", Prop_Multiple_Company_Code, "", 0, False)
                 Sql += " and head.Out_book_type = " & Val(Prop_BookTypeCode)
+                Sql += " Group by Head.Out_agent_code) K"
             End If
             ' Concatenating "" turns a null result into empty text, and Val makes that 0. Zero
             ' formats as ".00" because # drops the leading zero.
