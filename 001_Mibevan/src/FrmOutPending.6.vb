@@ -166,7 +166,7 @@ Partial Public Class FrmOutPending
             Str1 &= "  and out_app_refdate=Head.Out_Ref_Date and out_app_refamt=Dtl.Out_Ref_Amt"
 
         Else
-            If Val(Cmb_Loyalty.Items(Cmb_Loyalty.SelectedIndex).itemdata_id) >= 0 Or Val(Cmb_PaymDays.Items(Cmb_PaymDays.SelectedIndex).itemdata_id) >= 0 Or Val(Cmb_DistType.Items(Cmb_DistType.SelectedIndex).itemdata_id) > 0 Then
+            If Val(Cmb_Loyalty.Items(Cmb_Loyalty.SelectedIndex).itemdata_id) >= 0 Or Val(Cmb_PaymDays.Items(Cmb_PaymDays.SelectedIndex).itemdata_id) >= 0 Or Val(Cmb_DistType.Items(Cmb_DistType.SelectedIndex).itemdata_id) >= 0 Then
 
                 Str1 &= " inner join (" &
              " select dist_code, dist_name from mast_distributor"
@@ -263,8 +263,8 @@ Partial Public Class FrmOutPending
 
         ' The date range applies only when Cfg_UD_Date_Filter is 1, and both ends are inclusive.
         If Cfg_UD_Date_Filter = 1 Then
-            Str1 &= " and LoyPrg_Tran_Dt >= '" & Dtp_From.Value & "'"
-            Str1 &= " and LoyPrg_Tran_Dt <= '" & Dtp_To.Value & "'"
+            Str1 &= " and LoyPrg_Tran_Dt >= '" & Dtp_From.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+            Str1 &= " and LoyPrg_Tran_Dt <= '" & Dtp_To.Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         End If
 
         ' Loyalty rows are listed newest first, unlike the other lists.
