@@ -302,6 +302,9 @@ Partial Public Class FrmOutPending
     Private DueType_None As Integer
     Private DueType_Period As Integer
 
+    Private ReadOnly Lbl_Font_Selected As New Font("Arial", 17, FontStyle.Bold)
+    Private ReadOnly Lbl_Font_Normal As New Font("verdana", 11, FontStyle.Bold)
+
     Private Sub Fill_Cmb_Dist_Type()
         Try
             Dim Cntr As Integer
@@ -404,12 +407,17 @@ Partial Public Class FrmOutPending
 
     Private Sub Bp_OutDtl_KeyUp(sender As Object, e As KeyEventArgs) Handles Bp_OutDtl.KeyUp
         With (Bp_OutDtl)
-            ' Every other key is suppressed. Space toggles the tick of the current row between 1
-            ' and 0, and that change raises CellValueChanged, which recalculates the totals.
+            ' Every other key is suppressed. In approval mode Space toggles the tick of the current
+            ' row between 1 and 0, and that change raises CellValueChanged, which recalculates the
+            ' totals.
             If (e.KeyCode = Keys.Space) Then
 
                 e.Handled = True
                 e.SuppressKeyPress = True
+
+                If (Prop_Tran_Type <> ClsTransaction.Transaction.Nt_Outstanding_Approval) OrElse (.CurrentRow Is Nothing) Then
+                    Exit Sub
+                End If
 
                 If (.CurrentRow.Index >= 0) Then
                     ' The current cell moves off the tick column before the tick value is set.
@@ -505,7 +513,7 @@ Partial Public Class FrmOutPending
                 ' show the selected count and amount.
                 Pan_Top.Visible = False
                 With LblDistPendingAmt
-                    .Font = New Font("Arial", 17, FontStyle.Bold)
+                    .Font = Lbl_Font_Selected
                     .Width = 480
                     .Height = 40
                     ' The label sits right-aligned in the top panel; with a client width of 1200,
@@ -520,7 +528,7 @@ Partial Public Class FrmOutPending
                 ' With no ticks, the panel returns and the label shows the bill count only.
                 Pan_Top.Visible = True
                 With LblDistPendingAmt
-                    .Font = New Font("verdana", 11, FontStyle.Bold)
+                    .Font = Lbl_Font_Normal
                     .Width = 200
                     .Height = 20
                     .Left = Pan_Top.ClientSize.Width - .Width - 5
@@ -545,6 +553,7 @@ Partial Public Class FrmOutPending
 
         Dim Payment_Approval_Seq As Long
         Dim Payment_Approval_No As Long
+        Dim Committed As Boolean = False
 
         Try
 
@@ -594,6 +603,7 @@ Partial Public Class FrmOutPending
             End If
 
             Con.CommitTransaction()
+            Committed = True
 
             ' The number is shown and printed only after commit.
             Bp_Confirm("Please Note the payment approval no: " & CStr(Payment_Approval_No) & "", "Update Payment Approval", MessageBoxIcon.Information)
@@ -603,9 +613,12 @@ Partial Public Class FrmOutPending
             Return True
 
         Catch ex As Exception
-            Con.RollBack()
+            If (Not Committed) Then
+                Con.RollBack()
+            End If
             Con.Close()
-            Return False
+            ShowErrorMsg(Me.Name, "Update_Payment_Approval", ex, "", MsgBoxStyle.Critical)
+            Return Committed
         Finally
             Con.Close()
         End Try
