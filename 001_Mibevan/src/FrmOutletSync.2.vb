@@ -102,10 +102,10 @@ Partial Public Class FrmOutletSync
                 With Dgv_Status
                     ' The column's Name must match the value of FlexSync_Table_Ts, ignoring case.
                     If Trim(.Columns(e.ColumnIndex).Name & "").ToLower = FlexSync_Table_Ts.ToString.ToLower Then
-                        ' DateTime.Parse uses the current culture, and an empty or unparsable Ts
-                        ' value throws, so every such cell shows its own error message each time
-                        ' it is painted.
-                        e.Value = Format(DateTime.Parse(e.Value), "dd/MM/yyyy HH:mm")
+                        ' DateTime.TryParse uses the current culture. An empty or unparsable Ts
+                        ' value is shown as it is stored.
+                        Dim Ts_Value As DateTime
+                        If DateTime.TryParse(Convert.ToString(e.Value), Ts_Value) Then e.Value = Format(Ts_Value, "dd/MM/yyyy HH:mm")
                     End If
 
                 End With
