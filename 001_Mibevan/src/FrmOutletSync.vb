@@ -112,14 +112,13 @@ Partial Public Class FrmOutletSync
                     Sno_Sync_NewSellingUpdate = Dv_Sync_NewSellingUpdate.Find(Item_Code)
                     If Sno_Sync_NewSellingUpdate >= 0 Then
                         Item_Name = Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Name").ToString() & ""
-                        ' These assignments convert strings implicitly, unlike Val. A null outlet
-                        ' price gives an empty string, which raises an error and ends the fill
-                        ' through the Catch.
-                        Item_Selling_NewSync = Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Selling").ToString() & ""
-                        Item_Mrp_NewSync = Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Mrp").ToString() & ""
-                        Item_Ws_Price1_NewSync = Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Ws_Price1").ToString() & ""
-                        Item_Ws_Price2_NewSync = Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Ws_Price2").ToString() & ""
-                        Item_Ws_Price3_NewSync = Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Ws_Price3").ToString() & ""
+                        ' These assignments use Val as well, so a null outlet price compares
+                        ' as 0.
+                        Item_Selling_NewSync = Val(Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Selling").ToString() & "")
+                        Item_Mrp_NewSync = Val(Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Mrp").ToString() & "")
+                        Item_Ws_Price1_NewSync = Val(Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Ws_Price1").ToString() & "")
+                        Item_Ws_Price2_NewSync = Val(Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Ws_Price2").ToString() & "")
+                        Item_Ws_Price3_NewSync = Val(Dv_Sync_NewSellingUpdate(Sno_Sync_NewSellingUpdate).Item("Item_Ws_Price3").ToString() & "")
                         ' Exact Double comparison is used, so any difference at all lists the row.
                         If (Item_Selling_NewSync <> Item_Selling_Sync) Or (Item_Mrp_NewSync <> Item_Mrp_Sync) Or (Item_Ws_Price1_NewSync <> Item_Ws_Price1_Sync) Or (Item_Ws_Price2_NewSync <> Item_Ws_Price2_Sync) Or (Item_Ws_Price3_NewSync <> Item_Ws_Price3_Sync) Then
                             ' n counts only mismatched items. The grid grows one row at a time,
