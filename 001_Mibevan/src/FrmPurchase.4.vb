@@ -133,7 +133,7 @@ Partial Public Class FrmPurchase
                 If Val(Bp_InvTotal.Item(1, 63).Value) <> Val(Txt_LR_Inv_Freight.Text) And Val(Txt_LR_Inv_Freight.Text) <> 0 Then
                     Bp_Confirm("<SIZE=10>LR invoice Freight amount <B>" & Format(Val(Txt_LR_Inv_Freight.Text), Format_AmtWithPaise) & "</B> mismatch with Total freight amount <B>" & Format(Val(Bp_InvTotal.Item(1, 63).Value), Format_AmtWithPaise) & "</B></SIZE>", "Mismatch", MessageBoxIcon.Exclamation)
                     If Pan_LRdetails.Visible = False Then BtnLRdetails.PerformClick()
-                    Txt_LR_Inv_Bundles.Focus()
+                    Txt_LR_Inv_Freight.Focus()
                     Return False
                 End If
             End If
@@ -388,7 +388,7 @@ Partial Public Class FrmPurchase
                         'Selling cannot be less than Net Cost
                         If Val(.Item("Selling", Dg_Row).Value) < Val(Calc_NetCost) Then
                             ShowMsg(Me.Name, "Invalid Selling", "Selling price cannot be less than Net Cost", MsgBoxStyle.Critical)
-                            .CurrentCell = .Item("Mrp", Dg_Row)
+                            .CurrentCell = .Item("Selling", Dg_Row)
                             Return False
                         End If
 
@@ -707,7 +707,7 @@ Partial Public Class FrmPurchase
 
                         Bp_Str = Bp_Str & vbLf & vbLf
                         For i As Integer = 0 To DvReceiptNote.Count - 1
-                            If Bp_Str <> "" Then Bp_Str = Bp_Str & vbLf
+                            If Bp_Str <> "" And i <= 6 Then Bp_Str = Bp_Str & vbLf
                             ' The message lists at most six lines, then a single "..." for the
                             ' rest. The total count is already shown above the list.
                             If i < 6 Then
