@@ -90,9 +90,10 @@ Partial Public Class FrmPurchase
                 End If
 
                 For I As Integer = 0 To .RowCount - 1
-                    ' The loop stops at the first row with a zero Sno or Code, so rows after it
-                    ' are never checked.
-                    If Not Val(.Item("Sno", I).Value) = 0 And Not Val(.Item("Code", I).Value) = 0 Then
+                    ' The loop stops at the first row with a zero Sno or Code, unless the Code is
+                    ' zero and a quantity or name was typed in, so rows after it are never checked.
+                    If (Not Val(.Item("Sno", I).Value) = 0 And Not Val(.Item("Code", I).Value) = 0) Or _
+                       (Val(.Item("Code", I).Value) = 0 And (Not Val(.Item("Qty", I).Value) = 0 Or Trim(.Item("Name", I).Value & "") <> String.Empty)) Then
                         Dim n_NetCost As Double = Val(.Item("NetCost", I).Value)
                         ' When tax is not included, the unit cost is net minus tax over all units,
                         ' free units included. For example, (1180 - 180) / (9 + 1) = 100. In
