@@ -400,7 +400,7 @@ Partial Public Class FrmReorder
                 Case 594
                     Show_IndentRequest_Reprint()
 
-                Case 585
+                Case 595
                     zerostock_Flash_Msgbox.Show_Flash_Msg("<FONT=Verdana><SIZE=10>Collecting month wise weekly sales information</SIZE></FONT>" & vbCr & vbCr & vbCr & "<B><ALIGN=Right>Please wait ...</ALIGN></B>", "Sales Info", MessageBoxIcon.Information)
                     Con.Execute("Exec Sp_StockSales")
 
@@ -438,6 +438,10 @@ Partial Public Class FrmReorder
             End Select
 
         Catch ex As Exception
+            ' A failed stock sales run leaves the wait box up; Exit_Screen also closes its inner message
+            ' form, and it may run only on a box that was shown.
+            If zerostock_Flash_Msgbox.Visible Then zerostock_Flash_Msgbox.Exit_Screen(True)
+            zerostock_Flash_Msgbox.Dispose()
             ShowErrorMsg(Me.Name, "FunctionKey_Action", ex)
         End Try
 
