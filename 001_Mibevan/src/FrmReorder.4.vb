@@ -268,14 +268,14 @@ Partial Public Class FrmReorder
                 Con.Remove_DataTable(.DataTableName, False)
                 Con.Add_DataTable(dt)
                 ' When the text matches the start of some Item_Id, the list is sorted by id;
-                ' otherwise by name. The LOV only reloads when the sort column changes, and the
-                ' typed text is passed to its own search box at the end.
+                ' otherwise by name. The LOV reloads on every id match and when the sort column
+                ' changes to name, and the typed text is passed to its own search box at the end.
                 If dvfil.Count > 0 And SearchText <> "" Then
                     If .Column_Sort <> "Item_Id" Then
                         .Column_Sort = "Item_Id"
-                        .Sql_DataView = dvfil
-                        redis = True
                     End If
+                    .Sql_DataView = dvfil
+                    redis = True
                 Else
                     If .Column_Sort <> "Item_Name" Then
                         .Column_Sort = "Item_Name"
@@ -296,8 +296,6 @@ Partial Public Class FrmReorder
             ' that.
             dvfil = New DataView(Reorder_Dv.ToTable, "Item_Name Like '" & Replace(SearchText, "'", "''") & "%'", "Item_Name", DataViewRowState.CurrentRows)
             If dvfil.Count = 0 Then Exit Sub
-            idx = Reorder_Dv.Find(dvfil(0)("Item_Name"))
-            If idx < 0 Then Exit Sub
             With Dgv_Item
                 Dim col As DataGridViewColumn = .SortedColumn
                 ' An unsorted grid is assumed to be in Reorder_Dv order already.
@@ -308,6 +306,8 @@ Partial Public Class FrmReorder
                         .Sort(.Columns(FlexRord_Item_Name), System.ComponentModel.ListSortDirection.Ascending)
                     End If
                 End If
+                idx = Reorder_Dv.Find(dvfil(0)("Item_Name"))
+                If idx < 0 Then Exit Sub
                 .CurrentCell = .Item(FlexRord_Ord_Qty, idx)
             End With
         End If
@@ -398,8 +398,8 @@ Partial Public Class FrmReorder
 
     Private Sub Dgv_CellvalueChanged(ByVal Sender As Object, ByVal e As DataGridViewCellEventArgs)
         Try
-            Dim colidx As Integer = Dgv_Item.CurrentCell.ColumnIndex
-            Dim rowidx As Integer = Dgv_Item.CurrentRow.Index
+            Dim colidx As Integer = e.ColumnIndex
+            Dim rowidx As Integer = e.RowIndex
             Dgv_Item.Item(colidx, rowidx).Tag = Dgv_Item.Item(colidx, rowidx).Value
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Dgv_CellEndEdit", ex, "", MsgBoxStyle.Critical)
