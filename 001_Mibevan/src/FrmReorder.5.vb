@@ -306,8 +306,18 @@ Partial Public Class FrmReorder
         Try
             If Val(PurcOrd_No) > 0 Then
 
-                ' Appending an empty string before Val turns a missing distributor code into 0.
-                Check_Email_Settings(Val(Con.GetValue("Select PurOrd_Dist_Code from Tran_PurcOrd_Head with (nolock) where PurOrd_No = " & Val(PurcOrd_No)) & ""))
+                ' The distributor code is read from the header table of the list the number came from.
+                Dim Dist_Code_Sql As String = "Select PurOrd_Dist_Code from Tran_PurcOrd_Head with (nolock) where PurOrd_No = " & Val(PurcOrd_No)
+                If Lov_Reprint.DataTableName = "Repack_Scheduler_Reprint_Lov" Then
+                    Dist_Code_Sql = "Select RpkSch_Dist_Code from Tran_RepackSch_Head with (nolock) where RpkSch_No = " & Val(PurcOrd_No)
+                End If
+                If Lov_Reprint.DataTableName = "Indent_Request_Reprint_Lov" Then
+                    ' Indent requests go to a branch, so no distributor email option applies.
+                    Email_Status = 0
+                Else
+                    ' Appending an empty string before Val turns a missing distributor code into 0.
+                    Check_Email_Settings(Val(Con.GetValue(Dist_Code_Sql) & ""))
+                End If
 
                 ' The prompt appears only when Email_Status is non-zero at this point. The replies
                 ' Yes, No and Cancel set it to 0, 1 and 2, matching the order of the captions
