@@ -9,7 +9,7 @@ Partial Public Class FrmReorder
 #Region " Variables "
 
 
-    Private order_value As Integer
+    Private order_value As Double
     Private FlexRord_Item_Code As String
     Private FlexRord_Mrp As String
     Private FlexRord_Net_Cost As String
@@ -237,9 +237,8 @@ Partial Public Class FrmReorder
             order_value = 0
             For Rcount As Integer = 0 To Dgv_Item.RowCount - 1
                 If Val(Dgv_Item(FlexRord_Ord_Qty, Rcount).Value) > 0 Then
-                    ' order_value is an Integer, so the total is rounded to a whole number after
-                    ' every addition, using banker's rounding. For example, 3 × 2.5 = 7.5 adds 8.
-                    ' The header's Net_Amt keeps the decimals.
+                    ' order_value is a Double, so the total keeps the decimals, as the header's
+                    ' Net_Amt does.
                     order_value += Val(Dgv_Item(FlexRord_Ord_Qty, Rcount).Value) * Val(Dgv_Item(FlexRord_Net_Cost, Rcount).Value)
                 End If
             Next
