@@ -135,7 +135,7 @@ Partial Public Class FrmReorder
                         If Show_History = True Then
                             .RowCount = Dv_Purctran.Count
                         End If
-                        For intcntr As Integer = 0 To Dv_Purctran.Count - 1
+                        For intcntr As Integer = 0 To Math.Min(Dv_Purctran.Count, .RowCount) - 1
                             .Item(FlexPrv_Dist_Name, intcntr).Value = Trim(Dv_Purctran(intcntr)("Dist_Name") & "")
                             .Item(FlexPrv_GRNNo, intcntr).Value = Val(Dv_Purctran(intcntr)("Purc_Ref_No") & "")
                             .Item(FlexPrv_GRNDt, intcntr).Value = Format(Dv_Purctran(intcntr)("Purc_Date"), "dd/MM/yyyy")
