@@ -87,6 +87,8 @@ Partial Public Class FrmRep_Ledger
                 Sql += " and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
                 If Prop_Tran_Type = Bp_Leder_Report.LedRep_Balance_Sheet Then
                     Sql += " and Ledger_Division = 1"
+                ElseIf Prop_Tran_Type = Bp_Leder_Report.LedRep_Profit_N_Loss Then
+                    Sql += " and Ledger_code in (-15,-14,-5,-6,-9,-8)"
                 End If
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                 Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)
@@ -284,7 +286,7 @@ Partial Public Class FrmRep_Ledger
                     Sql += " Mast on Ledger_Code = Vouch_Opp_Ledger_Code"
                 End If
 
-                Sql += " where Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
+                Sql += " where Vouch_Date >= '" & DtpStartDt.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and Vouch_Date <= '" & DtpEndDt.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 If Prop_Tran_Type = Bp_Leder_Report.LedRep_DayBook Then
                     Sql += " and Vouch_DefaultEntry = 0"
                 Else
@@ -598,7 +600,7 @@ Skip:
                 ' least two rows after the add.
                 Bp_OutSum.Rows.Add()
                 Bp_OutSum.Rows(Bp_OutSum.RowCount - 1).DefaultCellStyle = Bp_OutSum.Rows(Bp_OutSum.RowCount - 2).DefaultCellStyle
-                Bp_OutSum.Item(FlexLed_Sno, Bp_OutSum.RowCount - 1).Value = Bp_OutSum.RowCount - 1
+                Bp_OutSum.Item(FlexLed_Sno, Bp_OutSum.RowCount - 1).Value = Bp_OutSum.RowCount
                 ' The difference goes on the smaller side, and that side's total box then shows
                 ' the larger total. Debits of 10,000 and credits of 9,400 put 600 under credit,
                 ' and the credit box reads 10000 without formatting.
@@ -673,7 +675,7 @@ Skip:
                 Dim Temp_RowCount As Integer
                 Temp_RowCount = Bp_OutSum.RowCount
                 If Bp_Total_Dv.Count > 0 Then
-                    Bp_OutSum.RowCount = Bp_OutSum.RowCount + Bp_Total_Dv.Count
+                    Bp_OutSum.RowCount = Math.Max(Bp_OutSum.RowCount + Bp_Total_Dv.Count, Temp_RowCount + 2)
                 Else
                     ' When there are no -9 or -8 rows, two blank rows are still added, so rows 7
                     ' and 8, which hold the net result below, exist.
@@ -681,7 +683,7 @@ Skip:
                 End If
 
                 For I = 0 To Bp_Total_Dv.Count - 1
-                    Temp_RowCount = Temp_RowCount + I
+                    If I > 0 Then Temp_RowCount = Temp_RowCount + 1
                     Bp_OutSum.Item(FlexLed_Sno, Temp_RowCount).Value = Temp_RowCount
                     Bp_OutSum.Item(FlexLed_VoucNo, Temp_RowCount).Value = Val(Bp_Total_Dv.Item(I).Item("Vouch_No"))
                     Bp_OutSum.Item(FlexLed_VoucTranNo, Temp_RowCount).Value = Val(Bp_Total_Dv.Item(I).Item("Vouch_Tran_No"))
