@@ -434,11 +434,11 @@ Partial Public Class FrmRep_Payment
 
             ' When both pickers hold the same value, an equality test is used instead of a one-day
             ' range.
-            If DtpFromDt.Value <> DtpToDt.Value Then
-                Sql += " And Vouch_Date between '" & DtpFromDt.Value & "' and '" & DtpToDt.Value & "'"
+            If DtpFromDt.Value.Date <> DtpToDt.Value.Date Then
+                Sql += " And Vouch_Date between '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
 
             Else
-                Sql += " And Vouch_Date = '" & DtpFromDt.Value & "'"
+                Sql += " And Vouch_Date = '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
 
             End If
             Con.Remove_DataTable("Report_DayEndDetail", False)
