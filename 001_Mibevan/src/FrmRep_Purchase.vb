@@ -216,7 +216,7 @@ Partial Public Class FrmRep_Purchase
             Tv_RepBar.Enabled = True
 
 
-            ' The loading message is closed only on this success path.
+            ' The loading message is closed here on success and in the catch on failure.
             Bp.Exit_Screen(True)
             Bp.Close()
             Bp.Dispose()
@@ -224,6 +224,9 @@ Partial Public Class FrmRep_Purchase
             ' Moves focus on to the next control once the report is ready.
             SendKeys.Send("{Tab}")
         Catch ex As Exception
+            Bp.Exit_Screen(True)
+            Bp.Close()
+            Bp.Dispose()
             ShowErrorMsg(Me.Name, "CmdBtn_Click", ex, "", MsgBoxStyle.Critical)
         End Try
 
