@@ -278,7 +278,7 @@ Partial Public Class FrmRep_Sales
             MyRep.Report_Book_Type = Drill_Down_Report_Book_Type
             MyRep.Report_View = dv_Report
             MyRep.Report_Show_AlternateColor = False
-            MyRep.Report_Title = "Minor Category wise profit summary"
+            MyRep.Report_Title = "Intermediate Category wise profit summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
 
             Set_Report_Sales_ItemWise_Profit_IntSum_Columns(MyRep, "")
@@ -382,8 +382,12 @@ Partial Public Class FrmRep_Sales
             Con.Fill_DataSet(Sql, "Sales_ProdMatSum_Report")
             dv_Report = New DataView(Con_DataSet.Tables("Sales_ProdMatSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
 
-            ' The matrix reports never dispose the previous MyRep, so each call places another
-            ' report in Pan_Rep on top of the earlier ones.
+            ' As with the other reports, only a top-level matrix report disposes the previous
+            ' MyRep; during a drill-down the earlier report stays in Pan_Rep under the new one.
+            If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
+                MyRep.Dispose()
+            End If
+
             MyRep = New ZendeNo.Bp_Report
             ' The filter string is stored on this report instance. Later changes to
             ' Manual_Drill_Down_Filter do not alter the Tag already set.
@@ -424,6 +428,10 @@ Partial Public Class FrmRep_Sales
             Con.Remove_DataTable("Sales_MfrMatSum_Report")
             Con.Fill_DataSet(Sql, "Sales_MfrMatSum_Report")
             dv_Report = New DataView(Con_DataSet.Tables("Sales_MfrMatSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
+
+            If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
+                MyRep.Dispose()
+            End If
 
             MyRep = New ZendeNo.Bp_Report
             MyRep.Tag = Manual_Drill_Down_Filter
