@@ -68,10 +68,12 @@ Partial Public Class FrmRoleRights
                                 ' its old value.
                                 If Folder.SelectedPath.Length > 100 Then
                                     Bp_Confirm("Selected path length cannot be greater than 100", "Path Selection", MessageBoxIcon.Asterisk)
+                                    Folder.Dispose()
                                     Exit Sub
                                 End If
                                 .Item(FlexCfg_Value, .CurrentRow.Index).value = Folder.SelectedPath
                             End If
+                            Folder.Dispose()
                         End If
                     End If
                 ElseIf Prop_Security_type = Role_Security_Type.UserManager Then
@@ -96,7 +98,7 @@ Partial Public Class FrmRoleRights
                         End If
                         ' KeyValue holds a Keys code, so letters arrive in the A to Z range
                         ' whatever the case; any other key, Delete included, stops here.
-                        If (is_KeyValue >= Asc("0") And is_KeyValue <= Asc("9") Or is_KeyValue >= Asc("A") And is_KeyValue <= Asc("Z") Or is_KeyValue >= Asc("a") And is_KeyValue <= Asc("z")) Then
+                        If (is_KeyValue >= Asc("0") And is_KeyValue <= Asc("9") Or is_KeyValue >= Asc("A") And is_KeyValue <= Asc("Z")) Then
 
                             ' A shortcut is built and saved only when Ctrl is held; keys pressed
                             ' without Ctrl leave the cell unchanged.
