@@ -155,7 +155,7 @@ Partial Public Class FrmRoleRights
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Fill_Screen", ex, "", MsgBoxStyle.Critical)
         Finally
-            Con.Remove_DataTable("Role_Rights_Mast", False)
+            Con.Remove_DataTable("Role_Rights_Screen_Mast", False)
             Dv_Screen.Dispose()
         End Try
     End Sub
