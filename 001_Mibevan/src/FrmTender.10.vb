@@ -172,7 +172,7 @@ Partial Public Class FrmTender
             Dim dDueAmount As Double = 0.0
             Set_DueData = True
 
-            If Validate_DueData() = False Then Set_DueData = False
+            If Validate_DueData() = False Then Return False
 
             With DgvTender
                 dDueAmount = Val(TxtDueAmount.Text)
