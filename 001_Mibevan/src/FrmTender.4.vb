@@ -167,7 +167,7 @@ Partial Public Class FrmTender
                             If ChkOffline() Then
                                 .Item(31, TempRow).Value = Con.GetValue_Ds("Ledger_Name", "Tender_Neft_Mast", "Ledger_Code = " & Val(.Item(3, TempRow).Value))
                             Else
-                                .Item(31, TempRow).Value = Con.GetValue("select Ledger_Code, Ledger_Name from Mast_Acc_Ledger where Ledger_Code = " & Val(.Item(3, TempRow).Value)) ' Code change to Ledger_Code, Ledger_Name from "Bank_Ledger_Code"
+                                .Item(31, TempRow).Value = Con.GetValue("select Ledger_Name from Mast_Acc_Ledger where Ledger_Code = " & Val(.Item(3, TempRow).Value)) ' Code change to Ledger_Name from "Bank_Ledger_Code"
                             End If
                             .Item(22, TempRow).Value = .Item(31, TempRow).Value
                         End If
@@ -178,7 +178,7 @@ Partial Public Class FrmTender
                             If ChkOffline() Then
                                 .Item(31, TempRow).Value = Con.GetValue_Ds("Ledger_Name", "Tender_Gv_Mast", "Ledger_Code = " & Val(.Item(3, TempRow).Value))
                             Else
-                                .Item(31, TempRow).Value = Con.GetValue("select Ledger_Code, Ledger_Name from Mast_Acc_Ledger where Ledger_Code = " & Val(.Item(3, TempRow).Value))
+                                .Item(31, TempRow).Value = Con.GetValue("select Ledger_Name from Mast_Acc_Ledger where Ledger_Code = " & Val(.Item(3, TempRow).Value))
                             End If
 
                             .Item(22, TempRow).Value = .Item(31, TempRow).Value
@@ -310,6 +310,7 @@ Partial Public Class FrmTender
 
 
         Dim TempRow As Integer, Index_Avail As Boolean
+        Dim Search_Wrapped As Boolean
         Dim StartIndex As Integer, EndIndex As Integer, IncValue As Integer
         Try
 
@@ -357,6 +358,8 @@ Partial Public Class FrmTender
 
                     If Index_Avail = True Then
                     ElseIf Index_Avail = False Then
+                        If Search_Wrapped Then Exit Sub
+                        Search_Wrapped = True
                         Index = 0
                         If Navigate_Down = False Then
                             StartIndex = .RowCount - 1
