@@ -84,7 +84,7 @@ Partial Public Class FrmTender
     ''' changed.
     ''' </summary>
     Private Sub Fill_Coupon_Mast()
-        Dim DV As DataView
+        Dim DV As New DataView
         Try
             Sql = "Select Coupon_Name, Coupon_Code from Mast_Coupon where Coupon_Status = 1"
             ' The shared table name is cleared before filling, so the view only holds rows from
@@ -397,7 +397,7 @@ Partial Public Class FrmTender
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Fill_GiftVoucher_Mast", ex, "", MsgBoxStyle.Critical)
         Finally
-            Con.Remove_DataTable("Tender_Neft_Mast", False)
+            Con.Remove_DataTable("Tender_Gv_Mast", False)
             DV.Dispose()
         End Try
     End Sub
