@@ -118,7 +118,7 @@ Partial Public Class FrmTender
         Try
             Dim Cash_Recd As Double
             Set_CashData = True
-            If Validate_CashData() = False Then Set_CashData = False
+            If Validate_CashData() = False Then Set_CashData = False : Exit Function
             With DgvTender
                 Cash_Recd = Val(TxtCashRecd.Text)
                 ' Both cells are blanked first so that a zero amount clears an earlier cash entry.
@@ -394,7 +394,7 @@ Partial Public Class FrmTender
             Dim Amt As Double
             Set_CouponData = True
 
-            If Validate_CouponData() = False Then Set_CouponData = False
+            If Validate_CouponData() = False Then Set_CouponData = False : Exit Function
 
             With DgvTender
                 Amt = Val(TxtCouponAmount.Text)
