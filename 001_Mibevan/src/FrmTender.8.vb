@@ -396,9 +396,9 @@ Partial Public Class FrmTender
                                             .Item(1, 0).Value = Get_VoucherNo
                                             ' This keeps the last four characters, e.g. a
                                             ' 16-character number ending "1234" gives
-                                            ' Mid(Get_Card, 13, 4) = "1234". A value shorter than
-                                            ' four characters gives a start below 1 and throws.
-                                            .Item(1, 1).Value = Mid(Get_Card, Len(Get_Card) - 3, 4)
+                                            ' "1234". A value shorter than four characters is
+                                            ' kept whole.
+                                            .Item(1, 1).Value = Strings.Right(Get_Card, 4)
                                         End If
 
                                     End With
@@ -448,6 +448,7 @@ Partial Public Class FrmTender
                 Frm_Ob_Flash.Close()
                 Frm_Ob_Flash.Dispose()
             End If
+            Card_exe.Dispose()
         End Try
     End Function
 End Class
