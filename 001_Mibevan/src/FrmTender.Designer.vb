@@ -582,7 +582,7 @@ Partial Class FrmTender
         Me.TxtWalletMobileNo.Location = New System.Drawing.Point(224, 133)
         Me.TxtWalletMobileNo.MaimumValue = 0.0R
         Me.TxtWalletMobileNo.Margin = New System.Windows.Forms.Padding(4)
-        Me.TxtWalletMobileNo.MaxLength = FlexDtlRow
+        Me.TxtWalletMobileNo.MaxLength = 10
         Me.TxtWalletMobileNo.Name = "TxtWalletMobileNo"
         Me.TxtWalletMobileNo.Regional_Language = ""
         Me.TxtWalletMobileNo.Restrict_Background_Color = False
