@@ -119,7 +119,7 @@ Module ModCommon
                     Sql = Sql & ",'" & Replace(Me_Ctrl.Text, "'", "''") & "'"
                     Sql = Sql & "," & Me_Ctrl.TabIndex
                     Sql = Sql & ",'" & Replace(Me_Ctrl.Font.Name, "'", "''") & "'"
-                    Sql = Sql & "," & Me_Ctrl.Font.Size
+                    Sql = Sql & "," & Me_Ctrl.Font.Size.ToString(CultureInfo.InvariantCulture)
                     Sql = Sql & "," & Bold_Value
                     Sql = Sql & "," & 0
                     Sql = Sql & "," & 0
@@ -509,7 +509,9 @@ Module ModCommon
         End If
 
         If RR_Dv.Count > 0 Then
-            Return Val(RR_Dv.Item(0).Item(Rights_Column_Name).ToString & "")
+            Dim Rights_Value As Integer = Val(RR_Dv.Item(0).Item(Rights_Column_Name).ToString & "")
+            RR_Dv.RowFilter = ""
+            Return Rights_Value
         Else
             RR_Dv.RowFilter = ""
             Return 0
@@ -538,9 +540,9 @@ Module ModCommon
         End If
 
         If RR_Dv.Count > 0 Then
-            If Val(RR_Dv.Item(0).Item("Rights_Allow").ToString & "") = 0 Then Return False
+            If Val(RR_Dv.Item(0).Item("Rights_Allow").ToString & "") = 0 Then RR_Dv.RowFilter = "" : Return False
         Else
-            If Allow_Empty = False Then Return False
+            If Allow_Empty = False Then RR_Dv.RowFilter = "" : Return False
         End If
         RR_Dv.RowFilter = ""
         Return True
@@ -697,8 +699,9 @@ JmpPoint:
         Modulus2 = Temp / 26
         Dim Action As Integer = 0
         If Modulus1 > 0 Then Modulus2 = Modulus2 + 1
+        If Modulus2 > 2 Then Modulus2 = 2
         For i = 1 To Modulus2
-            Action = i
+            Action = (Index - 1) \ 26
             If i = Modulus2 Then
                 Action = Modulus1 : If Action <= 0 Then Action = 26
             End If
@@ -918,7 +921,7 @@ JmpPoint:
             Chk_Ctrl_Old_Value:=Old_Column_Name, _
             Chk_Ctrl_New_Value:=Column_Name, Aud_No:=Aud_code)
 
-            RV = ""
+            RV = Result
         Catch ex As Exception
            RV = ex.Message
         End Try
