@@ -288,8 +288,8 @@ Partial Module ModConnect
 
         Try
 
-            If File.Exists(MyappPath & "\BillPrint.Ini") = False Then
-                Call ShowMsg("", "Sales Print", "Sales Print configuration file missing", MsgBoxStyle.Critical)
+            If File.Exists(MyappPath & "\KotPrint.Ini") = False Then
+                Call ShowMsg("", "KOT Print", "KOT Print configuration file missing", MsgBoxStyle.Critical)
                 Exit Sub
 
             End If
