@@ -27,16 +27,26 @@ Module ModGroupbyDatatable
                 i = 0
                 While DRead.Read
                     DR = TempDT.Rows.Find(Val(DRead.Item(Table_PK).ToString))
-                    DR.BeginEdit()
+                    Dim isNewRow As Boolean = DR Is Nothing
+                    If isNewRow Then DR = TempDT.NewRow()
+                    If Not isNewRow Then DR.BeginEdit()
                     allItems = Split(strFldName, ",")
-                    For i = 0 To allItems.Length - 1
-                        ' Values are compared and copied as text, so only columns whose text
-                        ' differs are written.
-                        If DR(allItems(i)).ToString <> DRead.Item(allItems(i)).ToString Then
-                            DR(allItems(i)) = DRead.Item(allItems(i)).ToString
+                    For j As Integer = 0 To allItems.Length - 1
+                        ' Values are compared and copied as text (nulls stay null), so only
+                        ' columns whose text differs are written.
+                        If DR(allItems(j)).ToString <> DRead.Item(allItems(j)).ToString Then
+                            If IsDBNull(DRead.Item(allItems(j))) Then
+                                DR(allItems(j)) = DBNull.Value
+                            Else
+                                DR(allItems(j)) = DRead.Item(allItems(j)).ToString
+                            End If
                         End If
                     Next
-                    DR.EndEdit()
+                    If isNewRow Then
+                        TempDT.Rows.Add(DR)
+                    Else
+                        DR.EndEdit()
+                    End If
                     ' Late-bound call, so any object with ReportProgress(Integer) works.
                     If BackThread Is Nothing = False Then BackThread.ReportProgress(i)
                     i += 1
