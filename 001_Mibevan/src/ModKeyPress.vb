@@ -405,13 +405,13 @@ Module ModKeyPress
                     MinTxt = CStr(x) + Chr(Key)
                 End If
 
-                ' Hours up to 24 and minutes up to 60 pass; only larger values are refused.
-                If Val(HourTxt) > 24 Then
+                ' Hours up to 23 and minutes up to 59 pass; only larger values are refused.
+                If Val(HourTxt) > 23 Then
                     Beep()
                     Return False
                 End If
 
-                If Val(MinTxt) > 60 Then
+                If Val(MinTxt) > 59 Then
                     Beep()
                     Return False
                 End If
