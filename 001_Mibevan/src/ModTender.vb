@@ -97,13 +97,15 @@ Module ModTender
         ' still yields one line, with a single field.
         Dim Paym_Result_line_spilt_Value As Object = Split(Paym_Result, "@$^*")
         For i As Integer = 0 To UBound(Paym_Result_line_spilt_Value) Step 1
-            ' Every line must have at least 36 fields, because index 35 is read below.
+            ' A line too short for the fields read below (an empty Paym_Result gives one) is
+            ' skipped; field 35 is read only where the line has it.
             Paym_po_bo_Lin = Split(Paym_Result_line_spilt_Value(i), "!#%&")
+            If UBound(Paym_po_bo_Lin) < 33 Then Continue For
             ' One line with field 4 set to 1 is enough to open the cash drawer for the whole sale.
             If Val(Paym_po_bo_Lin(4)) = 1 Then Paym_POPup_CashDraw = True
             ' This runs before the kind check, so a line whose kind matches no case below still
             ' adds its amount to the loyalty exclusion.
-            If Val(Paym_po_bo_Lin(35)) = 1 Then PaymTenderLoyaltyExclude = Val(PaymTenderLoyaltyExclude) + Val(Paym_po_bo_Lin(17))
+            If UBound(Paym_po_bo_Lin) >= 35 AndAlso Val(Paym_po_bo_Lin(35)) = 1 Then PaymTenderLoyaltyExclude = Val(PaymTenderLoyaltyExclude) + Val(Paym_po_bo_Lin(17))
 
             ' Field 2 holds the kind, field 17 the amount and field 3 the kind's code. Val turns
             ' non-numeric text into 0.
