@@ -3,9 +3,13 @@ Option Explicit On
 Imports System.Runtime.InteropServices
 Imports System.Collections.Generic
 Imports System.IO
+Imports System.Globalization
 Imports Newtonsoft.Json
 
 Partial Module ModTransaction
+
+    ''' <summary>Set when a held control entry could not be restored, so Fill_Hold_Data keeps the held bill.</summary>
+    Private Hold_Value_Assign_Failed As Boolean
 
     ''' <summary>
     ''' Reloads unsaved grid rows from the XML file TableName was saved to. Each row's
@@ -36,7 +40,7 @@ Partial Module ModTransaction
                 With Bp_Item
                     ' Grows the grid with 10 spare rows. For example, 20 saved rows and a 12-row
                     ' grid give 30 rows.
-                    If .RowCount < (Dt_Data.Rows.Count - 1) Then
+                    If .RowCount < Dt_Data.Rows.Count Then
                         .RowCount = Dt_Data.Rows.Count + 10
                     End If
                     For ROW = 0 To (Dt_Data.Rows.Count - 1)
@@ -136,8 +140,18 @@ Partial Module ModTransaction
 
                     '*** Hold Sequence Number 
                     If Hold_Seq_No = 0 Then
-                        Hold_Seq_No = Con.GetValue("Select isnull(ref_number, 0) + 1 from Ref_Number where Ref_Type = 'Hold Transaction'")
-                        Con.Execute("Update Ref_Number set ref_number = " & Hold_Seq_No & " where Ref_Type = 'Hold Transaction'")
+                        ' The increment locks the counter row until the commit, so a second till
+                        ' holding at the same time waits and reads the next number.
+                        Con.Open()
+                        Con.BeginTransaction()
+                        Try
+                            Con.Execute("Update Ref_Number set ref_number = isnull(ref_number, 0) + 1 where Ref_Type = 'Hold Transaction'")
+                            Hold_Seq_No = Con.GetValue("Select ref_number from Ref_Number where Ref_Type = 'Hold Transaction'")
+                            Con.CommitTransaction()
+                        Catch
+                            Con.RollBack() : Con.Close()
+                            Throw
+                        End Try
                     End If
 
                     '*** Get Grid Table Data 
@@ -197,7 +211,7 @@ Partial Module ModTransaction
                     Sql = Sql & ", '" & Till_Name & "'"
                     Sql = Sql & ", " & Hold_Seq_No
                     Sql = Sql & ", '" & Hold_Date & "'"
-                    Sql = Sql & ", " & Hold_Amount
+                    Sql = Sql & ", " & Hold_Amount.ToString(CultureInfo.InvariantCulture)
                     Sql = Sql & ", '" & Replace(Hold_Ref_Name, "'", "''") & "'"
                     Sql = Sql & ", '" & Replace(Hold_All_Control_Data, "'", "''") & "'"
                     Sql = Sql & ", getdate()"
@@ -244,10 +258,12 @@ Partial Module ModTransaction
             Con.Fill_DataSet("Select hold_grid_data from " & Hold_TableName_Dtl & " where Hold_No = " & Lov_Hold_No & " and Hold_Sno < 0", "Lov_Hold_Dtl", False)
             MyDataView = New DataView(Con_DataSet.Tables("Lov_Hold_Dtl"), "", "", DataViewRowState.CurrentRows)
 
+            Hold_Value_Assign_Failed = False
             For ROW = 0 To (MyDataView.Count - 1)
                 '*** Assgin Value in Control 
                 Assign_All_Control_Value_from_Hold_value(MyCtrl, MyDataView(ROW).Item("hold_grid_data").ToString, Excep_Ctrl_List)
             Next
+            If Hold_Value_Assign_Failed Then Exit Sub
 
             '*** Delete Header Table
             Con.Execute("Delete from " & Hold_TableName_Head & " where Hold_No = " & Lov_Hold_No)
@@ -388,6 +404,7 @@ Partial Module ModTransaction
             Next
 
         Catch ex As Exception
+            Hold_Value_Assign_Failed = True
             Call ShowErrorMsg("ModTransaction", "Assign_All_Control_Value_from_Hold_value", ex)
         End Try
 
