@@ -297,7 +297,7 @@ Partial Module ModTransaction
   End Function
 
   Public Function Insert_Audit_Mast_Item_Batch(ByVal Batch_Code As Long)
-    Dim Dr_Row As SqlDataReader
+    Dim Dr_Row As SqlDataReader = Nothing
     Dim Error_Str As String = ""
     Try
 
@@ -318,8 +318,8 @@ Partial Module ModTransaction
           Sql += ", " & Val(Dr_Row("Batch_Mrp").ToString)
           Sql += ", " & Val(Dr_Row("Batch_Selling").ToString)
           Sql += ", '" & Replace(Dr_Row("Batch_Batch_No").ToString, "'", "''") & "'"
-          Sql += ", '" & Dr_Row("Batch_Exp_Dt").ToString & "'"
-          Sql += ", '" & Dr_Row("Batch_Pkd_Dt").ToString & "'"
+          Sql += ", '" & If(IsDBNull(Dr_Row("Batch_Exp_Dt")), "", Format(Dr_Row("Batch_Exp_Dt"), "yyyyMMdd HH:mm:ss")) & "'"
+          Sql += ", '" & If(IsDBNull(Dr_Row("Batch_Pkd_Dt")), "", Format(Dr_Row("Batch_Pkd_Dt"), "yyyyMMdd HH:mm:ss")) & "'"
           Sql += ", '" & Replace(Dr_Row("Batch_Cust_Off").ToString, "'", "''") & "'"
           Sql += ", " & Val(Dr_Row("Batch_Cust_Off_SQ").ToString)
           Sql += ", " & Val(Dr_Row("Batch_Cust_Off_FQ").ToString)
@@ -348,7 +348,7 @@ Partial Module ModTransaction
     Catch ex As Exception
       Return ex.Message
     Finally
-      Dr_Row.Close()
+      If Dr_Row IsNot Nothing Then Dr_Row.Close()
     End Try
   End Function
 
