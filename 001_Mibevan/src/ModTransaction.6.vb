@@ -27,7 +27,7 @@ Partial Module ModTransaction
                 End If
 
                 For RowNo = StartingRowNo To EndingRowNo
-                    Dim strForTax As String = Trim(.Item("Old_Details", RowNo).Value)
+                    Dim strForTax As String = If(_Aud_Old_Details = "", Trim(.Item("Old_Details", RowNo).Value), Trim(Ary_Audit_Dtl(RowNo)))
                     ' The "<<TAXDED>>" marker is removed before the string is split or tested for
                     ' emptiness. A row whose old details contain only that marker counts as having
                     ' no prior state.
@@ -45,10 +45,9 @@ Partial Module ModTransaction
                         ' example, "Qty<<AUD=>>5<<AUDCOL>>Rate<<AUD=>>10" yields Qty 5 and Rate
                         ' 10.
                         Ary_Col_Dtl = Split(Ary_Audit_Dtl(RowNo), "<<AUDCOL>>")
-                        ' In this mode the whole old-details string is kept as the row's prior
-                        ' state. Because the string is non-empty, the edit comparison below is not
-                        ' skipped for lack of prior state.
-                        Ary_Row_Det = _Aud_Old_Details
+                        ' In this mode the values above are the only state for the row, so no
+                        ' separate prior state is kept and the edit comparison below is skipped.
+                        Ary_Row_Det = ""
                     End If
 
                     Dim Aud_No As Long = _Aud_No
@@ -146,7 +145,7 @@ Partial Module ModTransaction
                     ' "NEW" when ActionType is empty. Otherwise it is "ADD" when the row has no
                     ' old details and "EDIT" when it does.
                     If _Aud_Operation = "" Then
-                        strForTax = Trim(Bp_Item.Item("Old_Details", RowNo).Value)
+                        If _Aud_Old_Details = "" Then strForTax = Trim(Bp_Item.Item("Old_Details", RowNo).Value)
                         strForTax = Replace(strForTax, "<<TAXDED>>", "")
                         Aud_Action = "NEW"
                         If ActionType <> "" And strForTax = "" Then Aud_Action = "ADD" Else If ActionType <> "" And strForTax <> "" Then Aud_Action = "EDIT"
