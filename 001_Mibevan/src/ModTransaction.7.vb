@@ -65,8 +65,8 @@ Partial Module ModTransaction
 
         If ChkOffline() = True Then
             Filter = "tax_code = " & Val(Tax_Slab_Code)
-            Filter = Filter & " and " & Val(Rate) & " >= tax_start_amt"
-            Filter = Filter & " and " & Val(Rate) & " <= tax_end_amt"
+            Filter = Filter & " and (tax_start_amt = 0 or " & Val(Rate) & " >= tax_start_amt)"
+            Filter = Filter & " and (tax_end_amt = 0 or " & Val(Rate) & " <= tax_end_amt)"
 
             Dv_Tax_Slab = New DataView(Con_DataSet.Tables("Tax_Slab"), Filter, "", DataViewRowState.CurrentRows)
         Else
