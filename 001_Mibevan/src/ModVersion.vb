@@ -34,13 +34,14 @@ Module ModVersion
         ms_file = New MemoryStream
         Dim start_info As New ProcessStartInfo
         Dim process_system As New Process
+        Dim file_system As FileStream = Nothing
 
 
         Try
             Threading.Thread.Sleep(4000)
 
             If Not Directory.Exists(MyappPath & "\Relax_Updates") Then Directory.CreateDirectory(MyappPath & "\Relax_Updates")
-            Dim file_system As FileStream = File.Create(MyappPath & "\Relax_Updates\RelaxUpdates.zip")
+            file_system = File.Create(MyappPath & "\Relax_Updates\RelaxUpdates.zip")
 
             Show_Message_Status("Downloading Relax supported files", "Red", "Segoe UI", 8, FontStyle.Regular)
 
@@ -83,6 +84,7 @@ Module ModVersion
             End If
 
         Catch ex As Exception
+            If file_system IsNot Nothing Then file_system.Dispose()
             ShowMsg("", "AutoRelaxUpdate", ex.Message, MsgBoxStyle.Critical)
             Exit Sub
         End Try
