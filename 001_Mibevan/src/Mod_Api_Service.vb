@@ -355,8 +355,8 @@ Module Mod_Api_Service
             End If
         End If
 
-        ' The returned text always ends with an asterisk, for WhatsApp and plain text alike.
-        Return SqlStr & "*"
+        ' The returned text ends with the last amount, for WhatsApp and plain text alike.
+        Return SqlStr
     End Function
 
 End Module
