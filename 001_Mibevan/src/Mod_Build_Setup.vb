@@ -245,9 +245,9 @@ Module Mod_Build_Setup
 
         If Inst_Module_Delivery = False Then Get_Menu_List += " and Menu_Id not in (1025, 3003, 3004)"
         If Inst_Module_Loyalty = False Then Get_Menu_List += " and Menu_Id not in (10)"
-        If Inst_Module_Receipt = False And Inst_Module_DueReceipt = False Then Get_Menu_List += " and Menu_Id not in (4)"
-        If Inst_Module_Receipt = False Then Get_Menu_List += " and Menu_Id not in (6001, 6003, 6004, 6007, 6006)"
-        If Inst_Module_DueReceipt = False Then Get_Menu_List += " and Menu_Id not in (6002, 6003, 6005, 6006, 6008)"
+        If Inst_Module_Receipt = False And Inst_Module_DueReceipt = False Then Get_Menu_List += " and Menu_Id not in (4, 6003, 6006)"
+        If Inst_Module_Receipt = False Then Get_Menu_List += " and Menu_Id not in (6001, 6004, 6007)"
+        If Inst_Module_DueReceipt = False Then Get_Menu_List += " and Menu_Id not in (6002, 6005, 6008)"
         If Inst_Module_Repack = False Then Get_Menu_List += " and Menu_Id not in (7)"
         If Inst_Module_PriceLevel = False Then Get_Menu_List += " and Menu_Id not in (1057, 1058, 1079)"
         If Inst_Module_Variant = False Then Get_Menu_List += " and Menu_Id not in (1044, 1049,1070,1071,2025,2026,2027,1073)"
