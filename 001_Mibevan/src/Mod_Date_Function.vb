@@ -27,7 +27,7 @@ Module Mod_Date_Function
 
 	Public Function GetSqlDateTime_Elapsed(ByVal FromTime As Date) As String
 		If ChkOffline() Then
-			Return Date.Now.ToString("HH:mm:ss")
+			Return Date.Today.Add(Date.Now - FromTime).ToString("HH:mm:ss")
 		Else
 			' Style 108 shows only hh:mi:ss of the difference, so spans of a day or more wrap
 			' round.
@@ -74,7 +74,7 @@ Module Mod_Date_Function
 		' 31/01/2024 gives 28 Feb 2024.
 		N_ExpDate = DateAdd("m", 1, CDate(N_ExpDate))
 		N_ExpDate = DateAdd("d", -1, CDate(N_ExpDate))
-		N_ExpDate = DatePharse(CStr(N_ExpDate), False)
+		N_ExpDate = DatePharse(Format(CDate(N_ExpDate), "MM/dd/yyyy"), False)
 
 		Return N_ExpDate
 
@@ -90,7 +90,7 @@ Module Mod_Date_Function
 		' PkdDt_DM is the DateAdd interval. Packed 15/03/2024 with "m" and 6 gives 14 Sep 2024.
 		N_ExpDate = DateAdd(PkdDt_DM, ShelfLife, CDate(N_ExpDate))
 		N_ExpDate = DateAdd("d", -1, CDate(N_ExpDate))
-		N_ExpDate = DatePharse(CStr(N_ExpDate), False)	 'to calculate exp dt
+		N_ExpDate = DatePharse(Format(CDate(N_ExpDate), "MM/dd/yyyy"), False)	 'to calculate exp dt
 
 		Return N_ExpDate
 
