@@ -83,13 +83,14 @@ Module Mod_Serialized
             Dim Serno As Long = 0
             Dim TranType As ClsTransaction.Transaction = Get_Tran_type()
 
-            ' Release the line's earlier serials. Rows this line brought in are deleted; for
-            ' outgoing lines, their status is reset to 1 when Item_Qty is -1, otherwise to 0.
+            ' Release the line's earlier serials. Rows this line brought in are deleted, except for
+            ' sales returns, whose rows are marked sold again; for outgoing lines, their status is
+            ' reset to 1 when Item_Qty is -1, otherwise to 0.
             If Action_type = "Edit" Then
-                If TranType = ClsTransaction.Transaction.Nt_Serial_In Then
+                If TranType = ClsTransaction.Transaction.Nt_Serial_In And Not strTran_type = "SRet" Then
                     Sql = "Delete From Mast_Item_Serial Where Ser_No in (Select Ser_Ser_No From Tran_Serial_dtl Where ser_Tran_No=" & prop_Tranno & " and Ser_Tran_Sno=" & Prop_Serial_Transno & " And Ser_Tran_type='" & strTran_type & "')"
                 Else
-                    If Item_Qty = -1 Then
+                    If Item_Qty = -1 Or strTran_type = "SRet" Then
                         Sql = "Update Mast_Item_Serial set Ser_Status = 1 "
                     Else
                         Sql = "Update Mast_Item_Serial set Ser_Status = 0 "
@@ -104,15 +105,15 @@ Module Mod_Serialized
                 Sql = "Delete From Tran_Serial_Dtl Where Ser_Tran_No=" & prop_Tranno & " and Ser_Tran_Sno=" & Prop_Serial_Transno & " and ser_Tran_Type='" & strTran_type & "'"
                 Con.Execute(Sql)
             ElseIf Action_type = "Cancel" Then
-                If TranType = ClsTransaction.Transaction.Nt_Serial_In Then
+                If TranType = ClsTransaction.Transaction.Nt_Serial_In And Not strTran_type = "SRet" Then
                     Sql = "Delete From Mast_Item_Serial Where Ser_No in (Select Ser_Ser_No From Tran_Serial_dtl Where ser_Tran_No=" & prop_Tranno & " And Ser_Tran_type='" & strTran_type & "')"
                 Else
-                    If Item_Qty = -1 Then
+                    If Item_Qty = -1 Or strTran_type = "SRet" Then
                         Sql = "Update Mast_Item_Serial set Ser_Status = 1 "
                     Else
                         Sql = "Update Mast_Item_Serial set Ser_Status = 0 "
                     End If
-                    Sql = Sql & " Where (Ser_IMEI_No='' Or Ser_battery_no='' Or Ser_Charger_no='' Or ser_Serial_No='') And "
+                    Sql = Sql & " Where "
 
                     Sql = Sql & " Ser_No in (Select Ser_Ser_No From Tran_Serial_dtl Where ser_Tran_No=" & prop_Tranno & " And Ser_Tran_type='" & strTran_type & "')"
                 End If
