@@ -40,9 +40,9 @@ Module Mod_WebConnect
             request.ContentLength = jsonDataBytes.Length
             Lbl_Status.Text = "Accessing API ..."
             Application.DoEvents()
-            Dim requestStream As Stream = request.GetRequestStream()
-            requestStream.Write(jsonDataBytes, 0, jsonDataBytes.Length)
-            requestStream.Close()
+            Using requestStream As Stream = request.GetRequestStream()
+                requestStream.Write(jsonDataBytes, 0, jsonDataBytes.Length)
+            End Using
             'get response
             Lbl_Status.Text = "getting response from API ..."
             Application.DoEvents()
@@ -183,6 +183,7 @@ Module Mod_WebConnect
             IO.Directory.CreateDirectory(dir)
         End If
         httpclient.DownloadFile(New Uri(uri), Path.Combine(dir, DownLoad_File_Name))
+        Return True
     End Function
     ''' <summary>
     ''' Reads an error reply by splitting the raw text on fixed markers instead of parsing JSON, so
