@@ -26,9 +26,9 @@ Partial Module Mod_WebService
         Sql += " where bill_cust_code<>0"
 
         If FromDt_Value <> ToDt_Value Then
-            Sql += " And Bill_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " And Bill_Date between '" & Format(FromDt_Value, "yyyyMMdd") & "' and '" & Format(ToDt_Value, "yyyyMMdd") & "'"
         Else
-            Sql += " And Bill_Date='" & FromDt_Value & "'"
+            Sql += " And Bill_Date='" & Format(FromDt_Value, "yyyyMMdd") & "'"
         End If
         If Def_Filter <> "" Then
             Sql += " And " & Def_Filter & ""
@@ -82,7 +82,7 @@ Partial Module Mod_WebService
         Sql += " ) Main"
         Sql += " left outer join ( select Code ,Sum(SCommiAmt) as CommiAmt From ("
         Sql += "  Select salesMan_code As Code,Case when Scom_Type=0 then Sum((Bill_Net_Amt*Scom_Value)/100) else Sum(Bill_Qty*Scom_Value) End SCommiAmt "
-        Sql += " from " & TmpSqlTable & " where salesman_code>0 group by salesman_code,Scom_type"
+        Sql += " from " & TmpSqlTable & " where salesman_code>0" & If(Drill_Down_Report_Book_Type > 0, " and Bill_Book_Type = " & Drill_Down_Report_Book_Type, "") & " group by salesman_code,Scom_type"
         Sql += " )J Group By code) Jon on code=salesMan_code "
 
         '----- This is used for Clubbing Commission ------ '
@@ -176,10 +176,10 @@ Partial Module Mod_WebService
 
         Sql += " Group by SalesMan_Code, SalesMan_Name, month(Bill_Date), year(Bill_Date)"
         Sql += " ) Main"
-        Sql += " Left Outer join (select Code ,Mon,Sum(SCommiAmt) as CommiAmt From ( Select salesMan_code As Code,month(bill_date) as Mon,Case when Scom_Type=0 then "
-        Sql += " Sum((Bill_Net_Amt*Scom_Value)/100) else Sum(Bill_Qty*Scom_Value) End  SCommiAmt  from " & TmpSqlTable & " where salesman_code>0 "
-        Sql += " Group by Salesman_code,Month(Bill_Date) ,Scom_Type)J Group by Code,Mon) Jon on code=salesMan_code "
-        Sql += " And mon=Month(Bill_Date)"
+        Sql += " Left Outer join (select Code ,Mon,Yr,Sum(SCommiAmt) as CommiAmt From ( Select salesMan_code As Code,month(bill_date) as Mon,year(bill_date) as Yr,Case when Scom_Type=0 then "
+        Sql += " Sum((Bill_Net_Amt*Scom_Value)/100) else Sum(Bill_Qty*Scom_Value) End  SCommiAmt  from " & TmpSqlTable & " where salesman_code>0 " & If(Drill_Down_Report_Query <> String.Empty, " and " & Drill_Down_Report_Query, "") & If(Drill_Down_Report_Book_Type > 0, " and Bill_Book_Type = " & Drill_Down_Report_Book_Type, "")
+        Sql += " Group by Salesman_code,Month(Bill_Date) ,Year(Bill_Date) ,Scom_Type)J Group by Code,Mon,Yr) Jon on code=salesMan_code "
+        Sql += " And mon=Month(Bill_Date) And Yr=Year_Bill_Date"
         Sql += " left outer join (Select SalesMan_Code Com_SalesMan_Code, SalesMan_Start_Amt, SalesMan_End_Amt, SalesMan_Comm_Perc,Salesman_Comm_Type from Mast_Sales_Man_Comm) com on Com_SalesMan_Code = SalesMan_Code"
         Sql += " and Bill_Net_Amt >= Case when isnull(SalesMan_Start_Amt, 0) <> 0 then isnull(SalesMan_Start_Amt, 0) else Bill_Net_Amt end"
         Sql += " and Bill_Net_Amt <= Case when isnull(SalesMan_End_Amt, 0) <> 0 then isnull(SalesMan_End_Amt, 0) else Bill_Net_Amt end"
