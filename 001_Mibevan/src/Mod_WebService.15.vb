@@ -154,9 +154,13 @@ Partial Module Mod_WebService
         Sql = Sql & ", (Sum(Bill_Profit_Amt) * 100) / case when Sum(" & Profit_Report_Query & ") <> 0 then Sum(" & Profit_Report_Query & ") else 1 end as Bill_Profit_Perc"
         Sql = Sql & " from " & TmpSqlTable
         Sql_Where = " where "
+        If Drill_Down_Report_Query <> String.Empty Then
+            Sql = Sql & " where " & Drill_Down_Report_Query
+            Sql_Where = " and "
+        End If
 
         If Drill_Down_Report_Book_Type > 0 Then
-            Sql = Sql & " where Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql = Sql & Sql_Where & "Bill_Book_Type = " & Drill_Down_Report_Book_Type
             Sql_Where = " and "
         End If
 
