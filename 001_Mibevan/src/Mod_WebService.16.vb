@@ -208,7 +208,7 @@ Partial Module Mod_WebService
             MyRep.Add("Bill_Exchange_amt", "Exchange Disc Amt", Width:=0, Hide:=True, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         End If
 
-        MyRep.Add("GST", "GST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
+        MyRep.Add("Bill_vat_Amt", "GST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("SGST", "SGST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("CGST", "CGST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("IGST", "IGST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
@@ -301,7 +301,7 @@ Partial Module Mod_WebService
             MyRep.Add("Bill_Exchange_amt", "Exchange Disc Amt", Width:=0, Hide:=True, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         End If
 
-        MyRep.Add("GST", "GST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
+        MyRep.Add("Bill_vat_Amt", "GST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("SGST", "SGST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("CGST", "CGST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("IGST", "IGST Amount", Width:=100, Format:="#,##,##,###.00", CalCulate:="Sum", TextAlign:="R")
