@@ -306,8 +306,12 @@ Partial Module Mod_WebService
 
         Sql_Where = " where "
 
+        If Drill_Down_Report_Query <> String.Empty Then
+            Sql += " where " & Drill_Down_Report_Query
+            Sql_Where = " and "
+        End If
         If Drill_Down_Report_Book_Type > 0 Then
-            Sql += " where Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql += Sql_Where & " Bill_Book_Type = " & Drill_Down_Report_Book_Type
             Sql_Where = " and "
         End If
 
