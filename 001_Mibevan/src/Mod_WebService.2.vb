@@ -66,7 +66,7 @@ Partial Module Mod_WebService
                     ' fixed totals in a header pass keep "#0".
                     FormatString = "#0"
                     If Val(Tmprs(i)("Calc_Cat_precision").ToString) <> 0.0# Then
-                        If HeaderCalculation And Val(Tmprs(i)("Calc_Bill_Wise").ToString) = 1.0# And Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# And (Val(Tmprs(i)("Calc_Total").ToString) = 1.0# Or Val(Tmprs(i)("Calc_Profitperc").ToString) = 1.0#) Then
+                        If HeaderCalculation AndAlso Val(Tmprs(i)("Calc_Bill_Wise").ToString) = 1.0# AndAlso FindWhat >= 0 AndAlso Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# AndAlso (Val(Tmprs(i)("Calc_Total").ToString) = 1.0# Or Val(Tmprs(i)("Calc_Profitperc").ToString) = 1.0#) Then
                             FormatString = FormatString
                         Else
                             FormatString = "#0." & StrDup(CInt(Val(Tmprs(i)("Calc_Cat_precision").ToString)), "0")
@@ -105,10 +105,10 @@ Partial Module Mod_WebService
                     Calc_No = Val(FormulaContent(Calc_No, 4))
                     ' A bill-wise fixed amount is read from the header rather than accumulated per
                     ' line.
-                    If Val(TmprsAddSub(FindWhat)("Calc_Bill_Wise").ToString) = 1.0# And Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# And Val(Tmprs(i)("Calc_Total").ToString) = 0.0# And Val(Tmprs(i)("Calc_Profitperc").ToString) = 0.0# Then
+                    If FindWhat >= 0 AndAlso Val(TmprsAddSub(FindWhat)("Calc_Bill_Wise").ToString) = 1.0# AndAlso Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# AndAlso Val(Tmprs(i)("Calc_Total").ToString) = 0.0# AndAlso Val(Tmprs(i)("Calc_Profitperc").ToString) = 0.0# Then
                         Tmp_Val = Val(.Item(1, Calc_No).Value)
                     Else
-                        If Not (HeaderCalculation And Val(TmprsAddSub(FindWhat)("Calc_Bill_Wise").ToString) = 1.0# And Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# And (Val(Tmprs(i)("Calc_Total").ToString) = 1.0# Or Val(Tmprs(i)("Calc_Profitperc").ToString) = 1.0#)) Then
+                        If Not (HeaderCalculation AndAlso FindWhat >= 0 AndAlso Val(TmprsAddSub(FindWhat)("Calc_Bill_Wise").ToString) = 1.0# AndAlso Val(TmprsAddSub(FindWhat)("Calc_Perc").ToString) = 0.0# AndAlso (Val(Tmprs(i)("Calc_Total").ToString) = 1.0# Or Val(Tmprs(i)("Calc_Profitperc").ToString) = 1.0#)) Then
                             If Negative_Qty = True Then
                                 .Item(1, Calc_No).Value = Format(Val(.Item(1, Calc_No).Value) + Abs(Tmp_Val) * -1.0#, FormatString)
                             Else
