@@ -209,7 +209,7 @@ Partial Module Mod_WebService
         If Installed_Business_Type = Relax_Business_Type.FoodCourt Or Installed_Business_Type = Relax_Business_Type.Bar_N_Restaurant Or Installed_Business_Type = Relax_Business_Type.Restaurant Then Sql += " , " & Order_Report_String
         Sql += ", Bill_Free_Qty"
         If Installed_Business_Type = Relax_Business_Type.Super_Market Or Installed_Business_Type = Relax_Business_Type.Departmental Or Installed_Business_Type = Relax_Business_Type.HyperMarket Or Installed_Business_Type = Relax_Business_Type.Rice Or Installed_Business_Type = Relax_Business_Type.Oil Then
-            Sql += ", Case when Bill_conv_Qty>0 then Round(bill_Qty*Bill_Selling,0) Else Bill_Selling End As Bill_Selling"
+            Sql += ", Case when Bill_conv_Qty>0 then Round(Bill_conv_Qty*Bill_Selling,0) Else Bill_Selling End As Bill_Selling"
         Else
             Sql += ", Bill_Selling"
         End If
