@@ -211,9 +211,9 @@ Partial Module Mod_WebService
 
 
     Public Sub Set_Report_Sales_Matrix_FloorSum_Columns(ByRef MyRep As Bp_Report, ByRef Json As String)
-        MyRep.Add("Floor_Code", "BrandCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Floor_Id", "Brand Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Floor_Name", "Brand Name", 250, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Floor_Code", "FloorCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Floor_Id", "Floor Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Floor_Name", "Floor Name", 250, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Bill_Qty", "Qty", 100, False, "", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Bill_Free_Qty", "Free Qty", 100, False, "", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Bill_Net_Amt", "Item Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
