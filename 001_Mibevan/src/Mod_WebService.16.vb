@@ -282,9 +282,9 @@ Partial Module Mod_WebService
     Public Sub Set_Report_Sales_ItemWise_FloorSum_Columns(ByRef MyRep As ZendeNo.Bp_Report, ByRef Json As String)
 
         ' Hidden key column with zero width, holding each row's floor code.
-        MyRep.Add("Floor_Code", "BrandCode", Width:=0, Hide:=True, TextAlign:="L", Movable:=False, Solid:=False)
-        MyRep.Add("Floor_Id", "Brand Id", Width:=80, TextAlign:="L")
-        MyRep.Add("Floor_Name", "Brand Name", Width:=250, TextAlign:="L", Solid:=True)
+        MyRep.Add("Floor_Code", "FloorCode", Width:=0, Hide:=True, TextAlign:="L", Movable:=False, Solid:=False)
+        MyRep.Add("Floor_Id", "Floor Id", Width:=80, TextAlign:="L")
+        MyRep.Add("Floor_Name", "Floor Name", Width:=250, TextAlign:="L", Solid:=True)
 
         MyRep.Add("Bill_Qty", "Qty", Width:=100, CalCulate:="Sum", TextAlign:="R")
         MyRep.Add("Bill_Free_Qty", "Free Qty", Width:=100, CalCulate:="Sum", TextAlign:="R")
