@@ -307,7 +307,7 @@ Partial Module Mod_WebService
 
         Sql += " left outer join (select Code ,BillDate,Sum(SCommiAmt) as CommiAmt From ( "
         Sql += " Select salesMan_code As Code,bill_date as BillDate,Case when Scom_Type=0 then Sum((Bill_Net_Amt*Scom_Value)/100) else Sum(Bill_Qty*Scom_Value) End "
-        Sql += " SCommiAmt  from " & TmpSqlTable & " where salesman_code>0 Group By Salesman_code,Bill_Date,Scom_Type)J Group By Code,BillDate) Jon on code=salesMan_code "
+        Sql += " SCommiAmt  from " & TmpSqlTable & " where salesman_code>0" & If(Drill_Down_Report_Query <> String.Empty, " and " & Drill_Down_Report_Query, "") & If(Drill_Down_Report_Book_Type > 0, " and Bill_Book_Type = " & Drill_Down_Report_Book_Type, "") & " Group By Salesman_code,Bill_Date,Scom_Type)J Group By Code,BillDate) Jon on code=salesMan_code "
         Sql += " And Bill_date=billdate"
         Sql += " left outer join (Select SalesMan_Code Com_SalesMan_Code, SalesMan_Start_Amt, SalesMan_End_Amt, SalesMan_Comm_Perc,Salesman_Comm_Type from Mast_Sales_Man_Comm) com on Com_SalesMan_Code = SalesMan_Code"
         Sql += " and Bill_Net_Amt >= Case when isnull(SalesMan_Start_Amt, 0) <> 0 then isnull(SalesMan_Start_Amt, 0) else Bill_Net_Amt end"
