@@ -378,6 +378,45 @@ Public Class Masters_Tests
     End Sub
 
     <Fact>
+    Public Sub Variant_Offer_With_Two_Tiers_Keeps_Its_Tag_Once()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmOffers = Nothing
+        Try
+            Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling) values (990802, 0, 150)")
+            Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost) values (990802, 990802, 4, 90)")
+            Con.Execute_Params("Insert into Mast_Item_Variant_Dtl (Var_Code, Var_Id, Var_BatchSum_Code, Var_Batchdtl_Code) values (990802, 'TAG990802', 990802, 990802)")
+            Frm = CType(Back_Office.Open_Menu(13008), FrmOffers)
+            Using Closer As New Modal_Closer
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Dim Dgv As DataGridView = Ctl(Frm, "Dgv_Variant")
+                Dgv.CurrentCell = Dgv(2, 0)
+                Dgv.BeginEdit(True)
+                Dgv.EditingControl.Text = "TAG990802"
+                Dgv.EndEdit()
+                Application.DoEvents()
+                ' Buy 2 get 10 off, buy 5 get 20 off: two lines on the one tag.
+                For Each Tier As String In {"2|10", "5|20"}
+                    Ctl(Frm, "Txt_Buy_From_Qty").Text = Tier.Split("|")(0)
+                    Ctl(Frm, "Txt_Get_Qty").Text = Tier.Split("|")(1)
+                    CType(Ctl(Frm, "Btn_Get_Next"), Button).PerformClick()
+                Next
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
+            Assert.Equal(2, CInt(Con.GetValue_Params("Select count(*) from Mast_Offer_Product where Off_Pro_Offer_Code = @P0", Code)))
+            Assert.Equal("990802|1", Con.GetValue_Params("Select cast(min(Off_SubPro_Item_Code) as varchar) + '|' + cast(count(*) as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Sub_Issue|Off_SubIss_Offer_Code", "Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Sub_Product|Off_SubPro_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
+            For Each Table As String In {"Mast_Item_Variant_Dtl|Var_Code", "Mast_Item_Batch_Dtl|BatchDtl_Code", "Mast_Item_Batch|Batch_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " = 990802")
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Shortcut_Key_Pressed_On_A_Menu_Row_Is_Saved_And_A_Reserved_One_Refused()
         ' The screen opens as a dialog: a timer drives it while it is up, then closes it; another closes its messages.
         Dim Seen As New List(Of String)
