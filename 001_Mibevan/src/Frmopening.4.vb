@@ -21,7 +21,7 @@ Partial Public Class FrmOpening
 
         Try
             'To reset the shift value from the key from the function key handler when action is performed
-            If shiftvalue <> 0 Then FuncKey_Type.Text = "" : Call ModFunctionKey.Set_Function_Key(GrpFuncKey, ScreenCode, 0)
+            If shiftvalue <> 0 Then FuncKey_Type.Text = "" : functkeypost = 0 : Call ModFunctionKey.Set_Function_Key(GrpFuncKey, ScreenCode, 0)
 
             Select Case keyvalue
                 Case FuncKey.F_5
@@ -129,7 +129,7 @@ Partial Public Class FrmOpening
             Call ShowErrorMsg(Me.Name, "FunctionKey_Action", ex, "", MsgBoxStyle.Critical)
         Finally
             'To reset the shift value from the key from the function key handler when action is performed
-            If shiftvalue <> 0 Then Call ModFunctionKey.Set_Function_Key(GrpFuncKey, ScreenCode, 0)
+            If shiftvalue <> 0 AndAlso Not Me.IsDisposed Then Call ModFunctionKey.Set_Function_Key(GrpFuncKey, ScreenCode, 0)
         End Try
 
     End Sub
