@@ -340,6 +340,7 @@ Partial Public Class FrmHomeDelivery
         Try
             If shiftvalue <> 0 Then
                 FuncKey_Type.Text = ""
+                functkeypost = 0
                 Set_Function_Key(GrpFuncKey, ScreenCode, 0)
             End If
             Dim Caption As String = ""
