@@ -251,6 +251,7 @@ Partial Public Class FrmOutPending
             ' the modifier keys are still held.
             If shiftvalue <> 0 Then
                 FuncKey_Type.Text = ""
+                functkeypost = 0
                 Set_Function_Key(GrpFuncKey, ScreenCode, 0)
             End If
 
