@@ -839,6 +839,7 @@ Partial Class FrmSm_Jobcard_Creation
         Try
             If shiftvalue <> 0 Then
                 FuncKey_Type.Text = ""
+                functkeypost = 0
                 Set_Function_Key(GrpFuncKey, SCreencode, 0)
             End If
             Select Case keyvalue
