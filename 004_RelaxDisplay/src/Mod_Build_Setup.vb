@@ -406,8 +406,8 @@ Module Mod_Build_Setup
         End If
 
         ' Exclusions run for every edition and are joined with AND, so they win over the
-        ' allow-list. Example: with receipts off and due receipts on, 6003 and 6006 are still
-        ' hidden, because they belong to both groups.
+        ' allow-list. 6003 and 6006 belong to both receipt groups, so they are hidden only when
+        ' both are off.
         If Installed_Business_Type <> Relax_Business_Type.Restaurant Then
 
             MenuCriteria = MenuCriteria & " and Menu_Id not in (1085, 1086, 1087, 1088, 1089, 1090, 1091, 1092,1093)"
@@ -423,15 +423,15 @@ Module Mod_Build_Setup
         End If
 
         If Inst_Module_Receipt = False And Inst_Module_DueReceipt = False Then
-            MenuCriteria = MenuCriteria & " and Menu_Id not in (4)"
+            MenuCriteria = MenuCriteria & " and Menu_Id not in (4, 6003, 6006)"
         End If
 
         If Inst_Module_Receipt = False Then
-            MenuCriteria = MenuCriteria & " and Menu_Id not in (6001, 6003, 6004, 6007, 6006)"
+            MenuCriteria = MenuCriteria & " and Menu_Id not in (6001, 6004, 6007)"
         End If
 
         If Inst_Module_DueReceipt = False Then
-            MenuCriteria = MenuCriteria & " and Menu_Id not in (6002, 6003, 6005, 6006, 6008)"
+            MenuCriteria = MenuCriteria & " and Menu_Id not in (6002, 6005, 6008)"
         End If
 
         If Inst_Module_Repack = False Then
