@@ -252,16 +252,16 @@ Module Mod_Build_Setup
         If Inst_Module_Loyalty = False Then
             All_Term &= " and Menu_Id not in (10)"
         End If
-        ' Menu 4 is hidden only when both receipt flags are off, which matches the include
-        ' condition above.
+        ' Menu 4 and 6003 and 6006, which both receipt groups hold, are hidden only when both
+        ' receipt flags are off, which matches the include condition above.
         If Inst_Module_Receipt = False And Inst_Module_DueReceipt = False Then
-            All_Term &= " and Menu_Id not in (4)"
+            All_Term &= " and Menu_Id not in (4, 6003, 6006)"
         End If
         If Inst_Module_Receipt = False Then
-            All_Term &= " and Menu_Id not in (6001, 6003, 6004, 6007, 6006)"
+            All_Term &= " and Menu_Id not in (6001, 6004, 6007)"
         End If
         If Inst_Module_DueReceipt = False Then
-            All_Term &= " and Menu_Id not in (6002, 6003, 6005, 6006, 6008)"
+            All_Term &= " and Menu_Id not in (6002, 6005, 6008)"
         End If
         If Inst_Module_Repack = False Then
             All_Term &= " and Menu_Id not in (7)"
