@@ -20,7 +20,7 @@ Module Mod_Date_Function
         Return CDate(Con.GetValue("Select getdate()"))
     End Function
     Public Function GetSqlDateTime_Elapsed(ByVal FromTime As DateTime) As String
-        If ChkOffline() Then Return Date.Now.ToString("HH:mm:ss")
+        If ChkOffline() Then Return Date.Today.Add(Date.Now - FromTime).ToString("HH:mm:ss")
         ' The server subtracts FromTime from its clock and formats the difference as hh:mi:ss. For
         ' example, 1 hour 5 minutes gives "01:05:00".
         Return Con.GetValue("select convert(varchar(10),getdate() - '" & FromTime & "', 108)")
@@ -67,7 +67,7 @@ Module Mod_Date_Function
         GetExpDt_from_ExpDtFormat = CDate(DatePharse(ExpDate, True))
         GetExpDt_from_ExpDtFormat = DateAdd("m", 1, CDate(GetExpDt_from_ExpDtFormat))
         GetExpDt_from_ExpDtFormat = DateAdd("d", -1, CDate(GetExpDt_from_ExpDtFormat))
-        GetExpDt_from_ExpDtFormat = DatePharse(CStr(GetExpDt_from_ExpDtFormat))
+        GetExpDt_from_ExpDtFormat = DatePharse(Format(CDate(GetExpDt_from_ExpDtFormat), "MM/dd/yyyy"))
     End Function
 
     ''' <summary>
@@ -78,7 +78,7 @@ Module Mod_Date_Function
         GetExpDt_from_PkdDtFormat = CDate(DatePharse(PkdDate, True))
         GetExpDt_from_PkdDtFormat = DateAdd(PkdDt_DM, ShelfLife, CDate(GetExpDt_from_PkdDtFormat))
         GetExpDt_from_PkdDtFormat = DateAdd("d", -1, CDate(GetExpDt_from_PkdDtFormat))
-        GetExpDt_from_PkdDtFormat = DatePharse(CStr(GetExpDt_from_PkdDtFormat))
+        GetExpDt_from_PkdDtFormat = DatePharse(Format(CDate(GetExpDt_from_PkdDtFormat), "MM/dd/yyyy"))
     End Function
 
     ''' <summary>
