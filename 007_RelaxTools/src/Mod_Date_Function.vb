@@ -37,13 +37,13 @@ Module Mod_Date_Function
         GetExpDt_from_ExpDtFormat = CDate(DatePharse(ExpDate, True))
         GetExpDt_from_ExpDtFormat = DateAdd("m", 1, CDate(GetExpDt_from_ExpDtFormat))
         GetExpDt_from_ExpDtFormat = DateAdd("d", -1, CDate(GetExpDt_from_ExpDtFormat))
-        GetExpDt_from_ExpDtFormat = DatePharse(CStr(GetExpDt_from_ExpDtFormat), False)
+        GetExpDt_from_ExpDtFormat = DatePharse(Format(CDate(GetExpDt_from_ExpDtFormat), "MM/dd/yyyy"), False)
     End Function
     Public Function GetExpDt_from_PkdDtFormat(ByVal PkdDt_DM As String, ByVal PkdDate As String, ByVal ShelfLife As Integer)
         GetExpDt_from_PkdDtFormat = CDate(DatePharse(PkdDate, True))
         GetExpDt_from_PkdDtFormat = DateAdd(PkdDt_DM, ShelfLife, CDate(GetExpDt_from_PkdDtFormat))
         GetExpDt_from_PkdDtFormat = DateAdd("d", -1, CDate(GetExpDt_from_PkdDtFormat))
-        GetExpDt_from_PkdDtFormat = DatePharse(CStr(GetExpDt_from_PkdDtFormat), False)
+        GetExpDt_from_PkdDtFormat = DatePharse(Format(CDate(GetExpDt_from_PkdDtFormat), "MM/dd/yyyy"), False)
     End Function
     Public Function DatePharse(ByVal DDMMYY_dateformat_String As String, Optional ByVal ReturnString_as_DateValue As Boolean = False) As String
         If ReturnString_as_DateValue Then
