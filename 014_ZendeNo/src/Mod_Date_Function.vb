@@ -53,7 +53,7 @@ Module Mod_Date_Function
         ExpDt = CDate(DatePharse(ExpDate, True))
         ExpDt = DateAdd("m", 1, CDate(ExpDt))
         ExpDt = DateAdd("d", -1, CDate(ExpDt)) 'calculate end date
-        ExpDt = DatePharse(CStr(ExpDt))
+        ExpDt = DatePharse(Format(CDate(ExpDt), "MM/dd/yyyy"))
         Return ExpDt
     End Function
     ''' <summary>
@@ -65,7 +65,7 @@ Module Mod_Date_Function
         ExpDt = CDate(DatePharse(PkdDate, True))
         ExpDt = DateAdd(PkdDt_DM, ShelfLife, CDate(ExpDt))
         ExpDt = DateAdd("d", -1, CDate(ExpDt)) 'calculate end date
-        ExpDt = DatePharse(CStr(ExpDt))
+        ExpDt = DatePharse(Format(CDate(ExpDt), "MM/dd/yyyy"))
         Return ExpDt
     End Function
     ''' <summary>
