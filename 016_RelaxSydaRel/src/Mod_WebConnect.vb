@@ -51,9 +51,9 @@ Module Mod_WebConnect
             Lbl_Status.Text = "Accessing API ..."
             Application.DoEvents()
 
-            Dim webpageStrm As Stream = MyWebRequest.GetRequestStream()
-            webpageStrm.Write(jsonDataBytes, 0, jsonDataBytes.Length)
-            webpageStrm.Close()
+            Using webpageStrm As Stream = MyWebRequest.GetRequestStream()
+                webpageStrm.Write(jsonDataBytes, 0, jsonDataBytes.Length)
+            End Using
 
             Lbl_Status.Text = "getting response from API ..."
             Application.DoEvents()
@@ -222,7 +222,7 @@ Module Mod_WebConnect
         If IO.Directory.Exists(Folder_Name) = False Then IO.Directory.CreateDirectory(Folder_Name)
         ' DownloadFile replaces any file of the same name in the folder.
         httpclient.DownloadFile(New Uri(uri), IO.Path.Combine(Folder_Name, DownLoad_File_Name))
-
+        Return True
     End Function
 
     ''' <summary>
