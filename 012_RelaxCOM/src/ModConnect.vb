@@ -233,11 +233,12 @@ Module ModVersion
         Dim MyMemStream As New MemoryStream()
         Dim psi As New System.Diagnostics.ProcessStartInfo
         Dim MyPro As New Process
+        Dim fs As FileStream = Nothing
         Try
             If Not IO.Directory.Exists(MyappPath & "\RelaxHQ_Updates") Then
                 IO.Directory.CreateDirectory(MyappPath & "\RelaxHQ_Updates")
             End If
-            Dim fs As FileStream = File.Create(MyappPath & "\RelaxHQ_Updates\RelaxHqUpdates.zip")
+            fs = File.Create(MyappPath & "\RelaxHQ_Updates\RelaxHqUpdates.zip")
             Show_Message_Status("Downloading Relax supported files")
             Sql = "select name from master..sysdatabases where name='RelaxUpdates'"
             Con.Remove_DataTable("RelaxHQ_Updates", False)
@@ -271,6 +272,7 @@ Module ModVersion
                 End
             End If
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Dispose()
             Call Bp_Confirm(ex.Message, "AutoRelaxUpdate", MessageBoxIcon.Error)
         End Try
     End Sub
