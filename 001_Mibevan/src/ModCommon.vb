@@ -580,7 +580,7 @@ Module ModCommon
                 If ErrMsg <> "" Then Call Bp_Confirm(ErrMsg, ErrMsgTitle, ErrMsgIcon)
 JmpPdTagMpNo:
                 Passwd = Bp_UserInput("Enter Password : ", MessageBoxIcon.Exclamation, "Security", True)
-                If Passwd = String.Empty Then Return False
+                If Passwd = String.Empty Then RR_Dv.RowFilter = "" : Return False
                 ' User_Master must already be loaded into Con_DataSet. Any active admin's password
                 ' is accepted. The match follows User_Master's own CaseSensitive setting, not the
                 ' one Get_Menu_Approval sets.
@@ -593,11 +593,13 @@ JmpPdTagMpNo:
                 End If
             ElseIf Val(RR_Dv.Item(0).Item("Rights_Allow").ToString & "") = 0 Then
                 If ErrMsg <> "" Then Call Bp_Confirm(ErrMsg, ErrMsgTitle, ErrMsgIcon)
+                RR_Dv.RowFilter = ""
                 Return False
             End If
         Else
             If Allow_Empty = False Then
                 If ErrMsg <> "" Then Call Bp_Confirm(ErrMsg, ErrMsgTitle, ErrMsgIcon)
+                RR_Dv.RowFilter = ""
                 Return False
             End If
         End If
