@@ -378,13 +378,13 @@ Module ModKeyPress
                 End If
 
 
-                ' The limits are inclusive, so 24 hours and 60 minutes are accepted.
-                If Val(_FirstValue) > 24 Then
+                ' Hours up to 23 and minutes up to 59 pass; only larger values are refused.
+                If Val(_FirstValue) > 23 Then
                     Beep()
                     ChkTimeValue = False
                     Exit Function
 
-                ElseIf Val(_SecondValue) > 60 Then
+                ElseIf Val(_SecondValue) > 59 Then
                     Beep()
                     ChkTimeValue = False
                     Exit Function
