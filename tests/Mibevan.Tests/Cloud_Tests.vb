@@ -123,6 +123,14 @@ Public Class Cloud_Tests
     End Sub
 
     <Fact>
+    Public Sub Card_Payment_Approved_Without_A_Card_Number_Is_Taken()
+        Using Closer As New Modal_Closer
+            ' Pine Labs approves a payment whose answer carries no card number: the approval is kept, not reported as failed.
+            Assert.Contains("AP1302", Pay_By_Card(5, 60, "pay", "{""ApprovalCode"":""AP1302"",""BatchNumber"":""8"",""Card Holder Name"":""Test Holder""}"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Update_Package_Is_Downloaded_From_The_Update_Server()
         Dim Main As FrmMain = Back_Office.Main_Form()
         Dim Package As String = "Mibevan_Update_1301.exe"
