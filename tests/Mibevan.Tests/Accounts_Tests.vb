@@ -395,6 +395,23 @@ Public Class Accounts_Tests
     End Sub
 
     <Fact>
+    Public Sub Payment_Approval_Total_Is_That_Of_The_Distributors_Listed_For_The_Payment_Day_Picked()
+        On_Approval_Screen(Sub(Frm, Closer)
+                               ' 987612 is paid on Mondays (2), 987613 on Thursdays (5); Monday picked, Clear (F2) loads the lists again.
+                               Con.Execute("Update Mast_Distributor set Dist_PDays = '2' where Dist_Code = 987612")
+                               Con.Execute("Update Mast_Distributor set Dist_PDays = '5' where Dist_Code = 987613")
+                               Dim Pay_Days As ComboBox = Frm.Controls.Find("Cmb_PaymDays", True).OfType(Of ComboBox).Single
+                               Pay_Days.SelectedIndex = Pay_Days.Items.Cast(Of ItemData).ToList.FindIndex(Function(I) I.ItemData_Name = "Monday")
+                               Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                               Dim Listed As List(Of DataGridViewRow) = Frm.Bp_OutSum.Rows.Cast(Of DataGridViewRow).ToList
+                               Assert.Contains(Listed, Function(R) Val(R.Cells("Code").Value & "") = 987612)
+                               Assert.DoesNotContain(Listed, Function(R) Val(R.Cells("Code").Value & "") = 987613)
+                               ' The total is that of the distributors listed.
+                               Assert.Equal(Format(Listed.Sum(Function(R) Val(R.Cells("Amount").Value & "")), "#,##,##,###.00"), Frm.TxtPendingSum.Text)
+                           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Payment_Approval_Of_One_Distributors_Bill_Shows_No_Error_And_Prints_Distributor_Invoice_And_Amount()
         On_Approval_Screen(Sub(Frm, Closer)
                                ' The second distributor picked in the list shows its bill alone; its tick clicked, F1 approves it.
