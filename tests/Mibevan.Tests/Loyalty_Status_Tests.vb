@@ -48,6 +48,21 @@ Public Class Loyalty_Status_Tests
     End Sub
 
     <Fact>
+    Public Sub Space_In_The_Empty_Detail_Grid_Is_Ignored()
+        Dim Closer As New Modal_Closer, Frm As FrmOutPending = Nothing
+        Try
+            Frm = CType(Back_Office.Open_Menu(7002), FrmOutPending)
+            Assert.Equal(0, Frm.Bp_OutDtl.RowCount)
+            ' Space pressed and let go on the detail grid, which lists no points yet.
+            GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm.Bp_OutDtl, {New KeyEventArgs(Keys.Space)})
+            Assert.Equal(0, Frm.Bp_OutDtl.RowCount)
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Name_Typed_Is_Selected_When_The_Search_Box_Takes_The_Focus_Again()
         Dim Closer As New Modal_Closer, Frm As FrmOutPending = Nothing
         Try
