@@ -505,8 +505,8 @@ Public Class Cls_Tran_PickList
             Sql_FullQuery += ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Item_Code)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Batch_Code)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Mrp)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Mrp).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery += ", getdate()"
             Sql_FullQuery += ")"
             Con_Tran.Execute(Sql_FullQuery)
