@@ -85,6 +85,58 @@ Public Class Masters_Tests
     End Sub
 
     <Fact>
+    Public Sub Distributor_Picked_After_Another_Shows_And_Keeps_Its_Own_Credit_Days()
+        Dim Name As String = "Test supplier " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmDistributor = Nothing
+        Try
+            ' One supplier saved with 30 credit days, one with none; the first picked, then the second saved again.
+            Frm = Open(Of FrmDistributor)(1008)
+            Frm.TxtDistName.Text = Name & " A" : Frm.TxtDistCreditDays.Text = "30"
+            Frm.FuncKey_2.PerformClick()
+            Frm.TxtDistName.Text = Name & " B"
+            Frm.FuncKey_2.PerformClick()
+            Frm.FuncKey_1.PerformClick()
+            Pick(Frm.Dist_Lov, Name & " A")
+            Frm.FuncKey_1.PerformClick()
+            Pick(Frm.Dist_Lov, Name & " B")
+            Assert.Equal("0", Frm.TxtDistCreditDays.Text)
+            Frm.FuncKey_2.PerformClick()
+            Assert.Equal("0", Con.GetValue_Params("Select Dist_Credit_Days from Mast_Distributor where Dist_Name = @P0", Name & " B") & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Name like @P0", Name & " %")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Customer_Remark_Is_Typed_As_Text_And_Found_Again_With_No_Birth_Date()
+        Dim Mobile As String = "97" & (Now.Ticks Mod 100000000).ToString("00000000")
+        Dim Frm As FrmCustomer = Nothing
+        Try
+            ' The remark typed key by key is saved; the customer, his birth date left empty (as other writers leave it),
+            ' is picked again with all his fields and saved with no birth date.
+            Frm = Open(Of FrmCustomer)(1009)
+            Using Closer As New Modal_Closer
+                Frm.TxtCustName.Text = "Test customer " & Mobile
+                Frm.TxtCustMobile.Text = Mobile
+                Frm.TxtCustRemark.Focus()
+                Back_Office.Press_Keys(Frm, "Likes tea")
+                Frm.FuncKey_2.PerformClick()
+                Assert.Equal("Likes tea", Con.GetValue_Params("Select Cust_Emotion_Remark from Mast_Customer where Cust_Mobile = @P0", Mobile) & "")
+                Con.Execute_Params("Update Mast_Customer set Cust_DOB = null where Cust_Mobile = @P0", Mobile)
+                Frm.FuncKey_1.PerformClick()
+                Pick(Frm.Cust_Lov, "Test customer " & Mobile)
+                Assert.Equal("Likes tea", Frm.TxtCustRemark.Text)
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal("1900", Format(CDate(Con.GetValue_Params("Select Cust_DOB from Mast_Customer where Cust_Mobile = @P0", Mobile)), "yyyy"))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Mobile = @P0", Mobile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Item_Is_Added_Found_And_Edited()
         Dim Name As String = "Test item " & (Now.Ticks Mod 100000)
         Dim Frm As FrmItem = Nothing
