@@ -58,6 +58,38 @@ Public Class Order_Modes_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Part_Of_A_Unit_Is_Allocated_On_A_Machine_With_A_Decimal_Comma()
+        Remove_Allocation()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Selling, Item_Mrp) values (@P0, 'P987781', 'Test allocated 987781', 1, 1, 20, 25)", Code)
+        Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, Batch_Cur_Stock, Batch_Status) values (@P0, @P0, 20, 25, 10, 1)", Code)
+        Con.Execute_Params("Insert into Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@P0, 'B987781', 'Test branch 987781', 1)", Code)
+        ' The regional setting of a comma-decimal machine once the login has set its dates to MM/dd/yyyy.
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim Comma As Globalization.CultureInfo = CType(New Globalization.CultureInfo("de-DE").Clone, Globalization.CultureInfo)
+        Comma.DateTimeFormat.ShortDatePattern = "MM/dd/yyyy" : Comma.DateTimeFormat.DateSeparator = "/"
+        Dim Closer As New Modal_Closer, Frm As FrmHomeDelivery = Nothing
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = Comma
+            ' 8024: 2.5 of the 10 in stock allocated to the test branch.
+            Frm = CType(Back_Office.Open_Menu(8024), FrmHomeDelivery)
+            Dim Branches As CheckedListBox = Field(Frm, "Clb_Branch"), Dgv As DataGridView = Field(Frm, "Dgv_Deliv")
+            Branches.SetItemChecked(Branches.Items.Cast(Of ItemData).ToList.FindIndex(Function(B) B.ItemData_Id = CStr(Code)), True)
+            Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+            Dim Row As Integer = Dgv.Rows.Cast(Of DataGridViewRow).First(Function(R) R.Cells("FlexSa_Id").Value & "" = "P987781").Index
+            Dgv.Item("Branch_" & Code, Row).Value = "2.5"
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal("2.500 2.500", Con.GetValue_Params("Select DorrevikAlo_Qty from Tran_Stock_Allocation_Dtl where DorrevikAlo_Item_Code = @P0", Code) & " " &
+                                        Con.GetValue_Params("Select Pl_Qty from Tran_PickList_Dtl where Pl_Item_Code = @P0", Code))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Allocation()
+        End Try
+    End Sub
+
     Private Shared Function Printouts() As Integer
         Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Return If(IO.Directory.Exists(Folder), IO.Directory.GetFiles(Folder, "*.pdf").Length, 0)
