@@ -197,6 +197,7 @@ Partial Public Class FrmMain
             ' Set before ShowDialog, because ShowDialog does not return until the form closes.
             userRoleForm.FromMaster = True
             userRoleForm.ShowDialog(Me)
+            userRoleForm.Dispose()
         Else
             userRoleForm = My.Forms.FrmUserRole
             userRoleForm.MdiParent = Me
@@ -294,6 +295,7 @@ Partial Public Class FrmMain
                     frmRetVoucher.FromMaster = True
                     frmRetVoucher.IsGroupMaster = True
                     frmRetVoucher.ShowDialog(Me)
+                    frmRetVoucher.Dispose()
                 Else
                     frmRetVoucher.Tag = FromTag
                     frmRetVoucher.IsGroupMaster = True
@@ -410,6 +412,7 @@ Partial Public Class FrmMain
                 ' closes.
                 frmSecurity.Security_Type = FrmRoleRights.Role_Security_Type.SetShortcutKeys_4_Menu
                 frmSecurity.ShowDialog(Me)
+                frmSecurity.Dispose()
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_Menu_SetSortCutKey", ex, "", MsgBoxStyle.Critical)
@@ -455,6 +458,7 @@ Partial Public Class FrmMain
                     frm.Width = Me.Width - (frm.Left * 2)
                     frm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                     frm.ShowDialog(Me)
+                    frm.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -565,6 +569,7 @@ Partial Public Class FrmMain
                     frm.Width = Me.Width - (frm.Left * 2)
                     frm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                     frm.ShowDialog(Me)
+                    frm.Dispose()
                 End If
             End If
         Catch ex As Exception
