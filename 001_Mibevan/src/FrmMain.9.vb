@@ -870,6 +870,7 @@ Partial Public Class FrmMain
                 Frm.Tag = Frmname
                 Frm.Outlet_Sync_Action = FrmOutletSync.OutletSync_Action.OutletSync_Action_Donwload_CRM
                 Frm.ShowDialog()
+                Frm.Dispose()
 
             End If
 
