@@ -33,6 +33,7 @@ Partial Public Class FrmMain
             ' Shown modally and without MdiParent, because an MDI child cannot be shown as a
             ' dialog. The menu stays blocked until the upload screen closes.
             Frm_Obj.ShowDialog()
+            Frm_Obj.Dispose()
         Catch ex As Exception
             Mod_Message.ShowErrorMsg(Me.Name, "Mnu_CentralizedLoyalty_Download", ex, "", MsgBoxStyle.Critical)
         End Try
