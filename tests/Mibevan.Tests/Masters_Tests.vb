@@ -519,6 +519,34 @@ Public Class Masters_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Ctrl_With_A_Function_Key_On_A_Menu_Row_Saves_No_Letter_Shortcut()
+        ' Ctrl+F5 (key code 116, the code of "t") is no letter or digit: the row keeps no shortcut.
+        Dim Seen As String = Nothing
+        Dim Tick As New Timer With {.Interval = 300}
+        AddHandler Tick.Tick, Sub()
+                                  Tick.Stop()
+                                  Dim Frm As FrmRoleRights = Application.OpenForms.OfType(Of FrmRoleRights).First
+                                  Try
+                                      CType(Ctl(Frm, "Btn_Load"), Button).PerformClick()
+                                      Frm.Bp_Menu.CurrentCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053).Cells(11)
+                                      Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.F5)
+                                      Seen = Frm.Bp_Menu.CurrentCell.Value & ""
+                                  Finally
+                                      Frm.Close()
+                                  End Try
+                              End Sub
+        Try
+            Tick.Start()
+            Back_Office.Main_Form().Call_Menu(1101)
+            Assert.Equal("", Seen)
+            Assert.Equal("|0", Con.GetValue("Select isnull(Menu_ShortKey_Disp, '') + '|' + cast(isnull(Menu_ShortKey_Value, 0) as varchar) from Mast_Menu where Menu_Id = 1053") & "")
+        Finally
+            Tick.Dispose()
+            Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
+        End Try
+    End Sub
+
     ''' <summary>The texts a message box shows, in its controls and theirs.</summary>
     Private Shared Function Texts(ByVal Ctl As Control) As String
         Return Ctl.Text & " " & String.Join(" ", Ctl.Controls.Cast(Of Control).Select(Function(C) Texts(C)))
