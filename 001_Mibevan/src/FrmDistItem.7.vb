@@ -39,7 +39,7 @@ Partial Public Class FrmDistItem
             sql = sql & " and Dtl.Bill_Comp=" & Prop_Multiple_Company_Code & " And Dtl.Bill_Loca=" & Prop_Multiple_Location_Code
             sql = sql & " Group By Bill_Item_code"
             sql = sql & " )Dtl_year on itcode=Bill_item_code"
-            sql = sql & " where Bill_item_code=" & Prop_Item_code & " Group by Bill_Item_code"
+            sql = sql & " where Bill_item_code=" & Prop_Item_code & " And Dtl1.Bill_Comp=" & Prop_Multiple_Company_Code & " And Dtl1.Bill_Loca=" & Prop_Multiple_Location_Code & " Group by Bill_Item_code"
             Con.Remove_DataTable("Sales_Stat_Details", False)
             Con.Fill_DataSet(Sql, "Sales_Stat_Details", False)
             TDy = New DataView(Con.Con_DataSet.Tables("Sales_Stat_Details"), "", "", DataViewRowState.CurrentRows)
