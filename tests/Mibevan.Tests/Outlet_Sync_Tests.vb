@@ -271,6 +271,25 @@ Public Class Outlet_Sync_Tests
     End Sub
 
     <Fact>
+    Public Sub Transport_Register_Edit_Asks_To_Clear_A_Typed_Vehicle_First_And_Opens_No_List()
+        Dim Frm As FrmDistItem = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(8021), FrmDistItem)
+                Application.DoEvents()
+                Dim Field = Function(Name As String) Frm.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm)
+                ' With a vehicle typed, Edit (F4) asks to clear the screen, and the register list does not open over it.
+                CType(Field("Txt_Veichle"), Control).Text = "KL-07-AB-1234"
+                Frm.FuncKey_4.PerformClick()
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Please clear the Screen then Proceed"))
+                Assert.False(CType(Field("Lov_Edit"), Control).Visible)
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Outlet_Reorder_Orders_For_The_Outlet_Picked()
         Const Code As Long = 98779, Order_Item As Long = 987769
         Dim Remove = Sub()
