@@ -508,4 +508,32 @@ Public Class Main_Actions_Tests
             Con.Execute("Delete from Mast_Item where Item_Code = 98808")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Salesman_Commission_Filter_That_Matches_No_Item_Keeps_None_Of_The_Last_List()
+        Dim Frm As FrmDistItem = Nothing
+        Try
+            Con.Execute("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter, Item_Floor) values (98809, '98809', 'Test commission 98809', 1, 1, 1, 1, 1, 1, 1)")
+            Con.Execute("Insert into Mast_Mfr (Mfr_Code, Mfr_Id, Mfr_Name, Mfr_Status) values (98809, '98809', 'Test mfr 98809', 1)")
+            Frm = CType(Back_Office.Open_Menu(1073), FrmDistItem)
+            Dim Grid As DataGridView = Field(Frm, "Dgv_Item")
+            Field(Frm, "CmdFilter").PerformClick()
+            Field(Frm, "CmdFilter").PerformClick()
+            Assert.Contains(Grid.Rows.Cast(Of DataGridViewRow), Function(R) Not R.IsNewRow)
+            ' A manufacturer with no items picked in the filters (Enter adds it): pressed again, the filter lists nothing.
+            Field(Frm, "CmdFilter").PerformClick()
+            Dim Mfr As ComboBox = CType(CType(Field(Frm, "MapFilt_MFR"), Control).Controls.Find("Cmb_Filter", True).Single, ComboBox)
+            Mfr.SelectedIndex = Mfr.FindStringExact("Test mfr 98809")
+            Back_Office.Focus_Window(Frm)
+            Mfr.Focus()
+            Back_Office.Press_Keys(Frm, "", Keys.End)
+            Back_Office.Press_Keys(Frm, "")
+            Field(Frm, "CmdFilter").PerformClick()
+            Assert.DoesNotContain(Grid.Rows.Cast(Of DataGridViewRow), Function(R) Not R.IsNewRow)
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute("Delete from Mast_Mfr where Mfr_Code = 98809")
+            Con.Execute("Delete from Mast_Item where Item_Code = 98809")
+        End Try
+    End Sub
 End Class
