@@ -303,6 +303,7 @@ Partial Public Class FrmDistItem
             If shiftvalue <> 0 Then
 
                 FuncKey_Type.Text = ""
+                functkeypost = 0
 
                 Set_Function_Key(GrpFuncKey, (ScreenCode), 0)
             End If
