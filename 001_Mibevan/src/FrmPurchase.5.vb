@@ -337,7 +337,7 @@ Partial Public Class FrmPurchase
                     ' The header gives the full count. Only the first six rows are listed,
                     ' followed by a single "...".
                     For I As Integer = 0 To Rs_Val.Count - 1
-                        If Str_Err_Msg <> "" Then Str_Err_Msg &= Lf
+                        If Str_Err_Msg <> "" And I <= 6 Then Str_Err_Msg &= Lf
                         If I < 6 Then
                             Str_Err_Msg &= Rs_Val.Item(I)("ProductName").ToString() & " : RN Qty <B>" & Rs_Val.Item(I)("Qty").ToString() & "</B>   Adj Qty <B>" & Rs_Val.Item(I)("AdjQty").ToString() & "</B>"
                         ElseIf I = 6 Then
