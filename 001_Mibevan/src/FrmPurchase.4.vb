@@ -323,7 +323,8 @@ Partial Public Class FrmPurchase
                 End If
 
                 For Dg_Row As Integer = 0 To .RowCount - 1
-                    If Val(.Item("Sno", Dg_Row).Value) <> 0 And Val(.Item("Code", Dg_Row).Value) <> 0 Then
+                    If (Val(.Item("Sno", Dg_Row).Value) <> 0 And Val(.Item("Code", Dg_Row).Value) <> 0) Or _
+                       (Val(.Item("Code", Dg_Row).Value) = 0 And (Val(.Item("Qty", Dg_Row).Value) <> 0 Or Trim(.Item("Name", Dg_Row).Value & "") <> String.Empty)) Then
 
                         Calc_NetCost = Val(.Item("NetCost", Dg_Row).Value)
                         ' Tax-exclusive rows (Tax_IE 0) take net cost per unit as (Net_Amt -
