@@ -105,9 +105,11 @@ Partial Public Class FrmPurchase
                 ' message, so the save simply does not proceed.
                 If Val(.Item("Code", 0).Value) = 0 And Val(.Item("Qty", 0).Value) = 0 And Val(.Item("FreeQty", 0).Value) = 0 Then Return False
                 For RowCnt As Integer = 0 To .RowCount - 1
-                    ' Scanning stops at the first row with a zero serial number or zero code. Rows
-                    ' below it are never checked.
-                    If Val(.Item("Sno", RowCnt).Value) <> 0 And Val(.Item("Code", RowCnt).Value) <> 0 Then
+                    ' Scanning stops at the first row with a zero serial number or zero code, unless
+                    ' that row has no code but a quantity or name, which is refused. Rows below it are
+                    ' never checked.
+                    If (Val(.Item("Sno", RowCnt).Value) <> 0 And Val(.Item("Code", RowCnt).Value) <> 0) Or _
+                       (Val(.Item("Code", RowCnt).Value) = 0 And (Val(.Item("Qty", RowCnt).Value) <> 0 Or Trim(.Item("Name", RowCnt).Value & "") <> String.Empty)) Then
                         ' A line passes if any one of Qty, FreeQty or Billed_Qty is non-zero.
                         If Val(.Item("Code", RowCnt).Value) <> 0 And Val(.Item("Qty", RowCnt).Value) = 0 And Val(.Item("FreeQty", RowCnt).Value) = 0 And Val(.Item("Billed_Qty", RowCnt).Value) = 0 Then
                             ShowMsg(Me.Name, "Empty Quantity", "Item quantity cannot be empty", MsgBoxStyle.Critical)
@@ -211,7 +213,8 @@ Partial Public Class FrmPurchase
             With Bp_Item
                 If Val(.Item("Code", 0).Value) = 0 And Val(.Item("Qty", 0).Value) = 0 And Val(.Item("FreeQty", 0).Value) = 0 Then Return False
                 For RowCnt As Integer = 0 To .RowCount - 1
-                    If Val(.Item("Sno", RowCnt).Value) <> 0 And Val(.Item("Code", RowCnt).Value) <> 0 Then
+                    If (Val(.Item("Sno", RowCnt).Value) <> 0 And Val(.Item("Code", RowCnt).Value) <> 0) Or _
+                       (Val(.Item("Code", RowCnt).Value) = 0 And (Val(.Item("Qty", RowCnt).Value) <> 0 Or Trim(.Item("Name", RowCnt).Value & "") <> String.Empty)) Then
                         If Val(.Item("Code", RowCnt).Value) <> 0 And Val(.Item("Qty", RowCnt).Value) = 0 And Val(.Item("FreeQty", RowCnt).Value) = 0 And Val(.Item("Billed_Qty", RowCnt).Value) = 0 Then
                             ShowMsg(Me.Name, "Empty Quantity", "Item quantity cannot be empty", MsgBoxStyle.Critical)
                             .CurrentCell = .Item("Qty", RowCnt)
