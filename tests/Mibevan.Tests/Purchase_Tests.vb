@@ -115,6 +115,26 @@ Public Class Purchase_Tests
     End Sub
 
     <Fact>
+    Public Sub Receipt_Note_Refuses_A_Line_With_A_Quantity_But_No_Item()
+        Add_Masters()
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2018, "DC/987705")
+                Frm.ChkPrint.Checked = False
+                ' The third line gets a quantity but no item: the note is refused, not saved without that line.
+                Back_Office.Type_Cell(Frm.Bp_Item, "Qty", 2, "4")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Contains(Closer.Texts, Function(T) T.Contains("Item Code cannot be empty"))
+                Assert.Equal(0.0, Value("Select count(*) from Tran_PurcRn_Head where PurRn_Dist_Code = @P0", Dist))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Damage_Entry_Books_The_Damaged_Goods_Into_Their_Batch()
         Add_Masters()
         Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Mrp, Batch_Selling, Batch_Cur_Stock, Batch_Book_Type, Batch_Comp, Batch_Loca, Batch_Status) values (@P0, @P0, 16, 15, 10, 1, 1, 1, 1)", Item1)
