@@ -124,6 +124,42 @@ Public Class Accounts_Tests
     End Sub
 
     <Fact>
+    Public Sub Profit_And_Loss_Shows_Its_Net_Result_Beside_A_Freight_Paid_In_Cash()
+        Const Freight_Ledger As Long = 987604
+        Add_Ledgers()
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent, ledger_parent_code, Ledger_Division) values (@P0, 'Test freight 987604', 1, 1, 'P.-8.', -8, 2)", Freight_Ledger)
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As IDisposable = New Modal_Closer
+        Try
+            ' Rent and freight (a ledger of the direct expenses, -8) paid from the cash book: of the -9 and -8 groups only
+            ' -8 has a balance.
+            Frm = CType(Back_Office.Open_Menu(11011), FrmOutAdjust)
+            Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Cash_Ledger)
+            For Each Line In {New With {.Name = "Test rent 987602", .Amount = "250"}, New With {.Name = "Test freight 987604", .Amount = "40"}}
+                Back_Office.Type_Key(Frm.TxtCustName, Line.Name)
+                Frm.TxtAmtRecd.Text = Line.Amount
+                Back_Office.Type_Key(Frm.TxtRemark, "Paid")
+            Next
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            Assert.Equal(40.0, Math.Abs(Val(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Ledger_Code = @P0", Freight_Ledger) & "")))
+            ' Profit and loss (11029), with no opening or closing stock, ends with its net result.
+            Closer.Dispose()
+            Closer = Input_Answer("0")
+            Dim Pl As FrmRep_Ledger = CType(Back_Office.Open_Menu(11029), FrmRep_Ledger)
+            Dim Names = Pl.Bp_OutSum.Rows.Cast(Of DataGridViewRow).SelectMany(Function(R) {R.Cells("PL_Dr_Name").Value & "", R.Cells("PL_Cr_Name").Value & ""}).ToList
+            Pl.Dispose()
+            Assert.Contains(Names, Function(N) N.StartsWith("Net "))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Ledger_Code = @P0", Freight_Ledger)
+            Con.Execute_Params("Delete from Tran_Voucher where Vouch_Ledger_Code = @P0", Freight_Ledger)
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code = @P0", Freight_Ledger)
+            Remove_Ledgers()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Account_Report_Grid_Fills_The_Screen_With_Its_Columns_In_View()
         Dim Trial As FrmRep_Ledger = CType(Back_Office.Open_Menu(11028), FrmRep_Ledger)
         Try
