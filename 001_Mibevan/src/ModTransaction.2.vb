@@ -166,7 +166,7 @@ Next_Row:
 
                     For i As Integer = 0 To Dv.Count - 1
                         Bp_Item.Rows(CInt(Dv(i)("Sno").ToString)).DefaultCellStyle.ForeColor = Color.Red
-                        If E <> "" Then E = E & vbLf
+                        If E <> "" And i <= 6 Then E = E & vbLf
                         ' Only the first six short rows are listed and a seventh adds "...". Every
                         ' short row is still coloured red.
                         If i < 6 Then
@@ -271,7 +271,7 @@ AfterOnline_Validation:
 
                     For i As Integer = 0 To Dv.Count - 1
                         Bp_Item.Rows(CInt(Dv(i)("Sno").ToString)).DefaultCellStyle.ForeColor = Color.Red
-                        If E <> "" Then E = E & vbLf
+                        If E <> "" And i <= 6 Then E = E & vbLf
                         If i < 6 Then
                             E += Dv(i)("ProductName").ToString
                         ElseIf i = 6 Then
@@ -291,7 +291,7 @@ AfterOnline_Validation:
 
                     For i As Integer = 0 To Dv.Count - 1
                         Bp_Item.Rows(CInt(Dv(i)("Sno").ToString)).DefaultCellStyle.ForeColor = Color.Red
-                        If E <> "" Then E = E & vbLf
+                        If E <> "" And i <= 6 Then E = E & vbLf
                         If i < 6 Then
                             E += Dv(i)("ProductName").ToString & " : Qty <B>" & Dv(i)("Qty").ToString & "</B>   Stock <B>" & Dv(i)("Batch_Cur_Stock").ToString & "</B>"
                         ElseIf i = 6 Then
