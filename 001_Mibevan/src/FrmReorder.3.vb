@@ -266,7 +266,7 @@ Partial Public Class FrmReorder
             ' A nonzero shift value resets the function key set and clears FuncKey_Type before the
             ' action runs, so the keys are back in their base state whatever the action does.
             If shiftvalue <> 0 Then ' Reset to Function Key Property
-                FuncKey_Type.Text = "" : Set_Function_Key(GrpFuncKey, ScreenCode, 0)
+                FuncKey_Type.Text = "" : functkeypost = 0 : Set_Function_Key(GrpFuncKey, ScreenCode, 0)
             End If
 
             ' keyvalue is compared against each Case in order and only the first matching branch
