@@ -172,6 +172,7 @@ Partial Public Class FrmMain
             userForm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
             ' ShowDialog blocks, so this method returns only after the user closes the form.
             userForm.ShowDialog(Me)
+            userForm.Dispose()
         Else
             userForm = My.Forms.FrmUser
             userForm.MdiParent = Me
@@ -196,6 +197,7 @@ Partial Public Class FrmMain
             ' Set before ShowDialog, because ShowDialog does not return until the form closes.
             userRoleForm.FromMaster = True
             userRoleForm.ShowDialog(Me)
+            userRoleForm.Dispose()
         Else
             userRoleForm = My.Forms.FrmUserRole
             userRoleForm.MdiParent = Me
@@ -263,6 +265,7 @@ Partial Public Class FrmMain
                     frmRetVoucher.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                     frmRetVoucher.FromMaster = True
                     frmRetVoucher.ShowDialog(Me)
+                    frmRetVoucher.Dispose()
                 Else
                     frmRetVoucher.Tag = FromTag
                     frmRetVoucher.MdiParent = Me
@@ -292,6 +295,7 @@ Partial Public Class FrmMain
                     frmRetVoucher.FromMaster = True
                     frmRetVoucher.IsGroupMaster = True
                     frmRetVoucher.ShowDialog(Me)
+                    frmRetVoucher.Dispose()
                 Else
                     frmRetVoucher.Tag = FromTag
                     frmRetVoucher.IsGroupMaster = True
@@ -408,6 +412,7 @@ Partial Public Class FrmMain
                 ' closes.
                 frmSecurity.Security_Type = FrmRoleRights.Role_Security_Type.SetShortcutKeys_4_Menu
                 frmSecurity.ShowDialog(Me)
+                frmSecurity.Dispose()
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Mnu_Menu_SetSortCutKey", ex, "", MsgBoxStyle.Critical)
@@ -453,6 +458,7 @@ Partial Public Class FrmMain
                     frm.Width = Me.Width - (frm.Left * 2)
                     frm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                     frm.ShowDialog(Me)
+                    frm.Dispose()
                 End If
             End If
         Catch ex As Exception
@@ -563,6 +569,7 @@ Partial Public Class FrmMain
                     frm.Width = Me.Width - (frm.Left * 2)
                     frm.Height = StatusBar.Top - (PanelTool.Top + PanelTool.Height)
                     frm.ShowDialog(Me)
+                    frm.Dispose()
                 End If
             End If
         Catch ex As Exception

@@ -90,9 +90,10 @@ Partial Public Class FrmPurchase
                 End If
 
                 For I As Integer = 0 To .RowCount - 1
-                    ' The loop stops at the first row with a zero Sno or Code, so rows after it
-                    ' are never checked.
-                    If Not Val(.Item("Sno", I).Value) = 0 And Not Val(.Item("Code", I).Value) = 0 Then
+                    ' The loop stops at the first row with a zero Sno or Code, unless the Code is
+                    ' zero and a quantity or name was typed in, so rows after it are never checked.
+                    If (Not Val(.Item("Sno", I).Value) = 0 And Not Val(.Item("Code", I).Value) = 0) Or _
+                       (Val(.Item("Code", I).Value) = 0 And (Not Val(.Item("Qty", I).Value) = 0 Or Trim(.Item("Name", I).Value & "") <> String.Empty)) Then
                         Dim n_NetCost As Double = Val(.Item("NetCost", I).Value)
                         ' When tax is not included, the unit cost is net minus tax over all units,
                         ' free units included. For example, (1180 - 180) / (9 + 1) = 100. In
@@ -336,7 +337,7 @@ Partial Public Class FrmPurchase
                     ' The header gives the full count. Only the first six rows are listed,
                     ' followed by a single "...".
                     For I As Integer = 0 To Rs_Val.Count - 1
-                        If Str_Err_Msg <> "" Then Str_Err_Msg &= Lf
+                        If Str_Err_Msg <> "" And I <= 6 Then Str_Err_Msg &= Lf
                         If I < 6 Then
                             Str_Err_Msg &= Rs_Val.Item(I)("ProductName").ToString() & " : RN Qty <B>" & Rs_Val.Item(I)("Qty").ToString() & "</B>   Adj Qty <B>" & Rs_Val.Item(I)("AdjQty").ToString() & "</B>"
                         ElseIf I = 6 Then

@@ -266,7 +266,7 @@ Partial Public Class FrmReorder
             ' A nonzero shift value resets the function key set and clears FuncKey_Type before the
             ' action runs, so the keys are back in their base state whatever the action does.
             If shiftvalue <> 0 Then ' Reset to Function Key Property
-                FuncKey_Type.Text = "" : Set_Function_Key(GrpFuncKey, ScreenCode, 0)
+                FuncKey_Type.Text = "" : functkeypost = 0 : Set_Function_Key(GrpFuncKey, ScreenCode, 0)
             End If
 
             ' keyvalue is compared against each Case in order and only the first matching branch
@@ -400,7 +400,7 @@ Partial Public Class FrmReorder
                 Case 594
                     Show_IndentRequest_Reprint()
 
-                Case 585
+                Case 595
                     zerostock_Flash_Msgbox.Show_Flash_Msg("<FONT=Verdana><SIZE=10>Collecting month wise weekly sales information</SIZE></FONT>" & vbCr & vbCr & vbCr & "<B><ALIGN=Right>Please wait ...</ALIGN></B>", "Sales Info", MessageBoxIcon.Information)
                     Con.Execute("Exec Sp_StockSales")
 
@@ -438,6 +438,10 @@ Partial Public Class FrmReorder
             End Select
 
         Catch ex As Exception
+            ' A failed stock sales run leaves the wait box up; Exit_Screen also closes its inner message
+            ' form, and it may run only on a box that was shown.
+            If zerostock_Flash_Msgbox.Visible Then zerostock_Flash_Msgbox.Exit_Screen(True)
+            zerostock_Flash_Msgbox.Dispose()
             ShowErrorMsg(Me.Name, "FunctionKey_Action", ex)
         End Try
 

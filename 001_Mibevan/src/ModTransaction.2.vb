@@ -166,7 +166,7 @@ Next_Row:
 
                     For i As Integer = 0 To Dv.Count - 1
                         Bp_Item.Rows(CInt(Dv(i)("Sno").ToString)).DefaultCellStyle.ForeColor = Color.Red
-                        If E <> "" Then E = E & vbLf
+                        If E <> "" And i <= 6 Then E = E & vbLf
                         ' Only the first six short rows are listed and a seventh adds "...". Every
                         ' short row is still coloured red.
                         If i < 6 Then
@@ -243,7 +243,13 @@ AfterOnline_Validation:
                     Sql &= " Select BatchDtl_Item_Code, Sum(DorrevikLed_Qty) as BilledQty "
                     Sql &= " from Tran_Stock_Ledger with (nolock)"
                     Sql &= " inner join (Select BatchDtl_Code, BatchDtl_Item_Code from Mast_Item_Batch_Dtl with (nolock)) BatchDtl on BatchDtl_Code = DorrevikLed_BatchDtl_Code"
-                    Sql &= " where DorrevikLed_Tran_No = " & Val(Tran_No) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code)
+                    If Split_Tran_No = 0 Then
+                        Sql &= " where DorrevikLed_Tran_No = " & Val(Tran_No) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code)
+                    Else
+                        ' For a split bill, postings of every bill sharing the split number under
+                        ' types 3 and 4 are counted.
+                        Sql &= " where DorrevikLed_Tran_No in (Select Bill_No from Tran_Sales_Head with (nolock) where Bill_Split_Bno_Pk = " & Val(Split_Tran_No) & ") and DorrevikLed_Tran_Type in (3,4)"
+                    End If
                     Sql &= " group by BatchDtl_Item_Code"
                     Sql &= " ) edit on BatchDtl_Item_Code = Proc_Item_Code"
                 End If
@@ -265,7 +271,7 @@ AfterOnline_Validation:
 
                     For i As Integer = 0 To Dv.Count - 1
                         Bp_Item.Rows(CInt(Dv(i)("Sno").ToString)).DefaultCellStyle.ForeColor = Color.Red
-                        If E <> "" Then E = E & vbLf
+                        If E <> "" And i <= 6 Then E = E & vbLf
                         If i < 6 Then
                             E += Dv(i)("ProductName").ToString
                         ElseIf i = 6 Then
@@ -285,7 +291,7 @@ AfterOnline_Validation:
 
                     For i As Integer = 0 To Dv.Count - 1
                         Bp_Item.Rows(CInt(Dv(i)("Sno").ToString)).DefaultCellStyle.ForeColor = Color.Red
-                        If E <> "" Then E = E & vbLf
+                        If E <> "" And i <= 6 Then E = E & vbLf
                         If i < 6 Then
                             E += Dv(i)("ProductName").ToString & " : Qty <B>" & Dv(i)("Qty").ToString & "</B>   Stock <B>" & Dv(i)("Batch_Cur_Stock").ToString & "</B>"
                         ElseIf i = 6 Then

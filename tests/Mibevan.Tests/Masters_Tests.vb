@@ -85,6 +85,58 @@ Public Class Masters_Tests
     End Sub
 
     <Fact>
+    Public Sub Distributor_Picked_After_Another_Shows_And_Keeps_Its_Own_Credit_Days()
+        Dim Name As String = "Test supplier " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmDistributor = Nothing
+        Try
+            ' One supplier saved with 30 credit days, one with none; the first picked, then the second saved again.
+            Frm = Open(Of FrmDistributor)(1008)
+            Frm.TxtDistName.Text = Name & " A" : Frm.TxtDistCreditDays.Text = "30"
+            Frm.FuncKey_2.PerformClick()
+            Frm.TxtDistName.Text = Name & " B"
+            Frm.FuncKey_2.PerformClick()
+            Frm.FuncKey_1.PerformClick()
+            Pick(Frm.Dist_Lov, Name & " A")
+            Frm.FuncKey_1.PerformClick()
+            Pick(Frm.Dist_Lov, Name & " B")
+            Assert.Equal("0", Frm.TxtDistCreditDays.Text)
+            Frm.FuncKey_2.PerformClick()
+            Assert.Equal("0", Con.GetValue_Params("Select Dist_Credit_Days from Mast_Distributor where Dist_Name = @P0", Name & " B") & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Name like @P0", Name & " %")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Customer_Remark_Is_Typed_As_Text_And_Found_Again_With_No_Birth_Date()
+        Dim Mobile As String = "97" & (Now.Ticks Mod 100000000).ToString("00000000")
+        Dim Frm As FrmCustomer = Nothing
+        Try
+            ' The remark typed key by key is saved; the customer, his birth date left empty (as other writers leave it),
+            ' is picked again with all his fields and saved with no birth date.
+            Frm = Open(Of FrmCustomer)(1009)
+            Using Closer As New Modal_Closer
+                Frm.TxtCustName.Text = "Test customer " & Mobile
+                Frm.TxtCustMobile.Text = Mobile
+                Frm.TxtCustRemark.Focus()
+                Back_Office.Press_Keys(Frm, "Likes tea")
+                Frm.FuncKey_2.PerformClick()
+                Assert.Equal("Likes tea", Con.GetValue_Params("Select Cust_Emotion_Remark from Mast_Customer where Cust_Mobile = @P0", Mobile) & "")
+                Con.Execute_Params("Update Mast_Customer set Cust_DOB = null where Cust_Mobile = @P0", Mobile)
+                Frm.FuncKey_1.PerformClick()
+                Pick(Frm.Cust_Lov, "Test customer " & Mobile)
+                Assert.Equal("Likes tea", Frm.TxtCustRemark.Text)
+                Frm.FuncKey_2.PerformClick()
+            End Using
+            Assert.Equal("1900", Format(CDate(Con.GetValue_Params("Select Cust_DOB from Mast_Customer where Cust_Mobile = @P0", Mobile)), "yyyy"))
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Mast_Customer where Cust_Mobile = @P0", Mobile)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Item_Is_Added_Found_And_Edited()
         Dim Name As String = "Test item " & (Now.Ticks Mod 100000)
         Dim Frm As FrmItem = Nothing
@@ -378,6 +430,45 @@ Public Class Masters_Tests
     End Sub
 
     <Fact>
+    Public Sub Variant_Offer_With_Two_Tiers_Keeps_Its_Tag_Once()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmOffers = Nothing
+        Try
+            Con.Execute_Params("Insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling) values (990802, 0, 150)")
+            Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost) values (990802, 990802, 4, 90)")
+            Con.Execute_Params("Insert into Mast_Item_Variant_Dtl (Var_Code, Var_Id, Var_BatchSum_Code, Var_Batchdtl_Code) values (990802, 'TAG990802', 990802, 990802)")
+            Frm = CType(Back_Office.Open_Menu(13008), FrmOffers)
+            Using Closer As New Modal_Closer
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Dim Dgv As DataGridView = Ctl(Frm, "Dgv_Variant")
+                Dgv.CurrentCell = Dgv(2, 0)
+                Dgv.BeginEdit(True)
+                Dgv.EditingControl.Text = "TAG990802"
+                Dgv.EndEdit()
+                Application.DoEvents()
+                ' Buy 2 get 10 off, buy 5 get 20 off: two lines on the one tag.
+                For Each Tier As String In {"2|10", "5|20"}
+                    Ctl(Frm, "Txt_Buy_From_Qty").Text = Tier.Split("|")(0)
+                    Ctl(Frm, "Txt_Get_Qty").Text = Tier.Split("|")(1)
+                    CType(Ctl(Frm, "Btn_Get_Next"), Button).PerformClick()
+                Next
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            Dim Code As Long = Val(Con.GetValue_Params("Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0", Name) & "")
+            Assert.Equal(2, CInt(Con.GetValue_Params("Select count(*) from Mast_Offer_Product where Off_Pro_Offer_Code = @P0", Code)))
+            Assert.Equal("990802|1", Con.GetValue_Params("Select cast(min(Off_SubPro_Item_Code) as varchar) + '|' + cast(count(*) as varchar) from Mast_Offer_Sub_Product where Off_SubPro_Offer_Code = @P0", Code) & "")
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Sub_Issue|Off_SubIss_Offer_Code", "Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Sub_Product|Off_SubPro_Offer_Code", "Mast_Offer_Product|Off_Pro_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
+            For Each Table As String In {"Mast_Item_Variant_Dtl|Var_Code", "Mast_Item_Batch_Dtl|BatchDtl_Code", "Mast_Item_Batch|Batch_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " = 990802")
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Shortcut_Key_Pressed_On_A_Menu_Row_Is_Saved_And_A_Reserved_One_Refused()
         ' The screen opens as a dialog: a timer drives it while it is up, then closes it; another closes its messages.
         Dim Seen As New List(Of String)
@@ -425,6 +516,34 @@ Public Class Masters_Tests
             Tick.Dispose() : Boxes.Dispose()
             Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
             Con.Execute_Params("Delete from Mast_Config_User where Cfg_User_Code = @P0 and Cfg_KeyValue = 'FavMenu'", Login_Code)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Ctrl_With_A_Function_Key_On_A_Menu_Row_Saves_No_Letter_Shortcut()
+        ' Ctrl+F5 (key code 116, the code of "t") is no letter or digit: the row keeps no shortcut.
+        Dim Seen As String = Nothing
+        Dim Tick As New Timer With {.Interval = 300}
+        AddHandler Tick.Tick, Sub()
+                                  Tick.Stop()
+                                  Dim Frm As FrmRoleRights = Application.OpenForms.OfType(Of FrmRoleRights).First
+                                  Try
+                                      CType(Ctl(Frm, "Btn_Load"), Button).PerformClick()
+                                      Frm.Bp_Menu.CurrentCell = Frm.Bp_Menu.Rows.Cast(Of DataGridViewRow).First(Function(R) Val(R.Cells(1).Value & "") = 1053).Cells(11)
+                                      Back_Office.Type_Key(Frm.Bp_Menu, Nothing, Keys.Control Or Keys.F5)
+                                      Seen = Frm.Bp_Menu.CurrentCell.Value & ""
+                                  Finally
+                                      Frm.Close()
+                                  End Try
+                              End Sub
+        Try
+            Tick.Start()
+            Back_Office.Main_Form().Call_Menu(1101)
+            Assert.Equal("", Seen)
+            Assert.Equal("|0", Con.GetValue("Select isnull(Menu_ShortKey_Disp, '') + '|' + cast(isnull(Menu_ShortKey_Value, 0) as varchar) from Mast_Menu where Menu_Id = 1053") & "")
+        Finally
+            Tick.Dispose()
+            Con.Execute("Update Mast_Menu set Menu_ShortKey_Disp = '', Menu_ShortKey_Value = 0 where Menu_Id = 1053")
         End Try
     End Sub
 
