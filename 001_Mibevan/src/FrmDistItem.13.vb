@@ -50,16 +50,10 @@ Partial Public Class FrmDistItem
                                                         Dgv_Item(FlexGst_Remarks, j).Value = "Sgst/Cgst Amt Mismatched"
                                                     End If
                                                 Else
-                                                    ' When CGST differs but SGST matches, the row still
-                                                    ' gets the Sgst/Cgst remark. When both differ, it
-                                                    ' gets the same remark.
-                                                    If Ceiling(If(IsDBNull(Dv_Gst(i)("F13")), 0, Dv_Gst(i)("F13"))) = Ceiling(Val(Dgv_Item(FlexGst_Sgst, j).Value)) Then
-                                                        Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.Blue
-                                                        Dgv_Item(FlexGst_Remarks, j).Value = "Sgst/Cgst Amt Mismatched"
-                                                    Else
-                                                        Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.Blue
-                                                        Dgv_Item(FlexGst_Remarks, j).Value = "Sgst/Cgst Amt Mismatched"
-                                                    End If
+                                                    ' When CGST differs, the row gets the Sgst/Cgst remark
+                                                    ' whether SGST matches or not.
+                                                    Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.Blue
+                                                    Dgv_Item(FlexGst_Remarks, j).Value = "Sgst/Cgst Amt Mismatched"
                                                 End If
                                             Else
                                                 Dgv_Item.Rows(j).DefaultCellStyle.ForeColor = Color.FromArgb(255, 102, 0)

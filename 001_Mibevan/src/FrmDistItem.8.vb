@@ -361,7 +361,10 @@ Partial Public Class FrmDistItem
 
     End Sub
 
-    ''' <summary>Value with each bracket and wildcard (*, %) put in brackets, so a RowFilter Like reads it as itself.</summary>
+    ''' <summary>
+    ''' Value with each bracket and wildcard (*, %) put in brackets, so a RowFilter Like reads it
+    ''' as itself.
+    ''' </summary>
     Private Function Escape_Like_Chars(ByVal Value As String) As String
         Dim Sb As New System.Text.StringBuilder
         For Each Ch As Char In Value

@@ -8,7 +8,9 @@ Imports Newtonsoft.Json
 
 Partial Module ModTransaction
 
-    ''' <summary>Set when a held control entry could not be restored, so Fill_Hold_Data keeps the held bill.</summary>
+    ''' <summary>
+    ''' Set when a held control entry could not be restored, so Fill_Hold_Data keeps the held bill.
+    ''' </summary>
     Private Hold_Value_Assign_Failed As Boolean
 
     ''' <summary>
@@ -148,7 +150,7 @@ Partial Module ModTransaction
                             Con.Execute("Update Ref_Number set ref_number = isnull(ref_number, 0) + 1 where Ref_Type = 'Hold Transaction'")
                             Hold_Seq_No = Con.GetValue("Select ref_number from Ref_Number where Ref_Type = 'Hold Transaction'")
                             Con.CommitTransaction()
-                        Catch
+                        Catch ex As Exception
                             Con.RollBack() : Con.Close()
                             Throw
                         End Try
