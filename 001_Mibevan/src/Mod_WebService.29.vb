@@ -17,6 +17,14 @@ Partial Module Mod_WebService
         Sql += ", Sum(Bill_Qty) as Bill_Qty"
         Sql += " from " + TmpSqlTable
         Sql_Where = " where "
+        If Drill_Down_Report_Query <> String.Empty Then
+            Sql += " where " + Drill_Down_Report_Query
+            Sql_Where = " and "
+        End If
+        If Drill_Down_Report_Book_Type > 0 Then
+            Sql += Sql_Where + " Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql_Where = " and "
+        End If
 
         If Def_Filter <> "" Then
             Sql += Sql_Where + Def_Filter
@@ -257,7 +265,7 @@ Partial Module Mod_WebService
         Sql += ", Sum(Bill_Taxable_Selling) as Bill_Taxable_Selling"
         Sql += ", Sum(Bill_Taxable_PurcAmt) as Bill_Taxable_PurcAmt"
         Sql += ", Sum(Bill_Profit_Amt) as Bill_Profit_Amt"
-        Sql += ", (Sum(Bill_Profit_Amt) * 100) / case when Sum(Bill_Net_Amt - Bill_Vat_Amt) <> 0 then Sum(Bill_Net_Amt - Bill_Vat_Amt) else 1 end as Bill_Profit_Perc"
+        Sql += ", (Sum(Bill_Profit_Amt) * 100) / case when Sum(" + Profit_Report_Query + ") <> 0 then Sum(" + Profit_Report_Query + ") else 1 end as Bill_Profit_Perc"
         Sql += " from " + TmpSqlTable
 
         'Drill Down from "Total_Report Class" 
