@@ -45,8 +45,9 @@ Partial Module Mod_WebService
             Calc_Granular_VatAmt = 0
 
             If m_TransType = Transaction.Nt_Purchase Or m_TransType = Transaction.Nt_PurchaseOrder Then
-                ' The config table is filled only when it is absent. Later calls reuse the row
-                ' loaded here, whatever Formula_Id the current row carries.
+                ' The config table is reloaded on each call, for the Formula_Id the current row
+                ' carries.
+                Con.Remove_DataTable("Calc_Margin", False)
                 If Con_DataSet.Tables.Contains("Calc_Margin") = False Then
                     Sql = "select Calc_AddTax, Calc_PartOfRate from Mast_Calc_Config where Calc_No = 4 and Calc_Formula_No = " & Val(Get_Item_Grid_Value(Sender, RowIndex, Sender_name, EditingText, RowCount, "Formula_Id"))
                     Con.Fill_DataSet(Sql, "Calc_Margin", False)
@@ -112,7 +113,11 @@ Partial Module Mod_WebService
                 ' For example, MRP 150, cost 100 and 20 give 50 * 0.8 = 40, so 40%, and the
                 ' selling price becomes 140.
                 SellingVal = Val(SellingVal) * ((100 - VatVal) / 100)
-                VatVal = (Val(SellingVal) * 100) / CostVal
+                If CostVal <> 0 Then
+                    VatVal = (Val(SellingVal) * 100) / CostVal
+                Else
+                    VatVal = 0
+                End If
                 MarSel = "S"
             End If
 
