@@ -1,4 +1,5 @@
 Imports ZendeNo
+Imports System.Globalization
 
 Partial Module Mod_WebService
 
@@ -299,10 +300,13 @@ Partial Module Mod_WebService
         Sql += " Inner join Tran_serial_dtl Tser with(nolock)  on Tser.ser_Item_code=Mser.ser_Item_code and Bill_sno=ser_tran_sno and ser_ser_no=ser_No"
         Sql += " and Head.Bill_No=Ser_Tran_No"
 
-        Sql = Sql & " Where Bill_Date Between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+        Sql = Sql & " Where Bill_Date Between '" & FromDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) & "'"
 
         If Drill_Down_Report_Query <> String.Empty Then
             Sql = Sql & " and " & Drill_Down_Report_Query
+        End If
+        If Drill_Down_Report_Book_Type > 0 Then
+            Sql = Sql & " and head.Bill_Book_Type = " & Drill_Down_Report_Book_Type
         End If
 
         Return Sql
