@@ -112,7 +112,8 @@ Partial Module Mod_WebService
         Sql += ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
         Sql += ", Count(bill_No) As Bills"
         Sql += " from " & TmpSqlTable
-        If Drill_Down_Report_Book_Type > 0 Then Sql += " where Bill_Book_Type = " & Drill_Down_Report_Book_Type
+        If Drill_Down_Report_Query <> String.Empty Then Sql += " where " & Drill_Down_Report_Query
+        If Drill_Down_Report_Book_Type > 0 Then Sql += If(Drill_Down_Report_Query = String.Empty, " where ", " and ") & "Bill_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " Group by month(Bill_Date), year(Bill_Date)"
         Sql += ", RIGHT('0' + CAST(DATEPART(hh, Bill_Time) AS VARCHAR(2)), 2) + '_' + RIGHT('0' + CAST(DATEPART(hh, dateadd(hour,1,Bill_Time)) AS VARCHAR(2)), 2)"
         Sql += ", 'Bills'+'_'+RIGHT('0' + CAST(DATEPART(hh, Bill_Time) AS VARCHAR(2)), 2) + '_' + RIGHT('0' + CAST(DATEPART(hh, dateadd(hour,1,Bill_Time)) AS VARCHAR(2)), 2) "
@@ -135,7 +136,8 @@ Partial Module Mod_WebService
         Sql += ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
         Sql += ", Count(bill_No) As Bills"
         Sql += " from " & TmpSqlTable
-        If Drill_Down_Report_Book_Type > 0 Then Sql += " where Bill_Book_Type = " & Drill_Down_Report_Book_Type
+        If Drill_Down_Report_Query <> String.Empty Then Sql += " where " & Drill_Down_Report_Query
+        If Drill_Down_Report_Book_Type > 0 Then Sql += If(Drill_Down_Report_Query = String.Empty, " where ", " and ") & "Bill_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " Group by month(Bill_Date), year(Bill_Date)"
         Sql += ", RIGHT('0' + CAST(DATEPART(hh, Bill_Time) AS VARCHAR(2)), 2) + '_' + RIGHT('0' + CAST(DATEPART(hh, dateadd(hour,1,Bill_Time)) AS VARCHAR(2)), 2)"
         Sql += ", 'Bills'+'_'+RIGHT('0' + CAST(DATEPART(hh, Bill_Time) AS VARCHAR(2)), 2) + '_' + RIGHT('0' + CAST(DATEPART(hh, dateadd(hour,1,Bill_Time)) AS VARCHAR(2)), 2) "
