@@ -138,6 +138,8 @@ Partial Module Mod_WebService
         Sql = Sql & ", Bill_Item_Disc_Amt"
         Sql = Sql & ", Bill_Item_Disc2_Perc"
         Sql = Sql & ", Bill_Item_Disc2_Amt"
+        Sql = Sql & ", Bill_Cash_Disc1_Amt"
+        Sql = Sql & ", Bill_Cash_Disc2_Amt"
         Sql = Sql & ", Bill_Exchange_amt"
         Sql = Sql & ", Bill_Vat_Perc"
         Sql = Sql & ", Bill_Vat_Amt As GST"
