@@ -54,6 +54,7 @@ Partial Module Mod_WebService
         Sql += ", Cash, Cheque, Credit, CreditCard, Coupon, DueBill, CreditNote, Coupon_Excess"
         Sql += ", Bill_Basic_Amt, Bill_Item_Disc_Amt, Bill_Item_Disc2_Amt, Bill_Cash_Disc1_Amt, Bill_Cash_Disc2_Amt, Bill_Redeem_Dis_amt, Bill_Exchange_amt, GST,SGST,CGST,IGST"
         Sql += ", Bill_Round_Off_Amt"
+        Sql += ", Bill_Cess_Amt, Bill_AddlCess_Amt"
         Sql += ", Bill_Profit_Amt"
         Sql += ", Bill_Profit_Perc"
         Sql += ", Total_Bills"
