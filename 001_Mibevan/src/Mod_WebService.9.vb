@@ -275,7 +275,7 @@ Partial Module Mod_WebService
         Sql = "Select"
         Sql += " Bill_No, Bill_Ref_No, Bill_Date, Bill_Net_Amt"
         Sql += ", Bill_Net_Amt - Bill_Vat_Amt As AmtWithout_Tax"
-        Sql += ", Bill_Profit_Amt, Bill_Profit_Perc, Bill_Time, User_Id, Ctr_Code"
+        Sql += ", Bill_Profit_Amt, Bill_Profit_Perc, Bill_Time, User_Id, Ctr_Code, Bill_Cust_Code"
         Sql += " from " & TmpSqlTable
         If Drill_Down_Report_Query <> String.Empty Then
             Sql += " where " & Drill_Down_Report_Query
