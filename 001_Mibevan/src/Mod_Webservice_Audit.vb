@@ -647,9 +647,9 @@ Module Mod_Webservice_Audit
         Sql = Sql & " From Tran_sales_Dtl Dtl With (nolock) Inner join Tran_Sales_Head Head With (nolock) On Head.Bill_No=Dtl.Bill_No"
         Sql = Sql & " Where "
         If FromDt_Value <> ToDt_Value Then
-            Sql = Sql & " bill_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & " bill_date between '" & FromDt_Value.ToString("yyyyMMdd") & "' and '" & ToDt_Value.ToString("yyyyMMdd") & "'"
         Else
-            Sql = Sql & " bill_date = '" & FromDt_Value & "'"
+            Sql = Sql & " bill_date = '" & FromDt_Value.ToString("yyyyMMdd") & "'"
         End If
         Sql = Sql & " and Bill_selling<>Bill_Mast_Selling and Bill_qty<>0 and bill_pl_code=0 and bill_offer_code=0"
         Return Sql
@@ -696,7 +696,7 @@ Module Mod_Webservice_Audit
     End Function
 
     Public Sub Set_Report_Sales_Aud_Unlock_Ticket_Columns(ByRef MyRep As Bp_Report, ByRef Json As String)
-        MyRep.Add("Aud_No", "AudNo", 0, True, "", "", "L", False, False, "", 0, False, 0.0, False, "", False)
+        MyRep.Add("AudNo", "AudNo", 0, True, "", "", "L", False, False, "", 0, False, 0.0, False, "", False)
         MyRep.Add("Aud_Tran_No", "Bill No", 0, True, "", "", "L", False, False, "", 0, False, 0.0, False, "", False)
         MyRep.Add("Bill_Ref_No", "Bill No", 100, False, "", "", "L", False, False, "", 0, False, 0.0, False, "", False)
         MyRep.Add("Aud_Date", "Audit Date", 100, False, "dd/MM/yyyy", "", "L", True, False, "", 0, False, 0.0, False, "", False)
@@ -867,9 +867,9 @@ Module Mod_Webservice_Audit
             Sql_Where = " And "
         End If
         If FromDt_Value <> ToDt_Value Then
-            Sql = Sql & Sql_Where & "Bill_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & Sql_Where & "Bill_Date between '" & FromDt_Value.ToString("yyyyMMdd") & "' and '" & ToDt_Value.ToString("yyyyMMdd") & "'"
         Else
-            Sql = Sql & Sql_Where & "Bill_Date='" & FromDt_Value & "'"
+            Sql = Sql & Sql_Where & "Bill_Date='" & FromDt_Value.ToString("yyyyMMdd") & "'"
         End If
         Return Sql
 
@@ -913,9 +913,9 @@ Module Mod_Webservice_Audit
             Sql_Where = " and "
         End If
         If FromDt_Value <> ToDt_Value Then
-            Sql = Sql & Sql_Where & " Bill_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & Sql_Where & " Bill_Date between '" & FromDt_Value.ToString("yyyyMMdd") & "' and '" & ToDt_Value.ToString("yyyyMMdd") & "'"
         Else
-            Sql = Sql & Sql_Where & " Bill_Date='" & FromDt_Value & "'"
+            Sql = Sql & Sql_Where & " Bill_Date='" & FromDt_Value.ToString("yyyyMMdd") & "'"
         End If
         Return Sql
 
