@@ -95,9 +95,9 @@ Module Mod_Webservice_Chit
             Sql += " left outer join (Select Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Address_1,Cust_Status from Mast_Customer with (nolock)) Cust on Cust_Code = Chit_Cust_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Chit_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where Chit_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where Chit_Date = '" & FromDt_Value & "'"
+                Sql += " where Chit_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
 
             If Default_Filter <> "" Then
@@ -177,7 +177,7 @@ Module Mod_Webservice_Chit
         Sql = "Select"
         Sql += " Chit_Name, Chit_No, Chit_RefNo, Chit_Date, Cust_Name,Case when cust_Status=0 then 'IN-ACTIVE' When Cust_Status=1 Then 'ACTIVE' End As Status, Chit_Amount"
         Sql += ", Cash, Cheque, CreditCard, Coupon"
-        Sql += ", User_Id, Ctr_Code"
+        Sql += ", User_Id, Ctr_Code, Chit_Cust_Code"
 
         Sql += " from " & TmpSqlTable
         If Drill_Down_Report_Query <> String.Empty Then
