@@ -136,6 +136,10 @@ Module Mod_Webservice_Est
         Next
         Return Str
     End Function
+    ''' <summary>Dt_Value as date text the server reads the same whatever its language (yyyyMMdd HH:mm:ss).</summary>
+    Private Function Sql_Date_Text(ByVal Dt_Value As Date) As String
+        Return Dt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
     Public Function Generate_Report_SalesEst_Billwise(ByRef TmpSqlTable As String, ByVal FromDt_Value As Date, ByVal ToDt_Value As Date _
                                              , ByVal Default_Filter As String, ByVal Prop_Multiple_Company_Code As Integer _
                                              , ByVal Profit_Query As String)
@@ -161,16 +165,16 @@ Module Mod_Webservice_Est
                 " From Tran_Salesest_Dtl Dtl with (nolock)" &
                 " inner join Tran_Salesest_Head Head with (nolock) on Head.SalEst_No = Dtl.SalEst_No" &
                 " left Outer join Mast_customer On Cust_code=salest_Cust_Code" &
-                " left outer join Mast_calc_config with (nolock) on calc_formula_no = Salest_formula_id and Calc_No = 4 where Salest_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'" &
+                " left outer join Mast_calc_config with (nolock) on calc_formula_no = Salest_formula_id and Calc_No = 4 where Salest_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'" &
                 " group by Head.SalEst_No, Head.Salest_Ref_No, Head.Salest_Date, " &
                 " Calc_formula, Calc_PartOfRate, Cust_Sales_Type" &
                 " )Est"
             Sql += " On EstNo=SAlEst_No"
             Sql += " Left outer join Mast_customer with(nolock) on Cust_code=SalEst_Cust_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where SalEst_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where SalEst_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " Where SalEst_Date='" & FromDt_Value & "'    "
+                Sql += " Where SalEst_Date='" & Sql_Date_Text(FromDt_Value) & "'    "
             End If
             Sql += Get_MCL_Filt("and", "SalEst_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Con.Execute(Sql)
@@ -411,7 +415,7 @@ Module Mod_Webservice_Est
         Sql += ", Item_Name"
         Sql += ", SalEst_Qty"
         Sql += ", SalEst_Selling"
-        Sql += ", Net_Amt"
+        Sql += ", Net_Amt as SalEst_Net_Amt"
         Sql += ", SalEst_Basic_Amt"
         Sql += ", SalEst_Item_Disc_Perc"
         Sql += ", SalEst_Item_Disc_Amt"
