@@ -88,7 +88,7 @@ Module Mod_Webservice_Loctrnsfer
                 TmpSqlTable = "TmpRep_" & Till_Name & "_SplitStock"
             End If
 
-            Sql = "Exec Sp_Loca_Transfer_Dtl '" & CStr(FromDt_Value) & "','" & CStr(ToDt_Value) & "'"
+            Sql = "Exec Sp_Loca_Transfer_Dtl '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Con.Execute(Sql)
 
             Generate_Report_Stock_Location_Transfer = ""
