@@ -232,10 +232,10 @@ Module Mod_Webservice_Masters
         If Inst_Module_Multi_Company Then Sql += "Left outer join (select Comp_code,comp_name From Mast_company)comp On Comp_code=Item_comp"
         ''Regional
         If Cancel_Checkstate Then
-            ' FromDt_Value is turned into text in the current culture's date format, so the filter
-            ' depends on SQL Server reading that text as the same date. The comparison is
+            ' FromDt_Value is turned into ISO 8601 text, which SQL Server reads as the same date
+            ' whatever its language or date format setting. The comparison is
             ' inclusive, and any time part of the value takes part in it.
-            Sql += " Where Item_Cr_Date>='" & FromDt_Value & "'"
+            Sql += " Where Item_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
         End If
 
         Return Sql
