@@ -112,9 +112,9 @@ Module Mod_Webservice_Priceupdate
             End If
 
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) = '" & FromDt_Value & "'"
+                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
 
             If Default_Filter <> "" Then
