@@ -70,7 +70,7 @@ Partial Module Mod_Webservice_Pur
         Sql += ", Batchdtl_Profit"
         Sql += ", Isnull(PrvBatchdtl_ROI,0) As PrvBatchdtl_ROI"
         Sql += ", Isnull(PrvBatchdtl_Profit,0) As PrvBatchdtl_Profit"
-        Sql += ", (((purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc)))-Purc_Taxable_Cost)/Purc_Taxable_Cost)*100 as MRP_ROI"
+        Sql += ", (((purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc)))-Purc_Taxable_Cost)/NULLIF(Purc_Taxable_Cost,0))*100 as MRP_ROI"
         Sql += ", (((purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc)))-Purc_Taxable_Cost)/(purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc))))*100 as MRP_Profit"
         Sql += " from " & TmpSqlTable
 
@@ -206,7 +206,7 @@ Partial Module Mod_Webservice_Pur
         Sql += ", Purc_Recd_Qty"
         Sql += ", Purc_Free_Qty"
         Sql += ", Purc_Cost"
-        Sql += ", Purc_Net_Amt/(Purc_Recd_Qty+Purc_Free_Qty)"
+        Sql += ", Purc_Net_Amt/NULLIF(Purc_Recd_Qty+Purc_Free_Qty,0) As Purc_Net_Cost"
         Sql += ", Purc_Selling"
         Sql += ", Purc_Mrp"
         Sql += ", Purc_Taxable_Cost"
