@@ -1,5 +1,6 @@
 Imports BillPassBL
 Imports Newtonsoft.Json
+Imports System.Globalization
 Partial Module Mod_Webservice_Pur
 
     Public Function Get_Report_Purchase_ItemWise_SerDtl_Query(TmpSqlTable As String, Drill_Down_Report_Book_Type As Int32, Drill_Down_Report_Query As String, Def_Filter As String,
@@ -7,6 +8,7 @@ Partial Module Mod_Webservice_Pur
 
         Sql = "Select Head.Purc_No As Purc_No"
         Sql += ", Purc_Date"
+        Sql += ", Purc_Ref_No"
         Sql += ", Dist_Name"
         Sql += ", Dist_Payable_Name"
         Sql += ", Item_Code"
@@ -25,7 +27,7 @@ Partial Module Mod_Webservice_Pur
         Sql += " inner join Mast_item_serial Mser With (nolock) on item_code=Mser.ser_item_code "
         Sql += " inner join Tran_serial_dtl Tser With (nolock) on Tser.ser_Item_code=Mser.ser_Item_code and purc_sno=ser_tran_sno and ser_ser_no=ser_No"
         Sql += " and Head.Purc_No=Ser_Tran_No"
-        Sql += " Where Purc_Date Between '" & DtpFromDt & "' and '" & DtptoDt & "'"
+        Sql += " Where Purc_Date Between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
         Sql += " and Ser_Tran_Type='Pur'"
 
         If Drill_Down_Report_Query <> String.Empty Then
@@ -273,15 +275,15 @@ Partial Module Mod_Webservice_Pur
         Sql &= " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = Purc_formula_id and Calc_No = 4"
         If DtpFromDt <> DtptoDt Then
             If Cfg_Report_Date = 1 Then
-                Sql &= " where Purc_Inv_Dt between '" & DtpFromDt & "' and '" & DtptoDt & "'"
+                Sql &= " where Purc_Inv_Dt between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
             Else
-                Sql &= " where Purc_Date between '" & DtpFromDt & "' and '" & DtptoDt & "'"
+                Sql &= " where Purc_Date between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql &= " where Purc_Inv_dt = '" & DtpFromDt & "'"
+                Sql &= " where Purc_Inv_dt = '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
             Else
-                Sql &= " where Purc_Date = '" & DtpFromDt & "'"
+                Sql &= " where Purc_Date = '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
             End If
         End If
         Sql &= " and Purc_Status = 1"
@@ -300,9 +302,6 @@ Partial Module Mod_Webservice_Pur
     End Function
 
     Public Sub Set_Report_Purchase_ItemWise_TaxSum_Columns(ByRef MyRep As ZendeNo.Bp_Report, ByRef Json As String, Cfg_Dist_Name_Display_Type As Int32)
-        MyRep.Add("Dist_Name", "Name Of Seller", 250)
-        MyRep.Add("Purc_Inv_no", "Invoice No", 80, , , , "L")
-        MyRep.Add("Purc_Inv_Dt", "Invoice Date", 80, , "dd/MM/yyyy", , "L")
         MyRep.Add("Amount", "Taxable Value", 120, , "#,##,##,###.00", "Sum", "R")
         MyRep.Add("Purc_Vat_Perc", "GSt Rate", 80, , "#0.00", , "R")
         MyRep.Add("GST", "GST Amount", 100, , "#,##,##,###.00", "Sum", "R")
