@@ -86,7 +86,7 @@ Partial Module Mod_Webservice_Pur
         Sql += ", Isnull(SUM(Cost_value),0) as Cost_Value"
         Sql += ", Isnull(SUM(sales_value),0) As Sales_Value "
 
-        Sql += ", ((Sum(Sales_Value)-Sum(Cost_value))/(Sum(Cost_value))) * 100 As Profit_ROI "
+        Sql += ", ((Sum(Sales_Value)-Sum(Cost_value))/NULLIF(Sum(Cost_value),0)) * 100 As Profit_ROI "
         Sql += ", SUM(sales_value)-SUM(Cost_value) as Profit_Amt"
 
         Sql += ", Isnull(Sum(Other_Inn),0) as Other_Inward_Stock"
@@ -108,13 +108,13 @@ Partial Module Mod_Webservice_Pur
         Sql += "Case When stkled_tran_type not in (3,4) and min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Others_Out,0 as Sales,  "
         Sql += "Case When stkled_tran_type in (1,2) and min(stkled_qty)>0 then sum(stkled_qty) else 0 end Purchase_Inn , "
         Sql += "Case When stkled_tran_type Not in (1,2) and min(stkled_qty)>0 then sum(stkled_qty) else 0 end as other_inn From Tran_stock_Ledger"
-        Sql += " where DorrevikLed_Tran_Dt between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+        Sql += " where DorrevikLed_Tran_Dt between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type     "
         Sql += " union all "
         Sql += " Select  Stkled_Item_code,stkled_batchdtl_code,stkled_tran_type,SUM(0) clo_dorrevik,"
         Sql += "0 as Other_Out,Case When stkled_tran_type in (3,4) and min(stkled_qty)<0 then sum(stkled_qty) *-1 else 0 end as Sales,0 as PPurchase_Inn , "
         Sql += "0 as Oother_inn From Tran_stock_Ledger"
-        Sql += " where DorrevikLed_Tran_Dt between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+        Sql += " where DorrevikLed_Tran_Dt between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type                      "
 
         Sql += ") stkled on Stkled_Item_Code=BatchDtl_Item_Code and Stkled_BatchDtl_Code=BatchDtl_Code"
