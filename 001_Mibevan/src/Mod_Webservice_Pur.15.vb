@@ -108,7 +108,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", Head.Ctr_code"
         Sql = Sql & "  From  Tran_PurcOrd_Head Head With (nolock)"
         Sql = Sql & " Left Outer Join Mast_Distributor With (nolock) on Dist_code=PurOrd_dist_code"
-        Sql = Sql & " where Purord_date >='" & Fromdt_Value & "' and Purord_date<='" & TodtValue & "' "
+        Sql = Sql & " where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and Purord_date<='" & Format(TodtValue, "yyyyMMdd") & "' "
         If Def_Filter <> "" Then Sql = Sql & " and " & Def_Filter.ToString.Replace("Purc_Dist_Code", "Dist_Code")
         Return Sql
     End Function
@@ -256,7 +256,7 @@ Partial Module Mod_Webservice_Pur
         MyRep.Add("Purc_Date", "Purc Date", 80, False, "dd/MM/yyyy", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Purc_Ref_No", "Purc No", 70, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Purc_Sno", "Purc_Sno", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Purc_Item_Code", "Item Code", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Item_Code", "Item Code", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Name", "Item Name", 250, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Purc_Recd_Qty", "Qty", 100, False, "", "", "R", False, False, "", 0, False, 0, False, "", False)
