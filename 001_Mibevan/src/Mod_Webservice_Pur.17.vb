@@ -1,5 +1,6 @@
 Imports Bpartner.ModCommon_Variables
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports Bpartner.Mod_WebService
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
@@ -166,11 +167,11 @@ Partial Module Mod_Webservice_Pur
         ' These use the reverse tests of the basic-value CASEs (= 0 instead of <> 0). An amount is
         ' listed separately only when its token is absent, so it is never counted both here and in
         ' Purc_Basic_Amt.
-        Sql += ",sum(case when charindex('<<2>>',Calc_formula) = 0 then D.Purc_Item_Disc_Amt else 0 end)"
-        Sql += " + sum(case when charindex('<<18>>',Calc_formula) = 0 then D.Purc_Item_Disc2_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<3>>',Calc_formula) = 0 then D.Purc_Cash_Disc1_Amt else 0 end) as Purc_Disc_Amt"
-        Sql += ",sum(case when charindex('<<6>>',Calc_formula) = 0 then D.Purc_Freight_Amt else 0 end) as Purc_Freight_Amt"
-        Sql += ",sum(case when charindex('<<7>>',Calc_formula) = 0 then D.Purc_Packing_Amt else 0 end) as Purc_Packing_Amt"
+        Sql += ",sum(case when charindex('<<2>>',isnull(Calc_formula,'')) = 0 then D.Purc_Item_Disc_Amt else 0 end)"
+        Sql += " + sum(case when charindex('<<18>>',isnull(Calc_formula,'')) = 0 then D.Purc_Item_Disc2_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<3>>',isnull(Calc_formula,'')) = 0 then D.Purc_Cash_Disc1_Amt else 0 end) as Purc_Disc_Amt"
+        Sql += ",sum(case when charindex('<<6>>',isnull(Calc_formula,'')) = 0 then D.Purc_Freight_Amt else 0 end) as Purc_Freight_Amt"
+        Sql += ",sum(case when charindex('<<7>>',isnull(Calc_formula,'')) = 0 then D.Purc_Packing_Amt else 0 end) as Purc_Packing_Amt"
         Sql += ", Sum(d.Purc_Net_Amt) as Net_Amt"
 
         Sql += " From  Tran_purc_Dtl D "
@@ -184,15 +185,15 @@ Partial Module Mod_Webservice_Pur
             ' Cfg_Report_Date = 1 filters on the supplier invoice date. Any other value filters on
             ' Purc_Date.
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql += " where Purc_Date between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value & "'"
+                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where Purc_Date = '" & Fromdt_Value & "'"
+                Sql += " where Purc_Date = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
             End If
 
 
@@ -279,11 +280,11 @@ Partial Module Mod_Webservice_Pur
         Sql += ",Case When Purc_Type=2 then Sum(d.Purc_Vat_Amt)  Else 0 End as IGST_Amt"
         Sql += ",Sum(D.purc_cess_Amt) As Cess_Amt"
         Sql += ",Sum(D.Purc_Addlcess_Amt) As Addl_Cess_Amt"
-        Sql += ",sum(case when charindex('<<2>>',Calc_formula) = 0 then D.Purc_Item_Disc_Amt else 0 end)"
-        Sql += " + sum(case when charindex('<<18>>',Calc_formula) = 0 then D.Purc_Item_Disc2_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<3>>',Calc_formula) = 0 then D.Purc_Cash_Disc1_Amt else 0 end) as Purc_Disc_Amt"
-        Sql += ",sum(case when charindex('<<6>>',Calc_formula) = 0 then D.Purc_Freight_Amt else 0 end) as Purc_Freight_Amt"
-        Sql += ",sum(case when charindex('<<7>>',Calc_formula) = 0 then D.Purc_Packing_Amt else 0 end) as Purc_Packing_Amt"
+        Sql += ",sum(case when charindex('<<2>>',isnull(Calc_formula,'')) = 0 then D.Purc_Item_Disc_Amt else 0 end)"
+        Sql += " + sum(case when charindex('<<18>>',isnull(Calc_formula,'')) = 0 then D.Purc_Item_Disc2_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<3>>',isnull(Calc_formula,'')) = 0 then D.Purc_Cash_Disc1_Amt else 0 end) as Purc_Disc_Amt"
+        Sql += ",sum(case when charindex('<<6>>',isnull(Calc_formula,'')) = 0 then D.Purc_Freight_Amt else 0 end) as Purc_Freight_Amt"
+        Sql += ",sum(case when charindex('<<7>>',isnull(Calc_formula,'')) = 0 then D.Purc_Packing_Amt else 0 end) as Purc_Packing_Amt"
         Sql += ", Sum(d.Purc_Net_Amt) as Net_Amt"
 
         Sql += " From  Tran_purc_Dtl D "
@@ -293,15 +294,15 @@ Partial Module Mod_Webservice_Pur
 
         If Fromdt_Value <> TodtValue Then
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql += " where Purc_Date between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value & "'"
+                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where Purc_Date = '" & Fromdt_Value & "'"
+                Sql += " where Purc_Date = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
             End If
         End If
         Sql += " and Purc_Book_Type = 1 And Purc_Status=1"
@@ -387,10 +388,10 @@ Partial Module Mod_Webservice_Pur
         Sql += ",Case When Bill_Type=2 then Sum(d.Bill_Vat_Amt)  Else 0 End as IGST_Amt"
         ' These are the reverse tests of the basic-value CASEs, so each discount lands either in
         ' the basic value or in Bill_Disc_Amt, never in both.
-        Sql += ", sum(case when charindex('<<2>>',Calc_formula) = 0 then D.Bill_Item_Disc_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<18>>',Calc_formula) = 0 then D.Bill_Item_Disc2_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<3>>',Calc_formula) = 0 then D.Bill_Cash_Disc1_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<19>>',Calc_formula) = 0 then D.Bill_Cash_Disc2_Amt else 0 end) as Bill_Disc_Amt"
+        Sql += ", sum(case when charindex('<<2>>',isnull(Calc_formula,'')) = 0 then D.Bill_Item_Disc_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<18>>',isnull(Calc_formula,'')) = 0 then D.Bill_Item_Disc2_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<3>>',isnull(Calc_formula,'')) = 0 then D.Bill_Cash_Disc1_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<19>>',isnull(Calc_formula,'')) = 0 then D.Bill_Cash_Disc2_Amt else 0 end) as Bill_Disc_Amt"
         Sql += ",sum(d.Bill_Net_Amt) as Bill_Net_Amt"
         Sql += " From  Tran_Sales_Dtl D "
         Sql += " Inner join Tran_sales_Head H on H.Bill_No=D.Bill_No"
@@ -400,9 +401,9 @@ Partial Module Mod_Webservice_Pur
         ' trailing "And" requires the date condition to be appended next.
         Sql += " Where Bill_Status=1 And Bill_Qty<>0 And"
         If Fromdt_Value <> TodtValue Then
-            Sql += "  Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' "
+            Sql += "  Bill_Date between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "' "
         Else
-            Sql += "  Bill_Date = '" & Fromdt_Value & "' "
+            Sql += "  Bill_Date = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' "
         End If
         Sql += " and Bill_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "H.Bill_Comp", Prop_Multiple_Company_Code)
