@@ -211,7 +211,11 @@ Partial Module Mod_Webservice_Pur
     End Function
     Sub Set_Report_Purchase_Annexure_7_Columns(ByRef MyRep As Bp_Report, ByRef Json As String, ByVal Cfg_Dist_Name_Display_Type As Integer)
         MyRep.Add("Seller", "Type Of Seller", 250, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Dist_GST_Number", "Seller GSTIN", 120, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        If Cfg_Vat_Format = 1 Then
+            MyRep.Add("Dist_Tin_Number", "Seller TIN", 120, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        Else
+            MyRep.Add("Dist_GST_Number", "Seller GSTIN", 120, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        End If
         If Val(Cfg_Dist_Name_Display_Type) = 0 Then
             MyRep.Add("Dist_Name", "Name Of Seller", 250, False, "", "", "L", False, False, "", 0, True, 0, False, "", False)
         Else
