@@ -75,11 +75,11 @@ Partial Module Mod_Webservice_Pur
         ' Qty adds free quantity to billed quantity.
         Sql &= " Where Bill_Status=1 And Bill_Qty<>0 And"
         ' A single day uses equality. Otherwise BETWEEN includes both end dates. The dates are
-        ' embedded as text in the current culture's date format.
+        ' embedded as text in a culture-independent date format.
         If (Fromdt_Value <> TodtValue) Then
-            Sql &= "  Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' "
+            Sql &= "  Bill_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
         Else
-            Sql &= "  Bill_Date = '" & Fromdt_Value & "' "
+            Sql &= "  Bill_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
         End If
         Sql &= " and Bill_Book_Type = 1"
         ' Must come after a complete condition, because it is passed "and" as its connector.
@@ -243,9 +243,9 @@ Partial Module Mod_Webservice_Pur
         If (Fromdt_Value <> TodtValue) Then
             ' Cfg_Report_Date = 1 filters on the supplier invoice date; any other value filters on
             ' Purc_Date.
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Fromdt_Value & "' and '" & TodtValue & "'" Else Sql &= " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         Else
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Fromdt_Value & "'" Else Sql &= " where Purc_Date = '" & Fromdt_Value & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         End If
         ' Lines with a zero rate are left out. Dist_Purc_Type 1 selects the suppliers for this
         ' annexure; Annexure 3 uses 4.
