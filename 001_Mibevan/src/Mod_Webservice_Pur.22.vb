@@ -29,7 +29,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & " left join (select outlet_code as Out_code,Outlet_Name,Outlet_Type from info_outlet With (nolock))Info on Out_code=outlet_code "
         Sql = Sql & " left join (select Branch_Code,Branch_Name From Mast_Branch With (nolock) )Br on Branch_code=outlet_code"
         Sql = Sql & " Where"
-        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type Else Sql = Sql & " 1=1"
         If Drill_Down_Report_Query <> String.Empty Then Sql = Sql & " and " & Drill_Down_Report_Query
         If Def_Filter <> "" Then
             Sql_Where = " And "
@@ -92,7 +92,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
         Sql = Sql & " From " & TmpSqlTable
         Sql = Sql & " Where"
-        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type Else Sql = Sql & " 1=1"
         If Drill_Down_Report_Query <> String.Empty Then Sql = Sql & " and " & Drill_Down_Report_Query
         If Def_Filter <> "" Then
             sql_Where = " and "
@@ -145,7 +145,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
         Sql = Sql & " From " & TmpSqlTable
         Sql = Sql & " Where"
-        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type Else Sql = Sql & " 1=1"
         If Drill_Down_Report_Query <> String.Empty Then Sql = Sql & " and " & Drill_Down_Report_Query
         If Def_Filter <> "" Then
             sql_Where = " and "
@@ -198,7 +198,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", Isnull(Sum(closting_Stock_values),0) as Closing_Value"
         Sql = Sql & " From " & TmpSqlTable
         Sql = Sql & " Where"
-        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type
+        If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " Purc_Book_Type = " & Drill_Down_Report_Book_Type Else Sql = Sql & " 1=1"
         If Drill_Down_Report_Query <> String.Empty Then Sql = Sql & " and " & Drill_Down_Report_Query
         If Def_Filter <> "" Then
             sql_Where = " And "
