@@ -18,9 +18,9 @@ Partial Module Mod_Webservice_Pur
             Sql = Sql & " where " & Drill_Down_Report_Query
         Else
             If DtpFromDt <> DtpToDt Then
-                Sql = Sql & " where Lr_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+                Sql = Sql & " where Lr_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
             Else
-                Sql = Sql & " where Lr_Date = '" & DtpFromDt & "'"
+                Sql = Sql & " where Lr_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
             End If
         End If
         Sql = Sql & " and Head.LR_Status = " & 0 & ""
@@ -111,12 +111,12 @@ Partial Module Mod_Webservice_Pur
         MyRep.Add("LR_Lr_No", "LR No", 100)
         MyRep.Add("Lr_Date", "Date", 80, , "dd/MM/yyyy", , "L", True)
         MyRep.Add("LR_Sno", "Sno", 0, True)
-        MyRep.Add("Lr_Consignor_Code", "Dist Code", 0, True)
+        MyRep.Add("Lr_Dist_Code", "Dist Code", 0, True)
         MyRep.Add("Dist_Name", "Dist Name", 250)
         MyRep.Add("LR_Inv_No", "Inv No", 80)
         MyRep.Add("LR_Inv_Amt", "Inv Amount", 100, , "#,##,##,###.00", , "R")
         MyRep.Add("Lr_No_Of_Packages", "No of Pack", 100)
-        MyRep.Add("Lr_Pickupboy", "Picked By", 100)
+        MyRep.Add("Lr_Pickedby", "Picked By", 100)
         MyRep.Add("Purc_Ref_No", "Grn No", 100)
         MyRep.Add("Purc_Date", "Grn Date", 100)
         If Json <> "" Then Json = MyRep.Export_Columns_2_Json
