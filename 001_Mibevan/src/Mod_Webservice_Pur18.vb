@@ -150,7 +150,7 @@ Partial Module Mod_Webservice_Pur
         Else
             Sql = Sql + " where Salret_Date = '" & Fromdt_Value & "' and Dtl.Salret_Vat_Perc >0 and len(cust_tin_number)>6"
         End If
-        Sql += " and SalRet_Book_Type = 1"
+        Sql += " and SalRet_Status = 1 and SalRet_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "Head.SalRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " group by"
         Sql += " isnull(Cust_Name, '')"
@@ -236,7 +236,7 @@ Partial Module Mod_Webservice_Pur
         Else
             Sql = Sql + " where salret_Date = '" & Fromdt_Value & "' and Dtl.Salret_Vat_Perc =0 and len(cust_tin_number)>6"
         End If
-        Sql += " and Salret_Book_Type=1 "
+        Sql += " and SalRet_Status = 1 and Salret_Book_Type=1 "
         Sql += Get_MCL_Filt("and", "Head.SalRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " group by isnull(Cust_Name, ''), Dtl.salret_no, "
         Sql += " Head.salret_Ref_No, Head.salret_Date, Item_commodity,cust_tin_number"
