@@ -172,8 +172,8 @@ Module Mod_Webservice_PurRet
             Sql += " left outer join ("
 			Sql += " Select Dist_Code, Dist_Id, Dist_Name,Dist_Payable_Name,Dist_Area from Mast_Distributor"
 			Sql += " ) Dist on Dist_Code = PurRet_Dist_Code"
-            If FromDt_Value <> ToDt_Value Then Sql += " where PurRet_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'" _
-            Else Sql += " where PurRet_Date = '" & FromDt_Value & "'"
+            If FromDt_Value <> ToDt_Value Then Sql += " where PurRet_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+            Else Sql += " where PurRet_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             Sql += Mod_WebService.Get_MCL_Filt("and", "PurRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
             If ChkCancel Then
                 Sql += " and PurRet_Status = 0"
@@ -274,7 +274,7 @@ Module Mod_Webservice_PurRet
             If Installed_Business_Type = Relax_Business_Type.HyperMarket Or Installed_Business_Type = Relax_Business_Type.Apparel Then
                 Sql += " Left outer join (Select Var_Code, Var_Id, Brand_Name as Var_Brand_Name, Style_Name as Var_Style_Name, Var_Design_Code, Colour_Name as Var_Colour_Name, Size_Name as Var_Size_Name, Gender_Name as Var_Gender_Name, Material_Name as Var_Material_Name, Var_BatchSum_Code from View_item_variant_Dtl) Var on Var_BatchSum_Code = PurRet_Batch_Code"
             End If
-            If Default_Filter <> "" Then Sql += " And (" & Default_Filter & ")"
+            If Default_Filter <> "" Then Sql += " Where (" & Default_Filter & ")"
 
             Con.Execute(Sql)
 
@@ -654,7 +654,7 @@ Module Mod_Webservice_PurRet
         Sql += "+ case when charindex('<<18>>',Calc_formula) <> 0 then -sum(Dtl.PurRet_Item_Disc2_Amt) else 0 end"
         Sql += "+ case when charindex('<<6>>',Calc_formula) <> 0 then sum(Dtl.PurRet_Freight_Amt) else 0 end"
         Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.PurRet_AddlCess_Amt else 0 end) "
-        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.PurRet_Cess_Amt else 0 end)           "
+        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.PurRet_Cess_Amt else 0 end)           "
         Sql += "+ case when calc.Calc_PartOfRate <> 0 and calc.Calc_AddTax = 0 then -sum(Dtl.PurRet_Vat_Amt) else 0 end as Amount"
         Sql += ", PurRet_Vat_Perc"
         Sql += ", Sum(Dtl.PurRet_Vat_Amt) As GST"
@@ -720,7 +720,7 @@ Module Mod_Webservice_PurRet
         Sql += "+ case when charindex('<<18>>',Calc_formula) <> 0 then -sum(Dtl.PurRet_Item_Disc2_Amt) else 0 end"
         Sql += "+ case when charindex('<<6>>',Calc_formula) <> 0 then sum(Dtl.PurRet_Freight_Amt) else 0 end"
         Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.PurRet_AddlCess_Amt else 0 end) "
-        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.PurRet_Cess_Amt else 0 end)           "
+        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.PurRet_Cess_Amt else 0 end)           "
         Sql += "+ case when calc.Calc_PartOfRate <> 0 and calc.Calc_AddTax = 0 then -sum(Dtl.PurRet_Vat_Amt) else 0 end as Amount"
         Sql += ", PurRet_Vat_Perc"
         Sql += ", Sum(Dtl.PurRet_Vat_Amt) As GST"
