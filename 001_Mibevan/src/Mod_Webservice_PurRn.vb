@@ -187,9 +187,9 @@ Module Mod_Webservice_PurRn
             Sql += " Inner join (Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area) DT on Dist_Area_Code = Dist_Area"
             Sql += " ) Dist on Dist_Code = PurRn_Dist_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where PurRn_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where PurRn_Date between '" & FromDt_Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where PurRn_Date = '" & FromDt_Value & "'"
+                Sql += " where PurRn_Date = '" & FromDt_Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
             Sql += Get_MCL_Filt("and", "PurRn_Comp", Prop_Multiple_Company_Code, "", 0, False)
             If ChkCancel Then
@@ -300,9 +300,9 @@ Module Mod_Webservice_PurRn
             Sql += " inner join ("
             Sql += " Select PurRn_No, PurRn_Date, PurRn_Ref_No, PurRn_Book_Type,PurRn_Dist_code from tran_purcrn_head with (nolock)"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where PurRn_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where PurRn_Date between '" & FromDt_Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where PurRn_Date = '" & FromDt_Value & "'"
+                Sql += " where PurRn_Date = '" & FromDt_Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
             Sql += Get_MCL_Filt("and", "PurRn_Comp", Prop_Multiple_Company_Code, "", 0, False)
             If ChkCancel Then
