@@ -1,4 +1,5 @@
 Imports ZendeNo
+Imports System.Globalization
 
 Module Mod_Webservice_Receipt
 
@@ -132,6 +133,13 @@ Module Mod_Webservice_Receipt
         Return Json_Node
     End Function
 
+    ''' <summary>
+    ''' The date and time as yyyyMMdd HH:mm:ss, which the server reads the same way whatever the culture.
+    ''' </summary>
+    Private Function Sql_Date_Text(Value As Date) As String
+        Return Value.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture)
+    End Function
+
 #Region "Receipt: Payments for the day and Receipt against sales or old credit"
 
     Public Function Generate_Report_Receipt(ByRef TmpSqlTable As String, FromDt_Value As Date, ToDt_Value As Date, Default_Filter As String, Prop_Multiple_Company_Code As Integer)
@@ -155,9 +163,9 @@ Module Mod_Webservice_Receipt
             Sql &= " inner join Tmp_Bill_Payment tndr on tndr.Bill_Paym_Tran_no = Out_no"
             Sql &= " left outer join (Select Cust_Code, Cust_Id, Cust_Name from Mast_Customer with (nolock)) Cust on Cust_Code = Out_Cust_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Out_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql &= " where Out_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where Out_Date = '" & FromDt_Value & "'"
+                Sql &= " where Out_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql &= " and (Out_Tran_Type = 9 or Out_Tran_Type = 31)"
             Sql &= Get_MCL_Filt("and", "Out_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -211,9 +219,9 @@ Module Mod_Webservice_Receipt
             Sql &= " inner join Tmp_Bill_Payment tndr on tndr.Bill_Paym_Tran_no = Due_no"
             Sql &= " left outer join (Select Cust_Code, Cust_Id, Cust_Name from Mast_Customer with (nolock)) Cust on Cust_Code = Due_Cust_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Due_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql &= " where Due_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where Due_Date = '" & FromDt_Value & "'"
+                Sql &= " where Due_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql &= " and (due_tran_type = 11 or due_tran_type = 33)"
             Sql &= Get_MCL_Filt("and", "Due_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -231,9 +239,9 @@ Module Mod_Webservice_Receipt
                 Sql &= " inner join Tmp_Bill_Payment tndr on tndr.Bill_Paym_Tran_no = Bill_no"
                 Sql &= " left outer join (Select Cust_Code, Cust_Id, Cust_Name from Mast_Customer with (nolock)) Cust on Cust_Code = Bill_Cust_Code"
                 If FromDt_Value <> ToDt_Value Then
-                    Sql &= " where bill_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                    Sql &= " where bill_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
                 Else
-                    Sql &= " where bill_date = '" & FromDt_Value & "'"
+                    Sql &= " where bill_date = '" & Sql_Date_Text(FromDt_Value) & "'"
                 End If
                 Sql &= Get_MCL_Filt("and", "Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
                 If Default_Filter <> "" Then
@@ -348,7 +356,7 @@ Module Mod_Webservice_Receipt
         Sql = "Select"
         Sql &= " Out_No, Out_Ref_No, Out_Date, Cust_Id, Cust_Name, Out_Amt"
         Sql = Sql & "," & Report_String
-        Sql &= ", User_Id, Ctr_Code,Remarks,Out_Dis_Amt"
+        Sql &= ", User_Id, Ctr_Code,Remarks,Out_Dis_Amt, Out_Cust_Code"
 
         Sql = Sql & " from " & TmpSqlTable
         If Drill_Down_Report_Query <> String.Empty Then
@@ -403,6 +411,7 @@ Module Mod_Webservice_Receipt
         Sql &= ", isnull(Bill_Paym_Ref_Number,'') as Bill_Paym_Ref_Number"
         Sql &= ", isnull(Bill_Paym_Ref_Name,'') as Bill_Paym_Ref_Name"
         Sql &= ", Isnull(Out_Dis_Amt,'') As Discount"
+        Sql &= ", Isnull(Out_Dis_Amt,0) As Receipt_Discount_Amount"
         Sql &= ", Isnull(Out_Paym_Ref_Name,'') As Remarks"
         Sql &= ", H.User_Id As User_Id"
         Sql &= ", H.Ctr_code as Ctr_code"
@@ -417,9 +426,9 @@ Module Mod_Webservice_Receipt
         Sql = Sql & " where (h.out_tran_type = 9 or h.out_tran_type = 31)"
 
         If Fromdt_Value <> ToDt_Value Then
-            Sql = Sql & " and h.Out_Date between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & " and h.Out_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql = Sql & " And h.Out_Date='" & Fromdt_Value & "'"
+            Sql = Sql & " And h.Out_Date='" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
 
         If Drill_Down_Report_Query <> String.Empty Then
@@ -605,7 +614,7 @@ Module Mod_Webservice_Receipt
         Sql = "Select"
         Sql &= " Due_No, Due_Ref_No, Due_Date, Cust_Id, Cust_Name, Due_Amt"
         Sql = Sql & "," & Report_String
-        Sql &= ", User_Id, Ctr_Code"
+        Sql &= ", User_Id, Ctr_Code, Due_Cust_Code"
 
         Sql = Sql & " from " & TmpSqlTable
         If Drill_Down_Report_Query <> String.Empty Then
