@@ -261,13 +261,14 @@ Module Mod_Webservice_SalDn
             Sql = Sql + " isnull(Cust_Id, '') as Cust_Id, isnull(Cust_Name, '') as Cust_Name,User_Id, Ctr_Code"
             Sql = Sql + " Into " + Quote_Sql_Name(TmpSqlTable)
             Sql = Sql + " From Tran_salesDn_Dtl Dtl with (nolock) "
-            ' Per-line tax split, joined back on note number and item code. It uses the same
-            ' sales-type 2 rule as the bill-wise table, without summing.
-            Sql = Sql + " Inner join (select  Dtl.Saldn_No as saldnno, Saldn_ITem_code code,Dtl.Saldn_Vat_Amt As GST, Case when Isnull(Cust_Sales_Type,0)<>2 then Saldn_Sgst_Amt else 0 end As SGST,"
+            ' Per-line tax split, joined back on note number, item code and the line's tax amounts.
+            ' It uses the same sales-type 2 rule as the bill-wise table, without summing.
+            Sql = Sql + " Inner join (select  Dtl.Saldn_No as saldnno, Saldn_ITem_code code,Saldn_Sgst_Amt As SgstAmt,Saldn_cgst_Amt As CgstAmt,Dtl.Saldn_Vat_Amt As GST, Case when Isnull(Cust_Sales_Type,0)<>2 then Saldn_Sgst_Amt else 0 end As SGST,"
             Sql = Sql + "   Case when Isnull(Cust_Sales_Type,0)<>2 then Saldn_cgst_Amt else 0 end As CGST,case when Isnull(Cust_Sales_Type,0)=2 then Dtl.Saldn_Vat_Amt"
             Sql = Sql + " else 0 end IGST From Tran_Salesdn_Dtl Dtl with (nolock) inner join Tran_Salesdn_Head Head with (nolock) on Head.Saldn_No = Dtl.Saldn_No "
             Sql = Sql + " left join Mast_customer On Cust_code=saldn_Cust_Code"
             Sql = Sql + " Group by Dtl.Saldn_No,cust_Sales_type,Saldn_ITem_code,Dtl.Saldn_Vat_Amt,Saldn_Sgst_Amt,Saldn_cgst_Amt) Dt on Dt.Saldnno=Saldn_No And code=Saldn_Item_Code"
+            Sql = Sql + " And Isnull(Dt.GST,0)=Isnull(Dtl.SalDn_Vat_Amt,0) And Isnull(Dt.SgstAmt,0)=Isnull(Dtl.SalDn_Sgst_Amt,0) And Isnull(Dt.CgstAmt,0)=Isnull(Dtl.SalDn_Cgst_Amt,0)"
             ' The head is reduced to the columns used here. SalDn_Comp must stay in this list
             ' because the company filter refers to Head.SalDn_Comp.
             Sql = Sql + " Inner Join (Select SalDn_No,SalDn_Cust_code,User_id,Ctr_code,SalDn_Date,SalDn_Ref_No,SalDn_Comp"
@@ -463,7 +464,7 @@ Module Mod_Webservice_SalDn
         Sql += ", Item_Name"
         Sql += ", SalDn_Qty"
         Sql += ", SalDn_Selling"
-        Sql += ", Net_Amt"
+        Sql += ", SalDn_Net_Amt"
         Sql += ", SalDn_Basic_Amt"
         Sql += ", SalDn_Item_Disc_Perc"
         Sql += ", SalDn_Item_Disc_Amt"
