@@ -152,16 +152,16 @@ Module Mod_Webservice_SalOrd
             Sql = Sql & " Inner join (select  Head.SalOrd_No as Ordno, Sum(Dtl.SalOrd_Vat_Amt) As GST, Case when Isnull(Cust_Sales_Type,0)<>2 then Sum(SalOrd_Sgst_Amt) else 0 end As SGST,"
             Sql = Sql & "  Case when Isnull(Cust_Sales_Type,0)<>2 then Sum(SalOrd_cgst_Amt) else 0 end As CGST,case when Isnull(Cust_Sales_Type,0)=2 then Sum(Dtl.SalOrd_Vat_Amt) else 0 end IGST From Tran_SalesOrd_Dtl Dtl with (nolock)"
             Sql = Sql & " inner join Tran_SalesOrd_Head Head with (nolock) on Head.SalOrd_No = Dtl.SalOrd_No left Outer join Mast_customer On Cust_code=salOrd_Cust_Code "
-            Sql = Sql & " left outer join Mast_calc_config with (nolock) on calc_formula_no = SalOrd_formula_id and Calc_No = 4 where SalOrd_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & " left outer join Mast_calc_config with (nolock) on calc_formula_no = SalOrd_formula_id and Calc_No = 4 where SalOrd_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Sql = Sql & " group by Head.SalOrd_No, Head.SalOrd_Ref_No, Head.SalOrd_Date,  Calc_formula, Calc_PartOfRate, Cust_Sales_Type )Ord"
             Sql = Sql & " On OrdNo=SAlOrd_No"
             Sql = Sql & " Left outer join Mast_customer with(nolock) on Cust_code=SalOrd_Cust_Code"
 
 
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql & " where SalOrd_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql & " where SalOrd_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql = Sql & " Where SalOrd_Date='" & FromDt_Value & "'    "
+                Sql = Sql & " Where SalOrd_Date='" & Sql_Date_Text(FromDt_Value) & "'    "
             End If
 
             Sql = Sql & Get_MCL_Filt("and", "SalOrd_Comp", Prop_Multiple_Company_Code)
@@ -201,7 +201,7 @@ Module Mod_Webservice_SalOrd
             Sql = Sql & "   Case when Isnull(Cust_Sales_Type,0)<>2 then SalOrd_cgst_Amt else 0 end As CGST,case when Isnull(Cust_Sales_Type,0)=2 then Dtl.SalOrd_Vat_Amt"
             Sql = Sql & " else 0 end IGST From Tran_SalesOrd_Dtl Dtl with (nolock) inner join Tran_SalesOrd_Head Head with (nolock) on Head.SalOrd_No = Dtl.SalOrd_No "
             Sql = Sql & " left join Mast_customer On Cust_code=salOrd_Cust_Code"
-            Sql = Sql & " Group by Dtl.SalOrd_No,cust_Sales_type,SalOrd_ITem_code,Dtl.SalOrd_Vat_Amt,SalOrd_Sgst_Amt,SalOrd_cgst_Amt) Dt on Dt.SalOrdno=SalOrd_No And code=SalOrd_Item_Code"
+            Sql = Sql & " Group by Dtl.SalOrd_No,cust_Sales_type,SalOrd_ITem_code,Dtl.SalOrd_Vat_Amt,SalOrd_Sgst_Amt,SalOrd_cgst_Amt) Dt on Dt.SalOrdno=SalOrd_No And code=SalOrd_Item_Code And Isnull(Dt.GST,0)=Isnull(Dtl.SalOrd_Vat_Amt,0)"
             Sql = Sql & " Inner Join (Select SalOrd_No,SalOrd_Cust_code,User_id,Ctr_code,SalOrd_Date,SalOrd_Ref_No,SalOrd_Comp"
             Sql = Sql & " From Tran_SalesOrd_Head With (Nolock)) Head on Head.SalOrd_No=Dtl.SalOrd_No"
             Sql = Sql & " Inner Join (Select Item_Code,Item_Id,Item_Name From Mast_Item with (nolock)) Item on Item_code=SalOrd_Item_code"
@@ -214,9 +214,9 @@ Module Mod_Webservice_SalOrd
             End If
 
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql & " where SalOrd_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql & " where SalOrd_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql = Sql & " Where SalOrd_Date='" & FromDt_Value & "'"
+                Sql = Sql & " Where SalOrd_Date='" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql = Sql & Get_MCL_Filt("and", "Head.SalOrd_Comp", Prop_Multiple_Company_Code)
@@ -415,7 +415,7 @@ Module Mod_Webservice_SalOrd
         End If
         Sql = Sql + ", SalOrd_Qty"
         Sql = Sql + ", SalOrd_Selling"
-        Sql = Sql + ", Net_Amt"
+        Sql = Sql + ", Net_Amt as SalOrd_Net_Amt"
         Sql = Sql + ", SalOrd_Basic_Amt"
         Sql = Sql + ", SalOrd_Item_Disc_Perc"
         Sql = Sql + ", SalOrd_Item_Disc_Amt"
@@ -463,5 +463,12 @@ Module Mod_Webservice_SalOrd
         MyRep.Add("IGST", "IGST Amount", 100, False, "#,##,##,###.00", "Sum", "R")
         If Json <> "" Then Json = MyRep.Export_Columns_2_Json
     End Sub
+
+    ''' <summary>
+    ''' The date and time as yyyyMMdd HH:mm:ss, which the server reads the same way whatever the culture.
+    ''' </summary>
+    Private Function Sql_Date_Text(ByVal Dt As Date) As String
+        Return Dt.ToString("yyyyMMdd HH\:mm\:ss", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
 
 End Module
