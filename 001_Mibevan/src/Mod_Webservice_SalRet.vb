@@ -444,6 +444,7 @@ Module Mod_Webservice_SalRet
                     Installed_Business_Type = Relax_Business_Type.Apparel Then
                 Sql += " Left outer join (Select Var_Code, Var_Id, Brand_Name as Var_Brand_Name, Style_Name as Var_Style_Name, Var_Design_Code, Colour_Name as Var_Colour_Name, Size_Name as Var_Size_Name, Gender_Name as Var_Gender_Name, Material_Name as Var_Material_Name, Var_BatchSum_Code from View_item_variant_Dtl) Var on Var_BatchSum_Code = SalRet_Batch_Code"
             End If
+            If Default_Filter <> "" Then Sql += " where SalRet_Item_Code in (Select Item_Code from (Select Item_Code, Item_Type, Item_Mfr, Item_Brand as Brand_Code, Item_Cat_Major as Maj_Code, Item_Cat_Minor as Min_Code, Item_Cat_Inter as Int_Code from Mast_Item) Filt where " & Default_Filter & ")"
 
             Con.Execute(Sql)
             Generate_Report_SalRet_ItemWise = ""
@@ -526,6 +527,7 @@ Module Mod_Webservice_SalRet
                     Installed_Business_Type = Relax_Business_Type.Apparel Then
                 Sql += " Left outer join (Select Var_Code, Var_Id, Brand_Name as Var_Brand_Name, Style_Name as Var_Style_Name, Var_Design_Code, Colour_Name as Var_Colour_Name, Size_Name as Var_Size_Name, Gender_Name as Var_Gender_Name, Material_Name as Var_Material_Name, Var_BatchSum_Code from View_item_variant_Dtl) Var on Var_BatchSum_Code = ScrRet_Batch_Code"
             End If
+            If Default_Filter <> "" Then Sql += " where ScrRet_Item_Code in (Select Item_Code from (Select Item_Code, Item_Type, Item_Mfr, Item_Brand as Brand_Code, Item_Cat_Major as Maj_Code, Item_Cat_Minor as Min_Code, Item_Cat_Inter as Int_Code from Mast_Item) Filt where " & Default_Filter & ")"
 
             Con.Execute(Sql)
             Generate_Report_ScrapRet_ItemWise = ""
@@ -1190,7 +1192,7 @@ Module Mod_Webservice_SalRet
         Sql += "+ case when charindex('<<2>>',Calc_formula) <> 0 then -sum(Dtl.SalRet_Item_Disc_Amt) else 0 end"
         Sql += "+ case when charindex('<<3>>',Calc_formula) <> 0 then -sum(Dtl.SalRet_Cash_Disc1_Amt) else 0 end"
         Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.SalRet_cess_rate else 0 end) "
-        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.SalRet_Cess_Amt else 0 end) "
+        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.SalRet_Cess_Amt else 0 end) "
         Sql += "+ case when calc.Calc_PartOfRate <> 0 then -sum(Dtl.SalRet_Vat_Amt) else 0 end Amount"
         Sql += ", SalRet_Vat_Perc"
         Sql += ", Sum(Dtl.SalRet_Vat_Amt) As GST, Case when Isnull(Cust_Sales_Type,0)<>2 then Sum(SalRet_Sgst_Amt) else 0 end As SGST"
@@ -1252,7 +1254,7 @@ Module Mod_Webservice_SalRet
         Sql += "+ case when charindex('<<2>>',Calc_formula) <> 0 then -sum(Dtl.SalRet_Item_Disc_Amt) else 0 end"
         Sql += "+ case when charindex('<<3>>',Calc_formula) <> 0 then -sum(Dtl.SalRet_Cash_Disc1_Amt) else 0 end"
         Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.SalRet_cess_rate else 0 end) "
-        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.SalRet_Cess_Amt else 0 end) "
+        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.SalRet_Cess_Amt else 0 end) "
         Sql += "+ case when calc.Calc_PartOfRate <> 0 then -sum(Dtl.SalRet_Vat_Amt) else 0 end Amount"
         Sql += ", SalRet_Vat_Perc"
         Sql += ", Sum(Dtl.SalRet_Vat_Amt) As GST, Case when Isnull(Cust_Sales_Type,0)<>2 then Sum(SalRet_Sgst_Amt) else 0 end As SGST"
