@@ -112,9 +112,9 @@ Module Mod_Webservice_Session
             Sql &= " Inner Join Mast_Tender On Tid_pk=Sess_tender_code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " Where Sess_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " Where Sess_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " Where Sess_Date='" & FromDt_Value & "'"
+                Sql += " Where Sess_Date='" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
 
             Sql += " And Dtl.Sess_Dif_Amount<>0 And sess_Tender_type in (1,4,14)"
@@ -152,7 +152,7 @@ Module Mod_Webservice_Session
         MyRep.Add("Actual_Amt", "Actual Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, True, "", 0, False, 0, False, "", False)
         MyRep.Add("Collection_Amt", "Collected Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Diff_Amt", "Diff Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Short_Excess", "User", 80, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Short_Excess", "Short/Excess", 80, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
         If Json <> "" Then Json = MyRep.Export_Columns_2_Json
     End Sub
 #End Region
@@ -189,7 +189,7 @@ Module Mod_Webservice_Session
         MyRep.Add("Actual_Amt", "Actual Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, True, "", 0, False, 0, False, "", False)
         MyRep.Add("Collection_Amt", "Collected Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Diff_Amt", "Diff Amount", 100, False, "#,##,##,###.00", "Sum", "R", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Short_Excess", "User", 80, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Short_Excess", "Short/Excess", 80, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
         If Json <> "" Then Json = MyRep.Export_Columns_2_Json
     End Sub
 #End Region
