@@ -110,10 +110,10 @@ Module Mod_Webservice_SpDorrevik
             Sql &= " where split_sno = 100001"
             Sql &= " ) m on m.Split_No = s.Split_No"
 
-            If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Split_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            If FromDt_Value.Date <> ToDt_Value.Date Then
+                Sql &= " where Split_Date >= '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and Split_Date < '" & ToDt_Value.AddDays(1).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql &= " where Split_Date = '" & FromDt_Value & "'"
+                Sql &= " where Split_Date >= '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and Split_Date < '" & FromDt_Value.AddDays(1).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             End If
 
 
