@@ -172,9 +172,9 @@ Module Mod_Webservice_Sti
             Sql = Sql & " ) Dist on Branch_Code = STI_Branch_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql & " where Sti_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql & " where Sti_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql = Sql & " where Sti_Date = '" & FromDt_Value & "'"
+                Sql = Sql & " where Sti_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             End If
             Sql = Sql & Get_MCL_Filt("and", "Sti_Comp", Prop_Multiple_Company_Code, "", 0, False)
 
@@ -244,9 +244,9 @@ Module Mod_Webservice_Sti
             Sql = Sql & " ) Dist on Branch_Code = STI_Branch_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql & " where Sti_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql & " where Sti_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql = Sql & " where Sti_Date = '" & FromDt_Value & "'"
+                Sql = Sql & " where Sti_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             End If
             Sql = Sql & Get_MCL_Filt("and", "Sti_Comp", Prop_Multiple_Company_Code, "", 0, False)
 
