@@ -320,7 +320,7 @@ Partial Module Mod_Webservice_Stock
     End Function
     Public Sub Set_Report_Stock_Expired_ProdSum_Columns(ByRef MyRep As Bp_Report, ByRef Json As String, ByVal Var_Brand As Boolean, ByVal Var_Style As Boolean, ByVal Var_Size As Boolean, ByVal Var_Design As Boolean, ByVal Var_Colour As Boolean, ByVal Var_Gender As Boolean, ByVal Var_Material As Boolean, ByVal Cfg_Stock_Display_By As Integer, ByVal LCfg_Show_BatchNo As Boolean, ByVal Cfg_show_Short_Name As Integer)
 
-        MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Name", "Item Name", 400, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Maj_Name", "Major Name", 150, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
