@@ -81,9 +81,9 @@ Partial Module Mod_Webservice_Pur
         Sql &= ", Sum(case when Purack_Purc_No = 0 then 1 else 0 end) as Pend"
         Sql &= " from Tran_Purack_Dtl with (nolock)"
         If DtpFromDt <> DtpToDt Then
-            Sql = Sql & " where Purack_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+            Sql = Sql & " where Purack_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
         Else
-            Sql = Sql & " where Purack_Date = '" & DtpFromDt & "'"
+            Sql = Sql & " where Purack_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
         End If
         Sql = Sql & Get_MCL_Filt("and", "PurAck_Comp", Prop_Multiple_Company_Code)
         Sql &= " group by Purack_Date"
@@ -114,9 +114,9 @@ Partial Module Mod_Webservice_Pur
             Sql = Sql & " where " & Drill_Down_Report_Query
         Else
             If DtpFromDt <> DtpToDt Then
-                Sql = Sql & " where Purack_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+                Sql = Sql & " where Purack_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
             Else
-                Sql = Sql & " where Purack_Date = '" & DtpFromDt & "'"
+                Sql = Sql & " where Purack_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
             End If
         End If
         Sql = Sql & " and Purack_Purc_No = 0"
@@ -162,9 +162,9 @@ Partial Module Mod_Webservice_Pur
         Sql &= " Inner join (Select Purc_No, Purc_Ref_No, Purc_Date, Purc_Net_Amt from Tran_Purc_Head with (nolock)) P on Purc_No = PurAck_Purc_No"
 
         If DtpFromDt <> DtpToDt Then
-            Sql = Sql & " where Purack_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+            Sql = Sql & " where Purack_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
         Else
-            Sql = Sql & " where Purack_Date = '" & DtpFromDt & "'"
+            Sql = Sql & " where Purack_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
         End If
 
         If Default_Filter <> "" Then
@@ -224,9 +224,9 @@ Partial Module Mod_Webservice_Pur
         Sql &= " left join View_Payment_Payment on Bill_Paym_No=Out_Paym_Ref_No "
 
         If DtpFromDt <> DtpToDt Then
-            Sql = Sql & " where Purack_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+            Sql = Sql & " where Purack_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
         Else
-            Sql = Sql & " where Purack_Date = '" & DtpFromDt & "'"
+            Sql = Sql & " where Purack_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
         End If
 
         If Default_Filter <> "" Then
