@@ -16,10 +16,12 @@ Module Mod_Common
         ErrStatus.status_errmsg = Replace(ErrStatus.status_errmsg, RunTimeErrorMsg, "") & ""
         ErrStatus.status_result = Data
         Formjson = JsonConvert.SerializeObject(ErrStatus)
-        ' Removes the quotes around values starting with [{ or {, so status_result is emitted as
-        ' nested JSON rather than a string.
-        Formjson = Replace(Replace(Formjson, """[{", "[{"), "}]""", "}]")
-        Formjson = Replace(Replace(Formjson, """{", "{"), "}""", "}")
+        ' When Data starts with [{ or {, only the quotes around status_result are removed, so it is
+        ' emitted as nested JSON rather than a string; the callers' Regex.Unescape undoes its escapes.
+        If Data.StartsWith("[{") OrElse Data.StartsWith("{") Then
+            Dim tmp_Result As String = JsonConvert.SerializeObject(Data)
+            Formjson = Replace(Formjson, """status_result"":" & tmp_Result, """status_result"":" & Mid(tmp_Result, 2, tmp_Result.Length - 2))
+        End If
 
     End Function
 
