@@ -537,12 +537,12 @@ Module Mod_SalOrdUpdateData
                 Sql += ", '" & SqlText(TxtCustAddr2.Text) & "'"
                 Sql += ", '" & SqlText(TxtCustAddr3.Text) & "'"
                 Sql += ", '" & SqlText(TxtCustPlace.Text) & "'"
-                Sql += ", ''"
-                Sql += ", ''"
+                Sql += ", '" & SqlText(TxtCustCity.Text) & "'"
+                Sql += ", '" & SqlText(TxtCustPin.Text) & "'"
                 Sql += ", ''"
 
                 Sql += ", '" & SqlText(TxtCustMobile.Text) & "'"
-                Sql += ", 0"
+                Sql += ", " & Val(TxtAddressId.Text)
                 Sql += ", 1"
                 Sql += ")"
             Else
