@@ -143,7 +143,7 @@ Module Mod_Service
         Try
             Dim Invoice_Result = JsonConvert.DeserializeObject(res)
 
-            Table_no = "" & Invoice_Result("table") & ""
+            Table_no = Val("" & Invoice_Result("table") & "")
 
             If Val(Table_no) = 0 Then Throw New System.Exception("Table Number cannot be empty ...")
 
@@ -394,6 +394,7 @@ Module Mod_Service
                                 Exit For
                             End If
                         End If
+                        Dv = New DataView(Con.Con_DataSet.Tables("get_mobileimei"), "", "", DataViewRowState.CurrentRows)
                     End If
                 Next
             End If
@@ -434,7 +435,7 @@ Module Mod_Service
 
             If Dv.Count > 0 Then
                 For Lcount As Integer = 0 To Dv.Count - 1
-                    If Val("" & Dv(0)("user_status") & "") = 0 Then Throw New System.Exception("In-Active user ...")
+                    If Val("" & Dv(Lcount)("user_status") & "") = 0 Then Throw New System.Exception("In-Active user ...")
                 Next
                 Dv.RowFilter = "User_Password = '" & Replace(Password, "'", "''") & "' or User_Pin = '" & Replace(Password, "'", "''") & "'"
                 If Dv.Count > 0 Then
