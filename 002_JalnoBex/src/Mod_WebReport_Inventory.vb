@@ -12,8 +12,8 @@ Module Mod_WebReport_Inventory
     ''' </summary>
     Dim LCfg_Show_BatchNo As Boolean = False
     ''' <summary>
-    ''' Only Initiate writes WholeSale. It raises the value to 1 and nothing in this module lowers
-    ''' it, so once one call has set it, later calls also see 1.
+    ''' Only Initiate writes WholeSale. It resets the value to 0 on each call and raises it to 1
+    ''' when a wholesale config is on.
     ''' </summary>
     Dim WholeSale As Integer = 0
     ''' <summary>
@@ -45,6 +45,7 @@ Module Mod_WebReport_Inventory
                 LCfg_Show_BatchNo = True
             End If
         End If
+        WholeSale = 0
         ' VB's Or does not short-circuit, so all three Get_Config_Value calls run every time. Any
         ' one of them equal to 1 turns wholesale on.
         If (Val(Get_Config_Value(0, 1)) = 1 Or Val(Get_Config_Value(0, 2)) = 1) Or Val(Get_Config_Value(0, 3)) = 1 Then
