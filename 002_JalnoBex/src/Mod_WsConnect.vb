@@ -22,7 +22,8 @@ Module Mod_WsConnect
 
             MyappPath = IO.Path.GetDirectoryName(AssemblyName)
 
-            MyappPath = Get_Installed_Path()
+            Dim InstalledPath As String = Get_Installed_Path()
+            If InstalledPath <> "" Then MyappPath = InstalledPath
 
 
             ' A trailing backslash is dropped so that appending "\Register.ini" does not double
