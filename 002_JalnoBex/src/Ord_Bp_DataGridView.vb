@@ -119,6 +119,8 @@ Public Class Bp_DataGridView
 
             If Val(Temp_DataView(row_ind).Item("Layout_Column_WordWrap").ToString & "") = 1 Then
                 Columns(row_ind).DefaultCellStyle.WrapMode = DataGridViewTriState.True
+            Else
+                Columns(row_ind).DefaultCellStyle.WrapMode = DataGridViewTriState.NotSet
             End If
 
             If Val(Temp_DataView(row_ind).Item("Layout_Column_Disabled").ToString & "") = 1 Then
@@ -192,6 +194,8 @@ Public Class Bp_DataGridView
                     Columns(row_ind).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                 Case "MR"
                     Columns(row_ind).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                Case Else
+                    Columns(row_ind).DefaultCellStyle.Alignment = DataGridViewContentAlignment.NotSet
             End Select
 
         Next
