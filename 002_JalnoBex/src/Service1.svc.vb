@@ -19,9 +19,9 @@ Public Class Service1
         Con_DataSet = Con.Con_DataSet
         Get_Config_data()
         Get_General_Cfg_Value()
-        ' The message from Get_App_Details is shown only after the data set and configuration
+        ' The message from Get_App_Details is written to the trace only after the data set and configuration
         ' steps have run, so a non-empty message never stops them from loading.
-        If rMsg <> "" Then MsgBox(rMsg)
+        If rMsg <> "" Then System.Diagnostics.Trace.TraceWarning(rMsg)
     End Sub
 
     ''' <summary>
