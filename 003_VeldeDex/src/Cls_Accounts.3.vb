@@ -71,7 +71,7 @@ Partial Public Class Cls_Accounts
                     ' Invoice-level fields such as the date come from row 0, so every row is named
                     ' by the invoice date. Before the cut-over, Purc_Type 2 rows are named CST;
                     ' from then on they are named IGST.
-                    If CDate(Format(Dt2(0).Item("Purc_Date"), "MM/dd/yyyy")) < CDate("07/01/2017") Then
+                    If CDate(Dt2(0).Item("Purc_Date")).Date < New Date(2017, 7, 1) Then
                         If Dt2(i).Item("Purc_Type") = 2 Then
                             D1 = D1 & " CST"
                         End If
@@ -106,7 +106,7 @@ Partial Public Class Cls_Accounts
                     ' Only non-Purc_Type 2 rows from the cut-over on carry SGST/CGST, so only they
                     ' get the rounding adjustment. D_RoundOff is reset per row at 87 so one row's
                     ' rounding never reaches another.
-                    If CDate(Format(Dt2(0).Item("Purc_Date"), "MM/dd/yyyy")) >= CDate("07/01/2017") And Dt2(i).Item("Purc_Type") <> 2 Then
+                    If CDate(Dt2(0).Item("Purc_Date")).Date >= New Date(2017, 7, 1) And Dt2(i).Item("Purc_Type") <> 2 Then
 
                         D_SGSTAmt = Val(Dt2(i).Item("Purc_SGST_Amt") & "")
                         D_CGSTAmt = Val(Dt2(i).Item("Purc_CGST_Amt") & "")
@@ -140,7 +140,7 @@ Partial Public Class Cls_Accounts
                     ' tax" purchase ledger.
                     If Val(Dt2(i).Item("Purc_Vat_Perc") & "") > 0 Then
 
-                        If CDate(Format(Dt2(0).Item("Purc_Date"), "MM/dd/yyyy")) < CDate("07/01/2017") Then
+                        If CDate(Dt2(0).Item("Purc_Date")).Date < New Date(2017, 7, 1) Then
                             D1 = "VAT"
 
                             If Dt2(i).Item("Purc_Type") = 2 Then
