@@ -73,7 +73,7 @@ Partial Public Class Cls_Accounts
                     ' Only the first row's date decides the tax regime, and it applies to every
                     ' row. Before the cutoff, ledgers are named VAT and CST. From the cutoff on,
                     ' they are named SGST, CGST and IGST.
-                    If Date.Parse(Format(DV_AccVou.Item(0).Item("PurRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(DV_AccVou.Item(0).Item("PurRet_Date")).Date < New Date(2017, 7, 1) Then
                         If DV_AccVou.Item(I).Item("PurRet_Type") = 2 Then Acc_Table_ID = Acc_Table_ID & " CST"
                     Else
                         If DV_AccVou.Item(I).Item("PurRet_Type") = 2 Then Acc_Table_ID = Acc_Table_ID & " IGST"
@@ -101,7 +101,7 @@ Partial Public Class Cls_Accounts
 
                     Vou_SubSum_Amt = Val(DV_AccVou.Item(I).Item("PurRet_Basic_Amt") & "")
 
-                    If Date.Parse(Format(DV_AccVou.Item(0).Item("PurRet_Date"), "MM/dd/yyyy")) >= Date.Parse("07/01/2017") And DV_AccVou.Item(I).Item("PurRet_Type") <> 2 Then
+                    If CDate(DV_AccVou.Item(0).Item("PurRet_Date")).Date >= New Date(2017, 7, 1) And DV_AccVou.Item(I).Item("PurRet_Type") <> 2 Then
                         Vou_SubSGST_Amt = Val(DV_AccVou.Item(I).Item("PurRet_SGST_Amt") & "")
                         Vou_SubCGST_Amt = Val(DV_AccVou.Item(I).Item("PurRet_CGST_Amt") & "")
 
@@ -128,7 +128,7 @@ Partial Public Class Cls_Accounts
                     ' to the "non tax" ledger.
                     If Val(DV_AccVou.Item(vOu_Dr_Cr).Item("PurRet_Vat_Perc") & "") > 0 Then
 
-                        If Date.Parse(Format(DV_AccVou.Item(0).Item("PurRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                        If CDate(DV_AccVou.Item(0).Item("PurRet_Date")).Date < New Date(2017, 7, 1) Then
 
                             Acc_Table_ID = "VAT"
                             If DV_AccVou.Item(vOu_Dr_Cr).Item("PurRet_Type") = 2 Then Acc_Table_ID = "CST"
