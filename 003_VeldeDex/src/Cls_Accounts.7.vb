@@ -114,7 +114,7 @@ Partial Public Class Cls_Accounts
                     Item_Ledger_Name = "Sales"
                     ' Row 0's date decides the scheme for every line. Before 1 July 2017, bill
                     ' type 2 uses CST names; from that date it uses IGST names.
-                    If Date.Parse(Format(DV_Acc_Source.Item(0).Item("SalRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(DV_Acc_Source.Item(0).Item("SalRet_Date")) < New Date(2017, 7, 1) Then
                         If DV_Acc_Source.Item(I).Item("salRet_Bill_Type") = 2 Then
                             Item_Ledger_Name = Item_Ledger_Name & " CST"
                         End If
@@ -144,7 +144,7 @@ Partial Public Class Cls_Accounts
                     ' values, so item plus tax still totals the same. For example, with basic 100
                     ' and SGST and CGST of 4.515 each, if roundedoff gives 4.52 for both, the item
                     ' amount becomes 99.99.
-                    If (Date.Parse(Format(DV_Acc_Source.Item(0).Item("SalRet_Date"), "MM/dd/yyyy")) >= Date.Parse("07/01/2017")) And DV_Acc_Source.Item(I).Item("salRet_Bill_Type") <> 2 Then
+                    If (CDate(DV_Acc_Source.Item(0).Item("SalRet_Date")) >= New Date(2017, 7, 1)) And DV_Acc_Source.Item(I).Item("salRet_Bill_Type") <> 2 Then
                         SGST_Amt = Val(DV_Acc_Source.Item(I).Item("SalRet_SGST_Amt") & "")
                         CGST_Amt = Val(DV_Acc_Source.Item(I).Item("SalRet_CGST_Amt") & "")
                         Item_Amt_Less = Val(roundedoff(1, SGST_Amt, 3)) - Val(SGST_Amt)
@@ -166,7 +166,7 @@ Partial Public Class Cls_Accounts
                     ' with SalRet_Vat_Amt, and other bill types post SGST and CGST entries at half
                     ' the rate each.
                     If Val(DV_Acc_Source.Item(I).Item("SalRet_Vat_Perc") & "") > 0 Then
-                        If Date.Parse(Format(DV_Acc_Source.Item(0).Item("SalRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                        If CDate(DV_Acc_Source.Item(0).Item("SalRet_Date")) < New Date(2017, 7, 1) Then
                             Item_Ledger_Name = "VAT"
                             If DV_Acc_Source.Item(I).Item("salRet_Bill_Type") = 2 Then
                                 Item_Ledger_Name = "CST"
@@ -278,8 +278,8 @@ Partial Public Class Cls_Accounts
                     .Voucher_Tran_Type = Voucher_Tran_Type
                     .Voucher_Tran_No = Prop_Acc_Tran_No
                     .Voucher_RefNo = Voucher_RefNum
-                    .Voucher_Ledger_Code_List = Paym_Ledger
-                    .Voucher_Amt_List = Paym_Amount
+                    .Voucher_Ledger_Code_List = Paym_Ledger & If(Paym_Ledger <> "" And Item_Ledger_Code_List <> "", ",", "") & Item_Ledger_Code_List
+                    .Voucher_Amt_List = Paym_Amount & If(Paym_Amount <> "" And Item_Amt_List <> "", ",", "") & Item_Amt_List
                     .Voucher_Opp_Ledger_Code_Plus = Val(Minus_Ledger_Code)
                     .Voucher_Opp_Ledger_Code_Minus = Val(Current_Leg_Code)
                     .Voucher_DefEntry_Status = Voucher_Entry_Type.Auto_Mode
