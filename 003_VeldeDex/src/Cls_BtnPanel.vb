@@ -77,6 +77,15 @@ Public Class Cls_BtnPanel
         Call Fill_Buttons(Val(Sender.name))
     End Sub
 
+    Private Sub Dispose_Controls(ByVal Host As Control)
+        For i As Integer = Host.Controls.Count - 1 To 0 Step -1
+            Dim Ctl As Control = Host.Controls(i)
+            Dim Fnt As System.Drawing.Font = Ctl.Font
+            Ctl.Dispose()
+            If Fnt IsNot Host.Font Then Fnt.Dispose()
+        Next
+    End Sub
+
     Public Sub Load_Controls() 'Load Pages
         Dim Left As Integer = 5
         Dim Top As Integer = 10
@@ -85,16 +94,21 @@ Public Class Cls_BtnPanel
         Dim _LenC As Integer
         Try
             With Flp_Page
+                Call Dispose_Controls(Flp_Page)
                 .Controls.Clear()
                 ' The page strip is hidden only when Show_PageCount is False and every row
-                ' fits on one page. Nothing here sets it visible again, so later loads keep it
-                ' hidden. The 3px height leaves a thin strip.
+                ' fits on one page. Otherwise it is shown again at its full height. The 3px
+                ' height leaves a thin strip.
                 If Me.Show_PageCount = False And DView.Count <= (Rows_Count * Columns_Count) And .Visible Then
                     .Visible = False
                     .Height = 3
+                ElseIf Not (Me.Show_PageCount = False And DView.Count <= (Rows_Count * Columns_Count)) Then
+                    .Visible = True
+                    .Height = Button_Height + 4
                 End If
             End With
             With Flp_Item
+                Call Dispose_Controls(Flp_Item)
                 .Controls.Clear()
                 ' This must run after the strip is hidden, so the item area grows into the
                 ' freed height.
@@ -143,8 +157,8 @@ Public Class Cls_BtnPanel
             ' columns, the Double division yields Infinity or NaN rather than throwing.
             _LenC = Get_Int_From_Double(Prop_Tmp_Dv.Count / (Rows_Count * Columns_Count), True)
             ' Starting left offset for the page buttons, e.g. 3 pages in a 300px strip gives
-            ' (300 - (120 + 8)) / 2 = 86.
-            _NewLeft = (Flp_Page.ClientSize.Width - ((Button_Height * _LenC) + (2 * (_LenC + 1)))) / 2
+            ' (300 - (120 + 20)) / 2 = 80.
+            _NewLeft = (Flp_Page.ClientSize.Width - ((Button_Height * _LenC) + (Top * (_LenC - 1)))) / 2
 
             For i As Integer = 1 To _LenC
                 Btn_Page = New Cls_Button
@@ -268,6 +282,7 @@ Public Class Cls_BtnPanel
             _From = _IBTNCount * (_CurPage - 1)
             _To = _From + (_IBTNCount - 1)
 
+            Call Dispose_Controls(Flp_Item)
             Flp_Item.Controls.Clear()
             For i As Integer = _From To _To
                 Btn_Cls = New Cls_Button
