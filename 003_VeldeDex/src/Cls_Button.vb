@@ -568,8 +568,9 @@ Public Class Cls_Button
             ' 10.5 and so on. The last size that passed is kept, at most 22.
             Do
                 M_FontSize += 0.5
-                Dim WordSize As System.Drawing.SizeF = drawing.MeasureString(Obj.Text, _
-                                                   New Font(Obj.Font.Name, M_FontSize, Obj.Font.Style))
+                Dim MeasureFont As New Font(Obj.Font.Name, M_FontSize, Obj.Font.Style)
+                Dim WordSize As System.Drawing.SizeF = drawing.MeasureString(Obj.Text, MeasureFont)
+                MeasureFont.Dispose()
 
                 Dim StretchY As Single = Obj.Height / WordSize.Height
                 Dim StretchX As Single = Obj.Width / WordSize.Width
@@ -584,9 +585,13 @@ Public Class Cls_Button
                 ' AvgCharWidht, or the text is taller than the maximum height.
                 If Obj.MaximumSize.Width <> 0 And (M_FontSize > 22 Or MaxCharWidth < WordSize.Width And StretchY <= AvgCharWidht Or
                     MaxWordHeight < WordSize.Height) Then
+                    drawing.Dispose()
+                    img.Dispose()
                     Exit Sub
                 Else
+                    Dim OldFont As Font = Obj.Font
                     Obj.Font = New Font(Obj.Font.FontFamily, M_FontSize, Obj.Font.Style)
+                    OldFont.Dispose()
                 End If
             Loop
 
@@ -630,7 +635,7 @@ Public Class Cls_Button
                 ' resting look.
                 If Me.BorderStyle = BorderStyle.FixedSingle Then
                     Sw = BorderStyle.None
-                    T = Me.BackColour_2
+                    T = If(Prop_IsGradient, Me.BackColour_2, Me.BackColour_1)
                     M = Me.BackColour_1
                     Raise = True
                 Else
