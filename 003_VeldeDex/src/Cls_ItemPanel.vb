@@ -25,7 +25,7 @@ Public Class Cls_ItemPanel
             Prop_IsSumbitted = Value
             ' Obj_Click restores Prop_Forecolour when a row is deselected, so this dark red stays
             ' after deselection.
-            Prop_Forecolour = Color.FromArgb(125, 0, 0)
+            Prop_Forecolour = If(Value, Color.FromArgb(125, 0, 0), MyTheme.UserColourTextForeColor)
             MyBase.ForeColor = Prop_Forecolour
             lblStatus.ForeColor = Prop_Forecolour
         End Set
