@@ -236,7 +236,7 @@ Public Class Cls_KeyPad : Inherits System.Windows.Forms.FlowLayoutPanel
             Me.Controls.Add(_Button(Keys.P, "p", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.OemOpenBrackets, "[", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.OemCloseBrackets, "]", _Height, _width)) : Btn_Key.On_CreateControl()
-            Me.Controls.Add(_Button(Keys.OemBackslash, "\", _Height, _width)) : Btn_Key.On_CreateControl()
+            Me.Controls.Add(_Button(Keys.OemPipe, "\", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.Delete, "Delete", _Height, _width * 1.6 / 2)) : Btn_Key.On_CreateControl()
 
             Me.Controls.Add(_Button(Keys.CapsLock, "CapsLock", _Height, _width * 1.8)) : Btn_Key.On_CreateControl()
@@ -263,7 +263,7 @@ Public Class Cls_KeyPad : Inherits System.Windows.Forms.FlowLayoutPanel
             Me.Controls.Add(_Button(Keys.N, "n", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.M, "m", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.Oemcomma, ",", _Height, _width)) : Btn_Key.On_CreateControl()
-            Me.Controls.Add(_Button(Keys.Decimal, ".", _Height, _width)) : Btn_Key.On_CreateControl()
+            Me.Controls.Add(_Button(Keys.OemPeriod, ".", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.OemQuestion, "/", _Height, _width)) : Btn_Key.On_CreateControl()
             Me.Controls.Add(_Button(Keys.RShiftKey, "Shift", _Height, _width * 2.5 + _MarginSpace * 3)) : Btn_Key.On_CreateControl()
 
@@ -390,10 +390,10 @@ Public Class Cls_KeyPad : Inherits System.Windows.Forms.FlowLayoutPanel
                     ' than by Data.
                     RaiseEvent Keypad_Text(sender.name, "")
                 Else
-                    ' Text is upper-cased only when a shift is latched on screen and no physical
-                    ' shift is held. Otherwise it is lower-cased. Labels with no case, such as
+                    ' Text is upper-cased only when the letter labels show upper case and no
+                    ' physical shift is held. Otherwise it is lower-cased. Labels with no case, such as
                     ' "!", pass through unchanged.
-                    If Not _IsLShiftKeyboardOn And Not _IsRShiftKeyboardOn And (_IsLShiftOn Or _IsRShiftOn) Then
+                    If Not _IsLShiftKeyboardOn And Not _IsRShiftKeyboardOn And _IsCapsOn Then
                         RaiseEvent Keypad_Text(sender.name, sender.label_text.ToString.ToUpper)
                     Else
                         RaiseEvent Keypad_Text(sender.name, sender.label_text.ToString.ToLower)
@@ -405,6 +405,10 @@ Public Class Cls_KeyPad : Inherits System.Windows.Forms.FlowLayoutPanel
             AddHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
 
         Catch ex As Exception
+            RemoveHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
+            RemoveHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
+            AddHandler Cls_KeyboardHook.KeyDown, AddressOf kbHook_KeyDown
+            AddHandler Cls_KeyboardHook.KeyUp, AddressOf kbHook_Keyup
             ShowErrorMsg(ex.Message, Me.Name & " - Obj_Button_Selected")
         End Try
     End Sub
@@ -534,11 +538,11 @@ Public Class Cls_KeyPad : Inherits System.Windows.Forms.FlowLayoutPanel
                 DirectCast(Me.Controls.Item(Keys.Oemplus.ToString), Cls_Button).Label_Text = "+"
                 DirectCast(Me.Controls.Item(Keys.OemOpenBrackets.ToString), Cls_Button).Label_Text = "{"
                 DirectCast(Me.Controls.Item(Keys.OemCloseBrackets.ToString), Cls_Button).Label_Text = "}"
-                DirectCast(Me.Controls.Item(Keys.OemBackslash.ToString), Cls_Button).Label_Text = "|"
+                DirectCast(Me.Controls.Item(Keys.OemPipe.ToString), Cls_Button).Label_Text = "|"
                 DirectCast(Me.Controls.Item(Keys.OemSemicolon.ToString), Cls_Button).Label_Text = ":"
                 DirectCast(Me.Controls.Item(Keys.OemQuotes.ToString), Cls_Button).Label_Text = """" 'DoubleQuote "
                 DirectCast(Me.Controls.Item(Keys.Oemcomma.ToString), Cls_Button).Label_Text = "<"
-                DirectCast(Me.Controls.Item(Keys.Decimal.ToString), Cls_Button).Label_Text = ">"
+                DirectCast(Me.Controls.Item(Keys.OemPeriod.ToString), Cls_Button).Label_Text = ">"
                 DirectCast(Me.Controls.Item(Keys.OemQuestion.ToString), Cls_Button).Label_Text = "?"
             Else
                 DirectCast(Me.Controls.Item(Keys.Oemtilde.ToString), Cls_Button).Label_Text = "`"
@@ -556,11 +560,11 @@ Public Class Cls_KeyPad : Inherits System.Windows.Forms.FlowLayoutPanel
                 DirectCast(Me.Controls.Item(Keys.Oemplus.ToString), Cls_Button).Label_Text = "="
                 DirectCast(Me.Controls.Item(Keys.OemOpenBrackets.ToString), Cls_Button).Label_Text = "["
                 DirectCast(Me.Controls.Item(Keys.OemCloseBrackets.ToString), Cls_Button).Label_Text = "]"
-                DirectCast(Me.Controls.Item(Keys.OemBackslash.ToString), Cls_Button).Label_Text = "\"
+                DirectCast(Me.Controls.Item(Keys.OemPipe.ToString), Cls_Button).Label_Text = "\"
                 DirectCast(Me.Controls.Item(Keys.OemSemicolon.ToString), Cls_Button).Label_Text = ";"
                 DirectCast(Me.Controls.Item(Keys.OemQuotes.ToString), Cls_Button).Label_Text = "'"
                 DirectCast(Me.Controls.Item(Keys.Oemcomma.ToString), Cls_Button).Label_Text = ","
-                DirectCast(Me.Controls.Item(Keys.Decimal.ToString), Cls_Button).Label_Text = "."
+                DirectCast(Me.Controls.Item(Keys.OemPeriod.ToString), Cls_Button).Label_Text = "."
                 DirectCast(Me.Controls.Item(Keys.OemQuestion.ToString), Cls_Button).Label_Text = "/"
             End If
         Catch ex As Exception
