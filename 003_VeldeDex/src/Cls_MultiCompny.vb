@@ -52,11 +52,11 @@ Public Class Cls_MultiCompny : Inherits Form
         End Get
         Set(ByVal value As Long)
             MyBase.Width = value
-            Pan_Top.Width = value
-            ' The fill and bottom panels are one pixel narrower than the form. Pan_Fill must be
+            Pan_Top.Width = Me.ClientSize.Width
+            ' The fill and bottom panels are one pixel narrower than the form's client area. Pan_Fill must be
             ' sized first, because the list takes the fill panel's client width.
-            Pan_Fill.Width = value - 1
-            Pan_Bot.Width = value - 1
+            Pan_Fill.Width = Me.ClientSize.Width - 1
+            Pan_Bot.Width = Me.ClientSize.Width - 1
             Pan_Lov.Width = Pan_Fill.ClientSize.Width
             With Lov_Comp
                 .Width = Pan_Lov.Width
@@ -73,10 +73,10 @@ Public Class Cls_MultiCompny : Inherits Form
         Set(ByVal value As Long)
             MyBase.Height = value
             ' The bottom panel is placed first because the fill panel's height runs down to its
-            ' top. For example, with Height 400: Pan_Bot.Top is 360, and Pan_Fill runs from 30 to
+            ' top. For example, with a client height of 400: Pan_Bot.Top is 360, and Pan_Fill runs from 30 to
             ' 360, so it is 330 high.
             With Pan_Bot
-                .Top = value - .Height
+                .Top = Me.ClientSize.Height - .Height
             End With
             With Pan_Fill
                 .Top = Pan_Top.Top + Pan_Top.Height
@@ -207,8 +207,10 @@ Public Class Cls_MultiCompny : Inherits Form
             Wrd = String.Join(Spacing, Array.ConvertAll(Wrd.ToCharArray, Function(c) c.ToString))
             ' The black copy is drawn one pixel right and down of the white one, giving a drop
             ' shadow.
-            e.Graphics.DrawString(Wrd, New System.Drawing.Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.Black), 10, 5, Sf)
-            e.Graphics.DrawString(Wrd, New System.Drawing.Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.White), 9, 4, Sf)
+            Using Fnt As New System.Drawing.Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), BrBlack As New SolidBrush(Color.Black), BrWhite As New SolidBrush(Color.White)
+                e.Graphics.DrawString(Wrd, Fnt, BrBlack, 10, 5, Sf)
+                e.Graphics.DrawString(Wrd, Fnt, BrWhite, 9, 4, Sf)
+            End Using
         End Using
     End Sub
     Private Sub Lov_Selected(ByVal sender As Object, ByVal e As System.EventArgs)
