@@ -296,6 +296,7 @@ Partial Public Class Cls_Offers
             Return Offer_List_Code
         Finally
             Dv_Promotions.Dispose()
+            BC_Cls_Lov.Dispose()
         End Try
     End Function
 
@@ -392,6 +393,7 @@ Partial Public Class Cls_Offers
             Return Offer_List_Code
         Finally
             Dv_Promotions.Dispose()
+            BC_Cls_Lov.Dispose()
         End Try
     End Function
 End Class
