@@ -89,6 +89,7 @@ Partial Public Class Cls_Offers
                 Dim All_Qty As Double = 0
 
                 Dim Pro_Max_Qty As Double = 0
+                Dim Pro_Max_Set As Boolean = False
                 Dim Offer_Type As String
 
                 For Current_View_Row = 0 To View_Confirmation_Offer_List.Count - 1
@@ -96,7 +97,7 @@ Partial Public Class Cls_Offers
                     Offer_Type = View_Confirmation_Offer_List.Item(Current_View_Row)("Offer_Type").ToString.ToUpper
 
                     ' Pro_Max_Qty keeps the lowest count across the offer types this row names,
-                    ' and 0 counts as unset, so the first result always replaces it. For example,
+                    ' and the first result always replaces it, even when it is 0. For example,
                     ' BILL giving 3 and then GROUP giving 2 leaves 2. Contains is used, so a type
                     ' naming several keywords runs several count queries. "ALL" also matches any
                     ' type text that contains those letters.
@@ -108,7 +109,7 @@ Partial Public Class Cls_Offers
                         ' Item(0) assumes the count query returns a row. An empty result raises an
                         ' error, which ends in the Catch and stops all remaining offers.
                         Bill_Qty = Get_Int_From_Double(Val(View_Apply_Offers.Item(0).Item(0) & ""), False)
-                        If Bill_Qty < Pro_Max_Qty Or Pro_Max_Qty = 0 Then Pro_Max_Qty = Bill_Qty
+                        If Bill_Qty < Pro_Max_Qty Or Not Pro_Max_Set Then Pro_Max_Qty = Bill_Qty : Pro_Max_Set = True
                     End If
 
                     If Offer_Type.Contains("ALL") Then
@@ -117,7 +118,7 @@ Partial Public Class Cls_Offers
                         Con.Fill_DataSet(SqlQry, "Apply_Offers_Qury")
                         View_Apply_Offers = New DataView(Con_DataSet.Tables("Apply_Offers_Qury"), "", "", DataViewRowState.CurrentRows)
                         Bill_Qty = Get_Int_From_Double(Val(View_Apply_Offers.Item(0).Item(0) & ""), False)
-                        If Bill_Qty < Pro_Max_Qty Or Pro_Max_Qty = 0 Then Pro_Max_Qty = Bill_Qty
+                        If Bill_Qty < Pro_Max_Qty Or Not Pro_Max_Set Then Pro_Max_Qty = Bill_Qty : Pro_Max_Set = True
                     End If
 
                     If Offer_Type.Contains("THIS OR THAT") Then
@@ -126,7 +127,7 @@ Partial Public Class Cls_Offers
                         Con.Fill_DataSet(SqlQry, "Apply_Offers_Qury")
                         View_Apply_Offers = New DataView(Con_DataSet.Tables("Apply_Offers_Qury"), "", "", DataViewRowState.CurrentRows)
                         Bill_Qty = Get_Int_From_Double(Val(View_Apply_Offers.Item(0).Item(0) & ""), False)
-                        If Bill_Qty < Pro_Max_Qty Or Pro_Max_Qty = 0 Then Pro_Max_Qty = Bill_Qty
+                        If Bill_Qty < Pro_Max_Qty Or Not Pro_Max_Set Then Pro_Max_Qty = Bill_Qty : Pro_Max_Set = True
                     End If
 
                     If Offer_Type.Contains("GROUP") Then
@@ -135,7 +136,7 @@ Partial Public Class Cls_Offers
                         Con.Fill_DataSet(SqlQry, "Apply_Offers_Qury")
                         View_Apply_Offers = New DataView(Con_DataSet.Tables("Apply_Offers_Qury"), "", "", DataViewRowState.CurrentRows)
                         Bill_Qty = Get_Int_From_Double(Val(View_Apply_Offers.Item(0).Item(0) & ""), False)
-                        If Bill_Qty < Pro_Max_Qty Or Pro_Max_Qty = 0 Then Pro_Max_Qty = Bill_Qty
+                        If Bill_Qty < Pro_Max_Qty Or Not Pro_Max_Set Then Pro_Max_Qty = Bill_Qty : Pro_Max_Set = True
                     End If
 
                     If Offer_Type.Contains("CATEGORY") Then
@@ -144,7 +145,7 @@ Partial Public Class Cls_Offers
                         Con.Fill_DataSet(SqlQry, "Apply_Offers_Qury")
                         View_Apply_Offers = New DataView(Con_DataSet.Tables("Apply_Offers_Qury"), "", "", DataViewRowState.CurrentRows)
                         Bill_Qty = Get_Int_From_Double(Val(View_Apply_Offers.Item(0).Item(0) & ""), False)
-                        If Bill_Qty < Pro_Max_Qty Or Pro_Max_Qty = 0 Then Pro_Max_Qty = Bill_Qty
+                        If Bill_Qty < Pro_Max_Qty Or Not Pro_Max_Set Then Pro_Max_Qty = Bill_Qty : Pro_Max_Set = True
                     End If
 
                     If Offer_Type.Contains("VARIANT") Then
@@ -153,7 +154,7 @@ Partial Public Class Cls_Offers
                         Con.Fill_DataSet(SqlQry, "Apply_Offers_Qury")
                         View_Apply_Offers = New DataView(Con_DataSet.Tables("Apply_Offers_Qury"), "", "", DataViewRowState.CurrentRows)
                         Bill_Qty = Get_Int_From_Double(Val(View_Apply_Offers.Item(0).Item(0) & ""), False)
-                        If Bill_Qty < Pro_Max_Qty Or Pro_Max_Qty = 0 Then Pro_Max_Qty = Bill_Qty
+                        If Bill_Qty < Pro_Max_Qty Or Not Pro_Max_Set Then Pro_Max_Qty = Bill_Qty : Pro_Max_Set = True
                     End If
 
                     If Bill_Qty <> 0 And Bill_Qty < Pro_Max_Qty Then
@@ -182,11 +183,10 @@ Partial Public Class Cls_Offers
                 Con.Fill_DataSet(SqlQry, "Apply_Offers_Qury")
                 View_Apply_Offers_Direct = New DataView(Con_DataSet.Tables("Apply_Offers_Qury"), "", "", DataViewRowState.CurrentRows)
 
-                ' No issue rows ends the whole call. Later offers in the list are not processed,
-                ' the missed lists are not loaded, and Finally still disposes the views.
+                ' No issue rows skips this offer. Later offers in the list are still processed.
                 If View_Apply_Offers_Direct.Count = 0 Then
                     Prop_Offer_Applied = False
-                    Exit Sub
+                    Continue For
                 End If
 
                 For Current_View_Row2 = 0 To View_Apply_Offers_Direct.Count - 1
@@ -503,8 +503,11 @@ Partial Public Class Cls_Offers
                                 DR_Offer_Value = Pro_Max_Qty * (Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("offerqty") & "") * Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_value") & ""))
                             Else
                                 ' Uses All_Qty, the summed volume, and passes it as the quantity.
-                                ' All_Qty is only set in the branches above. Otherwise it keeps
-                                ' the value from an earlier issue row of the same offer, or 0.
+                                ' All_Qty is summed here from the matched bill lines of this row.
+                                All_Qty = 0
+                                For Count = 0 To View_Apply_Offers.Count - 1
+                                    All_Qty += Val(View_Apply_Offers.Item(Count)("Tran_Proc_Vol") & "")
+                                Next
                                 DR_Offer_Value = Pro_Max_Qty * (All_Qty * Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_value") & ""))
                             End If
                             Apply_Offers_Action(Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_Code") & ""), View_Apply_Offers, Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_type") & ""), Current_Row, DR_Offer_Value, Val(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_extra_condition") & ""), All_Qty, Pro_Max_Qty, Trim(View_Apply_Offers_Direct.Item(Current_View_Row2)("Off_Iss_offer_satisfied") & ""))
