@@ -88,8 +88,8 @@ Partial Public Class Cls_Offers
                             OfferAmt = Promotion_Value
 
                         ElseIf OfferType = Cls_Offer_Type.m_Amt_Perc_Off Then
-                            RaiseEvent Offer_Apply(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1, OfferType, Val(Promotion_Value), 0)
-                            OfferAmt = Promotion_Value
+                            RaiseEvent Offer_Apply(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1, OfferType, Val((Promotion_Offer_Qty / OfferQtyBy1) * Promotion_Value), 0)
+                            OfferAmt = (Promotion_Offer_Qty / OfferQtyBy1) * Promotion_Value
 
                         ElseIf OfferType = Cls_Offer_Type.m_Rate_Edit Then
                             RaiseEvent Offer_Apply(Val(Tmp_Dv.Item(i)("Tran_Proc_Sno") & "") - 1, OfferType, Val(Promotion_Offer_Qty), 0)
