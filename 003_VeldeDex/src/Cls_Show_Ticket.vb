@@ -178,6 +178,11 @@ Public Class Cls_Show_Ticket
                 .ForeColour = MyTheme.UserColourTextBackColor
                 .Font = New Font("Verdana", 16, FontStyle.Regular)
                 .Label_Text = "Merge Ticket"
+                If Prop_Show_Ticket_Type = Show_Ticket_Type.Show_Preview Then
+                    .Label_Text = "Reprint Multiple Bills"
+                ElseIf Prop_Show_Ticket_Type = Show_Ticket_Type.Show_Bills Then
+                    .Label_Text = "Edit Bill"
+                End If
                 .IsGradient = True
                 .Enabled = False
                 AddHandler .Button_Selected, AddressOf Obj_Button_Selected
@@ -407,7 +412,12 @@ Public Class Cls_Show_Ticket
             ElseIf Prop_Order_Type = 2 Or Prop_Order_Type = 3 Then
                 Top_Lbl_Table.Text = Prop_Table_Dv(0).Item("Bill_Cust_Name") & ""
             End If
+            Dim Old_Rows(Pan_Fill.Controls.Count - 1) As Control
+            Pan_Fill.Controls.CopyTo(Old_Rows, 0)
             Pan_Fill.Controls.Clear()
+            For Each Old_Row As Control In Old_Rows
+                Dispose_Row(Old_Row)
+            Next
             For Row As Integer = 0 To Dv_Ticket_Head.Count - 1
                 ' The header total is the sum of Bill_Net_Amt over every listed bill.
                 Total += Val(Dv_Ticket_Head.Item(Row).Item("Bill_Net_Amt"))
@@ -434,11 +444,27 @@ Public Class Cls_Show_Ticket
             ShowErrorMsg(ex.Message, Me.Name & " - Show_Ticket_Details")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Disposes one row taken off the list, its children with it, and the fonts its children were
+    ''' given (those not taken over from the row).
+    ''' </summary>
+    Private Sub Dispose_Row(ByVal Row As Control)
+        Dim Row_Fonts As New List(Of Font)
+        For Each Item As Control In Row.Controls
+            If Item.Font IsNot Row.Font Then Row_Fonts.Add(Item.Font)
+        Next
+        Row.Dispose()
+        For Each Item_Font As Font In Row_Fonts
+            Item_Font.Dispose()
+        Next
+    End Sub
     ''' <summary>
     ''' Turns "#12$#15$" into "12,15": markers removed, "$" becomes a comma, and the trailing comma
     ''' is dropped. Bill_Nos must hold at least one entry, or the length passed to Mid is -1.
     ''' </summary>
     Private Sub MergeTicket()
+        Dim Bill_Nos As String = Me.Bill_Nos
         Bill_Nos = Replace(Bill_Nos, "#", "")
         Bill_Nos = Replace(Bill_Nos, "$", ",")
         Bill_Nos = Mid(Bill_Nos, 1, Len(Bill_Nos) - 1)
