@@ -899,7 +899,7 @@ Public Class Cls_Tender
                     If Prop_Hide_Tender_List <> "" Then
                         ' The list is matched as comma-separated values, so it must hold plain
                         ' numbers without spaces.
-                        If InStr(1, "," & Prop_Hide_Tender_List & ",", "," & tender_Dv.Item(i).Item("TenderType") & ",") <> 0 Then
+                        If InStr(1, "," & Prop_Hide_Tender_List & ",", "," & tender_Dv.Item(i).Item("Tid_Pk") & ",") <> 0 Then
                             .Rows(i).Visible = False
                         End If
                     End If
@@ -950,9 +950,10 @@ Public Class Cls_Tender
                     End If
                     grid_height = grid_height + .Rows(i).Height
                 Next
-                ' Needs at least one tender row. With none, the exception is reported and the
-                ' filter below is not set.
-                .CurrentCell = .Item(0, 0)
+                ' The first visible tender row becomes current, since a hidden row cannot be
+                ' current.
+                Dim First_Row As Integer = .Rows.GetFirstRow(DataGridViewElementStates.Visible)
+                If First_Row >= 0 Then .CurrentCell = .Item(0, First_Row)
                 ' Padding rows have no TenderType, which is what ends the scan in Set_TenderData.
                 If .RowCount < 20 Then .RowCount = 20
                 .Height = grid_height
@@ -1414,9 +1415,11 @@ Public Class Cls_Tender
                 Set_Balance_Colour(False)
             End If
             With DgvTender
-                .Item(33, .CurrentRow.Index).Value = 0
-                ' Column 33 of the current tender row carries the change due. It is set only in
-                ' Return state with a non-zero balance; every other call resets it to 0.
+                For i = 0 To .RowCount - 1
+                    If Val(.Item(33, i).Value) <> 0 Then .Item(33, i).Value = 0
+                Next
+                ' Column 33 of the current tender row carries the change due, every other row's is
+                ' cleared above. It is set only in Return state with a non-zero balance.
                 If UCase(Mid(Lbl_Balance.Text, 1, 4)) = "RETU" And Val(Txt_Balance.Text) <> 0 Then .Item(33, .CurrentRow.Index).Value = Val(Txt_Balance.Text)
             End With
             ' Must follow the balance update so that the serialised result carries the new column
