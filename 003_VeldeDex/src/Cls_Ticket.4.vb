@@ -63,7 +63,7 @@ Partial Public Class Cls_Ticket
             With Status_lbl_FirstOrder
                 .Parent = Pan_Lbl
                 .Name = "Status_lbl_FirstOrder"
-                .AutoSize = True
+                .AutoSize = False
                 .Left = 0
                 .Top = 0
                 .Height = .Parent.ClientSize.Height
