@@ -70,7 +70,7 @@ Partial Public Class Cls_Ticket
                     Dim Txt_BatchNo As Control = Obj_Pan_Item.Controls("BatchNo")
                     ' Tag holds the offer name appended last time, so it can be stripped
                     ' before the new one is added.
-                    Txt_BatchNo.Text = Replace(Txt_BatchNo.Text, ", " & Txt_BatchNo.Tag, "")
+                    If Trim(Txt_BatchNo.Tag & "") <> "" Then Txt_BatchNo.Text = Replace(Txt_BatchNo.Text, ", " & Txt_BatchNo.Tag, "")
                     Txt_BatchNo.ForeColor = Obj_Pan_Item.Get_Forecolour
 
                     If Trim(Value) <> "" Then
