@@ -95,7 +95,7 @@ Partial Public Class Cls_Ticket
             ErrStr = Check_Stock_Exist(Prop_From_Tran_Type, Bp_Item, ActionType, Prop_Voucher_Code, Val(Prop_Bill_No), ErrMsg, 0, False)
             If ErrStr <> "" Then
                 Bp_Confirm(ErrStr, "Stock Mismatch", MessageBoxIcon.Warning)
-                UpdateData_Sales = False
+                UpdateData_Sales = ErrStr
                 Exit Try
             Else
                 Set_Stock_Update_Batch_Detail(ActionType, Prop_Voucher_Code, Val(Prop_Bill_No), ErrMsg)
@@ -156,8 +156,8 @@ Partial Public Class Cls_Ticket
                             If PaymTypeDue > 0 Then DueRecpt_Seq_Ref_No = Get_RefNum("DUERecpt_Seq Transaction", True)
                         End If
                     End If
-                    Bill_Book_Code = GetSeqNo(Con, "Tran_Sales_Head", "", "Bill_Comp", "", "Ctr_Code", "Bill_Ref_No", "Bill_Date", Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, Prop_InvoiceTypeCode, Till_Name, DtpBillDt.Value, "", "", S)
                 End If
+                Bill_Book_Code = GetSeqNo(Con, "Tran_Sales_Head", "", "Bill_Comp", "", "Ctr_Code", "Bill_Ref_No", "Bill_Date", Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, Prop_InvoiceTypeCode, Till_Name, DtpBillDt.Value, "", "", S)
                 ' A zero book code means no master settings for this voucher, and the whole save
                 ' aborts.
                 If Bill_Book_Code = 0 Then
