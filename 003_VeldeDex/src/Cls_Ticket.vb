@@ -497,6 +497,7 @@ Partial Public Class Cls_Ticket
         Ticket_Dis_Perc = 0
         Ticket_SrvTax_Perc = 0
         Ticket_SrvChrg_Perc = 0
+        Ticket_Redeem_Dis = 0
         Ticket_Note = ""
         Ticket_Unlock_Reason = ""
         Split_Count = 0
