@@ -460,7 +460,7 @@ Public Class Cls_Tran_SalesEstimate
             ' Each number passes through Val, so only a numeric literal reaches the statement.
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)                                  'SalEst_Ref_No
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"                                 'SalEst_Date
+            Sql_FullQuery += ", '" & Prop_Head_Date.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"   'SalEst_Date
             Sql_FullQuery += ", " & Val(Prop_Head_Cust_Code)                              'SalEst_Cust_Code
             Sql_FullQuery += ", " & Val(Prop_Head_Net_Amt)                                'SalEst_Net_Amt
             Sql_FullQuery += ", " & Val(Prop_Head_Basic_Amt)                              'SalEst_Basic_Amt
