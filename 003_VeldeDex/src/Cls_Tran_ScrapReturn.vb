@@ -688,7 +688,7 @@ Public Class Cls_Tran_ScrapReturn
             Sql_FullQuery &= ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery &= ", " & Val(Prop_Head_BookType)
             Sql_FullQuery &= ", " & Val(Prop_Head_BillType)
-            Sql_FullQuery &= ", '" & Prop_Head_Date & "'"
+            Sql_FullQuery &= ", '" & Prop_Head_Date.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Sql_FullQuery &= ", " & Val(Prop_Head_Cust_Code)
             Sql_FullQuery &= ", " & Val(Prop_Head_Net_Amt)
             Sql_FullQuery &= ", " & Val(Prop_Head_Basic_Amt)
