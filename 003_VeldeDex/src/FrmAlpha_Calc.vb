@@ -606,8 +606,8 @@ Public Class FrmAlpha_Calc
                         Call Create_New_Row(Dgv_Total)
                     End If
                     Denomination = Format(Val(Dv_tmp(I).Item("Denom_Amt") & ""), "#0")
-                    If Val(Denomination) < 1 Then
-                        Denomination = Format(Val(Denomination), Format_AmtWithPaise)
+                    If Val(Dv_tmp(I).Item("Denom_Amt") & "") < 1 Then
+                        Denomination = Format(Val(Dv_tmp(I).Item("Denom_Amt") & ""), Format_AmtWithPaise)
                     End If
                     .Item("Sno", I).Value = I + 1
                     .Item("Denom", I).Value = Denomination
@@ -636,7 +636,7 @@ Public Class FrmAlpha_Calc
                     ' Format_AmtWithPaise.
                     If Val(.Item("Sno", I).Value) > 0 And Trim(.Item("Denom", I).Value) <> "" Then
                         If (Convert_Aplha_Numeric(Cfg_Ten_Digit_Word, .Item("Denom", I).Value) <> "") Then
-
+                            .Rows(I).DefaultCellStyle.BackColor = Color.Empty
                             .Item("Amount", I).Value = _
                             Format(Val(Convert_Aplha_Numeric(Cfg_Ten_Digit_Word, .Item("Denom", I).Value)) * Val(.Item("Count", I).Value), Format_AmtWithPaise)
                             ' The running total is parsed back from the label on every step. That
@@ -1044,7 +1044,7 @@ Public Class FrmAlpha_Calc
 
                 End If
             Next
-            If DialogResult = (Bp_Confirm("Data Exported To path " & TxtExport.Text & "\Export ", "But_Export_Click", MessageBoxIcon.Information) = MsgBoxResult.Ok) Then
+            If Bp_Confirm("Data Exported To path " & TxtExport.Text & "\Export ", "But_Export_Click", MessageBoxIcon.Information) = MsgBoxResult.Yes Then
                 Me.Close()
                 Me.Dispose()
             End If
@@ -1057,6 +1057,7 @@ Public Class FrmAlpha_Calc
     Private Sub But_Import_Click()
         Try
             Dim dv_export As New DataView
+            Dim Import_Failed As Boolean = False
             For Each Chk_Box As CheckBox In GrpMenus.Controls
                 If Chk_Box.CheckState = CheckState.Checked Then
 
@@ -1079,6 +1080,7 @@ Public Class FrmAlpha_Calc
                             Reader_Settings.XmlResolver = Nothing
                             Reader_Settings.CloseInput = True
                             Using Xml_Reader As System.Xml.XmlReader = System.Xml.XmlReader.Create(fs, Reader_Settings)
+                                ds.Clear()
                                 ds.ReadXml(Xml_Reader)
                             End Using
                             ' The file must hold a table named as the Tag. Files written by
@@ -1089,6 +1091,7 @@ Public Class FrmAlpha_Calc
                         Catch ex As Exception
                             ' A bad file is reported, and the loop goes on to the next ticked box.
                             MsgBox(ex.Message)
+                            Import_Failed = True
                         End Try
                     Else
                         Bp_Confirm("Please Choose The Correct Path", "But_Import_click", MessageBoxIcon.Warning)
@@ -1097,6 +1100,7 @@ Public Class FrmAlpha_Calc
                 End If
             Next
 
+            If Import_Failed Then Exit Sub
             Bp_Confirm("Data Imported Sucessfully", "But_Import_click", MessageBoxIcon.Information)
             Me.Close()
             Me.Dispose()
@@ -1116,7 +1120,7 @@ Public Class FrmAlpha_Calc
             Dim Dt As New DataTable
 
             Dt = Con.Con_DataSet.Tables(tablename)
-            Dt.WriteXmlSchema(tablename & ".Xml")
+            Dt.WriteXmlSchema(Dtpath)
 
             ' The schema goes into the same file, so ReadXml on import rebuilds the table with its
             ' name and column types.
@@ -1125,6 +1129,7 @@ Public Class FrmAlpha_Calc
 
         Catch ex As Exception
             ShowMsg("", "create_xml", ex.Message, MsgBoxStyle.Critical)
+            Throw
         End Try
     End Sub
 
@@ -1174,6 +1179,7 @@ Public Class FrmAlpha_Calc
             ShowMsg("", "Insert_Records_From_Xml", ex.Message, MsgBoxStyle.Critical)
             Con.RollBack()
             Con.Close()
+            Throw
         End Try
     End Sub
 
@@ -1240,6 +1246,7 @@ Public Class FrmAlpha_Calc
 
         Catch ex As Exception
             ShowMsg("", "Fill_Config_Files", ex.Message, MsgBoxStyle.Critical)
+            Throw
         End Try
     End Sub
 
