@@ -20,6 +20,7 @@ Public Class FrmItemCatalouge
     Dim Prop_Target_SubDir As String
     Dim Prop_Target_FileName As String
     Dim Prop_Img_upload_mandatory As Boolean
+    Dim bLoading_Images As Boolean
 
 
     Public Property Image_Head_Title() As String
@@ -340,6 +341,7 @@ Public Class FrmItemCatalouge
             sTarget_Image = Prop_Target_Dir & "\" & Prop_Target_SubDir
 
             If IO.Directory.Exists(sTarget_Image) Then
+                bLoading_Images = True
                 Dim di As New IO.DirectoryInfo(sTarget_Image)
                 Dim diar2 As IO.FileInfo() = di.GetFiles("*.jpg")
 
@@ -371,10 +373,10 @@ Public Class FrmItemCatalouge
                             .Width = pviously.width
                         End If
                         .SizeMode = PictureBoxSizeMode.StretchImage
-                        .ImageLocation = sTarget_Image & "\" & dra.ToString
-                        ' Tag keeps the source path. update_data reads the pixels from Image, not
-                        ' from this path.
-                        .Tag = sTarget_Image & "\" & dra.ToString
+                        .ImageLocation = sTarget_Image & "\" & dra.Name
+                        ' Tag keeps the source path. update_data reads the pixels from Image, and
+                        ' from this path only while the file is not read yet.
+                        .Tag = sTarget_Image & "\" & dra.Name
                         .BorderStyle = BorderStyle.FixedSingle
                         AddHandler ppictb1.Click, AddressOf PictureBox_Click
                         ' Lets each thumbnail paint as it is added, so a large folder is not blank
@@ -387,6 +389,8 @@ Public Class FrmItemCatalouge
             End If
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Load_Images", ex, "", MsgBoxStyle.Critical)
+        Finally
+            bLoading_Images = False
         End Try
     End Sub
 
@@ -400,13 +404,13 @@ Public Class FrmItemCatalouge
             Dim sTarget_Image As String
 
             sTarget_Image = Prop_Target_Dir & "\" & Prop_Target_SubDir
-            Dim ofilename As New OpenFileDialog
+            Using ofilename As New OpenFileDialog
             With ofilename
                 .Filter = "Images (*.BMP;*.JPG;*.GIF,*.PNG,*.TIFF)|*.BMP;*.JPG;*.GIF;*.PNG;*.TIFF"
                 .Multiselect = True
+                .Title = "Select a Image File"
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
 
-                    .Title = "Select a Image File"
                     Dim str As String
                     For Each str In .FileNames
                         Dim ppictb1 As New PictureBox
@@ -440,6 +444,7 @@ Public Class FrmItemCatalouge
 
                 End If
             End With
+            End Using
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Frm_Upload_Newimages", ex, "", MsgBoxStyle.Critical)
         End Try
@@ -455,6 +460,21 @@ Public Class FrmItemCatalouge
         Try
             Dim sTarget_Image As String
             sTarget_Image = Prop_Target_Dir & "\" & Prop_Target_SubDir
+
+            If bLoading_Images Then Exit Sub
+            For Each cchk As Control In pnlimages.Controls
+                If TypeOf cchk Is PictureBox Then
+                    Dim pchk As PictureBox = DirectCast(cchk, PictureBox)
+                    ' A box whose file is not read yet (not painted, still loading or failed) reads
+                    ' it from its Tag path now, through a file stream as the save below. A file that
+                    ' cannot be read stops the update before the folder is emptied.
+                    If pchk.Image Is Nothing OrElse pchk.Image Is pchk.InitialImage OrElse pchk.Image Is pchk.ErrorImage Then
+                        Using Fs As New IO.FileStream(pchk.Tag, IO.FileMode.Open, IO.FileAccess.Read), Img As Image = Image.FromStream(Fs)
+                            pchk.Image = New Bitmap(Img)
+                        End Using
+                    End If
+                End If
+            Next
 
             If IO.Directory.Exists(sTarget_Image) Then
                 My.Computer.FileSystem.DeleteDirectory(sTarget_Image, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
@@ -475,8 +495,8 @@ Public Class FrmItemCatalouge
                     stag = ctrl.Tag
                     Dim ppicb As PictureBox = DirectCast(ctrl, PictureBox)
                     With ppicb
-                        ' Each box must hold a loaded Image. If one does not, the error goes to
-                        ' the catch, and any files after it are not written.
+                        ' Each box holds a loaded Image, as read before the folder was
+                        ' emptied.
                         ' Written through a file stream, whose path the program's file system maps (GDI+ takes a path as it is).
                         Using Jpg As New IO.FileStream(sTarget_Image & "\" & Prop_Target_FileName & "_" & i & ".jpg", IO.FileMode.Create)
                             .Image.Save(Jpg, System.Drawing.Imaging.ImageFormat.Jpeg)
@@ -514,9 +534,11 @@ Public Class FrmItemCatalouge
 
     Private Sub Resize_Image(ByVal Sender As Object, ByVal ZoomFactor As Double)
         Try
-            ' If ZoomImage returns Nothing, the next line throws and the error is reported by the
-            ' catch below.
+            ' If ZoomImage returns Nothing, reading its size below throws and the error is
+            ' reported by the catch below.
+            Dim oldImage As System.Drawing.Image = Me.picBox.Image
             Me.picBox.Image = ZoomImage(Sender.Image, ZoomFactor)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             Me.picBox.Width = Me.picBox.Image.Size.Width
             Me.picBox.Height = Me.picBox.Image.Size.Height
         Catch ex As Exception
@@ -531,9 +553,11 @@ Public Class FrmItemCatalouge
     ''' </summary>
     Public Function ZoomImage(ByVal original As System.Drawing.Image, ByVal ZoomFactor As Double) As System.Drawing.Image
         Try
-            Dim bmp As New System.Drawing.Bitmap(original, Convert.ToInt32(original.Width * ZoomFactor) / 100, Convert.ToInt32(original.Height * ZoomFactor / 100))
-            Dim g As Graphics = Graphics.FromImage(bmp)
-            g.InterpolationMode = InterpolationMode.Bicubic
+            Dim bmp As New System.Drawing.Bitmap(CInt(Convert.ToInt32(original.Width * ZoomFactor) / 100), Convert.ToInt32(original.Height * ZoomFactor / 100))
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.InterpolationMode = InterpolationMode.Bicubic
+                g.DrawImage(original, 0, 0, bmp.Width, bmp.Height)
+            End Using
             Return bmp
         Catch ex As Exception
             ' A size that rounds to 0 makes the Bitmap constructor fail, for example a 20-pixel
@@ -562,6 +586,7 @@ Public Class FrmItemCatalouge
     ''' </summary>
     Private Sub ExitScreen()
         Try
+            If bLoading_Images Then Exit Sub
             If Image_Upload_Mandatory = True Then
                 Validate_all()
             Else
