@@ -1348,7 +1348,7 @@ Partial Public Class FrmItemEancode
                     .AllowUserToResizeRows = False
                     .RowHeadersVisible = False
                     .RowTemplate.MinimumHeight = 30
-                    .ScrollBars = ScrollBars.None
+                    .ScrollBars = ScrollBars.Horizontal
                     .ReadOnly = True
                     .SelectionMode = DataGridViewSelectionMode.CellSelect
                     .StandardTab = True
@@ -1357,7 +1357,7 @@ Partial Public Class FrmItemEancode
 
                     .Top = 18
                     .Left = 0
-                    .Height = Pan_Bot.Top - .Top
+                    .Height = Pan_Fill.ClientSize.Height - .Top
                     .Width = Pan_Fill.ClientSize.Width - .Left
                     .RowCount = 1
                     .ColumnCount = FlexSer_Cols
@@ -2188,9 +2188,9 @@ Partial Public Class FrmItemEancode
                         .HeaderText = "Agent"
                         .Name = "Agent_Name"
                         ' Agent and the two percentage columns share the width left after the
-                        ' 70-pixel Sno column, at 0.75, 0.25 and 0.25 of it. On a 670-pixel grid
-                        ' that is 450, 150 and 150.
-                        .Width = (Dgv_ProdEancode.Width - 70) * 0.75
+                        ' 70-pixel Sno column, at 0.5, 0.25 and 0.25 of it. On a 670-pixel grid
+                        ' that is 300, 150 and 150.
+                        .Width = (Dgv_ProdEancode.Width - 70) * 0.5
                     End With
 
                     With .Columns(2)
