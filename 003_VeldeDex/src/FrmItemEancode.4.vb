@@ -90,17 +90,18 @@ Partial Public Class FrmItemEancode
                 Return False
             End If
             ' A blank ship code means a new address. Its key is the database server's getdate()
-            ' value, and it is put in the label before the insert, so later saves take the update
+            ' value, and it is put in the label after the insert succeeds, so later saves take the update
             ' branch.
+            Dim New_Ship_Code As String = ""
             If Trim(Lbl_Ship_Code.Text) = "" Then
-                Lbl_Ship_Code.Text = Con.GetValue("Select getdate()")
+                New_Ship_Code = Con.GetValue("Select getdate()")
                 Sql = "Insert into Mast_Cust_ShipAdr ("
                 Sql = Sql & "CustShip_Code, CustShip_CustCode, CustShip_Name"
                 Sql = Sql & ", CustShip_Address_1, CustShip_Address_2, CustShip_Address_3"
                 Sql = Sql & ", CustShip_Place, CustShip_City, CustShip_PinCode"
                 Sql = Sql & ", CustShip_LandMark, CustShip_Mobile, CustShip_App_Code, CustShip_Status"
                 Sql = Sql & ") values ("
-                Sql = Sql & " '" & Replace(Lbl_Ship_Code.Text, "'", "''") & "'"
+                Sql = Sql & " '" & Replace(New_Ship_Code, "'", "''") & "'"
                 Sql = Sql & ", " & Val(Prop_Product_Code)
                 Sql = Sql & ", '" & Replace(Txt_Ship_Name.Text, "'", "''") & "'"
                 Sql = Sql & ", '" & Replace(Txt_Ship_Adr1.Text, "'", "''") & "'"
@@ -133,6 +134,7 @@ Partial Public Class FrmItemEancode
             End If
 
             Con.Execute(Sql)
+            If New_Ship_Code <> "" Then Lbl_Ship_Code.Text = New_Ship_Code
             Return True
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "UpdateData_Shipping_Address", ex, "", MsgBoxStyle.Critical)
