@@ -118,6 +118,7 @@ Partial Public Class FrmLoginTouch
     Public Event Exit_Selected()
 
     Public Sub New()
+        InitializeComponent()
         Me.DoubleBuffered = True
     End Sub
 
