@@ -683,11 +683,13 @@ Public Class FrmLov
         Try
             ' The list's own search box is the one staff type into. Its text is copied into the
             ' hidden Txt_Search, and the filtering is then rerun with Txt_Search as sender. Empty
-            ' text skips filtering and leaves the current filter as it is.
+            ' text clears the filter so the whole list shows again.
             If Sender.name = Cust_Lov.TxtSearch.Name Then
                 Txt_Search.Text = Sender.text
                 If Not Txt_Search.Text = "" Then
                     Call Obj_TextChanged(Txt_Search, New System.EventArgs)
+                Else
+                    Cust_Lov.Get_DataView.RowFilter = ""
                 End If
                 Exit Sub
             End If
@@ -752,6 +754,7 @@ Public Class FrmLov
         Try
             If Prop_Lov_Screen_Type = Lov_Type.Customer_Select Then
                 Txt_Search.KeyPressed = New System.Windows.Forms.KeyPressEventArgs(Data)
+                Cust_Lov.TxtSearch.Text = Txt_Search.Text
                 ' An empty Data string from the keypad means clear. In select mode it empties both
                 ' the hidden and the visible search box.
                 If Data = "" Then
@@ -1007,6 +1010,8 @@ Public Class FrmLov
         Catch ex As Exception
             Con.RollBack()
             Con.Close()
+            If Not LedgerNumber = 0 Then Txt_Code.Text = ""
+            If Not Str_Number = "" Then Txt_ID.Text = ""
             Call ShowErrorMsg(ex.Message, Me.Name & " - Update_Customer")
         Finally
             Con.Close()
@@ -1137,7 +1142,7 @@ Public Class FrmLov
                 .WindowState = FormWindowState.Maximized
                 .Lov_Screen_Type = Lov_Type.Customer_Quick_Add
                 .LOV_Cust_Code = Val(Tmp_Dv(0).Item("Cust_Code") & "")
-                .LOV_Cust_Id = Val(Tmp_Dv(0).Item("Cust_ID") & "")
+                .LOV_Cust_Id = Trim(Tmp_Dv(0).Item("Cust_ID") & "")
                 .LOV_Cust_Name = Trim(Tmp_Dv(0).Item("Cust_Name") & "")
                 .LOV_Cust_Addr1 = Trim(Tmp_Dv(0).Item("Cust_Address_1") & "")
                 .LOV_Cust_Addr2 = Trim(Tmp_Dv(0).Item("Cust_Address_2") & "")
