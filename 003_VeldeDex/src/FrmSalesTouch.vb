@@ -781,10 +781,10 @@ Public Class FrmSalesTouch
             End If
 
             ' Lookups run in a fixed order and stop at the first single match: exact Item_Id, then
-            ' the one item the product panel already shows, then a barcode longer than six
+            ' the one item a search has left in the product panel, then a barcode longer than six
             ' characters, then Item_Alias. Several matches at one step fall through to the next
             ' step. If nothing matches, no item is added and the search text stays.
-            Sql = "Item_Id = '" & _array(0) & "'"
+            Sql = "Item_Id = '" & Replace(_array(0).ToString, "'", "''") & "'"
             dv = New Data.DataView(Item_Dv.Table, Sql, Item_Dv.Sort, Data.DataViewRowState.CurrentRows)
 
 
@@ -797,7 +797,7 @@ Public Class FrmSalesTouch
                 Panel_Tender.Search_TextClear(False)
                 Exit Sub
 
-            ElseIf Panel_Prod.DView.Count = 1 Then 'product dataview has only item
+            ElseIf Panel_Prod.DView.Count = 1 And Panel_Tender.Search_Tag <> "" Then 'product dataview has only item
                 With Panel_Ticket
                     dv = Panel_Prod.DView
                     .New_Row(dv, _qty, 0, "")
@@ -827,7 +827,7 @@ Public Class FrmSalesTouch
                 End If
             End If
 
-            Sql = "Item_Alias = '" & _array(0) & "'"
+            Sql = "Item_Alias = '" & Replace(_array(0).ToString, "'", "''") & "'"
             dv = New Data.DataView(Item_Dv.Table, Sql, Item_Dv.Sort, Data.DataViewRowState.CurrentRows)
 
             If dv.Count = 1 Then
@@ -880,9 +880,9 @@ Public Class FrmSalesTouch
 
             Sql = Get_Search_Text(sender.text, "Item_Name")
             If Val(Config_Var_IsTouchPOS_Value) = 2 Then
-                Sql = "(Item_Id like '" & sender.Text & "%') or " & Sql
+                Sql = "(Item_Id like '" & Replace(sender.Text, "'", "''") & "%') or " & Sql
             Else
-                Sql = "(Item_Id = '" & sender.text & "') or " & Sql
+                Sql = "(Item_Id = '" & Replace(sender.text, "'", "''") & "') or " & Sql
             End If
 
 
@@ -915,7 +915,7 @@ Public Class FrmSalesTouch
                 ' Distinct rows cut the matches down to code, id and name. Ids that begin with the
                 ' typed text are listed by id; if there are none, all matches are listed by name.
                 Dim dt As DataTable = dv.ToTable("Select_ItemLOV", True, "Item_Code", "Item_Id", "Item_Name")
-                Dim dv1 As New Data.DataView(dt, "Item_Id like '" & sender.text & "%'", "Item_Id", Data.DataViewRowState.CurrentRows)
+                Dim dv1 As New Data.DataView(dt, "Item_Id like '" & Replace(sender.text, "'", "''") & "%'", "Item_Id", Data.DataViewRowState.CurrentRows)
 
                 If dv1.Count > 0 Then
                     Lov_Prod.Column_Sort = "Item_Id"
