@@ -415,7 +415,7 @@ Public Class FrmSessionTouch
                 ' range covers the open session's start date.
                 If Cmb_Period.SelectedValue = 0 And Cmb_Session.SelectedIndex = 0 _
                 Or (Cmb_Period.SelectedValue > 0 _
-                    And (Date.Parse(Format(Dv(0).Item("Sess_Start_time"), "MM/dd/yyyy")) >= Dtp_From_Date.Value And Date.Parse(Format(Dv(0).Item("Sess_Start_time"), "MM/dd/yyyy")) <= Dtp_To_Date.Value)) Then Bill_PrintCls.Print_Pending_Due = True
+                    And (CDate(Dv(0).Item("Sess_Start_time")).Date >= Dtp_From_Date.Value And CDate(Dv(0).Item("Sess_Start_time")).Date <= Dtp_To_Date.Value)) Then Bill_PrintCls.Print_Pending_Due = True
             End If
 
             If Cmb_Period.SelectedValue = 0 Then
