@@ -250,7 +250,7 @@ Module Mod_Offline
                                     ' discount are zero". For example, with the setting 0, cash
                                     ' discount 0 and item discount 5, the line is left out of the
                                     ' loyalty amount.
-                                    If ((Val(Config_Var_Loyalty_For_Discount_Items_Value) = 1 Or Val(.Rows(RowIndex_Sal_Head)("Bill_Cash_Disc1_Amt")) = 0 And Val(DR("Bill_Item_Disc_Amt")) = 0) And (Val(Config_Var_Loyalty_For_PriceLevel_Items_Value) = 1 Or Val(DR("Bill_Pl_Code") = 0))) Then
+                                    If ((Val(Config_Var_Loyalty_For_Discount_Items_Value) = 1 Or Val(.Rows(RowIndex_Sal_Head)("Bill_Cash_Disc1_Amt")) = 0 And Val(DR("Bill_Item_Disc_Amt")) = 0) And (Val(Config_Var_Loyalty_For_PriceLevel_Items_Value) = 1 Or Val(DR("Bill_Pl_Code") & "") = 0)) Then
                                         Loyalty_Amt = Loyalty_Amt + Val(DR("Bill_Net_Amt"))
                                     End If
                                 End If
@@ -458,6 +458,7 @@ Module Mod_Offline
                 .Agent_Out_Amt = Val(DR("Bill_Comm_Amt") & "")
                 .Agent_Out_Offline_Sync = True
                 Insert_Sales_Head_Agent = .Insert_AgentDetails(Con)
+                If Insert_Sales_Head_Agent <> "" Then Return Insert_Sales_Head_Agent
             Next
         End With
     End Function
@@ -490,6 +491,7 @@ Module Mod_Offline
                 .Sales_Dtl_Sno = Val(DR1("SalesMan_Bill_Sno") & "")
                 .Sales_Head_SalesMan = Val(DR1("SalesMan_Code") & "")
                 Insert_SalesMan_Dtl = .Insert_SalesMan_Detail(Con)
+                If Insert_SalesMan_Dtl <> "" Then Return Insert_SalesMan_Dtl
             Next
         End With
     End Function
@@ -703,8 +705,8 @@ Module Mod_Offline
 
     End Function
     ''' <summary>
-    ''' Unlike the other helpers, this stops at the first failed agent row and returns its message.
-    ''' Book type, company and location are fixed at 1.
+    ''' This stops at the first failed agent row and returns its message.
+    ''' Book type, company and location come from the head row.
     ''' </summary>
     Private Function Insert_Agent_Outstanding(ByVal Agent_Out_Tran As Cls_Out_Agent, ByVal New_Bill_No As Long, ByVal Prev_Bill_No As Long, ByVal AutoCode As Long, ByVal RefCode As Long, _
                                               ByVal Voucher_Code As Integer, ByVal PlusMinus As Integer, ByVal Dt As DataTable, ByVal Dt_Sal_Head As DataTable, ByVal RowIndex_Sal_Head As Integer) As String
@@ -726,9 +728,9 @@ Module Mod_Offline
                 .Agent_Out_Paym_RefNo = ""
                 .Agent_Out_Paym_RefDt = Dt_Sal_Head.Rows(RowIndex_Sal_Head)("Bill_Date")
                 .Agent_Out_Paym_RefName = "Ctr : " & Dt_Sal_Head.Rows(RowIndex_Sal_Head)("Ctr_Code")
-                .Agent_Out_BookType = 1
-                .Agent_Out_Comp_Code = 1
-                .Agent_Out_Loca_Code = 1
+                .Agent_Out_BookType = Dt_Sal_Head.Rows(RowIndex_Sal_Head)("Bill_Book_Type")
+                .Agent_Out_Comp_Code = Dt_Sal_Head.Rows(RowIndex_Sal_Head)("Bill_Comp")
+                .Agent_Out_Loca_Code = Dt_Sal_Head.Rows(RowIndex_Sal_Head)("Bill_Loca")
                 .Agent_Out_User_ID = Dt_Sal_Head.Rows(RowIndex_Sal_Head)("User_Id")
                 .Agent_Out_Ctr_Code = Dt_Sal_Head.Rows(RowIndex_Sal_Head)("Ctr_Code")
                 Insert_Agent_Outstanding = .Insert_AgentOutstanding(Con)
