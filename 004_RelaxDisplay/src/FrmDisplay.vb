@@ -445,11 +445,11 @@ Public Class FrmDisplay
         Fill_Mast_Kitchen_Tracker()
 
         ' Each call brings a panel to the front, so the order from back to front becomes Pan_Main,
-        ' PanTop, PanFill, PanBottom. Docking is applied from back to front in that order.
+        ' PanTop, PanBottom, PanFill. Docking is applied from back to front in that order.
         Me.Controls.SetChildIndex(Pan_Main, 0)
         Me.Controls.SetChildIndex(PanTop, 0)
-        Me.Controls.SetChildIndex(PanFill, 0)
         Me.Controls.SetChildIndex(PanBottom, 0)
+        Me.Controls.SetChildIndex(PanFill, 0)
 
         Show_Data()
 
@@ -1101,8 +1101,10 @@ Public Class FrmDisplay
 
             Dim str As String = " Relax Display" & " [" & InstComp_Name.ToUpper & "]"
 
-            e.Graphics.DrawString(str, New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, 0), New SolidBrush(Color.Black), ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
-            e.Graphics.DrawString(str, New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, 0), New SolidBrush(Color.White), ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
+            Using TitleFont As New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, 0), BlackBrush As New SolidBrush(Color.Black), WhiteBrush As New SolidBrush(Color.White)
+                e.Graphics.DrawString(str, TitleFont, BlackBrush, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
+                e.Graphics.DrawString(str, TitleFont, WhiteBrush, ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
+            End Using
 
         End Using
 
