@@ -330,6 +330,29 @@ Public Class Purchase_Tests
     End Sub
 
     <Fact>
+    Public Sub Item_Wise_Purchase_Report_Lists_A_Free_Line()
+        Add_Masters()
+        Dim Frm As FrmPurchase = Nothing
+        Try
+            Using Closer As New Modal_Closer
+                Frm = Enter_Purchase(2001, "INV/987706")
+                Frm.ChkPrint.Checked = False
+                ' The second item comes free: no rate, so its line has no taxable cost.
+                Type_Cell(Frm, "Rate", 1, "0")
+                Type_Cell(Frm, "FreeQty", 1, "2")
+                Frm.TxtInvoiceAmt.Text = "50"
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+                Assert.Equal(2.0, Value("Select count(*) from Tran_Purc_Dtl where Purc_Item_Code in (@P0, @P1)", Item1, Item2))
+                ' The item-wise purchase report (2009) lists the free line beside the bought one.
+                Assert.Equal(2.0, Val(Report_Row(2009, "ProdDetail", "Item_Name = 'Test item 987702'")("Purc_Free_Qty") & ""))
+            End Using
+        Finally
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Masters()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Credit_Purchase_Of_The_Seeded_Items_Leaves_Its_Due_With_The_Distributor()
         Add_Masters()
         Dim Last_Batch As Long = CLng(Value("Select isnull(max(Batch_Code), 0) from Mast_Item_Batch")), Last_Dtl As Long = CLng(Value("Select isnull(max(BatchDtl_Code), 0) from Mast_Item_Batch_Dtl"))
