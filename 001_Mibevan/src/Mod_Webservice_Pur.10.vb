@@ -232,7 +232,7 @@ Partial Module Mod_Webservice_Pur
         Sql += ", Batchdtl_Profit"
         Sql += ", Isnull(PrvBatchdtl_ROI,0) As PrvBatchdtl_ROI"
         Sql += ", Isnull(PrvBatchdtl_Profit,0) As PrvBatchdtl_Profit"
-        Sql += ", (((purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc)))-Purc_Taxable_Cost)/Purc_Taxable_Cost)*100 as MRP_ROI"
+        Sql += ", (((purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc)))-Purc_Taxable_Cost)/NULLIF(Purc_Taxable_Cost,0))*100 as MRP_ROI"
         Sql += ", (((purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc)))-Purc_Taxable_Cost)/(purc_Mrp-((Purc_Mrp)*Purc_Vat_perc/(100+Purc_Vat_perc))))*100 as MRP_Profit"
 
         Sql += " from Tran_purc_dtl Dtl with (nolock)"
