@@ -191,6 +191,24 @@ Public Class Service_Tests
     End Sub
 
     ''' <summary>
+    ''' A purchase line with no purchase formula (no Mast_Calc_Config row, as a distributor without a formula gives):
+    ''' its discount still shows in the purchase HSN summary.
+    ''' </summary>
+    <Fact>
+    Public Sub WebRep_Purchase_Hsn_Summary_Shows_The_Discount_Of_A_Line_Without_Formula()
+        Run_Sql("Delete from Tran_Purc_Dtl where Purc_No = 9191") : Run_Sql("Delete from Tran_Purc_Head where Purc_No = 9191")
+        Run_Sql("Insert into Tran_Purc_Head (Purc_No, Purc_Ref_No, Purc_Date, Purc_Book_Type, Purc_Status, Purc_Type, Purc_Net_Amt, Purc_Comp) values (9191, 1, '2001-02-03', 1, 1, 1, 95, 1)")
+        Run_Sql("Insert into Tran_Purc_Dtl (Purc_No, Purc_Sno, Purc_Item_Code, Purc_Recd_Qty, Purc_Free_Qty, Purc_Basic_Amt, Purc_Item_Disc_Amt, Purc_Item_Disc2_Amt, Purc_Cash_Disc1_Amt," &
+                " Purc_Freight_Amt, Purc_Packing_Amt, Purc_Vat_Amt, Purc_Net_Amt, Purc_Formula_Id) values (9191, 1, 9191, 10, 0, 100, 5, 0, 0, 0, 0, 0, 95, 0)")
+        Try
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":2014,""menuname"":""Annexure_Purchase_Hsn_Summary"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Assert.Equal(5D, CDec(Report("status_result")("data")(0)("Disc_Amt")))
+        Finally
+            Run_Sql("Delete from Tran_Purc_Dtl where Purc_No = 9191") : Run_Sql("Delete from Tran_Purc_Head where Purc_No = 9191")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
     ''' and e-invoices, sales frequency.
