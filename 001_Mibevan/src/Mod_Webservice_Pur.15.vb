@@ -154,7 +154,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & " Left Outer Join Mast_Category_Minor with (nolock) on Item_cat_Minor=Min_code"
         Sql = Sql & " Left Outer Join Mast_Category_Inter with (nolock) on Item_cat_Inter=Int_code"
         Sql = Sql & " Left Outer Join Mast_Mfr with (nolock) on Item_Mfr=Mfr_code"
-        Sql = Sql & " Where Purord_date >='" & Fromdt_Value & "' and PurOrd_Date<='" & TodtValue & "'"
+        Sql = Sql & " Where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and PurOrd_Date<='" & Format(TodtValue, "yyyyMMdd") & "'"
         If Drill_Down_Report_Query <> String.Empty Then
             Sql = Sql & " And Head." & Drill_Down_Report_Query
         End If
@@ -199,7 +199,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & " Left Outer Join Mast_Distributor With (nolock) on Dist_code=PurOrd_dist_code"
         Sql = Sql & " Left Outer Join Mast_Item With (nolock) On Item_code=dtl.Purord_Item_code"
         Sql = Sql & " Inner join Tran_PurcOrd_Dtl_Note Note With (nolock) on Dtl.Purord_No=Note.PurOrd_No And Note.PurOrd_Sno=Dtl.PurOrd_Sno"
-        Sql = Sql & " Where Purord_date >='" & Fromdt_Value & "' and PurOrd_Date<='" & TodtValue & "'"
+        Sql = Sql & " Where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and PurOrd_Date<='" & Format(TodtValue, "yyyyMMdd") & "'"
         If Drill_Down_Report_Query <> String.Empty Then
             Sql = Sql & " And Head." & Drill_Down_Report_Query
         End If
@@ -246,7 +246,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", PurOrd_Ref_No"
         Sql = Sql & ", PurOrd_Date"
         Sql = Sql & " from Tmp_Purchase_Po_Status"
-        Sql_Where = " Where Purord_date >='" & Fromdt_Value & "' and PurOrd_Date<='" & TodtValue & "'"
+        Sql_Where = " Where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and PurOrd_Date<='" & Format(TodtValue, "yyyyMMdd") & "'"
         If Def_Filter <> "" Then Sql = Sql & Sql_Where & " and " & Def_Filter
         Return Sql
     End Function
