@@ -163,9 +163,9 @@ Partial Module Mod_Webservice_Pur
         Sql &= " Inner join Mast_Item on Item_code=Bill_Item_code"
         Sql &= " Where Bill_Status=1 And Bill_Qty<>0 And"
         If (Fromdt_Value <> TodtValue) Then
-            Sql &= "  Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' "
+            Sql &= "  Bill_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
         Else
-            Sql &= "  Bill_Date = '" & Fromdt_Value & "' "
+            Sql &= "  Bill_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
         End If
         Sql &= " and Bill_Book_Type = 1"
         Sql &= Get_MCL_Filt("and", "H.Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -333,9 +333,9 @@ Partial Module Mod_Webservice_Pur
         ' adding a NULL to a string yields NULL.
         Sql &= " Left outer join Mast_Commodity with  (nolock) on Item_Commodity = commodity_code"
         If (Fromdt_Value <> TodtValue) Then
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Fromdt_Value & "' and '" & TodtValue & "'" Else Sql &= " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         Else
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Fromdt_Value & "'" Else Sql &= " where Purc_Date = '" & Fromdt_Value & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
         End If
         ' Same as Annexure 1 except for supplier type 4 and the commodity schedule column.
         Sql &= " and Purc_Status = 1 and Purc_Book_Type = 1 and Purc_Vat_Perc >0 and Dist_Purc_Type=4"
