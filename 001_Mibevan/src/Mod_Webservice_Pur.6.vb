@@ -60,9 +60,9 @@ Partial Module Mod_Webservice_Pur
             Sql = Sql & " where " & Drill_Down_Report_Query
         Else
             If DtpFromDt <> DtpToDt Then
-                Sql = Sql & " where Lr_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+                Sql = Sql & " where Lr_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
             Else
-                Sql = Sql & " where Lr_Date = '" & DtpFromDt & "'"
+                Sql = Sql & " where Lr_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
             End If
         End If
         If Default_Filter <> "" Then
@@ -94,9 +94,9 @@ Partial Module Mod_Webservice_Pur
             Sql = Sql & " where " & Drill_Down_Report_Query
         Else
             If DtpFromDt <> DtpToDt Then
-                Sql = Sql & " where Lr_Date between '" & DtpFromDt & "' and '" & DtpToDt & "'"
+                Sql = Sql & " where Lr_Date between '" & DtpFromDt.ToString("yyyyMMdd") & "' and '" & DtpToDt.ToString("yyyyMMdd") & "'"
             Else
-                Sql = Sql & " where Lr_Date = '" & DtpFromDt & "'"
+                Sql = Sql & " where Lr_Date = '" & DtpFromDt.ToString("yyyyMMdd") & "'"
             End If
         End If
         If Default_Filter <> "" Then
