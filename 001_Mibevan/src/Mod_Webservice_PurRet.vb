@@ -259,8 +259,8 @@ Module Mod_Webservice_PurRet
             Sql += " from Tran_PurcRet_dtl Dtl"
             Sql += " inner join ("
             Sql += " Select PurRet_No, PurRet_Date, PurRet_Ref_No, PurRet_Book_Type,PurRet_Dist_code from tran_PurcRet_head"
-            If FromDt_Value <> ToDt_Value Then Sql += " where PurRet_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'" _
-            Else Sql += " where PurRet_Date = '" & FromDt_Value & "'"
+            If FromDt_Value <> ToDt_Value Then Sql += " where PurRet_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+            Else Sql += " where PurRet_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
             Sql += Mod_WebService.Get_MCL_Filt("and", "PurRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
             If ChkCancel Then
                 Sql += " and PurRet_Status = 0"
@@ -673,8 +673,8 @@ Module Mod_Webservice_PurRet
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = Purret_Formula_Id and Calc_No = 22 "
         Sql += " ) cess on cess.Purret_No = Dtl.Purret_No and cess.Purret_Sno = Dtl.Purret_Sno "
         Sql += " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = PurRet_formula_id and Calc_No = 4"
-        If DtpFromDt <> DtptoDt Then Sql += " where PurRet_Date between '" & DtpFromDt & "' and '" & DtptoDt & "'" _
-        Else Sql += " where PurRet_Date = '" & DtpFromDt & "'"
+        If DtpFromDt <> DtptoDt Then Sql += " where PurRet_Date between '" & DtpFromDt.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " where PurRet_Date = '" & DtpFromDt.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Drill_Down_Report_Book_Type > 0 Then
             Sql += " and PurRet_Book_Type = " & Drill_Down_Report_Book_Type
         End If
@@ -739,8 +739,8 @@ Module Mod_Webservice_PurRet
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = Purret_Formula_Id and Calc_No = 22 "
         Sql += " ) cess on cess.Purret_No = Dtl.Purret_No and cess.Purret_Sno = Dtl.Purret_Sno "
         Sql += " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = PurRet_formula_id and Calc_No = 4"
-        If DtpFromDt <> DtptoDt Then Sql += " where PurRet_Date between '" & DtpFromDt & "' and '" & DtptoDt & "'" _
-        Else Sql += " where PurRet_Date = '" & DtpFromDt & "'"
+        If DtpFromDt <> DtptoDt Then Sql += " where PurRet_Date between '" & DtpFromDt.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " where PurRet_Date = '" & DtpFromDt.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Drill_Down_Report_Book_Type > 0 Then
             Sql += " and PurRet_Book_Type = " & Drill_Down_Report_Book_Type
         End If
@@ -783,8 +783,8 @@ Module Mod_Webservice_PurRet
         Sql = "select Head.DmgEnt_No,DmgEnt_Ref_No,DmgEnt_Date,Head.DmgEnt_Net_Amt,User_id,Ctr_code,DmgEnt_Comp"
         Sql += " from tran_damage_head Head With (Nolock)"
         Sql += " Where DmgEnt_Dist_Code=0"
-        If FromDt_Value <> Todtvalue Then Sql += " And DmgEnt_Date between '" & FromDt_Value & "' and '" & Todtvalue & "'" _
-        Else Sql += " And DmgEnt_Date = '" & FromDt_Value & "'"
+        If FromDt_Value <> Todtvalue Then Sql += " And DmgEnt_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & Todtvalue.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " And DmgEnt_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ") "
         Sql += Mod_WebService.Get_MCL_Filt("and", "DmgEnt_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " Order By DmgEnt_No desc"
@@ -812,8 +812,8 @@ Module Mod_Webservice_PurRet
         Sql += " Inner Join Tran_damage_dtl Dtl With (nolock) on Head.DmgEnt_No=Dtl.DmgEnt_No And Head.DmgEnt_Dist_Code=0 "
         Sql += " Inner Join Mast_Item With (nolock) on item_code=DmgEnt_ITem_code"
         Sql += " inner join Mast_Distributor With (nolock) on Dist_code=Case when Dtl.DmgEnt_dist_code=0 then Head.DmgEnt_dist_code else Dtl.DmgEnt_dist_code End"
-        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value & "' and '" & Todtvalue & "'" _
-        Else Sql += " where DmgEnt_Date = '" & FromDt_Value & "'"
+        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & Todtvalue.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " where DmgEnt_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ") "
         Sql += Mod_WebService.Get_MCL_Filt("and", "Head.DmgEnt_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " Group by DmgEnt_Item_code,Dist_Name,Item_id,Item_Name,DmgEnt_Selling,DmgEnt_Mrp"
@@ -846,8 +846,8 @@ Module Mod_Webservice_PurRet
         Sql += " Inner Join Tran_damage_dtl Dtl With (nolock) on Head.DmgEnt_No=Dtl.DmgEnt_No And Head.DmgEnt_Dist_Code=0 "
         Sql += " Inner Join Mast_Item With (nolock) on item_code=DmgEnt_ITem_code"
         Sql += " inner join Mast_Distributor With (nolock) on Dist_code=Case when Dtl.DmgEnt_dist_code=0 then Head.DmgEnt_dist_code else Dtl.DmgEnt_dist_code End"
-        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value & "' and '" & Todtvalue & "'" _
-        Else Sql += " where DmgEnt_Date = '" & FromDt_Value & "'"
+        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & Todtvalue.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " where DmgEnt_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ") "
         Sql += Mod_WebService.Get_MCL_Filt("and", "Head.DmgEnt_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " Order By Item_Id desc"
@@ -884,8 +884,8 @@ Module Mod_Webservice_PurRet
         Sql += " Inner Join Tran_damage_dtl Dtl With (nolock) on Head.DmgEnt_No=Dtl.DmgEnt_No And Head.DmgEnt_Dist_Code=0"
         Sql += " Inner Join Mast_Item With (nolock) on item_code=DmgEnt_ITem_code"
         Sql += " inner join Mast_Distributor With (nolock) on Dist_code=Case when Dtl.DmgEnt_dist_code=0 then Head.DmgEnt_dist_code else Dtl.DmgEnt_dist_code End"
-        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value & "' and '" & Todtvalue & "'" _
-        Else Sql += " where DmgEnt_Date = '" & FromDt_Value & "'"
+        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & Todtvalue.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " where DmgEnt_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ") "
         Sql += Mod_WebService.Get_MCL_Filt("and", "Head.DmgEnt_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " Order By Item_Id desc"
@@ -922,8 +922,8 @@ Module Mod_Webservice_PurRet
         Sql += " inner join Mast_Distributor With (nolock) on Dist_code=Case when Dtl.DmgEnt_dist_code=0 then Head.DmgEnt_dist_code else Dtl.DmgEnt_dist_code End"
         Sql += " inner join Tran_Track_Transaction with (nolock) on Source_Tran_No=Dtl.DmgEnt_No and Source_Tran_Sno=DmgEnt_SlNo"
         Sql += " inner join Tran_PurcRet_Head with (nolock) on PurRet_No=Target_Tran_No and Source_Type='PRR'"
-        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value & "' and '" & Todtvalue & "'" _
-        Else Sql += " where DmgEnt_Date = '" & FromDt_Value & "'"
+        If FromDt_Value <> Todtvalue Then Sql += " where DmgEnt_Date between '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and '" & Todtvalue.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'" _
+        Else Sql += " where DmgEnt_Date = '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
         If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ") "
         Sql += Mod_WebService.Get_MCL_Filt("and", "Head.DmgEnt_Comp", Prop_Multiple_Company_Code, "", 0, False)
         Sql += " Order By Item_Id desc"
