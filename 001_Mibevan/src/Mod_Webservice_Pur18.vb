@@ -63,12 +63,12 @@ Partial Module Mod_Webservice_Pur
         Sql += ",Case When Bill_type<>2 then Sum(Bill_cgst_Amt) else 0 End as CGST_Amt"
         Sql += ",Case When Bill_Type=2 then Sum(d.Bill_Vat_Amt)  Else 0 End as IGST_Amt"
         ' These tests are the exact opposite of the ones above, so each discount lands either in
-        ' the basic deduction or in Disc_Amt. If no config row joins, Calc_Formula is NULL, both
-        ' tests are false, and the discounts appear in neither column.
-        Sql += ", sum(case when charindex('<<2>>',Calc_formula) = 0 then D.Bill_Item_Disc_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<18>>',Calc_formula) = 0 then D.Bill_Item_Disc2_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<3>>',Calc_formula) = 0 then D.Bill_Cash_Disc1_Amt else 0 end)"
-        Sql += "+ sum(case when charindex('<<19>>',Calc_formula) = 0 then D.Bill_Cash_Disc2_Amt else 0 end) as Bill_Disc_Amt"
+        ' the basic deduction or in Disc_Amt. A line with no config row (Calc_Formula NULL) lists
+        ' its discounts here.
+        Sql += ", sum(case when charindex('<<2>>',isnull(Calc_formula,'')) = 0 then D.Bill_Item_Disc_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<18>>',isnull(Calc_formula,'')) = 0 then D.Bill_Item_Disc2_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<3>>',isnull(Calc_formula,'')) = 0 then D.Bill_Cash_Disc1_Amt else 0 end)"
+        Sql += "+ sum(case when charindex('<<19>>',isnull(Calc_formula,'')) = 0 then D.Bill_Cash_Disc2_Amt else 0 end) as Bill_Disc_Amt"
         Sql += ",sum(d.Bill_Net_Amt) as Bill_Net_Amt"
         Sql += " From  Tran_Sales_Dtl D "
         Sql += " Inner join Tran_sales_Head H on H.Bill_No=D.Bill_No"
