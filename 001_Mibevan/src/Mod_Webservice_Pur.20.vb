@@ -53,7 +53,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql + "+ sum(case when charindex('<<18>>',Calc_formula) <> 0 then -Dtl.Bill_Item_Disc2_Amt else 0 end)"
         Sql = Sql + "+ sum(case when charindex('<<19>>',Calc_formula) <> 0 then -Dtl.Bill_Cash_Disc2_Amt else 0 end)"
         Sql = Sql + "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.Bill_Cess_Rate else 0 end)"
-        Sql = Sql + "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.bill_Cess_Amt else 0 end)"
+        Sql = Sql + "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.bill_Cess_Amt else 0 end)"
         Sql = Sql + "+ sum(case when charindex('<<AMOUNT-WITHOUTLEVY>>',Calc_formula) <> 0 then -Dtl.Bill_Levy_Amt else 0 end)"
         Sql = Sql + "+ case when calc.Calc_PartOfRate <> 0 then -sum(Dtl.Bill_Vat_Amt) else 0 end Amount"
         Sql = Sql + ", Case when Bill_type=2 then Sum(Dtl.Bill_Vat_Amt) else 0 end IGST"
