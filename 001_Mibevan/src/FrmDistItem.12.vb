@@ -23,7 +23,7 @@ Partial Public Class FrmDistItem
             ' Additional cess and cess are backed out only when the formula lacks their token and
             ' the config row marks them as part of the rate rather than an added tax.
             Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.Purc_AddlCess_Amt else 0 end)   "
-            Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.Purc_Cess_Amt else 0 end)   "
+            Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.Purc_Cess_Amt else 0 end)   "
             ' Backs out tax already included in the rate, so the taxable amount excludes it.
             Sql += "+ case when calc.Calc_PartOfRate <> 0 and calc.Calc_AddTax = 0 then -sum(Dtl.Purc_Vat_Amt) else 0 end as purc_basic_amt    "
             ' Type 2 reports the whole tax as IGST. Every other type splits it into SGST and CGST,
