@@ -170,7 +170,7 @@ Partial Module Mod_Webservice_Pur
             Sql &= ", Purc_Recd_Qty"
             Sql &= ", Purc_Free_Qty"
             Sql &= ", Purc_Cost"
-            Sql &= ", Purc_Net_Amt/(Purc_Recd_Qty+Purc_Free_Qty) as Purc_Net_Cost"
+            Sql &= ", Purc_Net_Amt/NULLIF(Purc_Recd_Qty+Purc_Free_Qty,0) as Purc_Net_Cost"
             Sql &= ", Purc_Selling"
             Sql &= ", Purc_Mrp"
             Sql &= ", Purc_Taxable_Cost"
