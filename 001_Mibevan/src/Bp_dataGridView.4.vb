@@ -225,7 +225,7 @@ Partial Public Class Bp_dataGridView : Inherits DataGridView
                 ' DataGridView rejects a DisplayIndex outside 0 to ColumnCount - 1. The stored
                 ' positions must stay within that range.
                 Me.Columns(LoopCount).DisplayIndex = Val(Temp_DataView(LoopCount)("Layout_Column_Position").ToString & "")
-                If Val(Temp_DataView(LoopCount)("Layout_Column_WordWrap").ToString & "") = 1 Then Me.Columns(LoopCount).DefaultCellStyle.WrapMode = DataGridViewTriState.True
+                Me.Columns(LoopCount).DefaultCellStyle.WrapMode = If(Val(Temp_DataView(LoopCount)("Layout_Column_WordWrap").ToString & "") = 1, DataGridViewTriState.True, DataGridViewTriState.NotSet)
                 If Val(Temp_DataView(LoopCount)("Layout_Column_Disabled").ToString & "") = 1 Then Me.Columns(LoopCount).Tag = "Disabled"
                 If Val(Temp_DataView(LoopCount)("Layout_Column_TabStop").ToString & "") = 1 Then Me.Columns(LoopCount).Tag &= "TabStop"
                 If Val(Temp_DataView(LoopCount)("Layout_Column_ReadOnly").ToString & "") = 1 Then Me.Columns(LoopCount).Tag &= "ReadOnly"
@@ -269,6 +269,7 @@ Partial Public Class Bp_dataGridView : Inherits DataGridView
                     Case "MC" : Me.Columns(LoopCount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                     Case "ML" : Me.Columns(LoopCount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                     Case "MR" : Me.Columns(LoopCount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                    Case Else : Me.Columns(LoopCount).DefaultCellStyle.Alignment = DataGridViewContentAlignment.NotSet
 
                 End Select
 
