@@ -472,8 +472,8 @@ Module Mod_SalOrdUpdateData
                 Sql += ", '" & SqlText(TxtCustAddr2.Text) & "'"
                 Sql += ", '" & SqlText(TxtCustAddr3.Text) & "'"
                 Sql += ", '" & SqlText(TxtCustPlace.Text) & "'"
-                Sql += ", '" & "" & "'"
-                Sql += ", '" & "" & "'"
+                Sql += ", '" & SqlText(TxtCustCity.Text) & "'"
+                Sql += ", '" & SqlText(TxtCustPin.Text) & "'"
                 Sql += ", '" & SqlText(TxtCustMobile.Text) & "'"
                 Sql += ", '" & "" & "'"
                 Sql += ", " & 0
@@ -552,6 +552,8 @@ Module Mod_SalOrdUpdateData
                 Sql += ", CustShip_Address_2 = '" & SqlText(TxtCustAddr2.Text) & "'"
                 Sql += ", CustShip_Address_3 = '" & SqlText(TxtCustAddr3.Text) & "'"
                 Sql += ", CustShip_Place = '" & SqlText(TxtCustPlace.Text) & "'"
+                Sql += ", CustShip_City = '" & SqlText(TxtCustCity.Text) & "'"
+                Sql += ", CustShip_PinCode = '" & SqlText(TxtCustPin.Text) & "'"
                 Sql += ", CustShip_Mobile = '" & SqlText(TxtCustMobile.Text) & "'"
                 ' Only a row that belongs to this customer code and this address code is updated.
                 Sql += " where CustShip_CustCode = " & Val(TxtCustCode.Text)
