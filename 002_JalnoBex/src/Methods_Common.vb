@@ -233,7 +233,9 @@ Module Methods_Common
             Con.Fill_DataSet_Sp("Sp_Eze_GetUser", "WebReport_Login", "@id", "varchar", User_Id)
             Dim Dv As New DataView(Con.Con_DataSet.Tables("WebReport_Login"), "", "", DataViewRowState.CurrentRows)
             If Dv.Count = 0 Then Throw New Exception("User Id not found ...")
-            If Val(Dv(0)("user_status") & "") = 0 Then Throw New Exception("In-Active user ...")
+            For Each Row As DataRowView In Dv
+                If Val(Row("user_status") & "") = 0 Then Throw New Exception("In-Active user ...")
+            Next
             For Each Row As DataRowView In Dv
                 If Row("User_Password") & "" = Password Or Row("User_Pin") & "" = Password Then
                     Return JsonConvert.SerializeObject(Dv.ToTable.Select("", "").Where(Function(R) R("User_Password") & "" = Password Or R("User_Pin") & "" = Password).CopyToDataTable)

@@ -114,7 +114,7 @@ Module Mod_Service
         Dim Dv As New DataView
         Try
             Dim Invoice_Result = JsonConvert.DeserializeObject(res)
-            Bill_No = "" & Invoice_Result("billno") & ""
+            Bill_No = Val("" & Invoice_Result("billno") & "")
             If Val(Bill_No) = 0 Then Throw New System.Exception("Bill Number cannot be empty ...")
 
             Con.Remove_DataTable("Kot_KotItemList")
