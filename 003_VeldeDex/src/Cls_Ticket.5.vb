@@ -266,9 +266,8 @@ Partial Public Class Cls_Ticket
             '---- end
             With Bp_Item
                 For i As Integer = 0 To Dv.Count - 1
-                    ' Inc is a running maximum, so a row can show a higher order number than
-                    ' its own. For example, stored numbers 1, 2, 1 are shown as 1, 2, 2.
-                    If Inc < Val(Dv(i)("Bill_Ord_No") & "") Then Inc = Val(Dv(i)("Bill_Ord_No") & "")
+                    ' Each row keeps its own order number, which a re-save writes back.
+                    Inc = Val(Dv(i)("Bill_Ord_No") & "")
                     ' "hh" is the 12-hour clock, so 14:05 shows as 02:05.
                     Time = Format(Dv(i)("Bill_Ord_Time"), "hh:mm")
 
