@@ -47,4 +47,17 @@ Public Class RelaxDisplay_Tests
             Run_Sql("delete from Tran_Ticket_Head where Bill_No = @p0", Bill)
         End Try
     End Sub
+
+    ''' <summary>The grid's panel ends where the bottom panel (the Exit button's) begins, so no row of the grid lies behind it.</summary>
+    <Fact>
+    Public Sub Grid_Ends_Above_The_Bottom_Panel()
+        Write_Register_Ini()
+        Using Closer As New Modal_Closer, Frm As New FrmDisplay
+            Frm.Show()
+            Dim Grid_Panel As Control = Frm.Controls.Find("MyDgv", True).Single.Parent
+            Dim Bottom_Panel As Control = Frm.Controls.Find("BtnExit", True).Single.Parent
+            Assert.True(Grid_Panel.Bottom <= Bottom_Panel.Top, "Grid " & Grid_Panel.Bounds.ToString & " under " & Bottom_Panel.Bounds.ToString)
+            Assert.Empty(Closer.Texts)
+        End Using
+    End Sub
 End Class

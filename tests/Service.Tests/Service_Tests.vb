@@ -152,6 +152,21 @@ Public Class Service_Tests
         Next
     End Sub
 
+    ''' <summary>A new shipping address keeps the order's city and pin code and the app's address id it is found by.</summary>
+    <Fact>
+    Public Sub SalOrdUpdateData_Keeps_The_City_And_Pin_Of_A_New_Shipping_Address()
+        Run_Sql("Delete from Mast_Cust_ShipAdr where CustShip_App_Code = 93")
+        Run_Sql("Delete from Tran_SalesOrd_Head where SalOrd_Ref_No = 5093")
+        Reply(Service.WebSo_SalOrdUpdateData(Body("{""head"":{""orderno"":5093,""orderdate"":""2026-01-01"",""custcode"":9191,""custid"":""C91"",""custname"":""Ravi"",""custmobile"":""9000000091"",""custaddr1"":""Main Road"",""custaddr2"":"""",""custaddr3"":"""",""custplace"":""Adyar"",""custcity"":""Chennai"",""custpin"":""600020"",""custgst"":"""",""addrid"":93,""remark"":"""",""basicamt"":25,""discountamt"":0,""taxamt"":0,""totqty"":2,""netamt"":25,""advanceamt"":0}," &
+                                                          """detail"":[{""itemcode"":9191,""itemid"":""T9191"",""itemname"":""Test Tea"",""qty"":2,""selling"":12.5,""mrp"":15,""amount"":25,""discperc"":0,""discamt"":0,""gstperc"":0,""gstamt"":0,""netamt"":25}]}")))
+        Assert.Equal("Chennai 600020", Run_Sql("Select CustShip_City + ' ' + CustShip_PinCode from Mast_Cust_ShipAdr where CustShip_App_Code = 93") & "")
+        Dim SalOrd_No As Object = Run_Sql("Select SalOrd_No from Tran_SalesOrd_Head where SalOrd_Ref_No = 5093")
+        For Each Table As String In {"Tran_SalesOrd_Head_ShipAdr", "Tran_SalesOrd_Head_Note", "Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+            Run_Sql("Delete from " & Table & " where SalOrd_No = @p0", SalOrd_No)
+        Next
+        Run_Sql("Delete from Mast_Cust_ShipAdr where CustShip_App_Code = 93")
+    End Sub
+
     <Fact>
     Public Sub SalOrdUpdateData_Adds_A_New_Customer_And_Records_The_Advance()
         Run_Sql("Delete from Mast_Customer where Cust_Mobile = '9000000092'")
