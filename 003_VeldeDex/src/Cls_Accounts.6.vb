@@ -41,7 +41,7 @@ Partial Public Class Cls_Accounts
                     LedgerPara = "Sales"
                     ' Bills dated before 1 July 2017 use VAT and CST ledgers. From that date on
                     ' they use GST ledgers, with IGST when Bill_Type is 2.
-                    If Date.Parse(Format(Tmp_Dv_Head.Item(RowIndex)("Bill_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(Tmp_Dv_Head.Item(RowIndex)("Bill_Date")).Date < New Date(2017, 7, 1) Then
                         If Tmp_Dv_Head.Item(RowIndex)("Bill_Type") = 2 Then LedgerPara = LedgerPara & " CST"
                     Else
                         If Tmp_Dv_Head.Item(RowIndex)("Bill_Type") = 2 Then LedgerPara = LedgerPara & " IGST"
@@ -62,7 +62,7 @@ Partial Public Class Cls_Accounts
                     Ctcs = 0
                     i1 = 0
                     CurrentAmt = Val(Tmp_Dv_Dtl.Item(i)("Bill_Basic_Amt") & "")
-                    If Date.Parse(Format(Tmp_Dv_Dtl.Item(0)("Bill_Date"), "MM/dd/yyyy")) >= Date.Parse("07/01/2017") And Tmp_Dv_Dtl.Item(i)("Bill_Type") <> 2 Then
+                    If CDate(Tmp_Dv_Dtl.Item(0)("Bill_Date")).Date >= New Date(2017, 7, 1) And Tmp_Dv_Dtl.Item(i)("Bill_Type") <> 2 Then
                         Ctcs = Val(Tmp_Dv_Dtl.Item(i)("Bill_SGST_Amt") & "")
                         Cvat = Val(Tmp_Dv_Dtl.Item(i)("Bill_CGST_Amt") & "")
                         ' The taxes are posted below at their roundedoff values, so the rounding
@@ -85,7 +85,7 @@ Partial Public Class Cls_Accounts
             'tax
             For i = 0 To Tmp_Dv_Dtl.Count - 1
                 If Val(Tmp_Dv_Dtl.Item(i)("Bill_Vat_Amt") & "") <> 0 Then
-                    If Date.Parse(Format(Tmp_Dv_Head.Item(RowIndex)("Bill_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(Tmp_Dv_Head.Item(RowIndex)("Bill_Date")).Date < New Date(2017, 7, 1) Then
                         LedgerPara = "VAT"
                         If Tmp_Dv_Head.Item(RowIndex)("Bill_Type") = 2 Then LedgerPara = LedgerPara & " CST"
                         LedgerPara = LedgerPara & " - " & Val(Tmp_Dv_Dtl.Item(i)("Bill_Vat_Perc") & "") & "%"
