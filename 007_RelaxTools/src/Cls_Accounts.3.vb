@@ -59,7 +59,7 @@ Partial Public Class Cls_Accounts
                     ' The date of row 0 decides the tax regime for every row. Before the cut-off
                     ' date, interstate rows (PurRet_Type 2) use CST purchase ledgers. From that
                     ' date on they use IGST ledgers.
-                    If Date.Parse(Format(Fetch_DvReturn(0)("PurRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(Fetch_DvReturn(0)("PurRet_Date")).Date < New Date(2017, 7, 1) Then
                         If Fetch_DvReturn(i)("PurRet_Type") = 2 Then
                             Vat_Type = Vat_Type & " CST"
                         End If
@@ -85,7 +85,7 @@ Partial Public Class Cls_Accounts
                     Temp_SGST_Amt = 0
                     Temp_CGST_Amt = 0
                     Temp_Basic_Amt = Val(Fetch_DvReturn(i)("PurRet_Basic_Amt") & "")
-                    If Date.Parse(Format(Fetch_DvReturn(0)("PurRet_Date"), "MM/dd/yyyy")) >= Date.Parse("07/01/2017") And Fetch_DvReturn(i)("PurRet_Type") <> 2 Then
+                    If CDate(Fetch_DvReturn(0)("PurRet_Date")).Date >= New Date(2017, 7, 1) And Fetch_DvReturn(i)("PurRet_Type") <> 2 Then
                         Temp_SGST_Amt = Val(Fetch_DvReturn(i)("PurRet_SGST_Amt") & "")
                         Temp_CGST_Amt = Val(Fetch_DvReturn(i)("PurRet_CGST_Amt") & "")
                         ' For intrastate GST rows, the gap between each roundedoff tax and its raw
@@ -112,7 +112,7 @@ Partial Public Class Cls_Accounts
                 ' each, so 18% books to "SGST - 9%" and "CGST - 9%".
                 For i As Integer = 0 To Fetch_DvReturn.Count - 1
                     If Val(Fetch_DvReturn(i)("PurRet_Vat_Perc") & "") > 0 Then
-                        If Date.Parse(Format(Fetch_DvReturn(0)("PurRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                        If CDate(Fetch_DvReturn(0)("PurRet_Date")).Date < New Date(2017, 7, 1) Then
                             Vat_Type = "VAT"
 
                             If Fetch_DvReturn(i)("PurRet_Type") = 2 Then
