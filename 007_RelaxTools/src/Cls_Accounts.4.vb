@@ -28,7 +28,7 @@ Partial Public Class Cls_Accounts
                     Tmp_LNam = "Sales"
                     ' Bills dated before 1 July 2017 use CST ledger names; later bills use IGST
                     ' names. Bill_Type 2 adds that suffix.
-                    If Date.Parse(Format(Tmp_Dv_Head(RowIndex).Item("Bill_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(Tmp_Dv_Head(RowIndex).Item("Bill_Date")).Date < New Date(2017, 7, 1) Then
                         If Tmp_Dv_Head(RowIndex).Item("Bill_Type") = 2 Then Tmp_LNam = Tmp_LNam & " CST"
                     Else
                         If Tmp_Dv_Head(RowIndex).Item("Bill_Type") = 2 Then Tmp_LNam = Tmp_LNam & " IGST"
@@ -46,7 +46,7 @@ Partial Public Class Cls_Accounts
                     If i = 0 Then Tmp_Cod2 = Tmp_Cod
                     Tmp_Fin1 = 0 : Tmp_Fin5 = 0 : Tmp_Fin6 = 0
                     Tmp_Fin2 = Val(Tmp_Dv_Dtl(i).Item("Bill_Basic_Amt") & "")
-                    If Date.Parse(Format(Tmp_Dv_Dtl(0).Item("Bill_Date"), "MM/dd/yyyy")) >= Date.Parse("07/01/2017") And Tmp_Dv_Dtl(i).Item("Bill_Type") <> 2 Then
+                    If CDate(Tmp_Dv_Dtl(0).Item("Bill_Date")).Date >= New Date(2017, 7, 1) And Tmp_Dv_Dtl(i).Item("Bill_Type") <> 2 Then
                         Tmp_Fin5 = Val(Tmp_Dv_Dtl(i).Item("Bill_SGST_Amt") & "")
                         Tmp_Fin6 = Val(Tmp_Dv_Dtl(i).Item("Bill_CGST_Amt") & "")
                         ' The rounding gained on SGST and CGST is taken out of the sales line, so
@@ -68,7 +68,7 @@ Partial Public Class Cls_Accounts
             Next
             For i = 0 To Tmp_Dv_Dtl.Count - 1
                 If Val(Tmp_Dv_Dtl(i).Item("Bill_Vat_Amt") & "") <> 0 Then
-                    If Date.Parse(Format(Tmp_Dv_Head(RowIndex).Item("Bill_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(Tmp_Dv_Head(RowIndex).Item("Bill_Date")).Date < New Date(2017, 7, 1) Then
                         Tmp_LNam = "VAT"
                         If Tmp_Dv_Head(RowIndex).Item("Bill_Type") = 2 Then Tmp_LNam = Tmp_LNam & " CST"
                         Tmp_LNam = Tmp_LNam & " - " & Val(Tmp_Dv_Dtl(i).Item("Bill_Vat_Perc") & "") & "%"
