@@ -110,7 +110,7 @@ Partial Public Class Cls_Accounts
                     Master_TaxName = "Sales"
                     ' The cutoff test reads row 0's date for every line, so one return never mixes
                     ' the VAT/CST and GST ledger naming.
-                    If Date.Parse(Format(Dt_VouType_Ledger(0)("SalRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                    If CDate(Dt_VouType_Ledger(0)("SalRet_Date")).Date < New Date(2017, 7, 1) Then
                         If Dt_VouType_Ledger(Ln)("salRet_Bill_Type") = 2 Then Master_TaxName = Master_TaxName & " CST"
                     Else
                         If Dt_VouType_Ledger(Ln)("salRet_Bill_Type") = 2 Then Master_TaxName = Master_TaxName & " IGST"
@@ -130,7 +130,7 @@ Partial Public Class Cls_Accounts
                     SGST_Amount = 0
                     CGST_Amount = 0
                     Amount_Net = Val(Dt_VouType_Ledger(Ln)("SalRet_Basic_Amt") & "")
-                    If Date.Parse(Format(Dt_VouType_Ledger(0)("SalRet_Date"), "MM/dd/yyyy")) >= Date.Parse("07/01/2017") And Dt_VouType_Ledger(Ln)("salRet_Bill_Type") <> 2 Then
+                    If CDate(Dt_VouType_Ledger(0)("SalRet_Date")).Date >= New Date(2017, 7, 1) And Dt_VouType_Ledger(Ln)("salRet_Bill_Type") <> 2 Then
                         SGST_Amount = Val(Dt_VouType_Ledger(Ln)("SalRet_SGST_Amt") & "")
                         CGST_Amount = Val(Dt_VouType_Ledger(Ln)("SalRet_CGST_Amt") & "")
                         ' TaxRounding is the rounded SGST and CGST minus their raw values;
@@ -154,7 +154,7 @@ Partial Public Class Cls_Accounts
                 Next
                 For Ln = 0 To Dt_VouType_Ledger.Count - 1
                     If Val(Dt_VouType_Ledger(Ln)("SalRet_Vat_Perc") & "") > 0 Then
-                        If Date.Parse(Format(Dt_VouType_Ledger(0)("SalRet_Date"), "MM/dd/yyyy")) < Date.Parse("07/01/2017") Then
+                        If CDate(Dt_VouType_Ledger(0)("SalRet_Date")).Date < New Date(2017, 7, 1) Then
                             Master_TaxName = "VAT"
                             If Dt_VouType_Ledger(Ln)("salRet_Bill_Type") = 2 Then Master_TaxName = "CST"
                             Master_TaxName &= " - " & Val(Dt_VouType_Ledger(Ln)("SalRet_Vat_Perc") & "") & "%"
