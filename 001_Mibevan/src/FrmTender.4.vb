@@ -265,9 +265,11 @@ Partial Public Class FrmTender
             End With
 
             With DgvTender
-                ' The change amount is cleared first, so the current row keeps a value only while
-                ' the tender is in excess and the difference is non-zero.
-                .Item(33, .CurrentRow.Index).Value = 0
+                ' The change amount is cleared first on every row, so the current row keeps a value
+                ' only while the tender is in excess and the difference is non-zero.
+                For TempRow = 0 To .RowCount - 1
+                    If Val(.Item(33, TempRow).Value) <> 0 Then .Item(33, TempRow).Value = 0
+                Next
                 ' The test relies on the caption set for row 8 starting with "Balance"; renaming
                 ' that caption also changes what Set_TenderFrame treats as fully paid.
                 If UCase(Mid(DgvDetail.Item(0, 8).Value, 1, 4)) = "BALA" And Not Val(DgvDetail.Item(1, 8).Value) = 0 Then
