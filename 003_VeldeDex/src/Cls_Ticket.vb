@@ -498,6 +498,9 @@ Partial Public Class Cls_Ticket
         Ticket_SrvTax_Perc = 0
         Ticket_SrvChrg_Perc = 0
         Ticket_Redeem_Dis = 0
+        Ticket_Loyalty_Redeemed = 0
+        Ticket_LoyaltyCode = 0
+        Ticket_LoyaltyName = 0
         Ticket_Note = ""
         Ticket_Unlock_Reason = ""
         Split_Count = 0
