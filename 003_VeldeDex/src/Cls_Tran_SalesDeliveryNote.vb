@@ -514,9 +514,9 @@ Public Class Cls_Tran_SalesDeliveryNote
             ' written as 'Kid''s'.
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Head_Prefix, "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_BookType) & ""
-            ' The date is written as its default text form inside quotes and is not escaped, so
-            ' the database has to be able to read that form.
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Date & "'"
+            ' The date is written as yyyyMMdd HH:mm:ss, which the database reads the same whatever the
+            ' regional settings.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Date.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cust_Code) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Net_Amt) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Basic_Amt) & ""

@@ -686,9 +686,9 @@ Public Class Cls_Tran_SalesReturn
             Sql_FullQuery += ", '" & Replace(Prop_Head_Prefix, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_BookType)
             Sql_FullQuery += ", " & Val(Prop_Head_BillType)
-            ' The date is inserted in its default string form between quotes with no doubling, so
-            ' the database must be able to read that format.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date is inserted as yyyyMMdd HH:mm:ss, which the database reads the same whatever
+            ' the regional settings.
+            Sql_FullQuery += ", '" & Prop_Head_Date.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Cust_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Net_Amt)
             Sql_FullQuery += ", " & Val(Prop_Head_Basic_Amt)
