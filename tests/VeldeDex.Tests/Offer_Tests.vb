@@ -155,6 +155,23 @@ Public Class Offer_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A bill offer from 40.00 saved without a value (no reward row) stands in the list before the
+    ''' Coffee offer: two Tea and two Coffee, 50.00, get nothing from it and still 5% off each Coffee.
+    ''' </summary>
+    <Fact>
+    Public Sub Offer_After_An_Offer_Without_Reward_Is_Still_Given()
+        Try
+            Define_Bill_Offer(Value:="")
+            Define_Offer(Today.AddDays(10))
+            Dim Bill As Long = Sell_Bill("Tea", "Tea", "Coffee", "Coffee")
+            Assert.Equal(48.5D, CDec(Value("Select sum(Bill_Net_Amt) from Tran_Sales_Dtl where Bill_No = @P0", Bill)))
+        Finally
+            Remove_Offer()
+            Remove_Offer(Bill_Offer_Name)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Bill_Below_The_Offer_Gives_Nothing()
         Try
