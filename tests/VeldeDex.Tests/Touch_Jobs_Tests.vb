@@ -220,6 +220,34 @@ Public Class Touch_Jobs_Tests
     End Sub
 
     ''' <summary>
+    ''' Item catalogue's Update writes the item's own pictures back (the folder holds their only copy), not the
+    ''' stand-in a thumbnail shows while its file is not read.
+    ''' </summary>
+    <Fact>
+    Public Sub Catalogue_Update_Keeps_The_Pictures()
+        Messages.Clear()
+        Start()
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "Catalogue28")
+        If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
+        IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "TEA"))
+        Using Img As New Bitmap(30, 20)
+            Img.Save(IO.Path.Combine(Folder, "TEA", "front.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
+        Try
+            Dim Catalogue As New FrmItemCatalouge With {.Image_Head_Title = "Product Catalouge (Soft Copy)", .Image_Sub_Title = "Catalouge for the product : Tea",
+                .Image_Target_Dir = Folder, .Image_Target_SubDir = "TEA", .Image_Target_FileName = "Tea", .Image_Upload_Mandatory = False}
+            Catalogue.Show()
+            Application.DoEvents()
+            CType(Catalogue.Controls.Find("Butupdt", True)(0), Button).PerformClick()
+            Using Img As Image = Image.FromFile(IO.Path.Combine(Folder, "TEA", "Tea_1.jpg"))
+                Assert.Equal(New Size(30, 20), Img.Size)
+            End Using
+        Finally
+            IO.Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Alpha calculator (menu 1050): with the ten-letter word of the barcode settings (screen 17), a letter-coded price
     ''' times its count gives the amount and the total (BLACKHORSE: K = 5, E = 0).
     ''' </summary>
