@@ -474,6 +474,7 @@ Module Mod_Offline
                 .Sales_Head_No = New_Bill_No
                 .Sales_Head_SalesMan = Val(DR1("SalesMan_Code") & "")
                 Insert_SalesMan_Head = .Insert_SalesMan_Header(Con)
+                If Insert_SalesMan_Head <> "" Then Return Insert_SalesMan_Head
             Next
         End With
     End Function
