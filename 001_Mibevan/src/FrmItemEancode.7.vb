@@ -90,9 +90,10 @@ Partial Public Class FrmItemEancode
             End If
 
             ' An empty code marks a new address. The server's current date and time, as text,
-            ' becomes its code.
+            ' becomes its code, put in the label once the insert succeeds.
+            Dim New_Ship_Code As String = ""
             If Trim(Lbl_Ship_Code.Text) = "" Then
-                Lbl_Ship_Code.Text = Con.GetValue("Select getdate()")
+                New_Ship_Code = Con.GetValue("Select getdate()")
                 Sql = "Insert into Mast_Cust_ShipAdr ("
                 Sql &= "CustShip_Code, CustShip_CustCode, CustShip_Name"
                 Sql &= ", CustShip_Address_1, CustShip_Address_2, CustShip_Address_3"
@@ -100,7 +101,7 @@ Partial Public Class FrmItemEancode
                 Sql &= ", CustShip_LandMark, CustShip_Mobile, CustShip_App_Code, CustShip_Status"
                 Sql &= ") values ("
                 ' Single quotes are doubled so the text stays inside the SQL literal.
-                Sql &= " '" & Replace(Lbl_Ship_Code.Text, "'", "''") & "'"
+                Sql &= " '" & Replace(New_Ship_Code, "'", "''") & "'"
                 Sql &= ", " & Val(Prop_Product_Code)
                 Sql &= ", '" & Replace(Txt_Ship_Name.Text, "'", "''") & "'"
                 Sql &= ", '" & Replace(Txt_Ship_Adr1.Text, "'", "''") & "'"
@@ -133,6 +134,7 @@ Partial Public Class FrmItemEancode
             End If
 
             Con.Execute(Sql)
+            If New_Ship_Code <> "" Then Lbl_Ship_Code.Text = New_Ship_Code
             Return True
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "UpdateData_Shipping_Address", ex, "", MsgBoxStyle.Critical)
