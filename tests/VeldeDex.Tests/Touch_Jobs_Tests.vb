@@ -278,6 +278,32 @@ Public Class Touch_Jobs_Tests
     End Sub
 
     ''' <summary>
+    ''' Cash counted by denomination (as the settlement's opening cash opens FrmAlpha_Calc): a coin below one keeps
+    ''' its value, so four 0.50 coins make 2.00.
+    ''' </summary>
+    <Fact>
+    Public Sub Denomination_Below_One_Counts_At_Its_Value()
+        Messages.Clear()
+        Start()
+        Con.Execute("Insert into Mast_Denomination (Denom_Amt, Denom_Valid) values (0.5, 1)")
+        Try
+            Dim Calc As New FrmAlpha_Calc With {.Is_Denomination = True}
+            Calc.Show()
+            Dim Grid As DataGridView = Calc.Dgv_Total
+            ' Largest first, so the coin is the last row before the blank one.
+            Dim Row As Integer = Grid.RowCount - 2
+            Grid.CurrentCell = Grid.Item("Count", Row)
+            Grid.BeginEdit(True)
+            Grid.EditingControl.Text = "4"
+            Grid.EndEdit()
+            Assert.Equal(2D, CDec(Grid.Item("Amount", Row).Value))
+            Calc.Close()
+        Finally
+            Con.Execute("Delete from Mast_Denomination where Denom_Amt = 0.5")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Accounts posting of the day's sales (as FrmAccPosting posts them): a bill sold on the till gets the day's sales
     ''' voucher, whose lines balance.
     ''' </summary>
