@@ -215,9 +215,9 @@ Module Mod_Webservice_Est
             Sql += " Inner Join (Select Item_Code,Item_Id,Item_Name From Mast_Item with (nolock)) Item on Item_code=SalEst_Item_code"
             Sql += " Left Outer Join (Select Cust_id,Cust_Name,Cust_Code From Mast_Customer With (Nolock)) Cust On Cust_code=SalEst_Cust_code"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where SalEst_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where SalEst_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " Where SalEst_Date='" & FromDt_Value & "'"
+                Sql += " Where SalEst_Date='" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "Head.SalEst_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Con.Execute(Sql)
