@@ -276,6 +276,10 @@ Partial Module Mod_WebService
             Sql += " where " & Drill_Down_Report_Query
             Sql_Where = " and "
         End If
+        If Drill_Down_Report_Book_Type > 0 Then
+            Sql += Sql_Where & " Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql_Where = " and "
+        End If
         If Def_Filter <> "" Then Sql += Sql_Where & Def_Filter
         '-----------------
         '#######################
@@ -308,8 +312,8 @@ Partial Module Mod_WebService
     End Sub
 
     ''' <summary>
-    ''' Returns the same quantity matrix grouped by category. Def_Filter is the only filter, and it
-    ''' is always opened with " where ".
+    ''' Returns the same quantity matrix grouped by category, filtered as the product one and by
+    ''' book type.
     ''' </summary>
     Public Function Get_Report_Sales_ItemWise_OrdMajSum_Query(ByVal TmpSqlTable As String, ByVal Drill_Down_Report_Book_Type As Integer, ByVal Drill_Down_Report_Query As String, ByVal Def_Filter As String, ByVal Sql_Where As String, ByVal Order_List As String, ByVal Profit_Report_Query As String)
         '------------------
@@ -325,6 +329,14 @@ Partial Module Mod_WebService
         Sql += " from " & TmpSqlTable
         '******************
         Sql_Where = " where "
+        If Drill_Down_Report_Query <> String.Empty Then
+            Sql += " where " & Drill_Down_Report_Query
+            Sql_Where = " and "
+        End If
+        If Drill_Down_Report_Book_Type > 0 Then
+            Sql += Sql_Where & " Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql_Where = " and "
+        End If
         If Def_Filter <> "" Then Sql += Sql_Where & Def_Filter
         '-----------------
         '#######################
