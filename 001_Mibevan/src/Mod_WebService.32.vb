@@ -25,8 +25,9 @@ Partial Module Mod_WebService
         Sql = Sql & ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
         Sql = Sql & ", Sum(bill_Qty) As Qty"
         Sql = Sql & " from " & TmpSqlTable
+        If Drill_Down_Report_Query <> String.Empty Then Sql = Sql & " where " & Drill_Down_Report_Query
         If Drill_Down_Report_Book_Type > 0 Then
-            Sql = Sql & " where Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql = Sql & If(Drill_Down_Report_Query = String.Empty, " where ", " and ") & "Bill_Book_Type = " & Drill_Down_Report_Book_Type
         End If
         Sql = Sql & " Group by month(Bill_Date), year(Bill_Date)"
         Sql = Sql & ", RIGHT('0' + CAST(DATEPART(hh, Bill_Time) AS VARCHAR(2)), 2) + '_' + RIGHT('0' + CAST(DATEPART(hh, dateadd(hour,1,Bill_Time)) AS VARCHAR(2)), 2)"
@@ -52,8 +53,9 @@ Partial Module Mod_WebService
         Sql = Sql & ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
         Sql = Sql & ", Sum(Bill_Qty) As Qty"
         Sql = Sql & " from " & TmpSqlTable
+        If Drill_Down_Report_Query <> String.Empty Then Sql = Sql & " where " & Drill_Down_Report_Query
         If Drill_Down_Report_Book_Type > 0 Then
-            Sql = Sql & " where Bill_Book_Type = " & Drill_Down_Report_Book_Type
+            Sql = Sql & If(Drill_Down_Report_Query = String.Empty, " where ", " and ") & "Bill_Book_Type = " & Drill_Down_Report_Book_Type
         End If
         Sql = Sql & " Group by month(Bill_Date), year(Bill_Date)"
         Sql = Sql & ", RIGHT('0' + CAST(DATEPART(hh, Bill_Time) AS VARCHAR(2)), 2) + '_' + RIGHT('0' + CAST(DATEPART(hh, dateadd(hour,1,Bill_Time)) AS VARCHAR(2)), 2)"
