@@ -205,6 +205,16 @@ Public Class Service_Tests
         Assert.Contains(Report("status_result")("header"), Function(H) H("name").ToString = "Bill_Net_Amt")
     End Sub
 
+    <Fact>
+    Public Sub WebRep_Report_Gives_The_Amount_Of_An_Estimate_Line()
+        Run_Sql("Delete from Tran_SalesEst_Dtl where SalEst_No = 9191")
+        Run_Sql("Delete from Tran_SalesEst_Head where SalEst_No = 9191")
+        Run_Sql("Insert into Tran_SalesEst_Head (SalEst_No, SalEst_Ref_No, SalEst_Date, SalEst_Comp, User_Id, Ctr_Code) values (9191, 1, '2001-02-05', 1, 'admin', 'Serve')")
+        Run_Sql("Insert into Tran_SalesEst_Dtl (SalEst_No, SalEst_Sno, SalEst_Item_Code, SalEst_Qty, SalEst_Vat_Amt, SalEst_Net_Amt, SalEst_Comp) values (9191, 1, 9191, 2, 0, 25, 1)")
+        Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3014,""menuname"":""EstProdDetail"",""fromdate"":""2001-02-05"",""todate"":""2001-02-05"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+        Assert.Equal(25D, CDec(Report("status_result")("data")(0)("SalEst_Net_Amt")))
+    End Sub
+
     ''' <summary>
     ''' A purchase line with no purchase formula (no Mast_Calc_Config row, as a distributor without a formula gives):
     ''' its discount still shows in the purchase HSN summary.
