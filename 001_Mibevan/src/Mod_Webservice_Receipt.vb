@@ -679,9 +679,9 @@ Module Mod_Webservice_Receipt
         Sql &= " where (h.Due_tran_type = 11 or h.Due_tran_type = 33) "
 
         If Fromdt_Value <> ToDt_Value Then
-            Sql = Sql & " and h.Due_Date between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & " and h.Due_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql = Sql & " And h.due_Date='" & Fromdt_Value & "'"
+            Sql = Sql & " And h.due_Date='" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
 
         If Drill_Down_Report_Query <> String.Empty Then
