@@ -213,9 +213,9 @@ Module Mod_Webservice_Repack
             Sql += " inner join ("
             Sql += " Select Rpk_No, Rpk_Date, Rpk_Ref_No from Tran_Repack_Head"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Rpk_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where Rpk_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where Rpk_Date = '" & FromDt_Value & "'"
+                Sql += " where Rpk_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
             Sql += " and Rpk_Status = 1"
             Sql += " ) Head on Head.Rpk_No = Dtl.Bulk_No"
