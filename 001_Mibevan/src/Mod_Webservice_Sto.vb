@@ -431,9 +431,9 @@ Module Mod_Webservice_Sto
         Sql += " Inner join Mast_Delivery_Boy on DelBoy_code=Trans_driver_Id"
         Sql += " Where Trans_no>0 "
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " and Trans_Date between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " and Trans_Date between '" & Sql_Date(Fromdt_Value) & "' and '" & Sql_Date(ToDt_Value) & "'"
         Else
-            Sql += " And Trans_Date = '" & Fromdt_Value & "'"
+            Sql += " And Trans_Date = '" & Sql_Date(Fromdt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then
             Sql += " And " + Drill_Down_Report_Query
