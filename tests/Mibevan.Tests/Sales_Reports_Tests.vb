@@ -14,14 +14,15 @@ Public Class Sales_Reports_Tests
         Back_Office.Main_Form()
     End Sub
 
-    ''' <summary>Opens menu Menu_Id, shows today's rows (F5), picks entry Node of its report bar and returns the report's rows that fit Filter.</summary>
-    Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String, Optional ByVal Day As Date = Nothing) As DataRow()
+    ''' <summary>Opens menu Menu_Id, shows today's rows (F5), picks entry Node of its report bar and returns the report's rows that fit Filter; Prepare, if given, works the screen before F5.</summary>
+    Private Shared Function Report_Rows(ByVal Menu_Id As Integer, ByVal Node As String, ByVal Filter As String, Optional ByVal Day As Date = Nothing, Optional ByVal Prepare As Action(Of Form) = Nothing) As DataRow()
         Dim Frm As Form = Back_Office.Open_Menu(Menu_Id)
         Try
             Using Closer As New Modal_Closer
                 For Each Dtp As String In If(Day = Nothing, {}, {"DtpFromDt", "DtpToDt"})
                     CType(Frm.GetType().GetProperty(Dtp, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), DateTimePicker).Value = Day
                 Next
+                If Prepare IsNot Nothing Then Prepare(Frm)
                 Back_Office.Type_Key(Frm, Nothing, Keys.F5)
                 Dim Tree As TreeView = CType(Frm.GetType().GetProperty("Tv_RepBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), TreeView)
                 Tree.SelectedNode = Tree.Nodes.Find(Node, True).First(Function(N) N.Nodes.Count = 0)
@@ -242,6 +243,33 @@ Public Class Sales_Reports_Tests
             Con.Execute_Params("Delete from Tran_SalesRet_Dtl where SalRet_No = @P0", Ret)
             Con.Execute_Params("Delete from Tran_SalesRet_Head where SalRet_No = @P0", Ret)
             Con.Execute_Params("Delete from Mast_Customer where Cust_Code = @P0", Ret)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The item-wise sales return report keeps to the major picked in its filter: a returned Tea (of major Food) is listed
+    ''' with no filter and left out with another major picked.
+    ''' </summary>
+    <Fact>
+    Public Sub Item_Wise_Sales_Return_Report_Keeps_To_The_Picked_Major()
+        Const Ret As Long = Code + 12
+        Con.Execute_Params("Insert into Mast_Category_Major (Maj_Code, Maj_Name, Maj_Order, Maj_Status, Maj_Id) values (@P0, 'Test major 987863', 2, 1, 'TM863')", Ret)
+        Con.Execute_Params("Insert into Tran_SalesRet_Head (SalRet_No, SalRet_Ref_No, SalRet_Date, SalRet_Cust_Code, SalRet_Net_Amt, SalRet_Book_Type, SalRet_Comp, User_Id, Ctr_Code) values (@P0, @P0, @P1, 0, 10, 1, 1, 'admin', 'Serve')", Ret, Today)
+        Con.Execute_Params("Insert into Tran_SalesRet_Dtl (SalRet_No, SalRet_Sno, SalRet_Item_Code, SalRet_Qty, SalRet_Basic_Amt, SalRet_Vat_Amt, SalRet_Sgst_Amt, SalRet_Cgst_Amt, SalRet_Net_Amt, SalRet_Comp) values (@P0, 1, 1, 1, 10, 0, 0, 0, 10, 1)", Ret)
+        Try
+            Assert.Single(Report_Rows(3008, "SretProdSum", "Item_Name = 'Tea'"))
+            Assert.Empty(Report_Rows(3008, "SretProdSum", "Item_Name = 'Tea'", Prepare:=Sub(Frm)
+                                                                                          Dim Pick As ComboBox = CType(Frm.Controls.Find("RepFilt_Major", True).Single.Controls.Find("Cmb_Filter", True).Single, ComboBox)
+                                                                                          Pick.SelectedIndex = Pick.FindStringExact("Test major 987863")
+                                                                                          Back_Office.Focus_Window(Frm)
+                                                                                          Pick.Focus()
+                                                                                          Back_Office.Press_Keys(Frm, "", Keys.End)
+                                                                                          Back_Office.Press_Keys(Frm, "")
+                                                                                      End Sub))
+        Finally
+            Con.Execute_Params("Delete from Tran_SalesRet_Dtl where SalRet_No = @P0", Ret)
+            Con.Execute_Params("Delete from Tran_SalesRet_Head where SalRet_No = @P0", Ret)
+            Con.Execute_Params("Delete from Mast_Category_Major where Maj_Code = @P0", Ret)
         End Try
     End Sub
 
