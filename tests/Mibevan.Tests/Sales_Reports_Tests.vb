@@ -273,6 +273,26 @@ Public Class Sales_Reports_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The item-wise sales order report (3023) sums each line once: an order of two Tea lines taxed at different amounts is
+    ''' 2 Tea for 223 in its product summary.
+    ''' </summary>
+    <Fact>
+    Public Sub Item_Wise_Sales_Order_Report_Sums_Two_Lines_Of_An_Item_Taxed_Apart_Once_Each()
+        Const Ord As Long = Code + 13
+        Dim Day As New Date(2020, 1, 22)
+        Con.Execute_Params("Insert into Tran_SalesOrd_Head (SalOrd_No, SalOrd_Ref_No, SalOrd_Date, SalOrd_Cust_Code, SalOrd_Net_Amt, SalOrd_Vat_Amt, SalOrd_Total_Qty, SalOrd_Status, SalOrd_Comp, User_Id, Ctr_Code) values (@P0, @P2, @P1, 0, 223, 23, 2, 1, 1, 'admin', 'Serve')", CStr(Ord), Day, Ord)
+        Con.Execute_Params("Insert into Tran_SalesOrd_Dtl (SalOrd_No, SalOrd_Sno, SalOrd_Item_Code, SalOrd_Qty, SalOrd_Basic_Amt, SalOrd_Vat_Amt, SalOrd_Sgst_Amt, SalOrd_cgst_Amt, SalOrd_Net_Amt, SalOrd_Comp) values (@P0, 1, 1, 1, 100, 18, 9, 9, 118, 1), (@P0, 2, 1, 1, 100, 5, 2.5, 2.5, 105, 1)", CStr(Ord))
+        Try
+            Dim Row As DataRow = Report_Rows(3023, "SoProdSum", "Item_Name = 'Tea'", Day).Single
+            Assert.Equal({2.0, 223.0, 23.0}, {"SalOrd_Qty", "SalOrd_Net_Amt", "GST"}.Select(Function(C) Val(Row(C) & "")))
+        Finally
+            For Each Table As String In {"Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+                Con.Execute_Params("Delete from " & Table & " where SalOrd_No = @P0", CStr(Ord))
+            Next
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Due_Receipt_Report_Lists_A_Due_Receipt_With_Its_Tender()
         Const Cust As Long = Code + 6
