@@ -177,7 +177,7 @@ Partial Module Mod_WebService
         Sql += "+ case when charindex('<<19>>',Calc_formula) <> 0 then -sum(Dtl.Bill_Cash_Disc2_Amt) else 0 end"
         Sql += "+ case when charindex('<<24>>',Calc_formula) <> 0 then -sum(Dtl.Bill_Exchange_amt) else 0 end"
         Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.Bill_Cess_Rate else 0 end)  " ' Additional_Cess
-        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.bill_Cess_Amt else 0 end) " ' Cess
+        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.bill_Cess_Amt else 0 end) " ' Cess
         Sql += "+ case when calc.Calc_PartOfRate <> 0 then -sum(Dtl.Bill_Vat_Amt) else 0 end Amount"
         Sql += ", Bill_Vat_Perc"
         Sql += ", Sum(Dtl.Bill_Vat_Amt) As GST"
@@ -243,7 +243,7 @@ Partial Module Mod_WebService
         Sql += "+ case when charindex('<<19>>',Calc_formula) <> 0 then -sum(Dtl.Bill_Cash_Disc2_Amt) else 0 end"
         Sql += "+ case when charindex('<<24>>',Calc_formula) <> 0 then -sum(Dtl.Bill_Exchange_amt) else 0 end"
         Sql += "+ sum(case when charindex('<<16>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -adcess.Bill_Cess_Rate else 0 end)  " ' Additional_Cess
-        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and adcess.Calc_PartOfRate <> 0 and adcess.Calc_AddTax = 0 then -cess.bill_Cess_Amt else 0 end) " ' Cess
+        Sql += "+ sum(case when charindex('<<22>>',Calc_formula) = 0 and cess.Calc_PartOfRate <> 0 and cess.Calc_AddTax = 0 then -cess.bill_Cess_Amt else 0 end) " ' Cess
         Sql += "+ case when calc.Calc_PartOfRate <> 0 then -sum(Dtl.Bill_Vat_Amt) else 0 end Amount"
         Sql += ", Bill_Vat_Perc"
         Sql += ", Sum(Dtl.Bill_Vat_Amt) As GST"
