@@ -108,7 +108,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", Head.Ctr_code"
         Sql = Sql & "  From  Tran_PurcOrd_Head Head With (nolock)"
         Sql = Sql & " Left Outer Join Mast_Distributor With (nolock) on Dist_code=PurOrd_dist_code"
-        Sql = Sql & " where Purord_date >='" & Fromdt_Value & "' and Purord_date<='" & TodtValue & "' "
+        Sql = Sql & " where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and Purord_date<='" & Format(TodtValue, "yyyyMMdd") & "' "
         If Def_Filter <> "" Then Sql = Sql & " and " & Def_Filter.ToString.Replace("Purc_Dist_Code", "Dist_Code")
         Return Sql
     End Function
@@ -154,7 +154,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & " Left Outer Join Mast_Category_Minor with (nolock) on Item_cat_Minor=Min_code"
         Sql = Sql & " Left Outer Join Mast_Category_Inter with (nolock) on Item_cat_Inter=Int_code"
         Sql = Sql & " Left Outer Join Mast_Mfr with (nolock) on Item_Mfr=Mfr_code"
-        Sql = Sql & " Where Purord_date >='" & Fromdt_Value & "' and PurOrd_Date<='" & TodtValue & "'"
+        Sql = Sql & " Where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and PurOrd_Date<='" & Format(TodtValue, "yyyyMMdd") & "'"
         If Drill_Down_Report_Query <> String.Empty Then
             Sql = Sql & " And Head." & Drill_Down_Report_Query
         End If
@@ -199,7 +199,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & " Left Outer Join Mast_Distributor With (nolock) on Dist_code=PurOrd_dist_code"
         Sql = Sql & " Left Outer Join Mast_Item With (nolock) On Item_code=dtl.Purord_Item_code"
         Sql = Sql & " Inner join Tran_PurcOrd_Dtl_Note Note With (nolock) on Dtl.Purord_No=Note.PurOrd_No And Note.PurOrd_Sno=Dtl.PurOrd_Sno"
-        Sql = Sql & " Where Purord_date >='" & Fromdt_Value & "' and PurOrd_Date<='" & TodtValue & "'"
+        Sql = Sql & " Where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and PurOrd_Date<='" & Format(TodtValue, "yyyyMMdd") & "'"
         If Drill_Down_Report_Query <> String.Empty Then
             Sql = Sql & " And Head." & Drill_Down_Report_Query
         End If
@@ -246,7 +246,7 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & ", PurOrd_Ref_No"
         Sql = Sql & ", PurOrd_Date"
         Sql = Sql & " from Tmp_Purchase_Po_Status"
-        Sql_Where = " Where Purord_date >='" & Fromdt_Value & "' and PurOrd_Date<='" & TodtValue & "'"
+        Sql_Where = " Where Purord_date >='" & Format(Fromdt_Value, "yyyyMMdd") & "' and PurOrd_Date<='" & Format(TodtValue, "yyyyMMdd") & "'"
         If Def_Filter <> "" Then Sql = Sql & Sql_Where & " and " & Def_Filter
         Return Sql
     End Function
@@ -256,7 +256,7 @@ Partial Module Mod_Webservice_Pur
         MyRep.Add("Purc_Date", "Purc Date", 80, False, "dd/MM/yyyy", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Purc_Ref_No", "Purc No", 70, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Purc_Sno", "Purc_Sno", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
-        MyRep.Add("Purc_Item_Code", "Item Code", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("Item_Code", "Item Code", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Name", "Item Name", 250, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Purc_Recd_Qty", "Qty", 100, False, "", "", "R", False, False, "", 0, False, 0, False, "", False)

@@ -497,6 +497,10 @@ Partial Public Class Cls_Ticket
         Ticket_Dis_Perc = 0
         Ticket_SrvTax_Perc = 0
         Ticket_SrvChrg_Perc = 0
+        Ticket_Redeem_Dis = 0
+        Ticket_Loyalty_Redeemed = 0
+        Ticket_LoyaltyCode = 0
+        Ticket_LoyaltyName = 0
         Ticket_Note = ""
         Ticket_Unlock_Reason = ""
         Split_Count = 0

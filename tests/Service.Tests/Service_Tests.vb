@@ -152,6 +152,21 @@ Public Class Service_Tests
         Next
     End Sub
 
+    ''' <summary>A new shipping address keeps the order's city and pin code and the app's address id it is found by.</summary>
+    <Fact>
+    Public Sub SalOrdUpdateData_Keeps_The_City_And_Pin_Of_A_New_Shipping_Address()
+        Run_Sql("Delete from Mast_Cust_ShipAdr where CustShip_App_Code = 93")
+        Run_Sql("Delete from Tran_SalesOrd_Head where SalOrd_Ref_No = 5093")
+        Reply(Service.WebSo_SalOrdUpdateData(Body("{""head"":{""orderno"":5093,""orderdate"":""2026-01-01"",""custcode"":9191,""custid"":""C91"",""custname"":""Ravi"",""custmobile"":""9000000091"",""custaddr1"":""Main Road"",""custaddr2"":"""",""custaddr3"":"""",""custplace"":""Adyar"",""custcity"":""Chennai"",""custpin"":""600020"",""custgst"":"""",""addrid"":93,""remark"":"""",""basicamt"":25,""discountamt"":0,""taxamt"":0,""totqty"":2,""netamt"":25,""advanceamt"":0}," &
+                                                          """detail"":[{""itemcode"":9191,""itemid"":""T9191"",""itemname"":""Test Tea"",""qty"":2,""selling"":12.5,""mrp"":15,""amount"":25,""discperc"":0,""discamt"":0,""gstperc"":0,""gstamt"":0,""netamt"":25}]}")))
+        Assert.Equal("Chennai 600020", Run_Sql("Select CustShip_City + ' ' + CustShip_PinCode from Mast_Cust_ShipAdr where CustShip_App_Code = 93") & "")
+        Dim SalOrd_No As Object = Run_Sql("Select SalOrd_No from Tran_SalesOrd_Head where SalOrd_Ref_No = 5093")
+        For Each Table As String In {"Tran_SalesOrd_Head_ShipAdr", "Tran_SalesOrd_Head_Note", "Tran_SalesOrd_Dtl", "Tran_SalesOrd_Head"}
+            Run_Sql("Delete from " & Table & " where SalOrd_No = @p0", SalOrd_No)
+        Next
+        Run_Sql("Delete from Mast_Cust_ShipAdr where CustShip_App_Code = 93")
+    End Sub
+
     <Fact>
     Public Sub SalOrdUpdateData_Adds_A_New_Customer_And_Records_The_Advance()
         Run_Sql("Delete from Mast_Customer where Cust_Mobile = '9000000092'")
@@ -188,6 +203,34 @@ Public Class Service_Tests
         Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3002,""menuname"":""DailySum"",""fromdate"":""2001-02-03"",""todate"":""2001-02-03"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
         Assert.Equal(100D, CDec(Report("status_result")("data")(0)("Bill_Net_Amt")))
         Assert.Contains(Report("status_result")("header"), Function(H) H("name").ToString = "Bill_Net_Amt")
+    End Sub
+
+    <Fact>
+    Public Sub WebRep_Report_Gives_The_Amount_Of_An_Estimate_Line()
+        Run_Sql("Delete from Tran_SalesEst_Dtl where SalEst_No = 9191")
+        Run_Sql("Delete from Tran_SalesEst_Head where SalEst_No = 9191")
+        Run_Sql("Insert into Tran_SalesEst_Head (SalEst_No, SalEst_Ref_No, SalEst_Date, SalEst_Comp, User_Id, Ctr_Code) values (9191, 1, '2001-02-05', 1, 'admin', 'Serve')")
+        Run_Sql("Insert into Tran_SalesEst_Dtl (SalEst_No, SalEst_Sno, SalEst_Item_Code, SalEst_Qty, SalEst_Vat_Amt, SalEst_Net_Amt, SalEst_Comp) values (9191, 1, 9191, 2, 0, 25, 1)")
+        Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3014,""menuname"":""EstProdDetail"",""fromdate"":""2001-02-05"",""todate"":""2001-02-05"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+        Assert.Equal(25D, CDec(Report("status_result")("data")(0)("SalEst_Net_Amt")))
+    End Sub
+
+    ''' <summary>
+    ''' A purchase line with no purchase formula (no Mast_Calc_Config row, as a distributor without a formula gives):
+    ''' its discount still shows in the purchase HSN summary.
+    ''' </summary>
+    <Fact>
+    Public Sub WebRep_Purchase_Hsn_Summary_Shows_The_Discount_Of_A_Line_Without_Formula()
+        Run_Sql("Delete from Tran_Purc_Dtl where Purc_No = 9191") : Run_Sql("Delete from Tran_Purc_Head where Purc_No = 9191")
+        Run_Sql("Insert into Tran_Purc_Head (Purc_No, Purc_Ref_No, Purc_Date, Purc_Book_Type, Purc_Status, Purc_Type, Purc_Net_Amt, Purc_Comp) values (9191, 1, '2001-02-03', 1, 1, 1, 95, 1)")
+        Run_Sql("Insert into Tran_Purc_Dtl (Purc_No, Purc_Sno, Purc_Item_Code, Purc_Recd_Qty, Purc_Free_Qty, Purc_Basic_Amt, Purc_Item_Disc_Amt, Purc_Item_Disc2_Amt, Purc_Cash_Disc1_Amt," &
+                " Purc_Freight_Amt, Purc_Packing_Amt, Purc_Vat_Amt, Purc_Net_Amt, Purc_Formula_Id) values (9191, 1, 9191, 10, 0, 100, 5, 0, 0, 0, 0, 0, 95, 0)")
+        Try
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":2014,""menuname"":""Annexure_Purchase_Hsn_Summary"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Assert.Equal(5D, CDec(Report("status_result")("data")(0)("Disc_Amt")))
+        Finally
+            Run_Sql("Delete from Tran_Purc_Dtl where Purc_No = 9191") : Run_Sql("Delete from Tran_Purc_Head where Purc_No = 9191")
+        End Try
     End Sub
 
     ''' <summary>

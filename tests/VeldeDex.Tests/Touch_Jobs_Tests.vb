@@ -220,6 +220,34 @@ Public Class Touch_Jobs_Tests
     End Sub
 
     ''' <summary>
+    ''' Item catalogue's Update writes the item's own pictures back (the folder holds their only copy), not the
+    ''' stand-in a thumbnail shows while its file is not read.
+    ''' </summary>
+    <Fact>
+    Public Sub Catalogue_Update_Keeps_The_Pictures()
+        Messages.Clear()
+        Start()
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "Catalogue28")
+        If IO.Directory.Exists(Folder) Then IO.Directory.Delete(Folder, True)
+        IO.Directory.CreateDirectory(IO.Path.Combine(Folder, "TEA"))
+        Using Img As New Bitmap(30, 20)
+            Img.Save(IO.Path.Combine(Folder, "TEA", "front.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
+        Try
+            Dim Catalogue As New FrmItemCatalouge With {.Image_Head_Title = "Product Catalouge (Soft Copy)", .Image_Sub_Title = "Catalouge for the product : Tea",
+                .Image_Target_Dir = Folder, .Image_Target_SubDir = "TEA", .Image_Target_FileName = "Tea", .Image_Upload_Mandatory = False}
+            Catalogue.Show()
+            Application.DoEvents()
+            CType(Catalogue.Controls.Find("Butupdt", True)(0), Button).PerformClick()
+            Using Img As Image = Image.FromFile(IO.Path.Combine(Folder, "TEA", "Tea_1.jpg"))
+                Assert.Equal(New Size(30, 20), Img.Size)
+            End Using
+        Finally
+            IO.Directory.Delete(Folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Alpha calculator (menu 1050): with the ten-letter word of the barcode settings (screen 17), a letter-coded price
     ''' times its count gives the amount and the total (BLACKHORSE: K = 5, E = 0).
     ''' </summary>
@@ -246,6 +274,32 @@ Public Class Touch_Jobs_Tests
         Finally
             Con.Execute_Params("Delete from Mast_Config where Cfg_Screen_Code = 17 and Cfg_KeyValue = 1 and Cfg_value = @P0", "BLACKHORSE")
             Get_Config_data()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Cash counted by denomination (as the settlement's opening cash opens FrmAlpha_Calc): a coin below one keeps
+    ''' its value, so four 0.50 coins make 2.00.
+    ''' </summary>
+    <Fact>
+    Public Sub Denomination_Below_One_Counts_At_Its_Value()
+        Messages.Clear()
+        Start()
+        Con.Execute("Insert into Mast_Denomination (Denom_Amt, Denom_Valid) values (0.5, 1)")
+        Try
+            Dim Calc As New FrmAlpha_Calc With {.Is_Denomination = True}
+            Calc.Show()
+            Dim Grid As DataGridView = Calc.Dgv_Total
+            ' Largest first, so the coin is the last row before the blank one.
+            Dim Row As Integer = Grid.RowCount - 2
+            Grid.CurrentCell = Grid.Item("Count", Row)
+            Grid.BeginEdit(True)
+            Grid.EditingControl.Text = "4"
+            Grid.EndEdit()
+            Assert.Equal(2D, CDec(Grid.Item("Amount", Row).Value))
+            Calc.Close()
+        Finally
+            Con.Execute("Delete from Mast_Denomination where Denom_Amt = 0.5")
         End Try
     End Sub
 
