@@ -137,7 +137,7 @@ Module Mod_Webservice_Est
         Return Str
     End Function
     ''' <summary>Dt_Value as date text the server reads the same whatever its language (yyyyMMdd HH:mm:ss).</summary>
-    Private Function Sql_Date_Text(ByVal Dt_Value As Date) As String
+    Friend Function Sql_Date_Text(ByVal Dt_Value As Date) As String
         Return Dt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
     End Function
     Public Function Generate_Report_SalesEst_Billwise(ByRef TmpSqlTable As String, ByVal FromDt_Value As Date, ByVal ToDt_Value As Date _

@@ -118,23 +118,23 @@ Partial Module Mod_Webservice_Pur
 
             Sql += " From Tran_stock_Ledger "
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where DorrevikLed_Tran_Dt between '" & Pur_Stat_Sql_Date(FromDt_Value) & "' and '" & Pur_Stat_Sql_Date(ToDt_Value) & "'"
+                Sql += " where DorrevikLed_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where DorrevikLed_Tran_Dt = '" & Pur_Stat_Sql_Date(FromDt_Value) & "'"
+                Sql += " where DorrevikLed_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type "
             Sql += "   )stock on stkled_item_code=Item_code and stkled_batchdtl_code=batchdtl_code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Purc_Date between '" & Pur_Stat_Sql_Date(FromDt_Value) & "' and '" & Pur_Stat_Sql_Date(ToDt_Value) & "'"
+                Sql += " where Purc_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Purc_Date = '" & Pur_Stat_Sql_Date(FromDt_Value) & "'"
+                Sql += " where Purc_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "head.Purc_Comp", Prop_Multiple_Company_Code, "", 0, False)
 
             If ChkCancel = True Then
-                Sql += " and Item_cr_Date >='" & Pur_Stat_Sql_Date(FromDt_Value) & "' "
+                Sql += " and Item_cr_Date >='" & Sql_Date_Text(FromDt_Value) & "' "
             End If
             Sql += " And Purc_Status = 1"
             If Default_Filter <> "" Then
@@ -266,23 +266,23 @@ Partial Module Mod_Webservice_Pur
             Sql += " From bpartner_hq..Tran_stock_Ledger "
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where DorrevikLed_Tran_Dt between '" & Pur_Stat_Sql_Date(FromDt_Value) & "' and '" & Pur_Stat_Sql_Date(ToDt_Value) & "'"
+                Sql += " where DorrevikLed_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where DorrevikLed_Tran_Dt = '" & Pur_Stat_Sql_Date(FromDt_Value) & "'"
+                Sql += " where DorrevikLed_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type "
             Sql += "   )stock on stkled_item_code=Item_code and  stkled_batchdtl_code=hq_BatchDtl_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Purc_Date between '" & Pur_Stat_Sql_Date(FromDt_Value) & "' and '" & Pur_Stat_Sql_Date(ToDt_Value) & "'"
+                Sql += " where Purc_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Purc_Date = '" & Pur_Stat_Sql_Date(FromDt_Value) & "'"
+                Sql += " where Purc_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "head.Purc_Comp", Prop_Multiple_Company_Code, "", 0, False)
 
             If ChkCancel = True Then
-                Sql += " and Item_cr_Date >='" & Pur_Stat_Sql_Date(FromDt_Value) & "' "
+                Sql += " and Item_cr_Date >='" & Sql_Date_Text(FromDt_Value) & "' "
             End If
             Sql += " And Purc_Status = 1"
             If Default_Filter <> "" Then
@@ -295,13 +295,6 @@ Partial Module Mod_Webservice_Pur
         Catch ex As Exception
             Return ex.Message
         End Try
-    End Function
-
-    ''' <summary>
-    ''' The date as text the server reads the same whatever the culture, for example 20260305 00:00:00.
-    ''' </summary>
-    Private Function Pur_Stat_Sql_Date(ByVal Dt As Date) As String
-        Return Dt.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
 End Module

@@ -1,5 +1,4 @@
 Imports ZendeNo
-Imports System.Globalization
 
 Module Mod_Webservice_Receipt
 
@@ -131,13 +130,6 @@ Module Mod_Webservice_Receipt
 
         Next
         Return Json_Node
-    End Function
-
-    ''' <summary>
-    ''' The date and time as yyyyMMdd HH:mm:ss, which the server reads the same way whatever the culture.
-    ''' </summary>
-    Private Function Sql_Date_Text(Value As Date) As String
-        Return Value.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture)
     End Function
 
 #Region "Receipt: Payments for the day and Receipt against sales or old credit"

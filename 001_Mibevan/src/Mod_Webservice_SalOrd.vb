@@ -464,11 +464,4 @@ Module Mod_Webservice_SalOrd
         If Json <> "" Then Json = MyRep.Export_Columns_2_Json
     End Sub
 
-    ''' <summary>
-    ''' The date and time as yyyyMMdd HH:mm:ss, which the server reads the same way whatever the culture.
-    ''' </summary>
-    Private Function Sql_Date_Text(ByVal Dt As Date) As String
-        Return Dt.ToString("yyyyMMdd HH\:mm\:ss", System.Globalization.CultureInfo.InvariantCulture)
-    End Function
-
 End Module

@@ -148,13 +148,6 @@ Module Mod_Webservice_Sto
         Return TmpJson
     End Function
 
-    ''' <summary>
-    ''' The date and time as yyyyMMdd HH:mm:ss, which the server reads the same way whatever the culture.
-    ''' </summary>
-    Private Function Sql_Date(Value As DateTime) As String
-        Return Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
-    End Function
-
     Public Function Generate_Report_Sto_Billwise(ByRef TmpSqlTable As String, FromDt_Value As DateTime, ToDt_Value As DateTime,
                                          Default_Filter As String, Prop_Multiple_Company_Code As Integer,
                                          Cfg_Report_Date As Integer, chkcancel As Boolean)
@@ -186,9 +179,9 @@ Module Mod_Webservice_Sto
             Sql += " inner join Mast_Delivery_Boy on Trans_Driver_Id=DelBoy_Code )Transport on Trans_Sto_No=Sto_no"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Sto_Date between '" & Sql_Date(FromDt_Value) & "' and '" & Sql_Date(ToDt_Value) & "'"
+                Sql += " where Sto_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Sto_Date = '" & Sql_Date(FromDt_Value) & "'"
+                Sql += " where Sto_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += Get_MCL_Filt("and", "Sto_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -281,9 +274,9 @@ Module Mod_Webservice_Sto
             Sql += " ) Dist on Branch_Code = Sto_Branch_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Sto_Date between '" & Sql_Date(FromDt_Value) & "' and '" & Sql_Date(ToDt_Value) & "'"
+                Sql += " where Sto_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Sto_Date = '" & Sql_Date(FromDt_Value) & "'"
+                Sql += " where Sto_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += Get_MCL_Filt("and", "Sto_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -395,9 +388,9 @@ Module Mod_Webservice_Sto
         Sql += " Distinct trans_no,Trans_date,trans_veichle_no,DelBoy_Name,DelBoy_Mobile,Sum(Trans_Box) As Trans_Box,Sum(Trans_Bag) as Trans_Bag,Sum(Trans_Bundle) as Trans_Bundle,Sum(Trans_Tray) as Trans_Tray from Tran_Sto_Transport_Dtl With (nolock)"
         Sql += " inner join Mast_Delivery_Boy with (nolock) on DelBoy_Code=Trans_Driver_Id"
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " Where Trans_Date between '" & Sql_Date(Fromdt_Value) & "' and '" & Sql_Date(ToDt_Value) & "'"
+            Sql += " Where Trans_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " Where Trans_Date = '" & Sql_Date(Fromdt_Value) & "'"
+            Sql += " Where Trans_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         Sql += " Group by trans_no,Trans_date,trans_veichle_no,DelBoy_Name,DelBoy_Mobile"
         Return Sql
@@ -431,9 +424,9 @@ Module Mod_Webservice_Sto
         Sql += " Inner join Mast_Delivery_Boy on DelBoy_code=Trans_driver_Id"
         Sql += " Where Trans_no>0 "
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " and Trans_Date between '" & Sql_Date(Fromdt_Value) & "' and '" & Sql_Date(ToDt_Value) & "'"
+            Sql += " and Trans_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " And Trans_Date = '" & Sql_Date(Fromdt_Value) & "'"
+            Sql += " And Trans_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then
             Sql += " And " + Drill_Down_Report_Query

@@ -77,6 +77,7 @@ Public Class Cls_BtnPanel
         Call Fill_Buttons(Val(Sender.name))
     End Sub
 
+    ''' <summary>Disposes the buttons on Host, and the fonts they were given (those not taken over from Host).</summary>
     Private Sub Dispose_Controls(ByVal Host As Control)
         For i As Integer = Host.Controls.Count - 1 To 0 Step -1
             Dim Ctl As Control = Host.Controls(i)
