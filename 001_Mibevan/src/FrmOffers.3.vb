@@ -262,27 +262,24 @@ Partial Public Class FrmOffers
         Dim Value As Integer
         Dim Extra_Code As Integer
         Dim Extra_Qty As Integer
-        Dim Dgv As New Bp_Dgv
         Try
             If Val(Txt_Bill_Value.Text) = 0 Then Return Str_Error
             With Offer_Mast
-                For I As Integer = 0 To 0
-                    Item_Code = 0 : Str_On = "All"
-                    Offer_Type = Val(Cmb_Bill_Offer_Type.Items(Cmb_Bill_Offer_Type.SelectedIndex).itemdata_id)
-                    Value = Val(Txt_Bill_Value.Text)
-                    Extra_Code = 1 : Extra_Qty = 0
-                    .Offer_Issue_Offer_Code = Code
-                    .Offer_Issue_Sno = 1
-                    .Offer_Issue_Item_Code = Item_Code
-                    .Offer_Issue_Offer_On = Str_On
-                    .Offer_Issue_Offer_Satisfied = "All"
-                    .Offer_Issue_Offer_Type = Offer_Type
-                    .Offer_Issue_Value = Value
-                    .Offer_Issue_Extra_Code = Extra_Code
-                    .Offer_Issue_Extra_Qty = Extra_Qty
-                    Str_Error = .Insert_Offer_Mast_Issue(Con)
-                    If Str_Error <> String.Empty Then Throw New Exception(Str_Error)
-                Next
+                Item_Code = 0 : Str_On = "All"
+                Offer_Type = Val(Cmb_Bill_Offer_Type.Items(Cmb_Bill_Offer_Type.SelectedIndex).itemdata_id)
+                Value = Val(Txt_Bill_Value.Text)
+                Extra_Code = 1 : Extra_Qty = 0
+                .Offer_Issue_Offer_Code = Code
+                .Offer_Issue_Sno = 1
+                .Offer_Issue_Item_Code = Item_Code
+                .Offer_Issue_Offer_On = Str_On
+                .Offer_Issue_Offer_Satisfied = "All"
+                .Offer_Issue_Offer_Type = Offer_Type
+                .Offer_Issue_Value = Value
+                .Offer_Issue_Extra_Code = Extra_Code
+                .Offer_Issue_Extra_Qty = Extra_Qty
+                Str_Error = .Insert_Offer_Mast_Issue(Con)
+                If Str_Error <> String.Empty Then Throw New Exception(Str_Error)
             End With
             Return Str_Error
         Catch ex As Exception

@@ -674,13 +674,9 @@ Skip:
 
                 Dim Temp_RowCount As Integer
                 Temp_RowCount = Bp_OutSum.RowCount
-                If Bp_Total_Dv.Count > 0 Then
-                    Bp_OutSum.RowCount = Math.Max(Bp_OutSum.RowCount + Bp_Total_Dv.Count, Temp_RowCount + 2)
-                Else
-                    ' When there are no -9 or -8 rows, two blank rows are still added, so rows 7
-                    ' and 8, which hold the net result below, exist.
-                    Bp_OutSum.RowCount = Bp_OutSum.RowCount + Bp_Total_Dv.Count + 2
-                End If
+                ' With fewer than two -9 or -8 rows, two rows are still added, so rows 7 and 8,
+                ' which hold the net result below, exist.
+                Bp_OutSum.RowCount = Temp_RowCount + Math.Max(Bp_Total_Dv.Count, 2)
 
                 For I = 0 To Bp_Total_Dv.Count - 1
                     If I > 0 Then Temp_RowCount = Temp_RowCount + 1

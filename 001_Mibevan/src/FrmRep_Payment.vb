@@ -432,7 +432,7 @@ Partial Public Class FrmRep_Payment
             ' column must also be added here, or its rows never appear.
             Sql += " Where A.ledger_parent_code=-19 and vouch_tran_type in (3,4,9,10,11,12,18,19)"
 
-            ' When both pickers hold the same value, an equality test is used instead of a one-day
+            ' When both pickers hold the same date, an equality test is used instead of a one-day
             ' range.
             If DtpFromDt.Value.Date <> DtpToDt.Value.Date Then
                 Sql += " And Vouch_Date between '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"

@@ -235,8 +235,9 @@ Partial Module ModTransaction
 
 
     ''' <summary>
-    ''' Restores a held bill into the form's controls, then deletes the held copy. The grid comes
-    ''' back through its own control entry, not from the positive-Sno rows.
+    ''' Restores a held bill into the form's controls, then deletes the held copy unless a control
+    ''' entry could not be restored. The grid comes back through its own control entry, not from
+    ''' the positive-Sno rows.
     ''' </summary>
     Public Sub Fill_Hold_Data(ByVal MyCtrl As Control, ByVal Bp_Item As Bp_dataGridView,
                               ByVal Lov_Hold_No As Integer, ByVal Hold_TableName_Head As String,

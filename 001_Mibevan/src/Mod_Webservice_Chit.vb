@@ -95,9 +95,9 @@ Module Mod_Webservice_Chit
             Sql += " left outer join (Select Cust_Code, Cust_Id, Cust_Name, Cust_Mobile, Cust_Address_1,Cust_Status from Mast_Customer with (nolock)) Cust on Cust_Code = Chit_Cust_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Chit_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Chit_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Chit_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Chit_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             If Default_Filter <> "" Then

@@ -88,7 +88,7 @@ Module Mod_Webservice_Loctrnsfer
                 TmpSqlTable = "TmpRep_" & Till_Name & "_SplitStock"
             End If
 
-            Sql = "Exec Sp_Loca_Transfer_Dtl '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql = "Exec Sp_Loca_Transfer_Dtl '" & Sql_Date_Text(FromDt_Value) & "','" & Sql_Date_Text(ToDt_Value) & "'"
             Con.Execute(Sql)
 
             Generate_Report_Stock_Location_Transfer = ""

@@ -157,9 +157,9 @@ Module Mod_Webservice_Opening
             Sql += " from Tran_Open_dtl Dtl"
             Sql += " inner join (Select Open_No, Open_Ref_No, Open_Date, User_Id, Ctr_Code from Tran_Open_Head"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Open_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Open_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Open_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Open_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "Open_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Sql += ") Head on Head.Open_No = Dtl.Open_No"

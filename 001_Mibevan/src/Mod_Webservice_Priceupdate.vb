@@ -112,9 +112,9 @@ Module Mod_Webservice_Priceupdate
             End If
 
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql &= " where dateadd(dd,0, DATEDIFF(dd, 0, ts) ) = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             If Default_Filter <> "" Then

@@ -1,6 +1,5 @@
 Imports BillPassBL
 Imports Newtonsoft.Json
-Imports System.Globalization
 Partial Module Mod_Webservice_Pur
 
     Public Function Get_Report_Purchase_ItemWise_SerDtl_Query(TmpSqlTable As String, Drill_Down_Report_Book_Type As Int32, Drill_Down_Report_Query As String, Def_Filter As String,
@@ -27,7 +26,7 @@ Partial Module Mod_Webservice_Pur
         Sql += " inner join Mast_item_serial Mser With (nolock) on item_code=Mser.ser_item_code "
         Sql += " inner join Tran_serial_dtl Tser With (nolock) on Tser.ser_Item_code=Mser.ser_Item_code and purc_sno=ser_tran_sno and ser_ser_no=ser_No"
         Sql += " and Head.Purc_No=Ser_Tran_No"
-        Sql += " Where Purc_Date Between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
+        Sql += " Where Purc_Date Between '" & Sql_Date_Text(DtpFromDt) & "' and '" & Sql_Date_Text(DtptoDt) & "'"
         Sql += " and Ser_Tran_Type='Pur'"
 
         If Drill_Down_Report_Query <> String.Empty Then
@@ -275,15 +274,15 @@ Partial Module Mod_Webservice_Pur
         Sql &= " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = Purc_formula_id and Calc_No = 4"
         If DtpFromDt <> DtptoDt Then
             If Cfg_Report_Date = 1 Then
-                Sql &= " where Purc_Inv_Dt between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
+                Sql &= " where Purc_Inv_Dt between '" & Sql_Date_Text(DtpFromDt) & "' and '" & Sql_Date_Text(DtptoDt) & "'"
             Else
-                Sql &= " where Purc_Date between '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & DtptoDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
+                Sql &= " where Purc_Date between '" & Sql_Date_Text(DtpFromDt) & "' and '" & Sql_Date_Text(DtptoDt) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql &= " where Purc_Inv_dt = '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
+                Sql &= " where Purc_Inv_dt = '" & Sql_Date_Text(DtpFromDt) & "'"
             Else
-                Sql &= " where Purc_Date = '" & DtpFromDt.ToString("yyyyMMdd HH:mm:ss", CultureInfo.InvariantCulture) & "'"
+                Sql &= " where Purc_Date = '" & Sql_Date_Text(DtpFromDt) & "'"
             End If
         End If
         Sql &= " and Purc_Status = 1"

@@ -77,9 +77,9 @@ Partial Module Mod_Webservice_Pur
         ' A single day uses equality. Otherwise BETWEEN includes both end dates. The dates are
         ' embedded as text in a culture-independent date format.
         If (Fromdt_Value <> TodtValue) Then
-            Sql &= "  Bill_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
+            Sql &= "  Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' "
         Else
-            Sql &= "  Bill_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
+            Sql &= "  Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "' "
         End If
         Sql &= " and Bill_Book_Type = 1"
         ' Must come after a complete condition, because it is passed "and" as its connector.
@@ -163,9 +163,9 @@ Partial Module Mod_Webservice_Pur
         Sql &= " Inner join Mast_Item on Item_code=Bill_Item_code"
         Sql &= " Where Bill_Status=1 And Bill_Qty<>0 And"
         If (Fromdt_Value <> TodtValue) Then
-            Sql &= "  Bill_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
+            Sql &= "  Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' "
         Else
-            Sql &= "  Bill_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' "
+            Sql &= "  Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "' "
         End If
         Sql &= " and Bill_Book_Type = 1"
         Sql &= Get_MCL_Filt("and", "H.Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -243,9 +243,9 @@ Partial Module Mod_Webservice_Pur
         If (Fromdt_Value <> TodtValue) Then
             ' Cfg_Report_Date = 1 filters on the supplier invoice date; any other value filters on
             ' Purc_Date.
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'" Else Sql &= " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Sql_Date_Text(Fromdt_Value) & "'" Else Sql &= " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         ' Lines with a zero rate are left out. Dist_Purc_Type 1 selects the suppliers for this
         ' annexure; Annexure 3 uses 4.
@@ -333,9 +333,9 @@ Partial Module Mod_Webservice_Pur
         ' adding a NULL to a string yields NULL.
         Sql &= " Left outer join Mast_Commodity with  (nolock) on Item_Commodity = commodity_code"
         If (Fromdt_Value <> TodtValue) Then
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date between '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'" Else Sql &= " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'" Else Sql &= " where Purc_Date = '" & Fromdt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+            If (Cfg_Report_Date = 1) Then Sql &= " where Purc_Inv_Dt = '" & Sql_Date_Text(Fromdt_Value) & "'" Else Sql &= " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         ' Same as Annexure 1 except for supplier type 4 and the commodity schedule column.
         Sql &= " and Purc_Status = 1 and Purc_Book_Type = 1 and Purc_Vat_Perc >0 and Dist_Purc_Type=4"

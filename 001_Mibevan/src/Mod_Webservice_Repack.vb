@@ -158,9 +158,9 @@ Module Mod_Webservice_Repack
             Sql += " inner join ("
             Sql += " Select Rpk_No, Rpk_Date, Rpk_Ref_No from Tran_Repack_Head"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Rpk_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Rpk_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Rpk_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Rpk_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += " and Rpk_Status = 1"
             Sql += " ) Head on Head.Rpk_No = Dtl.Rpk_No"
@@ -213,9 +213,9 @@ Module Mod_Webservice_Repack
             Sql += " inner join ("
             Sql += " Select Rpk_No, Rpk_Date, Rpk_Ref_No from Tran_Repack_Head"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Rpk_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Rpk_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Rpk_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Rpk_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += " and Rpk_Status = 1"
             Sql += " ) Head on Head.Rpk_No = Dtl.Bulk_No"

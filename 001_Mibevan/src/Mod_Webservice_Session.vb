@@ -112,9 +112,9 @@ Module Mod_Webservice_Session
             Sql &= " Inner Join Mast_Tender On Tid_pk=Sess_tender_code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " Where Sess_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " Where Sess_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " Where Sess_Date='" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " Where Sess_Date='" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += " And Dtl.Sess_Dif_Amount<>0 And sess_Tender_type in (1,4,14)"

@@ -110,11 +110,7 @@ Module Mod_Webservice_SpDorrevik
             Sql &= " where split_sno = 100001"
             Sql &= " ) m on m.Split_No = s.Split_No"
 
-            If FromDt_Value.Date <> ToDt_Value.Date Then
-                Sql &= " where Split_Date >= '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and Split_Date < '" & ToDt_Value.AddDays(1).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
-            Else
-                Sql &= " where Split_Date >= '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and Split_Date < '" & FromDt_Value.AddDays(1).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
-            End If
+            Sql &= " where Split_Date >= '" & FromDt_Value.ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "' and Split_Date < '" & ToDt_Value.AddDays(1).ToString("yyyyMMdd", Globalization.CultureInfo.InvariantCulture) & "'"
 
 
             Sql &= Get_MCL_Filt("and", "Split_Comp", Prop_Multiple_Company_Code, "", 0, False)

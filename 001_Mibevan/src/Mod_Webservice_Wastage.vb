@@ -150,9 +150,9 @@ Module Mod_Webservice_Wastage
             Sql += " from Tran_Wastage_dtl Dtl"
             Sql += " inner join (Select Wast_No, Wast_Ref_No, Wast_Date, User_Id, Ctr_Code from Tran_Wastage_Head"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Wast_Date between '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Wast_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Wast_Date = '" & FromDt_Value.ToString("yyyyMMdd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql += " where Wast_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "Wast_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Sql += ") Head on Head.Wast_No = Dtl.Wast_No"

@@ -309,13 +309,8 @@ Module Mod_UpdateKot
                         Exit Function
                     End If
 
-                    ' This is the running maximum of saved order numbers. Each line's own saved
-                    ' order number is passed as RefNo, so reloaded lines count as submitted and
-                    ' skip per-row totalling.
-                    If Old_Max_Ordno < Val(Tran_Ticket_Head_dv.Item(M)!Bill_Ord_No & "") Then
-                        Old_Max_Ordno = Val(Tran_Ticket_Head_dv.Item(M)!Bill_Ord_No & "")
-                    End If
-
+                    ' Each line's own saved order number is passed as RefNo, so reloaded lines count
+                    ' as submitted and skip per-row totalling.
                     'New Row 
                     NewRow(New DataView(Tran_Ticket_Head_dv.Table, "Item_Code = " & Val(Tran_Ticket_Head_dv.Item(M)!Bill_Item_Code & ""), "", DataViewRowState.CurrentRows), Val(Tran_Ticket_Head_dv.Item(M)!Bill_Ord_No & ""))
 

@@ -1120,7 +1120,6 @@ Public Class FrmAlpha_Calc
             Dim Dt As New DataTable
 
             Dt = Con.Con_DataSet.Tables(tablename)
-            Dt.WriteXmlSchema(Dtpath)
 
             ' The schema goes into the same file, so ReadXml on import rebuilds the table with its
             ' name and column types.

@@ -1101,9 +1101,9 @@ Public Class FrmDisplay
 
             Dim str As String = " Relax Display" & " [" & InstComp_Name.ToUpper & "]"
 
-            Using TitleFont As New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, 0), BlackBrush As New SolidBrush(Color.Black), WhiteBrush As New SolidBrush(Color.White)
-                e.Graphics.DrawString(str, TitleFont, BlackBrush, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
-                e.Graphics.DrawString(str, TitleFont, WhiteBrush, ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
+            Using TitleFont As New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, 0)
+                e.Graphics.DrawString(str, TitleFont, Brushes.Black, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
+                e.Graphics.DrawString(str, TitleFont, Brushes.White, ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
             End Using
 
         End Using

@@ -40,9 +40,9 @@ Public Class FrmManualBackup
             S = "E X T E R N A L   B A C K U P"
             ' Drawing black first and then white one pixel up and left gives the white title a
             ' dark shadow.
-            Using TitleFont As New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), BlackBrush As New SolidBrush(Color.Black), WhiteBrush As New SolidBrush(Color.White)
-                e.Graphics.DrawString(S, TitleFont, BlackBrush, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2), Sf)
-                e.Graphics.DrawString(S, TitleFont, WhiteBrush, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 1, Sf)
+            Using TitleFont As New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+                e.Graphics.DrawString(S, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2), Sf)
+                e.Graphics.DrawString(S, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 1, Sf)
             End Using
         End Using
 

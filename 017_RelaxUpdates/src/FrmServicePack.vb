@@ -351,9 +351,9 @@ Partial Public Class FrmServicePack
             ' Black is drawn first and white one pixel up and left on top of it, giving a drop
             ' shadow; swapping the order hides the white text. With a 40-pixel Pan_Bot and a
             ' 13-pixel font, (40 - 13) / 2 = 13.5 rounds to 14.
-            Using TitleFont As New Font("Times New Roman", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), BlackBrush As New SolidBrush(Color.Black), WhiteBrush As New SolidBrush(Color.White)
-                e.Graphics.DrawString(s1, TitleFont, BlackBrush, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Me.Font.Height) / 2), Sf)
-                e.Graphics.DrawString(s1, TitleFont, WhiteBrush, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Me.Font.Height) / 2) - 1, Sf)
+            Using TitleFont As New Font("Times New Roman", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+                e.Graphics.DrawString(s1, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Me.Font.Height) / 2), Sf)
+                e.Graphics.DrawString(s1, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Me.Font.Height) / 2) - 1, Sf)
             End Using
 
         End Using
