@@ -54,10 +54,10 @@ Public Class ClsConnection
 
     Sub Close()
         Con_Server.Close()
-        Con_Server.Dispose()
         ' Clearing the pool drops pooled connections for this string, so the next Open gets a new
         ' physical connection.
         SqlConnection.ClearPool(Con_Server)
+        Con_Server.Dispose()
     End Sub
 
     Sub Client_Open()
@@ -86,6 +86,7 @@ Public Class ClsConnection
             Con_SqlTransaction = Con_Server.BeginTransaction
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "BeginTransaction", ex, "")
+            Throw
         End Try
     End Sub
 
@@ -104,6 +105,12 @@ Public Class ClsConnection
             Close()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "CommitTransaction", ex, "")
+            Try
+                Con_SqlTransaction.Rollback()
+            Catch
+            End Try
+            Close()
+            Throw
         End Try
 
     End Sub
@@ -120,7 +127,12 @@ Public Class ClsConnection
             ' A command on a connection with a pending transaction must carry that transaction.
             ' This is Nothing when none was begun.
             Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.ExecuteNonQuery()
+            Try
+                Con_Sqlcommand.ExecuteNonQuery()
+            Catch
+                If Is_Close Then Close()
+                Throw
+            End Try
         End If
         If Is_Close Then
             Is_Close = False
@@ -164,9 +176,10 @@ Public Class ClsConnection
             ' A timeout of 0 means no time limit.
             Con_Sqlcommand.CommandTimeout = 0
             Dim arrImage() As Byte
-            ' No rows gives Nothing and an empty stream. A NULL column gives DBNull, which fails
-            ' this cast.
-            arrImage = CType(Con_Sqlcommand.ExecuteScalar, Byte())
+            ' No rows gives Nothing and an empty stream. A NULL column gives DBNull, which also
+            ' gives an empty stream.
+            Dim scalar As Object = Con_Sqlcommand.ExecuteScalar
+            If Not IsDBNull(scalar) Then arrImage = CType(scalar, Byte())
             If arrImage IsNot Nothing Then
                 mstream = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
                 ' After Write the position is at the end. Readers must set Position to 0 first.
@@ -193,15 +206,20 @@ Public Class ClsConnection
             ' supplies the primary key, so Fill merges by key and Update sends pending changes.
             Con_SqlcommandBuilder = New SqlCommandBuilder(Con_Adapter)
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
             Con_Adapter.Update(Con_DataSet, DataTableName)
             If Is_Close Then
                 Is_Close = False
                 Close()
             End If
         Catch ex As Exception
-            ' Errors are shown, not rethrown. A connection opened above then stays open.
+            ' Errors are shown, then rethrown after a connection opened above is closed.
+            Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
             ShowErrorMsg("ClsConnection", "Update", ex, "")
+            If Is_Close Then Close()
+            Throw
         End Try
 
     End Sub
