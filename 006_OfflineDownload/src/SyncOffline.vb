@@ -76,6 +76,7 @@ Public Class SyncOffline
 
     Public Sub Sync_with_Server()
         Dim Sql As String, TblName As String
+        Dim Own_Sync As Boolean = False
 
         Try
             ' Timer ticks run on thread-pool threads and can overlap when a sync takes longer than
@@ -88,6 +89,7 @@ Public Class SyncOffline
                 ' The flag is raised before the shared dataset is cleared or filled. The Catch and
                 ' the normal path both lower it again.
                 ModConnect.Sync_Process = True
+                Own_Sync = True
                 ' Clear empties the rows but keeps the table definitions, so tables from an
                 ' earlier run are still present by name.
                 ModConnect.Con_DataSet.Clear()
@@ -842,6 +844,8 @@ Public Class SyncOffline
                         ' The file name comes from Off_Img_FileName as stored, inside
                         ' Images\Offer.
                         newImage.Save("Images\Offer\" & DvOffer(RowCount).Item("Off_Img_FileName"))
+                        newImage.Dispose()
+                        bytImage.Dispose()
                     Next
                 End If
                 ' The flag is lowered only after the snapshot and all images are done.
@@ -855,10 +859,12 @@ Public Class SyncOffline
             ' A failure in the image section reports Check_Session_Exist_Tab.
             MsgBox("Table : " & TblName & vbLf & vbLf & ex.Message)
         Finally
-            ' The Finally block runs after every tick, whether the sync succeeded or failed.
-            ModConnect.Con_DataSet.Clear()
-            ModConnect.Con_DataSet.Dispose()
-            Con_Sync.Close()
+            ' The cleanup runs after every tick that ran a sync, whether it succeeded or failed.
+            If Own_Sync Then
+                ModConnect.Con_DataSet.Clear()
+                ModConnect.Con_DataSet.Dispose()
+                Con_Sync.Close()
+            End If
         End Try
 
     End Sub
