@@ -42,7 +42,7 @@ Partial Public Class Cls_Accounts
 
                 ' "1900-01-01" marks "no cheque date"; the check before the cheque update and the
                 ' CDate calls below rely on this exact text.
-                PayRefDate = MyAccvoucher(0)("Bill_Paym_Ref_Date")
+                PayRefDate = MyAccvoucher(0)("Bill_Paym_Ref_Date") & ""
                 If PayRefDate = "" Then
                     PayRefDate = "1900-01-01"
                 End If
@@ -387,7 +387,7 @@ Partial Public Class Cls_Accounts
                 Vouch_User_Id = MyAccvoucher(0)("User_Id") & ""
                 Vouch_Ctr_Code = MyAccvoucher(0)("Ctr_Code") & ""
 
-                PayRefDate = MyAccvoucher(0)("Bill_Paym_Ref_Date")
+                PayRefDate = MyAccvoucher(0)("Bill_Paym_Ref_Date") & ""
                 If PayRefDate = "" Then
                     PayRefDate = "1900-01-01"
                 End If
