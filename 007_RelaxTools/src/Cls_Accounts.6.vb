@@ -35,7 +35,7 @@ Partial Public Class Cls_Accounts
                 Dim Tran_Loca_Code As Integer = Multiple_Location_Code
                 Dim Tran_User_ID As String = Login_Id
                 Dim Tran_Ctr_Code As String = Till_Name
-                Tran_Credit_Date = cheque_Dt.Item(0).Item("chq_date")
+                Tran_Credit_Date = cheque_Dt.Item(0).Item("chq_date") & ""
                 ' Out_Date replaces the ledger posting date, so the voucher is dated by the
                 ' out_customer row.
                 Tran_Cur_Date = (cheque_Dt.Item(0).Item("Out_Date") & "")
@@ -121,7 +121,7 @@ Partial Public Class Cls_Accounts
             Return ex.Message
         Finally
             cheque_Dt.Dispose()
-            Con.Remove_DataTable("Check_Deposit_Posting", False)
+            Con.Remove_DataTable("Acc_Chq_bounce", False)
 
         End Try
 
