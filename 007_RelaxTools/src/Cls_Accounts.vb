@@ -197,7 +197,7 @@ Partial Public Class Cls_Accounts
                 Bill_Paym_Loca_Code = Val(Dt_Dist_Payment.Item(0).Item("Out_Loca") & "")
                 Bill_Paym_User_Id = Dt_Dist_Payment.Item(0).Item("User_Id") & ""
                 Bill_Paym_CtrCode = Dt_Dist_Payment.Item(0).Item("Ctr_Code") & ""
-                Bill_Paym_Ref_Date = Dt_Dist_Payment.Item(0).Item("Bill_Paym_Ref_Date")
+                Bill_Paym_Ref_Date = Dt_Dist_Payment.Item(0).Item("Bill_Paym_Ref_Date") & ""
                 ' An empty reference date becomes 1900-01-01, and that same value is written to
                 ' the cheque book row below.
                 If Bill_Paym_Ref_Date = "" Then Bill_Paym_Ref_Date = "1900-01-01"
