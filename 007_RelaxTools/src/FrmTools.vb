@@ -278,6 +278,7 @@ ExitProc:
             DtpFromDt.Visible = False
             DtpToDt.Visible = False
             Cmb_Box.Visible = False
+            Cmb_Dist.Visible = False
             Dim Cbx = CType(sender, ComboBox)
             If Cbx.SelectedValue = Tools_Id.Purge_Sales_data Then
                 DtpFromDt.Visible = True
@@ -415,25 +416,25 @@ ExitProc:
                     ' match and would be kept. Bk2 is appended after the date bracket, so it
                     ' narrows the selected bills to book 2 only.
                     Sql = "Delete from tran_sales_dtl where bill_no in (select bill_no from tran_sales_head where (bill_date >= '" &
-                          DtpFromDt.Value & "' and bill_date <= '" & DtpToDt.Value & "')" & Bk2 & ")"
+                          Format(DtpFromDt.Value, "yyyyMMdd") & "' and bill_date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')" & Bk2 & ")"
                     Con.Execute(Sql)
                     ' Only payments with transaction type 15 are removed, which is the same type
                     ' the settlement export joins to Tran_Sales_Head.
                     Sql = "Delete from tran_paym_dtl where bill_paym_tran_type = 15 and Bill_Paym_Tran_no in (select bill_no from tran_sales_head where (bill_date  >= '" &
-                          DtpFromDt.Value & "' and bill_date <= '" & DtpToDt.Value & "')" & Bk2 & ")"
+                          Format(DtpFromDt.Value, "yyyyMMdd") & "' and bill_date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')" & Bk2 & ")"
                     Con.Execute(Sql)
-                    Sql = "Delete from tran_sales_head where (bill_date >= '" & DtpFromDt.Value & "' and bill_date <= '" &
-                          DtpToDt.Value & "')" & Bk2
+                    Sql = "Delete from tran_sales_head where (bill_date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and bill_date <= '" &
+                          Format(DtpToDt.Value, "yyyyMMdd") & "')" & Bk2
                     Con.Execute(Sql)
                     'Deleting from shift start denominations
-                    Sql = "delete from Tran_Session_dtl where sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & DtpFromDt.Value & "' and Sess_Date <= '" & DtpToDt.Value & "')"
+                    Sql = "delete from Tran_Session_dtl where sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and Sess_Date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')"
                     ' Session tables are cleared for the whole date range whatever Only_Book_2
                     ' says. Their details go before Tran_Session_head for the same reason as the
                     ' sales tables.
                     Con.Execute(Sql)
-                    Sql = "delete from Tran_Sess_Denom_Dtl where sesden_sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & DtpFromDt.Value & "' and Sess_Date <= '" & DtpToDt.Value & "')"
+                    Sql = "delete from Tran_Sess_Denom_Dtl where sesden_sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and Sess_Date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')"
                     Con.Execute(Sql)
-                    Sql = "delete from Tran_Session_head where Sess_Date >= '" & DtpFromDt.Value & "' and Sess_Date <= '" & DtpToDt.Value & "'"
+                    Sql = "delete from Tran_Session_head where Sess_Date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and Sess_Date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "'"
                     Con.Execute(Sql)
                     Con.CommitTransaction()
                 Catch ex As Exception
@@ -830,8 +831,8 @@ ExitProc:
             ' when both tables are empty.
             Sql = "update Ref_Number set Ref_Number = (select isnull(max(bill_no), 0) from (select max(bill_no) bill_no from tran_sales_head union all select max(bill_no) bill_no from tran_sales_dtl where bill_no < 999999) a) where Ref_Type = 'Sales transaction'"
             Con.Execute(Sql)
-            ' This max has no isnull, so an empty Tran_Paym_Dtl yields NULL.
-            Sql = "update Ref_Number set Ref_Number = (select max(bill_paym_no) from Tran_Paym_Dtl ) where Ref_Type = 'tender receipt'"
+            ' isnull gives 0 when Tran_Paym_Dtl is empty.
+            Sql = "update Ref_Number set Ref_Number = (select isnull(max(bill_paym_no), 0) from Tran_Paym_Dtl ) where Ref_Type = 'tender receipt'"
             Con.Execute(Sql)
             MsgBox("Sales seq mismatch fixed sucessfully", MsgBoxStyle.OkOnly)
         Catch ex As Exception
@@ -1246,7 +1247,7 @@ ExitProc:
                 Export_Data_To_Excel()
             End If
         Catch ex As Exception
-
+            ShowErrorMsg(Me.Name, "Get_Item_Master", ex)
         End Try
     End Sub
     Private Sub Export_Data_To_Excel()
@@ -1263,7 +1264,7 @@ ExitProc:
             Dim xlBook = xlApp.Workbooks.Add()
             Dim xlSheet1 As Microsoft.Office.Interop.Excel.Worksheet
             xlSheet1 = xlBook.Worksheets(1)
-            xlBook.SaveAs(Myfile, FileFormat:=51)
+            xlBook.SaveAs(Myfile, FileFormat:=56)
             With xlSheet1
                 For Each dgvCol As DataGridViewColumn In dgv.Columns
                     ' The headers fill row 1 and the data is written from row 2 onward, which is
@@ -1311,9 +1312,9 @@ ExitProc:
         Dim SalVersion As String
         Try
             SalVersion = Con.GetValue("Select Ver_cur from info_Version")
-            ' Ver_cur is compared as text with the minimum version string.
-            If SalVersion >= "9.0.1.4" Then
-                Dim SelectedPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
+            ' Ver_cur is compared as a version number with the minimum version.
+            If Version.Parse(SalVersion) >= Version.Parse("9.0.1.4") Then
+                Dim SelectedPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
                 Dim Myfile As String = SelectedPath & "\Item_Master.xls"
                 Dim Excl_App As Object = CreateObject("Excel.Application")
                 Dim Excl_WK As Object = Excl_App.WorkBooks.open(Myfile)
