@@ -55,8 +55,8 @@ Module ModCommon
             Using baseKey As RegistryKey = Registry.LocalMachine.OpenSubKey(registry_base)
                 Dim count As Integer = 0
                 For Each sk As String In baseKey.GetSubKeyNames()
-                    Using sk_key = baseKey.OpenSubKey(sk)
-                        If sk_key.GetValue("DisplayName") IsNot Nothing And sk_key.GetValue("InstallLocation") IsNot Nothing Then
+                    Using sk_key = Open_Uninstall_SubKey(baseKey, sk)
+                        If sk_key IsNot Nothing AndAlso (sk_key.GetValue("DisplayName") IsNot Nothing And sk_key.GetValue("InstallLocation") IsNot Nothing) Then
                             If InStr(sk_key.GetValue("DisplayName").ToString().ToUpper(), "BPartner".ToUpper()) > 0 Then
                                 If Not sk_key.GetValue("InstallLocation") = "" Then
                                     Return sk_key.GetValue("InstallLocation")
@@ -71,8 +71,8 @@ Module ModCommon
             Using baseKey As RegistryKey = Registry.LocalMachine.OpenSubKey(registry_base)
                 Dim count As Integer = 0
                 For Each sk As String In baseKey.GetSubKeyNames()
-                    Using sk_key = baseKey.OpenSubKey(sk)
-                        If sk_key.GetValue("DisplayName") IsNot Nothing And sk_key.GetValue("InstallLocation") IsNot Nothing Then
+                    Using sk_key = Open_Uninstall_SubKey(baseKey, sk)
+                        If sk_key IsNot Nothing AndAlso (sk_key.GetValue("DisplayName") IsNot Nothing And sk_key.GetValue("InstallLocation") IsNot Nothing) Then
                             If InStr(sk_key.GetValue("DisplayName").ToString().ToUpper(), "BPartner".ToUpper()) > 0 Then
                                 If Not sk_key.GetValue("InstallLocation") = "" Then
                                     Return sk_key.GetValue("InstallLocation")
@@ -86,6 +86,18 @@ Module ModCommon
             Return ""
         Catch ex As Exception
             Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Opens one uninstall entry; gives Nothing when it cannot be opened (access denied), so the
+    ''' search goes on with the next entry and the other hive.
+    ''' </summary>
+    Private Function Open_Uninstall_SubKey(ByVal baseKey As RegistryKey, ByVal name As String) As RegistryKey
+        Try
+            Return baseKey.OpenSubKey(name)
+        Catch ex As Exception
+            Return Nothing
         End Try
     End Function
 
