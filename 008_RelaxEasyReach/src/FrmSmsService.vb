@@ -267,7 +267,7 @@ Public Class FrmSmsService
             Me.Location = New System.Drawing.Point(Si, Sj)
             TopMost = True
             Do While Si > (System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - Me.Width)
-                Si = Si - 4
+                Si = Math.Max(Si - 4, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - Me.Width)
                 Me.Location = New System.Drawing.Point(Si, Sj)
                 Application.DoEvents()
             Loop
@@ -335,10 +335,12 @@ Public Class FrmSmsService
 
 
         Catch ex As Exception
-            ' After an error here, loading still goes on to DesignForm and Start.
+            ' After an error here, the application ends before DesignForm and Start.
             NotifyRelaxSMSService.BalloonTipText = "Check_RegisterIni" & vbNewLine & ex.Message
             NotifyRelaxSMSService.ShowBalloonTip(3000)
             ShowErrorMsg("Easy Reach", "Check_RegisterIni", ex)
+            NotifyRelaxSMSService.Dispose()
+            End
         End Try
     End Sub
 
@@ -351,7 +353,7 @@ Public Class FrmSmsService
 
 
         Try
-            Dim srv As New System.ServiceProcess.ServiceController(myServiceName)
+            Using srv As New System.ServiceProcess.ServiceController(myServiceName)
 
             If srv.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
                 Threading.Thread.Sleep(1000)
@@ -360,6 +362,7 @@ Public Class FrmSmsService
                 Threading.Thread.Sleep(15000)
                 Return True
             End If
+            End Using
         Catch ex As NotImplementedException
             ' No service manager on this platform (Mono): the server is not waited for, and the
             ' connection's own error handling follows.
