@@ -103,6 +103,7 @@ Public Class ClsConnection
             Con_SqlTransaction = Con_Server.BeginTransaction()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "BeginTransaction", ex)
+            Throw
         End Try
     End Sub
 
@@ -111,17 +112,20 @@ Public Class ClsConnection
             Con_SqlTransaction.Rollback()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "RollBack", ex)
+            Throw
         End Try
     End Sub
 
     Public Sub CommitTransaction()
         Try
             Con_SqlTransaction.Commit()
+        Catch ex As Exception
+            ShowErrorMsg("ClsConnection", "CommitTransaction", ex)
+            Throw
+        Finally
             ' Committing also closes the server connection, so callers must Open again before more
             ' work.
             Me.Close()
-        Catch ex As Exception
-            ShowErrorMsg("ClsConnection", "CommitTransaction", ex)
         End Try
 
     End Sub
@@ -137,19 +141,21 @@ Public Class ClsConnection
             Close_Connection = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            ' Con_SqlTransaction is Nothing until BeginTransaction runs, and the command then runs
-            ' without a transaction.
-            Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            ' 0 means no time limit.
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.ExecuteNonQuery()
-        End If
-
-        If Close_Connection Then
-            Close_Connection = False
-            Me.Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                ' Con_SqlTransaction is Nothing until BeginTransaction runs, and the command then runs
+                ' without a transaction.
+                Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+                ' 0 means no time limit.
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If Close_Connection Then
+                Close_Connection = False
+                Me.Close()
+            End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -172,16 +178,18 @@ Public Class ClsConnection
             Close_Connection = True
         End If
 
-        Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-        Con_Sqlcommand.CommandTimeout = 0
-        ' Returns the first column of the first row. The result is Nothing when there are no rows
-        ' and DBNull for a SQL null.
-        GetValue = Con_Sqlcommand.ExecuteScalar
-
-        If Close_Connection Then
-            Close_Connection = False
-            Me.Close()
-        End If
+        Try
+            Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+            Con_Sqlcommand.CommandTimeout = 0
+            ' Returns the first column of the first row. The result is Nothing when there are no rows
+            ' and DBNull for a SQL null.
+            GetValue = Con_Sqlcommand.ExecuteScalar
+        Finally
+            If Close_Connection Then
+                Close_Connection = False
+                Me.Close()
+            End If
+        End Try
 
     End Function
 
@@ -207,17 +215,21 @@ Public Class ClsConnection
             ' Loading the schema first gives the table its primary key, so Fill merges rows by key
             ' instead of appending duplicates.
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            ' Keeping current values lets rows edited before this call stay modified after the merge.
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
             ' Writes only rows already added, changed or deleted in the table. Rows Fill just
             ' loaded are unchanged.
             Con_Adapter.Update(Con_DataSet, DataTableName)
-
+        Catch ex As Exception
+            ShowErrorMsg("ClsConnection", "Update", ex)
+            Throw
+        Finally
             If Close_Connection Then
                 Close_Connection = False
                 Me.Close()
             End If
-        Catch ex As Exception
-            ShowErrorMsg("ClsConnection", "Update", ex)
         End Try
     End Sub
 
@@ -229,20 +241,22 @@ Public Class ClsConnection
             Close_Connection = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
+        Try
+            If Con_Server.State = ConnectionState.Open Then
 
-            Con_Sqlcommand = New SqlClient.SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand            'Set DataAdapter Select Command
+                Con_Sqlcommand = New SqlClient.SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand            'Set DataAdapter Select Command
 
-            Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Con_DataSet, DataTableName)
-        End If
-
-        If Close_Connection Then
-            Close_Connection = False
-            Me.Close()
-        End If
+                Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Close_Connection Then
+                Close_Connection = False
+                Me.Close()
+            End If
+        End Try
     End Sub
 
     Public Sub Add_DataTable(ByVal New_DataTable As DataTable)
