@@ -25,6 +25,7 @@ Public Class Cls_Backup
     Private ThreadTimer As Threading.Timer
     Private ThreadTimerProgressBar As TimerCallback
     Private ThreadProgressBarTimer As Threading.Timer
+    Private Backup_Running As Integer = 0
     Public Event Backup_Started()
     Public Event Backup_Completed()
     Public Event Backup_Progress(ByVal Progress_Perc As Double)
@@ -149,6 +150,9 @@ Public Class Cls_Backup
         Dim Split_File_Txt As Array
         Dim dv As New DataView
 
+        If Interlocked.CompareExchange(Backup_Running, 1, 0) <> 0 Then
+            Exit Sub
+        End If
         Try
             Check_and_Create_Directory(FullBackup_Path, DiffBackup_Path, FullBackup_Mirror_Path, DiffBackup_Mirror_Path)
 
@@ -294,6 +298,8 @@ Public Class Cls_Backup
 
         Catch ex As Exception
             ShowErrorMsg("Backup", "Backup_Database", ex, "")
+        Finally
+            Interlocked.Exchange(Backup_Running, 0)
         End Try
     End Sub
     ''' <summary>
@@ -397,8 +403,8 @@ Public Class Cls_Backup
         Try
             While (True)
                 ' This matches BACKUP commands from any session, not only this database.
-                Sql = "SELECT percent_complete FROM sys.dm_exec_requests WHERE command like 'BACKUP%'"
-                Progress_Perc = Val(Con_Progress.GetValue(sql))
+                Dim Progress_Sql As String = "SELECT percent_complete FROM sys.dm_exec_requests WHERE command like 'BACKUP%'"
+                Progress_Perc = Val(Con_Progress.GetValue(Progress_Sql))
                 RaiseEvent Backup_Progress(Progress_Perc)
                 If Val(Progress_Perc) = 0 Then
                     Exit While
@@ -468,9 +474,9 @@ Public Class Cls_Backup
 
             Full_BackupTime_Taken = dv(0).Item("Full_End") - dv(0).Item("Full_Start")
 
-            ' Only the 0 to 59 Minutes component of the span is used, plus one, so a 12.5 minute
+            ' The whole minutes of the span are used, plus one, so a 12.5 minute
             ' full shows as "13 Min".
-            Full_Backup_TimeTaken = (Full_BackupTime_Taken.Minutes + 1) & " Min"
+            Full_Backup_TimeTaken = (Int(Full_BackupTime_Taken.TotalMinutes) + 1) & " Min"
             Full_Backup_Time = Format(dv(0).Item("Full_End"), "dd MMM yyyy HH:mm:ss")
             If Check_Time_Only Then
                 Return True
