@@ -89,6 +89,7 @@ Public Class FrmBackup
             SqlVersion = Get_Sql_Version()
             Prop_Backup_Path = Prop_Backup_Folder & "\Backup\" & "Bak_" & Trim(Replace(Con_Backup.GetValue("Select convert(varchar(20), getdate(), 106)"), " ", "_")) & SqlVersion
             Prop_Backup_Mirror_Path = Prop_Backup_Mirror_Folder & "\Backup\" & "Bak_" & Trim(Replace(Con_Backup.GetValue("Select convert(varchar(20), getdate(), 106)"), " ", "_")) & SqlVersion
+            Lbl_BackupFolder.Text = Prop_Backup_Path
 
 
             ClsBackup.Backup_Folder = Prop_Backup_Folder & "\Backup"
@@ -471,8 +472,8 @@ Public Class FrmBackup
 
             Prop_Backup_Folder = BackupIni.Get_Backup_Folder
             Prop_Backup_Mirror_Folder = BackupIni.Get_Backup_Mirror_Folder
-            ' A non-numeric value makes CInt throw. The Catch then leaves the remaining settings
-            ' at their defaults of 1 and 3 and skips the caps below.
+            ' A non-numeric value makes CInt throw. The Catch then reports it and ends the program,
+            ' as a missing Backup.ini does, so no backups start with partial settings.
             Prop_Refresh_Time = CInt(BackupIni.Get_DiffBackup_Time)
             Prop_Backup_History = CInt(BackupIni.Get_Backup_History)
 
@@ -494,6 +495,8 @@ Public Class FrmBackup
             Me.NotifyBackup.BalloonTipText = "Check_RegisterIni" & vbCrLf & ex.Message
             Me.NotifyBackup.ShowBalloonTip(3000)
             Call ShowErrorMsg("Backup", "Check_RegisterIni", ex, "")
+            NotifyBackup.Dispose()
+            End
         End Try
     End Sub
 
