@@ -222,7 +222,7 @@ Partial Public Class FrmReports
             MyRep.Report_Title = "Product Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
 
-            MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True)
+            MyRep.Add("Item_Code", "ItemCode", 0, True)
             MyRep.Add("Item_Id", "Item Id", 80)
             MyRep.Add("Item_Name", "Item Name", 400, , , , , True)
             If Filter <> "" Then
