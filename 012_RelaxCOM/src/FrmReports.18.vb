@@ -182,7 +182,7 @@ Partial Public Class FrmReports
             MyRep.Report_Title = "Product Non Moving Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
             ' columns setup
-            MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L")
+            MyRep.Add("Item_Code", "ItemCode", 0, True, "", "", "L")
             MyRep.Add("Item_Id", "Item Id", 80, , "", "", "L")
             ' The view is sorted by Item_Name, so this report lists products alphabetically.
             MyRep.Add("Item_Name", "Item Name", 400, , "", "", "L", True)
