@@ -103,10 +103,10 @@ Partial Public Class FrmReports
                 Sql &= " inner join view_branch on Branch_code = Bill_Outlet_Code"
                 ' When both dates are equal, an exact match is used. Otherwise the range is
                 ' inclusive at both ends through BETWEEN.
-                If DtpFromDt.Value <> DtpToDt.Value Then
-                    Sql &= " where bill_date between '" & CType(DtpFromDt.Value, Date) & "' and '" & CType(DtpToDt.Value, Date) & "'"
+                If DtpFromDt.Value.Date <> DtpToDt.Value.Date Then
+                    Sql &= " where bill_date between '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Else
-                    Sql &= " where bill_date = '" & CType(DtpFromDt.Value, Date) & "'"
+                    Sql &= " where bill_date = '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
                 con.Execute(Sql)
 
@@ -192,10 +192,10 @@ Partial Public Class FrmReports
                     ' them on the batch's variant code instead.
                     Sql &= " Left outer join (Select Var_Outlet_Code, Var_Code, Var_Id, Brand_Name as Var_Brand_Name, Style_Name as Var_Style_Name, Var_Design_Code, Colour_Name as Var_Colour_Name, Size_Name as Var_Size_Name, Var_BatchSum_Code from View_item_variant_Dtl) Var on Var_Outlet_Code = Bill_Outlet_Code and Var_BatchSum_Code = Bill_Batch_Code"
                 End If
-                If DtpFromDt.Value <> DtpToDt.Value Then
-                    Sql &= " where bill_date between '" & CType(DtpFromDt.Value, Date) & "' and '" & CType(DtpToDt.Value, Date) & "'"
+                If DtpFromDt.Value.Date <> DtpToDt.Value.Date Then
+                    Sql &= " where bill_date between '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 Else
-                    Sql &= " where bill_date = '" & CType(DtpFromDt.Value, Date) & "'"
+                    Sql &= " where bill_date = '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                 End If
                 con.Execute(Sql)
 
@@ -330,6 +330,7 @@ Partial Public Class FrmReports
             ' Moves focus on to the next control after the build.
             SendKeys.Send("{Tab}")
         Catch Ex As Exception
+            Tv_RepBar.Enabled = False
             Call ShowErrorMsg(Me.Name, "CmdBtn_Click", Ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
