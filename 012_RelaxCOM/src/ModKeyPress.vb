@@ -45,9 +45,9 @@ Module ModKeyPress
                 Exit Function
             End If
 
-            ' A MaxLength of 0 means no limit. The key is refused only once the text already
-            ' exceeds MaxLength.
-            If checkingstring.Length > MaxLength And MaxLength > 0 Then
+            ' A MaxLength of 0 means no limit. The key is refused once the text already
+            ' reaches MaxLength, except Backspace.
+            If checkingstring.Length >= MaxLength And MaxLength > 0 And Key <> System.Windows.Forms.Keys.Back Then
                 Beep()
                 ChkAlphaNumeric = False
                 Exit Function
@@ -305,25 +305,25 @@ Module ModKeyPress
                     Endate = Val(Format(GetSqlDate.AddDays(DaysAfterToDate), "yyyyMMdd"))
                 End If
 
-                ' Any DateBeforeDate or DateAfterDate other than the 01/01/1900 compared here
-                ' replaces the bound derived from days.
-                If CDate(DateBeforeDate) <> CDate("01/01/1900") Then startdate = Val(Format(DateBeforeDate, "yyyyMMdd"))
-                If CDate(DateAfterDate) <> CDate("01/01/1900") Then Endate = Val(Format(DateAfterDate, "yyyyMMdd"))
+                ' Any DateBeforeDate or DateAfterDate other than the unset default or the
+                ' 01/01/1900 compared here replaces the bound derived from days.
+                If DateBeforeDate <> Nothing AndAlso CDate(DateBeforeDate) <> CDate("01/01/1900") Then startdate = Val(Format(DateBeforeDate, "yyyyMMdd"))
+                If DateAfterDate <> Nothing AndAlso CDate(DateAfterDate) <> CDate("01/01/1900") Then Endate = Val(Format(DateAfterDate, "yyyyMMdd"))
             ElseIf DateFormat = Enum_Text_YearFormat.MM_YYYY And Len(Trim(checkingstring)) = 7 Then
                 Checkdate = Val(Mid(checkingstring, 4, 4) & Mid(checkingstring, 1, 2))
                 If DaysBeforeToDate < 0 Then
                     startdate = Checkdate
                 Else
-                    startdate = Val(Format(GetSqlDate.AddDays(DaysBeforeToDate * -1), "yyyyMMdd"))
+                    startdate = Val(Format(GetSqlDate.AddDays(DaysBeforeToDate * -1), "yyyyMM"))
                 End If
                 If DaysAfterToDate < 0 Then
                     Endate = Checkdate
                 Else
-                    Endate = Val(Format(GetSqlDate.AddDays(DaysAfterToDate), "yyyyMMdd"))
+                    Endate = Val(Format(GetSqlDate.AddDays(DaysAfterToDate), "yyyyMM"))
                 End If
 
-                If CDate(DateBeforeDate) <> CDate("01/01/1900") Then startdate = Val(Format(DateBeforeDate, "yyyyMM"))
-                If CDate(DateAfterDate) <> CDate("01/01/1900") Then Endate = Val(Format(DateAfterDate, "yyyyMM"))
+                If DateBeforeDate <> Nothing AndAlso CDate(DateBeforeDate) <> CDate("01/01/1900") Then startdate = Val(Format(DateBeforeDate, "yyyyMM"))
+                If DateAfterDate <> Nothing AndAlso CDate(DateAfterDate) <> CDate("01/01/1900") Then Endate = Val(Format(DateAfterDate, "yyyyMM"))
             End If
 
             If (Checkdate >= startdate And Checkdate <= Endate) = False Then
@@ -331,7 +331,7 @@ Module ModKeyPress
                     If DateFormat = Enum_Text_YearFormat.DD_MM_YYYY Then
                         DateErrmsg = Replace(DateErrmsg, "<<>>", checkingstring)
                     ElseIf DateFormat = Enum_Text_YearFormat.MM_YYYY Then
-                        DateErrmsg = Replace(DateErrmsg, "<<>>", Format(Mid(checkingstring, 4, 2) & "/" & Mid(checkingstring, 7, 4), "MMM 'yyyy"))
+                        DateErrmsg = Replace(DateErrmsg, "<<>>", Format(DateSerial(CInt(Mid(checkingstring, 4, 4)), CInt(Mid(checkingstring, 1, 2)), 1), "MMM \'yyyy"))
                     End If
                     ' The message is returned with "<<>>" replaced by the entered value.
                     Return DateErrmsg
@@ -399,15 +399,15 @@ Module ModKeyPress
 
 
                 ' The hour digits are paired as in the date check, so a '3' typed first gives 30
-                ' and is refused, while 24 still passes.
-                If Val(HrChar) > 24 Then
+                ' and is refused, and 24 is refused too.
+                If Val(HrChar) > 23 Then
                     Beep()
                     ChkTimeValue = False
                     Exit Function
                 End If
 
-                ' Minutes up to 60 pass.
-                If Val(MinChar) > 60 Then
+                ' Minutes up to 59 pass.
+                If Val(MinChar) > 59 Then
                     Beep()
                     ChkTimeValue = False
                     Exit Function
