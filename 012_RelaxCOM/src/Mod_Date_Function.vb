@@ -43,7 +43,7 @@ Module Mod_Date_Function
         Dim ExpiryDate_As_PkdDt As Object = CDate(DatePharse(ExpDate, True))
         ExpiryDate_As_PkdDt = DateAdd("m", 1, CDate(ExpiryDate_As_PkdDt))
         ExpiryDate_As_PkdDt = DateAdd("d", -1, CDate(ExpiryDate_As_PkdDt))
-        ExpiryDate_As_PkdDt = DatePharse(ExpiryDate_As_PkdDt)
+        ExpiryDate_As_PkdDt = DatePharse(CDate(ExpiryDate_As_PkdDt).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
         Return ExpiryDate_As_PkdDt
 
     End Function
@@ -55,7 +55,7 @@ Module Mod_Date_Function
         Dim ExpiryDate_As_PkdDt As Object = CDate(DatePharse(PkdDate, True))
         ExpiryDate_As_PkdDt = DateAdd(PkdDt_DM, ShelfLife, CDate(ExpiryDate_As_PkdDt))
         ExpiryDate_As_PkdDt = DateAdd("d", -1, CDate(ExpiryDate_As_PkdDt))
-        ExpiryDate_As_PkdDt = DatePharse(ExpiryDate_As_PkdDt)
+        ExpiryDate_As_PkdDt = DatePharse(CDate(ExpiryDate_As_PkdDt).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
         Return ExpiryDate_As_PkdDt
 
     End Function
