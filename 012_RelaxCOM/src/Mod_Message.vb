@@ -43,12 +43,15 @@ Module Mod_Message
         End If
         If Title = String.Empty Then Title = Application.ProductName
 
-        ' This follows the same unattended rule as above, and only the exception's Message is
-        ' logged, not its stack trace.
+        Dim Err_Text As String = Ex_err.Message
+        If Error_Description <> String.Empty Then Err_Text = Error_Description & ": " & Ex_err.Message
+
+        ' This follows the same unattended rule as above, and only the custom description (when
+        ' given) and the exception's Message are logged, not its stack trace.
         If (is_WebService_Call = True) Or (is_Monitor_Log = True) Then
-            MonitorLog_Write(Title & ", " & Ex_err.Message)
+            MonitorLog_Write(Title & ", " & Err_Text)
         Else
-            MsgBox(Ex_err.Message, MYButtons, Title)
+            MsgBox(Err_Text, MYButtons, Title)
         End If
     End Sub
 
