@@ -8,7 +8,7 @@ Module SystemDateTimeFormatChange
     ''' </summary>
     Declare Function SetLocaleInfo Lib "kernel32" Alias "SetLocaleInfoA" (ByVal Locale As Integer, ByVal LCType As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef lpLCData As String) As Integer
     Declare Function EnumDateFormats Lib "kernel32" Alias "EnumDateFormatsA" (ByVal lpDateFmtEnumProc As MyEnumDatesCallBack, ByVal Locale As Integer, ByVal dwFlags As Integer) As Integer
-    Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As System.IntPtr) As Integer
+    Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As System.IntPtr) As Integer
 
     Public Const LOCALE_SLANGUAGE As Integer = &H2
     Public Const LOCALE_SSHORTDATE As Integer = &H1F
