@@ -404,11 +404,14 @@ Public Class Load_details
             Dim checkdb_qry As String
             checkdb_qry = "Dbcc checkdb('" + SqlText(checkdbname) + "') with tableresults"
             Dim row As SqlDataReader = con.GetRow(checkdb_qry)
-            Do While row.Read
-                If Not pnldesc.Text = "" Then pnldesc.Text += vbLf
-                pnldesc.Text &= row(3)
-            Loop
-            row.Close()
+            Try
+                Do While row.Read
+                    If Not pnldesc.Text = "" Then pnldesc.Text += vbLf
+                    pnldesc.Text &= row(3)
+                Loop
+            Finally
+                row.Close()
+            End Try
 
             Dim title As String = "Check Database"
             MsgBox("Check Database Completed", MsgBoxStyle.Information, title)
@@ -465,20 +468,23 @@ Public Class Load_details
             End If
 
             repair_db = "dbcc checkdb('" + SqlText(repair_dbname) + "',repair_allow_Data_loss) with tableresults"
-            row = con.GetRow(repair_db)
-            Do While row.Read
-                If Not pnldesc.Text = "" Then pnldesc.Text += vbLf
-                pnldesc.Text &= row(3)
-            Loop
-            row.Close()
+            Try
+                row = con.GetRow(repair_db)
+                Do While row.Read
+                    If Not pnldesc.Text = "" Then pnldesc.Text += vbLf
+                    pnldesc.Text &= row(3)
+                Loop
+            Finally
+                If row IsNot Nothing AndAlso Not row.IsClosed Then row.Close()
 
-            repair_db = "alter database " + SqlName(repair_dbname) + " set multi_user"
-            row = con.GetRow(repair_db)
-            Do While row.Read
-                If Not pnldesc.Text = "" Then pnldesc.Text += vbLf
-                pnldesc.Text &= row(3)
-            Loop
-            row.Close()
+                repair_db = "alter database " + SqlName(repair_dbname) + " set multi_user"
+                row = con.GetRow(repair_db)
+                Do While row.Read
+                    If Not pnldesc.Text = "" Then pnldesc.Text += vbLf
+                    pnldesc.Text &= row(3)
+                Loop
+                row.Close()
+            End Try
 
             Dim title As String = "Repair Database"
             MsgBox("Repair Database Completed", MsgBoxStyle.Information, title)
@@ -559,6 +565,8 @@ Public Class Load_details
         butopen.Top = txtfull.Top
 
         butrestore.Text = "Restore DataBase"
+        butopen.Visible = True
+        ButAth.Visible = False
         butrestore.Top = txtdiff.Top + txtdiff.Height + 30
         Db_RestOrBack = 2
         For i As Integer = 0 To dgvdb.Rows.Count - 1
@@ -766,6 +774,8 @@ Public Class Load_details
     Private Sub butmigrate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butmigrate.Click
 
         butrestore.Text = "Export Data"
+        butopen.Visible = True
+        ButAth.Visible = False
         pnldesc.Visible = False
         pnlrestore.Visible = True
         lblfullbak.Visible = False
@@ -777,9 +787,9 @@ Public Class Load_details
         butdiff.Visible = False
         butrestore.Top = txtfull.Top + txtfull.Height + 20
         Radioexport.Checked = True
-        lblbakpath.Top += 20
-        txtfull.Top += 30
-        butopen.Top += 30
+        lblbakpath.Top = lblbakpath.Parent.ClientSize.Height * 0.085 + 20
+        txtfull.Top = lblfullbak.Top + lblfullbak.Height + 4 + 30
+        butopen.Top = txtfull.Top - 2
         butrestore.Top = txtfull.Top + txtfull.Height + 20
         txtfull.Height = 25
 
@@ -925,6 +935,7 @@ Public Class Load_details
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
             WriteLog("Error : " + Date.Now & "" + ex.Message)
+            Throw
         End Try
     End Sub
 
