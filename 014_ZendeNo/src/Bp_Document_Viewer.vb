@@ -413,7 +413,7 @@ Partial Public Class Bp_Document_Viewer
                     ' "1".
                     C1PP_txtPageNo.Text = Document_Viewer.StartPageIdx + 1
                 ElseIf .Name = C1PP_btnGoLast.Name Then
-                    Document_Viewer.StartPageIdx = Document_Viewer.Pages.Count()
+                    Document_Viewer.StartPageIdx = Document_Viewer.Pages.Count() - 1
                     C1PP_txtPageNo.Text = Document_Viewer.StartPageIdx + 1
                 ElseIf .Name = C1PP_btnGoNext.Name Then
                     Document_Viewer.DoGoNextPage()
