@@ -266,11 +266,11 @@ Public Class Bp_Lov
             If Prop_Show_Search Then
                 Pan_Top.Visible = True
                 Mast_Lov.Top = Pan_Top.Top + Pan_Top.Height
-                MyBase.Height = MyBase.Height
+                Me.Height = MyBase.Height
             Else
                 Pan_Top.Visible = False
                 Mast_Lov.Top = Pan_Top.Top
-                MyBase.Height = MyBase.Height
+                Me.Height = MyBase.Height
             End If
 
         End Set
@@ -413,7 +413,7 @@ Public Class Bp_Lov
         End With
         With Mast_Lov
             .Top = Pan_Top.Top + Pan_Top.Height
-            MyBase.Height = MyBase.Height
+            Me.Height = MyBase.Height
         End With
         With LblSearch
             ' Fills the bar's client height less the label's top margin on both sides, e.g. a 40
@@ -701,7 +701,7 @@ Public Class Bp_Lov
             End If
             ' After a user sort, an ascending sort field is recorded and shown in the combo;
             ' descending sorts leave both unchanged.
-            If Prop_Sort_Field.Trim.ToUpper <> Temp_DataView.Sort.Trim.ToUpper And InStr(Temp_DataView.Sort.Trim.ToUpper, " DESC") = 0 Then
+            If (Prop_Sort_Field & "").Trim.ToUpper <> Temp_DataView.Sort.Trim.ToUpper And InStr(Temp_DataView.Sort.Trim.ToUpper, " DESC") = 0 Then
                 Prop_Sort_Field = Temp_DataView.Sort.Trim.ToUpper
                 Set_CmbSearch_Text(Prop_Sort_Field)
             End If
@@ -746,6 +746,7 @@ Public Class Bp_Lov
                 Select Case Key_Code
                     Case Keys.Insert
                         ' Insert toggles the current row's key in the list and its check box.
+                        If Prop_DefMultiSelect_Field = "" Then Exit Select
                         If InStr(Prop_Selected_Rows, "<<" & .Item(Prop_DefMultiSelect_Field, .CurrentRow.Index).Value & "" & ">>") = 0 Then
                             .Item(Prop_MultiSelect_Field, .CurrentRow.Index).Value = 1
                             Prop_Selected_Rows &= "<<" & .Item(Prop_DefMultiSelect_Field, .CurrentRow.Index).Value & "" & ">>"
@@ -838,6 +839,8 @@ Public Class Bp_Lov
         Try
             ' Filling rebuilds the rows, so RowEnter is held off until the grid is complete.
             Allow_RowCol_Change = False
+            ' A refresh drops the check box column first, so the columns match the query's again.
+            If Mast_Lov.Columns.Contains("Select") Then Mast_Lov.Columns.Remove("Select")
             Fill_DataView_DG(Prop_DataTableName, Prop_DataView, Prop_Sql, Mast_Lov,
                          Temp_DataView, Sort_FieldName, Sort_Order, Prop_Field_Caption, Prop_Field_width, Mast_Lov.Width,
                          Child_Lov, CmbSearch, Prop_Field_FiltCond, Prop_Regional_FieldName, Prop_Regional_Lang, Prop_Regional_FontSize)
@@ -851,17 +854,18 @@ Public Class Bp_Lov
             ' After each fill a "Select" check box column is inserted in front of the key column,
             ' and the key column is hidden. From here on Prop_MultiSelect_Field names the check
             ' box column.
-            If Prop_MultiSelect_Field <> "" Then
+            If Prop_DefMultiSelect_Field <> "" Then
                 Dim checkcol As New DataGridViewCheckBoxColumn
                 checkcol.FlatStyle = FlatStyle.Standard
                 checkcol.Name = "Select"
-                Mast_Lov.Columns.Insert(Mast_Lov.Columns(Prop_MultiSelect_Field).Index, checkcol)
-                Mast_Lov.Columns(Prop_MultiSelect_Field).Visible = False
-                Mast_Lov.Columns("Select").Width = Mast_Lov.Columns(Prop_MultiSelect_Field).Width
+                Mast_Lov.Columns.Insert(Mast_Lov.Columns(Prop_DefMultiSelect_Field).Index, checkcol)
+                Mast_Lov.Columns(Prop_DefMultiSelect_Field).Visible = False
+                Mast_Lov.Columns("Select").Width = Mast_Lov.Columns(Prop_DefMultiSelect_Field).Width
                 Mast_Lov.Columns("Select").Visible = True
                 Prop_MultiSelect_Field = "Select"
             End If
         Catch ex As Exception
+            Allow_RowCol_Change = True
             ShowErrorMsg(Me.Name, "Fill_Lov", ex)
         End Try
     End Sub
