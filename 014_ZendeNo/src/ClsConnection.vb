@@ -485,7 +485,7 @@ Public Class ClsConnection
     Public Sub Master_Open(ByVal Con_Str As String)
         Try
             If Con_Str = String.Empty Then
-                Con_String_Master.ToString()
+                Con_Str = Con_String_Master
             End If
             Con_Server = New SqlConnection(Con_Str)
             Con_Server_Status = False
@@ -542,16 +542,18 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Ret_Val = Con_Sqlcommand.ExecuteNonQuery()
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Ret_Val = Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         ' The log is written only after the command succeeds; an exception skips it.
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
@@ -627,7 +629,8 @@ Public Class ClsConnection
             Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
             Con_Sqlcommand.CommandTimeout = 0
             ' An empty result leaves the stream empty.
-            Dim arrImage() As Byte = Con_Sqlcommand.ExecuteScalar
+            Dim Scalar_Value As Object = Con_Sqlcommand.ExecuteScalar
+            Dim arrImage() As Byte = If(IsDBNull(Scalar_Value), Nothing, Scalar_Value)
 
             If Not arrImage Is Nothing Then
                 Picture_Byte = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
@@ -679,7 +682,12 @@ Public Class ClsConnection
             ' Loading the schema first gives the table a primary key, so Fill merges rows by key
             ' before Update sends the pending changes.
             Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
+            Try
+                Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
+            Finally
+                Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
+            End Try
             Con_Adapter.Update(Prop_Con_DataSet, DataTableName)
         End If
         If Toggle_Open Then
