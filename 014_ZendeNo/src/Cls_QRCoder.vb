@@ -25,12 +25,12 @@ Public Class Cls_QRCoder
     Public Function Get_UPI_QR_Code(ByVal UPI_ID As String, ByVal UPI_Amount As Double, ByVal UPI_Note As String) As Bitmap
 
         Dim UPI_qrGenerator_Code As String = "upi://pay?pa=<<payid>>&am=<<payamount>>"
-        ' The note is added only when it is non-empty. ID and note go into the URI as given.
-        If UPI_Note <> "" Then UPI_qrGenerator_Code += "&tn=" & UPI_Note
-        UPI_qrGenerator_Code = Replace(UPI_qrGenerator_Code, "<<payid>>", UPI_ID)
-        ' The amount is turned into text with the current culture's number format, e.g. 150.5
-        ' gives "150.5" where the separator is a dot.
-        UPI_qrGenerator_Code = Replace(UPI_qrGenerator_Code, "<<payamount>>", UPI_Amount)
+        ' The note is added only when it is non-empty. ID and note are percent-encoded into the URI.
+        If UPI_Note <> "" Then UPI_qrGenerator_Code += "&tn=" & Uri.EscapeDataString(UPI_Note)
+        UPI_qrGenerator_Code = Replace(UPI_qrGenerator_Code, "<<payid>>", Uri.EscapeDataString(If(UPI_ID, "")).Replace("%40", "@"))
+        ' The amount is turned into text with the invariant number format, e.g. 150.5
+        ' gives "150.5" whatever the current culture.
+        UPI_qrGenerator_Code = Replace(UPI_qrGenerator_Code, "<<payamount>>", UPI_Amount.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 
         Dim qrGenerator As New QRCodeGenerator()

@@ -8,6 +8,6 @@ Public Class Cls_QRCoder_Tests
     Public Sub Upi_Qr_Code_Carries_The_Payment_Link()
         Dim Qr As Bitmap = New Cls_QRCoder().Get_UPI_QR_Code("shop@upi", 150.5, "Bill 12")
         Dim Result = New ZXing.BarcodeReader().Decode(Qr)
-        Assert.Equal("upi://pay?pa=shop@upi&am=150.5&tn=Bill 12", Result.Text)
+        Assert.Equal("upi://pay?pa=shop@upi&am=150.5&tn=Bill%2012", Result.Text)
     End Sub
 End Class
