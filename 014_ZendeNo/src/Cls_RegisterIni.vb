@@ -80,6 +80,7 @@ Public Class Cls_RegisterIni
 
         ' File number 9 is fixed, so it must not already be open when this runs.
         FileOpen(9, Registry_File_Path & "\" & SubIni_FileName, OpenMode.Input, OpenAccess.Default, OpenShare.Shared)
+        Try
 
         InputLine = 1
 
@@ -98,7 +99,9 @@ Public Class Cls_RegisterIni
             End If
             InputLine += 1
         End While
+        Finally
         FileClose(9)
+        End Try
     End Sub
 
     ''' <summary>
