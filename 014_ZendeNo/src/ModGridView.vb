@@ -134,10 +134,11 @@ Public Module ModGridView
             If Default_Filter <> "" Then Tmp_Filter = Default_Filter & " and "
             RowIndex = -1
             ' For example, "Name Desc" gives "name". An empty sort returns -1.
-            Sort_Field = Replace(LCase(Dv.Sort), LCase(" Desc"), "")
+            Sort_Field = Replace(Replace(LCase(Dv.Sort), LCase(" Desc"), ""), LCase(" Asc"), "")
             If Sort_Field = Nothing Then Return RowIndex
             Select Case Dv.Table.Columns(Trim(Sort_Field)).DataType.Name
                 Case "String"
+                    SearchStr = SearchStr.Replace("'", "''")
                     If Get_Exact_Filter Then
                         Dv.RowFilter = Tmp_Filter & Sort_Field & " = '" & SearchStr & "'"
                     Else
@@ -170,6 +171,10 @@ Public Module ModGridView
                             Return RowIndex
                         End If
                     Next
+                    If Show_Data_not_Found Then
+                        Mod_Message.Bp_Confirm("Data not found for the search text", "Search failed", MessageBoxIcon.Error)
+                    End If
+                    Return -1
             End Select
             RowIndex = -1
             ' After a string filter, the first remaining row is the match.
