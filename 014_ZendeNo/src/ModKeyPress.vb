@@ -374,8 +374,8 @@ Module ModKeyPress
 
                 ' An explicit DateBeforeDate or DateAfterDate other than 01/01/1900 replaces the
                 ' day-count bound.
-                If DateBeforeDate <> "01/01/1900" Then myTodate = Val(Format(DateBeforeDate, "yyyyMMdd"))
-                If DateAfterDate <> "01/01/1900" Then myBudget = Val(Format(DateAfterDate, "yyyyMMdd"))
+                If DateBeforeDate <> "01/01/1900" And DateBeforeDate <> Nothing Then myTodate = Val(Format(DateBeforeDate, "yyyyMMdd"))
+                If DateAfterDate <> "01/01/1900" And DateAfterDate <> Nothing Then myBudget = Val(Format(DateAfterDate, "yyyyMMdd"))
             ElseIf DateFormat = Enum_Text_YearFormat.MM_YYYY And Len(Trim(checkingstring)) = 7 Then
                 ' Rewrites "MM/yyyy" as yyyyMM. Example: "03/2024" gives 202403. Here any negative
                 ' day count disables that bound.
@@ -391,8 +391,8 @@ Module ModKeyPress
                     myBudget = Val(Format(GetSqlDate.AddDays(DaysAfterToDate), "yyyyMM"))
                 End If
 
-                If DateBeforeDate <> "01/01/1900" Then myTodate = Val(Format(DateBeforeDate, "yyyyMM"))
-                If DateAfterDate <> "01/01/1900" Then myBudget = Val(Format(DateAfterDate, "yyyyMM"))
+                If DateBeforeDate <> "01/01/1900" And DateBeforeDate <> Nothing Then myTodate = Val(Format(DateBeforeDate, "yyyyMM"))
+                If DateAfterDate <> "01/01/1900" And DateAfterDate <> Nothing Then myBudget = Val(Format(DateAfterDate, "yyyyMM"))
             End If
             If Not (myFromdate >= myTodate And myFromdate <= myBudget) Then
                 If DateErrmsg = "" Then
@@ -405,7 +405,7 @@ Module ModKeyPress
                         DateErrmsg = Replace(DateErrmsg, "<<>>", checkingstring)
                     ElseIf DateFormat = Enum_Text_YearFormat.MM_YYYY Then
                         DateErrmsg = Replace(DateErrmsg, "<<>>", _
-                        Format(Mid(checkingstring, 4, 2) & "/" & Mid(checkingstring, 7, 4), "MMM 'yyyy"))
+                        Format(Mid(checkingstring, 1, 2) & "/" & Mid(checkingstring, 4, 4), "MMM 'yyyy"))
                     End If
                     Check_Date_Between = DateErrmsg
                     Exit Function
@@ -604,7 +604,7 @@ Module ModKeyPress
         Try
 
             Dim myValue As String = CDbl(Value_2_Int) Mod 1
-            myValue = CDbl(Value_2_Int) - Val(myValue)
+            myValue = CDbl(Value_2_Int) - CDbl(myValue)
             Return CInt(myValue)
         Catch ex As Exception
             MyMsg.Show_Msg(ex.Message, "ModKeyPress - Offers - Get Integer from double")
