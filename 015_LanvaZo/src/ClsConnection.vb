@@ -20,6 +20,7 @@ Public Class ClsConnection
     Private Con_Server_DataSource As String
     Private Con_Client_DataSource As String
     Private Con_DataBase As String
+    Private Con_User As String
     Private Con_Password As String
     Private ClsLog As New Cls_Log
     Private Monitor_Connection_Log As Boolean = False
@@ -53,8 +54,8 @@ Public Class ClsConnection
     End Property
     ''' <summary>
     ''' Expects at least four ";"-separated "key=value" parts. Part 0 gives the data source, part 1
-    ''' the database and part 3 the password; part 2 is skipped. Example: "Data Source=srv;Initial
-    ''' Catalog=db;User ID=u;Password=p" gives srv, db and p. Fewer parts, or a part with no "=",
+    ''' the database, part 2 the user and part 3 (the rest of the text) the password. Example: "Data Source=srv;Initial
+    ''' Catalog=db;User ID=u;Password=p" gives srv, db, u and p. Fewer parts, or a part with no "=",
     ''' throws IndexOutOfRangeException.
     ''' </summary>
     Public Sub main()
@@ -67,12 +68,14 @@ Public Class ClsConnection
         Con_DataBase = "BPartner"
         Con_Password = "YOUR_PASSWORD"
 
-        Split_Str = Split(Prop_My_ServerConnection, ";")
+        Split_Str = Split(Prop_My_ServerConnection, ";", 4)
         Split_Item = Split(Split_Str(0), "=")
         Con_Server_DataSource = Split_Item(1).ToString
         Split_Item = Split(Split_Str(1), "=")
         Con_DataBase = Split_Item(1).ToString
-        Split_Item = Split(Split_Str(3), "=")
+        Split_Item = Split(Split_Str(2), "=", 2)
+        Con_User = Split_Item(1).ToString
+        Split_Item = Split(Split_Str(3), "=", 2)
         Con_Password = Split_Item(1).ToString
 
         Call Build_Connection_String(Con_Server_DataSource, Con_DataBase, Con_Password, Con_Client_DataSource)
@@ -98,8 +101,8 @@ Public Class ClsConnection
         If Con_Client_DataSource = String.Empty Then
             Con_Client_DataSource = Con_Server_DataSource
         End If
-        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa;Password=" & Con_Password
-        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa;Password=" & Con_Password
+        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
     ''' <summary>
     ''' Parses lazily if no data source is set yet. Each call creates a new SqlConnection and
@@ -168,8 +171,7 @@ Public Class ClsConnection
     End Sub
     ''' <summary>
     ''' Con_Server must already exist (Open called once) or reading State throws. A closed
-    ''' connection is opened for this statement and closed again. An exception skips both the close
-    ''' and the log entry.
+    ''' connection is opened for this statement and closed again. An exception skips the log entry.
     ''' </summary>
     Public Sub Execute(ByVal Sql As String)
         Dim Auto_Close As Boolean
@@ -179,17 +181,19 @@ Public Class ClsConnection
             Auto_Close = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            ' 0 means the command waits with no time limit.
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.ExecuteNonQuery()
-        End If
-
-        If Auto_Close = True Then
-            Auto_Close = False
-            Call Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+                ' 0 means the command waits with no time limit.
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If Auto_Close = True Then
+                Auto_Close = False
+                Call Close()
+            End If
+        End Try
 
         ClsLog.SW_Write("======================================================================")
         ClsLog.SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
@@ -231,14 +235,16 @@ Public Class ClsConnection
             Auto_Close = True
         End If
 
-        Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-        Con_Sqlcommand.CommandTimeout = 0
-        Result = Con_Sqlcommand.ExecuteScalar()
-
-        If Auto_Close = True Then
-            Auto_Close = False
-            Call Close()
-        End If
+        Try
+            Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+            Con_Sqlcommand.CommandTimeout = 0
+            Result = Con_Sqlcommand.ExecuteScalar()
+        Finally
+            If Auto_Close = True Then
+                Auto_Close = False
+                Call Close()
+            End If
+        End Try
 
         ClsLog.SW_Write("======================================================================")
         ClsLog.SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
@@ -288,7 +294,7 @@ Public Class ClsConnection
             End If
 
             Con_Adapter.SelectCommand = Con_Sqlcommand
-            Dr = Con_Sqlcommand.ExecuteReader()
+            Dr = Con_Sqlcommand.ExecuteReader(If(Auto_Close, CommandBehavior.CloseConnection, CommandBehavior.Default))
         End If
 
         ClsLog.SW_Write("======================================================================")
@@ -323,7 +329,10 @@ Public Class ClsConnection
             ' The schema gives the table its primary key, so Fill merges rows by key instead of
             ' appending duplicates.
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            Dim Prev_Load_Option As LoadOption = Con_Adapter.FillLoadOption
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.FillLoadOption = Prev_Load_Option
             Con_Adapter.Update(Con_DataSet, DataTableName)
 
             If Auto_Close = True Then
@@ -354,19 +363,21 @@ Public Class ClsConnection
             Auto_Close = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
 
-            Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Con_DataSet, DataTableName)
-        End If
-
-        If Auto_Close = True Then
-            Auto_Close = False
-            Call Close()
-        End If
+                Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Auto_Close = True Then
+                Auto_Close = False
+                Call Close()
+            End If
+        End Try
 
         ClsLog.SW_Write("======================================================================")
         ClsLog.SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
@@ -389,43 +400,45 @@ Public Class ClsConnection
             Auto_Close = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.CommandType = CommandType.StoredProcedure
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.CommandType = CommandType.StoredProcedure
 
-            'Add Parameter to Store Procedure.
-            Dim Param_Name, Param_Type, Param_Value As String
+                'Add Parameter to Store Procedure.
+                Dim Param_Name, Param_Type, Param_Value As String
 
-            For i As Integer = 0 To Sp_Param.Split(",").ToArray.Count - 1
-                Param_Name = Sp_Param.Split(",").ToArray()(i).Trim
-                Param_Type = Sp_Param_Type.Split(",").ToArray()(i).Trim.ToUpper
-                Param_Value = Sp_Param_Value.Split(",").ToArray()(i).Trim
+                For i As Integer = 0 To Sp_Param.Split(",").ToArray.Count - 1
+                    Param_Name = Sp_Param.Split(",").ToArray()(i).Trim
+                    Param_Type = Sp_Param_Type.Split(",").ToArray()(i).Trim.ToUpper
+                    Param_Value = Sp_Param_Value.Split(",").ToArray()(i).Trim
 
-                If Param_Type = "Date".ToUpper Then
-                    Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.DateTime)
-                ElseIf Param_Type = "Varchar".ToUpper Then
-                    Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.VarChar)
-                ElseIf Param_Type = "Int".ToUpper Then
-                    Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.Int)
-                ElseIf Param_Type = "Money".ToUpper Then
-                    Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.Money)
+                    If Param_Type = "Date".ToUpper Then
+                        Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.DateTime)
+                    ElseIf Param_Type = "Varchar".ToUpper Then
+                        Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.VarChar)
+                    ElseIf Param_Type = "Int".ToUpper Then
+                        Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.Int)
+                    ElseIf Param_Type = "Money".ToUpper Then
+                        Con_Sqlcommand.Parameters.Add(Param_Name, SqlDbType.Money)
+                    End If
+
+                    Con_Sqlcommand.Parameters(Param_Name).Value = Param_Value
+                Next
+
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                If With_Schema = True Then
+                    Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
                 End If
-
-                Con_Sqlcommand.Parameters(Param_Name).Value = Param_Value
-            Next
-
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            If With_Schema = True Then
-                Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Con_DataSet, DataTableName)
             End If
-            Con_Adapter.Fill(Con_DataSet, DataTableName)
-        End If
-
-        If Auto_Close = True Then
-            Auto_Close = False
-            Call Close()
-        End If
+        Finally
+            If Auto_Close = True Then
+                Auto_Close = False
+                Call Close()
+            End If
+        End Try
 
         ClsLog.SW_Write("======================================================================")
         ClsLog.SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
