@@ -17,10 +17,12 @@ Public Class Cls_GetPublic_IP
             Dim sData As String
             Dim strArr As String()
             wRemote = WebRequest.Create(strURL)
-            Dim wResp As WebResponse = wRemote.GetResponse()
-            sr = New System.IO.StreamReader(wResp.GetResponseStream())
-            sData = sr.ReadToEnd()
-            wResp.Close()
+            Using wResp As WebResponse = wRemote.GetResponse()
+                sr = New System.IO.StreamReader(wResp.GetResponseStream())
+                Using sr
+                    sData = sr.ReadToEnd()
+                End Using
+            End Using
             strArr = sData.Split(":")
             Return strArr(strArr.Count - 1).Trim.Split("<")(0).ToString
         Catch ex As Exception
