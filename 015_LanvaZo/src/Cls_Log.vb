@@ -18,7 +18,6 @@ Public Class Cls_Log
         End Get
         Set(ByVal value As String)
             strFile = value
-            strFile = "connectionlog.txt"
         End Set
     End Property
     ''' <summary>
