@@ -1067,13 +1067,13 @@ Public Class Cls_OutletManagementService
             Thread_Data_Process_N_Progress = False
         Catch ex As Exception
             Thread_Data_Process_N_Progress = False
-            Prop_Remote_Ip_Address = String.Empty
 
             If Tr_Is_Started Then
                 Con_Local.RollBack()
                 Con_Remote.RollBack()
             End If
             RaiseEvent Status_Hq(Prop_Index, Prop_Remote_Ip_Address, ex.Message)
+            Prop_Remote_Ip_Address = String.Empty
         Finally
             Thread_Data_Process_N_Progress = False
         End Try
@@ -1124,11 +1124,16 @@ Public Class Cls_OutletManagementService
                         End If
                     End With
 
+                Else
+                    ThreadTimerGetRemoteData.Change(5000, 0) 'Restart Timer
                 End If
+            Else
+                ThreadTimerGetRemoteData.Change(5000, 0) 'Restart Timer
             End If
 
         Catch ex As Exception
             RaiseEvent Status_Hq(Prop_Index, Prop_Remote_Ip_Address, ex.Message)
+            ThreadTimerGetRemoteData.Change(5000, 0) 'Restart Timer
         End Try
         End SyncLock
     End Sub
@@ -1292,12 +1297,11 @@ Public Class Cls_OutletManagementService
                 Execute_Sync_Update("update Sync_Tran set Sync_Ts = @Sync_Value where Sync_Type = @Sync_Type and isnull(@Sync_Value, '') > Sync_Ts", Dt_SyncDt.DefaultView.Item(0).Item("Cur_Ts").ToString, Dt_SyncDt.DefaultView.Item(0).Item("Sync_Type").ToString)
             End If
 
+            ThreadTimerGetRemoteData.Change(30 * 60 * 1000, 0) 'Restart Timer after iteration
         Catch ex As Exception
             RaiseEvent Status_Hq(Prop_Index, Prop_Remote_Ip_Address, ex.Message)
             ThreadTimerGetRemoteData.Change(5000, 0) 'Restart Timer
         End Try
-
-        ThreadTimerGetRemoteData.Change(30 * 60 * 1000, 0) 'Restart Timer after iteration
     End Sub
 
     Private Sub Merge_RemoteData()
@@ -1637,7 +1641,7 @@ Public Class Cls_OutletManagementService
                     Field_Value_List = Field_Value_List & "getdate()"
                 Else
                     Field_List = Field_List & Dv.Table.Columns(Col_No).ColumnName
-                    Field_Value_List = Field_Value_List & "'" & Tmp_Dv(Iteration).Item(Dv.Table.Columns(Col_No).ColumnName).ToString.Replace("'", "''") & "'"
+                    Field_Value_List = Field_Value_List & If(IsDBNull(Tmp_Dv(Iteration).Item(Dv.Table.Columns(Col_No).ColumnName)), "NULL", "'" & Tmp_Dv(Iteration).Item(Dv.Table.Columns(Col_No).ColumnName).ToString.Replace("'", "''") & "'")
                 End If
             Next
 
