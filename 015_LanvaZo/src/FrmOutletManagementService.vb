@@ -31,6 +31,7 @@ Public Class FrmOutletManagementService
     Public ClsLog As New Cls_Log
 
     Private Delegate Sub MyDelegate()
+    Private ReadOnly OMS_Status_Lock As New Object
 
     Private Sub FrmOutletConnector_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
@@ -39,13 +40,14 @@ Public Class FrmOutletManagementService
             Me.Text = "Checking SQL server connection, Please wait ..."
             Me.NotifyOutletManagementService.Icon = My.Resources.ResourceManager.GetObject("oms_icon")
             Me.NotifyOutletManagementService.Text = Me.Text
-            ' Waits here until the database service reports Running. A missing service makes
-            ' reading its status throw, which counts as offline, so the wait never ends. Where
-            ' the platform has no service manager (Mono) the wait ends at once.
+            ' Waits here, a second a try, until the database service reports Running. Where the
+            ' service is not installed, or the platform has no service manager (Mono), the wait
+            ' ends at once.
             Do
                 If Sql_Service_Online("MSSQL$BPS") = True Then
                     Exit Do
                 End If
+                Thread.Sleep(1000)
             Loop
             Me.Text = "Relax Outlet Management Service"
             ModConnect.Get_Application_Path()
@@ -125,21 +127,25 @@ Public Class FrmOutletManagementService
         End If
     End Sub
     Private Sub ClsOMS_Status(ByVal OMS_Message As String)
-        Prop_OMS_Message = OMS_Message
-        ' MyDelegate takes no arguments, so the event values are first stored in form fields and
-        ' then read by Show_OMS_Status on the UI thread. Invoke blocks the caller until the UI has
-        ' run it.
-        Me.Invoke(New MyDelegate(AddressOf Show_OMS_Status))
+        SyncLock OMS_Status_Lock
+            Prop_OMS_Message = OMS_Message
+            ' MyDelegate takes no arguments, so the event values are first stored in form fields and
+            ' then read by Show_OMS_Status on the UI thread. Invoke blocks the caller until the UI has
+            ' run it.
+            Me.Invoke(New MyDelegate(AddressOf Show_OMS_Status))
+        End SyncLock
     End Sub
     ''' <summary>
     ''' OMS_RowIndex is the worker's Index_Id, which Fill_Branch_List sets to the grid row of that
     ''' branch.
     ''' </summary>
     Private Sub ClsOMS_Status_Hq(ByVal OMS_RowIndex As Integer, ByVal OMS_IP As String, ByVal OMS_Message As String)
-        Prop_OMS_Remote_RowIndex = OMS_RowIndex
-        Prop_OMS_Message = OMS_Message
-        Prop_OMS_Remote_IP = OMS_IP
-        Me.Invoke(New MyDelegate(AddressOf Show_OMS_Status_Hq))
+        SyncLock OMS_Status_Lock
+            Prop_OMS_Remote_RowIndex = OMS_RowIndex
+            Prop_OMS_Message = OMS_Message
+            Prop_OMS_Remote_IP = OMS_IP
+            Me.Invoke(New MyDelegate(AddressOf Show_OMS_Status_Hq))
+        End SyncLock
     End Sub
     Private Sub ClsOMS_Local_Identification(ByVal Local_HostName As String,
                                             ByVal Local_IPAddress As String,
@@ -270,12 +276,12 @@ Public Class FrmOutletManagementService
 
     ''' <summary>
     ''' Returns True after a further 15 second pause once the service is Running, and at once where
-    ''' the platform has no service manager. Stopped waits 1 second and returns False. Any other
-    ''' status returns False at once with no wait.
+    ''' the service is not installed or the platform has no service manager. Stopped waits 1 second
+    ''' and returns False. Any other status returns False at once with no wait.
     ''' </summary>
     Private Function Sql_Service_Online(ByVal myServiceName As String) As Boolean
         Try
-            Dim objService As New System.ServiceProcess.ServiceController(myServiceName)
+            Using objService As New System.ServiceProcess.ServiceController(myServiceName)
             If objService.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
                 Thread.Sleep(1000)
                 Sql_Service_Online = False
@@ -283,9 +289,13 @@ Public Class FrmOutletManagementService
                 Thread.Sleep(15000)
                 Sql_Service_Online = True
             End If
+            End Using
         Catch ex As NotImplementedException
             ' No service manager on this platform (Mono): the server is not waited for, and the
             ' connection's own error handling follows.
+            Sql_Service_Online = True
+        Catch ex As InvalidOperationException
+            ' The service is not installed: likewise not waited for.
             Sql_Service_Online = True
         Catch ex As Exception
             Sql_Service_Online = False
