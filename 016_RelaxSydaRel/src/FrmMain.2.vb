@@ -257,15 +257,15 @@ Partial Public Class FrmMain
                     ' Major and minor rows come from the item table as distinct code/name/image
                     ' rows sorted by name. A category with no items therefore does not appear;
                     ' e.g. 50 items across 4 majors give 4 rows.
-                    .DataSource = New DataView(Item_Dt.DefaultView.ToTable("major", True, "major_code", "major_name", "major_image"), "", "major_name", DataViewRowState.CurrentRows)
+                    If Item_Dt IsNot Nothing Then .DataSource = New DataView(Item_Dt.DefaultView.ToTable("major", True, "major_code", "major_name", "major_image"), "", "major_name", DataViewRowState.CurrentRows)
                 Case "tabminor".ToLower
-                    .DataSource = New DataView(Item_Dt.DefaultView.ToTable("minor", True, "minor_code", "minor_name", "minor_image"), "", "minor_name", DataViewRowState.CurrentRows)
+                    If Item_Dt IsNot Nothing Then .DataSource = New DataView(Item_Dt.DefaultView.ToTable("minor", True, "minor_code", "minor_name", "minor_image"), "", "minor_name", DataViewRowState.CurrentRows)
                 Case "taboffer".ToLower
                     .DataSource = New DataView(Offer_Dt, "", "", DataViewRowState.CurrentRows)
                 Case "tabslider".ToLower
                     .DataSource = New DataView(Slider_Dt, "", "", DataViewRowState.CurrentRows)
                 Case "tabitem".ToLower
-                    .DataSource = New DataView(Item_Dt, "", "", DataViewRowState.CurrentRows)
+                    If Item_Dt IsNot Nothing Then .DataSource = New DataView(Item_Dt, "", "", DataViewRowState.CurrentRows)
             End Select
 
             ' A tab name not listed above leaves no source, so the count shows "0".
@@ -335,7 +335,7 @@ Partial Public Class FrmMain
             ' case shows Active, and any other value shows In-Active and turns the whole row
             ' orange-red.
             If InStr(.Columns(e.ColumnIndex).HeaderText.ToLower, "image".ToLower) <> 0 Then
-                If e.Value <> "" Then
+                If Not IsDBNull(e.Value) AndAlso e.Value <> "" Then
                     e.Value = "Image Available"
                     e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                 Else
