@@ -156,6 +156,7 @@ Partial Public Class FrmMain
 
                 Exit While
             End If
+            Exit While
         End While
     End Sub
 
