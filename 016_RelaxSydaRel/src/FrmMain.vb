@@ -83,7 +83,7 @@ Partial Public Class FrmMain
                     MsgBox(_SendData)
                 End If
             Else
-                Sb_UploadStatus.Text = R_Data("error").ToString & ""
+                Sb_UploadStatus.Text = If(R_Data("error"), "").ToString & ""
 
                 ' When "error" is empty, the text falls back to "status_errormsg".
                 If Sb_UploadStatus.Text = "" Then
@@ -170,7 +170,7 @@ Partial Public Class FrmMain
             .Name = "Txt_OfferDisPrice"
             .Location = New Point(88, 59)
             .Size = New Size(88, 23)
-            .TabIndex = Txt_OfferDisPerc.TabIndex
+            .TabIndex = Txt_OfferDisPerc.TabIndex + 1
 
             .Format = Bp_TextBox.Bp_Text_Format._Numbers
             .Restrict_Background_Color = True
