@@ -247,7 +247,7 @@ Module Mod_WebConnect
             ' branch.
             If InStr(Str(1).ToUpper, """infodtls"":[".ToUpper) > 0 Then
                 'Success Response
-                Str = Split(Str(1), """infodtls"":[")
+                Str = Split(Str(1), """infodtls"":[", -1, CompareMethod.Text)
                 Value = Str(0)
                 Value = Replace(Value, """Error"":[", "") & ""
                 Value = Replace(Value, "],", "") & ""
@@ -362,17 +362,11 @@ Module Mod_WebConnect
             Value = Replace(Value, ",", "") & ""
             GstReponse.SignedQRCode = Value
 
-            Str = Split(Str(1), """JwtIssuer"":")
-            Value = Str(0)
-            Value = Replace(Value, """", "") & ""
-            Value = Replace(Value, ",", "") & ""
-            GstReponse.Status = Value
-
             Str = Split(Str(1), """EwbNo"":")
             Value = Str(0)
             Value = Replace(Value, """", "") & ""
             Value = Replace(Value, ",", "") & ""
-            GstReponse.JwtIssuer = Value
+            GstReponse.Status = Value
 
             Str = Split(Str(1), """EwbDt"":")
             Value = Str(0)
@@ -392,13 +386,19 @@ Module Mod_WebConnect
             Value = Replace(Value, ",", "") & ""
             GstReponse.EwbValidTill = Value
 
-            Str = Split(Str(1), """infodtls"":")
+            Str = Split(Str(1), """infodtls"":", -1, CompareMethod.Text)
             Value = Str(0)
             Value = Replace(Value, """", "") & ""
             Value = Replace(Value, ",", "") & ""
             Value = Replace(Value, "{", "") & ""
             Value = Replace(Value, "}", "") & ""
             GstReponse.Remarks = Value
+
+            Str = Split(Str(1), """JwtIssuer"":")
+            Value = Split(Str(1), ",")(0)
+            Value = Replace(Value, """", "") & ""
+            Value = Replace(Value, "}", "") & ""
+            GstReponse.JwtIssuer = Value
 
             ' Callers get only the IRN line; the other fields are read from GstReponse.
             Value = "IRN : " & GstReponse.IRN
