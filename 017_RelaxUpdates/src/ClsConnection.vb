@@ -91,8 +91,8 @@ Public Class ClsConnection
     ''' </summary>
     Sub Open()
         If Con_Server_DataSource = "" Then main()
+        If Con_Server IsNot Nothing AndAlso Con_Server.State = ConnectionState.Open Then Close()
         Con_Server = New SqlClient.SqlConnection(Con_String_Server)
-        If Con_Server.State = ConnectionState.Open Then Close()
         Con_Server.Open()
         My.Settings.Save()
     End Sub
@@ -176,16 +176,19 @@ Public Class ClsConnection
             Open()
             ConOpened = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            ' Zero means no timeout: the command waits until SQL Server finishes.
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.ExecuteNonQuery()
-        End If
-        If ConOpened Then
-            ConOpened = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+                ' Zero means no timeout: the command waits until SQL Server finishes.
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
+        End Try
 
 
     End Sub
@@ -215,14 +218,16 @@ Public Class ClsConnection
             Open()
             ConOpened = True
         End If
-        Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-        Con_Sqlcommand.CommandTimeout = 0
-        val = Con_Sqlcommand.ExecuteScalar
-
-        If ConOpened Then
-            ConOpened = False
-            Close()
-        End If
+        Try
+            Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+            Con_Sqlcommand.CommandTimeout = 0
+            val = Con_Sqlcommand.ExecuteScalar
+        Finally
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
+        End Try
 
         Return val
 
@@ -249,7 +254,9 @@ Public Class ClsConnection
             ' FillSchema adds the primary key, so Fill merges rows by key instead of adding
             ' duplicates.
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.ResetFillLoadOption()
             ' Sends the table's added, modified and deleted rows back through the generated
             ' commands.
             Con_Adapter.Update(Con_DataSet, DataTableName)
@@ -259,6 +266,11 @@ Public Class ClsConnection
             End If
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Update", ex, "", MsgBoxStyle.Critical)
+            Con_Adapter.ResetFillLoadOption()
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
 
         End Try
 
