@@ -82,7 +82,7 @@ Partial Public Class FrmServicePack
 
         With Pan_Sp_Below
             .Left = RtbTitle.Left
-            .Top = RtbTitle.Top
+            .Top = RtbTitle.Top + RtbTitle.Height
             .Width = RtbTitle.Width
             ' Leaves a bottom margin equal to Pan_Sp.Top.
             .Height = Pan_fill.ClientSize.Height - .Top - Pan_Sp.Top
@@ -462,7 +462,7 @@ Partial Public Class FrmServicePack
     End Sub
     ''' <summary>
     ''' Buttons are told apart by Name through late binding on sender, which compiles only with
-    ''' Option Strict Off. Exceptions from Apply_Patch are swallowed without any message.
+    ''' Option Strict Off. Exceptions from Apply_Patch are shown in a message box.
     ''' </summary>
     Private Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -483,7 +483,7 @@ Partial Public Class FrmServicePack
             End With
 
         Catch ex As Exception
-
+            ShowErrorMsg(Me.Name, "Button_Click", ex)
         End Try
     End Sub
 End Class
