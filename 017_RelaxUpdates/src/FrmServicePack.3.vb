@@ -598,7 +598,7 @@ Partial Public Class FrmServicePack
                 Update_Print_Ini_Files(MyAppPath & "\BillPrint.ini", "Print_Tender=1", "", False)
 
                 Update_Print_Ini_Files(MyAppPath & "\BillPrint.ini", "Print_CustAddr1=1", "Print_Tender", False)
-                Update_Print_Ini_Files(MyAppPath & "\BillPrint.ini", "Print_CustAddr1=2", "Print_CustAddr1", False)
+                Update_Print_Ini_Files(MyAppPath & "\BillPrint.ini", "Print_CustAddr2=2", "Print_CustAddr1", False)
                 Update_Print_Ini_Files(MyAppPath & "\BillPrint.ini", "Print_CustPlace=1", "", False)
                 Update_Print_Ini_Files(MyAppPath & "\BillPrint.ini", "Print_CustPhone=1", "", False)
 
