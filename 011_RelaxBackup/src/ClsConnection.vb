@@ -71,10 +71,10 @@ Public Class ClsConnection
 
     Public Sub Close()
         Con_Server.Close()
-        Con_Server.Dispose()
         ' Clearing the pool drops pooled physical connections for this string, so the next Open
         ' connects afresh.
         SqlClient.SqlConnection.ClearPool(Con_Server)
+        Con_Server.Dispose()
     End Sub
 
     Public Sub Client_Open()
@@ -90,8 +90,8 @@ Public Class ClsConnection
     Public Sub Client_Close()
         Try
             Con_Client.Close()
-            Con_Client.Dispose()
             SqlClient.SqlConnection.ClearPool(Con_Client)
+            Con_Client.Dispose()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Client_Close", ex)
         End Try
