@@ -840,6 +840,8 @@ Public Class SyncOffline
                         ' Val turns Off_Img_Sno into a number; a non-numeric value becomes 0.
                         Sql = "Select Off_Img_Image from Mast_Offer_Image where Off_Img_Offer_Code = " & DvOffer(RowCount).Item("Off_Img_Offer_Code") & " and Off_Img_Sno = " & Val(DvOffer(RowCount).Item("Off_Img_Sno"))
                         bytImage = Con_Sync.GetByte(Sql)
+                        ' A NULL image gives an empty stream, and no file is written for it.
+                        If bytImage.Length = 0 Then Continue For
                         Dim newImage As System.Drawing.Image = System.Drawing.Image.FromStream(bytImage)
                         ' The file name comes from Off_Img_FileName as stored, inside
                         ' Images\Offer.
