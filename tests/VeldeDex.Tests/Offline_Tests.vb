@@ -50,6 +50,25 @@ Public Class Offline_Tests
     End Sub
 
     ''' <summary>
+    ''' An offer image row kept without its picture (Off_Img_Image NULL): the download (006, as RelaxOffline does) leaves
+    ''' it out of the offer images and ends without an error box.
+    ''' </summary>
+    <Fact>
+    Public Sub Download_Passes_Over_An_Offer_Image_Without_Its_Picture()
+        Messages.Clear()
+        Start()
+        Con.Execute_Params("Insert into Mast_Offer_Image (Off_Img_Offer_Code, Off_Img_Sno, Off_Img_FileName) values (@P0, 1, 'No_Picture.jpg')", 99001)
+        Try
+            Dim Download As New OfflineDownload.SyncOffline With {.Download_Path = MyLocalDataPath,
+                .ServerConnection = "Data Source=" & Con.Connection_DataSource & ";Initial Catalog=BPartner;User ID=sa;Password=" & Con.Connection_Password}
+            Download.Sync_with_Server()
+        Finally
+            Con.Execute_Params("Delete from Mast_Offer_Image where Off_Img_Offer_Code = @P0", 99001)
+        End Try
+        Assert.Empty(Messages)
+    End Sub
+
+    ''' <summary>
     ''' A bill of an item withdrawn from the server's items (1702, its batch still there) cannot post: the whole sync rolls back, nothing is
     ''' posted and the offline tables keep the bill for the next try.
     ''' </summary>
