@@ -11,7 +11,7 @@ Module Mod_Date_Function
 
     Public Function Get_FinYear(ByVal FieldName As String, ByVal Check_Financial_Year_Wise As Boolean, ByVal Date_tobe_Check As String)
         If Check_Financial_Year_Wise = True Then
-            Get_FinYear = "(" & FieldName & " between '" & Fn_Year_Begin() & "' and '" & Fn_Year_End() & "')"
+            Get_FinYear = "(" & FieldName & " between '" & Format(Fn_Year_Begin(), "yyyyMMdd") & "' and '" & Format(Fn_Year_End(), "yyyyMMdd") & "')"
         Else
             Get_FinYear = "(" & FieldName & " = '" & Date_tobe_Check & "')"
         End If
@@ -19,17 +19,17 @@ Module Mod_Date_Function
 
     Public Function Fn_Year_Begin() As Date
         If Month(Date.Today) >= 4 Then
-            Fn_Year_Begin = "04/01/" & Year(Date.Today)
+            Fn_Year_Begin = DateSerial(Year(Date.Today), 4, 1)
         Else
-            Fn_Year_Begin = "04/01/" & Year(Date.Today) - 1
+            Fn_Year_Begin = DateSerial(Year(Date.Today) - 1, 4, 1)
         End If
     End Function
 
     Public Function Fn_Year_End() As Date
         If Month(Date.Today) >= 4 Then
-            Fn_Year_End = "03/31/" & Year(Date.Today) + 1
+            Fn_Year_End = DateSerial(Year(Date.Today) + 1, 3, 31)
         Else
-            Fn_Year_End = "03/31/" & Year(Date.Today)
+            Fn_Year_End = DateSerial(Year(Date.Today), 3, 31)
         End If
     End Function
 
