@@ -49,7 +49,7 @@ Partial Public Class Cls_Accounts
 
                 Dim Tmp_LoginID As String = Login_Id
                 Dim Tmp_Till_Name As String = Till_Name
-                Dim Tmp_ChequeDate As String = TmpDv_ChequeBounce(0)("chq_date")
+                Dim Tmp_ChequeDate As String = TmpDv_ChequeBounce(0)("chq_date") & ""
                 ' Out_Date replaces the posting date above. A null Out_Date makes CDate throw, and
                 ' the message is returned.
                 Tmp_Narration_Tran_Date = CDate(TmpDv_ChequeBounce(0)("Out_Date") & "")
@@ -123,7 +123,7 @@ Partial Public Class Cls_Accounts
             Return ex.Message
         Finally
             TmpDv_ChequeBounce.Dispose()
-            Con.Remove_DataTable("Check_Deposit_Posting", False)
+            Con.Remove_DataTable("Acc_Chq_bounce", False)
         End Try
 
     End Function
