@@ -230,6 +230,24 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
+    Public Sub Posts_A_Cheque_Bounce_Whose_Cheque_Has_No_Deposit_Date()
+        ' Customer 601's cheque 456789 of 1000 bounced with a charge of 50, its cheque book row
+        ' without a deposit date: the customer is debited 1050 against the cheque's ledger 2001.
+        Dim Out_No As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Out_Customer (Out_No, Out_Cust_Code, Out_Amt, Out_Tran_Type, Out_Date, Out_Ref_No) values (@p0, 601, 1050, 50, @p1, '456789')", Out_No, Date.Today)
+        Run_Sql("insert into Tran_ChqBook_Dtl (Chq_No, Chq_Party_code, Chq_Ledger, Chq_Amt, Chq_Bounce_Amt, Chq_Status, Chq_Book_No) values ('456789', 601, 2001, 1000, 50, 3, 1)")
+        Try
+            Assert.Equal("", Post(Out_No, ClsTransaction.Transaction.Nt_Cheque_Bounce))
+            Assert.Equal(-1050D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 50 and Vouch_Ledger_Code = 601", Out_No)))
+            Assert.Equal(1050D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 50 and Vouch_Ledger_Code = 2001", Out_No)))
+        Finally
+            Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 50", Out_No)
+            Run_Sql("delete from Tran_ChqBook_Dtl where Chq_No = '456789' and Chq_Party_code = 601")
+            Run_Sql("delete from Out_Customer where Out_No = @p0", Out_No)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Sets_The_Daily_Bill_Sequence_After_The_Runtime_Password()
         Run_Sql("insert into Tran_Ref_Master (Tran_Ref_Tran_Id, Tran_Ref_Screen_Code, Tran_Ref_Book_Type, Tran_Ref_Gen_Seq, Tran_Ref_Desc) values (3, 3, 1, 'Y', 'Test daily sequence')")
         Try
