@@ -39,7 +39,7 @@ Module Mod_Date_Function
 	''' </summary>
 	Public Function Get_FinYear(ByVal FieldName As String, ByVal Check_Financial_Year_Wise As Boolean, ByVal Date_tobe_Check As String)
 		If Check_Financial_Year_Wise = True Then
-			Return "(" & FieldName & " between '" & Fn_Year_Begin() & "' and '" & Fn_Year_End() & "')"
+			Return "(" & FieldName & " between '" & Format(Fn_Year_Begin(), "yyyyMMdd") & "' and '" & Format(Fn_Year_End(), "yyyyMMdd") & "')"
 		Else
 			Return "(" & FieldName & " = '" & Date_tobe_Check & "')"
 		End If
@@ -49,16 +49,16 @@ Module Mod_Date_Function
 	''' </summary>
 	Public Function Fn_Year_Begin() As Date
 		If Month(Date.Today) < 4 Then
-			Return "04/01/" & Year(Date.Today) - 1
+			Return DateSerial(Year(Date.Today) - 1, 4, 1)
 		Else
-			Return "04/01/" & Year(Date.Today)
+			Return DateSerial(Year(Date.Today), 4, 1)
 		End If
 	End Function
 	Public Function Fn_Year_End() As Date
 		If Month(Date.Today) < 4 Then
-			Return "03/31/" & Year(Date.Today)
+			Return DateSerial(Year(Date.Today), 3, 31)
 		Else
-			Return "03/31/" & Year(Date.Today) + 1
+			Return DateSerial(Year(Date.Today) + 1, 3, 31)
 		End If
 	End Function
 	Public Function GetExpDt_from_ExpDtFormat(ByVal ExpDate As String)
