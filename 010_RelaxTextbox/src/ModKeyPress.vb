@@ -429,8 +429,8 @@ Module ModKeyPress
         Try
             ' Mod 1 keeps the sign of the value, which is why negatives truncate toward zero
             ' rather than down.
-            Dim tmp_Numeric As String = Value_2_Int Mod 1
-            tmp_Numeric = Value_2_Int - Val(tmp_Numeric)
+            Dim tmp_Numeric As Double = Value_2_Int Mod 1
+            tmp_Numeric = Value_2_Int - tmp_Numeric
             Get_Int_From_Double = tmp_Numeric
         Catch ex As Exception
             ShowErrorMsg("ModKeyPress", "Offers - Get Integer from double", ex, "")
