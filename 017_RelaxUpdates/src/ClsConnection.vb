@@ -291,18 +291,20 @@ Public Class ClsConnection
         End If
 
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Con_DataSet, DataTableName)
-        End If
-
-        If ConOpened Then
-            ConOpened = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Con_DataSet, DataTableName)
+            End If
+        Finally
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
+        End Try
     End Sub
 
 
