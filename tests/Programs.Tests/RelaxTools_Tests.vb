@@ -117,6 +117,24 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
+    Public Sub Purges_The_Chosen_Day_On_A_Machine_That_Writes_Dates_Day_First()
+        ' Bill: 3 February 2002, the chosen day, written 03/02/2002 there; Bill + 1: 2 March 2002.
+        Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Dim Day As New Date(2002, 2, 3)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Book_Type, Bill_Status) values (@p0, @p1, 1, 1), (@p2, @p3, 1, 1)", Bill, Day, Bill + 1, New Date(2002, 3, 2))
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+            Assert.Contains(Run_Tool("Purge_Sales_All_Data", Format(Date.Today, "yyyyMMdd"), Day), Function(T) T.EndsWith("Purge data completed"))
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal(Bill + 1, CLng(Run_Sql("select Bill_No from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 1)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Run_Sql("delete from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 1)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Exports_The_Settlement_Of_The_Chosen_Days()
         Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
         Dim Day As New Date(2003, 3, 3)
