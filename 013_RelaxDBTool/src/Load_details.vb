@@ -783,6 +783,7 @@ Public Class Load_details
         txtdiff.Visible = False
         lblrestart.Visible = False
         lblbakpath.Visible = True
+        grp1.Visible = True
         lbldbname.Visible = False
         butdiff.Visible = False
         butrestore.Top = txtfull.Top + txtfull.Height + 20
