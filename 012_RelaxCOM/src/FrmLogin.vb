@@ -205,9 +205,9 @@ Public Class FrmLogin
             Str = String.Join(" ", Array.ConvertAll(Of Char, String)(Str.ToCharArray(), Function(c As Char) c.ToString))
             'Shadow
             Using TitleFont As New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, 0)
-                e.Graphics.DrawString(Str, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2), sf)
+                e.Graphics.DrawString(Str, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2), sf)
                 'Text
-                e.Graphics.DrawString(Str, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 1, sf)
+                e.Graphics.DrawString(Str, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2) - 1, sf)
             End Using
 
         End Using
