@@ -426,7 +426,7 @@ Public Class FrmMain
             ShowErrorMsg(Me.Name, "Initialize_Variables", ex, "", MsgBoxStyle.Critical)
         Finally
             Con.Remove_DataTable("Info_Outlet", False)
-            Temp_DataView.Dispose()
+            If Temp_DataView IsNot Nothing Then Temp_DataView.Dispose()
         End Try
     End Sub
 
