@@ -59,7 +59,7 @@ Partial Public Class FrmReports
                     ' Branch_Id with spaces turned to underscores, so "Main Store" becomes
                     ' Main_Store. The column names added later must build the same name in the
                     ' same way.
-                    Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
 

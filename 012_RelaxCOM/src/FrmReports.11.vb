@@ -44,7 +44,7 @@ Partial Public Class FrmReports
                     ' into underscores. The Add calls below rebuild the same name, so both places
                     ' must change together. Val turns a non-numeric Branch_Code into 0.
                     Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i).Item("Branch_Code") & "") & " then Bill_Net_Amt else 0 end)" _
-                         & " as " & (Branch_Dv.Item(i).Item("Branch_Id") & "").ToString.Replace(" ", "_") & ""
+                         & " as " & Quote_Column_Alias((Branch_Dv.Item(i).Item("Branch_Id") & "").ToString.Replace(" ", "_")) & ""
                 Next i
             End If
             Sql += " from " & TmpSqlTable & ""

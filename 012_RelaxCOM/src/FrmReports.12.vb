@@ -49,7 +49,7 @@ Partial Public Class FrmReports
                     ' Each branch becomes its own column, aliased by Branch_Id with spaces turned
                     ' into underscores. The report columns added later build their keys the same
                     ' way and must stay in step with this alias.
-                    Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(I)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv(I)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(I)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(I)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
             Sql &= " from " & TmpSqlTable

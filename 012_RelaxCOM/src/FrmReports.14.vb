@@ -58,7 +58,7 @@ Partial Public Class FrmReports
                     ' underscores, and it must match the column key built the same way below. A
                     ' blank or null Branch_Code goes through Val as 0. Branch_Id values must stay
                     ' distinct after this change because each becomes a column name.
-                    Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Cnt).Item("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv(Cnt).Item("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Cnt).Item("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(Cnt).Item("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
 

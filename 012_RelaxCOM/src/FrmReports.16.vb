@@ -36,7 +36,7 @@ Partial Public Class FrmReports
                     ' non-numeric text gives 0. The alias is Branch_Id with spaces made
                     ' underscores, so "Main Store" becomes Main_Store. It must stay identical to
                     ' the column name added to the report further down.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
             Sql += " from " & TmpSqlTable
@@ -132,7 +132,7 @@ Partial Public Class FrmReports
                 Sql += ", sum(clo_qty) clo_qty"
                 For cnt = 0 To Branch_Dv.Count - 1
                     ' The alias must match the report column added in the loop below.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
             Sql += " from " & TmpSqlTable
@@ -204,7 +204,7 @@ Partial Public Class FrmReports
                 Sql += ", sum(clo_qty) clo_qty"
                 For cnt = 0 To Branch_Dv.Count - 1
                     ' The alias must match the report column added in the loop below.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
             Sql += " from " & TmpSqlTable
@@ -275,7 +275,7 @@ Partial Public Class FrmReports
             Else
                 Sql += ", sum(clo_qty) clo_qty"
                 For cnt = 0 To Branch_Dv.Count - 1
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv(cnt)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
             Sql += " from " & TmpSqlTable

@@ -56,7 +56,7 @@ Partial Public Class FrmReports
                     ' passed to MyRep.Add further down, or that report column finds no data. Val
                     ' turns a blank or non-numeric Branch_Code into 0, so such a branch matches
                     ' Outlet_Code = 0.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv.Item(I)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(I)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
 
 
@@ -194,7 +194,7 @@ Partial Public Class FrmReports
                 For I As Integer = 0 To Branch_Dv.Count - 1
                     ' The alias must match the MyRep.Add column name in the per-outlet loop below.
                     ' A blank Branch_Code becomes Outlet_Code 0 through Val.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv.Item(I)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(I)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
 
@@ -316,7 +316,7 @@ Partial Public Class FrmReports
                 For I As Integer = 0 To Branch_Dv.Count - 1
                     ' The alias must match the MyRep.Add column name in the per-outlet loop below.
                     ' A blank Branch_Code becomes Outlet_Code 0 through Val.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv.Item(I)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(I)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
 
 

@@ -57,7 +57,7 @@ Partial Public Class FrmReports
                     ' so a blank code becomes 0. The alias is Branch_Id with spaces changed to
                     ' underscores, so "Main Store" with code 12 gives "sum(case when Outlet_Code =
                     ' 12 then clo_qty else 0 end) as Main_Store".
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_") & ""
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_")) & ""
                 Next
             End If
             Sql += " from " & TmpSqlTable & ""
@@ -157,7 +157,7 @@ Partial Public Class FrmReports
                 Sql += ", sum(clo_qty) clo_qty"
                 For i As Integer = 0 To Branch_Dv.Count - 1
                     ' The alias must equal the column name added in the branch loop below.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_") & ""
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_")) & ""
                 Next
             End If
             Sql += " from " & TmpSqlTable & ""
@@ -242,7 +242,7 @@ Partial Public Class FrmReports
                 Sql += ", sum(clo_qty) clo_qty"
                 For i As Integer = 0 To Branch_Dv.Count - 1
                     ' The alias must equal the column name added in the branch loop below.
-                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then clo_qty else 0 end) as " & (Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_") & ""
+                    Sql += ", sum(case when Outlet_Code = " & Val(Branch_Dv.Item(i)("Branch_Code") & "") & " then clo_qty else 0 end) as " & Quote_Column_Alias((Branch_Dv.Item(i)("Branch_Id") & "").ToString.Replace(" ", "_")) & ""
                 Next
             End If
             Sql += " from " & TmpSqlTable & ""

@@ -69,7 +69,7 @@ Partial Public Class FrmReports
                     ' spaces turned into underscores, so "Main Store" becomes Main_Store. It must
                     ' match the column name added to the report below. Val turns a blank or
                     ' non-numeric Branch_Code into 0.
-                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(I)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv(I)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(I)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(I)("Branch_Id") & "").ToString.Replace(" ", "_"))
 
                 Next
 
@@ -256,7 +256,7 @@ Partial Public Class FrmReports
                 Sql += ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
 
                 For I As Integer = 0 To Branch_Dv.Count - 1
-                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(I)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv(I)("Branch_Id") & "").ToString.Replace(" ", "_")
+                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(I)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(I)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
 
             End If

@@ -46,7 +46,7 @@ Partial Public Class FrmReports
                     ' One column per branch. The alias is Branch_Id with spaces turned into
                     ' underscores, and it must match the column name added to the grid below. Val
                     ' turns a blank or non-numeric Branch_Code into 0.
-                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv(cnt)("Branch_Id") & "").ToString().Replace(" ", "_")
+                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(cnt)("Branch_Id") & "").ToString().Replace(" ", "_"))
                 Next
             End If
             Sql += " from " & TmpSqlTable
@@ -193,7 +193,7 @@ Partial Public Class FrmReports
                     ' One column per branch, aliased from Branch_Id with underscores for spaces.
                     ' It must match the grid column name added below. A blank Branch_Code becomes
                     ' 0 through Val.
-                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & (Branch_Dv(cnt)("Branch_Id") & "").ToString().Replace(" ", "_")
+                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(cnt)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(cnt)("Branch_Id") & "").ToString().Replace(" ", "_"))
                 Next
             End If
             Sql += " from " & TmpSqlTable

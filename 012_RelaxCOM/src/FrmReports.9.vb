@@ -53,7 +53,7 @@ Partial Public Class FrmReports
                 Sql += ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
                 For I = 0 To Branch_Dv.Count - 1
                     Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I).Item("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as "
-                    Sql += ((Branch_Dv.Item(I).Item("Branch_Id") & "").ToString.Replace(" ", "_"))
+                    Sql += Quote_Column_Alias((Branch_Dv.Item(I).Item("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
 
@@ -195,7 +195,7 @@ Partial Public Class FrmReports
                 Sql += ", Sum(Bill_Net_Amt) as Bill_Net_Amt"
                 For I = 0 To Branch_Dv.Count - 1
                     Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv.Item(I).Item("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as "
-                    Sql += ((Branch_Dv.Item(I).Item("Branch_Id") & "").ToString.Replace(" ", "_"))
+                    Sql += Quote_Column_Alias((Branch_Dv.Item(I).Item("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
 
