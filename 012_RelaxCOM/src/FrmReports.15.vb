@@ -30,10 +30,10 @@ Partial Public Class FrmReports
             Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = SalRet_formula_id and Calc_No = 4"
 
             ' Between includes both ends. Equal dates use a plain equality instead.
-            If DtpFromDt.Value <> DtpToDt.Value Then
-                Sql += " where SalRet_Date between '" & DtpFromDt.Value & "' and '" & DtpToDt.Value & "'"
+            If DtpFromDt.Value.Date <> DtpToDt.Value.Date Then
+                Sql += " where SalRet_Date between '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where SalRet_Date = '" & DtpFromDt.Value & "'"
+                Sql += " where SalRet_Date = '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
 
             ' A book type of zero or less adds no condition, so every book type is included.
@@ -107,10 +107,10 @@ Partial Public Class FrmReports
             Sql += " inner join Tran_SalesRet_Head Head with (nolock) on Head.SalRet_No = Dtl.SalRet_No"
             Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = SalRet_formula_id and Calc_No = 4"
 
-            If DtpFromDt.Value <> DtpToDt.Value Then
-                Sql += " where SalRet_Date between '" & DtpFromDt.Value & "' and '" & DtpToDt.Value & "'"
+            If DtpFromDt.Value.Date <> DtpToDt.Value.Date Then
+                Sql += " where SalRet_Date between '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & DtpToDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             Else
-                Sql += " where SalRet_Date = '" & DtpFromDt.Value & "'"
+                Sql += " where SalRet_Date = '" & DtpFromDt.Value.Date.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
             End If
 
             If Drill_Down_Report_Book_Type > 0 Then
