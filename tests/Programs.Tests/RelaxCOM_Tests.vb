@@ -309,6 +309,28 @@ Public Class RelaxCOM_Tests
     End Sub
 
     <Fact>
+    Public Sub Cash_And_Product_Reports_Give_A_Column_Also_To_A_Branch_Whose_Id_Has_A_Hyphen()
+        With_Branch(
+            Sub(Branch, Branch_Id)
+                ' A second branch, its id with a hyphen ("T-" and its code): its bills and an item's sale on a day.
+                For Each Db In {"MibeVan_HQ", "Bpartner"}
+                    Run_Sql("insert into " & Db & "..Mast_Branch (Branch_Code, Branch_Id, Branch_Name, Branch_Status) values (@p0, @p1, @p1, 1)", Branch + 1, "T-" & Branch + 1)
+                Next
+                Two_Bills(Branch + 1, #1/12/2001#)
+                Run_Sql("insert into Bpartner..Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Branch + 1, "I" & Branch + 1)
+                Run_Sql("insert into MibeVan_HQ..Tran_Sales_Dtl (Bill_Outlet_Code, Bill_Date, Bill_Book_Type, Bill_Item_Code, Bill_Qty, Bill_Net_Amt, Bill_Vat_Amt, Bill_Profit_Amt) values (@p0, @p1, 1, @p0, 2, 50, 0, 5)", Branch + 1, #1/12/2001#)
+                Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Bill_Wise}
+                    Assert.Equal(120.75, CDbl(Open_Report(Frm, #1/12/2001#, #1/12/2001#, "Cash").Dgv_Body.Rows(0).Cells("T-" & Branch + 1).Value))
+                    Assert.Empty(Closer.Texts)
+                End Using
+                Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Item_Wise}
+                    Assert.Equal(50, CDbl(Report_Row(Open_Report(Frm, #1/12/2001#, #1/12/2001#, "ProdSum"), "Item_Id", "I" & Branch + 1).Cells("T-" & Branch + 1).Value))
+                    Assert.Empty(Closer.Texts)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Product_Summary_Gives_Each_Branch_Its_Items_Sales_Or_The_Totals_Of_The_Branch_Picked()
         With_Branch(
             Sub(Branch, Branch_Id)
