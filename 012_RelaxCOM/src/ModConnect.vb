@@ -79,9 +79,12 @@ Public Sub main()
         con.Allow_Offline_First_Time = True
         Con.Data_Local_Path = MyLocalDataPath
         Con.Open()
-        Con.Fill_DataSet(Sql, "User_Master", False)
-        con.Allow_Offline_First_Time = False
-        Con.Close()
+        Try
+            Con.Fill_DataSet(Sql, "User_Master", False)
+        Finally
+            con.Allow_Offline_First_Time = False
+            Con.Close()
+        End Try
     End Sub
 
     Public Sub Set_Db_Version()
@@ -90,10 +93,13 @@ Public Sub main()
         Con.Isit_POS = Isit_Pos
         Con.Data_Local_Path = MyLocalDataPath
         Con.Open()
-        Con.Fill_DataSet(Sql, "Info_Version_Master", False)
-        MyView = New DataView(Con.Con_DataSet.Tables("Info_Version_Master"), "", "", DataViewRowState.CurrentRows)
-        Db_Version = MyView(0)("Ver_Cur").ToString & ""
-        Con.Close()
+        Try
+            Con.Fill_DataSet(Sql, "Info_Version_Master", False)
+            MyView = New DataView(Con.Con_DataSet.Tables("Info_Version_Master"), "", "", DataViewRowState.CurrentRows)
+            Db_Version = MyView(0)("Ver_Cur").ToString & ""
+        Finally
+            Con.Close()
+        End Try
     End Sub
     Public Function ChkOffline() As Boolean
         Return False
@@ -261,7 +267,7 @@ Module ModVersion
             MyPro.Start()
             MyPro.WaitForExit()
             Show_Message_Status("Start Updating Relax supported files")
-            If IO.File.Exists(MyappPath & "\RelaxHQ_Updates\Extract\RelaxHqUpdates.exe") Then
+            If MyDataView.Count > 0 AndAlso IO.File.Exists(MyappPath & "\RelaxHQ_Updates\Extract\RelaxHqUpdates.exe") Then
                 psi = New System.Diagnostics.ProcessStartInfo
                 psi.FileName = """" & MyappPath & "\RelaxHQ_Updates\Extract\RelaxHqUpdates.exe" & """"
                 psi.Arguments = """" & MyappPath & """"
