@@ -278,7 +278,7 @@ Module Mod_WebConnect
                 GstReponse.IRN = Value
             Else
                 'GSt Error Response
-                Str = Split(Str(1), """infodtls"":")
+                Str = Split(Str(1), """infodtls"":", -1, CompareMethod.Text)
                 Value = Str(0)
                 Value = Replace(Value, """Error"":[", "") & ""
                 Value = Replace(Value, "],", "") & ""
