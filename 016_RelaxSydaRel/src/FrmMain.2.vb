@@ -261,9 +261,9 @@ Partial Public Class FrmMain
                 Case "tabminor".ToLower
                     If Item_Dt IsNot Nothing Then .DataSource = New DataView(Item_Dt.DefaultView.ToTable("minor", True, "minor_code", "minor_name", "minor_image"), "", "minor_name", DataViewRowState.CurrentRows)
                 Case "taboffer".ToLower
-                    .DataSource = New DataView(Offer_Dt, "", "", DataViewRowState.CurrentRows)
+                    If Offer_Dt IsNot Nothing Then .DataSource = New DataView(Offer_Dt, "", "", DataViewRowState.CurrentRows)
                 Case "tabslider".ToLower
-                    .DataSource = New DataView(Slider_Dt, "", "", DataViewRowState.CurrentRows)
+                    If Slider_Dt IsNot Nothing Then .DataSource = New DataView(Slider_Dt, "", "", DataViewRowState.CurrentRows)
                 Case "tabitem".ToLower
                     If Item_Dt IsNot Nothing Then .DataSource = New DataView(Item_Dt, "", "", DataViewRowState.CurrentRows)
             End Select
