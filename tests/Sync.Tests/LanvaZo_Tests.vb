@@ -96,6 +96,21 @@ Public Class LanvaZo_Tests
     End Sub
 
     <Fact>
+    Public Sub A_Branch_Whose_Address_Is_Given_After_The_Start_Is_Still_Collected()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), "oms_" & Guid.NewGuid.ToString("N"))
+        Run_Sql("Update Mast_Branch set Branch_Ip = '' where Branch_Code = 9701")
+        Worker(9701, Folder, New List(Of String))
+        ' The worker's first look finds no address for the branch; the address is entered after it.
+        Threading.Thread.Sleep(4000)
+        Run_Sql("Update Mast_Branch set Branch_Ip = @p0 where Branch_Code = 9701", Data_Source)
+        For I As Integer = 1 To 40
+            If File.Exists(Folder & "/Out_9701/Mast_Item_Batch.xml") Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.True(File.Exists(Folder & "/Out_9701/Mast_Item_Batch.xml"))
+    End Sub
+
+    <Fact>
     Public Sub An_Outlet_Tells_Hq_Its_Address()
         Run_Sql("Delete from Mast_Branch where Branch_Code = 1; Insert into Mast_Branch (Branch_Code, Branch_Name, Branch_Ip, Branch_Status, Branch_Type) values (1, 'Main Outlet', '', 0, 'O')")
         Try
