@@ -41,8 +41,8 @@ Public Class FrmManualBackup
             ' Drawing black first and then white one pixel up and left gives the white title a
             ' dark shadow.
             Using TitleFont As New Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-                e.Graphics.DrawString(S, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2), Sf)
-                e.Graphics.DrawString(S, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 1, Sf)
+                e.Graphics.DrawString(S, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2), Sf)
+                e.Graphics.DrawString(S, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2) - 1, Sf)
             End Using
         End Using
 
@@ -156,7 +156,7 @@ Public Class FrmManualBackup
                         LblManBackup.Text += " " & Backup_TimeSpan_Ex.Seconds & " Seconds"
                     End If
                     LblManBackup.Text += " Old"
-                    LblManBackup.Text += "    (" & Format(Bak_Manual, "dd MMM yyyy hh:mm:ss") & ")"
+                    LblManBackup.Text += "    (" & Format(Bak_Manual, "dd MMM yyyy HH:mm:ss") & ")"
                 End If
                 If DateAndTime.Year(Bak_Date_Time) <> 1900 Then
                     Backup_TimeSpan = Date.Now.Subtract(Bak_Date_Time)
@@ -173,7 +173,7 @@ Public Class FrmManualBackup
                         LblBackup.Text += " " & Backup_TimeSpan.Seconds & " Seconds"
                     End If
                     LblBackup.Text += " Old"
-                    LblBackup.Text += "    (" & Format(Bak_Date_Time, "dd MMM yyyy hh:mm:ss") & ")"
+                    LblBackup.Text += "    (" & Format(Bak_Date_Time, "dd MMM yyyy HH:mm:ss") & ")"
                 End If
                 If Bak_Name_Full <> "" Then
                     LblFullBackup.Text = Bak_Name_Full
@@ -207,7 +207,10 @@ Public Class FrmManualBackup
     End Function
 
     Private Sub Update_Click(sender As Object, e As EventArgs) Handles Update.Click
+        ' Held off while the copy pumps events, so a second click cannot start another run.
+        Update.Enabled = False
         Manual_Backup()
+        Update.Enabled = True
     End Sub
     ''' <summary>
     ''' Copies the full backup, then the differential one, verifies both on the drive and stamps
@@ -265,22 +268,26 @@ Public Class FrmManualBackup
                     ' Copy to external device 
                     If System.IO.File.Exists(Source_Path & "\" & FullBackup_FileName) = True Then
                         myFile = New System.IO.FileStream(Source_Path & "\" & FullBackup_FileName, System.IO.FileMode.Open)
-                        aFile = New System.IO.FileStream(Backup_Path & "\" & FullBackup_FileName, System.IO.FileMode.Create)
-                        FileSize = myFile.Length - 1
+                        aFile = Nothing
+                        Try
+                            aFile = New System.IO.FileStream(Backup_Path & "\" & FullBackup_FileName, System.IO.FileMode.Create)
+                            FileSize = myFile.Length
 
-                        Pbar.Visible = True
-                        ' DoEvents keeps the label and bar repainting while the copy runs on the
-                        ' UI thread. Progress is position over FileSize as a percentage, so 512 KB
-                        ' read of 2 MB shows about 25.
-                        While myFile.Position < FileSize
-                            NumBytes = myFile.Read(Buffer, 0, 1024)
-                            aFile.Write(Buffer, 0, NumBytes)
-                            Pbar.Value = CInt(myFile.Position / FileSize * 100)
-                            Application.DoEvents()
-                        End While
-                        aFile.Flush()
-                        aFile.Close()
-                        myFile.Close()
+                            Pbar.Visible = True
+                            ' DoEvents keeps the label and bar repainting while the copy runs on the
+                            ' UI thread. Progress is position over FileSize as a percentage, so 512 KB
+                            ' read of 2 MB shows about 25.
+                            While myFile.Position < FileSize
+                                NumBytes = myFile.Read(Buffer, 0, 1024)
+                                aFile.Write(Buffer, 0, NumBytes)
+                                Pbar.Value = CInt(myFile.Position / FileSize * 100)
+                                Application.DoEvents()
+                            End While
+                            aFile.Flush()
+                        Finally
+                            If aFile IsNot Nothing Then aFile.Close()
+                            myFile.Close()
+                        End Try
                     Else
                         ' A missing full backup stops the run; a missing differential file below
                         ' is skipped without error.
@@ -292,18 +299,22 @@ Public Class FrmManualBackup
                     ' Copy differential backup to external device 
                     If System.IO.File.Exists(Source_Path & "\" & DiffBackup_FileName) = True Then
                         myFile = New System.IO.FileStream(Source_Path & "\" & DiffBackup_FileName, System.IO.FileMode.Open)
-                        aFile = New System.IO.FileStream(Backup_Path & "\" & DiffBackup_FileName, System.IO.FileMode.Create)
-                        FileSize = myFile.Length - 1
+                        aFile = Nothing
+                        Try
+                            aFile = New System.IO.FileStream(Backup_Path & "\" & DiffBackup_FileName, System.IO.FileMode.Create)
+                            FileSize = myFile.Length
 
-                        While myFile.Position < FileSize
-                            NumBytes = myFile.Read(Buffer, 0, 1024)
-                            aFile.Write(Buffer, 0, NumBytes)
-                            Pbar.Value = CInt(myFile.Position / FileSize * 100)
-                            Application.DoEvents()
-                        End While
-                        aFile.Flush()
-                        aFile.Close()
-                        myFile.Close()
+                            While myFile.Position < FileSize
+                                NumBytes = myFile.Read(Buffer, 0, 1024)
+                                aFile.Write(Buffer, 0, NumBytes)
+                                Pbar.Value = CInt(myFile.Position / FileSize * 100)
+                                Application.DoEvents()
+                            End While
+                            aFile.Flush()
+                        Finally
+                            If aFile IsNot Nothing Then aFile.Close()
+                            myFile.Close()
+                        End Try
                     End If
 
                 End If
