@@ -575,16 +575,18 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            GetRow = Con_Sqlcommand.ExecuteReader()
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                GetRow = Con_Sqlcommand.ExecuteReader()
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("GetRow :")
@@ -599,18 +601,20 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            ' ExecuteScalar returns the first column of the first row. It gives Nothing when there
-            ' are no rows and DBNull when the value is NULL.
-            GetValue = Con_Sqlcommand.ExecuteScalar()
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                ' ExecuteScalar returns the first column of the first row. It gives Nothing when there
+                ' are no rows and DBNull when the value is NULL.
+                GetValue = Con_Sqlcommand.ExecuteScalar()
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("GetValue :")
@@ -625,27 +629,29 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            ' An empty result leaves the stream empty.
-            Dim Scalar_Value As Object = Con_Sqlcommand.ExecuteScalar
-            Dim arrImage() As Byte = If(IsDBNull(Scalar_Value), Nothing, Scalar_Value)
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                ' An empty result leaves the stream empty.
+                Dim Scalar_Value As Object = Con_Sqlcommand.ExecuteScalar
+                Dim arrImage() As Byte = If(IsDBNull(Scalar_Value), Nothing, Scalar_Value)
 
-            If Not arrImage Is Nothing Then
-                Picture_Byte = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
+                If Not arrImage Is Nothing Then
+                    Picture_Byte = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
 
-                ' Write replaces the same bytes and leaves Position at the end, so readers must
-                ' rewind first.
-                Picture_Byte.Write(arrImage, 0, arrImage.Length)
+                    ' Write replaces the same bytes and leaves Position at the end, so readers must
+                    ' rewind first.
+                    Picture_Byte.Write(arrImage, 0, arrImage.Length)
+                End If
+
             End If
-
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("GetValue :")
@@ -671,29 +677,32 @@ Public Class ClsConnection
             Open()
             Toggle_Open = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            ' The builder derives insert, update and delete commands from this select, so the
-            ' query must return a key column for updates and deletes. Con_Adapter is shared, so
-            ' every fill replaces its SelectCommand.
-            Con_SqlcommandBuilder = New SqlCommandBuilder(Con_Adapter)
-            ' Loading the schema first gives the table a primary key, so Fill merges rows by key
-            ' before Update sends the pending changes.
-            Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
-            Try
-                Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
-            Finally
-                Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
-            End Try
-            Con_Adapter.Update(Prop_Con_DataSet, DataTableName)
-        End If
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                ' The builder derives insert, update and delete commands from this select, so the
+                ' query must return a key column for updates and deletes. Con_Adapter is shared, so
+                ' every fill replaces its SelectCommand.
+                Con_SqlcommandBuilder = New SqlCommandBuilder(Con_Adapter)
+                ' Loading the schema first gives the table a primary key, so Fill merges rows by key
+                ' before Update sends the pending changes.
+                Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
+                Try
+                    Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
+                Finally
+                    Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
+                End Try
+                Con_Adapter.Update(Prop_Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("Update :")
@@ -715,17 +724,20 @@ Public Class ClsConnection
             Open()
             Toggle_Open = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
-        End If
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("Fill_Dataset :")
@@ -742,47 +754,50 @@ Public Class ClsConnection
             Open()
             Toggle_Open = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.CommandType = CommandType.StoredProcedure
-            If Sp_Param <> "" Then
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.CommandType = CommandType.StoredProcedure
+                If Sp_Param <> "" Then
 
-                Dim Param_Key, Param_Type, Param_Val As String
-                ' The three comma lists line up by index: name, type and value at position i form
-                ' one parameter. "@Id,@Name" with "int,varchar" and "5,Tea" gives @Id Int 5 and
-                ' @Name VarChar "Tea". The count comes from Sp_Param, so shorter type or value
-                ' lists throw an index error. A value cannot contain a comma.
-                Dim No_of_Param As Integer = (Sp_Param.Split(",").ToArray.Count - 1)
+                    Dim Param_Key, Param_Type, Param_Val As String
+                    ' The three comma lists line up by index: name, type and value at position i form
+                    ' one parameter. "@Id,@Name" with "int,varchar" and "5,Tea" gives @Id Int 5 and
+                    ' @Name VarChar "Tea". The count comes from Sp_Param, so shorter type or value
+                    ' lists throw an index error. A value cannot contain a comma.
+                    Dim No_of_Param As Integer = (Sp_Param.Split(",").ToArray.Count - 1)
 
-                For i As Integer = 0 To No_of_Param
-                    Param_Key = Sp_Param.Split(",").ToArray()(i).Trim()
-                    Param_Type = Sp_Param_Type.Split(",").ToArray()(i).Trim.ToUpper
-                    Param_Val = Sp_Param_Value.Split(",").ToArray()(i).Trim
-                    ' A type other than Date, Varchar, Int or Money adds no parameter, so setting
-                    ' its value on the next line throws.
-                    If Param_Type = "Date".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.DateTime)
-                    ElseIf Param_Type = "Varchar".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.VarChar)
-                    ElseIf Param_Type = "Int".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Int)
-                    ElseIf Param_Type = "Money".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Money)
-                    End If
-                    Con_Sqlcommand.Parameters(Param_Key).Value = Param_Val
-                Next
+                    For i As Integer = 0 To No_of_Param
+                        Param_Key = Sp_Param.Split(",").ToArray()(i).Trim()
+                        Param_Type = Sp_Param_Type.Split(",").ToArray()(i).Trim.ToUpper
+                        Param_Val = Sp_Param_Value.Split(",").ToArray()(i).Trim
+                        ' A type other than Date, Varchar, Int or Money adds no parameter, so setting
+                        ' its value on the next line throws.
+                        If Param_Type = "Date".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.DateTime)
+                        ElseIf Param_Type = "Varchar".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.VarChar)
+                        ElseIf Param_Type = "Int".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Int)
+                        ElseIf Param_Type = "Money".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Money)
+                        End If
+                        Con_Sqlcommand.Parameters(Param_Key).Value = Param_Val
+                    Next
 
+                End If
+
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
             End If
-
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
-        End If
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("Fill_Dataset :")
