@@ -58,6 +58,26 @@ Public Class Grid_Layout_Tests
     End Sub
 
     <Fact>
+    Public Sub A_List_Search_With_An_Apostrophe_Finds_The_Name()
+        Dim Frm As New Form
+        Dim Lov As New ZendeNo.Bp_Lov With {.Sql_Query = "Select 1 as Item_Code, 'Amul Milk' as Item_Name union all Select 2, 'Lay''s Chips'",
+                                            .Column_Caption = "Code,Name", .Column_Width = "0.3,0.6", .Column_Sort = "Item_Name",
+                                            .Column_Sort_Order = "", .DataTableName = "Grid_Lov_Search"}
+        Try
+            Frm.Controls.Add(Lov)
+            Frm.Show()
+            Lov.Display()
+            Using Closer As New Modal_Closer
+                Lov.Controls.Find("TxtSearch", True).Single.Text = "Lay's"
+                Assert.Empty(Closer.Texts)
+            End Using
+            Assert.Equal("Lay's Chips", Lov.Mast_Lov.CurrentRow.Cells("Item_Name").Value)
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub A_List_Sorted_By_Another_Column_Names_That_Column_In_Its_Search_Box()
         Dim Frm As New Form
         Dim Lov As New ZendeNo.Bp_Lov With {.Sql_Query = "Select Item_Code, Item_Id, Item_Name from Mast_Item", .Column_Caption = "Code,Id,Name",
