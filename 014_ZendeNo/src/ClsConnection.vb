@@ -458,8 +458,8 @@ Public Class ClsConnection
     ''' </summary>
     Public Sub [Close]()
         Con_Server.Close()
-        Con_Server.Dispose()
         Con_Server.ClearPool(Con_Server)
+        Con_Server.Dispose()
     End Sub
 
     Public Sub Client_Open()
@@ -474,8 +474,8 @@ Public Class ClsConnection
 
     Public Sub Client_Close()
         Con_Client.Close()
-        Con_Client.Dispose()
         Con_Client.ClearPool(Con_Client)
+        Con_Client.Dispose()
     End Sub
 
     ''' <summary>
@@ -501,8 +501,8 @@ Public Class ClsConnection
 
     Public Sub Master_Close()
         Con_Server.Close()
-        Con_Server.Dispose()
         Con_Server.ClearPool(Con_Server)
+        Con_Server.Dispose()
 
     End Sub
 
