@@ -124,8 +124,8 @@ Public Class ClsConnection
     Public Sub Close()
 
         Con_Server.Close()
-        Con_Server.Dispose()
         SqlConnection.ClearPool(Con_Server)
+        Con_Server.Dispose()
 
     End Sub
     ''' <summary>
@@ -144,8 +144,8 @@ Public Class ClsConnection
     Public Sub Client_Close()
         Try
             Con_Client.Close()
-            Con_Client.Dispose()
             SqlConnection.ClearPool(Con_Client)
+            Con_Client.Dispose()
 
         Catch ex As Exception
             Call ShowErrorMsg("ClsConnection", "Client_Close", ex, "")
