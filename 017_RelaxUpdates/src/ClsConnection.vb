@@ -123,8 +123,8 @@ Public Class ClsConnection
     Sub Client_Close()
         Try
             Con_Client.Close()
-            Con_Client.Dispose()
             SqlConnection.ClearPool(Con_Client)
+            Con_Client.Dispose()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Client_Close", ex, "", MsgBoxStyle.Critical)
 
