@@ -15,6 +15,7 @@ Public Class ClsConnection
     Dim Con_Server_DataSource As String
     Dim Con_Client_DataSource As String
     Dim Con_DataBase As String
+    Dim Con_User As String = "sa"
     Dim Con_Password As String
 
     Sub main()
@@ -24,15 +25,17 @@ Public Class ClsConnection
         Con_Password = "<password>"
         Dim Con_Array As Array, Con_Sub As Array
         ' ServerConnection is read by position after splitting on ";" and "=": part 0 is the data
-        ' source, part 1 the catalog and part 3 the password, and part 2 is skipped. For "Data
-        ' Source=A;Initial Catalog=B;User ID=u;Password=p" this gives A, B and p. A value holding
-        ' ";" or "=" is cut short, and fewer than four parts throws.
-        Con_Array = Split(My.Settings.ServerConnection, ";")
+        ' source, part 1 the catalog, part 2 the user and part 3 (the rest of the text) the password.
+        ' For "Data Source=A;Initial Catalog=B;User ID=u;Password=p" this gives A, B, u and p. Only
+        ' the password may hold ";" or "=", and fewer than four parts throws.
+        Con_Array = Split(My.Settings.ServerConnection, ";", 4)
         Con_Sub = Split(Con_Array(0), "=")
         Con_Server_DataSource = Con_Sub(1).ToString
         Con_Sub = Split(Con_Array(1), "=")
         Con_DataBase = Con_Sub(1).ToString
-        Con_Sub = Split(Con_Array(3), "=")
+        Con_Sub = Split(Con_Array(2), "=", 2)
+        Con_User = Con_Sub(1).ToString
+        Con_Sub = Split(Con_Array(3), "=", 2)
         Con_Password = Con_Sub(1).ToString
         Build_Connection_String(Con_Server_DataSource, Con_DataBase, Con_Password, Con_Client_DataSource)
     End Sub
@@ -40,8 +43,8 @@ Public Class ClsConnection
     Sub Build_Connection_String(ByVal Con_Server_DataSource As String, ByVal Con_DataBase As String, ByVal Con_Password As String, Optional ByVal Con_Client_DataSource As String = "")
         ' An empty client source makes both connection strings the same.
         If Con_Client_DataSource = String.Empty Then Con_Client_DataSource = Con_Server_DataSource
-        Con_String_Server = "Data Source=" + Con_Server_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=sa;Password=" & Con_Password
-        Con_String_Client = "Data Source=" + Con_Client_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=sa;Password=" & Con_Password
+        Con_String_Server = "Data Source=" + Con_Server_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" + Con_Client_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
 
     Sub Open()
