@@ -30,9 +30,9 @@ Public Class ClsConnection
         Dim Sp As Array
 
         ' The connection text is read by position: segment 0 is the data source, 1 the database
-        ' and 3 the password. Segment 2 is ignored. Each segment must contain "=", or indexing
-        ' fails.
-        Sp_String = Split(Prop_My_ServerConnection, ";")
+        ' and 3 (the rest of the text) the password. Segment 2 is ignored. Each segment must
+        ' contain "=", or indexing fails.
+        Sp_String = Split(Prop_My_ServerConnection, ";", 4)
 
         Sp = Split(Sp_String(0), "=")
         Con_Server_DataSource = Sp(1).ToString
@@ -40,7 +40,7 @@ Public Class ClsConnection
         Sp = Split(Sp_String(1), "=")
         Con_DataBase = Sp(1).ToString
 
-        Sp = Split(Sp_String(3), "=")
+        Sp = Split(Sp_String(3), "=", 2)
         Con_Password = Sp(1).ToString
 
         ' The client source keeps its value from above, because the connection text does not set
@@ -54,8 +54,8 @@ Public Class ClsConnection
         If Con_Client_DataSource = String.Empty Then
             Con_Client_DataSource = Con_Server_DataSource
         End If
-        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=" & Con_Password
-        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=" & Con_Password
+        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
 
     Public Sub Open()
