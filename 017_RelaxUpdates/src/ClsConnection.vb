@@ -54,16 +54,16 @@ Public Class ClsConnection
         Con_Password = "your_password"
 
         ' Parts are read by position, not by key. "Data Source=a;Initial Catalog=b;User
-        ' ID=c;Password=d" gives server a, database b and password d. The third part is skipped,
-        ' and fewer than four parts throws.
-        Dim X As Array = Split(Prop_My_ServerConnection, ";")
+        ' ID=c;Password=d" gives server a, database b and password d (the rest of the text). The
+        ' third part is skipped, and fewer than four parts throws.
+        Dim X As Array = Split(Prop_My_ServerConnection, ";", 4)
 
-        ' A value that contains "=" keeps only the text before its next "=".
+        ' A server or database that contains "=" keeps only the text before its next "=".
         Dim X1 As Array = Split(X(0), "=")
         Con_Server_DataSource = X1(1).ToString
         X1 = Split(X(1), "=")
         Con_DataBase = X1(1).ToString
-        X1 = Split(X(3), "=")
+        X1 = Split(X(3), "=", 2)
         Con_Password = X1(1).ToString
 
         ' The client source is not in the string, so it keeps the default set above.
@@ -79,11 +79,11 @@ Public Class ClsConnection
         Con_String_Server = "Data Source=" & Con_Server_DataSource & _
                         ";Initial Catalog=" & Con_DataBase & _
                         ";User ID=" & "sa" & _
-                        ";Password=" & Con_Password
+                        ";Password=""" & Replace(Con_Password, """", """""") & """"
         Con_String_Client = "Data Source=" & Con_Client_DataSource & _
                         ";Initial Catalog=" & Con_DataBase & _
                         ";User ID=" & "sa" & _
-                        ";Password=" & Con_Password
+                        ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
 
     ''' <summary>
