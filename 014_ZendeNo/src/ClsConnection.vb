@@ -44,6 +44,7 @@ Public Class ClsConnection
     Dim Con_Server_DataSource As String
     Dim Con_Client_DataSource As String
     Dim Con_DataBase As String
+    Dim Con_User As String = "sa"
     Dim Con_Password As String
 
     Private Con_IsitPos As Boolean = False
@@ -139,10 +140,10 @@ Public Class ClsConnection
             Dim Split_Con, Get_Serv_Con, Get_Pswd_Con As Array
 
             ' Fields are read by position, not by key. Field 0 is the data source, field 1 the
-            ' catalog and field 3 the password, and field 2 (the user) is skipped. "Data
-            ' Source=X;Initial Catalog=Y;User ID=sa;Password=P" gives X, Y and P. Fewer than four
+            ' catalog, field 2 the user and field 3 (the rest of the text) the password. "Data
+            ' Source=X;Initial Catalog=Y;User ID=sa;Password=P" gives X, Y, sa and P. Fewer than four
             ' parts, or a part without "=", throws.
-            Split_Con = Split(Prop_My_ServerConnection, ";")
+            Split_Con = Split(Prop_My_ServerConnection, ";", 4)
 
             Get_Serv_Con = Split(Split_Con(0), "=")
             Con_Server_DataSource = Get_Serv_Con(1).ToString
@@ -150,7 +151,10 @@ Public Class ClsConnection
             Get_Serv_Con = Split(Split_Con(1), "=")
             Con_DataBase = Get_Serv_Con(1).ToString
 
-            Get_Pswd_Con = Split(Split_Con(3), "=")
+            Get_Serv_Con = Split(Split_Con(2), "=", 2)
+            Con_User = Get_Serv_Con(1).ToString
+
+            Get_Pswd_Con = Split(Split_Con(3), "=", 2)
             Con_Password = Get_Pswd_Con(1).ToString
 
             Build_Connection_Server_DataSource(Con_Server_DataSource)
@@ -250,12 +254,12 @@ Public Class ClsConnection
         ' An empty client source falls back to the server source.
         If Con_Client_DataSource = String.Empty Then Con_Client_DataSource = Con_Server_DataSource
 
-        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & "sa" & ";Password=" & Con_Password
-        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & "sa" & ";Password=" & Con_Password
-        Con_String_Master = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=Master" & ";User ID=" & "sa" & ";Password=" & Con_Password
+        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Master = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=Master" & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
 
         ' Only the server string switches to Windows authentication on an empty password. The
-        ' client and master strings still use sa with an empty password.
+        ' client and master strings still use the user with an empty password.
         If Con_Password = "" Then
             Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";Integrated Security=true"
         End If
