@@ -72,7 +72,7 @@ Module ModVersion
 
             Show_Message_Status("Start Updating Relax supported files", "Red", "Segoe UI", 8, FontStyle.Regular)
 
-            If File.Exists(MyappPath & "\Relax_Updates\Extract\RelaxUpdates.exe") Then
+            If dv_updts.Count > 0 AndAlso File.Exists(MyappPath & "\Relax_Updates\Extract\RelaxUpdates.exe") Then
                 start_info = New ProcessStartInfo
                 start_info.FileName = Chr(34) & MyappPath & "\Relax_Updates\Extract\RelaxUpdates.exe" & Chr(34)
                 start_info.Arguments = Chr(34) & MyappPath & Chr(34)
