@@ -79,9 +79,12 @@ Partial Module ModConnect
         Con.Data_Local_Path = MyLocalDataPath
 
         Con.Open()
-        Con.Fill_DataSet(Sql, "User_Master", False)
-        Con.Allow_Offline_First_Time = False
-        Con.Close()
+        Try
+            Con.Fill_DataSet(Sql, "User_Master", False)
+        Finally
+            Con.Allow_Offline_First_Time = False
+            Con.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -94,8 +97,11 @@ Partial Module ModConnect
         Con.Data_Local_Path = MyLocalDataPath
 
         Con.Open()
-        Con.Fill_DataSet(Sql, "Tran_Ref_Master", False)
-        Con.Close()
+        Try
+            Con.Fill_DataSet(Sql, "Tran_Ref_Master", False)
+        Finally
+            Con.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -109,16 +115,19 @@ Partial Module ModConnect
         Con.Isit_POS = Isit_Pos
         Con.Data_Local_Path = MyLocalDataPath
         Con.Open()
-        Con.Fill_DataSet(Sql, "Info_Version_Master", False)
-        ' The view has no filter or sort, so row 0 is the first row as Fill_DataSet returned it.
-        Temp_View = New DataView(Con_DataSet.Tables("Info_Version_Master"), "", "", DataViewRowState.CurrentRows)
-        ' ToString on a null column gives "", so each version field is an empty string rather than
-        ' Nothing.
-        Db_Version = Temp_View.Item(0).Item("Ver_Cur").ToString() & ""
-        New_Version = Temp_View.Item(0).Item("Ver_New").ToString() & ""
-        New_Updates_Path = Temp_View.Item(0).Item("Ver_Updates_path").ToString() & ""
-        New_RelNotes_Path = Temp_View.Item(0).Item("Ver_RelNotes_Path").ToString() & ""
-        Con.Close()
+        Try
+            Con.Fill_DataSet(Sql, "Info_Version_Master", False)
+            ' The view has no filter or sort, so row 0 is the first row as Fill_DataSet returned it.
+            Temp_View = New DataView(Con_DataSet.Tables("Info_Version_Master"), "", "", DataViewRowState.CurrentRows)
+            ' ToString on a null column gives "", so each version field is an empty string rather than
+            ' Nothing.
+            Db_Version = Temp_View.Item(0).Item("Ver_Cur").ToString() & ""
+            New_Version = Temp_View.Item(0).Item("Ver_New").ToString() & ""
+            New_Updates_Path = Temp_View.Item(0).Item("Ver_Updates_path").ToString() & ""
+            New_RelNotes_Path = Temp_View.Item(0).Item("Ver_RelNotes_Path").ToString() & ""
+        Finally
+            Con.Close()
+        End Try
     End Sub
 
     ''' <summary>
