@@ -671,8 +671,8 @@ Public Class Bp_Message_Box : Inherits Windows.Forms.Form
             ' The title is drawn twice in upper case: black at x 10 as a shadow, then white
             ' one pixel up and to the left.
             Using TitleFont As New Font("Times New Roman", 16, FontStyle.Bold, GraphicsUnit.Point, 0)
-                e.Graphics.DrawString(DrawTitle, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2), drawFormat)  'shadow
-                e.Graphics.DrawString(DrawTitle, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 1, drawFormat)
+                e.Graphics.DrawString(DrawTitle, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2), drawFormat)  'shadow
+                e.Graphics.DrawString(DrawTitle, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2) - 1, drawFormat)
             End Using
         End Using
     End Sub
