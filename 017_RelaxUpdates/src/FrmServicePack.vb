@@ -349,11 +349,11 @@ Partial Public Class FrmServicePack
             s1 = String.Join(" ", Array.ConvertAll(Of Char, String)(s1.ToCharArray(), AddressOf Char.ToString))
 
             ' Black is drawn first and white one pixel up and left on top of it, giving a drop
-            ' shadow; swapping the order hides the white text. With a 40-pixel Pan_Bot and a
-            ' 13-pixel font, (40 - 13) / 2 = 13.5 rounds to 14.
+            ' shadow; swapping the order hides the white text. The title is centred in Pan_Top by
+            ' the height of the font it is drawn with.
             Using TitleFont As New Font("Times New Roman", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-                e.Graphics.DrawString(s1, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Me.Font.Height) / 2), Sf)
-                e.Graphics.DrawString(s1, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Me.Font.Height) / 2) - 1, Sf)
+                e.Graphics.DrawString(s1, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2), Sf)
+                e.Graphics.DrawString(s1, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2) - 1, Sf)
             End Using
 
         End Using
