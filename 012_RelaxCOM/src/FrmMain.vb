@@ -371,8 +371,8 @@ Public Class FrmMain
             ' The caption is drawn twice: a black copy offset 1 px right and down, then white on
             ' top, which gives a shadow effect.
             Using TitleFont As New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-                e.Graphics.DrawString(StringUser, TitleFont, Brushes.Black, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Me.Font.Height) / 2, fmt)
-                e.Graphics.DrawString(StringUser, TitleFont, Brushes.White, ImgIco.Left + ImgIco.Width, ((Pan_Main.ClientSize.Height - Me.Font.Height) / 2) - 1, fmt)
+                e.Graphics.DrawString(StringUser, TitleFont, Brushes.Black, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - TitleFont.Height) / 2, fmt)
+                e.Graphics.DrawString(StringUser, TitleFont, Brushes.White, ImgIco.Left + ImgIco.Width, ((Pan_Main.ClientSize.Height - TitleFont.Height) / 2) - 1, fmt)
             End Using
 
         End Using
