@@ -255,10 +255,12 @@ Public Class FrmRegister
             ' Spaces the letters out, giving "R E G I S T R A T I O N".
             s = String.Join(" ", Array.ConvertAll(Of Char, String)(s.ToCharArray(), Function(c) c.ToString()))
 
-            ' Black at (10, y), then white at (9, y-1), gives a one-pixel shadow. With a 40-pixel
-            ' bar and font height 13, (40-13)/2 = 13.5 rounds to even, so y = 14.
-            e.Graphics.DrawString(s, New System.Drawing.Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.Black), 10, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 0, sd)
-            e.Graphics.DrawString(s, New System.Drawing.Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte)), New SolidBrush(Color.White), 9, Convert.ToInt32((Pan_Bot.ClientRectangle.Height - Font.Height) / 2) - 1, sd)
+            ' Black at (10, y), then white at (9, y-1), gives a one-pixel shadow. y centres the
+            ' drawn font in the top bar.
+            Using TitleFont As New System.Drawing.Font("Garamond", 16, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+                e.Graphics.DrawString(s, TitleFont, Brushes.Black, 10, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2) - 0, sd)
+                e.Graphics.DrawString(s, TitleFont, Brushes.White, 9, Convert.ToInt32((Pan_Top.ClientRectangle.Height - TitleFont.Height) / 2) - 1, sd)
+            End Using
         End Using
     End Sub
 
