@@ -95,10 +95,10 @@ Module Mod_WsConnect
             Using key = Registry.LocalMachine.OpenSubKey(MyRegKey)
                 Dim MySno As Integer = 0
                 For Each subkeyName In key.GetSubKeyNames()
-                    Using subkey = key.OpenSubKey(subkeyName)
+                    Using subkey = Open_Uninstall_SubKey(key, subkeyName)
                         ' GetValue returns Nothing for an absent name, so both values are checked
                         ' before they are used.
-                        If subkey.GetValue("DisplayName") Is Nothing = False And subkey.GetValue("InstallLocation") Is Nothing = False Then
+                        If subkey Is Nothing = False AndAlso (subkey.GetValue("DisplayName") Is Nothing = False And subkey.GetValue("InstallLocation") Is Nothing = False) Then
                             If InStr(subkey.GetValue("DisplayName").ToString.ToUpper, "MibeVan".ToUpper) > 0 Then
                                 If Not subkey.GetValue("InstallLocation") = "" Then
                                     Return subkey.GetValue("InstallLocation")
@@ -115,8 +115,8 @@ Module Mod_WsConnect
             Using key1 = Registry.LocalMachine.OpenSubKey(MyRegKey)
                 Dim MySno As Integer = 0
                 For Each subkeyName In key1.GetSubKeyNames()
-                    Using subkey = key1.OpenSubKey(subkeyName)
-                        If subkey.GetValue("DisplayName") Is Nothing = False And subkey.GetValue("InstallLocation") Is Nothing = False Then
+                    Using subkey = Open_Uninstall_SubKey(key1, subkeyName)
+                        If subkey Is Nothing = False AndAlso (subkey.GetValue("DisplayName") Is Nothing = False And subkey.GetValue("InstallLocation") Is Nothing = False) Then
                             If InStr(subkey.GetValue("DisplayName").ToString.ToUpper, "MibeVan".ToUpper) > 0 Then
                                 If Not subkey.GetValue("InstallLocation") = "" Then
                                     Return subkey.GetValue("InstallLocation")
@@ -134,6 +134,18 @@ Module Mod_WsConnect
             Return ""
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Opens one uninstall entry; gives Nothing when it cannot be opened (access denied), so the
+    ''' search goes on with the next entry and the other hive.
+    ''' </summary>
+    Private Function Open_Uninstall_SubKey(ByVal key As RegistryKey, ByVal subkeyName As String) As RegistryKey
+        Try
+            Return key.OpenSubKey(subkeyName)
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
 
     Public Sub Get_Config_data()
