@@ -391,9 +391,8 @@ Partial Public Class FrmServicePack
 
     ''' <summary>
     ''' Returns the InstallLocation of the first uninstall entry whose DisplayName contains BPARTNER
-    ''' in any case. It searches the native view first, then Wow6432Node. It returns an empty string
-    ''' when nothing matches or on any exception, so an exception in the first search, such as a key
-    ''' that cannot be opened, also skips the second one.
+    ''' in any case. It searches the native view first, then Wow6432Node, skipping an entry that cannot
+    ''' be opened. It returns an empty string when nothing matches or on any exception.
     ''' </summary>
     Private Function Get_Installed_Path() As String
 
@@ -402,11 +401,11 @@ Partial Public Class FrmServicePack
             Using reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall")
                 Dim i As Integer = 0
                 For Each k As String In reg.GetSubKeyNames
-                    Using subkey As Microsoft.Win32.RegistryKey = reg.OpenSubKey(k)
+                    Using subkey As Microsoft.Win32.RegistryKey = Open_Uninstall_SubKey(reg, k)
 
                         ' And does not short-circuit, so both values are read even when the first
                         ' is Nothing. The check passes only when both exist.
-                        If subkey.GetValue("DisplayName") IsNot Nothing And subkey.GetValue("InstallLocation") IsNot Nothing Then
+                        If subkey IsNot Nothing AndAlso (subkey.GetValue("DisplayName") IsNot Nothing And subkey.GetValue("InstallLocation") IsNot Nothing) Then
                             If InStr(subkey.GetValue("DisplayName").ToString.ToUpper, "BPartner".ToUpper) > 0 Then
                                 If subkey.GetValue("InstallLocation") <> "" Then
                                     Return subkey.GetValue("InstallLocation")
@@ -421,9 +420,9 @@ Partial Public Class FrmServicePack
             Using reg_1 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Wow6432Node\Microsoft\Windows\CurrentVersion\Uninstall\")
                 Dim i_1 As Integer = 0
                 For Each k As String In reg_1.GetSubKeyNames
-                    Using subkey_1 As Microsoft.Win32.RegistryKey = reg_1.OpenSubKey(k)
+                    Using subkey_1 As Microsoft.Win32.RegistryKey = Open_Uninstall_SubKey(reg_1, k)
 
-                        If subkey_1.GetValue("DisplayName") IsNot Nothing And subkey_1.GetValue("InstallLocation") IsNot Nothing Then
+                        If subkey_1 IsNot Nothing AndAlso (subkey_1.GetValue("DisplayName") IsNot Nothing And subkey_1.GetValue("InstallLocation") IsNot Nothing) Then
                             If InStr(subkey_1.GetValue("DisplayName").ToString.ToUpper, "BPartner".ToUpper) > 0 Then
                                 If subkey_1.GetValue("InstallLocation") <> "" Then
                                     Return subkey_1.GetValue("InstallLocation")
@@ -440,6 +439,17 @@ Partial Public Class FrmServicePack
             Return ""
         End Try
 
+    End Function
+    ''' <summary>
+    ''' Opens one uninstall entry; gives Nothing when it cannot be opened (access denied), so the
+    ''' search goes on with the next entry and the other hive.
+    ''' </summary>
+    Private Function Open_Uninstall_SubKey(ByVal reg As Microsoft.Win32.RegistryKey, ByVal k As String) As Microsoft.Win32.RegistryKey
+        Try
+            Return reg.OpenSubKey(k)
+        Catch ex As Exception
+            Return Nothing
+        End Try
     End Function
     ''' <summary>
     ''' Acts only on Delete in Dgv. The selected first-column value goes to Kill_App as
