@@ -337,6 +337,8 @@ Public Class FrmOutletManagementService
             NotifyOutletManagementService.BalloonTipText = "Check_RegisterIni" & vbCrLf & ex.Message
             NotifyOutletManagementService.ShowBalloonTip(3000)
             ModConnect.ShowErrorMsg("OMS", "Check_RegisterIni", ex, "")
+            NotifyOutletManagementService.Dispose()
+            End
         End Try
     End Sub
     Private Sub Set_Connection()
