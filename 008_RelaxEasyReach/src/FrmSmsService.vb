@@ -25,10 +25,10 @@ Public Class FrmSmsService
             Me.NotifyRelaxSMSService.Text = Me.Text
 
 
-            ' Blocks the UI thread until the named service reports Running; if it never does, the
-            ' tray icon stays on the waiting text.
+            ' Blocks the UI thread, a second a try, until the named service reports Running. Where the
+            ' service is not installed, or the platform has no service manager (Mono), the wait ends at once.
             Do Until Sql_Service_Online("MSSQL$ELLERA")
-
+                Threading.Thread.Sleep(1000)
             Loop
 
             Me.Text = "Relax SMS Service"
@@ -345,9 +345,9 @@ Public Class FrmSmsService
     End Sub
 
     ''' <summary>
-    ''' Returns True for Running, after a 15-second wait, and where the platform has no service
-    ''' manager. Stopped waits 1 second. Other states and any other exception, such as an unknown
-    ''' service name, return False at once.
+    ''' Returns True for Running, after a 15-second wait, and where the service is not installed or
+    ''' the platform has no service manager. Stopped waits 1 second. Other states and any other
+    ''' exception return False at once.
     ''' </summary>
     Private Function Sql_Service_Online(ByVal myServiceName As String) As Boolean
 
@@ -366,6 +366,9 @@ Public Class FrmSmsService
         Catch ex As NotImplementedException
             ' No service manager on this platform (Mono): the server is not waited for, and the
             ' connection's own error handling follows.
+            Return True
+        Catch ex As InvalidOperationException
+            ' The service is not installed: likewise not waited for.
             Return True
         Catch ex As Exception
             Return False
