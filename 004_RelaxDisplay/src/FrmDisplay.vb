@@ -1102,8 +1102,8 @@ Public Class FrmDisplay
             Dim str As String = " Relax Display" & " [" & InstComp_Name.ToUpper & "]"
 
             Using TitleFont As New Font("Verdana", 8, FontStyle.Bold, GraphicsUnit.Point, 0)
-                e.Graphics.DrawString(str, TitleFont, Brushes.Black, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - Font.Height) / 2, sf)
-                e.Graphics.DrawString(str, TitleFont, Brushes.White, ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - Font.Height) / 2 - 1, sf)
+                e.Graphics.DrawString(str, TitleFont, Brushes.Black, ImgIco.Left + ImgIco.Width + 1, (Pan_Main.ClientSize.Height - TitleFont.Height) / 2, sf)
+                e.Graphics.DrawString(str, TitleFont, Brushes.White, ImgIco.Left + ImgIco.Width, (Pan_Main.ClientSize.Height - TitleFont.Height) / 2 - 1, sf)
             End Using
 
         End Using
