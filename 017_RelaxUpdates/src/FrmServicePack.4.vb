@@ -289,7 +289,7 @@ Partial Public Class FrmServicePack
         Using Frm_Register As New ZendeNo.FrmRegister
             Frm_Register.Database_Name = DbName
             Frm_Register.TxtSqlServerServer.Text = Split(Split(Con_Patch.ServerConnection, ";")(0), "=")(1)
-            Frm_Register.TxtSqlServerPassword.Text = Split(Split(Con_Patch.ServerConnection, ";")(3), "=")(1)
+            Frm_Register.TxtSqlServerPassword.Text = Split(Split(Con_Patch.ServerConnection, ";", 4)(3), "=", 2)(1)
             Return Frm_Register.AttachMyDb(DbName, DataFileName, LogfileName)
         End Using
     End Function
