@@ -439,14 +439,14 @@ Module ModKeyPress
     End Function
 
     Public Function Get_Int_From_Double(ByVal Value_2_Int As Double, Optional ByVal Round_Upper As Boolean = False) As Integer
-        Dim f_strInt As String, f_strfloat As String
+        Dim f_strInt As String, f_strfloat As Double
         Try
             ' Mod 1 keeps the fraction and its sign. For 7.25 this gives 0.25, so the result is 7,
             ' or 8 when Round_Upper is set.
             f_strfloat = Value_2_Int Mod 1
-            f_strInt = Value_2_Int - Val(f_strfloat)
+            f_strInt = Value_2_Int - f_strfloat
             ' A whole input such as 7.0 is never raised, even with Round_Upper.
-            If Val(f_strfloat) <> 0 And Round_Upper Then f_strInt = Val(f_strInt) + 1
+            If f_strfloat <> 0 And Round_Upper Then f_strInt = Val(f_strInt) + 1
             Return f_strInt
         Catch ex As Exception
             Call ShowErrorMsg("ModKeyPress", "Offers - Get Integer from double", ex, "", MsgBoxStyle.Critical)
