@@ -15,6 +15,7 @@ Public Class ClsConnection
     Dim Con_Server_DataSource As String
     Dim Con_Client_DataSource As String
     Dim Con_DataBase As String
+    Dim Con_User As String = "sa"
     Dim Con_Password As String
 
     Sub main()
@@ -24,15 +25,17 @@ Public Class ClsConnection
         Con_Password = "<password>"
         Dim Con_Array As Array, Con_Sub As Array
         ' ServerConnection is read by position after splitting on ";" and "=": part 0 is the data
-        ' source, part 1 the catalog and part 3 the password, and part 2 is skipped. For "Data
-        ' Source=A;Initial Catalog=B;User ID=u;Password=p" this gives A, B and p. A value holding
-        ' ";" or "=" is cut short, and fewer than four parts throws.
-        Con_Array = Split(My.Settings.ServerConnection, ";")
+        ' source, part 1 the catalog, part 2 the user and part 3 (the rest of the text) the password.
+        ' For "Data Source=A;Initial Catalog=B;User ID=u;Password=p" this gives A, B, u and p. Only
+        ' the password may hold ";" or "=", and fewer than four parts throws.
+        Con_Array = Split(My.Settings.ServerConnection, ";", 4)
         Con_Sub = Split(Con_Array(0), "=")
         Con_Server_DataSource = Con_Sub(1).ToString
         Con_Sub = Split(Con_Array(1), "=")
         Con_DataBase = Con_Sub(1).ToString
-        Con_Sub = Split(Con_Array(3), "=")
+        Con_Sub = Split(Con_Array(2), "=", 2)
+        Con_User = Con_Sub(1).ToString
+        Con_Sub = Split(Con_Array(3), "=", 2)
         Con_Password = Con_Sub(1).ToString
         Build_Connection_String(Con_Server_DataSource, Con_DataBase, Con_Password, Con_Client_DataSource)
     End Sub
@@ -40,8 +43,8 @@ Public Class ClsConnection
     Sub Build_Connection_String(ByVal Con_Server_DataSource As String, ByVal Con_DataBase As String, ByVal Con_Password As String, Optional ByVal Con_Client_DataSource As String = "")
         ' An empty client source makes both connection strings the same.
         If Con_Client_DataSource = String.Empty Then Con_Client_DataSource = Con_Server_DataSource
-        Con_String_Server = "Data Source=" + Con_Server_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=sa;Password=" & Con_Password
-        Con_String_Client = "Data Source=" + Con_Client_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=sa;Password=" & Con_Password
+        Con_String_Server = "Data Source=" + Con_Server_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" + Con_Client_DataSource + ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
 
     Sub Open()
@@ -54,10 +57,10 @@ Public Class ClsConnection
 
     Sub Close()
         Con_Server.Close()
-        Con_Server.Dispose()
         ' Clearing the pool drops pooled connections for this string, so the next Open gets a new
         ' physical connection.
         SqlConnection.ClearPool(Con_Server)
+        Con_Server.Dispose()
     End Sub
 
     Sub Client_Open()
@@ -74,8 +77,8 @@ Public Class ClsConnection
     Sub Client_Close()
         Try
             Con_Client.Close()
-            Con_Client.Dispose()
             SqlConnection.ClearPool(Con_Client)
+            Con_Client.Dispose()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Client_Close", ex, "")
         End Try
@@ -86,6 +89,7 @@ Public Class ClsConnection
             Con_SqlTransaction = Con_Server.BeginTransaction
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "BeginTransaction", ex, "")
+            Throw
         End Try
     End Sub
 
@@ -104,6 +108,12 @@ Public Class ClsConnection
             Close()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "CommitTransaction", ex, "")
+            Try
+                Con_SqlTransaction.Rollback()
+            Catch
+            End Try
+            Close()
+            Throw
         End Try
 
     End Sub
@@ -120,7 +130,12 @@ Public Class ClsConnection
             ' A command on a connection with a pending transaction must carry that transaction.
             ' This is Nothing when none was begun.
             Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.ExecuteNonQuery()
+            Try
+                Con_Sqlcommand.ExecuteNonQuery()
+            Catch
+                If Is_Close Then Close()
+                Throw
+            End Try
         End If
         If Is_Close Then
             Is_Close = False
@@ -164,9 +179,10 @@ Public Class ClsConnection
             ' A timeout of 0 means no time limit.
             Con_Sqlcommand.CommandTimeout = 0
             Dim arrImage() As Byte
-            ' No rows gives Nothing and an empty stream. A NULL column gives DBNull, which fails
-            ' this cast.
-            arrImage = CType(Con_Sqlcommand.ExecuteScalar, Byte())
+            ' No rows gives Nothing and an empty stream. A NULL column gives DBNull, which also
+            ' gives an empty stream.
+            Dim scalar As Object = Con_Sqlcommand.ExecuteScalar
+            If Not IsDBNull(scalar) Then arrImage = CType(scalar, Byte())
             If arrImage IsNot Nothing Then
                 mstream = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
                 ' After Write the position is at the end. Readers must set Position to 0 first.
@@ -193,15 +209,20 @@ Public Class ClsConnection
             ' supplies the primary key, so Fill merges by key and Update sends pending changes.
             Con_SqlcommandBuilder = New SqlCommandBuilder(Con_Adapter)
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
             Con_Adapter.Update(Con_DataSet, DataTableName)
             If Is_Close Then
                 Is_Close = False
                 Close()
             End If
         Catch ex As Exception
-            ' Errors are shown, not rethrown. A connection opened above then stays open.
+            ' Errors are shown, then rethrown after a connection opened above is closed.
+            Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
             ShowErrorMsg("ClsConnection", "Update", ex, "")
+            If Is_Close Then Close()
+            Throw
         End Try
 
     End Sub

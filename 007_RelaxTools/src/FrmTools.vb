@@ -278,6 +278,7 @@ ExitProc:
             DtpFromDt.Visible = False
             DtpToDt.Visible = False
             Cmb_Box.Visible = False
+            Cmb_Dist.Visible = False
             Dim Cbx = CType(sender, ComboBox)
             If Cbx.SelectedValue = Tools_Id.Purge_Sales_data Then
                 DtpFromDt.Visible = True
@@ -415,25 +416,25 @@ ExitProc:
                     ' match and would be kept. Bk2 is appended after the date bracket, so it
                     ' narrows the selected bills to book 2 only.
                     Sql = "Delete from tran_sales_dtl where bill_no in (select bill_no from tran_sales_head where (bill_date >= '" &
-                          DtpFromDt.Value & "' and bill_date <= '" & DtpToDt.Value & "')" & Bk2 & ")"
+                          Format(DtpFromDt.Value, "yyyyMMdd") & "' and bill_date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')" & Bk2 & ")"
                     Con.Execute(Sql)
                     ' Only payments with transaction type 15 are removed, which is the same type
                     ' the settlement export joins to Tran_Sales_Head.
                     Sql = "Delete from tran_paym_dtl where bill_paym_tran_type = 15 and Bill_Paym_Tran_no in (select bill_no from tran_sales_head where (bill_date  >= '" &
-                          DtpFromDt.Value & "' and bill_date <= '" & DtpToDt.Value & "')" & Bk2 & ")"
+                          Format(DtpFromDt.Value, "yyyyMMdd") & "' and bill_date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')" & Bk2 & ")"
                     Con.Execute(Sql)
-                    Sql = "Delete from tran_sales_head where (bill_date >= '" & DtpFromDt.Value & "' and bill_date <= '" &
-                          DtpToDt.Value & "')" & Bk2
+                    Sql = "Delete from tran_sales_head where (bill_date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and bill_date <= '" &
+                          Format(DtpToDt.Value, "yyyyMMdd") & "')" & Bk2
                     Con.Execute(Sql)
                     'Deleting from shift start denominations
-                    Sql = "delete from Tran_Session_dtl where sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & DtpFromDt.Value & "' and Sess_Date <= '" & DtpToDt.Value & "')"
+                    Sql = "delete from Tran_Session_dtl where sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and Sess_Date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')"
                     ' Session tables are cleared for the whole date range whatever Only_Book_2
                     ' says. Their details go before Tran_Session_head for the same reason as the
                     ' sales tables.
                     Con.Execute(Sql)
-                    Sql = "delete from Tran_Sess_Denom_Dtl where sesden_sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & DtpFromDt.Value & "' and Sess_Date <= '" & DtpToDt.Value & "')"
+                    Sql = "delete from Tran_Sess_Denom_Dtl where sesden_sess_code in (select sess_code from Tran_Session_head where Sess_Date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and Sess_Date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "')"
                     Con.Execute(Sql)
-                    Sql = "delete from Tran_Session_head where Sess_Date >= '" & DtpFromDt.Value & "' and Sess_Date <= '" & DtpToDt.Value & "'"
+                    Sql = "delete from Tran_Session_head where Sess_Date >= '" & Format(DtpFromDt.Value, "yyyyMMdd") & "' and Sess_Date <= '" & Format(DtpToDt.Value, "yyyyMMdd") & "'"
                     Con.Execute(Sql)
                     Con.CommitTransaction()
                 Catch ex As Exception
@@ -552,7 +553,7 @@ ExitProc:
                 Sql = Sql & " inner join Tran_Sales_Head with (nolock) on Bill_No = Bill_Paym_Tran_No and Bill_Paym_Tran_Type = 15"
                 ' Total Sales sums the payments of every tender for bills with Bill_Status 1. The
                 ' non-cash tenders are listed again further down as outflows.
-                Sql = Sql & " where Bill_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and Bill_Status = 1"
+                Sql = Sql & " where Bill_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and Bill_Status = 1"
                 Sql = Sql & " Group by Bill_Date"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -562,7 +563,7 @@ ExitProc:
                 Sql = Sql & " , 0 as Amount_Out"
                 Sql = Sql & "  from Tran_Sess_Denom_Dtl with (nolock)"
                 Sql = Sql & "  inner join Tran_Session_Head with (nolock) on Sess_Code = Sesden_Sess_Code"
-                Sql = Sql & " where Sess_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and SesDen_Tender_Code = 9001"
+                Sql = Sql & " where Sess_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and SesDen_Tender_Code = 9001"
                 Sql = Sql & " Group by Sess_Date, Sess_Ctr_Code"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -572,7 +573,7 @@ ExitProc:
                 Sql = Sql & " , 0 as Amount_Out"
                 Sql = Sql & "  from Tran_Sess_Denom_Dtl with (nolock)"
                 Sql = Sql & "  inner join Tran_Session_Head with (nolock) on Sess_Code = Sesden_Sess_Code"
-                Sql = Sql & " where Sess_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and SesDen_Tender_Code = 9002"
+                Sql = Sql & " where Sess_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and SesDen_Tender_Code = 9002"
                 Sql = Sql & " Group by Sess_Date, Sess_Ctr_Code, SesDen_Ref"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -582,7 +583,7 @@ ExitProc:
                 Sql = Sql & " , 0 as Amount_Out"
                 Sql = Sql & " from Tran_Paym_Dtl  with (nolock)"
                 Sql = Sql & " inner join Tran_Chit_Head with (nolock) on Chit_Paym_Ref_No = Bill_Paym_No and Bill_Paym_TenderType = 1"
-                Sql = Sql & " where Chit_Date = '" & DtpFromDt.Value.AddDays(Increment) & "'"
+                Sql = Sql & " where Chit_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "'"
                 Sql = Sql & " Group by Chit_Date"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -592,7 +593,7 @@ ExitProc:
                 Sql = Sql & " , 0 as Amount_Out"
                 Sql = Sql & " from Tran_Paym_Dtl  with (nolock)"
                 Sql = Sql & " inner join Due_Customer with (nolock) on Due_No = Bill_Paym_Tran_No and Bill_Paym_Tran_Type = 23 and Bill_Paym_TenderType = 1"
-                Sql = Sql & " where Due_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and Due_Tran_Type = 11"
+                Sql = Sql & " where Due_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and Due_Tran_Type = 11"
                 Sql = Sql & " Group by Due_Date"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -602,7 +603,7 @@ ExitProc:
                 Sql = Sql & " , 0 as Amount_Out"
                 Sql = Sql & " from Tran_Paym_Dtl  with (nolock)"
                 Sql = Sql & " inner join Out_Customer with (nolock) on Out_No = Bill_Paym_Tran_No and Bill_Paym_Tran_Type = 21 and Bill_Paym_TenderType = 1"
-                Sql = Sql & " where Out_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and Out_Tran_Type = 9"
+                Sql = Sql & " where Out_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and Out_Tran_Type = 9"
                 Sql = Sql & " Group by Out_Date"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -615,7 +616,7 @@ ExitProc:
                 ' tender description.
                 Sql = Sql & " inner join Tran_Sales_Head with (nolock) on Bill_No = Bill_Paym_Tran_No and Bill_Paym_Tran_Type = 15 and Bill_Paym_TenderType <> 1"
                 Sql = Sql & " inner join Mast_Tender with (nolock) on Bill_Paym_TenderCode = TID_Pk"
-                Sql = Sql & " where Bill_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and Bill_Status = 1"
+                Sql = Sql & " where Bill_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and Bill_Status = 1"
                 Sql = Sql & " group by Bill_Date, Description"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -625,7 +626,7 @@ ExitProc:
                 Sql = Sql & " , isnull(SUM(Bill_Paym_Amount), 0) as Amount_Out "
                 Sql = Sql & " from Tran_Paym_Dtl with (nolock)"
                 Sql = Sql & " inner join Tran_SalesRet_Head with (nolock) on SalRet_No = Bill_Paym_Tran_No and Bill_Paym_Tran_Type = 27 and Bill_Paym_TenderType = 1"
-                Sql = Sql & " where SalRet_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and SalRet_Status = 1"
+                Sql = Sql & " where SalRet_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and SalRet_Status = 1"
                 Sql = Sql & " Group by SalRet_Date"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -635,7 +636,7 @@ ExitProc:
                 Sql = Sql & " , isnull(SUM(sesden_amount), 0) as Amount_Out"
                 Sql = Sql & "  from Tran_Sess_Denom_Dtl with (nolock)"
                 Sql = Sql & "  inner join Tran_Session_Head with (nolock) on Sess_Code = Sesden_Sess_Code"
-                Sql = Sql & " where Sess_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and SesDen_Tender_Code = 9003"
+                Sql = Sql & " where Sess_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and SesDen_Tender_Code = 9003"
                 Sql = Sql & " Group by Sess_Date, Sess_Ctr_Code, SesDen_Ref"
                 Sql = Sql & " "
                 Sql = Sql & " union all"
@@ -646,7 +647,7 @@ ExitProc:
                 Sql = Sql & " from Tran_Paym_Dtl d with (nolock)"
                 Sql = Sql & " inner join Tran_Voucher with (nolock) on Vouch_Paym_Ref_No = Bill_Paym_No and Bill_Paym_Tran_Type = 33 and Bill_Paym_TenderType = 1"
                 Sql = Sql & " inner join Mast_Ledger on Ledger_Code = Vouch_Ledger_Code"
-                Sql = Sql & " where Vouch_Date = '" & DtpFromDt.Value.AddDays(Increment) & "'"
+                Sql = Sql & " where Vouch_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "'"
                 Sql = Sql & " group by Vouch_Date, d.Ctr_Code, Ledger_Name"
                 ' Removing the table first keeps rows from the previous query or the previous day
                 ' out of this fill.
@@ -725,7 +726,7 @@ ExitProc:
                 Sql = Sql & " , isnull(SUM(d.Sess_Dif_Amount), 0) as Diff"
                 Sql = Sql & "  from Tran_Session_Dtl D"
                 Sql = Sql & "  inner join Tran_Session_Head H on H.Sess_Code = D.Sess_Code"
-                Sql = Sql & " where Sess_Date = '" & DtpFromDt.Value.AddDays(Increment) & "' and Sess_Tender_Type = 1"
+                Sql = Sql & " where Sess_Date = '" & Format(DtpFromDt.Value.AddDays(Increment), "yyyyMMdd") & "' and Sess_Tender_Type = 1"
                 Sql = Sql & " Group by Sess_Date, Sess_Ctr_Code"
                 Con.Remove_DataTable("Settlement")
                 Con.Fill_DataSet(Sql, "Settlement")
@@ -830,8 +831,8 @@ ExitProc:
             ' when both tables are empty.
             Sql = "update Ref_Number set Ref_Number = (select isnull(max(bill_no), 0) from (select max(bill_no) bill_no from tran_sales_head union all select max(bill_no) bill_no from tran_sales_dtl where bill_no < 999999) a) where Ref_Type = 'Sales transaction'"
             Con.Execute(Sql)
-            ' This max has no isnull, so an empty Tran_Paym_Dtl yields NULL.
-            Sql = "update Ref_Number set Ref_Number = (select max(bill_paym_no) from Tran_Paym_Dtl ) where Ref_Type = 'tender receipt'"
+            ' isnull gives 0 when Tran_Paym_Dtl is empty.
+            Sql = "update Ref_Number set Ref_Number = (select isnull(max(bill_paym_no), 0) from Tran_Paym_Dtl ) where Ref_Type = 'tender receipt'"
             Con.Execute(Sql)
             MsgBox("Sales seq mismatch fixed sucessfully", MsgBoxStyle.OkOnly)
         Catch ex As Exception
@@ -1246,7 +1247,7 @@ ExitProc:
                 Export_Data_To_Excel()
             End If
         Catch ex As Exception
-
+            ShowErrorMsg(Me.Name, "Get_Item_Master", ex)
         End Try
     End Sub
     Private Sub Export_Data_To_Excel()
@@ -1263,7 +1264,7 @@ ExitProc:
             Dim xlBook = xlApp.Workbooks.Add()
             Dim xlSheet1 As Microsoft.Office.Interop.Excel.Worksheet
             xlSheet1 = xlBook.Worksheets(1)
-            xlBook.SaveAs(Myfile, FileFormat:=51)
+            xlBook.SaveAs(Myfile, FileFormat:=56)
             With xlSheet1
                 For Each dgvCol As DataGridViewColumn In dgv.Columns
                     ' The headers fill row 1 and the data is written from row 2 onward, which is
@@ -1311,9 +1312,9 @@ ExitProc:
         Dim SalVersion As String
         Try
             SalVersion = Con.GetValue("Select Ver_cur from info_Version")
-            ' Ver_cur is compared as text with the minimum version string.
-            If SalVersion >= "9.0.1.4" Then
-                Dim SelectedPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase)
+            ' Ver_cur is compared as a version number with the minimum version.
+            If Version.Parse(SalVersion) >= Version.Parse("9.0.1.4") Then
+                Dim SelectedPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
                 Dim Myfile As String = SelectedPath & "\Item_Master.xls"
                 Dim Excl_App As Object = CreateObject("Excel.Application")
                 Dim Excl_WK As Object = Excl_App.WorkBooks.open(Myfile)

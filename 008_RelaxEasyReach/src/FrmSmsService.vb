@@ -25,10 +25,10 @@ Public Class FrmSmsService
             Me.NotifyRelaxSMSService.Text = Me.Text
 
 
-            ' Blocks the UI thread until the named service reports Running; if it never does, the
-            ' tray icon stays on the waiting text.
+            ' Blocks the UI thread, a second a try, until the named service reports Running. Where the
+            ' service is not installed, or the platform has no service manager (Mono), the wait ends at once.
             Do Until Sql_Service_Online("MSSQL$ELLERA")
-
+                Threading.Thread.Sleep(1000)
             Loop
 
             Me.Text = "Relax SMS Service"
@@ -267,7 +267,7 @@ Public Class FrmSmsService
             Me.Location = New System.Drawing.Point(Si, Sj)
             TopMost = True
             Do While Si > (System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - Me.Width)
-                Si = Si - 4
+                Si = Math.Max(Si - 4, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width - Me.Width)
                 Me.Location = New System.Drawing.Point(Si, Sj)
                 Application.DoEvents()
             Loop
@@ -335,23 +335,25 @@ Public Class FrmSmsService
 
 
         Catch ex As Exception
-            ' After an error here, loading still goes on to DesignForm and Start.
+            ' After an error here, the application ends before DesignForm and Start.
             NotifyRelaxSMSService.BalloonTipText = "Check_RegisterIni" & vbNewLine & ex.Message
             NotifyRelaxSMSService.ShowBalloonTip(3000)
             ShowErrorMsg("Easy Reach", "Check_RegisterIni", ex)
+            NotifyRelaxSMSService.Dispose()
+            End
         End Try
     End Sub
 
     ''' <summary>
-    ''' Returns True for Running, after a 15-second wait, and where the platform has no service
-    ''' manager. Stopped waits 1 second. Other states and any other exception, such as an unknown
-    ''' service name, return False at once.
+    ''' Returns True for Running, after a 15-second wait, and where the service is not installed or
+    ''' the platform has no service manager. Stopped waits 1 second. Other states and any other
+    ''' exception return False at once.
     ''' </summary>
     Private Function Sql_Service_Online(ByVal myServiceName As String) As Boolean
 
 
         Try
-            Dim srv As New System.ServiceProcess.ServiceController(myServiceName)
+            Using srv As New System.ServiceProcess.ServiceController(myServiceName)
 
             If srv.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
                 Threading.Thread.Sleep(1000)
@@ -360,9 +362,13 @@ Public Class FrmSmsService
                 Threading.Thread.Sleep(15000)
                 Return True
             End If
+            End Using
         Catch ex As NotImplementedException
             ' No service manager on this platform (Mono): the server is not waited for, and the
             ' connection's own error handling follows.
+            Return True
+        Catch ex As InvalidOperationException
+            ' The service is not installed: likewise not waited for.
             Return True
         Catch ex As Exception
             Return False

@@ -30,9 +30,9 @@ Public Class ClsConnection
         Dim Sp As Array
 
         ' The connection text is read by position: segment 0 is the data source, 1 the database
-        ' and 3 the password. Segment 2 is ignored. Each segment must contain "=", or indexing
-        ' fails.
-        Sp_String = Split(Prop_My_ServerConnection, ";")
+        ' and 3 (the rest of the text) the password. Segment 2 is ignored. Each segment must
+        ' contain "=", or indexing fails.
+        Sp_String = Split(Prop_My_ServerConnection, ";", 4)
 
         Sp = Split(Sp_String(0), "=")
         Con_Server_DataSource = Sp(1).ToString
@@ -40,7 +40,7 @@ Public Class ClsConnection
         Sp = Split(Sp_String(1), "=")
         Con_DataBase = Sp(1).ToString
 
-        Sp = Split(Sp_String(3), "=")
+        Sp = Split(Sp_String(3), "=", 2)
         Con_Password = Sp(1).ToString
 
         ' The client source keeps its value from above, because the connection text does not set
@@ -54,8 +54,8 @@ Public Class ClsConnection
         If Con_Client_DataSource = String.Empty Then
             Con_Client_DataSource = Con_Server_DataSource
         End If
-        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=" & Con_Password
-        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=" & Con_Password
+        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=sa" & ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
 
     Public Sub Open()
@@ -71,10 +71,10 @@ Public Class ClsConnection
 
     Public Sub Close()
         Con_Server.Close()
-        Con_Server.Dispose()
         ' Clearing the pool drops pooled physical connections for this string, so the next Open
         ' connects afresh.
         SqlClient.SqlConnection.ClearPool(Con_Server)
+        Con_Server.Dispose()
     End Sub
 
     Public Sub Client_Open()
@@ -90,8 +90,8 @@ Public Class ClsConnection
     Public Sub Client_Close()
         Try
             Con_Client.Close()
-            Con_Client.Dispose()
             SqlClient.SqlConnection.ClearPool(Con_Client)
+            Con_Client.Dispose()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Client_Close", ex)
         End Try
@@ -103,6 +103,7 @@ Public Class ClsConnection
             Con_SqlTransaction = Con_Server.BeginTransaction()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "BeginTransaction", ex)
+            Throw
         End Try
     End Sub
 
@@ -111,17 +112,20 @@ Public Class ClsConnection
             Con_SqlTransaction.Rollback()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "RollBack", ex)
+            Throw
         End Try
     End Sub
 
     Public Sub CommitTransaction()
         Try
             Con_SqlTransaction.Commit()
+        Catch ex As Exception
+            ShowErrorMsg("ClsConnection", "CommitTransaction", ex)
+            Throw
+        Finally
             ' Committing also closes the server connection, so callers must Open again before more
             ' work.
             Me.Close()
-        Catch ex As Exception
-            ShowErrorMsg("ClsConnection", "CommitTransaction", ex)
         End Try
 
     End Sub
@@ -137,19 +141,21 @@ Public Class ClsConnection
             Close_Connection = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            ' Con_SqlTransaction is Nothing until BeginTransaction runs, and the command then runs
-            ' without a transaction.
-            Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            ' 0 means no time limit.
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.ExecuteNonQuery()
-        End If
-
-        If Close_Connection Then
-            Close_Connection = False
-            Me.Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                ' Con_SqlTransaction is Nothing until BeginTransaction runs, and the command then runs
+                ' without a transaction.
+                Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+                ' 0 means no time limit.
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If Close_Connection Then
+                Close_Connection = False
+                Me.Close()
+            End If
+        End Try
     End Sub
 
     ''' <summary>
@@ -172,16 +178,18 @@ Public Class ClsConnection
             Close_Connection = True
         End If
 
-        Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-        Con_Sqlcommand.CommandTimeout = 0
-        ' Returns the first column of the first row. The result is Nothing when there are no rows
-        ' and DBNull for a SQL null.
-        GetValue = Con_Sqlcommand.ExecuteScalar
-
-        If Close_Connection Then
-            Close_Connection = False
-            Me.Close()
-        End If
+        Try
+            Con_Sqlcommand = New SqlClient.SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+            Con_Sqlcommand.CommandTimeout = 0
+            ' Returns the first column of the first row. The result is Nothing when there are no rows
+            ' and DBNull for a SQL null.
+            GetValue = Con_Sqlcommand.ExecuteScalar
+        Finally
+            If Close_Connection Then
+                Close_Connection = False
+                Me.Close()
+            End If
+        End Try
 
     End Function
 
@@ -207,17 +215,21 @@ Public Class ClsConnection
             ' Loading the schema first gives the table its primary key, so Fill merges rows by key
             ' instead of appending duplicates.
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            ' Keeping current values lets rows edited before this call stay modified after the merge.
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
             ' Writes only rows already added, changed or deleted in the table. Rows Fill just
             ' loaded are unchanged.
             Con_Adapter.Update(Con_DataSet, DataTableName)
-
+        Catch ex As Exception
+            ShowErrorMsg("ClsConnection", "Update", ex)
+            Throw
+        Finally
             If Close_Connection Then
                 Close_Connection = False
                 Me.Close()
             End If
-        Catch ex As Exception
-            ShowErrorMsg("ClsConnection", "Update", ex)
         End Try
     End Sub
 
@@ -229,20 +241,22 @@ Public Class ClsConnection
             Close_Connection = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
+        Try
+            If Con_Server.State = ConnectionState.Open Then
 
-            Con_Sqlcommand = New SqlClient.SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand            'Set DataAdapter Select Command
+                Con_Sqlcommand = New SqlClient.SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand            'Set DataAdapter Select Command
 
-            Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Con_DataSet, DataTableName)
-        End If
-
-        If Close_Connection Then
-            Close_Connection = False
-            Me.Close()
-        End If
+                Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Close_Connection Then
+                Close_Connection = False
+                Me.Close()
+            End If
+        End Try
     End Sub
 
     Public Sub Add_DataTable(ByVal New_DataTable As DataTable)

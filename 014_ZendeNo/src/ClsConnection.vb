@@ -44,6 +44,7 @@ Public Class ClsConnection
     Dim Con_Server_DataSource As String
     Dim Con_Client_DataSource As String
     Dim Con_DataBase As String
+    Dim Con_User As String = "sa"
     Dim Con_Password As String
 
     Private Con_IsitPos As Boolean = False
@@ -139,10 +140,10 @@ Public Class ClsConnection
             Dim Split_Con, Get_Serv_Con, Get_Pswd_Con As Array
 
             ' Fields are read by position, not by key. Field 0 is the data source, field 1 the
-            ' catalog and field 3 the password, and field 2 (the user) is skipped. "Data
-            ' Source=X;Initial Catalog=Y;User ID=sa;Password=P" gives X, Y and P. Fewer than four
+            ' catalog, field 2 the user and field 3 (the rest of the text) the password. "Data
+            ' Source=X;Initial Catalog=Y;User ID=sa;Password=P" gives X, Y, sa and P. Fewer than four
             ' parts, or a part without "=", throws.
-            Split_Con = Split(Prop_My_ServerConnection, ";")
+            Split_Con = Split(Prop_My_ServerConnection, ";", 4)
 
             Get_Serv_Con = Split(Split_Con(0), "=")
             Con_Server_DataSource = Get_Serv_Con(1).ToString
@@ -150,7 +151,10 @@ Public Class ClsConnection
             Get_Serv_Con = Split(Split_Con(1), "=")
             Con_DataBase = Get_Serv_Con(1).ToString
 
-            Get_Pswd_Con = Split(Split_Con(3), "=")
+            Get_Serv_Con = Split(Split_Con(2), "=", 2)
+            Con_User = Get_Serv_Con(1).ToString
+
+            Get_Pswd_Con = Split(Split_Con(3), "=", 2)
             Con_Password = Get_Pswd_Con(1).ToString
 
             Build_Connection_Server_DataSource(Con_Server_DataSource)
@@ -250,12 +254,12 @@ Public Class ClsConnection
         ' An empty client source falls back to the server source.
         If Con_Client_DataSource = String.Empty Then Con_Client_DataSource = Con_Server_DataSource
 
-        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & "sa" & ";Password=" & Con_Password
-        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & "sa" & ";Password=" & Con_Password
-        Con_String_Master = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=Master" & ";User ID=" & "sa" & ";Password=" & Con_Password
+        Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Client = "Data Source=" & Con_Client_DataSource & ";Initial Catalog=" & Con_DataBase & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
+        Con_String_Master = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=Master" & ";User ID=" & Con_User & ";Password=""" & Replace(Con_Password, """", """""") & """"
 
         ' Only the server string switches to Windows authentication on an empty password. The
-        ' client and master strings still use sa with an empty password.
+        ' client and master strings still use the user with an empty password.
         If Con_Password = "" Then
             Con_String_Server = "Data Source=" & Con_Server_DataSource & ";Initial Catalog=" & Con_DataBase & ";Integrated Security=true"
         End If
@@ -458,8 +462,8 @@ Public Class ClsConnection
     ''' </summary>
     Public Sub [Close]()
         Con_Server.Close()
-        Con_Server.Dispose()
         Con_Server.ClearPool(Con_Server)
+        Con_Server.Dispose()
     End Sub
 
     Public Sub Client_Open()
@@ -474,8 +478,8 @@ Public Class ClsConnection
 
     Public Sub Client_Close()
         Con_Client.Close()
-        Con_Client.Dispose()
         Con_Client.ClearPool(Con_Client)
+        Con_Client.Dispose()
     End Sub
 
     ''' <summary>
@@ -485,7 +489,7 @@ Public Class ClsConnection
     Public Sub Master_Open(ByVal Con_Str As String)
         Try
             If Con_Str = String.Empty Then
-                Con_String_Master.ToString()
+                Con_Str = Con_String_Master
             End If
             Con_Server = New SqlConnection(Con_Str)
             Con_Server_Status = False
@@ -501,8 +505,8 @@ Public Class ClsConnection
 
     Public Sub Master_Close()
         Con_Server.Close()
-        Con_Server.Dispose()
         Con_Server.ClearPool(Con_Server)
+        Con_Server.Dispose()
 
     End Sub
 
@@ -542,16 +546,18 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Ret_Val = Con_Sqlcommand.ExecuteNonQuery()
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Ret_Val = Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         ' The log is written only after the command succeeds; an exception skips it.
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
@@ -573,16 +579,18 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            GetRow = Con_Sqlcommand.ExecuteReader()
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                GetRow = Con_Sqlcommand.ExecuteReader()
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("GetRow :")
@@ -597,18 +605,20 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            ' ExecuteScalar returns the first column of the first row. It gives Nothing when there
-            ' are no rows and DBNull when the value is NULL.
-            GetValue = Con_Sqlcommand.ExecuteScalar()
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                ' ExecuteScalar returns the first column of the first row. It gives Nothing when there
+                ' are no rows and DBNull when the value is NULL.
+                GetValue = Con_Sqlcommand.ExecuteScalar()
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("GetValue :")
@@ -623,26 +633,29 @@ Public Class ClsConnection
             Toggle_Open = True
         End If
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            ' An empty result leaves the stream empty.
-            Dim arrImage() As Byte = Con_Sqlcommand.ExecuteScalar
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand([Sql], Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                ' An empty result leaves the stream empty.
+                Dim Scalar_Value As Object = Con_Sqlcommand.ExecuteScalar
+                Dim arrImage() As Byte = If(IsDBNull(Scalar_Value), Nothing, Scalar_Value)
 
-            If Not arrImage Is Nothing Then
-                Picture_Byte = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
+                If Not arrImage Is Nothing Then
+                    Picture_Byte = New System.IO.MemoryStream(arrImage, 0, arrImage.Length)
 
-                ' Write replaces the same bytes and leaves Position at the end, so readers must
-                ' rewind first.
-                Picture_Byte.Write(arrImage, 0, arrImage.Length)
+                    ' Write replaces the same bytes and leaves Position at the end, so readers must
+                    ' rewind first.
+                    Picture_Byte.Write(arrImage, 0, arrImage.Length)
+                End If
+
             End If
-
-        End If
-
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("GetValue :")
@@ -668,24 +681,32 @@ Public Class ClsConnection
             Open()
             Toggle_Open = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            ' The builder derives insert, update and delete commands from this select, so the
-            ' query must return a key column for updates and deletes. Con_Adapter is shared, so
-            ' every fill replaces its SelectCommand.
-            Con_SqlcommandBuilder = New SqlCommandBuilder(Con_Adapter)
-            ' Loading the schema first gives the table a primary key, so Fill merges rows by key
-            ' before Update sends the pending changes.
-            Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
-            Con_Adapter.Update(Prop_Con_DataSet, DataTableName)
-        End If
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                ' The builder derives insert, update and delete commands from this select, so the
+                ' query must return a key column for updates and deletes. Con_Adapter is shared, so
+                ' every fill replaces its SelectCommand.
+                Con_SqlcommandBuilder = New SqlCommandBuilder(Con_Adapter)
+                ' Loading the schema first gives the table a primary key, so Fill merges rows by key
+                ' before Update sends the pending changes.
+                Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
+                Try
+                    Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
+                Finally
+                    Con_Adapter.FillLoadOption = LoadOption.OverwriteChanges
+                End Try
+                Con_Adapter.Update(Prop_Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("Update :")
@@ -707,17 +728,20 @@ Public Class ClsConnection
             Open()
             Toggle_Open = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
-        End If
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
+            End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("Fill_Dataset :")
@@ -734,47 +758,50 @@ Public Class ClsConnection
             Open()
             Toggle_Open = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.CommandType = CommandType.StoredProcedure
-            If Sp_Param <> "" Then
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.CommandType = CommandType.StoredProcedure
+                If Sp_Param <> "" Then
 
-                Dim Param_Key, Param_Type, Param_Val As String
-                ' The three comma lists line up by index: name, type and value at position i form
-                ' one parameter. "@Id,@Name" with "int,varchar" and "5,Tea" gives @Id Int 5 and
-                ' @Name VarChar "Tea". The count comes from Sp_Param, so shorter type or value
-                ' lists throw an index error. A value cannot contain a comma.
-                Dim No_of_Param As Integer = (Sp_Param.Split(",").ToArray.Count - 1)
+                    Dim Param_Key, Param_Type, Param_Val As String
+                    ' The three comma lists line up by index: name, type and value at position i form
+                    ' one parameter. "@Id,@Name" with "int,varchar" and "5,Tea" gives @Id Int 5 and
+                    ' @Name VarChar "Tea". The count comes from Sp_Param, so shorter type or value
+                    ' lists throw an index error. A value cannot contain a comma.
+                    Dim No_of_Param As Integer = (Sp_Param.Split(",").ToArray.Count - 1)
 
-                For i As Integer = 0 To No_of_Param
-                    Param_Key = Sp_Param.Split(",").ToArray()(i).Trim()
-                    Param_Type = Sp_Param_Type.Split(",").ToArray()(i).Trim.ToUpper
-                    Param_Val = Sp_Param_Value.Split(",").ToArray()(i).Trim
-                    ' A type other than Date, Varchar, Int or Money adds no parameter, so setting
-                    ' its value on the next line throws.
-                    If Param_Type = "Date".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.DateTime)
-                    ElseIf Param_Type = "Varchar".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.VarChar)
-                    ElseIf Param_Type = "Int".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Int)
-                    ElseIf Param_Type = "Money".ToUpper Then
-                        Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Money)
-                    End If
-                    Con_Sqlcommand.Parameters(Param_Key).Value = Param_Val
-                Next
+                    For i As Integer = 0 To No_of_Param
+                        Param_Key = Sp_Param.Split(",").ToArray()(i).Trim()
+                        Param_Type = Sp_Param_Type.Split(",").ToArray()(i).Trim.ToUpper
+                        Param_Val = Sp_Param_Value.Split(",").ToArray()(i).Trim
+                        ' A type other than Date, Varchar, Int or Money adds no parameter, so setting
+                        ' its value on the next line throws.
+                        If Param_Type = "Date".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.DateTime)
+                        ElseIf Param_Type = "Varchar".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.VarChar)
+                        ElseIf Param_Type = "Int".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Int)
+                        ElseIf Param_Type = "Money".ToUpper Then
+                            Con_Sqlcommand.Parameters.Add(Param_Key, SqlDbType.Money)
+                        End If
+                        Con_Sqlcommand.Parameters(Param_Key).Value = Param_Val
+                    Next
 
+                End If
+
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
             End If
-
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            If With_Schema Then Con_Adapter.FillSchema(Prop_Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Prop_Con_DataSet, DataTableName)
-        End If
-        If Toggle_Open Then
-            Toggle_Open = False
-            Close()
-        End If
+        Finally
+            If Toggle_Open Then
+                Toggle_Open = False
+                Close()
+            End If
+        End Try
         SW_Write("======================================================================")
         SW_Write(Con_Server_DataSource & " : " & Format(Now, "dd/MM/yyyy HH:mm:ss"))
         SW_Write("Fill_Dataset :")

@@ -54,16 +54,16 @@ Public Class ClsConnection
         Con_Password = "your_password"
 
         ' Parts are read by position, not by key. "Data Source=a;Initial Catalog=b;User
-        ' ID=c;Password=d" gives server a, database b and password d. The third part is skipped,
-        ' and fewer than four parts throws.
-        Dim X As Array = Split(Prop_My_ServerConnection, ";")
+        ' ID=c;Password=d" gives server a, database b and password d (the rest of the text). The
+        ' third part is skipped, and fewer than four parts throws.
+        Dim X As Array = Split(Prop_My_ServerConnection, ";", 4)
 
-        ' A value that contains "=" keeps only the text before its next "=".
+        ' A server or database that contains "=" keeps only the text before its next "=".
         Dim X1 As Array = Split(X(0), "=")
         Con_Server_DataSource = X1(1).ToString
         X1 = Split(X(1), "=")
         Con_DataBase = X1(1).ToString
-        X1 = Split(X(3), "=")
+        X1 = Split(X(3), "=", 2)
         Con_Password = X1(1).ToString
 
         ' The client source is not in the string, so it keeps the default set above.
@@ -79,11 +79,11 @@ Public Class ClsConnection
         Con_String_Server = "Data Source=" & Con_Server_DataSource & _
                         ";Initial Catalog=" & Con_DataBase & _
                         ";User ID=" & "sa" & _
-                        ";Password=" & Con_Password
+                        ";Password=""" & Replace(Con_Password, """", """""") & """"
         Con_String_Client = "Data Source=" & Con_Client_DataSource & _
                         ";Initial Catalog=" & Con_DataBase & _
                         ";User ID=" & "sa" & _
-                        ";Password=" & Con_Password
+                        ";Password=""" & Replace(Con_Password, """", """""") & """"
     End Sub
 
     ''' <summary>
@@ -91,8 +91,8 @@ Public Class ClsConnection
     ''' </summary>
     Sub Open()
         If Con_Server_DataSource = "" Then main()
+        If Con_Server IsNot Nothing AndAlso Con_Server.State = ConnectionState.Open Then Close()
         Con_Server = New SqlClient.SqlConnection(Con_String_Server)
-        If Con_Server.State = ConnectionState.Open Then Close()
         Con_Server.Open()
         My.Settings.Save()
     End Sub
@@ -123,8 +123,8 @@ Public Class ClsConnection
     Sub Client_Close()
         Try
             Con_Client.Close()
-            Con_Client.Dispose()
             SqlConnection.ClearPool(Con_Client)
+            Con_Client.Dispose()
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Client_Close", ex, "", MsgBoxStyle.Critical)
 
@@ -176,16 +176,19 @@ Public Class ClsConnection
             Open()
             ConOpened = True
         End If
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-            ' Zero means no timeout: the command waits until SQL Server finishes.
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Sqlcommand.ExecuteNonQuery()
-        End If
-        If ConOpened Then
-            ConOpened = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+                ' Zero means no timeout: the command waits until SQL Server finishes.
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Sqlcommand.ExecuteNonQuery()
+            End If
+        Finally
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
+        End Try
 
 
     End Sub
@@ -215,14 +218,16 @@ Public Class ClsConnection
             Open()
             ConOpened = True
         End If
-        Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
-        Con_Sqlcommand.CommandTimeout = 0
-        val = Con_Sqlcommand.ExecuteScalar
-
-        If ConOpened Then
-            ConOpened = False
-            Close()
-        End If
+        Try
+            Con_Sqlcommand = New SqlCommand(Sql, Con_Server, Con_SqlTransaction)
+            Con_Sqlcommand.CommandTimeout = 0
+            val = Con_Sqlcommand.ExecuteScalar
+        Finally
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
+        End Try
 
         Return val
 
@@ -249,7 +254,9 @@ Public Class ClsConnection
             ' FillSchema adds the primary key, so Fill merges rows by key instead of adding
             ' duplicates.
             Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+            Con_Adapter.FillLoadOption = LoadOption.PreserveChanges
             Con_Adapter.Fill(Con_DataSet, DataTableName)
+            Con_Adapter.ResetFillLoadOption()
             ' Sends the table's added, modified and deleted rows back through the generated
             ' commands.
             Con_Adapter.Update(Con_DataSet, DataTableName)
@@ -259,6 +266,11 @@ Public Class ClsConnection
             End If
         Catch ex As Exception
             ShowErrorMsg("ClsConnection", "Update", ex, "", MsgBoxStyle.Critical)
+            Con_Adapter.ResetFillLoadOption()
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
 
         End Try
 
@@ -279,18 +291,20 @@ Public Class ClsConnection
         End If
 
 
-        If Con_Server.State = ConnectionState.Open Then
-            Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
-            Con_Sqlcommand.CommandTimeout = 0
-            Con_Adapter.SelectCommand = Con_Sqlcommand
-            Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
-            Con_Adapter.Fill(Con_DataSet, DataTableName)
-        End If
-
-        If ConOpened Then
-            ConOpened = False
-            Close()
-        End If
+        Try
+            If Con_Server.State = ConnectionState.Open Then
+                Con_Sqlcommand = New SqlCommand(Sql_Query, Con_Server, Con_SqlTransaction)
+                Con_Sqlcommand.CommandTimeout = 0
+                Con_Adapter.SelectCommand = Con_Sqlcommand
+                Con_Adapter.FillSchema(Con_DataSet, SchemaType.Source, DataTableName)
+                Con_Adapter.Fill(Con_DataSet, DataTableName)
+            End If
+        Finally
+            If ConOpened Then
+                ConOpened = False
+                Close()
+            End If
+        End Try
     End Sub
 
 

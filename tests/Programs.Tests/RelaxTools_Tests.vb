@@ -117,6 +117,24 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
+    Public Sub Purges_The_Chosen_Day_On_A_Machine_That_Writes_Dates_Day_First()
+        ' Bill: 3 February 2002, the chosen day, written 03/02/2002 there; Bill + 1: 2 March 2002.
+        Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Dim Day As New Date(2002, 2, 3)
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Run_Sql("insert into Tran_Sales_Head (Bill_No, Bill_Date, Bill_Book_Type, Bill_Status) values (@p0, @p1, 1, 1), (@p2, @p3, 1, 1)", Bill, Day, Bill + 1, New Date(2002, 3, 2))
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+            Assert.Contains(Run_Tool("Purge_Sales_All_Data", Format(Date.Today, "yyyyMMdd"), Day), Function(T) T.EndsWith("Purge data completed"))
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal(Bill + 1, CLng(Run_Sql("select Bill_No from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 1)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Run_Sql("delete from Tran_Sales_Head where Bill_No between @p0 and @p1", Bill, Bill + 1)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Exports_The_Settlement_Of_The_Chosen_Days()
         Dim Bill As Long = 900000000 + Date.Now.Ticks Mod 100000000
         Dim Day As New Date(2003, 3, 3)
@@ -226,6 +244,24 @@ Public Class RelaxTools_Tests
             Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0", Ord)
             Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_Tran_No = @p0 and Bill_Paym_Tran_Type = 130", Ord)
             Run_Sql("delete from Tran_SalesOrd_Head where SalOrd_No = @p0", CStr(Ord))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Posts_A_Cheque_Bounce_Whose_Cheque_Has_No_Deposit_Date()
+        ' Customer 601's cheque 456789 of 1000 bounced with a charge of 50, its cheque book row
+        ' without a deposit date: the customer is debited 1050 against the cheque's ledger 2001.
+        Dim Out_No As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Out_Customer (Out_No, Out_Cust_Code, Out_Amt, Out_Tran_Type, Out_Date, Out_Ref_No) values (@p0, 601, 1050, 50, @p1, '456789')", Out_No, Date.Today)
+        Run_Sql("insert into Tran_ChqBook_Dtl (Chq_No, Chq_Party_code, Chq_Ledger, Chq_Amt, Chq_Bounce_Amt, Chq_Status, Chq_Book_No) values ('456789', 601, 2001, 1000, 50, 3, 1)")
+        Try
+            Assert.Equal("", Post(Out_No, ClsTransaction.Transaction.Nt_Cheque_Bounce))
+            Assert.Equal(-1050D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 50 and Vouch_Ledger_Code = 601", Out_No)))
+            Assert.Equal(1050D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 50 and Vouch_Ledger_Code = 2001", Out_No)))
+        Finally
+            Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Tran_Type = 50", Out_No)
+            Run_Sql("delete from Tran_ChqBook_Dtl where Chq_No = '456789' and Chq_Party_code = 601")
+            Run_Sql("delete from Out_Customer where Out_No = @p0", Out_No)
         End Try
     End Sub
 
