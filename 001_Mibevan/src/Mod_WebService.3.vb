@@ -46,7 +46,7 @@ Partial Module Mod_WebService
 
             If m_TransType = Transaction.Nt_Purchase Or m_TransType = Transaction.Nt_PurchaseOrder Then
                 ' The config table is reloaded on each call, for the Formula_Id the current row
-                ' carries.
+                ' carries; on an offline POS Remove_DataTable keeps the loaded copy.
                 Con.Remove_DataTable("Calc_Margin", False)
                 If Con_DataSet.Tables.Contains("Calc_Margin") = False Then
                     Sql = "select Calc_AddTax, Calc_PartOfRate from Mast_Calc_Config where Calc_No = 4 and Calc_Formula_No = " & Val(Get_Item_Grid_Value(Sender, RowIndex, Sender_name, EditingText, RowCount, "Formula_Id"))

@@ -1,5 +1,4 @@
 Imports ZendeNo
-Imports System.Globalization
 
 Partial Module Mod_WebService
 
@@ -300,7 +299,7 @@ Partial Module Mod_WebService
         Sql += " Inner join Tran_serial_dtl Tser with(nolock)  on Tser.ser_Item_code=Mser.ser_Item_code and Bill_sno=ser_tran_sno and ser_ser_no=ser_No"
         Sql += " and Head.Bill_No=Ser_Tran_No"
 
-        Sql = Sql & " Where Bill_Date Between '" & FromDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture) & "'"
+        Sql = Sql & " Where Bill_Date Between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
 
         If Drill_Down_Report_Query <> String.Empty Then
             Sql = Sql & " and " & Drill_Down_Report_Query

@@ -235,7 +235,7 @@ Module Mod_Webservice_Masters
             ' FromDt_Value is turned into ISO 8601 text, which SQL Server reads as the same date
             ' whatever its language or date format setting. The comparison is
             ' inclusive, and any time part of the value takes part in it.
-            Sql += " Where Item_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql += " Where Item_Cr_Date>='" & Sql_Date_Text(FromDt_Value) & "'"
         End If
 
         Return Sql
@@ -344,7 +344,7 @@ Module Mod_Webservice_Masters
         If Cancel_Checkstate Then
             ' Appended with And, so it depends on the text from Get_MCL_Filt having opened a Where
             ' clause.
-            Sql += " And Item_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql += " And Item_Cr_Date>='" & Sql_Date_Text(FromDt_Value) & "'"
         End If
 
         Return Sql
@@ -383,7 +383,7 @@ Module Mod_Webservice_Masters
         Sql += " inner join (Select Item_Code as Ean_Item_Code, Item_EanCode from mast_item_eancode with (nolock)) b on Ean_Item_Code = item_code"
 
         If Cancel_Checkstate Then
-            Sql += " Where Item_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql += " Where Item_Cr_Date>='" & Sql_Date_Text(FromDt_Value) & "'"
         End If
 
         Return Sql
@@ -438,7 +438,7 @@ Module Mod_Webservice_Masters
         Sql += " inner join (Select Pl_Code, Pl_ID, Pl_Name from Mast_Price_Level with (nolock)) Price on Pl_Code = Cust_Price_Level"
 
         If Cancel_Checkstate Then
-            Sql += " Where Cust_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql += " Where Cust_Cr_Date>='" & Sql_Date_Text(FromDt_Value) & "'"
         End If
 
         Return Sql
@@ -518,7 +518,7 @@ Module Mod_Webservice_Masters
         Sql += " Left outer join (Select Tax_Code, Tax_Perc from Mast_Tax with (nolock)) a5 on Tax_Code = Dist_Cst_Tax_Code"
 
         If Cancel_Checkstate Then
-            Sql += " Where Dist_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql += " Where Dist_Cr_Date>='" & Sql_Date_Text(FromDt_Value) & "'"
         End If
 
         Return Sql
@@ -670,7 +670,7 @@ Module Mod_Webservice_Masters
         If Cancel_Checkstate Then
             ' Filters on the distributor's creation date, not the item's. Every item of a
             ' distributor created from that date is listed.
-            Sql += " Where Dist_Cr_Date>='" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+            Sql += " Where Dist_Cr_Date>='" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Return Sql
     End Function

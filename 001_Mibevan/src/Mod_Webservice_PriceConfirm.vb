@@ -104,9 +104,9 @@ Module Mod_Webservice_PriceConfirm
             Sql &= " ) Dist on Dist_Code = Purc_Dist_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Pc_Date between '" & FromDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "' and '" & ToDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql &= " where Pc_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where Pc_Date = '" & FromDt_Value.ToString("yyyy-MM-ddTHH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+                Sql &= " where Pc_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Con.Execute(Sql)

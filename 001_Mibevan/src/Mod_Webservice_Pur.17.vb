@@ -1,6 +1,5 @@
 Imports Bpartner.ModCommon_Variables
 Imports System.Data.SqlClient
-Imports System.Globalization
 Imports Bpartner.Mod_WebService
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
@@ -185,15 +184,15 @@ Partial Module Mod_Webservice_Pur
             ' Cfg_Report_Date = 1 filters on the supplier invoice date. Any other value filters on
             ' Purc_Date.
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Inv_Dt between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             Else
-                Sql += " where Purc_Date between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Inv_Dt = '" & Sql_Date_Text(Fromdt_Value) & "'"
             Else
-                Sql += " where Purc_Date = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
             End If
 
 
@@ -294,15 +293,15 @@ Partial Module Mod_Webservice_Pur
 
         If Fromdt_Value <> TodtValue Then
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Inv_Dt between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             Else
-                Sql += " where Purc_Date between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Inv_Dt = '" & Sql_Date_Text(Fromdt_Value) & "'"
             Else
-                Sql += " where Purc_Date = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "'"
+                Sql += " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
             End If
         End If
         Sql += " and Purc_Book_Type = 1 And Purc_Status=1"
@@ -401,9 +400,9 @@ Partial Module Mod_Webservice_Pur
         ' trailing "And" requires the date condition to be appended next.
         Sql += " Where Bill_Status=1 And Bill_Qty<>0 And"
         If Fromdt_Value <> TodtValue Then
-            Sql += "  Bill_Date between '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' and '" & TodtValue.ToString("s", CultureInfo.InvariantCulture) & "' "
+            Sql += "  Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' "
         Else
-            Sql += "  Bill_Date = '" & Fromdt_Value.ToString("s", CultureInfo.InvariantCulture) & "' "
+            Sql += "  Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "' "
         End If
         Sql += " and Bill_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "H.Bill_Comp", Prop_Multiple_Company_Code)

@@ -95,9 +95,9 @@ Partial Module Mod_Webservice_Stock
         Sql += "Drop Table Tmp_Report_Stock_Ledger"
         Con.Execute(Sql)
 
-        ' Each Date is written in the ISO 8601 form, which the server reads the same way whatever
+        ' Each Date is written in a form the server reads the same way whatever
         ' the culture or login date format. The stored procedure receives that text inside quotes.
-        Sql = "Exec Sp_Tmp_Item_Stock_Ledger_all '" & FromDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "','" & ToDt_Value.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "'"
+        Sql = "Exec Sp_Tmp_Item_Stock_Ledger_all '" & Sql_Date_Text(FromDt_Value) & "','" & Sql_Date_Text(ToDt_Value) & "'"
         Con.Execute(Sql)
         Sql = "Select "
         Sql += " Item_Name,   b.stkled_tran_dt as Tran_dt,  b.tran_ref_desc As Description"

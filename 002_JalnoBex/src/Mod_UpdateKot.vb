@@ -232,7 +232,6 @@ Module Mod_UpdateKot
         Dim Tran_Ticket_Dtl_Note_tbl As String = "Tran_Ticket_Dtl_Note"
 
         Dim Tmp_Sno As Integer
-        Dim Old_Max_Ordno As Integer = 0
 
         Dim temp_JobId As String = ""
         Dim Item_head_Dv As New DataView(Dt, "", "", DataViewRowState.CurrentRows)
@@ -360,14 +359,12 @@ Module Mod_UpdateKot
                 ' cleared.
                 For M As Integer = Tran_Ticket_Head_dv.Count To Item_head_Dv.Count - 1
                     Dim Item_Code As Integer = 0
-                    ' A zero order number marks the line as not yet sent to the kitchen. It gets a
-                    ' fresh token when saved.
-                    Old_Max_Ordno = 0
-
                     ' Reassigning this view does not change the loop, because VB evaluates the For
                     ' bounds once at entry.
                     Tran_Ticket_Head_dv = New DataView(Item_Master_Dv.Table, "Item_Code = " & Val(Item_head_Dv.Item(M)!itemcode & ""), "", DataViewRowState.CurrentRows)
-                    temp_JobId = NewRow(New DataView(Tran_Ticket_Head_dv.Table, "Item_Code = " & Val(Item_head_Dv.Item(M)!itemcode & ""), "", DataViewRowState.CurrentRows), Old_Max_Ordno)
+                    ' A zero order number marks the line as not yet sent to the kitchen. It gets a
+                    ' fresh token when saved.
+                    temp_JobId = NewRow(New DataView(Tran_Ticket_Head_dv.Table, "Item_Code = " & Val(Item_head_Dv.Item(M)!itemcode & ""), "", DataViewRowState.CurrentRows), 0)
 
                     If temp_JobId <> "" Then
                         UpdateData = RunTimeErrorMsg + temp_JobId

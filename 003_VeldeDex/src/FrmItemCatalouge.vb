@@ -20,7 +20,7 @@ Public Class FrmItemCatalouge
     Dim Prop_Target_SubDir As String
     Dim Prop_Target_FileName As String
     Dim Prop_Img_upload_mandatory As Boolean
-    Dim bLoading_Images As Boolean
+    Dim Loading_Images As Boolean
 
 
     Public Property Image_Head_Title() As String
@@ -341,7 +341,7 @@ Public Class FrmItemCatalouge
             sTarget_Image = Prop_Target_Dir & "\" & Prop_Target_SubDir
 
             If IO.Directory.Exists(sTarget_Image) Then
-                bLoading_Images = True
+                Loading_Images = True
                 Dim di As New IO.DirectoryInfo(sTarget_Image)
                 Dim diar2 As IO.FileInfo() = di.GetFiles("*.jpg")
 
@@ -390,7 +390,7 @@ Public Class FrmItemCatalouge
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Load_Images", ex, "", MsgBoxStyle.Critical)
         Finally
-            bLoading_Images = False
+            Loading_Images = False
         End Try
     End Sub
 
@@ -461,7 +461,7 @@ Public Class FrmItemCatalouge
             Dim sTarget_Image As String
             sTarget_Image = Prop_Target_Dir & "\" & Prop_Target_SubDir
 
-            If bLoading_Images Then Exit Sub
+            If Loading_Images Then Exit Sub
             For Each cchk As Control In pnlimages.Controls
                 If TypeOf cchk Is PictureBox Then
                     Dim pchk As PictureBox = DirectCast(cchk, PictureBox)
@@ -586,7 +586,7 @@ Public Class FrmItemCatalouge
     ''' </summary>
     Private Sub ExitScreen()
         Try
-            If bLoading_Images Then Exit Sub
+            If Loading_Images Then Exit Sub
             If Image_Upload_Mandatory = True Then
                 Validate_all()
             Else

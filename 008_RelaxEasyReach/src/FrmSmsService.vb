@@ -25,7 +25,7 @@ Public Class FrmSmsService
             Me.NotifyRelaxSMSService.Text = Me.Text
 
 
-            ' Blocks the UI thread, a second a try, until the named service reports Running. Where the
+            ' Blocks the UI thread, pausing a second between tries, until the named service reports Running. Where the
             ' service is not installed, or the platform has no service manager (Mono), the wait ends at once.
             Do Until Sql_Service_Online("MSSQL$ELLERA")
                 Threading.Thread.Sleep(1000)

@@ -54,7 +54,7 @@ Partial Public Class FrmReports
                     ' One amount column per branch. The alias is Branch_Id with spaces turned to
                     ' underscores, and it must match the field name used for the branch columns
                     ' below. Val turns a non-numeric Branch_Code into 0.
-                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(CurRow)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as [" & (Branch_Dv(CurRow)("Branch_Id") & "").ToString.Replace(" ", "_") & "]"
+                    Sql += ", Sum(case when Outlet_Code = " & Val(Branch_Dv(CurRow)("Branch_Code") & "") & " then Bill_Net_Amt else 0 end) as " & Quote_Column_Alias((Branch_Dv(CurRow)("Branch_Id") & "").ToString.Replace(" ", "_"))
                 Next
             End If
 

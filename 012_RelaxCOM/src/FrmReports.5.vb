@@ -181,7 +181,7 @@ Partial Public Class FrmReports
                 ' This adds one column per branch, aliased from Branch_Id with spaces turned into
                 ' underscores. The alias must match the column name added below for that branch.
                 ' Val gives 0 for a blank or non-numeric Branch_Code.
-                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then Cash else 0 end) as [" & (Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_").Replace("]", "]]") & "]"
+                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then Cash else 0 end) as " & Quote_Column_Alias((Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_"))
             Next
             Sql &= " from " & TmpSqlTable
             ' Only bills with a cash part count. Each branch column therefore sums cash from those
@@ -242,7 +242,7 @@ Partial Public Class FrmReports
             Sql = "Select"
             Sql &= " month(Bill_Date) Month_Bill_Date, year(Bill_Date) Year_Bill_Date, min(Bill_Date) Bill_Date, Sum(CreditCard) as CreditCard"
             For Ctr As Integer = 0 To Branch_Dv.Count - 1
-                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then CreditCard else 0 end) as [" & (Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_").Replace("]", "]]") & "]"
+                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then CreditCard else 0 end) as " & Quote_Column_Alias((Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_"))
             Next
             Sql &= " from " & TmpSqlTable
             ' Only bills with a card part count. Each branch column therefore sums card amounts
@@ -294,7 +294,7 @@ Partial Public Class FrmReports
             Sql = "Select"
             Sql &= " Bill_Date, Sum(Cash) as Cash"
             For Ctr As Integer = 0 To Branch_Dv.Count - 1
-                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then Cash else 0 end) as [" & (Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_").Replace("]", "]]") & "]"
+                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then Cash else 0 end) as " & Quote_Column_Alias((Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_"))
             Next
             Sql &= " from " & TmpSqlTable
             Sql &= " where Cash > 0"
@@ -341,7 +341,7 @@ Partial Public Class FrmReports
             Sql = "Select"
             Sql &= " Bill_Date, Sum(CreditCard) as CreditCard"
             For Ctr As Integer = 0 To Branch_Dv.Count - 1
-                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then CreditCard else 0 end) as [" & (Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_").Replace("]", "]]") & "]"
+                Sql &= ", Sum(case when Outlet_Code = " & Val(Branch_Dv(Ctr)("Branch_Code") & "") & " then CreditCard else 0 end) as " & Quote_Column_Alias((Branch_Dv(Ctr)("Branch_Id") & "").ToString.Replace(" ", "_"))
             Next
             Sql &= " from " & TmpSqlTable
             Sql &= " where CreditCard > 0"

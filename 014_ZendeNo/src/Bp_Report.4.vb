@@ -50,13 +50,13 @@ Partial Public Class Bp_Report
         For i = 0 To ArrayCount - 1
             ' Every value is wrapped in quotes, so numbers and booleans come out as strings, e.g.
             ' "width":"120".
-            Json_Row = "{" & """name"":" & """" & Json_Escape(FieldName(i)) & """"
-            Json_Row = Json_Row & "," & """caption"":" & """" & Json_Escape(FieldCaption(i)) & """"
+            Json_Row = "{" & """name"":" & Newtonsoft.Json.JsonConvert.ToString(FieldName(i) & "")
+            Json_Row = Json_Row & "," & """caption"":" & Newtonsoft.Json.JsonConvert.ToString(FieldCaption(i) & "")
             Json_Row = Json_Row & "," & """width"":" & """" & FieldWidth(i) & """"
             Json_Row = Json_Row & "," & """hide"":" & """" & FieldHide(i) & """"
             Json_Row = Json_Row & "," & """isshow"":" & """" & FieldIsShow(i) & """"
             Json_Row = Json_Row & "," & """isprint"":" & """" & FieldIsPrint(i) & """"
-            Json_Row = Json_Row & "," & """displayformat"":" & """" & Json_Escape(FieldDisplayFormat(i)) & """"
+            Json_Row = Json_Row & "," & """displayformat"":" & Newtonsoft.Json.JsonConvert.ToString(FieldDisplayFormat(i) & "")
             Json_Row = Json_Row & "," & """aggregate"":" & """" & FieldAggregate(i) & """"
             Json_Row = Json_Row & "," & """allign"":" & """" & FieldAllign(i) & """"
             Json_Row = Json_Row & "," & """frozen"":" & """" & FieldFrozen(i) & """"
@@ -79,29 +79,6 @@ Partial Public Class Bp_Report
         Json_Header = Json_Header & """header"":" & "[" & Json_Body & "]"
         Json_Header = Json_Header & "}"
         Return Json_Header
-    End Function
-    ''' <summary>
-    ''' The value as JSON string text: quotes, backslashes and control characters escaped, e.g. 12" gives 12\".
-    ''' </summary>
-    Private Function Json_Escape(ByVal value As Object) As String
-        Dim s As String = Convert.ToString(value)
-        Dim sb As New System.Text.StringBuilder()
-        For Each ch As Char In s
-            Select Case ch
-                Case """"c : sb.Append("\""")
-                Case "\"c : sb.Append("\\")
-                Case ChrW(13) : sb.Append("\r")
-                Case ChrW(10) : sb.Append("\n")
-                Case ChrW(9) : sb.Append("\t")
-                Case Else
-                    If AscW(ch) < 32 Then
-                        sb.Append("\u" & AscW(ch).ToString("x4"))
-                    Else
-                        sb.Append(ch)
-                    End If
-            End Select
-        Next
-        Return sb.ToString()
     End Function
     Private Sub ExportTo_Excel()
         Dim objExcel = New Microsoft.Office.Interop.Excel.Application

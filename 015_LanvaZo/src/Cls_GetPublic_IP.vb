@@ -13,13 +13,11 @@ Public Class Cls_GetPublic_IP
     Public Function Get_Public_Ip() As String
         Try
             Dim wRemote As WebRequest
-            Dim sr As StreamReader
             Dim sData As String
             Dim strArr As String()
             wRemote = WebRequest.Create(strURL)
             Using wResp As WebResponse = wRemote.GetResponse()
-                sr = New System.IO.StreamReader(wResp.GetResponseStream())
-                Using sr
+                Using sr As New StreamReader(wResp.GetResponseStream())
                     sData = sr.ReadToEnd()
                 End Using
             End Using

@@ -40,7 +40,7 @@ Public Class FrmOutletManagementService
             Me.Text = "Checking SQL server connection, Please wait ..."
             Me.NotifyOutletManagementService.Icon = My.Resources.ResourceManager.GetObject("oms_icon")
             Me.NotifyOutletManagementService.Text = Me.Text
-            ' Waits here, a second a try, until the database service reports Running. Where the
+            ' Waits here, pausing a second between tries, until the database service reports Running. Where the
             ' service is not installed, or the platform has no service manager (Mono), the wait
             ' ends at once.
             Do
