@@ -14,7 +14,7 @@ Partial Public Class Cls_Print
         Payment_Job_02 = 2
     End Enum
 
-    ''' <summary>Declared by the purchase layout of Cls_Print.24; its locals are typed by them.</summary>
+    ''' <summary>Declared by the purchase layout of Cls_Print.Purchase_Return_WinPrint_Job_03; its locals are typed by them.</summary>
     Private Enum Tax_Type_No_Enum
         Local = 1
         Inter_State = 2

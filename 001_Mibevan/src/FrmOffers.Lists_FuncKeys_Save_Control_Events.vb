@@ -149,7 +149,7 @@ Partial Public Class FrmOffers
 #End Region
 
 #Region "Save"
-    ''' <summary>Writes the offer head and every section (FrmOffers.3's Insert_ functions) in one transaction.</summary>
+    ''' <summary>Writes the offer head and every section (the Insert_ functions of FrmOffers.Insert_Offer_Mast_Sections.vb) in one transaction.</summary>
     Private Function UpdateData() As Boolean
         Dim Str_Error As String
         If Trim(Txt_Offer_Name.Text) = "" Then
