@@ -16,7 +16,7 @@ Partial Public Class Cls_Print
         Dim Desc_Len, I, Cur_Idx As Integer
         Dim CompName, Qty, Free_Qty, Rep_No, Cost_Per_Unit, Rate, MRP, Amt, BillAmt As String
         Dim Total_Pcs As String
-        Dim Item_Index, Bat_Index, Dorrevik_Index As Object
+        Dim Item_Index, Bat_Index, Stk_Index As Object
         Dim Item_Dec As Integer
         Dim S As String
         Dim Sno As Integer
@@ -28,7 +28,7 @@ Partial Public Class Cls_Print
         Dim Dbl_Page_Tot_Qty, Dbl_Page_Tot_Free_Qty, Dbl_Page_Tot_Dis_Amt, Dbl_Page_Tot_Vat_Amt As Double
         Dim Dbl_Page_Tot_Net_Amt, Dbl_Page_Tot_Sal_Amt, Dbl_Page_Tot_Taxable_Net_Amt, Dbl_Page_Tot_Taxable_Sal_Amt As Double
         Dim Dbl_Row_Tot_Prev_Net_Amt, Dbl_Page_Tot_Prev_Net_Amt As Double
-        Dim Dbl_Per_Day, Dbl_Dorrevik_Days, Dbl_Cur_Stock As Double
+        Dim Dbl_Per_Day, Dbl_Stk_Days, Dbl_Cur_Stock As Double
         ' Vertical limits use the full paper height, while widths use the margin width. With the
         ' default row step of 15, rows stop 195 units above the paper's bottom edge and the totals
         ' bar sits 228 above it.
@@ -376,7 +376,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString("NetCost", Drawfont, System.Drawing.Brushes.Black, Rect_6, SFRight)
             e.Graphics.DrawString("MRP", Drawfont, System.Drawing.Brushes.Black, Rect_10, SFRight)
             e.Graphics.DrawString("Amount", Drawfont, System.Drawing.Brushes.Black, Rect_14, SFRight)
-            e.Graphics.DrawString("Dorrevik Days", Drawfont, System.Drawing.Brushes.Black, Rect_16, SFRight)
+            e.Graphics.DrawString("Stk Days", Drawfont, System.Drawing.Brushes.Black, Rect_16, SFRight)
 
             Db_Top = Db_Top + (Db_HeightVar + 5)
             e.Graphics.DrawLine(System.Drawing.Pens.Gray, Db_Left, Db_Top, Db_Width, Db_Top)
@@ -426,13 +426,13 @@ Partial Public Class Cls_Print
                 ' number. For example, 90 in stock at 7.5 a day gives 12. They are worked out only
                 ' when a usage row exists, the stock is above 0 and the usage is not 0.
                 Dbl_Cur_Stock = 0
-                Dbl_Dorrevik_Days = 0
+                Dbl_Stk_Days = 0
                 Bat_Index = Dv_Batch.Find(Idx)
                 If Bat_Index >= 0 Then Dbl_Cur_Stock = Val(Dv_Batch(Bat_Index)("Batch_Cur_Stock").ToString() & "")
-                Dorrevik_Index = Dv_Stock_Days.Find(Idx)
-                If Dorrevik_Index >= 0 Then
-                    Dbl_Per_Day = Val(Dv_Stock_Days(Dorrevik_Index)("Per_Day").ToString() & "")
-                    If Dbl_Cur_Stock > 0 AndAlso Dbl_Per_Day <> 0 Then Dbl_Dorrevik_Days = Format(Dbl_Cur_Stock / Dbl_Per_Day, "#0")
+                Stk_Index = Dv_Stock_Days.Find(Idx)
+                If Stk_Index >= 0 Then
+                    Dbl_Per_Day = Val(Dv_Stock_Days(Stk_Index)("Per_Day").ToString() & "")
+                    If Dbl_Cur_Stock > 0 AndAlso Dbl_Per_Day <> 0 Then Dbl_Stk_Days = Format(Dbl_Cur_Stock / Dbl_Per_Day, "#0")
                 End If
 
                 Item_Dec = Val(Dv_Item(Cur_Idx)("item_decimal").ToString() & "")
@@ -498,7 +498,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Format(Val(Dbl_Disc_Cost), Format_AmtWithPaise), Drawfont, System.Drawing.Brushes.Black, Rect_6, SFRight)
                 e.Graphics.DrawString(Format(Val(Dbl_Mrp), Format_AmtWithPaise), Drawfont, System.Drawing.Brushes.Black, Rect_10, SFRight)
                 e.Graphics.DrawString(Format(Val(Dbl_Net_Rate), Format_AmtWithPaise), Drawfont, System.Drawing.Brushes.Black, Rect_14, SFRight)
-                e.Graphics.DrawString(Format(Val(Dbl_Dorrevik_Days), Format_AmtWithPaise), Drawfont, System.Drawing.Brushes.Black, Rect_16, SFRight)
+                e.Graphics.DrawString(Format(Val(Dbl_Stk_Days), Format_AmtWithPaise), Drawfont, System.Drawing.Brushes.Black, Rect_16, SFRight)
 
 
                 ' Accumulate onto totals carried over from earlier pages.

@@ -64,7 +64,7 @@ Partial Public Class Cls_Print
         Dim Prev_Stock As Double
         Dim Item_Updt_Qty As Double
         Dim Item_Per_Day As Double
-        Dim Item_Dorrevik_Days As Double
+        Dim Item_Stk_Days As Double
         Dim Mrgn_Perc As Double
         Dim Purc_Addl As Double
         Dim Purc_Dest As Double
@@ -119,7 +119,7 @@ Partial Public Class Cls_Print
         Dim rect_Dtl_Stock As New Rectangle
         Dim rect_Dtl_Basic_Amt As New Rectangle
         Dim rect_Dtl_Updt_Stock As New Rectangle
-        Dim rect_Dtl_Dorrevik_Days As New Rectangle
+        Dim rect_Dtl_Stk_Days As New Rectangle
 
         Dim lsFontname As String = "Verdana"
         Dim lFontStyle As Long
@@ -708,7 +708,7 @@ Partial Public Class Cls_Print
             rect_Dtl_S_Qty = New Rectangle(rect_Dtl_P_Qty.Left + rect_Dtl_P_Qty.Width, rect_Dtl_P_Qty.Top, rect_Dtl_P_RoiPerc.Width, lnRowHeight)
             rect_Dtl_Updt_Stock = New Rectangle(rect_Dtl_S_Qty.Left + rect_Dtl_S_Qty.Width, rect_Dtl_S_Qty.Top, rect_Dtl_P_RoiPerc.Width, lnRowHeight)
             rect_Dtl_Stock = New Rectangle(rect_Dtl_Updt_Stock.Left + rect_Dtl_Updt_Stock.Width, rect_Dtl_Updt_Stock.Top, rect_Dtl_RoiPerc.Width, lnRowHeight)
-            rect_Dtl_Dorrevik_Days = New Rectangle(rect_Dtl_Stock.Left + rect_Dtl_Stock.Width, rect_Dtl_Stock.Top, rect_Dtl_RoiPerc.Width, lnRowHeight)
+            rect_Dtl_Stk_Days = New Rectangle(rect_Dtl_Stock.Left + rect_Dtl_Stock.Width, rect_Dtl_Stock.Top, rect_Dtl_RoiPerc.Width, lnRowHeight)
 
             lnCurTopMargin = lnCurTopMargin + lnRowHeight + 5
             e.Graphics.DrawLine(Pens.Gray, lnLeftMargin, lnCurTopMargin, lnPrintableWidth, lnCurTopMargin)
@@ -745,8 +745,8 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString("S.Qty", Printfont, Brushes.Black, rect_Dtl_S_Qty, sFormatRight)
             e.Graphics.DrawString("P.Date", Printfont, Brushes.Black, rect_Dtl_P_Date, sFormatRight)
             e.Graphics.DrawString("Stock", Printfont, Brushes.Black, rect_Dtl_Stock, sFormatRight)
-            e.Graphics.DrawString("Upd Dorrevik", Printfont, Brushes.Black, rect_Dtl_Updt_Stock, sFormatRight)
-            e.Graphics.DrawString("Dorrevik Days", Printfont, Brushes.Black, rect_Dtl_Dorrevik_Days, sFormatRight)
+            e.Graphics.DrawString("Upd Stk", Printfont, Brushes.Black, rect_Dtl_Updt_Stock, sFormatRight)
+            e.Graphics.DrawString("Stk Days", Printfont, Brushes.Black, rect_Dtl_Stk_Days, sFormatRight)
 
             lnCurTopMargin = lnCurTopMargin + lnRowHeight + 5
             ' sNo is a string, so " *" can be appended to it later.
@@ -800,7 +800,7 @@ Partial Public Class Cls_Print
                 Prev_Batch_NetCost = 0
                 Batch_roi = 0
                 Prev_Item_ROI = 0
-                Item_Dorrevik_Days = 0
+                Item_Stk_Days = 0
                 Prev_Stock = 0
                 Prev_Sale_Billed_Date = ""
                 Prev_Batch_Taxable_Amt = 0
@@ -847,7 +847,7 @@ Partial Public Class Cls_Print
                     ' whole number by the "#0" format. This is done only when stock is above zero
                     ' and the daily rate is not zero.
                     ' Example: 120 / 7.5 gives 16.
-                    If Prev_Stock > 0 AndAlso Item_Per_Day <> 0 Then Item_Dorrevik_Days = VB.Format(Prev_Stock / Item_Per_Day, "#0")
+                    If Prev_Stock > 0 AndAlso Item_Per_Day <> 0 Then Item_Stk_Days = VB.Format(Prev_Stock / Item_Per_Day, "#0")
                 End If
 
                 ' BatchI and BatchR are reused here for the previous batch. The current batch's
@@ -992,7 +992,7 @@ Partial Public Class Cls_Print
                 rect_Dtl_S_Qty = New Rectangle(rect_Dtl_P_Qty.Left + rect_Dtl_P_Qty.Width, rect_Dtl_P_Qty.Top, rect_Dtl_P_RoiPerc.Width, lnRowHeight)
                 rect_Dtl_Updt_Stock = New Rectangle(rect_Dtl_S_Qty.Left + rect_Dtl_S_Qty.Width, rect_Dtl_S_Qty.Top, rect_Dtl_P_RoiPerc.Width, lnRowHeight)
                 rect_Dtl_Stock = New Rectangle(rect_Dtl_Updt_Stock.Left + rect_Dtl_Updt_Stock.Width, rect_Dtl_Updt_Stock.Top, rect_Dtl_RoiPerc.Width, lnRowHeight)
-                rect_Dtl_Dorrevik_Days = New Rectangle(rect_Dtl_Stock.Left + rect_Dtl_Stock.Width, rect_Dtl_Stock.Top, rect_Dtl_RoiPerc.Width, lnRowHeight)
+                rect_Dtl_Stk_Days = New Rectangle(rect_Dtl_Stock.Left + rect_Dtl_Stock.Width, rect_Dtl_Stock.Top, rect_Dtl_RoiPerc.Width, lnRowHeight)
 
                 e.Graphics.DrawString(sNo, Printfont, Brushes.Black, rect_Dtl_Sno, sFormat)
                 e.Graphics.DrawString(Item_Name, Printfont, Brushes.Black, rect_Dtl_Item, sFormat)
@@ -1003,7 +1003,7 @@ Partial Public Class Cls_Print
                 e.Graphics.DrawString(Prev_Sold, Printfont, Brushes.Black, rect_Dtl_S_Qty, sFormatRight)
                 e.Graphics.DrawString(Item_Updt_Qty, Printfont, Brushes.Black, rect_Dtl_Updt_Stock, sFormatRight)
                 e.Graphics.DrawString(Prev_Stock, Printfont, Brushes.Black, rect_Dtl_Stock, sFormatRight)
-                e.Graphics.DrawString(Item_Dorrevik_Days, Printfont, Brushes.Black, rect_Dtl_Dorrevik_Days, sFormatRight)
+                e.Graphics.DrawString(Item_Stk_Days, Printfont, Brushes.Black, rect_Dtl_Stk_Days, sFormatRight)
                 e.Graphics.DrawString(Item_Basic_Amt, Printfont, Brushes.Black, rect_Dtl_Basic_Amt, sFormatRight)
 
                 e.Graphics.DrawString(Prev_Sale_Billed_Date, Printfont, Brushes.Black, rect_Dtl_P_Date, sFormatRight)

@@ -245,9 +245,9 @@ Partial Public Class Cls_Print
     Private Function Get_Sales_Print_BillOnCost_Dv() As DataView
 
         Get_Sales_Print_BillOnCost_Dv = New DataView
-        SqlQuery = " select DorrevikLed_Tran_Slno, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt"
+        SqlQuery = " select StkLed_Tran_Slno, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt"
         SqlQuery &= " from tran_stock_ledger with (nolock)"
-        SqlQuery &= " inner join (Select BatchDtl_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt from Mast_Item_Batch_Dtl with (nolock)) Batch on BatchDtl_Code = DorrevikLed_BatchDtl_Code"
+        SqlQuery &= " inner join (Select BatchDtl_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt from Mast_Item_Batch_Dtl with (nolock)) Batch on BatchDtl_Code = StkLed_BatchDtl_Code"
 
         If Prop_Print_SplitNo <> 0 Then
             SqlQuery = SqlQuery + " where stkled_tran_no >= " & Val(Dv_Head(0)("Min_Bill_No") & "") & " and stkled_tran_no <= " & Val(Dv_Head(0)("Max_Bill_No") & "")
@@ -259,7 +259,7 @@ Partial Public Class Cls_Print
         Con.Remove_DataTable("Sales_Print_BillOnCost", False)
         Con.Fill_DataSet(SqlQuery, "Sales_Print_BillOnCost", False)
 
-        Get_Sales_Print_BillOnCost_Dv = New DataView(Con_DataSet.Tables("Sales_Print_BillOnCost"), "", "DorrevikLed_Tran_Slno", DataViewRowState.CurrentRows)
+        Get_Sales_Print_BillOnCost_Dv = New DataView(Con_DataSet.Tables("Sales_Print_BillOnCost"), "", "StkLed_Tran_Slno", DataViewRowState.CurrentRows)
 
     End Function
 

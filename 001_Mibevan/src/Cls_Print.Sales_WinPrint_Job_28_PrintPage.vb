@@ -428,7 +428,7 @@ Partial Public Class Cls_Print
             Dim ssAmount As Double
             Dim MRPRate As Double
             Dim ItmCd As Long
-            Dim VariantDorrevikCd As Integer
+            Dim VariantStkCd As Integer
             Dim BatchRow, ItemRow, GstRow, UnitRow As Integer
             Dim ItName As String
             Dim FreeQty As Double
@@ -537,28 +537,28 @@ Partial Public Class Cls_Print
                     ' matches. Dv_Batch must therefore be sorted by batch code, Dv_Variant by
                     ' variant code and Dv_Item by item code.
                     BatchRow = Dv_Batch.Find(Val(Dv_Dtl(LoopCnt).Item("Bill_Batch_Code").ToString))
-                    VariantDorrevikCd = -1
-                    If BatchRow >= 0 Then VariantDorrevikCd = Dv_Variant.Find(Val(Dv_Batch(BatchRow).Item("Batch_Variant_Code").ToString))
+                    VariantStkCd = -1
+                    If BatchRow >= 0 Then VariantStkCd = Dv_Variant.Find(Val(Dv_Batch(BatchRow).Item("Batch_Variant_Code").ToString))
 
                     'Variant Item Scan And Name Concat...
                     VarId = "" : BrandName = "" : StyleName = ""
                     VarDesign = "" : ColorName = "" : SizeName = ""
                     GenderName = "" : MatName = ""
 
-                    ' VariantDorrevikCd of -1 leaves all variant parts empty, and the description then
+                    ' VariantStkCd of -1 leaves all variant parts empty, and the description then
                     ' has no brand, style, size, colour or design suffixes. Appending "" turns
                     ' DBNull into an empty string.
-                    If VariantDorrevikCd >= 0 Then
-                        VarId = Dv_Variant(VariantDorrevikCd).Item("Var_ID") & ""
-                        BrandName = Dv_Variant(VariantDorrevikCd).Item("Brand_Name") & ""
-                        StyleName = Dv_Variant(VariantDorrevikCd).Item("Style_Name") & ""
+                    If VariantStkCd >= 0 Then
+                        VarId = Dv_Variant(VariantStkCd).Item("Var_ID") & ""
+                        BrandName = Dv_Variant(VariantStkCd).Item("Brand_Name") & ""
+                        StyleName = Dv_Variant(VariantStkCd).Item("Style_Name") & ""
 
-                        VarDesign = Dv_Variant(VariantDorrevikCd).Item("Var_Design_Code") & ""
+                        VarDesign = Dv_Variant(VariantStkCd).Item("Var_Design_Code") & ""
 
-                        ColorName = Dv_Variant(VariantDorrevikCd).Item("Colour_Name") & ""
-                        SizeName = Dv_Variant(VariantDorrevikCd).Item("Size_Name") & ""
-                        GenderName = Dv_Variant(VariantDorrevikCd).Item("Gender_Name") & ""
-                        MatName = Dv_Variant(VariantDorrevikCd).Item("Material_Name") & ""
+                        ColorName = Dv_Variant(VariantStkCd).Item("Colour_Name") & ""
+                        SizeName = Dv_Variant(VariantStkCd).Item("Size_Name") & ""
+                        GenderName = Dv_Variant(VariantStkCd).Item("Gender_Name") & ""
+                        MatName = Dv_Variant(VariantStkCd).Item("Material_Name") & ""
                     End If
 
                     ItemRow = Dv_Item.Find(ItmCd)

@@ -443,13 +443,13 @@ Public Class Cls_Report_Filter
 
                 Lbl_Filter.Text = "PriceLevel"
             ElseIf (Prop_Filt_Type = Report_Filter_Type.Stock_Type) Then
-                Sql = "Select 0 As Dorrevik_type_code,'' As Dorrevik_Type_Name"
+                Sql = "Select 0 As Stk_type_code,'' As Stk_Type_Name"
                 Sql += " Union all "
-                Sql += " Select Dorrevik_type_code,Dorrevik_Type_Name From Mast_Stock_Type "
+                Sql += " Select Stk_type_code,Stk_Type_Name From Mast_Stock_Type "
 
-                Prop_Cmb_Disp_Memb = "Dorrevik_Type_Name"
-                Prop_Cmb_Value_Memb = "Dorrevik_Type_code"
-                Prop_Cmb_Order_By = "Dorrevik_Type_code"
+                Prop_Cmb_Disp_Memb = "Stk_Type_Name"
+                Prop_Cmb_Value_Memb = "Stk_Type_code"
+                Prop_Cmb_Order_By = "Stk_Type_code"
                 Prop_Cmb_Table_Name = "StockType_RepFilt"
 
                 Lbl_Filter.Text = "StockType"

@@ -31,7 +31,7 @@ Public Class Cls_Tran_StockUpdt
     Private Prop_Head_User_ID As String
     Private Prop_Head_Ctr_Code As String
 
-    Public Property DorrevikUpdt_Head_No() As Int64
+    Public Property StkUpdt_Head_No() As Int64
         Get
             Return Prop_Head_No
         End Get
@@ -39,7 +39,7 @@ Public Class Cls_Tran_StockUpdt
             Prop_Head_No = value
         End Set
     End Property
-    Public Property DorrevikUpdt_Head_RefNo() As Int64
+    Public Property StkUpdt_Head_RefNo() As Int64
         Get
             Return Prop_Head_RefNo
         End Get
@@ -48,7 +48,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_JobId() As Int64
+    Public Property StkUpdt_Head_JobId() As Int64
         Get
             Return Prop_Head_JobId
         End Get
@@ -57,7 +57,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_BookType() As Integer
+    Public Property StkUpdt_Head_BookType() As Integer
         Get
             Return Prop_Head_BookType
         End Get
@@ -66,7 +66,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_Date() As Date
+    Public Property StkUpdt_Head_Date() As Date
         Get
             Return Prop_Head_Date
         End Get
@@ -75,7 +75,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_Comp_Code() As Integer
+    Public Property StkUpdt_Head_Comp_Code() As Integer
         Get
             Return Prop_Head_Comp_Code
         End Get
@@ -84,7 +84,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_Loca_Code() As Integer
+    Public Property StkUpdt_Head_Loca_Code() As Integer
         Get
             Return Prop_Head_Loca_Code
         End Get
@@ -93,7 +93,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_RealTimeUpdate() As Integer
+    Public Property StkUpdt_Head_RealTimeUpdate() As Integer
         Get
             Return Prop_Head_RealTimeUpdate
         End Get
@@ -102,7 +102,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_User_ID() As String
+    Public Property StkUpdt_Head_User_ID() As String
         Get
             Return Prop_Head_User_ID
         End Get
@@ -111,7 +111,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Head_Ctr_Code() As String
+    Public Property StkUpdt_Head_Ctr_Code() As String
         Get
             Return Prop_Head_Ctr_Code
         End Get
@@ -135,7 +135,7 @@ Public Class Cls_Tran_StockUpdt
     Private Prop_Dtl_Comp_Code As Integer = 1
     Private Prop_Dtl_Loca_Code As Integer = 1
 
-    Public Property DorrevikUpdt_Dtl_Tran_Id() As Integer
+    Public Property StkUpdt_Dtl_Tran_Id() As Integer
         Get
             Return Prop_Dtl_Tran_Id
         End Get
@@ -143,7 +143,7 @@ Public Class Cls_Tran_StockUpdt
             Prop_Dtl_Tran_Id = value
         End Set
     End Property
-    Public Property DorrevikUpdt_Dtl_Tran_Sum_Id() As Integer
+    Public Property StkUpdt_Dtl_Tran_Sum_Id() As Integer
         Get
             Return Prop_Dtl_Tran_Sum_Id
         End Get
@@ -152,7 +152,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_No() As Integer
+    Public Property StkUpdt_Dtl_No() As Integer
         Get
             Return Prop_Dtl_No
         End Get
@@ -161,7 +161,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Sno() As Integer
+    Public Property StkUpdt_Dtl_Sno() As Integer
         Get
             Return Prop_Dtl_Sno
         End Get
@@ -170,7 +170,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Item_Code() As Integer
+    Public Property StkUpdt_Dtl_Item_Code() As Integer
         Get
             Return Prop_Dtl_Item_Code
         End Get
@@ -179,7 +179,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Phy_Stock() As Double
+    Public Property StkUpdt_Dtl_Phy_Stock() As Double
         Get
             Return Prop_Dtl_Phy_Stock
         End Get
@@ -188,7 +188,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Cur_Stock() As Double
+    Public Property StkUpdt_Dtl_Cur_Stock() As Double
         Get
             Return Prop_Dtl_Cur_Stock
         End Get
@@ -197,7 +197,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Adj_Stock() As Double
+    Public Property StkUpdt_Dtl_Adj_Stock() As Double
         Get
             Return Prop_Dtl_Adj_Stock
         End Get
@@ -206,7 +206,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Comp_Code() As Integer
+    Public Property StkUpdt_Dtl_Comp_Code() As Integer
         Get
             Return Prop_Dtl_Comp_Code
         End Get
@@ -215,7 +215,7 @@ Public Class Cls_Tran_StockUpdt
         End Set
     End Property
 
-    Public Property DorrevikUpdt_Dtl_Loca_Code() As Integer
+    Public Property StkUpdt_Dtl_Loca_Code() As Integer
         Get
             Return Prop_Dtl_Loca_Code
         End Get
@@ -316,11 +316,11 @@ Public Class Cls_Tran_StockUpdt
     ''' added on one side only shifts every later value or fails the insert.
     ''' </summary>
     Private Function GetSql_OpenHead() As String
-        Sql_InsertQuery = "Insert into Tran_DorrevikUpdt_Head "
+        Sql_InsertQuery = "Insert into Tran_StkUpdt_Head "
         Sql_InsertQuery += "("
-        Sql_InsertQuery += " DorrevikUpdt_No, DorrevikUpdt_Ref_No, DorrevikUpdt_JobId, DorrevikUpdt_Book_Type, DorrevikUpdt_Date"
-        Sql_InsertQuery += ", DorrevikUpdt_Comp, DorrevikUpdt_Loca"
-        Sql_InsertQuery += ", DorrevikUpdt_RealTimeUpdt"
+        Sql_InsertQuery += " StkUpdt_No, StkUpdt_Ref_No, StkUpdt_JobId, StkUpdt_Book_Type, StkUpdt_Date"
+        Sql_InsertQuery += ", StkUpdt_Comp, StkUpdt_Loca"
+        Sql_InsertQuery += ", StkUpdt_RealTimeUpdt"
         Sql_InsertQuery += ", User_Id, Ctr_Code"
         Sql_InsertQuery += ", Ts)"
 
@@ -361,23 +361,23 @@ Public Class Cls_Tran_StockUpdt
     End Function
     ''' <summary>
     ''' The column order here must match Insert_StockUpdate_Detail. Tran_Id fills
-    ''' DorrevikUpdt_BatchDtl_Code and Tran_Sum_Id fills DorrevikUpdt_Batch_Code.
+    ''' StkUpdt_BatchDtl_Code and Tran_Sum_Id fills StkUpdt_Batch_Code.
     ''' </summary>
     Private Function GetSql_OpenDtl() As String
-        Sql_InsertQuery = "Insert into Tran_DorrevikUpdt_Dtl "
+        Sql_InsertQuery = "Insert into Tran_StkUpdt_Dtl "
         Sql_InsertQuery += "("
-        Sql_InsertQuery += " DorrevikUpdt_BatchDtl_Code, DorrevikUpdt_Batch_Code, DorrevikUpdt_No"
-        Sql_InsertQuery += ", DorrevikUpdt_Sno, DorrevikUpdt_Item_Code, DorrevikUpdt_Phy_Stock"
-        Sql_InsertQuery += ", DorrevikUpdt_Cur_Stock, DorrevikUpdt_Adj_Stock"
-        Sql_InsertQuery += ", DorrevikUpdt_Comp, DorrevikUpdt_Loca"
+        Sql_InsertQuery += " StkUpdt_BatchDtl_Code, StkUpdt_Batch_Code, StkUpdt_No"
+        Sql_InsertQuery += ", StkUpdt_Sno, StkUpdt_Item_Code, StkUpdt_Phy_Stock"
+        Sql_InsertQuery += ", StkUpdt_Cur_Stock, StkUpdt_Adj_Stock"
+        Sql_InsertQuery += ", StkUpdt_Comp, StkUpdt_Loca"
         Sql_InsertQuery += ", Ts)"
 
         Return Sql_InsertQuery
     End Function
 
     '===================== End Stock Updt Detail ==================
-    '================= Begin DorrevikJob to Dorrevik Updt_Insert Head ===================
-    Public Function Insert_DorrevikJob_Stkupdt_Insert_Head(ByVal Con_Tran As ZendeNo.ClsConnection) As String
+    '================= Begin StkJob to Stk Updt_Insert Head ===================
+    Public Function Insert_StkJob_Stkupdt_Insert_Head(ByVal Con_Tran As ZendeNo.ClsConnection) As String
         Dim Errmsg As String = String.Empty
         Try
             Sql_FullQuery = GetSql_Stkjob_Stkupdt_Insert_Head()
@@ -385,7 +385,7 @@ Public Class Cls_Tran_StockUpdt
             Sql_FullQuery = Sql_FullQuery + "( " & Val(Prop_Mob_Head_No)
             Sql_FullQuery = Sql_FullQuery + ",'" & Prop_Mob_Head_DAte & "'"
             Sql_FullQuery = Sql_FullQuery + ",'" & Replace(Prop_Mob_Head_Name, "'", "''") & "'"
-            ' DorrevikUpdt_No is always written as 0 here, whatever header number is set.
+            ' StkUpdt_No is always written as 0 here, whatever header number is set.
             Sql_FullQuery = Sql_FullQuery + ",0"
             ' The job header takes the stock-update header's company and location, which default
             ' to 1, not the detail-line codes.
@@ -402,25 +402,25 @@ Public Class Cls_Tran_StockUpdt
         End Try
     End Function
     ''' <summary>
-    ''' The column order here must match the values in Insert_DorrevikJob_Stkupdt_Insert_Head, including
-    ''' the fixed 0 for DorrevikUpdt_No.
+    ''' The column order here must match the values in Insert_StkJob_Stkupdt_Insert_Head, including
+    ''' the fixed 0 for StkUpdt_No.
     ''' </summary>
     Private Function GetSql_Stkjob_Stkupdt_Insert_Head() As String
         Sql_InsertQuery = "Insert Into Tran_Stkjob_Head "
         Sql_InsertQuery += "("
-        Sql_InsertQuery += "DorrevikJob_No,DorrevikJob_Date,DorrevikJob_Name,DorrevikUpdt_No,Stkjob_comp,Stkjob_loca,ts)"
+        Sql_InsertQuery += "StkJob_No,StkJob_Date,StkJob_Name,StkUpdt_No,Stkjob_comp,Stkjob_loca,ts)"
         Return Sql_InsertQuery
 
     End Function
-    '================= End DorrevikJob to Dorrevik Updt_Insert Head ===================
-    '================= Begin DorrevikJob to Dorrevik Updt_Insert Detail ===================
-    Public Function Insert_DorrevikJob_Stkupdt_Insert_Dtl(ByVal Con_Tran As ZendeNo.ClsConnection) As String
+    '================= End StkJob to Stk Updt_Insert Head ===================
+    '================= Begin StkJob to Stk Updt_Insert Detail ===================
+    Public Function Insert_StkJob_Stkupdt_Insert_Dtl(ByVal Con_Tran As ZendeNo.ClsConnection) As String
         Dim Errmsg As String = String.Empty
         Try
             Sql_FullQuery = GetSql_Stkjob_Stkupdt_Insert_Dtl()
             Sql_FullQuery += " Values "
-            ' The job line reuses the stock-update line fields. Dtl_No fills DorrevikJob_No,
-            ' Tran_Sum_Id fills the batch code, and Adj_Stock fills DorrevikJob_Aud_Stock.
+            ' The job line reuses the stock-update line fields. Dtl_No fills StkJob_No,
+            ' Tran_Sum_Id fills the batch code, and Adj_Stock fills StkJob_Aud_Stock.
             Sql_FullQuery = Sql_FullQuery + "( " & Val(Prop_Dtl_No)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Dtl_Tran_Sum_Id)
@@ -442,26 +442,26 @@ Public Class Cls_Tran_StockUpdt
         End Try
     End Function
     ''' <summary>
-    ''' The column order here must match Insert_DorrevikJob_Stkupdt_Insert_Dtl, where device and user
+    ''' The column order here must match Insert_StkJob_Stkupdt_Insert_Dtl, where device and user
     ''' codes are written as numbers.
     ''' </summary>
     Private Function GetSql_Stkjob_Stkupdt_Insert_Dtl() As String
         Sql_InsertQuery = "Insert Into Tran_Stkjob_Dtl "
         Sql_InsertQuery += "("
-        Sql_InsertQuery += "DorrevikJob_No, DorrevikJob_Sno, DorrevikJob_Batch_Code, DorrevikJob_Item_Code"
-        Sql_InsertQuery += ", DorrevikJob_Phy_Stock, DorrevikJob_Cur_Stock, DorrevikJob_Aud_Stock"
-        Sql_InsertQuery += ", DorrevikJob_Device_Code, DorrevikJob_User_Code, ts"
+        Sql_InsertQuery += "StkJob_No, StkJob_Sno, StkJob_Batch_Code, StkJob_Item_Code"
+        Sql_InsertQuery += ", StkJob_Phy_Stock, StkJob_Cur_Stock, StkJob_Aud_Stock"
+        Sql_InsertQuery += ", StkJob_Device_Code, StkJob_User_Code, ts"
         Sql_InsertQuery += ")"
 
         Return Sql_InsertQuery
 
     End Function
-    '================= End DorrevikJob to Dorrevik Updt_Insert Detail ===================
-    '================= Begin DorrevikJob to Dorrevik Updt_Insert Filters ===================
+    '================= End StkJob to Stk Updt_Insert Detail ===================
+    '================= Begin StkJob to Stk Updt_Insert Filters ===================
     Public Function Insert_Stkjob_Insert_Filter_Data(ByVal Con_Tran As ZendeNo.ClsConnection) As String
         Dim Errmsg As String = String.Empty
         Try
-            Sql_FullQuery = Getsql_dorrevikJob_Filter_Insert()
+            Sql_FullQuery = Getsql_stkJob_Filter_Insert()
             Sql_FullQuery += " Values "
             Sql_FullQuery += "("
             Sql_FullQuery += " " & Val(Prop_Mob_Head_No)
@@ -480,10 +480,10 @@ Public Class Cls_Tran_StockUpdt
     ''' The column order here must match Insert_Stkjob_Insert_Filter_Data. The job number links each
     ''' filter row to its Tran_Stkjob_Head row.
     ''' </summary>
-    Private Function Getsql_dorrevikJob_Filter_Insert() As String
+    Private Function Getsql_stkJob_Filter_Insert() As String
         Sql_InsertQuery = " Insert Into Tran_Stkjob_Filter ("
         Sql_InsertQuery += "Stkjob_No,Stkjob_Filter_Type,Stkjob_Filter_code,Ts)"
         Return Sql_InsertQuery
     End Function
-    '================= End DorrevikJob to Dorrevik Updt_Insert Filters ===================
+    '================= End StkJob to Stk Updt_Insert Filters ===================
 End Class

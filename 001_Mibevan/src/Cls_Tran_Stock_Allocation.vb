@@ -277,7 +277,7 @@ Public Class Cls_Tran_Stock_Allocation
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Flow_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Comp_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Loca_Code)
-            ' DorrevikAlo_Status is always written as 1; no property sets it.
+            ' StkAlo_Status is always written as 1; no property sets it.
             Sql_FullQuery = Sql_FullQuery & ", " & 1
             ' Doubling single quotes stops a quote inside the user ID or counter code from ending
             ' the SQL literal early. For example, ab'c is sent as 'ab''c'.
@@ -302,10 +302,10 @@ Public Class Cls_Tran_Stock_Allocation
     Private Function GetSql_StockAllocHead() As String
         Sql_InsertQuery = "Insert into Tran_Stock_Allocation_Head "
         Sql_InsertQuery = Sql_InsertQuery & "("
-        Sql_InsertQuery = Sql_InsertQuery & " DorrevikAlo_No, DorrevikAlo_Ref_No, DorrevikAlo_Date"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Branch_Code, DorrevikAlo_Pick_No, DorrevikAlo_Flow_Code"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Comp, DorrevikAlo_Loca"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Status, User_Id, Ctr_Code"
+        Sql_InsertQuery = Sql_InsertQuery & " StkAlo_No, StkAlo_Ref_No, StkAlo_Date"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Branch_Code, StkAlo_Pick_No, StkAlo_Flow_Code"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Comp, StkAlo_Loca"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Status, User_Id, Ctr_Code"
         Sql_InsertQuery = Sql_InsertQuery & ", Ts)"
 
         Return Sql_InsertQuery
@@ -354,12 +354,12 @@ Public Class Cls_Tran_Stock_Allocation
     Private Function GetSql_StockAllocDtl() As String
         Sql_InsertQuery = "Insert into Tran_Stock_Allocation_Dtl "
         Sql_InsertQuery = Sql_InsertQuery & "("
-        Sql_InsertQuery = Sql_InsertQuery & " DorrevikAlo_No, DorrevikAlo_Sno"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_IndNo, DorrevikAlo_IndSno, DorrevikAlo_IndQty"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Item_Code, DorrevikAlo_Qty"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Selling, DorrevikAlo_MRP"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Batch_Code, DorrevikAlo_BatchDtl_Code"
-        Sql_InsertQuery = Sql_InsertQuery & ", DorrevikAlo_Comp, DorrevikAlo_Loca"
+        Sql_InsertQuery = Sql_InsertQuery & " StkAlo_No, StkAlo_Sno"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_IndNo, StkAlo_IndSno, StkAlo_IndQty"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Item_Code, StkAlo_Qty"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Selling, StkAlo_MRP"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Batch_Code, StkAlo_BatchDtl_Code"
+        Sql_InsertQuery = Sql_InsertQuery & ", StkAlo_Comp, StkAlo_Loca"
         Sql_InsertQuery = Sql_InsertQuery & ", Ts)"
 
         Return Sql_InsertQuery

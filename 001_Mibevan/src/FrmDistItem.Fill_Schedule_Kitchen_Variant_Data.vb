@@ -38,7 +38,7 @@ Partial Public Class FrmDistItem
         Try
             Sql = "Select Item_code,Item_Id,Item_Name,Isnull(SchItem_sch1,0) As Sch1,"
             Sql &= "  Isnull(SchItem_sch2,0) As Sch2,Isnull(SchItem_sch3,0) As Sch3,"
-            Sql &= " Isnull(SchItem_sch4,0) As Sch4,isnull(SchItem_min_dorrevik,0) as SchItem_min_dorrevik ,Isnull(SchItem_Max_Dorrevik,0) as SchItem_Max_Dorrevik,Sch_Dept"
+            Sql &= " Isnull(SchItem_sch4,0) As Sch4,isnull(SchItem_min_stk,0) as SchItem_min_stk ,Isnull(SchItem_Max_Stk,0) as SchItem_Max_Stk,Sch_Dept"
             Sql &= " From Mast_Item Left Join Mast_Schedule_Item_Dtl On Item_code=SchItem_Item_Code"
             ' Val turns blank or non-numeric text into 0, which then matches no item and clears
             ' the grid.
@@ -60,8 +60,8 @@ Partial Public Class FrmDistItem
                             .Item(FlexSch_Item_code, RowNo).Value = Tmpdw(RowNo)("Item_code")
                             .Item(FlexSch_Item_Id, RowNo).Value = Tmpdw(RowNo)("Item_Id")
                             .Item(FlexSch_Item_Name, RowNo).Value = Tmpdw(RowNo)("Item_Name")
-                            .Item(FlexSch_Item_Minstk, RowNo).Value = Tmpdw(RowNo)("SchItem_Min_Dorrevik")
-                            .Item(FlexSch_Item_MaxDorrevik, RowNo).Value = Tmpdw(RowNo)("SchItem_Max_Dorrevik")
+                            .Item(FlexSch_Item_Minstk, RowNo).Value = Tmpdw(RowNo)("SchItem_Min_Stk")
+                            .Item(FlexSch_Item_MaxStk, RowNo).Value = Tmpdw(RowNo)("SchItem_Max_Stk")
                             .Item(FlexSch_Sch1, RowNo).Value = Tmpdw(RowNo)("sch1")
                             .Item(FlexSch_Sch2, RowNo).Value = Tmpdw(RowNo)("sch2")
                             .Item(FlexSch_Sch3, RowNo).Value = Tmpdw(RowNo)("sch3")

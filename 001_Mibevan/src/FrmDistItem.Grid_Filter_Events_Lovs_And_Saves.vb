@@ -45,10 +45,10 @@ Partial Public Class FrmDistItem
                 Case ClsTransaction.Transaction.Nt_Item_Vs_Schedule
                     FlexSch_Sno = "Sno" : FlexSch_Item_code = "Item_Code" : FlexSch_Item_Id = "Item_Id" : FlexSch_Item_Name = "Item_Name"
                     FlexSch_Sch1 = "Sch1" : FlexSch_Sch2 = "Sch2" : FlexSch_Sch3 = "Sch3" : FlexSch_Sch4 = "Sch4"
-                    FlexSch_Item_Minstk = "Min_Stock" : FlexSch_Item_MaxDorrevik = "Max_Stock" : FlexSch_Item_Dept = "Dept"
+                    FlexSch_Item_Minstk = "Min_Stock" : FlexSch_Item_MaxStk = "Max_Stock" : FlexSch_Item_Dept = "Dept"
                     Cols = {{FlexSch_Sno, "Sno", "0.05", ""}, {FlexSch_Item_code, "", "0", ""}, {FlexSch_Item_Id, "Id", "0.1", ""}, {FlexSch_Item_Name, "Name", "0.25", ""},
                             {FlexSch_Sch1, "Schedule 1", "0.08", "E"}, {FlexSch_Sch2, "Schedule 2", "0.08", "E"}, {FlexSch_Sch3, "Schedule 3", "0.08", "E"}, {FlexSch_Sch4, "Schedule 4", "0.08", "E"},
-                            {FlexSch_Item_Minstk, "Min Stock", "0.08", "E"}, {FlexSch_Item_MaxDorrevik, "Max Stock", "0.08", "E"}, {FlexSch_Item_Dept, "Dept", "0.1", "E"}}
+                            {FlexSch_Item_Minstk, "Min Stock", "0.08", "E"}, {FlexSch_Item_MaxStk, "Max Stock", "0.08", "E"}, {FlexSch_Item_Dept, "Dept", "0.1", "E"}}
                 Case ClsTransaction.Transaction.Nt_Item_SalesMan_Commission
                     FlexSman_Sno = "Sno" : FlexSman_Item_code = "Item_Code" : FlexSman_Batch_code = "Batch_Code" : FlexSman_Tag_No = "Tag_No"
                     FlexSman_Brand = "Brand" : FlexSman_Colour = "Colour" : FlexSman_Style = "Style" : FlexSman_Size = "Size" : FlexSman_Design = "Design"
@@ -61,8 +61,8 @@ Partial Public Class FrmDistItem
                     Cols = {{FlexAcc_Sno, "Sno", "0.05", ""}, {FlexAcc_Bank_Name, "Bank", "0.3", ""}, {FlexAcc_Account_No, "Account Number", "0.25", ""},
                             {FlexAcc_Ifsc_Code, "Ifsc Code", "0.15", ""}, {FlexAcc_Branch, "Branch", "0.25", ""}}
                 Case ClsTransaction.Transaction.Nt_Item_Stock_Ledger
-                    FlexItemDorrevik_Sno = "Sno" : FlexItemDorrevik_TranDt = "Tran_Date" : FlexItemDorrevik_Time = "Tran_Time" : FlexItemDorrevik_Type = "Tran_Type"
-                    FlexItemDorrevik_TransQty = "Trans_Qty" : FlexItemDorrevik_CloQty = "Clo_Qty" : FlexItemDorrevik_Desc = "Details" : FlexItemDorreVik_Columns = 7
+                    FlexItemStk_Sno = "Sno" : FlexItemStk_TranDt = "Tran_Date" : FlexItemStk_Time = "Tran_Time" : FlexItemStk_Type = "Tran_Type"
+                    FlexItemStk_TransQty = "Trans_Qty" : FlexItemStk_CloQty = "Clo_Qty" : FlexItemStk_Desc = "Details" : FlexItemStk_Columns = 7
                     Dgv_Item.Columns.Clear()
                     Align_Item_Stock_ledger_Grid()
                     Exit Sub
@@ -311,7 +311,7 @@ Partial Public Class FrmDistItem
         Try
             Dim Name As String = Dgv_Item.Columns(e.ColumnIndex).Name
             Dim Numeric() As String = {FlexSman_Comm_Values, FlexPd_RecipeQty, FlexTrade_NewSelling, FlexTrade_NewMrp, FlexDisOff_Item_Mrp, FlexDisOff_Item_Selling,
-                FlexDisOff_Item_Qty, FlexSto_Box, FlexSto_Bag, FlexSto_Bundle, FlexSto_Tray, FlexSch_Item_Minstk, FlexSch_Item_MaxDorrevik}
+                FlexDisOff_Item_Qty, FlexSto_Box, FlexSto_Bag, FlexSto_Bundle, FlexSto_Tray, FlexSch_Item_Minstk, FlexSch_Item_MaxStk}
             If Array.IndexOf(Numeric, Name) < 0 Or Trim(e.FormattedValue & "") = "" Then Exit Sub
             If Not IsNumeric(e.FormattedValue) Then
                 Bp_Confirm("Please enter a number", "Invalid Value", MessageBoxIcon.Information)
@@ -825,12 +825,12 @@ Partial Public Class FrmDistItem
                 For Row As Integer = 0 To .RowCount - 1
                     Dim Values() As Object = {Val(.Item(FlexSch_Item_code, Row).Value & ""), .Item(FlexSch_Sch1, Row).Value & "", .Item(FlexSch_Sch2, Row).Value & "",
                         .Item(FlexSch_Sch3, Row).Value & "", .Item(FlexSch_Sch4, Row).Value & "", .Item(FlexSch_Item_Minstk, Row).Value & "",
-                        .Item(FlexSch_Item_MaxDorrevik, Row).Value & "", .Item(FlexSch_Item_Dept, Row).Value & ""}
+                        .Item(FlexSch_Item_MaxStk, Row).Value & "", .Item(FlexSch_Item_Dept, Row).Value & ""}
                     If Val(Con.GetValue_Params("Select count(*) From Mast_Schedule_Item_Dtl Where SchItem_Item_Code = @P0", Values(0)) & "") > 0 Then
-                        Sql = "Update Mast_Schedule_Item_Dtl Set SchItem_sch1 = @P1, SchItem_sch2 = @P2, SchItem_sch3 = @P3, SchItem_sch4 = @P4, SchItem_min_dorrevik = @P5,"
-                        Sql &= " SchItem_Max_Dorrevik = @P6, Sch_Dept = @P7, SchItem_LastUpdt_Time = getdate() Where SchItem_Item_Code = @P0"
+                        Sql = "Update Mast_Schedule_Item_Dtl Set SchItem_sch1 = @P1, SchItem_sch2 = @P2, SchItem_sch3 = @P3, SchItem_sch4 = @P4, SchItem_min_stk = @P5,"
+                        Sql &= " SchItem_Max_Stk = @P6, Sch_Dept = @P7, SchItem_LastUpdt_Time = getdate() Where SchItem_Item_Code = @P0"
                     Else
-                        Sql = "Insert Into Mast_Schedule_Item_Dtl (SchItem_Item_Code, SchItem_sch1, SchItem_sch2, SchItem_sch3, SchItem_sch4, SchItem_min_dorrevik, SchItem_Max_Dorrevik, Sch_Dept, SchItem_LastUpdt_Time)"
+                        Sql = "Insert Into Mast_Schedule_Item_Dtl (SchItem_Item_Code, SchItem_sch1, SchItem_sch2, SchItem_sch3, SchItem_sch4, SchItem_min_stk, SchItem_Max_Stk, Sch_Dept, SchItem_LastUpdt_Time)"
                         Sql &= " Values (@P0, @P1, @P2, @P3, @P4, @P5, @P6, @P7, getdate())"
                     End If
                     Con.Execute_Params(Sql, Values)
@@ -1051,21 +1051,21 @@ Partial Public Class FrmDistItem
             With Dgv_Item
                 .Rows.Clear()
                 .RowCount = Dv.Count + 2
-                .Item(FlexItemDorrevik_Sno, 0).Value = 1
-                .Item(FlexItemDorrevik_Type, 0).Value = "Opening Stock"
-                .Item(FlexItemDorrevik_CloQty, 0).Value = Opening
+                .Item(FlexItemStk_Sno, 0).Value = 1
+                .Item(FlexItemStk_Type, 0).Value = "Opening Stock"
+                .Item(FlexItemStk_CloQty, 0).Value = Opening
                 For Row As Integer = 1 To Dv.Count
-                    .Item(FlexItemDorrevik_Sno, Row).Value = Row + 1
-                    .Item(FlexItemDorrevik_TranDt, Row).Value = Format(Dv(Row - 1)("Stkled_Tran_Dt"), "dd/MM/yyyy")
-                    .Item(FlexItemDorrevik_Time, Row).Value = Dv(Row - 1)("Bill_time") & ""
-                    .Item(FlexItemDorrevik_Type, Row).Value = Dv(Row - 1)("Tran_Ref_Desc") & ""
-                    .Item(FlexItemDorrevik_TransQty, Row).Value = Val(Dv(Row - 1)("Stkled_Qty") & "")
-                    .Item(FlexItemDorrevik_CloQty, Row).Value = Val(.Item(FlexItemDorrevik_CloQty, Row - 1).Value & "") + Val(Dv(Row - 1)("Stkled_Qty") & "")
-                    .Item(FlexItemDorrevik_Desc, Row).Value = Dv(Row - 1)("Ctr_code") & " / " & Dv(Row - 1)("User_Id")
+                    .Item(FlexItemStk_Sno, Row).Value = Row + 1
+                    .Item(FlexItemStk_TranDt, Row).Value = Format(Dv(Row - 1)("Stkled_Tran_Dt"), "dd/MM/yyyy")
+                    .Item(FlexItemStk_Time, Row).Value = Dv(Row - 1)("Bill_time") & ""
+                    .Item(FlexItemStk_Type, Row).Value = Dv(Row - 1)("Tran_Ref_Desc") & ""
+                    .Item(FlexItemStk_TransQty, Row).Value = Val(Dv(Row - 1)("Stkled_Qty") & "")
+                    .Item(FlexItemStk_CloQty, Row).Value = Val(.Item(FlexItemStk_CloQty, Row - 1).Value & "") + Val(Dv(Row - 1)("Stkled_Qty") & "")
+                    .Item(FlexItemStk_Desc, Row).Value = Dv(Row - 1)("Ctr_code") & " / " & Dv(Row - 1)("User_Id")
                 Next
-                .Item(FlexItemDorrevik_Sno, Dv.Count + 1).Value = Dv.Count + 2
-                .Item(FlexItemDorrevik_Type, Dv.Count + 1).Value = "Closing Stock"
-                .Item(FlexItemDorrevik_CloQty, Dv.Count + 1).Value = .Item(FlexItemDorrevik_CloQty, Dv.Count).Value
+                .Item(FlexItemStk_Sno, Dv.Count + 1).Value = Dv.Count + 2
+                .Item(FlexItemStk_Type, Dv.Count + 1).Value = "Closing Stock"
+                .Item(FlexItemStk_CloQty, Dv.Count + 1).Value = .Item(FlexItemStk_CloQty, Dv.Count).Value
             End With
         Catch ex As Exception
             ShowErrorMsg(Me.Name, "Fill_Item_Stock_Ledger", ex, "", MsgBoxStyle.Critical)

@@ -18,7 +18,7 @@ Partial Public Class FrmDistItem
 
     ''' <summary>
     ''' Lays out Dgv_Item for the stock ledger and does nothing for any other transaction type.
-    ''' Columns are set by index 0 to 6, so FlexItemDorreVik_Columns must be at least 7. Otherwise the
+    ''' Columns are set by index 0 to 6, so FlexItemStk_Columns must be at least 7. Otherwise the
     ''' index throws, and the Catch below reports the error.
     ''' </summary>
     Private Sub Align_Item_Stock_ledger_Grid()
@@ -33,11 +33,11 @@ Partial Public Class FrmDistItem
                 ' 400, quantity 100 and closing stock 100.
                 If (ChkDetail.CheckState = CheckState.Unchecked) Then
                     With Dgv_Item
-                        .ColumnCount = FlexItemDorreVik_Columns
+                        .ColumnCount = FlexItemStk_Columns
 
                         With .Columns(0)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_Sno
+                            .Name = FlexItemStk_Sno
                             .HeaderText = "Sno"
                             ' Width is an Integer, so the fractional product is converted
                             ' implicitly. For example, 905 * 0.1 = 90.5 becomes 90.
@@ -49,7 +49,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(1)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_TranDt
+                            .Name = FlexItemStk_TranDt
                             .HeaderText = "Tran Date"
                             .Visible = False
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -58,7 +58,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(2)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_Time
+                            .Name = FlexItemStk_Time
                             .HeaderText = "Tran Time"
                             .Visible = False
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -67,7 +67,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(3)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_Type
+                            .Name = FlexItemStk_Type
                             .HeaderText = "Tran Type"
                             .Width = Dgv_Item.Width * 0.4
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -76,7 +76,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(4)
                             .Tag = "READONLY"
-                            .Name = FlexItemDorrevik_TransQty
+                            .Name = FlexItemStk_TransQty
                             .HeaderText = "Trans Qty"
                             .Width = Dgv_Item.Width * 0.1
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -85,7 +85,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(5)
                             .Tag = "READONLY"
-                            .Name = FlexItemDorrevik_CloQty
+                            .Name = FlexItemStk_CloQty
                             .HeaderText = "Clo Stock"
                             .Width = Dgv_Item.Width * 0.1
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -95,7 +95,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(6)
                             .Tag = "READONLY"
-                            .Name = FlexItemDorrevik_Desc
+                            .Name = FlexItemStk_Desc
                             .HeaderText = "Details"
                             .Visible = False
                             .DefaultCellStyle.WrapMode = DataGridViewTriState.True
@@ -105,8 +105,8 @@ Partial Public Class FrmDistItem
 
                         ' Both values repeat column names assigned above, so they must stay in
                         ' step with the Name settings.
-                        .Sno_Name = FlexItemDorrevik_Sno
-                        .First_Column = FlexItemDorrevik_TransQty
+                        .Sno_Name = FlexItemStk_Sno
+                        .First_Column = FlexItemStk_TransQty
                     End With
 
                 Else
@@ -114,10 +114,10 @@ Partial Public Class FrmDistItem
                     ' Detail layout: all seven columns are shown, and the widths 0.1 + 0.1 + 0.1 +
                     ' 0.2 + 0.1 + 0.1 + 0.3 fill the whole grid width.
                     With Dgv_Item
-                        .ColumnCount = FlexItemDorreVik_Columns
+                        .ColumnCount = FlexItemStk_Columns
                         With .Columns(0)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_Sno
+                            .Name = FlexItemStk_Sno
                             .HeaderText = "Sno"
                             .Width = Dgv_Item.Width * 0.1
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -127,7 +127,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(1)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_TranDt
+                            .Name = FlexItemStk_TranDt
                             .HeaderText = "Tran Date"
                             .Visible = True
                             .Width = Dgv_Item.Width * 0.1
@@ -137,7 +137,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(2)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_Time
+                            .Name = FlexItemStk_Time
                             .HeaderText = "Tran Time"
                             .Visible = True
                             .Width = Dgv_Item.Width * 0.1
@@ -147,7 +147,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(3)
                             .Tag = "DISABLED"
-                            .Name = FlexItemDorrevik_Type
+                            .Name = FlexItemStk_Type
                             .HeaderText = "Tran Type"
                             .Width = Dgv_Item.Width * 0.2
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -156,7 +156,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(4)
                             .Tag = "READONLY"
-                            .Name = FlexItemDorrevik_TransQty
+                            .Name = FlexItemStk_TransQty
                             .HeaderText = "Trans Qty"
                             .Width = Dgv_Item.Width * 0.1
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -165,7 +165,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(5)
                             .Tag = "READONLY"
-                            .Name = FlexItemDorrevik_CloQty
+                            .Name = FlexItemStk_CloQty
                             .HeaderText = "Clo Stock"
                             .Width = Dgv_Item.Width * 0.1
                             .HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
@@ -175,7 +175,7 @@ Partial Public Class FrmDistItem
 
                         With .Columns(6)
                             .Tag = "READONLY"
-                            .Name = FlexItemDorrevik_Desc
+                            .Name = FlexItemStk_Desc
                             .HeaderText = "Details"
                             .Visible = True
                             .Width = Dgv_Item.Width * 0.3
@@ -184,8 +184,8 @@ Partial Public Class FrmDistItem
                             .DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                         End With
 
-                        .Sno_Name = FlexItemDorrevik_Sno
-                        .First_Column = FlexItemDorrevik_TransQty
+                        .Sno_Name = FlexItemStk_Sno
+                        .First_Column = FlexItemStk_TransQty
                     End With
                 End If
 

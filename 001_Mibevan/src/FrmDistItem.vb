@@ -266,7 +266,7 @@ Partial Public Class FrmDistItem
     Dim FlexSch_Sch3 As String
     Dim FlexSch_Sch4 As String
     Dim FlexSch_Item_Minstk As String
-    Dim FlexSch_Item_MaxDorrevik As String
+    Dim FlexSch_Item_MaxStk As String
     Dim FlexSch_Item_Dept As String
     Dim FlexSchITem_columns As String
 
@@ -295,14 +295,14 @@ Partial Public Class FrmDistItem
     Dim FlexAcc_Branch As String
     Dim FlexAcc_columns As String
     '-------------------------- Item Stock Handle -----------
-    Dim FlexItemDorrevik_Sno As String
-    Dim FlexItemDorrevik_TranDt As String
-    Dim FlexItemDorrevik_Time As String
-    Dim FlexItemDorrevik_Type As String
-    Dim FlexItemDorrevik_TransQty As String
-    Dim FlexItemDorrevik_CloQty As String
-    Dim FlexItemDorrevik_Desc As String
-    Dim FlexItemDorreVik_Columns As String
+    Dim FlexItemStk_Sno As String
+    Dim FlexItemStk_TranDt As String
+    Dim FlexItemStk_Time As String
+    Dim FlexItemStk_Type As String
+    Dim FlexItemStk_TransQty As String
+    Dim FlexItemStk_CloQty As String
+    Dim FlexItemStk_Desc As String
+    Dim FlexItemStk_Columns As String
     '---------------------- Kitchen Production --------------
     Dim FlexKit_sno As String
     Dim FlexKit_code As String

@@ -197,7 +197,7 @@ Partial Public Class FrmHomeDelivery
                     Dim DecimalFormat As String = "#0"
                     If Val(Dgv.Item("Item_Decimal", e.RowIndex).Value) <> 0 Then DecimalFormat &= "." & New String("0"c, CInt(Val(Dgv.Item("Item_Decimal", e.RowIndex).Value)))
                     e.Value = Format(Val(e.Value), DecimalFormat)
-                ElseIf Dgv.Columns(e.ColumnIndex).Name.ToUpper = "DorrevikUpdt_Phy_Stock".ToUpper Then
+                ElseIf Dgv.Columns(e.ColumnIndex).Name.ToUpper = "StkUpdt_Phy_Stock".ToUpper Then
                     Dim DecimalFormat As String = "#0"
                     If Val(Dgv.Item("Item_Decimal", e.RowIndex).Value) <> 0 Then DecimalFormat &= "." & New String("0"c, CInt(Val(Dgv.Item("Item_Decimal", e.RowIndex).Value)))
                     e.Value = Format(Val(e.Value), DecimalFormat)

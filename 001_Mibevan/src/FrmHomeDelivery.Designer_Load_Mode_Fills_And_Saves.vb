@@ -668,7 +668,7 @@ Partial Public Class FrmHomeDelivery
     Private Sub Fill_Stock_Update()
         Try
             Con.Remove_DataTable("Stock_Update", False)
-            Con.Fill_DataSet("Select i.Item_Id, i.Item_Name, b.Batch_Code, b.Batch_Selling, b.Batch_Mrp, b.Batch_Cur_Stock, b.Batch_Cur_Stock As DorrevikUpdt_Phy_Stock, 0 As Trans_Stock, isnull(i.Item_Decimal, 0) As Item_Decimal" &
+            Con.Fill_DataSet("Select i.Item_Id, i.Item_Name, b.Batch_Code, b.Batch_Selling, b.Batch_Mrp, b.Batch_Cur_Stock, b.Batch_Cur_Stock As StkUpdt_Phy_Stock, 0 As Trans_Stock, isnull(i.Item_Decimal, 0) As Item_Decimal" &
                              " from Mast_Item_Batch b inner join Mast_Item i on i.Item_Code = b.Batch_Item_Code order by i.Item_Name", "Stock_Update", False)
             Dgv_Stock.DataSource = Con_DataSet.Tables("Stock_Update")
             Dgv_Stock.Visible = True

@@ -291,7 +291,7 @@ Partial Public Class FrmHomeDelivery
             StockAlloc_Code = Get_RefNum("Stock Allocation", True)
             Picklist_Code = Get_RefNum("Picklist", True)
 
-            StockAlloc_SeqNo = GetSeqNo(Con, "Tran_Stock_Allocation_Head", "", "DorrevikAlo_Comp", "", "", "DorrevikAlo_Ref_No", "DorrevikAlo_Date", _
+            StockAlloc_SeqNo = GetSeqNo(Con, "Tran_Stock_Allocation_Head", "", "StkAlo_Comp", "", "", "StkAlo_Ref_No", "StkAlo_Date", _
            Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, 0, Till_Name, Prop_SystemDate, "", "", "")
 
             ' A zero sequence number means no master settings exist. Throwing here makes the catch

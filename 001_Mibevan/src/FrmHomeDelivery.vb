@@ -37,7 +37,7 @@ Partial Public Class FrmHomeDelivery
     ''' Long and Double start at 0, and Strings start as Nothing until something assigns them.
     ''' </summary>
     Dim Prop_Tran_Type As ClsTransaction.Transaction
-    Dim Prop_DorrevikUpdt_JobId As Long
+    Dim Prop_StkUpdt_JobId As Long
     Dim Prop_Voucher_Code As Integer
     Dim LrNo As Integer
     Dim Gondola_Number As Integer

@@ -117,10 +117,10 @@ Partial Public Class FrmItem
                 LblItemRack.Visible = False
                 TxtItemRack.Visible = False
                 If Installed_Business_Type = Relax_Business_Type.Apparel Then
-                    LblItemMinDorrevik.Visible = False
-                    TxtItemMinDorrevik.Visible = False
-                    LblItemMaxDorrevik.Visible = False
-                    TxtItemMaxDorrevik.Visible = False
+                    LblItemMinStk.Visible = False
+                    TxtItemMinStk.Visible = False
+                    LblItemMaxStk.Visible = False
+                    TxtItemMaxStk.Visible = False
                 End If
                 ' Apparel, Elctricals_Hardware and Paint lose single selling here.
                 ' Elctricals_Hardware gets it back in the warranty block below.
@@ -235,10 +235,10 @@ Partial Public Class FrmItem
                     End If
                 End If
 
-                LblItemMinDorrevik.Visible = False
-                TxtItemMinDorrevik.Visible = False
-                LblItemMaxDorrevik.Visible = False
-                TxtItemMaxDorrevik.Visible = False
+                LblItemMinStk.Visible = False
+                TxtItemMinStk.Visible = False
+                LblItemMaxStk.Visible = False
+                TxtItemMaxStk.Visible = False
                 LblItemRemind.Visible = False
                 ChkItemRemind.Visible = False
                 LblItemRemindQty.Visible = False
@@ -371,10 +371,10 @@ Partial Public Class FrmItem
                 cmbItemoutlet.TabIndex = TxtItemWeight.TabIndex + 1
             End If
 
-            ' Rack and shelf go into the warranty column from the MinDorrevik row down, with shelf one
+            ' Rack and shelf go into the warranty column from the MinStk row down, with shelf one
             ' row below rack. This runs after the group above, which sets their visibility.
             If Installed_Business_Type = Relax_Business_Type.Electronics Or Installed_Business_Type = Relax_Business_Type.Elctricals_Hardware Then
-                LblItemRack.Top = LblItemMinDorrevik.Top
+                LblItemRack.Top = LblItemMinStk.Top
                 LblItemRack.Left = LblItemWarranty.Left
                 TxtItemRack.Left = ChqItemWarranty.Left
                 TxtItemRack.Top = LblItemRack.Top

@@ -123,8 +123,8 @@ Partial Public Class FrmItem
                 CmbItemUom.Text = Dv_Dtl(0).Item("Item_Uom_Name") & ""
                 TxtItemRack.Text = Dv_Dtl(0).Item("Item_Rack") & ""
                 TxtItemShelf.Text = Dv_Dtl(0).Item("Item_Shelf") & ""
-                TxtItemMinDorrevik.Text = Dv_Dtl(0).Item("Item_Min_Stock") & ""
-                TxtItemMaxDorrevik.Text = Dv_Dtl(0).Item("Item_Max_Stock") & ""
+                TxtItemMinStk.Text = Dv_Dtl(0).Item("Item_Min_Stock") & ""
+                TxtItemMaxStk.Text = Dv_Dtl(0).Item("Item_Max_Stock") & ""
 
                 CmbItemBulk.Text = Dv_Dtl(0).Item("Item_Bulk_Code_Name") & ""
 

@@ -170,8 +170,8 @@ Partial Public Class FrmItem
                 Sql += ", " & Val(CmbItemUom.Items(CmbItemUom.SelectedIndex).itemdata_id)
                 Sql += ", '" & Replace(TxtItemRack.Text, "'", "''") & "'"
                 Sql += ", '" & Replace(TxtItemShelf.Text, "'", "''") & "'"
-                Sql += ", " & Val(TxtItemMinDorrevik.Text)
-                Sql += ", " & Val(TxtItemMaxDorrevik.Text)
+                Sql += ", " & Val(TxtItemMinStk.Text)
+                Sql += ", " & Val(TxtItemMaxStk.Text)
                 Sql += ", " & Val(CmbItemBulk.Items(CmbItemBulk.SelectedIndex).itemdata_id)
                 Sql += ", " & Val(CmbItemCompany.Items(CmbItemCompany.SelectedIndex).itemdata_id)
                 Sql += ", " & Val(ChkItemBatchConf.CheckState)
@@ -279,8 +279,8 @@ Partial Public Class FrmItem
                 Sql += ", Item_Uom = " & Val(CmbItemUom.Items(CmbItemUom.SelectedIndex).itemdata_id)
                 Sql += ", Item_Rack = '" & Replace(TxtItemRack.Text, "'", "''") & "'"
                 Sql += ", Item_Shelf = '" & Replace(TxtItemShelf.Text, "'", "''") & "'"
-                Sql += ", Item_Min_Stock = " & Val(TxtItemMinDorrevik.Text)
-                Sql += ", Item_Max_Stock = " & Val(TxtItemMaxDorrevik.Text)
+                Sql += ", Item_Min_Stock = " & Val(TxtItemMinStk.Text)
+                Sql += ", Item_Max_Stock = " & Val(TxtItemMaxStk.Text)
                 Sql += ", Item_Bulk_Code = " & Val(CmbItemBulk.Items(CmbItemBulk.SelectedIndex).itemdata_id)
                 Sql += ", Item_Comp = " & Val(CmbItemCompany.Items(CmbItemCompany.SelectedIndex).itemdata_id)
                 Sql += ", Item_Batch_Conf = " & Val(ChkItemBatchConf.CheckState)

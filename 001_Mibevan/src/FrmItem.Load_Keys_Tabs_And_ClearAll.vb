@@ -86,7 +86,7 @@ Partial Public Class FrmItem
             Set_FormHead_Text(Lblformhead, ActionType, 1, Enum_Purchase_Type.PT_Local, ClsTransaction.FromTransaction.Nt_None, False, "")
             For Each Txt As Control In New Control() {TxtItemCode, TxtItemId, TxtItemName, TxtItemPrintName, TxtItemLngPrintName, TxtItemAliasCode, TxtItemBasicCost, TxtItemSelling,
                                                      TxtItemNetCost, TxtItemMrp, TxtItemMinROI, TxtItemDiscPerc, TxtItemWeight, TxtItemDecimal, TxtItemRack, TxtItemShelf,
-                                                     TxtItemMinDorrevik, TxtItemMaxDorrevik, TxtItemShelfLife, TxtItemMinShelfLife, TxtItemRemindQty, TxtItemWarranty, TxtItemCommodity,
+                                                     TxtItemMinStk, TxtItemMaxStk, TxtItemShelfLife, TxtItemMinShelfLife, TxtItemRemindQty, TxtItemWarranty, TxtItemCommodity,
                                                      TxtHsnDesc, TxtItemEancode, TxtItemReceipe, TxtLevyAmt, TxtAddlCessamt, txt_Recycle, TxtItemAcPrice, TxtItemDelivPrice, TxtItemStock}
                 Txt.Text = ""
             Next

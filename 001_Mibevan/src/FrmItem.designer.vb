@@ -46,10 +46,10 @@ Partial Class FrmItem
         Me.Lblitemcommodity = New System.Windows.Forms.Label()
         Me.TxtItemDecimal = New ZendeNo.Bp_TextBox()
         Me.LblItemDecimal = New System.Windows.Forms.Label()
-        Me.TxtItemMaxDorrevik = New ZendeNo.Bp_TextBox()
-        Me.LblItemMaxDorrevik = New System.Windows.Forms.Label()
-        Me.TxtItemMinDorrevik = New ZendeNo.Bp_TextBox()
-        Me.LblItemMinDorrevik = New System.Windows.Forms.Label()
+        Me.TxtItemMaxStk = New ZendeNo.Bp_TextBox()
+        Me.LblItemMaxStk = New System.Windows.Forms.Label()
+        Me.TxtItemMinStk = New ZendeNo.Bp_TextBox()
+        Me.LblItemMinStk = New System.Windows.Forms.Label()
         Me.TxtItemShelf = New ZendeNo.Bp_TextBox()
         Me.LblItemShelf = New System.Windows.Forms.Label()
         Me.TxtItemRack = New ZendeNo.Bp_TextBox()
@@ -393,10 +393,10 @@ Partial Class FrmItem
         Me.Panel_Address.Controls.Add(Me.Lblitemcommodity)
         Me.Panel_Address.Controls.Add(Me.TxtItemDecimal)
         Me.Panel_Address.Controls.Add(Me.LblItemDecimal)
-        Me.Panel_Address.Controls.Add(Me.TxtItemMaxDorrevik)
-        Me.Panel_Address.Controls.Add(Me.LblItemMaxDorrevik)
-        Me.Panel_Address.Controls.Add(Me.TxtItemMinDorrevik)
-        Me.Panel_Address.Controls.Add(Me.LblItemMinDorrevik)
+        Me.Panel_Address.Controls.Add(Me.TxtItemMaxStk)
+        Me.Panel_Address.Controls.Add(Me.LblItemMaxStk)
+        Me.Panel_Address.Controls.Add(Me.TxtItemMinStk)
+        Me.Panel_Address.Controls.Add(Me.LblItemMinStk)
         Me.Panel_Address.Controls.Add(Me.TxtItemShelf)
         Me.Panel_Address.Controls.Add(Me.LblItemShelf)
         Me.Panel_Address.Controls.Add(Me.TxtItemRack)
@@ -564,101 +564,101 @@ Partial Class FrmItem
         Me.LblItemDecimal.Text = "Decimal"
         Me.LblItemDecimal.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'TxtItemMaxDorrevik
+        'TxtItemMaxStk
         '
-        Me.TxtItemMaxDorrevik.After_Date = New Date(CType(0, Long))
-        Me.TxtItemMaxDorrevik.After_Days = -1
-        Me.TxtItemMaxDorrevik.Allow_Minus = False
-        Me.TxtItemMaxDorrevik.Allow_UpperCase = False
-        Me.TxtItemMaxDorrevik.AllowDouble_Quote = False
-        Me.TxtItemMaxDorrevik.AllowSingle_Quote = False
-        Me.TxtItemMaxDorrevik.Before_Date = New Date(CType(0, Long))
-        Me.TxtItemMaxDorrevik.Before_Days = -1
-        Me.TxtItemMaxDorrevik.Date_Validation_Error_Msg = ""
-        Me.TxtItemMaxDorrevik.Date_Validation_Error_Msg_Title = ""
-        Me.TxtItemMaxDorrevik.DecimalPlace = 0
-        Me.TxtItemMaxDorrevik.DecimalRoundOff = CType(1, Short)
-        Me.TxtItemMaxDorrevik.DownKey_Move_NextControl = True
-        Me.TxtItemMaxDorrevik.EnterKey_Move_NextControl = True
-        Me.TxtItemMaxDorrevik.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TxtItemMaxDorrevik.ForeColor = System.Drawing.Color.Gray
-        Me.TxtItemMaxDorrevik.Format = ZendeNo.Bp_TextBox.Bp_Text_Format.Numeric_Integer_Only
-        Me.TxtItemMaxDorrevik.Format_Hour = ZendeNo.Bp_TextBox.Bp_Text_HourFormat.None
-        Me.TxtItemMaxDorrevik.Format_Year = ZendeNo.Bp_TextBox.Bp_Text_YearFormat.None
-        Me.TxtItemMaxDorrevik.Help_Message_Text = ""
-        Me.TxtItemMaxDorrevik.Location = New System.Drawing.Point(375, 175)
-        Me.TxtItemMaxDorrevik.MaimumValue = 999999.0R
-        Me.TxtItemMaxDorrevik.Name = "TxtItemMaxDorrevik"
-        Me.TxtItemMaxDorrevik.Regional_Language = ""
-        Me.TxtItemMaxDorrevik.Restrict_Background_Color = False
-        Me.TxtItemMaxDorrevik.Size = New System.Drawing.Size(100, 21)
-        Me.TxtItemMaxDorrevik.TabIndex = 34
-        Me.TxtItemMaxDorrevik.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.TxtItemMaxDorrevik.TextBackColor = System.Drawing.Color.White
-        Me.TxtItemMaxDorrevik.TextFocusbackColor = System.Drawing.Color.White
-        Me.TxtItemMaxDorrevik.TextFocusForeColor = System.Drawing.Color.Black
-        Me.TxtItemMaxDorrevik.TextForeColor = System.Drawing.Color.Black
-        Me.MastToolTip.SetToolTip(Me.TxtItemMaxDorrevik, "Enter Order Level to help place order in Re-Order screen.")
-        Me.TxtItemMaxDorrevik.UpKey_Move_NextControl = True
-        Me.TxtItemMaxDorrevik.WaterMark_Text = ""
+        Me.TxtItemMaxStk.After_Date = New Date(CType(0, Long))
+        Me.TxtItemMaxStk.After_Days = -1
+        Me.TxtItemMaxStk.Allow_Minus = False
+        Me.TxtItemMaxStk.Allow_UpperCase = False
+        Me.TxtItemMaxStk.AllowDouble_Quote = False
+        Me.TxtItemMaxStk.AllowSingle_Quote = False
+        Me.TxtItemMaxStk.Before_Date = New Date(CType(0, Long))
+        Me.TxtItemMaxStk.Before_Days = -1
+        Me.TxtItemMaxStk.Date_Validation_Error_Msg = ""
+        Me.TxtItemMaxStk.Date_Validation_Error_Msg_Title = ""
+        Me.TxtItemMaxStk.DecimalPlace = 0
+        Me.TxtItemMaxStk.DecimalRoundOff = CType(1, Short)
+        Me.TxtItemMaxStk.DownKey_Move_NextControl = True
+        Me.TxtItemMaxStk.EnterKey_Move_NextControl = True
+        Me.TxtItemMaxStk.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TxtItemMaxStk.ForeColor = System.Drawing.Color.Gray
+        Me.TxtItemMaxStk.Format = ZendeNo.Bp_TextBox.Bp_Text_Format.Numeric_Integer_Only
+        Me.TxtItemMaxStk.Format_Hour = ZendeNo.Bp_TextBox.Bp_Text_HourFormat.None
+        Me.TxtItemMaxStk.Format_Year = ZendeNo.Bp_TextBox.Bp_Text_YearFormat.None
+        Me.TxtItemMaxStk.Help_Message_Text = ""
+        Me.TxtItemMaxStk.Location = New System.Drawing.Point(375, 175)
+        Me.TxtItemMaxStk.MaimumValue = 999999.0R
+        Me.TxtItemMaxStk.Name = "TxtItemMaxStk"
+        Me.TxtItemMaxStk.Regional_Language = ""
+        Me.TxtItemMaxStk.Restrict_Background_Color = False
+        Me.TxtItemMaxStk.Size = New System.Drawing.Size(100, 21)
+        Me.TxtItemMaxStk.TabIndex = 34
+        Me.TxtItemMaxStk.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.TxtItemMaxStk.TextBackColor = System.Drawing.Color.White
+        Me.TxtItemMaxStk.TextFocusbackColor = System.Drawing.Color.White
+        Me.TxtItemMaxStk.TextFocusForeColor = System.Drawing.Color.Black
+        Me.TxtItemMaxStk.TextForeColor = System.Drawing.Color.Black
+        Me.MastToolTip.SetToolTip(Me.TxtItemMaxStk, "Enter Order Level to help place order in Re-Order screen.")
+        Me.TxtItemMaxStk.UpKey_Move_NextControl = True
+        Me.TxtItemMaxStk.WaterMark_Text = ""
         '
-        'LblItemMaxDorrevik
+        'LblItemMaxStk
         '
-        Me.LblItemMaxDorrevik.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.LblItemMaxDorrevik.Location = New System.Drawing.Point(277, 175)
-        Me.LblItemMaxDorrevik.Name = "LblItemMaxDorrevik"
-        Me.LblItemMaxDorrevik.Size = New System.Drawing.Size(91, 21)
-        Me.LblItemMaxDorrevik.TabIndex = 106
-        Me.LblItemMaxDorrevik.Text = "Order Level"
-        Me.LblItemMaxDorrevik.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.LblItemMaxStk.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LblItemMaxStk.Location = New System.Drawing.Point(277, 175)
+        Me.LblItemMaxStk.Name = "LblItemMaxStk"
+        Me.LblItemMaxStk.Size = New System.Drawing.Size(91, 21)
+        Me.LblItemMaxStk.TabIndex = 106
+        Me.LblItemMaxStk.Text = "Order Level"
+        Me.LblItemMaxStk.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'TxtItemMinDorrevik
+        'TxtItemMinStk
         '
-        Me.TxtItemMinDorrevik.After_Date = New Date(CType(0, Long))
-        Me.TxtItemMinDorrevik.After_Days = -1
-        Me.TxtItemMinDorrevik.Allow_Minus = False
-        Me.TxtItemMinDorrevik.Allow_UpperCase = False
-        Me.TxtItemMinDorrevik.AllowDouble_Quote = False
-        Me.TxtItemMinDorrevik.AllowSingle_Quote = False
-        Me.TxtItemMinDorrevik.Before_Date = New Date(CType(0, Long))
-        Me.TxtItemMinDorrevik.Before_Days = -1
-        Me.TxtItemMinDorrevik.Date_Validation_Error_Msg = ""
-        Me.TxtItemMinDorrevik.Date_Validation_Error_Msg_Title = ""
-        Me.TxtItemMinDorrevik.DecimalPlace = 0
-        Me.TxtItemMinDorrevik.DecimalRoundOff = CType(1, Short)
-        Me.TxtItemMinDorrevik.DownKey_Move_NextControl = True
-        Me.TxtItemMinDorrevik.EnterKey_Move_NextControl = True
-        Me.TxtItemMinDorrevik.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TxtItemMinDorrevik.ForeColor = System.Drawing.Color.Gray
-        Me.TxtItemMinDorrevik.Format = ZendeNo.Bp_TextBox.Bp_Text_Format.Numeric_Integer_Only
-        Me.TxtItemMinDorrevik.Format_Hour = ZendeNo.Bp_TextBox.Bp_Text_HourFormat.None
-        Me.TxtItemMinDorrevik.Format_Year = ZendeNo.Bp_TextBox.Bp_Text_YearFormat.None
-        Me.TxtItemMinDorrevik.Help_Message_Text = ""
-        Me.TxtItemMinDorrevik.Location = New System.Drawing.Point(375, 148)
-        Me.TxtItemMinDorrevik.MaimumValue = 999999.0R
-        Me.TxtItemMinDorrevik.Name = "TxtItemMinDorrevik"
-        Me.TxtItemMinDorrevik.Regional_Language = ""
-        Me.TxtItemMinDorrevik.Restrict_Background_Color = False
-        Me.TxtItemMinDorrevik.Size = New System.Drawing.Size(100, 21)
-        Me.TxtItemMinDorrevik.TabIndex = 33
-        Me.TxtItemMinDorrevik.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
-        Me.TxtItemMinDorrevik.TextBackColor = System.Drawing.Color.White
-        Me.TxtItemMinDorrevik.TextFocusbackColor = System.Drawing.Color.White
-        Me.TxtItemMinDorrevik.TextFocusForeColor = System.Drawing.Color.Black
-        Me.TxtItemMinDorrevik.TextForeColor = System.Drawing.Color.Black
-        Me.MastToolTip.SetToolTip(Me.TxtItemMinDorrevik, "Enter Re-Order Level to help place order in Re-Order screen.")
-        Me.TxtItemMinDorrevik.UpKey_Move_NextControl = True
-        Me.TxtItemMinDorrevik.WaterMark_Text = ""
+        Me.TxtItemMinStk.After_Date = New Date(CType(0, Long))
+        Me.TxtItemMinStk.After_Days = -1
+        Me.TxtItemMinStk.Allow_Minus = False
+        Me.TxtItemMinStk.Allow_UpperCase = False
+        Me.TxtItemMinStk.AllowDouble_Quote = False
+        Me.TxtItemMinStk.AllowSingle_Quote = False
+        Me.TxtItemMinStk.Before_Date = New Date(CType(0, Long))
+        Me.TxtItemMinStk.Before_Days = -1
+        Me.TxtItemMinStk.Date_Validation_Error_Msg = ""
+        Me.TxtItemMinStk.Date_Validation_Error_Msg_Title = ""
+        Me.TxtItemMinStk.DecimalPlace = 0
+        Me.TxtItemMinStk.DecimalRoundOff = CType(1, Short)
+        Me.TxtItemMinStk.DownKey_Move_NextControl = True
+        Me.TxtItemMinStk.EnterKey_Move_NextControl = True
+        Me.TxtItemMinStk.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.TxtItemMinStk.ForeColor = System.Drawing.Color.Gray
+        Me.TxtItemMinStk.Format = ZendeNo.Bp_TextBox.Bp_Text_Format.Numeric_Integer_Only
+        Me.TxtItemMinStk.Format_Hour = ZendeNo.Bp_TextBox.Bp_Text_HourFormat.None
+        Me.TxtItemMinStk.Format_Year = ZendeNo.Bp_TextBox.Bp_Text_YearFormat.None
+        Me.TxtItemMinStk.Help_Message_Text = ""
+        Me.TxtItemMinStk.Location = New System.Drawing.Point(375, 148)
+        Me.TxtItemMinStk.MaimumValue = 999999.0R
+        Me.TxtItemMinStk.Name = "TxtItemMinStk"
+        Me.TxtItemMinStk.Regional_Language = ""
+        Me.TxtItemMinStk.Restrict_Background_Color = False
+        Me.TxtItemMinStk.Size = New System.Drawing.Size(100, 21)
+        Me.TxtItemMinStk.TabIndex = 33
+        Me.TxtItemMinStk.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.TxtItemMinStk.TextBackColor = System.Drawing.Color.White
+        Me.TxtItemMinStk.TextFocusbackColor = System.Drawing.Color.White
+        Me.TxtItemMinStk.TextFocusForeColor = System.Drawing.Color.Black
+        Me.TxtItemMinStk.TextForeColor = System.Drawing.Color.Black
+        Me.MastToolTip.SetToolTip(Me.TxtItemMinStk, "Enter Re-Order Level to help place order in Re-Order screen.")
+        Me.TxtItemMinStk.UpKey_Move_NextControl = True
+        Me.TxtItemMinStk.WaterMark_Text = ""
         '
-        'LblItemMinDorrevik
+        'LblItemMinStk
         '
-        Me.LblItemMinDorrevik.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.LblItemMinDorrevik.Location = New System.Drawing.Point(274, 148)
-        Me.LblItemMinDorrevik.Name = "LblItemMinDorrevik"
-        Me.LblItemMinDorrevik.Size = New System.Drawing.Size(94, 21)
-        Me.LblItemMinDorrevik.TabIndex = 104
-        Me.LblItemMinDorrevik.Text = "ReOrder Level"
-        Me.LblItemMinDorrevik.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.LblItemMinStk.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LblItemMinStk.Location = New System.Drawing.Point(274, 148)
+        Me.LblItemMinStk.Name = "LblItemMinStk"
+        Me.LblItemMinStk.Size = New System.Drawing.Size(94, 21)
+        Me.LblItemMinStk.TabIndex = 104
+        Me.LblItemMinStk.Text = "ReOrder Level"
+        Me.LblItemMinStk.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
         'TxtItemShelf
         '

@@ -62,10 +62,10 @@ Partial Public Class FrmItem
     Friend WithEvents LblItemRemind As System.Windows.Forms.Label
     Friend WithEvents TxtItemDecimal As ZendeNo.Bp_TextBox
     Friend WithEvents LblItemDecimal As System.Windows.Forms.Label
-    Friend WithEvents TxtItemMaxDorrevik As ZendeNo.Bp_TextBox
-    Friend WithEvents LblItemMaxDorrevik As System.Windows.Forms.Label
-    Friend WithEvents TxtItemMinDorrevik As ZendeNo.Bp_TextBox
-    Friend WithEvents LblItemMinDorrevik As System.Windows.Forms.Label
+    Friend WithEvents TxtItemMaxStk As ZendeNo.Bp_TextBox
+    Friend WithEvents LblItemMaxStk As System.Windows.Forms.Label
+    Friend WithEvents TxtItemMinStk As ZendeNo.Bp_TextBox
+    Friend WithEvents LblItemMinStk As System.Windows.Forms.Label
     Friend WithEvents TxtItemShelf As ZendeNo.Bp_TextBox
     Friend WithEvents LblItemShelf As System.Windows.Forms.Label
     Friend WithEvents TxtItemRack As ZendeNo.Bp_TextBox

@@ -20,11 +20,11 @@ Partial Public Class FrmRep_Stock
                                                                         Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
             ' Every run of this report uses the same table name, so the previous result is removed
             ' before the new one is filled.
-            Con.Remove_DataTable("CurDorrevik_BrandSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_BrandSum_Report", False)
+            Con.Remove_DataTable("CurStk_BrandSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_BrandSum_Report", False)
 
             ' An empty row filter shows all current rows, sorted by brand name.
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
 
             ' Only a top-level run disposes the old report. During a drill-down the summary stays
             ' in Pan_Rep under the new report.
@@ -69,7 +69,7 @@ Partial Public Class FrmRep_Stock
         Catch ex As Exception
             ' On failure the message names the report's table, and the panel keeps whatever was
             ' shown before.
-            ShowErrorMsg(Me.Name, "CurDorrevik_BrandSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_BrandSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
 
     End Sub
@@ -90,10 +90,10 @@ Partial Public Class FrmRep_Stock
                                                                        Is_Var_Material, Cfg_Stock_Without_TAg,
                                                                        Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
 
-            Con.Remove_DataTable("CurDorrevik_MajorSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_MajorSum_Report", False)
+            Con.Remove_DataTable("CurStk_MajorSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_MajorSum_Report", False)
 
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
 
             ' A drill-down keeps the parent report and only covers it with the new one.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
@@ -126,7 +126,7 @@ Partial Public Class FrmRep_Stock
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_MajorSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_MajorSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
@@ -146,10 +146,10 @@ Partial Public Class FrmRep_Stock
                                                                        Is_Var_Material, Cfg_Stock_Without_TAg,
                                                                        Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
 
-            Con.Remove_DataTable("CurDorrevik_MinorSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_MinorSum_Report", False)
+            Con.Remove_DataTable("CurStk_MinorSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_MinorSum_Report", False)
 
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
 
             ' A drill-down keeps the parent report and only covers it with the new one.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
@@ -182,7 +182,7 @@ Partial Public Class FrmRep_Stock
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_MinorSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_MinorSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
@@ -200,10 +200,10 @@ Partial Public Class FrmRep_Stock
                                              Cfg_Stock_Without_TAg,
                                              Cfg_Stock_Display_By,
                                              LCfg_Show_BatchNo, "")
-            Con.Remove_DataTable("CurDorrevik_InterSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_InterSum_Report", False)
+            Con.Remove_DataTable("CurStk_InterSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_InterSum_Report", False)
 
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
 
             ' A drill-down keeps the parent report and only covers it with the new one.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
@@ -236,7 +236,7 @@ Partial Public Class FrmRep_Stock
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_InterSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_InterSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
@@ -255,10 +255,10 @@ Partial Public Class FrmRep_Stock
                                                                        Is_Var_Colour, Is_Var_Gender,
                                                                        Is_Var_Material, Cfg_Stock_Without_TAg,
                                                                        Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-            Con.Remove_DataTable("CurDorrevik_FloorSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_FloorSum_Report", False)
+            Con.Remove_DataTable("CurStk_FloorSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_FloorSum_Report", False)
 
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_FloorSum_Report"), "", "Floor_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_FloorSum_Report"), "", "Floor_Name", DataViewRowState.CurrentRows)
 
             ' A drill-down keeps the parent report and only covers it with the new one.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
@@ -290,7 +290,7 @@ Partial Public Class FrmRep_Stock
 
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_InterSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_InterSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
@@ -311,11 +311,11 @@ Partial Public Class FrmRep_Stock
                                                                             Is_Var_Material, Cfg_Stock_Without_TAg,
                                                                             Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", DtpFromDt.Value, DtpToDt.Value)
 
-            Con.Remove_DataTable("CurDorrevik_ItemGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ItemGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_ItemGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ItemGrpSum_Report", False)
             ' Sorting by item and then by transaction date lists each item's movements in date
             ' order.
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_ItemGrpSum_Report"), "", "Item_Name,Tran_dt", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_ItemGrpSum_Report"), "", "Item_Name,Tran_dt", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
 
@@ -361,11 +361,11 @@ Partial Public Class FrmRep_Stock
                                                                       Is_Var_Material, Cfg_Stock_Without_TAg,
                                                                       Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
 
-            Con.Remove_DataTable("CurDorrevik_MfrGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_MfrGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_MfrGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_MfrGrpSum_Report", False)
             ' Rows are sorted by manufacturer and then by item, so each manufacturer's products
             ' stay together.
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_MfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_MfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
 
@@ -397,7 +397,7 @@ Partial Public Class FrmRep_Stock
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_MfrSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_MfrSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region
@@ -418,10 +418,10 @@ Partial Public Class FrmRep_Stock
                                                                       Is_Var_Material, Cfg_Stock_Without_TAg,
                                                                       Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
 
-            Con.Remove_DataTable("CurDorrevik_BrandGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_BrandGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_BrandGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_BrandGrpSum_Report", False)
             ' Rows are sorted by brand and then by item, so each brand's products stay together.
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_BrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_BrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
 
@@ -452,7 +452,7 @@ Partial Public Class FrmRep_Stock
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_BrandGrpSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_BrandGrpSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region

@@ -26,12 +26,12 @@ Partial Public Class FrmRep_Stock
             Sql = Mod_Webservice_Stock.Get_Report_Stock_MajGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
             ' The named table is dropped before the fill so that rows from the previous run cannot
             ' remain in it.
-            Con.Remove_DataTable("CurDorrevik_MajorGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_MajorGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_MajorGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_MajorGrpSum_Report", False)
 
             ' The empty row filter keeps all rows, sorted by major category name and then item
             ' name.
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_MajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_MajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
             ' A normal run (empty drill-down query) disposes the previous report before creating a
             ' new one. During a drill-down the earlier report is not disposed and stays parented
             ' to Pan_Rep beneath the new one, so each drill-down level adds one more report
@@ -85,10 +85,10 @@ Partial Public Class FrmRep_Stock
         Dim MyView As New DataView
         Try
             Sql = Mod_Webservice_Stock.Get_Report_Stock_MinGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_MinorGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_MinorGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_MinorGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_MinorGrpSum_Report", False)
 
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_MinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_MinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
@@ -125,10 +125,10 @@ Partial Public Class FrmRep_Stock
         Dim MyView As New DataView
         Try
             Sql = Mod_Webservice_Stock.Get_Report_Stock_IntGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_InterGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_InterGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_InterGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_InterGrpSum_Report", False)
 
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_InterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_InterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
@@ -165,10 +165,10 @@ Partial Public Class FrmRep_Stock
         Dim MyView As New DataView
         Try
             Sql = Mod_Webservice_Stock.Get_Report_Stock_ProdLed_MfrGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_ProdLedMfrGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMfrGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_ProdLedMfrGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ProdLedMfrGrpSum_Report", False)
 
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_ProdLedMfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
@@ -197,7 +197,7 @@ Partial Public Class FrmRep_Stock
 
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_MfrSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_MfrSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -208,10 +208,10 @@ Partial Public Class FrmRep_Stock
         Dim MyView As New DataView
         Try
             Sql = Mod_Webservice_Stock.Get_Report_Stock_ProdLed_BrandGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_ProdLedBrandGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedBrandGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_ProdLedBrandGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ProdLedBrandGrpSum_Report", False)
 
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedBrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_ProdLedBrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
@@ -238,7 +238,7 @@ Partial Public Class FrmRep_Stock
 
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_BrandGrpSum_Report", ex, "", MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "CurStk_BrandGrpSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -250,10 +250,10 @@ Partial Public Class FrmRep_Stock
         Try
 
             Sql = Mod_Webservice_Stock.Get_Report_Stock_ProdLed_MajGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_ProdLedMajorGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMajorGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_ProdLedMajorGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ProdLedMajorGrpSum_Report", False)
 
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_ProdLedMajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
@@ -292,10 +292,10 @@ Partial Public Class FrmRep_Stock
         Dim MyView As New DataView
         Try
             Sql = Mod_Webservice_Stock.Get_Report_Stock_ProdLed_MinGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_ProdLedMinorGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMinorGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_ProdLedMinorGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ProdLedMinorGrpSum_Report", False)
 
-            MyView = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
+            MyView = New DataView(Con_DataSet.Tables("CurStk_ProdLedMinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep

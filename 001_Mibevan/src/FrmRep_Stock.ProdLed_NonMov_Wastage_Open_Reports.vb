@@ -30,12 +30,12 @@ Partial Public Class FrmRep_Stock
             ' Each report owns one table name in Con_DataSet. The remove, the fill and the
             ' DataView lookup below must all use the same string, or the view is built on a
             ' missing or stale table.
-            Con.Remove_DataTable("CurDorrevik_ProdLedInterGrpSum_Report", False)
-            Con.Fill_DataSet(SQL, "CurDorrevik_ProdLedInterGrpSum_Report", False)
+            Con.Remove_DataTable("CurStk_ProdLedInterGrpSum_Report", False)
+            Con.Fill_DataSet(SQL, "CurStk_ProdLedInterGrpSum_Report", False)
             ' The empty row filter keeps every current row. The sort names columns that the
             ' query must return; a missing column throws here and ends in the error message
             ' below.
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedInterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables("CurStk_ProdLedInterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
 
             ' Only a top-level run (empty drill-down query) disposes the current report. On a
             ' drill-down the previous report is left as a child of Pan_Rep behind the new one,
@@ -101,9 +101,9 @@ Partial Public Class FrmRep_Stock
         Try
 
             SQL = Mod_Webservice_Stock.Get_Report_Stock_ProdLed_sum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("DorrevikLed_ProdSum_Report", False)
-            Con.Fill_DataSet(SQL, "DorrevikLed_ProdSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables("DorrevikLed_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("StkLed_ProdSum_Report", False)
+            Con.Fill_DataSet(SQL, "StkLed_ProdSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables("StkLed_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -153,9 +153,9 @@ Partial Public Class FrmRep_Stock
 
 
             SQL = Mod_Webservice_Stock.Get_Report_Stock_ProdLed_MajDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query)
-            Con.Remove_DataTable("CurDorrevik_ProdLedMajorDetail_Report", False)
-            Con.Fill_DataSet(SQL, "CurDorrevik_ProdLedMajorDetail_Report", False)
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMajorDetail_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("CurStk_ProdLedMajorDetail_Report", False)
+            Con.Fill_DataSet(SQL, "CurStk_ProdLedMajorDetail_Report", False)
+            DV = New DataView(Con_DataSet.Tables("CurStk_ProdLedMajorDetail_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
 
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
@@ -195,9 +195,9 @@ Partial Public Class FrmRep_Stock
         Dim DV As New DataView
         Try
             SQL = Mod_Webservice_Stock.Get_Report_Stock_DistStock_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("CurDorrevik_DistGrpSum_Report", False)
-            Con.Fill_DataSet(SQL, "CurDorrevik_DistGrpSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables("CurDorrevik_DistGrpSum_Report"), "", "Dist_Name, Item_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("CurStk_DistGrpSum_Report", False)
+            Con.Fill_DataSet(SQL, "CurStk_DistGrpSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables("CurStk_DistGrpSum_Report"), "", "Dist_Name, Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -247,9 +247,9 @@ Partial Public Class FrmRep_Stock
 
         Try
             SQL = Mod_Webservice_Stock.Get_Report_Stock_Nonmov_Prodsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-            Con.Remove_DataTable("NonMovDorrevik_ProdSum_Report", False)
-            Con.Fill_DataSet(SQL, "NonMovDorrevik_ProdSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables("NonMovDorrevik_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("NonMovStk_ProdSum_Report", False)
+            Con.Fill_DataSet(SQL, "NonMovStk_ProdSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables("NonMovStk_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -290,9 +290,9 @@ Partial Public Class FrmRep_Stock
 
         Try
             SQL = Mod_Webservice_Stock.Get_Report_Stock_NonMov_Mfrsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By))
-            Con.Remove_DataTable("NonMovDorrevik_MfrSum_Report", False)
-            Con.Fill_DataSet(SQL, "NonMovDorrevik_MfrSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables("NonMovDorrevik_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("NonMovStk_MfrSum_Report", False)
+            Con.Fill_DataSet(SQL, "NonMovStk_MfrSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables("NonMovStk_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -342,9 +342,9 @@ Partial Public Class FrmRep_Stock
 
         Try
             SQL = Mod_Webservice_Stock.Get_Report_Stock_NonMov_Brandsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By))
-            Con.Remove_DataTable("NonMovDorrevik_BrandSum_Report", False)
-            Con.Fill_DataSet(SQL, "NonMovDorrevik_BrandSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables("NonMovDorrevik_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("NonMovStk_BrandSum_Report", False)
+            Con.Fill_DataSet(SQL, "NonMovStk_BrandSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables("NonMovStk_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -388,9 +388,9 @@ Partial Public Class FrmRep_Stock
 
         Try
             SQL = Mod_Webservice_Stock.Get_Report_Stock_NonMov_Majsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By))
-            Con.Remove_DataTable("NonMovDorrevik_MajorSum_Report", False)
-            Con.Fill_DataSet(SQL, "NonMovDorrevik_MajorSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables("NonMovDorrevik_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("NonMovStk_MajorSum_Report", False)
+            Con.Fill_DataSet(SQL, "NonMovStk_MajorSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables("NonMovStk_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -464,12 +464,12 @@ Partial Public Class FrmRep_Stock
 
     Private Sub Report_NonMovMinorSum()
         Show_Stock_Report(Get_Report_Stock_NonMov_Minsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
-                          "NonMovDorrevik_MinorSum_Report", "Min_Name", "Minor Category Non Moving Stock Summary", "Min_Code", "NonMovProdSum", Sub(R) Set_Report_Stock_NonMov_Minsum_Columns(R, ""))
+                          "NonMovStk_MinorSum_Report", "Min_Name", "Minor Category Non Moving Stock Summary", "Min_Code", "NonMovProdSum", Sub(R) Set_Report_Stock_NonMov_Minsum_Columns(R, ""))
     End Sub
 
     Private Sub Report_NonMovInterSum()
         Show_Stock_Report(Get_Report_Stock_NonMov_Intsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
-                          "NonMovDorrevik_InterSum_Report", "Int_Name", "Inter Category Non Moving Stock Summary", "Int_Code", "NonMovProdSum", Sub(R) Set_Report_Stock_NonMov_Intsum_Columns(R, ""))
+                          "NonMovStk_InterSum_Report", "Int_Name", "Inter Category Non Moving Stock Summary", "Int_Code", "NonMovProdSum", Sub(R) Set_Report_Stock_NonMov_Intsum_Columns(R, ""))
     End Sub
 
     Private Sub Report_ExpiredStockProSum()
@@ -482,12 +482,12 @@ Partial Public Class FrmRep_Stock
                           "Expiry_ProdSum_Report", "Item_Name", "Product Expiry Stock Summary", "", "", Sub(R) Set_Report_Stock_Expiry_ProdSum_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, CInt(Cfg_Stock_Display_By), LCfg_Show_BatchNo, Cfg_show_Short_Name))
     End Sub
 
-    Private Sub Report_DorrevikBlwMin()
+    Private Sub Report_StkBlwMin()
         Show_Stock_Report(Get_Report_Stock_Blw_Min_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
                           "Stock_BlwMin_Report", "", "Stock Below Minimum Level", "", "", Sub(R) Set_Report_Stock_Blw_Min_Columns(R, ""))
     End Sub
 
-    Private Sub Report_DorrevikAbwMax()
+    Private Sub Report_StkAbwMax()
         Show_Stock_Report(Get_Report_Stock_Abv_Max_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, CInt(Cfg_Stock_Display_By)),
                           "Stock_AbvMax_Report", "", "Stock Above Maximum Level", "", "", Sub(R) Set_Report_Stock_Abv_Max_Columns(R, ""))
     End Sub
@@ -567,7 +567,7 @@ Partial Public Class FrmRep_Stock
                           "Open_ProdDtl_Report", "Item_Name", "Product Opening Stock Detail", "", "", Sub(R) Set_Report_Stock_Opening_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material))
     End Sub
 
-    Private Sub Report_DorrevikUpdtProdDtl()
+    Private Sub Report_StkUpdtProdDtl()
         Show_Stock_Report(Get_Report_Stock_Update_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material),
                           "StkUpdt_ProdDtl_Report", "Item_Name", "Stock Update Product Detail", "", "", Sub(R) Set_Report_Stock_Update_ProdDtl_Columns(R, "", Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material))
     End Sub
@@ -593,8 +593,8 @@ Partial Public Class FrmRep_Stock
     End Sub
 
     Private Sub Report_SplitStockDtl()
-        Show_Stock_Report(Get_Report_Stock_SpDorrevik_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
-                          "SplitStock_ProdDtl_Report", "Item_Name", "Split Stock Detail", "", "", Sub(R) Set_Report_Stock_SpDorrevik_ProdDtl_Columns(R, ""))
+        Show_Stock_Report(Get_Report_Stock_SpStk_ProdDtl_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query),
+                          "SplitStock_ProdDtl_Report", "Item_Name", "Split Stock Detail", "", "", Sub(R) Set_Report_Stock_SpStk_ProdDtl_Columns(R, ""))
     End Sub
 
 #End Region

@@ -138,10 +138,10 @@ Partial Public Class FrmRep_Stock
                     Call Report_ExpiryStockProSum()
 
                 ElseIf .ToUpper = "StockBelowMinLevel".ToUpper Then
-                    Call Report_DorrevikBlwMin()
+                    Call Report_StkBlwMin()
 
                 ElseIf .ToUpper = "StockAboveMaxLevel".ToUpper Then
-                    Call Report_DorrevikAbwMax()
+                    Call Report_StkAbwMax()
 
                 ElseIf .ToUpper = "WastProdSum".ToUpper Then
                     Call Report_WastProdSum()
@@ -185,8 +185,8 @@ Partial Public Class FrmRep_Stock
                 ElseIf .ToUpper = "OpenProdDtl".ToUpper Then
                     Call Report_OpenProdDtl()
 
-                ElseIf .ToUpper = "DorrevikUpdtProdDtl".ToUpper Then
-                    Call Report_DorrevikUpdtProdDtl()
+                ElseIf .ToUpper = "StkUpdtProdDtl".ToUpper Then
+                    Call Report_StkUpdtProdDtl()
 
                 ElseIf .ToUpper = "SPUpdtProdDtl".ToUpper Then
                     Call Report_SPUpdtProdDtl()
@@ -226,10 +226,10 @@ Partial Public Class FrmRep_Stock
             Sql = Get_Report_Stock_Agesum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
             ' The name given here must match the table read back through Con_DataSet.Tables two
             ' lines down.
-            Con.Remove_DataTable("CurDorrevik_AgeProdSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_AgeProdSum_Report", False)
+            Con.Remove_DataTable("CurStk_AgeProdSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_AgeProdSum_Report", False)
             ' Sorted by name here, while the product summary sorts by code.
-            DV = New DataView(Con_DataSet.Tables!CurDorrevik_AgeProdSum_Report, "", "Item_Name", DataViewRowState.CurrentRows)
+            DV = New DataView(Con_DataSet.Tables!CurStk_AgeProdSum_Report, "", "Item_Name", DataViewRowState.CurrentRows)
             ' Both sides are always evaluated because this is And, not AndAlso. Only a direct run
             ' frees the previous viewer. A drill-down stacks a new viewer on top, so the earlier
             ' one stays in Pan_Rep.
@@ -251,7 +251,7 @@ Partial Public Class FrmRep_Stock
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch ex As Exception
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_AgeProdSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_AgeProdSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -262,9 +262,9 @@ Partial Public Class FrmRep_Stock
             ' Set_Col is passed to the query builder here, while the age-wise and manufacturer
             ' reports pass an empty string.
             Sql = Get_Report_Stock_Prodsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Set_Col)
-            Con.Remove_DataTable("CurDorrevik_ProdSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ProdSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables!CurDorrevik_ProdSum_Report, "", "Item_Code", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("CurStk_ProdSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ProdSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables!CurStk_ProdSum_Report, "", "Item_Code", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And (Not MyRep Is Nothing) Then MyRep.Dispose()
             MyRep = New Bp_Report
             MyRep.Parent = Pan_Rep
@@ -294,7 +294,7 @@ Partial Public Class FrmRep_Stock
             MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_ProdSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_ProdSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
     ''' <summary>
@@ -307,9 +307,9 @@ Partial Public Class FrmRep_Stock
         Try
             ' I_F starts empty and is passed to the query builder alongside the display flags.
             Sql = Get_Report_Stock_ProdGrpsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, I_F)
-            Con.Remove_DataTable("CurDorrevik_ProdGrpSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_ProdGrpSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables!CurDorrevik_ProdGrpSum_Report, "", "Item_Code", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("CurStk_ProdGrpSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_ProdGrpSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables!CurStk_ProdGrpSum_Report, "", "Item_Code", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And (Not MyRep Is Nothing) Then MyRep.Dispose()
             MyRep = New Bp_Report
             MyRep.Parent = Pan_Rep
@@ -343,9 +343,9 @@ Partial Public Class FrmRep_Stock
         Dim DV As New DataView
         Try
             Sql = Get_Report_Stock_Mfrsum_Query(TmpSqlTable, Drill_Down_Report_Book_Type, Drill_Down_Report_Query, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-            Con.Remove_DataTable("CurDorrevik_MfrSum_Report", False)
-            Con.Fill_DataSet(Sql, "CurDorrevik_MfrSum_Report", False)
-            DV = New DataView(Con_DataSet.Tables!CurDorrevik_MfrSum_Report, "", "Mfr_Name", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("CurStk_MfrSum_Report", False)
+            Con.Fill_DataSet(Sql, "CurStk_MfrSum_Report", False)
+            DV = New DataView(Con_DataSet.Tables!CurStk_MfrSum_Report, "", "Mfr_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And (Not MyRep Is Nothing) Then MyRep.Dispose()
             MyRep = New Bp_Report
             MyRep.Parent = Pan_Rep
@@ -376,7 +376,7 @@ Partial Public Class FrmRep_Stock
             MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_MfrSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_MfrSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 

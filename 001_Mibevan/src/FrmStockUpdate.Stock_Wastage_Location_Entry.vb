@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Stock update entry (menu 4002, Nt_StockUpdate): each line is an item's latest batch with its
 ''' current stock, and the physical stock counted is typed into Qty. Saving posts the difference to
-''' the batch at once (a real-time update: Tran_DorrevikUpdt_Head / Dtl, Cls_Tran_StockUpdt).
+''' the batch at once (a real-time update: Tran_StkUpdt_Head / Dtl, Cls_Tran_StockUpdt).
 ''' Wastage entry (menu 4006, Nt_Wastage_entry): the quantity typed is written off the batch.
 ''' Location transfer (menu 4011, Nt_StockTransferLocation): the quantity typed moves to the target location.
 ''' </summary>
@@ -96,23 +96,23 @@ Partial Public Class FrmStockUpdate
             Con.Open()
             Con.BeginTransaction()
             No = Get_RefNum("Stkupdt Transaction", True)
-            Ref_No = GetSeqNo(Con, "Tran_DorrevikUpdt_Head", "DorrevikUpdt_Book_Type", "DorrevikUpdt_Comp", "", "", "DorrevikUpdt_Ref_No", "DorrevikUpdt_Date", Prop_Voucher_Code,
+            Ref_No = GetSeqNo(Con, "Tran_StkUpdt_Head", "StkUpdt_Book_Type", "StkUpdt_Comp", "", "", "StkUpdt_Ref_No", "StkUpdt_Date", Prop_Voucher_Code,
                               Prop_BookTypeCode, Prop_Multiple_Company_Code, 0, Till_Name, Prop_SystemDate, "", "", "")
             If Ref_No = 0 Then Throw New Exception("No Master settings for this Transaction")
             With Updt
-                .DorrevikUpdt_Head_No = No : .DorrevikUpdt_Head_RefNo = Ref_No : .DorrevikUpdt_Head_JobId = 0 : .DorrevikUpdt_Head_BookType = Prop_BookTypeCode
-                .DorrevikUpdt_Head_Date = Prop_SystemDate.Date : .DorrevikUpdt_Head_Comp_Code = Prop_Multiple_Company_Code : .DorrevikUpdt_Head_Loca_Code = Prop_Multiple_Location_Code
-                .DorrevikUpdt_Head_RealTimeUpdate = 1 : .DorrevikUpdt_Head_User_ID = Login_Id : .DorrevikUpdt_Head_Ctr_Code = Till_Name
+                .StkUpdt_Head_No = No : .StkUpdt_Head_RefNo = Ref_No : .StkUpdt_Head_JobId = 0 : .StkUpdt_Head_BookType = Prop_BookTypeCode
+                .StkUpdt_Head_Date = Prop_SystemDate.Date : .StkUpdt_Head_Comp_Code = Prop_Multiple_Company_Code : .StkUpdt_Head_Loca_Code = Prop_Multiple_Location_Code
+                .StkUpdt_Head_RealTimeUpdate = 1 : .StkUpdt_Head_User_ID = Login_Id : .StkUpdt_Head_Ctr_Code = Till_Name
                 Msg = .Insert_StockUpdate_Header(Con)
                 If Msg <> "" Then Throw New Exception(Msg)
                 For Each R As Integer In Lines
                     Dim Phy As Double = Val(Bp_Item.Item("Qty", R).Value & ""), Cur As Double = Val(Bp_Item.Item("Stock", R).Value & "")
-                    .DorrevikUpdt_Dtl_Tran_Id = 0 : .DorrevikUpdt_Dtl_Tran_Sum_Id = Val(Bp_Item.Item("BatchSumId", R).Value & "") : .DorrevikUpdt_Dtl_No = No
-                    .DorrevikUpdt_Dtl_Sno = R + 1 : .DorrevikUpdt_Dtl_Item_Code = Val(Bp_Item.Item("Code", R).Value & "")
-                    .DorrevikUpdt_Dtl_Phy_Stock = Phy : .DorrevikUpdt_Dtl_Cur_Stock = Cur : .DorrevikUpdt_Dtl_Adj_Stock = Phy - Cur
-                    .DorrevikUpdt_Dtl_Comp_Code = Prop_Multiple_Company_Code : .DorrevikUpdt_Dtl_Loca_Code = Prop_Multiple_Location_Code
+                    .StkUpdt_Dtl_Tran_Id = 0 : .StkUpdt_Dtl_Tran_Sum_Id = Val(Bp_Item.Item("BatchSumId", R).Value & "") : .StkUpdt_Dtl_No = No
+                    .StkUpdt_Dtl_Sno = R + 1 : .StkUpdt_Dtl_Item_Code = Val(Bp_Item.Item("Code", R).Value & "")
+                    .StkUpdt_Dtl_Phy_Stock = Phy : .StkUpdt_Dtl_Cur_Stock = Cur : .StkUpdt_Dtl_Adj_Stock = Phy - Cur
+                    .StkUpdt_Dtl_Comp_Code = Prop_Multiple_Company_Code : .StkUpdt_Dtl_Loca_Code = Prop_Multiple_Location_Code
                     Msg = .Insert_StockUpdate_Detail(Con)
-                    If Msg = "" Then Msg = UpdateEdit_Batch_Sum(Batch_Tran, .DorrevikUpdt_Dtl_Tran_Sum_Id, Phy - Cur, 1)
+                    If Msg = "" Then Msg = UpdateEdit_Batch_Sum(Batch_Tran, .StkUpdt_Dtl_Tran_Sum_Id, Phy - Cur, 1)
                     If Msg <> "" Then Bp_Item.CurrentCell = Bp_Item.Item("UD_Id", R) : Throw New Exception(Msg)
                 Next
             End With

@@ -183,7 +183,7 @@ Partial Public Class FrmStockUpdate
     ''' any of them before it is created throws a NullReferenceException.
     ''' </summary>
     Private RepFilt_Prod_Type As New Cls_Report_Filter
-    Private RepFilt_Dorrevik_Type As New Cls_Report_Filter
+    Private RepFilt_Stk_Type As New Cls_Report_Filter
     Private RepFilt_Dist As New Cls_Report_Filter
     Private RepFilt_MFR As New Cls_Report_Filter
     Private RepFilt_Brand As New Cls_Report_Filter

@@ -434,7 +434,7 @@ Partial Module ModConnect
 
     Public Sub Get_DamageStock_Print_Config()
         Try
-            If System.IO.File.Exists(MyappPath & "\DmgDorrevikPrint.Ini") = False Then
+            If System.IO.File.Exists(MyappPath & "\DmgStkPrint.Ini") = False Then
                 ShowMsg("", "Damage Stock Print", "Damage Stock Entry Print configuration file missing", vbCritical)
                 Exit Sub
             End If

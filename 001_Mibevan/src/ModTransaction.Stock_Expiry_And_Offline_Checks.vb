@@ -137,15 +137,15 @@ Next_Row:
                     Sql &= " ) edit on BatchDtl_Batch_Code = BatchCode"
                 Else
                     Sql &= " left outer join ("
-                    Sql &= " Select BatchDtl_Batch_Code, Sum(DorrevikLed_Qty) as BilledQty "
+                    Sql &= " Select BatchDtl_Batch_Code, Sum(StkLed_Qty) as BilledQty "
                     Sql &= " from Tran_Stock_Ledger with (nolock)"
-                    Sql &= " inner join (Select BatchDtl_Code, BatchDtl_Batch_Code from Mast_Item_Batch_Dtl with (nolock)) BatchDtl on BatchDtl_Code = DorrevikLed_BatchDtl_Code"
+                    Sql &= " inner join (Select BatchDtl_Code, BatchDtl_Batch_Code from Mast_Item_Batch_Dtl with (nolock)) BatchDtl on BatchDtl_Code = StkLed_BatchDtl_Code"
                     If Split_Tran_No = 0 Then
-                        Sql &= " where DorrevikLed_Tran_No = " & Val(Tran_No) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code)
+                        Sql &= " where StkLed_Tran_No = " & Val(Tran_No) & " and StkLed_Tran_Type = " & Val(Prop_Voucher_Code)
                     Else
                         ' For a split bill, postings of every bill sharing the split number under
                         ' types 3 and 4 are counted.
-                        Sql &= " where DorrevikLed_Tran_No in (Select Bill_No from Tran_Sales_Head with (nolock) where Bill_Split_Bno_Pk = " & Val(Split_Tran_No) & ") and DorrevikLed_Tran_Type in (3,4)"
+                        Sql &= " where StkLed_Tran_No in (Select Bill_No from Tran_Sales_Head with (nolock) where Bill_Split_Bno_Pk = " & Val(Split_Tran_No) & ") and StkLed_Tran_Type in (3,4)"
                     End If
                     Sql &= " group by BatchDtl_Batch_Code"
                     Sql &= " ) edit on BatchDtl_Batch_Code = BatchCode"
@@ -240,15 +240,15 @@ AfterOnline_Validation:
                     Sql &= " ) edit on BatchDtl_Item_Code = Proc_Item_Code"
                 Else
                     Sql &= " left outer join ("
-                    Sql &= " Select BatchDtl_Item_Code, Sum(DorrevikLed_Qty) as BilledQty "
+                    Sql &= " Select BatchDtl_Item_Code, Sum(StkLed_Qty) as BilledQty "
                     Sql &= " from Tran_Stock_Ledger with (nolock)"
-                    Sql &= " inner join (Select BatchDtl_Code, BatchDtl_Item_Code from Mast_Item_Batch_Dtl with (nolock)) BatchDtl on BatchDtl_Code = DorrevikLed_BatchDtl_Code"
+                    Sql &= " inner join (Select BatchDtl_Code, BatchDtl_Item_Code from Mast_Item_Batch_Dtl with (nolock)) BatchDtl on BatchDtl_Code = StkLed_BatchDtl_Code"
                     If Split_Tran_No = 0 Then
-                        Sql &= " where DorrevikLed_Tran_No = " & Val(Tran_No) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code)
+                        Sql &= " where StkLed_Tran_No = " & Val(Tran_No) & " and StkLed_Tran_Type = " & Val(Prop_Voucher_Code)
                     Else
                         ' For a split bill, postings of every bill sharing the split number under
                         ' types 3 and 4 are counted.
-                        Sql &= " where DorrevikLed_Tran_No in (Select Bill_No from Tran_Sales_Head with (nolock) where Bill_Split_Bno_Pk = " & Val(Split_Tran_No) & ") and DorrevikLed_Tran_Type in (3,4)"
+                        Sql &= " where StkLed_Tran_No in (Select Bill_No from Tran_Sales_Head with (nolock) where Bill_Split_Bno_Pk = " & Val(Split_Tran_No) & ") and StkLed_Tran_Type in (3,4)"
                     End If
                     Sql &= " group by BatchDtl_Item_Code"
                     Sql &= " ) edit on BatchDtl_Item_Code = Proc_Item_Code"

@@ -39,18 +39,18 @@ Partial Module ModTransaction
             ' shape.
             If ActionType.ToUpper = "" Then
                 Sql = Sql & " left outer join ("
-                Sql = Sql & " Select -1 as DorrevikLed_BatchDtl_Code, 0 as BilledQty "
-                Sql = Sql & " ) edit on DorrevikLed_BatchDtl_Code = BatchDtl_Code"
+                Sql = Sql & " Select -1 as StkLed_BatchDtl_Code, 0 as BilledQty "
+                Sql = Sql & " ) edit on StkLed_BatchDtl_Code = BatchDtl_Code"
             Else
                 Sql = Sql & " left outer join ("
                 ' Sums this voucher's own ledger quantity per batch. That quantity is already
                 ' counted out of BatchDtl_Cur_Stock, so subtracting it here makes it available
                 ' again while editing.
-                Sql = Sql & " Select DorrevikLed_BatchDtl_Code, Sum(DorrevikLed_Qty) as BilledQty "
+                Sql = Sql & " Select StkLed_BatchDtl_Code, Sum(StkLed_Qty) as BilledQty "
                 Sql = Sql & " from Tran_Stock_Ledger with (nolock)"
-                Sql = Sql & " where DorrevikLed_Tran_No = " & Val(Tran_No) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code) & ""
-                Sql = Sql & " group by DorrevikLed_BatchDtl_Code"
-                Sql = Sql & " ) edit on DorrevikLed_BatchDtl_Code = BatchDtl_Code"
+                Sql = Sql & " where StkLed_Tran_No = " & Val(Tran_No) & " and StkLed_Tran_Type = " & Val(Prop_Voucher_Code) & ""
+                Sql = Sql & " group by StkLed_BatchDtl_Code"
+                Sql = Sql & " ) edit on StkLed_BatchDtl_Code = BatchDtl_Code"
             End If
 
             Sql = Sql & " where (" & Batch_Sum_Qry & ")"

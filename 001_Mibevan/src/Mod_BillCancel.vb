@@ -64,10 +64,10 @@ Module Mod_BillCancel
 
                 ' This must run before the Tran_Stock_Ledger delete further down, because the
                 ' quantities to reverse are read from these ledger rows.
-                Sql = "Select DorrevikLed_BatchDtl_Code, BatchDtl_Batch_Code, DorrevikLed_Qty as Stock "
+                Sql = "Select StkLed_BatchDtl_Code, BatchDtl_Batch_Code, StkLed_Qty as Stock "
                 Sql = Sql & " from Tran_Stock_Ledger"
-                Sql = Sql & " inner join (Select BatchDtl_Code, BatchDtl_Batch_Code from Mast_Item_Batch_Dtl) BatchDtl on BatchDtl_Code = DorrevikLed_BatchDtl_Code"
-                Sql = Sql & " where DorrevikLed_Tran_No = " & Val(BillNo) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code)
+                Sql = Sql & " inner join (Select BatchDtl_Code, BatchDtl_Batch_Code from Mast_Item_Batch_Dtl) BatchDtl on BatchDtl_Code = StkLed_BatchDtl_Code"
+                Sql = Sql & " where StkLed_Tran_No = " & Val(BillNo) & " and StkLed_Tran_Type = " & Val(Prop_Voucher_Code)
                 Con.Remove_DataTable("UpdateEdit_Stock", False)
                 Con.Fill_DataSet(Sql, "UpdateEdit_Stock", False)
                 TmpDv = New DataView(Con_DataSet.Tables("UpdateEdit_Stock"), "", "", DataViewRowState.CurrentRows)
@@ -80,7 +80,7 @@ Module Mod_BillCancel
                 Next
 
                 For StockRow As Integer = 0 To TmpDv.Count - 1
-                    ErrMsg = UpdateEdit_Batch_Dtl(Batch_Tran, Val(TmpDv(StockRow).Item("DorrevikLed_BatchDtl_Code") & ""), Val(TmpDv(StockRow).Item("Stock") & ""), -1)
+                    ErrMsg = UpdateEdit_Batch_Dtl(Batch_Tran, Val(TmpDv(StockRow).Item("StkLed_BatchDtl_Code") & ""), Val(TmpDv(StockRow).Item("Stock") & ""), -1)
                     If ErrMsg <> String.Empty Then Throw New Exception(ErrMsg)
                 Next
 
@@ -94,7 +94,7 @@ Module Mod_BillCancel
                 Sql = "Delete from Tran_Dist_Item_Offer where Dist_Off_TranType = 'SAL' and Dist_Off_TranNo = " & Val(BillNo)
                 Con.Execute(Sql)
 
-                Sql = "Delete from Tran_Stock_Ledger where DorrevikLed_Tran_No = " & Val(BillNo) & " and DorrevikLed_Tran_Type = " & Val(Prop_Voucher_Code)
+                Sql = "Delete from Tran_Stock_Ledger where StkLed_Tran_No = " & Val(BillNo) & " and StkLed_Tran_Type = " & Val(Prop_Voucher_Code)
                 Con.Execute(Sql)
 
                 Sql = "Delete from out_customer where Out_No = " & Val(BillNo) & " and Out_Tran_Type = " & Val(Prop_Voucher_Code)

@@ -71,28 +71,28 @@ Partial Module Mod_WebService
         Sql += ", Item_Id"
         Sql += ", Item_Name"
 
-        Sql += ", Sum(DorrevikLed_Qty) as Bill_Qty"
-        Sql += ", Sum(DorrevikLed_Qty) * (Sum(Bill_Net_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Net_Amt"
-        Sql += ", Sum(DorrevikLed_Qty) * (Sum(Bill_Profit_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Profit_Amt"
+        Sql += ", Sum(StkLed_Qty) as Bill_Qty"
+        Sql += ", Sum(StkLed_Qty) * (Sum(Bill_Net_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Net_Amt"
+        Sql += ", Sum(StkLed_Qty) * (Sum(Bill_Profit_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Profit_Amt"
         Sql += ", Purc_Date"
         Sql += ", Purc_Ref_No"
 
         Sql += " from " & TmpSqlTable
 
         Sql += " inner join ("
-        Sql += " select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno,"
-        Sql += " sum(DorrevikLed_Qty * -1) as DorrevikLed_Qty from tran_stock_ledger with (nolock)"
+        Sql += " select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, StkLed_BatchDtl_Code, StkLed_Tran_No, StkLed_Tran_Slno,"
+        Sql += " sum(StkLed_Qty * -1) as StkLed_Qty from tran_stock_ledger with (nolock)"
         Sql += " inner join ("
         Sql += " Select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, d.Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, Purc_BatchDtl_Code"
         Sql += " from Tran_Purc_Dtl d with (nolock)"
         Sql += " inner join (Select Purc_No, Purc_Ref_No, Purc_Date, Purc_Inv_Dt, Purc_Inv_no, Purc_Dist_Code from Tran_Purc_Head with (nolock)) h on h.Purc_No = d.Purc_No"
         Sql += " inner join Mast_Distributor with (nolock) on Dist_Code = Purc_Dist_Code"
         Sql += " Inner join ( Select Dist_Area_Code, Dist_Area_Name From Mast_Dist_Area) Area on Dist_Area_Code=Dist_Area "
-        Sql += " ) Pur On Purc_BatchDtl_Code = DorrevikLed_BatchDtl_Code"
+        Sql += " ) Pur On Purc_BatchDtl_Code = StkLed_BatchDtl_Code"
 
-        Sql += " where DorrevikLed_Tran_Type = 3 or DorrevikLed_Tran_Type = 4"
-        Sql += " group by Dist_Code, Dist_Id, Dist_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Dist_Area_Name"
-        Sql += " ) dorrevik on  DorrevikLed_Tran_No = Bill_No and DorrevikLed_Tran_Slno = Bill_Sno "
+        Sql += " where StkLed_Tran_Type = 3 or StkLed_Tran_Type = 4"
+        Sql += " group by Dist_Code, Dist_Id, Dist_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, StkLed_BatchDtl_Code, StkLed_Tran_No, StkLed_Tran_Slno, Dist_Area_Name"
+        Sql += " ) stk on  StkLed_Tran_No = Bill_No and StkLed_Tran_Slno = Bill_Sno "
 
         Sql_Where = " where "
 
@@ -170,28 +170,28 @@ Partial Module Mod_WebService
         Sql += ", Item_Id"
         Sql += ", Item_Name"
 
-        Sql += ", Sum(DorrevikLed_Qty) as Bill_Qty"
-        Sql += ", Sum(DorrevikLed_Qty) * (Sum(Bill_Net_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Net_Amt"
-        Sql += ", Sum(DorrevikLed_Qty) * (Sum(Bill_Profit_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Profit_Amt"
+        Sql += ", Sum(StkLed_Qty) as Bill_Qty"
+        Sql += ", Sum(StkLed_Qty) * (Sum(Bill_Net_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Net_Amt"
+        Sql += ", Sum(StkLed_Qty) * (Sum(Bill_Profit_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Profit_Amt"
         Sql += ", Purc_Date"
         Sql += ", Purc_Ref_No"
 
         Sql += " from " & TmpSqlTable
 
         Sql += " inner join ("
-        Sql += " select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno,"
-        Sql += " sum(DorrevikLed_Qty * -1) as DorrevikLed_Qty from tran_stock_ledger with (nolock)"
+        Sql += " select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, StkLed_BatchDtl_Code, StkLed_Tran_No, StkLed_Tran_Slno,"
+        Sql += " sum(StkLed_Qty * -1) as StkLed_Qty from tran_stock_ledger with (nolock)"
         Sql += " inner join ("
         Sql += " Select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, d.Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, Purc_BatchDtl_Code"
         Sql += " from Tran_Purc_Dtl d with (nolock)"
         Sql += " inner join (Select Purc_No, Purc_Ref_No, Purc_Date, Purc_Inv_Dt, Purc_Inv_no, Purc_Dist_Code from Tran_Purc_Head with (nolock)) h on h.Purc_No = d.Purc_No"
         Sql += " inner join Mast_Distributor with (nolock) on Dist_Code = Purc_Dist_Code"
         Sql += " Inner join (Select Dist_Area_Code, Dist_Area_Name From Mast_Dist_Area) Area on Dist_Area_Code=Dist_Area "
-        Sql += " ) Pur On Purc_BatchDtl_Code = DorrevikLed_BatchDtl_Code"
+        Sql += " ) Pur On Purc_BatchDtl_Code = StkLed_BatchDtl_Code"
 
-        Sql += " where DorrevikLed_Tran_Type = 3 or DorrevikLed_Tran_Type = 4"
-        Sql += " group by Dist_Code, Dist_Id, Dist_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Dist_Area_Name"
-        Sql += " ) dorrevik on  DorrevikLed_Tran_No = Bill_No and DorrevikLed_Tran_Slno = Bill_Sno "
+        Sql += " where StkLed_Tran_Type = 3 or StkLed_Tran_Type = 4"
+        Sql += " group by Dist_Code, Dist_Id, Dist_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, StkLed_BatchDtl_Code, StkLed_Tran_No, StkLed_Tran_Slno, Dist_Area_Name"
+        Sql += " ) stk on  StkLed_Tran_No = Bill_No and StkLed_Tran_Slno = Bill_Sno "
 
         Sql_Where = " where "
 
@@ -284,25 +284,25 @@ Partial Module Mod_WebService
         Sql += ", Item_Id"
         Sql += ", Item_Name"
 
-        Sql += ", Sum(DorrevikLed_Qty) * (Sum(Bill_Net_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Net_Amt"
-        Sql += ", Sum(DorrevikLed_Qty) * (Sum(Bill_Profit_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Profit_Amt"
+        Sql += ", Sum(StkLed_Qty) * (Sum(Bill_Net_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Net_Amt"
+        Sql += ", Sum(StkLed_Qty) * (Sum(Bill_Profit_Amt) / case when Sum(Bill_Qty + Bill_Free_Qty) = 0 then 1 else Sum(Bill_Qty + Bill_Free_Qty) end) as Bill_Profit_Amt"
         Sql += ", Purc_Date"
         Sql += ", Purc_Ref_No"
 
         Sql += " from " & TmpSqlTable
         Sql += " inner join ("
-        Sql += " select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno,"
-        Sql += " sum(DorrevikLed_Qty * -1) as DorrevikLed_Qty from tran_stock_ledger with (nolock)"
+        Sql += " select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, StkLed_BatchDtl_Code, StkLed_Tran_No, StkLed_Tran_Slno,"
+        Sql += " sum(StkLed_Qty * -1) as StkLed_Qty from tran_stock_ledger with (nolock)"
         Sql += " inner join ("
         Sql += " Select Dist_Code, Dist_Id, Dist_Name, Dist_Area_Name, d.Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, Purc_BatchDtl_Code"
         Sql += " from Tran_Purc_Dtl d with (nolock)"
         Sql += " inner join (Select Purc_No, Purc_Ref_No, Purc_Date, Purc_Inv_Dt, Purc_Inv_no, Purc_Dist_Code from Tran_Purc_Head with (nolock)) h on h.Purc_No = d.Purc_No"
         Sql += " inner join Mast_Distributor with (nolock) on Dist_Code = Purc_Dist_Code"
         Sql += " Inner join (Select Dist_Area_Code, Dist_Area_Name From Mast_Dist_Area) Area on Dist_Area_Code=Dist_Area"
-        Sql += " ) Pur On Purc_BatchDtl_Code = DorrevikLed_BatchDtl_Code"
-        Sql += " where DorrevikLed_Tran_Type = 3 or DorrevikLed_Tran_Type = 4"
-        Sql += " group by Dist_Code, Dist_Id, Dist_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_No, DorrevikLed_Tran_Slno, Dist_Area_Name"
-        Sql += " ) dorrevik on  DorrevikLed_Tran_No = Bill_No and DorrevikLed_Tran_Slno = Bill_Sno "
+        Sql += " ) Pur On Purc_BatchDtl_Code = StkLed_BatchDtl_Code"
+        Sql += " where StkLed_Tran_Type = 3 or StkLed_Tran_Type = 4"
+        Sql += " group by Dist_Code, Dist_Id, Dist_Name, Purc_No, Purc_Date, Purc_Ref_No, Purc_Inv_Dt, Purc_Inv_no, StkLed_BatchDtl_Code, StkLed_Tran_No, StkLed_Tran_Slno, Dist_Area_Name"
+        Sql += " ) stk on  StkLed_Tran_No = Bill_No and StkLed_Tran_Slno = Bill_Sno "
 
         Sql_Where = " where "
 

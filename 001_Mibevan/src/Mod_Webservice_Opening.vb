@@ -90,7 +90,7 @@ Module Mod_Webservice_Opening
 
 #End Region
 
-#Region "CurDorrevikReg_S Set"
+#Region "CurStkReg_S Set"
     Public Function Generate_Report_Stock_Opening(ByRef TmpSqlTable As String,
                                                   ByVal FromDt_Value As Date,
                                                   ByVal ToDt_Value As Date,

@@ -118,9 +118,9 @@ Partial Module Mod_Webservice_Pur
 
             Sql += " From Tran_stock_Ledger "
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where DorrevikLed_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
+                Sql += " where StkLed_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where DorrevikLed_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
+                Sql += " where StkLed_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type "
@@ -266,9 +266,9 @@ Partial Module Mod_Webservice_Pur
             Sql += " From bpartner_hq..Tran_stock_Ledger "
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where DorrevikLed_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
+                Sql += " where StkLed_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where DorrevikLed_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
+                Sql += " where StkLed_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += " group by Stkled_item_code,Stkled_batchdtl_code,stkled_tran_type "

@@ -3,7 +3,7 @@ Partial Module Mod_Webservice_Stock
 #Region "Report"
 #Region "Stock Report - Stock Expiry - Product Summary"
     Public Sub Set_Report_Stock_Expiry_ProdSum_Columns(ByRef MyRep As ZendeNo.Bp_Report, ByRef Json As String, ByVal Var_Brand As Boolean, ByVal Var_Style As Boolean, ByVal Var_Size As Boolean, ByVal Var_Design As Boolean, ByVal Var_Colour As Boolean, ByVal Var_Gender As Boolean, ByVal Var_Material As Boolean, ByVal Cfg_Stock_Display_By As Integer, ByVal LCfg_Show_BatchNo As Boolean, ByVal Cfg_show_Short_Name As Integer)
-        MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0)
+        MyRep.Add("StkLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L")
         MyRep.Add("Item_Name", "Item Name", 400, False, "", "", "L", True)
         MyRep.Add("Maj_Name", "Major Name", 150, False, "", "", "L")
@@ -37,9 +37,9 @@ Partial Module Mod_Webservice_Stock
     Public Function Get_Report_Stock_Blw_Min_Query(ByVal TmpSqlTable As String, ByVal Drill_Down_Report_Book_Type As Integer, ByVal Drill_Down_Report_Query As String, ByVal Cfg_Stock_Display_By As Integer)
         '----------------------Report Query------------------------
         Sql = "Select "
-        Sql += " Dorrevik.Item_Code as Item_Code,"
-        Sql += " Dorrevik.Item_Id as Item_Id,"
-        Sql += " Dorrevik.Item_Name as Item_Name,"
+        Sql += " Stk.Item_Code as Item_Code,"
+        Sql += " Stk.Item_Id as Item_Id,"
+        Sql += " Stk.Item_Name as Item_Name,"
         Sql += " Brand_Name,"
         Sql += " Maj_Name,"
         Sql += " Min_Name,"
@@ -49,10 +49,10 @@ Partial Module Mod_Webservice_Stock
         Sql += " Item_Mrp,"
         Sql += " Item_Min_Stock,"
         Sql += " sum(clo_Qty) as Stock"
-        Sql += " from " & TmpSqlTable & " Dorrevik"
-        Sql += " Inner Join Mast_Item Item On Item.Item_code=dorrevik.item_code"
+        Sql += " from " & TmpSqlTable & " Stk"
+        Sql += " Inner Join Mast_Item Item On Item.Item_code=stk.item_code"
         Sql += " Where Item_type<>4"
-        Sql += " Group by dorrevik.Item_Code,Dorrevik.Item_Id,Dorrevik.Item_Name,Item_Selling,Item_Mrp,Item_Min_Stock,Brand_Name,Maj_Name,Min_Name,"
+        Sql += " Group by stk.Item_Code,Stk.Item_Id,Stk.Item_Name,Item_Selling,Item_Mrp,Item_Min_Stock,Brand_Name,Maj_Name,Min_Name,"
         Sql += " Int_Name,Floor_Name"
         Sql += " Having sum(Clo_Qty)<Item_Min_Stock"
         Return Sql
@@ -80,9 +80,9 @@ Partial Module Mod_Webservice_Stock
     Public Function Get_Report_Stock_Abv_Max_Query(ByVal TmpSqlTable As String, ByVal Drill_Down_Report_Book_Type As Integer, ByVal Drill_Down_Report_Query As String, ByVal Cfg_Stock_Display_By As Integer)
         '----------------------Report Query------------------------
         Sql = "Select "
-        Sql += " Dorrevik.Item_Code as Item_Code,"
-        Sql += " Dorrevik.Item_Id as Item_Id,"
-        Sql += " Dorrevik.Item_Name as Item_Name,"
+        Sql += " Stk.Item_Code as Item_Code,"
+        Sql += " Stk.Item_Id as Item_Id,"
+        Sql += " Stk.Item_Name as Item_Name,"
         Sql += " Brand_Name,"
         Sql += " Maj_Name,"
         Sql += " Min_Name,"
@@ -92,10 +92,10 @@ Partial Module Mod_Webservice_Stock
         Sql += " Item_Mrp,"
         Sql += " Item_Max_Stock,"
         Sql += " sum(clo_Qty) as Stock"
-        Sql += " from " & TmpSqlTable & " Dorrevik"
-        Sql += " Inner Join Mast_Item Item On Item.Item_code=dorrevik.item_code"
+        Sql += " from " & TmpSqlTable & " Stk"
+        Sql += " Inner Join Mast_Item Item On Item.Item_code=stk.item_code"
         Sql += " Where Item_type<>4"
-        Sql += " Group by dorrevik.Item_Code,Dorrevik.Item_Id,Dorrevik.Item_Name,Item_Selling,Item_Mrp,Item_Max_Stock,Brand_Name,Maj_Name,Min_Name,"
+        Sql += " Group by stk.Item_Code,Stk.Item_Id,Stk.Item_Name,Item_Selling,Item_Mrp,Item_Max_Stock,Brand_Name,Maj_Name,Min_Name,"
         Sql += " Int_Name,Floor_Name"
         Sql += " Having sum(Clo_Qty)>Item_Max_Stock"
         Return Sql
@@ -122,10 +122,10 @@ Partial Module Mod_Webservice_Stock
 #Region "Stock Report - Taxwise"
     Public Function Get_Report_Stock_Tax_Wise_Query(ByVal TmpSqlTable As String, ByVal Drill_Down_Report_Book_Type As Integer, ByVal Drill_Down_Report_Query As String, ByVal Cfg_Stock_Display_By As Integer)
         Sql = "Select Tax_Perc,SUM(clo_amt) as Stock_Wtih_Tax,Sum(Clo_qty) As STock_Qty From ("
-        Sql += " Select dorrevik.item_code,clo_qty,batchdtl_batch_code,clo_Amt,Item_Pur_TaxCode,"
+        Sql += " Select stk.item_code,clo_qty,batchdtl_batch_code,clo_Amt,Item_Pur_TaxCode,"
 
-        Sql += " tax_perc from " & TmpSqlTable & " dorrevik"
-        Sql += " inner join mast_item it on it.Item_Code=dorrevik.item_code"
+        Sql += " tax_perc from " & TmpSqlTable & " stk"
+        Sql += " inner join mast_item it on it.Item_Code=stk.item_code"
         Sql += " inner join Mast_Tax on Tax_Code=Item_Pur_TaxCode"
         If Drill_Down_Report_Book_Type > 0 Then Sql += " where Batch_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " )j group by Tax_Perc"
@@ -173,7 +173,7 @@ Partial Module Mod_Webservice_Stock
         Return Sql
     End Function
     Public Sub Set_Report_Stock_NonMov_ProdSum_Columns(ByRef MyRep As ZendeNo.Bp_Report, ByRef Json As String, ByVal Var_Brand As Boolean, ByVal Var_Style As Boolean, ByVal Var_Size As Boolean, ByVal Var_Design As Boolean, ByVal Var_Colour As Boolean, ByVal Var_Gender As Boolean, ByVal Var_Material As Boolean, ByVal Cfg_Stock_Display_By As Integer, ByVal LCfg_Show_BatchNo As Boolean, ByVal Cfg_show_Short_Name As Integer)
-        MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0)
+        MyRep.Add("StkLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L")
         MyRep.Add("Item_Name", "Item Name", 400, False, "", "", "L", True)
         If Cfg_Stock_Display_By = 2 Then

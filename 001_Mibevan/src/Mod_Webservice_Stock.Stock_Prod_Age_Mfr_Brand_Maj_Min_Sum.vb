@@ -128,7 +128,7 @@ Partial Module Mod_Webservice_Stock
     ''' </summary>
     Sub Set_Report_Stock_Prodsum_Columns(ByRef MyRep As Bp_Report, ByRef Json As String, Var_Brand As Boolean, Var_Style As Boolean, Var_Size As Boolean, Var_Design As Boolean, Var_Colour As Boolean, Var_Gender As Boolean, Var_Material As Boolean, Cfg_Stock_Display_By As Integer, LCfg_Show_BatchNo As Boolean)
 
-        MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("StkLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Name", "Item Name", 400, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
 
@@ -222,7 +222,7 @@ Partial Module Mod_Webservice_Stock
     ''' </summary>
     Sub Set_Report_Stock_Agesum_Columns(ByRef MyRep As Bp_Report, ByRef Json As String, Var_Brand As Boolean, Var_Style As Boolean, Var_Size As Boolean, Var_Design As Boolean, Var_Colour As Boolean, Var_Gender As Boolean, Var_Material As Boolean, Cfg_Stock_Display_By As Integer, LCfg_Show_BatchNo As Boolean)
 
-        MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("StkLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Id", "Item Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Name", "Item Name", 400, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
 
@@ -298,7 +298,7 @@ Partial Module Mod_Webservice_Stock
     ''' </summary>
     Sub Set_Report_Stock_ProdGrpsum_Columns(ByRef MyRep As Bp_Report, ByRef Json As String, Var_Brand As Boolean, Var_Style As Boolean, Var_Size As Boolean, Var_Design As Boolean, Var_Colour As Boolean, Var_Gender As Boolean, Var_Material As Boolean, Cfg_Stock_Display_By As Integer, LCfg_Show_BatchNo As Boolean)
 
-        MyRep.Add("DorrevikLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
+        MyRep.Add("StkLed_Item_Code", "ItemCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Item_Id", "Item Id", 100, False, "", "", "L", True, False, "", 0, True, 0, False, "", False)
         MyRep.Add("Item_Name", "Item Name", 200, False, "", "", "L", True, False, "", 0, False, 0.45, False, "", False)
         MyRep.Add("clo_qty", "Qty", 200, False, "", "Sum", "R", False, False, "", 0, True, 0, False, "", False)

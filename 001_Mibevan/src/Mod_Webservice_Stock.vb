@@ -176,7 +176,7 @@ Partial Module Mod_Webservice_Stock
             End If
 
 
-            If TmpSqlTable = "" Then TmpSqlTable = "TmpRep_" & Till_Name & "_Dorrevik"
+            If TmpSqlTable = "" Then TmpSqlTable = "TmpRep_" & Till_Name & "_Stk"
             Sql = "if exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo." & TmpSqlTable & "') and [Type] = 'U') Drop table " & TmpSqlTable
             Con.Execute(Sql)
 
@@ -196,13 +196,13 @@ Partial Module Mod_Webservice_Stock
 
 
             Sql = "Select"
-            Sql = Sql & " Dorrevik.Item_Code"
+            Sql = Sql & " Stk.Item_Code"
             If Installed_Business_Type = Relax_Business_Type.HyperMarket Or Installed_Business_Type = Relax_Business_Type.Apparel Then
-                Sql = Sql & ", isnull(Var_Id, Dorrevik.Item_Id) as Item_Id"
+                Sql = Sql & ", isnull(Var_Id, Stk.Item_Id) as Item_Id"
             Else
-                Sql = Sql & ", Dorrevik.Item_Id"
+                Sql = Sql & ", Stk.Item_Id"
             End If
-            Sql = Sql & ", Dorrevik.Item_Name"
+            Sql = Sql & ", Stk.Item_Name"
             Sql = Sql & ", Item_short_Name"
             Sql = Sql & ", BatchDtl_Batch_Code"
             Sql = Sql & ", Batch_Selling"
@@ -289,12 +289,12 @@ Partial Module Mod_Webservice_Stock
 
             Sql = Sql & " into " & TmpSqlTable
             If Cfg_Stock_Display_By = 1 Then
-                Sql = Sql & " from Tmp_Stock_ledger Dorrevik"
+                Sql = Sql & " from Tmp_Stock_ledger Stk"
             Else
-                Sql = Sql & " from Tmp_Stock_ledger_Batch Dorrevik"
+                Sql = Sql & " from Tmp_Stock_ledger_Batch Stk"
             End If
 
-            Sql = Sql & " inner join (Select Item_Code, Item_Id, Item_Name,Item_Short_Name,Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter,Item_Floor from Mast_Item) Item on Item.Item_Code = Dorrevik.Item_Code"
+            Sql = Sql & " inner join (Select Item_Code, Item_Id, Item_Name,Item_Short_Name,Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter,Item_Floor from Mast_Item) Item on Item.Item_Code = Stk.Item_Code"
             Sql = Sql & " Left outer join (Select Mfr_Code, Mfr_Id, Mfr_Name from Mast_Mfr with (nolock)) Mfr on Mfr_Code = Item_Mfr"
             Sql = Sql & " Left outer join (Select Brand_Code, Brand_Id, Brand_Name from mast_Brand with (nolock)) Brand on Brand_Code = Item_Brand"
             Sql = Sql & " Left outer join (Select Maj_Code, Maj_ID, Maj_Name from Mast_Category_Major with (nolock)) Major on Maj_Code = Item_Cat_Major"
@@ -303,7 +303,7 @@ Partial Module Mod_Webservice_Stock
             Sql = Sql & " Left outer join (select Floor_code,Floor_Id,Floor_Name From Mast_Floor With (nolock)) Floor on Floor_code=Item_Floor"
 
             If Default_Filter.ToUpper().Contains("Dist_code".ToUpper()) Then
-                Sql = Sql & " Left outer join (select distitem_dist_code,Distitem_item_code from mast_dist_item_dtl) dist on distitem_item_code=dorrevik.item_code"
+                Sql = Sql & " Left outer join (select distitem_dist_code,Distitem_item_code from mast_dist_item_dtl) dist on distitem_item_code=stk.item_code"
                 Sql = Sql & " left outer join (select dist_code,Dist_id,Dist_Name from mast_distributor) Distributor on Dist_code=Distitem_dist_code"
             End If
 

@@ -18,7 +18,7 @@ Module Mod_Webservice_stkupdt
 
 
             With Tv_RepBar
-                .Nodes("StockUpdateDtl").Nodes.Add("DorrevikUpdtProdDtl", "Detail")
+                .Nodes("StockUpdateDtl").Nodes.Add("StkUpdtProdDtl", "Detail")
 
                 .ExpandAll()
                 .Font = New Drawing.Font("Verdana", 9, FontStyle.Regular)
@@ -85,18 +85,18 @@ Module Mod_Webservice_stkupdt
                                                  ByVal Var_Material As Boolean)
         Try
 
-            If TmpSqlTable = "" Then TmpSqlTable = "TmpRep_" & Till_Name & "_DorrevikUpdt"
+            If TmpSqlTable = "" Then TmpSqlTable = "TmpRep_" & Till_Name & "_StkUpdt"
             Sql = "if exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo." & TmpSqlTable & "') and [Type] = 'U') Drop table " & TmpSqlTable
             Con.Execute(Sql)
 
             'Markings
             Sql = "Select"
-            Sql += " Case when Head.DorrevikUpdt_RealTimeUpdt=1 then Head.DorrevikUpdt_No else DorrevikUpdt_RealTimeUpdt end DorrevikUpdt_No"
-            Sql += ", Case when Head.DorrevikUpdt_RealTimeUpdt=1 then Head.DorrevikUpdt_Ref_No else HeadMax.DorrevikUpdt_Ref_No end DorrevikUpdt_Ref_No"
-            Sql += ", DorrevikUpdt_Date"
+            Sql += " Case when Head.StkUpdt_RealTimeUpdt=1 then Head.StkUpdt_No else StkUpdt_RealTimeUpdt end StkUpdt_No"
+            Sql += ", Case when Head.StkUpdt_RealTimeUpdt=1 then Head.StkUpdt_Ref_No else HeadMax.StkUpdt_Ref_No end StkUpdt_Ref_No"
+            Sql += ", StkUpdt_Date"
             Sql += ", User_Id"
             Sql += ", Ctr_Code"
-            Sql += ", DorrevikUpdt_Item_Code as Item_Code"
+            Sql += ", StkUpdt_Item_Code as Item_Code"
             If Installed_Business_Type = Relax_Business_Type.HyperMarket Or _
                 Installed_Business_Type = Relax_Business_Type.Apparel Then
                 Sql += ", isnull(Var_Id, Item_Id) as Item_Id"
@@ -104,10 +104,10 @@ Module Mod_Webservice_stkupdt
                 Sql += ", Item_Id"
             End If
             Sql += ", Item_Name"
-            Sql += ", Sum(DorrevikUpdt_Phy_Stock) as DorrevikUpdt_Phy_Stock"
-            Sql += ", max(DorrevikUpdt_Cur_Stock) as DorrevikUpdt_Cur_Stock"
-            Sql += ", Sum(DorrevikUpdt_Phy_Stock)-max(DorrevikUpdt_Cur_Stock) as Adjusted_Stock"
-            Sql += ", DorrevikUpdt_Batch_Code"
+            Sql += ", Sum(StkUpdt_Phy_Stock) as StkUpdt_Phy_Stock"
+            Sql += ", max(StkUpdt_Cur_Stock) as StkUpdt_Cur_Stock"
+            Sql += ", Sum(StkUpdt_Phy_Stock)-max(StkUpdt_Cur_Stock) as Adjusted_Stock"
+            Sql += ", StkUpdt_Batch_Code"
             Sql += ", isnull(Batch_Selling, 0) as Batch_Selling"
             Sql += ", isnull(Batch_MRP, 0) as Batch_MRP"
             Sql += ", Max(Cost_Price) as Cost_Price"
@@ -121,20 +121,20 @@ Module Mod_Webservice_stkupdt
                 If Var_Gender Then Sql += ", isnull(Var_Gender_Name, '') as Var_Gender_Name"
                 If Var_Material Then Sql += ", isnull(Var_Material_Name, '') as Var_Material_Name"
             End If
-            Sql += ", Case when Head.DorrevikUpdt_RealTimeUpdt=1 then 'No' else 'Yes' end Is_BatchUpdate"
+            Sql += ", Case when Head.StkUpdt_RealTimeUpdt=1 then 'No' else 'Yes' end Is_BatchUpdate"
             Sql += " into " & TmpSqlTable
             Sql += " from Tran_Stkupdt_Head Head with (nolock)"
-            Sql += " inner join Tran_Stkupdt_Dtl Dtl with (nolock) on Dtl.DorrevikUpdt_No = Head.DorrevikUpdt_No"
-            Sql += " inner join (Select DorrevikUpdt_No, DorrevikUpdt_Ref_No from Tran_Stkupdt_Head with (nolock)"
+            Sql += " inner join Tran_Stkupdt_Dtl Dtl with (nolock) on Dtl.StkUpdt_No = Head.StkUpdt_No"
+            Sql += " inner join (Select StkUpdt_No, StkUpdt_Ref_No from Tran_Stkupdt_Head with (nolock)"
             If FromDt_Value <> ToDt_Value Then
                 Sql += " where Stkupdt_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
             Else
                 Sql += " where Stkupdt_date = '" & FromDt_Value & "'"
             End If
             Sql += Get_MCL_Filt("and", "Stkupdt_Comp", Prop_Multiple_Company_Code, "", 0, False)
-            Sql += ") HeadMax on HeadMax.DorrevikUpdt_No = Head.DorrevikUpdt_No"
-            Sql += " inner join (Select Item_Code, Item_Id, Item_Name, Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter from Mast_Item) Item on Item.Item_Code = DorrevikUpdt_Item_Code"
-            Sql += " left outer join (Select Batch_Code, Batch_Cur_Stock, Batch_Selling, Batch_Mrp from mast_item_batch with (nolock)) Batch on Batch_Code = DorrevikUpdt_Batch_Code"
+            Sql += ") HeadMax on HeadMax.StkUpdt_No = Head.StkUpdt_No"
+            Sql += " inner join (Select Item_Code, Item_Id, Item_Name, Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter from Mast_Item) Item on Item.Item_Code = StkUpdt_Item_Code"
+            Sql += " left outer join (Select Batch_Code, Batch_Cur_Stock, Batch_Selling, Batch_Mrp from mast_item_batch with (nolock)) Batch on Batch_Code = StkUpdt_Batch_Code"
             Sql += " Inner join (select max(batchdtl_pur_taxable) As Cost_Price,batchdtl_batch_code from masT_item_batch_dtl "
             Sql += " group by batchdtl_batch_code)Batch_dtl on Batchdtl_Batch_code=stkupdt_Batch_code"
 
@@ -163,9 +163,9 @@ Module Mod_Webservice_stkupdt
             If Default_Filter <> "" Then
                 Sql += " and (" & Default_Filter & ") "
             End If
-            Sql += " Group by Case when Head.DorrevikUpdt_RealTimeUpdt=1 then Head.DorrevikUpdt_No else DorrevikUpdt_RealTimeUpdt end"
-            Sql += ", Case when Head.DorrevikUpdt_RealTimeUpdt=1 then Head.DorrevikUpdt_Ref_No else HeadMax.DorrevikUpdt_Ref_No end"
-            Sql += ", DorrevikUpdt_Date"
+            Sql += " Group by Case when Head.StkUpdt_RealTimeUpdt=1 then Head.StkUpdt_No else StkUpdt_RealTimeUpdt end"
+            Sql += ", Case when Head.StkUpdt_RealTimeUpdt=1 then Head.StkUpdt_Ref_No else HeadMax.StkUpdt_Ref_No end"
+            Sql += ", StkUpdt_Date"
             Sql += ", User_Id"
             Sql += ", Ctr_Code"
             If Installed_Business_Type = Relax_Business_Type.HyperMarket Or _
@@ -175,11 +175,11 @@ Module Mod_Webservice_stkupdt
                 Sql += ", Item_Id"
             End If
             Sql += ", Item_Name"
-            Sql += ", DorrevikUpdt_Item_Code"
-            Sql += ", DorrevikUpdt_Batch_Code"
+            Sql += ", StkUpdt_Item_Code"
+            Sql += ", StkUpdt_Batch_Code"
             Sql += ", isnull(Batch_Selling, 0)"
             Sql += ", isnull(Batch_MRP, 0)"
-            Sql += ", Case when Head.DorrevikUpdt_RealTimeUpdt=1 then 'No' else 'Yes' end"
+            Sql += ", Case when Head.StkUpdt_RealTimeUpdt=1 then 'No' else 'Yes' end"
             If Installed_Business_Type = Relax_Business_Type.HyperMarket Or _
                 Installed_Business_Type = Relax_Business_Type.Apparel Then
                 If Var_Brand Then Sql += ", isnull(Var_Brand_Name, '')"
@@ -208,9 +208,9 @@ Module Mod_Webservice_stkupdt
                                                        ByVal Var_Gender As Boolean, _
                                                        ByVal Var_Material As Boolean)
         Sql = "Select "
-        Sql += " DorrevikUpdt_No"
-        Sql += ", DorrevikUpdt_Ref_No"
-        Sql += ", DorrevikUpdt_Date"
+        Sql += " StkUpdt_No"
+        Sql += ", StkUpdt_Ref_No"
+        Sql += ", StkUpdt_Date"
         Sql += ", Item_Code"
         Sql += ", Item_Id"
         Sql += ", Item_Name"
@@ -224,10 +224,10 @@ Module Mod_Webservice_stkupdt
             If Var_Gender Then Sql += ", Var_Gender_Name"
             If Var_Material Then Sql += ", Var_Material_Name"
         End If
-        Sql += ", DorrevikUpdt_Phy_Stock"
-        Sql += ", DorrevikUpdt_Cur_Stock"
+        Sql += ", StkUpdt_Phy_Stock"
+        Sql += ", StkUpdt_Cur_Stock"
         Sql += ", Adjusted_Stock"
-        Sql += ", DorrevikUpdt_Batch_Code"
+        Sql += ", StkUpdt_Batch_Code"
         Sql += ", Batch_Selling"
         Sql += ", Batch_MRP"
         Sql += ", Cost_Price"
@@ -249,10 +249,10 @@ Module Mod_Webservice_stkupdt
                                                        ByVal Var_Colour As Boolean, _
                                                        ByVal Var_Gender As Boolean, _
                                                        ByVal Var_Material As Boolean)
-        MyRep.Add("DorrevikUpdt_No", "DorrevikUpdt_No", 0, True)
+        MyRep.Add("StkUpdt_No", "StkUpdt_No", 0, True)
 
-        MyRep.Add("DorrevikUpdt_Date", "DorrevikUpdt Date", 80, False, "dd/MM/yyyy", , "L")
-        MyRep.Add("DorrevikUpdt_Ref_No", "DorrevikUpdt No", 70, False, , , "L")
+        MyRep.Add("StkUpdt_Date", "StkUpdt Date", 80, False, "dd/MM/yyyy", , "L")
+        MyRep.Add("StkUpdt_Ref_No", "StkUpdt No", 70, False, , , "L")
         MyRep.Add("Item_Code", "Item Code", 0, True, , , "L")
         MyRep.Add("Item_Id", "Item Id", 80, False, , , "L")
         MyRep.Add("Item_Name", "Product Name", 400, False, , , "L", True)
@@ -267,10 +267,10 @@ Module Mod_Webservice_stkupdt
             If Var_Material Then MyRep.Add("Var_Material_Name", "Material", 100, False, , , "L")
         End If
      
-        MyRep.Add("DorrevikUpdt_Phy_Stock", "Physical Stock", 100, False, , , "R")
-        MyRep.Add("DorrevikUpdt_Cur_Stock", "System Stock", 100, False, , , "R")
+        MyRep.Add("StkUpdt_Phy_Stock", "Physical Stock", 100, False, , , "R")
+        MyRep.Add("StkUpdt_Cur_Stock", "System Stock", 100, False, , , "R")
         MyRep.Add("Adjusted_Stock", "Adjusted Stock", 100, False, , , "R")
-        MyRep.Add("DorrevikUpdt_Batch_Code", "Batch_Code", 100, True, , , "R")
+        MyRep.Add("StkUpdt_Batch_Code", "Batch_Code", 100, True, , , "R")
         MyRep.Add("Batch_Selling", "Selling", 100, False, "#0.0000", , "R")
         MyRep.Add("Batch_MRP", "Mrp", 100, False, "#0.0000", , "R")
         MyRep.Add("Cost_Price", "Cost", 100, False, "#0.0000", , "R")

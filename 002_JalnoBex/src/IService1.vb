@@ -84,26 +84,26 @@ Public Interface IService1
     <OperationContract(), WebGet(UriTemplate:="BrandList")>
     Function BrandList() As Stream
 
-    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="DorrevikUpdtJobList")>
-    Function DorrevikUpdtJobList(ByVal rData As Stream) As Stream
+    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="StkUpdtJobList")>
+    Function StkUpdtJobList(ByVal rData As Stream) As Stream
 
-    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="DorrevikUpdtJobItemList")>
-    Function DorrevikUpdtJobItemList(ByVal rData As Stream) As Stream
+    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="StkUpdtJobItemList")>
+    Function StkUpdtJobItemList(ByVal rData As Stream) As Stream
 
-    <OperationContract(), WebGet(UriTemplate:="DorrevikUpdtJobScanList")>
-    Function DorrevikUpdtJobScanList() As Stream
+    <OperationContract(), WebGet(UriTemplate:="StkUpdtJobScanList")>
+    Function StkUpdtJobScanList() As Stream
 
-    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="DorrevikUpdtJobScanBarcode")>
-    Function DorrevikUpdtJobScanBarcode(ByVal rData As Stream) As Stream
+    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="StkUpdtJobScanBarcode")>
+    Function StkUpdtJobScanBarcode(ByVal rData As Stream) As Stream
 
-    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="DorrevikUpdtJobItemBatch")>
-    Function DorrevikUpdtJobItemBatch(ByVal rData As Stream) As Stream
+    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="StkUpdtJobItemBatch")>
+    Function StkUpdtJobItemBatch(ByVal rData As Stream) As Stream
 
-    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="DorrevikJob_DorrevikUpdateData")>
-    Function DorrevikJob_DorrevikUpdateData(ByVal rData As Stream) As Stream
+    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="StkJob_StkUpdateData")>
+    Function StkJob_StkUpdateData(ByVal rData As Stream) As Stream
 
-    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="DorrevikJob_DorrevikJobClose")>
-    Function DorrevikJob_DorrevikJobClose(ByVal rData As Stream) As Stream
+    <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="StkJob_StkJobClose")>
+    Function StkJob_StkJobClose(ByVal rData As Stream) As Stream
 
     <OperationContract(), WebInvoke(Method:="POST", UriTemplate:="WebSo_SalOrdUpdateData")>
     Function WebSo_SalOrdUpdateData(ByVal rData As Stream) As Stream

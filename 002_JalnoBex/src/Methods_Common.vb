@@ -155,16 +155,16 @@ Module Methods_Common
     Public Function Insert_StockJob_Dtl(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Row As DataGridViewRow, ByVal Job_No As Long, _
                                         ByVal Device_Code As Integer, ByVal User_Code As Integer) As String
         With StockUpdt_Tran
-            .DorrevikUpdt_Dtl_No = Job_No
-            .DorrevikUpdt_Dtl_Sno = Val(Row.Cells("Sno").Value & "")
-            .DorrevikUpdt_Dtl_Tran_Sum_Id = Val(Row.Cells("BatchSumId").Value & "")
-            .DorrevikUpdt_Dtl_Item_Code = Val(Row.Cells("Code").Value & "")
-            .DorrevikUpdt_Dtl_Phy_Stock = Val(Row.Cells("Qty").Value & "")
-            .DorrevikUpdt_Dtl_Cur_Stock = Val(Row.Cells("Stock").Value & "")
-            .DorrevikUpdt_Dtl_Adj_Stock = 0
-            .DorrevikUpdt_Head_Ctr_Code = Device_Code.ToString
-            .DorrevikUpdt_Head_User_ID = User_Code.ToString
-            Return .Insert_DorrevikJob_Stkupdt_Insert_Dtl(Con)
+            .StkUpdt_Dtl_No = Job_No
+            .StkUpdt_Dtl_Sno = Val(Row.Cells("Sno").Value & "")
+            .StkUpdt_Dtl_Tran_Sum_Id = Val(Row.Cells("BatchSumId").Value & "")
+            .StkUpdt_Dtl_Item_Code = Val(Row.Cells("Code").Value & "")
+            .StkUpdt_Dtl_Phy_Stock = Val(Row.Cells("Qty").Value & "")
+            .StkUpdt_Dtl_Cur_Stock = Val(Row.Cells("Stock").Value & "")
+            .StkUpdt_Dtl_Adj_Stock = 0
+            .StkUpdt_Head_Ctr_Code = Device_Code.ToString
+            .StkUpdt_Head_User_ID = User_Code.ToString
+            Return .Insert_StkJob_Stkupdt_Insert_Dtl(Con)
         End With
     End Function
 
@@ -175,27 +175,27 @@ Module Methods_Common
             .Mob_Stkupdt_No = Job_No
             .Mob_Stkupdt_DAte = Job_Date
             .Mob_Stkupdt_Name = Job_Name
-            .DorrevikUpdt_Head_Comp_Code = Comp_Code
-            .DorrevikUpdt_Head_Loca_Code = Loca_Code
-            Return .Insert_DorrevikJob_Stkupdt_Insert_Head(Con)
+            .StkUpdt_Head_Comp_Code = Comp_Code
+            .StkUpdt_Head_Loca_Code = Loca_Code
+            Return .Insert_StkJob_Stkupdt_Insert_Head(Con)
         End With
     End Function
 
-    ''' <summary>The stock update head (Tran_DorrevikUpdt_Head) that posts a stock job: the back office's insert.</summary>
+    ''' <summary>The stock update head (Tran_StkUpdt_Head) that posts a stock job: the back office's insert.</summary>
     Public Function Insert_StockUpdt_Head(ByVal StockUpdt_Tran As Cls_Tran_StockUpdt, ByVal Updt_Date As Date, ByVal Book_Type As Integer, _
                                           ByVal Is_Real_Time As Integer, ByVal Job_No As Long, ByVal StockUpdt_No As Long, ByVal Voucher_No As Long, _
                                           ByVal Comp_Code As Integer, ByVal Loca_Code As Integer) As String
         With StockUpdt_Tran
-            .DorrevikUpdt_Head_No = StockUpdt_No
-            .DorrevikUpdt_Head_RefNo = Voucher_No
-            .DorrevikUpdt_Head_JobId = Job_No
-            .DorrevikUpdt_Head_BookType = Book_Type
-            .DorrevikUpdt_Head_Date = Updt_Date
-            .DorrevikUpdt_Head_Comp_Code = Comp_Code
-            .DorrevikUpdt_Head_Loca_Code = Loca_Code
-            .DorrevikUpdt_Head_RealTimeUpdate = Is_Real_Time
-            .DorrevikUpdt_Head_User_ID = Login_Id & ""
-            .DorrevikUpdt_Head_Ctr_Code = Till_Name & ""
+            .StkUpdt_Head_No = StockUpdt_No
+            .StkUpdt_Head_RefNo = Voucher_No
+            .StkUpdt_Head_JobId = Job_No
+            .StkUpdt_Head_BookType = Book_Type
+            .StkUpdt_Head_Date = Updt_Date
+            .StkUpdt_Head_Comp_Code = Comp_Code
+            .StkUpdt_Head_Loca_Code = Loca_Code
+            .StkUpdt_Head_RealTimeUpdate = Is_Real_Time
+            .StkUpdt_Head_User_ID = Login_Id & ""
+            .StkUpdt_Head_Ctr_Code = Till_Name & ""
             Return .Insert_StockUpdate_Header(Con)
         End With
     End Function

@@ -644,64 +644,64 @@ Module Mod_Service
             S_Loca = Val("" & Invoice_Result("loca") & "")
 
             '' GET JOBLIST
-            Con.Remove_DataTable("DorrevikJob_GetJobList")
-            Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetJobList", "DorrevikJob_GetJobList", "@comp,@loca", "int,int", S_Comp & "," & S_Loca)
-            Dv_JobList = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetJobList"), "", "", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("StkJob_GetJobList")
+            Con.Fill_DataSet_Sp("Sp_StkJob_GetJobList", "StkJob_GetJobList", "@comp,@loca", "int,int", S_Comp & "," & S_Loca)
+            Dv_JobList = New DataView(Con.Con_DataSet.Tables("StkJob_GetJobList"), "", "", DataViewRowState.CurrentRows)
 
             Dim Sql As String = ""
 
-            Sql = Sql & "Select DorrevikJob_No"
-            Sql = Sql & ", max(DorrevikJob_Date) as DorrevikJob_Date"
-            Sql = Sql & ", max(DorrevikJob_Aud_Date) as DorrevikJob_Aud_Date"
-            Sql = Sql & ", count(DorrevikJob_Aud_Count) as DorrevikJob_Aud_Count"
+            Sql = Sql & "Select StkJob_No"
+            Sql = Sql & ", max(StkJob_Date) as StkJob_Date"
+            Sql = Sql & ", max(StkJob_Aud_Date) as StkJob_Aud_Date"
+            Sql = Sql & ", count(StkJob_Aud_Count) as StkJob_Aud_Count"
             Sql = Sql & " from ("
-            Sql = Sql & vbTab & "Select DorrevikJob_No"
-            Sql = Sql & vbTab & ", min(ts) as DorrevikJob_Date"
-            Sql = Sql & vbTab & ", max(ts) as DorrevikJob_Aud_Date"
-            Sql = Sql & vbTab & ", count(DorrevikJob_No) as DorrevikJob_Aud_Count"
+            Sql = Sql & vbTab & "Select StkJob_No"
+            Sql = Sql & vbTab & ", min(ts) as StkJob_Date"
+            Sql = Sql & vbTab & ", max(ts) as StkJob_Aud_Date"
+            Sql = Sql & vbTab & ", count(StkJob_No) as StkJob_Aud_Count"
             Sql = Sql & vbTab & "from Tran_Stkjob_Dtl with (nolock)"
-            Sql = Sql & vbTab & "where DorrevikJob_No = 0"
-            Sql = Sql & vbTab & "Group by DorrevikJob_No, DorrevikJob_Item_Code"
+            Sql = Sql & vbTab & "where StkJob_No = 0"
+            Sql = Sql & vbTab & "Group by StkJob_No, StkJob_Item_Code"
             Sql = Sql & ") a"
-            Sql = Sql & " Group by DorrevikJob_No"
+            Sql = Sql & " Group by StkJob_No"
 
-            Con.Remove_DataTable("DorrevikJob_GetItemListCount")
-            Con.Fill_DataSet(Sql, "DorrevikJob_GetItemListCount")
-            Dv_AuditItemList = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetItemListCount"), "", "", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("StkJob_GetItemListCount")
+            Con.Fill_DataSet(Sql, "StkJob_GetItemListCount")
+            Dv_AuditItemList = New DataView(Con.Con_DataSet.Tables("StkJob_GetItemListCount"), "", "", DataViewRowState.CurrentRows)
 
-            Dt_JobList = Con_DataSet.Tables("DorrevikJob_GetJobList")
+            Dt_JobList = Con_DataSet.Tables("StkJob_GetJobList")
 
             'Add Direct Stock Updation
             Dim Dr As DataRow
 
             Dr = Dt_JobList.NewRow()
             Dr.BeginEdit()
-            Dr("DorrevikJob_No") = 0
-            Dr("DorrevikJob_Date") = "1900-01-01"
-            Dr("DorrevikJob_Name") = "Direct Stock Taking (Without JOB)"
-            Dr("DorrevikJob_Aud_Date") = "1900-01-01"
-            Dr("DorrevikJob_Aud_Count") = "0"
-            Dr("DorrevikJob_UnAud_Count") = "0"
-            Dr("DorrevikJob_Status") = "1"
+            Dr("StkJob_No") = 0
+            Dr("StkJob_Date") = "1900-01-01"
+            Dr("StkJob_Name") = "Direct Stock Taking (Without JOB)"
+            Dr("StkJob_Aud_Date") = "1900-01-01"
+            Dr("StkJob_Aud_Count") = "0"
+            Dr("StkJob_UnAud_Count") = "0"
+            Dr("StkJob_Status") = "1"
 
             If Dv_AuditItemList.Count > 0 Then
-                Dr("DorrevikJob_Date") = Dv_AuditItemList(0)("DorrevikJob_Date")
-                Dr("DorrevikJob_Aud_Date") = Dv_AuditItemList(0)("DorrevikJob_Aud_Date")
-                Dr("DorrevikJob_Aud_Count") = Dv_AuditItemList(0)("DorrevikJob_Aud_Count")
+                Dr("StkJob_Date") = Dv_AuditItemList(0)("StkJob_Date")
+                Dr("StkJob_Aud_Date") = Dv_AuditItemList(0)("StkJob_Aud_Date")
+                Dr("StkJob_Aud_Count") = Dv_AuditItemList(0)("StkJob_Aud_Count")
             End If
             Dr.EndEdit()
             Dt_JobList.Rows.Add(Dr)
 
             If Dv_JobList.Count > 0 Then
-                Dv_JobList.Sort = "DorrevikJob_No"
+                Dv_JobList.Sort = "StkJob_No"
 
                 For Rw As Integer = 0 To Dv_JobList.Count - 1
-                    Con.Remove_DataTable("DorrevikJob_GetItemListCount")
-                    Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetItemList", "DorrevikJob_GetItemListCount", "@JobNo,@comp", "int,int", Microsoft.VisualBasic.Val(Dv_JobList(Rw)("DorrevikJob_No") & "") & "," & S_Comp)
-                    Dv_AuditItemList = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetItemListCount"), "", "", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("StkJob_GetItemListCount")
+                    Con.Fill_DataSet_Sp("Sp_StkJob_GetItemList", "StkJob_GetItemListCount", "@JobNo,@comp", "int,int", Microsoft.VisualBasic.Val(Dv_JobList(Rw)("StkJob_No") & "") & "," & S_Comp)
+                    Dv_AuditItemList = New DataView(Con.Con_DataSet.Tables("StkJob_GetItemListCount"), "", "", DataViewRowState.CurrentRows)
 
                     If Dv_AuditItemList.Count > 0 Then
-                        Dv_JobList(Rw)("DorrevikJob_UnAud_Count") = Dv_AuditItemList.Count - Microsoft.VisualBasic.Val(Dv_JobList(Rw)("DorrevikJob_Aud_Count") & "")
+                        Dv_JobList(Rw)("StkJob_UnAud_Count") = Dv_AuditItemList.Count - Microsoft.VisualBasic.Val(Dv_JobList(Rw)("StkJob_Aud_Count") & "")
                     End If
 
                 Next
@@ -711,8 +711,8 @@ Module Mod_Service
         Catch ex As System.Exception
             Return RunTimeErrorMsg & ex.Message
         Finally
-            Con.Remove_DataTable("DorrevikJob_GetJobAuditItemList")
-            Con.Remove_DataTable("DorrevikJob_GetJobList")
+            Con.Remove_DataTable("StkJob_GetJobAuditItemList")
+            Con.Remove_DataTable("StkJob_GetJobList")
         End Try
 
         Return Reply
@@ -734,25 +734,25 @@ Module Mod_Service
             S_Comp = Val("" & Invoice_Result("comp") & "")
 
             If JobType.ToLower = "stkitemlist".ToLower Then
-                Con.Remove_DataTable("DorrevikJob_GetItemList")
-                Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetItemList", "DorrevikJob_GetItemList", "@JobNo,@comp", "int,int", JobId & "," & S_Comp)
-                Dv = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetItemList"), "", "", DataViewRowState.CurrentRows)
+                Con.Remove_DataTable("StkJob_GetItemList")
+                Con.Fill_DataSet_Sp("Sp_StkJob_GetItemList", "StkJob_GetItemList", "@JobNo,@comp", "int,int", JobId & "," & S_Comp)
+                Dv = New DataView(Con.Con_DataSet.Tables("StkJob_GetItemList"), "", "", DataViewRowState.CurrentRows)
                 If Dv.Count > 0 Then
                     Reply = JsonConvert.SerializeObject(Dv.ToTable)
                 End If
 
             ElseIf JobType.ToLower = "stkitemaudit".ToLower Then
-                Con.Remove_DataTable("DorrevikJob_GetAuditItemList")
-                Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetAuditItemList", "DorrevikJob_GetAuditItemList", "@JobNo,@comp,@isAudit", "int,int,int", JobId & "," & S_Comp & ",1")
-                Dv = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetAuditItemList"), "", "", DataViewRowState.CurrentRows)
+                Con.Remove_DataTable("StkJob_GetAuditItemList")
+                Con.Fill_DataSet_Sp("Sp_StkJob_GetAuditItemList", "StkJob_GetAuditItemList", "@JobNo,@comp,@isAudit", "int,int,int", JobId & "," & S_Comp & ",1")
+                Dv = New DataView(Con.Con_DataSet.Tables("StkJob_GetAuditItemList"), "", "", DataViewRowState.CurrentRows)
                 If Dv.Count > 0 Then
                     Reply = JsonConvert.SerializeObject(Dv.ToTable)
                 End If
 
             ElseIf JobType.ToLower = "stkitemunaudit".ToLower Then
-                Con.Remove_DataTable("DorrevikJob_GetUnAuditItemList")
-                Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetAuditItemList", "DorrevikJob_GetUnAuditItemList", "@JobNo,@comp,@isAudit", "int,int,int", JobId & "," & S_Comp & ",0")
-                Dv = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetUnAuditItemList"), "", "", DataViewRowState.CurrentRows)
+                Con.Remove_DataTable("StkJob_GetUnAuditItemList")
+                Con.Fill_DataSet_Sp("Sp_StkJob_GetAuditItemList", "StkJob_GetUnAuditItemList", "@JobNo,@comp,@isAudit", "int,int,int", JobId & "," & S_Comp & ",0")
+                Dv = New DataView(Con.Con_DataSet.Tables("StkJob_GetUnAuditItemList"), "", "", DataViewRowState.CurrentRows)
                 If Dv.Count > 0 Then
                     Reply = JsonConvert.SerializeObject(Dv.ToTable)
                 End If
@@ -770,9 +770,9 @@ Module Mod_Service
         Dim Dv As New DataView
 
         Try
-            Con.Remove_DataTable("DorrevikJob_GetScanList")
-            Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetScanList", "DorrevikJob_GetScanList")
-            Dv = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetScanList"), "", "", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("StkJob_GetScanList")
+            Con.Fill_DataSet_Sp("Sp_StkJob_GetScanList", "StkJob_GetScanList")
+            Dv = New DataView(Con.Con_DataSet.Tables("StkJob_GetScanList"), "", "", DataViewRowState.CurrentRows)
 
             If Dv.Count > 0 Then
                 Reply = JsonConvert.SerializeObject(Dv.ToTable)
@@ -784,7 +784,7 @@ Module Mod_Service
         Return Reply
     End Function
 
-    Function get_DorrevikUpdtJobScanBarcode(ByVal res As String) As String
+    Function get_StkUpdtJobScanBarcode(ByVal res As String) As String
         Dim Reply As String = ""
         Dim Dv As New DataView
         Dim Dv_D As New DataView
@@ -832,9 +832,9 @@ Module Mod_Service
 
                         If Val(JobId) > 0 Then
 
-                            Con.Remove_DataTable("DorrevikJob_GetItemList")
-                            Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetItemList", "DorrevikJob_GetItemList", "@JobNo,@comp", "int,int", JobId & "," & S_Comp)
-                            Dv_D = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetItemList"), "item_code = " & Val(Dv(0)("item_code") & ""), "", DataViewRowState.CurrentRows)
+                            Con.Remove_DataTable("StkJob_GetItemList")
+                            Con.Fill_DataSet_Sp("Sp_StkJob_GetItemList", "StkJob_GetItemList", "@JobNo,@comp", "int,int", JobId & "," & S_Comp)
+                            Dv_D = New DataView(Con.Con_DataSet.Tables("StkJob_GetItemList"), "item_code = " & Val(Dv(0)("item_code") & ""), "", DataViewRowState.CurrentRows)
 
                             If Dv_D.Count = 0 Then
                                 Throw New System.Exception("Item (" & Microsoft.VisualBasic.Trim("" & Dv(0)("item_name") & "") & ") not found in the selected Job List ...")
@@ -879,9 +879,9 @@ Module Mod_Service
             S_Comp = Val("" & Invoice_Result("comp") & "")
             S_Loca = Val("" & Invoice_Result("loca") & "")
 
-            Con.Remove_DataTable("DorrevikJob_GetItemBatch")
-            Con.Fill_DataSet_Sp("Sp_DorrevikJob_GetItemBatch", "DorrevikJob_GetItemBatch", "@JobNo,@ItemCode,@BatchCode,@comp,@loca", "int,int,int,int,int", JobId & "," & Item_Code & "," & Batch_Code & "," & S_Comp & "," & S_Loca)
-            Dv = New DataView(Con.Con_DataSet.Tables("DorrevikJob_GetItemBatch"), "", "", DataViewRowState.CurrentRows)
+            Con.Remove_DataTable("StkJob_GetItemBatch")
+            Con.Fill_DataSet_Sp("Sp_StkJob_GetItemBatch", "StkJob_GetItemBatch", "@JobNo,@ItemCode,@BatchCode,@comp,@loca", "int,int,int,int,int", JobId & "," & Item_Code & "," & Batch_Code & "," & S_Comp & "," & S_Loca)
+            Dv = New DataView(Con.Con_DataSet.Tables("StkJob_GetItemBatch"), "", "", DataViewRowState.CurrentRows)
             If Dv.Count > 0 Then
                 Reply = JsonConvert.SerializeObject(Dv.ToTable)
             End If
@@ -893,7 +893,7 @@ Module Mod_Service
         Return Reply
     End Function
 
-    Function get_DorrevikUpdateData(ByVal res As String) As String
+    Function get_StkUpdateData(ByVal res As String) As String
 
         Dim Reply As String = ""
         Dim Imei As String
@@ -914,7 +914,7 @@ Module Mod_Service
 
             Dim Data As DataTable = JsonConvert.DeserializeObject(Of DataTable)(Invoice_Result("data").ToString)
 
-            Reply = DorrevikJob_UpdateData(Imei, JobId, Elvilin, DeviceCode, UserCode, Data)
+            Reply = StkJob_UpdateData(Imei, JobId, Elvilin, DeviceCode, UserCode, Data)
         Catch ex As System.Exception
             Return RunTimeErrorMsg & ex.Message
         End Try
@@ -922,7 +922,7 @@ Module Mod_Service
         Return Reply
     End Function
 
-    Function get_DorrevikJobClose(ByVal res As String) As String
+    Function get_StkJobClose(ByVal res As String) As String
 
         Dim Reply As String = ""
         Dim Imei As String
@@ -944,7 +944,7 @@ Module Mod_Service
             Till_Name = "" & Invoice_Result("devicename") & ""
             Login_ID = "" & Invoice_Result("userid") & ""
 
-            Reply = DorrevikJob_JobClose(Imei, JobId, Elvilin, CompCode, LocaCode)
+            Reply = StkJob_JobClose(Imei, JobId, Elvilin, CompCode, LocaCode)
 
         Catch ex As System.Exception
             Return RunTimeErrorMsg & ex.Message

@@ -41,7 +41,7 @@ Module Mod_StockUpdateData
     Private ActionType As String = ""
 
     Private Formul_Id_Incl As Integer = 4, Formul_Id_Excl As Integer = 13
-    Private DorrevikUpdt_Tran As New Cls_Tran_StockUpdt
+    Private StkUpdt_Tran As New Cls_Tran_StockUpdt
 
     Private DtpBillDt As New DateTimePicker
     Private Bp_Item As New Bp_DataGridView
@@ -79,7 +79,7 @@ Module Mod_StockUpdateData
     ''' Returns "" on success. Any error comes back prefixed with RunTimeErrorMsg and stops the
     ''' remaining steps.
     ''' </summary>
-    Public Function DorrevikJob_UpdateData(ByVal Imei As String, ByVal JobId As String, ByVal DorrevikJobId As String, _
+    Public Function StkJob_UpdateData(ByVal Imei As String, ByVal JobId As String, ByVal StkJobId As String, _
                                    ByVal DeviceCode As String, ByVal UserCode As String, _
                                    ByVal Dtl_Dt As DataTable) As String
 
@@ -112,7 +112,7 @@ Module Mod_StockUpdateData
                 Next
             End With
 
-            ErrStr = UpdateData_StocJobkUpdate(Val(DorrevikJobId), Val(DeviceCode), Val(UserCode))
+            ErrStr = UpdateData_StocJobkUpdate(Val(StkJobId), Val(DeviceCode), Val(UserCode))
             If ErrStr <> "" Then Return RunTimeErrorMsg & ErrStr
 
             ' The job is closed only after the detail rows have been committed.
@@ -127,7 +127,7 @@ Module Mod_StockUpdateData
     End Function
 
 
-    Public Function DorrevikJob_JobClose(ByVal Imei As String, ByVal JobId As String, ByVal DorrevikJobId As String, _
+    Public Function StkJob_JobClose(ByVal Imei As String, ByVal JobId As String, ByVal StkJobId As String, _
                                    ByVal CompCode As String, ByVal LocaCode As String) As String
 
         Dim ErrStr As String = ""
@@ -140,7 +140,7 @@ Module Mod_StockUpdateData
 
             ' The job id is checked first, and the job is closed only after the voucher posting
             ' succeeds.
-            ErrStr = UpdateData_StockJobClose(Val(DorrevikJobId), Val(CompCode), Val(LocaCode))
+            ErrStr = UpdateData_StockJobClose(Val(StkJobId), Val(CompCode), Val(LocaCode))
             If ErrStr <> "" Then Return RunTimeErrorMsg & ErrStr
 
             ErrStr = Close_JobId(Imei, JobId)
@@ -230,14 +230,14 @@ Module Mod_StockUpdateData
                 If DocNo = 0 Then Throw New Exception("No Master settings for this Transaction")
                 ' New rows are numbered after the job's existing highest serial. If the maximum is
                 ' 12, grid rows 0, 1 and 2 get 13, 14 and 15.
-                Dim SNo1 As Integer = CInt(Con.GetValue("select isnull(Max(DorrevikJob_Sno), 0) from Tran_Stkjob_Dtl where DorrevikJob_No = " & JobId))
+                Dim SNo1 As Integer = CInt(Con.GetValue("select isnull(Max(StkJob_Sno), 0) from Tran_Stkjob_Dtl where StkJob_No = " & JobId))
                 For Sno = 0 To Bp_Item.RowCount - 1
                     ' Same stop rule as Validate_StockJobUpdate, so only validated rows are
                     ' inserted.
                     If Val(Bp_Item.Item("Sno", Sno).Value) <> 0 And Val(Bp_Item.Item("Code", Sno).Value) <> 0 Then
 
                         Bp_Item.Item("Sno", Sno).Value = SNo1 + (Sno + 1)
-                        ErrStr = Insert_StockJob_Dtl(DorrevikUpdt_Tran, Bp_Item.Rows(Sno), JobId, DeviceCode, UserCode)
+                        ErrStr = Insert_StockJob_Dtl(StkUpdt_Tran, Bp_Item.Rows(Sno), JobId, DeviceCode, UserCode)
                         ' One failed insert rolls back every row of this call.
                         If ErrStr <> String.Empty Then Throw New Exception(ErrStr)
 
@@ -266,7 +266,7 @@ Module Mod_StockUpdateData
 
     End Function
 
-    Public Function UpdateData_StockJobClose(ByVal DorrevikJobId As Long, ByVal CompCode As Integer, ByVal LocaCode As Integer) As String
+    Public Function UpdateData_StockJobClose(ByVal StkJobId As Long, ByVal CompCode As Integer, ByVal LocaCode As Integer) As String
         Dim ActRefNo As Long = 0
         Dim Dv As New DataView
         Dim ErrStr As String
@@ -284,12 +284,12 @@ Module Mod_StockUpdateData
                     Con.Fill_DataSet(Sql, "Tran_Ref_Master", False)
                 End If
 
-                ' A DorrevikJobId of 0 means no job head exists yet, so a new job number is taken and a
+                ' A StkJobId of 0 means no job head exists yet, so a new job number is taken and a
                 ' head is created below.
-                If DorrevikJobId = 0 Then
+                If StkJobId = 0 Then
                     ActRefNo = Get_RefNum("Stkjob Transaction", True)
                 Else
-                    ActRefNo = DorrevikJobId
+                    ActRefNo = StkJobId
                 End If
 
                 Prop_Voucher_Code = CInt(Get_voucher_code(Prop_Tran_Type, Prop_BookTypeCode))
@@ -297,39 +297,39 @@ Module Mod_StockUpdateData
                 Prop_Multiple_Location_Code = LocaCode
                 Prop_SystemDate = GetSqlDate()
 
-                Dim DorrevikUpdt_No As Long = Get_RefNum("Stkupdt Transaction", True)
+                Dim StkUpdt_No As Long = Get_RefNum("Stkupdt Transaction", True)
 
                 ' A voucher number of 0 means no numbering settings exist, and the whole posting
                 ' is rolled back.
-                Dim VoucherNo As Long = GetSeqNo(Con, "Tran_DorrevikUpdt_Head", "DorrevikUpdt_Book_Type", "DorrevikUpdt_Comp", "", "", _
-                                                        "DorrevikUpdt_Ref_No", "DorrevikUpdt_Date", Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, _
+                Dim VoucherNo As Long = GetSeqNo(Con, "Tran_StkUpdt_Head", "StkUpdt_Book_Type", "StkUpdt_Comp", "", "", _
+                                                        "StkUpdt_Ref_No", "StkUpdt_Date", Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, _
                                                         0, Till_Name, Prop_SystemDate, "", "", "")
                 If VoucherNo = 0 Then Throw New Exception("No Master settings for this Transaction")
 
-                If DorrevikJobId = 0 Then
-                    ErrStr = Insert_Stkjob_Head(DorrevikUpdt_Tran, ActRefNo, "Mobile direct stock taking (" & Till_Name & ")", _
+                If StkJobId = 0 Then
+                    ErrStr = Insert_Stkjob_Head(StkUpdt_Tran, ActRefNo, "Mobile direct stock taking (" & Till_Name & ")", _
                                                 0, Prop_SystemDate, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code)
                     If ErrStr <> String.Empty Then Throw New Exception(ErrStr)
 
                     ' Detail rows saved under job number 0 are moved to the new job. This comes
                     ' after the head insert, so the rows always have a head.
-                    Con.Execute("Update Tran_Stkjob_Dtl set DorrevikJob_No = " & ActRefNo & " where DorrevikJob_No = 0")
+                    Con.Execute("Update Tran_Stkjob_Dtl set StkJob_No = " & ActRefNo & " where StkJob_No = 0")
                 End If
 
 
-                ErrStr = Insert_StockUpdt_Head(DorrevikUpdt_Tran, Prop_SystemDate, Prop_BookTypeCode, 0, ActRefNo, DorrevikUpdt_No, _
+                ErrStr = Insert_StockUpdt_Head(StkUpdt_Tran, Prop_SystemDate, Prop_BookTypeCode, 0, ActRefNo, StkUpdt_No, _
                                             VoucherNo, Prop_Multiple_Company_Code, Prop_Multiple_Location_Code)
                 If ErrStr <> String.Empty Then Throw New Exception(ErrStr)
 
                 ' Runs after the stock update head exists and before the job head is linked to it.
-                Con.Execute("Sp_Stock_Job_Pending " & ActRefNo & "," & DorrevikUpdt_No)
+                Con.Execute("Sp_Stock_Job_Pending " & ActRefNo & "," & StkUpdt_No)
 
-                Con.Execute("Update Tran_Stkjob_Head set DorrevikUpdt_No = " & DorrevikUpdt_No & " where DorrevikJob_No = " & ActRefNo)
+                Con.Execute("Update Tran_Stkjob_Head set StkUpdt_No = " & StkUpdt_No & " where StkJob_No = " & ActRefNo)
 
                 ' The reference counters advance only after every insert has succeeded. The job
                 ' counter advances only when a job was created here.
-                If DorrevikJobId = 0 Then Set_RefNum("Stkjob Transaction", ActRefNo)
-                Set_RefNum("Stkupdt Transaction", DorrevikUpdt_No)
+                If StkJobId = 0 Then Set_RefNum("Stkjob Transaction", ActRefNo)
+                Set_RefNum("Stkupdt Transaction", StkUpdt_No)
 
                 ' A result of 0 here also aborts and rolls back the whole posting.
                 VoucherNo = SetSeqNo(Con, Prop_Voucher_Code, Prop_BookTypeCode, Prop_Multiple_Company_Code, 0, VoucherNo, Prop_SystemDate, Till_Name, "")

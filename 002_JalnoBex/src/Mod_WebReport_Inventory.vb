@@ -127,14 +127,14 @@ Module Mod_WebReport_Inventory
                     Sql = Get_Report_Stock_Prodsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, FilterCode)
                     ' Removes any table of this name left in the shared Con_DataSet by an earlier
                     ' call, so the table read back below is the one this call fills.
-                    Con.Remove_DataTable("CurDorrevik_ProdSum_Report")
+                    Con.Remove_DataTable("CurStk_ProdSum_Report")
                     ' This table name must match the one read back from Con_DataSet.Tables on the
                     ' next line, or the view is built on a missing table.
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdSum_Report") 'Actual Execution with temp table
+                    Con.Fill_DataSet(Sql, "CurStk_ProdSum_Report") 'Actual Execution with temp table
                     ' Rows are ordered by Item_Code. The sort column must be one the query
                     ' returns, or the view cannot be built and only the error text is returned.
                     ' The empty filter keeps every row, and CurrentRows leaves out deleted rows.
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdSum_Report"), "", "Item_Code", DataViewRowState.CurrentRows)
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdSum_Report"), "", "Item_Code", DataViewRowState.CurrentRows)
                     ' SerializeObject on a DataTable writes a JSON array with one object per row,
                     ' keyed by column name. The keys the client receives are therefore the column
                     ' names the query returns. ToTable copies the rows in the view's sort order,
@@ -160,10 +160,10 @@ Module Mod_WebReport_Inventory
                 Case "AgeProdSum".ToUpper
                     ' The last query argument is "" here, where ProdSum passes FilterCode.
                     Sql = Get_Report_Stock_Agesum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_AgeProdSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_AgeProdSum_Report") 'Actual Execution with temp table
+                    Con.Remove_DataTable("CurStk_AgeProdSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_AgeProdSum_Report") 'Actual Execution with temp table
                     ' Rows are ordered by item name rather than by item code.
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_AgeProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    dv = New DataView(Con_DataSet.Tables("CurStk_AgeProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Agesum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -177,9 +177,9 @@ Module Mod_WebReport_Inventory
                 ' all four must change together.
                 Case "MfrSum".ToUpper
                     Sql = Get_Report_Stock_Mfrsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_MfrSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_MfrSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_MfrSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_MfrSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Mfrsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -190,9 +190,9 @@ Module Mod_WebReport_Inventory
 
                 Case "BrandSum".ToUpper
                     Sql = Get_Report_Stock_Brandsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_BrandSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_BrandSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_BrandSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_BrandSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Brandsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -203,9 +203,9 @@ Module Mod_WebReport_Inventory
 
                 Case "MajorSum".ToUpper
                     Sql = Get_Report_Stock_Majsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_MajorSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_MajorSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_MajorSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_MajorSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Majsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -216,9 +216,9 @@ Module Mod_WebReport_Inventory
 
                 Case "MinorSum".ToUpper
                     Sql = Get_Report_Stock_Minsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_MinorSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_MinorSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_MinorSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_MinorSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Minsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -229,9 +229,9 @@ Module Mod_WebReport_Inventory
 
                 Case "InterSum".ToUpper
                     Sql = Get_Report_Stock_Intsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_InterSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_InterSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_InterSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_InterSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Intsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -243,9 +243,9 @@ Module Mod_WebReport_Inventory
                 ' Location-wise summary, ordered by Floor_Name.
                 Case "FloorSum".ToUpper 'Report By Location
                     Sql = Get_Report_Stock_Floorsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "")
-                    Con.Remove_DataTable("CurDorrevik_FloorSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_FloorSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_FloorSum_Report"), "", "Floor_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_FloorSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_FloorSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_FloorSum_Report"), "", "Floor_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Floorsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -258,11 +258,11 @@ Module Mod_WebReport_Inventory
                     ' From here on the grouped queries also take Cfg_show_Short_Name. Their column
                     ' setter does not, except in DistGrpSum and the ledger cases.
                     Sql = Get_Report_Stock_MfrGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_MfrGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_MfrGrpSum_Report") 'Actual Execution with temp table
+                    Con.Remove_DataTable("CurStk_MfrGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_MfrGrpSum_Report") 'Actual Execution with temp table
                     ' Sorted by group and then by item, so all rows of one manufacturer stay
                     ' together in item-name order.
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_MfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
+                    dv = New DataView(Con_DataSet.Tables("CurStk_MfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_MfrGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -273,9 +273,9 @@ Module Mod_WebReport_Inventory
 
                 Case "BrandGrpSum".ToUpper
                     Sql = Get_Report_Stock_BrandGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_BrandGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_BrandGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_BrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_BrandGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_BrandGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_BrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_BrandGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -286,9 +286,9 @@ Module Mod_WebReport_Inventory
 
                 Case "MajorGrpSum".ToUpper
                     Sql = Get_Report_Stock_MajGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_MajorGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_MajorGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_MajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_MajorGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_MajorGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_MajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_MajGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -301,9 +301,9 @@ Module Mod_WebReport_Inventory
                     ' Uses the grouped product query with FilterCode and orders rows by Item_Code,
                     ' the same as ProdSum.
                     Sql = Get_Report_Stock_ProdGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, FilterCode)
-                    Con.Remove_DataTable("CurDorrevik_ProdGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdGrpSum_Report"), "", "Item_Code", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdGrpSum_Report"), "", "Item_Code", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -314,9 +314,9 @@ Module Mod_WebReport_Inventory
 
                 Case "MinorGrpSum".ToUpper
                     Sql = Get_Report_Stock_MinGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_MinorGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_MinorGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_MinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_MinorGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_MinorGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_MinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_MinGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -327,9 +327,9 @@ Module Mod_WebReport_Inventory
 
                 Case "InterGrpSum".ToUpper
                     Sql = Get_Report_Stock_IntGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_InterGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_InterGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_InterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_InterGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_InterGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_InterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_IntGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -341,9 +341,9 @@ Module Mod_WebReport_Inventory
                 Case "DistGrpSum".ToUpper
                     ' Here both the query and the column setter receive Cfg_show_Short_Name.
                     Sql = Get_Report_Stock_DistStock_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_DistGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_DistGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_DistGrpSum_Report"), "", "Dist_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_DistGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_DistGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_DistGrpSum_Report"), "", "Dist_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_DistStock_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -354,9 +354,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ProdLedSum".ToUpper
                     Sql = Get_Report_Stock_ProdLed_sum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("DorrevikLed_ProdSum_Report")
-                    Con.Fill_DataSet(Sql, "DorrevikLed_ProdSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("DorrevikLed_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("StkLed_ProdSum_Report")
+                    Con.Fill_DataSet(Sql, "StkLed_ProdSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("StkLed_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_sum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -369,10 +369,10 @@ Module Mod_WebReport_Inventory
                     ' This query and the expiry query are the only ones in this function given
                     ' FromDate and ToDate.
                     Sql = Get_Report_Stock_ItemGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", FromDate, ToDate)
-                    Con.Remove_DataTable("CurDorrevik_ItemGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ItemGrpSum_Report") 'Actual Execution with temp table
+                    Con.Remove_DataTable("CurStk_ItemGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ItemGrpSum_Report") 'Actual Execution with temp table
                     ' Ordered by item and then Tran_dt, so each item's entries come in date order.
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ItemGrpSum_Report"), "", "Item_Name,Tran_dt", DataViewRowState.CurrentRows)
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ItemGrpSum_Report"), "", "Item_Name,Tran_dt", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ItemGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo)
                     If bindingtype <> "" Then
@@ -383,9 +383,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ProdLedMfrGrpSum".ToUpper
                     Sql = Get_Report_Stock_ProdLed_MfrGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_ProdLedMfrGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMfrGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdLedMfrGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdLedMfrGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdLedMfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_MfrGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -396,9 +396,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ProdLedBrandGrpSum".ToUpper
                     Sql = Get_Report_Stock_ProdLed_BrandGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_ProdLedBrandGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedBrandGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedBrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdLedBrandGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdLedBrandGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdLedBrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_BrandGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -409,9 +409,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ProdLedMajorGrpSum".ToUpper
                     Sql = Get_Report_Stock_ProdLed_MajGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_ProdLedMajorGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMajorGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdLedMajorGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdLedMajorGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdLedMajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_MajGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -422,9 +422,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ProdLedMinorGrpSum".ToUpper
                     Sql = Get_Report_Stock_ProdLed_MinGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_ProdLedMinorGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMinorGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdLedMinorGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdLedMinorGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdLedMinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_MinGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -435,9 +435,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ProdLedInterGrpSum".ToUpper
                     Sql = Get_Report_Stock_ProdLed_IntGrpsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("CurDorrevik_ProdLedInterGrpSum_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedInterGrpSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedInterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdLedInterGrpSum_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdLedInterGrpSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdLedInterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_IntGrpsum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -450,9 +450,9 @@ Module Mod_WebReport_Inventory
                     ' Takes only the cursor, column count and item code. Its column setter takes
                     ' no flags.
                     Sql = Get_Report_Stock_ProdLed_MajDtl_Query(CursorName, lastcolumn, Itemcode)
-                    Con.Remove_DataTable("CurDorrevik_ProdLedMajorDetail_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_ProdLedMajorDetail_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdLedMajorDetail_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_ProdLedMajorDetail_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_ProdLedMajorDetail_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_ProdLedMajorDetail_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_ProdLed_MajDtl_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -463,9 +463,9 @@ Module Mod_WebReport_Inventory
 
                 Case "NonMovProdSum".ToUpper
                     Sql = Get_Report_Stock_Nonmov_Prodsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("NonMovDorrevik_ProdSum_Report")
-                    Con.Fill_DataSet(Sql, "NonMovDorrevik_ProdSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("NonMovStk_ProdSum_Report")
+                    Con.Fill_DataSet(Sql, "NonMovStk_ProdSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("NonMovStk_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_NonMov_ProdSum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -478,9 +478,9 @@ Module Mod_WebReport_Inventory
                     ' The non-moving summaries below take only Cfg_Stock_Display_By, and their
                     ' column setters take no flags.
                     Sql = Get_Report_Stock_NonMov_Mfrsum_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("NonMovDorrevik_MfrSum_Report")
-                    Con.Fill_DataSet(Sql, "NonMovDorrevik_MfrSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("NonMovStk_MfrSum_Report")
+                    Con.Fill_DataSet(Sql, "NonMovStk_MfrSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("NonMovStk_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_NonMov_Mfrsum_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -491,9 +491,9 @@ Module Mod_WebReport_Inventory
 
                 Case "NonMovBrandSum".ToUpper
                     Sql = Get_Report_Stock_NonMov_Brandsum_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("NonMovDorrevik_BrandSum_Report")
-                    Con.Fill_DataSet(Sql, "NonMovDorrevik_BrandSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("NonMovStk_BrandSum_Report")
+                    Con.Fill_DataSet(Sql, "NonMovStk_BrandSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("NonMovStk_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_NonMov_Brandsum_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -504,9 +504,9 @@ Module Mod_WebReport_Inventory
 
                 Case "NonMovMajorSum".ToUpper
                     Sql = Get_Report_Stock_NonMov_Majsum_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("NonMovDorrevik_MajorSum_Report")
-                    Con.Fill_DataSet(Sql, "NonMovDorrevik_MajorSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("NonMovStk_MajorSum_Report")
+                    Con.Fill_DataSet(Sql, "NonMovStk_MajorSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("NonMovStk_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_NonMov_Majsum_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -517,9 +517,9 @@ Module Mod_WebReport_Inventory
 
                 Case "NonMovMinorSum".ToUpper
                     Sql = Get_Report_Stock_NonMov_Minsum_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("NonMovDorrevik_MinorSum_Report")
-                    Con.Fill_DataSet(Sql, "NonMovDorrevik_MinorSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("NonMovStk_MinorSum_Report")
+                    Con.Fill_DataSet(Sql, "NonMovStk_MinorSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("NonMovStk_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_NonMov_Minsum_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -530,9 +530,9 @@ Module Mod_WebReport_Inventory
 
                 Case "NonMovInterSum".ToUpper
                     Sql = Get_Report_Stock_NonMov_Intsum_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("NonMovDorrevik_InterSum_Report")
-                    Con.Fill_DataSet(Sql, "NonMovDorrevik_InterSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("NonMovStk_InterSum_Report")
+                    Con.Fill_DataSet(Sql, "NonMovStk_InterSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("NonMovStk_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_NonMov_Intsum_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -543,9 +543,9 @@ Module Mod_WebReport_Inventory
 
                 Case "ExpiredStockProSum".ToUpper
                     Sql = Get_Report_Stock_Expired_Prodsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name)
-                    Con.Remove_DataTable("ExpiredDorrevik_ProdSum_Report")
-                    Con.Fill_DataSet(Sql, "ExpiredDorrevik_ProdSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("ExpiredDorrevik_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("ExpiredStk_ProdSum_Report")
+                    Con.Fill_DataSet(Sql, "ExpiredStk_ProdSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("ExpiredStk_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Expired_ProdSum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -557,9 +557,9 @@ Module Mod_WebReport_Inventory
                 Case "ExpiryStockProSum".ToUpper
                     ' Also receives the report dates along with the flags.
                     Sql = Get_Report_Stock_Expiry_Prodsum_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Without_TAg, Cfg_Stock_Display_By, LCfg_Show_BatchNo, "", Cfg_show_Short_Name, FromDate, ToDate)
-                    Con.Remove_DataTable("ExpiryDorrevik_ProdSum_Report")
-                    Con.Fill_DataSet(Sql, "ExpiryDorrevik_ProdSum_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("ExpiryDorrevik_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("ExpiryStk_ProdSum_Report")
+                    Con.Fill_DataSet(Sql, "ExpiryStk_ProdSum_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("ExpiryStk_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Expiry_ProdSum_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Size, Is_Var_Design, Is_Var_Colour, Is_Var_Gender, Is_Var_Material, Cfg_Stock_Display_By, LCfg_Show_BatchNo, Cfg_show_Short_Name)
                     If bindingtype <> "" Then
@@ -572,9 +572,9 @@ Module Mod_WebReport_Inventory
                     ' The minimum and maximum level reports take only the display setting, and
                     ' their column setters take no flags.
                     Sql = Get_Report_Stock_Blw_Min_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("CurDorrevik_Below_Min_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_Below_Min_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_Below_Min_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_Below_Min_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_Below_Min_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_Below_Min_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Blw_Min_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -585,9 +585,9 @@ Module Mod_WebReport_Inventory
 
                 Case "StockAboveMaxLevel".ToUpper
                     Sql = Get_Report_Stock_Abv_Max_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("CurDorrevik_Above_Max_Report")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_Above_Max_Report") 'Actual Execution with temp table
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_Above_Max_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+                    Con.Remove_DataTable("CurStk_Above_Max_Report")
+                    Con.Fill_DataSet(Sql, "CurStk_Above_Max_Report") 'Actual Execution with temp table
+                    dv = New DataView(Con_DataSet.Tables("CurStk_Above_Max_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Abv_Max_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -598,10 +598,10 @@ Module Mod_WebReport_Inventory
 
                 Case "TaxCurStock".ToUpper
                     Sql = Get_Report_Stock_Tax_Wise_Query(CursorName, lastcolumn, Itemcode, Cfg_Stock_Display_By)
-                    Con.Remove_DataTable("CurDorrevik_Taxwise_Stock")
-                    Con.Fill_DataSet(Sql, "CurDorrevik_Taxwise_Stock") 'Actual Execution with temp table
+                    Con.Remove_DataTable("CurStk_Taxwise_Stock")
+                    Con.Fill_DataSet(Sql, "CurStk_Taxwise_Stock") 'Actual Execution with temp table
                     ' Ordered by Tax_Perc, so rows sharing a rate sit together.
-                    dv = New DataView(Con_DataSet.Tables("CurDorrevik_Taxwise_Stock"), "", "Tax_Perc", DataViewRowState.CurrentRows)
+                    dv = New DataView(Con_DataSet.Tables("CurStk_Taxwise_Stock"), "", "Tax_Perc", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Tax_wise_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
@@ -971,15 +971,15 @@ Module Mod_WebReport_Inventory
                     strout = Generate_Report_Nodes_Stock_Update(tv, strNodes)
                     If InStr(strout.ToLower, Trim("{""data"":[").ToLower) = 0 Then Throw New Exception(strout)
 
-                Case "DorrevikUpdtProdDtl".ToUpper
+                Case "StkUpdtProdDtl".ToUpper
                     ' Flags are in the Brand, Style, Colour, Size, Design, Gender, Material order,
                     ' matching the column setter below.
                     Sql = Get_Report_Stock_Update_ProdDtl_Query(CursorName, lastcolumn, Itemcode, Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
-                    Con.Remove_DataTable("DorrevikUpdt_ProdDtl_Report")
-                    Con.Fill_DataSet(Sql, "DorrevikUpdt_ProdDtl_Report") 'Actual Execution with temp table
-                    ' Ordered by DorrevikUpdt_No and then DorrevikUpdt_Ref_No, so the lines of one update
+                    Con.Remove_DataTable("StkUpdt_ProdDtl_Report")
+                    Con.Fill_DataSet(Sql, "StkUpdt_ProdDtl_Report") 'Actual Execution with temp table
+                    ' Ordered by StkUpdt_No and then StkUpdt_Ref_No, so the lines of one update
                     ' stay together.
-                    dv = New DataView(Con_DataSet.Tables("DorrevikUpdt_ProdDtl_Report"), "", "DorrevikUpdt_No, DorrevikUpdt_Ref_No", DataViewRowState.CurrentRows)
+                    dv = New DataView(Con_DataSet.Tables("StkUpdt_ProdDtl_Report"), "", "StkUpdt_No, StkUpdt_Ref_No", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
                     Set_Report_Stock_Update_ProdDtl_Columns(Rep, bindingtype, Is_Var_Brand, Is_Var_Style, Is_Var_Colour, Is_Var_Size, Is_Var_Design, Is_Var_Gender, Is_Var_Material)
                     If bindingtype <> "" Then
@@ -1260,13 +1260,13 @@ Module Mod_WebReport_Inventory
                     If InStr(strout.ToLower, Trim("{""data"":[").ToLower) = 0 Then Throw New Exception(strout)
 
                 Case "SplitStockDetail".ToUpper
-                    Sql = Get_Report_Stock_SpDorrevik_ProdDtl_Query(CursorName, lastcolumn, Itemcode)
+                    Sql = Get_Report_Stock_SpStk_ProdDtl_Query(CursorName, lastcolumn, Itemcode)
                     Con.Remove_DataTable("Split_Stock_Report")
                     Con.Fill_DataSet(Sql, "Split_Stock_Report") 'Actual Execution with temp table
                     ' Ordered by Split_No, so the lines of one split stay together.
                     dv = New DataView(Con_DataSet.Tables("Split_Stock_Report"), "", "Split_No", DataViewRowState.CurrentRows)
                     strJsonValues = """data"":" & JsonConvert.SerializeObject((dv.ToTable()))
-                    Set_Report_Stock_SpDorrevik_ProdDtl_Columns(Rep, bindingtype)
+                    Set_Report_Stock_SpStk_ProdDtl_Columns(Rep, bindingtype)
                     If bindingtype <> "" Then
                         bindingtype = Mid(bindingtype, 2, Len(bindingtype) - 1)
                         bindingtype = Mid(bindingtype, 1, Len(bindingtype) - 1)

@@ -625,7 +625,7 @@ Public Class Service1
     ''' The body text goes to get_StockUpdateJob unchanged. It uses the same failure rules as
     ''' Mobile_Register.
     ''' </summary>
-    Public Function DorrevikUpdtJobList(rData As Stream) As Stream Implements IService1.DorrevikUpdtJobList
+    Public Function StkUpdtJobList(rData As Stream) As Stream Implements IService1.StkUpdtJobList
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
         Dim rReq As String = ""
@@ -654,7 +654,7 @@ Public Class Service1
     ''' <summary>
     ''' The body text goes to get_StockUpdateJob_Item unchanged.
     ''' </summary>
-    Public Function DorrevikUpdtJobItemList(rData As Stream) As Stream Implements IService1.DorrevikUpdtJobItemList
+    Public Function StkUpdtJobItemList(rData As Stream) As Stream Implements IService1.StkUpdtJobItemList
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
         Dim rReq As String = ""
@@ -684,7 +684,7 @@ Public Class Service1
     ''' Takes no input, so nothing from the device narrows the list that get_StockUpdateJob_ScanList
     ''' returns.
     ''' </summary>
-    Public Function DorrevikUpdtJobScanList() As Stream Implements IService1.DorrevikUpdtJobScanList
+    Public Function StkUpdtJobScanList() As Stream Implements IService1.StkUpdtJobScanList
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
 
@@ -706,9 +706,9 @@ Public Class Service1
     End Function
 
     ''' <summary>
-    ''' The scanned request text goes to get_DorrevikUpdtJobScanBarcode unchanged.
+    ''' The scanned request text goes to get_StkUpdtJobScanBarcode unchanged.
     ''' </summary>
-    Public Function DorrevikUpdtJobScanBarcode(rData As Stream) As Stream Implements IService1.DorrevikUpdtJobScanBarcode
+    Public Function StkUpdtJobScanBarcode(rData As Stream) As Stream Implements IService1.StkUpdtJobScanBarcode
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
         Dim rReq As String = ""
@@ -719,7 +719,7 @@ Public Class Service1
             rReader.Close()
             rReader.Dispose()
 
-            results = get_DorrevikUpdtJobScanBarcode(rReq)
+            results = get_StkUpdtJobScanBarcode(rReq)
             If results.Contains(RunTimeErrorMsg) Then
                 Throw New Exception(results)
             End If
@@ -737,7 +737,7 @@ Public Class Service1
     ''' <summary>
     ''' The body text goes to get_StockUpdateJob_ItemBatch unchanged.
     ''' </summary>
-    Public Function DorrevikUpdtJobItemBatch(rData As Stream) As Stream Implements IService1.DorrevikUpdtJobItemBatch
+    Public Function StkUpdtJobItemBatch(rData As Stream) As Stream Implements IService1.StkUpdtJobItemBatch
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
         Dim rReq As String = ""
@@ -770,10 +770,10 @@ Public Class Service1
 #Region "Web Sales Order"
 
     ''' <summary>
-    ''' The body text goes to get_DorrevikUpdateData unchanged. A result containing RunTimeErrorMsg is
+    ''' The body text goes to get_StkUpdateData unchanged. A result containing RunTimeErrorMsg is
     ''' reported as errno -1.
     ''' </summary>
-    Public Function DorrevikJob_DorrevikUpdateData(rData As Stream) As Stream Implements IService1.DorrevikJob_DorrevikUpdateData
+    Public Function StkJob_StkUpdateData(rData As Stream) As Stream Implements IService1.StkJob_StkUpdateData
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
         Dim rReq As String = ""
@@ -784,7 +784,7 @@ Public Class Service1
             rReader.Close()
             rReader.Dispose()
 
-            results = get_DorrevikUpdateData(rReq)
+            results = get_StkUpdateData(rReq)
             If results.Contains(RunTimeErrorMsg) Then
                 Throw New Exception(results)
             End If
@@ -800,10 +800,10 @@ Public Class Service1
     End Function
 
     ''' <summary>
-    ''' The body text goes to get_DorrevikJobClose unchanged, with the same failure reporting as the
+    ''' The body text goes to get_StkJobClose unchanged, with the same failure reporting as the
     ''' other stock job calls.
     ''' </summary>
-    Public Function DorrevikJob_DorrevikJobClose(rData As Stream) As Stream Implements IService1.DorrevikJob_DorrevikJobClose
+    Public Function StkJob_StkJobClose(rData As Stream) As Stream Implements IService1.StkJob_StkJobClose
         Dim results As String = ""
         Dim r_PostResult As New Cls_JsonPostResult
         Dim rReq As String = ""
@@ -814,7 +814,7 @@ Public Class Service1
             rReader.Close()
             rReader.Dispose()
 
-            results = get_DorrevikJobClose(rReq)
+            results = get_StkJobClose(rReq)
             If results.Contains(RunTimeErrorMsg) Then
                 Throw New Exception(results)
             End If

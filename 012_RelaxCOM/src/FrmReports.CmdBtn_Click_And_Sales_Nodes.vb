@@ -200,7 +200,7 @@ Partial Public Class FrmReports
                 con.Execute(Sql)
 
             ElseIf Prop_Tran_Type = Reports_Type.Stock_Wise Then
-                TmpSqlTable = "TmpRep_" & Till_Name & "_Dorrevik"
+                TmpSqlTable = "TmpRep_" & Till_Name & "_Stk"
                 Sql = "if exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo." & TmpSqlTable & "') and [Type] = 'U') Drop table " & TmpSqlTable
                 con.Execute(Sql)
                 ' The stored procedure must run before the select, because the select reads
@@ -210,13 +210,13 @@ Partial Public Class FrmReports
                 con.Execute(Sql)
                 Sql = "Select"
                 Sql &= " BatchDtl_Outlet_Code as Outlet_Code"
-                Sql &= ", Dorrevik.Item_Code"
+                Sql &= ", Stk.Item_Code"
                 If (Installed_Business_Type = Relax_Business_Type.HyperMarket) Or (Installed_Business_Type = Relax_Business_Type.Apparel) Then
-                    Sql &= ", isnull(Var_Id, Dorrevik.Item_Id) as Item_Id"
+                    Sql &= ", isnull(Var_Id, Stk.Item_Id) as Item_Id"
                 Else
-                    Sql &= ", Dorrevik.Item_Id"
+                    Sql &= ", Stk.Item_Id"
                 End If
-                Sql &= ", Dorrevik.Item_Name"
+                Sql &= ", Stk.Item_Name"
                 Sql &= ", BatchDtl_Batch_Code"
                 Sql &= ", Batch_Selling"
                 Sql &= ", Batch_Mrp"
@@ -242,37 +242,37 @@ Partial Public Class FrmReports
                 Sql &= ", trn_qty_in"
                 Sql &= ", trn_qty_out"
                 Sql &= ", clo_qty"
-                ' The amount columns depend on the CmbDorrevikOn item's itemdata_id. 2 takes the
+                ' The amount columns depend on the CmbStkOn item's itemdata_id. 2 takes the
                 ' ledger's net amounts. 3 and 4 multiply quantity by batch purchase net without or
                 ' with tax. 5 uses the latest MRP and 6 the latest selling price. Any other id
                 ' keeps the ledger's own amounts. For example, clo_qty 10 at a price of 12.5 gives
                 ' clo_amt 125. With no selection, SelectedIndex is -1, the lookup throws, and the
                 ' Catch reports it after the old table is already dropped.
-                If Val(CmbDorrevikOn.Items(CmbDorrevikOn.SelectedIndex).itemdata_id) = 2 Then
+                If Val(CmbStkOn.Items(CmbStkOn.SelectedIndex).itemdata_id) = 2 Then
                     Sql &= ", opn_Netamt as opn_amt"
                     Sql &= ", trn_Netamt_in as trn_amt_in"
                     Sql &= ", trn_Netamt_out as trn_amt_out"
                     Sql &= ", clo_Netamt as clo_amt"
                 Else
-                    If Val(CmbDorrevikOn.Items(CmbDorrevikOn.SelectedIndex).itemdata_id) = 3 Then
+                    If Val(CmbStkOn.Items(CmbStkOn.SelectedIndex).itemdata_id) = 3 Then
                         Sql &= ", opn_qty * BatchDtl_Pur_Net_WTHOUT_Tax as opn_amt"
                         Sql &= ", trn_qty_in * BatchDtl_Pur_Net_WTHOUT_Tax as trn_amt_in"
                         Sql &= ", trn_qty_out * BatchDtl_Pur_Net_WTHOUT_Tax as trn_amt_out"
                         Sql &= ", clo_qty * BatchDtl_Pur_Net_WTHOUT_Tax as clo_amt"
                     Else
-                        If Val(CmbDorrevikOn.Items(CmbDorrevikOn.SelectedIndex).itemdata_id) = 4 Then
+                        If Val(CmbStkOn.Items(CmbStkOn.SelectedIndex).itemdata_id) = 4 Then
                             Sql &= ", opn_qty * BatchDtl_Pur_Net_WTH_Tax as opn_amt"
                             Sql &= ", trn_qty_in * BatchDtl_Pur_Net_WTH_Tax as trn_amt_in"
                             Sql &= ", trn_qty_out * BatchDtl_Pur_Net_WTH_Tax as trn_amt_out"
                             Sql &= ", clo_qty * BatchDtl_Pur_Net_WTH_Tax as clo_amt"
                         Else
-                            If Val(CmbDorrevikOn.Items(CmbDorrevikOn.SelectedIndex).itemdata_id) = 5 Then
+                            If Val(CmbStkOn.Items(CmbStkOn.SelectedIndex).itemdata_id) = 5 Then
                                 Sql &= ", opn_qty * Batch_Latest_MRP as opn_amt"
                                 Sql &= ", trn_qty_in * Batch_Latest_MRP as trn_amt_in"
                                 Sql &= ", trn_qty_out * Batch_Latest_MRP as trn_amt_out"
                                 Sql &= ", clo_qty * Batch_Latest_MRP as clo_amt"
                             Else
-                                If Val(CmbDorrevikOn.Items(CmbDorrevikOn.SelectedIndex).itemdata_id) = 6 Then
+                                If Val(CmbStkOn.Items(CmbStkOn.SelectedIndex).itemdata_id) = 6 Then
                                     Sql &= ", opn_qty * Batch_Latest_Selling as opn_amt"
                                     Sql &= ", trn_qty_in * Batch_Latest_Selling as trn_amt_in"
                                     Sql &= ", trn_qty_out * Batch_Latest_Selling as trn_amt_out"
@@ -305,9 +305,9 @@ Partial Public Class FrmReports
                     End If
                 End If
                 Sql &= " into " & TmpSqlTable
-                Sql &= " from Tmp_Stock_ledger Dorrevik"
+                Sql &= " from Tmp_Stock_ledger Stk"
                 ' The inner join drops ledger rows whose item is missing from Mast_Item.
-                Sql &= " inner join (Select Item_Code, Item_Id, Item_Name, Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter from Bpartner..Mast_Item) Item on Item.Item_Code = Dorrevik.Item_Code"
+                Sql &= " inner join (Select Item_Code, Item_Id, Item_Name, Item_Mfr, Item_Brand, Item_Cat_Major, Item_Cat_Minor, Item_Cat_Inter from Bpartner..Mast_Item) Item on Item.Item_Code = Stk.Item_Code"
                 Sql &= " Left outer join (Select Mfr_Code, Mfr_Id, Mfr_Name from Bpartner..Mast_Mfr with (nolock)) Mfr on Mfr_Code = Item_Mfr"
                 Sql &= " Left outer join (Select Brand_Code, Brand_Id, Brand_Name from Bpartner..mast_Brand with (nolock)) Brand on Brand_Code = Item_Brand"
                 Sql &= " Left outer join (Select Maj_Code, Maj_ID, Maj_Name from Bpartner..Mast_Category_Major with (nolock)) Major on Maj_Code = Item_Cat_Major"

@@ -79,7 +79,7 @@ Partial Public Class FrmReports
             End With
 
             If Prop_Tran_Type = Reports_Type.Stock_Wise Then
-                With CmbDorrevikOn
+                With CmbStkOn
                     .Items.Clear()
                     ' Ids are not in list order: "Latest Selling" is 6 and "Latest MRP" is 5. Keep
                     ' each text paired with its id.

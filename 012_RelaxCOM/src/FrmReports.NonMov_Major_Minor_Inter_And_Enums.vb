@@ -74,10 +74,10 @@ Partial Public Class FrmReports
             Sql += ", Maj_Name"
             ' The table is dropped and refilled on each run, because the selected columns differ
             ' between the filtered and all-branch forms.
-            con.Remove_DataTable("NonMovDorrevik_MajorSum_Report", False)
-            con.Fill_DataSet(Sql, "NonMovDorrevik_MajorSum_Report", False)
+            con.Remove_DataTable("NonMovStk_MajorSum_Report", False)
+            con.Fill_DataSet(Sql, "NonMovStk_MajorSum_Report", False)
 
-            Rep_Dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+            Rep_Dv = New DataView(Con_DataSet.Tables("NonMovStk_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
             ' The old report is disposed only when no drill-down query is set. Otherwise it stays
             ' under the new one, which is brought to the front.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
@@ -170,10 +170,10 @@ Partial Public Class FrmReports
             Sql += " Min_Code"
             Sql += ", Min_Id"
             Sql += ", Min_Name"
-            con.Remove_DataTable("NonMovDorrevik_MinorSum_Report", False)
-            con.Fill_DataSet(Sql, "NonMovDorrevik_MinorSum_Report", False)
+            con.Remove_DataTable("NonMovStk_MinorSum_Report", False)
+            con.Fill_DataSet(Sql, "NonMovStk_MinorSum_Report", False)
 
-            Rep_Dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
+            Rep_Dv = New DataView(Con_DataSet.Tables("NonMovStk_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
             ' The current report is kept when drilling down.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()
@@ -256,10 +256,10 @@ Partial Public Class FrmReports
             Sql += ", Int_Id"
             Sql += ", Int_Name"
 
-            con.Remove_DataTable("NonMovDorrevik_InterSum_Report", False)
-            con.Fill_DataSet(Sql, "NonMovDorrevik_InterSum_Report", False)
+            con.Remove_DataTable("NonMovStk_InterSum_Report", False)
+            con.Fill_DataSet(Sql, "NonMovStk_InterSum_Report", False)
 
-            Rep_Dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
+            Rep_Dv = New DataView(Con_DataSet.Tables("NonMovStk_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
             ' The current report is kept when drilling down.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
                 MyRep.Dispose()

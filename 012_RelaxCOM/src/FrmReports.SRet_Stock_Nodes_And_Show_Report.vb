@@ -140,18 +140,18 @@ Partial Public Class FrmReports
             Tv_RepBar.Nodes.Add(M_Node_Main)
 
             With Tv_RepBar
-                .Nodes("StockSum").Nodes.Add("DorrevikProdSum", "Product Summary")
-                .Nodes("StockSum").Nodes.Add("DorrevikMfrSum", "Mfr Summary")
-                .Nodes("StockSum").Nodes.Add("DorrevikBrandSum", "Brand Summary")
-                .Nodes("StockSum").Nodes.Add("DorrevikMajorSum", "Major Summary")
-                .Nodes("StockSum").Nodes.Add("DorrevikMinorSum", "Minor Summary")
-                .Nodes("StockSum").Nodes.Add("DorrevikInterSum", "Inter Summary")
+                .Nodes("StockSum").Nodes.Add("StkProdSum", "Product Summary")
+                .Nodes("StockSum").Nodes.Add("StkMfrSum", "Mfr Summary")
+                .Nodes("StockSum").Nodes.Add("StkBrandSum", "Brand Summary")
+                .Nodes("StockSum").Nodes.Add("StkMajorSum", "Major Summary")
+                .Nodes("StockSum").Nodes.Add("StkMinorSum", "Minor Summary")
+                .Nodes("StockSum").Nodes.Add("StkInterSum", "Inter Summary")
 
-                .Nodes("StockGrpSum").Nodes.Add("DorrevikMfrGrpSum", "Mfr wise Summary")
-                .Nodes("StockGrpSum").Nodes.Add("DorrevikBrandGrpSum", "Brand wise Summary")
-                .Nodes("StockGrpSum").Nodes.Add("DorrevikMajorGrpSum", "Major wise Summary")
-                .Nodes("StockGrpSum").Nodes.Add("DorrevikMinorGrpSum", "Minor wise Summary")
-                .Nodes("StockGrpSum").Nodes.Add("DorrevikInterGrpSum", "Inter wise Summary")
+                .Nodes("StockGrpSum").Nodes.Add("StkMfrGrpSum", "Mfr wise Summary")
+                .Nodes("StockGrpSum").Nodes.Add("StkBrandGrpSum", "Brand wise Summary")
+                .Nodes("StockGrpSum").Nodes.Add("StkMajorGrpSum", "Major wise Summary")
+                .Nodes("StockGrpSum").Nodes.Add("StkMinorGrpSum", "Minor wise Summary")
+                .Nodes("StockGrpSum").Nodes.Add("StkInterGrpSum", "Inter wise Summary")
 
                 .Nodes("NonMovStockSum").Nodes.Add("NonMovProdSum", "Product Summary")
                 .Nodes("NonMovStockSum").Nodes.Add("NonMovMfrSum", "Mfr Summary")
@@ -236,29 +236,29 @@ Partial Public Class FrmReports
                 Case "SretTaxDet".ToUpper
                     Call Report_SretTaxDtl()
 
-                Case "DorrevikProdSum".ToUpper
-                    Call Report_DorrevikProdSum()
-                Case "DorrevikMfrSum".ToUpper
-                    Call Report_DorrevikMfrSum()
-                Case "DorrevikBrandSum".ToUpper
-                    Call Report_DorrevikBrandSum()
-                Case "DorrevikMajorSum".ToUpper
-                    Call Report_DorrevikMajorSum()
-                Case "DorrevikMinorSum".ToUpper
-                    Call Report_DorrevikMinorSum()
-                Case "DorrevikInterSum".ToUpper
-                    Call Report_DorrevikInterSum()
+                Case "StkProdSum".ToUpper
+                    Call Report_StkProdSum()
+                Case "StkMfrSum".ToUpper
+                    Call Report_StkMfrSum()
+                Case "StkBrandSum".ToUpper
+                    Call Report_StkBrandSum()
+                Case "StkMajorSum".ToUpper
+                    Call Report_StkMajorSum()
+                Case "StkMinorSum".ToUpper
+                    Call Report_StkMinorSum()
+                Case "StkInterSum".ToUpper
+                    Call Report_StkInterSum()
 
-                Case "DorrevikMfrGrpSum".ToUpper
-                    Call Report_DorrevikMfrGrpSum()
-                Case "DorrevikBrandGrpSum".ToUpper
-                    Call Report_DorrevikBrandGrpSum()
-                Case "DorrevikMajorGrpSum".ToUpper
-                    Call Report_DorrevikMajorGrpSum()
-                Case "DorrevikMinorGrpSum".ToUpper
-                    Call Report_DorrevikMinorGrpSum()
-                Case "DorrevikInterGrpSum".ToUpper
-                    Call Report_DorrevikInterGrpSum()
+                Case "StkMfrGrpSum".ToUpper
+                    Call Report_StkMfrGrpSum()
+                Case "StkBrandGrpSum".ToUpper
+                    Call Report_StkBrandGrpSum()
+                Case "StkMajorGrpSum".ToUpper
+                    Call Report_StkMajorGrpSum()
+                Case "StkMinorGrpSum".ToUpper
+                    Call Report_StkMinorGrpSum()
+                Case "StkInterGrpSum".ToUpper
+                    Call Report_StkInterGrpSum()
 
                 Case "NonMovProdSum".ToUpper
                     Call Report_NonMovProdSum()

@@ -165,7 +165,7 @@ Partial Public Class FrmReports
     ''' Product stock summary from TmpSqlTable. A drill-down condition, when set, is added after the
     ''' branch filter.
     ''' </summary>
-    Private Sub Report_DorrevikProdSum()
+    Private Sub Report_StkProdSum()
         Dim dv As DataView = New DataView
 
         Dim Where_Cond As String = ""
@@ -208,10 +208,10 @@ Partial Public Class FrmReports
             Sql += ", Item_Id"
             Sql += ", Item_Name"
 
-            con.Remove_DataTable("CurDorrevik_ProdSum_Report")
-            con.Fill_DataSet(Sql, "CurDorrevik_ProdSum_Report")
+            con.Remove_DataTable("CurStk_ProdSum_Report")
+            con.Fill_DataSet(Sql, "CurStk_ProdSum_Report")
 
-            dv = New DataView(Con_DataSet.Tables("CurDorrevik_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+            dv = New DataView(Con_DataSet.Tables("CurStk_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And Not MyRep Is Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
@@ -243,7 +243,7 @@ Partial Public Class FrmReports
 
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_ProdSum_Report", ex)
+            ShowErrorMsg(Me.Name, "CurStk_ProdSum_Report", ex)
         End Try
     End Sub
 
@@ -251,7 +251,7 @@ Partial Public Class FrmReports
     ''' Manufacturer stock summary. It has the same column layout as the product summary, grouped by
     ''' manufacturer.
     ''' </summary>
-    Private Sub Report_DorrevikMfrSum()
+    Private Sub Report_StkMfrSum()
         Dim dv As DataView = New DataView
 
         Dim Where_Cond As String = ""
@@ -284,10 +284,10 @@ Partial Public Class FrmReports
             Sql += ", Mfr_Id"
             Sql += ", Mfr_Name"
 
-            con.Remove_DataTable("CurDorrevik_MfrSum_Report")
-            con.Fill_DataSet(Sql, "CurDorrevik_MfrSum_Report")
+            con.Remove_DataTable("CurStk_MfrSum_Report")
+            con.Fill_DataSet(Sql, "CurStk_MfrSum_Report")
 
-            dv = New DataView(Con_DataSet.Tables("CurDorrevik_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
+            dv = New DataView(Con_DataSet.Tables("CurStk_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And Not MyRep Is Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
@@ -297,12 +297,12 @@ Partial Public Class FrmReports
             MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Mfr Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
-            ' Drilling a row opens the product summary (DorrevikProdSum). That report adds
+            ' Drilling a row opens the product summary (StkProdSum). That report adds
             ' Drill_Down_Report_Query to its where clause, so this condition must name a column of
             ' TmpSqlTable.
             MyRep.Report_Drill_Down_Query = "Mfr_Code = '{0}'"
             MyRep.Report_Drill_Down_Param = "Mfr_Code"
-            MyRep.Report_Drill_Down_Report_Type = "DorrevikProdSum"
+            MyRep.Report_Drill_Down_Report_Type = "StkProdSum"
 
             MyRep.Add("Mfr_Code", "MfrCode", 0, True)
             MyRep.Add("Mfr_Id", "Mfr Id", 80)
@@ -323,14 +323,14 @@ Partial Public Class FrmReports
 
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_MfrSum_Report", ex)
+            ShowErrorMsg(Me.Name, "CurStk_MfrSum_Report", ex)
         End Try
     End Sub
 
     ''' <summary>
     ''' Brand stock summary. It has the same column layout as the product summary, grouped by brand.
     ''' </summary>
-    Private Sub Report_DorrevikBrandSum()
+    Private Sub Report_StkBrandSum()
         Dim dv As DataView = New DataView
 
         Dim Where_Cond As String = ""
@@ -363,10 +363,10 @@ Partial Public Class FrmReports
             Sql += ", Brand_Id"
             Sql += ", Brand_Name"
 
-            con.Remove_DataTable("CurDorrevik_BrandSum_Report")
-            con.Fill_DataSet(Sql, "CurDorrevik_BrandSum_Report")
+            con.Remove_DataTable("CurStk_BrandSum_Report")
+            con.Fill_DataSet(Sql, "CurStk_BrandSum_Report")
 
-            dv = New DataView(Con_DataSet.Tables("CurDorrevik_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
+            dv = New DataView(Con_DataSet.Tables("CurStk_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And Not MyRep Is Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
@@ -380,7 +380,7 @@ Partial Public Class FrmReports
             ' over TmpSqlTable.
             MyRep.Report_Drill_Down_Query = "Brand_Code = '{0}'"
             MyRep.Report_Drill_Down_Param = "Brand_Code"
-            MyRep.Report_Drill_Down_Report_Type = "DorrevikProdSum"
+            MyRep.Report_Drill_Down_Report_Type = "StkProdSum"
 
             MyRep.Add("Brand_Code", "BrandCode", 0, True)
             MyRep.Add("Brand_Id", "Brand Id", 80)
@@ -401,7 +401,7 @@ Partial Public Class FrmReports
 
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "CurDorrevik_BrandSum_Report", ex)
+            ShowErrorMsg(Me.Name, "CurStk_BrandSum_Report", ex)
         End Try
     End Sub
 

@@ -13,13 +13,13 @@ Partial Public Class FrmReports
 
 
 #End Region
-#Region "Dorrevik_Reports - Stock Reports"
+#Region "Stk_Reports - Stock Reports"
 
     ''' <summary>
     ''' Builds the brand-wise stock summary: one row per brand and item with summed closing
     ''' quantity, shown either for one branch or with a column per outlet.
     ''' </summary>
-    Private Sub Report_DorrevikBrandGrpSum()
+    Private Sub Report_StkBrandGrpSum()
         Dim Dv As New DataView
         Dim Tmp_Sql As String
         Dim Tmp_Delimeter As String
@@ -80,13 +80,13 @@ Partial Public Class FrmReports
             Sql += ", Item_Id"
             Sql += ", Item_Name"
             ' The table name here must match the one the DataView below reads from.
-            con.Remove_DataTable("CurDorrevik_BrandGrpSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_BrandGrpSum_Report", False)
+            con.Remove_DataTable("CurStk_BrandGrpSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_BrandGrpSum_Report", False)
 
 
             ' Rows are ordered by brand name, then item name, whatever order the query returned
             ' them in.
-            Dv = New DataView(Con_DataSet.Tables("CurDorrevik_BrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
+            Dv = New DataView(Con_DataSet.Tables("CurStk_BrandGrpSum_Report"), "", "Brand_Name, Item_Name", DataViewRowState.CurrentRows)
 
 
             ' When a drill-down query is set, the previous report is not disposed. The new report
@@ -154,7 +154,7 @@ Partial Public Class FrmReports
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch Ex As Exception
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_DorrevikBrandGrpSum_Report", Ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_StkBrandGrpSum_Report", Ex, "", MsgBoxStyle.Critical)
         End Try
 
     End Sub
@@ -164,7 +164,7 @@ Partial Public Class FrmReports
     ''' Same structure as the brand report, grouped by major category. The per-outlet aliases and
     ''' the report columns must stay in step in the same way.
     ''' </summary>
-    Private Sub Report_DorrevikMajorGrpSum()
+    Private Sub Report_StkMajorGrpSum()
         Dim Dv As New DataView
         Dim Tmp_Sql As String
         Dim Tmp_Delimeter As String
@@ -213,11 +213,11 @@ Partial Public Class FrmReports
             Sql += ", Maj_Name"
             Sql += ", Item_Id"
             Sql += ", Item_Name"
-            con.Remove_DataTable("CurDorrevik_MajorGrpSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_MajorGrpSum_Report", False)
+            con.Remove_DataTable("CurStk_MajorGrpSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_MajorGrpSum_Report", False)
 
 
-            Dv = New DataView(Con_DataSet.Tables("CurDorrevik_MajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
+            Dv = New DataView(Con_DataSet.Tables("CurStk_MajorGrpSum_Report"), "", "Maj_Name, Item_Name", DataViewRowState.CurrentRows)
 
             ' A set drill-down query keeps the previous report alive beneath the new one.
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then
@@ -277,7 +277,7 @@ Partial Public Class FrmReports
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch Ex As Exception
-            Call ShowErrorMsg(Me.Name, "Report_DorrevikMajorGrpSum", Ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "Report_StkMajorGrpSum", Ex, "", MsgBoxStyle.Critical)
         End Try
 
     End Sub
@@ -286,7 +286,7 @@ Partial Public Class FrmReports
     ''' Same structure as the brand report, grouped by minor category. The per-outlet aliases and
     ''' the report columns must stay in step in the same way.
     ''' </summary>
-    Private Sub Report_DorrevikMinorGrpSum()
+    Private Sub Report_StkMinorGrpSum()
         Dim Dv As New DataView
         Dim Tmp_Sql As String
         Dim Tmp_Delimeter As String
@@ -337,11 +337,11 @@ Partial Public Class FrmReports
             Sql += ", Min_Name"
             Sql += ", Item_Id"
             Sql += ", Item_Name"
-            con.Remove_DataTable("CurDorrevik_MinorGrpSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_MinorGrpSum_Report", False)
+            con.Remove_DataTable("CurStk_MinorGrpSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_MinorGrpSum_Report", False)
 
 
-            Dv = New DataView(Con_DataSet.Tables("CurDorrevik_MinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
+            Dv = New DataView(Con_DataSet.Tables("CurStk_MinorGrpSum_Report"), "", "Min_Name, Item_Name", DataViewRowState.CurrentRows)
 
 
             ' A set drill-down query keeps the previous report alive beneath the new one.
@@ -400,7 +400,7 @@ Partial Public Class FrmReports
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
 
         Catch Ex As Exception
-            Call ShowErrorMsg(Me.Name, "Report_DorrevikMinorGrpSum", Ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "Report_StkMinorGrpSum", Ex, "", MsgBoxStyle.Critical)
         End Try
 
     End Sub

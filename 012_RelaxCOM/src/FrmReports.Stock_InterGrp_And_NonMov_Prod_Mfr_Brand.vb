@@ -15,10 +15,10 @@ Partial Public Class FrmReports
     ''' and amount; without one it shows total quantity plus one quantity column per row of
     ''' Branch_Dv.
     ''' </summary>
-    Private Sub Report_DorrevikInterGrpSum()
+    Private Sub Report_StkInterGrpSum()
         Dim Tmp_Branch_Condition As String
 
-        Dim CurDorrevik_Qty_Report_Dv As New DataView
+        Dim CurStk_Qty_Report_Dv As New DataView
         Dim Condstr As String = "" : Dim Condstr1 As String = ""
         Try
             Condstr = Get_Default_Filter()
@@ -60,10 +60,10 @@ Partial Public Class FrmReports
 
             ' The same table name is used on every run, so the previous copy is removed before
             ' refilling.
-            con.Remove_DataTable("CurDorrevik_InterGrpSum_Report")
-            con.Fill_DataSet(Sql, "CurDorrevik_InterGrpSum_Report")
+            con.Remove_DataTable("CurStk_InterGrpSum_Report")
+            con.Fill_DataSet(Sql, "CurStk_InterGrpSum_Report")
 
-            CurDorrevik_Qty_Report_Dv = New DataView(Con_DataSet.Tables("CurDorrevik_InterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
+            CurStk_Qty_Report_Dv = New DataView(Con_DataSet.Tables("CurStk_InterGrpSum_Report"), "", "Int_Name, Item_Name", DataViewRowState.CurrentRows)
 
             ' A new report is shown while a drill-down query is set, but the current one is not
             ' disposed. It stays in Pan_Rep behind the new one.
@@ -71,7 +71,7 @@ Partial Public Class FrmReports
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
             MyRep.Dock = DockStyle.Fill
-            MyRep.Report_View = CurDorrevik_Qty_Report_Dv
+            MyRep.Report_View = CurStk_Qty_Report_Dv
             MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Inter Category wise Product Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
@@ -117,7 +117,7 @@ Partial Public Class FrmReports
             ' Each run attaches the handler to the newly created report.
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ShowErrorMsg(Me.Name, "Report_DorrevikInterGrpSum", ex, , MsgBoxStyle.Critical)
+            ShowErrorMsg(Me.Name, "Report_StkInterGrpSum", ex, , MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -128,7 +128,7 @@ Partial Public Class FrmReports
     Private Sub Report_NonMovProdSum()
         Dim Tmp_Branch_Condition As String
 
-        Dim CurDorrevik_Qty_Report_Dv As New DataView
+        Dim CurStk_Qty_Report_Dv As New DataView
         Dim Condstr As String = ""
         Try
             Condstr = Get_Default_Filter()
@@ -168,16 +168,16 @@ Partial Public Class FrmReports
             Sql &= ", Item_Id"
             Sql &= ", Item_Name"
 
-            con.Remove_DataTable("NonMovDorrevik_ProdSum_Report")
-            con.Fill_DataSet(Sql, "NonMovDorrevik_ProdSum_Report")
+            con.Remove_DataTable("NonMovStk_ProdSum_Report")
+            con.Fill_DataSet(Sql, "NonMovStk_ProdSum_Report")
 
-            CurDorrevik_Qty_Report_Dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
+            CurStk_Qty_Report_Dv = New DataView(Con_DataSet.Tables("NonMovStk_ProdSum_Report"), "", "Item_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
             MyRep.Dock = DockStyle.Fill
-            MyRep.Report_View = CurDorrevik_Qty_Report_Dv
+            MyRep.Report_View = CurStk_Qty_Report_Dv
             MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Product Non Moving Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
@@ -212,7 +212,7 @@ Partial Public Class FrmReports
     Private Sub Report_NonMovMfrSum()
         Dim Tmp_Branch_Condition As String
 
-        Dim CurDorrevik_Qty_Report_Dv As New DataView
+        Dim CurStk_Qty_Report_Dv As New DataView
         Dim Condstr As String = ""
         Try
             Condstr = Get_Default_Filter()
@@ -243,16 +243,16 @@ Partial Public Class FrmReports
             Sql &= ", Mfr_Id"
             Sql &= ", Mfr_Name"
 
-            con.Remove_DataTable("NonMovDorrevik_MfrSum_Report")
-            con.Fill_DataSet(Sql, "NonMovDorrevik_MfrSum_Report")
+            con.Remove_DataTable("NonMovStk_MfrSum_Report")
+            con.Fill_DataSet(Sql, "NonMovStk_MfrSum_Report")
 
-            CurDorrevik_Qty_Report_Dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
+            CurStk_Qty_Report_Dv = New DataView(Con_DataSet.Tables("NonMovStk_MfrSum_Report"), "", "Mfr_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
             MyRep.Dock = DockStyle.Fill
-            MyRep.Report_View = CurDorrevik_Qty_Report_Dv
+            MyRep.Report_View = CurStk_Qty_Report_Dv
             MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Mfr Non Moving Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
@@ -292,7 +292,7 @@ Partial Public Class FrmReports
     Private Sub Report_NonMovBrandSum()
         Dim Tmp_Branch_Condition As String
 
-        Dim CurDorrevik_Qty_Report_Dv As New DataView
+        Dim CurStk_Qty_Report_Dv As New DataView
         Dim Condstr As String = ""
         Try
             Condstr = Get_Default_Filter()
@@ -324,16 +324,16 @@ Partial Public Class FrmReports
             Sql &= ", Brand_Id"
             Sql &= ", Brand_Name"
 
-            con.Remove_DataTable("NonMovDorrevik_BrandSum_Report")
-            con.Fill_DataSet(Sql, "NonMovDorrevik_BrandSum_Report")
+            con.Remove_DataTable("NonMovStk_BrandSum_Report")
+            con.Fill_DataSet(Sql, "NonMovStk_BrandSum_Report")
 
-            CurDorrevik_Qty_Report_Dv = New DataView(Con_DataSet.Tables("NonMovDorrevik_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
+            CurStk_Qty_Report_Dv = New DataView(Con_DataSet.Tables("NonMovStk_BrandSum_Report"), "", "Brand_Name", DataViewRowState.CurrentRows)
 
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New ZendeNo.Bp_Report
             MyRep.Parent = Pan_Rep
             MyRep.Dock = DockStyle.Fill
-            MyRep.Report_View = CurDorrevik_Qty_Report_Dv
+            MyRep.Report_View = CurStk_Qty_Report_Dv
             MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Brand Non Moving Stock Summary"
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)

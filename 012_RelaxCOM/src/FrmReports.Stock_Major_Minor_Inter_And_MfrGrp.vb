@@ -9,7 +9,7 @@ Partial Public Class FrmReports
     ''' Builds the stock summary grouped by major category from the rows in TmpSqlTable, then
     ''' replaces the report shown in Pan_Rep with it.
     ''' </summary>
-    Private Sub Report_DorrevikMajorSum()
+    Private Sub Report_StkMajorSum()
         Dim Tmp_Dv As New DataView
         Dim CurConn As String = ""
         Dim Def_Filter, Branch_Filter As String
@@ -55,11 +55,11 @@ Partial Public Class FrmReports
             Sql += ", Maj_Name"
             ' The table name used in both calls must match the name read back from
             ' Con_DataSet.Tables on the next line.
-            con.Remove_DataTable("CurDorrevik_MajorSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_MajorSum_Report", False)
+            con.Remove_DataTable("CurStk_MajorSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_MajorSum_Report", False)
             ' The view has no row filter and is sorted by name, so rows appear alphabetically
             ' rather than in code order.
-            Tmp_Dv = New DataView(Con_DataSet.Tables("CurDorrevik_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
+            Tmp_Dv = New DataView(Con_DataSet.Tables("CurStk_MajorSum_Report"), "", "Maj_Name", DataViewRowState.CurrentRows)
 
             ' The old report is disposed only when no drill-down query is set. Otherwise the old
             ' instance is left alone, and the new one covers it through BringToFront.
@@ -71,12 +71,12 @@ Partial Public Class FrmReports
             MyRep.Report_Show_AlternateColor = False
             MyRep.Report_Title = "Major Category Stock Summary"
             MyRep.Report_Period = Mod_Report.Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
-            ' The {0} slot and Report_Drill_Down_Param both refer to Maj_Code, so the DorrevikProdSum
+            ' The {0} slot and Report_Drill_Down_Param both refer to Maj_Code, so the StkProdSum
             ' report is filtered on the code of the chosen row. Maj_Code must stay in the view for
             ' this to work.
             MyRep.Report_Drill_Down_Query = "Maj_Code = '{0}'"
             MyRep.Report_Drill_Down_Param = "Maj_Code"
-            MyRep.Report_Drill_Down_Report_Type = "DorrevikProdSum"
+            MyRep.Report_Drill_Down_Report_Type = "StkProdSum"
             ' The code column has width 0. It is kept in the report because the drill-down
             ' parameter refers to it.
             MyRep.Add("Maj_Code", "MajorCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
@@ -106,14 +106,14 @@ Partial Public Class FrmReports
         Catch ex As Exception
             ' Any failure, including a missing Branch_Dv or a bad query, is shown as a critical
             ' message instead of being thrown.
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_MajorSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_MajorSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
     ''' <summary>
     ''' Same steps as the major summary, grouped and sorted on the minor category columns.
-    ''' Drill-down filters DorrevikProdSum on Min_Code.
+    ''' Drill-down filters StkProdSum on Min_Code.
     ''' </summary>
-    Private Sub Report_DorrevikMinorSum()
+    Private Sub Report_StkMinorSum()
         Dim Tmp_Dv As New DataView
         Dim CurConn As String = ""
         Dim Def_Filter, Branch_Filter As String
@@ -145,9 +145,9 @@ Partial Public Class FrmReports
             Sql += " Min_Code"
             Sql += ", Min_Id"
             Sql += ", Min_Name"
-            con.Remove_DataTable("CurDorrevik_MinorSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_MinorSum_Report", False)
-            Tmp_Dv = New DataView(Con_DataSet.Tables("CurDorrevik_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
+            con.Remove_DataTable("CurStk_MinorSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_MinorSum_Report", False)
+            Tmp_Dv = New DataView(Con_DataSet.Tables("CurStk_MinorSum_Report"), "", "Min_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New Bp_Report
             MyRep.Parent = Pan_Rep
@@ -159,7 +159,7 @@ Partial Public Class FrmReports
             ' The {0} slot and the drill-down parameter both refer to Min_Code.
             MyRep.Report_Drill_Down_Query = "Min_Code = '{0}'"
             MyRep.Report_Drill_Down_Param = "Min_Code"
-            MyRep.Report_Drill_Down_Report_Type = "DorrevikProdSum"
+            MyRep.Report_Drill_Down_Report_Type = "StkProdSum"
             MyRep.Add("Min_Code", "MinorCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
             MyRep.Add("Min_Id", "Minor Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
             MyRep.Add("Min_Name", "Minor Name", 400, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
@@ -178,14 +178,14 @@ Partial Public Class FrmReports
             MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_MinorSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_MinorSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
     ''' <summary>
     ''' Same steps as the major summary, grouped on the intermediate category columns. Drill-down
-    ''' filters DorrevikProdSum on Int_Code.
+    ''' filters StkProdSum on Int_Code.
     ''' </summary>
-    Private Sub Report_DorrevikInterSum()
+    Private Sub Report_StkInterSum()
         Dim Tmp_Dv As New DataView
         Dim CurConn As String = ""
         Dim Def_Filter, Branch_Filter As String
@@ -217,9 +217,9 @@ Partial Public Class FrmReports
             Sql += " Int_Code"
             Sql += ", Int_Id"
             Sql += ", Int_Name"
-            con.Remove_DataTable("CurDorrevik_InterSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_InterSum_Report", False)
-            Tmp_Dv = New DataView(Con_DataSet.Tables("CurDorrevik_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
+            con.Remove_DataTable("CurStk_InterSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_InterSum_Report", False)
+            Tmp_Dv = New DataView(Con_DataSet.Tables("CurStk_InterSum_Report"), "", "Int_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New Bp_Report
             MyRep.Parent = Pan_Rep
@@ -231,7 +231,7 @@ Partial Public Class FrmReports
             ' The {0} slot and the drill-down parameter both refer to Int_Code.
             MyRep.Report_Drill_Down_Query = "Int_Code = '{0}'"
             MyRep.Report_Drill_Down_Param = "Int_Code"
-            MyRep.Report_Drill_Down_Report_Type = "DorrevikProdSum"
+            MyRep.Report_Drill_Down_Report_Type = "StkProdSum"
             MyRep.Add("Int_Code", "InterCode", 0, True, "", "", "L", False, False, "", 0, False, 0, False, "", False)
             MyRep.Add("Int_Id", "Inter Id", 80, False, "", "", "L", False, False, "", 0, False, 0, False, "", False)
             MyRep.Add("Int_Name", "Inter Name", 400, False, "", "", "L", True, False, "", 0, False, 0, False, "", False)
@@ -249,14 +249,14 @@ Partial Public Class FrmReports
             MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_InterSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_InterSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
     ''' <summary>
     ''' Summarises stock per manufacturer and item. No drill-down query or parameter is set here,
     ''' unlike the category summaries.
     ''' </summary>
-    Private Sub Report_DorrevikMfrGrpSum()
+    Private Sub Report_StkMfrGrpSum()
         Dim Tmp_Dv As New DataView
         Dim CurConn As String = ""
         Dim Def_Filter, Branch_Filter As String
@@ -291,11 +291,11 @@ Partial Public Class FrmReports
             Sql += ", Mfr_Name"
             Sql += ", Item_Id"
             Sql += ", Item_Name"
-            con.Remove_DataTable("CurDorrevik_MfrGrpSum_Report", False)
-            con.Fill_DataSet(Sql, "CurDorrevik_MfrGrpSum_Report", False)
+            con.Remove_DataTable("CurStk_MfrGrpSum_Report", False)
+            con.Fill_DataSet(Sql, "CurStk_MfrGrpSum_Report", False)
             ' Sorting by Mfr_Name and then Item_Name keeps the items of each manufacturer together
             ' under it.
-            Tmp_Dv = New DataView(Con_DataSet.Tables("CurDorrevik_MfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
+            Tmp_Dv = New DataView(Con_DataSet.Tables("CurStk_MfrGrpSum_Report"), "", "Mfr_Name, Item_Name", DataViewRowState.CurrentRows)
             If Drill_Down_Report_Query = String.Empty And MyRep IsNot Nothing Then MyRep.Dispose()
             MyRep = New Bp_Report
             MyRep.Parent = Pan_Rep
@@ -347,9 +347,9 @@ Partial Public Class FrmReports
             MyRep.Focus()
             AddHandler MyRep.Drill_Down, AddressOf Drill_Down_Report
         Catch ex As Exception
-            ' This error label differs from the table name CurDorrevik_MfrGrpSum_Report, so it cannot
+            ' This error label differs from the table name CurStk_MfrGrpSum_Report, so it cannot
             ' be used to look up the table.
-            Call ShowErrorMsg(Me.Name, "CurDorrevik_DorrevikMfrSum_Report", ex, "", MsgBoxStyle.Critical)
+            Call ShowErrorMsg(Me.Name, "CurStk_StkMfrSum_Report", ex, "", MsgBoxStyle.Critical)
         End Try
     End Sub
 #End Region

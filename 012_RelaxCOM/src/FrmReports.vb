@@ -43,7 +43,7 @@ Partial Public Class FrmReports
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label18 = New System.Windows.Forms.Label()
         Me.Label19 = New System.Windows.Forms.Label()
-        Me.CmbDorrevikOn = New System.Windows.Forms.ComboBox()
+        Me.CmbStkOn = New System.Windows.Forms.ComboBox()
         Me.LblStkon = New System.Windows.Forms.Label()
         Me.Pan_Date.SuspendLayout()
         Me.SuspendLayout()
@@ -97,7 +97,7 @@ Partial Public Class FrmReports
         Me.Pan_Date.BackColour1 = System.Drawing.SystemColors.Control
         Me.Pan_Date.BackColour2 = System.Drawing.SystemColors.Control
         Me.Pan_Date.Controls.Add(Me.LblStkon)
-        Me.Pan_Date.Controls.Add(Me.CmbDorrevikOn)
+        Me.Pan_Date.Controls.Add(Me.CmbStkOn)
         Me.Pan_Date.Controls.Add(Me.CmdGo)
         Me.Pan_Date.Controls.Add(Me.DtpToDt)
         Me.Pan_Date.Controls.Add(Me.DtpFromDt)
@@ -190,19 +190,19 @@ Partial Public Class FrmReports
         Me.Label19.Text = "From Date"
         Me.Label19.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'CmbDorrevikOn
+        'CmbStkOn
         '
-        Me.CmbDorrevikOn.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Suggest
-        Me.CmbDorrevikOn.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
-        Me.CmbDorrevikOn.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.CmbDorrevikOn.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.CmbDorrevikOn.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.CmbDorrevikOn.FormattingEnabled = True
-        Me.CmbDorrevikOn.Location = New System.Drawing.Point(86, 118)
-        Me.CmbDorrevikOn.Name = "CmbDorrevikOn"
-        Me.CmbDorrevikOn.Size = New System.Drawing.Size(148, 21)
-        Me.CmbDorrevikOn.TabIndex = 78
-        Me.CmbDorrevikOn.Visible = False
+        Me.CmbStkOn.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.Suggest
+        Me.CmbStkOn.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
+        Me.CmbStkOn.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.CmbStkOn.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.CmbStkOn.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.CmbStkOn.FormattingEnabled = True
+        Me.CmbStkOn.Location = New System.Drawing.Point(86, 118)
+        Me.CmbStkOn.Name = "CmbStkOn"
+        Me.CmbStkOn.Size = New System.Drawing.Size(148, 21)
+        Me.CmbStkOn.TabIndex = 78
+        Me.CmbStkOn.Visible = False
         '
         'LblStkon
         '
@@ -244,7 +244,7 @@ Partial Public Class FrmReports
     Friend WithEvents Label18 As System.Windows.Forms.Label
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents CmdGo As System.Windows.Forms.Button
-    Friend WithEvents CmbDorrevikOn As System.Windows.Forms.ComboBox
+    Friend WithEvents CmbStkOn As System.Windows.Forms.ComboBox
     Friend WithEvents LblStkon As System.Windows.Forms.Label
 
     Dim Panel_Filter As New Bp_Panel.Bp_Panel

@@ -2139,7 +2139,7 @@ Public Class Cls_License
         Sql += " union all"
         Sql = Sql & " select count(*) from (Select count(*) Cnt from " & License_Product_Name & "..tran_purc_head group by purc_date) a"
         Sql += " union all"
-        Sql = Sql & " select count(*) from (Select count(*) Cnt from " & License_Product_Name & "..tran_stock_ledger group by DorrevikLed_Tran_Dt) a"
+        Sql = Sql & " select count(*) from (Select count(*) Cnt from " & License_Product_Name & "..tran_stock_ledger group by StkLed_Tran_Dt) a"
         Sql += " ) a"
 
         ' Shares the "Registry_From_Data" name with the table loaders, so its rows replace

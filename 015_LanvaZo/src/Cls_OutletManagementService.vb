@@ -1174,10 +1174,10 @@ Public Class Cls_OutletManagementService
                 Dt_Mast_Item_Batch.DefaultView.ToTable.WriteXml(Prop_RemoteData_Outlet_XMLDir & Path.DirectorySeparatorChar & "Mast_Item_Batch" & XML_File_Name, XmlWriteMode.WriteSchema, False)
                 Dt_Mast_Item_Batch_Dtl.DefaultView.ToTable.WriteXml(Prop_RemoteData_Outlet_XMLDir & Path.DirectorySeparatorChar & "Mast_Item_Batch_Dtl" & XML_File_Name, XmlWriteMode.WriteSchema, False)
 
-                Dv_Each_Date = New DataView(Dt_Tran_Stock_Ledger.DefaultView.ToTable(Dt_Tran_Stock_Ledger.TableName, True, "DorrevikLed_Tran_Dt"), "", "", DataViewRowState.CurrentRows)
+                Dv_Each_Date = New DataView(Dt_Tran_Stock_Ledger.DefaultView.ToTable(Dt_Tran_Stock_Ledger.TableName, True, "StkLed_Tran_Dt"), "", "", DataViewRowState.CurrentRows)
                 For I = 0 To Dv_Each_Date.Count - 1
-                    XML_File_Name = Format(Dv_Each_Date.Item(I).Item("DorrevikLed_Tran_Dt"), "yyyyMMdd") & File_Name_Extn
-                    Dt_Tran_Stock_Ledger.DefaultView.RowFilter = "DorrevikLed_Tran_Dt = '" & Dv_Each_Date.Item(I).Item("DorrevikLed_Tran_Dt") & "'"
+                    XML_File_Name = Format(Dv_Each_Date.Item(I).Item("StkLed_Tran_Dt"), "yyyyMMdd") & File_Name_Extn
+                    Dt_Tran_Stock_Ledger.DefaultView.RowFilter = "StkLed_Tran_Dt = '" & Dv_Each_Date.Item(I).Item("StkLed_Tran_Dt") & "'"
                     Dt_Tran_Stock_Ledger.DefaultView.ToTable.WriteXml(Prop_RemoteData_Outlet_XMLDir & Path.DirectorySeparatorChar & "Tran_Stock_Ledger_" & XML_File_Name, XmlWriteMode.WriteSchema, False)
                 Next
                 Execute_Sync_Update("update Sync_Tran set Sync_Ts = @Sync_Value where Sync_Type = @Sync_Type and isnull(@Sync_Value, '') > Sync_Ts", Dt_SyncDt.DefaultView.Item(0).Item("Cur_Ts").ToString, Dt_SyncDt.DefaultView.Item(0).Item("Sync_Type").ToString)
@@ -1372,7 +1372,7 @@ Public Class Cls_OutletManagementService
                         Sql = "Select * into Hq_Tran_Stock_Ledger from Tran_Stock_Ledger where 1 = -1"
                         Con_hq.Execute(Sql)
                         Merge_Temp_Data(F.FullName, "Hq_Tran_Stock_Ledger")
-                        MyErrMsg = Merge_Data("Hq_Tran_Stock_Ledger", "Tran_Stock_Ledger", "DorrevikLed_Outlet_Code", "DorrevikLed_Outlet_Code, DorrevikLed_Tran_Dt, DorrevikLed_Tran_Type, DorrevikLed_BatchDtl_Code", "DorrevikLed_Tran_Dt", "DorrevikLed_Tran_Dt", True)
+                        MyErrMsg = Merge_Data("Hq_Tran_Stock_Ledger", "Tran_Stock_Ledger", "StkLed_Outlet_Code", "StkLed_Outlet_Code, StkLed_Tran_Dt, StkLed_Tran_Type, StkLed_BatchDtl_Code", "StkLed_Tran_Dt", "StkLed_Tran_Dt", True)
                         If MyErrMsg = "" Then
                             Archive_Data(F.FullName)
                         Else

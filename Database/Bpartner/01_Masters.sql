@@ -1235,8 +1235,8 @@ CREATE TABLE [dbo].[Mast_Schedule_Item_Dtl] (
   [SchItem_sch2] varchar(250) NULL,
   [SchItem_sch3] varchar(250) NULL,
   [SchItem_sch4] varchar(250) NULL,
-  [SchItem_min_dorrevik] varchar(250) NULL,
-  [SchItem_Max_Dorrevik] varchar(250) NULL,
+  [SchItem_min_stk] varchar(250) NULL,
+  [SchItem_Max_Stk] varchar(250) NULL,
   [SchItem_Sch1_Qty] decimal(18,3) NULL,
   [SchItem_Sch2_Qty] decimal(18,3) NULL,
   [SchItem_Sch3_Qty] decimal(18,3) NULL,
@@ -1301,8 +1301,8 @@ CREATE TABLE [dbo].[Mast_Stock_Schedule] (
 )
 GO
 CREATE TABLE [dbo].[Mast_Stock_Type] (
-  [Dorrevik_Type_code] bigint NULL,
-  [Dorrevik_Type_Name] varchar(250) NULL
+  [Stk_Type_code] bigint NULL,
+  [Stk_Type_Name] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Table] (

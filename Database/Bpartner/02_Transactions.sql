@@ -599,29 +599,29 @@ CREATE TABLE [dbo].[Tran_Dist_Item_Offer] (
   [Dist_Off_Mrp] decimal(18,3) NULL
 )
 GO
-CREATE TABLE [dbo].[Tran_DorrevikUpdt_Dtl] (
-  [DorrevikUpdt_BatchDtl_Code] bigint NULL,
-  [DorrevikUpdt_Batch_Code] bigint NULL,
-  [DorrevikUpdt_No] bigint NULL,
-  [DorrevikUpdt_Sno] int NULL,
-  [DorrevikUpdt_Item_Code] bigint NULL,
-  [DorrevikUpdt_Phy_Stock] decimal(18,3) NULL,
-  [DorrevikUpdt_Cur_Stock] decimal(18,3) NULL,
-  [DorrevikUpdt_Adj_Stock] decimal(18,3) NULL,
-  [DorrevikUpdt_Comp] int NULL,
-  [DorrevikUpdt_Loca] int NULL,
+CREATE TABLE [dbo].[Tran_StkUpdt_Dtl] (
+  [StkUpdt_BatchDtl_Code] bigint NULL,
+  [StkUpdt_Batch_Code] bigint NULL,
+  [StkUpdt_No] bigint NULL,
+  [StkUpdt_Sno] int NULL,
+  [StkUpdt_Item_Code] bigint NULL,
+  [StkUpdt_Phy_Stock] decimal(18,3) NULL,
+  [StkUpdt_Cur_Stock] decimal(18,3) NULL,
+  [StkUpdt_Adj_Stock] decimal(18,3) NULL,
+  [StkUpdt_Comp] int NULL,
+  [StkUpdt_Loca] int NULL,
   [TS] datetime NULL
 )
 GO
-CREATE TABLE [dbo].[Tran_DorrevikUpdt_Head] (
-  [DorrevikUpdt_No] bigint NULL,
-  [DorrevikUpdt_Ref_No] bigint NULL,
-  [DorrevikUpdt_JobId] int NULL,
-  [DorrevikUpdt_Book_Type] int NULL,
-  [DorrevikUpdt_Date] datetime NULL,
-  [DorrevikUpdt_Comp] int NULL,
-  [DorrevikUpdt_Loca] int NULL,
-  [DorrevikUpdt_RealTimeUpdt] int NULL,
+CREATE TABLE [dbo].[Tran_StkUpdt_Head] (
+  [StkUpdt_No] bigint NULL,
+  [StkUpdt_Ref_No] bigint NULL,
+  [StkUpdt_JobId] int NULL,
+  [StkUpdt_Book_Type] int NULL,
+  [StkUpdt_Date] datetime NULL,
+  [StkUpdt_Comp] int NULL,
+  [StkUpdt_Loca] int NULL,
+  [StkUpdt_RealTimeUpdt] int NULL,
   [User_Id] varchar(100) NULL,
   [Ctr_Code] varchar(250) NULL,
   [TS] datetime NULL
@@ -2005,19 +2005,19 @@ CREATE TABLE [dbo].[Tran_Sti_Head] (
 )
 GO
 CREATE TABLE [dbo].[Tran_Stkjob_Dtl] (
-  [DorrevikJob_Sno] varchar(250) NULL,
-  [DorrevikJob_No] bigint NULL,
-  [DorrevikJob_Batch_Code] varchar(250) NULL,
-  [DorrevikJob_Item_Code] bigint NULL,
-  [DorrevikJob_Phy_Stock] decimal(18,3) NULL,
-  [DorrevikJob_Cur_Stock] decimal(18,3) NULL,
-  [DorrevikJob_Aud_Stock] decimal(18,3) NULL,
-  [DorrevikJob_Device_Code] bigint NULL,
-  [DorrevikJob_User_Code] bigint NULL,
-  [DorrevikJob_Aud_Date] datetime NULL,
-  [DorrevikJob_Aud_Count] int NULL,
-  [DorrevikJob_UnAud_Count] int NULL,
-  [DorrevikJob_Status] int NULL,
+  [StkJob_Sno] varchar(250) NULL,
+  [StkJob_No] bigint NULL,
+  [StkJob_Batch_Code] varchar(250) NULL,
+  [StkJob_Item_Code] bigint NULL,
+  [StkJob_Phy_Stock] decimal(18,3) NULL,
+  [StkJob_Cur_Stock] decimal(18,3) NULL,
+  [StkJob_Aud_Stock] decimal(18,3) NULL,
+  [StkJob_Device_Code] bigint NULL,
+  [StkJob_User_Code] bigint NULL,
+  [StkJob_Aud_Date] datetime NULL,
+  [StkJob_Aud_Count] int NULL,
+  [StkJob_UnAud_Count] int NULL,
+  [StkJob_Status] int NULL,
   [TS] datetime NULL
 )
 GO
@@ -2029,10 +2029,10 @@ CREATE TABLE [dbo].[Tran_Stkjob_Filter] (
 )
 GO
 CREATE TABLE [dbo].[Tran_Stkjob_Head] (
-  [DorrevikUpdt_No] varchar(250) NULL,
-  [DorrevikJob_No] bigint NULL,
-  [DorrevikJob_Date] datetime NULL,
-  [DorrevikJob_Name] varchar(250) NULL,
+  [StkUpdt_No] varchar(250) NULL,
+  [StkJob_No] bigint NULL,
+  [StkJob_Date] datetime NULL,
+  [StkJob_Name] varchar(250) NULL,
   [Stkjob_comp] int NULL,
   [Stkjob_loca] int NULL,
   [TS] datetime NULL
@@ -2088,52 +2088,47 @@ CREATE TABLE [dbo].[Tran_Sto_Transport_Dtl] (
 )
 GO
 CREATE TABLE [dbo].[Tran_Stock_Allocation_Dtl] (
-  [DorrevikAlo_No] bigint NULL,
-  [DorrevikAlo_Sno] int NULL,
-  [DorrevikAlo_IndNo] varchar(250) NULL,
-  [DorrevikAlo_IndSno] varchar(250) NULL,
-  [DorrevikAlo_IndQty] decimal(18,3) NULL,
-  [DorrevikAlo_Item_Code] bigint NULL,
-  [DorrevikAlo_Qty] decimal(18,3) NULL,
-  [DorrevikAlo_Selling] decimal(18,3) NULL,
-  [DorrevikAlo_MRP] decimal(18,3) NULL,
-  [DorrevikAlo_Batch_Code] bigint NULL,
-  [DorrevikAlo_BatchDtl_Code] bigint NULL,
-  [DorrevikAlo_Comp] int NULL,
-  [DorrevikAlo_Loca] int NULL,
+  [StkAlo_No] bigint NULL,
+  [StkAlo_Sno] int NULL,
+  [StkAlo_IndNo] varchar(250) NULL,
+  [StkAlo_IndSno] varchar(250) NULL,
+  [StkAlo_IndQty] decimal(18,3) NULL,
+  [StkAlo_Item_Code] bigint NULL,
+  [StkAlo_Qty] decimal(18,3) NULL,
+  [StkAlo_Selling] decimal(18,3) NULL,
+  [StkAlo_MRP] decimal(18,3) NULL,
+  [StkAlo_Batch_Code] bigint NULL,
+  [StkAlo_BatchDtl_Code] bigint NULL,
+  [StkAlo_Comp] int NULL,
+  [StkAlo_Loca] int NULL,
   [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Stock_Allocation_Head] (
-  [DorrevikAlo_No] bigint NULL,
-  [DorrevikAlo_Ref_No] bigint NULL,
-  [DorrevikAlo_Date] datetime NULL,
-  [DorrevikAlo_Branch_Code] bigint NULL,
-  [DorrevikAlo_Pick_No] bigint NULL,
-  [DorrevikAlo_Flow_Code] bigint NULL,
-  [DorrevikAlo_Comp] int NULL,
-  [DorrevikAlo_Loca] int NULL,
-  [DorrevikAlo_Status] int NULL,
+  [StkAlo_No] bigint NULL,
+  [StkAlo_Ref_No] bigint NULL,
+  [StkAlo_Date] datetime NULL,
+  [StkAlo_Branch_Code] bigint NULL,
+  [StkAlo_Pick_No] bigint NULL,
+  [StkAlo_Flow_Code] bigint NULL,
+  [StkAlo_Comp] int NULL,
+  [StkAlo_Loca] int NULL,
+  [StkAlo_Status] int NULL,
   [User_Id] varchar(100) NULL,
   [Ctr_Code] varchar(250) NULL,
   [TS] datetime NULL
 )
 GO
 CREATE TABLE [dbo].[Tran_Stock_Ledger] (
-  [DorrevikLed_Tran_Dt] datetime NULL,
-  [Stkled_Item_code] bigint NULL,
-  [Stkled_Batchdtl_Code] bigint NULL,
-  [stkled_tran_type] int NULL,
-  [Stkled_Qty] decimal(18,3) NULL,
   [Stkled_Tran_Dt] datetime NULL,
+  [Stkled_Item_code] bigint NULL,
+  [StkLed_BatchDtl_Code] bigint NULL,
+  [StkLed_Tran_Type] int NULL,
+  [Stkled_Qty] decimal(18,3) NULL,
   [Stkled_Comp] int NULL,
   [Stkled_Loca] int NULL,
-  [DorrevikLed_BatchDtl_Code] bigint NULL,
-  [DorrevikLed_Qty] decimal(18,3) NULL,
-  [DorrevikLed_Tran_No] bigint NULL,
-  [DorrevikLed_Tran_Type] int NULL,
-  [DorrevikLed_Tran_Slno] varchar(250) NULL,
-  [stkled_tran_no] bigint NULL,
+  [StkLed_Tran_No] bigint NULL,
+  [StkLed_Tran_Slno] varchar(250) NULL,
   [Stkled_AutoId] bigint IDENTITY(1,1) NOT NULL
 )
 GO

@@ -193,13 +193,3 @@ CREATE VIEW [dbo].[Vw_Batch_Stock_Age] AS
 SELECT d.[BatchDtl_Code] AS [Max_BatchDtl_Code], datediff(day, d.[BatchDtl_Tran_Dt], getdate()) AS [StockAge]
 FROM [dbo].[Mast_Item_Batch_Dtl] d
 GO
--- The stock update's head and lines under the names the stock update report reads (Stkupdt_Date, Stkupdt_Comp,
--- Stkupdt_Batch_Code beside the DorrevikUpdt_ names of the same columns).
-CREATE VIEW [dbo].[Tran_Stkupdt_Head] AS
-SELECT h.*, h.[DorrevikUpdt_Date] AS [Stkupdt_Date], h.[DorrevikUpdt_Comp] AS [Stkupdt_Comp]
-FROM [dbo].[Tran_DorrevikUpdt_Head] h
-GO
-CREATE VIEW [dbo].[Tran_Stkupdt_Dtl] AS
-SELECT d.*, d.[DorrevikUpdt_Batch_Code] AS [Stkupdt_Batch_Code]
-FROM [dbo].[Tran_DorrevikUpdt_Dtl] d
-GO

@@ -624,20 +624,20 @@ GO
 -- Stock taking jobs: the open jobs (not yet closed into a stock update) with their counted and
 -- uncounted items; a job's items are those its Tran_Stkjob_Filter rows select (1 major, 2 minor,
 -- 3 inter category, 4 brand, 5 manufacturer, 6 item), every active item for job 0.
-CREATE PROCEDURE [dbo].[Sp_DorrevikJob_GetJobList] @comp int, @loca int
+CREATE PROCEDURE [dbo].[Sp_StkJob_GetJobList] @comp int, @loca int
 AS
 BEGIN
   SET NOCOUNT ON
-  SELECT h.DorrevikJob_No, h.DorrevikJob_Date, cast(h.DorrevikJob_Name AS varchar(250)) AS DorrevikJob_Name
-    , (SELECT max(d.TS) FROM Tran_Stkjob_Dtl d WHERE d.DorrevikJob_No = h.DorrevikJob_No) AS DorrevikJob_Aud_Date
-    , (SELECT count(DISTINCT d.DorrevikJob_Item_Code) FROM Tran_Stkjob_Dtl d WHERE d.DorrevikJob_No = h.DorrevikJob_No) AS DorrevikJob_Aud_Count
-    , 0 AS DorrevikJob_UnAud_Count, 1 AS DorrevikJob_Status
+  SELECT h.StkJob_No, h.StkJob_Date, cast(h.StkJob_Name AS varchar(250)) AS StkJob_Name
+    , (SELECT max(d.TS) FROM Tran_Stkjob_Dtl d WHERE d.StkJob_No = h.StkJob_No) AS StkJob_Aud_Date
+    , (SELECT count(DISTINCT d.StkJob_Item_Code) FROM Tran_Stkjob_Dtl d WHERE d.StkJob_No = h.StkJob_No) AS StkJob_Aud_Count
+    , 0 AS StkJob_UnAud_Count, 1 AS StkJob_Status
   FROM Tran_Stkjob_Head h
-  WHERE isnull(h.DorrevikUpdt_No, '0') IN ('', '0') AND (@comp = 0 OR h.Stkjob_comp = @comp) AND (@loca = 0 OR h.Stkjob_loca = @loca)
-  ORDER BY h.DorrevikJob_No
+  WHERE isnull(h.StkUpdt_No, '0') IN ('', '0') AND (@comp = 0 OR h.Stkjob_comp = @comp) AND (@loca = 0 OR h.Stkjob_loca = @loca)
+  ORDER BY h.StkJob_No
 END
 GO
-CREATE PROCEDURE [dbo].[Sp_DorrevikJob_GetItemList] @JobNo int, @comp int
+CREATE PROCEDURE [dbo].[Sp_StkJob_GetItemList] @JobNo int, @comp int
 AS
 BEGIN
   SET NOCOUNT ON
@@ -648,34 +648,34 @@ BEGIN
   ORDER BY i.Item_Name
 END
 GO
-CREATE PROCEDURE [dbo].[Sp_DorrevikJob_GetAuditItemList] @JobNo int, @comp int, @isAudit int
+CREATE PROCEDURE [dbo].[Sp_StkJob_GetAuditItemList] @JobNo int, @comp int, @isAudit int
 AS
 BEGIN
   SET NOCOUNT ON
   SELECT i.Item_Code, i.Item_Id, i.Item_Name
-    , (SELECT sum(d.DorrevikJob_Phy_Stock) FROM Tran_Stkjob_Dtl d WHERE d.DorrevikJob_No = @JobNo AND d.DorrevikJob_Item_Code = i.Item_Code) AS DorrevikJob_Phy_Stock
+    , (SELECT sum(d.StkJob_Phy_Stock) FROM Tran_Stkjob_Dtl d WHERE d.StkJob_No = @JobNo AND d.StkJob_Item_Code = i.Item_Code) AS StkJob_Phy_Stock
   FROM Mast_Item i
   WHERE isnull(i.Item_Status, 1) = 1 AND (@comp = 0 OR isnull(i.Item_Comp, 0) IN (0, @comp))
     AND (@JobNo = 0 OR EXISTS (SELECT * FROM Tran_Stkjob_Filter f WHERE f.Stkjob_No = @JobNo AND f.Stkjob_Filter_code =
       case f.Stkjob_Filter_Type when 1 then i.Item_Cat_Major when 2 then i.Item_Cat_Minor when 3 then i.Item_Cat_Inter when 4 then i.Item_Brand when 5 then i.Item_Mfr else i.Item_Code end))
-    AND (case when EXISTS (SELECT * FROM Tran_Stkjob_Dtl d WHERE d.DorrevikJob_No = @JobNo AND d.DorrevikJob_Item_Code = i.Item_Code) then 1 else 0 end) = @isAudit
+    AND (case when EXISTS (SELECT * FROM Tran_Stkjob_Dtl d WHERE d.StkJob_No = @JobNo AND d.StkJob_Item_Code = i.Item_Code) then 1 else 0 end) = @isAudit
   ORDER BY i.Item_Name
 END
 GO
-CREATE PROCEDURE [dbo].[Sp_DorrevikJob_GetScanList]
+CREATE PROCEDURE [dbo].[Sp_StkJob_GetScanList]
 AS
-SELECT d.DorrevikJob_No, d.DorrevikJob_Sno, d.DorrevikJob_Item_Code, i.Item_Id, i.Item_Name, d.DorrevikJob_Batch_Code, d.DorrevikJob_Phy_Stock, d.DorrevikJob_Cur_Stock, d.TS
-FROM Tran_Stkjob_Dtl d LEFT OUTER JOIN Mast_Item i ON i.Item_Code = d.DorrevikJob_Item_Code
-WHERE d.DorrevikJob_No IN (SELECT DorrevikJob_No FROM Tran_Stkjob_Head WHERE isnull(DorrevikUpdt_No, '0') IN ('', '0')) OR d.DorrevikJob_No = 0
+SELECT d.StkJob_No, d.StkJob_Sno, d.StkJob_Item_Code, i.Item_Id, i.Item_Name, d.StkJob_Batch_Code, d.StkJob_Phy_Stock, d.StkJob_Cur_Stock, d.TS
+FROM Tran_Stkjob_Dtl d LEFT OUTER JOIN Mast_Item i ON i.Item_Code = d.StkJob_Item_Code
+WHERE d.StkJob_No IN (SELECT StkJob_No FROM Tran_Stkjob_Head WHERE isnull(StkUpdt_No, '0') IN ('', '0')) OR d.StkJob_No = 0
 ORDER BY d.TS DESC
 GO
-CREATE PROCEDURE [dbo].[Sp_DorrevikJob_GetItemBatch] @JobNo int, @ItemCode int, @BatchCode int, @comp int, @loca int
+CREATE PROCEDURE [dbo].[Sp_StkJob_GetItemBatch] @JobNo int, @ItemCode int, @BatchCode int, @comp int, @loca int
 AS
 BEGIN
   SET NOCOUNT ON
   SELECT b.Batch_Code, b.Batch_Item_Code, b.Batch_Batch_No, b.Batch_Selling, b.Batch_Mrp, b.Batch_Exp_Dt, isnull(b.Batch_Cur_Stock, 0) AS Batch_Cur_Stock
-    , isnull((SELECT sum(d.DorrevikJob_Phy_Stock) FROM Tran_Stkjob_Dtl d WHERE d.DorrevikJob_No = @JobNo AND d.DorrevikJob_Item_Code = @ItemCode
-        AND d.DorrevikJob_Batch_Code = cast(b.Batch_Code AS varchar(20))), 0) AS DorrevikJob_Phy_Stock
+    , isnull((SELECT sum(d.StkJob_Phy_Stock) FROM Tran_Stkjob_Dtl d WHERE d.StkJob_No = @JobNo AND d.StkJob_Item_Code = @ItemCode
+        AND d.StkJob_Batch_Code = cast(b.Batch_Code AS varchar(20))), 0) AS StkJob_Phy_Stock
   FROM Mast_Item_Batch b
   WHERE b.Batch_Item_Code = @ItemCode AND (@BatchCode = 0 OR b.Batch_Code = @BatchCode)
     AND (@comp = 0 OR isnull(b.Batch_Comp, 0) IN (0, @comp)) AND (@loca = 0 OR isnull(b.Batch_Loca, 0) IN (0, @loca))
@@ -687,9 +687,9 @@ CREATE PROCEDURE [dbo].[Sp_Stock_Job_Pending] @Job_No int, @Updt_No int
 AS
 BEGIN
   SET NOCOUNT ON
-  INSERT INTO Tran_Stkupdt_Dtl (DorrevikUpdt_No, DorrevikUpdt_Item_Code, DorrevikUpdt_Batch_Code, DorrevikUpdt_Phy_Stock, DorrevikUpdt_Cur_Stock)
-  SELECT @Updt_No, DorrevikJob_Item_Code, cast(DorrevikJob_Batch_Code AS bigint), sum(DorrevikJob_Phy_Stock), max(DorrevikJob_Cur_Stock)
-  FROM Tran_Stkjob_Dtl WHERE DorrevikJob_No = @Job_No GROUP BY DorrevikJob_Item_Code, DorrevikJob_Batch_Code
+  INSERT INTO Tran_Stkupdt_Dtl (StkUpdt_No, StkUpdt_Item_Code, StkUpdt_Batch_Code, StkUpdt_Phy_Stock, StkUpdt_Cur_Stock)
+  SELECT @Updt_No, StkJob_Item_Code, cast(StkJob_Batch_Code AS bigint), sum(StkJob_Phy_Stock), max(StkJob_Cur_Stock)
+  FROM Tran_Stkjob_Dtl WHERE StkJob_No = @Job_No GROUP BY StkJob_Item_Code, StkJob_Batch_Code
 END
 GO
 -- The unit and the weight written at the end of an item name ("Sugar 500g", "Oil 1 Ltr"): @Type
@@ -803,11 +803,10 @@ BEGIN
   SELECT * FROM #BatchDtl
   -- The ledger under this outlet's code, one line a day for each kind of entry and batch detail (its lines summed),
   -- which the HQ merges it by: each day's whole movement since the last collection's day.
-  SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS DorrevikLed_Outlet_Code, l.DorrevikLed_Tran_Dt, l.DorrevikLed_Tran_Type, l.DorrevikLed_BatchDtl_Code
-    , max(l.Stkled_Item_code) AS Stkled_Item_code, max(l.Stkled_Batchdtl_Code) AS Stkled_Batchdtl_Code, max(l.stkled_tran_type) AS stkled_tran_type, max(l.Stkled_Tran_Dt) AS Stkled_Tran_Dt
-    , sum(l.Stkled_Qty) AS Stkled_Qty, sum(l.DorrevikLed_Qty) AS DorrevikLed_Qty, max(l.Stkled_Comp) AS Stkled_Comp, max(l.Stkled_Loca) AS Stkled_Loca
-  FROM Tran_Stock_Ledger l WHERE l.DorrevikLed_Tran_Dt >= cast(@Ts AS date)
-  GROUP BY l.DorrevikLed_Tran_Dt, l.DorrevikLed_Tran_Type, l.DorrevikLed_BatchDtl_Code
+  SELECT (SELECT max(Outlet_Code) FROM Info_Outlet) AS StkLed_Outlet_Code, l.Stkled_Tran_Dt, l.StkLed_Tran_Type, l.StkLed_BatchDtl_Code
+    , max(l.Stkled_Item_code) AS Stkled_Item_code, sum(l.Stkled_Qty) AS Stkled_Qty, max(l.Stkled_Comp) AS Stkled_Comp, max(l.Stkled_Loca) AS Stkled_Loca
+  FROM Tran_Stock_Ledger l WHERE l.StkLed_Tran_Dt >= cast(@Ts AS date)
+  GROUP BY l.StkLed_Tran_Dt, l.StkLed_Tran_Type, l.StkLed_BatchDtl_Code
   SELECT getdate() AS Cur_Ts, 1 AS Sync_Type
   DROP TABLE #Batch
   DROP TABLE #BatchDtl

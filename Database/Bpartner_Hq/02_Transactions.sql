@@ -220,20 +220,15 @@ CREATE TABLE [dbo].[Tran_Sales_Head] (
 )
 GO
 CREATE TABLE [dbo].[Tran_Stock_Ledger] (
-  [DorrevikLed_Tran_Dt] datetime NULL,
-  [Stkled_Item_code] bigint NULL,
-  [Stkled_Batchdtl_Code] bigint NULL,
-  [stkled_tran_type] int NULL,
-  [Stkled_Qty] decimal(18,3) NULL,
   [Stkled_Tran_Dt] datetime NULL,
+  [Stkled_Item_code] bigint NULL,
+  [StkLed_BatchDtl_Code] bigint NULL,
+  [StkLed_Tran_Type] int NULL,
+  [Stkled_Qty] decimal(18,3) NULL,
   [Stkled_Comp] int NULL,
   [Stkled_Loca] int NULL,
-  [DorrevikLed_BatchDtl_Code] bigint NULL,
-  [DorrevikLed_Qty] decimal(18,3) NULL,
-  [DorrevikLed_Tran_No] bigint NULL,
-  [DorrevikLed_Tran_Type] int NULL,
-  [DorrevikLed_Tran_Slno] varchar(250) NULL,
-  [stkled_tran_no] bigint NULL,
-  [DorrevikLed_Outlet_Code] bigint NULL
+  [StkLed_Tran_No] bigint NULL,
+  [StkLed_Tran_Slno] varchar(250) NULL,
+  [StkLed_Outlet_Code] bigint NULL
 )
 GO

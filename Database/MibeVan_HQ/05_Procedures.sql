@@ -27,7 +27,7 @@ BEGIN
     , (SELECT isnull(max(lb.Batch_Selling), 0) FROM Mast_Item_Batch lb WHERE lb.Batch_Code = max(bd.BatchDtl_Batch_Code) AND lb.Batch_Outlet_Code = bd.BatchDtl_Outlet_Code) AS Batch_Latest_Selling
   INTO Tmp_Stock_ledger
   FROM Bpartner_Hq..Tran_Stock_Ledger l
-  LEFT OUTER JOIN Bpartner_Hq..Mast_Item_Batch_Dtl bd ON bd.BatchDtl_Code = l.Stkled_Batchdtl_Code AND bd.BatchDtl_Outlet_Code = l.DorrevikLed_Outlet_Code
+  LEFT OUTER JOIN Bpartner_Hq..Mast_Item_Batch_Dtl bd ON bd.BatchDtl_Code = l.Stkled_Batchdtl_Code AND bd.BatchDtl_Outlet_Code = l.StkLed_Outlet_Code
   LEFT OUTER JOIN Bpartner..Mast_Item i ON i.Item_Code = l.Stkled_Item_code
   WHERE l.Stkled_Tran_Dt < dateadd(day, 1, @To_Date) AND (@Comp = 0 OR l.Stkled_Comp = @Comp) AND (@Loca = 0 OR l.Stkled_Loca = @Loca)
   GROUP BY bd.BatchDtl_Outlet_Code, l.Stkled_Item_code

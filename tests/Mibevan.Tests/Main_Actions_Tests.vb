@@ -238,7 +238,7 @@ Public Class Main_Actions_Tests
                 Grid.Item(CStr(Field(Frm, "FlexSch_Item_Minstk")), 0).Value = "5"
                 Grid.Item(CStr(Field(Frm, "FlexSch_Sch1")), 0).Value = "1"
                 Frm.FuncKey_1.PerformClick()
-                Assert.Equal("5|1", Con.GetValue_Params("Select SchItem_min_dorrevik + '|' + SchItem_sch1 from Mast_Schedule_Item_Dtl where SchItem_Item_Code = @P0", Item_Code) & "")
+                Assert.Equal("5|1", Con.GetValue_Params("Select SchItem_min_stk + '|' + SchItem_sch1 from Mast_Schedule_Item_Dtl where SchItem_Item_Code = @P0", Item_Code) & "")
                 ' Picked again, the item shows what was saved.
                 Back_Office.Type_Key(Field(Frm, "Txt_ItemName"), "Tea")
                 Pick(Field(Frm, "Lov_Item"), "Tea")

@@ -19,8 +19,8 @@ Public Class Order_Modes_Tests
     End Function
 
     Private Shared Sub Remove_Allocation()
-        Con.Execute_Params("Delete from Tran_Stock_Allocation_Head where DorrevikAlo_No in (Select DorrevikAlo_No from Tran_Stock_Allocation_Dtl where DorrevikAlo_Item_Code = @P0)", Code)
-        Con.Execute_Params("Delete from Tran_Stock_Allocation_Dtl where DorrevikAlo_Item_Code = @P0", Code)
+        Con.Execute_Params("Delete from Tran_Stock_Allocation_Head where StkAlo_No in (Select StkAlo_No from Tran_Stock_Allocation_Dtl where StkAlo_Item_Code = @P0)", Code)
+        Con.Execute_Params("Delete from Tran_Stock_Allocation_Dtl where StkAlo_Item_Code = @P0", Code)
         Con.Execute_Params("Delete from Tran_Picklist_Head where Pl_No in (Select Pl_No from Tran_PickList_Dtl where Pl_Item_Code = @P0)", Code)
         Con.Execute_Params("Delete from Tran_PickList_Dtl where Pl_Item_Code = @P0", Code)
         Con.Execute_Params("Delete from Mast_Item_Batch where Batch_Item_Code = @P0", Code)
@@ -47,8 +47,8 @@ Public Class Order_Modes_Tests
             Assert.Contains(Closer.Texts, Function(T) T.Contains("cannot be greater than available quantity 10"))
             Dgv.Item("Branch_" & Code, Row).Value = "4"
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
-            Assert.Equal(Code & " 4.000 4.000", String.Join(" ", Con.GetValue_Params("Select h.DorrevikAlo_Branch_Code from Tran_Stock_Allocation_Head h inner join Tran_Stock_Allocation_Dtl d on d.DorrevikAlo_No = h.DorrevikAlo_No where d.DorrevikAlo_Item_Code = @P0", Code),
-                                                     Con.GetValue_Params("Select DorrevikAlo_Qty from Tran_Stock_Allocation_Dtl where DorrevikAlo_Item_Code = @P0", Code),
+            Assert.Equal(Code & " 4.000 4.000", String.Join(" ", Con.GetValue_Params("Select h.StkAlo_Branch_Code from Tran_Stock_Allocation_Head h inner join Tran_Stock_Allocation_Dtl d on d.StkAlo_No = h.StkAlo_No where d.StkAlo_Item_Code = @P0", Code),
+                                                     Con.GetValue_Params("Select StkAlo_Qty from Tran_Stock_Allocation_Dtl where StkAlo_Item_Code = @P0", Code),
                                                      Con.GetValue_Params("Select Pl_Qty from Tran_PickList_Dtl where Pl_Item_Code = @P0", Code)))
             Assert.DoesNotContain(Closer.Texts, Function(T) T.Contains("rror") Or T.Contains("Master settings"))
         Finally
@@ -80,7 +80,7 @@ Public Class Order_Modes_Tests
             Dgv.Item("Branch_" & Code, Row).Value = "2.5"
             Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             Threading.Thread.CurrentThread.CurrentCulture = Culture
-            Assert.Equal("2.500 2.500", Con.GetValue_Params("Select DorrevikAlo_Qty from Tran_Stock_Allocation_Dtl where DorrevikAlo_Item_Code = @P0", Code) & " " &
+            Assert.Equal("2.500 2.500", Con.GetValue_Params("Select StkAlo_Qty from Tran_Stock_Allocation_Dtl where StkAlo_Item_Code = @P0", Code) & " " &
                                         Con.GetValue_Params("Select Pl_Qty from Tran_PickList_Dtl where Pl_Item_Code = @P0", Code))
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = Culture

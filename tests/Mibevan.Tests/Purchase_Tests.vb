@@ -515,8 +515,8 @@ Public Class Purchase_Tests
                 Rep.Dispose()
             End Try
         Finally
-            Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0)", Item1)
-            Con.Execute_Params("Delete from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0", Item1)
+            Con.Execute_Params("Delete from Tran_StkUpdt_Head where StkUpdt_No in (Select StkUpdt_No from Tran_StkUpdt_Dtl where StkUpdt_Item_Code = @P0)", Item1)
+            Con.Execute_Params("Delete from Tran_StkUpdt_Dtl where StkUpdt_Item_Code = @P0", Item1)
             Remove_Masters()
         End Try
     End Sub

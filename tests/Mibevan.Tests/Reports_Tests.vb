@@ -84,10 +84,10 @@ Public Class Reports_Tests
 
     ''' <summary>Removes the test masters and every document, stock and ledger row written for them.</summary>
     Private Shared Sub Remove_Rows()
-        Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code in (@P0, @P1))", Item1, Item2)
+        Con.Execute_Params("Delete from Tran_StkUpdt_Head where StkUpdt_No in (Select StkUpdt_No from Tran_StkUpdt_Dtl where StkUpdt_Item_Code in (@P0, @P1))", Item1, Item2)
         Con.Execute_Params("Delete from Tran_Wastage_Head where Wast_No in (Select Wast_No from Tran_Wastage_Dtl where Wast_Item_Code in (@P0, @P1))", Item1, Item2)
         For Each Table_Key As String In {"Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Tran_Purc_Dtl:Purc_Item_Code", "Tran_PurcRet_Dtl:PurRet_Item_Code",
-                                         "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Mast_Item:Item_Code"}
+                                         "Tran_PurcRn_Dtl:PurRn_Item_Code", "Tran_Stock_Ledger:Stkled_Item_code", "Tran_StkUpdt_Dtl:StkUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1)", Item1, Item2)
         Next
         For Each Table_Key As String In {"Tran_Purc_Head:Purc_Dist_Code", "Tran_PurcRet_Head:PurRet_Dist_Code", "Tran_PurcRn_Head:PurRn_Dist_Code", "Out_Distributor:Out_Dist_Code", "Mast_Distributor:Dist_Code"}
@@ -250,9 +250,9 @@ Public Class Reports_Tests
                 Frm.Dispose()
             End Try
         End Using
-        Dim Line As DataRow = Report_Rows(4015, "DorrevikUpdtProdDtl", "Item_Code = " & Item2).Single
+        Dim Line As DataRow = Report_Rows(4015, "StkUpdtProdDtl", "Item_Code = " & Item2).Single
         ' The batch holds the 2 purchased and the 2 of the receipt note.
-        Assert.Equal({1.0, 4.0, -3.0}, {Val(Line("DorrevikUpdt_Phy_Stock") & ""), Val(Line("DorrevikUpdt_Cur_Stock") & ""), Val(Line("Adjusted_Stock") & "")})
+        Assert.Equal({1.0, 4.0, -3.0}, {Val(Line("StkUpdt_Phy_Stock") & ""), Val(Line("StkUpdt_Cur_Stock") & ""), Val(Line("Adjusted_Stock") & "")})
     End Sub
 
     <Fact>

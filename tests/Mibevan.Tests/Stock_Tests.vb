@@ -22,7 +22,7 @@ Public Class Stock_Tests
 
     Private Shared Sub Remove_Items()
         Con.Execute_Params("Delete from Tran_Repack_Head where Rpk_No in (Select Rpk_No from Tran_Bulk_Dtl where Bulk_Item_Code = @P0)", Bulk)
-        Con.Execute_Params("Delete from Tran_DorrevikUpdt_Head where DorrevikUpdt_No in (Select DorrevikUpdt_No from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0)", Bulk)
+        Con.Execute_Params("Delete from Tran_StkUpdt_Head where StkUpdt_No in (Select StkUpdt_No from Tran_StkUpdt_Dtl where StkUpdt_Item_Code = @P0)", Bulk)
         Con.Execute_Params("Delete from Tran_Wastage_Head where Wast_No in (Select Wast_No from Tran_Wastage_Dtl where Wast_Item_Code = @P0)", Bulk)
         ' An opening, split or combo with a test item, all its lines (a seeded item's too) and their stock ledger rows.
         For Each Head_Dtl As String In {"Tran_Open_Head:Open_No:Tran_Open_Dtl:Open_Item_Code:33", "Tran_Split_Head:Split_No:Tran_Split_Dtl:Split_Item_Code:54", "Tran_Combo_Head:Combo_No:Tran_Combo_Dtl:Combo_Item_Code:74"}
@@ -31,7 +31,7 @@ Public Class Stock_Tests
                 Con.Execute_Params("Delete from " & Table & " in (" & Nos & ")", Bulk, Pack1, Pack2)
             Next
         Next
-        For Each Table_Key As String In {"Tran_Stock_Ledger:Stkled_Item_code", "Tran_DorrevikUpdt_Dtl:DorrevikUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Tran_Bulk_Dtl:Bulk_Item_Code", "Tran_Repack_Dtl:Rpk_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
+        For Each Table_Key As String In {"Tran_Stock_Ledger:Stkled_Item_code", "Tran_StkUpdt_Dtl:StkUpdt_Item_Code", "Tran_Wastage_Dtl:Wast_Item_Code", "Tran_Bulk_Dtl:Bulk_Item_Code", "Tran_Repack_Dtl:Rpk_Item_Code", "Mast_Item_Batch_Dtl:BatchDtl_Item_Code", "Mast_Item_Batch:Batch_Item_Code", "Mast_Item:Item_Code"}
             Con.Execute_Params("Delete from " & Split(Table_Key, ":")(0) & " where " & Split(Table_Key, ":")(1) & " in (@P0, @P1, @P2)", Bulk, Pack1, Pack2)
         Next
     End Sub
@@ -58,7 +58,7 @@ Public Class Stock_Tests
                 Frm.Bp_Item.Item("Qty", 0).Value = 8
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
                 Assert.Equal(8.0, Value("Select Batch_Cur_Stock from Mast_Item_Batch where Batch_Code = @P0", Bulk))
-                Assert.Equal(-2.0, Value("Select DorrevikUpdt_Adj_Stock from Tran_DorrevikUpdt_Dtl where DorrevikUpdt_Item_Code = @P0", Bulk))
+                Assert.Equal(-2.0, Value("Select StkUpdt_Adj_Stock from Tran_StkUpdt_Dtl where StkUpdt_Item_Code = @P0", Bulk))
                 ' The stock ledger takes the 2 off the batch's detail row.
                 Assert.Equal(Bulk * 100, CLng(Value("Select Stkled_Batchdtl_Code from Tran_Stock_Ledger where Stkled_Item_code = @P0 and stkled_tran_type = 34", Bulk)))
             End Using
@@ -212,14 +212,14 @@ Public Class Stock_Tests
     Private Shared Sub Add_Later_Receipt()
         Con.Execute_Params("Insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Cur_Stock, BatchDtl_Pur_Cost, BatchDtl_Pur_Taxable) values (@P1, @P0, @P0, 2, 50, 50)", Bulk, Bulk + 3)
         Con.Execute_Params("Update Mast_Item_Batch set Batch_Cur_Stock = 12 where Batch_Code = @P0", Bulk)
-        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
-                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), @P0, @P1, 33, 0, 2, 1, 1)", Bulk, Bulk + 3)
     End Sub
 
     ''' <summary>The bulk item's 10 in the stock ledger, as the seed enters its batches' stock (opening, type 33).</summary>
     Private Shared Sub Add_Opening_Ledger()
-        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, DorrevikLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
-                           " values (cast(getdate() AS date), cast(getdate() AS date), @P0, @P0, 33, 0, 10, 1, 1)", Bulk)
+        Con.Execute_Params("Insert into Tran_Stock_Ledger (Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, stkled_tran_type, stkled_tran_no, Stkled_Qty, Stkled_Comp, Stkled_Loca)" &
+                           " values (cast(getdate() AS date), @P0, @P0, 33, 0, 10, 1, 1)", Bulk)
     End Sub
 
     ''' <summary>Enter on the first line of Frm's grid opens the item list (then its batch list); Item_Id is picked and Qty typed.</summary>

@@ -26,7 +26,7 @@ Public Class RelaxCOM_Tests
             Check(Branch, "T" & Branch)
         Finally
             For Each Rows In {"Bpartner_Hq..Tran_Sales_Head where Bill_Outlet_Code", "Bpartner_Hq..Tran_Sales_Dtl where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Head where Bill_Outlet_Code", "MibeVan_HQ..Tran_Sales_Dtl where Bill_Outlet_Code", "Bpartner_Hq..Mast_Item_Batch_Dtl where BatchDtl_Outlet_Code",
-                              "Bpartner_Hq..Mast_Item_Batch where Batch_Outlet_Code", "MibeVan_HQ..Mast_Item_Batch where Batch_Outlet_Code", "Bpartner_Hq..Tran_Stock_Ledger where DorrevikLed_Outlet_Code", "Bpartner..Tran_Stock_Ledger where Stkled_Item_code", "Bpartner..Mast_Item_Batch_Dtl where BatchDtl_Code", "Bpartner..Mast_Item_Batch where Batch_Code",
+                              "Bpartner_Hq..Mast_Item_Batch where Batch_Outlet_Code", "MibeVan_HQ..Mast_Item_Batch where Batch_Outlet_Code", "Bpartner_Hq..Tran_Stock_Ledger where StkLed_Outlet_Code", "Bpartner..Tran_Stock_Ledger where Stkled_Item_code", "Bpartner..Mast_Item_Batch_Dtl where BatchDtl_Code", "Bpartner..Mast_Item_Batch where Batch_Code",
                               "Bpartner_Hq..Tran_Stock_Ledger where Stkled_Batchdtl_Code", "Bpartner..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Item where Item_Code", "MibeVan_HQ..Mast_Branch where Branch_Code", "Bpartner..Mast_Branch where Branch_Code"}
                 Run_Sql("delete from " & Rows & " in (@p0, @p1, @p2)", Branch, Branch + 1, Branch + 2)
             Next
@@ -209,14 +209,14 @@ Public Class RelaxCOM_Tests
                 ' The outlet's item Branch: a batch with 7 and 3 in on a day (two lines of one kind), in its ledger.
                 Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Branch, "I" & Branch)
                 Run_Sql("insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code, Batch_Selling, Batch_Mrp, TS) values (@p0, @p0, 12, 15, getdate()); insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt) values (@p0, @p0, @p0, 10, 1)", Branch)
-                Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p0, @p0, 1, 7, 7), (@p1, @p1, @p0, @p0, @p0, 1, 3, 3)", Branch, #1/9/2001#)
+                Run_Sql("insert into Tran_Stock_Ledger (StkLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, StkLed_Tran_Type, Stkled_Qty) values (@p1, @p0, @p0, 1, 7), (@p1, @p0, @p0, 1, 3)", Branch, #1/9/2001#)
                 As_Outlet(Branch, CLng(Run_Sql("select isnull(max(Bill_No), 0) + 1 from Tran_Sales_Head")),
                     Sub()
                         For Each Collection In {1, 2}
                             Run_Sql("update Sync_Tran set Sync_Ts = '1900-01-01' where Sync_Type = 1")
                             Sync_To_Hq(Branch, "Mast_Item_Batch_Dtl.xml", "Tran_Stock_Ledger_20010109.xml")
                             Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Stock_Wise}
-                                Dim Row = Report_Row(Open_Report(Frm, #1/9/2001#, #1/9/2001#, "DorrevikProdSum"), "Item_Id", "I" & Branch)
+                                Dim Row = Report_Row(Open_Report(Frm, #1/9/2001#, #1/9/2001#, "StkProdSum"), "Item_Id", "I" & Branch)
                                 Assert.Equal({"I" & Branch, "10"}, {CStr(Row.Cells("Item_Name").Value), CDbl(Row.Cells(Branch_Id).Value).ToString})
                                 Assert.Empty(Closer.Texts)
                             End Using
@@ -237,7 +237,7 @@ Public Class RelaxCOM_Tests
                 For Each Item In {New With {.Code = Branch, .Batch = Branch, .Qty = 4}, New With {.Code = Branch + 1, .Batch = Branch + 1, .Qty = 2}, New With {.Code = Branch, .Batch = Branch + 2, .Qty = 1}}
                     If Item.Batch = Item.Code Then Run_Sql("insert into Mast_Item (Item_Code, Item_Id, Item_Name) values (@p0, @p1, @p1)", Item.Code, "I" & Item.Code)
                     Run_Sql("insert into Mast_Item_Batch (Batch_Code, Batch_Item_Code) values (@p1, @p0); insert into Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code) values (@p1, @p1, @p0)", Item.Code, Item.Batch)
-                    Run_Sql("insert into Tran_Stock_Ledger (DorrevikLed_Tran_Dt, Stkled_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, DorrevikLed_BatchDtl_Code, DorrevikLed_Tran_Type, Stkled_Qty, DorrevikLed_Qty) values (@p1, @p1, @p0, @p3, @p3, 1, @p2, @p2)", Item.Code, #1/10/2001#, Item.Qty, Item.Batch)
+                    Run_Sql("insert into Tran_Stock_Ledger (StkLed_Tran_Dt, Stkled_Item_code, Stkled_Batchdtl_Code, StkLed_Tran_Type, Stkled_Qty) values (@p1, @p0, @p3, 1, @p2)", Item.Code, #1/10/2001#, Item.Qty, Item.Batch)
                 Next
                 ' Each outlet's MRP and selling (the second item's one more), collected by 015 there; then its stock report on each.
                 For Each Outlet In {New With {.Code = Branch, .Mrp = 15, .Selling = 12}, New With {.Code = Branch + 1, .Mrp = 20, .Selling = 18}}
@@ -249,8 +249,8 @@ Public Class RelaxCOM_Tests
                         Frm.Show()
                         Pick_Branch(Frm, Outlet.Code)
                         For Each Stock_On In {New With {.Index = 5, .Price = Outlet.Mrp}, New With {.Index = 4, .Price = Outlet.Selling}}
-                            Frm.CmbDorrevikOn.SelectedIndex = Stock_On.Index
-                            Dim Stock = Open_Report(Frm, #1/10/2001#, #1/10/2001#, "DorrevikProdSum")
+                            Frm.CmbStkOn.SelectedIndex = Stock_On.Index
+                            Dim Stock = Open_Report(Frm, #1/10/2001#, #1/10/2001#, "StkProdSum")
                             Assert.Equal({5.0 * (Stock_On.Price - 5), 2.0 * (Stock_On.Price + 1)}, {CDbl(Report_Row(Stock, "Item_Id", "I" & Branch).Cells("clo_amt").Value), CDbl(Report_Row(Stock, "Item_Id", "I" & Branch + 1).Cells("clo_amt").Value)})
                         Next
                         Assert.Empty(Closer.Texts)
@@ -360,9 +360,9 @@ Public Class RelaxCOM_Tests
                     Next
                     Run_Sql("insert into Bpartner_Hq..Mast_Item_Batch_Dtl (BatchDtl_Code, BatchDtl_Batch_Code, BatchDtl_Item_Code, BatchDtl_Outlet_Code, BatchDtl_Pur_Taxable, BatchDtl_Pur_Tax_Amt) values (@p0, @p0, @p0, @p1, 10, 1)", Item, Branch)
                 Next
-                Run_Sql("insert into Bpartner_Hq..Tran_Stock_Ledger (DorrevikLed_Outlet_Code, Stkled_Item_code, Stkled_Batchdtl_Code, Stkled_Qty, Stkled_Tran_Dt) values (@p0, @p0, @p0, 10, @p2), (@p0, @p0, @p0, -3, @p3), (@p0, @p1, @p1, 5, @p2)", Branch, Branch + 1, #1/5/2001#, #2/10/2001#)
+                Run_Sql("insert into Bpartner_Hq..Tran_Stock_Ledger (StkLed_Outlet_Code, Stkled_Item_code, Stkled_Batchdtl_Code, Stkled_Qty, Stkled_Tran_Dt) values (@p0, @p0, @p0, 10, @p2), (@p0, @p0, @p0, -3, @p3), (@p0, @p1, @p1, 5, @p2)", Branch, Branch + 1, #1/5/2001#, #2/10/2001#)
                 Using Closer As New Modal_Closer, Frm As New FrmReports With {.Report_Type = FrmReports.Reports_Type.Stock_Wise}
-                    Dim Stock = Open_Report(Frm, #2/1/2001#, #2/28/2001#, "DorrevikProdSum")
+                    Dim Stock = Open_Report(Frm, #2/1/2001#, #2/28/2001#, "StkProdSum")
                     Assert.Equal(7, CDbl(Report_Row(Stock, "Item_Id", "I" & Branch).Cells(Branch_Id).Value))
                     Assert.Equal(5, CDbl(Report_Row(Stock, "Item_Id", "I" & Branch + 1).Cells(Branch_Id).Value))
                     Dim Non_Moving = Open_Report(Frm, #2/1/2001#, #2/28/2001#, "NonMovProdSum")
@@ -370,8 +370,8 @@ Public Class RelaxCOM_Tests
                     Assert.DoesNotContain("I" & Branch, Non_Moving.Dgv_Body.Rows.Cast(Of DataGridViewRow).Select(Function(R) CStr(R.Cells("Item_Id").Value)))
                     ' For the branch picked, the stock valued at the latest cost with tax: 7 x (10 + 1).
                     Pick_Branch(Frm, Branch)
-                    Frm.CmbDorrevikOn.SelectedIndex = 3
-                    Assert.Equal(77, CDbl(Report_Row(Open_Report(Frm, #2/1/2001#, #2/28/2001#, "DorrevikProdSum"), "Item_Id", "I" & Branch).Cells("clo_amt").Value))
+                    Frm.CmbStkOn.SelectedIndex = 3
+                    Assert.Equal(77, CDbl(Report_Row(Open_Report(Frm, #2/1/2001#, #2/28/2001#, "StkProdSum"), "Item_Id", "I" & Branch).Cells("clo_amt").Value))
                     Assert.Empty(Closer.Texts)
                 End Using
             End Sub)

@@ -185,13 +185,13 @@ Public Class Service_Tests
 
     <Fact>
     Public Sub Stock_Job_Counts_Are_Posted_And_The_Job_Closed()
-        Run_Sql("Delete from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91")
-        Reply(Service.DorrevikJob_DorrevikUpdateData(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""devicecode"":91,""usercode"":1,""data"":""[{\""itemcode\"":9191,\""itemid\"":\""T9191\"",\""itemname\"":\""Test Tea\"",\""batchcode\"":9191,\""phystock\"":8,\""curstock\"":10}]""}")))
-        Assert.Equal(8D, CDec(Run_Sql("Select DorrevikJob_Phy_Stock from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91 and DorrevikJob_No = 0")))
-        Reply(Service.DorrevikJob_DorrevikJobClose(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""compcode"":1,""locacode"":1,""devicename"":""M91"",""userid"":""admin""}")))
-        Dim Job_No As Object = Run_Sql("Select DorrevikJob_No from Tran_Stkjob_Dtl where DorrevikJob_Device_Code = 91")
+        Run_Sql("Delete from Tran_Stkjob_Dtl where StkJob_Device_Code = 91")
+        Reply(Service.StkJob_StkUpdateData(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""devicecode"":91,""usercode"":1,""data"":""[{\""itemcode\"":9191,\""itemid\"":\""T9191\"",\""itemname\"":\""Test Tea\"",\""batchcode\"":9191,\""phystock\"":8,\""curstock\"":10}]""}")))
+        Assert.Equal(8D, CDec(Run_Sql("Select StkJob_Phy_Stock from Tran_Stkjob_Dtl where StkJob_Device_Code = 91 and StkJob_No = 0")))
+        Reply(Service.StkJob_StkJobClose(Body("{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""stkjobid"":0,""compcode"":1,""locacode"":1,""devicename"":""M91"",""userid"":""admin""}")))
+        Dim Job_No As Object = Run_Sql("Select StkJob_No from Tran_Stkjob_Dtl where StkJob_Device_Code = 91")
         Assert.NotEqual(0L, CLng(Job_No))
-        Assert.NotNull(Run_Sql("Select DorrevikUpdt_No from Tran_DorrevikUpdt_Head where DorrevikUpdt_JobId = @p0", Job_No))
+        Assert.NotNull(Run_Sql("Select StkUpdt_No from Tran_StkUpdt_Head where StkUpdt_JobId = @p0", Job_No))
     End Sub
 
     <Fact>

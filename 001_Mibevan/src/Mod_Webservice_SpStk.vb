@@ -1,6 +1,6 @@
 Imports ZendeNo
 
-Module Mod_Webservice_SpDorrevik
+Module Mod_Webservice_SpStk
 
     Public Function Generate_Report_Nodes_Stock_Split(ByRef Tv_RepBar As TreeView, ByRef Json As String) As String
         Try
@@ -122,7 +122,7 @@ Module Mod_Webservice_SpDorrevik
         End Try
     End Function
 
-    Public Function Get_Report_Stock_SpDorrevik_ProdDtl_Query(ByVal TmpSqlTable As String, _
+    Public Function Get_Report_Stock_SpStk_ProdDtl_Query(ByVal TmpSqlTable As String, _
                                                         ByVal Drill_Down_Report_Book_Type As Integer, _
                                                         ByVal Drill_Down_Report_Query As String)
 
@@ -134,7 +134,7 @@ Module Mod_Webservice_SpDorrevik
         Return Sql
 
     End Function
-    Public Sub Set_Report_Stock_SpDorrevik_ProdDtl_Columns(ByRef MyRep As Bp_Report, ByRef Json As String)
+    Public Sub Set_Report_Stock_SpStk_ProdDtl_Columns(ByRef MyRep As Bp_Report, ByRef Json As String)
 
         MyRep.Add("Split_No", "Split No", 0, True, "", "", "", False, False, "", 0, False, 0, False, "", False)
         MyRep.Add("Split_Ref_No", "Split No", 80, False, "", "", "", False, False, "", 0, False, 0, False, "", False)
