@@ -24,10 +24,10 @@ Partial Public Class FrmMain
         Dim shopid As String = ""
         Dim strurl As String
         Dim seurl As Byte()
-        Dim tmprsteduh As String
+        Dim tmpResponse As String
         Dim Cls_License As New ZendeNo.Cls_License
 
-        tmprsteduh = ""
+        tmpResponse = ""
 
         If System.IO.File.Exists("license.ini") = True Then
             All_Shops = False
@@ -45,9 +45,9 @@ Partial Public Class FrmMain
         seurl = System.Text.Encoding.UTF8.GetBytes(strJson)
         strurl = baseURL & Apiurl & "/get_sydarel.php"
 
-        tmprsteduh = Mod_WebConnect.SendRequest(strurl, seurl, "application/json", "POST", New Label, "")
-        If InStr(tmprsteduh, "{") <> 0 Then
-            Dim strObj As Object = Newtonsoft.Json.JsonConvert.DeserializeObject(tmprsteduh)
+        tmpResponse = Mod_WebConnect.SendRequest(strurl, seurl, "application/json", "POST", New Label, "")
+        If InStr(tmpResponse, "{") <> 0 Then
+            Dim strObj As Object = Newtonsoft.Json.JsonConvert.DeserializeObject(tmpResponse)
             Dim Recent_Version As String = ""
             If strObj("version").ToString <> "" And strObj("version").ToString <> "[]" Then
                 Recent_Version = strObj("version").ToString
@@ -74,7 +74,7 @@ Partial Public Class FrmMain
         End If
 
         If Shop_id = "" Then
-            MsgBox("Empty data" + vbLf + vbLf + strJson + vbLf + tmprsteduh, , Nothing)
+            MsgBox("Empty data" + vbLf + vbLf + strJson + vbLf + tmpResponse, , Nothing)
             End
         End If
 

@@ -1,4 +1,4 @@
--- Bpartner: rows the back office's calls to the outside services need (issue 13): a bank account type for the
+-- Bpartner: rows the back office's calls to the outside services need: a bank account type for the
 -- distributor's bank accounts (FrmDistItem, IFSC lookup), and the card terminals' requests (FrmTender, terminal
 -- option 3: payment 3005 and its status 3006; option 5: 3009 and 3010) pointed at their stand-in (stubs/SmsGateway).
 INSERT INTO [dbo].[Mast_Bank_Account_Type] (Acc_Typecode, Acc_TypeName, Acc_Status) VALUES (1, 'Current Account', 1)

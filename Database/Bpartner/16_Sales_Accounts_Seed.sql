@@ -1,4 +1,4 @@
--- Bpartner: rows the back office's sales, receipts and accounts jobs need (issue 16). FrmTender reads the tender
+-- Bpartner: rows the back office's sales, receipts and accounts jobs need. FrmTender reads the tender
 -- flags of Mast_Tender as numbers (Val of the raw value): none of them may be NULL.
 UPDATE [dbo].[Mast_Tender] SET Pop_Cash_Drawer = 0 WHERE Pop_Cash_Drawer IS NULL
 GO

@@ -1,4 +1,4 @@
--- Bpartner: rows the purchase and stock reports need (issue 15). The voucher code (Tran_Ref_Tran_Id) of a purchase
+-- Bpartner: rows the purchase and stock reports need. The voucher code (Tran_Ref_Tran_Id) of a purchase
 -- is 1 in book 1 and 2 in book 2, of a purchase return 13 in book 1: the bill-wise purchase report reads
 -- Out_Distributor rows of type 1 or 2, the purchase posting makes a payment of type 10 from type 1 and 32 otherwise,
 -- and the return reports read stock ledger rows of type 13.

@@ -1,4 +1,4 @@
--- Bpartner: rows the payment, expense, income and chit reports need (issue 16). The voucher code (Tran_Ref_Tran_Id)
+-- Bpartner: rows the payment, expense, income and chit reports need. The voucher code (Tran_Ref_Tran_Id)
 -- of an expense entry is 18 and of an income entry 19 in book 1: the expense and income reports, the day-end
 -- report and the voucher prints read Tran_Voucher rows of type 18 and 19. Opening stock and stock update take the
 -- codes those two held, so that each code stays one row (the ledger reports join Tran_Ref_Master on it).

@@ -1,4 +1,4 @@
--- Bpartner: rows the sales reports and the sales accounts need (issue 16). The voucher code (Tran_Ref_Tran_Id) of a
+-- Bpartner: rows the sales reports and the sales accounts need. The voucher code (Tran_Ref_Tran_Id) of a
 -- sale is 3 in book 1 and 4 in book 2, as the sales posting writes its vouchers (Cls_Accounts: type 3, else 4) and the
 -- ledger, day book and cash reports read them back through Tran_Ref_Master.
 UPDATE [dbo].[Tran_Ref_Master] SET Tran_Ref_Tran_Id = 3 WHERE Tran_Ref_Screen_Code = 15 AND Tran_Ref_Book_Type = 1

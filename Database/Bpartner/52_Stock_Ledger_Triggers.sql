@@ -1,4 +1,4 @@
--- Bpartner: the database keeps Tran_Stock_Ledger (issue 26). The programs move stock by writing the lines of their
+-- Bpartner: the database keeps Tran_Stock_Ledger. The programs move stock by writing the lines of their
 -- stock entries and read the movements back from the ledger (current stock and stock ledger reports, bill edit and
 -- cancel, the purchase and sales reports): each line table's insert adds its lines to the ledger, a quantity in as
 -- positive and out as negative, on the entry's date, under the voucher code of Tran_Ref_Master. Lines that name the

@@ -1,4 +1,4 @@
--- Bpartner: the account groups and ledgers the postings name (issue 26). Groups are Mast_Acc_Ledger rows of
+-- Bpartner: the account groups and ledgers the postings name. Groups are Mast_Acc_Ledger rows of
 -- Ledger_Type 0 with negative codes, ledgers Ledger_Type 1; Ledger_Parent is the group path ("P." at the top,
 -- "P.-3.-1." under group -1 under group -3) that Get_Ledger_Code and the ledger reports roll up by.
 -- Group codes as the code reads them: -15 sales and -14 purchase (and expense) ledgers, -30 duties and taxes,

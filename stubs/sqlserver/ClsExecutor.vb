@@ -1037,7 +1037,7 @@ Public Class ClsExecutor
         Dim Quoted As String = ""
         Dim Qm = Text.RegularExpressions.Regex.Match(Msg, """([^""]+)""")
         If Qm.Success Then Quoted = Qm.Groups(1).Value
-        If ModMain.Log_Statements OrElse True Then Console.Error.WriteLine("pg error " & ex.SqlState & ": " & Msg & " in: " & Sql)
+        Console.Error.WriteLine("pg error " & ex.SqlState & ": " & Msg & " in: " & Sql)
         Select Case ex.SqlState
             Case "42P01", "3F000" : Return New ClsTsql_Error(208, 16, "Invalid object name '" & Quoted & "'.")
             Case "42703" : Return New ClsTsql_Error(207, 16, "Invalid column name '" & Quoted & "'.")

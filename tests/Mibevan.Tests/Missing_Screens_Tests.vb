@@ -5,7 +5,7 @@ Imports Mibevan
 ' (the linked Modal_Closer.vb sets that for the assembly).
 
 ''' <summary>
-''' The screens FrmMain opened that were missing (issue 9), against the SQL Server stand-in: each
+''' The screens FrmMain opened that were missing, against the SQL Server stand-in: each
 ''' master job saves a row typed into its screen, lists it, edits and deletes it; each report fills
 ''' from rows that exist; the dialogs do their one job. Rows a test adds are removed again.
 ''' </summary>
