@@ -161,7 +161,7 @@ Partial Public Class Cls_Print
 
         Dim Rect_Head_Amt_Value As Rectangle = New Rectangle(0, 0, 0, 0)
 
-        Dim Rect_Lbape As Rectangle = New Rectangle(0, 0, 0, 0)
+        Dim Rect_Sno As Rectangle = New Rectangle(0, 0, 0, 0)
 
         Dim Rect_Head_Sno As Rectangle = New Rectangle(0, 0, 0, 0)
         Dim Rec_Print_Name As Rectangle = New Rectangle(0, 0, 0, 0)
@@ -942,8 +942,8 @@ Partial Public Class Cls_Print
             End If
 
             e.Graphics.DrawLine(Pens.Gray, X1, Y1, Page_Wd, Y1)
-            Rect_Lbape = New Rectangle(X1, Y1 + 2, Page_Wd * 0.05, Row_Ht)
-            Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.08, Row_Ht)
+            Rect_Sno = New Rectangle(X1, Y1 + 2, Page_Wd * 0.05, Row_Ht)
+            Rect_Head_Sno = New Rectangle(Rect_Sno.Left + Rect_Sno.Width, Rect_Sno.Top, Page_Wd * 0.08, Row_Ht)
             Rec_Print_Name = New Rectangle(Rect_Head_Sno.Left + Rect_Head_Sno.Width, Rect_Head_Sno.Top, Page_Wd * ColN_Sno, Row_Ht)
             Rect_Head_Qty = New Rectangle(Rec_Print_Name.Left + Rec_Print_Name.Width, Rec_Print_Name.Top, Page_Wd * 0.08, Row_Ht)
             ' Rect_Head_Rate is sized by ColN_MRP and holds the Rate text. Rect_Head_Disc is sized
@@ -962,7 +962,7 @@ Partial Public Class Cls_Print
 
 
             Display_Font = New Font(Cur_Font_Name, 8, FontStyle.Bold)
-            e.Graphics.DrawString("Sno", Display_Font, Brushes.Black, Rect_Lbape, sHead_Left_Fmt)
+            e.Graphics.DrawString("Sno", Display_Font, Brushes.Black, Rect_Sno, sHead_Left_Fmt)
             e.Graphics.DrawString("Code", Display_Font, Brushes.Black, Rect_Head_Sno, sHead_Left_Fmt)
             e.Graphics.DrawString("Description", Display_Font, Brushes.Black, Rec_Print_Name, sHead_Left_Fmt)
             e.Graphics.DrawString("Qty", Display_Font, Brushes.Black, Rect_Head_Qty, sHead_Center_Fmt)
@@ -1232,8 +1232,8 @@ Partial Public Class Cls_Print
 
                     ' The row rectangles must repeat the header column chain exactly. Otherwise
                     ' row values would drift out from under their column heads.
-                    Rect_Lbape = New Rectangle(X1, Y1 + 2, Page_Wd * 0.05, Row_Ht)
-                    Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.08, Row_Ht)
+                    Rect_Sno = New Rectangle(X1, Y1 + 2, Page_Wd * 0.05, Row_Ht)
+                    Rect_Head_Sno = New Rectangle(Rect_Sno.Left + Rect_Sno.Width, Rect_Sno.Top, Page_Wd * 0.08, Row_Ht)
                     Rec_Print_Name = New Rectangle(Rect_Head_Sno.Left + Rect_Head_Sno.Width, Rect_Head_Sno.Top, Page_Wd * ColN_Sno, Row_Ht)
                     Rect_Head_Qty = New Rectangle(Rec_Print_Name.Left + Rec_Print_Name.Width, Rec_Print_Name.Top, Page_Wd * 0.08, Row_Ht)
                     Rect_Head_Rate = New Rectangle(Rect_Head_Qty.Left + Rect_Head_Qty.Width, Rect_Head_Qty.Top, Page_Wd * ColN_MRP, Row_Ht)
@@ -1245,7 +1245,7 @@ Partial Public Class Cls_Print
                     Rect_Head_VatAmt = New Rectangle(Rect_Head_Vat.Left + Rect_Head_Vat.Width, Rect_Head_Vat.Top, Page_Wd * 0.08, Row_Ht)
                     Rect_Head_Amount = New Rectangle(Rect_Head_VatAmt.Left + Rect_Head_VatAmt.Width, Rect_Head_VatAmt.Top, Page_Wd * ColN_BasicAmt, Row_Ht)
 
-                    e.Graphics.DrawString(CStr(Bsno), Display_Font, Brushes.Black, Rect_Lbape, sHead_Left_Fmt)
+                    e.Graphics.DrawString(CStr(Bsno), Display_Font, Brushes.Black, Rect_Sno, sHead_Left_Fmt)
 
                     If It_Batch_Exp <> "" Then
                         e.Graphics.DrawString(It_Batch_Exp, Display_Font, Brushes.Black, Rect_Head_Sno, sHead_Left_Fmt)
@@ -1523,8 +1523,8 @@ Partial Public Class Cls_Print
 
             Footer_Y = Page_Ht - (Row_Ht * (11 + Rint_Latter))
 
-            Rect_Lbape = New Rectangle(X1, Footer_Y, Page_Wd * 0.05, Row_Ht)
-            Rect_Head_Sno = New Rectangle(Rect_Lbape.Left + Rect_Lbape.Width, Rect_Lbape.Top, Page_Wd * 0.08, Row_Ht)
+            Rect_Sno = New Rectangle(X1, Footer_Y, Page_Wd * 0.05, Row_Ht)
+            Rect_Head_Sno = New Rectangle(Rect_Sno.Left + Rect_Sno.Width, Rect_Sno.Top, Page_Wd * 0.08, Row_Ht)
             Rec_Print_Name = New Rectangle(Rect_Head_Sno.Left + Rect_Head_Sno.Width, Rect_Head_Sno.Top, Page_Wd * ColN_Sno, Row_Ht)
 
             Rect_Head_Qty = New Rectangle(Rec_Print_Name.Left, Rec_Print_Name.Top, CInt(Rec_Print_Name.Width + (Page_Wd * 0.08)), Row_Ht)

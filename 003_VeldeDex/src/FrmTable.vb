@@ -349,12 +349,12 @@ Public Class FrmTable
             If Lov_Steward Is Nothing Then
                 Dim Dv As DataView = New DataView(Con.Con_DataSet.Tables("Mast_Steward"), "", "", DataViewRowState.CurrentRows)
                 ' Passing True keeps only distinct Stew_Code, Stew_Id and Stew_Name rows.
-                Dim DasselLov As DataTable = Dv.ToTable("Select_StewardLOV", True, {"Stew_Code", "Stew_Id", "Stew_Name"})
+                Dim StewardLov As DataTable = Dv.ToTable("Select_StewardLOV", True, {"Stew_Code", "Stew_Id", "Stew_Name"})
 
                 ' Any earlier table with this name is removed before Add, because a DataSet
                 ' refuses two tables of the same name.
                 Con.Remove_DataTable("Select_StewardLOV", True)
-                Con.Con_DataSet.Tables.Add(DasselLov)
+                Con.Con_DataSet.Tables.Add(StewardLov)
 
                 Lov_Steward = New Bp_Lov
 
@@ -362,7 +362,7 @@ Public Class FrmTable
                     .Visible = False
                     .Name = "Lov_Steward"
 
-                    .Sql_DataView = New DataView(DasselLov, "", "Stew_Name", DataViewRowState.CurrentRows)
+                    .Sql_DataView = New DataView(StewardLov, "", "Stew_Name", DataViewRowState.CurrentRows)
                     ' Caption and width lists give one comma-separated entry per column. Code and
                     ' id get width 0, and Name takes the full width.
                     .Column_Caption = ",,Name"
