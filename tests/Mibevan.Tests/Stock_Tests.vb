@@ -565,6 +565,39 @@ Public Class Stock_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Location_Transfer_Saved_Under_A_Day_First_Culture_Keeps_Its_Date()
+        Add_Bulk_And_Packs()
+        Con.Execute_Params("Insert into Mast_Location (Loca_Code, Loca_Comp_Code, Loca_Name, Loca_Status) values (@P0, 1, 'Test store 987711', 1)", Bulk)
+        Dim Frm As FrmStockUpdate = Nothing, Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture, UI_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4011), FrmStockUpdate)
+                Application.DoEvents()
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 0)
+                Frm.Bp_Item.BeginEdit(True)
+                Back_Office.Type_Key(Frm.Bp_Item.EditingControl, "4")
+                Frm.CmbToLoca.SelectedIndex = Frm.CmbToLoca.FindStringExact("Test store 987711")
+                ' Saved (F2) where dates are written day first (en-GB, as the home en-IN): the head keeps the day's date.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                Threading.Thread.CurrentThread.CurrentUICulture = Threading.Thread.CurrentThread.CurrentCulture
+                Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            End Using
+            Threading.Thread.CurrentThread.CurrentCulture = Culture : Threading.Thread.CurrentThread.CurrentUICulture = UI_Culture
+            Assert.Equal(GetSqlDate().Date, CDate(Con.GetValue_Params("Select Loca_Date from Tran_Location_Transfer_Head where Loca_No in (Select Loca_No from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0)", Bulk)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture : Threading.Thread.CurrentThread.CurrentUICulture = UI_Culture
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Tran_Location_Transfer_Head where Loca_No in (Select Loca_No from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0)", Bulk)
+            Con.Execute_Params("Delete from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0", Bulk)
+            Con.Execute_Params("Delete from Mast_Location where Loca_Code = @P0", Bulk)
+            Remove_Items()
+        End Try
+    End Sub
+
     ''' <summary>Removes the counter refill's rows of Items (schedule, transfers, sales, items).</summary>
     Private Shared Sub Remove_Refill(ByVal ParamArray Items() As Object)
         For Each Table_Key As String In {"Tran_Sales_Dtl:Bill_Item_Code", "Tran_Sales_Head:Bill_No", "Tran_Schedule_Item_Dtl:Sch_Item_Code", "Mast_Schedule_Item_Dtl:SchItem_Item_Code", "Mast_Item:Item_Code"}
