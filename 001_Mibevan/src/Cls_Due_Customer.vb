@@ -251,17 +251,16 @@ Public Class Cls_Due_Customer
 
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Out_Cust_Code) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Out_Tran_Type) & ""
-            ' Dates are joined as text in the current culture's date format, so the database must
-            ' accept that format.
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Out_Date & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Out_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Out_No) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Out_Seq_No) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Out_Amt) & ""
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Out_RefDt & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Out_RefDt) & "'"
             Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Out_RefNo & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Out_RefAmt) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Out_Paym_Type) & ""
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Out_Paym_RefDt & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Out_Paym_RefDt) & "'"
             ' Doubling single quotes keeps the text inside its literal, so A'B is sent as 'A''B'.
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Out_Paym_RefNo, "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Out_Paym_RefName, "'", "''") & "'"

@@ -322,9 +322,8 @@ Public Class Cls_Gift_Voucher
 			Sql_FullQuery = GetSql_GiftTranHead()
 			Sql_FullQuery += " Values ("
 			Sql_FullQuery += Val(Prop_Gvh_Tran_Code) & ","
-			' The date goes in through the default Date-to-String conversion. The text follows
-			' the current culture, and the server must be able to parse that form.
-			Sql_FullQuery += "'" & Prop_Gvh_Date & "',"
+			' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+			Sql_FullQuery += "'" & Sql_Date_Text(Prop_Gvh_Date) & "',"
 
 			Sql_FullQuery += " " & Val(Prop_Gvh_Tran_Type) & ","
 

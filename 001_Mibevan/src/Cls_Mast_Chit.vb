@@ -226,10 +226,9 @@ Public Class Cls_Mast_Chit
             Sql_FullQuery += ", '" & Trim(Replace(Prop_Mst_Head_User_ID, "'", "''")) & "'"
             Sql_FullQuery += ", '" & Trim(Replace(Prop_Mst_Head_Name, "'", "''")) & "'"
             Sql_FullQuery += ", " & Val(Prop_Mst_Head_Amount)
-            ' Trim turns the Date into a culture-formatted string first, and the server must
-            ' accept that format.
-            Sql_FullQuery += ", '" & Trim(Prop_Mst_Head_From_Dt) & "'"
-            Sql_FullQuery += ", '" & Trim(Prop_Mst_Head_To_Dt) & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Mst_Head_From_Dt) & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Mst_Head_To_Dt) & "'"
             Sql_FullQuery += ", " & Val(Prop_Mst_Head_Status)
             Sql_FullQuery += ", getdate()"
             Sql_FullQuery += ")"
@@ -280,8 +279,8 @@ Public Class Cls_Mast_Chit
             Sql_FullQuery += " Chit_ID = '" & Trim(Replace(Prop_Mst_Head_User_ID, "'", "''")) & "'"
             Sql_FullQuery += ", Chit_Name = '" & Trim(Replace(Prop_Mst_Head_Name, "'", "''")) & "'"
             Sql_FullQuery += ", Chit_Amount = " & Val(Prop_Mst_Head_Amount)
-            Sql_FullQuery += ", Chit_From_Date = '" & Trim(Prop_Mst_Head_From_Dt) & "'"
-            Sql_FullQuery += ", Chit_To_Date = '" & Trim(Prop_Mst_Head_To_Dt) & "'"
+            Sql_FullQuery += ", Chit_From_Date = '" & Sql_Date_Text(Prop_Mst_Head_From_Dt) & "'"
+            Sql_FullQuery += ", Chit_To_Date = '" & Sql_Date_Text(Prop_Mst_Head_To_Dt) & "'"
             Sql_FullQuery += ", Chit_Status = " & Val(Prop_Mst_Head_Status)
             Sql_FullQuery += ", Ts = getdate()"
             ' Only the row with this Chit_Code changes. Chit_Code itself is never rewritten
@@ -452,9 +451,8 @@ Public Class Cls_Mast_Chit
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Tran_Head_Code)
             Sql_FullQuery += ", " & Val(Prop_Tran_Head_Cust_Code)
-            ' The date is formatted by the current culture, and the server must parse that
-            ' form.
-            Sql_FullQuery += ", '" & Prop_Tran_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Tran_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Tran_Head_No)
             Sql_FullQuery += ", '" & Replace(Prop_Tran_Head_RefNo, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Tran_Head_PaymNo)
@@ -502,7 +500,7 @@ Public Class Cls_Mast_Chit
             ' Values follow the column order in GetSql_ChitTranDtl: number, period, amount,
             ' then Ts.
             Sql_FullQuery += "( " & Val(Prop_Tran_Dtl_No)
-            Sql_FullQuery += ", '" & Prop_Tran_Dtl_Period & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Tran_Dtl_Period) & "'"
             Sql_FullQuery += ", " & Val(Prop_Tran_Dtl_Amt)
             Sql_FullQuery += ", getdate()"
             Sql_FullQuery += ")"

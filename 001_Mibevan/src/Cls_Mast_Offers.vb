@@ -693,11 +693,9 @@ Public Class Cls_Mast_Offers
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Loyalty_Card)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Confirm)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Period)
-            ' The Date is turned into text using the current culture of the client machine. The
-            ' database server's date settings must read that same layout, or the insert fails or
-            ' stores a different day.
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_From_Date & "'"
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_To_Date & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_From_Date) & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_To_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Happy_Days)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Happy_Hours)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_First_N_Customer)

@@ -296,18 +296,17 @@ Public Class Cls_Out_Agent
 
             Sql_FullQuery = Sql_FullQuery + "( " & Val(Prop_Out_Agent_Code)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Tran_Type)
-            ' Dates are inserted as quoted text in the current culture's date format, so the
-            ' server must be able to parse that format.
-            Sql_FullQuery = Sql_FullQuery + ", " & "'" & Prop_Out_Date & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery + ", " & "'" & Sql_Date_Text(Prop_Out_Date) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_No)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Seq_No)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Dis_Amt).ToString(System.Globalization.CultureInfo.InvariantCulture)
-            Sql_FullQuery = Sql_FullQuery + ", " & "'" & Prop_Out_RefDt & "'"
+            Sql_FullQuery = Sql_FullQuery + ", " & "'" & Sql_Date_Text(Prop_Out_RefDt) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Replace(Prop_Out_RefNo, "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_RefAmt).ToString(System.Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_Paym_Type)
-            Sql_FullQuery = Sql_FullQuery + ", " & "'" & Prop_Out_Paym_RefDt & "'"
+            Sql_FullQuery = Sql_FullQuery + ", " & "'" & Sql_Date_Text(Prop_Out_Paym_RefDt) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Replace(Prop_Out_Paym_RefNo, "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & "'" & Replace(Prop_Out_Paym_RefName, "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Out_BookType)

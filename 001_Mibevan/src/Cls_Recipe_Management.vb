@@ -427,9 +427,8 @@ Public Class Cls_Recipe_Management
             Sql_ValueQuery = " " & Prop_Prod_Plan_No & ","
             Sql_ValueQuery &= " " & Prop_Recipe_Code & ","
             Sql_ValueQuery &= " " & Prop_Prod_Plan_Qty & ","
-            ' The date is concatenated as text, using the current culture's default format, inside
-            ' quotes. The database server has to be able to read that format.
-            Sql_ValueQuery &= " '" & Prop_Prod_Plan_Date & "',"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_ValueQuery &= " '" & Sql_Date_Text(Prop_Prod_Plan_Date) & "',"
             ' A new plan line always starts at status 1. Update_Production_Plan_Status later moves
             ' it to 2.
             Sql_ValueQuery &= "1,"
@@ -477,7 +476,7 @@ Public Class Cls_Recipe_Management
 
             Sql_ValueQuery = Prop_Bom_No & ","
             Sql_ValueQuery &= Prop_Bom_RefNo & ","
-            Sql_ValueQuery &= "'" & Prop_Bom_Date & "',"
+            Sql_ValueQuery &= "'" & Sql_Date_Text(Prop_Bom_Date) & "',"
             Sql_ValueQuery &= Prop_Prod_Plan_No & ","
             ' The plan number comes from Prod_PlanNo and the item from RecipeCode. The Bom_ plan
             ' property is not read here, so the caller must set the plan and recipe properties
@@ -604,7 +603,7 @@ Public Class Cls_Recipe_Management
             Sql_ValueQuery &= Val(Prop_recipe_Finished_Goods_RefNo) & ","
             Sql_ValueQuery &= Val(Prop_recipe_Finished_Goods_PlanNo) & ","
             Sql_ValueQuery &= Val(Prop_recipe_Finished_Goods_Recipecode) & ","
-            Sql_ValueQuery &= "'" & Prop_Recipe_Finished_DAte & "',"
+            Sql_ValueQuery &= "'" & Sql_Date_Text(Prop_Recipe_Finished_DAte) & "',"
             Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Planned_Qty) & ","
             Sql_ValueQuery &= Val(Prop_Recipe_Finished_Qty) & ","
             Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Batchdtl_Code) & ","

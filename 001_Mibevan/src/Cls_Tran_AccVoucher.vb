@@ -238,7 +238,7 @@ Public Class Cls_Tran_AccVoucher
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Vou_No)
             Sql_FullQuery += ", " & Val(Prop_Vou_Sno)
-            Sql_FullQuery += ", '" & Prop_Vou_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Vou_Tran_Type)
             Sql_FullQuery += ", " & Val(Prop_Vou_Tran_No)
             Sql_FullQuery += ", " & Val(Prop_Vou_RefNo)
@@ -248,7 +248,7 @@ Public Class Cls_Tran_AccVoucher
             Sql_FullQuery += ", " & Val(Prop_Vou_DefEntry)
             ' Single quotes are doubled so the text stays inside its SQL string literal.
             Sql_FullQuery += ", '" & Replace(Prop_Vou_Remarks, "'", "''") & "'"
-            Sql_FullQuery += ", '" & Prop_Vou_ChequeDate & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_ChequeDate) & "'"
             Sql_FullQuery += ", '" & Replace(Prop_Vou_ChequeNumber, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Vou_Comp_Code)
             Sql_FullQuery += ", " & Val(Prop_Vou_Loca_Code)

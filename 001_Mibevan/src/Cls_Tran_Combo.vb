@@ -208,9 +208,8 @@ Public Class Cls_Tran_Combo
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            ' The date is written as VB's default Date-to-String text inside quotes, so the
-            ' server has to be able to read that format.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Comp_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Loca_Code)
             ' Doubling single quotes keeps a quote in the value from ending the literal, so

@@ -409,9 +409,8 @@ Public Class Cls_Tran_Damage_Stock
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            ' The date is written as VB's default Date-to-String text inside quotes, so the
-            ' server must accept that format.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Dist_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_BookType)
             ' Single quotes are doubled so they stay inside the literal, so ab'c becomes

@@ -123,9 +123,8 @@ Public Class Cls_Tran_IndentRequest
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            ' The date goes in as quoted text made from the Date's default string form, not as a
-            ' parameter.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Branch_Code)
             ' IndReq_Status is always written as 1 on insert.
             Sql_FullQuery += ", " & 1

@@ -202,8 +202,8 @@ Public Class Cls_Tran_LocationTransfer
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            ' The date is sent as quoted text made from the Date's default string form.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Comp_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Source_Loca_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Target_Loca_Code)

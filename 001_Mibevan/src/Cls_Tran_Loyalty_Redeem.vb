@@ -130,7 +130,7 @@ Public Class Cls_Tran_Loyalty_Redeem
             ' needs its value at the same position here.
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Amount)
             Sql_FullQuery += ", " & Val(Prop_Head_LoyPrg_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Cust_Code)

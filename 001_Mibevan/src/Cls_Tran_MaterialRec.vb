@@ -267,9 +267,8 @@ Public Class Cls_Tran_MaterialRec
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Head_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_BookType)
-            ' The date is sent as a quoted text literal in the form CStr gives it, and the
-            ' database parses that text back into a date.
-            Sql_FullQuery = Sql_FullQuery & ", '" & CStr(Prop_Head_Date) & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             ' Each single quote is doubled so that a remark such as don't stays inside the literal
             ' as one string. A remark of Nothing is written as an empty literal, because Replace
             ' returns Nothing and concatenation treats it as empty.

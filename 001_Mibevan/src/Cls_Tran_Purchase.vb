@@ -938,11 +938,10 @@ Public Class Cls_Tran_Purchase
             Sql_FullQuery = Sql_FullQuery & ", " & "'" & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & 0
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_BookType)
-            ' Dates are joined in as their default text form, so the database must be able to read
-            ' the date text produced under the machine's current culture.
-            Sql_FullQuery = Sql_FullQuery & ", " & "'" & Prop_Head_Date & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", " & "'" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Dist_Code)
-            Sql_FullQuery = Sql_FullQuery & ", " & "'" & Prop_Head_Inv_Dt & "'"
+            Sql_FullQuery = Sql_FullQuery & ", " & "'" & Sql_Date_Text(Prop_Head_Inv_Dt) & "'"
             ' Single quotes are doubled so the text stays one literal. For example, AB'12 is
             ' written as 'AB''12'.
             Sql_FullQuery = Sql_FullQuery & ", " & "'" & Replace(Prop_Head_Inv_no, "'", "''") & "'"
@@ -1426,7 +1425,7 @@ Public Class Cls_Tran_Purchase
             Sql_InsertQuery = Sql_InsertQuery & " where PurAck_No = " & Prop_Head_AckNo
             Sql_InsertQuery = Sql_InsertQuery & " and PurAck_Dist_Code = " & Prop_Head_Dist_Code
             Sql_InsertQuery = Sql_InsertQuery & " and PurAck_Inv_No = '" & Replace(Prop_Head_Inv_no, "'", "''") & "'"
-            Sql_InsertQuery = Sql_InsertQuery & " and PurAck_Inv_Date = '" & Prop_Head_Inv_Dt & "'"
+            Sql_InsertQuery = Sql_InsertQuery & " and PurAck_Inv_Date = '" & Sql_Date_Text(Prop_Head_Inv_Dt) & "'"
             Con_Tran.Execute(Sql_InsertQuery)
             ErrDesc = String.Empty
             Update_Purchase_Acknowledgement = ErrDesc

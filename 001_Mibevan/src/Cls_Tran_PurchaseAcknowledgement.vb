@@ -164,12 +164,11 @@ Public Class Cls_Tran_PurchaseAcknowledgement
             ' There are fifteen in all, ending with Ts.
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Dtl_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_RefNo)
-            ' Dates are written as quoted text in the current culture's default date format, so
-            ' the database has to accept that format.
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Dtl_Date & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Dtl_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Sno)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Dtl_Dist_Code)
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Dtl_Inv_Date & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Dtl_Inv_Date) & "'"
             ' Single quotes are doubled so the text stays inside its SQL literal. An unset string
             ' becomes an empty literal ''.
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Dtl_Inv_No, "'", "''") & "'"

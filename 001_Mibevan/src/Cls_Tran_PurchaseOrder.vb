@@ -479,8 +479,8 @@ Public Class Cls_Tran_PurchaseOrder
             ' Adding or moving a column means changing both lists together.
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Head_No) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_RefNo) & ""
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Date & "'"
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Expiry_Date & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Expiry_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Dist_Code) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Net_Amt) & ""
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Basic_Amt) & ""

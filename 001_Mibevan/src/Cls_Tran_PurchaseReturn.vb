@@ -658,9 +658,8 @@ Public Class Cls_Tran_PurchaseReturn
             Sql_FullQuery += ", '" & "" & "'"
             Sql_FullQuery += ", " & 0
             Sql_FullQuery += ", " & Val(Prop_Head_BookType)
-            ' The date goes in as quoted text made by the default Date to String conversion. The
-            ' server has to read that text as a date in the same form.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Dist_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Net_Amt)
             Sql_FullQuery += ", " & Val(Prop_Head_Basic_Amt)
@@ -699,9 +698,8 @@ Public Class Cls_Tran_PurchaseReturn
             Sql_FullQuery += ", " & Val(Prop_Head_Tcs_Amt)
             Sql_FullQuery += ", '" & Replace(Prop_Head_User_ID, "'", "''") & "'"
             Sql_FullQuery += ", '" & Replace(Prop_Head_Ctr_Code, "'", "''") & "'"
-            ' Cr_Date is quoted the same way as the header date, so it has the same format
-            ' dependence.
-            Sql_FullQuery += ", '" & Prop_Head_Cr_Date & "'"
+            ' Cr_Date goes in as invariant text the same way as the header date.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Cr_Date) & "'"
             Sql_FullQuery += ", '" & Replace(Prop_Head_Cr_No, "'", "''") & "'"
             ' Ts takes the database server's clock, not the client's, so rows saved from different
             ' machines share one time source.

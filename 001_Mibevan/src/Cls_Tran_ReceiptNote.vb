@@ -615,10 +615,10 @@ Public Class Cls_Tran_ReceiptNote
             ' PurRn_Prefix is always written as empty text by this method.
             Sql_FullQuery = Sql_FullQuery & ", '" & "" & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_BookType)
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Date & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
 
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Dist_Code)
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Doc_Dt & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Doc_Dt) & "'"
             ' Apostrophes are doubled so a document number containing one stays inside its SQL
             ' quotes.
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Head_Doc_no, "'", "''") & "'"

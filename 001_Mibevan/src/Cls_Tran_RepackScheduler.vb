@@ -134,8 +134,8 @@ Public Class Cls_Tran_RepackScheduler
             Sql_FullQuery += " values "
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
-            Sql_FullQuery += ", '" & Prop_Head_Time & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Time) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Dist_Code)
             ' RpkSch_Status is always written as 1; no property sets it.
             Sql_FullQuery += ", " & 1

@@ -421,9 +421,9 @@ Public Class Cls_Tran_STI
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery += ", " & Val(Prop_Head_BookType)
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Branch_Code)
-            Sql_FullQuery += ", '" & Prop_Head_Sto_Dt & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Sto_Dt) & "'"
             ' Single quotes are doubled so text containing an apostrophe stays one SQL string
             ' literal.
             Sql_FullQuery += ", '" & Replace(Prop_Head_Sto_no, "'", "''") & "'"

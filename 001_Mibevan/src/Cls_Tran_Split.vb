@@ -197,9 +197,8 @@ Public Class Cls_Tran_Split
 			Sql_FullQuery += " values "
 			Sql_FullQuery += "( " & Val(Prop_Head_No)
 			Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-			' The Date goes in as its string form between quotes, so the server must be able to
-			' parse that text.
-			Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+			' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+			Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
 			Sql_FullQuery += ", " & Val(Prop_Head_Comp_Code)
 			Sql_FullQuery += ", " & Val(Prop_Head_Loca_Code)
 			' Single quotes are doubled so the text stays inside the literal, e.g. ab'c becomes

@@ -284,10 +284,9 @@ Public Class Cls_Tran_StockUpdt
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_JobId)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_BookType)
-            ' The date is turned into text by the current culture's date conversion and sent as a
-            ' quoted literal, so the database must be able to read that format. An unset date goes
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture. An unset date goes
             ' out as the minimum Date value.
-            Sql_FullQuery = Sql_FullQuery + ", '" & Prop_Head_Date & "'"
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_Comp_Code)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_Loca_Code)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_RealTimeUpdate)
@@ -383,7 +382,7 @@ Public Class Cls_Tran_StockUpdt
             Sql_FullQuery = GetSql_Stkjob_Stkupdt_Insert_Head()
             Sql_FullQuery += " Values "
             Sql_FullQuery = Sql_FullQuery + "( " & Val(Prop_Mob_Head_No)
-            Sql_FullQuery = Sql_FullQuery + ",'" & Prop_Mob_Head_DAte & "'"
+            Sql_FullQuery = Sql_FullQuery + ",'" & Sql_Date_Text(Prop_Mob_Head_DAte) & "'"
             Sql_FullQuery = Sql_FullQuery + ",'" & Replace(Prop_Mob_Head_Name, "'", "''") & "'"
             ' StkUpdt_No is always written as 0 here, whatever header number is set.
             Sql_FullQuery = Sql_FullQuery + ",0"

@@ -269,9 +269,8 @@ Public Class Cls_Tran_Stock_Allocation
             ' Adding or moving a column means changing both places together.
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Head_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_RefNo)
-            ' The date goes in as quoted text, so the server parses whatever string the Date turns
-            ' into here.
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Branch_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Pick_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Flow_Code)

@@ -267,9 +267,8 @@ Public Class Cls_Tran_Voucher
             ' means editing both places.
             Sql_FullQuery += "( " & Val(Prop_Vou_Ledger_Code)
             Sql_FullQuery += ", " & Val(Prop_Vou_Tran_Type)
-            ' The date is embedded as quoted text in the format CStr gives for the current
-            ' culture, so the database must read dates in that format.
-            Sql_FullQuery += ", '" & Prop_Vou_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Vou_No)
             Sql_FullQuery += ", " & Val(Prop_Vou_RefNo)
             Sql_FullQuery += ", " & Val(Prop_Vou_Amt)
@@ -278,7 +277,7 @@ Public Class Cls_Tran_Voucher
             Sql_FullQuery += ", '" & Replace(Prop_Vou_Remarks, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Vou_Paym_Type)
             Sql_FullQuery += ", '" & Replace(Prop_Vou_Paym_RefNo, "'", "''") & "'"
-            Sql_FullQuery += ", '" & Prop_Vou_Paym_RefDt & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_Paym_RefDt) & "'"
             Sql_FullQuery += ", '" & Replace(Prop_Vou_Paym_RefName, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Vou_Book_Type)
             Sql_FullQuery += ", " & Val(Prop_Vou_Comp_Code)
@@ -321,8 +320,8 @@ Public Class Cls_Tran_Voucher
             Sql_FullQuery += " Values "
             Sql_FullQuery += "( " & Prop_Vou_Ledger_Code
             Sql_FullQuery += ", " & Val(Prop_Vou_No)
-            ' Same culture-formatted date text as the voucher row.
-            Sql_FullQuery += ", '" & Prop_Vou_Date & "'"
+            ' Same invariant date text as the voucher row.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_Date) & "'"
             Sql_FullQuery += "," & Val(Prop_Vou_Amt)
             Sql_FullQuery += ", '" & Replace(Prop_Ledger_GstNum, "'", "''") & "'"
             Sql_FullQuery += ", " & Prop_Gst_Perc
@@ -351,11 +350,11 @@ Public Class Cls_Tran_Voucher
             Sql_FullQuery += "( " & Prop_Vou_Ledger_Code
             Sql_FullQuery += ", " & Val(Prop_Vou_No)
             Sql_FullQuery += ", " & Val(Prop_Vou_RefNo)
-            Sql_FullQuery += ", '" & Prop_Vou_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_Date) & "'"
             Sql_FullQuery += ", '" & Replace(Prop_vou_Inv_No, "'", "''") & "'"
-            ' Written without quote doubling. The stored text only ever comes from CStr of a Date.
+            ' The stored text only ever comes from CStr of a Date: it goes back to that Date and in as invariant text.
             ' If the date was never set, it is written as ''.
-            Sql_FullQuery += ", '" & Prop_Vou_Inv_Date & "'"
+            Sql_FullQuery += ", '" & If(Prop_Vou_Inv_Date = "", "", Sql_Date_Text(CDate(Prop_Vou_Inv_Date))) & "'"
             Sql_FullQuery += "," & Val(Prop_Vou_Amt)
             Sql_FullQuery += "," & Val(Prop_Vou_Comp_Code)
             Sql_FullQuery += "," & Val(Prop_Vou_Loca_Code)

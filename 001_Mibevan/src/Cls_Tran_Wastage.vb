@@ -234,9 +234,8 @@ Public Class Cls_Tran_Wastage
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery += ", " & Val(Prop_Head_BookType)
-            ' The date is embedded as quoted text in the current culture's format, which the
-            ' database must be able to read.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             ' Doubling single quotes keeps the remark inside the literal. An unset remark is
             ' written as ''.
             Sql_FullQuery += ", '" & Replace(Prop_Head_Remarks, "'", "''") & "'"

@@ -222,9 +222,8 @@ Public Class Cls_Tran_Opening
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery += ", " & Val(Prop_Head_BookType)
-            ' The date is converted to text with its default string form and sent as a quoted
-            ' literal, so the database parses that text.
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Comp_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Loca_Code)
             ' Single quotes are doubled so the text stays inside its literal, for example a'b
@@ -462,7 +461,7 @@ Public Class Cls_Tran_PickList
             ' The values must follow the column order in GetSql_PickListHead.
             Sql_FullQuery += "( " & Val(Prop_Head_No)
             Sql_FullQuery += ", " & Val(Prop_Head_RefNo)
-            Sql_FullQuery += ", '" & Prop_Head_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Head_Branch_Code)
             Sql_FullQuery += ", " & Val(Prop_Head_Sto_No)
             ' PL_Status is always written as 1 for a new header and has no property to change it.

@@ -301,20 +301,19 @@ Public Class Cls_Out_Customer
             ' the column list in GetSql_Out, with Out_Dis_Amt near the end.
             Sql_FullQuery += "( " & Val(Prop_Out_Cust_Code) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Tran_Type) & ""
-            ' The date is turned into text by Visual Basic's conversion under the current culture,
-            ' so the server must read that format. A Date property never set is sent as the year-1
-            ' default.
-            Sql_FullQuery += ", '" & Prop_Out_Date & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture. A Date property never
+            ' set is sent as the year-1 default.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Out_No) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Seq_No) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Amt) & ""
-            Sql_FullQuery += ", '" & Prop_Out_RefDt & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_RefDt) & "'"
             ' The reference number is a Long here but is written inside quotes, unlike the other
             ' numbers.
             Sql_FullQuery += ", '" & Prop_Out_RefNo & "'"
             Sql_FullQuery += ", " & Val(Prop_Out_RefAmt) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Paym_Type) & ""
-            Sql_FullQuery += ", '" & Prop_Out_Paym_RefDt & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_Paym_RefDt) & "'"
             ' A single quote is doubled so the value stays inside its quotes, so O'Neil is written
             ' as O''Neil. A property left as Nothing is written as an empty string ''.
             Sql_FullQuery += ", '" & Replace(Prop_Out_Paym_RefNo, "'", "''") & "'"
@@ -828,20 +827,20 @@ Public Class Cls_Out_Distributor
             ' GetSql_Out, where Out_Dis_Amt comes right after Out_Amt, unlike the customer table.
             Sql_FullQuery += "( " & Val(Prop_Out_Dist_Code) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Tran_Type) & ""
-            Sql_FullQuery += ", '" & Prop_Out_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Out_No) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Seq_No) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Amt) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Dis_Amt) & ""
-            ' The date is turned into text under the current culture, the same as the other date
-            ' values. A Date property never set is sent as the year-1 default.
-            Sql_FullQuery += ", '" & Prop_Out_RefDt & "'"
+            ' The date goes in as invariant text, the same as the other date values. A Date property
+            ' never set is sent as the year-1 default.
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_RefDt) & "'"
             ' The master row stores the reference number as quoted text. The detail row stores
             ' only its numeric value, as read by Val.
             Sql_FullQuery += ", '" & Replace(Prop_Out_RefNo, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Out_RefAmt) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Paym_Type) & ""
-            Sql_FullQuery += ", '" & Prop_Out_Paym_RefDt & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_Paym_RefDt) & "'"
             Sql_FullQuery += ", '" & Replace(Prop_Out_Paym_RefNo, "'", "''") & "'"
             Sql_FullQuery += ", '" & Replace(Prop_Out_Paym_RefName, "'", "''") & "'"
             Sql_FullQuery += ", " & Val(Prop_Out_BookType) & ""
@@ -935,7 +934,7 @@ Public Class Cls_Out_Distributor
             ' The cheque number is trimmed before its quotes are doubled, so "  00123 " is stored
             ' as 00123. A cheque number of Nothing becomes an empty string.
             Sql_FullQuery += ", '" & Replace(Trim(Prop_Chq_No), "'", "''") & "'"
-            Sql_FullQuery += ", '" & Prop_Chq_Date & "'"
+            Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Chq_Date) & "'"
             ' Chq_Clear_Date is written as an empty string at insert time.
             Sql_FullQuery += ", ''"
             Sql_FullQuery += ", " & Val(Prop_Chq_Amt) & "" & ""
