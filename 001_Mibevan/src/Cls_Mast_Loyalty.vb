@@ -392,10 +392,9 @@ Public Class Cls_Mast_Loyalty
             Sql_FullQuery = Sql_FullQuery + ", '" & Replace(Trim(Prop_Mst_Head_User_ID), "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", '" & Replace(Trim(Prop_Mst_Head_Name), "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Mst_Head_Type)
-            ' A Date concatenated here becomes text in the current culture's format, and the
-            ' server must be able to parse that form.
-            Sql_FullQuery = Sql_FullQuery + ", '" & Trim(Prop_Mst_Head_From_Dt) & "'"
-            Sql_FullQuery = Sql_FullQuery + ", '" & Trim(Prop_Mst_Head_To_Dt) & "'"
+            ' Dates go in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Mst_Head_From_Dt) & "'"
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Mst_Head_To_Dt) & "'"
 
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Mst_Head_Recurring_Month)
 
@@ -459,8 +458,8 @@ Public Class Cls_Mast_Loyalty
             Sql_FullQuery = Sql_FullQuery + " LoyPrg_ID = '" & Replace(Trim(Prop_Mst_Head_User_ID), "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Name = '" & Replace(Trim(Prop_Mst_Head_Name), "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Type = " & Val(Prop_Mst_Head_Type)
-            Sql_FullQuery = Sql_FullQuery + ", LoyPrg_From_Date = '" & Trim(Prop_Mst_Head_From_Dt) & "'"
-            Sql_FullQuery = Sql_FullQuery + ", LoyPrg_To_Date = '" & Trim(Prop_Mst_Head_To_Dt) & "'"
+            Sql_FullQuery = Sql_FullQuery + ", LoyPrg_From_Date = '" & Sql_Date_Text(Prop_Mst_Head_From_Dt) & "'"
+            Sql_FullQuery = Sql_FullQuery + ", LoyPrg_To_Date = '" & Sql_Date_Text(Prop_Mst_Head_To_Dt) & "'"
             Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Rec_Period = " & Val(Prop_Mst_Head_Recurring_Month)
             Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Redeem_Min_Balance = " & Val(Prop_Mst_Head_Redeem_Min_Balance)
             Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Redeem_Eligble = " & Val(Prop_Mst_Head_Redeem_Eligible)
@@ -717,12 +716,11 @@ Public Class Cls_Mast_Loyalty
             Sql_FullQuery = Sql_FullQuery + ", " & 0
             Sql_FullQuery = Sql_FullQuery + ", " & 0
 
-            ' These dates are concatenated without Trim. They still become text in the current
-            ' culture's format.
-            Sql_FullQuery = Sql_FullQuery + ", '" & (Prop_Tran_Head_From_Date) & "'"
-            Sql_FullQuery = Sql_FullQuery + ", '" & (Prop_Tran_Head_To_Date) & "'"
+            ' These dates go in as invariant text too.
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Tran_Head_From_Date) & "'"
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Tran_Head_To_Date) & "'"
 
-            Sql_FullQuery = Sql_FullQuery + ", '" & (Prop_Tran_Head_Redeem_Date) & "'"
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Tran_Head_Redeem_Date) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Tran_Head_Redeem_No)
 
             Sql_FullQuery = Sql_FullQuery + ", '" & Replace(Prop_Tran_Head_Redeem_Gift, "'", "''") & "'"
@@ -773,7 +771,7 @@ Public Class Cls_Mast_Loyalty
             ' purchase without a redemption keeps the last redemption on record. Trim of Nothing
             ' gives an empty string, so an unset gift also skips this block.
             If Trim(Prop_Tran_Head_Redeem_Gift) <> String.Empty Then
-                Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Redeem_Date = '" & Trim(Prop_Tran_Head_Redeem_Date) & "'"
+                Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Redeem_Date = '" & Sql_Date_Text(Prop_Tran_Head_Redeem_Date) & "'"
                 Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Redeem_No = " & Val(Prop_Tran_Head_Redeem_No)
 
                 Sql_FullQuery = Sql_FullQuery + ", LoyPrg_Redeem_Gift = '" & Replace(Trim(Prop_Tran_Head_Redeem_Gift), "'", "''") & "'"
@@ -811,9 +809,8 @@ Public Class Cls_Mast_Loyalty
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Tran_Dtl_Cust_Code)
 
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Tran_Dtl_Tran_Type)
-            ' The transaction date goes in as culture-formatted text, the same as the header
-            ' dates.
-            Sql_FullQuery = Sql_FullQuery + ", '" & (Prop_Tran_Dtl_Tran_Dt) & "'"
+            ' The transaction date goes in as invariant text, the same as the header dates.
+            Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Tran_Dtl_Tran_Dt) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Tran_Dtl_Tran_No)
 
             Sql_FullQuery = Sql_FullQuery + ", '" & Replace(Prop_Tran_Dtl_Tran_RefNo, "'", "''") & "'"

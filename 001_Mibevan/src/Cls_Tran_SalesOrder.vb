@@ -513,9 +513,8 @@ Public Class Cls_Tran_SalesOrder
             ' values for 25 columns, so keep both lists in step when a column is added or moved.
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Head_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_RefNo)
-            ' The date literal is built from a Date-to-string conversion, so its text follows the
-            ' current culture's date format. The server must read that format the same way.
-            Sql_FullQuery = Sql_FullQuery & ", '" & CDate(Prop_Head_Date) & "'"
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Cust_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Advance_Amt)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Head_Net_Amt)
