@@ -350,9 +350,8 @@ Public Class Cls_Tran_AccVoucher
             Sql_FullQuery = Sql_FullQuery & " values "
             Sql_FullQuery = Sql_FullQuery & "( " & Val(Prop_Vou_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_Sno)
-            ' Dates are concatenated with the current culture's default format, so the server must
-            ' accept that format.
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Vou_Date & "'"
+            ' Dates go in as invariant yyyyMMdd HH:mm:ss text, whatever the client's culture.
+            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Vou_Date.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_Tran_Type)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_Tran_No)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_RefNo)
@@ -362,7 +361,7 @@ Public Class Cls_Tran_AccVoucher
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_DefEntry)
             ' Single quotes are doubled so text stays inside its SQL literal.
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Vou_Remarks, "'", "''") & "'"
-            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Vou_ChequeDate & "'"
+            Sql_FullQuery = Sql_FullQuery & ", '" & Prop_Vou_ChequeDate.ToString("yyyyMMdd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Prop_Vou_ChequeNumber, "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_Comp_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Vou_Loca_Code)
