@@ -284,8 +284,8 @@ Public Class Cls_Tran_StockUpdt
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_RefNo)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_JobId)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_BookType)
-            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture. An unset date goes
-            ' out as the minimum Date value.
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture. An
+            ' unset date goes out as the minimum Date value.
             Sql_FullQuery = Sql_FullQuery + ", '" & Sql_Date_Text(Prop_Head_Date) & "'"
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_Comp_Code)
             Sql_FullQuery = Sql_FullQuery + ", " & Val(Prop_Head_Loca_Code)

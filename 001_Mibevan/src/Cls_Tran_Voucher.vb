@@ -352,7 +352,8 @@ Public Class Cls_Tran_Voucher
             Sql_FullQuery += ", " & Val(Prop_Vou_RefNo)
             Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Vou_Date) & "'"
             Sql_FullQuery += ", '" & Replace(Prop_vou_Inv_No, "'", "''") & "'"
-            ' The stored text only ever comes from CStr of a Date: it goes back to that Date and in as invariant text.
+            ' The stored text only ever comes from CStr of a Date: it is read back to that Date and
+            ' written as invariant text (Sql_Date_Text).
             ' If the date was never set, it is written as ''.
             Sql_FullQuery += ", '" & If(Prop_Vou_Inv_Date = "", "", Sql_Date_Text(CDate(Prop_Vou_Inv_Date))) & "'"
             Sql_FullQuery += "," & Val(Prop_Vou_Amt)

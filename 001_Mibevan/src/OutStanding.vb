@@ -301,8 +301,8 @@ Public Class Cls_Out_Customer
             ' the column list in GetSql_Out, with Out_Dis_Amt near the end.
             Sql_FullQuery += "( " & Val(Prop_Out_Cust_Code) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Tran_Type) & ""
-            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture. A Date property never
-            ' set is sent as the year-1 default.
+            ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture. A
+            ' Date property never set is sent as the year-1 default.
             Sql_FullQuery += ", '" & Sql_Date_Text(Prop_Out_Date) & "'"
             Sql_FullQuery += ", " & Val(Prop_Out_No) & ""
             Sql_FullQuery += ", " & Val(Prop_Out_Seq_No) & ""
