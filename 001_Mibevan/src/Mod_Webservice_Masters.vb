@@ -683,7 +683,6 @@ Module Mod_Webservice_Masters
         MyRep.Add("Dist_Name", "Distributor Name", 350, Nothing, "", "", "L", True)
         MyRep.Add("Dist_Gst_Number", "Gstin", 130, Nothing, "", "", "L")
         MyRep.Add("DistItem_Vat_Perc", "Gst %", 80, Nothing, "", "", "L")
-        MyRep.Add("Cust_Gst_Number", "Gst Number #", 150, Nothing, "", "", "L")
         MyRep.Add("DistItem_Item_Disc_Perc", "Item Disc %", 80, Nothing, "", "", "L")
         MyRep.Add("DistItem_Cost", "Cost", 120, Nothing, "", "", "L")
         MyRep.Add("DistItem_selling", "Selling", 120, Nothing, "", "", "L")

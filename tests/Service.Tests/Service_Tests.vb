@@ -233,6 +233,22 @@ Public Class Service_Tests
         End Try
     End Sub
 
+    ''' <summary>The distributor-versus-item list (a distributor with one item) lays out only the columns its rows have.</summary>
+    <Fact>
+    Public Sub WebRep_Distributor_Item_List_Lays_Out_The_Columns_Of_Its_Rows()
+        Run_Sql("Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = 9191") : Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
+        Run_Sql("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status, Dist_Gst_Number) values (9191, 'D9191', 'Test dist', 1, '32ABCDE9191F1Z1')")
+        Run_Sql("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Vat_Perc, DistItem_Cost, DistItem_Selling, DistItem_Mrp) values (9191, 9191, 5, 10, 12.5, 15)")
+        Try
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":1037,""menuname"":""DistMastItem"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Dim Row As JObject = CType(Report("status_result")("data").Single(Function(R) CInt(R("Distitem_Dist_Code")) = 9191), JObject)
+            Assert.Equal("32ABCDE9191F1Z1", Row("Dist_Gst_Number").ToString)
+            Assert.All(Report("status_result")("header"), Sub(H) Assert.True(Row.Property(H("name").ToString) IsNot Nothing, H("name").ToString))
+        Finally
+            Run_Sql("Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = 9191") : Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
