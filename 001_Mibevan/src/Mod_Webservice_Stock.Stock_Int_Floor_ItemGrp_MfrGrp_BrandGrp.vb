@@ -84,20 +84,22 @@ Partial Module Mod_Webservice_Stock
     End Sub
 
     ''' <summary>
-    ''' Builds an item ledger from the fixed table Tmp_Report_Stock_Ledger, not from TmpSqlTable.
+    ''' Builds an item ledger from TmpSqlTable & "_Led", this till's copy of the procedure's shared
+    ''' Tmp_Report_Stock_Ledger taken as soon as the procedure fills it, not from TmpSqlTable itself.
     ''' Before returning the select text, it runs two statements on Con, so every call rebuilds that
     ''' table even if the returned query is never run.
     ''' </summary>
     Function Get_Report_Stock_ItemGrpsum_Query(ByVal TmpSqlTable As String, ByVal Drill_Down_Report_Book_Type As Integer, ByVal Drill_Down_Report_Query As String, ByVal Var_Brand As Boolean, ByVal Var_Style As Boolean, ByVal Var_Size As Boolean, ByVal Var_Design As Boolean, ByVal Var_Colour As Boolean, ByVal Var_Gender As Boolean, ByVal Var_Material As Boolean, ByVal Cfg_Stock_Without_TAg As Integer, ByVal Cfg_Stock_Display_By As Integer, ByVal LCfg_Show_BatchNo As Boolean, ByVal Sql_Where As String, ByVal FromDt_Value As Date, ByVal ToDt_Value As Date)
-        ' Drops the previous ledger table so the stored procedure can create it again. [Type] =
+        ' Drops this till's previous ledger table so the copy below can create it again. [Type] =
         ' 'U' limits the check to a user table of that name.
-        Sql = "IF Exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo.Tmp_Report_Stock_Ledger') and [Type] = 'U')"
-        Sql += "Drop Table Tmp_Report_Stock_Ledger"
+        Sql = "IF Exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo." & TmpSqlTable & "_Led') and [Type] = 'U')"
+        Sql += "Drop Table " & TmpSqlTable & "_Led"
         Con.Execute(Sql)
 
         ' Each Date is written in a form the server reads the same way whatever
         ' the culture or login date format. The stored procedure receives that text inside quotes.
         Sql = "Exec Sp_Tmp_Item_Stock_Ledger_all '" & Sql_Date_Text(FromDt_Value) & "','" & Sql_Date_Text(ToDt_Value) & "'"
+        Sql += " Select * into " & TmpSqlTable & "_Led from Tmp_Report_Stock_Ledger"
         Con.Execute(Sql)
         Sql = "Select "
         Sql += " Item_Name,   b.stkled_tran_dt as Tran_dt,  b.tran_ref_desc As Description"
@@ -118,10 +120,10 @@ Partial Module Mod_Webservice_Stock
         Sql += "("
         ' Running total of movements for the same item, covering every row whose sno is less than
         ' or equal to the current row's sno. The ledger sequence therefore depends on sno.
-        Sql += "SELECT sum(b.stkled_qty) FROM Tmp_Report_Stock_Ledger b WHERE b.sno <= a.sno and b.stkled_item_code = a.stkled_item_code"
+        Sql += "SELECT sum(b.stkled_qty) FROM " & TmpSqlTable & "_Led b WHERE b.sno <= a.sno and b.stkled_item_code = a.stkled_item_code"
         Sql += ") as closing_qty"
-        Sql += ",(SELECT sum(c.open_qty+stkled_qty) FROM Tmp_Report_Stock_Ledger C WHERE C.sno <= a.sno and c.stkled_item_code=a.stkled_item_code) as Opening_qty  "
-        Sql += " FROM  Tmp_Report_Stock_Ledger a"
+        Sql += ",(SELECT sum(c.open_qty+stkled_qty) FROM " & TmpSqlTable & "_Led C WHERE C.sno <= a.sno and c.stkled_item_code=a.stkled_item_code) as Opening_qty  "
+        Sql += " FROM  " & TmpSqlTable & "_Led a"
         ' The inner join drops ledger rows whose item code has no matching Mast_item row.
         Sql += ") b Inner join Mast_item on Item_code=stkled_Item_code"
         Return Sql

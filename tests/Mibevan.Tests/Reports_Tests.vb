@@ -206,6 +206,22 @@ Public Class Reports_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Two tills ask for the item stock ledger of the stock report, the first for today and the second for a day of 2001,
+    ''' the second before the first's rows are read: the first still reads today's movements.
+    ''' </summary>
+    <Fact>
+    Public Sub Item_Stock_Ledgers_Of_Two_Tills_Keep_Their_Own_Periods()
+        Using Closer As New Modal_Closer
+            Dim Today_Sql As String = Mod_Webservice_Stock.Get_Report_Stock_ItemGrpsum_Query("TmpRep_Test1_Stk", 1, "", False, False, False, False, False, False, False, 0, 2, False, "", Date.Today, Date.Today)
+            Mod_Webservice_Stock.Get_Report_Stock_ItemGrpsum_Query("TmpRep_Test2_Stk", 1, "", False, False, False, False, False, False, False, 0, 2, False, "", #2/3/2001#, #2/3/2001#)
+            Con.Remove_DataTable("Test_Item_Ledger", False)
+            Con.Fill_DataSet(Today_Sql, "Test_Item_Ledger", False)
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+            Assert.NotEmpty(Con_DataSet.Tables("Test_Item_Ledger").Select("ItemCode = " & Item1))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Gstr2A_Reconciliation_Matches_The_Purchase_With_The_Portal_Row()
         ' The portal's B2B sheet as the screen's OleDb read gives it (no header text: F1 supplier GSTIN, F3 invoice
