@@ -361,8 +361,8 @@ Partial Public Class FrmRep_Stock
             MyRep.Report_Period = Get_Report_Period(DtpFromDt.Value, DtpToDt.Value)
             ' This is a format string, and {0} takes the clicked row's Mfr_Code value. For
             ' example, a row with code M01 gives the filter Mfr_Code = 'M01', which becomes
-            ' Drill_Down_Report_Query for the next report. A code containing a quote is inserted
-            ' as it stands.
+            ' Drill_Down_Report_Query for the next report. Bp_Report doubles a quote in the value
+            ' before it is inserted.
             MyRep.Report_Drill_Down_Query = "Mfr_Code = '{0}'"
             MyRep.Report_Drill_Down_Param = "Mfr_Code"
             ' Must equal one of the names tested in Show_Report, or the drill-down opens nothing.
