@@ -1042,11 +1042,12 @@ Partial Public Class FrmDistItem
     ''' </summary>
     Private Sub Fill_Item_Stock_Ledger()
         Try
-            Con.Execute("IF Exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo.Tmp_Report_Stock_Ledger') and [Type] = 'U') Drop Table Tmp_Report_Stock_Ledger")
-            Con.Execute_Params("Exec Sp_Tmp_Item_Stock_Ledger @P0, @P1, @P2", DtpFrmdt.Value.Date, DtpTodt.Value.Date, Val(Txt_ItemCode.Text))
+            ' The procedure fills the shared Tmp_Report_Stock_Ledger; this till reads its own copy of it, taken in the same batch.
+            Con.Execute("IF Exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo.TmpRep_" & Till_Name & "_Item_Led') and [Type] = 'U') Drop Table TmpRep_" & Till_Name & "_Item_Led")
+            Con.Execute_Params("Exec Sp_Tmp_Item_Stock_Ledger @P0, @P1, @P2 Select * into TmpRep_" & Till_Name & "_Item_Led from Tmp_Report_Stock_Ledger", DtpFrmdt.Value.Date, DtpTodt.Value.Date, Val(Txt_ItemCode.Text))
             Dim Opening As Double = Val(Con.GetValue_Params("Select isnull(sum(Stkled_Qty), 0) From Tran_Stock_Ledger with (nolock) Where Stkled_Tran_Dt < @P0 and Stkled_Item_Code = @P1 and Stkled_Comp = @P2 and Stkled_Loca = @P3", DtpFrmdt.Value.Date, Val(Txt_ItemCode.Text), Multiple_Company_Code, Multiple_Location_Code) & "")
             Con.Remove_DataTable("Item_Stock_Ledger", False)
-            Con.Fill_DataSet_Params("Select Sno, Stkled_Tran_Dt, Bill_time, Tran_Ref_Desc, Stkled_Qty, Ctr_code, User_Id From Tmp_Report_Stock_Ledger Where Stkled_Comp = @P0 and Stkled_Loca = @P1", "Item_Stock_Ledger", Multiple_Company_Code, Multiple_Location_Code)
+            Con.Fill_DataSet_Params("Select Sno, Stkled_Tran_Dt, Bill_time, Tran_Ref_Desc, Stkled_Qty, Ctr_code, User_Id From TmpRep_" & Till_Name & "_Item_Led Where Stkled_Comp = @P0 and Stkled_Loca = @P1", "Item_Stock_Ledger", Multiple_Company_Code, Multiple_Location_Code)
             Dim Dv As New DataView(Con.Con_DataSet.Tables("Item_Stock_Ledger"), "", "Sno", DataViewRowState.CurrentRows)
             With Dgv_Item
                 .Rows.Clear()

@@ -202,18 +202,20 @@ Partial Public Class FrmDistItem
             Lbl_tot_Last_30Days_Value.Text = Format(dw_GrnView_Details(0).Item("Item_Mrp"), Format_AmtWithPaise)
             Lbl_Tot_Profit_value.Text = Format(dw_GrnView_Details(0).Item("Item_Net_Cost"), Format_AmtWithPaise)
             'Stock Varaiable Clearr
-            sql = "IF Exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo.Tmp_Report_Stock_Ledger') and [Type] = 'U')"
-            sql = sql & "Drop Table Tmp_Report_Stock_Ledger"
+            sql = "IF Exists (Select * FROM dbo.sysobjects (nolock) WHERE ID = OBJECT_ID(N'dbo.TmpRep_" & Till_Name & "_Item_Led') and [Type] = 'U')"
+            sql = sql & "Drop Table TmpRep_" & Till_Name & "_Item_Led"
             Con.Execute(sql)
-            sql = "Exec Sp_Tmp_Item_Stock_Ledger '" & fromDate & "','" & todate & "'," & Prop_Item_code & ""
+            ' The procedure fills the shared Tmp_Report_Stock_Ledger; this till reads its own copy of it, taken in the same batch.
+            sql = "Exec Sp_Tmp_Item_Stock_Ledger '" & Sql_Date_Text(fromDate) & "','" & Sql_Date_Text(todate) & "'," & Prop_Item_code & ""
+            sql = sql & " Select * into TmpRep_" & Till_Name & "_Item_Led from Tmp_Report_Stock_Ledger"
             Con.Execute(sql)
 
             ' Opening stock is the sum of every ledger quantity dated before fromDate. This query
             ' and the grid query filter on the module-level Multiple_ codes, not the Prop_ ones.
-            sql = " Select Isnull(sum(stkled_qty),0) From Tran_Stock_Ledger With (noLock) Where Stkled_Tran_dt<'" & fromDate & "' And Stkled_Item_code=" & Prop_Item_code & ""
+            sql = " Select Isnull(sum(stkled_qty),0) From Tran_Stock_Ledger With (noLock) Where Stkled_Tran_dt<'" & Sql_Date_Text(fromDate) & "' And Stkled_Item_code=" & Prop_Item_code & ""
             sql = sql & " and Stkled_Comp=" & Multiple_Company_Code & " and Stkled_Loca=" & Multiple_Location_Code & " "
             avail = CDbl(Con.GetValue(sql))
-            sql = "Select Stkled_Tran_Dt,Bill_time,Tran_Ref_Desc,Stkled_Qty,'' As Closing_Qty,Ctr_code,User_Id From Tmp_Report_Stock_Ledger"
+            sql = "Select Stkled_Tran_Dt,Bill_time,Tran_Ref_Desc,Stkled_Qty,'' As Closing_Qty,Ctr_code,User_Id From TmpRep_" & Till_Name & "_Item_Led"
             sql = sql & " Where Stkled_Comp=" & Multiple_Company_Code & " and Stkled_Loca=" & Multiple_Location_Code & " "
 
             Con.Remove_DataTable("Item_Stock_Ledger", False)
