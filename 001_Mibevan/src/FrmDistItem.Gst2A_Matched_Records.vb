@@ -22,9 +22,11 @@ Partial Public Class FrmDistItem
                 If Char.IsNumber(Firsttwo) And Char.IsLetter(Secondtwo) Then
 
                     ' Every sheet row is compared with every grid row, so a later sheet row can
-                    ' overwrite the remark set by an earlier one. A grid row that no branch
-                    ' reaches keeps whatever colour and remark it already had.
+                    ' overwrite the remark set by an earlier one, except a Matched row, which keeps
+                    ' its match. A grid row that no branch reaches keeps whatever colour and remark
+                    ' it already had.
                     For j As Integer = 0 To Dgv_Item.RowCount - 1
+                        If Dgv_Item(FlexGst_Remarks, j).Value & "" = "Matched" Then Continue For
 #Region "GSTNumber InvNo InvDate matched"
                         If Dv_Gst(i)(0) & "" = Dgv_Item(FlexGST_GstNumber, j).Value Then
                             If Dv_Gst(i)("F3") & "" = Dgv_Item(FlexGst_InvNo, j).Value Then

@@ -252,6 +252,28 @@ Public Class Reports_Tests
     End Sub
 
     <Fact>
+    Public Sub Gstr2A_Reconciliation_Keeps_The_Match_When_Another_Suppliers_Row_Has_The_Same_Amounts()
+        ' The matching row of the bill, then another supplier's invoice of the same value and taxable amount.
+        Dim Frm As Form = Back_Office.Open_Menu(9011)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Sheet As New DataTable
+                For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col, If(Col >= 9 Or Col = 6, GetType(Double), GetType(String))) : Next
+                Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987901", "", "", 90, "", "", 0, 90, 0, 0, 0)
+                Sheet.Rows.Add("32VWXYZ9878F1Z1", "", "INV/987999", "", "", 90, "", "", 0, 90, 0, 0, 0)
+                Frm.GetType().GetField("Dt_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, Sheet)
+                Frm.GetType().GetField("Dv_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, New DataView(Sheet))
+                Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
+                Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+                Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                Assert.Equal("Matched", Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Inv_No").Value & "" = "INV/987901").Cells("Remarks").Value & "")
+            End Using
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Stock_Update_Report_Shows_The_Counted_Stock()
         Using Closer As New Modal_Closer
             Dim Frm As FrmStockUpdate = CType(Back_Office.Open_Menu(4002), FrmStockUpdate)
