@@ -54,7 +54,7 @@ Partial Public Class FrmLoyaltyMast
             End With
 
             With Dtp_To_Dt
-                If .Visible And .Value > Dtp_To_Dt.Value Then
+                If .Visible And .Value.Date < Dtp_From_Dt.Value.Date Then
                     ShowMsg(Me.Name, , "To date cannot be less than from date", MsgBoxStyle.Critical)
                     .Focus()
                     Return False

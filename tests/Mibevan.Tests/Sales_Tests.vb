@@ -183,4 +183,32 @@ Public Class Sales_Tests
             Con.Execute_Params("Delete from Mast_LoyaltyPrg where LoyPrg_ID = 'LY987641'")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Loyalty_Programme_Ending_Before_It_Starts_Is_Not_Saved()
+        Dim Texts As New List(Of String)
+        Dim Closer As Timer = Cash_Tender("", Texts) ' no tender here: it only closes the dialogs
+        Dim Field = Function(Frm As Form, Name As String) CType(Frm.GetType.GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Frm), Control)
+        Dim Loyalty As FrmLoyaltyMast = Nothing
+        Try
+            Back_Office.Main_Form().Call_Menu(7001)
+            Loyalty = Back_Office.Main_Form().MdiChildren.OfType(Of FrmLoyaltyMast).First
+            Field(Loyalty, "Txt_Id").Text = "LY987642" : Field(Loyalty, "Txt_Name").Text = "Test loyalty 987642"
+            ' From today (the screen's) to yesterday, with slabs that would save.
+            CType(Field(Loyalty, "Dtp_To_Dt"), DateTimePicker).Value = Today.AddDays(-1)
+            For Each Grid As String In {"Dgv_Loyalty", "Dgv_Redeem"}
+                For Each Cell In {New With {.Col = 1, .Text = "1"}, New With {.Col = 2, .Text = "1000"}, New With {.Col = 3, .Text = "100"}, New With {.Col = 4, .Text = "1"}}
+                    Back_Office.Type_Cell(CType(Field(Loyalty, Grid), DataGridView), Cell.Col, 0, Cell.Text)
+                Next
+            Next
+            Back_Office.Type_Key(Loyalty, Nothing, Keys.F2)
+            Assert.Contains(Texts, Function(T) T.Contains("To date cannot be less than from date"))
+            Assert.Equal(0, CInt(Con.GetValue_Params("Select count(*) from Mast_LoyaltyPrg where LoyPrg_ID = 'LY987642'")))
+        Finally
+            Closer.Dispose()
+            If Loyalty IsNot Nothing Then Loyalty.Dispose()
+            Con.Execute_Params("Delete from Mast_LoyaltyPrg_Dtl where LoyPrg_Code in (Select LoyPrg_Code from Mast_LoyaltyPrg where LoyPrg_ID = 'LY987642')")
+            Con.Execute_Params("Delete from Mast_LoyaltyPrg where LoyPrg_ID = 'LY987642'")
+        End Try
+    End Sub
 End Class
