@@ -914,9 +914,9 @@ Partial Public Class FrmHomeDelivery
             Code = Val(Con.GetValue("Select isnull(max(Lr_Seq_No), 0) + 1 from Tran_Lr_Head") & "")
             Dim Ref_No As Long = GetSeqNo(Con, "Tran_Lr_Head", "", "", "", "", "Lr_Seq_Ref_No", "Lr_Date", Prop_Voucher_Code, Prop_BookTypeCode)
             If Ref_No = 0 Then Throw New Exception("No Master settings for this Transaction")
-            Con.Execute_Params("Insert into Tran_Lr_Head (Lr_Seq_No, Lr_Seq_Ref_No, Lr_Date, Lr_Status, Lr_No_Of_Packages, Lr_Dist_Code, Lr_Lr_No, Lr_Trnspt_Code, Lr_Freight_Amt, Lr_User_Id, TS)" &
-                               " values (@P0, @P1, @P2, 0, @P3, @P4, @P5, @P6, @P7, @P8, getdate())", Code, Ref_No, Prop_SystemDate, Val(Txt_No_of_Packages.Text), Val(TxtDistCode.Text),
-                               Val(Txt_LrNo.Text), Val(Txt_Trnsptcode.Text), Val(Txt_FreightAmt.Text), Login_Id)
+            Con.Execute_Params("Insert into Tran_Lr_Head (Lr_Seq_No, Lr_Seq_Ref_No, Lr_Date, Lr_Status, Lr_No_Of_Packages, Lr_Dist_Code, Lr_Lr_No, Lr_Trnspt_Code, Lr_Freight_Amt, Lr_User_Id, Lr_Comp, TS)" &
+                               " values (@P0, @P1, @P2, 0, @P3, @P4, @P5, @P6, @P7, @P8, @P9, getdate())", Code, Ref_No, Prop_SystemDate, Val(Txt_No_of_Packages.Text), Val(TxtDistCode.Text),
+                               Val(Txt_LrNo.Text), Val(Txt_Trnsptcode.Text), Val(Txt_FreightAmt.Text), Login_Id, Prop_Multiple_Company_Code)
             Dim Sno As Integer = 0
             For i As Integer = 0 To Dgv_Deliv.RowCount - 1
                 If Trim(Dgv_Deliv.Item(FlexLr_Inv_No, i).Value & "") = "" Then Continue For

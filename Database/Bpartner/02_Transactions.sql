@@ -758,9 +758,6 @@ CREATE TABLE [dbo].[Tran_Lr_Dtl] (
   [Lr_Inv_Date] datetime NULL,
   [Lr_Comp] int NULL,
   [Lr_Loca] int NULL,
-  [Lr_Dist_Code] bigint NULL,
-  [LR_Lr_No] bigint NULL,
-  [Lr_PickedBy] varchar(250) NULL,
   [TS] datetime NULL
 )
 GO
@@ -776,6 +773,7 @@ CREATE TABLE [dbo].[Tran_Lr_Head] (
   [Lr_Freight_Amt] decimal(18,3) NULL,
   [Lr_PickedBy] varchar(250) NULL,
   [Lr_User_Id] varchar(100) NULL,
+  [Lr_Comp] int NULL,
   [TS] datetime NULL
 )
 GO

@@ -124,7 +124,7 @@ Public Class Order_Modes_Tests
             Dgv.Item("FlexLr_Inv_No", 0).Value = "INV-987782" : Dgv.Item("FlexLr_Inv_Amt", 0).Value = "1200.50" : Dgv.Item("FlexLr_Inv_Date", 0).Value = "10/12/2026"
             Dim Prints As Integer = Printouts()
             Back_Office.Type_Key(Entry, Nothing, Keys.F2)
-            Assert.Equal("0 3 150.000 " & (Code + 2) & " INV-987782 1200.500 2026-12-10", String.Join(" ", Lr_Value("h.Lr_Status"), Lr_Value("h.Lr_No_Of_Packages"), Lr_Value("h.Lr_Freight_Amt"),
+            Assert.Equal("0 1 3 150.000 " & (Code + 2) & " INV-987782 1200.500 2026-12-10", String.Join(" ", Lr_Value("h.Lr_Status"), Lr_Value("h.Lr_Comp"), Lr_Value("h.Lr_No_Of_Packages"), Lr_Value("h.Lr_Freight_Amt"),
                          Lr_Value("h.Lr_Trnspt_Code"), Lr_Value("d.Lr_Inv_No"), Lr_Value("d.Lr_Inv_Amt"), Format(CDate(Lr_Value("d.Lr_Inv_Date")), "yyyy-MM-dd")))
             Dim Until As Date = Now.AddSeconds(20)
             Do While Printouts() = Prints And Now < Until

@@ -250,7 +250,7 @@ Public Class Service_Tests
     End Sub
 
     ''' <summary>
-    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out,
+    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out, LR pending and closed,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
     ''' and e-invoices, sales frequency.
     ''' </summary>
@@ -263,6 +263,8 @@ Public Class Service_Tests
     <InlineData(5005, "PaymOutUncleared")>
     <InlineData(5005, "PaymChqPending")>
     <InlineData(5005, "PaymApprovDtl")>
+    <InlineData(2008, "LRPendSum")>
+    <InlineData(2008, "LrClosed")>
     <InlineData(2024, "PurcStatDistSoldSum")>
     <InlineData(2014, "Annexure15")>
     <InlineData(3019, "SellingOvwrDtl")>
