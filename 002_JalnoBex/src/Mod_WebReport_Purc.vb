@@ -320,7 +320,7 @@ Module Mod_WebReport_Purc
                 Case "LrPend".ToUpper
 
                     ''Lr Pending
-                    Sql = Get_Report_Purchase_BillWise_LrPendSum_Query(CursorName, Typeid, Invstatus, FromDate, ToDate, Loca_Code)
+                    Sql = Get_Report_Purchase_BillWise_LrPendDtl_Query(CursorName, Typeid, Invstatus, FromDate, ToDate, Loca_Code, Favourite_Option)
                     ModCommon_Variables.Con.Remove_DataTable("PurchaseLr_Pend_Report")
 
                     ModCommon_Variables.Con.Fill_DataSet(Sql, "PurchaseLr_Pend_Report")

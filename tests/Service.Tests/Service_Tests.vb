@@ -249,6 +249,22 @@ Public Class Service_Tests
         End Try
     End Sub
 
+    ''' <summary>The purchase bill report's pending LR detail lists the invoices of a pending LR entry.</summary>
+    <Fact>
+    Public Sub WebRep_Purchase_Lr_Pending_Detail_Lists_The_Invoices_Of_The_Lr()
+        Run_Sql("Delete from Tran_Lr_Dtl where Lr_Seq_No = 9191") : Run_Sql("Delete from Tran_Lr_Head where Lr_Seq_No = 9191")
+        Run_Sql("Insert into Tran_Lr_Head (Lr_Seq_No, Lr_Seq_Ref_No, Lr_Date, Lr_Status, Lr_No_Of_Packages, Lr_Dist_Code, Lr_Lr_No, Lr_Comp) values (9191, 1, '2001-02-06', 0, 2, 9191, 55, 1)")
+        Run_Sql("Insert into Tran_Lr_Dtl (Lr_Seq_No, LR_Sno, LR_Inv_No, LR_Inv_Amt, Lr_Comp, Lr_Loca, Lr_Status) values (9191, 1, 'INV9191', 250, 1, 1, 0)")
+        Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191") : Run_Sql("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status) values (9191, 'Test dist 9191', 1)")
+        Try
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":2008,""menuname"":""LrPend"",""fromdate"":""2001-02-06"",""todate"":""2001-02-06"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Assert.Equal("INV9191", CStr(Report("status_result")("data")(0)("LR_Inv_No")))
+        Finally
+            Run_Sql("Delete from Tran_Lr_Dtl where Lr_Seq_No = 9191") : Run_Sql("Delete from Tran_Lr_Head where Lr_Seq_No = 9191")
+            Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out, LR pending and closed,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
