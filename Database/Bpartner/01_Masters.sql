@@ -951,7 +951,7 @@ CREATE TABLE [dbo].[Mast_LoyaltyPrg_Gift] (
 GO
 CREATE TABLE [dbo].[Mast_Lr_Status] (
   [Status_code] int NULL,
-  [Status_Name] int NULL
+  [Status_Name] varchar(250) NULL
 )
 GO
 CREATE TABLE [dbo].[Mast_Menu] (

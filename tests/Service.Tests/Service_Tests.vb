@@ -266,7 +266,7 @@ Public Class Service_Tests
     End Sub
 
     ''' <summary>
-    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out, LR pending and closed,
+    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out, LR pending, status and closed,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
     ''' and e-invoices, sales frequency.
     ''' </summary>
@@ -281,6 +281,7 @@ Public Class Service_Tests
     <InlineData(5005, "PaymApprovDtl")>
     <InlineData(2008, "LRPendSum")>
     <InlineData(2008, "LrClosed")>
+    <InlineData(2008, "LrStatus")>
     <InlineData(2024, "PurcStatDistSoldSum")>
     <InlineData(2014, "Annexure15")>
     <InlineData(3019, "SellingOvwrDtl")>
