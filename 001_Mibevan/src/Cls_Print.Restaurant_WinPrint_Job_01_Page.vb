@@ -521,6 +521,7 @@ Partial Public Class Cls_Print
                     strItemName = String.Empty
 
                     dblQty = Val(Dv_Dtl(i)("Bill_Qty").ToString & "")
+                    dblFQty = Val(Dv_Dtl(i)("Bill_Free_Qty").ToString & "")
 
                     dblRate = Val(Dv_Dtl(i)("Bill_Selling").ToString & "")
                     dblMRP = Val(Dv_Dtl(i)("Bill_Mrp").ToString & "")

@@ -371,6 +371,7 @@ Partial Public Class Cls_Print
                     Item_Code = Val(Dv_Dtl(ICount)("Bill_Item_Code").ToString & "")
                     Tmp_Str = String.Empty
                     Qty = Val(Dv_Dtl(ICount)("Bill_Qty").ToString & "")
+                    Free_Qty = Val(Dv_Dtl(ICount)("Bill_Free_Qty").ToString & "")
                     Selling = Val(Dv_Dtl(ICount)("Bill_Selling").ToString & "")
                     MRP = Val(Dv_Dtl(ICount)("Bill_Mrp").ToString & "")
                     Discount_Perc = Val(Dv_Dtl(ICount)("Bill_Item_Disc_Perc").ToString & "")

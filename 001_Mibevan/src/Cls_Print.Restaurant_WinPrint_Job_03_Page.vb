@@ -399,6 +399,7 @@ Partial Public Class Cls_Print
                     Item_Code = Val(Dv_Dtl(RowIndex_Dv_Dtl)("Bill_Item_Code").ToString & "")
                     Item_Short_Name = String.Empty
                     Item_Qty = Val(Dv_Dtl(RowIndex_Dv_Dtl)("Bill_Qty").ToString & "")
+                    Item_Free_Qty = Val(Dv_Dtl(RowIndex_Dv_Dtl)("Bill_Free_Qty").ToString & "")
                     Item_Rate = Val(Dv_Dtl(RowIndex_Dv_Dtl)("Bill_Selling").ToString & "")
                     Item_MRP = Val(Dv_Dtl(RowIndex_Dv_Dtl)("Bill_Mrp").ToString & "")
                     Item_Disc_Perc = Val(Dv_Dtl(RowIndex_Dv_Dtl)("Bill_Item_Disc_Perc").ToString & "")

@@ -74,6 +74,42 @@ Public Class Print_Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A bill of Tea and Coffee paid in cash, then given an offer's free items (Bill_Free_Qty): 2 Tea free beside the one
+    ''' bought, the Coffee free only. Printed again (the till's reprint), in each of its three layouts (print profile 1 to
+    ''' 3), the bill shows the Tea's Free Qty line and the Coffee's row marked Free.
+    ''' </summary>
+    <Theory>
+    <InlineData(1)>
+    <InlineData(2)>
+    <InlineData(3)>
+    Public Sub Free_Quantity_Prints_On_The_Bill(ByVal Layout As Integer)
+        Messages.Clear()
+        Free_Table(1)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Try
+                Sales_Print_Ini.Profile_Id = Layout
+                Sell(Open_Table(Host, "T1"), "Tea", "Coffee")
+                Tender_Key(Host.Sales, "", Keys.F8)
+                Dim Bill As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Sales_Head where Ctr_Code = 'Till1' and Bill_Table_No = 1") & "")
+                Con.Execute_Params("Update Tran_Sales_Dtl set Bill_Free_Qty = 2 where Bill_No = @P0 and Bill_Sno = 1", Bill)
+                Con.Execute_Params("Update Tran_Sales_Dtl set Bill_Qty = 0, Bill_Free_Qty = 1 where Bill_No = @P0 and Bill_Sno = 2", Bill)
+                Dim Since As Date = Now
+                Run(Open_Table(Host, "T1"), "PrintBill", Bill, 0L, True, False, False, True, True, False, "")
+                Dim Text As String = ""
+                Wait(Function()
+                         Text = Printed_Since(Since)
+                         Return Text.Contains("Free Qty")
+                     End Function, 30)
+                Assert.Matches("Free Qty\s+2\s", Text)
+                Assert.Matches("COFFEE\s.*\s1\s+Free", Text)
+            Finally
+                Sales_Print_Ini.Profile_Id = 1
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>The text (pdftotext -layout) of the PDF printouts written since Since.</summary>
     Private Function Printed_Since(ByVal Since As Date) As String
         Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
