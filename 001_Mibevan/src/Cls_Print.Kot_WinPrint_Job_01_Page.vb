@@ -275,6 +275,7 @@ Partial Public Class Cls_Print
 
                     tempStr1 = String.Empty
                     Dcpt_Qty = Val(Dv_Dtl(tmpcntr1).Item("Bill_Qty").ToString & "")
+                    Dcpt_Aux_Qty = Val(Dv_Dtl(tmpcntr1).Item("Bill_Free_Qty").ToString & "")
 
                     ordertype_ind = Dv_Dtl_Note.Find(Val(Dv_Dtl(tmpcntr1).Item("Bill_Sno").ToString & ""))
                     Msg_Frmt = ""

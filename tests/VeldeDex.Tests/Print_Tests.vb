@@ -110,6 +110,34 @@ Public Class Print_Tests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A held ticket of Tea and Coffee given an offer's free items (Bill_Free_Qty): 2 Tea free beside the one ordered, the
+    ''' Coffee free only. Its KOT printed again shows the Tea's Free Qty line and the Coffee marked Free.
+    ''' </summary>
+    <Fact>
+    Public Sub Free_Quantity_Prints_On_The_Kot()
+        Messages.Clear()
+        Free_Table(1)
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Sell(Open_Table(Host, "T1"), "Tea", "Coffee")
+            Tender_Key(Host.Sales, "", Keys.F6)
+            Dim Ticket As Long = Val(Value("Select isnull(max(Bill_No), 0) from Tran_Ticket_Head where Bill_Table_No = 1") & "")
+            Con.Execute_Params("Update Tran_Ticket_Dtl set Bill_Free_Qty = 2 where Bill_No = @P0 and Bill_Sno = 1", Ticket)
+            Con.Execute_Params("Update Tran_Ticket_Dtl set Bill_Qty = 0, Bill_Free_Qty = 1 where Bill_No = @P0 and Bill_Sno = 2", Ticket)
+            Dim Since As Date = Now
+            Run(Open_Table(Host, "T1"), "PrintBill", Ticket, 0L, True, False, False, True, False, False, "")
+            Dim Text As String = ""
+            Wait(Function()
+                     Text = Printed_Since(Since)
+                     Return Text.Contains("Free Qty")
+                 End Function, 30)
+            Assert.Matches("2\s+Free Qty", Text)
+            Assert.Matches("1\s+COFFEE\s+Free", Text)
+        End Using
+        Free_Table(1)
+    End Sub
+
     ''' <summary>The text (pdftotext -layout) of the PDF printouts written since Since.</summary>
     Private Function Printed_Since(ByVal Since As Date) As String
         Dim Folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
