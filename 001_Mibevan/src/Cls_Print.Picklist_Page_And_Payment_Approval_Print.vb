@@ -321,7 +321,7 @@ Partial Public Class Cls_Print
         Dv_Dtl = Get_Payment_Approval_Print_Dtl_Dv()
         Dv_Dist = Get_Dist_Master_Print_Dv(0)
         If Prop_DosMode_Print = True Then
-            If Prop_Print_Job_Id = 1 Then Payment_Approval_WinPrint_Job_01()
+            If Prop_Print_Job_Id = 1 Then Payment_Approval_WinPrint_Job_01().Print()
         Else
             If Prop_Print_Job_Id = 1 Then
                 print_document = Payment_Approval_WinPrint_Job_01()

@@ -383,6 +383,31 @@ Public Class Accounts_Tests
     End Sub
 
     ''' <summary>
+    ''' An approval of a distributor's bill of 650 printed with the DOS (text) mode on: the approval has no text layout, so
+    ''' its page is printed, with the distributor, the bill and its amount.
+    ''' </summary>
+    <Fact>
+    Public Sub Payment_Approval_Prints_In_Dos_Mode()
+        Const Dist As Long = 987614
+        Con.Execute_Params("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status) values (@P0, 'DA987614', 'Test approval 987614', 1)", Dist)
+        Con.Execute_Params("Insert into Tran_Out_Distributor_Approval (Out_App_No, Out_App_Distcode, Out_app_trantype, Out_App_Tranno, Out_App_Refno, Out_App_RefAmt, Out_App_Refdate, Out_App_Ref_No, Out_App_Date, User_Id)" &
+                           " values (@P0, @P0, 1, @P0, 'INV987614', 650, @P1, @P0, @P1, 'admin')", Dist, Today)
+        Try
+            ' The approval's print profile, as the start reads it from the program's folder.
+            Dim App_Path As String = MyappPath
+            MyappPath = AppDomain.CurrentDomain.BaseDirectory
+            Get_PaymConfirmation_Print_Config()
+            MyappPath = App_Path
+            Dim Since As Date = Now
+            PrintPayment_Approval(Dist, False, False, True)
+            Assert.Matches("Test approval 987614\s+INV987614\s.*650\.00", Back_Office.Printed_Text(Since, "Test approval 987614"))
+        Finally
+            Con.Execute_Params("Delete from Tran_Out_Distributor_Approval where Out_App_No = @P0", Dist)
+            Con.Execute_Params("Delete from Mast_Distributor where Dist_Code = @P0", Dist)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Two distributors' bills of 300 (due in 14 days) and 450 (due today) pending, as the purchase save leaves them
     ''' in Out_Distributor; Body runs on 5008 as FrmMain opens it, then the rows are removed again.
     ''' </summary>
