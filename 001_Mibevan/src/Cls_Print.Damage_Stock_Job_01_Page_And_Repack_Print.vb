@@ -6,8 +6,9 @@ Imports Bpartner.ModPrintVariables
 Partial Public Class Cls_Print
 
     ''' <summary>
-    ''' Draws the damaged-stock slip onto one page: header, distributor, entry details, item rows,
-    ''' totals and signature lines.
+    ''' Draws one page of the damaged-stock slip: header, distributor, entry details, item rows,
+    ''' totals and signature lines. It resumes at More_Page_CurRow and sets HasMorePages when the
+    ''' rows left do not fit above the totals.
     ''' </summary>
     Private Sub Print_PrintPage_Damage_Stock_WinPrint_Job_01(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
 
@@ -327,9 +328,8 @@ Partial Public Class Cls_Print
 
             LineHt = 15
 
-            ' Rows are drawn from More_Page_CurRow to the last detail row on this one page, with
-            ' no check against page height; this handler reads More_Page_CurRow but never changes
-            ' it.
+            ' Rows are drawn from More_Page_CurRow on; a row that would leave no room for the
+            ' totals and signature lines below it goes to the next page.
             For MyTbl_What = More_Page_CurRow To Dv_Dtl.Count - 1
 
                 S1 = Val(Dv_Dtl(MyTbl_What)("DmgEnt_Batch_Code").ToString)
@@ -391,6 +391,14 @@ Partial Public Class Cls_Print
                 Item_Free_Str = Format(Item_Free, IIf(K = 0, "#0", "#0." & New String("0"c, K)))
 
                 TopMargin = Item_Code_Rect.Top + Item_Code_Rect.Height + 4
+                ' The row, then the totals row, the gap and the signature line end 108 below
+                ' TopMargin at LineHt 15; (LineHt + 4) * 6 = 114 keeps them inside the margins.
+                If TopMargin + (LineHt + 4) * 6 > e.MarginBounds.Height Then
+                    e.HasMorePages = True
+                    ' Row MyTbl_What was not drawn, so the next page starts with it.
+                    More_Page_CurRow = MyTbl_What
+                    Exit Sub
+                End If
                 Item_Code_Rect = New Drawing.Rectangle(LeftMargin, TopMargin + 2, RightMargin * 0.55, LineHt)
 
                 Item_Value_Rect = New Drawing.Rectangle(Item_Code_Rect.Left + Item_Code_Rect.Width, Item_Code_Rect.Top, RightMargin * 0.08, LineHt)
@@ -435,6 +443,8 @@ Partial Public Class Cls_Print
 
 
             Next
+            ' All rows are drawn, so the next document starts at the first row.
+            More_Page_CurRow = 0
 
             ' With no detail rows, Item_Code_Rect is still the column-header cell, so the rule and
             ' a zero totals row are drawn directly under the headings.

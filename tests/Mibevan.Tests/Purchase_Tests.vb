@@ -161,6 +161,39 @@ Public Class Purchase_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A damage entry of 60 lines of the test item (line n: n damaged for n * 10) printed in its page layout (job 1):
+    ''' the lines the first page cannot hold go on to the next, down to the last line and the totals.
+    ''' </summary>
+    <Fact>
+    Public Sub Damage_Entry_Of_More_Lines_Than_A_Page_Prints_Them_All()
+        Add_Masters()
+        Con.Execute_Params("Insert into Tran_Damage_Head (DmgEnt_No, DmgEnt_Ref_No, DmgEnt_Date, DmgEnt_Dist_Code, DmgEnt_Book_Type, User_Id, Ctr_Code, DmgEnt_Comp, DmgEnt_Loca, DmgEnt_Net_Amt)" &
+                           " values (@P0, @P0, @P1, @P0, 1, 'admin', 'Serve', 1, 1, 18300)", Dist, Today)
+        For Line As Integer = 1 To 60
+            Con.Execute_Params("Insert into Tran_Damage_Dtl (DmgEnt_No, DmgEnt_SlNo, DmgEnt_Item_Code, DmgEnt_Qty, DmgEnt_Cost, DmgEnt_Selling, DmgEnt_Mrp, DmgEnt_Net_Amt, DmgEnt_Comp, DmgEnt_Loca, DmgEnt_Dist_Code, DmgEnt_Item_Status)" &
+                               " values (@P0, @P2, @P1, @P2, 10, 15, 16, @P3, 1, 1, @P0, 1)", Dist, Item1, Line, Line * 10)
+        Next
+        Try
+            ' The damage entry's print profile, as the start reads it from the program's folder.
+            Dim App_Path As String = MyappPath
+            MyappPath = AppDomain.CurrentDomain.BaseDirectory
+            Get_DamageStock_Print_Config()
+            MyappPath = App_Path
+            Dim Since As Date = Now
+            Dim Doc_Print As New Cls_Print With {.Print_CompName = InstComp_Name, .Print_CompAddr = InstComp_Address, .Print_CompPlace = InstComp_Place, .Print_CompCity = InstComp_City,
+                .Print_CompPhone = InstComp_Phone, .Print_CompTin = InstComp_Tin, .Print_RefNo = Dist, .Print_Job_Id = 1}
+            Doc_Print.Print_DamageStock_Entry()
+            Dim Text As String = Back_Office.Printed_Text(Since, "DmgEnt Number")
+            Assert.Matches("Test item 987701\s+60\s+10\.00\s+600\.00", Text)
+            Assert.Matches("1830\s+18300\.00", Text)
+        Finally
+            Con.Execute_Params("Delete from Tran_Damage_Dtl where DmgEnt_No = @P0", Dist)
+            Con.Execute_Params("Delete from Tran_Damage_Head where DmgEnt_No = @P0", Dist)
+            Remove_Masters()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Purchase_Damage_Report_Lists_A_Return_Request_By_Its_Distributor()
         Add_Masters()
