@@ -205,6 +205,22 @@ Public Class Service_Tests
         Assert.Contains(Report("status_result")("header"), Function(H) H("name").ToString = "Bill_Net_Amt")
     End Sub
 
+    ''' <summary>Where dates are written day first (en-GB), the customer sales summary of February still finds a bill of 13 February.</summary>
+    <Fact>
+    Public Sub WebRep_Customer_Sales_Summary_Finds_The_Bills_Of_The_Period_Where_Dates_Are_Written_Day_First()
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Run_Sql("Delete from Tran_Sales_Head where Bill_No = 9191")
+        Run_Sql("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Book_Type, Bill_Order_Type, Bill_Net_Amt, Bill_Total_Qty, Ctr_Code, User_Id, Bill_Cust_Code) values (9191, 1, '2001-02-13', 1, 1, 100, 2, 'Serve', 'admin', 9191)")
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3002,""menuname"":""CustSum"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Assert.Equal(100D, CDec(Report("status_result")("data").Single(Function(R) CInt(R("Bill_Cust_code")) = 9191)("Total_Amount")))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Run_Sql("Delete from Tran_Sales_Head where Bill_No = 9191")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WebRep_Report_Gives_The_Amount_Of_An_Estimate_Line()
         Run_Sql("Delete from Tran_SalesEst_Dtl where SalEst_No = 9191")
