@@ -139,8 +139,8 @@ Partial Public Class FrmCustomer
                 Sql = Sql & ", '" + TxtBondno.Text.Replace("'", "''") + "'"
                 ' The bond dates and number are written even when the sales type hides those
                 ' controls.
-                Sql = Sql & ", '" & DtpBondFrom.Value & "'"
-                Sql = Sql & ", '" & DtpBondTo.Value & "'"
+                Sql = Sql & ", '" & Sql_Date_Text(DtpBondFrom.Value) & "'"
+                Sql = Sql & ", '" & Sql_Date_Text(DtpBondTo.Value) & "'"
                 Sql = Sql + ", getdate()"                            ' RecTime
                 Sql = Sql + ", getdate()"               ' Ts
                 Sql = Sql & ")"
@@ -187,8 +187,8 @@ Partial Public Class FrmCustomer
                 Sql = Sql & ", Cust_State_Code=" & Val(CmbState.Items(CmbState.SelectedIndex).Itemdata_Id)
                 Sql = Sql + ", Cust_Tcs_Perc=" & Val(TxtTcsPerc.Text)
                 Sql = Sql + ", Cust_Bond_No='" + TxtBondno.Text.Replace("'", "''") + "'"
-                Sql = Sql + ", Cust_Bond_From='" & DtpBondFrom.Value & "'"
-                Sql = Sql + ", Cust_Bond_To='" & DtpBondTo.Value & "'"
+                Sql = Sql + ", Cust_Bond_From='" & Sql_Date_Text(DtpBondFrom.Value) & "'"
+                Sql = Sql + ", Cust_Bond_To='" & Sql_Date_Text(DtpBondTo.Value) & "'"
                 Sql = Sql + ", Ts = Getdate()"
                 ' The row is matched on the code held in the text box. Val turns empty or
                 ' non-numeric text into 0.

@@ -150,7 +150,7 @@ Partial Public Class FrmDistItem
                         ' together.
                         Sql += Val(cur_no) & ","
                         Sql += Val(.Item(FlexDisOff_Item_code, i).Value) & ","
-                        Sql += "'" & GetSqlDate() & "',"
+                        Sql += "'" & Sql_Date_Text(GetSqlDate()) & "',"
                         Sql += "'" & Grid_Date_To_Sql(.Item(FlexDisOff_Item_Frmdt, i).Value) & "',"
                         Sql += "'" & Grid_Date_To_Sql(.Item(FlexDisOff_Item_ToDt, i).Value) & "',"
                         Sql += Val(.Item(FlexDisOff_Item_Qty, i).Value) & ","
@@ -233,7 +233,7 @@ Partial Public Class FrmDistItem
                     Sql += Val(cur_no) & ","
                     If Action_Type = "" Then
                         ' New registers take GetSqlDate. Edits keep the date from the picker.
-                        Sql += "'" & GetSqlDate() & "',"
+                        Sql += "'" & Sql_Date_Text(GetSqlDate()) & "',"
                     ElseIf Action_Type.ToUpper = "edit".ToUpper Then
                         Sql += "'" & Format(DtpFrmdt.Value, "yyyyMMdd") & "',"
                     End If

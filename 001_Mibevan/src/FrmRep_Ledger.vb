@@ -44,11 +44,11 @@ Partial Public Class FrmRep_Ledger
                 ' Ledgers in division 1 take every voucher up to the end date as a running
                 ' balance. All other ledgers count only vouchers between the start and end dates.
                 ' The outer where clause supplies the end-date bound for both.
-                Sql += ", sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) as vouch_amt"
+                Sql += ", sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) as vouch_amt"
                 Sql += " from acc_voucher with (nolock)"
                 Sql += " inner join mast_acc_ledger on ledger_code = vouch_ledger_code"
                 Sql += " inner join (Select Tran_Ref_Tran_Id, Tran_ref_Book_Type from tran_ref_master with (nolock)) MS on Tran_Ref_Tran_Id = Vouch_Tran_Type"
-                Sql += " where Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
+                Sql += " where Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
                 ' A Prop_BookTypeCode of 0 means all book types; any other value restricts the
                 ' query to that book. Every query applies it the same way.
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
@@ -74,8 +74,8 @@ Partial Public Class FrmRep_Ledger
                 ' (ledger_parent_code = 0), which the prefix join above does not match.
                 Sql += " union all "
                 Sql += " select 0 as Vouch_No, '1900/01/01' as Vouch_Date, Ledger_Code as Vouch_Ledger_Code, Ledger_Name, Ledger_Type, Ledger_Division"
-                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) < 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) else 0 end as Debit_Amt"
-                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) >= 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) else 0 end as Credit_Amt"
+                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) < 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) else 0 end as Debit_Amt"
+                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) >= 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) else 0 end as Credit_Amt"
                 Sql += ", '' as Vouch_Remarks"
                 Sql += ", '1900/01/01' as Vouch_Chq_Date, '' as Vouch_Chq_No"
                 Sql += ", 0 as Vouch_Tran_No"
@@ -84,7 +84,7 @@ Partial Public Class FrmRep_Ledger
                 Sql += " inner join mast_acc_ledger on ledger_code = vouch_ledger_code"
                 Sql += " inner join (Select Tran_Ref_Tran_Id, Tran_ref_Book_Type from tran_ref_master with (nolock)) MS on Tran_Ref_Tran_Id = Vouch_Tran_Type"
                 Sql += " where ledger_parent_code = 0"
-                Sql += " and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
+                Sql += " and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
                 If Prop_Tran_Type = Bp_Leder_Report.LedRep_Balance_Sheet Then
                     Sql += " and Ledger_Division = 1"
                 ElseIf Prop_Tran_Type = Bp_Leder_Report.LedRep_Profit_N_Loss Then
@@ -93,7 +93,7 @@ Partial Public Class FrmRep_Ledger
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                 Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)
                 Sql += " group by Ledger_Code, ledger_name, Ledger_Type, Ledger_Division"
-                Sql += " having sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) <> 0"
+                Sql += " having sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) <> 0"
                 Sql += " order by m.ledger_code "
 
                 ' This is kept so the profit and loss section can run the same query again into a
@@ -105,8 +105,8 @@ Partial Public Class FrmRep_Ledger
                 ' The first half gives one row per ledger directly under the group in
                 ' TxtGroupCode, using the same division rule for the date range.
                 Sql = "select 0 as Vouch_No, '1900/01/01' as Vouch_Date, Vouch_Ledger_Code, Ledger_Name"
-                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) < 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) else 0 end as Debit_Amt"
-                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) >= 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) else 0 end as Credit_Amt"
+                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) < 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) else 0 end as Debit_Amt"
+                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) >= 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) else 0 end as Credit_Amt"
                 Sql += ", '' as Vouch_Remarks"
                 Sql += ", '1900/01/01' as Vouch_Chq_Date, '' as Vouch_Chq_No"
                 Sql += ", 0 as Vouch_Tran_No"
@@ -124,7 +124,7 @@ Partial Public Class FrmRep_Ledger
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                 Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)
                 Sql += " group by Vouch_Ledger_Code, Ledger_Name"
-                Sql += " having sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) <> 0"
+                Sql += " having sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) <> 0"
 
                 ' The second half gives one row per sub-group of the selected group, totalling
                 ' every ledger whose path contains the selected group code.
@@ -142,8 +142,8 @@ Partial Public Class FrmRep_Ledger
                 Sql += " from Mast_Acc_Ledger M"
                 Sql += " inner join ("
                 Sql += " select ledger_parent, Vouch_Ledger_Code, Ledger_Name"
-                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) < 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) else 0 end as Debit_Amt"
-                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) >= 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "' then vouch_amt else 0 end end) else 0 end as Credit_Amt"
+                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) < 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) else 0 end as Debit_Amt"
+                Sql += ", case when sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) >= 0 then sum(case when Ledger_Division = 1 then Vouch_Amt else case when Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' then vouch_amt else 0 end end) else 0 end as Credit_Amt"
                 Sql += " from Acc_Voucher with (nolock)"
                 Sql += " inner join ("
                 Sql += " select Ledger_Parent, Ledger_Code, Ledger_Division, Ledger_Name from Mast_Acc_Ledger"
@@ -181,7 +181,7 @@ Partial Public Class FrmRep_Ledger
                 Sql += " ) "
                 Sql += " Mast on Ledger_Code = Vouch_Ledger_Code"
                 Sql += " inner join (Select Tran_Ref_Tran_Id, Tran_ref_Book_Type from tran_ref_master with (nolock)) MS on Tran_Ref_Tran_Id = Vouch_Tran_Type"
-                Sql += " where Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
+                Sql += " where Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
                 Sql += " and Vouch_Ledger_Code = " & Val(TxtLedgerCode.Text)
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                 Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)
@@ -204,7 +204,7 @@ Partial Public Class FrmRep_Ledger
                 Sql += " ) "
                 Sql += " Mast on Ledger_Code = Vouch_Ledger_Code"
                 Sql += " inner join (Select Tran_Ref_Tran_Id, Tran_ref_Book_Type from tran_ref_master with (nolock)) MS on Tran_Ref_Tran_Id = Vouch_Tran_Type"
-                Sql += " where Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
+                Sql += " where Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
                 Sql += " and Vouch_Ledger_Code = " & Val(TxtLedgerCode.Text)
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                 Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)
@@ -248,15 +248,15 @@ Partial Public Class FrmRep_Ledger
                 ' each entry rather than the bank ledger itself.
                 Sql += " Mast on Ledger_Code = Vouch_Opp_Ledger_Code"
                 If ChkBankStatement.Checked = True Then
-                    Sql += " where isnull(Chq_Clear_Date, Vouch_Date) >= '" & DtpStartDt.Value.Date & "' and isnull(Chq_Clear_Date, Vouch_Date) <= '" & DtpEndDt.Value.Date & "'"
+                    Sql += " where isnull(Chq_Clear_Date, Vouch_Date) >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and isnull(Chq_Clear_Date, Vouch_Date) <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
                 ElseIf ChkUnClearedChq.Checked = True Then
                     ' An empty or null clearing date counts as uncleared: isnull turns null into
                     ' 1900-01-01, and SQL Server converts '' to that same date. Vouchers with no
                     ' cheque row are excluded by the next condition.
-                    Sql += " where Vouch_Date <= '" & DtpEndDt.Value.Date & "' and year(isnull(Chq_Clear_Date, '1900/01/01')) = 1900"
+                    Sql += " where Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "' and year(isnull(Chq_Clear_Date, '1900/01/01')) = 1900"
                     Sql += " and isnull(Chq_Vouch_No,'')<>''"
                 Else
-                    Sql += " where Vouch_Date >= '" & DtpStartDt.Value.Date & "' and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
+                    Sql += " where Vouch_Date >= '" & Sql_Date_Text(DtpStartDt.Value.Date) & "' and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
                 End If
                 Sql += " and Vouch_Ledger_Code = " & Val(TxtLedgerCode.Text)
                 ' Cheque rows with status 3 are dropped from every BRS mode.
@@ -353,15 +353,15 @@ Partial Public Class FrmRep_Ledger
                             ' In bank statement mode the opening uses the clearing date. A cheque
                             ' issued before the start date but cleared inside the period therefore
                             ' falls into the period, not the opening.
-                            Sql += " and isnull(Chq_Clear_Date, Vouch_Date) < '" & DtpStartDt.Value.Date & "'"
+                            Sql += " and isnull(Chq_Clear_Date, Vouch_Date) < '" & Sql_Date_Text(DtpStartDt.Value.Date) & "'"
                             ' This drops rows whose effective date is in 1900, the value a blank
                             ' clearing date converts to.
                             Sql += " and year(isnull(Chq_Clear_Date,Vouch_Date)) <> 1900"
                         Else
-                            Sql += " and Vouch_Date < '" & DtpStartDt.Value.Date & "'"
+                            Sql += " and Vouch_Date < '" & Sql_Date_Text(DtpStartDt.Value.Date) & "'"
                         End If
                     Else
-                        Sql += " and Vouch_Date < '" & DtpStartDt.Value.Date & "'"
+                        Sql += " and Vouch_Date < '" & Sql_Date_Text(DtpStartDt.Value.Date) & "'"
                     End If
                     If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                     Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)
@@ -564,8 +564,8 @@ Skip:
                 Sql += " where Chq_Ledger = " & Val(TxtLedgerCode.Text)
                 Sql += " ) Chq on Chq_vouch_No = Vouch_No and Chq_No = Vouch_Chq_No and chq_status<>" & 3 & ""
                 Sql += " where vouch_ledger_code = " & Val(TxtLedgerCode.Text)
-                Sql += " and Vouch_Date <= '" & DtpEndDt.Value.Date & "'"
-                Sql += " and (isnull(Chq_Clear_Date, '') = '' or isnull(Chq_Clear_Date, '1900/01/01') > '" & DtpEndDt.Value.Date & "')"
+                Sql += " and Vouch_Date <= '" & Sql_Date_Text(DtpEndDt.Value.Date) & "'"
+                Sql += " and (isnull(Chq_Clear_Date, '') = '' or isnull(Chq_Clear_Date, '1900/01/01') > '" & Sql_Date_Text(DtpEndDt.Value.Date) & "')"
                 Sql += " and isnull(Chq_Vouch_No,'')<>''"
                 If Prop_BookTypeCode <> 0 Then Sql += " and Tran_Ref_Book_Type = " & Prop_BookTypeCode
                 Sql += Get_MCL_Filt(" and ", "Vouch_Comp", Me.Prop_Multiple_Company_Code, "", 0, False)

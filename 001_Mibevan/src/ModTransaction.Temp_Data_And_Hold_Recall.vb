@@ -212,7 +212,7 @@ Partial Module ModTransaction
                     Sql = Sql & Screen_Code
                     Sql = Sql & ", '" & Till_Name & "'"
                     Sql = Sql & ", " & Hold_Seq_No
-                    Sql = Sql & ", '" & Hold_Date & "'"
+                    Sql = Sql & ", '" & Sql_Date_Text(Hold_Date) & "'"
                     Sql = Sql & ", " & Hold_Amount.ToString(CultureInfo.InvariantCulture)
                     Sql = Sql & ", '" & Replace(Hold_Ref_Name, "'", "''") & "'"
                     Sql = Sql & ", '" & Replace(Hold_All_Control_Data, "'", "''") & "'"

@@ -63,9 +63,9 @@ Partial Module Mod_WebService
         Sql = Sql & ", Cust_Place,Cust_Mobile"
         Sql = Sql & " From " & TmpSqlTable
         If DtpBillDt_Value <> DtpToDt_Value Then
-            Sql = Sql & " where Bill_Date between '" & DtpBillDt_Value & "' and '" & DtpToDt_Value & "'"
+            Sql = Sql & " where Bill_Date between '" & Sql_Date_Text(DtpBillDt_Value) & "' and '" & Sql_Date_Text(DtpToDt_Value) & "'"
         Else
-            Sql = Sql & " where Bill_Date = '" & DtpBillDt_Value & "'"
+            Sql = Sql & " where Bill_Date = '" & Sql_Date_Text(DtpBillDt_Value) & "'"
         End If
         If Drill_Down_Report_Book_Type > 0 Then Sql = Sql & " and Bill_Book_Type = " & Drill_Down_Report_Book_Type
         Sql = Sql & " And Bill_Cust_Code<>0 "
@@ -100,9 +100,9 @@ Partial Module Mod_WebService
             Sql = Sql & " where " & Drill_Down_Report_Query
         Else
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql & " where Bill_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql & " where Bill_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql = Sql & " where Bill_Date = '" & FromDt_Value & "'"
+                Sql = Sql & " where Bill_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
         End If
 
@@ -144,9 +144,9 @@ Partial Module Mod_WebService
         Sql = Sql & " Inner Join Mast_Customer With (nolock) on Cust_Code=Loyprg_Cust_Code"
         Sql = Sql & " where "
         If FromDt_Value <> ToDt_Value Then
-            Sql = Sql & " LoyPrg_Tran_Dt between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql = Sql & " LoyPrg_Tran_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql = Sql & " LoyPrg_Tran_Dt = '" & FromDt_Value & "'"
+            Sql = Sql & " LoyPrg_Tran_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql = Sql & " and Loyprg_Tran_Type in (38, 16)"
         Return Sql

@@ -198,9 +198,9 @@ Partial Module Mod_WebService
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = Bill_Formula_Id and Calc_No = 22 "     ' Cess
         Sql += " ) cess on cess.Bill_No = Dtl.Bill_No and cess.Bill_Sno = Dtl.Bill_Sno    "
         If FromDt_Value <> ToDt_value Then
-            Sql += " where Head.Bill_Date between '" & FromDt_Value & "' and '" & ToDt_value & "'"
+            Sql += " where Head.Bill_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_value) & "'"
         Else
-            Sql += " where Head.Bill_Date = '" & FromDt_Value & "'"
+            Sql += " where Head.Bill_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql += " and Bill_Status = 1"
         If Drill_Down_Report_Book_Type > 0 Then
@@ -265,9 +265,9 @@ Partial Module Mod_WebService
         Sql += " ) cess on cess.Bill_No = Dtl.Bill_No and cess.Bill_Sno = Dtl.Bill_Sno    "
         Sql += " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = Bill_formula_id and Calc_No = 4"
         If FromDt_Value <> ToDt_value Then
-            Sql += " where Head.Bill_Date between '" & FromDt_Value & "' and '" & ToDt_value & "'"
+            Sql += " where Head.Bill_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_value) & "'"
         Else
-            Sql += " where Head.Bill_Date = '" & FromDt_Value & "'"
+            Sql += " where Head.Bill_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql += " and Bill_Status = 1"
         If Drill_Down_Report_Book_Type > 0 Then

@@ -157,9 +157,9 @@ Module Mod_Webservice_Expense
             Sql &= " inner join View_Expense_Voucher on Bill_Paym_no = Vouch_Paym_Ref_No"
             Sql &= " left outer join (Select Ledger_Code, Ledger_Name from Mast_Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Vouch_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql &= " where Vouch_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where Vouch_Date = '" & FromDt_Value & "'"
+                Sql &= " where Vouch_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql &= " and Vouch_tran_type = 18"
             Sql &= Get_MCL_Filt("and", "Vouch_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -178,9 +178,9 @@ Module Mod_Webservice_Expense
             Sql &= " left outer join (Select Dist_Code, Dist_Id, Dist_Name, Dist_Area from Mast_Distributor with (nolock)) Dist on Dist_Code = Out_Dist_Code"
             Sql &= " left outer join (Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area) DT on Dist_Area_Code = Dist_Area"
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Out_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql &= " where Out_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where Out_Date = '" & FromDt_Value & "'"
+                Sql &= " where Out_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql &= " and (Out_Tran_Type = 10 or Out_Tran_Type = 32)"
             Sql &= Get_MCL_Filt("and", "Out_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -207,9 +207,9 @@ Module Mod_Webservice_Expense
             Sql &= " inner join View_Income_Voucher on Bill_Paym_no = Vouch_Paym_Ref_No"
             Sql &= " left outer join (Select Ledger_Code, Ledger_Name from Mast_acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql &= " where Vouch_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql &= " where Vouch_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql &= " where Vouch_Date = '" & FromDt_Value & "'"
+                Sql &= " where Vouch_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql &= " and Vouch_tran_type = 19"
             Sql &= Get_MCL_Filt("and", "Vouch_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -351,9 +351,9 @@ Module Mod_Webservice_Expense
         Sql &= " left outer join (Select Dist_Code, Dist_Id, Dist_Name, Dist_Area from Mast_Distributor with (nolock)) Dist on Dist_Code = Out_Dist_Code"
         Sql &= " left outer join (Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area) DT on Dist_Area_Code = Dist_Area"
         If FromDt_Value <> ToDt_Value Then
-            Sql &= " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql &= " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then
             Sql &= " and " & Drill_Down_Report_Query
@@ -369,9 +369,9 @@ Module Mod_Webservice_Expense
         Sql &= " inner join View_Expense_Voucher on Bill_Paym_no = Vouch_Paym_Ref_No"
         Sql &= " left outer join (Select Ledger_Code, Ledger_Name from Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
         If FromDt_Value <> ToDt_Value Then
-            Sql &= " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql &= " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then
             Sql &= " and " & Drill_Down_Report_Query
@@ -449,9 +449,9 @@ Module Mod_Webservice_Expense
         Sql &= " inner join tran_voucher_gst_dtl on vouch_no=voucher_no"
 
         If FromDt_Value <> ToDt_Value Then
-            Sql &= " where Voucher_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql &= " where Voucher_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql &= " where Voucher_Date = '" & FromDt_Value & "'"
+            Sql &= " where Voucher_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Return Sql
     End Function
@@ -490,16 +490,16 @@ Module Mod_Webservice_Expense
         Sql &= " from ("
         Sql &= " Select 'P' as Type, ChqDate, Cheque from View_Payment_Payment"
         If FromDt_Value <> ToDt_Value Then
-            Sql &= " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql &= " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql &= " union all"
         Sql &= " Select 'E' as Type, ChqDate, Cheque from View_Expense_Voucher"
         If FromDt_Value <> ToDt_Value Then
-            Sql &= " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql &= " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql &= " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql &= ") a"
         Sql &= " Group by cast(ChqDate as datetime), substring(ChqDate,4,3) + substring(ChqDate,1,3) + substring(ChqDate,7,4)"

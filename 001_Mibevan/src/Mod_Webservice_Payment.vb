@@ -216,9 +216,9 @@ Module Mod_Webservice_Payment
             Sql += " left outer join (Select Dist_Code, Dist_Id, Dist_Name, Dist_Area from Mast_Distributor with (nolock)) Dist on Dist_Code = Out_Dist_Code"
             Sql += " left outer join (Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area) DT on Dist_Area_Code = Dist_Area"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Out_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where Out_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Out_Date = '" & FromDt_Value & "'"
+                Sql += " where Out_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += " and (Out_Tran_Type = 10 or Out_Tran_Type = 32)"
             Sql += Get_MCL_Filt("and", "Out_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -240,9 +240,9 @@ Module Mod_Webservice_Payment
             Sql += "  Left outer join (Select Dist_code ,Dist_Area from Mast_distributor)Distibut  on Dist_code=Vouch_Ledger_Code"
             Sql += " left outer join (Select Ledger_Code, Ledger_Name from Mast_Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Vouch_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where Vouch_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Vouch_Date = '" & FromDt_Value & "'"
+                Sql += " where Vouch_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += " and Vouch_tran_type = 18"
             Sql += Get_MCL_Filt("and", "Vouch_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -358,16 +358,16 @@ Module Mod_Webservice_Payment
         Sql += " from ("
         Sql += " Select 'P' as Type, Cast(chqdate as datetime) As ChqDate, Cheque from View_Payment_Payment"
         If FromDt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql += " union all"
         Sql += " Select 'E' as Type, Cast(chqdate as datetime) As chqDate, Cheque from View_Expense_Voucher"
         If FromDt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         Sql += ") a"
         Sql += " Group by ChqDate"
@@ -405,9 +405,9 @@ Module Mod_Webservice_Payment
         Sql += " left outer join (Select Dist_Code, Dist_Id, Dist_Name, Dist_Area from Mast_Distributor with (nolock)) Dist on Dist_Code = Out_Dist_Code"
         Sql += " left outer join (Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area) DT on Dist_Area_Code = Dist_Area"
         If FromDt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         Sql += " and (out_tran_type = 10 or out_tran_type = 32) and Cheque <> 0"
@@ -424,9 +424,9 @@ Module Mod_Webservice_Payment
         Sql += " Left outer join (select Dist_code,Dist_Area From Mast_Distributor ) Dist on Dist_code=Bill_Paym_Ledger "
         Sql += " left outer join (Select Ledger_Code, Ledger_Name from Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
         If FromDt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         Sql += " and Vouch_Tran_Type = 18 and Cheque <> 0"
@@ -462,7 +462,7 @@ Module Mod_Webservice_Payment
         Sql += " inner join (select Chq_No,Chq_Ledger,Chq_Status,Chq_Date,Chq_Book_no From Tran_chqbook_dtl With (nolock)) chq on Chq_No=Chqno And Chq_Ledger=Bill_Paym_Ledger"
         Sql += " Inner join  Acc_Voucher With (nolock) on Vouch_No=Out_AccVouc_no"
         Sql += " Inner join (Select Ledger_code,ledger_NAme From Mast_Acc_Ledger With (Nolock) ) Ledger on Vouch_Ledger_code=Ledger_code"
-        Sql += " where Chq_date<= '" & ToDt_Value & "'and vouch_defaultentry=0 And Chq_Status=1 and Chq_Book_No<999999"
+        Sql += " where Chq_date<= '" & Sql_Date_Text(ToDt_Value) & "'and vouch_defaultentry=0 And Chq_Status=1 and Chq_Book_No<999999"
 
         Sql += " union all "
         Sql += " Select "
@@ -472,9 +472,9 @@ Module Mod_Webservice_Payment
         Sql += " inner join View_Expense_Voucher on Bill_Paym_no = Vouch_Paym_Ref_No"
         Sql += " left outer join (Select Ledger_Code, Ledger_Name from MAst_Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
         If FromDt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & FromDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         Sql += " and Vouch_Tran_Type = 18 and Cheque <> 0 "
@@ -582,9 +582,9 @@ Module Mod_Webservice_Payment
         Sql += " left outer join (select purack_no,purack_ref_No,purack_purc_No From Tran_PurAck_dtl)Ackdtl on PurAck_Purc_No=d.Out_Ref_No"
         Sql += " where (h.out_tran_type = 10 or h.out_tran_type = 32)"
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " and h.out_date between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " and h.out_date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " and h.out_date = '" & Fromdt_Value & "'"
+            Sql += " and h.out_date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         If Drill_Down_Report_Book_Type > 0 Then Sql += " and Out_Book_Type = " & Drill_Down_Report_Book_Type
@@ -637,9 +637,9 @@ Module Mod_Webservice_Payment
         Sql += " left outer join (Select Dist_Code, Dist_Id, Dist_Name, Dist_Area from Mast_Distributor with (nolock)) Dist on Dist_Code = Out_Dist_Code"
         Sql += " left outer join (Select Dist_Area_Code, Dist_Area_Name from Mast_Dist_Area) DT on Dist_Area_Code = Dist_Area"
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & Fromdt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         Sql += " and (out_tran_type = 10 or out_tran_type = 32) and (NEFT <> 0 or RTGS<>0)"
@@ -656,9 +656,9 @@ Module Mod_Webservice_Payment
         Sql += " Left outer join (select Dist_code,Dist_Area From Mast_Distributor ) Dist on Dist_code=Bill_Paym_Ledger "
         Sql += " left outer join (Select Ledger_Code, Ledger_Name from MAst_Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & Fromdt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         Sql += " and Vouch_Tran_Type = 18 and (NEFT <> 0 or RTGS<>0)"
@@ -695,7 +695,7 @@ Module Mod_Webservice_Payment
         Sql += " inner join (select Chq_No,Chq_Ledger,Chq_Status,Chq_Date,Chq_Book_No From Tran_chqbook_dtl With (nolock)) chq on Chq_No=Chqno And Chq_Ledger=Bill_Paym_Ledger"
         Sql += " Inner join  Acc_Voucher With (nolock) on Vouch_No=Out_AccVouc_no"
         Sql += " Inner join (Select Ledger_code,ledger_NAme From Mast_Acc_Ledger With (Nolock) ) Ledger on Vouch_Ledger_code=Ledger_code"
-        Sql += " where Chq_date<= '" & ToDt_Value & "'and vouch_defaultentry=0 And Chq_Status=1 And Chq_Book_No=999999"
+        Sql += " where Chq_date<= '" & Sql_Date_Text(ToDt_Value) & "'and vouch_defaultentry=0 And Chq_Status=1 And Chq_Book_No=999999"
 
         Sql += " union all "
         Sql += " Select "
@@ -705,9 +705,9 @@ Module Mod_Webservice_Payment
         Sql += " inner join View_Expense_Voucher on Bill_Paym_no = Vouch_Paym_Ref_No"
         Sql += " left outer join (Select Ledger_Code, Ledger_Name from MAst_Acc_Ledger with (nolock)) Led on Ledger_Code = Vouch_Ledger_Code"
         If Fromdt_Value <> ToDt_Value Then
-            Sql += " where cast(ChqDate as datetime) between '" & Fromdt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " where cast(ChqDate as datetime) = '" & Fromdt_Value & "'"
+            Sql += " where cast(ChqDate as datetime) = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " and " + Drill_Down_Report_Query
         Sql += " and Vouch_Tran_Type = 18 and (NEFT<>0 Or RTGS<>0) "
@@ -873,9 +873,9 @@ Module Mod_Webservice_Payment
         Sql += " Inner Join Mast_distributor on Dist_code=Out_App_Distcode"
         Sql += " Inner join Mast_Dist_Type on Dist_Type=Dist_Type_Code"
         If FromDt_Value <> ToDt_Value Then
-            Sql += " Where Out_App_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+            Sql += " Where Out_App_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
         Else
-            Sql += " Where Out_App_Date = '" & FromDt_Value & "'"
+            Sql += " Where Out_App_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Query <> String.Empty Then Sql += " And " + Drill_Down_Report_Query
         Return Sql
@@ -899,7 +899,7 @@ Module Mod_Webservice_Payment
     Public Function Get_Report_Paym_Out_Ledger_Query(ByVal TmpSqlTable As String, ByVal Drill_Down_Report_Book_Type As Integer, ByVal FromDt_Value As Date)
         Sql = " select Dist_Code,Dist_Id,Dist_Name,Sum(Out_Amt-Out_Dis_Amt) As Out_amt from out_distributor"
         Sql += "    Inner join mast_distributor on dist_code=out_dist_code"
-        Sql += " and out_date<='" & FromDt_Value & "' "
+        Sql += " and out_date<='" & Sql_Date_Text(FromDt_Value) & "' "
         If Drill_Down_Report_Book_Type > 0 Then Sql += " and Out_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " Group by Dist_Code,Dist_Id,Dist_Name"
         Return Sql

@@ -80,9 +80,9 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql + "  ) cess on cess.Bill_No = dtl.Bill_No and cess.Bill_Sno = dtl.Bill_Sno  "
 
         If Fromdt_Value <> Todt_Value Then
-            Sql = Sql & " where Bill_Date between '" & Fromdt_Value & "' and '" & Todt_Value & "'"
+            Sql = Sql & " where Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(Todt_Value) & "'"
         Else
-            Sql = Sql & " where Bill_Date = '" & Fromdt_Value & "'"
+            Sql = Sql & " where Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         Sql = Sql + " and len(cust_Gst_number)>6"
         Sql = Sql + " and Bill_Status = 1 and Bill_Book_Type = 1"

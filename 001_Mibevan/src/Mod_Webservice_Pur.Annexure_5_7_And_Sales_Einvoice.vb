@@ -72,9 +72,9 @@ Partial Module Mod_Webservice_Pur
 
         ' A single-day range uses equality; otherwise between includes both end dates.
         If Fromdt_Value <> TodtValue Then
-            Sql += " where PurRet_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            Sql += " where PurRet_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            Sql += " where PurRet_Date = '" & Fromdt_Value & "'"
+            Sql += " where PurRet_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         Sql += " and PurRet_Status = 1 and PurRet_Book_Type = 1 and Dist_Purc_Type=1 and stkled_tran_type=13 and Purret_vat_Perc>0 "
         ' The connector "and" is passed because a where clause is always open at this point.
@@ -173,15 +173,15 @@ Partial Module Mod_Webservice_Pur
             ' Cfg_Report_Date 1 filters on the supplier invoice date. Any other value filters on
             ' the purchase entry date.
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql += " where Purc_Inv_Dt between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             Else
-                Sql += " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql += " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt = '" & Fromdt_Value & "'"
+                Sql += " where Purc_Inv_Dt = '" & Sql_Date_Text(Fromdt_Value) & "'"
             Else
-                Sql += " where Purc_Date = '" & Fromdt_Value & "'"
+                Sql += " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
             End If
         End If
         Sql += " and Purc_Status = 1 and Purc_Book_Type = 1 and Purc_Vat_Perc =0"
@@ -274,9 +274,9 @@ Partial Module Mod_Webservice_Pur
         Sql += " Left outer join Mast_State on State_code=cust_State_code"
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = Bill_formula_id and Calc_No = 4"
         If Fromdt_Value <> TodtValue Then
-            Sql += " where Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            Sql += " where Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            Sql += " where Bill_Date = '" & Fromdt_Value & "'"
+            Sql += " where Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         Sql += " and Bill_Status = 1 and Bill_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "Head.Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -358,9 +358,9 @@ Partial Module Mod_Webservice_Pur
         Sql += " left outer join Mast_Calc_Config on Calc_Formula_no=Purc_Formula_Id and calc_no=4"
         Sql += " Inner join Mast_Item on Item_code=Purc_Item_code"
         If Fromdt_Value <> TodtValue Then
-            Sql += " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' "
+            Sql += " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' "
         Else
-            Sql += " where Purc_Date = '" & Fromdt_Value & "' "
+            Sql += " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "' "
         End If
         Sql += " and Purc_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "H.Purc_Comp", Prop_Multiple_Company_Code, "", 0, False)

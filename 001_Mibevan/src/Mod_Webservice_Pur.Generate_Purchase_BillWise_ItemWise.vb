@@ -97,15 +97,15 @@ Partial Module Mod_Webservice_Pur
 
             If FromDt_Value <> ToDt_Value Then
                 If Cfg_Report_Date = 1 Then
-                    Sql &= " where Purc_Inv_Dt between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                    Sql &= " where Purc_Inv_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
                 Else
-                    Sql &= " where Purc_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                    Sql &= " where Purc_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
                 End If
             Else
                 If Cfg_Report_Date = 1 Then
-                    Sql &= " where Purc_Inv_Dt = '" & FromDt_Value & "'"
+                    Sql &= " where Purc_Inv_Dt = '" & Sql_Date_Text(FromDt_Value) & "'"
                 Else
-                    Sql &= " where Purc_Date = '" & FromDt_Value & "'"
+                    Sql &= " where Purc_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
                 End If
             End If
             Sql &= Get_MCL_Filt("and", "Purc_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -242,15 +242,15 @@ Partial Module Mod_Webservice_Pur
             Sql &= " Select Purc_No, Purc_Date, Purc_Ref_No, Purc_Book_Type,Purc_inv_no,Purc_Inv_dt,Purc_dist_code from tran_purc_head with (nolock)"
             If FromDt_Value <> ToDt_Value Then
                 If Cfg_Report_Date = 1 Then
-                    Sql &= " where Purc_Inv_Dt between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                    Sql &= " where Purc_Inv_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
                 Else
-                    Sql &= " where Purc_Date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                    Sql &= " where Purc_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
                 End If
             Else
                 If Cfg_Report_Date = 1 Then
-                    Sql &= " where Purc_Inv_Dt between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                    Sql &= " where Purc_Inv_Dt between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
                 Else
-                    Sql &= " where Purc_Date = '" & FromDt_Value & "'"
+                    Sql &= " where Purc_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
                 End If
             End If
             Sql &= Get_MCL_Filt("and", "Purc_Comp", Prop_Multiple_Company_Code, "", 0, False)

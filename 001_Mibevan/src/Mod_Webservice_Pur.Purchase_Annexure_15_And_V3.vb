@@ -36,14 +36,14 @@ Partial Module Mod_Webservice_Pur
         ' null formula and flag make every CASE fall to 0, so nothing is deducted.
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = Bill_formula_id and Calc_No = 4"
         ' Between is inclusive of both ends. Equal dates use a plain equality test. The dates are
-        ' inserted as text in the current culture's format, which the database must read the same
-        ' way.
+        ' inserted as invariant yyyyMMdd HH:mm:ss text (Sql_Date_Text), which the database reads
+        ' the same whatever the client's culture.
         If Fromdt_Value <> TodtValue Then
             ' Only taxed lines to customers whose TIN is longer than six characters. A null TIN
             ' has null length and is excluded.
-            Sql = Sql & " where Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' and Dtl.Bill_Vat_Perc >0 and len(cust_tin_number)>6"
+            Sql = Sql & " where Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' and Dtl.Bill_Vat_Perc >0 and len(cust_tin_number)>6"
         Else
-            Sql = Sql & " where Bill_Date = '" & Fromdt_Value & "' and Dtl.Bill_Vat_Perc >0 and len(cust_tin_number)>6"
+            Sql = Sql & " where Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "' and Dtl.Bill_Vat_Perc >0 and len(cust_tin_number)>6"
         End If
         Sql += " and Bill_Status = 1 and Bill_Book_Type = 1"
 
@@ -113,15 +113,15 @@ Partial Module Mod_Webservice_Pur
             ' A value of 1 filters on the supplier invoice date; any other value filters on the
             ' purchase entry date.
             If Cfg_Report_Date = 1 Then
-                Sql = Sql & " where Purc_Inv_Dt between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql = Sql & " where Purc_Inv_Dt between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             Else
-                Sql = Sql & " where Purc_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+                Sql = Sql & " where Purc_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql = Sql & " where Purc_Inv_Dt = '" & Fromdt_Value & "'"
+                Sql = Sql & " where Purc_Inv_Dt = '" & Sql_Date_Text(Fromdt_Value) & "'"
             Else
-                Sql = Sql & " where Purc_Date = '" & Fromdt_Value & "'"
+                Sql = Sql & " where Purc_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
             End If
         End If
         Sql += " And Purc_Book_Type=1 and Purc_Status=1"
@@ -216,9 +216,9 @@ Partial Module Mod_Webservice_Pur
         Sql = Sql & " left join MAst_customer with (nolock) on Cust_code=Bill_cust_code inner join mast_item with (nolock) on item_code=Bill_Item_code"
         Sql = Sql & " Left join Mast_State with (nolock) on state_code=cust_state_code"
         If Fromdt_Value <> TodtValue Then
-            Sql += " where Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            Sql += " where Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            Sql += " where Bill_Date = '" & Fromdt_Value & "'"
+            Sql += " where Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         ' Zero and negative quantity lines are left out. There is no status filter, so cancelled
         ' bills appear and are marked by Documnet_Cancelled.

@@ -15,15 +15,15 @@ Partial Module Mod_Webservice_Pur
 
             Sql = Sql & ", COUNT(*) as Total_Sales_Days "
             Sql = Sql & ", 180/COUNT(*) as Freq_Days "
-            Sql = Sql & ", datediff(dd,0,'" & ToDt_Value & "') - datediff(dd,0,max(bill_date)) As Days_from_Last_Sales "
+            Sql = Sql & ", datediff(dd,0,'" & Sql_Date_Text(ToDt_Value) & "') - datediff(dd,0,max(bill_date)) As Days_from_Last_Sales "
             Sql = Sql & ", max(bill_date) As Last_Sales_Date "
-            Sql = Sql & ", DATEADD(dd, -((180/COUNT(*))-1), '" & ToDt_Value & "') as Exp_Last_Sales_Date "
+            Sql = Sql & ", DATEADD(dd, -((180/COUNT(*))-1), '" & Sql_Date_Text(ToDt_Value) & "') as Exp_Last_Sales_Date "
 
             Sql = Sql & " Into " & TmpSqlTable & ""
             Sql = Sql & "  from  "
             Sql = Sql & " ( Select bill_item_code, bill_date from Tran_Sales_Dtl d With(nolock) "
             Sql = Sql & " inner join Tran_Sales_Head h With(nolock) On h.bill_no = d.bill_no"
-            Sql = Sql & " where bill_date >='" & FromDt_Value & "'  and bill_date <= '" & ToDt_Value & "'"
+            Sql = Sql & " where bill_date >='" & Sql_Date_Text(FromDt_Value) & "'  and bill_date <= '" & Sql_Date_Text(ToDt_Value) & "'"
             Sql = Sql & " group by bill_item_code, bill_date "
             Sql = Sql & " ) a "
             Sql = Sql & " inner join (Select Item_Code, item_id, Item_Name, Item_Type,Item_Brand,Item_cat_Major,Item_cat_Minor,Item_cat_inter from mast_item with (nolock)) item on Item_Code = Bill_Item_Code "
@@ -36,7 +36,7 @@ Partial Module Mod_Webservice_Pur
             End If
 
             Sql = Sql & " group by bill_item_code, item_id, Item_Name,item_type,Brand_code,Brand_Name,Maj_code,Maj_Name,Min_Code,Min_Name,Int_Code,Int_Name  "
-            Sql = Sql & " having max(bill_date) < DATEADD(dd, -((180/COUNT(*))-1), '" & ToDt_Value & "') "
+            Sql = Sql & " having max(bill_date) < DATEADD(dd, -((180/COUNT(*))-1), '" & Sql_Date_Text(ToDt_Value) & "') "
             Sql = Sql & " order by Freq_Days, Days_from_Last_Sales Desc"
             Con.Execute(Sql)
             Generate_Report_Purchase_SalesFreq = ""

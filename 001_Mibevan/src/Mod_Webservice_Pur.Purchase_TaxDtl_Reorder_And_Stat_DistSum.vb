@@ -44,15 +44,15 @@ Partial Module Mod_Webservice_Pur
         Sql += " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = Purc_formula_id and Calc_No = 4"
         If DtpFromDt <> DtptoDt Then
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt between '" & DtpFromDt & "' and '" & DtptoDt & "'"
+                Sql += " where Purc_Inv_Dt between '" & Sql_Date_Text(DtpFromDt) & "' and '" & Sql_Date_Text(DtptoDt) & "'"
             Else
-                Sql += " where Purc_Date between '" & DtpFromDt & "' and '" & DtptoDt & "'"
+                Sql += " where Purc_Date between '" & Sql_Date_Text(DtpFromDt) & "' and '" & Sql_Date_Text(DtptoDt) & "'"
             End If
         Else
             If Cfg_Report_Date = 1 Then
-                Sql += " where Purc_Inv_Dt = '" & DtpFromDt & "'"
+                Sql += " where Purc_Inv_Dt = '" & Sql_Date_Text(DtpFromDt) & "'"
             Else
-                Sql += " where Purc_Date = '" & DtpFromDt & "'"
+                Sql += " where Purc_Date = '" & Sql_Date_Text(DtpFromDt) & "'"
             End If
         End If
         Sql += " and Purc_Status = 1"

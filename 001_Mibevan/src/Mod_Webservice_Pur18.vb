@@ -82,13 +82,13 @@ Partial Module Mod_Webservice_Pur
         ' Lines with zero billed quantity are skipped even when they carry free quantity, although
         ' Qty adds free quantity for the lines that remain.
         Sql += " Where Bill_Status=1 And Bill_Qty<>0 And"
-        ' The dates are turned into text by Visual Basic's culture-dependent conversion, so that
-        ' format must be one the database server reads as a date. When both dates are equal, a
+        ' The dates go in as invariant yyyyMMdd HH:mm:ss text (Sql_Date_Text), which the database
+        ' server reads the same whatever the client's culture. When both dates are equal, a
         ' plain equality test is used instead of BETWEEN.
         If Fromdt_Value <> TodtValue Then
-            Sql = Sql + "  Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' "
+            Sql = Sql + "  Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' "
         Else
-            Sql = Sql + "  Bill_Date = '" & Fromdt_Value & "' "
+            Sql = Sql + "  Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "' "
         End If
         Sql += " and Bill_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "H.Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -146,9 +146,9 @@ Partial Module Mod_Webservice_Pur
         If Fromdt_Value <> TodtValue Then
             ' The TIN length test in WHERE drops returns with no matching customer, even though
             ' the customer join is an outer join.
-            Sql = Sql + " where Salret_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' and Dtl.Salret_Vat_Perc >0 and len(cust_tin_number)>6"
+            Sql = Sql + " where Salret_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' and Dtl.Salret_Vat_Perc >0 and len(cust_tin_number)>6"
         Else
-            Sql = Sql + " where Salret_Date = '" & Fromdt_Value & "' and Dtl.Salret_Vat_Perc >0 and len(cust_tin_number)>6"
+            Sql = Sql + " where Salret_Date = '" & Sql_Date_Text(Fromdt_Value) & "' and Dtl.Salret_Vat_Perc >0 and len(cust_tin_number)>6"
         End If
         Sql += " and SalRet_Status = 1 and SalRet_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "Head.SalRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -203,9 +203,9 @@ Partial Module Mod_Webservice_Pur
         Sql += " inner join Tran_Sales_Head Head with (nolock) on Head.Bill_No = Dtl.Bill_No"
         Sql += " left outer join Mast_Customer Cust with (nolock) on Cust_Code = Head.Bill_Cust_Code"
         If Fromdt_Value <> TodtValue Then
-            Sql = Sql + " where Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' and Dtl.Bill_Vat_Perc=0 and len(cust_tin_number)>6"
+            Sql = Sql + " where Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' and Dtl.Bill_Vat_Perc=0 and len(cust_tin_number)>6"
         Else
-            Sql = Sql + " where Bill_Date = '" & Fromdt_Value & "' and Dtl.Bill_Vat_Perc =0 and len(cust_tin_number)>6"
+            Sql = Sql + " where Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "' and Dtl.Bill_Vat_Perc =0 and len(cust_tin_number)>6"
         End If
         Sql += " and Bill_Status = 1 and Bill_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "Head.Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -232,9 +232,9 @@ Partial Module Mod_Webservice_Pur
         Sql += " inner join Tran_Salesret_Head Head with (nolock) on Head.Salret_No = Dtl.salret_No"
         Sql += " left outer join Mast_Customer Cust with (nolock) on Cust_Code = Head.salret_Cust_Code "
         If Fromdt_Value <> TodtValue Then
-            Sql = Sql + " where Salret_Date between '" & Fromdt_Value & "' and '" & TodtValue & "' and Dtl.Salret_Vat_Perc=0 and len(cust_tin_number)>6"
+            Sql = Sql + " where Salret_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "' and Dtl.Salret_Vat_Perc=0 and len(cust_tin_number)>6"
         Else
-            Sql = Sql + " where salret_Date = '" & Fromdt_Value & "' and Dtl.Salret_Vat_Perc =0 and len(cust_tin_number)>6"
+            Sql = Sql + " where salret_Date = '" & Sql_Date_Text(Fromdt_Value) & "' and Dtl.Salret_Vat_Perc =0 and len(cust_tin_number)>6"
         End If
         Sql += " and SalRet_Status = 1 and Salret_Book_Type=1 "
         Sql += Get_MCL_Filt("and", "Head.SalRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -275,9 +275,9 @@ Partial Module Mod_Webservice_Pur
         Sql += " left outer join Mast_Customer Cust with (nolock) on Cust_Code = Head.Bill_Cust_Code"
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = Bill_formula_id and Calc_No = 4"
         If Fromdt_Value <> TodtValue Then
-            Sql = Sql + " where Bill_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            Sql = Sql + " where Bill_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            Sql = Sql + " where Bill_Date = '" & Fromdt_Value & "'"
+            Sql = Sql + " where Bill_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         Sql += " and Bill_Status = 1 and Bill_Book_Type = 1"
         Sql += Get_MCL_Filt("and", "Head.Bill_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -304,9 +304,9 @@ Partial Module Mod_Webservice_Pur
         Sql += " left outer join Mast_Customer Cust with (nolock) on Cust_Code = Head.SalRet_Cust_Code"
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = SalRet_formula_id and Calc_No = 4"
         If Fromdt_Value <> TodtValue Then
-            Sql = Sql + " where SalRet_Date between '" & Fromdt_Value & "' and '" & TodtValue & "'"
+            Sql = Sql + " where SalRet_Date between '" & Sql_Date_Text(Fromdt_Value) & "' and '" & Sql_Date_Text(TodtValue) & "'"
         Else
-            Sql = Sql + " where SalRet_Date = '" & Fromdt_Value & "'"
+            Sql = Sql + " where SalRet_Date = '" & Sql_Date_Text(Fromdt_Value) & "'"
         End If
         ' The company filter and the status conditions are both ANDed, so their order here does
         ' not change the result.

@@ -218,13 +218,13 @@ Module Mod_Webservice_SalDn
             Sql = Sql + " From Tran_SalesDn_Dtl Dtl Inner join Tran_SalesDn_Head Head on Head.SalDn_No=Dtl.SalDn_No left join Mast_customer On Cust_code=salDn_Cust_Code"
             Sql = Sql + "  Group by Dtl.SalDn_No,cust_Sales_type)DN On Dn.salDnno=SalDn_No"
             Sql = Sql + " Left outer join Mast_customer with(nolock) on Cust_code=SalDn_Cust_Code"
-            ' Equal dates use "=", otherwise BETWEEN, which includes both ends. The dates are
-            ' turned into text by the current culture's Date conversion, so the server must be
-            ' able to read that format.
+            ' Equal dates use "=", otherwise BETWEEN, which includes both ends. The dates go in as
+            ' invariant yyyyMMdd HH:mm:ss text (Sql_Date_Text), which the server reads the same
+            ' whatever the client's culture.
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql + " where SalDn_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql + " where SalDn_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql = Sql + " Where SalDn_Date='" & FromDt_Value & "'    "
+                Sql = Sql + " Where SalDn_Date='" & Sql_Date_Text(FromDt_Value) & "'    "
             End If
             ' The company condition is added after the WHERE, joined with "and".
             Sql = Sql + Get_MCL_Filt("and", "SalDn_Comp", Prop_Multiple_Company_Code, "", 0, False)
@@ -279,9 +279,9 @@ Module Mod_Webservice_SalDn
             ' Cust_Name become ''.
             Sql = Sql + " Left Outer Join (Select Cust_id,Cust_Name,Cust_Code From Mast_Customer With (Nolock)) Cust On Cust_code=SalDn_Cust_code"
             If FromDt_Value <> ToDt_Value Then
-                Sql = Sql + " where SalDn_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql = Sql + " where SalDn_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql = Sql + " Where SalDn_Date='" & FromDt_Value & "'"
+                Sql = Sql + " Where SalDn_Date='" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql = Sql + Get_MCL_Filt("and", "Head.SalDn_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Con.Execute(Sql)

@@ -312,9 +312,9 @@ Module Mod_Webservice_SalRet
             Sql += " left outer join (Select Cust_Code, Cust_Id, Cust_Name from Mast_Customer with (nolock)) Cust on Cust_Code = SalRet_Cust_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where SalRet_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where SalRet_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where SalRet_date = '" & FromDt_Value & "'"
+                Sql += " where SalRet_date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "SalRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
             If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ")"
@@ -356,9 +356,9 @@ Module Mod_Webservice_SalRet
             Sql += " left outer join (Select Cust_Code, Cust_Id, Cust_Name from Mast_Customer with (nolock)) Cust on Cust_Code = ScrRet_Cust_Code"
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where ScrRet_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where ScrRet_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where ScrRet_date = '" & FromDt_Value & "'"
+                Sql += " where ScrRet_date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "ScrRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
             If Default_Filter <> "" Then Sql += " and (" & Default_Filter & ")"
@@ -433,9 +433,9 @@ Module Mod_Webservice_SalRet
             Sql += " inner join ("
             Sql += " Select SalRet_no, SalRet_date, Ctr_Code, SalRet_Ref_no, SalRet_Book_Type from tran_salesret_head with (nolock)"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where SalRet_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where SalRet_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where SalRet_date = '" & FromDt_Value & "'"
+                Sql += " where SalRet_date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "SalRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Sql += " ) Head on Head.SalRet_No = Dtl.SalRet_no"
@@ -516,9 +516,9 @@ Module Mod_Webservice_SalRet
             Sql += " inner join ("
             Sql += " Select ScrRet_no, ScrRet_date, Ctr_Code, ScrRet_Ref_no, ScrRet_Book_Type from tran_Scrapret_head with (nolock)"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where ScrRet_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where ScrRet_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where ScrRet_date = '" & FromDt_Value & "'"
+                Sql += " where ScrRet_date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "ScrRet_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Sql += " ) Head on Head.ScrRet_No = Dtl.ScrRet_no"
@@ -1214,9 +1214,9 @@ Module Mod_Webservice_SalRet
         Sql += " ) cess on cess.salret_No = Dtl.SalRet_No and cess.Salret_Sno = Dtl.salret_Sno  "
         Sql += " left outer join Mast_calc_config Calc with (nolock) on calc_formula_no = SalRet_formula_id and Calc_No = 4"
         If FromDt_Value <> ToDt_value Then
-            Sql += " where SalRet_Date between '" & FromDt_Value & "' and '" & ToDt_value & "'"
+            Sql += " where SalRet_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_value) & "'"
         Else
-            Sql += " where SalRet_Date = '" & FromDt_Value & "'"
+            Sql += " where SalRet_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Book_Type > 0 Then Sql += " and SalRet_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " and SalRet_Status = 1"
@@ -1276,9 +1276,9 @@ Module Mod_Webservice_SalRet
         Sql += " ) cess on cess.salret_No = Dtl.SalRet_No and cess.Salret_Sno = Dtl.salret_Sno  "
         Sql += " left outer join Mast_calc_config calc with (nolock) on calc_formula_no = SalRet_formula_id and Calc_No = 4"
         If FromDt_Value <> ToDt_value Then
-            Sql += " where SalRet_Date between '" & FromDt_Value & "' and '" & ToDt_value & "'"
+            Sql += " where SalRet_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_value) & "'"
         Else
-            Sql += " where SalRet_Date = '" & FromDt_Value & "'"
+            Sql += " where SalRet_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Book_Type > 0 Then Sql += " and SalRet_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " and SalRet_Status = 1"
@@ -1447,9 +1447,9 @@ Module Mod_Webservice_SalRet
         Sql += " left join Mast_customer On Cust_code=ScrRet_Cust_Code"
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = ScrRet_formula_id and Calc_No = 4"
         If FromDt_Value <> ToDt_value Then
-            Sql += " where ScrRet_Date between '" & FromDt_Value & "' and '" & ToDt_value & "'"
+            Sql += " where ScrRet_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_value) & "'"
         Else
-            Sql += " where ScrRet_Date = '" & FromDt_Value & "'"
+            Sql += " where ScrRet_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Book_Type > 0 Then Sql += " and ScrRet_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " and ScrRet_Status = 1"
@@ -1493,9 +1493,9 @@ Module Mod_Webservice_SalRet
         Sql += " left join Mast_customer On Cust_code=ScrRet_Cust_Code"
         Sql += " left outer join Mast_calc_config with (nolock) on calc_formula_no = ScrRet_formula_id and Calc_No = 4"
         If FromDt_Value <> ToDt_value Then
-            Sql += " where ScrRet_Date between '" & FromDt_Value & "' and '" & ToDt_value & "'"
+            Sql += " where ScrRet_Date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_value) & "'"
         Else
-            Sql += " where ScrRet_Date = '" & FromDt_Value & "'"
+            Sql += " where ScrRet_Date = '" & Sql_Date_Text(FromDt_Value) & "'"
         End If
         If Drill_Down_Report_Book_Type > 0 Then Sql += " and ScrRet_Book_Type = " & Drill_Down_Report_Book_Type
         Sql += " and ScrRet_Status = 1"

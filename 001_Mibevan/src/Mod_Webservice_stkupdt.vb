@@ -127,9 +127,9 @@ Module Mod_Webservice_stkupdt
             Sql += " inner join Tran_Stkupdt_Dtl Dtl with (nolock) on Dtl.StkUpdt_No = Head.StkUpdt_No"
             Sql += " inner join (Select StkUpdt_No, StkUpdt_Ref_No from Tran_Stkupdt_Head with (nolock)"
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Stkupdt_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where Stkupdt_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Stkupdt_date = '" & FromDt_Value & "'"
+                Sql += " where Stkupdt_date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
             Sql += Get_MCL_Filt("and", "Stkupdt_Comp", Prop_Multiple_Company_Code, "", 0, False)
             Sql += ") HeadMax on HeadMax.StkUpdt_No = Head.StkUpdt_No"
@@ -153,9 +153,9 @@ Module Mod_Webservice_stkupdt
             End If
 
             If FromDt_Value <> ToDt_Value Then
-                Sql += " where Stkupdt_date between '" & FromDt_Value & "' and '" & ToDt_Value & "'"
+                Sql += " where Stkupdt_date between '" & Sql_Date_Text(FromDt_Value) & "' and '" & Sql_Date_Text(ToDt_Value) & "'"
             Else
-                Sql += " where Stkupdt_date = '" & FromDt_Value & "'"
+                Sql += " where Stkupdt_date = '" & Sql_Date_Text(FromDt_Value) & "'"
             End If
 
             Sql += Get_MCL_Filt("and", "Head.Stkupdt_Comp", Prop_Multiple_Company_Code, "", 0, False)

@@ -321,7 +321,7 @@ Module Mod_SalOrdUpdateData
             ' (settled) block the save, and any other status lets it go on.
             If Val(Bp_InvTotal.Item(1, 111).Value) > 0 And Val(Bp_InvTotal.Item(1, 93).Value) <> 0 Then
                 Sql = "Select Sess_Status from tran_session_head "
-                Sql += " where Sess_date = '" & DtpBillDt.Value & "'"
+                Sql += " where Sess_date = '" & Sql_Date_Text(DtpBillDt.Value) & "'"
                 Sql += " and Sess_Ctr_Code = '" & Bp_InvTotal.Item(1, 98).Value & "'"
                 Sql += " and Sess_User_Id = '" & Bp_InvTotal.Item(1, 110).Value & "'"
                 Tmp_Str = Con.GetValue(Sql)
