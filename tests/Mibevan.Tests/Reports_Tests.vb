@@ -206,6 +206,22 @@ Public Class Reports_Tests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Two tills ask for the item stock ledger of the stock report, the first for today and the second for a day of 2001,
+    ''' the second before the first's rows are read: the first still reads today's movements.
+    ''' </summary>
+    <Fact>
+    Public Sub Item_Stock_Ledgers_Of_Two_Tills_Keep_Their_Own_Periods()
+        Using Closer As New Modal_Closer
+            Dim Today_Sql As String = Mod_Webservice_Stock.Get_Report_Stock_ItemGrpsum_Query("TmpRep_Test1_Stk", 1, "", False, False, False, False, False, False, False, 0, 2, False, "", Date.Today, Date.Today)
+            Mod_Webservice_Stock.Get_Report_Stock_ItemGrpsum_Query("TmpRep_Test2_Stk", 1, "", False, False, False, False, False, False, False, 0, 2, False, "", #2/3/2001#, #2/3/2001#)
+            Con.Remove_DataTable("Test_Item_Ledger", False)
+            Con.Fill_DataSet(Today_Sql, "Test_Item_Ledger", False)
+            Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+            Assert.NotEmpty(Con_DataSet.Tables("Test_Item_Ledger").Select("ItemCode = " & Item1))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Gstr2A_Reconciliation_Matches_The_Purchase_With_The_Portal_Row()
         ' The portal's B2B sheet as the screen's OleDb read gives it (no header text: F1 supplier GSTIN, F3 invoice
@@ -229,6 +245,28 @@ Public Class Reports_Tests
                 Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
                 Assert.Equal("Taxable Amount Mismatched", Remark())
                 Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+            End Using
+        Finally
+            Frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Gstr2A_Reconciliation_Keeps_The_Match_When_Another_Suppliers_Row_Has_The_Same_Amounts()
+        ' The matching row of the bill, then another supplier's invoice of the same value and taxable amount.
+        Dim Frm As Form = Back_Office.Open_Menu(9011)
+        Try
+            Using Closer As New Modal_Closer
+                Dim Sheet As New DataTable
+                For Col As Integer = 1 To 13 : Sheet.Columns.Add("F" & Col, If(Col >= 9 Or Col = 6, GetType(Double), GetType(String))) : Next
+                Sheet.Rows.Add("32ABCDE9878F1Z1", "", "INV/987901", "", "", 90, "", "", 0, 90, 0, 0, 0)
+                Sheet.Rows.Add("32VWXYZ9878F1Z1", "", "INV/987999", "", "", 90, "", "", 0, 90, 0, 0, 0)
+                Frm.GetType().GetField("Dt_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, Sheet)
+                Frm.GetType().GetField("Dv_Gst", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, New DataView(Sheet))
+                Dim Grid As DataGridView = CType(Field(Frm, "Dgv_Item"), DataGridView)
+                Back_Office.Run(Frm, "Fill_B2B_Entered_Details")
+                Assert.True(Closer.Texts.Count = 0, String.Join(" / ", Closer.Texts))
+                Assert.Equal("Matched", Grid.Rows.Cast(Of DataGridViewRow).Single(Function(R) R.Cells("Inv_No").Value & "" = "INV/987901").Cells("Remarks").Value & "")
             End Using
         Finally
             Frm.Dispose()

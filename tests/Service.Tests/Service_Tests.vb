@@ -205,6 +205,22 @@ Public Class Service_Tests
         Assert.Contains(Report("status_result")("header"), Function(H) H("name").ToString = "Bill_Net_Amt")
     End Sub
 
+    ''' <summary>Where dates are written day first (en-GB), the customer sales summary of February still finds a bill of 13 February.</summary>
+    <Fact>
+    Public Sub WebRep_Customer_Sales_Summary_Finds_The_Bills_Of_The_Period_Where_Dates_Are_Written_Day_First()
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Run_Sql("Delete from Tran_Sales_Head where Bill_No = 9191")
+        Run_Sql("Insert into Tran_Sales_Head (Bill_No, Bill_Ref_No, Bill_Date, Bill_Book_Type, Bill_Order_Type, Bill_Net_Amt, Bill_Total_Qty, Ctr_Code, User_Id, Bill_Cust_Code) values (9191, 1, '2001-02-13', 1, 1, 100, 2, 'Serve', 'admin', 9191)")
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3002,""menuname"":""CustSum"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Assert.Equal(100D, CDec(Report("status_result")("data").Single(Function(R) CInt(R("Bill_Cust_code")) = 9191)("Total_Amount")))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Run_Sql("Delete from Tran_Sales_Head where Bill_No = 9191")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub WebRep_Report_Gives_The_Amount_Of_An_Estimate_Line()
         Run_Sql("Delete from Tran_SalesEst_Dtl where SalEst_No = 9191")
@@ -233,8 +249,40 @@ Public Class Service_Tests
         End Try
     End Sub
 
+    ''' <summary>The distributor-versus-item list (a distributor with one item) lays out only the columns its rows have.</summary>
+    <Fact>
+    Public Sub WebRep_Distributor_Item_List_Lays_Out_The_Columns_Of_Its_Rows()
+        Run_Sql("Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = 9191") : Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
+        Run_Sql("Insert into Mast_Distributor (Dist_Code, Dist_Id, Dist_Name, Dist_Status, Dist_Gst_Number) values (9191, 'D9191', 'Test dist', 1, '32ABCDE9191F1Z1')")
+        Run_Sql("Insert into Mast_Dist_Item_Dtl (DistItem_Dist_Code, DistItem_Item_Code, DistItem_Vat_Perc, DistItem_Cost, DistItem_Selling, DistItem_Mrp) values (9191, 9191, 5, 10, 12.5, 15)")
+        Try
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":1037,""menuname"":""DistMastItem"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Dim Row As JObject = CType(Report("status_result")("data").Single(Function(R) CInt(R("Distitem_Dist_Code")) = 9191), JObject)
+            Assert.Equal("32ABCDE9191F1Z1", Row("Dist_Gst_Number").ToString)
+            Assert.All(Report("status_result")("header"), Sub(H) Assert.True(Row.Property(H("name").ToString) IsNot Nothing, H("name").ToString))
+        Finally
+            Run_Sql("Delete from Mast_Dist_Item_Dtl where DistItem_Dist_Code = 9191") : Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
+        End Try
+    End Sub
+
+    ''' <summary>The purchase bill report's pending LR detail lists the invoices of a pending LR entry.</summary>
+    <Fact>
+    Public Sub WebRep_Purchase_Lr_Pending_Detail_Lists_The_Invoices_Of_The_Lr()
+        Run_Sql("Delete from Tran_Lr_Dtl where Lr_Seq_No = 9191") : Run_Sql("Delete from Tran_Lr_Head where Lr_Seq_No = 9191")
+        Run_Sql("Insert into Tran_Lr_Head (Lr_Seq_No, Lr_Seq_Ref_No, Lr_Date, Lr_Status, Lr_No_Of_Packages, Lr_Dist_Code, Lr_Lr_No, Lr_Comp) values (9191, 1, '2001-02-06', 0, 2, 9191, 55, 1)")
+        Run_Sql("Insert into Tran_Lr_Dtl (Lr_Seq_No, LR_Sno, LR_Inv_No, LR_Inv_Amt, Lr_Comp, Lr_Loca, Lr_Status) values (9191, 1, 'INV9191', 250, 1, 1, 0)")
+        Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191") : Run_Sql("Insert into Mast_Distributor (Dist_Code, Dist_Name, Dist_Status) values (9191, 'Test dist 9191', 1)")
+        Try
+            Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":2008,""menuname"":""LrPend"",""fromdate"":""2001-02-06"",""todate"":""2001-02-06"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+            Assert.Equal("INV9191", CStr(Report("status_result")("data")(0)("LR_Inv_No")))
+        Finally
+            Run_Sql("Delete from Tran_Lr_Dtl where Lr_Seq_No = 9191") : Run_Sql("Delete from Tran_Lr_Head where Lr_Seq_No = 9191")
+            Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
+        End Try
+    End Sub
+
     ''' <summary>
-    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out,
+    ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out, LR pending, status and closed,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
     ''' and e-invoices, sales frequency.
     ''' </summary>
@@ -247,6 +295,9 @@ Public Class Service_Tests
     <InlineData(5005, "PaymOutUncleared")>
     <InlineData(5005, "PaymChqPending")>
     <InlineData(5005, "PaymApprovDtl")>
+    <InlineData(2008, "LRPendSum")>
+    <InlineData(2008, "LrClosed")>
+    <InlineData(2008, "LrStatus")>
     <InlineData(2024, "PurcStatDistSoldSum")>
     <InlineData(2014, "Annexure15")>
     <InlineData(3019, "SellingOvwrDtl")>
