@@ -328,9 +328,8 @@ Public Class Cls_Gift_Voucher
 			Sql_FullQuery += " " & Val(Prop_Gvh_Tran_Type) & ","
 
 			Sql_FullQuery += " " & Val(Prop_Gvh_Tran_No) & ","
-			' The amount is joined without Val, so the decimal separator in the text comes
-			' from the current culture.
-			Sql_FullQuery += " " & Prop_Gvh_Amount & ","
+			' The amount is written with a decimal point, whatever the client's culture.
+			Sql_FullQuery += " " & Prop_Gvh_Amount.ToString(Globalization.CultureInfo.InvariantCulture) & ","
 			Sql_FullQuery += " " & Val(Prop_Gvh_Payment_No) & ","
 			Sql_FullQuery += " " & Val(Prop_Gvh_vouch_no) & ","
 			' Single quotes are doubled so the value stays one SQL string literal. For
@@ -365,7 +364,7 @@ Public Class Cls_Gift_Voucher
 
 			Sql_FullQuery += " " & Val(Prop_Gvh_Tran_Code) & ","
 			Sql_FullQuery += " " & Val(Prop_Gvs_code) & ","
-			Sql_FullQuery += " " & Val(Prop_Gvs_value) & ","
+			Sql_FullQuery += " " & Val(Prop_Gvs_value).ToString(Globalization.CultureInfo.InvariantCulture) & ","
 			Sql_FullQuery += " " & Val(Prop_Gvd_status) & ","
 			Sql_FullQuery += "Getdate())"
 

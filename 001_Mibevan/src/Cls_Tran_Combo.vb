@@ -269,11 +269,11 @@ Public Class Cls_Tran_Combo
             Sql_FullQuery += ", " & Val(Prop_Dtl_Item_Code)
             ' Quantity and money values are written unquoted as numbers. There are 12 columns
             ' including Ts, and 12 values including getdate().
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Cost)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Taxable_Cost)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Vat_Perc)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Vat_Amt)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Cost).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Taxable_Cost).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Vat_Perc).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Vat_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Comp_Code)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Loca_Code)
             Sql_FullQuery += ", getdate()"

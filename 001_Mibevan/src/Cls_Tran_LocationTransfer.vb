@@ -247,9 +247,9 @@ Public Class Cls_Tran_LocationTransfer
             ' Loca_Batch_Code_Target columns. The names differ, but their positions pair them.
             Sql_FullQuery += ", " & Val(Prop_Dtl_Source_Tran_Sum_Id)
             Sql_FullQuery += ", " & Val(Prop_Dtl_Target_Tran_Sum_Id)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Taxable_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Net_Amt)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Taxable_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Net_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
             ' The detail company and location are separate from the header's and default to 1 on
             ' their own.
             Sql_FullQuery += ", " & Val(Prop_Dtl_Comp_Code)

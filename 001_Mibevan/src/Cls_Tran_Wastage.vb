@@ -282,9 +282,9 @@ Public Class Cls_Tran_Wastage
             Sql_FullQuery += ", " & Val(Prop_Dtl_Sno)
 
             Sql_FullQuery += ", " & Val(Prop_Dtl_Item_Code)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Taxable_Amt)
-            Sql_FullQuery += ", " & Val(Prop_Dtl_Net_Amt)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Qty).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Taxable_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery += ", " & Val(Prop_Dtl_Net_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
             ' Detail remarks are trimmed before the quotes are doubled; header remarks are not. An
             ' unset remark trims to an empty string and is written as ''.
             Sql_FullQuery += ", '" & Replace(Trim(Prop_Dtl_Remarks), "'", "''") & "'"

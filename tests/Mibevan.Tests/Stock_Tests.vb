@@ -565,8 +565,8 @@ Public Class Stock_Tests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Location_Transfer_Saved_Under_A_Day_First_Culture_Keeps_Its_Date()
+    <Theory, InlineData("en-GB", "4"), InlineData("de-DE", "2.5")>
+    Public Sub Location_Transfer_Saved_Under_A_Day_First_Culture_Keeps_Its_Date_And_Quantity(ByVal Culture_Name As String, ByVal Qty As String)
         Add_Bulk_And_Packs()
         Con.Execute_Params("Insert into Mast_Location (Loca_Code, Loca_Comp_Code, Loca_Name, Loca_Status) values (@P0, 1, 'Test store 987711', 1)", Bulk)
         Dim Frm As FrmStockUpdate = Nothing, Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture, UI_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
@@ -579,15 +579,17 @@ Public Class Stock_Tests
                 Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
                 Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("Qty", 0)
                 Frm.Bp_Item.BeginEdit(True)
-                Back_Office.Type_Key(Frm.Bp_Item.EditingControl, "4")
+                Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Qty)
                 Frm.CmbToLoca.SelectedIndex = Frm.CmbToLoca.FindStringExact("Test store 987711")
-                ' Saved (F2) where dates are written day first (en-GB, as the home en-IN): the head keeps the day's date.
-                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+                ' Saved (F2) where dates are written day first (en-GB, as the home en-IN; de-DE, with a decimal comma too):
+                ' the head keeps the day's date, the line its quantity.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Culture_Name)
                 Threading.Thread.CurrentThread.CurrentUICulture = Threading.Thread.CurrentThread.CurrentCulture
                 Back_Office.Type_Key(Frm, Nothing, Keys.F2)
             End Using
             Threading.Thread.CurrentThread.CurrentCulture = Culture : Threading.Thread.CurrentThread.CurrentUICulture = UI_Culture
             Assert.Equal(GetSqlDate().Date, CDate(Con.GetValue_Params("Select Loca_Date from Tran_Location_Transfer_Head where Loca_No in (Select Loca_No from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0)", Bulk)))
+            Assert.Equal(Val(Qty), CDbl(Con.GetValue_Params("Select Loca_Qty from Tran_Location_Transfer_Dtl where Loca_Item_Code = @P0", Bulk)))
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = Culture : Threading.Thread.CurrentThread.CurrentUICulture = UI_Culture
             If Frm IsNot Nothing Then Frm.Dispose()
