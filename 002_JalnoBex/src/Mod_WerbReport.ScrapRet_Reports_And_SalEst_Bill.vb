@@ -104,7 +104,7 @@ Partial Module Mod_WerbReport
                     Con.Fill_DataSet(Sql, "ScrapRet_DailySum_Report", False)
                     ViewReport = New DataView(Con_DataSet.Tables("ScrapRet_DailySum_Report"), "", "ScrRet_Date", DataViewRowState.CurrentRows)
                     Data_str = """data"":" & JsonConvert.SerializeObject(ViewReport.ToTable())
-                    Call Set_Report_ScrapRet_BillWise_MonSum_Columns(Report, Format)
+                    Call Set_Report_ScrapRet_BillWise_DailySum_Columns(Report, Format)
                     If Format <> "" Then
                         Format = Mid(Format, 2, Len(Format) - 1)
                         Format = Mid(Format, 1, Len(Format) - 1)

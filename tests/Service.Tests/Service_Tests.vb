@@ -281,6 +281,14 @@ Public Class Service_Tests
         End Try
     End Sub
 
+    ''' <summary>The scrap-return daily summary heads its rows by their day (as the other daily summaries), not by a month.</summary>
+    <Fact>
+    Public Sub WebRep_Scrap_Return_Daily_Summary_Heads_Its_Rows_By_Day()
+        Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3025,""menuname"":""ScrapretDailySum"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+        Dim Day_Column As JToken = Report("status_result")("header").Single(Function(H) H("name").ToString = "ScrRet_Date")
+        Assert.Equal({"Date", "dd/MM/yyyy"}, {Day_Column("caption").ToString, Day_Column("displayformat").ToString})
+    End Sub
+
     ''' <summary>
     ''' Reports whose work tables, columns or empty-string comparisons failed, each refreshed twice: transfers in and out, LR pending, status and closed,
     ''' receipts and due receipts, offers, payments (uncleared, cheques, approvals), purchase statistics and reorder, GST annexures
