@@ -422,6 +422,23 @@ Public Class Sales_Reports_Tests
         End Try
     End Sub
 
+    ''' <summary>The same line and formula in the tax detail: the bill's row takes the cess off its taxable value.</summary>
+    <Fact>
+    Public Sub Item_Wise_Tax_Detail_Takes_A_Cess_In_The_Rate_Off_The_Taxable_Value()
+        For Each Calc In {({4, 0}), ({16, 0}), ({22, 1})}
+            Con.Execute_Params("Insert into Mast_Calc_Config (Calc_Formula_no, Calc_No, Calc_PartOfRate, Calc_AddTax, Calc_Formula) values (@P0, @P1, @P2, 0, '<<1>>')", Code, Calc(0), Calc(1))
+        Next
+        Try
+            With_Sales(Sub()
+                           Con.Execute_Params("Update Tran_Sales_Dtl set Bill_Formula_Id = @P1, Bill_Cess_Amt = 5 where Bill_No = @P0", Code + 7, Code)
+                           Dim Tax_Dtl As DataRow = Report_Rows(3005, "TaxDtl", "Bill_No = " & Code + 7, New Date(2020, 1, 15)).Single
+                           Assert.Equal(95.0, Val(Tax_Dtl("Amount") & ""))
+                       End Sub)
+        Finally
+            Con.Execute_Params("Delete from Mast_Calc_Config where Calc_Formula_no = @P0", Code)
+        End Try
+    End Sub
+
     ''' <summary>The hourly reports (PIVOT on the bill's hour): the 10-11 bill and the 11-12 bill each in its hour's column, with its count.</summary>
     <Theory>
     <InlineData(3002, "TimeMonSum", "")> <InlineData(3002, "TimeDailySum", "")> <InlineData(3005, "TimeProdSummary", "Item_Name = 'Tea'")>
