@@ -342,20 +342,20 @@ Partial Public Class Cls_Print
                         End If
 
                         If Qty > 0 Then
-                            ' Each row is 76 columns wide: 2 + 3 serial + 37 name + 1 + 8 HSN + 3
-                            ' rate + 3 qty + 1 + 8 price + 10 amount. Values wider than their
+                            ' Each row is 76 columns wide: 2 + 3 serial + 33 name + 1 + 8 HSN + 3
+                            ' rate + 7 qty + 1 + 8 price + 10 amount. Values wider than their
                             ' field are cut, so keep the widths summing to PrinterItems when
                             ' changing any of them.
-                            Str_Page = Str_Page & vbCrLf & "  " & LSet(Cnt_Print, 3) & LSet(Mid(ItemName, 1, PrinterItems - 39), PrinterItems - 39) & " " & _
-                                    LSet(HSNCode, 8) & RSet(Format(Vat_Per, "#0"), 3) & RSet(Str_Qty, 3) & " " & RSet(Format(Sell_Rate, Format_AmtWithPaise), 8) & RSet(Format(NetAmt - VatAmt, Format_AmtWithPaise), 10)
+                            Str_Page = Str_Page & vbCrLf & "  " & LSet(Cnt_Print, 3) & LSet(Mid(ItemName, 1, PrinterItems - 43), PrinterItems - 43) & " " & _
+                                    LSet(HSNCode, 8) & RSet(Format(Vat_Per, "#0"), 3) & RSet(Str_Qty, 7) & " " & RSet(Format(Sell_Rate, Format_AmtWithPaise), 8) & RSet(Format(NetAmt - VatAmt, Format_AmtWithPaise), 10)
 
                             Bill_Sales = Bill_Sales + (MRP_Rate - Sell_Rate) * Qty
                         ElseIf FreeQty > 0 And Qty = 0 Then
                             Str_Qty = Format(FreeQty, IIf(ItemDecimal = 0, "#0", "#0." & New String("0", ItemDecimal)))
 
 
-                            Str_Page = Str_Page & vbCrLf & "  " & LSet(Cnt_Print, 3) & LSet("*FREE : " + Mid(ItemName, 1, PrinterItems - 39), PrinterItems - 39) & " " & _
-                            LSet(HSNCode, 8) & RSet(Format(Vat_Per, "#0"), 3) & RSet(Str_Qty, 3) & " " & RSet(Format(Sell_Rate, Format_AmtWithPaise), 8) & RSet(Format(NetAmt - VatAmt, Format_AmtWithPaise), 10)
+                            Str_Page = Str_Page & vbCrLf & "  " & LSet(Cnt_Print, 3) & LSet("*FREE : " + Mid(ItemName, 1, PrinterItems - 43), PrinterItems - 43) & " " & _
+                            LSet(HSNCode, 8) & RSet(Format(Vat_Per, "#0"), 3) & RSet(Str_Qty, 7) & " " & RSet(Format(Sell_Rate, Format_AmtWithPaise), 8) & RSet(Format(NetAmt - VatAmt, Format_AmtWithPaise), 10)
                         End If
 
 
@@ -375,8 +375,8 @@ Partial Public Class Cls_Print
                         If Free_Items <> String.Empty Then
                             Free_Items += vbCrLf
                         End If
-                        Free_Items = Free_Items & vbCrLf & "  " & LSet(Cnt_Print, 3) & LSet(Mid(ItemName, 1, PrinterItems - 39), PrinterItems - 39) & " " & _
-                                LSet(HSNCode, 8) & RSet(Format(Vat_Per, "#0"), 3) & RSet(Str_Qty, 3) & " " & RSet(Format(Sell_Rate, Format_AmtWithPaise), 8) & RSet(Format(NetAmt - VatAmt, Format_AmtWithPaise), 10)
+                        Free_Items = Free_Items & vbCrLf & "  " & LSet(Cnt_Print, 3) & LSet(Mid(ItemName, 1, PrinterItems - 43), PrinterItems - 43) & " " & _
+                                LSet(HSNCode, 8) & RSet(Format(Vat_Per, "#0"), 3) & RSet(Str_Qty, 7) & " " & RSet(Format(Sell_Rate, Format_AmtWithPaise), 8) & RSet(Format(NetAmt - VatAmt, Format_AmtWithPaise), 10)
 
                         Bill_ReturnAmt = Bill_ReturnAmt + NetAmt - VatAmt
                     End If
