@@ -14,6 +14,7 @@ Public Class Cls_WebService
 
     Public Sub Start_Notify(ByVal DataSource As String, ByVal DataBase As String, ByVal Password As String)
         Try
+            MyCon.Build_Connection_Server_DataSource(DataSource)
             MyCon.Build_Connection_String(DataSource, DataBase, Password, "")
             MyCon.Open()
 
