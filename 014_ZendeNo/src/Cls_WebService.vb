@@ -58,7 +58,8 @@ Public Class Cls_WebService
             ThreadTimer.Change(1000, Timeout.Infinite)
         Catch ex As Exception
             Processing = False
-            ThreadTimer.Change(0, Timeout.Infinite)
+            ' A failed poll waits the same second before the next one.
+            ThreadTimer.Change(1000, Timeout.Infinite)
             RaiseEvent ErrorMsg(ex.Message)
         Finally
             MyCon.Close()

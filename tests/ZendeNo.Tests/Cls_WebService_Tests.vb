@@ -28,4 +28,19 @@ Public Class Cls_WebService_Tests
             Run_Sql("Delete from WebService_Notify where Notify_No = @p0", No)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' A poll that fails (a database without WebService_Notify) waits the poll's second before the next one,
+    ''' as a poll that succeeds does: a few failures in three seconds, not a stream of them at the database.
+    ''' </summary>
+    <Fact>
+    Public Sub Failing_Poll_Waits_Its_Second_Before_The_Next()
+        Dim Failures As Integer = 0
+        Dim Service As New Cls_WebService
+        AddHandler Service.ErrorMsg, Sub(Msg) Threading.Interlocked.Increment(Failures)
+        Service.Start_Notify(Data_Source, "Bpartner_Audit", Sa_Password)
+        Threading.Thread.Sleep(3500)
+        Assert.InRange(Threading.Volatile.Read(Failures), 1, 5)
+        GC.KeepAlive(Service)
+    End Sub
 End Class
