@@ -19,9 +19,10 @@ Public Class Cls_WebService
             MyCon.Open()
 
             ThreadTimerRead = New TimerCallback(AddressOf Notify_WebService)
-            ' A period of 0 makes the timer fire once right away. Each run then reschedules
-            ' itself, so polls follow one another instead of repeating on a fixed interval.
-            ThreadTimer = New System.Threading.Timer(ThreadTimerRead, Nothing, 0, 0)
+            ' Created stopped and started only once the field holds it: each run reschedules itself
+            ' through ThreadTimer, so polls follow one another instead of repeating on a fixed interval.
+            ThreadTimer = New System.Threading.Timer(ThreadTimerRead, Nothing, Timeout.Infinite, Timeout.Infinite)
+            ThreadTimer.Change(0, Timeout.Infinite)
         Catch ex As Exception
             RaiseEvent ErrorMsg(ex.Message)
         End Try
