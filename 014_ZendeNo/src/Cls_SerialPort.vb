@@ -716,9 +716,10 @@ Public Class Cls_SerialPort
                 Pole_Scroll_Line_2 = If(Val(Dt_PolePort.Rows(0)("Scroll_Line_2").ToString) = 0, False, True)
                 Pole_Blink_Speed = Val(Dt_PolePort.Rows(0)("Blink").ToString)
             End If
-            ThreadTimer.Change(5, 0)
+            ' The timer is not re-armed here: MyPort_DataSent, which reads the lines here, re-arms it
+            ' once its writes to the display are done, so no second run overlaps them.
         Catch ex As Exception
-            ThreadTimer.Change(0, 0)
+            ' A file caught while it is written is read again on the display's next run.
         End Try
     End Sub
 
