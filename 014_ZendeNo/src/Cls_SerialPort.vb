@@ -386,7 +386,9 @@ Public Class Cls_SerialPort
         Try
             If Pole_Working = True Then Exit Sub
             ThreadTimerRead = New Threading.TimerCallback(AddressOf MyPort_DataSent)
-            ThreadTimer = New Threading.Timer(ThreadTimerRead, Nothing, 0, 0)
+            ' Started once the field holds it: MyPort_DataSent stops and re-arms it through ThreadTimer.
+            ThreadTimer = New Threading.Timer(ThreadTimerRead, Nothing, -1, 0)
+            ThreadTimer.Change(0, 0)
             Pole_Working = True
         Catch ex As Exception
             ShowErrorMsg("Port", "Read_Port", ex)
