@@ -16,11 +16,11 @@ Module Mod_Common
         ErrStatus.status_errmsg = Replace(ErrStatus.status_errmsg, RunTimeErrorMsg, "") & ""
         ErrStatus.status_result = Data
         Formjson = JsonConvert.SerializeObject(ErrStatus)
-        ' When Data starts with [{ or {, only the quotes around status_result are removed, so it is
-        ' emitted as nested JSON rather than a string; the callers' Regex.Unescape undoes its escapes.
+        ' When Data starts with [{ or {, the status_result string is replaced by Data itself, so it is
+        ' emitted as nested JSON rather than a string; every other text keeps its JSON escapes.
         If Data.StartsWith("[{") OrElse Data.StartsWith("{") Then
             Dim tmp_Result As String = JsonConvert.SerializeObject(Data)
-            Formjson = Replace(Formjson, """status_result"":" & tmp_Result, """status_result"":" & Mid(tmp_Result, 2, tmp_Result.Length - 2))
+            Formjson = Replace(Formjson, """status_result"":" & tmp_Result, """status_result"":" & Data)
         End If
 
     End Function

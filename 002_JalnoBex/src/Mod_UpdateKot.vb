@@ -102,14 +102,14 @@ Module Mod_UpdateKot
                 ' last transaction date.
                 Customer_Last_Tran_Date = CDate(Con.GetValue("Select Tran_Ref_Date from tran_ref_number where Tran_Ref_Id = " & Val(Prop_Voucher_Code)))
                 If Customer_Last_Tran_Date > DtpBillDt.Value Then
-                    Validate_Sales = "Please check your BILL Date\nYour last BILL date is " & Format(Customer_Last_Tran_Date, "dd/MM/yyyy") & ", BILL date cannot be less than last transaction date"
+                    Validate_Sales = "Please check your BILL Date" & vbLf & "Your last BILL date is " & Format(Customer_Last_Tran_Date, "dd/MM/yyyy") & ", BILL date cannot be less than last transaction date"
                     Exit Try
                 End If
             End If
             ' A ticket number with no head row left means the ticket was already settled into a
             ' bill.
             If Val(Top_lbl_OrdNo.Tag) <> 0 AndAlso Val(Con.GetValue("Select Count(*) from Tran_Ticket_Head where Bill_No = " & Val(Top_lbl_OrdNo.Tag)) & "") = 0 Then
-                Validate_Sales = "Bill settled for this ticket\nPlease click exit and continue ..."
+                Validate_Sales = "Bill settled for this ticket" & vbLf & "Please click exit and continue ..."
                 Exit Try
             End If
 

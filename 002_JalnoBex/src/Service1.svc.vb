@@ -25,7 +25,7 @@ Public Class Service1
     End Sub
 
     ''' <summary>
-    ''' For value 5 this returns "You entered: 5", with no envelope and no unescaping.
+    ''' For value 5 this returns "You entered: 5", with no envelope.
     ''' </summary>
     Public Function GetData(ByVal value As Integer) As String Implements IService1.GetData
 
@@ -56,14 +56,13 @@ Public Class Service1
         Dim r_PostResult As New Cls_JsonPostResult
 
         results = formJson(r_PostResult, "Status ok")
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
 
     ''' <summary>
     ''' Name "T1" with age 30 gives "Status ok - ", a line feed, then "Name : T1, Age :30". name is
-    ''' inserted as given, so any backslash in it is also subject to the Unescape below.
+    ''' inserted as given.
     ''' </summary>
     Public Function GetSample(ByVal name As String, ByVal age As Integer) As Stream Implements IService1.GetSample
 
@@ -71,7 +70,6 @@ Public Class Service1
         Dim r_PostResult As New Cls_JsonPostResult
 
         results = formJson(r_PostResult, "Status ok - " & vbLf & "Name : " & name & ", Age :" & age)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -99,7 +97,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
 
     End Function
@@ -139,10 +136,6 @@ Public Class Service1
         ' results still holds the helper output on both paths. After a rethrow it is the full
         ' error text. If reading the body failed before the helper ran, it is an empty string.
         results = formJson(r_PostResult, results)
-        ' Runs over the whole JSON text and turns escape sequences back into literal characters.
-        ' It is outside the Try, so an ArgumentException from an unrecognised escape leaves the
-        ' method instead of becoming an errno -1 response.
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
 
         ' The UTF-8 bytes carry no byte order mark. The new stream starts at position 0, so WCF
         ' sends the whole reply.
@@ -175,7 +168,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -202,7 +194,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -229,7 +220,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -256,7 +246,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -284,7 +273,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -312,7 +300,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -340,7 +327,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -367,7 +353,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -394,7 +379,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -424,7 +408,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -451,7 +434,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -476,7 +458,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -499,7 +480,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -522,7 +502,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -545,7 +524,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -568,7 +546,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -591,7 +568,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -614,7 +590,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -647,7 +622,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -676,7 +650,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -701,7 +674,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -730,7 +702,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -759,7 +730,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -795,7 +765,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -825,7 +794,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -854,13 +822,12 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
     ''' <summary>
-    ''' The body text goes to get_WebReportData unchanged. Report text is unescaped like every other
-    ''' reply before sending.
+    ''' The body text goes to get_WebReportData unchanged. Its reply uses the shared JSON envelope
+    ''' like every other reply.
     ''' </summary>
     Public Function WebRep_Report(rData As Stream) As Stream Implements IService1.WebRep_Report
         Dim results As String = ""
@@ -884,7 +851,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 
@@ -913,7 +879,6 @@ Public Class Service1
         End Try
 
         results = formJson(r_PostResult, results)
-        results = System.Text.RegularExpressions.Regex.Unescape(results)
         Return New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(results))
     End Function
 #End Region

@@ -118,6 +118,23 @@ Public Class Service_Tests
         Assert.Equal(9191, CInt(Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""T9191""}")))("status_result")(0)("item_code")))
     End Sub
 
+    ''' <summary>
+    ''' An item named 5" PIPE: the item list and the stock job scan's message (the item not active)
+    ''' come back as JSON that carries the name as it is.
+    ''' </summary>
+    <Fact>
+    Public Sub An_Item_Name_With_A_Double_Quote_Comes_Back_As_Json_Carrying_The_Name()
+        Run_Sql("Delete from Mast_Item where Item_Code = 9192")
+        Run_Sql("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Cat_Major, Item_Selling, Item_Mrp, Item_Status, Item_Serial_Type, Item_Type, Item_Tax_IE) values (9192, 'T9192', '5"" PIPE', 91, 40, 45, 1, 0, 1, 0)")
+        Try
+            Assert.Contains(Reply(Service.ItemList())("status_result"), Function(I) I("Item_Name").ToString = "5"" PIPE")
+            Run_Sql("Update Mast_Item set Item_Status = 0 where Item_Code = 9192")
+            Assert.Equal("Item (5"" PIPE) is not ACTIVE ...", Reply(Service.StkUpdtJobScanBarcode(Body("{""jobid"":0,""comp"":1,""barcode"":""9192""}")), -1)("status_errmsg").ToString)
+        Finally
+            Run_Sql("Delete from Mast_Item where Item_Code = 9192")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub KotUpdate_Writes_The_Ticket_Once_And_KotBillPrint_Locks_It()
         Dim Kot As String = "{""imei"":""T-IMEI-91"",""jobid"":""" & Guid.NewGuid.ToString & """,""billno"":0,""table"":91,""stewcode"":91,""tillname"":""Serve"",""billnote"":"""",""data"":""[{\""billsno\"":1,\""itemcode\"":9191,\""qty\"":2,\""retqty\"":0,\""retqtystatus\"":0,\""selling\"":12.5,\""ordertime\"":\""2026-01-01 10:00:00\"",\""isvoid\"":0,\""itemnote\"":\""hot\""}]""}"
