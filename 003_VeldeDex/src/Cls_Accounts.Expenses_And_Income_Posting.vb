@@ -160,7 +160,7 @@ Partial Public Class Cls_Accounts
                     ' name.
                     If Val(DV_Expense.Item(0).Item("Ledger_Igst_Amt")) > 0 Then
                         'Insert Igst Ledger Dr Voucher'
-                        Crt_Ledger_Code = Get_Ledger_Code("IGST - " & Ledger_Gst_PercCst, "-30") ' Group by Duties & Taxes'
+                        Crt_Ledger_Code = Get_Ledger_Code("IGST - " & Ledger_Gst_PercCst & "%", "-30") ' Group by Duties & Taxes'
 
                         Ledger_Code_list = Ledger_Code_list & "," & Crt_Ledger_Code
                         Amt_List = Amt_List & "," & Igst_Amt * -1

@@ -168,7 +168,7 @@ Partial Public Class Cls_Accounts
                     ' rate is halved across SGST and CGST, e.g. 18 becomes "SGST - 9%" and "CGST -
                     ' 9%". Ledger names are looked up exactly as built here.
                     If Val(MyAccvoucher(0)("Ledger_Igst_Amt")) > 0 Then
-                        Led_ID_Exp = Get_Ledger_Code("IGST - " & Gst_Perc, "-30")
+                        Led_ID_Exp = Get_Ledger_Code("IGST - " & Gst_Perc & "%", "-30")
                         led_Code = led_Code & "," & Led_ID_Exp
                         led_Amt = led_Amt & "," & (Igst_Amt * -1)
                     Else

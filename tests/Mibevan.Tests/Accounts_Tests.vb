@@ -272,6 +272,43 @@ Public Class Accounts_Tests
             Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1)", Expense_Ledger, Till_Ledger)
         End Try
     End Sub
+    ''' <summary>
+    ''' An expense of 1000 + 18% IGST (180) typed with Claim GST: its tax voucher takes the IGST to
+    ''' the ledger named as the other tax ledgers are, "IGST - 18%".
+    ''' </summary>
+    <Fact>
+    Public Sub Expense_Entry_Claiming_Igst_Posts_The_Tax_To_The_Igst_Ledger()
+        Const Expense_Ledger As Long = 987607, Till_Ledger As Long = 987608, Gst_Expense_Ledger As Long = 987609, Igst_Ledger As Long = 987610
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent, ledger_parent_code) values (@P0, 'Test power 987607', 1, 1, '.-5.', -5), (@P1, 'Test till 987608', 1, 1, '.-15.', -15), " &
+                           "(@P2, 'Expenses - 18%', 1, 1, '.-5.', -5), (@P3, 'IGST - 18%', 1, 1, '.-2.-30.', -30)", Expense_Ledger, Till_Ledger, Gst_Expense_Ledger, Igst_Ledger)
+        Dim Frm As FrmOutAdjust = Nothing
+        Dim Closer As New Modal_Closer
+        Try
+            Frm = CType(Back_Office.Open_Menu(11003), FrmOutAdjust)
+            Back_Office.Type_Key(Frm.TxtCustName, "Test power 987607")
+            Back_Office.Type_Key(Frm.TxtAmtRecd, "1180")
+            Frm.CmbBookEntry.SelectedIndex = Frm.CmbBookEntry.Items.Cast(Of Object).ToList.FindIndex(Function(I) Val(I.itemdata_id) = Till_Ledger)
+            Dim Top As Control = Frm.TxtAmtRecd.Parent
+            Top.Controls.OfType(Of CheckBox).Single.Checked = True
+            Dim Box = Function(Caption As String) Top.Controls.OfType(Of TextBox).Single(Function(T) T.Visible And T.Left = Top.Controls.OfType(Of Label).Single(Function(L) L.Text = Caption).Left)
+            Box("Gst % ").Text = "18"
+            Box("IGST Amt").Text = "180"
+            Back_Office.Type_Key(Frm, Nothing, Keys.F2)
+            ' Saved, the screen starts a new entry.
+            Assert.Equal("", Frm.TxtCustName.Text & Frm.TxtAmtRecd.Text)
+            Dim Vouch_No As Long = CLng(Con.GetValue_Params("Select max(Vouch_No) from Tran_Voucher where Vouch_Ledger_Code = @P0", Expense_Ledger))
+            Assert.Equal(-180D, CDec(Con.GetValue_Params("Select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @P0 and Vouch_Ledger_Code = @P1", Vouch_No, Igst_Ledger)))
+        Finally
+            Closer.Dispose()
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_Tran_No in (Select Vouch_No from Tran_Voucher where Vouch_Ledger_Code = @P0)", Expense_Ledger)
+            Con.Execute_Params("Delete from Tran_Voucher_Gst_Dtl where Ledger_Code = @P0", Expense_Ledger)
+            Con.Execute_Params("Delete from Tran_Paym_Dtl where Bill_Paym_No in (Select Vouch_Paym_Ref_No from Tran_Voucher where Vouch_Ledger_Code = @P0)", Expense_Ledger)
+            Con.Execute_Params("Delete from Tran_Voucher where Vouch_Ledger_Code = @P0", Expense_Ledger)
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code between @P0 and @P1", Expense_Ledger, Igst_Ledger)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Distributor_Payment_In_Cash_Settles_Part_Of_A_Purchase_Bill_And_Is_Posted()
         Const Dist As Long = 987661

@@ -230,6 +230,27 @@ Public Class RelaxTools_Tests
     End Sub
 
     <Fact>
+    Public Sub Posts_An_Expense_With_Igst_To_Its_Igst_Ledger()
+        ' An expense of 1000 + 18% IGST (180) paid in cash from ledger 2001: its tax voucher takes
+        ' the IGST to the ledger named as the other tax ledgers are, "IGST - 18%".
+        Dim Vouch As Long = 900000000 + Date.Now.Ticks Mod 100000000
+        Run_Sql("insert into Tran_Voucher (Vouch_No, Vouch_Ledger_Code, Vouch_Tran_Type, Vouch_Date, Vouch_Ref_No, Vouch_Amt, Vouch_Remarks, Vouch_Paym_Ref_No, Vouch_Book_Type, Vouch_Comp, Vouch_Loca, Vouch_AccVouc_No, User_Id, Ctr_Code) values (@p0, @p0, 18, @p1, '1', 1180, 'Test expense', @p0, 1, '1', '1', 0, 'admin', '1')", Vouch, Date.Today)
+        Run_Sql("insert into Tran_Paym_Dtl (Bill_Paym_No, Bill_Paym_Tran_No, Bill_Paym_Tran_Type, Bill_Paym_Ledger, Bill_Paym_TenderType, Bill_Paym_Amount, Bill_Paym_Ref_Number) values (@p0, @p0, 18, 2001, 1, 1180, '')", Vouch)
+        Run_Sql("insert into Tran_Voucher_Gst_Dtl (Ledger_Code, Voucher_No, Voucher_Date, Voucher_Amt, Ledger_Gst_Perc, Ledger_Sgst_Amt, Ledger_Cgst_Amt, Ledger_Igst_Amt) values (@p0, @p0, @p1, 1180, 18, 0, 0, 180)", Vouch, Date.Today)
+        Run_Sql("insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Parent_Code, Ledger_Status) values (@p0, 'Test expense', -5, 1), (@p1, 'Expenses - 18%', -5, 1), (@p2, 'IGST - 18%', -30, 1)", Vouch, Vouch + 1, Vouch + 2)
+        Try
+            Assert.Equal("", Post(Vouch, ClsTransaction.Transaction.Nt_Expenses))
+            Assert.Equal(-180D, CDec(Run_Sql("select sum(Vouch_Amt) from Acc_Voucher where Vouch_Tran_No = @p0 and Vouch_Ledger_Code = @p1", Vouch, Vouch + 2)))
+        Finally
+            Run_Sql("delete from Acc_Voucher where Vouch_Tran_No = @p0", Vouch)
+            Run_Sql("delete from Mast_Acc_Ledger where Ledger_Code between @p0 and @p1", Vouch, Vouch + 2)
+            Run_Sql("delete from Tran_Voucher_Gst_Dtl where Voucher_No = @p0", Vouch)
+            Run_Sql("delete from Tran_Paym_Dtl where Bill_Paym_No = @p0", Vouch)
+            Run_Sql("delete from Tran_Voucher where Vouch_No = @p0", Vouch)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Posts_A_Sales_Order_Advance_Paid_In_Cash()
         ' A sales order's 500 advance paid in cash, whose tender has no reference date: the customer's
         ' voucher and the move of the advance to the "Advance from Customers" ledger are posted.
