@@ -5,6 +5,7 @@ Partial Public Class FrmServicePack
     Inherits System.Windows.Forms.Form
 
     Private Sub Apply_Patch()
+        Dim Backup_Taken As Boolean = False
         Try
             WriteToLog("Checking Running Application", "", True)
             ' The grid doubles as the result of each check: a row count above zero means something
@@ -77,7 +78,7 @@ Partial Public Class FrmServicePack
                 Dgv.ClearSelection() : Exit Sub
             End If
             ' Both buttons are disabled before the backup so the update cannot be started twice or
-            ' cancelled part way. Nothing below re-enables them.
+            ' cancelled part way. Only a failure (the Catch block) enables them again.
             OK.Enabled = False : Cancel.Enabled = False
             ' The backup comes before any script or file replacement. If it fails, the log is
             ' written out here because End follows and skips the writeToLogFile call near the end.
@@ -86,6 +87,7 @@ Partial Public Class FrmServicePack
                 Version_History_Update("Relax Updates failed - unable to take backup for revert process")
                 Me.Dispose() : End
             End If
+            Backup_Taken = True
             ' Exactly one of the next two lines runs: executable-only runs replace program files,
             ' and data updates run the update scripts.
             If Not Relax_Data_Updates Then Replace_Executables(0)
@@ -825,13 +827,16 @@ Partial Public Class FrmServicePack
             ' the form.
             Me.Dispose() : End
         Catch ex As Exception
-            ' The exception only produces a message box, and the form stays open. If the failure
-            ' came after the buttons were disabled, OK and Cancel remain disabled.
-            ' Remove_Revertpatch_Folder is not called, so the revert folder is left. Neither
-            ' writeToLogFile nor Version_History_Update records the failure. Steps that finished
-            ' before the exception are not undone here, including Version_Update when the failure
-            ' is in the ini section.
+            ' A failure after the backup puts back what the backup kept, then the failure is
+            ' logged and recorded as a failed backup is, and the form stays open with the buttons
+            ' enabled again. OK stays disabled when the revert failed, so that a retry's backup
+            ' cannot overwrite the one kept in the revert folder, which is left in place.
+            WriteToLog("Relax Updates failed : " & ex.Message, "", True)
+            Dim Reverted As Boolean = Not Backup_Taken OrElse Revert_From_Backup()
+            writeToLogFile()
+            Version_History_Update("Relax Updates failed - " & ex.Message)
             ShowMsg(Text, "", ex.Message, vbCritical)
+            OK.Enabled = Reverted : Cancel.Enabled = True
         End Try
     End Sub
 

@@ -232,6 +232,28 @@ Partial Public Class FrmServicePack
     End Function
 
     ''' <summary>
+    ''' Puts back what Take_Backup_2_Revert kept in Revert_Patch after a failed update: the database
+    ''' from its backup (data updates), the program files it copied (program updates); False when
+    ''' that fails.
+    ''' </summary>
+    Private Function Revert_From_Backup() As Boolean
+        Try
+            WriteToLog("Reverting from backup", "", True)
+            If Relax_Data_Updates Then
+                Execute_Param("Use master; Restore Database BPartner from disk = @Bak_File with replace", "@Bak_File", Revert_Folder() & "\BPartner_" & Db_Version & ".bak")
+            Else
+                For Each Old_File As String In Directory.GetFiles(Revert_Folder, "*", SearchOption.AllDirectories)
+                    File.Copy(Old_File, MyAppPath & "\" & Old_File.Substring(Len(Revert_Folder() & "\")), True)
+                Next
+            End If
+            Return True
+        Catch ex As Exception
+            WriteToLog("Revert failed : " & ex.Message, "", True)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Copies Executables\ of the package over the installed folder. A file still in use is tried
     ''' again after two seconds, three times at most.
     ''' </summary>

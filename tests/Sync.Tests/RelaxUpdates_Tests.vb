@@ -19,6 +19,7 @@ Public Class RelaxUpdates_Tests
         Dim Frm As New FrmServicePack
         Frm.Dgv_Log.ColumnCount = 1
         Frm.Dgv.ColumnCount = 1
+        Frm.Dgv.AllowUserToAddRows = False
         Return Frm
     End Function
 
@@ -88,6 +89,36 @@ Public Class RelaxUpdates_Tests
                 Run(Frm, "Remove_Revertpatch_Folder")
                 Assert.False(Directory.Exists(App & "/Revert_Patch"))
             End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A program update whose second file cannot be written (a file stands where its folder goes):
+    ''' the file already replaced is put back from the revert copy, the failure is logged and
+    ''' recorded, and both buttons are enabled again for a retry.
+    ''' </summary>
+    <Fact>
+    Public Sub Program_Update_That_Fails_After_The_Backup_Is_Reverted_Logged_And_Can_Be_Retried()
+        Dim Pkg As String = New_Folder(), App As String = New_Folder()
+        Directory.CreateDirectory(Pkg & "/Executables/Reports")
+        File.WriteAllText(Pkg & "/Executables/Mibevan.exe.config", "new")
+        File.WriteAllText(Pkg & "/Executables/Reports/Sales.rpt", "new")
+        File.WriteAllText(Pkg & "/Relax_Updates.ini", "[Version]" & vbLf & "Number=9.9.9.9" & vbLf & "Relax_Base_Version=9.0.0.0" & vbLf)
+        File.WriteAllText(App & "/Mibevan.exe.config", "old")
+        File.WriteAllText(App & "/Reports", "a file, not the folder")
+        Using Closer As New Modal_Closer, Frm As FrmServicePack = New_Form()
+            GetType(FrmServicePack).GetField("App_Path", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, Pkg)
+            GetType(FrmServicePack).GetField("Relax_Data_Updates", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Frm, False)
+            ModConnect.MyAppPath = App
+            Dim Con = Member(Frm, "Con_Patch")
+            Con.ServerConnection = "Data Source=" & Data_Source & ";Initial Catalog=BPartner;User ID=sa;Password=" & Sa_Password
+            Con.Open()
+            Run(Frm, "Display_Status")
+            Run(Frm, "Apply_Patch")
+            Assert.Equal("old", File.ReadAllText(App & "/Mibevan.exe.config"))
+            Assert.True(Frm.OK.Enabled And Frm.Cancel.Enabled)
+            Assert.Contains("Relax Updates failed", File.ReadAllText(App & "/Patch_Log/Relax_Updates.log"))
+            Assert.StartsWith("Relax Updates failed", CStr(Con.GetValue("Select top 1 His_Remarks from Info_Version_History order by His_Id desc")))
         End Using
     End Sub
 
