@@ -373,8 +373,8 @@ Module Mod_Service
             Dv.RowFilter = "imeino = '" & Replace(ImeiNo, "'", "''") & "'"
 
             If Dv.Count > 0 Then
-                MachineNo = """deviceno"":""" & Dv(0)("refno") & """"
-                MachineNo = MachineNo & "," & """devicename"":""" & Dv(0)("mobilename") & """"
+                MachineNo = """deviceno"":" & JsonConvert.SerializeObject(Dv(0)("refno") & "")
+                MachineNo = MachineNo & "," & """devicename"":" & JsonConvert.SerializeObject(Dv(0)("mobilename") & "")
             Else
                 'GET NEW CLIENT MACHINE NAME [MACHINE + RUNNING NO.]
                 Dim K As Integer = 1
@@ -389,8 +389,8 @@ Module Mod_Service
                         Dv = New DataView(Con.Con_DataSet.Tables("Register_Ctr"), "", "", DataViewRowState.CurrentRows)
                         If Dv.Count > 0 Then
                             If Val("" & Dv(0)("status") & "") = 1 Then
-                                MachineNo = """deviceno"":""" & Dv(0)("refno") & """"
-                                MachineNo = MachineNo & "," & """devicename"":""" & Dv(0)("mobilename") & """"
+                                MachineNo = """deviceno"":" & JsonConvert.SerializeObject(Dv(0)("refno") & "")
+                                MachineNo = MachineNo & "," & """devicename"":" & JsonConvert.SerializeObject(Dv(0)("mobilename") & "")
                                 Exit For
                             End If
                         End If

@@ -83,6 +83,19 @@ Public Class Service_Tests
         Assert.NotEmpty(Reply(Service.MenuList(0))("status_result"))
     End Sub
 
+    ''' <summary>A device registered under a name with a double quote logs in, its reply JSON carrying the name.</summary>
+    <Fact>
+    Public Sub UserLogin_Of_A_Device_Named_With_A_Double_Quote_Gives_Its_Name()
+        Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-94'")
+        Try
+            Reply(Service.Mobile_Register(Body("{""machine"":""Tab \""94\"""",""imeino"":""T-IMEI-94""}")))
+            Dim Login As JObject = Reply(Service.UserLogin(Body("{""userid"":""admin"",""password"":""admin"",""imeino"":""T-IMEI-94""}")))
+            Assert.Equal("Tab ""94""", Login("status_result")(0)("devicename").ToString)
+        Finally
+            Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-94'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Host_Hands_A_Typed_Body_And_A_Raw_Body_To_Their_Operations()
         Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
