@@ -231,11 +231,13 @@ Public Class FrmSettlement
 
             Sql = "Update Tran_Session_Head set Sess_Status = 2"
             Sql = Sql & " where Sess_Status < 2"
-            ' Sessions not yet settled (status below 2) whose date is on or before the viewed date
-            ' minus Cfg_AutoClose_Session_Days are marked settled before the list is read. With 3
-            ' days and a viewed date of 10/05, the cutoff is 07/05. With 0 days, every unsettled
-            ' session dated up to the viewed date itself is settled.
+            ' Sessions ended but not yet settled (status below 2) whose date is on or before the
+            ' viewed date minus Cfg_AutoClose_Session_Days are marked settled before the list is read.
+            ' With 3 days and a viewed date of 10/05, the cutoff is 07/05; with 0 days (the setting
+            ' empty, its default) it is the viewed date itself. A session still open (its closing time
+            ' in 1900, as Check_Session_Exist has it) stays open, so the block on settling it holds.
             Sql = Sql & " and Sess_date <= '" & Sess_Date.AddDays(Cfg_AutoClose_Session_Days * -1) & "'"
+            Sql = Sql & " and year(Sess_Closing_Time) <> 1900"
             Con.Execute(Sql)
 
             Sql = "Select * from Tran_Session_Head"

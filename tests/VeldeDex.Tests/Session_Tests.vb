@@ -85,6 +85,27 @@ Public Class Session_Tests
         Free_Table(4)
     End Sub
 
+    ''' <summary>
+    ''' A session started and not ended, then the settlement screen opened with the auto-close days (0/71) at
+    ''' their default (unset): the session stays open, not settled, and Enter on it keeps its Settlement off.
+    ''' </summary>
+    <Fact>
+    Public Sub Settlement_Screen_Leaves_An_Open_Session_Open()
+        Messages.Clear()
+        Using Host As FrmTouch_Host = Login()
+            Start_Session()
+            Dim Code As Long = Val(Value("Select Sess_Code from Tran_Session_Head where Sess_Ctr_Code = 'Till1' and year(Sess_Closing_Time) = 1900") & "")
+            Assert.NotEqual(0L, Code)
+            Assert.Equal(0, Val(Get_Config_Value(0, 71)))
+            Dim Settle As FrmSettlement = Menu(Host, "Btn_Settlement")
+            Assert.Equal(0, CInt(Value("Select Sess_Status from Tran_Session_Head where Sess_Code = @P0", Code)))
+            Run(Settle.DgvNavigator, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+            Assert.True(Settle.PanDtl.Visible, "No session shown; dialogs: " & String.Join(" | ", Messages))
+            Assert.Equal("Open", Settle.LblStatus.Text)
+            Assert.False(Settle.BtnSettlement.Enabled)
+        End Using
+    End Sub
+
     ''' <summary>A company address line wider than the slip's 40 columns: the settlement's slip still shows, the address on it.</summary>
     <Fact>
     Public Sub Settlement_Slip_Shows_A_Company_Address_Wider_Than_The_Slip()
