@@ -980,10 +980,8 @@ Public Class Cls_ColorTheme
             Prop_UserColourGridAlternateRow2Color = Color.FromArgb(251, 220, 200)
         ElseIf Prop_UserColourTheme = Color_Theme.pink Then
 
-            ' The pink branch assigns only the category, button, function, page and ticket
-            ' groups. Form, command, text, label, list and grid colours stay as the previous
-            ' theme left them, or as Color.Empty on a fresh instance. In that empty case
-            ' SetThemes throws at BackgroundColor when it reaches a grid.
+            ' Pink's back, command, text and grid groups take its own category pinks: the light
+            ' one for labels, lists and grid back, the deep one for commands and bold labels.
             Prop_UserColourCategoryBackColor1 = Color.FromArgb(254, 121, 122)
             Prop_UserColourCategoryBackColor2 = Color.FromArgb(254, 167, 175)
             Prop_UserColourCategoryForeColor = Color.Black
@@ -1003,6 +1001,38 @@ Public Class Cls_ColorTheme
             Prop_UserColourTicketTopBackColor1 = Color.FromArgb(24, 173, 36)
             Prop_UserColourTicketTopBackColor2 = Color.FromArgb(31, 223, 48)
             Prop_UserColourTicketTopForeColor = Color.White
+
+            Prop_UserColourBackColor = Color.FromArgb(255, 221, 225)
+            UserColourCommandBackColor = Color.FromArgb(254, 121, 122)
+
+            Prop_UserColourTextBackColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourTextForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourTextFocusBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourTextFocusForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourCheckBoxBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourCheckBoxForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourOptionButtonBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourOptionButtonForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourListViewBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourListViewForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourLabelBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourLabelForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourBoldBackColor = Color.FromArgb(254, 121, 122)
+            Prop_UserColourBoldForeColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourListBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourListForeColor = Color.FromArgb(0, 0, 0)
+
+            Prop_UserColourGridBackColor = Color.FromArgb(254, 167, 175)
+            Prop_UserColourGridBackGroundColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridBackFixedColor = Color.FromArgb(214, 61, 92)
+            Prop_UserColourGridBackSelectColor = Color.FromArgb(178, 31, 66)
+            Prop_UserColourGridForeColor = Color.FromArgb(0, 0, 0)
+            Prop_UserColourGridForeFixedColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridForeSelectColor = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridLineColor = Color.FromArgb(255, 221, 225)
+            Prop_UserColourGridLineFixedColor = Color.FromArgb(255, 221, 225)
+            Prop_UserColourGridAlternateRow1Color = Color.FromArgb(255, 255, 255)
+            Prop_UserColourGridAlternateRow2Color = Color.FromArgb(255, 221, 225)
         ElseIf Prop_UserColourTheme = Color_Theme.Dove_Grey Then
             ' Dove_Grey, Baggy_Green and Misc assign only the back, command, text, label, list
             ' and grid groups, using COLORREF integers. Category, button, page and ticket
@@ -2128,7 +2158,7 @@ Public Class Cls_ColorTheme
                     ' by throwing ArgumentException. Colour fields without an initializer
                     ' start as Color.Empty, and SetColor fills UserColourGridBackGroundColor
                     ' only in the Normal, Indian_Blue, Green, Yellow, Orange, Red, Purple, the
-                    ' two-colour themes, Dove_Grey, Baggy_Green, Misc and Black_N_White
+                    ' two-colour themes, pink, Dove_Grey, Baggy_Green, Misc and Black_N_White
                     ' branches. So before this method reaches a form that holds a
                     ' DataGridView, UserColourTheme must have been set at least once to a
                     ' theme that fills the grid group. All FromArgb(r, g, b) and FromWin32
@@ -2136,8 +2166,7 @@ Public Class Cls_ColorTheme
                     .BackgroundColor = Me.UserColourGridBackGroundColor
 
                     ' GridColor also throws on Color.Empty, so the same rule applies to
-                    ' UserColourGridLineColor. A fresh instance whose only theme so far has
-                    ' been pink leaves this value empty.
+                    ' UserColourGridLineColor.
                     .GridColor = Me.UserColourGridLineColor
                 End With
 
