@@ -14,13 +14,15 @@ Public Class Cls_WebService
 
     Public Sub Start_Notify(ByVal DataSource As String, ByVal DataBase As String, ByVal Password As String)
         Try
+            MyCon.Build_Connection_Server_DataSource(DataSource)
             MyCon.Build_Connection_String(DataSource, DataBase, Password, "")
             MyCon.Open()
 
             ThreadTimerRead = New TimerCallback(AddressOf Notify_WebService)
-            ' A period of 0 makes the timer fire once right away. Each run then reschedules
-            ' itself, so polls follow one another instead of repeating on a fixed interval.
-            ThreadTimer = New System.Threading.Timer(ThreadTimerRead, Nothing, 0, 0)
+            ' Created stopped and started only once the field holds it: each run reschedules itself
+            ' through ThreadTimer, so polls follow one another instead of repeating on a fixed interval.
+            ThreadTimer = New System.Threading.Timer(ThreadTimerRead, Nothing, Timeout.Infinite, Timeout.Infinite)
+            ThreadTimer.Change(0, Timeout.Infinite)
         Catch ex As Exception
             RaiseEvent ErrorMsg(ex.Message)
         End Try
@@ -57,7 +59,8 @@ Public Class Cls_WebService
             ThreadTimer.Change(1000, Timeout.Infinite)
         Catch ex As Exception
             Processing = False
-            ThreadTimer.Change(0, Timeout.Infinite)
+            ' A failed poll waits the same second before the next one.
+            ThreadTimer.Change(1000, Timeout.Infinite)
             RaiseEvent ErrorMsg(ex.Message)
         Finally
             MyCon.Close()

@@ -83,6 +83,19 @@ Public Class Service_Tests
         Assert.NotEmpty(Reply(Service.MenuList(0))("status_result"))
     End Sub
 
+    ''' <summary>A device registered under a name with a double quote logs in, its reply JSON carrying the name.</summary>
+    <Fact>
+    Public Sub UserLogin_Of_A_Device_Named_With_A_Double_Quote_Gives_Its_Name()
+        Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-94'")
+        Try
+            Reply(Service.Mobile_Register(Body("{""machine"":""Tab \""94\"""",""imeino"":""T-IMEI-94""}")))
+            Dim Login As JObject = Reply(Service.UserLogin(Body("{""userid"":""admin"",""password"":""admin"",""imeino"":""T-IMEI-94""}")))
+            Assert.Equal("Tab ""94""", Login("status_result")(0)("devicename").ToString)
+        Finally
+            Run_Sql("Delete from Mast_Mobile where Mobile_Imei = 'T-IMEI-94'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Host_Hands_A_Typed_Body_And_A_Raw_Body_To_Their_Operations()
         Dim Free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -116,6 +129,23 @@ Public Class Service_Tests
         Dim Scan As JObject = Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""8901234567891""}")))
         Assert.Equal(12.5, CDbl(Scan("status_result")(0)("selling")))
         Assert.Equal(9191, CInt(Reply(Service.SydaRel_ScanBarcode(Body("{""barcode"":""T9191""}")))("status_result")(0)("item_code")))
+    End Sub
+
+    ''' <summary>
+    ''' An item named 5" PIPE: the item list and the stock job scan's message (the item not active)
+    ''' come back as JSON that carries the name as it is.
+    ''' </summary>
+    <Fact>
+    Public Sub An_Item_Name_With_A_Double_Quote_Comes_Back_As_Json_Carrying_The_Name()
+        Run_Sql("Delete from Mast_Item where Item_Code = 9192")
+        Run_Sql("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Cat_Major, Item_Selling, Item_Mrp, Item_Status, Item_Serial_Type, Item_Type, Item_Tax_IE) values (9192, 'T9192', '5"" PIPE', 91, 40, 45, 1, 0, 1, 0)")
+        Try
+            Assert.Contains(Reply(Service.ItemList())("status_result"), Function(I) I("Item_Name").ToString = "5"" PIPE")
+            Run_Sql("Update Mast_Item set Item_Status = 0 where Item_Code = 9192")
+            Assert.Equal("Item (5"" PIPE) is not ACTIVE ...", Reply(Service.StkUpdtJobScanBarcode(Body("{""jobid"":0,""comp"":1,""barcode"":""9192""}")), -1)("status_errmsg").ToString)
+        Finally
+            Run_Sql("Delete from Mast_Item where Item_Code = 9192")
+        End Try
     End Sub
 
     <Fact>
@@ -279,6 +309,14 @@ Public Class Service_Tests
             Run_Sql("Delete from Tran_Lr_Dtl where Lr_Seq_No = 9191") : Run_Sql("Delete from Tran_Lr_Head where Lr_Seq_No = 9191")
             Run_Sql("Delete from Mast_Distributor where Dist_Code = 9191")
         End Try
+    End Sub
+
+    ''' <summary>The scrap-return daily summary heads its rows by their day (as the other daily summaries), not by a month.</summary>
+    <Fact>
+    Public Sub WebRep_Scrap_Return_Daily_Summary_Heads_Its_Rows_By_Day()
+        Dim Report As JObject = Reply(Service.WebRep_Report(Body("{""method"":""report"",""data"":{""menuid"":3025,""menuname"":""ScrapretDailySum"",""fromdate"":""2001-02-01"",""todate"":""2001-02-28"",""repname"":""TmpRep_Service_Tests"",""repstatus"":""refresh""}}")))
+        Dim Day_Column As JToken = Report("status_result")("header").Single(Function(H) H("name").ToString = "ScrRet_Date")
+        Assert.Equal({"Date", "dd/MM/yyyy"}, {Day_Column("caption").ToString, Day_Column("displayformat").ToString})
     End Sub
 
     ''' <summary>
