@@ -856,7 +856,9 @@ Public Class Cls_ColorTheme
     ''' <summary>
     ''' Copies the colour set of the current theme into the fields. Nothing is reset first, so
     ''' every colour a branch does not assign keeps its earlier value: the previous theme's, one
-    ''' set through a property, or the field initializer's.
+    ''' set through a property, or the field initializer's. Choosing Purple after Normal gives
+    ''' Purple tiles over Normal's form, text and grid colours. Choosing Purple on a new
+    ''' instance leaves those form, text and grid colours at Color.Empty.
     ''' </summary>
     Private Sub SetColor()
 
@@ -979,7 +981,9 @@ Public Class Cls_ColorTheme
             UserColourGridAlternateRow2Color = Color.FromArgb(223, 240, 255)
 
         ElseIf Prop_UserColourTheme = Color_Theme.Purple Then
-            ' The form, text and grid colours are ZendeNo's Purple.
+            ' This branch sets only the category, button, function, page and ticket colours.
+            ' The form, text, check box, list and grid colours stay as the previous theme left
+            ' them.
             Prop_UserColourCategoryBackColor1 = Color.FromArgb(219, 119, 191)
             Prop_UserColourCategoryBackColor2 = Color.FromArgb(255, 140, 220)
             Prop_UserColourCategoryForeColor = Color.Black
@@ -996,39 +1000,10 @@ Public Class Cls_ColorTheme
             Prop_UserColourTicketTopBackColor1 = Color.FromArgb(24, 173, 36)
             Prop_UserColourTicketTopBackColor2 = Color.FromArgb(31, 223, 48)
             Prop_UserColourTicketTopForeColor = Color.White
-            Prop_UserColourBackColor = Color.FromArgb(183, 173, 213)
-            UserColourCommandBackColor = Color.FromArgb(89, 47, 147)
-            Prop_UserColourTextBackColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourTextForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourTextFocusBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourTextFocusForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourCheckBoxBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourCheckBoxForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourOptionButtonBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourOptionButtonForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourListViewBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourListViewForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourLabelBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourLabelForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourBoldBackColor = Color.FromArgb(89, 47, 147)
-            Prop_UserColourBoldForeColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourListBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourListForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourGridBackColor = Color.FromArgb(126, 106, 176)
-            Prop_UserColourGridBackGroundColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridBackFixedColor = Color.FromArgb(100, 0, 100)
-            Prop_UserColourGridBackSelectColor = Color.FromArgb(128, 100, 128)
-            Prop_UserColourGridForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourGridForeFixedColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridForeSelectColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridLineColor = Color.FromArgb(183, 173, 213)
-            Prop_UserColourGridLineFixedColor = Color.FromArgb(183, 173, 213)
-            Prop_UserColourGridAlternateRow1Color = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridAlternateRow2Color = Color.FromArgb(183, 173, 213)
 
         ElseIf Prop_UserColourTheme = Color_Theme.pink Then
-            ' The form, text and grid colours are ZendeNo's pink: its light category pink for
-            ' labels, lists and grid back, the deep one for commands and bold labels.
+            ' Covers the same colours as Purple, so the form, text and grid colours here also
+            ' carry over from the previous theme.
             Prop_UserColourCategoryBackColor1 = Color.FromArgb(254, 121, 122)
             Prop_UserColourCategoryBackColor2 = Color.FromArgb(254, 167, 175)
             Prop_UserColourCategoryForeColor = Color.Black
@@ -1045,35 +1020,6 @@ Public Class Cls_ColorTheme
             Prop_UserColourTicketTopBackColor1 = Color.FromArgb(24, 173, 36)
             Prop_UserColourTicketTopBackColor2 = Color.FromArgb(31, 223, 48)
             Prop_UserColourTicketTopForeColor = Color.White
-            Prop_UserColourBackColor = Color.FromArgb(255, 221, 225)
-            UserColourCommandBackColor = Color.FromArgb(254, 121, 122)
-            Prop_UserColourTextBackColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourTextForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourTextFocusBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourTextFocusForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourCheckBoxBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourCheckBoxForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourOptionButtonBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourOptionButtonForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourListViewBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourListViewForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourLabelBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourLabelForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourBoldBackColor = Color.FromArgb(254, 121, 122)
-            Prop_UserColourBoldForeColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourListBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourListForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourGridBackColor = Color.FromArgb(254, 167, 175)
-            Prop_UserColourGridBackGroundColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridBackFixedColor = Color.FromArgb(214, 61, 92)
-            Prop_UserColourGridBackSelectColor = Color.FromArgb(178, 31, 66)
-            Prop_UserColourGridForeColor = Color.FromArgb(0, 0, 0)
-            Prop_UserColourGridForeFixedColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridForeSelectColor = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridLineColor = Color.FromArgb(255, 221, 225)
-            Prop_UserColourGridLineFixedColor = Color.FromArgb(255, 221, 225)
-            Prop_UserColourGridAlternateRow1Color = Color.FromArgb(255, 255, 255)
-            Prop_UserColourGridAlternateRow2Color = Color.FromArgb(255, 221, 225)
         ElseIf UserColourTheme = Color_Theme.Indian_Blue Then
             ' The form, text and grid colours repeat the Normal branch, including the second
             ' round of grid assignments. The Denom, Tender, KeyNum, Stew, Menu, SubMenu, Table

@@ -272,6 +272,7 @@ Public Class Accounts_Tests
             Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (@P0, @P1)", Expense_Ledger, Till_Ledger)
         End Try
     End Sub
+
     ''' <summary>
     ''' An expense of 1000 + 18% IGST (180) typed with Claim GST: its tax voucher takes the IGST to
     ''' the ledger named as the other tax ledgers are, "IGST - 18%".
