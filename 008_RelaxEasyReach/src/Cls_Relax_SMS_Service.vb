@@ -682,9 +682,8 @@ Public Class Cls_Relax_SMS_Service
 
             Dim Result As String = ""
 
-            ' Over 10 characters means at least two numbers joined by a comma (10 + 1 + 10 = 21);
-            ' a batch holding a single number is closed as invalid.
-            If MobileList.Length > 10 Then
+            ' The caller lists only 10-digit mobiles, so 10 characters or more is at least one number.
+            If MobileList.Length >= 10 Then
                 Result = SendSms(Url, MobileList, Message, Date.Now)
             Else
                 Result = "Invalid Mobile Number"

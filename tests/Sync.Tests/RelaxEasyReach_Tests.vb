@@ -108,6 +108,15 @@ Public Class RelaxEasyReach_Tests
     End Sub
 
     <Fact>
+    Public Sub Sends_A_Promotional_Sms_Queued_To_One_Customer()
+        Run_Sql("Delete from Sms_Mast_Template where Temp_Code = 999999; Insert into Sms_Mast_Template (Temp_Code, Temp_Message) values (999999, 'Sale for one'); Delete from Sms_Tran_Notify where Tran_Temp_Code = 999999")
+        Customer(9023, "Indu", "9876500023")
+        Dim Response As String = Notify(999999, 9023, "")
+        Dim Sent = Kept("sms")
+        Assert.Equal("Sent to 919876500023, message id " & (Sent.FindLastIndex(Function(M) CStr(M("message")) = "Sale for one") + 1), Response)
+    End Sub
+
+    <Fact>
     Public Sub Sends_A_WhatsApp_Batch_And_Records_Each_Messages_Result_A_Bad_Mobile_Is_Closed_Unsent()
         Api(4002, "http://127.0.0.1:18081/whatsapp", "application/json", "={""refno"":""<<refno>>"",""mobile"":""<<custmobile>>"",""name"":""<<custname>>""}")
         Customer(9002, "Bina", "9876500002")
