@@ -683,8 +683,9 @@ Public Class Cls_Relax_SMS_Service
             Dim Result As String = ""
 
             ' The caller lists only 10-digit mobiles, so 10 characters or more is at least one number.
+            ' SendSms puts the country code before the first number; each number after a comma gets it here.
             If MobileList.Length >= 10 Then
-                Result = SendSms(Url, MobileList, Message, Date.Now)
+                Result = SendSms(Url, Replace(MobileList, ",", "," & Prop_Country_Code), Message, Date.Now)
             Else
                 Result = "Invalid Mobile Number"
             End If

@@ -103,8 +103,8 @@ Public Class RelaxEasyReach_Tests
         Dim Response As String = Closed(999999, 9021)
         Dim Sent = Kept("sms")
         Dim Message = Sent.Last(Function(M) CStr(M("message")) = "Sale today")
-        Assert.Equal("919876500021,9876500022", CStr(Message("mobile")))
-        Assert.Equal({"Sent to 919876500021,9876500022, message id " & (Sent.IndexOf(Message) + 1), Response}, {Response, Closed(999999, 9022)})
+        Assert.Equal("919876500021,919876500022", CStr(Message("mobile")))
+        Assert.Equal({"Sent to 919876500021,919876500022, message id " & (Sent.IndexOf(Message) + 1), Response}, {Response, Closed(999999, 9022)})
     End Sub
 
     <Fact>
