@@ -753,9 +753,9 @@ Public Class Cls_Mast_Offers
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_Operator)
             ' From, To and Notify amounts go into the Start, End and Notify amount columns, in
             ' that order.
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_From_Amt)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_To_Amt)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_Notify_Amt)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_From_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_To_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Bill_Notify_Amt).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", getdate()"
             Sql_FullQuery = Sql_FullQuery & ")"
             Con_Tran.Execute(Sql_FullQuery)
@@ -792,8 +792,8 @@ Public Class Cls_Mast_Offers
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Trim(Prop_Prod_Offer_On), "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_Offer_Based_On)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_Offer_Operator)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_From_Value)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_To_Value)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_From_Value).ToString(Globalization.CultureInfo.InvariantCulture)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_To_Value).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Prod_Exception)
             Sql_FullQuery = Sql_FullQuery & ", getdate()"
             Sql_FullQuery = Sql_FullQuery & ")"
@@ -865,7 +865,7 @@ Public Class Cls_Mast_Offers
             Sql_FullQuery = Sql_FullQuery & ", '" & Replace(Trim(Prop_Issue_Offer_Satisfied), "'", "''") & "'"
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Issue_Offer_Type)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Issue_Item_Code)
-            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Issue_Value)
+            Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Issue_Value).ToString(Globalization.CultureInfo.InvariantCulture)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Issue_Extra_Code)
             Sql_FullQuery = Sql_FullQuery & ", " & Val(Prop_Issue_Extra_Qty)
             Sql_FullQuery = Sql_FullQuery & ", getdate()"

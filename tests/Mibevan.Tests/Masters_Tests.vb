@@ -267,6 +267,32 @@ Public Class Masters_Tests
     End Sub
 
     <Fact>
+    Public Sub Bill_Offer_Saved_Under_A_Comma_Decimal_Culture_Keeps_Its_Fractional_Amount()
+        Dim Name As String = "Test offer " & (Now.Ticks Mod 100000)
+        Dim Frm As FrmOffers = Nothing, Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Frm = CType(Back_Office.Open_Menu(13001), FrmOffers)
+            Using Closer As New Modal_Closer
+                Ctl(Frm, "Txt_Offer_Name").Text = Name
+                Ctl(Frm, "Txt_Bill_From_Value").Text = "499.5"
+                Ctl(Frm, "Txt_Bill_To_Value").Text = "1000"
+                Ctl(Frm, "Txt_Bill_Value").Text = "10"
+                ' Saved (F1) where numbers are written with a decimal comma (de-DE): the bill range keeps its 499.5.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                Frm.FuncKey_1.PerformClick()
+            End Using
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal(499.5D, CDec(Con.GetValue_Params("Select Off_Bill_Start_Amount from Mast_Offer_Bill where Off_Bill_Offer_Code in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            If Frm IsNot Nothing Then Frm.Dispose()
+            For Each Table As String In {"Mast_Offer_Issue|Off_Iss_Offer_Code", "Mast_Offer_Bill|Off_Bill_Offer_Code", "Mast_Offer_Head|Off_Head_Code"}
+                Con.Execute_Params("Delete from " & Table.Split("|")(0) & " where " & Table.Split("|")(1) & " in (Select Off_Head_Code from Mast_Offer_Head where Off_Head_Name = @P0)", Name)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Item_Is_Given_A_Unit_With_Its_Conversion()
         Dim Item_Code As Long = Val(Con.GetValue("Select min(Item_Code) from Mast_Item where Item_Name = 'Tea'") & "")
         Dim Uom_Code As Long = Val(Con.GetValue("Select min(Uom_Code) from Mast_Uom where Uom_Name = 'Nos'") & "")
