@@ -357,9 +357,8 @@ Public Class Cls_Recipe_Management
             Sql_InsertQuery = "Insert Into Mast_Food_Recipe_Head (Fr_code,Fr_Qty,Ts) Values ("
 
             Sql_ValueQuery = " " & Val(Prop_Recipe_Code) & ","
-            ' Doubles are also turned into text with the current culture. A culture that uses a
-            ' comma as its decimal separator would add an extra comma to the value list.
-            Sql_ValueQuery += " " & Prop_Recipe_Qty & ","
+            ' The quantity is written with a decimal point, whatever the client's culture.
+            Sql_ValueQuery += " " & Prop_Recipe_Qty.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Sql_ValueQuery += " Getdate())"
 
             Sql_FullQuery = Sql_InsertQuery & Sql_ValueQuery
@@ -388,7 +387,7 @@ Public Class Cls_Recipe_Management
             Sql_ValueQuery += " " & Prop_Recipe_Item_code & ","
             ' The same Recipe_Qty field holds the head quantity and each ingredient quantity. The
             ' caller must reset it (and Recipe_ItemCode) before every detail row.
-            Sql_ValueQuery += " " & Prop_Recipe_Qty & ","
+            Sql_ValueQuery += " " & Prop_Recipe_Qty.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Sql_ValueQuery += " Getdate())"
 
             ' The helper overwrites Sql_InsertQuery as a side effect. That is why the values are
@@ -426,7 +425,7 @@ Public Class Cls_Recipe_Management
 
             Sql_ValueQuery = " " & Prop_Prod_Plan_No & ","
             Sql_ValueQuery &= " " & Prop_Recipe_Code & ","
-            Sql_ValueQuery &= " " & Prop_Prod_Plan_Qty & ","
+            Sql_ValueQuery &= " " & Prop_Prod_Plan_Qty.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             ' The date goes in as invariant text (Sql_Date_Text), whatever the client's culture.
             Sql_ValueQuery &= " '" & Sql_Date_Text(Prop_Prod_Plan_Date) & "',"
             ' A new plan line always starts at status 1. Update_Production_Plan_Status later moves
@@ -523,10 +522,10 @@ Public Class Cls_Recipe_Management
             ' Bom_sno numbers the lines within one Bom_No. The caller sets it for each detail row.
             Sql_ValueQuery &= Prop_Bom_Sno & ","
             Sql_ValueQuery &= Prop_Bom_Item_code & ","
-            Sql_ValueQuery &= Prop_Bom_Item_Issued_Qty & ","
-            Sql_ValueQuery &= Prop_Bom_Item_Cost & ","
-            Sql_ValueQuery &= Prop_Bom_Item_Taxable_Cost & ","
-            Sql_ValueQuery &= Prop_Bom_Item_Net_cost & ","
+            Sql_ValueQuery &= Prop_Bom_Item_Issued_Qty.ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Prop_Bom_Item_Cost.ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Prop_Bom_Item_Taxable_Cost.ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Prop_Bom_Item_Net_cost.ToString(Globalization.CultureInfo.InvariantCulture) & ","
             ' Company and location come from the same properties as the issue head. When one
             ' instance writes both, the head and its details share them.
             Sql_ValueQuery &= Prop_Bom_comp_code & ","
@@ -598,19 +597,20 @@ Public Class Cls_Recipe_Management
 
 
             ' Val turns each number into a Double before it is concatenated. A whole value such as
-            ' 15 is still written as 15.
+            ' 15 is still written as 15; quantities, prices and costs with a decimal point, whatever
+            ' the client's culture.
             Sql_ValueQuery = Val(Prop_recipe_Finished_Goods_No) & ","
             Sql_ValueQuery &= Val(Prop_recipe_Finished_Goods_RefNo) & ","
             Sql_ValueQuery &= Val(Prop_recipe_Finished_Goods_PlanNo) & ","
             Sql_ValueQuery &= Val(Prop_recipe_Finished_Goods_Recipecode) & ","
             Sql_ValueQuery &= "'" & Sql_Date_Text(Prop_Recipe_Finished_DAte) & "',"
-            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Planned_Qty) & ","
-            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Qty) & ","
+            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Planned_Qty).ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Qty).ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Batchdtl_Code) & ","
-            Sql_ValueQuery &= Val(Prop_Recipe_Selling) & ","
-            Sql_ValueQuery &= Val(Prop_Recipe_Mrp) & ","
-            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Cost) & ","
-            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Taxble_Cost) & ","
+            Sql_ValueQuery &= Val(Prop_Recipe_Selling).ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Val(Prop_Recipe_Mrp).ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Cost).ToString(Globalization.CultureInfo.InvariantCulture) & ","
+            Sql_ValueQuery &= Val(Prop_Recipe_Finished_Goods_Taxble_Cost).ToString(Globalization.CultureInfo.InvariantCulture) & ","
             Sql_ValueQuery &= Val(Prop_Recipe_Comp) & ","
             ' User and counter are read from the Bom_Userid and Bom_CtrCode properties, even for
             ' finished goods and plan rows. They must be set before any of these saves.

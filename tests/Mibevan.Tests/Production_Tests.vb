@@ -122,6 +122,33 @@ Public Class Production_Tests
     End Sub
 
     <Fact>
+    Public Sub Recipe_Saved_Under_A_Comma_Decimal_Culture_Keeps_Its_Fractional_Quantities()
+        Add_Items()
+        Dim Frm As FrmOpening = Nothing, Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(16004), FrmOpening)
+                Application.DoEvents()
+                Pick_Cake(Frm)
+                Frm.TxtQty.Text = "2.5"
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "F987802")
+                Back_Office.Type_Cell(Frm.Bp_Item, "Qty", 0, "0.5")
+                ' Saved (F10) where numbers are written with a decimal comma (de-DE): 2.5 cakes take 0.5 of flour.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F10)
+            End Using
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal({2.5, 0.5}, {Value("Select Fr_Qty from Mast_Food_Recipe_Head where Fr_code = @P0", Cake), Value("Select Fr_Item_Qty from Mast_Food_Recipe_Dtl where Fr_code = @P0", Cake)})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Each_Screen_Refuses_Its_Mistake()
         Add_Items()
         ' The cake's recipe, and a plan of 30 cakes: more flour (15) than the batch holds (10).
