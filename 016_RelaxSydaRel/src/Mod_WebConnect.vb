@@ -234,13 +234,14 @@ Module Mod_WebConnect
         Try
             Dim Value As String = ""
             Dim Str() As String = Split(Data, """Error"":[")
-            ' StatusCd gets all text before "Error":[ with only the status_cd key, commas and
-            ' braces removed.
+            ' StatusCd gets the status_cd value: the text up to the first comma, without the key,
+            ' braces and quotes.
             Value = Str(0)
             Value = Replace(Value, """status_cd"":", "") & ""
-            Value = Replace(Value, ",", "") & ""
+            Value = Split(Value, ",")(0)
             Value = Replace(Value, "{", "") & ""
             Value = Replace(Value, "}", "") & ""
+            Value = Replace(Value, """", "") & ""
             GstReponse.StatusCd = Value
 
             ' The key test is case-insensitive, so "InfoDtls":[ in the reply also takes this
@@ -326,9 +327,10 @@ Module Mod_WebConnect
             Dim Str() As String = Split(Data, """response_data"":{")
             Value = Str(0)
             Value = Replace(Value, """status_cd"":", "") & ""
-            Value = Replace(Value, ",", "") & ""
+            Value = Split(Value, ",")(0)
             Value = Replace(Value, "{", "") & ""
             Value = Replace(Value, "}", "") & ""
+            Value = Replace(Value, """", "") & ""
             GstReponse.StatusCd = Value
 
             Str = Split(Str(1), """AckNo"":")

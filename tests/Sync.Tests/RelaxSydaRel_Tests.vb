@@ -80,4 +80,12 @@ Public Class RelaxSydaRel_Tests
         Assert.Equal({"item_21.jpg", ""}, {"21", "22"}.Select(Function(Code) CStr(Items(Code)("item_image"))))
     End Sub
 
+    <Fact>
+    Public Sub The_E_Invoice_Replies_Give_Their_Status_Code()
+        Dim Reply As New ZendeNo.Cls_GstCafeResponse, Failed As New ZendeNo.Cls_GstCafeResponse
+        Assert.Equal("IRN : irn1", Mod_WebConnect.GetGstCafeResponse(Reply, "{""status_cd"":""1"",""status_desc"":""Success"",""response_data"":{""AckNo"":""11"",""AckDt"":""2021-07-15 11:38:00"",""Irn"":""irn1"",""SignedInvoice"":""si"",""SignedQrCode"":""qr"",""Status"":""ACT"",""EwbNo"":null,""EwbDt"":null,""EwbValidTill"":null,""Remarks"":null,""InfoDtls"":null,""JwtIssuer"":""gstcafe"",""exp"":1894410903},""msg"":""event procceed""}"))
+        Mod_WebConnect.GetGstCafeError(Failed, "{""status_cd"":""4"",""status_desc"":""Failure"",""msg"":""Multiple error(s)"",""Error"":[{""ErrorCode"":2280,""ErrorMessage"":""Supplier GSTIN is required""}]}")
+        Assert.Equal({"1", "4"}, {Reply.StatusCd, Failed.StatusCd})
+    End Sub
+
 End Class
