@@ -740,4 +740,35 @@ Public Class Stock_Tests
             Remove_Items()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Opening_Stock_Saved_Under_A_Comma_Decimal_Culture_Keeps_Its_Fractional_Quantity()
+        Remove_Items()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Id, Item_Name, Item_Status, Item_Type, Item_Basic_Cost, Item_Net_Cost, Item_Selling, Item_Mrp, Item_Pur_TaxCode, Item_Sal_TaxCode)" &
+                           " values (@P0, 'B987711', 'Test bulk 987711', 1, 1, 40, 40, 50, 55, 1, 1)", Bulk)
+        Dim Frm As FrmOpening = Nothing, Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(4001), FrmOpening)
+                Application.DoEvents()
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                If Frm.Bp_Item.CurrentCell.RowIndex = 0 Then Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 1)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "B987711")
+                For Each Col_Text In {({"Qty", "2.5"}), ({"Rate", "40"})}
+                    Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item(Col_Text(0), 0)
+                    Frm.Bp_Item.BeginEdit(True)
+                    Back_Office.Type_Key(Frm.Bp_Item.EditingControl, Col_Text(1))
+                Next
+                ' Saved (F5) where numbers are written with a decimal comma (de-DE): the line keeps its 2.5.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F5)
+            End Using
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal(2.5, Value("Select sum(Open_Qty) from Tran_Open_Dtl where Open_Item_Code = @P0", Bulk))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
 End Class
