@@ -187,9 +187,8 @@ Module Mod_WebConnect
     End Function
     ''' <summary>
     ''' Reads an error reply by splitting the raw text on fixed markers instead of parsing JSON, so
-    ''' key spelling, case and order must match exactly. The text before "Error":[ becomes StatusCd
-    ''' with the key name, commas and braces removed but quotes kept, e.g. {"status_cd":"0", gives
-    ''' "0" with its quotes.
+    ''' key spelling, case and order must match exactly. StatusCd gets the status_cd value alone,
+    ''' without key, braces and quotes, e.g. {"status_cd":"0", gives 0.
     ''' </summary>
     Public Function GetGstCafeError(GstReponse As ZendeNo.Cls_GstCafeResponse, Data As String) As String
         Try
@@ -198,9 +197,10 @@ Module Mod_WebConnect
             Ary = Split(Data, """Error"":[")
             Str = Ary(0)
             Str = Replace(Str, """status_cd"":", "") & ""
-            Str = Replace(Str, ",", "") & ""
+            Str = Split(Str, ",")(0)
             Str = Replace(Str, "{", "") & ""
             Str = Replace(Str, "}", "") & ""
+            Str = Replace(Str, """", "") & ""
 
             GstReponse.StatusCd = Str
             ' This test ignores case but the split below does not. When infodtls holds a list,
@@ -279,9 +279,10 @@ Module Mod_WebConnect
             Ary = Split(Data, """response_data"":{")
             Str = Ary(0)
             Str = Replace(Str, """status_cd"":", "") & ""
-            Str = Replace(Str, ",", "") & ""
+            Str = Split(Str, ",")(0)
             Str = Replace(Str, "{", "") & ""
             Str = Replace(Str, "}", "") & ""
+            Str = Replace(Str, """", "") & ""
 
             GstReponse.StatusCd = Str
 
