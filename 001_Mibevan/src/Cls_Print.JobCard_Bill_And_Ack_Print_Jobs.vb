@@ -16,7 +16,7 @@ Partial Public Class Cls_Print
     ''' Dv_Job_Head's JobCard_No as the group number. Dv_Job_Head must hold at least one row.
     ''' </summary>
     Private Function Get_JobCard_Spares_Dv() As DataView
-        Sql = "Select Item_Name, Spares_Qty, Spares_Rate, Spares_Amount"
+        Sql = "Select Item_Name, Item_Decimal, Spares_Qty, Spares_Rate, Spares_Amount"
         Sql += " From Srv_Tran_Job_Card_Spares"
         Sql += " Inner join Mast_Item on item_code = Spares_item_code"
         ' Val turns non-numeric text into 0, so the filter then matches group 0.

@@ -304,6 +304,7 @@ Partial Public Class Cls_Print
                 ln_Qty = Val(Dv_Job_Spares(I)("Spares_Qty").ToString & "")
                 ln_rate = Val(Dv_Job_Spares(I)("Spares_Rate").ToString & "")
                 ln_Amount = Val(Dv_Job_Spares(I)("Spares_Amount").ToString & "")
+                Tmp_Qty_Decimal_Points = Val(Dv_Job_Spares(I)("Item_Decimal").ToString & "")
 
                 Sno = Sno + 1
                 gstr = Format(ln_Qty, IIf(Tmp_Qty_Decimal_Points = 0, "#0", "#0." & New String("0", Tmp_Qty_Decimal_Points)))

@@ -257,6 +257,24 @@ Public Class JobCard_Tests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Job_Card_Bill_Prints_A_Spare_Quantity_With_Its_Items_Decimals()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Name, Item_Decimal, Item_Status) values (987802, 'Test spare 987802', '3', 1)")
+        Con.Execute_Params("Insert into Srv_Tran_Job_Card_Head (JobCard_No, JobCard_Group_No, JobCard_Date, JobCard_Bill_No, JobCard_Bill_Date, JobCard_Est_Amt, JobCard_Bill_Amt) values (987802, 987802, getdate(), 987802, getdate(), 0, 150)")
+        Con.Execute_Params("Insert into Srv_Tran_Job_Card_Spares (Spares_JobCard_No, Spares_Item_Code, Spares_Qty, Spares_Rate, Spares_Amount) values (987802, 987802, 1.5, 100, 150)")
+        Try
+            Get_JobCard_Print_Config()
+            Dim Since As Date = Now
+            PrintJobCardBill(987802)
+            ' 1.5 of an item kept to 3 decimals prints as 1.500 (not rounded to 2).
+            Assert.Matches("TEST SPARE 987802\s+1\.500\s+100\.00\s+150\.00", Back_Office.Printed_Text(Since, "TEST SPARE 987802"))
+        Finally
+            Con.Execute_Params("Delete from Srv_Tran_Job_Card_Spares where Spares_JobCard_No = 987802")
+            Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_No = 987802")
+            Con.Execute_Params("Delete from Mast_Item where Item_Code = 987802")
+        End Try
+    End Sub
+
     Private Shared Sub Remove_Card()
         Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_Cust_Mobile = @P0", Mobile)
         Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code in (Select Cust_Code from Mast_Customer where Cust_Mobile = @P0)", Mobile)
