@@ -21,6 +21,7 @@ Partial Public Class FrmRep_Ledger
         Dim Total_ChqReturns_Amt As Double
         Dim Total_Income_Debit As Double
         Dim Total_Income_Credit As Double
+        Dim Pl_Row As Integer
         Dim Bp_Total_Dv As New DataView
 
         Try
@@ -496,22 +497,24 @@ Skip:
                     Next I
                     If Prop_Tran_Type = Bp_Leder_Report.LedRep_Profit_N_Loss Then
                         With Bp_OutSum
-                            ' The profit and loss layout writes fixed rows 4 to 6 (stock, gross
-                            ' result and totals), so the grid is grown to at least seven rows.
+                            ' The profit and loss layout adds three rows (stock, gross result and
+                            ' totals) from Pl_Row, below the ledger rows and not before row 4, so
+                            ' the grid is grown to at least seven rows.
                             If Bp_OutSum.RowCount < 4 Then .RowCount = 4
+                            Pl_Row = .RowCount
                             .RowCount = Bp_OutSum.RowCount + 3
 
-                            .Item(FlexLed_Sno, 4).Value = "5"
-                            .Item(FlexLed_Sno, 5).Value = "6"
-                            .Item(FlexLed_Sno, 6).Value = "7"
-                            .Rows(4).Tag = "DND"
-                            .Rows(5).Tag = "DND"
-                            .Rows(6).Tag = "DND"
+                            .Item(FlexLed_Sno, Pl_Row).Value = Pl_Row + 1
+                            .Item(FlexLed_Sno, Pl_Row + 1).Value = Pl_Row + 2
+                            .Item(FlexLed_Sno, Pl_Row + 2).Value = Pl_Row + 3
+                            .Rows(Pl_Row).Tag = "DND"
+                            .Rows(Pl_Row + 1).Tag = "DND"
+                            .Rows(Pl_Row + 2).Tag = "DND"
 
-                            .Item(FlexLed_PL_Dr_Name, 4).Value = "OPENING STOCK"
-                            .Item(FlexLed_PL_Cr_Name, 4).Value = "CLOSING STOCK"
-                            .Item(FledLed_PL_Dr_Amt, 4).Value = Pl_Opening
-                            .Item(FlexLed_PL_Cr_Amt, 4).Value = Pl_Closing
+                            .Item(FlexLed_PL_Dr_Name, Pl_Row).Value = "OPENING STOCK"
+                            .Item(FlexLed_PL_Cr_Name, Pl_Row).Value = "CLOSING STOCK"
+                            .Item(FledLed_PL_Dr_Amt, Pl_Row).Value = Pl_Opening
+                            .Item(FlexLed_PL_Cr_Amt, Pl_Row).Value = Pl_Closing
 
                         End With
                     End If
@@ -618,64 +621,64 @@ Skip:
             End If
 
             If Prop_Tran_Type = Bp_Leder_Report.LedRep_Profit_N_Loss Then
-                ' Row 4 holds the stock figures. Opening stock joins the debit side and closing
+                ' Row Pl_Row holds the stock figures. Opening stock joins the debit side and closing
                 ' stock joins the credit side before the gross result is worked out.
-                Total_Income_Debit = Val(Total_Debit) + Val(Bp_OutSum.Item(FledLed_PL_Dr_Amt, 4).Value)
-                Total_Income_Credit = Val(Total_Credit) + Val(Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 4).Value)
+                Total_Income_Debit = Val(Total_Debit) + Val(Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row).Value)
+                Total_Income_Credit = Val(Total_Credit) + Val(Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row).Value)
 
-                ' The gross result is written in row 5 on the smaller side so that both sides
+                ' The gross result is written in row Pl_Row + 1 on the smaller side so that both sides
                 ' balance. Debits of 8,000 against credits of 7,000 give a gross loss of 1,000 in
                 ' the credit column.
                 If Total_Income_Debit > Total_Income_Credit Then
                     Pl_Loss_or_profit = "Gross Loss"
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 5).Value = Pl_Loss_or_profit
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 5).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 5).Style.ForeColor = Color.FromArgb(246, 8, 4)
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 5).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 5).Value = (Total_Income_Debit - Total_Income_Credit)
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 5).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 5).Style.ForeColor = Color.FromArgb(246, 8, 4)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 1).Value = Pl_Loss_or_profit
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 1).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 1).Style.ForeColor = Color.FromArgb(246, 8, 4)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 1).Value = (Total_Income_Debit - Total_Income_Credit)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 1).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 1).Style.ForeColor = Color.FromArgb(246, 8, 4)
 
                     Con.Remove_DataTable("AccVoucher_PlIncomes", False)
                     Con.Fill_DataSet(Report_SqlQry, "AccVoucher_PlIncomes", False)
                     Bp_Total_Dv = New DataView(Con_DataSet.Tables("AccVoucher_PlIncomes"), "Vouch_Ledger_Code in (-9,-8)", "Vouch_Date,Vouch_No", DataViewRowState.CurrentRows)
                 Else
                     Pl_Loss_or_profit = "Gross Profit"
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 5).Value = Pl_Loss_or_profit
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 5).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 5).Style.ForeColor = Color.FromArgb(12, 100, 5)
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 5).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 5).Value = (Total_Income_Credit - Total_Income_Debit)
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 5).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 5).Style.ForeColor = Color.FromArgb(12, 100, 5)
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 1).Value = Pl_Loss_or_profit
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 1).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 1).Style.ForeColor = Color.FromArgb(12, 100, 5)
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 1).Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 1).Value = (Total_Income_Credit - Total_Income_Debit)
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 1).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 1).Style.ForeColor = Color.FromArgb(12, 100, 5)
 
                     Con.Remove_DataTable("AccVoucher_PlIncomes", False)
                     Con.Fill_DataSet(Report_SqlQry, "AccVoucher_PlIncomes", False)
                     Bp_Total_Dv = New DataView(Con_DataSet.Tables("AccVoucher_PlIncomes"), "Vouch_Ledger_Code in (-9,-8)", "Ledger_Name", DataViewRowState.CurrentRows)
                 End If
-                Bp_OutSum.Item(FlexLed_PL_Dr_Name, 6).Value = "Total : "
-                Bp_OutSum.Item(FlexLed_PL_Dr_Name, 6).Style.Font = New Font("verdana", 10, FontStyle.Bold)
-                Bp_OutSum.Item(FlexLed_PL_Dr_Name, 6).Style.Alignment = DataGridViewContentAlignment.MiddleRight
+                Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 2).Value = "Total : "
+                Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 2).Style.Font = New Font("verdana", 10, FontStyle.Bold)
+                Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 2).Style.Alignment = DataGridViewContentAlignment.MiddleRight
 
-                Bp_OutSum.Item(FlexLed_PL_Cr_Name, 6).Value = "Total : "
-                Bp_OutSum.Item(FlexLed_PL_Cr_Name, 6).Style.Font = New Font("verdana", 10, FontStyle.Bold)
-                Bp_OutSum.Item(FlexLed_PL_Cr_Name, 6).Style.Alignment = DataGridViewContentAlignment.MiddleRight
+                Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 2).Value = "Total : "
+                Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 2).Style.Font = New Font("verdana", 10, FontStyle.Bold)
+                Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 2).Style.Alignment = DataGridViewContentAlignment.MiddleRight
 
                 Dim Dr_Temp_Total As Double
                 Dim Cr_Temp_Total As Double
-                ' The row 6 totals add the row 5 gross figure to each side. On the side without
+                ' The row Pl_Row + 2 totals add the row Pl_Row + 1 gross figure to each side. On the side without
                 ' it, Val of the empty cell adds 0.
-                Dr_Temp_Total = Val(Total_Income_Debit) + Val(Bp_OutSum.Item(FledLed_PL_Dr_Amt, 5).Value)
-                Cr_Temp_Total = Val(Total_Income_Credit) + Val(Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 5).Value)
-                Bp_OutSum.Item(FledLed_PL_Dr_Amt, 6).Value = Dr_Temp_Total
-                Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 6).Value = Cr_Temp_Total
-                Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 6).Style.Font = New Font("verdana", 10, FontStyle.Bold)
-                Bp_OutSum.Item(FledLed_PL_Dr_Amt, 6).Style.Font = New Font("verdana", 10, FontStyle.Bold)
+                Dr_Temp_Total = Val(Total_Income_Debit) + Val(Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 1).Value)
+                Cr_Temp_Total = Val(Total_Income_Credit) + Val(Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 1).Value)
+                Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 2).Value = Dr_Temp_Total
+                Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 2).Value = Cr_Temp_Total
+                Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 2).Style.Font = New Font("verdana", 10, FontStyle.Bold)
+                Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 2).Style.Font = New Font("verdana", 10, FontStyle.Bold)
 
                 Dim Temp_RowCount As Integer
                 Temp_RowCount = Bp_OutSum.RowCount
-                ' With fewer than two -9 or -8 rows, two rows are still added, so rows 7 and 8,
-                ' which hold the net result below, exist.
+                ' With fewer than two -9 or -8 rows, two rows are still added, so rows Pl_Row + 3
+                ' and Pl_Row + 4, which hold the net result below, exist.
                 Bp_OutSum.RowCount = Temp_RowCount + Math.Max(Bp_Total_Dv.Count, 2)
 
                 For I = 0 To Bp_Total_Dv.Count - 1
@@ -709,29 +712,29 @@ Skip:
                     Bp_OutSum.Rows(Temp_RowCount).Tag = "DND"
 
                 Next
-                ' The gross figure is carried to row 7 on the opposite side. The net result in row
-                ' 8 combines it with the amounts already in rows 7 and 8.
+                ' The gross figure is carried to row Pl_Row + 3 on the opposite side. The net result
+                ' in row Pl_Row + 4 combines it with the amounts already in those two rows.
                 If Total_Income_Debit > Total_Income_Credit Then
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 7).Value = Bp_OutSum.Item(FlexLed_PL_Cr_Name, 5).Value
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 7).Value = Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 5).Value
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 3).Value = Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 1).Value
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 3).Value = Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 1).Value
 
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 8).Value = "Net Loss "
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 8).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 8).Value = Bp_OutSum.Item(FledLed_PL_Dr_Amt, 7).Value + Bp_OutSum.Item(FledLed_PL_Dr_Amt, 8).Value - Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 7).Value
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 4).Value = "Net Loss "
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 4).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 4).Value = Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 3).Value + Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 4).Value - Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 3).Value
 
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 8).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 8).Style.ForeColor = Color.FromArgb(246, 8, 4)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 4).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 4).Style.ForeColor = Color.FromArgb(246, 8, 4)
 
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 8).Style.ForeColor = Color.FromArgb(246, 8, 4)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 4).Style.ForeColor = Color.FromArgb(246, 8, 4)
                 Else
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, 7).Value = Bp_OutSum.Item(FlexLed_PL_Dr_Name, 5).Value
-                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 7).Value = Bp_OutSum.Item(FledLed_PL_Dr_Amt, 5).Value
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 8).Value = "Net Profit "
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 8).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, 8).Style.ForeColor = Color.FromArgb(12, 100, 5)
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 8).Value = Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 7).Value + Bp_OutSum.Item(FlexLed_PL_Cr_Amt, 8).Value - Bp_OutSum.Item(FledLed_PL_Dr_Amt, 7).Value
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 8).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
-                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, 8).Style.ForeColor = Color.FromArgb(12, 100, 5)
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Name, Pl_Row + 3).Value = Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 1).Value
+                    Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 3).Value = Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 1).Value
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 4).Value = "Net Profit "
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 4).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FlexLed_PL_Dr_Name, Pl_Row + 4).Style.ForeColor = Color.FromArgb(12, 100, 5)
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 4).Value = Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 3).Value + Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 4).Value - Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 3).Value
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 4).Style.Font = New Font("verdana", 9, FontStyle.Bold Or FontStyle.Italic)
+                    Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 4).Style.ForeColor = Color.FromArgb(12, 100, 5)
                 End If
 
                 Pl_Open_Status = 1 'To Disable the Opening and Closing Stock Entry

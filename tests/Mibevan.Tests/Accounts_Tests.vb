@@ -160,6 +160,27 @@ Public Class Accounts_Tests
     End Sub
 
     <Fact>
+    Public Sub Profit_And_Loss_Keeps_Each_Group_Row_Beside_Its_Stock_Rows()
+        ' A ledger under each of the four main groups, and a voucher posted to the direct incomes group itself: five rows.
+        Con.Execute_Params("Insert into Mast_Acc_Ledger (Ledger_Code, Ledger_Name, Ledger_Status, Ledger_Type, Ledger_Parent, ledger_parent_code, Ledger_Division) values " &
+                           "(987611, 'Test pl 1', 1, 1, 'P.-15.', -15, 2), (987612, 'Test pl 2', 1, 1, 'P.-14.', -14, 2), (987613, 'Test pl 3', 1, 1, 'P.-5.', -5, 2), (987614, 'Test pl 4', 1, 1, 'P.-6.', -6, 2)")
+        Con.Execute_Params("Insert into Acc_Voucher (Vouch_No, Vouch_Sno, Vouch_Date, Vouch_Tran_Type, Vouch_Ledger_Code, Vouch_Amt, Vouch_Comp) values " &
+                           "(987611, 1, @P0, 70, 987611, 1000, 1), (987611, 2, @P0, 70, 987612, -400, 1), (987611, 3, @P0, 70, 987613, -100, 1), (987611, 4, @P0, 70, 987614, 300, 1), (987611, 5, @P0, 70, -6, 50, 1)", Today)
+        Dim Closer As IDisposable = Input_Answer("0")
+        Try
+            Dim Pl As FrmRep_Ledger = CType(Back_Office.Open_Menu(11029), FrmRep_Ledger)
+            Dim Names = Pl.Bp_OutSum.Rows.Cast(Of DataGridViewRow).SelectMany(Function(R) {R.Cells("PL_Dr_Name").Value & "", R.Cells("PL_Cr_Name").Value & ""}).ToList
+            Pl.Dispose()
+            ' Each group row keeps its name, the stock rows come below them.
+            Assert.Equal({1, 1, 1, 2, 1}, {"Sales Accounts", "Purchase and Expense Accounts", "Indirect Expenses", "Direct Incomes", "OPENING STOCK"}.Select(Function(N) Names.Where(Function(X) X = N).Count).ToArray)
+        Finally
+            Closer.Dispose()
+            Con.Execute_Params("Delete from Acc_Voucher where Vouch_No = 987611")
+            Con.Execute_Params("Delete from Mast_Acc_Ledger where Ledger_Code between 987611 and 987614")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Account_Report_Grid_Fills_The_Screen_With_Its_Columns_In_View()
         Dim Trial As FrmRep_Ledger = CType(Back_Office.Open_Menu(11028), FrmRep_Ledger)
         Try
