@@ -377,16 +377,18 @@ Partial Public Class Cls_Print
             fHead1 = New Font(LanguageFontName, 8, FontStyle.Bold)
             e.Graphics.DrawString(Str, fHead1, Brushes.Black, Rect3, Format_Right)
 
-            ''Column Ref     SNo 5% ; Item Name 35% ; Hsn 10% ; Qty 8% ; Rate 10% ; Disc 8 % ; Taxble 10% ; Amount 14% ;
+            ''Column Ref     SNo 5% ; Item Name 35% ; Hsn 10% ; Qty 8% ; Rate 10% ; Disc 8 % ; Taxble 10% ; Amount 14% ; (MRP 8% after Qty, from Item Name, when printed)
 
-            Dim ItemNm_Perc As Double = 0, Qty_Perc As Double = 0, Rate_Perc As Double = 0, Disc_Perc As Double = 0, Taxable_Perc As Double = 0, Amt_Perc As Double = 0
+            Dim ItemNm_Perc As Double = 0, Qty_Perc As Double = 0, Rate_Perc As Double = 0, Disc_Perc As Double = 0, Taxable_Perc As Double = 0, Amt_Perc As Double = 0, Mrp_Perc As Double = 0
             ' Column widths as fractions of Wid. Portrait gives 5+35+10+8+10+8+10+14 = 100%.
             ' Landscape cut sheet gives 5+29+10+8+12+8+12+16 = 100%. Any change here must keep the
-            ' sum at 100 and must also be made in the per-row copy of this layout.
+            ' sum at 100 and must also be made in the per-row copy of this layout. The MRP column,
+            ' when printed, takes 8% of the item name's width.
             ItemNm_Perc = 0.35 : Disc_Perc = 0.1 : Taxable_Perc = 0.1 : Amt_Perc = 0.14
             If Print_Landscape = True And Prop_Print_A4Cut_Sheet = True Then
                 ItemNm_Perc = 0.29 : Disc_Perc = 0.12 : Taxable_Perc = 0.12 : Amt_Perc = 0.16
             End If
+            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then ItemNm_Perc -= 0.08 : Mrp_Perc = 0.08
             ' The heading row is 30 high, so two-word headings can wrap onto a second line. Row
             ' height returns to 15 after the heading.
             CurWid = 30
@@ -395,7 +397,8 @@ Partial Public Class Cls_Print
             Rect3 = New Rectangle(Rect2.Left + Rect2.Width, Rect2.Top, ItemNm_Perc * Wid, CurWid)
             Rect4 = New Rectangle(Rect3.Left + Rect3.Width, Rect3.Top, 10 / 100 * Wid, CurWid)
             Rect5 = New Rectangle(Rect4.Left + Rect4.Width, Rect4.Top, 8 / 100 * Wid, CurWid)
-            Rect6 = New Rectangle(Rect5.Left + Rect5.Width, Rect5.Top, Disc_Perc * Wid, CurWid)
+            Rect9 = New Rectangle(Rect5.Left + Rect5.Width, Rect5.Top, Mrp_Perc * Wid, CurWid)
+            Rect6 = New Rectangle(Rect9.Left + Rect9.Width, Rect9.Top, Disc_Perc * Wid, CurWid)
             Rect7 = New Rectangle(Rect6.Left + Rect6.Width, Rect6.Top, 8 / 100 * Wid, CurWid)
             Rect8 = New Rectangle(Rect7.Left + Rect7.Width, Rect7.Top, Taxable_Perc * Wid, CurWid)
             Rect10 = New Rectangle(Rect8.Left + Rect8.Width, Rect8.Top, Amt_Perc * Wid, CurWid)
@@ -404,6 +407,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawString("Description", fHead1, Brushes.Black, Rect3, Format_Left)
             e.Graphics.DrawString("Hsn Code", fHead1, Brushes.Black, Rect4, Format_Left)
             e.Graphics.DrawString("Qty", fHead1, Brushes.Black, Rect5, Format_Right)
+            If Val(Config_Var_Print_MRP_Bill_Value) = 1 Then e.Graphics.DrawString("MRP", fHead1, Brushes.Black, Rect9, Format_Right)
             e.Graphics.DrawString("Rate (Incl GST)", fHead1, Brushes.Black, Rect6, Format_Right)
             e.Graphics.DrawString("Dis%", fHead1, Brushes.Black, Rect7, Format_Right)
             e.Graphics.DrawString("Taxable Value", fHead1, Brushes.Black, Rect8, Format_Right)
@@ -417,6 +421,7 @@ Partial Public Class Cls_Print
             e.Graphics.DrawLine(Pens.Gray, Rect3.Left, Rect3.Top, Rect3.Left, PaperHt - CurWid * 23)
             e.Graphics.DrawLine(Pens.Gray, Rect4.Left, Rect4.Top, Rect4.Left, PaperHt - CurWid * 23)
             e.Graphics.DrawLine(Pens.Gray, Rect5.Left, Rect5.Top, Rect5.Left, PaperHt - CurWid * 23)
+            e.Graphics.DrawLine(Pens.Gray, Rect9.Left, Rect9.Top, Rect9.Left, PaperHt - CurWid * 23)
             e.Graphics.DrawLine(Pens.Gray, Rect6.Left, Rect6.Top, Rect6.Left, PaperHt - CurWid * 23)
             e.Graphics.DrawLine(Pens.Gray, Rect7.Left, Rect7.Top, Rect7.Left, PaperHt - CurWid * 23)
             e.Graphics.DrawLine(Pens.Gray, Rect8.Left, Rect8.Top, Rect8.Left, PaperHt - CurWid * 23)
@@ -575,7 +580,8 @@ Partial Public Class Cls_Print
                 Rect3 = New Rectangle(Rect2.Left + Rect2.Width, Rect2.Top, ItemNm_Perc * Wid, CurWid)
                 Rect4 = New Rectangle(Rect3.Left + Rect3.Width, Rect3.Top, 10 / 100 * Wid, CurWid)
                 Rect5 = New Rectangle(Rect4.Left + Rect4.Width, Rect4.Top, 8 / 100 * Wid, CurWid)
-                Rect6 = New Rectangle(Rect5.Left + Rect5.Width, Rect5.Top, Disc_Perc * Wid, CurWid)
+                Rect9 = New Rectangle(Rect5.Left + Rect5.Width, Rect5.Top, Mrp_Perc * Wid, CurWid)
+                Rect6 = New Rectangle(Rect9.Left + Rect9.Width, Rect9.Top, Disc_Perc * Wid, CurWid)
                 Rect7 = New Rectangle(Rect6.Left + Rect6.Width, Rect6.Top, 8 / 100 * Wid, CurWid)
                 Rect8 = New Rectangle(Rect7.Left + Rect7.Width, Rect7.Top, Taxable_Perc * Wid, CurWid)
                 Rect10 = New Rectangle(Rect8.Left + Rect8.Width, Rect8.Top, Amt_Perc * Wid, CurWid)
