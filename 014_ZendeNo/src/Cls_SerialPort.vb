@@ -610,7 +610,7 @@ Public Class Cls_SerialPort
                 If Prop_Prefix <> String.Empty Then
                     Pos_1 = InStr(Raw_Data, Prop_Prefix)
                     Pos_1 = Pos_1 + Prop_Prefix.Length
-                    If Pos_1 > 0 Then
+                    If Pos_1 > Prop_Prefix.Length Then
                         Raw_Data = Microsoft.VisualBasic.Mid(Raw_Data, Pos_1, Raw_Data.Length)
                     End If
                 End If

@@ -149,6 +149,16 @@ Public Class Sales_Tests
         End Using
     End Sub
 
+    ''' <summary>A scale set to a prefix ("ST,GS,") that a line comes without: the line's reading is kept whole.</summary>
+    <Fact>
+    Public Sub Scale_Line_Without_The_Prefix_Keeps_Its_Reading()
+        Using Scale As New ZendeNo.Cls_SerialPort With {.Pos_Accessories_Type = ZendeNo.Cls_SerialPort.Enum_Pos_Accessories_Type.Weighing_Scale,
+                .Read_Line = False, .Prefix = "ST,GS,", .Write_Data_Path = IO.Path.GetTempPath, .Write_Data_FileName = "Scale_Prefix.xml"}
+            Run(Scale, "MyPort_DataReceived", New Scale_Line With {.Line = "  1.250kg" & vbCrLf}, Nothing)
+            Assert.Equal("1.250", Scale.Result)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The tender's discount key: 10% keyed on a 20.00 bill takes 2.00 off, saved as the bill's cash discount and
     ''' tendered as 18.00 in cash; once a payment is collected the key is refused and the bill keeps its total.
@@ -207,8 +217,9 @@ Public Class Sales_Tests
 
     ''' <summary>The scale's end of the serial line: what the port has received.</summary>
     Private Class Scale_Line
+        Public Line As String = "ST,GS,  1.250kg" & vbCrLf
         Public Function ReadExisting() As String
-            Return "ST,GS,  1.250kg" & vbCrLf
+            Return Line
         End Function
     End Class
 End Class
