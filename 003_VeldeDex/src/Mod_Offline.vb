@@ -292,12 +292,15 @@ Module Mod_Offline
                         Next
                         'sales agent outstanding
                         MyFlash_Msg.Show_Flash_Msg("Processing Record " & RowIndex_Sal_Head + 1 & "/" & .Rows.Count & vbCr & "Agent Outstanding", "Data Synchronize", MessageBoxIcon.Information)
+                        ' The bill's agent entries take the agent's own sequence number, as an agent payment does.
+                        New_RefNo = Get_RefNum("Agent_Seq_Transaction", True)
                         If Val(.Rows(RowIndex_Sal_Head)("Bill_Book_Type")) = 1 Then
                             Res = Insert_Agent_Outstanding(Agent_Out_Tran, New_Bill_Seq, Val(.Rows(RowIndex_Sal_Head)("bill_no")), New_RefNo, New_Bill_RefNo, 3, 1, Dt_Sales_Agent, Dt_Sales_Head, RowIndex_Sal_Head)
                         Else
                             Res = Insert_Agent_Outstanding(Agent_Out_Tran, New_Bill_Seq, Val(.Rows(RowIndex_Sal_Head)("bill_no")), New_RefNo, New_Bill_RefNo, 4, 1, Dt_Sales_Agent, Dt_Sales_Head, RowIndex_Sal_Head)
                         End If
                         If Res <> String.Empty Then Throw New Exception(Res)
+                        If Dt_Sales_Agent.Select("Bill_No = " & Val(.Rows(RowIndex_Sal_Head)("bill_no"))).Length > 0 Then Set_RefNum("Agent_Seq_Transaction", New_RefNo)
 
 
                         MyFlash_Msg.Show_Flash_Msg("Processing Record " & RowIndex_Sal_Head + 1 & "/" & .Rows.Count & vbCr & "Loyalty", "Data Synchronize", MessageBoxIcon.Information)

@@ -94,6 +94,23 @@ Public Class Offline_Tests
         End Using
     End Sub
 
+    ''' <summary>A cash bill kept offline with an agent: its agent outstanding posts under the agent's own next sequence number.</summary>
+    <Fact>
+    Public Sub Agent_Outstanding_Takes_The_Agents_Sequence_Number()
+        Messages.Clear()
+        Using Host As FrmTouch_Host = Login()
+            Dim Seq As Long = Val(Value("Select Ref_Number from Ref_Number where Ref_Type = 'Agent_Seq_Transaction'") & "") + 1
+            Go_Offline()
+            Try
+                Keep_Offline_Bill(1701, 1701, 1, 12)
+                Con.Insert_Offline_Row("Tran_Sales_Head_Agent", Split("Bill_No Bill_Agent_Code Bill_Comm_Amt"), {Con_DataSet.Tables("Off_Tran_Sales_Head").Rows.Count, 1, 2})
+            Finally
+                Restart()
+            End Try
+            Assert.Equal(Seq, CLng(Value("Select Out_Seq_No from Out_Agent where Out_Tran_Type = 3 and Out_No = (Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'TillOff')")))
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The till starts with the server unreachable (a closed port): its first open fails and the user goes offline,
     ''' which loads the offline data downloaded beside the program (ModConnect.Set_User_DataSet's path).
