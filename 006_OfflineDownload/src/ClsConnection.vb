@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 
 Public Class ClsConnection
-    Dim Con_Server As SqlConnection
+    Dim Con_Server As New SqlConnection
     Dim Con_Client As SqlConnection
 
     Dim Con_Sqlcommand As SqlCommand

@@ -111,6 +111,14 @@ Public Class Offline_Tests
         End Using
     End Sub
 
+    ''' <summary>A new download connection (006) asked for a value before any Open opens itself, as it does once closed.</summary>
+    <Fact>
+    Public Sub Download_Connection_Opens_Itself_On_Its_First_Query()
+        Start()
+        Dim Download As New OfflineDownload.SyncOffline With {.ServerConnection = "Data Source=" & Con.Connection_DataSource & ";Initial Catalog=BPartner;User ID=sa;Password=" & Con.Connection_Password}
+        Assert.Equal(1, CInt(New OfflineDownload.ClsConnection().GetValue("Select 1")))
+    End Sub
+
     ''' <summary>
     ''' The till starts with the server unreachable (a closed port): its first open fails and the user goes offline,
     ''' which loads the offline data downloaded beside the program (ModConnect.Set_User_DataSet's path).
