@@ -583,7 +583,7 @@ Public Class Bp_Dgv
                 End If
 
             ElseIf InStr(Col_Tag.ToUpper, "PASSWORD".ToUpper) <> 0 Then
-                CurrentCell.Tag = e.Value
+                If e.RowIndex >= 0 Then Item(e.ColumnIndex, e.RowIndex).Tag = e.Value
                 If e.Value Is Nothing = False Then
                     ' The display shows one asterisk per character of the value.
                     e.Value = New String("*", e.Value.ToString.Length)

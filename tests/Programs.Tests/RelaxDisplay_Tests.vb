@@ -48,6 +48,24 @@ Public Class RelaxDisplay_Tests
         End Try
     End Sub
 
+    ''' <summary>A grid (Bp_Dgv) painting its password column while another cell is current: that cell keeps its own tag (READONLY).</summary>
+    <Fact>
+    Public Sub Password_Column_Leaves_The_Current_Cells_Tag()
+        Using Closer As New Modal_Closer, Frm As New Form, Grid As New Bp_Dgv With {.ColumnCount = 2, .RowCount = 2, .Dock = DockStyle.Fill}
+            Grid.Columns(1).Tag = "Password"
+            Grid.Item(1, 0).Value = "secret"
+            Grid.Item(1, 1).Value = "other"
+            Frm.Controls.Add(Grid)
+            Frm.Show()
+            Grid.CurrentCell = Grid.Item(0, 0)
+            Grid.Item(0, 0).Tag = "READONLY"
+            Grid.Refresh()
+            Assert.Equal("READONLY", Grid.Item(0, 0).Tag)
+            Assert.Equal("******", Grid.Item(1, 0).FormattedValue)
+            Assert.Empty(Closer.Texts)
+        End Using
+    End Sub
+
     ''' <summary>The grid's panel ends where the bottom panel (the Exit button's) begins, so no row of the grid lies behind it.</summary>
     <Fact>
     Public Sub Grid_Ends_Above_The_Bottom_Panel()
