@@ -107,7 +107,16 @@ Public Class Offline_Tests
             Finally
                 Restart()
             End Try
-            Assert.Equal(Seq, CLng(Value("Select Out_Seq_No from Out_Agent where Out_Tran_Type = 3 and Out_No = (Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'TillOff')")))
+            Dim Bill As Long = Val(Value("Select max(Bill_No) from Tran_Sales_Head where Ctr_Code = 'TillOff'") & "")
+            Try
+                Assert.Equal(Seq, CLng(Value("Select Out_Seq_No from Out_Agent where Out_Tran_Type = 3 and Out_No = @P0", Bill)))
+            Finally
+                ' The bill's bare rows (no tax columns, agent 1 without a ledger) would stop the later accounts postings.
+                For Each Sql As String In {"Delete from Out_Agent where Out_No = @P0", "Delete from Tran_Sales_Head_Agent where Bill_No = @P0", "Delete from Tran_Paym_Dtl where Bill_Paym_Tran_No = @P0 and Bill_Paym_Tran_Type = 15",
+                                           "Delete from Tran_Sales_Dtl where Bill_No = @P0", "Delete from Tran_Sales_Head where Bill_No = @P0"}
+                    Con.Execute_Params(Sql, Bill)
+                Next
+            End Try
         End Using
     End Sub
 
