@@ -122,6 +122,33 @@ Public Class Production_Tests
     End Sub
 
     <Fact>
+    Public Sub Recipe_Saved_Under_A_Comma_Decimal_Culture_Keeps_Its_Fractional_Quantities()
+        Add_Items()
+        Dim Frm As FrmOpening = Nothing, Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Using Closer As New Modal_Closer
+                Frm = CType(Back_Office.Open_Menu(16004), FrmOpening)
+                Application.DoEvents()
+                Pick_Cake(Frm)
+                Frm.TxtQty.Text = "2.5"
+                Frm.Bp_Item.CurrentCell = Frm.Bp_Item.Item("UD_Id", 0)
+                Back_Office.Type_Key(Frm.Bp_Item, Nothing)
+                Back_Office.Type_Key(Frm.Lov_Item.TxtSearch, "F987802")
+                Back_Office.Type_Cell(Frm.Bp_Item, "Qty", 0, "0.5")
+                ' Saved (F10) where numbers are written with a decimal comma (de-DE): 2.5 cakes take 0.5 of flour.
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                Back_Office.Type_Key(Frm, Nothing, Keys.F10)
+            End Using
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            Assert.Equal({2.5, 0.5}, {Value("Select Fr_Qty from Mast_Food_Recipe_Head where Fr_code = @P0", Cake), Value("Select Fr_Item_Qty from Mast_Food_Recipe_Dtl where Fr_code = @P0", Cake)})
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+            If Frm IsNot Nothing Then Frm.Dispose()
+            Remove_Items()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Each_Screen_Refuses_Its_Mistake()
         Add_Items()
         ' The cake's recipe, and a plan of 30 cakes: more flour (15) than the batch holds (10).
@@ -227,6 +254,24 @@ Public Class JobCard_Tests
         Finally
             If Frm IsNot Nothing Then Frm.Dispose()
             Remove_Card()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Job_Card_Bill_Prints_A_Spare_Quantity_With_Its_Items_Decimals()
+        Con.Execute_Params("Insert into Mast_Item (Item_Code, Item_Name, Item_Decimal, Item_Status) values (987802, 'Test spare 987802', '3', 1)")
+        Con.Execute_Params("Insert into Srv_Tran_Job_Card_Head (JobCard_No, JobCard_Group_No, JobCard_Date, JobCard_Bill_No, JobCard_Bill_Date, JobCard_Est_Amt, JobCard_Bill_Amt) values (987802, 987802, getdate(), 987802, getdate(), 0, 150)")
+        Con.Execute_Params("Insert into Srv_Tran_Job_Card_Spares (Spares_JobCard_No, Spares_Item_Code, Spares_Qty, Spares_Rate, Spares_Amount) values (987802, 987802, 1.5, 100, 150)")
+        Try
+            Get_JobCard_Print_Config()
+            Dim Since As Date = Now
+            PrintJobCardBill(987802)
+            ' 1.5 of an item kept to 3 decimals prints as 1.500 (not rounded to 2).
+            Assert.Matches("TEST SPARE 987802\s+1\.500\s+100\.00\s+150\.00", Back_Office.Printed_Text(Since, "TEST SPARE 987802"))
+        Finally
+            Con.Execute_Params("Delete from Srv_Tran_Job_Card_Spares where Spares_JobCard_No = 987802")
+            Con.Execute_Params("Delete from Srv_Tran_Job_Card_Head where JobCard_No = 987802")
+            Con.Execute_Params("Delete from Mast_Item where Item_Code = 987802")
         End Try
     End Sub
 

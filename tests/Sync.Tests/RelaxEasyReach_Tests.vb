@@ -103,8 +103,17 @@ Public Class RelaxEasyReach_Tests
         Dim Response As String = Closed(999999, 9021)
         Dim Sent = Kept("sms")
         Dim Message = Sent.Last(Function(M) CStr(M("message")) = "Sale today")
-        Assert.Equal("919876500021,9876500022", CStr(Message("mobile")))
-        Assert.Equal({"Sent to 919876500021,9876500022, message id " & (Sent.IndexOf(Message) + 1), Response}, {Response, Closed(999999, 9022)})
+        Assert.Equal("919876500021,919876500022", CStr(Message("mobile")))
+        Assert.Equal({"Sent to 919876500021,919876500022, message id " & (Sent.IndexOf(Message) + 1), Response}, {Response, Closed(999999, 9022)})
+    End Sub
+
+    <Fact>
+    Public Sub Sends_A_Promotional_Sms_Queued_To_One_Customer()
+        Run_Sql("Delete from Sms_Mast_Template where Temp_Code = 999999; Insert into Sms_Mast_Template (Temp_Code, Temp_Message) values (999999, 'Sale for one'); Delete from Sms_Tran_Notify where Tran_Temp_Code = 999999")
+        Customer(9023, "Indu", "9876500023")
+        Dim Response As String = Notify(999999, 9023, "")
+        Dim Sent = Kept("sms")
+        Assert.Equal("Sent to 919876500023, message id " & (Sent.FindLastIndex(Function(M) CStr(M("message")) = "Sale for one") + 1), Response)
     End Sub
 
     <Fact>
