@@ -666,8 +666,8 @@ Skip:
 
                 Dim Dr_Temp_Total As Double
                 Dim Cr_Temp_Total As Double
-                ' The row Pl_Row + 2 totals add the row Pl_Row + 1 gross figure to each side. On the side without
-                ' it, Val of the empty cell adds 0.
+                ' The row Pl_Row + 2 totals add the row Pl_Row + 1 gross figure to each side. On the
+                ' side without it, Val of the empty cell adds 0.
                 Dr_Temp_Total = Val(Total_Income_Debit) + Val(Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 1).Value)
                 Cr_Temp_Total = Val(Total_Income_Credit) + Val(Bp_OutSum.Item(FlexLed_PL_Cr_Amt, Pl_Row + 1).Value)
                 Bp_OutSum.Item(FledLed_PL_Dr_Amt, Pl_Row + 2).Value = Dr_Temp_Total
